@@ -1,0 +1,380 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmRetsore
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Dim DataGridViewCellStyle4 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmRetsore))
+        Me.grpDoc = New System.Windows.Forms.GroupBox()
+        Me.dgvAvailable = New System.Windows.Forms.DataGridView()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.cmbUserID = New CalnoRix.Windows.Control.Base.CalnoRixComboBox()
+        Me.lblUserID = New System.Windows.Forms.Label()
+        Me.btnselect = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.btnRestore = New System.Windows.Forms.Button()
+        Me.lblDateEnd = New System.Windows.Forms.Label()
+        Me.dgvSelected = New System.Windows.Forms.DataGridView()
+        Me.grpOut = New System.Windows.Forms.GroupBox()
+        Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
+        Me.tsCRNumber = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.tsUserID = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.tsNothing = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ToolStripProgressBar1 = New System.Windows.Forms.ToolStripProgressBar()
+        Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
+        Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
+        Me.btnRAL = New System.Windows.Forms.Button()
+        Me.btnRL = New System.Windows.Forms.Button()
+        Me.btnAAR = New System.Windows.Forms.Button()
+        Me.btnAR = New System.Windows.Forms.Button()
+        Me.btnClear = New System.Windows.Forms.Button()
+        Me.grpDoc.SuspendLayout()
+        CType(Me.dgvAvailable, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.GroupBox1.SuspendLayout()
+        CType(Me.dgvSelected, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.grpOut.SuspendLayout()
+        Me.StatusStrip1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'grpDoc
+        '
+        Me.grpDoc.Controls.Add(Me.dgvAvailable)
+        Me.grpDoc.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.grpDoc.Location = New System.Drawing.Point(12, 152)
+        Me.grpDoc.Name = "grpDoc"
+        Me.grpDoc.Size = New System.Drawing.Size(451, 294)
+        Me.grpDoc.TabIndex = 1
+        Me.grpDoc.TabStop = False
+        Me.grpDoc.Text = "Available permits to restore"
+        '
+        'dgvAvailable
+        '
+        Me.dgvAvailable.AllowUserToAddRows = False
+        Me.dgvAvailable.AllowUserToDeleteRows = False
+        DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        DataGridViewCellStyle3.SelectionForeColor = System.Drawing.Color.Black
+        Me.dgvAvailable.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle3
+        Me.dgvAvailable.BackgroundColor = System.Drawing.Color.White
+        Me.dgvAvailable.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.dgvAvailable.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.dgvAvailable.GridColor = System.Drawing.Color.Black
+        Me.dgvAvailable.Location = New System.Drawing.Point(6, 19)
+        Me.dgvAvailable.Name = "dgvAvailable"
+        Me.dgvAvailable.ReadOnly = True
+        Me.dgvAvailable.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.dgvAvailable.Size = New System.Drawing.Size(439, 269)
+        Me.dgvAvailable.StandardTab = True
+        Me.dgvAvailable.TabIndex = 0
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.btnClear)
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Controls.Add(Me.cmbUserID)
+        Me.GroupBox1.Controls.Add(Me.lblUserID)
+        Me.GroupBox1.Controls.Add(Me.btnselect)
+        Me.GroupBox1.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.GroupBox1.Location = New System.Drawing.Point(12, 7)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(955, 139)
+        Me.GroupBox1.TabIndex = 0
+        Me.GroupBox1.TabStop = False
+        Me.GroupBox1.Text = "Selection"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(18, 48)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(301, 14)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "click the Restore from... button to load Archive file(s):"
+        '
+        'cmbUserID
+        '
+        Me.cmbUserID.BorderStyle = CalnoRix.Windows.Control.Base.CalnoRixComboBox.TipiBordi.Flat3D
+        Me.cmbUserID.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.cmbUserID.ColumnNum = 2
+        Me.cmbUserID.ColumnWidth = "60;120"
+        Me.cmbUserID.DisplayMember = "Text"
+        Me.cmbUserID.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed
+        Me.cmbUserID.DropDownBackColor = System.Drawing.Color.FromArgb(CType(CType(193, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(238, Byte), Integer))
+        Me.cmbUserID.DropDownForeColor = System.Drawing.Color.Black
+        Me.cmbUserID.DropDownStyle = CalnoRix.Windows.Control.Base.CalnoRixComboBox.CustomDropDownStyle.DropDown
+        Me.cmbUserID.DropDownWidth = 200
+        Me.cmbUserID.EnterFocusColor = System.Drawing.Color.Empty
+        Me.cmbUserID.GridLineColor = System.Drawing.Color.LightGray
+        Me.cmbUserID.GridLineHorizontal = True
+        Me.cmbUserID.GridLineVertical = True
+        Me.cmbUserID.LeaveFocusColor = System.Drawing.Color.Empty
+        Me.cmbUserID.LoadingType = CalnoRix.Windows.Control.Base.CalnoRixComboBox.CaricamentoCombo.Manuale
+        Me.cmbUserID.Location = New System.Drawing.Point(164, 19)
+        Me.cmbUserID.ManagingFastMouseMoving = True
+        Me.cmbUserID.ManagingFastMouseMovingInterval = 30
+        Me.cmbUserID.Mandatory = False
+        Me.cmbUserID.MaxLength = 6
+        Me.cmbUserID.Name = "cmbUserID"
+        Me.cmbUserID.Size = New System.Drawing.Size(177, 21)
+        Me.cmbUserID.TabIndex = 1
+        Me.cmbUserID.TabStop = False
+        Me.cmbUserID.Visible = False
+        '
+        'lblUserID
+        '
+        Me.lblUserID.AutoSize = True
+        Me.lblUserID.Location = New System.Drawing.Point(18, 26)
+        Me.lblUserID.Name = "lblUserID"
+        Me.lblUserID.Size = New System.Drawing.Size(52, 14)
+        Me.lblUserID.TabIndex = 0
+        Me.lblUserID.Text = "User ID :"
+        Me.lblUserID.Visible = False
+        '
+        'btnselect
+        '
+        Me.btnselect.AutoSize = True
+        Me.btnselect.FlatAppearance.BorderSize = 0
+        Me.btnselect.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.btnselect.Location = New System.Drawing.Point(21, 76)
+        Me.btnselect.Margin = New System.Windows.Forms.Padding(0)
+        Me.btnselect.Name = "btnselect"
+        Me.btnselect.Size = New System.Drawing.Size(100, 24)
+        Me.btnselect.TabIndex = 1
+        Me.btnselect.Text = "&Restore from..."
+        Me.btnselect.UseVisualStyleBackColor = True
+        '
+        'btnCancel
+        '
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnCancel.Location = New System.Drawing.Point(869, 463)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(82, 23)
+        Me.btnCancel.TabIndex = 5
+        Me.btnCancel.Text = "&Cancel"
+        Me.btnCancel.UseVisualStyleBackColor = True
+        '
+        'btnRestore
+        '
+        Me.btnRestore.Location = New System.Drawing.Point(781, 463)
+        Me.btnRestore.Name = "btnRestore"
+        Me.btnRestore.Size = New System.Drawing.Size(82, 23)
+        Me.btnRestore.TabIndex = 4
+        Me.btnRestore.Text = "&Restore"
+        Me.btnRestore.UseVisualStyleBackColor = True
+        '
+        'lblDateEnd
+        '
+        Me.lblDateEnd.AutoSize = True
+        Me.lblDateEnd.ForeColor = System.Drawing.Color.Blue
+        Me.lblDateEnd.Location = New System.Drawing.Point(143, 349)
+        Me.lblDateEnd.Name = "lblDateEnd"
+        Me.lblDateEnd.Size = New System.Drawing.Size(0, 13)
+        Me.lblDateEnd.TabIndex = 21
+        '
+        'dgvSelected
+        '
+        Me.dgvSelected.AllowUserToAddRows = False
+        Me.dgvSelected.AllowUserToDeleteRows = False
+        DataGridViewCellStyle4.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        DataGridViewCellStyle4.SelectionForeColor = System.Drawing.Color.Black
+        Me.dgvSelected.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle4
+        Me.dgvSelected.BackgroundColor = System.Drawing.Color.White
+        Me.dgvSelected.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.dgvSelected.GridColor = System.Drawing.Color.Black
+        Me.dgvSelected.Location = New System.Drawing.Point(6, 19)
+        Me.dgvSelected.Name = "dgvSelected"
+        Me.dgvSelected.ReadOnly = True
+        Me.dgvSelected.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.dgvSelected.Size = New System.Drawing.Size(439, 269)
+        Me.dgvSelected.StandardTab = True
+        Me.dgvSelected.TabIndex = 0
+        '
+        'grpOut
+        '
+        Me.grpOut.Controls.Add(Me.dgvSelected)
+        Me.grpOut.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.grpOut.Location = New System.Drawing.Point(516, 152)
+        Me.grpOut.Name = "grpOut"
+        Me.grpOut.Size = New System.Drawing.Size(451, 294)
+        Me.grpOut.TabIndex = 2
+        Me.grpOut.TabStop = False
+        Me.grpOut.Text = "Selected permits to restore"
+        '
+        'StatusStrip1
+        '
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsCRNumber, Me.tsUserID, Me.tsNothing, Me.ToolStripProgressBar1})
+        Me.StatusStrip1.Location = New System.Drawing.Point(0, 505)
+        Me.StatusStrip1.Name = "StatusStrip1"
+        Me.StatusStrip1.Size = New System.Drawing.Size(979, 22)
+        Me.StatusStrip1.TabIndex = 25
+        Me.StatusStrip1.Text = "StatusStrip1"
+        '
+        'tsCRNumber
+        '
+        Me.tsCRNumber.AutoSize = False
+        Me.tsCRNumber.Name = "tsCRNumber"
+        Me.tsCRNumber.Size = New System.Drawing.Size(180, 17)
+        '
+        'tsUserID
+        '
+        Me.tsUserID.AutoSize = False
+        Me.tsUserID.Name = "tsUserID"
+        Me.tsUserID.Size = New System.Drawing.Size(180, 17)
+        '
+        'tsNothing
+        '
+        Me.tsNothing.AutoSize = False
+        Me.tsNothing.Name = "tsNothing"
+        Me.tsNothing.Size = New System.Drawing.Size(200, 17)
+        '
+        'ToolStripProgressBar1
+        '
+        Me.ToolStripProgressBar1.Name = "ToolStripProgressBar1"
+        Me.ToolStripProgressBar1.Size = New System.Drawing.Size(250, 16)
+        Me.ToolStripProgressBar1.Visible = False
+        '
+        'OpenFileDialog1
+        '
+        Me.OpenFileDialog1.DefaultExt = "*.ZIP"
+        Me.OpenFileDialog1.Filter = "Zip files (*.zip)|*.zip"
+        Me.OpenFileDialog1.InitialDirectory = """C:\"""
+        Me.OpenFileDialog1.Multiselect = True
+        Me.OpenFileDialog1.RestoreDirectory = True
+        Me.OpenFileDialog1.Title = "Select the File(s) to Restore"
+        '
+        'btnRAL
+        '
+        Me.btnRAL.Location = New System.Drawing.Point(478, 262)
+        Me.btnRAL.Name = "btnRAL"
+        Me.btnRAL.Size = New System.Drawing.Size(28, 23)
+        Me.btnRAL.TabIndex = 3
+        Me.btnRAL.Text = "<<"
+        Me.btnRAL.UseCompatibleTextRendering = True
+        Me.btnRAL.UseVisualStyleBackColor = True
+        '
+        'btnRL
+        '
+        Me.btnRL.Location = New System.Drawing.Point(478, 241)
+        Me.btnRL.Name = "btnRL"
+        Me.btnRL.Size = New System.Drawing.Size(28, 23)
+        Me.btnRL.TabIndex = 2
+        Me.btnRL.Text = "<"
+        Me.btnRL.UseCompatibleTextRendering = True
+        Me.btnRL.UseVisualStyleBackColor = True
+        '
+        'btnAAR
+        '
+        Me.btnAAR.Enabled = False
+        Me.btnAAR.Location = New System.Drawing.Point(478, 220)
+        Me.btnAAR.Name = "btnAAR"
+        Me.btnAAR.Size = New System.Drawing.Size(28, 23)
+        Me.btnAAR.TabIndex = 1
+        Me.btnAAR.Text = ">>"
+        Me.btnAAR.UseCompatibleTextRendering = True
+        Me.btnAAR.UseVisualStyleBackColor = True
+        '
+        'btnAR
+        '
+        Me.btnAR.Location = New System.Drawing.Point(478, 199)
+        Me.btnAR.Name = "btnAR"
+        Me.btnAR.Size = New System.Drawing.Size(28, 23)
+        Me.btnAR.TabIndex = 0
+        Me.btnAR.Text = ">"
+        Me.btnAR.UseCompatibleTextRendering = True
+        Me.btnAR.UseVisualStyleBackColor = True
+        '
+        'btnClear
+        '
+        Me.btnClear.AutoSize = True
+        Me.btnClear.FlatAppearance.BorderSize = 0
+        Me.btnClear.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.btnClear.Location = New System.Drawing.Point(134, 76)
+        Me.btnClear.Margin = New System.Windows.Forms.Padding(0)
+        Me.btnClear.Name = "btnClear"
+        Me.btnClear.Size = New System.Drawing.Size(82, 24)
+        Me.btnClear.TabIndex = 2
+        Me.btnClear.Text = "Clea&r"
+        Me.btnClear.UseVisualStyleBackColor = True
+        '
+        'frmRetsore
+        '
+        Me.AcceptButton = Me.btnRestore
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.Lavender
+        Me.CancelButton = Me.btnCancel
+        Me.ClientSize = New System.Drawing.Size(979, 527)
+        Me.Controls.Add(Me.btnRAL)
+        Me.Controls.Add(Me.btnRL)
+        Me.Controls.Add(Me.btnAAR)
+        Me.Controls.Add(Me.btnAR)
+        Me.Controls.Add(Me.StatusStrip1)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.lblDateEnd)
+        Me.Controls.Add(Me.grpDoc)
+        Me.Controls.Add(Me.btnRestore)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.grpOut)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.Name = "frmRetsore"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Restore"
+        Me.grpDoc.ResumeLayout(False)
+        CType(Me.dgvAvailable, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        CType(Me.dgvSelected, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpOut.ResumeLayout(False)
+        Me.StatusStrip1.ResumeLayout(False)
+        Me.StatusStrip1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents grpDoc As System.Windows.Forms.GroupBox
+    Friend WithEvents dgvAvailable As System.Windows.Forms.DataGridView
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnRestore As System.Windows.Forms.Button
+    Friend WithEvents btnselect As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblDateEnd As System.Windows.Forms.Label
+    Friend WithEvents dgvSelected As System.Windows.Forms.DataGridView
+    Friend WithEvents grpOut As System.Windows.Forms.GroupBox
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents tsCRNumber As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tsUserID As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tsNothing As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents cmbUserID As CalnoRix.Windows.Control.Base.CalnoRixComboBox
+    Friend WithEvents lblUserID As System.Windows.Forms.Label
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents btnRAL As System.Windows.Forms.Button
+    Friend WithEvents btnRL As System.Windows.Forms.Button
+    Friend WithEvents btnAAR As System.Windows.Forms.Button
+    Friend WithEvents btnAR As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents btnClear As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,35 @@
+Option Strict On
+
+Namespace Structures
+    ''' <summary>
+    ''' Record for IPermitApprovalCode, keyed by CASCPermitCode. TimeStamp reads as Date.MinValue
+    ''' when unset.
+    ''' </summary>
+    <Serializable()> _
+    Public Structure structPermitApprovalCode
+#Region "Private Constant"
+#End Region
+
+#Region "Private Member"
+        Public CASCPermitCode As String
+        Public CASCPermitCondition As String
+        Public TimeStamp As Date
+#End Region
+
+#Region "Property"
+#End Region
+
+#Region "Constructor"
+#End Region
+
+#Region "Private Function/Sub"
+#End Region
+
+#Region "Public Function/Sub"
+#End Region
+
+#Region "Event"
+#End Region
+
+    End Structure
+End Namespace

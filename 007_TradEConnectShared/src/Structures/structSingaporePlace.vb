@@ -1,0 +1,50 @@
+Option Strict On
+
+Namespace Structures
+    ''' <summary>
+    ''' A local place keyed by in-house short code, with three name and address lines, a category,
+    ''' and release and validity dates.
+    ''' </summary>
+    <Serializable()> _
+    Public Structure structSingaporePlace
+#Region "Private Constant"
+#End Region
+
+#Region "Private Member"
+        Public InhouseShortCode As String
+        Public PlaceCode As String
+        Public PlaceDescription As String
+        Public PlaceNameAddress1 As String
+        Public PlaceNameAddress2 As String
+        Public PlaceNameAddress3 As String
+        Public PlaceCategory As String
+        Public ReleaseNumber As String
+        Public ReleaseDate As Date
+        Public PreviousReleaseNumber As String
+        Public PreviousReleaseDate As Date
+        Public ReferenceID As String
+        Public EffectiveDate As Date
+        ''' <summary>
+        ''' Unset dates read as Date.MinValue, not Nothing.
+        ''' </summary>
+        Public ExpiryDate As Date
+        Public TimeStamp As Date
+#End Region
+
+#Region "Property"
+#End Region
+
+#Region "Constructor"
+#End Region
+
+#Region "Private Function/Sub"
+#End Region
+
+#Region "Public Function/Sub"
+#End Region
+
+#Region "Event"
+#End Region
+
+    End Structure
+End Namespace

@@ -1,0 +1,303 @@
+Imports System
+Imports System.Data
+Imports System.Data.SqlClient
+Imports System.String
+Imports System.Threading
+Imports CalnoRix.Utilities
+Imports TradEConnectDC
+Imports CalnoRix.ArchiveRestore
+
+Partial Public NotInheritable Class frmTradeNetUpdates
+    Inherits System.Windows.Forms.Form
+
+#Region "Declaration"
+
+#End Region
+
+#Region "Import SG Place Code"
+
+    ''' <summary>
+    ''' Inserts place codes from dtImportTable that the local table does not already hold. It runs
+    ''' inside the caller's transaction, so the caller decides whether to commit or roll back.
+    ''' </summary>
+    Private Sub ImportSGPlaceCode(ByVal dtImportTable As DataTable, ByVal strDatabaseType As String,
+            ByVal destConnection As SqlConnection, ByVal trans As SqlTransaction)
+        Dim dsSingaporePlace As DataSet
+        Dim dtbSingaporePlace As DataTable
+        Dim strSelCla As String
+        Dim strSelSql As String
+        Dim aryResult() As DataRow
+        Dim drSingaporePlaceCode As DataRow
+        Dim strInsertSQL As String
+        Dim destCmd As SqlCommand
+        Dim intCount As Int32
+        Dim objSingaporePlace As SingaporePlaceDC
+
+        ' Only SQLEXPRESS does any work. SQLite and any other type leave the table unchanged.
+        Select Case strDatabaseType
+            Case Is = "SQLEXPRESS"
+                strInsertSQL = "INSERT INTO ttec_singapore_place_code ([Inhouse_Short_Code],[Place_Code],[Place_Description]," _
+                                & "[Place_Name_Address_1],[Place_Name_Address_2],[Place_Name_Address_3],[Place_Category]," _
+                                & "[Time_Stamp],[ReleaseNumber],[ReleaseDate],[PreviousReleaseNumber],[PreviousReleaseDate]," _
+                                & "[ReferenceID],[EffectiveDate],[ExpiryDate])" _
+                            & "VALUES (@Inhouse_Short_Code,@Place_Code,@Place_Description,@Place_Name_Address_1," _
+                            & "@Place_Name_Address_2,@Place_Name_Address_3,@Place_Category,@Time_Stamp,@ReleaseNumber," _
+                            & "@ReleaseDate,@PreviousReleaseNumber,@PreviousReleaseDate,@ReferenceID,@EffectiveDate," _
+                            & "@ExpiryDate) "
+                destCmd = New SqlCommand(strInsertSQL, destConnection)
+                With destCmd
+                    .Transaction = trans
+                    .CommandType = CommandType.Text
+                    ' Parameters are read by position below, so indexes 0 to 14 must stay in the
+                    ' order of the INSERT column list. The values set here are overwritten for
+                    ' every row before it is executed.
+                    .Parameters.AddWithValue("@Inhouse_Short_Code", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@Place_Code", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@Place_Description", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@Place_Name_Address_1", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@Place_Name_Address_2", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@Place_Name_Address_3", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@Place_Category", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@Time_Stamp", SqlDbType.DateTime)
+                    .Parameters.AddWithValue("@ReleaseNumber", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@ReleaseDate", SqlDbType.DateTime)
+                    .Parameters.AddWithValue("@PreviousReleaseNumber", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@PreviousReleaseDate", SqlDbType.DateTime)
+                    .Parameters.AddWithValue("@ReferenceID", SqlDbType.VarChar)
+                    .Parameters.AddWithValue("@EffectiveDate", SqlDbType.DateTime)
+                    .Parameters.AddWithValue("@ExpiryDate", SqlDbType.DateTime)
+                End With
+                objSingaporePlace = New SingaporePlaceDC
+                dsSingaporePlace = New DataSet
+                ' This is a snapshot of the codes present before the import. Rows inserted by this
+                ' loop are not added to it, so it cannot spot a code that repeats within
+                ' dtImportTable.
+                dsSingaporePlace.Merge(objSingaporePlace.LoadProxy)
+                dtbSingaporePlace = dsSingaporePlace.Tables(0)
+                intCount = 0
+
+                For Each drSingaporePlaceCode In dtImportTable.Rows
+                    ' Reset per row so every one of the 15 parameters is refilled and nothing
+                    ' carries over from the previous row.
+                    intCount = 0
+                    Do
+                        Select Case intCount
+                            Case Is = CType("7", Int32) 'Time_Stamp
+                                destCmd.Parameters(intCount).Value = DateTime.Now
+                            Case Is = CType("3", Int32), _  'Place_Name_Address_1
+                            CType("4", Int32), _  'Place_Name_Address_2
+                            CType("5", Int32) 'Place_Name_Address_3
+                                destCmd.Parameters(intCount).Value = ""
+                            Case Else 'Other Column 
+                                ' Uses the same index for the import column and the parameter.
+                                ' dtImportTable must therefore have its columns in the insert
+                                ' order, at least 15 of them, with index 14 as ExpiryDate.
+                                destCmd.Parameters(intCount).Value = drSingaporePlaceCode(intCount)
+                        End Select
+                        intCount = intCount + 1
+                    Loop Until intCount > 14 'ExpiryDate
+
+                    ' Trimmed so that padding in the import value still matches the stored code.
+                    strSelCla = "Inhouse_Short_Code" & " = '" & Convert.ToString(drSingaporePlaceCode("Inhouse Short Code")).Trim & "'"
+                    strSelSql = "Inhouse_Short_Code" & " ASC"
+                    aryResult = dtbSingaporePlace.Select(strSelCla, strSelSql)
+
+                    ' Existing codes are skipped, not updated, so only new codes are added.
+                    If aryResult.Length = 0 Then
+                        destCmd.ExecuteNonQuery()
+                        ' Steps only for inserted rows, so the bar may stop short of full when
+                        ' most codes already exist.
+                        TradeEProgressBar.PerformStep()
+                    End If
+                Next
+                destCmd = Nothing
+                dtImportTable = Nothing
+                objSingaporePlace = Nothing
+                dsSingaporePlace = Nothing
+                dtbSingaporePlace = Nothing
+
+            Case Is = "SQLite"
+
+        End Select
+
+    End Sub
+
+#End Region
+
+#Region "ShrinkDatabase"
+
+    ''' <summary>
+    ''' Compacts the database and its log file. The order matters: the log can only be truncated
+    ''' under SIMPLE recovery, and FULL is restored afterwards.
+    ''' </summary>
+    Private Sub ShrinkDatabase()
+        Dim objCommand As SqlCommand
+        Dim objConn As SqlConnection
+        Dim strConnString As String
+        Dim strDatabaseType As String
+
+        strDatabaseType = CalnoRixRegReader.getDatabaseType
+
+        Select Case strDatabaseType
+            Case "SQLEXPRESS"
+                strConnString = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                objConn = New SqlConnection(strConnString)
+                objCommand = New SqlCommand
+
+                Try
+                    objConn.Open()
+                    With objCommand
+                        .Connection = objConn
+                        .CommandTimeout = 120
+                        ' Shrinks the data files and leaves 10 percent free space in them.
+                        .CommandText = "DBCC SHRINKDATABASE ([" & mstrDatabaseName & "], 10)"
+                        .ExecuteNonQuery()
+                    End With
+
+                    With objCommand
+                        .Connection = objConn
+                        .CommandTimeout = 120
+                        ' Switches to SIMPLE so that the next step can reclaim log space.
+                        .CommandText = "ALTER DATABASE [" & mstrDatabaseName & "] SET RECOVERY SIMPLE;"
+                        .ExecuteNonQuery()
+                    End With
+
+                    With objCommand
+                        .Connection = objConn
+                        .CommandTimeout = 120
+                        ' The logical log file name is fixed and does not follow mstrDatabaseName.
+                        .CommandText = "DBCC SHRINKFILE ([TECSYSTEM_LOG], 0)"
+                        .ExecuteNonQuery()
+                    End With
+
+                    With objCommand
+                        .Connection = objConn
+                        .CommandTimeout = 120
+                        .CommandText = "ALTER DATABASE [" & mstrDatabaseName & "] SET RECOVERY FULL;"
+                        .ExecuteNonQuery()
+                    End With
+
+                    objConn.Close()
+                    objCommand.Dispose()
+                    objConn.Dispose()
+                Catch exc As Exception
+                    objConn.Close()
+                End Try
+        End Select
+
+    End Sub
+
+#End Region
+
+#Region "PerformCuscomUpdateTrxn"
+
+    ''' <summary>
+    ''' Runs each code set that has a nonzero count, in a fixed order: CASC, country, procedure, HS,
+    ''' port, then place codes.
+    ''' </summary>
+    Private Function PerformCuscomUpdateTrxn() As Boolean
+        Dim dtsTodayDate As Date
+        Dim datFrom As Date
+        Dim datTo As Date
+
+        dtsTodayDate = Now
+        ' Covers the whole current day. For example, on day D the range is D 00:00:00 to D
+        ' 23:59:59.
+        datFrom = New Date(dtsTodayDate.Year, Now.Month, Now.Day, 0, 0, 0)
+        datTo = New Date(Now.Year, Now.Month, Now.Day, 23, 59, 59)
+
+        If mintCASCCode <> 0 Or
+            mintCountryCode <> 0 Or
+            mintCPCCode <> 0 Or
+            mintHSCCode <> 0 Or
+            mintPortCode <> 0 Or
+            mintSGPlaceCode <> 0 Then
+
+            PaneCaption3.Caption = "By SG CUSTOMS -  CUSCOM CODE Updates Available"
+            ' Update repaints the caption straight away, because the work that follows holds the
+            ' UI thread.
+            PaneCaption3.Update()
+
+
+            If mintCASCCode <> "0" Then
+                PaneCaption1.Caption = "CASCCode Update Progressing...Please wait..."
+                PaneCaption1.Update()
+                TradeEProgressBar.Value = 0
+                TradeEProgressBar.Step = 10
+                PerformUpdateCASCCode(datFrom, datTo)
+                ' Forced to full regardless of how many steps the update performed.
+                TradeEProgressBar.Value = 100
+                PaneCaption1.Caption = "CASCCode Update Completed."
+                PaneCaption1.Update()
+                ' Keeps the completed caption visible briefly before the next set overwrites it.
+                Thread.Sleep(200)
+            End If
+
+            If mintCountryCode <> "0" Then
+                PaneCaption1.Caption = "CountryCode Update Progressing...Please wait..."
+                PaneCaption1.Update()
+                TradeEProgressBar.Value = 0
+                TradeEProgressBar.Step = 10
+                PerformUpdateCountryCode(datFrom, datTo)
+                TradeEProgressBar.Value = 100
+                PaneCaption1.Caption = "CountryCode Update Completed."
+                PaneCaption1.Update()
+                Thread.Sleep(200)
+            End If
+
+            If mintCPCCode <> "0" Then
+                PaneCaption1.Caption = "CustomsProcedureCode Update Progressing...Please wait..."
+                PaneCaption1.Update()
+                TradeEProgressBar.Value = 0
+                TradeEProgressBar.Step = 10
+                PerformUpdateCustomsProcedureCodeLinkHS(datFrom, datTo)
+                TradeEProgressBar.Value = 100
+                PaneCaption1.Caption = "CustomsProcedureCode Update Completed."
+                PaneCaption1.Update()
+                Thread.Sleep(200)
+            End If
+
+            If mintHSCCode <> "0" Then
+                PaneCaption1.Caption = "HSCode Update Progressing...Please wait..."
+                PaneCaption1.Update()
+                TradeEProgressBar.Value = 0
+                TradeEProgressBar.Step = 10
+                PerformUpdateHSCode(datFrom, datTo)
+                TradeEProgressBar.Value = 100
+                PaneCaption1.Caption = "HSCode Update Completed."
+                PaneCaption1.Update()
+                Thread.Sleep(200)
+            End If
+
+            If mintPortCode <> "0" Then
+                PaneCaption1.Caption = "PortCode Update Progressing...Please wait..."
+                PaneCaption1.Update()
+                TradeEProgressBar.Value = 0
+                TradeEProgressBar.Step = 10
+                PerformUpdateInternationalPort(datFrom, datTo)
+                TradeEProgressBar.Value = 100
+                PaneCaption1.Caption = "PortCode Update Completed."
+                PaneCaption1.Update()
+                Thread.Sleep(200)
+            End If
+
+            If mintSGPlaceCode <> "0" Then
+                PaneCaption1.Caption = "SingaporePlaceCode Update Progressing...Please wait..."
+                PaneCaption1.Update()
+                TradeEProgressBar.Value = 0
+                TradeEProgressBar.Step = 10
+                PerformUpdateSingaporePlace(datFrom, datTo)
+                TradeEProgressBar.Value = 100
+                PaneCaption1.Caption = "SingaporePlaceCode Update Completed."
+                PaneCaption1.Update()
+                Thread.Sleep(200)
+            End If
+
+            ' Keeps the final state on screen before returning.
+            Thread.Sleep(2000)
+        End If
+    End Function
+
+#End Region
+
+End Class

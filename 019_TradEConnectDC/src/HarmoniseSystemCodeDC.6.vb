@@ -1,0 +1,380 @@
+Imports System.Data.SqlClient
+Imports System.Data.SQLite
+Imports System.Windows.Forms
+Imports Business.Rules.Base.Attributes
+Imports CalnoRix.Utilities
+Imports TradEConnectShared
+
+
+Partial Public Class HarmoniseSystemCodeDC
+    Inherits MarshalByRefObject
+    Implements TradEConnectShared.Interfaces.IHarmoniseSystemCode
+
+#Region " Member Variables "
+
+    ''' <summary>
+    ''' These attributed fields describe the record's columns and limits. The load function
+    ''' below does not set them; it fills and returns a separate structure.
+    ''' </summary>
+    <MaxLength(10), NotEmpty, NotNull, DisplayName("Inhouse Short Code")>
+    Public InhouseShortCode As String
+    <MaxLength(10), NotNull, DisplayName("HS Code"), NotEmpty, MinLength(8)>
+    Public HSCode As String
+    <MaxLength(7), DisplayName("SITC Code")>
+    Public SITCCode As String
+    <MaxLength(50), DisplayName("Description 1")>
+    Public Description1 As String
+    <MaxLength(50), DisplayName("Description 3")>
+    Public Description3 As String
+    <MaxLength(50), DisplayName("Description 5")>
+    Public Description5 As String
+    <MaxLength(50), DisplayName("Description 6")>
+    Public Description6 As String
+    <MaxLength(50), DisplayName("Description 7")>
+    Public Description7 As String
+    <MaxLength(50), DisplayName("Description 10")>
+    Public Description10 As String
+    <MaxLength(3), DisplayName("HS UOM")>
+    Public HSUOM As String
+    <MaxLength(1), DisplayName("HS Type")>
+    Public HSType As String
+    <MaxLength(1), DisplayName("Duty Rate Type")>
+    Public DutyRateType As String
+    <MaxLength(10), DisplayName("Duty Rate 1/Full Rate")>
+    Public DutyRate1Full As Double
+    <MaxLength(10), DisplayName("Duty Rate 3")>
+    Public DutyRate3 As Double
+    <MaxLength(10), DisplayName("Preferential Rate")>
+    Public PreferentialRate As Double
+    <MaxLength(500), DisplayName("PO Description")>
+    Public PODescription As String
+    <MaxLength(1024), DisplayName("IM CA Description")>
+    Public ImportCADescription As String
+    <MaxLength(1024), DisplayName("TP CA Description")>
+    Public TranshipmentCADescription As String
+    <MaxLength(5), DisplayName("Previous Release Number")>
+    Public PreviousReleaseNumber As String
+    <MaxLength(35), DisplayName("Reference ID")>
+    Public ReferenceID As String
+
+#End Region
+
+#Region " Public Functions "
+
+    ''' <summary>
+    ''' Looks up one record by in-house short code and returns it as a structure with its
+    ''' product-code and licence rows attached. If no row matches, the structure comes back with
+    ''' its fields at their defaults and both link arrays left as Nothing. Callers must read an
+    ''' unset short code as "not found".
+    ''' </summary>
+    Public Function LoadRecordByShCdCusCom(ByVal strInhouseShortCode As String) As Structures.structHarmoniseSystemCodeTemp
+
+        ' The configured type picks the provider. Only "SQLEXPRESS" and "SQLite" run a query;
+        ' any other value just shows a message and runs nothing.
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
+
+        'Set up a DataSet and Harmonise System Code stucture to pass back
+        Dim objDs As DataSet = New DataSet()
+        Dim objStru As New Structures.structHarmoniseSystemCodeTemp
+
+        'temp variables
+        Dim drLink As DataRow
+        Dim objCASCProductLinkHSDS As DataSet
+        Dim objLicenseLinkHSDS As DataSet
+        Dim intIndex As Integer
+        Dim objCASCProductLinkHS As Interfaces.ICASCProductLinkHS
+        Dim objLicenseLinkHS As Interfaces.ILicenseLinkHS
+        Dim dr As DataRow
+
+        'load harmonise system code data first from SQL, fill it into objDS
+        Select Case strDatabaseType
+            Case "SQLEXPRESS" 'Sql Server
+                Dim connection As New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim command As New SqlCommand()
+                Dim da As New SqlDataAdapter(command)
+                Try
+                    connection.Open()
+                    With command
+                        .Connection = connection
+                        ' Both providers take CommandTimeout in seconds, so each query may run
+                        ' for up to two minutes before it fails.
+                        .CommandTimeout = 120
+                        .CommandText = "SELECT * FROM TTEC_HARMONISE_SYSTEM_CODE_TEMP WHERE (Inhouse_Short_Code = @Inhouse_Short_Code)"
+
+                        ' The short code goes in as a parameter, so its text is never spliced
+                        ' into the SQL string. The SQLite branch does the same.
+                        .Parameters.AddWithValue("@Inhouse_Short_Code", strInhouseShortCode)
+                    End With
+
+                    da.Fill(objDs)
+
+                    command = Nothing
+                    connection.Close()
+                Catch sqlExcept As SqlException
+                    mstrErrorMessage = ""
+                    ' SQL Server errors are mapped by error number to a configured message. If
+                    ' the lookup comes back blank, a generic message is shown instead. The
+                    ' SQLite branch has no such map and shows the exception text as it is.
+                    mstrErrorMessage = CalnoRixError.GetXMLMessage(strDatabaseType, sqlExcept.Number.ToString)
+
+                    If Len(mstrErrorMessage.Trim) = 0 Then
+                        MessageBox.Show("Harmonise System Code - Database SQL General Error.  Error has been logged.", "Load Harmonise System Code")
+                    Else
+                        MessageBox.Show("Harmonise System Code - " & mstrErrorMessage, "Load Harmonise System Code")
+                    End If
+                    ' Only a user in the Windows Administrator role gets the extra no-prompt
+                    ' log entry. ErrorDatabase.LogException below runs for every user.
+                    If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                        CalnoRixExceptionEvent.LogNoPrompt(sqlExcept)
+                    End If
+                    ErrorDatabase.LogException(sqlExcept)
+                Catch ex As Exception
+                    Throw ex
+                End Try
+
+            Case "SQLite" 'SQLite
+                Dim connection As New SQLiteConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim command As New SQLiteCommand()
+                Dim da As New SQLiteDataAdapter(command)
+                Try
+                    connection.Open()
+                    With command
+                        .Connection = connection
+                        .CommandTimeout = 120
+                        .CommandText = "SELECT * FROM TTEC_HARMONISE_SYSTEM_CODE_TEMP WHERE (Inhouse_Short_Code = @Inhouse_Short_Code)"
+
+                        .Parameters.AddWithValue("@Inhouse_Short_Code", strInhouseShortCode)
+                    End With
+
+                    da.Fill(objDs)
+
+                    command = Nothing
+                    connection.Close()
+                Catch sqlExcept As SQLiteException
+                    MessageBox.Show("Harmonise System Code - " & sqlExcept.Message, "Load Harmonise System Code")
+                    If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                        CalnoRixExceptionEvent.LogNoPrompt(sqlExcept)
+                    End If
+                    ErrorDatabase.LogException(sqlExcept)
+                Catch ex As Exception
+                    Throw ex
+                End Try
+
+            Case Else
+                MessageBox.Show("Please check configuration.")
+
+        End Select
+
+        'once filled the objDs with record
+        'then we check if objDs got record listed
+        'if yes then we fill into our structure for passing back
+        Try
+
+            ' Only the first matching row is used; any further rows with the same short code
+            ' are ignored.
+            If objDs.Tables(0).Rows.Count > 0 Then
+                dr = objDs.Tables(0).Rows(0)
+                ' Convert.ToString turns DBNull into an empty string, so NULL text columns
+                ' arrive as "" rather than Nothing.
+                objStru.InhouseShortCode = Convert.ToString(dr.Item("Inhouse_Short_Code"))
+                objStru.HSCode = Convert.ToString(dr.Item("HS_Code"))
+                objStru.SITCCode = Convert.ToString(dr.Item("SITC_Code"))
+                objStru.Description1 = Convert.ToString(dr.Item("Description_1"))
+                objStru.Description2 = Convert.ToString(dr.Item("Description_2"))
+                objStru.Description3 = Convert.ToString(dr.Item("Description_3"))
+                objStru.Description4 = Convert.ToString(dr.Item("Description_4"))
+                objStru.Description5 = Convert.ToString(dr.Item("Description_5"))
+                objStru.Description6 = Convert.ToString(dr.Item("Description_6"))
+                objStru.Description7 = Convert.ToString(dr.Item("Description_7"))
+                objStru.Description8 = Convert.ToString(dr.Item("Description_8"))
+                objStru.Description9 = Convert.ToString(dr.Item("Description_9"))
+                objStru.Description10 = Convert.ToString(dr.Item("Description_10"))
+                objStru.Description11 = Convert.ToString(dr.Item("Description_11"))
+                objStru.HSUOM = Convert.ToString(dr.Item("HS_UOM"))
+                objStru.HSType = Convert.ToString(dr.Item("HS_Type"))
+                If IsDBNull(dr.Item("Six_Digit_AHTN_Indicator")) = True Then
+                    objStru.SixDigitAHTNIndicator = False
+                Else
+                    ' Convert.ToBoolean takes a stored boolean or a number, where any non-zero
+                    ' value means True. This covers both providers' storage. A NULL indicator
+                    ' is read as False.
+                    objStru.SixDigitAHTNIndicator = Convert.ToBoolean(dr.Item("Six_Digit_AHTN_Indicator"))
+                End If
+                objStru.Brand = Convert.ToString(dr.Item("Brand"))
+                objStru.Model = Convert.ToString(dr.Item("Model"))
+                If IsDBNull(dr.Item("Controlled_Indicator")) = True Then
+                    objStru.ControlledIndicator = False
+                Else
+                    objStru.ControlledIndicator = Convert.ToBoolean(dr.Item("Controlled_Indicator"))
+                End If
+                If IsDBNull(dr.Item("Import_Indicator")) = True Then
+                    objStru.ImportIndicator = False
+                Else
+                    objStru.ImportIndicator = Convert.ToBoolean(dr.Item("Import_Indicator"))
+                End If
+                If IsDBNull(dr.Item("Export_Indicator")) = True Then
+                    objStru.ExportIndicator = False
+                Else
+                    objStru.ExportIndicator = Convert.ToBoolean(dr.Item("Export_Indicator"))
+                End If
+                If IsDBNull(dr.Item("Transhipment_Indicator")) = True Then
+                    objStru.TranshipmentIndicator = False
+                Else
+                    objStru.TranshipmentIndicator = Convert.ToBoolean(dr.Item("Transhipment_Indicator"))
+                End If
+                objStru.DutyRateDescription = Convert.ToString(dr.Item("Duty_Rate_Description"))
+                objStru.DutyRateUOM = Convert.ToString(dr.Item("Duty_Rate_UOM"))
+                objStru.DutyRateType = Convert.ToString(dr.Item("Duty_Rate_Type"))
+                ' Unlike the indicators and dates, the rate columns have no DBNull check. They
+                ' must hold a number for the record to load.
+                objStru.DutyRate1Full = Convert.ToDouble(dr.Item("Duty_Rate_1_Full"))
+                objStru.DutyRate2Excise = Convert.ToDouble(dr.Item("Duty_Rate_2_Excise"))
+                objStru.DutyRate3 = Convert.ToDouble(dr.Item("Duty_Rate_3"))
+                objStru.OtherTaxRate = Convert.ToDouble(dr.Item("Other_Tax_Rate"))
+                objStru.PreferentialRate = Convert.ToDouble(dr.Item("Preferential_Rate"))
+                If IsDBNull(dr.Item("PO_Import_Indicator")) = True Then
+                    objStru.POImportIndicator = False
+                Else
+                    objStru.POImportIndicator = Convert.ToBoolean(dr.Item("PO_Import_Indicator"))
+                End If
+                If IsDBNull(dr.Item("PO_Export_Indicator")) = True Then
+                    objStru.POExportIndicator = False
+                Else
+                    objStru.POExportIndicator = Convert.ToBoolean(dr.Item("PO_Export_Indicator"))
+                End If
+                If IsDBNull(dr.Item("PO_Both_Indicator")) = True Then
+                    objStru.POBothIndicator = False
+                Else
+                    objStru.POBothIndicator = Convert.ToBoolean(dr.Item("PO_Both_Indicator"))
+                End If
+                objStru.PODescription = Convert.ToString(dr.Item("PO_Description"))
+                objStru.ImportCADescription = Convert.ToString(dr.Item("IM_CA_Description"))
+                objStru.ExportCADescription = Convert.ToString(dr.Item("EX_CA_Description"))
+                objStru.TranshipmentCADescription = Convert.ToString(dr.Item("TP_CA_Description"))
+                objStru.ReleaseNumber = Convert.ToString(dr.Item("ReleaseNumber"))
+                If IsDBNull(dr.Item("ReleaseDate")) = True Then
+                    ' NULL dates become CalnoRixConstant.MinDate, not DateTime's default. Code
+                    ' that tests for "no date" must compare with that constant.
+                    objStru.ReleaseDate = CalnoRixConstant.MinDate
+                Else
+                    objStru.ReleaseDate = Convert.ToDateTime(dr.Item("ReleaseDate"))
+                End If
+                objStru.PreviousReleaseNumber = Convert.ToString(dr.Item("PreviousReleaseNumber"))
+                If IsDBNull(dr.Item("PreviousReleaseDate")) = True Then
+                    objStru.PreviousReleaseDate = CalnoRixConstant.MinDate
+                Else
+                    objStru.PreviousReleaseDate = Convert.ToDateTime(dr.Item("PreviousReleaseDate"))
+                End If
+                objStru.ReferenceID = Convert.ToString(dr.Item("ReferenceID"))
+                If IsDBNull(dr.Item("EffectiveDate")) = True Then
+                    objStru.EffectiveDate = CalnoRixConstant.MinDate
+                Else
+                    objStru.EffectiveDate = Convert.ToDateTime(dr.Item("EffectiveDate"))
+                End If
+                If IsDBNull(dr.Item("ExpiryDate")) = True Then
+                    objStru.ExpiryDate = CalnoRixConstant.MinDate
+                Else
+                    objStru.ExpiryDate = Convert.ToDateTime(dr.Item("ExpiryDate"))
+                End If
+                objStru.OperationCode = Convert.ToString(dr.Item("OperationCode"))
+
+
+                'once load the harmonise system code data
+                'we further load the sub child record, for ex we load the CASC Product Link and License Link for this inhouse short code
+                'fill the objCASCProductLinkHSDS and load the proxy by inhouse short code
+                objCASCProductLinkHSDS = Nothing
+                intIndex = 0
+                objCASCProductLinkHS = New CASCProductLinkHSDC
+                ' The child rows are loaded with the short code passed in, not the value read
+                ' back from the row. This happens only after the main record was found.
+                objCASCProductLinkHSDS = objCASCProductLinkHS.LoadProxyByInhouseShortCode(strInhouseShortCode)
+                objCASCProductLinkHS = Nothing
+                If objCASCProductLinkHSDS.Tables(0).Rows.Count <> 0 Then
+                    ' The upper bound is one less than the row count, so indices run from 0 to
+                    ' Count-1; for example, 3 link rows give slots 0, 1 and 2. With zero rows
+                    ' the array is not allocated, and the loop below never runs, so nothing
+                    ' indexes it.
+                    ReDim objStru.CASCProductLinkHS(objCASCProductLinkHSDS.Tables(0).Rows.Count - 1)
+                End If
+
+                intIndex = 0
+                ' intIndex must move in step with the row order so that each row fills its own
+                ' slot. It is the only thing tying a row to its array position.
+                For Each drLink In objCASCProductLinkHSDS.Tables(0).Rows
+
+                    'pass the value into the structure object for sending back
+                    objStru.CASCProductLinkHS(intIndex).InhouseShortCode = Convert.ToString(drLink.Item("Inhouse_Short_Code"))
+                    objStru.CASCProductLinkHS(intIndex).CASCProductCode = Convert.ToString(drLink.Item("CASC_Product_Code"))
+                    objStru.CASCProductLinkHS(intIndex).CASCProductQuantity = Convert.ToDouble(drLink.Item("CASC_Product_Quantity"))
+                    objStru.CASCProductLinkHS(intIndex).CASCProductUOM = Convert.ToString(drLink.Item("CASC_Product_UOM"))
+                    objStru.CASCProductLinkHS(intIndex).Description1 = Convert.ToString(drLink.Item("Description_1"))
+                    ' A NULL link time stamp becomes CalnoRixConstant.MinDate, the same as the
+                    ' record dates.
+                    If IsDBNull(drLink.Item("Time_Stamp")) = True Then
+                        objStru.CASCProductLinkHS(intIndex).TimeStamp = CalnoRixConstant.MinDate
+                    Else
+                        objStru.CASCProductLinkHS(intIndex).TimeStamp = Convert.ToDateTime(drLink.Item("Time_Stamp"))
+                    End If
+
+                    intIndex += 1
+                Next
+                objCASCProductLinkHSDS = Nothing
+                'complete loop to store all the CASC Product Link HS
+
+
+                'do the same as above, but for License Link HS now
+                objLicenseLinkHSDS = Nothing
+                intIndex = 0
+                objLicenseLinkHS = New LicenseLinkHSDC
+                ' Licence rows follow the same rules as the product-code rows: they are keyed
+                ' by the passed short code, sized from the row count, and the array is left as
+                ' Nothing when there are none.
+                objLicenseLinkHSDS = objLicenseLinkHS.LoadProxyByInhouseShortCode(strInhouseShortCode)
+                objLicenseLinkHS = Nothing
+                If objLicenseLinkHSDS.Tables(0).Rows.Count <> 0 Then
+                    ' For example, 2 licence rows give an array with slots 0 and 1.
+                    ReDim objStru.LicenseLinkHS(objLicenseLinkHSDS.Tables(0).Rows.Count - 1)
+                End If
+
+                intIndex = 0
+                For Each drLink In objLicenseLinkHSDS.Tables(0).Rows
+
+                    'pass the value into the structure object for sending back
+                    objStru.LicenseLinkHS(intIndex).InhouseShortCode = Convert.ToString(drLink.Item("Inhouse_Short_Code"))
+                    objStru.LicenseLinkHS(intIndex).License = Convert.ToString(drLink.Item("License"))
+                    objStru.LicenseLinkHS(intIndex).Remarks = Convert.ToString(drLink.Item("Remarks"))
+                    If IsDBNull(drLink.Item("Time_Stamp")) = True Then
+                        objStru.LicenseLinkHS(intIndex).TimeStamp = CalnoRixConstant.MinDate
+                    Else
+                        objStru.LicenseLinkHS(intIndex).TimeStamp = Convert.ToDateTime(drLink.Item("Time_Stamp"))
+                    End If
+
+                    intIndex += 1
+                Next
+                objLicenseLinkHSDS = Nothing
+                'complete loop to store all the License Link HS
+
+                'pass in the time stamp for latest check
+                If IsDBNull(dr.Item("Time_Stamp")) = True Then
+                    ' The time stamp is copied into the structure only here, after both link
+                    ' sets have loaded. A NULL time stamp becomes CalnoRixConstant.MinDate.
+                    objStru.TimeStamp = CalnoRixConstant.MinDate
+                Else
+                    objStru.TimeStamp = Convert.ToDateTime(dr.Item("Time_Stamp"))
+                End If
+                dr = Nothing
+                'complete fill in data back to our struture of harmonise system code detail
+            End If
+            objDs = Nothing
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+        'return our struture object of harmonise system code with all data filled
+        Return objStru
+
+    End Function
+
+#End Region
+
+End Class

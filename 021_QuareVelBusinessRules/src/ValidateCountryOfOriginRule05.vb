@@ -1,0 +1,144 @@
+Imports System
+Imports Business.Rules.Base
+Imports Business.Rules.Base.Attributes
+Imports System.Windows.Forms
+Imports QuareVel.Business.Rules.Utilities
+
+''' <summary>
+''' The check runs once in the constructor. IsValid and ValidationError only return what it
+''' stored.
+''' </summary>
+<BusinessRulesAttribute(ForImplementation:=True)> _
+Public Class ValidateCountryOfOriginRule05
+    Implements DeclarationValidationStrategy, IDisposable
+    'implements the DeclarationValidationStrategy interface
+
+#Region " Private variables "
+
+    ''' <summary>
+    ''' These defaults stand when ForImplementation is False, so the rule then reports valid
+    ''' with an empty message.
+    ''' </summary>
+    Private mbolIsValid As Boolean = True
+    Private mstrValidationError As String = ""
+    'cast the current type as a BusinessRulesAttribute instance
+    Private bussRulesAttr As BusinessRulesAttribute
+    Private bolForImplementation As Boolean = False
+
+#End Region
+
+#Region " Public constructors "
+
+    Public Sub New(ByVal strCountryOfOrigin As String, ByVal strPortOfLoading As String)
+
+
+        'perform the validation logic in the constructor
+        '1.create a BusinessRulesAttribute instance
+        'passing the current class type (Typeof) as an argument 
+        '2.Determine if this rule should be performed 
+        '3.In addition to the validation logic set both
+        '4.The mbolIsValid variable and the appropriate error message
+
+        Try
+            ' If no BusinessRulesAttribute is found, the lookup gives Nothing and the next
+            ' line throws into the Catch.
+            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bolForImplementation = bussRulesAttr.ForImplementation
+
+            If bolForImplementation = True Then 'business rule has been implemented for release 1
+                ' If either value is blank after trimming, including Nothing, the comparison
+                ' is skipped and the rule passes.
+                If Trim(strCountryOfOrigin) <> "" And Trim(strPortOfLoading) <> "" Then
+                    ' This compares the first two characters of the trimmed port with the
+                    ' whole trimmed country. Country "AB" with port "ABXYZ" passes, and port
+                    ' "CDXYZ" fails. A one-character port is taken whole, so port "A" against
+                    ' "AB" fails.
+                    If Left(Trim(strPortOfLoading), 2) <> Trim(strCountryOfOrigin) Then
+                        mbolIsValid = False
+                        mstrValidationError = "Please confirm Country of Origin & Port of Loading."
+                    Else 'boolean variable and the error message if appropriate
+                        mbolIsValid = True
+                        mstrValidationError = ""
+                    End If
+                Else
+                    mbolIsValid = True
+                    mstrValidationError = ""
+                End If
+            Else
+                'business rule has not been implemented yet
+                'depending on the phase of deployment
+            End If
+
+            bussRulesAttr = Nothing
+        Catch ex As Exception
+
+            ' The rethrown exception names this rule and carries the original as
+            ' InnerException.
+            bussRulesAttr = Nothing
+
+            ' Severe error for rule execution failure
+            mbolIsValid = False
+
+            ' Throws the caught exception with a wrapping message
+            Throw New Exception("Unable to validate rule : ValidateCountryOfOriginRule05", ex)
+        End Try
+
+    End Sub
+
+#End Region
+
+#Region " Exposed methods of the rule "
+
+    Public Function IsValid() As Boolean Implements DeclarationValidationStrategy.IsValid
+        'output this boolean value
+        Return mbolIsValid
+    End Function
+
+    Public Function ValidationError() As String Implements DeclarationValidationStrategy.ValidationError
+        'output this validation error message
+        Return mstrValidationError
+    End Function
+
+
+#End Region
+
+#Region " IDisposable "
+
+    Private disposedValue As Boolean = False        ' To detect redundant calls
+
+    ' IDisposable
+    Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+        If Not Me.disposedValue Then
+            If disposing Then
+            End If
+
+        End If
+        ' Nothing is released. The flag makes a second call a no-op.
+        Me.disposedValue = True
+    End Sub
+
+#Region " Clean up "
+
+    ''' <summary>
+    ''' This is reachable only through the DeclarationValidationStrategy interface and matches
+    ''' IDisposable.Dispose.
+    ''' </summary>
+    Private Sub CleanUp() Implements DeclarationValidationStrategy.Dispose
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+    End Sub
+
+#Region " IDisposable Support "
+    ' Do not change or add Overridable to these methods.
+    ' Put cleanup code in Dispose(disposing As Boolean) above.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+    End Sub
+#End Region
+
+#End Region
+
+#End Region
+
+End Class

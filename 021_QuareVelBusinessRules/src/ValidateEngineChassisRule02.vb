@@ -1,0 +1,74 @@
+Imports Business.Rules.Base.Attributes
+
+'Added declaration to this class as CR 024
+
+<BusinessRulesAttribute(ForImplementation:=True)> _
+Public Class ValidateEngineChassisRule02
+	Implements DeclarationValidationStrategy
+	Implements IDisposable
+
+	Private mbolIsValid As Boolean = True
+	Private mstrValidationError As String = ""
+	Private bussRulesAttr As BusinessRulesAttribute
+	Private bolForImplementation As Boolean = False
+
+
+	Public Sub New(ByVal intTotalEngineChassis As Integer)
+		Try
+			'To check the switch value ForImplementation is set to True or False
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
+			' The switch comes from ValidateBillOfLadingRule01's attribute; a missing
+			' attribute throws here.
+			bolForImplementation = bussRulesAttr.ForImplementation
+			If (bolForImplementation = True) Then
+				' The rule fails only when the current count is exactly 48, because adding one
+				' more would make 49. Larger counts do not match and pass. A count of
+				' Integer.MaxValue overflows on the addition and is wrapped below.
+				If (intTotalEngineChassis + 1) = 49 Then
+					mbolIsValid = False
+					mstrValidationError = "Maximum number of Engine/Chassis reached."
+				Else
+					mbolIsValid = True
+					mstrValidationError = ""
+				End If
+			End If
+			bussRulesAttr = Nothing
+		Catch ex As Exception
+			bussRulesAttr = Nothing
+			mbolIsValid = False
+			Throw New Exception("Unable to validate rule : ValidateEngineChassisRule02", ex)
+		End Try
+	End Sub
+
+	Public Function IsValid() As Boolean Implements DeclarationValidationStrategy.IsValid
+		Return mbolIsValid
+	End Function
+
+	Public Function ValidationError() As String Implements DeclarationValidationStrategy.ValidationError
+		Return mstrValidationError
+	End Function
+
+#Region " IDisposable Support "
+	Private disposedValue As Boolean = False        ' To detect redundant calls
+
+	' IDisposable
+	Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+		If Not Me.disposedValue Then
+		End If
+
+		Me.disposedValue = True
+	End Sub
+
+	' This code added by Visual Basic to correctly implement the disposable pattern.
+	Public Sub Dispose() Implements IDisposable.Dispose
+		' Do not change this code.  Put cleanup code in Dispose(ByVal disposing As Boolean) above.
+		Dispose(True)
+		GC.SuppressFinalize(Me)
+	End Sub
+
+	Private Sub IDisposable_Dispose() Implements DeclarationValidationStrategy.Dispose
+		Me.Dispose()
+	End Sub
+#End Region
+
+End Class

@@ -1,0 +1,91 @@
+Option Strict Off
+Option Explicit On
+
+Imports System
+Imports Business.Rules.Base
+Imports Business.Rules.Base.Classes
+Imports Business.Rules.Base.Attributes
+Imports QuareVel.Business.Rules.Utilities
+
+' This is business rule and is implemented
+<BusinessRules(ForImplementation:=True)> Public Class ValidateLicenceRule01 : Implements DeclarationValidationStrategy : Implements IDisposable
+
+''' <summary>
+''' Fields start as a pass and are set once when the rule is constructed.
+''' </summary>
+Private mbolIsValid As Boolean = True
+Private mstrValidationError As String = ""
+Private bussRulesAttr As BusinessRulesAttribute
+Private bolForImplementation As Boolean = False
+
+''' <summary>
+''' intNewLicense is the count already present. The check asks whether adding one more would
+''' make 11.
+''' </summary>
+Public Sub New(ByVal intNewLicense As Integer)
+    Try
+        bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)) ' Should instead use this definition and embed the actual rule class
+        bolForImplementation = bussRulesAttr.ForImplementation
+        'implement only when flag is true
+        If bolForImplementation = True Then
+            'Start of Customized Code Inclusion
+            ' CODE START HERE
+
+            If intNewLicense + 1 = 11 Then
+                ' Fails only when intNewLicense is exactly 10, since the test is equality. 9
+                ' passes, and so does 11. Integer.MaxValue overflows on the addition and
+                ' throws, and the exception is reported through the wrapper below.
+                mbolIsValid = False
+                mstrValidationError = "Maximum number of License Document reached."
+            Else
+                mbolIsValid = True
+                mstrValidationError = ""
+            End If
+
+            ' CODE END HERE
+            'End of Customized Code Inclusion
+        End If
+        bussRulesAttr = Nothing
+    Catch ex As Exception
+        bussRulesAttr = Nothing
+        mbolIsValid = False
+        ' The wrapped exception carries the rule name so the caller can tell which rule
+        ' failed.
+        Throw New Exception("Unable to validate rule : ValidateLicenceRule01", ex)
+    End Try
+End Sub
+
+Public Function IsValid() As Boolean Implements DeclarationValidationStrategy.IsValid
+    Return mbolIsValid
+End Function
+Public Function ValidationError() As String Implements DeclarationValidationStrategy.ValidationError
+    Return mstrValidationError
+End Function
+Dim disposedValue As Boolean = False
+Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+    If Not Me.disposedValue Then
+        'Start of Customized Code Inclusion
+        ' CODE START HERE
+
+        ' CODE END HERE
+        'End of Customized Code Inclusion
+    End If
+    ' Set after the guarded block so cleanup there runs at most once.
+    Me.disposedValue = True
+End Sub
+#Region " IDisposable Support "
+' This code added by Visual Basic to correctly implement the disposable pattern.
+Public Sub Dispose()
+    ' Do not change this code.  Put cleanup code in Dispose(ByVal disposing As Boolean) above.
+    Dispose(True)
+    GC.SuppressFinalize(Me)
+End Sub
+Private Sub IDisposable_Dispose() Implements System.IDisposable.Dispose
+    Me.Dispose()
+ End Sub
+Private Sub DeclarationValidationStrategy_Dispose() Implements DeclarationValidationStrategy.Dispose
+    Me.Dispose()
+End Sub
+#End Region
+
+End Class

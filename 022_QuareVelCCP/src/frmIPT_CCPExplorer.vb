@@ -1,0 +1,408 @@
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
+Imports CalnoRix.Utilities
+
+Partial Public Class frmIPT_CCPExplorer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents dgvCCPList As System.Windows.Forms.DataGridView
+    Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
+    Friend WithEvents MarkAsPrintToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+    Private mstrCRNumber As String
+    Private mstrUserID As String
+    Private mstrItemMenuSelect As String
+
+#Region "PRINT ROUTINE"
+    ''' <summary>
+    ''' Prints every selected grid row using the report type chosen by mstrItemMenuSelect. Each
+    ''' row's data is written out before its report is printed, and the row is marked as printed
+    ''' afterwards. An exception on any row skips the remaining rows and the completion message, but
+    ''' rows already printed stay printed and marked.
+    ''' </summary>
+    Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Try
+            ' Any selection not listed below falls through to Case Else, which shows no dialog and
+            ' prints nothing.
+            Select Case mstrItemMenuSelect
+                Case "IPTPMT"
+                    ' One instance is reused for every selected row, and LoadRecord refills it
+                    ' before its data is read.
+                    Dim uc As New QuareVel.UC.InPaymentPermit
+                    With PrintDialog1
+                        ' Lets the user pick a page range. FromPage and ToPage are then passed to
+                        ' PrintToPrinter for every row.
+                        .AllowSomePages = True
+
+                        ' Cancel skips all rows and the "Printing done." message.
+                        If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            For Each row As DataGridViewRow In dgvCCPList.SelectedRows
+                                Dim cryRpt As New ReportDocument
+                                ' Column 0 holds the record key. A cell whose Value is Nothing
+                                ' throws here, which ends the loop through the Catch.
+                                uc.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTPMT")
+                                ' The data must be written before the report is loaded and
+                                ' printed, because this is the output written for the report.
+                                CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetDeclarationReport(uc.InPayment.Header, uc.InPayment.HeaderRemarks, uc.InPayment.HeaderCustomsProcedureCodes, New QuareVel.UC.Certificate, uc.InPayment.Cargo, uc.InPayment.CargoTransportEquipments, uc.InPayment.Transports, uc.InPayment.Parties, uc.InPayment.Licences, uc.InPayment.SupportingDocRefs, uc.InPayment.Invoices, uc.InPayment.Items, uc.InPayment.Summary, uc.Permit)
+
+                                ' The report file is looked up in the database directory read by
+                                ' CalnoRixRegReader, so that directory must contain this .rpt
+                                ' file.
+                                cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "CargoClearancePermit.rpt")
+                                ' RawKind passes the printer's own paper size and source codes
+                                ' from the dialog's default page settings to Crystal.
+                                cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                ' Runs only after PrintToPrinter returns for this row, so a row
+                                ' whose print throws is never marked.
+                                Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                            Next
+                            System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTPMT/IPTUPT CCP ", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        End If
+                    End With
+                Case "IPTUPT"
+                    Dim uc As New QuareVel.UC.InPaymentUpdatePermit
+                    With PrintDialog1
+                        .AllowSomePages = True
+
+                        If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            For Each row As DataGridViewRow In dgvCCPList.SelectedRows
+                                Dim cryRpt As New ReportDocument
+                                uc.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTUPT")
+                                ' Same call shape as the permit branch, plus the amendment data
+                                ' from UpdateInPayment.
+                                CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetDeclarationUpdateReport(uc.InPayment.Header, uc.InPayment.HeaderRemarks, uc.InPayment.HeaderCustomsProcedureCodes, New QuareVel.UC.Certificate, uc.InPayment.Cargo, uc.InPayment.CargoTransportEquipments, uc.InPayment.Transports, uc.InPayment.Parties, uc.InPayment.Licences, uc.InPayment.SupportingDocRefs, uc.InPayment.Invoices, uc.InPayment.Items, uc.InPayment.Summary, uc.Permit, uc.UpdateInPayment.Amendment)
+
+                                ' Amendments use their own report template, separate from
+                                ' CargoClearancePermit.rpt.
+                                cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "CargoClearanceAmendmentPermit.rpt")
+                                cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                            Next
+                            System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTPMT/IPTUPT CCP ", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        End If
+                    End With
+                ' The three refund branches run the same steps and use the same report. They
+                ' differ only in the caption of the completion message.
+                Case "IPTUPT - FRF Full Refund"
+                    With PrintDialog1
+                        .AllowSomePages = True
+
+                        If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            For Each row As DataGridViewRow In dgvCCPList.SelectedRows
+                                Dim cryRpt As New ReportDocument
+                                ' The refund is loaded only to check its reference number. It is
+                                ' not passed to the writer below.
+                                Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                Refund.LoadRecord()
+
+                                ' A refund with a blank reference number is skipped without a
+                                ' message. It is neither printed nor marked, yet "Printing done."
+                                ' is still shown.
+                                If Len(Refund.RefundReferenceNumber.Trim) > 0 Then
+                                    Dim Header As New QuareVel.UC.Header(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    ' Takes the first six characters of the selection. For
+                                    ' example, "IPTUPT - FRF Full Refund" gives "IPTUPT". It is
+                                    ' assigned before LoadRecord is called.
+                                    Header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
+                                    Header.LoadRecord()
+                                    Dim Update As New QuareVel.UC.Update(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Update.LoadRecord()
+                                    Dim permit As New QuareVel.UC.Permit(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID)
+                                    permit.LoadRecord()
+                                    Dim Parties As New QuareVel.UC.Parties(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Dim Summary As New UC.Summary(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Summary.LoadRecord()
+
+                                    ' Writes the refund data that RefundInformation.rpt is printed
+                                    ' from. It must come before the Load and PrintToPrinter below.
+                                    CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetRefundReport(Header, Update, Parties, Summary, permit)
+
+                                    cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "RefundInformation.rpt")
+                                    cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                    cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                    cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                    cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                    Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                End If
+                            Next
+                            ' Shown after the loop even if some or all rows were skipped for
+                            ' having no refund reference.
+                            System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTUPT-FRF Full Refund CCP", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        End If
+                    End With
+                Case "IPTUPT - PRG Partial Refund General"
+                    With PrintDialog1
+                        .AllowSomePages = True
+
+                        If PrintDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            For Each row As DataGridViewRow In dgvCCPList.SelectedRows
+                                Dim cryRpt As New ReportDocument
+                                Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                Refund.LoadRecord()
+
+                                If Len(Refund.RefundReferenceNumber.Trim) > 0 Then
+                                    Dim Header As New QuareVel.UC.Header(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    ' Same six-character cut as in the full refund branch; "IPTUPT
+                                    ' - PRG Partial Refund General" also gives "IPTUPT".
+                                    Header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
+                                    Header.LoadRecord()
+                                    Dim Update As New QuareVel.UC.Update(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Update.LoadRecord()
+                                    Dim permit As New QuareVel.UC.Permit(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID)
+                                    permit.LoadRecord()
+                                    Dim Parties As New QuareVel.UC.Parties(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Dim Summary As New UC.Summary(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Summary.LoadRecord()
+
+                                    CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetRefundReport(Header, Update, Parties, Summary, permit)
+
+                                    cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "RefundInformation.rpt")
+                                    cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                    cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                    cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                    cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                    Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                End If
+                            Next
+                            System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTUPT-PRG Partial Refund General CCP", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        End If
+                    End With
+                Case "IPTUPT - PRS Partial Refund Specific"
+                    With PrintDialog1
+                        .AllowSomePages = True
+
+                        If PrintDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            For Each row As DataGridViewRow In dgvCCPList.SelectedRows
+                                Dim cryRpt As New ReportDocument
+                                Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                Refund.LoadRecord()
+
+                                If Len(Refund.RefundReferenceNumber.Trim) > 0 Then
+                                    Dim Header As New QuareVel.UC.Header(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    ' Same six-character cut; "IPTUPT - PRS Partial Refund
+                                    ' Specific" also gives "IPTUPT".
+                                    Header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
+                                    Header.LoadRecord()
+                                    Dim Update As New QuareVel.UC.Update(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Update.LoadRecord()
+                                    Dim permit As New QuareVel.UC.Permit(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID)
+                                    permit.LoadRecord()
+                                    Dim Parties As New QuareVel.UC.Parties(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Dim Summary As New UC.Summary(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                    Summary.LoadRecord()
+
+                                    CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetRefundReport(Header, Update, Parties, Summary, permit)
+
+                                    cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "RefundInformation.rpt")
+                                    cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                    cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                    cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                    cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                    Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                End If
+                            Next
+                            System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTUPT-PRS Partial Refund Specific CCP", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        End If
+                    End With
+                ' Received rows can mix message types, so the report type is decided per row
+                ' instead of by the menu.
+                Case "Received CCPs"
+                    ' Both loaders are created once and reused across all rows of their type.
+                    Dim ucIP As New QuareVel.UC.InPaymentPermit
+                    Dim ucUPT As New QuareVel.UC.InPaymentUpdatePermit
+                    With PrintDialog1
+                        .AllowSomePages = True
+
+                        If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            For Each row As DataGridViewRow In dgvCCPList.SelectedRows
+                                ' Read by column name, not by index 0, which is the record key
+                                ' passed to the loaders.
+                                Dim messagetype As String = row.Cells.Item("Message_Type").Value.ToString
+                                Dim updateindicator As String
+                                ' The update indicator is read only for IPTUPT rows. For other
+                                ' rows it stays Nothing.
+                                If messagetype.Contains("IPTUPT") Then
+                                    updateindicator = row.Cells.Item("Update_Indicator").Value.ToString
+                                End If
+
+                                ' And does not short-circuit, so updateindicator is compared even
+                                ' for IPTPMT rows. VB string comparison treats an unset string as
+                                ' empty, so those tests are False rather than an error.
+                                If messagetype = "IPTPMT" Then
+                                    ' The shared selection field is overwritten for each row so
+                                    ' that the inner Select picks that row's report. It is not
+                                    ' restored after the loop, so it keeps the value chosen for
+                                    ' the last row that matched.
+                                    mstrItemMenuSelect = "IPTPMT"
+                                ElseIf messagetype = "IPTUPT" And updateindicator = "Amendment" Then
+                                    mstrItemMenuSelect = "IPTUPT"
+                                ElseIf messagetype = "IPTUPT" And updateindicator = "FRF Full Refund" Then
+                                    mstrItemMenuSelect = "IPTUPT - FRF Full Refund"
+                                ElseIf messagetype = "IPTUPT" And updateindicator = "PRG Partial Refund General" Then
+                                    mstrItemMenuSelect = "IPTUPT - PRG Partial Refund General"
+                                ElseIf messagetype = "IPTUPT" And updateindicator = "PRS Partial Refund Specific" Then
+                                    mstrItemMenuSelect = "IPTUPT - PRS Partial Refund Specific"
+                                End If
+
+                                ' These cases repeat the menu-driven branches above, with the same
+                                ' templates, writers and refund-reference check, but they share
+                                ' one print dialog for all rows.
+                                Select Case mstrItemMenuSelect
+                                    Case "IPTPMT"
+                                        Dim cryRpt As New ReportDocument
+                                        ' Passes "IPTPMT" directly, as the menu branch does,
+                                        ' instead of the selection field.
+                                        ucIP.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTPMT")
+                                        CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetDeclarationReport(ucIP.InPayment.Header, ucIP.InPayment.HeaderRemarks, ucIP.InPayment.HeaderCustomsProcedureCodes, New QuareVel.UC.Certificate, ucIP.InPayment.Cargo, ucIP.InPayment.CargoTransportEquipments, ucIP.InPayment.Transports, ucIP.InPayment.Parties, ucIP.InPayment.Licences, ucIP.InPayment.SupportingDocRefs, ucIP.InPayment.Invoices, ucIP.InPayment.Items, ucIP.InPayment.Summary, ucIP.Permit)
+
+                                        cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "CargoClearancePermit.rpt")
+                                        cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                        cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                        cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                        cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                        Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                    Case "IPTUPT"
+                                        Dim cryRpt As New ReportDocument
+                                        ' Only rows whose indicator is exactly "Amendment" reach
+                                        ' here and print the amendment template.
+                                        ucUPT.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTUPT")
+                                        CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetDeclarationUpdateReport(ucUPT.InPayment.Header, ucUPT.InPayment.HeaderRemarks, ucUPT.InPayment.HeaderCustomsProcedureCodes, New QuareVel.UC.Certificate, ucUPT.InPayment.Cargo, ucUPT.InPayment.CargoTransportEquipments, ucUPT.InPayment.Transports, ucUPT.InPayment.Parties, ucUPT.InPayment.Licences, ucUPT.InPayment.SupportingDocRefs, ucUPT.InPayment.Invoices, ucUPT.InPayment.Items, ucUPT.InPayment.Summary, ucUPT.Permit, ucUPT.UpdateInPayment.Amendment)
+
+                                        cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "CargoClearanceAmendmentPermit.rpt")
+                                        cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                        cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                        cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                        cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                        Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                    Case "IPTUPT - FRF Full Refund"
+                                        Dim cryRpt As New ReportDocument
+                                        Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                        Refund.LoadRecord()
+
+                                        ' The same blank-reference skip as in the menu-driven
+                                        ' refund branches: nothing is printed or marked for such a
+                                        ' row.
+                                        If Len(Refund.RefundReferenceNumber.Trim) > 0 Then
+                                            Dim Header As New QuareVel.UC.Header(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            ' mstrItemMenuSelect was just set from this row, so
+                                            ' this again yields "IPTUPT".
+                                            Header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
+                                            Header.LoadRecord()
+                                            Dim Update As New QuareVel.UC.Update(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Update.LoadRecord()
+                                            Dim permit As New QuareVel.UC.Permit(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID)
+                                            permit.LoadRecord()
+                                            Dim Parties As New QuareVel.UC.Parties(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Dim Summary As New UC.Summary(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Summary.LoadRecord()
+
+                                            CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetRefundReport(Header, Update, Parties, Summary, permit)
+
+                                            cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "RefundInformation.rpt")
+                                            cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                            cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                            cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                            cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                            Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        End If
+                                    Case "IPTUPT - PRG Partial Refund General"
+                                        Dim cryRpt As New ReportDocument
+                                        Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                        Refund.LoadRecord()
+
+                                        If Len(Refund.RefundReferenceNumber.Trim) > 0 Then
+                                            Dim Header As New QuareVel.UC.Header(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            ' mstrItemMenuSelect was just set from this row, so
+                                            ' this again yields "IPTUPT".
+                                            Header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
+                                            Header.LoadRecord()
+                                            Dim Update As New QuareVel.UC.Update(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Update.LoadRecord()
+                                            Dim permit As New QuareVel.UC.Permit(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID)
+                                            permit.LoadRecord()
+                                            Dim Parties As New QuareVel.UC.Parties(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Dim Summary As New UC.Summary(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Summary.LoadRecord()
+
+                                            CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetRefundReport(Header, Update, Parties, Summary, permit)
+
+                                            cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "RefundInformation.rpt")
+                                            cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                            cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                            cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                            cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                            Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        End If
+                                    Case "IPTUPT - PRS Partial Refund Specific"
+                                        Dim cryRpt As New ReportDocument
+                                        Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                        Refund.LoadRecord()
+
+                                        If Len(Refund.RefundReferenceNumber.Trim) > 0 Then
+                                            Dim Header As New QuareVel.UC.Header(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            ' mstrItemMenuSelect was just set from this row, so
+                                            ' this again yields "IPTUPT".
+                                            Header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
+                                            Header.LoadRecord()
+                                            Dim Update As New QuareVel.UC.Update(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Update.LoadRecord()
+                                            Dim permit As New QuareVel.UC.Permit(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID)
+                                            permit.LoadRecord()
+                                            Dim Parties As New QuareVel.UC.Parties(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Dim Summary As New UC.Summary(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
+                                            Summary.LoadRecord()
+
+                                            CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetRefundReport(Header, Update, Parties, Summary, permit)
+
+                                            cryRpt.Load(CalnoRix.Utilities.CalnoRixRegReader.getDatabaseDirectory & "RefundInformation.rpt")
+                                            cryRpt.PrintOptions.PaperSize = .PrinterSettings.DefaultPageSettings.PaperSize.RawKind
+                                            cryRpt.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
+                                            cryRpt.PrintOptions.PrinterName = .PrinterSettings.PrinterName
+                                            cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+
+                                            Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        End If
+                                End Select
+                            Next
+                            ' One message covers the whole mixed selection, including any refund
+                            ' rows that were skipped.
+                            System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTPMT/IPTUPT CCP ", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        End If
+                    End With
+                Case Else
+
+            End Select
+        Catch ex As Exception
+            ' The user is told before logging runs, so a failure inside either logger happens
+            ' after the message.
+            MessageBox.Show("TradEConnect Error at IPT_CCP Print: " & ex.Message & ". Error has been logged")
+            ' The local event log entry is written only when the Windows user is in the
+            ' Administrators role.
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
+            ' Every caught error goes to the error database, whatever the user's role.
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        Finally
+            ' Runs on success, on cancel and after an error.
+            FlushMemory()
+        End Try
+
+    End Sub
+#End Region
+
+End Class
