@@ -22,7 +22,7 @@ Partial Public Class DeclarationField
 
             ' Listeners get one "Field=State" string, e.g. "EndUserParty=Optional". The state
             ' words are exactly "Mandatory", "Optional" and "Disable".
-            raise_StateChange("EndUserParty=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("EndUserParty=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             ' On any failure the state is cleared to an empty string and the error is rethrown
@@ -59,7 +59,7 @@ Partial Public Class DeclarationField
 
             End Select
 
-            raise_StateChange("EndUserParty=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("EndUserParty=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -102,7 +102,7 @@ Partial Public Class DeclarationField
 
             End Select
 
-            raise_StateChange("EngineCapacity=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("EngineCapacity=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -151,7 +151,7 @@ Partial Public Class DeclarationField
             End Select
 
 
-            raise_StateChange("EntryYear=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("EntryYear=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -187,7 +187,7 @@ Partial Public Class DeclarationField
 
             End If
 
-            raise_StateChange("ESDNP=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ESDNP=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -213,7 +213,7 @@ Partial Public Class DeclarationField
                     mstrState = "Disable"
             End Select
 
-            raise_StateChange("ESDNP=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ESDNP=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -238,7 +238,7 @@ Partial Public Class DeclarationField
 
             End If
 
-            raise_StateChange("ESDNP=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ESDNP=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -266,7 +266,7 @@ Partial Public Class DeclarationField
                 mstrState = "Optional"
             End If
 
-            raise_StateChange("ExchangeRate=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ExchangeRate=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -326,7 +326,7 @@ Partial Public Class DeclarationField
 
             End Select
 
-            raise_StateChange("ExciseDutyAmount=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ExciseDutyAmount=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -354,7 +354,7 @@ Partial Public Class DeclarationField
 
 
 
-            raise_StateChange("ExhibitionTemporaryImportPeriod=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ExhibitionTemporaryImportPeriod=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -397,7 +397,7 @@ Partial Public Class DeclarationField
 
             ' This rule drives the start date field, not the ExhibitionTemporaryImportPeriod
             ' field set by Rule01.
-            raise_StateChange("ExhibitionTemporaryImportPeriodStartDate=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ExhibitionTemporaryImportPeriodStartDate=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -435,7 +435,7 @@ Partial Public Class DeclarationField
 
             End Select
 
-            raise_StateChange("ExporterParty=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ExporterParty=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -481,7 +481,7 @@ Partial Public Class DeclarationField
 
             End Select
 
-            raise_StateChange("ExporterPartyAddress=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("ExporterPartyAddress=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -604,7 +604,7 @@ Partial Public Class DeclarationField
             ' released.
             objStringFunction.Dispose()
 
-            raise_StateChange("FinalDestinationCountry=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("FinalDestinationCountry=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -630,7 +630,7 @@ Partial Public Class DeclarationField
 
             End If
 
-            raise_StateChange("FreightForwarderParty=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("FreightForwarderParty=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -675,7 +675,7 @@ Partial Public Class DeclarationField
 
             End Select
 
-            raise_StateChange("FreightForwarderParty=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("FreightForwarderParty=" + mstrState, System.EventArgs.Empty)
 
 
         Catch ex As System.Exception
@@ -701,7 +701,7 @@ Partial Public Class DeclarationField
 
             End If
 
-            raise_StateChange("FreightParty=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("FreightParty=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -752,7 +752,7 @@ Partial Public Class DeclarationField
 
             End If
 
-            raise_StateChange("FreightParty=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("FreightParty=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -805,7 +805,7 @@ Partial Public Class DeclarationField
                     mstrState = "Disable"
             End Select
 
-            raise_StateChange("GSPDonorCountry=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("GSPDonorCountry=" + mstrState, System.EventArgs.Empty)
 
         Catch ex As System.Exception
             mstrState = ""
@@ -867,7 +867,7 @@ Partial Public Class DeclarationField
                     mstrState = "Disable"
             End Select
 
-            raise_StateChange("GSTAmount=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("GSTAmount=" + mstrState, System.EventArgs.Empty)
         Catch ex As System.Exception
             mstrState = ""
             Throw New System.Exception("Unable to validate rule : ChangeStateGSTAmountRule01", ex)
@@ -917,7 +917,7 @@ Partial Public Class DeclarationField
                     mstrState = "Mandatory"
             End Select
 
-            raise_StateChange("GSTRate=" + mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("GSTRate=" + mstrState, System.EventArgs.Empty)
         Catch ex As System.Exception
             mstrState = ""
             Throw New System.Exception("Unable to validate rule : ChangeStateGSTRateRule01", ex)

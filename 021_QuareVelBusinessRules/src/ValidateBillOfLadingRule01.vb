@@ -40,6 +40,36 @@ Public Class ValidateBillOfLadingRule01
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Fails when the bill of lading is empty or reads as zero. Val parses only the leading number, so
+    ''' "0012" passes while "ABC" or "A12" fail.
+    ''' </summary>
+    Public Sub New(ByVal strBillOfLading As String)
+        Try
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bolForImplementation = bussRulesAttr.ForImplementation
+
+            If bolForImplementation = True Then
+                ' Or evaluates both sides. Val ignores spaces and stops at the first character
+                ' that is not numeric.
+                If Val(strBillOfLading) = 0 Or strBillOfLading = "" Then
+                    mbolIsValid = False
+                    mstrValidationError = "Bill Of Lading must not be blank or zero."
+                Else
+                    mbolIsValid = True
+                    mstrValidationError = ""
+                End If
+
+            End If
+
+            bussRulesAttr = Nothing
+        Catch ex As Exception
+            bussRulesAttr = Nothing
+            mbolIsValid = False
+            Throw New Exception("Unable to validate rule : ValidateBillOfLadingRule01", ex)
+        End Try
+    End Sub
+
     Public Function IsValid() As Boolean Implements DeclarationValidationStrategy.IsValid
         Return mbolIsValid
     End Function

@@ -59,7 +59,7 @@ Public Class ValidateRemarksRule03
 
 #Region " IDisposable Support "
     ' This code added by Visual Basic to correctly implement the disposable pattern.
-    Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
+    Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
         End If
         ' No resources are held, so marking the instance disposed is all this does.

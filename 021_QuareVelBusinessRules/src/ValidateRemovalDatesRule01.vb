@@ -65,7 +65,7 @@ Public Class ValidateRemovalDatesRule01
 
 #Region " IDisposable Support "
     ' This code added by Visual Basic to correctly implement the disposable pattern.
-    Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
+    Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
         End If
         ' Nothing is held that needs releasing. The flag only marks the instance as disposed, so

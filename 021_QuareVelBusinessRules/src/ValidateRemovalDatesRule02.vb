@@ -60,7 +60,7 @@ Public Class ValidateRemovalDatesRule02
 
 #Region " IDisposable Support "
     ' This code added by Visual Basic to correctly implement the disposable pattern.
-    Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
+    Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
         End If
         Me.disposedValue = True

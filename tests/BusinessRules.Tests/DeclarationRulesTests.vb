@@ -1,0 +1,43 @@
+Imports QuareVel.Business.Rules
+
+''' <summary>The declaration rules of QuareVel.Business.Rules, on valid and invalid input.</summary>
+Public Class DeclarationRulesTests
+
+    <Fact>
+    Public Sub BillOfLadingRuleRejectsBlankZeroAndDuplicate()
+        Assert.Equal("Bill Of Lading must not be blank or zero.", New ValidateBillOfLadingRule01("").ValidationError())
+        Assert.False(New ValidateBillOfLadingRule01("0").IsValid())
+        Assert.True(New ValidateBillOfLadingRule01("0012").IsValid())
+        Assert.Equal("Master/House BL/AWB already exist.", New ValidateBillOfLadingRule01(True).ValidationError())
+        Assert.True(New ValidateBillOfLadingRule01(False).IsValid())
+    End Sub
+
+    <Fact>
+    Public Sub HSCodeRuleWarnsOnDirectImportOfListedItemTypes()
+        Assert.False(New ValidateHSCodeRule01("DI", "t").IsValid())
+        Assert.True(New ValidateHSCodeRule01("DI", "X").IsValid())
+        Assert.True(New ValidateHSCodeRule01("BW", "L").IsValid())
+    End Sub
+
+    <Fact>
+    Public Sub DeclarationFieldRaisesFieldStateChanges()
+        Dim objField As New DeclarationField
+        Dim lstStates As New List(Of String)
+        AddHandler objField.StateChange, Sub(sender, e) lstStates.Add(CStr(sender))
+
+        objField.ChangeStateEndUserPartyRule01("OUT01")
+        objField.ChangeStateEndUserPartyRule01("IPT01")
+        objField.ChangeStateTotalCIFFOBValueRule01("INP01", "APS", False, "FP01")
+        objField.ChangeStateTotalCIFFOBValueRule01("INP01", "APS", False, "ZN01")
+
+        Assert.Equal({"EndUserParty=Optional", "EndUserParty=Disable",
+                      "TotalCIFFOBValue=Optional", "TotalCIFFOBValue=Mandatory"}, lstStates)
+    End Sub
+
+    <Fact>
+    Public Sub TotalAmountPayableAddsTheTaxesExceptForImports()
+        Assert.Equal(12.5, CDbl(CalnoRixComputation.Compute_TotalAmountPayable("IPT01", "GTR", False, "5", "2.5", "3", "2")))
+        Assert.Equal(0.0, CDbl(CalnoRixComputation.Compute_TotalAmountPayable("INP01", "APS", True, "5", "2.5", "3", "2")))
+    End Sub
+
+End Class
