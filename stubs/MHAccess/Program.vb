@@ -1,0 +1,93 @@
+' Stand-in for the mail-exchange client's command-line program MHAccess.exe, which can't be had here
+' (its message service can't be reached). It does on this machine what the program expects of it.
+' Started as "MHAccess.exe [<folder>\]<mailbox>.pro", the profile named relative to this program's
+' folder (the communication directory), it carries out the command files send.msg and then recv.msg
+' in the profile's folder, a command a line, in fields "name=value" split by "|":
+'   Command=Submit|filename=<file>|...[|attachment_files=<a>,<b>]  copies the file and its
+'       attachments into the client's outbox, the folder outbox beside this program;
+'   Command=Receive[|dir=<folder>]  moves the files of the client's inbox, the folder inbox beside
+'       this program, into the folder named, or into inmsg in the profile's folder.
+' It then writes pmmout.msg there with a line for each file submitted or received,
+' "Job No <n>|Command=<command>|filename=<file>|ErrorMsg=null" (the error in place of null when it
+' failed), and phoenix.sta: 0 when every job went well, else -1; the mailbox; the count of jobs
+' done. Each job is also added to the trace phoenix.trc. It ends with 0, or 1 after an error.
+Imports System.IO
+
+Module Program
+
+    Function Main(ByVal args() As String) As Integer
+        If args.Length = 0 Then
+            Console.Error.WriteLine("Usage: MHAccess.exe <mailbox>.pro")
+            Return 1
+        End If
+        Dim strHome As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim strProfile As String = Path.Combine(strHome, LocalPath(args(0)))
+        Dim strWork As String = Path.GetDirectoryName(strProfile)
+        Dim lstJobs As New List(Of String)
+        Dim intFailed As Integer = 0
+
+        For Each strCommandFile As String In {"send.msg", "recv.msg"}
+            If Not File.Exists(Path.Combine(strWork, strCommandFile)) Then Continue For
+            For Each strLine As String In File.ReadAllLines(Path.Combine(strWork, strCommandFile))
+                If strLine.Trim = "" Then Continue For
+                Dim dicFields As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+                For Each strField As String In strLine.Split("|"c)
+                    If strField.IndexOf("="c) > 0 Then dicFields(strField.Substring(0, strField.IndexOf("="c)).Trim) = strField.Substring(strField.IndexOf("="c) + 1)
+                Next
+                Dim strCommand As String = FieldOf(dicFields, "Command")
+                Select Case strCommand.ToLowerInvariant
+                    Case "submit"
+                        Dim strFile As String = LocalPath(FieldOf(dicFields, "filename"))
+                        Dim lstFiles As New List(Of String) From {strFile}
+                        For Each strAttachment As String In FieldOf(dicFields, "attachment_files").Split(","c)
+                            If strAttachment.Trim <> "" Then lstFiles.Add(Path.Combine(Path.GetDirectoryName(strFile), LocalPath(strAttachment.Trim)))
+                        Next
+                        For Each strSubmit As String In lstFiles
+                            Dim strError As String = Nothing
+                            If File.Exists(strSubmit) Then
+                                Directory.CreateDirectory(Path.Combine(strHome, "outbox"))
+                                File.Copy(strSubmit, Path.Combine(strHome, "outbox", Date.Now.ToString("yyyyMMddHHmmssfff") & "_" & Path.GetFileName(strSubmit)))
+                            Else
+                                strError = "File not found: " & strSubmit
+                            End If
+                            AddJob(lstJobs, intFailed, strCommand, strSubmit, strError)
+                        Next
+                    Case "receive"
+                        Dim strTarget As String = FieldOf(dicFields, "dir")
+                        strTarget = If(strTarget = "", Path.Combine(strWork, "inmsg"), LocalPath(strTarget))
+                        Directory.CreateDirectory(strTarget)
+                        Directory.CreateDirectory(Path.Combine(strHome, "inbox"))
+                        For Each strReceived As String In Directory.GetFiles(Path.Combine(strHome, "inbox")).OrderBy(Function(f) f)
+                            Dim strDestination As String = Path.Combine(strTarget, Path.GetFileName(strReceived))
+                            If File.Exists(strDestination) Then File.Delete(strDestination)
+                            File.Move(strReceived, strDestination)
+                            AddJob(lstJobs, intFailed, strCommand, strDestination, Nothing)
+                        Next
+                    Case Else
+                        AddJob(lstJobs, intFailed, strCommand, "", "Unknown command: " & strCommand)
+                End Select
+            Next
+        Next
+
+        File.WriteAllLines(Path.Combine(strWork, "pmmout.msg"), lstJobs)
+        File.WriteAllLines(Path.Combine(strWork, "phoenix.sta"), {If(intFailed = 0, "0", "-1"),
+                           "Mailbox " & Path.GetFileNameWithoutExtension(strProfile), (lstJobs.Count - intFailed) & " of " & lstJobs.Count & " job(s) done"})
+        File.AppendAllLines(Path.Combine(strWork, "phoenix.trc"), lstJobs.Select(Function(j) Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & " " & j))
+        Return If(intFailed = 0, 0, 1)
+    End Function
+
+    Private Sub AddJob(ByVal lstJobs As List(Of String), ByRef intFailed As Integer, ByVal strCommand As String, ByVal strFile As String, ByVal strError As String)
+        If strError IsNot Nothing Then intFailed += 1
+        lstJobs.Add("Job No " & (lstJobs.Count + 1) & "|Command=" & strCommand & "|filename=" & strFile & "|ErrorMsg=" & If(strError Is Nothing, "null", strError.Replace("|", "/")))
+    End Sub
+
+    Private Function FieldOf(ByVal dicFields As Dictionary(Of String, String), ByVal strName As String) As String
+        Return If(dicFields.ContainsKey(strName), dicFields(strName).Trim, "")
+    End Function
+
+    ''' <summary>A path the program wrote with Windows separators, in this machine's form.</summary>
+    Private Function LocalPath(ByVal strPath As String) As String
+        Return strPath.Replace("\"c, Path.DirectorySeparatorChar)
+    End Function
+
+End Module
