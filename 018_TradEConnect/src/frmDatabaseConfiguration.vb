@@ -153,7 +153,7 @@ Public Class frmDatabaseConfiguration
             Dim xmlDoc_Child As XmlElement
             Dim xmlDoc_Child2 As XmlNode
             Dim dbAppConfigPath As String
-            dbAppConfigPath = "D:\iTradeConnect Development\TradEConnectSystem\TradEConnect\bin\TradEConnect.exe.config"
+            dbAppConfigPath = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
 
             xmlDoc.Load(dbAppConfigPath)
 
