@@ -18,7 +18,7 @@ Public Class CalnoRixData
     ''' <summary>
     ''' Column intColumn of the row for strCode. A non-empty strXMLFile is read instead of dsData.
     ''' </summary>
-    Public Function GetDescription(ByVal strCode As String, ByVal strXMLFile As String, ByVal dsData As DataSet, ByVal intColumn As Integer) As String
+    Public Function GetDescription(ByVal strCode As String, ByVal strXMLFile As String, Optional ByVal dsData As DataSet = Nothing, Optional ByVal intColumn As Integer = 1) As String
         If Len(strXMLFile) > 0 Then dsData = ReadFile(strXMLFile)
         Dim drRow As DataRow = FindRow(dsData, 0, strCode)
         If drRow Is Nothing Then Return Nothing

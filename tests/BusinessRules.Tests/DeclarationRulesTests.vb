@@ -40,4 +40,19 @@ Public Class DeclarationRulesTests
         Assert.Equal(0.0, CDbl(CalnoRixComputation.Compute_TotalAmountPayable("INP01", "APS", True, "5", "2.5", "3", "2")))
     End Sub
 
+    <Fact>
+    Public Sub InvoiceAmountsFollowFromTheirExchangeRates()
+        Assert.Equal(160.0, CDbl(CalnoRixComputation.Compute_FOBAmount("100", "1.5", "10", "1")))
+        Assert.Equal(176.0, CDbl(CalnoRixComputation.Compute_CIFAmount("160", "5", "2", "6", "1")))
+        Assert.Equal(8.0, CDbl(CalnoRixComputation.Compute_FreightChargeAmount("USD", "2", "10", "100", "1.6")))
+        Assert.Equal(0.0, CDbl(CalnoRixComputation.Compute_FreightChargeAmount("", "2", "10", "100", "1.6")))
+    End Sub
+
+    <Fact>
+    Public Sub ContainerNumberCheckDigit()
+        Assert.True(CalnoRixComputation.Valid_Container_ID("CSQU3054383"))
+        Assert.False(CalnoRixComputation.Valid_Container_ID("CSQU3054384"))
+        Assert.False(CalnoRixComputation.Valid_Container_Length("CSQU305438"))
+    End Sub
+
 End Class
