@@ -12,7 +12,7 @@ Public Class clsPrinter
         Dim PName As System.Drawing.Printing.PrinterSettings.StringCollection
 
         With prtDialog
-            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+            If .ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 .AllowSomePages = True
 
                 ' Verifico que exista al menos una impresora instalada 

@@ -335,7 +335,7 @@ Public Class frmAuditTrail
 
         If e.ColumnIndex = -1 Then Return
 
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
             ' With exactly one row selected, the right-clicked row becomes the selection. With
             ' several selected, the selection is kept so "Export Selected Row" covers them all.
             If dgvAuditTrailList.SelectedRows.Count = 1 Then
@@ -366,7 +366,7 @@ Public Class frmAuditTrail
         Using brush As New SolidBrush(Me.dgvAuditTrailList.RowHeadersDefaultCellStyle.ForeColor)
             ' Draws a 1-based row number in the row header, offset 20 pixels right and 4 down from
             ' the row's corner.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, brush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, dgvAuditTrailList.Font), brush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
     Private Sub LoadAuditTrailData()

@@ -127,7 +127,7 @@ Public Class frmCustomsCommonCodes
             ' Draws a 1-based row number in the row header, offset 20 pixels right and 4 pixels
             ' down from the row's corner.
             e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), _
-                e.InheritedRowStyle.Font, headerBrush, _
+                If(e.InheritedRowStyle.Font, dgvCustomCommonCodes.Font), headerBrush, _
                 e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub

@@ -259,7 +259,7 @@ Partial Public Class frmSubmittedDeclaration
                 ' and start at 1; row index 0 draws "1", placed 20 pixels in and 4 down from the
                 ' row's top left corner.
                 e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), _
-                    e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+                    If(e.InheritedRowStyle.Font, dgvSubmittedDecList.Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
             End Using
         Catch objException As Exception
             Throw objException
@@ -273,7 +273,7 @@ Partial Public Class frmSubmittedDeclaration
         End If
 
         'check if the operation is right mouse click
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
             ' A right click does not move the current cell by itself, so the clicked cell is made
             ' current and selected before the export menu opens.
             dgvSubmittedDecList.CurrentCell = dgvSubmittedDecList(e.ColumnIndex, e.RowIndex)

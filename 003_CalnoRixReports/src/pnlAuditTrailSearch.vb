@@ -173,7 +173,7 @@ Public Class pnlAuditTrailSearch
                 End If
 
                 dtSource = GetFunctionName()
-                mastrFunctionName = New String(0) {"FunctionName"}
+                mastrFunctionName = New String(0) {"Function_Name"}
 
                 cmbFunction.SelectedIndex = -1
                 cmbFunction.Items.Clear()

@@ -140,7 +140,7 @@ Public Class Cargo02B
 
             Select Case strMsg
                 Case "RemovalStartDate"
-                    CalnoRix.Windows.Control.Base.Field.ChangeState(dtpRemovalStartDate, strMatchVal)
+                    Field.ChangeState(dtpRemovalStartDate, strMatchVal)
                     If strMatchVal = "Mandatory" Then
                         ' Both branches show the yellow validator box the same way, and only when
                         ' GetOSVersion starts with "Vista".

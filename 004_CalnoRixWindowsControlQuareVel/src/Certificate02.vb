@@ -400,20 +400,20 @@ Public Class Certificate02
                     If strFieldName = "Disable" Then
                         Me.Clear_Values_CertificateType1()
                     End If
-                    Call CalnoRix.Windows.Control.Base.Field.ChangeState(Me.cmbCertificateType1, strFieldName)
+                    Call Field.ChangeState(Me.cmbCertificateType1, strFieldName)
                 Case "CertificateType"
                     If strFieldName = "Disable" Then
                         Me.Clear_Values_CertificateType2()
                     End If
-                    Call CalnoRix.Windows.Control.Base.Field.ChangeState(Me.cmbCertificateType2, strFieldName)
+                    Call Field.ChangeState(Me.cmbCertificateType2, strFieldName)
                 Case "CertificateCopies"
                     If strFieldName = "Disable" Then
                         Me.Clear_Values_AdditionalCopies1()
                         Me.Clear_Values_AdditionalCopies2()
                     End If
 
-                    Call CalnoRix.Windows.Control.Base.Field.ChangeState(Me.txtAdditionalCopies1, strFieldName)
-                    Call CalnoRix.Windows.Control.Base.Field.ChangeState(Me.txtAdditionalCopies2, strFieldName)
+                    Call Field.ChangeState(Me.txtAdditionalCopies1, strFieldName)
+                    Call Field.ChangeState(Me.txtAdditionalCopies2, strFieldName)
             End Select
             strFieldName = Nothing
             strState = Nothing

@@ -25,6 +25,7 @@ Public Class Header02A
     Private mobjHeader As Header
     Private mbolViewPreviousPermitReport As Boolean = False
     Private mbolListLoaded As Boolean = False
+    Private mastrPreviousPermitNumber As String()
 
     ''' <summary>
     ''' Leaves mobjHeader Nothing. PermitHeader must be set before Bind_Controls or a Check Permit
@@ -47,6 +48,13 @@ Public Class Header02A
     Public WriteOnly Property PermitHeader() As Header
         Set(ByVal value As Header)
             Me.mobjHeader = value
+        End Set
+    End Property
+
+    '''<summary> Sets the columns the previous permit number list shows.</summary>
+    Public WriteOnly Property PreviousPermitNumberDataString() As String()
+        Set(ByVal value As String())
+            Me.mastrPreviousPermitNumber = value
         End Set
     End Property
 
@@ -115,7 +123,7 @@ Public Class Header02A
 
         Dim objTradEConnect As CalnoRix.Windows.Control.Base.CalnoRixComboBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
         Dim dsOriginData As DataSet, dtbOriginDataTable As DataTable = Nothing
-        Dim strDestinationFields As String() 'Array of Destination fields
+        Dim strDestinationFields As String() = mastrPreviousPermitNumber 'Array of Destination fields
         Dim objHeaderViewPermit As TradEConnectShared.Interfaces.IHeaderViewPermit
 
         Try
@@ -126,11 +134,11 @@ Public Class Header02A
             dsOriginData = objHeaderViewPermit.LoadByPreviousPermitNumber(String.Empty)
             objHeaderViewPermit = Nothing
 
-            ' Locals start as Nothing on every call, so both of these assignments always run. A
-            ' dataset with no tables throws here and is reported by the handler.
+            ' The table is read on every call. A dataset with no tables throws here and is
+            ' reported by the handler.
             If (dtbOriginDataTable Is Nothing) Then dtbOriginDataTable = dsOriginData.Tables(0) 'First table
-            ' Only Permit_Number is named as a source field, though the designer sets ColumnNum =
-            ' 3 with widths 120;130;100.
+            ' The columns are those the form set through PreviousPermitNumberDataString, else
+            ' Permit_Number alone, though the designer sets ColumnNum = 3 with widths 120;130;100.
             If (strDestinationFields Is Nothing) Then strDestinationFields = New String() {"Permit_Number"}
 
             ' Selection is reset before the items are cleared. LoadingType is then switched from

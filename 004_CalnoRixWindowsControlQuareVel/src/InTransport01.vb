@@ -97,6 +97,54 @@ Public Class InTransport01
         End Set
     End Property
 
+    Private mtblTransportModeCode As DataTable
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property TransportModeCodeDataTable() As DataTable
+        Set(ByVal value As DataTable)
+            mtblTransportModeCode = value
+        End Set
+    End Property
+
+    Private mastrTransportModeCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property TransportModeCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrTransportModeCode = value
+        End Set
+    End Property
+
+    Private mastrPortOfLoadingCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property PortOfLoadingCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrPortOfLoadingCode = value
+        End Set
+    End Property
+
+    Private mastrPortOfLoadingName As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property PortOfLoadingNameDataString() As String()
+        Set(ByVal value As String())
+            mastrPortOfLoadingName = value
+        End Set
+    End Property
+
     ''' <summary>
     ''' The field is declared WithEvents. Assigning it hooks State_Change to the new object's
     ''' StateChange and unhooks the previous one.
@@ -269,10 +317,10 @@ Public Class InTransport01
     Private Sub cmbTransportMode_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbTransportMode.DropDown
         Dim cmbSender As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         cmbSender = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
-        Dim strColumnsList As String()
+        Dim strColumnsList As String() = mastrTransportModeCode
         Dim objXML As CalnoRixDataAccess
         Dim dsData As DataSet = Nothing
-        Dim dtTable As DataTable = Nothing
+        Dim dtTable As DataTable = mtblTransportModeCode
 
         Try
             If objXML Is Nothing Then
@@ -398,7 +446,7 @@ Public Class InTransport01
         cmbSender = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
         Dim objNationalParty As TradEConnectShared.Interfaces.IInternationalPort
 
-        Dim strColumnsList As String()
+        Dim strColumnsList As String() = mastrPortOfLoadingCode
         Dim dsData As DataSet
         Dim dtTable As DataTable = Nothing
         Try
@@ -482,7 +530,7 @@ Public Class InTransport01
         Dim cmbSender As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         cmbSender = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
         Dim objNationalParty As TradEConnectShared.Interfaces.IInternationalPort
-        Dim strColumnsList As String()
+        Dim strColumnsList As String() = mastrPortOfLoadingName
         Dim dsData As DataSet
         Dim dtTable As DataTable = Nothing
 

@@ -67,4 +67,114 @@ Partial Public Class Invoice03
     Dim mtblCurrencyCode As DataTable
     Dim mastrCurrencyCode() As String
 
+
+    ''' <summary>
+    ''' Binds the boxes to the current invoice of the invoices' binding source, once. The boxes
+    ''' that the Compute_ routines fill pass their value on as soon as it is set.
+    ''' </summary>
+    Public Sub Bind_Controls(Optional ByRef bsInvoices As BindingSource = Nothing)
+        If Not mbolListLoaded Then Load_List_Choices()
+        If bsInvoices IsNot Nothing Then mbsInvoices = bsInvoices
+        mobjCurrentInvoice = Nothing
+        If mbsInvoices.Count <> 0 Then mobjCurrentInvoice = DirectCast(mbsInvoices.Current, Global.QuareVel.UC.Invoice)
+
+        Bind_Text(cmbUnitPriceTermType, mbsInvoices, "UnitPriceTermType")
+        Bind_Text(cmbTotalInvoiceCurrencyCode, mbsInvoices, "TotalInvoiceCurrencyCode")
+        Bind_Text(txtTotalInvoiceAmount, mbsInvoices, "TotalInvoiceAmount", "#############.00")
+        Bind_Text(txtTotalInvoiceExchangeRate, mbsInvoices, "TotalInvoiceExchangeRate", "####.000000", True)
+        For Each strCharge As String In New String() {"OptionalItemCharge", "FreightCharge", "InsuranceCharge", "OtherTaxableCommissionCharge", "OtherTaxableDiscountCharge", "OtherTaxableOthersCharge"}
+            Bind_Text(Me.Controls.Find("cmb" & strCharge & "CurrencyCode", True)(0), mbsInvoices, strCharge & "CurrencyCode")
+            Bind_Text(Me.Controls.Find("txt" & strCharge & "Amount", True)(0), mbsInvoices, strCharge & "Amount", "#############.00", True)
+            Bind_Text(Me.Controls.Find("txt" & strCharge & "ExchangeRate", True)(0), mbsInvoices, strCharge & "ExchangeRate", "####.000000", True)
+            If strCharge <> "OptionalItemCharge" Then Bind_Text(Me.Controls.Find("txt" & strCharge & "Percent", True)(0), mbsInvoices, strCharge & "Percent", "####.000")
+        Next
+        Bind_Text(cmbTotalOtherTaxableCurrencyCode, mbsInvoices, "OtherTaxableChargeCurrencyCode")
+        Bind_Text(txtTotalOtherTaxableChargeAmount, mbsInvoices, "OtherTaxableChargeAmount", "#############.00", True)
+        Bind_Text(txtTotalOtherTaxableExchangeRate, mbsInvoices, "OtherTaxableChargeExchangeRate", "####.000000", True)
+        Bind_Text(txtTotalOtherTaxablePercent, mbsInvoices, "OtherTaxableChargePercent", "####.000", True)
+        Bind_Text(txtFOBAmount, mbsInvoices, "FOBAmount", "#############.00", True)
+        Bind_Text(txtCandFAmount, mbsInvoices, "CAndFAmount", "#############.00", True)
+        Bind_Text(txtCIFAmount, mbsInvoices, "CIFAmount", "#############.00", True)
+    End Sub
+
+    ''' <summary>
+    ''' Ticking the box lets the commission, discount and others charges be entered one by one
+    ''' instead of as one total; unticking clears them and recomputes the amounts.
+    ''' </summary>
+    Private Sub cbxEnterCommissionEtc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxEnterCommissionEtc.Click
+        Try
+            Enable_Other_Taxable_Charges(cbxEnterCommissionEtc.Checked)
+            If Not cbxEnterCommissionEtc.Checked Then
+                Initialize_Other_Taxable_Charges_Values()
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
+            End If
+        Catch ex As Exception
+            Report_Error("Enter Commission", ex)
+        End Try
+    End Sub
+
+    Private Sub cmbUnitPriceTermType_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbUnitPriceTermType.Validated
+        Try
+            If mobjCurrentInvoice Is Nothing Then Exit Sub
+            mobjCurrentInvoice.UnitPriceTermType = cmbUnitPriceTermType.Text
+            If mobjDeclarationField IsNot Nothing Then
+                mobjDeclarationField.ChangeStateOceanFreightChargeRule(cmbUnitPriceTermType.Text)
+                mobjDeclarationField.ChangeStateInsuranceChargeRule(cmbUnitPriceTermType.Text)
+            End If
+            txtUnitPriceTermType.Text = (New CalnoRix.Utilities.CalnoRixData).GetDescription(cmbUnitPriceTermType.Text, mstrXMLPath & "UnitPriceTermType.xml", Nothing, 1)
+        Catch ex As Exception
+            Report_Error("Unit Price Term Type", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The invoice and optional item charge currencies bring today's exchange rate.
+    ''' </summary>
+    Private Sub Currency_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbTotalInvoiceCurrencyCode.Validated, cmbOptionalItemChargeCurrencyCode.Validated
+        Try
+            If mobjCurrentInvoice Is Nothing Then
+                Remind_Add("Invoice", "Currency Code")
+            ElseIf sender Is cmbTotalInvoiceCurrencyCode Then
+                mobjCurrentInvoice.TotalInvoiceCurrencyCode = cmbTotalInvoiceCurrencyCode.Text
+                txtTotalInvoiceExchangeRate.Text = Exchange_Rate(cmbTotalInvoiceCurrencyCode.Text)
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
+            Else
+                mobjCurrentInvoice.OptionalItemChargeCurrencyCode = cmbOptionalItemChargeCurrencyCode.Text
+                txtOptionalItemChargeExchangeRate.Text = Exchange_Rate(cmbOptionalItemChargeCurrencyCode.Text)
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
+            End If
+        Catch ex As Exception
+            Report_Error("Currency Code", ex)
+        End Try
+    End Sub
+
+    Private Sub txtTotalInvoiceAmount_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTotalInvoiceAmount.Validated
+        Try
+            If mobjCurrentInvoice Is Nothing Then
+                Remind_Add("Invoice", "Total Invoice Amount")
+                Exit Sub
+            End If
+            mbsInvoices.EndEdit()
+            If mobjDeclarationField IsNot Nothing Then mobjDeclarationField.ChangeTotalInvoiceAmount(txtTotalInvoiceAmount.Text)
+            Compute_FOBAmount()
+            Compute_CAndFAmount()
+            Compute_CIFAmount()
+        Catch ex As Exception
+            Report_Error("Total Invoice Amount", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The exchange rate boxes are filled from the currency; entering one only needs an invoice.
+    ''' </summary>
+    Private Sub ExchangeRate_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTotalInvoiceExchangeRate.Validated, txtOptionalItemChargeExchangeRate.Validated
+        If mobjCurrentInvoice Is Nothing Then Remind_Add("Invoice", "Exchange Rate")
+    End Sub
+
 End Class

@@ -186,4 +186,230 @@ Partial Public Class Item01B
 #End Region
 
 
+    Public Sub New()
+        InitializeComponent()
+        mstrXMLPath = CalnoRix.Utilities.CalnoRixRegReader.getXMLDirectory()
+    End Sub
+
+    Public Property PermitHeader() As Global.QuareVel.UC.Header
+        Get
+            Return mobjHeader
+        End Get
+        Set(ByVal value As Global.QuareVel.UC.Header)
+            mobjHeader = value
+        End Set
+    End Property
+
+    Public WriteOnly Property PermitCargo() As Global.QuareVel.UC.Cargo
+        Set(ByVal value As Global.QuareVel.UC.Cargo)
+            mobjCargo = value
+        End Set
+    End Property
+
+    Public Property PermitCurrentItem() As Global.QuareVel.UC.Item
+        Get
+            Return mobjCurrentItem
+        End Get
+        Set(ByVal value As Global.QuareVel.UC.Item)
+            mobjCurrentItem = value
+        End Set
+    End Property
+
+    Public Property ItemsBindingSource() As BindingSource
+        Get
+            Return mbsItems
+        End Get
+        Set(ByVal value As BindingSource)
+            mbsItems = value
+        End Set
+    End Property
+
+    Public WriteOnly Property DeclarationField() As Global.QuareVel.Business.Rules.DeclarationField
+        Set(ByVal value As Global.QuareVel.Business.Rules.DeclarationField)
+            mobjDeclarationField = value
+        End Set
+    End Property
+
+    Public WriteOnly Property HSShortCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrHSShortCode = value
+        End Set
+    End Property
+
+    Public WriteOnly Property HSCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrHSCode = value
+        End Set
+    End Property
+
+    Public WriteOnly Property CountryDataString() As String()
+        Set(ByVal value As String())
+            mastrCountry = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The in-house short code last chosen for the current item.
+    ''' </summary>
+    Public ReadOnly Property HSShortCodeValue() As String
+        Get
+            Return mstrHSShortCodeValue
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The HS code and country lists, read from the code tables.
+    ''' </summary>
+    Private Sub Load_List_Choices()
+        mtblHSCode = CType(New TradEConnectDC.HarmoniseSystemCodeDC, TradEConnectShared.Interfaces.IBaseInterface).LoadProxy.Tables(0)
+        Load_List(cmbHSShortCode, mastrHSShortCode, mtblHSCode)
+        Load_List(cmbHSCode, mastrHSCode, mtblHSCode)
+        mtblCountry = CType(New TradEConnectDC.CountryDC, TradEConnectShared.Interfaces.IBaseInterface).LoadProxy.Tables(0)
+        Load_List(cmbCountryOfOrigin, mastrCountry, mtblCountry)
+        mbolListLoaded = True
+    End Sub
+
+    ''' <summary>
+    ''' Binds the boxes to the current item, and the two grids to its descriptions and its marks
+    ''' and numbers, so they follow the item the form moves to.
+    ''' </summary>
+    Public Sub Bind_Controls(Optional ByRef bsItems As BindingSource = Nothing)
+        If Not mbolListLoaded Then Load_List_Choices()
+        If bsItems IsNot Nothing Then mbsItems = bsItems
+        mobjCurrentItem = Nothing
+        If mbsItems.Count <> 0 Then mobjCurrentItem = DirectCast(mbsItems.Current, Global.QuareVel.UC.Item)
+
+        Bind_Text(txtItemSequenceNumber, mbsItems, "SequenceNumber")
+        Bind_Text(cmbHSShortCode, mbsItems, "ShortCode")
+        Bind_Text(cmbHSCode, mbsItems, "HSCode")
+        Bind_Text(txtItemTypeCode, mbsItems, "HSType")
+        Bind_Text(txtDutyTypeCode, mbsItems, "DutyRateType")
+        Bind_Text(cmbCountryOfOrigin, mbsItems, "CountryOrigin")
+
+        If mbsItemGridDescriptions Is Nothing Then
+            mbsItemGridDescriptions = New BindingSource(mbsItems, "ItemDescriptions")
+            dgvItemDescriptions.AutoGenerateColumns = False
+            dgvItemDescriptions.Columns.Clear()
+            dgvItemDescriptions.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = "Description1", .HeaderText = "Description", .Name = "Description1", .MaxInputLength = 70, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
+            dgvItemDescriptions.DataSource = mbsItemGridDescriptions
+            bnItemDescriptions.BindingSource = mbsItemGridDescriptions
+
+            mbsItemMarksAndNumbers = New BindingSource(mbsItems, "ItemMarksAndNumbers")
+            dgvItemMarksAndNumbers.AutoGenerateColumns = False
+            dgvItemMarksAndNumbers.Columns.Clear()
+            dgvItemMarksAndNumbers.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = "MarksAndNumbers", .HeaderText = "Marks And Numbers", .Name = "MarksAndNumbers", .MaxInputLength = 70, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
+            dgvItemMarksAndNumbers.DataSource = mbsItemMarksAndNumbers
+            bnItemMarksAndNumbers.BindingSource = mbsItemMarksAndNumbers
+        End If
+        If mobjCurrentItem IsNot Nothing Then mstrHSShortCodeValue = mobjCurrentItem.ShortCode
+        Check_State_Fields()
+    End Sub
+
+    Public Sub Check_State_Fields()
+        If mobjDeclarationField Is Nothing OrElse mobjHeader Is Nothing Then Exit Sub
+        mobjDeclarationField.ChangeStateHSCodeRule00(mobjHeader.MessageType)
+        mobjDeclarationField.ChangeStateCountryOriginRule00(mobjHeader.MessageType)
+    End Sub
+
+    ''' <summary>
+    ''' Choosing an in-house short code takes the HS code, item type, duty type and the
+    ''' controlled and dutiable marks of that code; an item with no description yet takes the
+    ''' code's description.
+    ''' </summary>
+    Private Sub cmbHSShortCode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbHSShortCode.Validated
+        Try
+            If mobjCurrentItem Is Nothing Then
+                If Len(Trim(cmbHSShortCode.Text)) <> 0 Then Remind_Add("Item", "HS Short Code")
+                Exit Sub
+            End If
+            If Len(Trim(cmbHSShortCode.Text)) = 0 Then Exit Sub
+            Dim objHSCodeDC As TradEConnectShared.Interfaces.IHarmoniseSystemCode = New TradEConnectDC.HarmoniseSystemCodeDC
+            Dim objHSCode As TradEConnectShared.Structures.structHarmoniseSystemCode = objHSCodeDC.LoadRecordByShCd(Trim(cmbHSShortCode.Text))
+            mstrHSShortCodeValue = Trim(cmbHSShortCode.Text)
+            With mobjCurrentItem
+                .ShortCode = mstrHSShortCodeValue
+                If Len(objHSCode.HSCode) <> 0 Then
+                    .HSCode = objHSCode.HSCode
+                    .HSType = objHSCode.HSType
+                    .DutyRateType = objHSCode.DutyRateType
+                    .ControlledIndicator = objHSCode.ControlledIndicator
+                    .DutiableIndicator = objHSCode.DutyRate1Full > 0 OrElse objHSCode.DutyRate2Excise > 0
+                    If .ItemDescriptions IsNot Nothing AndAlso .ItemDescriptions.Count = 0 Then
+                        Dim objDescription As New Global.QuareVel.UC.ItemDescription
+                        objDescription.Description1 = objHSCode.Description1
+                        objDescription.Description2 = objHSCode.Description2
+                        objDescription.Description3 = objHSCode.Description3
+                        objDescription.Description4 = objHSCode.Description4
+                        objDescription.Description5 = objHSCode.Description5
+                        .ItemDescriptions.Add(objDescription)
+                        mbsItemGridDescriptions.ResetBindings(False)
+                    End If
+                End If
+            End With
+            txtDutyTypeDescription.Text = objHSCode.DutyRateDescription
+            lblControlled.Visible = mobjCurrentItem.ControlledIndicator
+            lblDutiable.Visible = mobjCurrentItem.DutiableIndicator
+            mbsItems.ResetCurrentItem()
+            If mobjDeclarationFieldChanged IsNot Nothing Then mobjDeclarationFieldChanged.ChangedValueHSShortCode(mstrHSShortCodeValue)
+        Catch ex As Exception
+            Report_Error("HS Short Code", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds a code through its maintenance screen, then reloads the lists with it.
+    ''' </summary>
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, btnAdd1.Click
+        Try
+            Dim strShortCode As String = cmbHSShortCode.Text, strHSCode As String = cmbHSCode.Text, strCountry As String = cmbCountryOfOrigin.Text
+            If sender Is btnAdd Then LoadCodeMaintenance.Add_HSCode() Else LoadCodeMaintenance.Add_Country()
+            Load_List_Choices()
+            cmbHSShortCode.Text = strShortCode
+            cmbHSCode.Text = strHSCode
+            cmbCountryOfOrigin.Text = strCountry
+        Catch ex As Exception
+            Report_Error("TradEConnect Error at Item01B-btnAdd_Click", ex)
+        End Try
+    End Sub
+
+    Private Sub ClearDescriptionToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearDescriptionToolStripMenuItem.Click
+        Try
+            If mobjCurrentItem Is Nothing Then Exit Sub
+            mobjCurrentItem.ItemDescriptions.Clear()
+            mbsItemGridDescriptions.ResetBindings(False)
+        Catch ex As Exception
+            Report_Error("Clear Description", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the item's description with the one of its HS code.
+    ''' </summary>
+    Private Sub UseOriginalDescriptionToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UseOriginalDescriptionToolStripMenuItem.Click
+        Try
+            If mobjCurrentItem Is Nothing Then Exit Sub
+            mobjCurrentItem.ItemDescriptions.Clear()
+            cmbHSShortCode_Validated(cmbHSShortCode, EventArgs.Empty)
+        Catch ex As Exception
+            Report_Error("Use Original Description", ex)
+        End Try
+    End Sub
+
+    Private Sub State_Change(ByVal sender As Object, ByVal e As System.EventArgs) Handles mobjDeclarationField.StateChange
+        Try
+            Dim strState As String = ""
+            Select Case Split_State(sender, strState)
+                Case "HSCode"
+                    Field.ChangeState(cmbHSShortCode, strState)
+                    Field.ChangeState(cmbHSCode, strState)
+                Case "CountryOrigin"
+                    Field.ChangeState(cmbCountryOfOrigin, strState)
+                Case "ItemDescription1", "ItemGoodsDescription"
+                    Field.ChangeState(dgvItemDescriptions, strState)
+            End Select
+        Catch ex As Exception
+            Report_Error("TradEConnect Error at Item01B-StateChange", ex)
+        End Try
+    End Sub
+
 End Class

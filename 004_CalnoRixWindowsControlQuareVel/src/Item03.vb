@@ -294,13 +294,13 @@ Public Class Item03
             ' Names for fields that are not on this panel fall through without any action.
             Select Case (strObject)
                 Case "ItemInMAWBOUCROBLNumber"
-                    Base.Field.ChangeState(txtInMAWBOUCROBLNumber, strStateName)
+                    Field.ChangeState(txtInMAWBOUCROBLNumber, strStateName)
                 Case "ItemOuMAWBOUCROBLNumber"
-                    Base.Field.ChangeState(txtOutMAWBOUCROBLNumber, strStateName)
+                    Field.ChangeState(txtOutMAWBOUCROBLNumber, strStateName)
                 Case "ItemInHAWBHUCRHBLNumber"
-                    Base.Field.ChangeState(txtInHAWBHUCRHBLNumber, strStateName)
+                    Field.ChangeState(txtInHAWBHUCRHBLNumber, strStateName)
                 Case "ItemOuHAWBHUCRHBLNumber"
-                    Base.Field.ChangeState(txtOutHAWBHUCRHBLNumber, strStateName)
+                    Field.ChangeState(txtOutHAWBHUCRHBLNumber, strStateName)
             End Select
 
             strStateName = Nothing

@@ -12,7 +12,7 @@ Public Class Item09
     Private mobjCurrentItemCASCProductAdditional As UC.ItemCASCProductAdditional
     Private mbsItemCASCProductAdditionals As BindingSource
     Private WithEvents mbsItems As BindingSource
-    Private WithEvents mobjDeclarationField As Business.Rules.DeclarationField
+    Private WithEvents mobjDeclarationField As Global.QuareVel.Business.Rules.DeclarationField
     Private mbolListLoaded As Boolean = False
 
 #Region "Contructors"
@@ -53,8 +53,8 @@ Public Class Item09
     ''' Set PermitHeader before this, since Check_State_Fields reads the header whenever a
     ''' DeclarationField is present.
     ''' </summary>
-    Public WriteOnly Property DeclarationField() As Business.Rules.DeclarationField
-        Set(ByVal Value As Business.Rules.DeclarationField)
+    Public WriteOnly Property DeclarationField() As Global.QuareVel.Business.Rules.DeclarationField
+        Set(ByVal Value As Global.QuareVel.Business.Rules.DeclarationField)
             mobjDeclarationField = Value
         End Set
     End Property

@@ -1159,7 +1159,7 @@ Public Class Item11
                     wrap = WrapText(strTemp, 35)
                     If wrap.Count > 0 Then
                         For i = 0 To (wrap.Count - 1)
-                            If Len(Trim(wrap(i).ToString())) <> 0 Then
+                            If Len(Strings.Trim(wrap(i).ToString())) <> 0 Then
                                 objItemGridDescription = New ItemGridDescription
                                 ' Numbering restarts at 1 for every entry, and the job, CR, user
                                 ' and item numbers are not set here. RowPostPaint renumbers rows
@@ -1489,7 +1489,7 @@ Public Class Item11
 
             ' A text with no "=" makes InStr return 0, so Substring(0, -1) throws and the Catch
             ' shows and logs the error. Blank text leaves both parts empty and matches no case.
-            If Len(Trim(lsbOb)) > 0 Then
+            If Len(Strings.Trim(lsbOb)) > 0 Then
                 lsbMandatory = lsbOb.Substring(InStr(1, lsbOb, "="))
                 lsbState = lsbOb.Substring(0, InStr(1, lsbOb, "=") - 1)
             End If

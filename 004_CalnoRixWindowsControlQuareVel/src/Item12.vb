@@ -128,7 +128,7 @@ Public Class Item12
     ''' Setting this attaches State_Change to the new object's StateChange event.
     ''' </summary>
     Public WriteOnly Property DeclarationField() As DeclarationField
-        Set(ByVal Value As Business.Rules.DeclarationField)
+        Set(ByVal Value As Global.QuareVel.Business.Rules.DeclarationField)
             mobjDeclarationField = Value
         End Set
     End Property

@@ -108,6 +108,54 @@ Public Class OutTransport01
         End Set
     End Property
 
+    Private mtblTransportModeCode As DataTable
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property TransportModeCodeDataTable() As DataTable
+        Set(ByVal value As DataTable)
+            mtblTransportModeCode = value
+        End Set
+    End Property
+
+    Private mastrTransportModeCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property TransportModeCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrTransportModeCode = value
+        End Set
+    End Property
+
+    Private mastrPortOfDischargeCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property PortOfDischargeCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrPortOfDischargeCode = value
+        End Set
+    End Property
+
+    Private mastrPortOfDischargeName As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property PortOfDischargeNameDataString() As String()
+        Set(ByVal value As String())
+            mastrPortOfDischargeName = value
+        End Set
+    End Property
+
     Public WriteOnly Property DeclarationField() As DeclarationField
         Set(ByVal value As DeclarationField)
             mobjDeclarationField = value
@@ -251,12 +299,12 @@ Public Class OutTransport01
         Dim cmbChoice As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim clsData As CalnoRix.Utilities.CalnoRixDataAccess
         Dim myxmlDS As DataSet
-        Dim myxmlDT As DataTable = Nothing
-        Dim arstrShowColumns() As String
+        Dim myxmlDT As DataTable = mtblTransportModeCode
+        Dim arstrShowColumns() As String = mastrTransportModeCode
         Dim excError As Exception
 
-        ' All locals are new on each call, so the Is Nothing checks always pass. TransportMode.xml
-        ' is read again on every drop-down.
+        ' TransportMode.xml is read again on every drop-down; its table and columns are used
+        ' unless the form handed in its own.
         cmbChoice = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
         Try
             If clsData Is Nothing Then
@@ -386,7 +434,7 @@ Public Class OutTransport01
     Private Sub cmbPortOfDischargeCode_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPortOfDischargeCode.DropDown
         Dim cmbChoice As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim ds As DataSet
-        Dim arstrShowColumns() As String
+        Dim arstrShowColumns() As String = mastrPortOfDischargeCode
         Dim objClsData As New CalnoRix.Utilities.CalnoRixData
         Dim strDescription As String = ""
         Dim dt As DataTable = Nothing
@@ -498,7 +546,7 @@ Public Class OutTransport01
     Private Sub cmbPortOfDischargeName_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPortOfDischargeName.DropDown
         Dim cmbChoice As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim ds As DataSet
-        Dim arstrShowColumns() As String
+        Dim arstrShowColumns() As String = mastrPortOfDischargeName
         Dim objClsData As New CalnoRix.Utilities.CalnoRixData
         Dim strDescription As String = ""
         Dim dt As DataTable = Nothing

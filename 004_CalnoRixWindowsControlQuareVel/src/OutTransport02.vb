@@ -53,6 +53,30 @@ Public Class OutTransport02
         End Set
     End Property
 
+    Private mtblVesselTypeCode As DataTable
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property VesselTypeCodeDataTable() As DataTable
+        Set(ByVal value As DataTable)
+            mtblVesselTypeCode = value
+        End Set
+    End Property
+
+    Private mastrVesselTypeCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property VesselTypeCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrVesselTypeCode = value
+        End Set
+    End Property
+
     Public WriteOnly Property DeclarationField() As DeclarationField
         Set(ByVal Value As DeclarationField)
             mobjDeclarationField = Value
@@ -127,12 +151,12 @@ Public Class OutTransport02
 
 #Region "ControlsEvenets"
     ''' <summary>
-    ''' Each drop-down reads VesselType.xml again and rebinds its first table, because the local
-    ''' reader and data set are always new here.
+    ''' Each drop-down reads VesselType.xml again and rebinds its first table, unless the form
+    ''' handed in a vessel type table.
     ''' </summary>
     Private Sub cmbVesselType_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbVesselType.DropDown
         Dim objCombo As CalnoRixComboBox = CType(sender, CalnoRixComboBox)
-        Dim objDataTable As DataTable = Nothing
+        Dim objDataTable As DataTable = mtblVesselTypeCode
         Try
             Dim obj As CalnoRixDataAccess
             If obj Is Nothing Then
@@ -150,7 +174,7 @@ Public Class OutTransport02
                 objDataTable = objDS.Tables(0)
             End If
 
-            Dim mastrSourceString As String()
+            Dim mastrSourceString As String() = mastrVesselTypeCode
             If mastrSourceString Is Nothing Then
                 ' These names must match the XML table's columns, with the code first and the
                 ' description second, to fit the two columns set in the designer.

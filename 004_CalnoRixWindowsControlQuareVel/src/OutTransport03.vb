@@ -83,6 +83,30 @@ Public Class OutTransport03
 
 #Region "Declaration Business Rule Object"
 
+    Private mastrCountryCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property CountryCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrCountryCode = value
+        End Set
+    End Property
+
+    Private mastrCountryName As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property CountryNameDataString() As String()
+        Set(ByVal value As String())
+            mastrCountryName = value
+        End Set
+    End Property
+
     ''' <summary>
     ''' The backing field is declared WithEvents. Assigning an object here hooks its StateChange to
     ''' State_Change and unhooks the previous object.
@@ -217,7 +241,7 @@ Public Class OutTransport03
         Dim tmpDataTable As DataTable = Nothing
         Dim tmpDataSet As DataSet
         Dim objCountryDC As TradEConnectShared.Interfaces.ICountry
-        Dim strWhereClauses() As String = Nothing
+        Dim strWhereClauses() As String = mastrCountryCode
         Dim strWhereClause As String = ""
 
         Try
@@ -310,7 +334,7 @@ Public Class OutTransport03
         Dim tmpDataTable As DataTable = Nothing
         Dim tmpDataSet As DataSet
         Dim objCountryDC As TradEConnectShared.Interfaces.ICountry
-        Dim strWhereClauses() As String = Nothing
+        Dim strWhereClauses() As String = mastrCountryName
         Dim strWhereClause As String = ""
 
         Try

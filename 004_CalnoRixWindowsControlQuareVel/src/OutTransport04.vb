@@ -73,6 +73,66 @@ Public Class OutTransport04
             mobjItems = Value
         End Set
     End Property
+    Private mastrPortCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property PortCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrPortCode = value
+        End Set
+    End Property
+
+    Private mastrNextPortName As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property NextPortNameDataString() As String()
+        Set(ByVal value As String())
+            mastrNextPortName = value
+        End Set
+    End Property
+
+    Private mastrFinalPortName As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property FinalPortNameDataString() As String()
+        Set(ByVal value As String())
+            mastrFinalPortName = value
+        End Set
+    End Property
+
+    Private mastrCountryCode As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property CountryCodeDataString() As String()
+        Set(ByVal value As String())
+            mastrCountryCode = value
+        End Set
+    End Property
+
+    Private mastrCountryName As String()
+
+    ''' <summary>
+    ''' What the form hands in for the list that its DropDown handler fills; the handler's own
+    ''' choice when not set.
+    ''' </summary>
+    Public WriteOnly Property CountryNameDataString() As String()
+        Set(ByVal value As String())
+            mastrCountryName = value
+        End Set
+    End Property
+
     Public WriteOnly Property DeclarationField() As Global.QuareVel.Business.Rules.DeclarationField
         Set(ByVal Value As Global.QuareVel.Business.Rules.DeclarationField)
             mobjDeclarationField = Value
@@ -231,7 +291,7 @@ Public Class OutTransport04
         Dim objData As Utilities.CalnoRixData
         Dim objDSData As DataSet
         Dim dtData As DataTable
-        Dim arstrDisplayColumns() As String
+        Dim arstrDisplayColumns() As String = mastrPortCode
         Dim objInternationalPort As TradEConnectDC.InternationalPortDC
         Dim objControlInterface As TradEConnectShared.Interfaces.IInternationalPort
 
@@ -358,7 +418,7 @@ Public Class OutTransport04
         Dim objCalnoRixComboBox As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim objData As CalnoRixData
         Dim objDsData As DataSet
-        Dim arstrDisplayColumns() As String
+        Dim arstrDisplayColumns() As String = mastrNextPortName
         Dim dtData As DataTable
         Dim objInternationalPort As TradEConnectDC.InternationalPortDC
         Dim objControlInterface As TradEConnectShared.Interfaces.IInternationalPort
@@ -466,7 +526,7 @@ Public Class OutTransport04
         Dim objCalnoRixComboBox As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim objData As CalnoRixData
         Dim objDsData As DataSet
-        Dim arstrDisplayColumns() As String
+        Dim arstrDisplayColumns() As String = mastrPortCode
         Dim dtData As DataTable
         Dim objInternationalPort As TradEConnectDC.InternationalPortDC
         Dim strValue As String
@@ -574,7 +634,7 @@ Public Class OutTransport04
         Dim objCalnoRixComboBox As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim objData As CalnoRixData
         Dim objDsData As DataSet
-        Dim arstrDisplayColumns() As String
+        Dim arstrDisplayColumns() As String = mastrFinalPortName
         Dim dtData As DataTable
         Dim objInternationalPort As TradEConnectDC.InternationalPortDC
         Dim strFinalPortOfLoading As String
@@ -686,7 +746,7 @@ Public Class OutTransport04
         Dim objCalnoRixComboBox As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim objData As CalnoRixData
         Dim objDSData As DataSet
-        Dim arstrDisplayColumns() As String
+        Dim arstrDisplayColumns() As String = mastrCountryCode
         Dim dtData As DataTable
         Dim objCountry As TradEConnectDC.CountryDC
         Dim strValue As String
@@ -810,7 +870,7 @@ Public Class OutTransport04
         Dim objCalnoRixComboBox As CalnoRix.Windows.Control.Base.CalnoRixComboBox
         Dim objData As CalnoRixData
         Dim objDsData As DataSet
-        Dim arstrDisplayColumns() As String
+        Dim arstrDisplayColumns() As String = mastrCountryName
         Dim dtData As DataTable
         Dim objCountry As TradEConnectDC.CountryDC
         Dim strCountryOfFinalDestination As String

@@ -14,7 +14,7 @@ Public Class Party06
     Private mobjTransports As UC.Transports
     Private mobjItems As UC.Items
     Private mobjCurrentItem As UC.Item
-    Private WithEvents mobjDeclarationField As Business.Rules.DeclarationField
+    Private WithEvents mobjDeclarationField As Global.QuareVel.Business.Rules.DeclarationField
     Private mtblParty As DataTable
     Private mastrPartyShortCode() As String
     Private mastrPartyCRNumber() As String
@@ -120,8 +120,8 @@ Public Class Party06
             mastrPartyName = Value
         End Set
     End Property
-    Public WriteOnly Property DeclarationField() As Business.Rules.DeclarationField
-        Set(ByVal Value As Business.Rules.DeclarationField)
+    Public WriteOnly Property DeclarationField() As Global.QuareVel.Business.Rules.DeclarationField
+        Set(ByVal Value As Global.QuareVel.Business.Rules.DeclarationField)
             mobjDeclarationField = Value
         End Set
     End Property

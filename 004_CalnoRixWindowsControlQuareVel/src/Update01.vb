@@ -55,6 +55,7 @@ Public Class Update01
     Private mbolListLoaded As Boolean = False
 
     Private mstrUpdateType As String
+    Private mastrPermitNumber As String()
 
     Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Int32, ByVal maximumWorkingSetSize As Int32) As Int32
 #End Region
@@ -111,6 +112,19 @@ Public Class Update01
         Set(ByVal Value As String())
 
             mastrUpdateIndicator = Value
+
+        End Set
+
+    End Property
+
+    ''' <summary>
+    ''' The columns the permit number list shows; Permit_Number and Job_Number when not set.
+    ''' </summary>
+    Public WriteOnly Property PermitNumberDataString() As String()
+
+        Set(ByVal Value As String())
+
+            mastrPermitNumber = Value
 
         End Set
 
@@ -265,7 +279,7 @@ Public Class Update01
     Private Sub cmbPermitNumber_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPermitNumber.DropDown
 
         Dim cmbCombo As CalnoRix.Windows.Control.Base.CalnoRixComboBox = sender
-        Dim strDataString As String()
+        Dim strDataString As String() = mastrPermitNumber
         Dim tblDataTable As DataTable = Nothing
         Dim dsTradeNetDeclaration As DataSet
         Dim objIHeaderViewPermit As IHeaderViewPermit

@@ -43,6 +43,7 @@ Public Class Update02
     '-- DataTable and arrays for CalnoRixCombo Drop down List
     Private mtblReason As DataTable = Nothing
     Private mastrReason() As String
+    Private mastrReplacementPermitNumber() As String
 
     '-- Boolean for Drop down List
     Private mbolListLoaded As Boolean = False
@@ -122,6 +123,15 @@ Public Class Update02
         Set(ByVal Value As String())
             '-- Set the Data String Code
             mastrReason = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Columns of the replacement permit number list; Permit_Number and Job_Number when not set.
+    ''' </summary>
+    Public WriteOnly Property ReplacementPermitNumberDataString() As String()
+        Set(ByVal Value As String())
+            mastrReplacementPermitNumber = Value
         End Set
     End Property
 
@@ -316,7 +326,7 @@ Public Class Update02
     ''' <remarks></remarks>
     Private Sub cmbReplacementPermitNumber_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbReplacementPermitNumber.DropDown
         '-- Working variables
-        Dim astrColumns() As String = Nothing
+        Dim astrColumns() As String = mastrReplacementPermitNumber
 
         Dim objCurrentComboBox As CalnoRixComboBox = CType(sender, CalnoRixComboBox)
 

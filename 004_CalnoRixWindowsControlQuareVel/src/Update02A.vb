@@ -10,7 +10,7 @@ Partial Public Class Update02A
     ''' seen by an existing panel.
     ''' </summary>
     Private mstrXMLPath As String = CalnoRixRegReader.getXMLDirectory()
-    Private WithEvents mobjDeclarationField As Business.Rules.DeclarationField
+    Private WithEvents mobjDeclarationField As Global.QuareVel.Business.Rules.DeclarationField
     Private mobjRefund As UC.Refund
     Private mobjHeader As UC.Header
     Private mobjUpdate As UC.Update
@@ -62,8 +62,8 @@ Partial Public Class Update02A
             Me.mastrReason = Value
         End Set
     End Property
-    Public WriteOnly Property DeclarationField() As Business.Rules.DeclarationField
-        Set(ByVal Value As Business.Rules.DeclarationField)
+    Public WriteOnly Property DeclarationField() As Global.QuareVel.Business.Rules.DeclarationField
+        Set(ByVal Value As Global.QuareVel.Business.Rules.DeclarationField)
             Me.mobjDeclarationField = Value
         End Set
     End Property

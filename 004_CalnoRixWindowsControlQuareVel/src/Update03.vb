@@ -188,7 +188,7 @@ Public Class Update03
 
             ' A negative RowIndex is a header click.
             If e.RowIndex >= 0 And e.ColumnIndex = dgv.Columns("FilenamePath").Index Then
-                If OpenFileDlgSupportingDoc.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                If OpenFileDlgSupportingDoc.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                     Dim PrevCell As DataGridViewCell = dgvSupportingDocument.CurrentCell
                     ' The file name column must sit directly left of the button column, or the
                     ' path lands in the wrong cell.
@@ -324,7 +324,7 @@ Public Class Update03
             Exit Sub
         End If
         Dim result As DialogResult = MessageBox.Show("Are you sure you want to delele all SupportingDocuments.?", "Delete SupportingDocuments", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If result = Windows.Forms.DialogResult.No Then
+        If result = System.Windows.Forms.DialogResult.No Then
             Exit Sub
         End If
         ' The collection is cleared directly, then the bindings are reset so the grid redraws from

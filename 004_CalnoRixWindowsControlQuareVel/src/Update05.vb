@@ -282,7 +282,7 @@ Public Class Update05
                     ' The HS list is always reloaded in full from the data layer on each
                     ' drop-down, replacing the table supplied through HSCodeDataTable.
                     hscodelist = New HarmoniseSystemCodeDC()
-                    dsDynamic = hscodelist.LoadProxy
+                    dsDynamic = CType(hscodelist, IBaseInterface).LoadProxy
                     hscodelist = Nothing
                     If hscodeTbl Is Nothing Then
                         hscodeTbl = dsDynamic.Tables(0)
@@ -333,7 +333,7 @@ Public Class Update05
                     If Len(Trim(cmbEvent.Text)) = 0 Then
                         hscodelist = New HarmoniseSystemCodeDC()
                         If Len(Trim(Me.cmbHSCode.Text)) = 0 Then
-                            dsDynamic = hscodelist.LoadProxy()
+                            dsDynamic = CType(hscodelist, IBaseInterface).LoadProxy()
                         Else
                             dsDynamic = hscodelist.LoadProxyByCode(Me.cmbHSCode.Text)
                         End If
@@ -851,7 +851,7 @@ Public Class Update05
         Try
             LoadCodeMaintenance.Add_HSCode()
             hsCodeDC = New HarmoniseSystemCodeDC
-            hsCodeDS = hsCodeDC.LoadProxy()
+            hsCodeDS = CType(hsCodeDC, IBaseInterface).LoadProxy()
             mtblHSCode = hsCodeDS.Tables(0)
 
             ' Cleared items and SelectedIndex -1 below would blank both boxes, so their text is

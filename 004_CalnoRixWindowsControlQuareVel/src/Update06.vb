@@ -431,7 +431,7 @@ Public Class Update06
                 ' Summing doubles can leave tiny fractions. Formatting and then converting back
                 ' rounds to two decimals, e.g. 30.299999 becomes "30.30" and stores 30.3.
                 strGSTTotal = Format(dblGSTAmt, "#############.00")
-                mobjSummary.TotalGoodsServicesTaxAmount = CDbl(strGSTTotal)
+                mobjSummary.TotalGoodsServicesTaxRefundAmount = CDbl(strGSTTotal)
             End If
         End If
 
@@ -448,11 +448,11 @@ Public Class Update06
 
                 For i As Integer = 1 To mobjItems.Count
                     objItem = CType(mobjItems.Item(i - 1), UC.Item)
-                    dblGSTAmt = dblGSTAmt + objItem.GoodsServicesTaxRefundAmount
+                    dblGSTAmt = dblGSTAmt + objItem.ExciseDutyRefundAmount
                 Next
 
                 strGSTTotal = Format(dblGSTAmt, "#############.00")
-                mobjSummary.TotalGoodsServicesTaxAmount = CDbl(strGSTTotal)
+                mobjSummary.TotalExciseDutyRefundAmount = CDbl(strGSTTotal)
             End If
         End If
 
@@ -469,11 +469,11 @@ Public Class Update06
 
                 For i As Integer = 1 To mobjItems.Count
                     objItem = CType(mobjItems.Item(i - 1), UC.Item)
-                    dblGSTAmt = dblGSTAmt + objItem.GoodsServicesTaxRefundAmount
+                    dblGSTAmt = dblGSTAmt + objItem.CustomsDutyRefundAmount
                 Next
 
                 strGSTTotal = Format(dblGSTAmt, "#############.00")
-                mobjSummary.TotalGoodsServicesTaxAmount = CDbl(strGSTTotal)
+                mobjSummary.TotalCustomsDutyRefundAmount = CDbl(strGSTTotal)
             End If
         End If
 

@@ -23,7 +23,7 @@ Partial Public Class Interfaces
         ''' <param name="strCRNumber">The CR number</param>
         ''' <param name="strUserID">The user identification</param>
         ''' <returns>The dataset containing the records</returns>
-        Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitNumber As String, ByVal strJobNumberReference As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet
+        Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitNumber As String, ByVal strJobNumberReference As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet
 
         ''' <summary>
         ''' Gets the records
@@ -31,7 +31,7 @@ Partial Public Class Interfaces
         ''' <param name="strCRNumber">The CR number</param>
         ''' <param name="strUserID">The user identification</param>
         ''' <returns>The dataset containing the records</returns>
-        Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet
+        Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet
 
         ''' <summary>
         ''' Gets the records
@@ -456,7 +456,7 @@ Partial Public Class Interfaces
         ''' message type only. Unlike the longest LoadRecords overload, it takes no status and no
         ''' date range.
         ''' </summary>
-        Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+        Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
 
         ''' <summary>
         ''' Gets the record
@@ -654,7 +654,7 @@ Partial Public Class Interfaces
         ''' This lookup filters by CR number, user and message type only. Status, update indicator
         ''' and date range are available only through the LoadRecords and LoadAllRecords overloads.
         ''' </summary>
-        Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+        Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
 
 
         ''' <summary>

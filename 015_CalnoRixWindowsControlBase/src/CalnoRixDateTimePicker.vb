@@ -125,6 +125,8 @@ Public Class CalnoRixDateTimePicker
         Dim p As IntPtr
         Dim l As Integer
 
+        ' The calendar is a Win32 window only on Windows; elsewhere (Mono) these calls don't exist.
+        If Environment.OSVersion.Platform = System.PlatformID.Win32NT Then
         p = SendMessage(Handle, DTM_GETMONTHCAL, 0, 0)
 
         l = GetWindowLong(p, GWL_STYLE)
@@ -144,6 +146,7 @@ Public Class CalnoRixDateTimePicker
         ' Two pixels wider than the minimum. For example, a minimum rectangle ending at 178,155
         ' gives a 180 by 155 window.
         MoveWindow(p, 0, 0, r.Right + 2, r.Bottom, True)
+        End If
 
         MyBase.OnDropDown(e)
     End Sub

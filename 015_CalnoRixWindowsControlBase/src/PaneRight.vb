@@ -98,7 +98,7 @@ Public Class PaneRight
 
     End Sub
 
-    Public Sub FillComboColumns() Implements IFind.FillComboColumns
+    Public Sub FillComboColumns() Handles cmbColumns.Enter
         Try
             ' Once filled, the combo is only reset to the first column and never refilled, so
             ' columns added later will not appear in it.

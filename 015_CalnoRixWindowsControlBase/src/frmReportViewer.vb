@@ -252,7 +252,6 @@ Public Class frmReportViewer
                                     .OwnerPassword = "<PDF_OWNER_PASSWORD>"
                                     .PermitPrint = True
                                     .PermitFullQualityPrint = True
-                                    .PermitAccessibilityExtractContent = True
                                     .PermitExtractContent = True
                                     .PermitAnnotations = False
                                     .PermitAssembleDocument = False
@@ -318,7 +317,6 @@ Public Class frmReportViewer
                     .OwnerPassword = "<PDF_OWNER_PASSWORD>"
                     .PermitPrint = True
                     .PermitFullQualityPrint = True
-                    .PermitAccessibilityExtractContent = True
                     .PermitExtractContent = True
                     .PermitAnnotations = False
                     .PermitAssembleDocument = False
@@ -390,7 +388,7 @@ Public Class frmReportViewer
                     Dim objShortcut = objShell.CreateShortcut(strLinkFile)
 
                     strLastFileName = objShortcut.TargetPath
-                    strPDFTarget = IO.Path.GetPathRoot(strLastFileName)
+                    strPDFTarget = Path.GetPathRoot(strLastFileName)
                     objShell = Nothing
 
                     Exit For

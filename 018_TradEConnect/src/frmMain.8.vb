@@ -343,7 +343,7 @@ Partial Public Class frmMain
     ''' Runs the SQLite per-user copy, the optional backup and the worker cleanup, then exits the
     ''' application. Errors are swallowed so closing never shows an exception.
     ''' </summary>
-    Private Sub frmMain_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmMain_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
 
             Try

@@ -84,6 +84,387 @@ Partial Public Class frmMain
     Friend WithEvents tsmItemHSCodeClassification As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmItemSingaporeCustoms As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmItemStrategicGoodsControl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PaneCaption1 As CalnoRix.Windows.Control.Base.PaneCaption
+    Friend WithEvents PnlHarmoniseSystemCode1 As TradEConnect.pnlHarmoniseSystemCode
+    Friend WithEvents PnlSingaporePlace1 As TradEConnect.pnlSingaporePlace
+    Friend WithEvents PnlAccount1 As TradEConnect.pnlAccount
+    Friend WithEvents PnlOldCurrencyExchangeRate1 As TradEConnect.pnlOldCurrencyExchangeRate
+    Friend WithEvents PnlCountry1 As TradEConnect.pnlCountry
+    Friend WithEvents PnlCurrencyExchangeRate1 As TradEConnect.pnlCurrencyExchangeRate
+    Friend WithEvents PnlProhibitionOrderType1 As TradEConnect.pnlProhibitionOrderType
+    Friend WithEvents PnlInternationalPort1 As TradEConnect.pnlInternationalPort
+    Friend WithEvents PnlUnitOfMeasurement1 As TradEConnect.pnlUnitOfMeasurement
+    Friend WithEvents PnlPartyTrader1 As TradEConnect.pnlPartyTrader
+    Friend WithEvents PnlTextileCategory1 As TradEConnect.pnlTextileCategory
+    Friend WithEvents PnlPermitApprovalCode1 As TradEConnect.pnlPermitApprovalCode
+    Friend WithEvents PnlCASCProduct1 As TradEConnect.pnlCASCProduct
+    Friend WithEvents PnlUENPartyTrader1 As TradEConnect.PnlPartyTraderUEN
+    Friend WithEvents pnlCustomsProcedureCode1 As TradEConnect.pnlCustomsProcedureCode
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents sbarPanDateFormat As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents sbarPanAppType As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents TradEConnectProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents TradEConnectToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents lblRenewalInfo As System.Windows.Forms.Label
+    Friend WithEvents tipUpdates As System.Windows.Forms.ToolTip
+    Friend WithEvents UpdateTimer As System.Windows.Forms.Timer
+    Private components As System.ComponentModel.IContainer
+
+#End Region
+
+#Region "Start"
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        mtvMenu = PnlTreeView1.tvMenu
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    ''' <summary>
+    ''' First-run settings, the database check, the sign-in and the activation key come before the
+    ''' window shows; a cancelled settings dialog, a failed check or a cancelled sign-in end the
+    ''' program.
+    ''' </summary>
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim frmSignIn As New frmLogin
+
+        TradeNet_DBSettings()
+        If Not Verify_TradeConnect_DBConfiguration() OrElse frmSignIn.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+            frmSignIn.Dispose()
+            Me.Close()
+            Exit Sub
+        End If
+        frmSignIn.Dispose()
+
+        sbarPanCRNumber.Text = TradEConnectUC.AppPublicVariables.pstrCRNumber
+        sbarPanUserID.Text = TradEConnectUC.AppPublicVariables.pstrUserID
+        sbarPanMailboxID.Text = TradEConnectUC.AppPublicVariables.pstrMailboxID
+        sbarPanDateFormat.Text = Format(Now, "dd/MM/yyyy HH:mm:ss")
+        mobjAccount = New TradEConnectUC.Account(TradEConnectUC.AppPublicVariables.pstrUserID)
+        mobjAccount.LoadRecord()
+
+        ' No key stored yet: ask for it. A refused or cancelled key leaves the program going on.
+        If Len(mobjAccount.SerialKey.Trim) = 0 Then LoadActivationKey()
+
+        LoadMenus()
+        mstrHTMLPath = CalnoRix.Utilities.CalnoRixRegReader.getHTMLDirectory()
+        UpdateNotifier = New TaskBarNotifier
+        PnlMain1.Visible = True
+        DockPanel(PnlMain1)
+        TradEConnectTimer.Start()
+        TradEConnectBackupTimer.Start()
+    End Sub
+
+    Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        If mobjAccount IsNot Nothing Then
+            mobjAccount.UpdateUserLoginStatus("LOGOUT", mobjAccount.UserID, 0, "", "", Now)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows objPanel in the right-hand area, in front of the other panels.
+    ''' </summary>
+    Private Sub DockPanel(ByVal objPanel As Control)
+        objPanel.Dock = DockStyle.Fill
+        objPanel.Visible = True
+        objPanel.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Takes objPanel out of the right-hand area; objControl is hidden with it.
+    ''' </summary>
+    Private Sub UnDockPanel(ByVal objPanel As Control, ByVal objControl As Control)
+        objPanel.Dock = DockStyle.None
+        objControl.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' The declaration screens draw their job number from the dashboard's sequence, for the
+    ''' signed-in account.
+    ''' </summary>
+    Private Function CreateNewJobNumber() As String
+        Return PnlMain1.CreateNewJobNumber(mobjAccount)
+    End Function
+
+#End Region
+
+#Region "Menu and toolbar"
+
+    ''' <summary>
+    ''' The items of the menu that LoadMenus builds from TTEC_MENU, routed by caption. Tools items
+    ''' go through the tool strip's items, whose Enabled state AddItems copies from the menu.
+    ''' </summary>
+    Private Sub mnuTradEConnect_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Select Case CType(sender, MenuItem).Text
+                Case "&Change Program Password" : LoadChangeProgramPassword()
+                Case "&Activation Key" : LoadActivationKey()
+                Case "E&xit" : Me.Close()
+                Case "&IPTDEC - In Payment Declaration" : LoadIPTDEC()
+                Case "I&NPDEC - In Non Payment Declaration" : LoadINPDEC()
+                Case "&OUTDEC - Outward Declaration" : LoadOUTDEC()
+                Case "&TNPDEC - Transhipment/Movement Declaration" : LoadTNPDEC()
+                Case "&COODEC - Stand-alone Certificate of Origin Declaration" : LoadCOODEC()
+                Case "&IPTUPD - In Payment Permit Amendment" : LoadAmendmentIPTUPD()
+                Case "I&NPUPD - In Non Payment Permit Amendment" : LoadAmendmentINPUPD()
+                Case "&OUTUPD - Outward Permit Amendment" : LoadAmendmentOUTUPD()
+                Case "&TNPUPD - Transhipment/Movement Permit Amendment" : LoadAmendmentTNPUPD()
+                Case "&IPTUPD - In Payment Permit Refund" : LoadRefundIPTUPD()
+                Case "&IPTUPD - In Payment Permit Cancellation" : LoadCancellationIPTUPD("Cancellation")
+                Case "I&NPUPD - In Non Payment Permit Cancellation" : LoadCancellationINPUPD("Cancellation")
+                Case "&OUTUPD - Outward Permit Cancellation" : LoadCancellationOUTUPD("Cancellation")
+                Case "&TNPUPD - Transhipment Permit Cancellation" : LoadCancellationTNPUPD("Cancellation")
+                Case "In Payment Duplicate Declaration/Permit" : LoadDuplicateIPTDECPMTExplorer()
+                Case "In Non Payment Duplicate Declaration/Permit" : LoadDuplicateINPDECPMTExplorer()
+                Case "Transhipment/Movement Duplicate Declaration/Permit" : LoadDuplicateTNPDECPMTExplorer()
+                Case "Outward Duplicate Declaration/Permit" : LoadDuplicateOUTDECPMTExplorer()
+                Case "&Send" : LoadCommunicationSend()
+                Case "&Receive" : LoadCommunicationRecv()
+                Case "&Mail Exchange Client" : LoadCommunication()
+                Case "Reset &Send Status" : LoadResetSend()
+                Case "&In-Tray" : LoadInTrayExplorer("0", "ALL")
+                Case "IPT CCP Explorer" : LoadIPT_CCPExplorer()
+                Case "INP CCP Explorer" : LoadINP_CCPExplorer()
+                Case "TNP CCP Explorer" : LoadTNP_CCPExplorer()
+                Case "OUT CCP Explorer" : LoadOUT_CCPExplorer()
+                Case "COO CCP Explorer" : LoadCOO_CCPExplorer()
+                Case "STATUS CCP Explorer" : LoadSTATUS_CCPExplorer()
+                Case "CCN Export" : LoadCCN()
+                Case "GST/Duty Payment" : LoadGSTDutyReport()
+                Case "Submitted Declaration" : LoadSubmittedDeclarationReport()
+                Case "Update" : LoadUpdateReport()
+                Case "Audit Trail" : LoadAuditTrailReport()
+                Case "User Statistics" : LoadUserStatisticsReport()
+                Case "Permit Conditions" : LoadPermitConditionsReport()
+                Case "Reply Status" : LoadReplyStatus()
+                Case "Customs Common Codes" : LoadCustomsCommonCodeReport()
+                Case "&System Configuration" : LoadSystemConfiguration()
+                Case "&Party/Trader Profile" : LoadPartyTraderProfile()
+                Case "&Harmonise System Code" : LoadHarmoniseSystemCode()
+                Case "&User Profile" : LoadCodeMaintenance(PnlAccount1)
+                Case "&Current Exchange Rate" : LoadCodeMaintenance(PnlCurrencyExchangeRate1)
+                Case "&Old Exchange Rate" : LoadCodeMaintenance(PnlOldCurrencyExchangeRate1)
+                Case "&Country Code" : LoadCodeMaintenance(PnlCountry1)
+                Case "&Port Code" : LoadCodeMaintenance(PnlInternationalPort1)
+                Case "Singapore &Place Code" : LoadCodeMaintenance(PnlSingaporePlace1)
+                Case "&Textile Category Code" : LoadCodeMaintenance(PnlTextileCategory1)
+                Case "&Unit of Measurement" : LoadCodeMaintenance(PnlUnitOfMeasurement1)
+                Case "Permit &Condition Code" : LoadCodeMaintenance(PnlPermitApprovalCode1)
+                Case "CA/SC &Product Code" : LoadCodeMaintenance(PnlCASCProduct1)
+                Case "&Archive" : Archieve.PerformClick()
+                Case "&Restore" : Restore.PerformClick()
+                Case "&Database Backup/Tuning" : tsmItemDatabaseBackup.PerformClick()
+                Case "&Deletion By Date" : tsmItemPermitDeletion.PerformClick()
+            End Select
+        Catch ex As Exception
+            MessageBox.Show("TradeConnect Error: " + ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The node last opened by a click: clicking it again opens it again, which AfterSelect alone
+    ''' does not do for a node that is already selected.
+    ''' </summary>
+    Private mobjClickedNode As TreeNode
+
+    Private Sub mtvMenu_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtvMenu.Click
+        Dim objNode As TreeNode = mtvMenu.GetNodeAt(mtvMenu.PointToClient(Control.MousePosition))
+        If objNode IsNot Nothing AndAlso objNode Is mobjClickedNode AndAlso objNode Is mtvMenu.SelectedNode Then
+            mtvMenu_AfterSelect(mtvMenu, New TreeViewEventArgs(objNode))
+        End If
+        mobjClickedNode = mtvMenu.SelectedNode
+    End Sub
+
+    Private Sub tsbtnBack_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnBack.Click
+        If mtvMenu.SelectedNode IsNot Nothing AndAlso mtvMenu.SelectedNode.PrevVisibleNode IsNot Nothing Then
+            mtvMenu.SelectedNode = mtvMenu.SelectedNode.PrevVisibleNode
+            mobjClickedNode = mtvMenu.SelectedNode
+        End If
+    End Sub
+
+    Private Sub tsbtnForward_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnForward.Click
+        If mtvMenu.SelectedNode Is Nothing Then
+            mtvMenu.SelectedNode = mtvMenu.Nodes(0)
+        ElseIf mtvMenu.SelectedNode.NextVisibleNode IsNot Nothing Then
+            mtvMenu.SelectedNode = mtvMenu.SelectedNode.NextVisibleNode
+        End If
+        mobjClickedNode = mtvMenu.SelectedNode
+    End Sub
+
+    Private Sub tsbtnOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnOpen.Click
+        If mtvMenu.SelectedNode IsNot Nothing Then
+            mtvMenu_AfterSelect(mtvMenu, New TreeViewEventArgs(mtvMenu.SelectedNode))
+        End If
+    End Sub
+
+    Private Sub tsbtnHome_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnHome.Click
+        Me.PnlMain1.Visible = True
+        DockPanel(PnlMain1)
+    End Sub
+
+    ''' <summary>
+    ''' Save and Print act on the information page when it is in front.
+    ''' </summary>
+    Private Sub tsbtnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnSave.Click, tsbtnPrint.Click
+        If Panel1.Controls(0) Is PnlMessage1 AndAlso PnlMessage1.oDoc IsNot Nothing Then
+            PnlMessage1.oDoc.ExecCommand(If(sender Is tsbtnSave, "SaveAs", "Print"), True, Nothing)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Searches the list of the panel in front.
+    ''' </summary>
+    Private Sub tsbtnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnFind.Click
+        If TypeOf Panel1.Controls(0) Is CalnoRix.Windows.Control.Base.IFind Then
+            CType(Panel1.Controls(0), CalnoRix.Windows.Control.Base.IFind).Find()
+        End If
+    End Sub
+
+    Private Sub tsbtnEmail_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnEmail.Click
+        LoadCommunication()
+    End Sub
+
+    Private Sub tsbtnSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnSend.Click
+        LoadCommunicationSend()
+    End Sub
+
+    Private Sub tsbtnReceive_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnReceive.Click
+        LoadCommunicationRecv()
+    End Sub
+
+    Private Sub tsbGroup_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbCommunication.MouseHover, _
+            tsbHelp.MouseHover, tsbToolsUtilities.MouseHover, tsbUserfulLinks.MouseHover
+        CType(sender, ToolStripSplitButton).ShowDropDown()
+    End Sub
+
+    Private Sub TradEConnectTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TradEConnectTimer.Tick
+        sbarPanDateFormat.Text = Format(Now, "dd/MM/yyyy HH:mm:ss")
+    End Sub
+
+    ''' <summary>
+    ''' A party saved through the profile screen reaches the party list when it is shown.
+    ''' </summary>
+    Private Sub mobjPartyTrader_ObjectChanged(ByVal sender As Object, ByVal e As TradEConnectUC.ChangedEventArgs) Handles mobjPartyTrader.ObjectChanged
+        If Panel1.Controls(0) Is PnlPartyTrader1 Then PnlPartyTrader1.LoadList()
+    End Sub
+
+#End Region
+
+#Region "Code maintenance"
+
+    ''' <summary>
+    ''' Shows a code-maintenance list panel in front, with its title and list read afresh.
+    ''' </summary>
+    Private Sub LoadCodeMaintenance(ByVal objPanel As Object)
+        Try
+            Me.Cursor = Cursors.WaitCursor
+            If objPanel Is PnlAccount1 Then PnlAccount1.AccountCRNumber = sbarPanCRNumber.Text
+            objPanel.LoadTitle()
+            objPanel.LoadList()
+            DockPanel(objPanel)
+        Catch ex As Exception
+            MessageBox.Show("TradeConnect Error: " + ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    Private Sub CodeMaintenance_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UserProfile.Click, _
+            PartyTraderProfile.Click, CurrencyExchangeRateCurrent.Click, tsmItemUpdateExchangeRate.Click, Old.Click, _
+            CountryCode.Click, PortCode.Click, HarmonizeSystemCode.Click, SingaporePlaceRelRecVessel.Click, _
+            TextileCategoryCode.Click, UnitofMeasurement.Click, PermitConditionCode.Click, CASCProductCodeToolStripMenuItem.Click
+        Select Case True
+            Case sender Is UserProfile : LoadCodeMaintenance(PnlAccount1)
+            Case sender Is PartyTraderProfile : LoadCodeMaintenance(PnlPartyTrader1)
+            Case sender Is CurrencyExchangeRateCurrent, sender Is tsmItemUpdateExchangeRate : LoadCodeMaintenance(PnlCurrencyExchangeRate1)
+            Case sender Is Old : LoadCodeMaintenance(PnlOldCurrencyExchangeRate1)
+            Case sender Is CountryCode : LoadCodeMaintenance(PnlCountry1)
+            Case sender Is PortCode : LoadCodeMaintenance(PnlInternationalPort1)
+            Case sender Is HarmonizeSystemCode : LoadCodeMaintenance(PnlHarmoniseSystemCode1)
+            Case sender Is SingaporePlaceRelRecVessel : LoadCodeMaintenance(PnlSingaporePlace1)
+            Case sender Is TextileCategoryCode : LoadCodeMaintenance(PnlTextileCategory1)
+            Case sender Is UnitofMeasurement : LoadCodeMaintenance(PnlUnitOfMeasurement1)
+            Case sender Is PermitConditionCode : LoadCodeMaintenance(PnlPermitApprovalCode1)
+            Case sender Is CASCProductCodeToolStripMenuItem : LoadCodeMaintenance(PnlCASCProduct1)
+        End Select
+    End Sub
+
+    Private Sub SystemConfiguration_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SystemConfiguration.Click
+        LoadSystemConfiguration()
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the exchange rates issued more than 30 days ago; a shown old-rate list is read again.
+    ''' </summary>
+    Private Sub HouseKeepOldExchangeRate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HouseKeepOldExchangeRate.Click
+        Dim objRate As New TradEConnectUC.CurrencyExchangeRate
+        objRate.DeleteOldCurrencyCodes()
+        If Panel1.Controls(0) Is PnlOldCurrencyExchangeRate1 Then LoadCodeMaintenance(PnlOldCurrencyExchangeRate1)
+    End Sub
+
+#End Region
+
+#Region "Backup"
+
+    Private mdteLastDailyBackup As Date
+
+    ''' <summary>
+    ''' The daily backup: once a day, from the time set on the backup screen (Daily Scan), the
+    ''' screen runs its backup. Its settings and backup are SQL Server's, so with SQLite nothing
+    ''' is scheduled.
+    ''' </summary>
+    Private Sub TradEConnectBackupTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TradEConnectBackupTimer.Tick
+        If mdteLastDailyBackup = Today Then Exit Sub
+        Dim objBackup As New frmDBBackup
+        Try
+            objBackup.Bind_Controls()
+            If objBackup.cbxEnableScan.Checked AndAlso objBackup.dtpScanTime.Value.TimeOfDay <= Now.TimeOfDay Then
+                mdteLastDailyBackup = Today
+                RunBackup(objBackup)
+            End If
+        Finally
+            objBackup.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Backs up when the program closes if Auto Backup is set on the backup screen
+    ''' (ManualBK_Indicator of ttec_ted_database_maintainence).
+    ''' </summary>
+    Private Sub DatabseBackupOnExit()
+        Dim objBackup As New frmDBBackup
+        Try
+            objBackup.Bind_Controls()
+            If objBackup.cbxAutoBackup.Checked Then RunBackup(objBackup)
+        Finally
+            objBackup.Dispose()
+        End Try
+    End Sub
+
+    Private Sub RunBackup(ByVal objBackup As frmDBBackup)
+        objBackup.Show()
+        objBackup.btnBackup.Enabled = True
+        objBackup.btnBackup.PerformClick()
+        objBackup.Close()
+    End Sub
 
 #End Region
 

@@ -38,10 +38,10 @@ Public Class pnlMain
 #Region "Function"
     ''' <summary>
     ''' Builds the next job number for the current company and the account's sequence range, then
-    ''' saves the advanced sequence. mobjAccount must already be loaded, because its
-    ''' MailboxTypeForSequence chooses the sequence row.
+    ''' saves the advanced sequence. The account (this panel's mobjAccount unless frmMain hands in
+    ''' its own) must already be loaded, because its MailboxTypeForSequence chooses the sequence row.
     ''' </summary>
-    Private Function CreateNewJobNumber() As String
+    Friend Function CreateNewJobNumber(Optional ByVal objAccount As TradEConnectUC.Account = Nothing) As String
         Dim objException As CalnoRix.Utilities.CalnoRixException
 
         Dim objSequenceNumber As TradEConnectUC.SequenceNumber
@@ -56,7 +56,8 @@ Public Class pnlMain
             Try
 
                 ''Get last sequence nuber and update table
-                objSequenceNumber = New TradEConnectUC.SequenceNumber(AppPublicVariables.pstrCRNumber, mobjAccount.MailboxTypeForSequence)
+                If objAccount Is Nothing Then objAccount = mobjAccount
+                objSequenceNumber = New TradEConnectUC.SequenceNumber(AppPublicVariables.pstrCRNumber, objAccount.MailboxTypeForSequence)
                 objSequenceNumber.LoadRecord()
 
 

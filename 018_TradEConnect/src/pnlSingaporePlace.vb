@@ -9,7 +9,7 @@ Public Class pnlSingaporePlace
     ''' Nothing detaches it. Only objects held here, not in locals, update the list through
     ''' ObjectHasChange.
     ''' </summary>
-    Private WithEvents mobjSingaporePlace As SingaporePlace
+    Private WithEvents mobjSingaporePlace As TradEConnectUC.SingaporePlace
     Private mobjSingaporePlaceMgr As SingaporePlaceMgr
     Private WithEvents mfrmSingaporePlace As SingaporePlace.frmSingaporePlace
     ''' <summary>
@@ -21,8 +21,8 @@ Public Class pnlSingaporePlace
 #End Region
 
 #Region "Property"
-    Public WriteOnly Property SingaporePlace(ByVal mobjSingaporePlace As SingaporePlace) As SingaporePlace
-        Set(ByVal Value As SingaporePlace)
+    Public WriteOnly Property SingaporePlace(ByVal mobjSingaporePlace As TradEConnectUC.SingaporePlace) As TradEConnectUC.SingaporePlace
+        Set(ByVal Value As TradEConnectUC.SingaporePlace)
             mobjSingaporePlace = Value
         End Set
     End Property
@@ -43,7 +43,7 @@ Public Class pnlSingaporePlace
 
             Me.Cursor = Cursors.WaitCursor
 
-            mobjSingaporePlace = New SingaporePlace
+            mobjSingaporePlace = New TradEConnectUC.SingaporePlace
             mfrmSingaporePlace = New SingaporePlace.frmSingaporePlace(mobjSingaporePlace)
             mfrmSingaporePlace.ShowDialog()
             mfrmSingaporePlace = Nothing
@@ -58,7 +58,7 @@ Public Class pnlSingaporePlace
             ' form only on the next Add click.
             If mbolItemExisted = True Then
                 Me.Cursor = Cursors.WaitCursor
-                mobjSingaporePlace = New SingaporePlace
+                mobjSingaporePlace = New TradEConnectUC.SingaporePlace
                 mfrmSingaporePlace = New SingaporePlace.frmSingaporePlace(mobjSingaporePlace)
                 mfrmSingaporePlace.ShowDialog()
                 mfrmSingaporePlace = Nothing
@@ -79,9 +79,9 @@ Public Class pnlSingaporePlace
             If mfrmSingaporePlace Is Nothing Then
                 If lvList.SelectedItems.Count > 0 Then
 
-                    ' The tag is the lower-cased InhouseShortCode followed by the PlaceCode, for
-                    ' example "ABC" and "X1" give "abcx1". Delete, Duplicate and the Update match
-                    ' in ObjectHasChange rely on this same form.
+                    ' The tag is the InhouseShortCode followed by the PlaceCode, for example "ABC"
+                    ' and "X1" give "ABCX1", the key SingaporePlaceMgr holds the place under.
+                    ' Delete, Duplicate and the Update match in ObjectHasChange rely on this form.
                     mobjSingaporePlace = mobjSingaporePlaceMgr.Item(lvList.SelectedItems(0).Tag)
                     mobjSingaporePlace.LoadRecord()
                     mfrmSingaporePlace = New SingaporePlace.frmSingaporePlace(mobjSingaporePlace)
@@ -106,7 +106,7 @@ Public Class pnlSingaporePlace
     End Sub
 
     Protected Overrides Sub DeleteButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim objSingaporePlace As SingaporePlace
+        Dim objSingaporePlace As TradEConnectUC.SingaporePlace
         Dim deleteResult As DialogResult
         Try
             If lvList.SelectedItems.Count > 0 Then
@@ -146,13 +146,13 @@ Public Class pnlSingaporePlace
         Try
             ' SelectedItems(0) throws when nothing is selected. That error is reported by the
             ' Catch, and the Finally still reloads the list.
-            Dim objSingaporePlace As New SingaporePlace(lvList.SelectedItems(0).Tag)
-            Dim objSingaporePlacedup As SingaporePlace
+            Dim objSingaporePlace As New TradEConnectUC.SingaporePlace(mobjSingaporePlaceMgr.Item(lvList.SelectedItems(0).Tag).InhouseShortCode)
+            Dim objSingaporePlacedup As TradEConnectUC.SingaporePlace
             Dim frmSingaporePlace As SingaporePlace.frmSingaporePlace
             objSingaporePlace.LoadRecord()
             ' The copy is held in locals, not in the WithEvents field, so no ObjectChanged reaches
             ' this panel. The Finally rebuilds the list from the refreshed manager instead.
-            objSingaporePlacedup = objSingaporePlace.DuplicateRecord(lvList.SelectedItems(0).Tag)
+            objSingaporePlacedup = objSingaporePlace.DuplicateRecord(objSingaporePlace.InhouseShortCode, objSingaporePlace.PlaceCode)
             frmSingaporePlace = New SingaporePlace.frmSingaporePlace(objSingaporePlacedup)
             frmSingaporePlace.TaskName = "Duplicate"
             frmSingaporePlace.ShowDialog()
@@ -168,7 +168,7 @@ Public Class pnlSingaporePlace
         Finally
             ' The manager is fetched again before Refresh, so the reload does not depend on the
             ' earlier mobjSingaporePlaceMgr value.
-            mobjSingaporePlaceMgr = SingaporePlaceMgr.GetInstance
+            mobjSingaporePlaceMgr = TradEConnectUC.SingaporePlaceMgr.GetInstance
             mobjSingaporePlaceMgr.Refresh()
             LoadList()
         End Try
@@ -200,13 +200,13 @@ Public Class pnlSingaporePlace
         Me.btnFilters.Enabled = False
         Me.PaneCaption1.Caption = "Maintenance"
         Me.PaneCaption2.Caption = "Singapore Place Code"
-        SingaporePlaceMgr.GetInstanceRefresh()
+        TradEConnectUC.SingaporePlaceMgr.GetInstanceRefresh()
     End Sub
 
     Public Sub LoadList()
         Dim item As ListViewItem()
         Dim lvLoop As Integer
-        Dim objSingaporePlace As SingaporePlace
+        Dim objSingaporePlace As TradEConnectUC.SingaporePlace
         Dim enumCollection As Collections.IDictionaryEnumerator
         Dim enumEntry As Collections.DictionaryEntry
         Try
@@ -245,7 +245,7 @@ Public Class pnlSingaporePlace
 
             lvList.Items.Clear()
 
-            mobjSingaporePlaceMgr = SingaporePlaceMgr.GetInstance
+            mobjSingaporePlaceMgr = TradEConnectUC.SingaporePlaceMgr.GetInstance
             mobjProgressBar.Maximum = mobjSingaporePlaceMgr.Count
             ' For a count of 0 this gives an empty array, so AddRange adds nothing.
             ReDim item(mobjSingaporePlaceMgr.Count - 1)
@@ -259,7 +259,7 @@ Public Class pnlSingaporePlace
                 item(lvLoop) = New ListViewItem(objSingaporePlace.ToString)
                 ' Same key form as in ObjectHasChange. The two must change together or Edit and
                 ' Delete lookups and Update matching stop finding rows.
-                item(lvLoop).Tag = objSingaporePlace.InhouseShortCode.ToLower & objSingaporePlace.PlaceCode.ToLower
+                item(lvLoop).Tag = objSingaporePlace.InhouseShortCode & objSingaporePlace.PlaceCode
                 item(lvLoop).SubItems.Add(objSingaporePlace.PlaceCode)
                 item(lvLoop).SubItems.Add(objSingaporePlace.PlaceDescription)
                 item(lvLoop).SubItems.Add(objSingaporePlace.PlaceNameAddress1)
@@ -300,10 +300,10 @@ Public Class pnlSingaporePlace
     End Sub
 
     Public Sub ObjectHasChange(ByVal sender As Object, ByVal e As ChangedEventArgs)
-        Dim objSingaporePlace As SingaporePlace
+        Dim objSingaporePlace As TradEConnectUC.SingaporePlace
         Dim item As ListViewItem
         Try
-            objSingaporePlace = CType(sender, SingaporePlace)
+            objSingaporePlace = CType(sender, TradEConnectUC.SingaporePlace)
 
             ' Only Add and Update change the list. Any other change kind only refreshes the
             ' caption.
@@ -313,7 +313,7 @@ Public Class pnlSingaporePlace
                     ' Subitem order must match the column order in LoadList, because the Update
                     ' branch writes by index 1 to 13.
                     item = New ListViewItem(objSingaporePlace.ToString)
-                    item.Tag = objSingaporePlace.InhouseShortCode.ToLower & objSingaporePlace.PlaceCode.ToLower
+                    item.Tag = objSingaporePlace.InhouseShortCode & objSingaporePlace.PlaceCode
                     item.SubItems.Add(objSingaporePlace.PlaceCode)
                     item.SubItems.Add(objSingaporePlace.PlaceDescription)
                     item.SubItems.Add(objSingaporePlace.PlaceNameAddress1)
@@ -331,10 +331,9 @@ Public Class pnlSingaporePlace
                     lvList.Items.Add(item)
                 Case ChangedEventArgs.eChange.Update
                     For Each item In lvList.Items
-                        ' Matching uses the same lower-cased key as the Tag, so rows match
-                        ' regardless of case. Only the first match is updated. Column 0 text is
-                        ' not rewritten.
-                        If Convert.ToString(item.Tag) = objSingaporePlace.InhouseShortCode.ToLower & objSingaporePlace.PlaceCode.ToLower Then
+                        ' Matching uses the same key as the Tag. Only the first match is
+                        ' updated. Column 0 text is not rewritten.
+                        If Convert.ToString(item.Tag) = objSingaporePlace.InhouseShortCode & objSingaporePlace.PlaceCode Then
                             item.SubItems(1).Text = objSingaporePlace.PlaceCode
                             item.SubItems(2).Text = objSingaporePlace.PlaceDescription
                             item.SubItems(3).Text = objSingaporePlace.PlaceNameAddress1

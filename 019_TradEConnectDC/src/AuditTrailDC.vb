@@ -1186,7 +1186,7 @@ Public Class AuditTrailDC
     ''' it.
     ''' </summary>
     Public Sub ConditionSave(Optional ByVal strCRNumber As String = "",  _
-                        Optional ByVal strUserID As String = "") 
+                        Optional ByVal strUserID As String = "") Implements IAuditTrail.ConditionSave
 
         Dim strDB As String = CalnoRixRegReader.getDatabaseType()
 

@@ -11,67 +11,15 @@ Partial Public Class CASCProductLinkHSDC
 
     ' The public fields match those in the database Table
 
-    <DisplayName("Inhouse Short Code")> _
-    <MaxLength(10), NotNull(), NotEmpty()> _
-    Public InhouseShortCode As String
-
-    <DisplayName("CASC Product Code")> _
-    <MaxLength(17), NotNull(), NotEmpty()> _
-     Public CASCProductCode As String
-
-    <DisplayName("CASC Product UOM")> _
-    <MaxLength(3)> _
-     Public CASCProductUOM As String
-
     ' -----------------------------------------------------
-    <DisplayName("IM CD Description")> _
-      <MaxLength(1024)> _
-     Public ImportCDDescription As String
-
-
-    <DisplayName("EX CD Description")> _
-      <MaxLength(1024)> _
-     Public ExportCDDescription As String
-
-
-    <DisplayName("TP CD Description")> _
-     <MaxLength(1024)> _
-      Public TranshipmentCDDescription As String
 
     '  ------------------------------------------------------
-
-    <DisplayName("IM Control Departement")> _
-    <MaxLength(512)> _
-     Public ImportControlDepartement As String
-
-    <DisplayName("EX Control Departement")> _
-     <MaxLength(512)> _
-      Public ExportControlDepartement As String
-
-    <DisplayName("TP Control Departement")> _
-     <MaxLength(512)> _
-     Public TranshipmentControlDepartement As String
-
-
-    <DisplayName("Release Number")> _
-    <MaxLength(5)> _
-     Public ReleaseNumber As String
-
-
-    <DisplayName("Previous Release Number")> _
-    <MaxLength(5)> _
-     Public PreviousReleaseNumber As String
-
-    <DisplayName("Reference ID")> _
-    <MaxLength(35)> _
-    Public ReferenceID As String
-
 
     ' TTEC 362
 
     <CLSCompliant(False)> _
      Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sCASCProductLinkHS As TradEConnectShared.Structures.structCASCProductLinkHS, _
-                   ByRef strInhouseShortCode As String, ByRef strCASCProductCode As String)
+                   ByRef strInhouseShortCode As String, ByRef strCASCProductCode As String) Implements TradEConnectShared.Interfaces.ICASCProductLinkHS.Update
         ' Updates the stored link for one product pair inside the caller's transaction. The
         ' caller owns the commit or rollback. The fields are copied from the structure before
         ' the query runs, so this object holds the new values even if the update then fails.

@@ -24,7 +24,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' database error is shown and logged, not thrown, and the DataSet comes back with whatever
     ''' Fill loaded.
     ''' </summary>
-    Public Function LoadProxyByInhouseShortCode1(ByVal strInhouseShortCode As String) As System.Data.DataSet
+    Public Function LoadProxyByInhouseShortCode1(ByVal strInhouseShortCode As String) As System.Data.DataSet Implements ICASCProductLinkHS.LoadProxyByInhouseShortCode1
         Dim strDatabaseType As String
         strDatabaseType = CalnoRixRegReader.getDatabaseType()
         Dim ds As New DataSet
@@ -145,7 +145,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' results and unknown database types are handled the same way as in
     ''' LoadProxyByInhouseShortCode1.
     ''' </summary>
-    Public Function LoadProxyByInhouseShortCodeOld(ByVal strInhouseShortCode As String) As System.Data.DataSet
+    Public Function LoadProxyByInhouseShortCodeOld(ByVal strInhouseShortCode As String) As System.Data.DataSet Implements ICASCProductLinkHS.LoadProxyByInhouseShortCodeOld
         Dim strDatabaseType As String
         strDatabaseType = CalnoRixRegReader.getDatabaseType()
         Dim ds As New DataSet
@@ -245,7 +245,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' Returns the same four columns as LoadProxyByInhouseShortCode1, including the pipe-joined
     ''' CASC_Desc1, but reads them from TTEC_CASC_PRODUCT_CODE_LINK_HS_AHTN2017.
     ''' </summary>
-    Public Function LoadProxyByInhouseShortCode1Old(ByVal strInhouseShortCode As String) As System.Data.DataSet
+    Public Function LoadProxyByInhouseShortCode1Old(ByVal strInhouseShortCode As String) As System.Data.DataSet Implements ICASCProductLinkHS.LoadProxyByInhouseShortCode1Old
         Dim strDatabaseType As String
         strDatabaseType = CalnoRixRegReader.getDatabaseType()
         Dim ds As New DataSet

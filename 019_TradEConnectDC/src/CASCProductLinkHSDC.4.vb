@@ -7,36 +7,6 @@ Partial Public Class CASCProductLinkHSDC
     Implements ICASCProductLinkHS
 
     ''' <summary>
-    ''' These public fields carry validation attributes. The MaxLength values give the allowed text
-    ''' widths, for example 10 for the short code and 17 for the product code. Neither load method
-    ''' writes to them.
-    ''' </summary>
-    <DisplayName("Inhouse Short Code"), NotEmpty(), NotNull(), MaxLength(10)> _
-    Public InhouseShortCode As String
-    <DisplayName("CASC Product Code"), NotEmpty(), NotNull(), MaxLength(17)> _
-    Public CASCProductCode As String
-    <DisplayName("CASC Product UOM"), MaxLength(3)> _
-    Public CASCProductUOM As String
-    <DisplayName("IM CD Description"), MaxLength(1024)> _
-    Public ImportCDDescription As String
-    <DisplayName("EX CD Description"), MaxLength(1024)> _
-    Public ExportCDDescription As String
-    <DisplayName("TP CD Description"), MaxLength(1024)> _
-    Public TranshipmentCDDescription As String
-    <DisplayName("IM Control Departement"), MaxLength(512)> _
-    Public ImportControlDepartement As String
-    <DisplayName("EX Control Departement"), MaxLength(512)> _
-    Public ExportControlDepartement As String
-    <DisplayName("TP Control Departement"), MaxLength(512)> _
-    Public TranshipmentControlDepartement As String
-    <DisplayName("Release Number"), MaxLength(5)> _
-    Public ReleaseNumber As String
-    <DisplayName("Previous Release Number"), MaxLength(5)> _
-    Public PreviousReleaseNumber As String
-    <DisplayName("Reference ID"), MaxLength(35)> _
-    Public ReferenceID As String
-
-    ''' <summary>
     ''' Reads one link between an in-house short code and a CASC product code from the live table.
     ''' Both codes must match. The result is returned as a new structure; this instance's public
     ''' fields are not filled.

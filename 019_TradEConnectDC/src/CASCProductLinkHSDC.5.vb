@@ -17,56 +17,6 @@ Partial Public Class CASCProductLinkHSDC
 
 #Region " Properties "
 
-    ''' <summary>
-    ''' These two fields form the key that LoadRecordOld matches on, and both are marked as
-    ''' required.
-    ''' </summary>
-    <NotEmptyAttribute(), NotNullAttribute(), MaxLengthAttribute(10), DisplayNameAttribute("Inhouse Short Code")> _
-    Public InhouseShortCode As String
-    <NotEmptyAttribute(), NotNullAttribute(), MaxLengthAttribute(17), DisplayNameAttribute("CASC Product Code")> _
-    Public CASCProductCode As String
-
-    <DisplayNameAttribute("CASC Product Quantity")> _
-    Public CASCProductQuantity As Double
-    <MaxLengthAttribute(3), DisplayNameAttribute("CASC Product UOM")> _
-    Public CASCProductUOM As String
-    <DisplayNameAttribute("Time Stamp")> _
-    Public TimeStamp As DateTime
-    <DisplayNameAttribute("Description 1")> _
-    Public Description1 As String
-    <DisplayNameAttribute("Import Indicator")> _
-    Public ImportIndicator As Boolean
-    <DisplayNameAttribute("Export Indicator")> _
-    Public ExportIndicator As Boolean
-    <DisplayNameAttribute("Transhipment Indicator")> _
-    Public TranshipmentIndicator As Boolean
-    <MaxLengthAttribute(1024), DisplayNameAttribute("IM CD Description")> _
-    Public ImportCDDescription As String
-    <MaxLengthAttribute(1024), DisplayNameAttribute("EX CD Description")> _
-    Public ExportCDDescription As String
-    <MaxLengthAttribute(1024), DisplayNameAttribute("TP CD Description")> _
-    Public TranshipmentCDDescription As String
-    <MaxLengthAttribute(512), DisplayNameAttribute("IM Control Departement")> _
-    Public ImportControlDepartement As String
-    <MaxLengthAttribute(512), DisplayNameAttribute("EX Control Departement")> _
-    Public ExportControlDepartement As String
-    <MaxLengthAttribute(512), DisplayNameAttribute("TP Control Departement")> _
-    Public TranshipmentControlDepartement As String
-    <MaxLengthAttribute(5), DisplayNameAttribute("Release Number")> _
-    Public ReleaseNumber As String
-    <DisplayNameAttribute("Release Date")> _
-    Public ReleaseDate As DateTime
-    <MaxLengthAttribute(5), DisplayNameAttribute("Previous Release Number")> _
-    Public PreviousReleaseNumber As String
-    <DisplayNameAttribute("Previous Release Date")> _
-    Public PreviousReleaseDate As DateTime
-    <MaxLengthAttribute(35), DisplayNameAttribute("Reference ID")> _
-    Public ReferenceID As String
-    <DisplayNameAttribute("Effective Date")> _
-    Public EffectiveDate As DateTime
-    <DisplayNameAttribute("Expiry Date")> _
-    Public ExpiryDate As DateTime
-
 #End Region
 
 #Region " Functions "
@@ -75,7 +25,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' the registry names. When no row matches, or a SQL Server or SQLite error was handled below,
     ''' every field keeps its default, including the two key fields.
     ''' </summary>
-    Public Function LoadRecordOld(ByVal strInhouseShortCode As String, ByVal strCASCProductCode As String) As structCASCProductLinkHS
+    Public Function LoadRecordOld(ByVal strInhouseShortCode As String, ByVal strCASCProductCode As String) As structCASCProductLinkHS Implements ICASCProductLinkHS.LoadRecordOld
         Dim strDatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
         'If nothing found, return structure for "empty" record with the PK values supplied.
         Dim structDefaultOnly As New structCASCProductLinkHS

@@ -14,12 +14,6 @@ Partial Public Class CASCProductLinkHSDC
     Inherits MarshalByRefObject
     Implements ICASCProductLinkHS
 
-    <NotNull(), NotEmpty(), MaxLength(10), DisplayName("Inhouse Short Code")> _
-    Public InhouseShortCode As String
-
-    <NotNull(), NotEmpty(), MaxLength(17), DisplayName("CASC Product Code")> _
-    Public CASCProductCode As String
-
     '---[HS DETAILS]------------------------------------------------------
 
     ''' <summary>

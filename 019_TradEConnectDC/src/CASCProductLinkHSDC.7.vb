@@ -14,68 +14,15 @@ Partial Public Class CASCProductLinkHSDC
   Inherits System.MarshalByRefObject
   Implements ICASCProductLinkHS
 
-  ''' <summary>
-  ''' The attributes declare display names and limits, for example 10 characters for the in-house
-  ''' code and 17 for the customs code. The save methods below do not check these limits themselves.
-  ''' </summary>
-  <DisplayName("Inhouse Short Code")> _
-  <NotNull()> _
-  <NotEmpty()> _
-  <MaxLength(10)> _
-  Public InhouseShortCode As String
-
-  <NotNull()> _
-  <NotEmpty()> _
-  <MaxLength(17)> _
-      <DisplayName("CASC Product Code")> _
-  Public CASCProductCode As String
-
-  <DisplayName("CASC Product UOM")> _
-  <MaxLength(3)> _
-  Public CASCProductUOM As String
-
-  <DisplayName("IM CD Description")> _
-  <MaxLength(1024)> _
-  Public ImportCDDescription As String
-
-  <DisplayName("EX CD Description")> _
-  <MaxLength(1024)> _
-  Public ExportCDDescription As String
-
-  <DisplayName("TP CD Description")> _
-  <MaxLength(1024)> _
-  Public TranshipmentCDDescription As String
-
-  <DisplayName("IM Control Departement")> _
-  <MaxLength(512)> _
-  Public ImportControlDepartement As String
-
-  <DisplayName("EX Control Departement")> _
-  <MaxLength(512)> _
-  Public ExportControlDepartement As String
-
-  <DisplayName("TP Control Departement")> _
-  <MaxLength(512)> _
-  Public TranshipmentControlDepartement As String
-
   'ReleaseNumber
-  <DisplayName("Release Number")> _
-  <MaxLength(5)> _
-  Public ReleaseNumber As String
 
   'ReleaseDate
 
   'PreviousReleaseNumber
-  <DisplayName("Previous Release Number")> _
-  <MaxLength(5)> _
-  Public PreviousReleaseNumber As String
 
   'PreviousReleaseDate
 
   'ReferenceID
-  <DisplayName("Reference ID")> _
-  <MaxLength(35)> _
-  Public ReferenceID As String
 
   'EffectiveDate 
 
@@ -88,7 +35,7 @@ Partial Public Class CASCProductLinkHSDC
   ''' opens itself, outside any caller transaction. The database type comes from CalnoRixRegReader,
   ''' and only "SQLEXPRESS" and "SQLite" insert anything.
   ''' </summary>
-  Public Sub SaveCusCom(ByVal sCASCProductLinkHS As structCASCProductLinkHSTemp, ByVal strInhouseShortCode As String, ByVal strCASCProductCode As String)
+  Public Sub SaveCusCom(ByVal sCASCProductLinkHS As structCASCProductLinkHSTemp, ByVal strInhouseShortCode As String, ByVal strCASCProductCode As String) Implements ICASCProductLinkHS.SaveCusCom
     Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
     ' Both code arguments are overwritten here from the structure, so the values the caller passed
     ' for them are never used. The insert always takes both codes from sCASCProductLinkHS.
@@ -283,7 +230,7 @@ Partial Public Class CASCProductLinkHSDC
   ''' reference ID are copied into fields but not inserted.
   ''' </summary>
   <CLSCompliant(False)> _
-  Public Sub Save(ByVal tr As MySqlTransaction, ByVal sCASCProductLinkHS As structCASCProductLinkHS, ByVal strInhouseShortCode As String)
+  Public Sub Save(ByVal tr As MySqlTransaction, ByVal sCASCProductLinkHS As structCASCProductLinkHS, ByVal strInhouseShortCode As String) Implements ICASCProductLinkHS.Save
     Dim cmd As New MySqlCommand
     InhouseShortCode = sCASCProductLinkHS.InhouseShortCode
     CASCProductCode = sCASCProductLinkHS.CASCProductCode
@@ -341,7 +288,7 @@ Partial Public Class CASCProductLinkHSDC
   ''' not written here.
   ''' </summary>
   <CLSCompliant(False)> _
-  Public Sub Save(ByVal tr As SqlTransaction, ByVal sCASCProductLinkHS As structCASCProductLinkHS, ByVal strInhouseShortCode As String)
+  Public Sub Save(ByVal tr As SqlTransaction, ByVal sCASCProductLinkHS As structCASCProductLinkHS, ByVal strInhouseShortCode As String) Implements ICASCProductLinkHS.Save
     Dim cmd As New SqlCommand
     InhouseShortCode = sCASCProductLinkHS.InhouseShortCode
     CASCProductCode = sCASCProductLinkHS.CASCProductCode

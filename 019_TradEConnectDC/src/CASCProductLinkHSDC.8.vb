@@ -7,105 +7,6 @@ Partial Public Class CASCProductLinkHSDC
 
 
 #Region "Properties"
-    ''' <summary>
-    ''' These fields mirror one link row. Save and Update overwrite all of them from the struct
-    ''' before writing, so values set on the instance beforehand are replaced. The attributes
-    ''' declare the display name and the required and length rules for each field.
-    ''' </summary>
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Inhouse Short Code")> _
-    <Business.Rules.Base.Attributes.NotEmptyAttribute()> _
-    <Business.Rules.Base.Attributes.NotNullAttribute()> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(10)> _
-    Public InhouseShortCode As String
-
-    ''' <summary>
-    ''' Together with InhouseShortCode this forms the pair that every Update branch matches rows on.
-    ''' </summary>
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("CASC Product Code")> _
-    <Business.Rules.Base.Attributes.NotNullAttribute()> _
-    <Business.Rules.Base.Attributes.NotEmptyAttribute()> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(17)> _
-    Public CASCProductCode As String
-
-    ''' <summary>
-    ''' Stored as a Double, and nothing rounds it before the write.
-    ''' </summary>
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("CASC Product Quantity")> _
-    Public CASCProductQuantity As Double
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("CASC Product UOM")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(3)> _
-    Public CASCProductUOM As String
-
-    ''' <summary>
-    ''' Update copies this from the struct, but every write stores Date.Now in Time_Stamp, never
-    ''' this value.
-    ''' </summary>
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Time Stamp")> _
-    Public TimeStamp As Date
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Description 1")> _
-    Public Description1 As String
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Import Indicator")> _
-    Public ImportIndicator As Boolean
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Export Indicator")> _
-    Public ExportIndicator As Boolean
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Transhipment Indicator")> _
-    Public TranshipmentIndicator As Boolean
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("IM CD Description")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(1024)> _
-    Public ImportCDDescription As String
-
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("EX CD Description")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(1024)> _
-    Public ExportCDDescription As String
-
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("TP CD Description")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(1024)> _
-    Public TranshipmentCDDescription As String
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("IM Control Departement")> _
-      <Business.Rules.Base.Attributes.MaxLengthAttribute(512)> _
-      Public ImportControlDepartement As String
-
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(512)> _
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("EX Control Departement")> _
-    Public ExportControlDepartement As String
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("TP Control Departement")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(512)> _
-    Public TranshipmentControlDepartement As String
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Release Number")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(5)> _
-    Public ReleaseNumber As String
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Release Date")> _
-    Public ReleaseDate As Date
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Previous Release Number")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(5)> _
-    Public PreviousReleaseNumber As String
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Previous Release Date")> _
-    Public PreviousReleaseDate As Date
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Reference ID")> _
-    <Business.Rules.Base.Attributes.MaxLengthAttribute(35)> _
-    Public ReferenceID As String
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Effective Date")> _
-    Public EffectiveDate As Date
-
-    <Business.Rules.Base.Attributes.DisplayNameAttribute("Expiry Date")> _
-    Public ExpiryDate As Date
-
 
 #End Region
 
@@ -119,7 +20,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' other exception is rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SQLite.SQLiteTransaction, ByVal sCASCProductLinkHS As Structures.structCASCProductLinkHS, ByVal strInhouseShortCode As String)
+    Public Sub Save(ByVal tr As SQLite.SQLiteTransaction, ByVal sCASCProductLinkHS As Structures.structCASCProductLinkHS, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ICASCProductLinkHS.Save
         'Save all the variable to the database here
         Dim objCmd As New SQLite.SQLiteCommand
 
@@ -286,7 +187,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' type read from configuration. Neither key column is in any SET list, so the struct's
     ''' InhouseShortCode and CASCProductCode never change which pair the row is stored under.
     ''' </summary>
-    Public Sub Update(ByVal sCASCProductLinkHS As Structures.structCASCProductLinkHS, ByVal strInhouseShortCode As String, ByVal strCASCProductCode As String)
+    Public Sub Update(ByVal sCASCProductLinkHS As Structures.structCASCProductLinkHS, ByVal strInhouseShortCode As String, ByVal strCASCProductCode As String) Implements TradEConnectShared.Interfaces.ICASCProductLinkHS.Update
 
         ' The value must match "MySQL", "SQLEXPRESS" or "SQLite" as written. Anything else falls
         ' to Case Else.

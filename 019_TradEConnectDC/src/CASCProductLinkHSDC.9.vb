@@ -18,17 +18,6 @@ Partial Public Class CASCProductLinkHSDC
 
 #Region "Public Properties and Fields"
 
-    <DisplayName("Inhouse Short Code"), MaxLength(10), NotEmpty(), NotNull()> _
-    Public InhouseShortCode As String
-    <NotNull(), MaxLength(17), NotEmpty(), DisplayName("CASC Product Code")> _
-    Public CASCProductCode As String
-    <DisplayName("IM CD Description"), MaxLength(1024)> _
-    Public ImportCDDescription As String
-    <DisplayName("EX CD Description"), MaxLength(1024)> _
-    Public ExportCDDescription As String
-    <DisplayName("IM Control Departement"), MaxLength(512)> _
-    Public ImportControlDepartement As String
-
     ''' <summary>
     ''' Writes one row of the _TEMP link table on a connection this method opens and closes itself.
     ''' The write is not part of any caller's transaction. The database kind comes from
@@ -36,7 +25,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' </summary>
     Public Sub UpdateCuscom(ByVal sCASCProductLinkHS As structCASCProductLinkHSTemp, _
                             ByVal strInhouseShortCode As String, _
-                            ByVal strCASCProductCode As String)
+                            ByVal strCASCProductCode As String) Implements ICASCProductLinkHS.UpdateCuscom
         Dim appSetting As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
         ' Every field of the instance is overwritten from the structure before the statement is

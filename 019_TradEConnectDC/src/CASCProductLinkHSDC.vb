@@ -118,7 +118,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' the attributes on its public fields. The Delete methods work from their parameters and
     ''' not from these fields, so they never pass through these rules.
     ''' </summary>
-    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors
+    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors Implements IBaseInterface.GetBusinessRules
         Return Business.Rules.Base.Validate.Validation.GetBusinessRules(Me)
     End Function
 
@@ -619,7 +619,7 @@ Partial Public Class CASCProductLinkHSDC
     ''' in-house short code, whatever the CASC product code.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As MySqlTransaction, ByVal strInhouseShortCode As String)
+    Public Sub DeleteRecords(ByVal tr As MySqlTransaction, ByVal strInhouseShortCode As String) Implements ICASCProductLinkHS.DeleteRecords
 
         Dim objCmd As New MySqlCommand
 

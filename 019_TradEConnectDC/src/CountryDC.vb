@@ -217,7 +217,7 @@ Public Class CountryDC
     ''' </summary>
     ''' <returns>DataTable for Proxy</returns>
     ''' <remarks></remarks>
-    Public Function LoadProxy() As System.Data.DataSet
+    Public Function LoadProxy() As System.Data.DataSet Implements IBaseInterface.LoadProxy
 
         ' A DataSet is always returned, never Nothing. It is empty when the type is unknown or
         ' the load fails on SQL Server or SQLite, so check Tables.Count before using
@@ -326,7 +326,7 @@ Public Class CountryDC
     ''' database's collation for that column, which can differ between MySQL, SQL Server and
     ''' SQLite.
     ''' </summary>
-    Public Function LoadProxyByName() As System.Data.DataSet
+    Public Function LoadProxyByName() As System.Data.DataSet Implements ICountry.LoadProxyByName
 
 
         Dim a_strType As String = CalnoRixRegReader.getDatabaseType

@@ -11,44 +11,6 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
     Inherits MarshalByRefObject
     Implements ICustomsProcedureCodeLinkHS
 
-    <Business.Rules.Base.Attributes.NotEmpty(), _
-    Business.Rules.Base.Attributes.MaxLength(10), _
-    Business.Rules.Base.Attributes.NotNull(), _
-    Business.Rules.Base.Attributes.DisplayName("Inhouse Short Code")> Public InhouseShortCode As String
-
-    <Business.Rules.Base.Attributes.NotEmpty(), _
-    Business.Rules.Base.Attributes.MaxLength(4), _
-    Business.Rules.Base.Attributes.NotNull(), _
-    Business.Rules.Base.Attributes.DisplayName("AdditionalProcedureCode")> Public AdditionalProcedureCode As String
-
-    <Business.Rules.Base.Attributes.NotEmpty(), _
-    Business.Rules.Base.Attributes.MaxLength(7), _
-    Business.Rules.Base.Attributes.NotNull(), _
-    Business.Rules.Base.Attributes.DisplayName("CustomsProcedureCode")> Public CustomsProcedureCode As String
-
-    <Business.Rules.Base.Attributes.NotEmpty(), _
-    Business.Rules.Base.Attributes.MaxLength(1024), _
-    Business.Rules.Base.Attributes.NotNull(), _
-    Business.Rules.Base.Attributes.DisplayName("Description")> Public Description As String
-
-    <Business.Rules.Base.Attributes.MaxLength(5), _
-    Business.Rules.Base.Attributes.DisplayName("Release Number")> Public ReleaseNumber As String
-
-    <Business.Rules.Base.Attributes.DisplayName("Release Date")> Public ReleaseDate As Date
-
-    <Business.Rules.Base.Attributes.MaxLength(5), _
-    Business.Rules.Base.Attributes.DisplayName("Previous Release Number")> Public PreviousReleaseNumber As String
-
-    <Business.Rules.Base.Attributes.DisplayName("Previous Release Date")> Public PreviousReleaseDate As Date
-
-    <Business.Rules.Base.Attributes.MaxLength(35), _
-    Business.Rules.Base.Attributes.DisplayName("Reference ID")> Public ReferenceID As String
-
-    <Business.Rules.Base.Attributes.DisplayName("Effective Date")> Public EffectiveDate As Date
-    <Business.Rules.Base.Attributes.DisplayName("Expiry Date")> Public ExpiryDate As Date
-    <Business.Rules.Base.Attributes.DisplayName("Customs Processing Code Link HS")> Public CustomsProcessingCodeLinkHS() As structCustomsProcessingCodeLinkHS
-    <Business.Rules.Base.Attributes.DisplayName("Time Stamp")> Public TimeStamp As Date
-
     ''' <summary>
     ''' Returns every link row ordered by CustomsProcedureCode, or Nothing when the configured
     ''' database type is unknown.

@@ -19,13 +19,6 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 
 #Region "Variable Declarations"
 
-    ''' <summary>
-    ''' The attributes hold the validation rules for each field. NotNull and NotEmpty apply only to
-    ''' the four key text fields, and MaxLength gives the column width in characters.
-    ''' </summary>
-    <DisplayName("Inhouse Short Code"), NotEmpty(), MaxLength(10), NotNull()>
-    Public InhouseShortCode As String
-
 #End Region
 
 #Region "Method Declarations"

@@ -14,14 +14,6 @@ Implements ICustomsProcedureCodeLinkHS
 
 #Region "Property Declarations"
 
-    ''' <summary>
-    ''' The limits on these fields are declared as attributes. Nothing in this class checks them
-    ''' before Save writes the values.
-    ''' </summary>
-    <DisplayName("Inhouse Short Code"), NotEmpty, MaxLength(10), NotNull()> _
-    Public InhouseShortCode As String
-
-
 #End Region
     ''' <summary>
     ''' Returns one row per distinct short code, procedure code, additional code and description
@@ -321,7 +313,7 @@ Implements ICustomsProcedureCodeLinkHS
     ''' Inserts one header row and then its processing codes in a single transaction. It only
     ''' inserts and never updates an existing row.
     ''' </summary>
-    Public Sub Save(ByVal sCustomsProcedureCodeLinkHS As structCustomsProcedureCodeLinkHS, ByVal strInhouseShortCode As String, ByVal strAdditionalProcedureCode As String, ByVal strCustomsProcedureCode As String) Implements ICustomsProcedureCodeLinkHS.Save
+    Public Overloads Sub Save(ByVal sCustomsProcedureCodeLinkHS As structCustomsProcedureCodeLinkHS, ByVal strInhouseShortCode As String, ByVal strAdditionalProcedureCode As String, ByVal strCustomsProcedureCode As String) Implements ICustomsProcedureCodeLinkHS.Save
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         ' The short code and procedure code arguments are replaced here by the struct's values, so
         ' the values passed in for them are never used. The additional procedure code is not

@@ -344,7 +344,4 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 
     End Sub
 
-    <DisplayName("Inhouse Short Code"), NotEmpty(), MaxLength(10), NotNull()> _
-    Public InhouseShortCode As String
-
 End Class

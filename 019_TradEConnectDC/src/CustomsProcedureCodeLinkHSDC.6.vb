@@ -7,69 +7,6 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 
 #Region "Properties"
 
-	''' <summary>
-	''' These attributes state the limits on each value, for example InhouseShortCode at most 10
-	''' characters and not empty. The release, reference and date fields carry no NotEmpty rule
-	''' and may be left unset.
-	''' </summary>
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Inhouse Short Code")> _
-	<Business.Rules.Base.Attributes.MaxLengthAttribute(10)> _
-	<Business.Rules.Base.Attributes.NotEmptyAttribute()> _
-	<Business.Rules.Base.Attributes.NotNullAttribute()> _
-	Public InhouseShortCode As String
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("AdditionalProcedureCode")> _
-	<Business.Rules.Base.Attributes.MaxLengthAttribute(4)> _
-	<Business.Rules.Base.Attributes.NotEmptyAttribute()> _
-	<Business.Rules.Base.Attributes.NotNullAttribute()> _
-	Public AdditionalProcedureCode As String
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("CustomsProcedureCode")> _
-	<Business.Rules.Base.Attributes.MaxLengthAttribute(7)> _
-	<Business.Rules.Base.Attributes.NotEmptyAttribute()> _
-	<Business.Rules.Base.Attributes.NotNullAttribute()> _
-	Public CustomsProcedureCode As String
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Description")> _
-	<Business.Rules.Base.Attributes.MaxLengthAttribute(1024)> _
-	<Business.Rules.Base.Attributes.NotEmptyAttribute()> _
-	<Business.Rules.Base.Attributes.NotNullAttribute()> _
-	Public Description As String
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Release Number")> _
-	<Business.Rules.Base.Attributes.MaxLengthAttribute(5)> _
-	Public ReleaseNumber As String
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Release Date")> _
-	Public ReleaseDate As Date
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Previous Release Number")> _
-	<Business.Rules.Base.Attributes.MaxLengthAttribute(5)> _
-	Public PreviousReleaseNumber As String
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Previous Release Date")> _
-	Public PreviousReleaseDate As Date
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Reference ID")> _
-	<Business.Rules.Base.Attributes.MaxLengthAttribute(35)> _
-	Public ReferenceID As String
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Effective Date")> _
-	Public EffectiveDate As Date
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Expiry Date")> _
-	Public ExpiryDate As Date
-
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Operation Code")> _
-	Public OperationCode As String
-
-	''' <summary>
-	''' Each element becomes one linked row when Update runs. UpdateCusCom neither reads nor
-	''' sets this field.
-	''' </summary>
-	<Business.Rules.Base.Attributes.DisplayNameAttribute("Customs Processing Code Link HS")> _
-	Public CustomsProcessingCodeLinkHS() As TradEConnectShared.Structures.structCustomsProcessingCodeLinkHS
-
 #End Region
 
 	''' <summary>
@@ -77,7 +14,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 	''' arguments, and replaces its linked processing-code rows. The structure is first copied
 	''' into the public fields, so after the call they hold the last values written.
 	''' </summary>
-	Public Sub Update(ByVal sCustomsProcedureCodeLinkHS As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS, _
+	Public Overloads Sub Update(ByVal sCustomsProcedureCodeLinkHS As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS, _
 	ByVal strInhouseShortCode As String, ByVal strAdditionalProcedureCode As String, _
 	ByVal strCustomsProcedureCode As String) Implements TradEConnectShared.Interfaces.ICustomsProcedureCodeLinkHS.Update
 		Dim strType As String

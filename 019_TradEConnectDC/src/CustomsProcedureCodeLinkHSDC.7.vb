@@ -8,9 +8,8 @@ Imports TradEConnectShared.Interfaces
 Partial Public Class CustomsProcedureCodeLinkHSDC
     Inherits MarshalByRefObject
     Implements ICustomsProcedureCodeLinkHS
-    <DisplayName("Inhouse Short Code"), NotEmpty(), MaxLength(10), NotNull()> Public InhouseShortCode As String
 
-    <CLSCompliant(False)> Public Overloads Sub Update(ByVal tr As SqlClient.SqlTransaction, ByVal sCustomsProcedureCodeLinkHS As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS, ByRef strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Overloads Sub Update(ByVal tr As SqlClient.SqlTransaction, ByVal sCustomsProcedureCodeLinkHS As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS, ByRef strInhouseShortCode As String) Implements ICustomsProcedureCodeLinkHS.Update
         Dim com As New SqlClient.SqlCommand
         InhouseShortCode = sCustomsProcedureCodeLinkHS.InhouseShortCode
         AdditionalProcedureCode = sCustomsProcedureCodeLinkHS.AdditionalProcedureCode
@@ -131,7 +130,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
     ''' SQLite counterpart of the update above. It runs the same statement and does the same child
     ''' replacement; only the error reporting differs.
     ''' </summary>
-    <CLSCompliant(False)> Public Overloads Sub Update(ByVal tr As SQLiteTransaction, ByVal sCustomsProcedureCodeLinkHS As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS, ByRef strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Overloads Sub Update(ByVal tr As SQLiteTransaction, ByVal sCustomsProcedureCodeLinkHS As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS, ByRef strInhouseShortCode As String) Implements ICustomsProcedureCodeLinkHS.Update
         Dim com As New SQLiteCommand
         InhouseShortCode = sCustomsProcedureCodeLinkHS.InhouseShortCode
         AdditionalProcedureCode = sCustomsProcedureCodeLinkHS.AdditionalProcedureCode
@@ -222,7 +221,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
     ''' fields when the database type is not recognised, when a database error occurred, or when no
     ''' row matches. The return value does not distinguish these cases.
     ''' </summary>
-    Public Function LoadRecord1(ByVal strInhouseShortCode As String, ByVal strAdditionalProcedureCode As String, ByVal strCustomsProcedureCode As String) As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS
+    Public Function LoadRecord1(ByVal strInhouseShortCode As String, ByVal strAdditionalProcedureCode As String, ByVal strCustomsProcedureCode As String) As TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS Implements ICustomsProcedureCodeLinkHS.LoadRecord1
         ' The database type is read on every call, and only "SQLEXPRESS" and "SQLite" are handled.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim sCustomsProcedureCodeLinkHS As New TradEConnectShared.Structures.structCustomsProcedureCodeLinkHS

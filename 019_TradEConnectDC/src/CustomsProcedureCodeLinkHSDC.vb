@@ -25,7 +25,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
     ''' within the Validate class.
     ''' </summary>
     ''' <returns>BusinessErrors</returns>
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements IBaseInterface.GetBusinessRules
         ' The rules are built by reflection from the attributes on the public fields below, so
         ' editing an attribute changes what this returns without any other code change.
         Return Validation.GetBusinessRules(Me)

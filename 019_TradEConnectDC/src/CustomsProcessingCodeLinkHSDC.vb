@@ -494,7 +494,7 @@ Public Class CustomsProcessingCodeLinkHSDC
     ''' declared on ICustomsProcessingCodeLinkHS, so only callers holding this class can reach it.
     ''' </summary>
     Public Function LoadRecords(ByVal strInhouseShortCode As String, _
-                                ByVal strCustomsProcedureCode As String) As DataSet
+                                ByVal strCustomsProcedureCode As String) As DataSet Implements ICustomsProcessingCodeLinkHS.LoadRecords
 
         Dim mstrDBTYPE As String = CalnoRixRegReader.getDatabaseType()
         Dim mReturnValue As New structCustomsProcessingCodeLinkHS

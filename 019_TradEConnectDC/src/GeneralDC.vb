@@ -33,7 +33,7 @@ Public Class GeneralDC
 
 
 #Region "GetBusinessRules"
-    Public Function GetBusinessRules() As Errors.BusinessErrors
+    Public Function GetBusinessRules() As Errors.BusinessErrors Implements IBaseInterface.GetBusinessRules
         Return Validate.Validation.GetBusinessRules(Me)
     End Function
 #End Region
@@ -42,7 +42,7 @@ Public Class GeneralDC
     ''' <summary>
     ''' Lists inbound waybill numbers with their CG agent names for all transport modes.
     ''' </summary>
-    Public Function LoadProxy() As System.Data.DataSet
+    Public Function LoadProxy() As System.Data.DataSet Implements IBaseInterface.LoadProxy
         Dim strCnString As String
         Dim strDatabase As String = getDatabaseType()
         Dim dsData As New DataSet

@@ -15,7 +15,7 @@ Partial Public Class HarmoniseSystemCodeDC
     ''' TTEC_HARMONISE_SYSTEM_CODE_AHTN2022, not from TTEC_HARMONISE_SYSTEM_CODE, which is the table
     ''' the load functions below read. Commit happens only after both deletes have run.
     ''' </summary>
-    Public Sub DeleteNewHSCode(ByVal strInhouseShortCode As String)
+    Public Sub DeleteNewHSCode(ByVal strInhouseShortCode As String) Implements IHarmoniseSystemCode.DeleteNewHSCode
         Dim strCS As String
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 
@@ -205,7 +205,7 @@ Partial Public Class HarmoniseSystemCodeDC
     ''' <summary>
     ''' Returns all rows of TTEC_HARMONISE_SYSTEM_CODE as the first table of a new DataSet.
     ''' </summary>
-    Public Function LoadProxy() As DataSet Implements IHarmoniseSystemCode.LoadProxy
+    Public Function LoadProxy() As DataSet Implements TradEConnectShared.Interfaces.IBaseInterface.LoadProxy
         Dim strCS As String
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 

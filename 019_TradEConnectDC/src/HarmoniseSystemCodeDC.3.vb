@@ -15,7 +15,7 @@ Partial Public Class HarmoniseSystemCodeDC
     ''' configured database type. An unknown type shows a message and returns a DataSet with no
     ''' tables.
     ''' </summary>
-    Public Function LoadProxyOld() As System.Data.DataSet
+    Public Function LoadProxyOld() As System.Data.DataSet Implements TradEConnectShared.Interfaces.IHarmoniseSystemCode.LoadProxyOld
 
         Dim strDBType As String
         ' This string alone decides which provider, connection string and SQL dialect are used for
@@ -150,7 +150,7 @@ Partial Public Class HarmoniseSystemCodeDC
     ''' Same three database branches as the parameterless overload, but the 2017 table is filtered
     ''' by the in-house short code.
     ''' </summary>
-    Public Function LoadProxyOld(ByVal strInhouseShortCode As String) As System.Data.DataSet
+    Public Function LoadProxyOld(ByVal strInhouseShortCode As String) As System.Data.DataSet Implements TradEConnectShared.Interfaces.IHarmoniseSystemCode.LoadProxyOld
 
         Dim strDBType As String
         strDBType = CalnoRixRegReader.getDatabaseType
@@ -283,7 +283,7 @@ Partial Public Class HarmoniseSystemCodeDC
     ''' Returns the 2017 rows whose HS_Code exactly equals the argument. The DataSet holds one
     ''' table, which is empty when nothing matches.
     ''' </summary>
-    Public Function LoadProxyByCodeOld(ByVal strHSCode As String) As System.Data.DataSet
+    Public Function LoadProxyByCodeOld(ByVal strHSCode As String) As System.Data.DataSet Implements TradEConnectShared.Interfaces.IHarmoniseSystemCode.LoadProxyByCodeOld
 
         Dim strDBType As String
         strDBType = CalnoRixRegReader.getDatabaseType

@@ -12,51 +12,6 @@ Partial Public Class HarmoniseSystemCodeDC
 
 #Region " Member Variables "
 
-    ''' <summary>
-    ''' These attributed fields describe the record's columns and limits. The load function
-    ''' below does not set them; it fills and returns a separate structure.
-    ''' </summary>
-    <MaxLength(10), NotEmpty, NotNull, DisplayName("Inhouse Short Code")>
-    Public InhouseShortCode As String
-    <MaxLength(10), NotNull, DisplayName("HS Code"), NotEmpty, MinLength(8)>
-    Public HSCode As String
-    <MaxLength(7), DisplayName("SITC Code")>
-    Public SITCCode As String
-    <MaxLength(50), DisplayName("Description 1")>
-    Public Description1 As String
-    <MaxLength(50), DisplayName("Description 3")>
-    Public Description3 As String
-    <MaxLength(50), DisplayName("Description 5")>
-    Public Description5 As String
-    <MaxLength(50), DisplayName("Description 6")>
-    Public Description6 As String
-    <MaxLength(50), DisplayName("Description 7")>
-    Public Description7 As String
-    <MaxLength(50), DisplayName("Description 10")>
-    Public Description10 As String
-    <MaxLength(3), DisplayName("HS UOM")>
-    Public HSUOM As String
-    <MaxLength(1), DisplayName("HS Type")>
-    Public HSType As String
-    <MaxLength(1), DisplayName("Duty Rate Type")>
-    Public DutyRateType As String
-    <MaxLength(10), DisplayName("Duty Rate 1/Full Rate")>
-    Public DutyRate1Full As Double
-    <MaxLength(10), DisplayName("Duty Rate 3")>
-    Public DutyRate3 As Double
-    <MaxLength(10), DisplayName("Preferential Rate")>
-    Public PreferentialRate As Double
-    <MaxLength(500), DisplayName("PO Description")>
-    Public PODescription As String
-    <MaxLength(1024), DisplayName("IM CA Description")>
-    Public ImportCADescription As String
-    <MaxLength(1024), DisplayName("TP CA Description")>
-    Public TranshipmentCADescription As String
-    <MaxLength(5), DisplayName("Previous Release Number")>
-    Public PreviousReleaseNumber As String
-    <MaxLength(35), DisplayName("Reference ID")>
-    Public ReferenceID As String
-
 #End Region
 
 #Region " Public Functions "
@@ -67,7 +22,7 @@ Partial Public Class HarmoniseSystemCodeDC
     ''' its fields at their defaults and both link arrays left as Nothing. Callers must read an
     ''' unset short code as "not found".
     ''' </summary>
-    Public Function LoadRecordByShCdCusCom(ByVal strInhouseShortCode As String) As Structures.structHarmoniseSystemCodeTemp
+    Public Function LoadRecordByShCdCusCom(ByVal strInhouseShortCode As String) As Structures.structHarmoniseSystemCodeTemp Implements TradEConnectShared.Interfaces.IHarmoniseSystemCode.LoadRecordByShCdCusCom
 
         ' The configured type picks the provider. Only "SQLEXPRESS" and "SQLite" run a query;
         ' any other value just shows a message and runs nothing.
@@ -373,6 +328,57 @@ Partial Public Class HarmoniseSystemCodeDC
         'return our struture object of harmonise system code with all data filled
         Return objStru
 
+    End Function
+
+    ''' <summary>
+    ''' SaveCusCom stages a tariff code row, with its OperationCode, in TTEC_HARMONISE_SYSTEM_CODE_TEMP;
+    ''' UpdateHSOnlyCusCom rewrites the staged row whose short code is strInhouseShortCode.
+    ''' </summary>
+    Public Sub SaveCusCom(ByVal sHarmoniseSystemCode As Structures.structHarmoniseSystemCodeTemp, ByRef strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.IHarmoniseSystemCode.SaveCusCom
+        Dim aobjValues() As Object = TempValues(sHarmoniseSystemCode)
+        Dim strColumns As String = "", strValues As String = ""
+        For i As Integer = 0 To aobjValues.Length - 1 Step 2
+            strColumns &= If(i = 0, "", ", ") & aobjValues(i)
+            strValues &= If(i = 0, "@", ", @") & aobjValues(i)
+        Next
+        DCDatabase.Execute("Harmonise System Code", "INSERT INTO TTEC_HARMONISE_SYSTEM_CODE_TEMP (Inhouse_Short_Code, " & strColumns & _
+                           ") VALUES (@Inhouse_Short_Code, " & strValues & ")", "Save Harmonise System Code", _
+                           aobjValues.Concat(New Object() {"Inhouse_Short_Code", sHarmoniseSystemCode.InhouseShortCode}).ToArray())
+    End Sub
+
+    Public Sub UpdateHSOnlyCusCom(ByVal sHarmoniseSystemCode As Structures.structHarmoniseSystemCodeTemp, ByRef strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.IHarmoniseSystemCode.UpdateHSOnlyCusCom
+        Dim aobjValues() As Object = TempValues(sHarmoniseSystemCode)
+        Dim strSets As String = ""
+        For i As Integer = 0 To aobjValues.Length - 1 Step 2
+            strSets &= If(i = 0, "", ", ") & aobjValues(i) & " = @" & aobjValues(i)
+        Next
+        DCDatabase.Execute("Harmonise System Code", "UPDATE TTEC_HARMONISE_SYSTEM_CODE_TEMP SET " & strSets & _
+                           " WHERE (Inhouse_Short_Code = @Inhouse_Short_Code)", "Update Harmonise System Code", _
+                           aobjValues.Concat(New Object() {"Inhouse_Short_Code", strInhouseShortCode}).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Column/value pairs of a staged row, all but its short code; the flags are stored as 1 or 0.
+    ''' </summary>
+    Private Shared Function TempValues(ByVal s As Structures.structHarmoniseSystemCodeTemp) As Object()
+        Return New Object() {"HS_Code", s.HSCode, "SITC_Code", s.SITCCode, _
+            "Description_1", s.Description1, "Description_2", s.Description2, "Description_3", s.Description3, _
+            "Description_4", s.Description4, "Description_5", s.Description5, "Description_6", s.Description6, _
+            "Description_7", s.Description7, "Description_8", s.Description8, "Description_9", s.Description9, _
+            "Description_10", s.Description10, "Description_11", s.Description11, "HS_UOM", s.HSUOM, "HS_Type", s.HSType, _
+            "Six_Digit_AHTN_Indicator", If(s.SixDigitAHTNIndicator, 1, 0), "Brand", s.Brand, "Model", s.Model, _
+            "Controlled_Indicator", If(s.ControlledIndicator, 1, 0), "Import_Indicator", If(s.ImportIndicator, 1, 0), _
+            "IM_CA_Description", s.ImportCADescription, "Export_Indicator", If(s.ExportIndicator, 1, 0), _
+            "EX_CA_Description", s.ExportCADescription, "Transhipment_Indicator", If(s.TranshipmentIndicator, 1, 0), _
+            "TP_CA_Description", s.TranshipmentCADescription, "Duty_Rate_Description", s.DutyRateDescription, _
+            "Duty_Rate_UOM", s.DutyRateUOM, "Duty_Rate_Type", s.DutyRateType, "Duty_Rate_1_Full", s.DutyRate1Full, _
+            "Duty_Rate_2_Excise", s.DutyRate2Excise, "Duty_Rate_3", s.DutyRate3, "Other_Tax_Rate", s.OtherTaxRate, _
+            "Preferential_Rate", s.PreferentialRate, "PO_Import_Indicator", If(s.POImportIndicator, 1, 0), _
+            "PO_Export_Indicator", If(s.POExportIndicator, 1, 0), "PO_Both_Indicator", If(s.POBothIndicator, 1, 0), _
+            "PO_Description", s.PODescription, "ReleaseNumber", s.ReleaseNumber, "ReleaseDate", s.ReleaseDate, _
+            "PreviousReleaseNumber", s.PreviousReleaseNumber, "PreviousReleaseDate", s.PreviousReleaseDate, _
+            "ReferenceID", s.ReferenceID, "EffectiveDate", s.EffectiveDate, "ExpiryDate", s.ExpiryDate, _
+            "OperationCode", s.OperationCode, "Time_Stamp", Date.Now}
     End Function
 
 #End Region

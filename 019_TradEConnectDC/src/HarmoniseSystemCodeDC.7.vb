@@ -22,7 +22,7 @@ Partial Public Class HarmoniseSystemCodeDC
     'Description   : It Saves the Harmonise System Code record.
     '********************************************************************************
 
-    Public Sub Save(ByVal sHarmoniseSystemCode As structHarmoniseSystemCode, ByRef strInhouseShortCode As String)
+    Public Sub Save(ByVal sHarmoniseSystemCode As structHarmoniseSystemCode, ByRef strInhouseShortCode As String) Implements IHarmoniseSystemCode.Save
         ' The value picks one of three branches by exact, case-sensitive match on "MySQL",
         ' "SQLEXPRESS" or "SQLite". Any other value saves nothing and only shows a message.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()

@@ -91,7 +91,7 @@ Partial Public Class HarmoniseSystemCodeDC
     ''' Returns the errors found by checking this instance's public fields against their attributes;
     ''' an empty result means every rule passed.
     ''' </summary>
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements IBaseInterface.GetBusinessRules
         Return Validate.Validation.GetBusinessRules(Me)
     End Function
 

@@ -357,7 +357,7 @@ Public Class InternationalPortDC
     ''' Same rows as LoadProxy, sorted by Port_Name ascending. The database's collation decides
     ''' how names that differ only in case or accents are ordered.
     ''' </summary>
-    Public Function LoadProxyByName() As DataSet
+    Public Function LoadProxyByName() As DataSet Implements IInternationalPort.LoadProxyByName
 
         Dim strDBaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim dsInternationalPort As New DataSet
@@ -657,7 +657,7 @@ Public Class InternationalPortDC
     ''' Reads one row from the _TEMP staging table by Port_Code, including OperationCode. Only
     ''' SQL Server and SQLite are handled; with MySQL the Case Else message is shown.
     ''' </summary>
-    Public Function LoadRecordCusCom(ByVal strPortCode As String) As structInternationalPortTemp
+    Public Function LoadRecordCusCom(ByVal strPortCode As String) As structInternationalPortTemp Implements IInternationalPort.LoadRecordCusCom
 
         Dim strDBaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim dsInternationalPort As New DataSet
@@ -811,7 +811,7 @@ Public Class InternationalPortDC
     ''' Looks up one port by Port_Name in the main table. A match depends on how the database
     ''' compares text, so trailing spaces and case count according to the server's rules.
     ''' </summary>
-    Public Function LoadRecordByName(ByVal strPortName As String) As structInternationalPort
+    Public Function LoadRecordByName(ByVal strPortName As String) As structInternationalPort Implements IInternationalPort.LoadRecordByName
 
         Dim strDBaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim dsInternationalPort As New DataSet
@@ -1382,7 +1382,7 @@ Public Class InternationalPortDC
     ''' with MySQL only the configuration message is shown. strPortCode is set from the struct
     ''' before the insert.
     ''' </summary>
-    Public Sub SaveCusCom(ByVal sInternationalPort As structInternationalPortTemp, ByRef strPortCode As String)
+    Public Sub SaveCusCom(ByVal sInternationalPort As structInternationalPortTemp, ByRef strPortCode As String) Implements IInternationalPort.SaveCusCom
 
         Dim strDBaseType As String = CalnoRixRegReader.getDatabaseType()
         ' As in Save, the ByRef code is taken from the struct before any write.
@@ -2037,7 +2037,7 @@ Public Class InternationalPortDC
     ''' OperationCode and a new Time_Stamp. Port_Code itself and the main table are not changed,
     ''' and strPortCode is not assigned. Only SQL Server and SQLite are handled.
     ''' </summary>
-    Public Sub UpdateCusCom(ByVal sInternationalPort As structInternationalPortTemp, ByRef strPortCode As String)
+    Public Sub UpdateCusCom(ByVal sInternationalPort As structInternationalPortTemp, ByRef strPortCode As String) Implements IInternationalPort.UpdateCusCom
 
         Dim strDBaseType As String = CalnoRixRegReader.getDatabaseType()
         ' As in Update, PortCode is copied but the WHERE clause uses strPortCode.

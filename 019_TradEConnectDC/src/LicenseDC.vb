@@ -41,7 +41,7 @@ Public Class LicenseDC
     ''' Validation receives this instance, so the rules apply to the values last copied in by Save
     ''' or Update, not to a structure the caller still holds.
     ''' </summary>
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements TradEConnectShared.Interfaces.IBaseInterface.GetBusinessRules
         Return Validation.GetBusinessRules(Me)
     End Function
 

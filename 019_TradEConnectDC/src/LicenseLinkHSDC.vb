@@ -194,7 +194,7 @@ Public Class LicenseLinkHSDC
     ''' transaction. The connection belongs to the transaction; this method never opens or closes it
     ''' and never commits.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As MySqlTransaction, ByVal strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As MySqlTransaction, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.DeleteRecords
         Dim cmdSQL As MySqlCommand = New MySqlCommand()
 
         Try
@@ -220,7 +220,7 @@ Public Class LicenseLinkHSDC
     ''' SQL Server variant of the bulk delete. A SqlException is shown, logged and not rethrown, so
     ''' the caller's transaction is left open and the caller sees a normal return.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As SqlTransaction, ByVal strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As SqlTransaction, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.DeleteRecords
         Dim cmdSQL As SqlCommand = New SqlCommand()
 
         Try
@@ -256,7 +256,7 @@ Public Class LicenseLinkHSDC
     ''' SQLite variant of the bulk delete. A SQLiteException is shown, logged and not rethrown; the
     ''' surrounding transaction stays with the caller to commit or roll back.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As SQLiteTransaction, ByVal strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As SQLiteTransaction, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.DeleteRecords
         Dim cmdSQL As SQLiteCommand = New SQLiteCommand()
 
         Try
@@ -970,7 +970,7 @@ Public Class LicenseLinkHSDC
     ''' Transactional insert for MySQL. The key written is strInhouseShortCode and the license comes
     ''' from sLicenseLinkHS; the caller's transaction decides whether the row persists.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub Save(ByVal tr As MySqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByVal strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub Save(ByVal tr As MySqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.Save
         Dim cmdSQL As MySqlCommand = New MySqlCommand()
 
         InhouseShortCode = sLicenseLinkHS.InhouseShortCode
@@ -1004,7 +1004,7 @@ Public Class LicenseLinkHSDC
     ''' Transactional insert for SQL Server. A SqlException is shown, logged and not rethrown, so
     ''' the caller continues as if the insert succeeded.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub Save(ByVal tr As SqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByVal strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub Save(ByVal tr As SqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.Save
         Dim cmdSQL As SqlCommand = New SqlCommand()
 
         InhouseShortCode = sLicenseLinkHS.InhouseShortCode
@@ -1051,7 +1051,7 @@ Public Class LicenseLinkHSDC
     ''' Transactional insert for SQLite. A SQLiteException is shown, logged and not rethrown; the
     ''' transaction stays with the caller.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByVal strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.Save
         Dim cmdSQL As SQLiteCommand = New SQLiteCommand()
 
         InhouseShortCode = sLicenseLinkHS.InhouseShortCode
@@ -1204,7 +1204,7 @@ Public Class LicenseLinkHSDC
     ''' caller. Like the other transaction overloads, it is not part of ILicenseLinkHS and is
     ''' reachable only through the class type.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub Update(ByVal tr As MySqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByRef strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub Update(ByVal tr As MySqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByRef strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.Update
         Dim cmdSQL As MySqlCommand = New MySqlCommand()
 
         InhouseShortCode = sLicenseLinkHS.InhouseShortCode
@@ -1241,7 +1241,7 @@ Public Class LicenseLinkHSDC
     ''' rethrown, so the caller gets a normal return and must decide itself whether to commit or
     ''' roll back. Every row with strInhouseShortCode is changed, whatever its license.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub Update(ByVal tr As SqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByRef strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub Update(ByVal tr As SqlTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByRef strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.Update
         Dim cmdSQL As SqlCommand = New SqlCommand()
 
         InhouseShortCode = sLicenseLinkHS.InhouseShortCode
@@ -1290,7 +1290,7 @@ Public Class LicenseLinkHSDC
     ''' the caller sees a normal return. The filter is the short code only, so all links for that
     ''' code receive the same License and Remarks.
     ''' </summary>
-    <CLSCompliant(False)> Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByRef strInhouseShortCode As String)
+    <CLSCompliant(False)> Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sLicenseLinkHS As structLicenseLinkHS, ByRef strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ILicenseLinkHS.Update
         Dim cmdSQL As SQLiteCommand = New SQLiteCommand()
 
         InhouseShortCode = sLicenseLinkHS.InhouseShortCode

@@ -449,9 +449,11 @@ Imports Business.Rules.Base
         Me.AccountType = sMenu.AccountType
         Me.MenuID = sMenu.MenuID
         Me.MenuUnderID = sMenu.MenuUnderID
+        Me.MenuOrder = sMenu.MenuOrder
         Me.MenuCaption = sMenu.MenuCaption
         Me.MenuName = sMenu.MenuName
         Me.Description = sMenu.Description
+        Me.MenuShortcut = sMenu.MenuShortcut
         Me.Enabled = sMenu.Enabled
         Me.GroupNumber = sMenu.GroupNumber
         Me.ForUserMaintenance = sMenu.ForUserMaintenance
@@ -509,8 +511,12 @@ Imports Business.Rules.Base
                         .Connection = sqlConn
                         .CommandTimeout = 120
                         .CommandText = "INSERT INTO TTEC_MENU (User_ID,Account_Type, Menu_Caption, Menu_Name, Description, " & _
-                            "Menu_ID, Menu_Under_ID, Enabled, Group_Number, Got_Access) VALUES (@User_ID,@Account_Type, @Menu_Caption, @Menu_Name, @Description, " & _
-                            "@Menu_ID, @Menu_Under_ID, @Enabled, @Group_Number, @Got_Access)"
+                            "Menu_ID, Menu_Under_ID, Enabled, Group_Number, Got_Access, Menu_Order, Menu_Shortcut, For_User_Maintenance) VALUES (@User_ID,@Account_Type, @Menu_Caption, @Menu_Name, @Description, " & _
+                            "@Menu_ID, @Menu_Under_ID, @Enabled, @Group_Number, @Got_Access, @Menu_Order, @Menu_Shortcut, @For_User_Maintenance)"
+                        .Parameters.AddWithValue("@User_ID", DBNull.Value)
+                        .Parameters.AddWithValue("@Menu_Order", MenuOrder)
+                        .Parameters.AddWithValue("@Menu_Shortcut", MenuShortcut)
+                        .Parameters.AddWithValue("@For_User_Maintenance", ForUserMaintenance)
                         .Parameters.AddWithValue("@Account_Type", AccountType)
                         .Parameters.AddWithValue("@Menu_Caption", MenuCaption)
                         .Parameters.AddWithValue("@Menu_Name", MenuName)
@@ -557,8 +563,12 @@ Imports Business.Rules.Base
                         .Connection = sqlConn
                         .CommandTimeout = 120
                         .CommandText = "INSERT INTO TTEC_MENU (User_ID,Account_Type, Menu_Caption, Menu_Name, Description, " & _
-                            "Menu_ID, Menu_Under_ID, Enabled, Group_Number, Got_Access) VALUES (@User_ID,@Account_Type, @Menu_Caption, @Menu_Name, @Description, " & _
-                            "@Menu_ID, @Menu_Under_ID, @Enabled, @Group_Number, @Got_Access)"
+                            "Menu_ID, Menu_Under_ID, Enabled, Group_Number, Got_Access, Menu_Order, Menu_Shortcut, For_User_Maintenance) VALUES (@User_ID,@Account_Type, @Menu_Caption, @Menu_Name, @Description, " & _
+                            "@Menu_ID, @Menu_Under_ID, @Enabled, @Group_Number, @Got_Access, @Menu_Order, @Menu_Shortcut, @For_User_Maintenance)"
+                        .Parameters.AddWithValue("@User_ID", DBNull.Value)
+                        .Parameters.AddWithValue("@Menu_Order", MenuOrder)
+                        .Parameters.AddWithValue("@Menu_Shortcut", MenuShortcut)
+                        .Parameters.AddWithValue("@For_User_Maintenance", ForUserMaintenance)
                         .Parameters.AddWithValue("@Account_Type", AccountType)
                         .Parameters.AddWithValue("@Menu_Caption", MenuCaption)
                         .Parameters.AddWithValue("@Menu_Name", MenuName)
@@ -752,7 +762,7 @@ Imports Business.Rules.Base
     ''' The menu layout is read from TECMenu.xml through CalnoRixDataAccess, not from the
     ''' database, and no account type takes part. Each call replaces daMenu with a new instance.
     ''' </summary>
-    Public Function GetMenuStructure() As DataSet
+    Public Function GetMenuStructure() As DataSet Implements TradEConnectShared.Interfaces.IMenu.GetMenuStructure
         Dim ds As New DataSet
         daMenu = New CalnoRixDataAccess
         daMenu.XMLFileName = "TECMenu.xml"

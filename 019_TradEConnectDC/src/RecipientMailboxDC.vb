@@ -58,7 +58,7 @@ Public Class RecipientMailboxDC
     ''' those fields from their argument, so the result reflects the last record passed to
     ''' either of them.
     ''' </summary>
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements IBaseInterface.GetBusinessRules
         Return Validation.GetBusinessRules(Me)
     End Function
 

@@ -84,7 +84,7 @@ Public Class TextileCategoryDC
     ''' Checks the values currently held in this instance's fields. Save and Update overwrite
     ''' those fields from the structure they receive.
     ''' </summary>
-    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors
+    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors Implements TradEConnectShared.Interfaces.IBaseInterface.GetBusinessRules
         Return Business.Rules.Base.Validate.Validation.GetBusinessRules(Me)
     End Function
 

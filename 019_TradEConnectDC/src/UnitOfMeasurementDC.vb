@@ -64,7 +64,7 @@ Public TimeStamp As DateTime
     ''' method. Validation therefore has to be requested separately, and it checks whatever
     ''' values were last copied in.
     ''' </summary>
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements IBaseInterface.GetBusinessRules
         Return Validation.GetBusinessRules(Me)
     End Function
     Public Sub Delete(ByVal strUOMCode As String) Implements TradEConnectShared.Interfaces.IUnitOfMeasurement.Delete

@@ -7,6 +7,11 @@ Public Class ChangedEventArgs
         ''' </summary>
         Added = 0
         Updated = 1
+        ePreCommit = 2
+        Add = Added
+        Update = Updated
+        eCommit = Added
+        eUnCommit = Updated
     End Enum
     Private meChange As eChange
     Public Sub New(ByVal ChangeEvent As eChange)

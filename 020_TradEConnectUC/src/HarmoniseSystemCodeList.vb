@@ -30,7 +30,7 @@ Public Class HarmoniseSystemCodeList
   ''' </summary>
   Private Sub Load()
     Dim objDAO As IHarmoniseSystemCode = New HarmoniseSystemCodeDC
-    Dim dt As DataSet = objDAO.LoadProxy
+    Dim dt As DataSet = DirectCast(objDAO, TradEConnectShared.Interfaces.IBaseInterface).LoadProxy
     objDAO = Nothing
     Dim obj As HarmoniseSystemCode
     For Each row As DataRow In dt.Tables(0).Rows

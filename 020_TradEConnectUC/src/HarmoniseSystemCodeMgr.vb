@@ -60,7 +60,7 @@ Public Class HarmoniseSystemCodeMgr
     Try
 
       Dim objDAO As IHarmoniseSystemCode = New HarmoniseSystemCodeDC
-      Dim dt As DataSet = objDAO.LoadProxy
+      Dim dt As DataSet = DirectCast(objDAO, TradEConnectShared.Interfaces.IBaseInterface).LoadProxy
       objDAO = Nothing
       Dim blnFirstTime As Boolean = True
       Dim obj As HarmoniseSystemCode

@@ -31,7 +31,7 @@ Public Class HarmoniseSystemCodes
 
         Try
             Dim oProxy As IHarmoniseSystemCode = New HarmoniseSystemCodeDC
-            iDataSet = oProxy.LoadProxy
+            iDataSet = DirectCast(oProxy, TradEConnectShared.Interfaces.IBaseInterface).LoadProxy
             oProxy = Nothing
 
             ' Only the first table of the returned DataSet is read. An empty table leaves the

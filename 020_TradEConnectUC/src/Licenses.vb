@@ -40,7 +40,7 @@ Public Class Licenses
 
                 With objLicense
                     .Loading = True
-                    .b = Convert.ToString(objDR.Item("License")).Trim
+                    .License = Convert.ToString(objDR.Item("License")).Trim
                     .HSCode = Convert.ToString(objDR.Item("HS_Code")).Trim
                     .Loading = False
                 End With
@@ -81,9 +81,9 @@ Public Class Licenses
         Try
             While (i < Count)
 
-                ' The match ignores case but does not trim. Because b is trimmed on load, a key
+                ' The match ignores case but does not trim. Because License is trimmed on load, a key
                 ' with surrounding spaces finds nothing and -1 is returned.
-                If Me.Item(i).b.ToLower = CStr(key).ToLower Then
+                If Me.Item(i).License.ToLower = CStr(key).ToLower Then
                     Return i
                 End If
                 i += 1
@@ -107,8 +107,8 @@ Public Class Licenses
 
 
             For Each objLicense As License In Me
-                If objLicense.b.ToLower = CStr(key).ToLower Then
-                    objLicenseFound.b = objLicense.b.Trim
+                If objLicense.License.ToLower = CStr(key).ToLower Then
+                    objLicenseFound.License = objLicense.License.Trim
                     objLicenseFound.HSCode = objLicense.HSCode.Trim
 
                     Return objLicenseFound

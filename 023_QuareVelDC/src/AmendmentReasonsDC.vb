@@ -231,7 +231,7 @@ Public Class AmendmentReasonsDC
     ''' LoadRecords also filters by job and qualifier. This method is not part of
     ''' IAmendmentReasons.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         Dim strdatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dsData As New DataSet
 
@@ -448,7 +448,7 @@ Public Class AmendmentReasonsDC
     ''' transaction's connection must already be open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer)
+    Public Sub Delete(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements IAmendmentReasons.Delete
         Dim Command As New MySqlCommand
         Try
             With Command
@@ -476,7 +476,7 @@ Public Class AmendmentReasonsDC
     ''' back.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer)
+    Public Sub Delete(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements IAmendmentReasons.Delete
         Dim Command As New SqlCommand
         Try
             With Command
@@ -510,7 +510,7 @@ Public Class AmendmentReasonsDC
     ''' transaction itself is not touched.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer)
+    Public Sub Delete(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements IAmendmentReasons.Delete
         Dim Command As New SQLiteCommand
         Try
             With Command
@@ -628,7 +628,7 @@ Public Class AmendmentReasonsDC
     ''' with no commit or rollback here.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub DeleteRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IAmendmentReasons.DeleteRecords
         Dim Command As New MySqlCommand
         Try
             With Command
@@ -654,7 +654,7 @@ Public Class AmendmentReasonsDC
     ''' logged, and the transaction stays open for the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub DeleteRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IAmendmentReasons.DeleteRecords
         Dim Command As New SqlCommand
         Try
             With Command
@@ -683,7 +683,7 @@ Public Class AmendmentReasonsDC
     End Sub
 
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub DeleteRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IAmendmentReasons.DeleteRecords
         Dim Command As New SQLiteCommand
         Try
             With Command
@@ -851,7 +851,7 @@ Public Class AmendmentReasonsDC
     ''' connection is already open, so Fill leaves it open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structAmendmentReasons
+    Public Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structAmendmentReasons Implements IAmendmentReasons.Load
         Dim Command As New MySqlCommand
         ' The adapter keeps a reference to this command. The connection, transaction, text and
         ' parameters set below are therefore the ones Fill uses, and clearing the local
@@ -909,7 +909,7 @@ Public Class AmendmentReasonsDC
     End Function
 
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structAmendmentReasons
+    Public Function Load(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structAmendmentReasons Implements IAmendmentReasons.Load
         Dim Command As New SqlCommand
         ' The adapter is built before the command is configured. It holds the command itself,
         ' so the settings made below still apply when Fill runs.
@@ -975,7 +975,7 @@ Public Class AmendmentReasonsDC
     End Function
 
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structAmendmentReasons
+    Public Function Load(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structAmendmentReasons Implements IAmendmentReasons.Load
         Dim Command As New SQLiteCommand
         ' The adapter holds this command object, so the transaction and parameters assigned
         ' below are in effect at Fill.
@@ -1140,7 +1140,7 @@ Public Class AmendmentReasonsDC
     ''' so the command's default applies.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strQualifier As String) As DataSet
+    Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strQualifier As String) As DataSet Implements IAmendmentReasons.LoadRecords
         Dim Command As New MySqlCommand
         Dim adp As New MySqlDataAdapter(Command)
         Dim dsData As New DataSet
@@ -1148,7 +1148,7 @@ Public Class AmendmentReasonsDC
             With Command
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "SELECT * FROM TTEC_TED_AMENDMENT_REMARKS WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Qualifier = ?Qualifier)"
+                .CommandText = "SELECT * FROM TTEC_TED_AMENDMENT_REASONS WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Qualifier = ?Qualifier)"
                 .Parameters.Add("?Job_Number", strJobNumber)
                 .Parameters.Add("?CR_Number", strCRNumber)
                 .Parameters.Add("?User_ID", strUserID)
@@ -1170,7 +1170,7 @@ Public Class AmendmentReasonsDC
     ''' kind is rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strQualifier As String) As DataSet
+    Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strQualifier As String) As DataSet Implements IAmendmentReasons.LoadRecords
         Dim Command As New SqlCommand
         Dim adp As New SqlDataAdapter(Command)
         Dim dsData As New DataSet
@@ -1178,7 +1178,7 @@ Public Class AmendmentReasonsDC
             With Command
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "SELECT * FROM TTEC_TED_AMENDMENT_REMARKS WITH(NOLOCK) WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Qualifier = @Qualifier)"
+                .CommandText = "SELECT * FROM TTEC_TED_AMENDMENT_REASONS WITH(NOLOCK) WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Qualifier = @Qualifier)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1206,7 +1206,7 @@ Public Class AmendmentReasonsDC
     ''' Runs on the caller's SQLite transaction. The connection is left open for the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strQualifier As String) As DataSet
+    Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strQualifier As String) As DataSet Implements IAmendmentReasons.LoadRecords
         Dim Command As New SQLiteCommand
         Dim adp As New SQLiteDataAdapter(Command)
         Dim dsData As New DataSet
@@ -1214,7 +1214,7 @@ Public Class AmendmentReasonsDC
             With Command
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "SELECT * FROM TTEC_TED_AMENDMENT_REMARKS WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Qualifier = @Qualifier)"
+                .CommandText = "SELECT * FROM TTEC_TED_AMENDMENT_REASONS WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Qualifier = @Qualifier)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1418,7 +1418,7 @@ Public Class AmendmentReasonsDC
     ''' open. There is no commit, no rollback and no timeout setting here.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons)
+    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons) Implements IAmendmentReasons.Save
         Dim Command As New MySqlCommand
         With Me
             .JobNumber = sAmendmentReasons.JobNumber
@@ -1475,7 +1475,7 @@ Public Class AmendmentReasonsDC
     ''' logged, and the transaction is left for the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons)
+    Public Sub Save(ByVal tr As SqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons) Implements IAmendmentReasons.Save
         Dim Command As New SqlCommand
         With Me
             .JobNumber = sAmendmentReasons.JobNumber
@@ -1539,7 +1539,7 @@ Public Class AmendmentReasonsDC
     ''' logged, and the transaction is left for the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sAmendmentReasons As structAmendmentReasons)
+    Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sAmendmentReasons As structAmendmentReasons) Implements IAmendmentReasons.Save
         Dim Command As New SQLiteCommand
         With Me
             .JobNumber = sAmendmentReasons.JobNumber
@@ -1796,7 +1796,7 @@ Public Class AmendmentReasonsDC
     ''' which must already be open. On success nothing is committed here.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IAmendmentReasons.SaveRecords
         Dim Command As New MySqlCommand
         Dim dap As MySqlDataAdapter
         Dim cb As MySqlCommandBuilder
@@ -1852,7 +1852,7 @@ Public Class AmendmentReasonsDC
     ''' roll that transaction back, and success leaves it open for the caller to commit.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function SaveRecords(ByVal tr As SqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Function SaveRecords(ByVal tr As SqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IAmendmentReasons.SaveRecords
         Dim Command As New SqlCommand
         Dim dap As SqlDataAdapter
         Dim cb As SqlCommandBuilder
@@ -1909,7 +1909,7 @@ Public Class AmendmentReasonsDC
     ''' it back, and success leaves the commit to the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function SaveRecords(ByVal tr As SQLiteTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Function SaveRecords(ByVal tr As SQLiteTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IAmendmentReasons.SaveRecords
         Dim Command As New SQLiteCommand
         Dim dap As SQLiteDataAdapter
         Dim cb As SQLiteCommandBuilder
@@ -2139,7 +2139,7 @@ Public Class AmendmentReasonsDC
     ''' and the connection must already be open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As MySqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    Public Sub Update(ByVal tr As MySqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IAmendmentReasons.Update
         Dim Command As New MySqlCommand
         With Me
             .JobNumber = sAmendmentReasons.JobNumber
@@ -2207,7 +2207,7 @@ Public Class AmendmentReasonsDC
     ''' a message box, and the transaction stays open for the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As SqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    Public Sub Update(ByVal tr As SqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IAmendmentReasons.Update
         Dim Command As New SqlCommand
         With Me
             .JobNumber = sAmendmentReasons.JobNumber
@@ -2266,7 +2266,7 @@ Public Class AmendmentReasonsDC
     ''' the transaction is left for the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IAmendmentReasons.Update
         Dim Command As New SQLiteCommand
         With Me
             .JobNumber = sAmendmentReasons.JobNumber
@@ -2506,7 +2506,7 @@ Public Class AmendmentReasonsDC
     ''' to the caller, and a failure rolls the whole transaction back.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function UpdateRecords(ByVal tr As MySqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Function UpdateRecords(ByVal tr As MySqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IAmendmentReasons.UpdateRecords
         Dim Command As New MySqlCommand
         Dim dap As MySqlDataAdapter
         Dim cb As MySqlCommandBuilder
@@ -2559,7 +2559,7 @@ Public Class AmendmentReasonsDC
     ''' the transaction back, and success leaves it open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function UpdateRecords(ByVal tr As SqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Function UpdateRecords(ByVal tr As SqlTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IAmendmentReasons.UpdateRecords
         Dim Command As New SqlCommand
         Dim dap As SqlDataAdapter
         Dim cb As SqlCommandBuilder
@@ -2613,7 +2613,7 @@ Public Class AmendmentReasonsDC
     ''' transaction back, and success leaves it open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsAmendmentReasons As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IAmendmentReasons.UpdateRecords
         Dim Command As New SQLiteCommand
         Dim dap As SQLiteDataAdapter
         Dim cb As SQLiteCommandBuilder

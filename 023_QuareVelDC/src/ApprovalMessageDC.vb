@@ -98,7 +98,7 @@ Public Class ApprovalMessageDC
     ''' shown and logged and the method then returns normally, so callers see that failure as an
     ''' empty or partly filled DataSet.
     ''' </summary>
-    Public Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IApprovalMessage.LoadProxy
+    Public Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         Dim strDatabase_Type As String
         strDatabase_Type = CalnoRixRegReader.getDatabaseType
         ' Created before the branch, so every path, including a failed one, returns a DataSet
@@ -1705,7 +1705,7 @@ Public Class ApprovalMessageDC
     ''' not through IApprovalMessage. It adds Message_Status to the three conditions of the overload
     ''' above.
     ''' </summary>
-    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet
+    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet Implements IApprovalMessage.LoadRecords
         Dim strDatabase_Type As String
         strDatabase_Type = CalnoRixRegReader.getDatabaseType
         LoadRecords = New DataSet

@@ -53,7 +53,7 @@ Public Class CargoDC
     ''' Nothing, an empty string, or more than 12 characters, and a rejected value leaves the
     ''' field unchanged.
     ''' </summary>
-    Public Property JobNumber() As String Implements IShared.JobNumber
+    Public Property JobNumber() As String Implements ICargo.JobNumber
         Get
             Return mstrJobNumber
         End Get
@@ -79,7 +79,7 @@ Public Class CargoDC
     ''' Key field. Nothing, an empty string, or more than 20 characters is rejected, and the
     ''' field keeps its previous value.
     ''' </summary>
-    Public Property CRNumber() As String Implements IShared.CRNumber
+    Public Property CRNumber() As String Implements ICargo.CRNumber
         Get
             Return mstrCRNumber
         End Get
@@ -100,7 +100,7 @@ Public Class CargoDC
     ''' Key field. Nothing, an empty string, or more than 18 characters is rejected, and the
     ''' field keeps its previous value.
     ''' </summary>
-    Public Property UserID() As String Implements IShared.UserID
+    Public Property UserID() As String Implements ICargo.UserID
         Get
             Return mstrUserID
         End Get
@@ -364,7 +364,7 @@ Public Class CargoDC
     ''' <summary>
     ''' No validation. The save paths store it as 1 or 0.
     ''' </summary>
-    Public Property CompleteIndicator() As Boolean Implements IShared.CompleteIndicator
+    Public Property CompleteIndicator() As Boolean Implements ICargo.CompleteIndicator
         Get
             Return mbolCompleteIndicator
         End Get
@@ -376,7 +376,7 @@ Public Class CargoDC
     ''' Optional. At most 10 characters. Nothing is rejected through the catch, and "" is
     ''' accepted.
     ''' </summary>
-    Public Property TaskID() As String Implements IShared.TaskID
+    Public Property TaskID() As String Implements ICargo.TaskID
         Get
             Return mstrTaskID
         End Get
@@ -393,7 +393,7 @@ Public Class CargoDC
     ''' Set from sCargo in Save and Update, but the stored Time_Stamp is always the current time
     ''' at execution.
     ''' </summary>
-    Public Property TimeStamp() As Date Implements IShared.TimeStamp
+    Public Property TimeStamp() As Date Implements ICargo.TimeStamp
         Get
             Return mdteTimeStamp
         End Get
@@ -404,13 +404,13 @@ Public Class CargoDC
 #End Region
 #Region "   Class Methods   "
     '   Summary:    Returns the business rule errors of this object.
-    Public Function GetBusinessRules() As Errors.BusinessErrors
+    Public Function GetBusinessRules() As Errors.BusinessErrors Implements IBaseInterface.GetBusinessRules
         ' The result comes from the shared Validation routine, given this instance.
         Return Validation.GetBusinessRules(Me)
     End Function
 
     '   Summary:    Loads a DataSet
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         ' The database type and connection string are looked up on every call rather than held
         ' in this object.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
@@ -678,7 +678,7 @@ Public Class CargoDC
     '   Parameters: Primary key chosen for a unique row value.
     '   Returns:    Nothing. 
     <CLSCompliantAttribute(False)> _
-    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ICargo.Delete
         ' Runs inside a transaction owned by the caller. This method never opens, closes,
         ' commits or rolls back the connection, so those steps stay with the caller.
         Dim cmdDatabase As New MySql.Data.MySqlClient.MySqlCommand
@@ -716,7 +716,7 @@ Public Class CargoDC
     '   Parameters: Primary key chosen for a unique row value.
     '   Returns:    Nothing. 
     <CLSCompliantAttribute(False)> _
-    Public Sub Delete(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ICargo.Delete
         ' Same rules as the MySQL transaction overload: the caller owns the connection and the
         ' transaction, and must keep both open until this returns.
         Dim cmdDatabase As New SqlClient.SqlCommand
@@ -758,7 +758,7 @@ Public Class CargoDC
     '   Parameters: Primary key chosen for a unique row value.
     '   Returns:    Nothing. 
     <CLSCompliantAttribute(False)> _
-    Public Sub Delete(ByVal tr As SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ICargo.Delete
         ' Same rules as the other transaction overloads: the caller's transaction decides
         ' whether this delete is kept.
         Dim cmdDatabase As New SQLite.SQLiteCommand
@@ -1007,7 +1007,7 @@ Public Class CargoDC
     '   Parameters: Primary key chosen for a unique row value.
     '   Returns:    A structure holding record data.
     <CLSCompliantAttribute(False)> _
-    Public Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structCargo
+    Public Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structCargo Implements ICargo.Load
         ' Reads through the caller's transaction, so rows inserted or changed earlier in the
         ' same transaction are visible even before commit.
         Dim cmdDatabase As New MySql.Data.MySqlClient.MySqlCommand
@@ -1110,7 +1110,7 @@ Public Class CargoDC
     '   Parameters: Primary key chosen for a unique row value.
     '   Returns:    A structure holding record data.
     <CLSCompliantAttribute(False)> _
-    Public Function Load(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structCargo
+    Public Function Load(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structCargo Implements ICargo.Load
         ' Reads inside the caller's SqlClient transaction, and sees its uncommitted changes.
         Dim cmdDatabase As New SqlClient.SqlCommand
         Dim daDatabase As New SqlClient.SqlDataAdapter(cmdDatabase)
@@ -1216,7 +1216,7 @@ Public Class CargoDC
     '   Parameters: Primary key chosen for a unique row value.
     '   Returns:    A structure holding record data.
     <CLSCompliantAttribute(False)> _
-    Public Function Load(ByVal tr As SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structCargo
+    Public Function Load(ByVal tr As SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structCargo Implements ICargo.Load
         ' Reads inside the caller's SQLite transaction. The caller keeps ownership of the
         ' connection.
         Dim cmdDatabase As New SQLite.SQLiteCommand
@@ -1765,7 +1765,7 @@ Public Class CargoDC
     '   Parameters: Structure containing all values to be saved.
     '   Returns:    Nothing.        
     <CLSCompliantAttribute(False)> _
-    Public Sub Save(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sCargo As structCargo)
+    Public Sub Save(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sCargo As structCargo) Implements ICargo.Save
         ' Insert inside the caller's MySQL transaction. The caller must commit for the row to
         ' persist, and a rollback removes it.
         Dim cmdDatabase As New MySql.Data.MySqlClient.MySqlCommand
@@ -1913,7 +1913,7 @@ Public Class CargoDC
     '   Parameters: Structure containing all values to be saved.
     '   Returns:    Nothing.        
     <CLSCompliantAttribute(False)> _
-    Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sCargo As structCargo)
+    Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sCargo As structCargo) Implements ICargo.Save
         ' Insert inside the caller's SqlClient transaction. Commit and rollback stay with the
         ' caller.
         Dim cmdDatabase As New SqlClient.SqlCommand
@@ -2072,7 +2072,7 @@ Public Class CargoDC
     '   Parameters: Structure containing all values to be saved.
     '   Returns:    Nothing.        
     <CLSCompliantAttribute(False)> _
-    Public Sub Save(ByVal tr As SQLite.SQLiteTransaction, ByVal sCargo As structCargo)
+    Public Sub Save(ByVal tr As SQLite.SQLiteTransaction, ByVal sCargo As structCargo) Implements ICargo.Save
         ' Insert inside the caller's SQLite transaction. The caller commits or rolls back.
         Dim cmdDatabase As New SQLite.SQLiteCommand
         ' The setters run first, so only validated values are bound.
@@ -2592,7 +2592,7 @@ Public Class CargoDC
     '   Parameters: Structure containing all values to be saved.
     '   Returns:    Nothing.
     <CLSCompliantAttribute(False)> _
-    Public Sub Update(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sCargo As structCargo, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sCargo As structCargo, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements ICargo.Update
         ' Update inside the caller's MySQL transaction. Nothing here commits, rolls back or
         ' closes the connection.
         Dim cmdDatabase As New MySql.Data.MySqlClient.MySqlCommand
@@ -2714,7 +2714,7 @@ Public Class CargoDC
     '   Parameters: Structure containing all values to be saved.
     '   Returns:    Nothing.
     <CLSCompliantAttribute(False)> _
-    Public Sub Update(ByVal tr As SqlClient.SqlTransaction, ByVal sCargo As structCargo, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal tr As SqlClient.SqlTransaction, ByVal sCargo As structCargo, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements ICargo.Update
         ' Update inside the caller's SqlClient transaction. The caller keeps control of commit
         ' and rollback.
         Dim cmdDatabase As New SqlClient.SqlCommand
@@ -2848,7 +2848,7 @@ Public Class CargoDC
     '   Parameters: Structure containing all values to be saved.
     '   Returns:    Nothing.
     <CLSCompliantAttribute(False)> _
-    Public Sub Update(ByVal tr As SQLite.SQLiteTransaction, ByVal sCargo As structCargo, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal tr As SQLite.SQLiteTransaction, ByVal sCargo As structCargo, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements ICargo.Update
         ' Update inside the caller's SQLite transaction. Commit and rollback stay with the
         ' caller.
         Dim cmdDatabase As New SQLite.SQLiteCommand

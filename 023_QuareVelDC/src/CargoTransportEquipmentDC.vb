@@ -626,7 +626,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Delete(ByVal tr As MySqlTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
-    ByVal strUserID As String, ByVal intSequenceNumber As Integer)
+    ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements ICargoTransportEquipment.Delete
         Dim cmdMySQL As New MySqlCommand
         Try
             With cmdMySQL
@@ -659,7 +659,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Delete(ByVal tr As SqlTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
-    ByVal strUserID As String, ByVal intSequenceNumber As Integer)
+    ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements ICargoTransportEquipment.Delete
         Dim cmdSQLExpress As New SqlCommand
         Try
             With cmdSQLExpress
@@ -699,7 +699,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Delete(ByVal tr As SQLiteTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
-    ByVal strUserID As String, ByVal intSequenceNumber As Integer)
+    ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements ICargoTransportEquipment.Delete
         Dim cmdSQLite As New SQLiteCommand
         Try
             With cmdSQLite
@@ -838,7 +838,7 @@ Public Class CargoTransportEquipmentDC
     ''' tr lets a caller replace a job's rows atomically.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub DeleteRecords(ByVal tr As MySqlTransaction, _
-    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ICargoTransportEquipment.DeleteRecords
         Dim cmdMySQL As New MySqlCommand
         Try
             With cmdMySQL
@@ -867,7 +867,7 @@ Public Class CargoTransportEquipmentDC
     ''' passed on, so the caller must not take a normal return as proof of deletion.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub DeleteRecords(ByVal tr As SqlTransaction, _
-    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ICargoTransportEquipment.DeleteRecords
         Dim cmdSQLExpress As New SqlCommand
         Try
             With cmdSQLExpress
@@ -903,7 +903,7 @@ Public Class CargoTransportEquipmentDC
     ''' caller commits.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub DeleteRecords(ByVal tr As SQLiteTransaction, _
-    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ICargoTransportEquipment.DeleteRecords
         Dim cmdSQLite As New SQLiteCommand
         Try
             With cmdSQLite
@@ -1096,7 +1096,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function Load(ByVal tr As MySqlTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
-    ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structCargoTransportEquipment
+    ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structCargoTransportEquipment Implements ICargoTransportEquipment.Load
         Dim cmdMySQL As New MySqlCommand
         Dim daMySQL As New MySqlDataAdapter(cmdMySQL)
         Dim dstCargoTransportEquipment As New DataSet
@@ -1159,7 +1159,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function Load(ByVal tr As SqlTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
-    ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structCargoTransportEquipment
+    ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structCargoTransportEquipment Implements ICargoTransportEquipment.Load
         Dim cmdSQLExpress As New SqlCommand
         Dim daSQLExpress As New SqlDataAdapter(cmdSQLExpress)
         Dim dstCargoTransportEquipment As New DataSet
@@ -1230,7 +1230,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function Load(ByVal tr As SQLiteTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
-    ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structCargoTransportEquipment
+    ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structCargoTransportEquipment Implements ICargoTransportEquipment.Load
         Dim cmdSQLite As New SQLiteCommand
         Dim daSQLite As New SQLiteDataAdapter(cmdSQLite)
         Dim dstCargoTransportEquipment As New DataSet
@@ -1405,7 +1405,7 @@ Public Class CargoTransportEquipmentDC
     ''' can be used after it ends.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function LoadRecords(ByVal tr As MySqlTransaction, _
-    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements ICargoTransportEquipment.LoadRecords
         Dim cmdMySQL As New MySqlCommand
         Dim daMySQL As New MySqlDataAdapter(cmdMySQL)
         Dim dstCargoTransportEquipment As New DataSet
@@ -1436,7 +1436,7 @@ Public Class CargoTransportEquipmentDC
     ''' Fills from the caller's SQL Server transaction, with NOLOCK on the read.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function LoadRecords(ByVal tr As SqlTransaction, _
-    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements ICargoTransportEquipment.LoadRecords
         Dim cmdSQLExpress As New SqlCommand
         Dim daSQLExpress As New SqlDataAdapter(cmdSQLExpress)
         Dim dstCargoTransportEquipment As New DataSet
@@ -1474,7 +1474,7 @@ Public Class CargoTransportEquipmentDC
     ''' Fills from the caller's SQLite transaction. Rows inserted earlier under it are included.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function LoadRecords(ByVal tr As SQLiteTransaction, _
-    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements ICargoTransportEquipment.LoadRecords
         Dim cmdSQLite As New SQLiteCommand
         Dim daSQLite As New SQLiteDataAdapter(cmdSQLite)
         Dim dstCargoTransportEquipment As New DataSet
@@ -1768,7 +1768,7 @@ Public Class CargoTransportEquipmentDC
     ''' after the caller commits.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As MySqlTransaction, _
-    ByVal sCargoTransportEquipment As structCargoTransportEquipment)
+    ByVal sCargoTransportEquipment As structCargoTransportEquipment) Implements ICargoTransportEquipment.Save
         Dim cmdMySQL As New MySqlCommand
         JobNumber = sCargoTransportEquipment.JobNumber
         CRNumber = sCargoTransportEquipment.CRNumber
@@ -1852,7 +1852,7 @@ Public Class CargoTransportEquipmentDC
     ''' but the caller's transaction is not rolled back here.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SqlTransaction, _
-    ByVal sCargoTransportEquipment As structCargoTransportEquipment)
+    ByVal sCargoTransportEquipment As structCargoTransportEquipment) Implements ICargoTransportEquipment.Save
         Dim cmdSQLExpress As New SqlCommand
         JobNumber = sCargoTransportEquipment.JobNumber
         CRNumber = sCargoTransportEquipment.CRNumber
@@ -1941,7 +1941,7 @@ Public Class CargoTransportEquipmentDC
     ''' the caller decides whether to commit without knowing the insert failed.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SQLiteTransaction, _
-    ByVal sCargoTransportEquipment As structCargoTransportEquipment)
+    ByVal sCargoTransportEquipment As structCargoTransportEquipment) Implements ICargoTransportEquipment.Save
         Dim cmdSQLite As New SQLiteCommand
         JobNumber = sCargoTransportEquipment.JobNumber
         CRNumber = sCargoTransportEquipment.CRNumber
@@ -2248,7 +2248,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function SaveRecords(ByVal tr As MySqlTransaction, _
     ByVal dsCargoTransportEquipment As DataSet, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements ICargoTransportEquipment.SaveRecords
         Dim cmdMySQL As New MySqlCommand
         Dim daMySQL As MySqlDataAdapter
         Dim cbMySQL As MySqlCommandBuilder
@@ -2306,7 +2306,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function SaveRecords(ByVal tr As SqlTransaction, _
     ByVal dsCargoTransportEquipment As DataSet, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements ICargoTransportEquipment.SaveRecords
         Dim cmdSQLExpress As New SqlCommand
         Dim daSQLExpress As SqlDataAdapter
         Dim cbSQLExpress As SqlCommandBuilder
@@ -2365,7 +2365,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function SaveRecords(ByVal tr As SQLiteTransaction, _
     ByVal dsCargoTransportEquipment As DataSet, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements ICargoTransportEquipment.SaveRecords
         Dim cmdSQLite As New SQLiteCommand
         Dim daSQLite As SQLiteDataAdapter
         Dim cbSQLite As SQLiteCommandBuilder
@@ -2626,7 +2626,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Update(ByVal tr As MySqlTransaction, _
     ByVal sCargoTransportEquipment As structCargoTransportEquipment, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements ICargoTransportEquipment.Update
         Dim cmdMySQL As New MySqlCommand
         JobNumber = sCargoTransportEquipment.JobNumber
         CRNumber = sCargoTransportEquipment.CRNumber
@@ -2693,7 +2693,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Update(ByVal tr As SqlTransaction, _
     ByVal sCargoTransportEquipment As structCargoTransportEquipment, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements ICargoTransportEquipment.Update
         Dim cmdSQLExpress As New SqlCommand
         JobNumber = sCargoTransportEquipment.JobNumber
         CRNumber = sCargoTransportEquipment.CRNumber
@@ -2766,7 +2766,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Update(ByVal tr As SQLiteTransaction, _
     ByVal sCargoTransportEquipment As structCargoTransportEquipment, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements ICargoTransportEquipment.Update
         Dim cmdSQLite As New SQLiteCommand
         JobNumber = sCargoTransportEquipment.JobNumber
         CRNumber = sCargoTransportEquipment.CRNumber
@@ -3035,7 +3035,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function UpdateRecords(ByVal tr As MySqlTransaction, _
     ByVal dsCargoTransportEquipment As DataSet, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements ICargoTransportEquipment.UpdateRecords
         Dim cmdMySQL As New MySqlCommand
         Dim daMySQL As MySqlDataAdapter
         Dim cbMySQL As MySqlCommandBuilder
@@ -3087,7 +3087,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function UpdateRecords(ByVal tr As SqlTransaction, _
     ByVal dsCargoTransportEquipment As DataSet, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements ICargoTransportEquipment.UpdateRecords
         Dim cmdSQLExpress As New SqlCommand
         Dim daSQLExpress As SqlDataAdapter
         Dim cbSQLExpress As SqlCommandBuilder
@@ -3146,7 +3146,7 @@ Public Class CargoTransportEquipmentDC
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Function UpdateRecords(ByVal tr As SQLiteTransaction, _
     ByVal dsCargoTransportEquipment As DataSet, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements ICargoTransportEquipment.UpdateRecords
         Dim cmdSQLite As New SQLiteCommand
         Dim daSQLite As SQLiteDataAdapter
         Dim cbSQLite As SQLiteCommandBuilder

@@ -241,7 +241,7 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
                 ' here that opens its own connection. The overloads that join a caller's
                 ' transaction leave the default in place.
                 .CommandTimeout = 120
-                .CommandText = "SELECT * FROM TTEC_TED_ITEM_CERTIFICATE_DETAILS_OTHERS " & "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                .CommandText = "SELECT * FROM TTEC_TED_CERTIFICATE_DETAILS_OTHERS " & "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                 ' The ?-prefixed names must match the placeholders in the text above, because
                 ' MySql.Data binds them by name, not by position.
                 .Parameters.Add("?CR_Number", strCRNumber)
@@ -277,7 +277,7 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
                 ' WITH(NOLOCK) reads without taking shared locks. The result can include rows
                 ' another connection has written but not committed, and the read is not blocked by
                 ' their locks. Only the SQL Server queries carry this hint.
-                .CommandText = "SELECT * FROM TTEC_TED_ITEM_CERTIFICATE_DETAILS_OTHERS WITH(NOLOCK) " & "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                .CommandText = "SELECT * FROM TTEC_TED_CERTIFICATE_DETAILS_OTHERS WITH(NOLOCK) " & "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
             End With
@@ -315,7 +315,7 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             With sqlComm
                 .Connection = sqlConn
                 .CommandTimeout = 120
-                .CommandText = "SELECT * FROM TTEC_TED_ITEM_CERTIFICATE_DETAILS_OTHERS " & "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                .CommandText = "SELECT * FROM TTEC_TED_CERTIFICATE_DETAILS_OTHERS " & "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
             End With

@@ -44,7 +44,7 @@ Partial Public Class CertificateOfOriginDC
                         ' Value is in seconds and applies to the single SELECT below.
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " &
-                                       "FROM ZENLAVO_TED_TRADENET_MESSAGE " &
+                                       "FROM TTEC_TED_TRADENET_MESSAGE " &
                                        "WHERE (CR_Number = ?CR_Number AND " &
                                        "User_ID = ?User_ID AND " &
                                        "Message_Type = ?Message_Type AND " &
@@ -89,7 +89,7 @@ Partial Public Class CertificateOfOriginDC
                         ' writers, but rows from uncommitted transactions can appear in the
                         ' result.
                         .CommandText = "SELECT * " &
-                                       "FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) " &
+                                       "FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) " &
                                        "WHERE (CR_Number = @CR_Number AND " &
                                        "User_ID = @User_ID AND " &
                                        "Message_Type = @Message_Type AND " &
@@ -133,7 +133,7 @@ Partial Public Class CertificateOfOriginDC
                         .Connection = con
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " &
-                                       "FROM ZENLAVO_TED_TRADENET_MESSAGE " &
+                                       "FROM TTEC_TED_TRADENET_MESSAGE " &
                                        "WHERE (CR_Number = @CR_Number AND " &
                                        "User_ID = @User_ID AND " &
                                        "Message_Type = @Message_Type AND " &
@@ -200,7 +200,7 @@ Partial Public Class CertificateOfOriginDC
                         .Connection = conMySQL
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " &
-                                       "FROM ZENLAVO_TED_TRADENET_MESSAGE " &
+                                       "FROM TTEC_TED_TRADENET_MESSAGE " &
                                        "WHERE (CR_Number = ?CR_Number AND " &
                                        "User_ID = ?User_ID AND " &
                                        "Message_Type = ?Message_Type AND " &
@@ -244,7 +244,7 @@ Partial Public Class CertificateOfOriginDC
                         .Connection = con
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " &
-                                       "FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) " &
+                                       "FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) " &
                                        "WHERE (CR_Number = @CR_Number AND " &
                                        "User_ID = @User_ID AND " &
                                        "Message_Type = @Message_Type AND " &
@@ -292,7 +292,7 @@ Partial Public Class CertificateOfOriginDC
                         .Connection = con
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " &
-                                       "FROM ZENLAVO_TED_TRADENET_MESSAGE " &
+                                       "FROM TTEC_TED_TRADENET_MESSAGE " &
                                        "WHERE (CR_Number = @CR_Number AND " &
                                        "User_ID = @User_ID AND " &
                                        "Message_Type = @Message_Type AND " &

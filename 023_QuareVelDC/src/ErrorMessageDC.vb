@@ -93,7 +93,7 @@ Public Class ErrorMessageDC
     ''' <param name="strUserID">User ID</param>
     ''' <returns>Dataset containing all messages in grid format</returns>
     ''' <remarks></remarks>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         ' Returns header rows for a CR number and user across every job, because Job_Number is not
         ' part of the filter. In the SQL Express and SQLite branches a database error is shown and
         ' logged but not rethrown, so the caller gets dsReturn as it stood, with no table if Fill
@@ -263,7 +263,7 @@ Public Class ErrorMessageDC
     ''' Same as the two-argument LoadProxy with Message_Type added to the filter. Only header rows
     ''' of that type come back for the CR number and user, still across all jobs.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements IErrorMessage.LoadProxy
         Dim strConnType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
         Dim dsReturn As New DataSet
 
@@ -399,7 +399,7 @@ Public Class ErrorMessageDC
     ''' user also sees a message box first. An unknown database type deletes nothing and raises no
     ''' error.
     ''' </summary>
-    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IErrorMessage.Delete
         Dim strConnType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
         ''MySQL
@@ -589,7 +589,7 @@ Public Class ErrorMessageDC
     ''' deletes are limited to strMessageType, but the status message delete is not, so status rows
     ''' of every type for that job are removed.
     ''' </summary>
-    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
+    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements IErrorMessage.Delete
         Dim strConnType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
         ''MySQL

@@ -116,7 +116,7 @@ Public Class FeeMessageDC
     ''' numbers. It is not part of IFeeMessage. A swallowed database error or an unknown database
     ''' type gives a data set with no tables.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IBaseInterface.LoadProxy
 
         Dim strDatabase As String = CalnoRixRegReader.getDatabaseType
 

@@ -420,7 +420,7 @@ Public Class FeeMessageDetailDC
     '*****************************************************************************************
     ' Sub to Delete a Fee Message
     '*****************************************************************************************
-    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IFeeMessageDetail.Delete
         ' Deletes every row matching all three key values. Matching no row is not an error,
         ' because the count from ExecuteNonQuery is not checked.
         Dim dbServer As String = getDatabaseType()

@@ -341,7 +341,7 @@ Public Class HeaderCustomsProcedureCodeDC
     ''' Checks this instance's current property values, as last set directly or copied in by
     ''' Save or Update.
     ''' </summary>
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements IBaseInterface.GetBusinessRules
 
         Return Validation.GetBusinessRules(Me)
 

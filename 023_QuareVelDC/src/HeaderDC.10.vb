@@ -192,7 +192,7 @@ Partial Public Class HeaderDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As MySqlTransaction, ByVal sHeader As structHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, _
-                        ByRef strMessageType As String)
+                        ByRef strMessageType As String) Implements IHeader.Update
         Dim cmdSQL As New MySqlCommand()
 
         JobNumber = sHeader.JobNumber

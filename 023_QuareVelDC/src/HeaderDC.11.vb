@@ -19,6 +19,7 @@ Partial Public Class HeaderDC
 #End Region
 
 #Region " Header Properties "
+#If False Then ' Left out: these auto-properties repeat the validating properties of HeaderDC.vb, which are kept.
     ''' <summary>
     ''' Header fields of one application. Update overwrites all of them from the structHeader it
     ''' receives, and they keep those values after the call returns. Because the class derives from
@@ -57,6 +58,7 @@ Partial Public Class HeaderDC
     Public Property TimeStamp() As Date Implements IHeader.TimeStamp
     Public Property SubmissionDatetime() As Date Implements IHeader.SubmissionDatetime
     Public Property DutyExemptionIndicator() As Boolean Implements IHeader.DutyExemptionIndicator
+#End If
 #End Region
 
 #Region " Method Update "

@@ -50,7 +50,7 @@ Partial Public Class HeaderDC
                         ' MySQL Connector/NET binds ?-prefixed names, while SQL Server and SQLite
                         ' bind @-prefixed names. Each parameter name must match its placeholder
                         ' exactly.
-                        .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?Job_Number", strJobNumber)
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -82,7 +82,7 @@ Partial Public Class HeaderDC
                     With cmd
                         .Connection = oConn
                         .CommandTimeout = 120
-                        .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -128,7 +128,7 @@ Partial Public Class HeaderDC
                     With cmd
                         .Connection = oConn
                         .CommandTimeout = 120
-                        .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
                         paramJobNumber = New SQLiteParameter("@Job_Number", strJobNumber)
                         paramCRNumber = New SQLiteParameter("@CR_Number", strCRNumber)
                         paramUserID = New SQLiteParameter("@User_ID", strUserID)
@@ -186,7 +186,7 @@ Partial Public Class HeaderDC
                         .CommandTimeout = 120
                         ' All four conditions are joined with AND, so a row is removed only when
                         ' every key matches.
-                        .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?Job_Number", strJobNumber)
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -219,7 +219,7 @@ Partial Public Class HeaderDC
                     With cmd
                         .Connection = oConn
                         .CommandTimeout = 120
-                        .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -259,7 +259,7 @@ Partial Public Class HeaderDC
                     With cmd
                         .Connection = oConn
                         .CommandTimeout = 120
-                        .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -292,7 +292,7 @@ Partial Public Class HeaderDC
     ''' and is rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IHeader.Delete
 
         Dim cmd As MySqlCommand
 
@@ -303,7 +303,7 @@ Partial Public Class HeaderDC
                 ' itself, or the delete would not be enlisted in it.
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                 .Parameters.Add("?Job_Number", strJobNumber)
                 .Parameters.Add("?CR_Number", strCRNumber)
                 .Parameters.Add("?User_ID", strUserID)
@@ -328,7 +328,7 @@ Partial Public Class HeaderDC
     ''' stay with the caller, as in the overload above.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
+    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements IHeader.Delete
 
         Dim cmd As MySqlCommand
 
@@ -337,7 +337,7 @@ Partial Public Class HeaderDC
             With cmd
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                 .Parameters.Add("?Job_Number", strJobNumber)
                 .Parameters.Add("?CR_Number", strCRNumber)
                 .Parameters.Add("?User_ID", strUserID)
@@ -364,7 +364,7 @@ Partial Public Class HeaderDC
     ''' two assignments is irrelevant but both are required.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IHeader.Delete
 
         Dim cmd As SqlCommand
 
@@ -373,7 +373,7 @@ Partial Public Class HeaderDC
             With cmd
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
+                .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -405,7 +405,7 @@ Partial Public Class HeaderDC
     ''' applies: the message is shown and logged, and nothing is rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
+    Public Sub Delete(ByVal tr As Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements IHeader.Delete
 
         Dim cmd As SqlCommand
 
@@ -414,7 +414,7 @@ Partial Public Class HeaderDC
             With cmd
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -456,7 +456,7 @@ Partial Public Class HeaderDC
             With cmd
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
+                .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -491,7 +491,7 @@ Partial Public Class HeaderDC
             With cmd
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "DELETE FROM ZENLAVO_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                .CommandText = "DELETE FROM TTEC_TED_HEADER WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)

@@ -12,7 +12,7 @@ Partial Public Class HeaderDC
     ''' caller's transaction.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As QuareVel.Shared.Structures.structHeader
+    Public Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As QuareVel.Shared.Structures.structHeader Implements QuareVel.Shared.Interfaces.IHeader.Load
         Dim objCmd As New MySql.Data.MySqlClient.MySqlCommand
         Dim objAdapter As New MySql.Data.MySqlClient.MySqlDataAdapter(objCmd)
         Dim dsTemp As New DataSet
@@ -148,7 +148,7 @@ Partial Public Class HeaderDC
     ''' that message type is returned.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As QuareVel.Shared.Structures.structHeader
+    Public Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As QuareVel.Shared.Structures.structHeader Implements QuareVel.Shared.Interfaces.IHeader.Load
         Dim objCmd As New MySql.Data.MySqlClient.MySqlCommand
         Dim objAdapter As New MySql.Data.MySqlClient.MySqlDataAdapter(objCmd)
         Dim dsTemp As New DataSet
@@ -266,7 +266,7 @@ Partial Public Class HeaderDC
     ''' on a SQL error before logging it.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As QuareVel.Shared.Structures.structHeader
+    Public Function Load(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As QuareVel.Shared.Structures.structHeader Implements QuareVel.Shared.Interfaces.IHeader.Load
         Dim objCmd As New SqlClient.SqlCommand
         Dim objAdapter As New SqlClient.SqlDataAdapter(objCmd)
         Dim dsTemp As New DataSet

@@ -17,7 +17,7 @@ Partial Public Class HeaderDC
     <CLSCompliant(False)>
     Public Function Load(tr As SqlTransaction, _
               strJobNumber As String, strCRNumber As String, _
-              strUserID As String, strMessageType As String) As structHeader
+              strUserID As String, strMessageType As String) As structHeader Implements IHeader.Load
 
         Dim cmd As New SqlCommand()
         Dim adapter As New SqlDataAdapter(cmd)
@@ -167,7 +167,7 @@ Partial Public Class HeaderDC
     ' ########### Load (For SQLite)
     ' #################################################
     <CLSCompliant(False)>
-    Public Function Load(tr As SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String) As structHeader
+    Public Function Load(tr As SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String) As structHeader Implements IHeader.Load
 
         ' This overload does not filter on Message_Type. It returns the first header for the job
         ' number, reference number and user, whatever its message type.
@@ -296,7 +296,7 @@ Partial Public Class HeaderDC
     <CLSCompliant(False)>
     Public Function Load(tr As SQLiteTransaction, _
                   strJobNumber As String, strCRNumber As String, _
-                  strUserID As String, strMessageType As String) As structHeader
+                  strUserID As String, strMessageType As String) As structHeader Implements IHeader.Load
 
         ' Same lookup as the overload above, narrowed by Message_Type. A header whose Message_Type
         ' is NULL is never matched here.

@@ -16,7 +16,7 @@ Partial Public Class HeaderDC
     ''' databases is configured. Each call adds a row, and nothing here checks whether the job
     ''' already has a header.
     ''' </summary>
-    Public Sub Save(ByVal sHeader As structHeader) Implements QuareVel.Shared.Interfaces.IHeader.Save
+    Public Overloads Sub Save(ByVal sHeader As structHeader) Implements QuareVel.Shared.Interfaces.IHeader.Save
 
         ' The configured type selects one branch below. Only "MySQL", "SQLEXPRESS" and "SQLite"
         ' lead to an insert.

@@ -20,7 +20,7 @@ Partial Public Class HeaderDC
     ''' shown or logged here rather than returned, and the ByRef arguments are only read, never
     ''' changed.
     ''' </summary>
-    Public Sub Update(ByVal sHeader As QuareVel.Shared.Structures.structHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal sHeader As QuareVel.Shared.Structures.structHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.IHeader.Update
 
         Dim mstrDatabaseType As String
         ' The database type is read on every call, so a changed configuration applies to the next

@@ -25,7 +25,7 @@ Partial Public Class HeaderDC
     ''' ExecuteNonQuery affects zero rows and Update returns normally, with no message.
     ''' </summary>
     Public Sub Update(ByVal sHeader As QuareVel.Shared.Structures.structHeader, ByRef strJobNumber As String, ByRef strCRNumber As String,
-                      ByRef strUserID As String, ByRef strMessageType As String)
+                      ByRef strUserID As String, ByRef strMessageType As String) Implements QuareVel.Shared.Interfaces.IHeader.Update
         Dim strDatabaseType As String
 
         ' The configured type is read once and chooses the branch below. Only the exact strings

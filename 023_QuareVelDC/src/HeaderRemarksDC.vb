@@ -273,7 +273,7 @@ Public Class HeaderRemarksDC
     ''' database error reported here, or on an unknown database type, the DataSet can come back
     ''' with no tables, so check Tables.Count before using Tables(0).
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IBaseInterface.LoadProxy
 
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dsItem As DataSet = New DataSet()

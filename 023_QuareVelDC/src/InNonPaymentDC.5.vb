@@ -24,7 +24,7 @@ Partial Public Class InNonPaymentDC
     ''' <param name="strCRNumber">CR number</param>
     ''' <param name="strUserID">Logon user id</param>
     ''' <param name="strMessageType">Message type</param>
-    Public Sub Update(ByVal sInNonPayment As structInNonPayment, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strMessageType As String)
+    Public Sub Update(ByVal sInNonPayment As structInNonPayment, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strMessageType As String) Implements IInNonPayment.Update
         ' Replaces the whole stored declaration for one job: every section is deleted under the
         ' given keys, then saved again from sInNonPayment within a single transaction. The
         ' configured database type chooses which provider branch runs.

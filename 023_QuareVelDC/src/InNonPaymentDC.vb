@@ -152,7 +152,7 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
     ''' Validates the sections this object currently holds by passing Me. Set the section properties
     ''' before calling, or the rules run against whatever was last assigned.
     ''' </summary>
-    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors
+    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors Implements IBaseInterface.GetBusinessRules
         Return Business.Rules.Base.Validate.Validation.GetBusinessRules(Me)
     End Function
 #End Region

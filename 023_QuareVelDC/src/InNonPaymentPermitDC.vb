@@ -87,7 +87,7 @@ Public Class InNonPaymentPermitDC
     ''' Returns an empty DataSet when nothing matches, when the database type is unknown, or after a
     ''' handled database error.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
         Dim strDatabaseType As String
         '---Get the type of database from the registry---
@@ -212,7 +212,7 @@ Public Class InNonPaymentPermitDC
     ''' <summary>
     ''' As the two-argument overload, narrowed to one message type.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements IInNonPaymentPermit.LoadProxy
 
         Dim strDatabaseType As String
         '---Get the type of database from the registry---
@@ -320,7 +320,7 @@ Public Class InNonPaymentPermitDC
     ''' overload below takes From first, so callers must not swap them by habit. Returns the
     ''' distinct message keys that match.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitApprovalCode As String, ByVal strImporterName As String, ByVal dtePermitApprovalDateTo As Date, ByVal dtePermitApprovalDateFrom As Date) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitApprovalCode As String, ByVal strImporterName As String, ByVal dtePermitApprovalDateTo As Date, ByVal dtePermitApprovalDateFrom As Date) As DataSet Implements IInNonPaymentPermit.LoadProxy
 
         Dim strDatabaseType As String
         '---Get the type of database from the registry---
@@ -551,7 +551,7 @@ Public Class InNonPaymentPermitDC
                               ByVal strOutVesselName As String, _
                               ByVal dtePermitApprovalDateFrom As Date, _
                               ByVal dtePermitApprovalDateTo As Date _
-                              ) As DataSet
+                              ) As DataSet Implements IInNonPaymentPermit.LoadProxy
 
         Dim strDatabaseType As String
         '---Get the type of database from the registry---
@@ -2034,7 +2034,7 @@ Public Class InNonPaymentPermitDC
     ''' handled SQL Server or SQLite error, the user has seen a message and an empty or partly
     ''' filled DataSet is returned.
     ''' </summary>
-    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements IInNonPaymentPermit.LoadRecords
 
         Dim strDatabaseType As String
         '---Get the type of database from the registry---
@@ -2142,7 +2142,7 @@ Public Class InNonPaymentPermitDC
     ''' <summary>
     ''' As the three-argument LoadRecords, further limited to one message status.
     ''' </summary>
-    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet
+    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet Implements IInNonPaymentPermit.LoadRecords
 
         Dim strDatabaseType As String
         '---Get the type of database from the registry---
@@ -2260,7 +2260,7 @@ Public Class InNonPaymentPermitDC
 	  ''' <param name="dteDateFrom">Date From</param>
 	  ''' <param name="dteDateTo">Date To</param>
 
-    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet
+    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements IInNonPaymentPermit.LoadRecords
 
         ' Returns the message rows for one CR number, user and message type whose permit approval
         ' date lies within the given days. The dates are widened to whole days in every branch

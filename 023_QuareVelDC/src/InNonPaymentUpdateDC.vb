@@ -103,7 +103,7 @@ Public Class InNonPaymentUpdateDC
     ''' types. The DataSet is returned even after a handled database error or an unknown database
     ''' type, and it may then hold no table. Check Tables.Count before reading Tables(0).
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements QuareVel.Shared.Interfaces.IBaseInterface.LoadProxy
         Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
         Select Case strSqlConnection
@@ -221,7 +221,7 @@ Public Class InNonPaymentUpdateDC
     ''' <summary>
     ''' Same as the two-argument LoadProxy, with Message_Type added to the filter.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As System.Data.DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As System.Data.DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdate.LoadProxy
         Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
         Select Case strSqlConnection

@@ -124,7 +124,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' This branch writes its placeholders with a leading question mark, and
                         ' the names added below carry the same prefix and spelling. A placeholder
                         ' without a matching parameter name is not bound.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                     End With
@@ -169,7 +169,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' WITH(NOLOCK) reads without taking shared locks. The rows can include
                         ' changes that another transaction has not committed yet, and a concurrent
                         ' Save or Update may be seen half done.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
@@ -218,7 +218,7 @@ Public Class InNonPaymentUpdatePermitDC
                     With objCmd
                         .Connection = objConn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
@@ -282,7 +282,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' All three values are compared exactly. Unlike the search overloads, this
                         ' overload has no skip-when-blank rule, so a blank argument is compared as
                         ' it stands.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
@@ -321,7 +321,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .CommandTimeout = 120
                         ' NOLOCK applies here as in the overload above, so uncommitted header rows
                         ' can be returned.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -367,7 +367,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .CommandTimeout = 120
                         ' The SQLite text is the SQL Server query without the NOLOCK hint, which
                         ' SQLite does not accept.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -444,7 +444,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' touches that table. DISTINCT folds the repeats that several matching
                         ' condition, party or permit rows would produce, which leaves one row per
                         ' job, CR number, user and message type.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) WHERE ("
                         ' CR number is the only filter that is always applied. A blank CR number
                         ' does not widen the search; it matches only rows whose CR_Number equals
                         ' the value passed.
@@ -553,7 +553,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .CommandTimeout = 120
                         ' Same query as the SQL Server branch without the NOLOCK hints, which
                         ' SQLite does not accept. The same inner-join and DISTINCT rules apply.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"
                         ' SQLiteParameter objects are added directly. Each name must match its @
                         ' placeholder in the text exactly, as in the SQL Server branch.
@@ -667,7 +667,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' one row in each of the condition, party, permit, transport and header
                         ' tables, whichever filters are set. DISTINCT cuts the result back to one
                         ' row per job, CR number, user and message type.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) JOIN ZENLAVO_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) JOIN ZENLAVO_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) JOIN TTEC_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) JOIN TTEC_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
 
@@ -813,7 +813,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .CommandTimeout = 120
                         ' Same six-way inner join as the SQL Server branch, without NOLOCK hints.
                         ' A message must have a row in every joined table to be returned.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) JOIN ZENLAVO_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) JOIN ZENLAVO_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) JOIN TTEC_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) JOIN TTEC_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"
                         .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@CR_Number", strCRNumber))
 
@@ -970,7 +970,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' The inner joins to the update and permit tables mean a message lacking
                         ' either row is never returned. DISTINCT keeps one row per job, CR number,
                         ' user and message type when several update or permit rows match.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_UPDATE b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PERMIT c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_UPDATE b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PERMIT c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
 
@@ -1060,7 +1060,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Connection = objConn
                         .CommandTimeout = 120
                         ' Same join as the SQL Server branch without NOLOCK hints.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PERMIT c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PERMIT c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"
                         .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@CR_Number", strCRNumber))
 
@@ -2654,7 +2654,7 @@ Public Class InNonPaymentUpdatePermitDC
                     With objCmd
                         .Connection = objConn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type ", strMessageType)
@@ -2692,7 +2692,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Connection = objConn
                         .CommandTimeout = 120
                         ' NOLOCK lets uncommitted message rows appear in the result.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2737,7 +2737,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Connection = objConn
                         .CommandTimeout = 120
                         ' Same query without the NOLOCK hint for SQLite.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2794,7 +2794,7 @@ Public Class InNonPaymentUpdatePermitDC
                     With objCmd
                         .Connection = objConn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type ", strMessageType)
@@ -2834,7 +2834,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .CommandTimeout = 120
                         ' All four values are compared exactly. There is no skip-when-blank rule
                         ' in this overload.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2880,7 +2880,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Connection = objConn
                         .CommandTimeout = 120
                         ' Same four-way exact match without the NOLOCK hint.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2943,7 +2943,7 @@ Public Class InNonPaymentUpdatePermitDC
                     With objCmd
                         .Connection = objConn
                         .CommandTimeout = 120
-                        .CommandText = "select * from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText = "(a.CR_number = ?a.CR_number"
                         .CommandText = "and a.Job_Number=?a.Job_Number "
                         .CommandText = "and a.User_ID=?a.User_ID) "
@@ -2995,7 +2995,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' Only the message columns a.* are returned. There is no DISTINCT, so a
                         ' message joined to several permit rows inside the range appears once per
                         ' such permit row.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT b WITH(NOLOCK) on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT b WITH(NOLOCK) on "
                         ' The message and permit rows are matched on all three key columns: CR
                         ' number, job number and user.
                         .CommandText &= "(a.CR_Number = b.CR_number "
@@ -3062,7 +3062,7 @@ Public Class InNonPaymentUpdatePermitDC
                         ' Same join and range as the SQL Server branch without NOLOCK. The date
                         ' placeholders are named @Date_From and @Date_To here, and the names added
                         ' below must match them.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText &= "(a.CR_Number = b.CR_number "
                         .CommandText &= "and a.Job_Number = b.Job_Number "
                         .CommandText &= "and a.User_ID = b.User_ID) "

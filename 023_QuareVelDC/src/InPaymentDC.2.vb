@@ -302,4 +302,38 @@ Partial Public Class InPaymentDC
 
 #End Region
 
+#Region " Load "
+
+    ''' <summary>
+    ''' Loads the whole declaration by the three keys, each section through its own data class.
+    ''' </summary>
+    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As QuareVel.Shared.Structures.structInPayment Implements IInPayment.Load
+        Return Load(strJobNumber, strCRNumber, strUserID, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Same, with the message and the header also selected by message type.
+    ''' </summary>
+    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As QuareVel.Shared.Structures.structInPayment Implements IInPayment.Load
+        Dim sInPayment As New QuareVel.Shared.Structures.structInPayment
+        With sInPayment
+            .TradeNetMessage = DeclarationSections.TradeNetMessage(strJobNumber, strCRNumber, strUserID, strMessageType)
+            .Header = DeclarationSections.Header(strJobNumber, strCRNumber, strUserID, strMessageType)
+            .HeaderRemarks = DeclarationSections.HeaderRemarks(strJobNumber, strCRNumber, strUserID)
+            .HeaderCustomsProcedureCode = DeclarationSections.HeaderCustomsProcedureCodes(strJobNumber, strCRNumber, strUserID)
+            .Cargo = DeclarationSections.Cargo(strJobNumber, strCRNumber, strUserID)
+            .CargoTransportEquipments = DeclarationSections.CargoTransportEquipments(strJobNumber, strCRNumber, strUserID)
+            .Transports = DeclarationSections.Transports(strJobNumber, strCRNumber, strUserID)
+            .Parties = DeclarationSections.Parties(strJobNumber, strCRNumber, strUserID)
+            .Licences = DeclarationSections.Licences(strJobNumber, strCRNumber, strUserID)
+            .SupportingDocumentReferences = DeclarationSections.SupportingDocumentReferences(strJobNumber, strCRNumber, strUserID)
+            .Invoices = DeclarationSections.Invoices(strJobNumber, strCRNumber, strUserID)
+            .Items = DeclarationSections.Items(strJobNumber, strCRNumber, strUserID)
+            .Summary = DeclarationSections.Summary(strJobNumber, strCRNumber, strUserID)
+        End With
+        Return sInPayment
+    End Function
+
+#End Region
+
 End Class

@@ -25,7 +25,7 @@ Partial Public Class InPaymentDC
     ''' If they differ, the rows under the parameter key are removed and the new rows go under
     ''' the record key.
     ''' </summary>
-    Public Sub Update(ByVal sInPayment As structInPayment, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal sInPayment As structInPayment, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IInPayment.Update
 
         ' The configured database type selects one of the three branches below. Each branch
         ' repeats the same delete and save sequence against its own provider.

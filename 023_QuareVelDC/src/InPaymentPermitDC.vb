@@ -17,7 +17,7 @@ Imports CalnoRix.Utilities
 ''' </summary>
 Public Class InPaymentPermitDC
     Inherits MarshalByRefObject
-    Implements IInPaymentPermit
+    Implements IInPaymentPermit, Business.Rules.Base.Validate.IEntityValidation
 
 
 #Region "Private Declarations"
@@ -39,7 +39,7 @@ Public Class InPaymentPermitDC
     ''' Validation is delegated to the shared Validation class with this instance as the entity,
     ''' so the rules see the current InPayment and Permit values.
     ''' </summary>
-    Public Function GetBusinessRules() As Errors.BusinessErrors Implements Business.Rules.Base.Validate.IEntityValidation.GetBusinessRules
+    Public Function GetBusinessRules() As Errors.BusinessErrors Implements Business.Rules.Base.Validate.IEntityValidation.GetBusinessRules, IBaseInterface.GetBusinessRules
         Return Validate.Validation.GetBusinessRules(Me)
     End Function
 
@@ -112,7 +112,7 @@ Public Class InPaymentPermitDC
 
                         ' MySQL Connector/NET names parameters with a "?" prefix. The SQL
                         ' Server and SQLite branches use "@".
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
 
@@ -152,7 +152,7 @@ Public Class InPaymentPermitDC
                         ' WITH(NOLOCK) reads without taking shared locks. The query is not
                         ' blocked by writers, but it can return rows from transactions that
                         ' have not been committed yet.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) " & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         ' AddWithValue takes the parameter type from the .NET value, so a
                         ' String is sent as nvarchar.
@@ -210,7 +210,7 @@ Public Class InPaymentPermitDC
 
                         ' SQLite has no NOLOCK hint, so this text differs from the SQL Server
                         ' query only by that clause.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER " & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -267,7 +267,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnMySql
                         .CommandTimeout = 120
 
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number " & _
                                         "AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -301,7 +301,7 @@ Public Class InPaymentPermitDC
 
                         ' Same dirty-read hint as the other SQL Server reads. A header that
                         ' another session is still writing can appear here.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) " & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -342,7 +342,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnSqLite
                         .CommandTimeout = 120
 
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER " & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -415,11 +415,11 @@ Public Class InPaymentPermitDC
                         ' job can match several condition and party rows, DISTINCT collapses
                         ' the result to one row per job, CR, user and message type.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM" & _
-                                        " ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)" & _
+                                        " TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK)" & _
+                                        " JOIN TTEC_TED_PARTY c WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK)" & _
+                                        " JOIN TTEC_TED_PERMIT d WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)" & _
                                         " WHERE ("
 
@@ -518,11 +518,11 @@ Public Class InPaymentPermitDC
                         .CommandTimeout = 120
 
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM" & _
-                                        " ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b" & _
+                                        " TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b" & _
                                         " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PARTY c" & _
+                                        " JOIN TTEC_TED_PARTY c" & _
                                         " ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PERMIT d" & _
+                                        " JOIN TTEC_TED_PERMIT d" & _
                                         " ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)" & _
                                         " WHERE ("
 
@@ -643,15 +643,15 @@ Public Class InPaymentPermitDC
                         ' without a transport row or header row is never returned, even when
                         ' no transport or declaration filter is set.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM" & _
-                                        " ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)" & _
+                                        " TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK)" & _
+                                        " JOIN TTEC_TED_PARTY c WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK)" & _
+                                        " JOIN TTEC_TED_PERMIT d WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_TRANSPORT e WITH(NOLOCK)" & _
+                                        " JOIN TTEC_TED_TRANSPORT e WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_HEADER f WITH(NOLOCK)" & _
+                                        " JOIN TTEC_TED_HEADER f WITH(NOLOCK)" & _
                                         " ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)" & _
                                         " WHERE ("
 
@@ -791,15 +791,15 @@ Public Class InPaymentPermitDC
                         .CommandTimeout = 120
 
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM" & _
-                                        " ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b" & _
+                                        " TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b" & _
                                         " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PARTY c" & _
+                                        " JOIN TTEC_TED_PARTY c" & _
                                         " ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_PERMIT d" & _
+                                        " JOIN TTEC_TED_PERMIT d" & _
                                         " ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_TRANSPORT e" & _
+                                        " JOIN TTEC_TED_TRANSPORT e" & _
                                         " ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)" & _
-                                        " JOIN ZENLAVO_TED_HEADER f" & _
+                                        " JOIN TTEC_TED_HEADER f" & _
                                         " ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)" & _
                                         " WHERE ("
 
@@ -2151,7 +2151,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnMySql
                         .CommandTimeout = 120
 
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number " & _
                                         "AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -2185,7 +2185,7 @@ Public Class InPaymentPermitDC
 
                         ' Dirty read as elsewhere, so messages from uncommitted transactions
                         ' can appear.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
                                            "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID " & _
                                            "AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -2224,7 +2224,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnSql
                         .CommandTimeout = 120
 
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                            "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID " & _
                                            "AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -2274,7 +2274,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnMySql
                         .CommandTimeout = 120
 
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number " & _
                                         "AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -2309,7 +2309,7 @@ Public Class InPaymentPermitDC
 
                         ' All four values must match exactly. No filter is dropped when its
                         ' value is blank.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
                                            "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID " & _
                                            "AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -2349,7 +2349,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnSql
                         .CommandTimeout = 120
 
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                            "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID " & _
                                            "AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -2402,7 +2402,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnMySql
                         .CommandTimeout = 120
 
-                        .CommandText = "select * from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText = "(a.CR_number = ?a.CR_number"
                         .CommandText = "and a.Job_Number=?a.Job_Number "
                         .CommandText = "and a.User_ID=?a.User_ID) "
@@ -2449,7 +2449,7 @@ Public Class InPaymentPermitDC
                         ' permit table drops any message that has no permit row, and it
                         ' repeats a message once for each of its permits that falls inside the
                         ' date range.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT b WITH(NOLOCK) on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT b WITH(NOLOCK) on "
                         .CommandText &= "(a.CR_Number = b.CR_number "
                         .CommandText &= "and a.Job_Number = b.Job_Number "
                         .CommandText &= "and a.User_ID = b.User_ID) "
@@ -2505,7 +2505,7 @@ Public Class InPaymentPermitDC
                         .CommandTimeout = 120
 
                         ' Same join and filters as SQL Server, without NOLOCK.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText &= "(a.CR_Number = b.CR_number "
                         .CommandText &= "and a.Job_Number = b.Job_Number "
                         .CommandText &= "and a.User_ID = b.User_ID) "
@@ -2577,7 +2577,7 @@ Public Class InPaymentPermitDC
                         .Connection = cnnMySql
                         .CommandTimeout = 120
 
-                        .CommandText = "select * from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText = "(a.CR_number = ?a.CR_number"
                         .CommandText = "and a.Job_Number=?a.Job_Number "
                         .CommandText = "and a.User_ID=?a.User_ID) "
@@ -2619,17 +2619,17 @@ Public Class InPaymentPermitDC
                         ' The invoice join is added on top of the LoadProxy search joins, so a
                         ' job with no invoice row is never returned.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM" & _
-                                       " ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)" & _
+                                       " TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)" & _
                                        " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK)" & _
+                                       " JOIN TTEC_TED_PARTY c WITH(NOLOCK)" & _
                                        " ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK)" & _
+                                       " JOIN TTEC_TED_PERMIT d WITH(NOLOCK)" & _
                                        " ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_TRANSPORT e WITH(NOLOCK)" & _
+                                       " JOIN TTEC_TED_TRANSPORT e WITH(NOLOCK)" & _
                                        " ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_HEADER f WITH(NOLOCK)" & _
+                                       " JOIN TTEC_TED_HEADER f WITH(NOLOCK)" & _
                                        " ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_INVOICE g WITH(NOLOCK)" & _
+                                       " JOIN TTEC_TED_INVOICE g WITH(NOLOCK)" & _
                                        " ON (a.Job_Number = g.Job_Number AND a.CR_Number = g.CR_Number AND a.User_ID = g.User_ID)" & _
                                        " WHERE ("
 
@@ -2706,17 +2706,17 @@ Public Class InPaymentPermitDC
                         ' The SQLite branch has the same seven-table join without the NOLOCK
                         ' hints.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM" & _
-                                       " ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b" & _
+                                       " TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b" & _
                                        " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_PARTY c" & _
+                                       " JOIN TTEC_TED_PARTY c" & _
                                        " ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_PERMIT d" & _
+                                       " JOIN TTEC_TED_PERMIT d" & _
                                        " ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_TRANSPORT e" & _
+                                       " JOIN TTEC_TED_TRANSPORT e" & _
                                        " ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_HEADER f" & _
+                                       " JOIN TTEC_TED_HEADER f" & _
                                        " ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)" & _
-                                       " JOIN ZENLAVO_TED_INVOICE g" & _
+                                       " JOIN TTEC_TED_INVOICE g" & _
                                        " ON (a.Job_Number = g.Job_Number AND a.CR_Number = g.CR_Number AND a.User_ID = g.User_ID)" & _
                                        " WHERE ("
 

@@ -111,7 +111,7 @@ Public Class InPaymentUpdateDC
     ''' DataSet in whatever state Fill left it instead of throwing. An unrecognised database
     ''' type returns an empty DataSet.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         ' The value must equal one of the three Case labels below, or the Case Else branch
         ' shows a configuration message and nothing is read.
         Dim strDBType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
@@ -138,7 +138,7 @@ Public Class InPaymentUpdateDC
                         .CommandTimeout = 120
                         ' Both key columns must match. A CR number that belongs to another
                         ' user returns no rows.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                     End With
@@ -180,7 +180,7 @@ Public Class InPaymentUpdateDC
                         ' WITH(NOLOCK) reads without taking shared locks, so the result can
                         ' include rows written by transactions that have not committed yet,
                         ' and the read never waits on a writer.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         ' AddWithValue takes the parameter type from the value, so both keys
                         ' are sent as string parameters.
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -235,7 +235,7 @@ Public Class InPaymentUpdateDC
                     With myCommand
                         .Connection = myConnection
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
@@ -272,7 +272,7 @@ Public Class InPaymentUpdateDC
     ''' Same as the two-key LoadProxy, narrowed to a single message type. All three values must
     ''' match for a header row to be returned.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements IInPaymentUpdate.LoadProxy
         Dim strDBType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
         Dim dsResults As New DataSet
 
@@ -293,7 +293,7 @@ Public Class InPaymentUpdateDC
                     With myCommand
                         .Connection = myConnection
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
@@ -332,7 +332,7 @@ Public Class InPaymentUpdateDC
                         ' On SQL Server this overload has no NOLOCK hint, so it reads under
                         ' the connection's isolation level and can wait on rows that another
                         ' transaction is writing.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -376,7 +376,7 @@ Public Class InPaymentUpdateDC
                         .CommandTimeout = 120
                         ' For SQLite the three conditions and their parameter names match the
                         ' SQL Server text exactly.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2205,9 +2205,9 @@ Public Class InPaymentUpdateDC
                     With myCommand
                         .Connection = myConnection
                         .CommandTimeout = 120
-                        ' This reads ZENLAVO_TED_TRADENET_MESSAGE, not the header table that
+                        ' This reads TTEC_TED_TRADENET_MESSAGE, not the header table that
                         ' LoadProxy reads.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type ", strMessageType)
@@ -2246,7 +2246,7 @@ Public Class InPaymentUpdateDC
                         .CommandTimeout = 120
                         ' The NOLOCK hint lets this read return rows from transactions that
                         ' have not committed yet, without waiting on them.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2289,7 +2289,7 @@ Public Class InPaymentUpdateDC
                         .Connection = myConnection
                         .CommandTimeout = 120
                         ' SQLite text with the same three conditions, without the NOLOCK hint.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2346,7 +2346,7 @@ Public Class InPaymentUpdateDC
                     With myCommand
                         .Connection = myConnection
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND " & _
                                         "Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -2387,7 +2387,7 @@ Public Class InPaymentUpdateDC
                         .CommandTimeout = 120
                         ' SQL Server read with NOLOCK, so uncommitted rows may appear in the
                         ' result.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND " & _
                                         "Message_Type = @Message_Type AND Message_Status = @Message_Status)"
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -2432,7 +2432,7 @@ Public Class InPaymentUpdateDC
                         .Connection = myConnection
                         .CommandTimeout = 120
                         ' The SQLite version of the same four-condition query.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND " & _
                                         "Message_Type = @Message_Type AND Message_Status = @Message_Status)"
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -2504,7 +2504,7 @@ Public Class InPaymentUpdateDC
                         .CommandTimeout = 120
                         ' Only the message table's columns are selected ("a.*"), but the row
                         ' count follows the join, as noted above.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b " & _
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b " & _
                                        "on (a.CR_Number=b.CR_Number and a.User_ID=b.User_ID and a.Job_Number=b.Job_Number) "
                         .CommandText = .CommandText & "WHERE (a.CR_Number=?CR_Number and a.User_ID=?User_ID and a.Message_Type=?Message_Type AND a.Message_Status=?Message_Status "
                         .CommandText = .CommandText & "and b.Update_Indicator_Code=?Update_Indicator AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
@@ -2557,7 +2557,7 @@ Public Class InPaymentUpdateDC
                         .CommandTimeout = 120
                         ' Both tables are read with NOLOCK, so either side of the join can
                         ' include uncommitted rows.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_UPDATE b WITH(NOLOCK) " & _
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_UPDATE b WITH(NOLOCK) " & _
                                         "on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
                         .CommandText = .CommandText & "WHERE (a.CR_Number = @CR_Number and a.User_ID = @User_ID and a.Message_Type = @Message_Type AND a.Message_Status = @Message_Status "
                         .CommandText = .CommandText & "and b.Update_Indicator_Code = @Update_Indicator AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
@@ -2614,7 +2614,7 @@ Public Class InPaymentUpdateDC
                     With myCommand
                         .Connection = myConnection
                         .CommandTimeout = 120
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b " & _
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b " & _
                                        "on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
                         .CommandText = .CommandText & "WHERE (a.CR_Number = @CR_Number and a.User_ID = @User_ID and a.Message_Type = @Message_Type AND a.Message_Status = @Message_Status "
                         .CommandText = .CommandText & "and b.Update_Indicator_Code = @Update_Indicator AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
@@ -2699,7 +2699,7 @@ Public Class InPaymentUpdateDC
                     With myCommand
                         .Connection = myConnection
                         .CommandTimeout = 120
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b " & _
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b " & _
                                        "on (a.CR_Number=b.CR_Number and a.User_ID=b.User_ID and a.Job_Number=b.Job_Number) "
                         .CommandText = .CommandText & "WHERE (a.CR_Number=?CR_Number and a.User_ID=?User_ID and a.Message_Type=?Message_Type "
                         .CommandText = .CommandText & "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
@@ -2747,7 +2747,7 @@ Public Class InPaymentUpdateDC
                         .CommandTimeout = 120
                         ' Both tables are read with NOLOCK, so uncommitted rows on either side
                         ' can take part in the join.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_UPDATE b WITH(NOLOCK)" & _
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_UPDATE b WITH(NOLOCK)" & _
                                         " on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
                         .CommandText = .CommandText & "WHERE (a.CR_Number = @CR_Number and a.User_ID = @User_ID and a.Message_Type = @Message_Type "
                         .CommandText = .CommandText & "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
@@ -2799,7 +2799,7 @@ Public Class InPaymentUpdateDC
                     With myCommand
                         .Connection = myConnection
                         .CommandTimeout = 120
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b " & _
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b " & _
                                        "on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
                         .CommandText = .CommandText & "WHERE (a.CR_Number = @CR_Number and a.User_ID = @User_ID and a.Message_Type = @Message_Type "
                         .CommandText = .CommandText & "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"

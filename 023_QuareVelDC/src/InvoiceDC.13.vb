@@ -14,6 +14,7 @@ Partial Public Class InvoiceDC
 
 #Region " Invoice Properties "
 
+#If False Then ' Left out: these auto-properties repeat the validating properties of InvoiceDC.vb/.2.vb, which are kept.
     ''' <summary>
     ''' Each property mirrors a column of TTEC_TED_INVOICE. Update fills them from a
     ''' structInvoice before building its parameters.
@@ -72,6 +73,7 @@ Partial Public Class InvoiceDC
     Public Property CompleteIndicator As Boolean Implements QuareVel.Shared.Interfaces.IInvoice.CompleteIndicator
     Public Property TaskID As String
     Public Property TimeStamp As DateTime
+#End If
 
 #End Region 'Invoice Properties
 
@@ -87,7 +89,7 @@ Partial Public Class InvoiceDC
     <CLSCompliant(False)>
     Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sInvoice As structInvoice,
                            ByRef strJobNumber As String, ByRef strCRNumber As String,
-                           ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+                           ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IInvoice.Update
 
         ' The command is bound to the caller's connection and transaction below. Because of
         ' that, the statement only runs if tr is still open when Update is called.
@@ -552,7 +554,7 @@ Partial Public Class InvoiceDC
     <CLSCompliant(False)>
     Public Function UpdateRecords(ByVal tr As MySqlTransaction, dsInvoice As DataSet,
                                     ByRef strJobNumber As String, ByRef strCRNumber As String,
-                                    ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+                                    ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IInvoice.UpdateRecords
         ' Runs on the caller's MySQL transaction and never commits; committing is left to the
         ' caller. On a row error or an exception it rolls back the caller's transaction
         ' itself. After a False result, the caller must not commit or roll back again.
@@ -624,7 +626,7 @@ Partial Public Class InvoiceDC
     <CLSCompliant(False)>
     Public Function UpdateRecords(ByVal tr As SqlTransaction, dsInvoice As DataSet,
                                     ByRef strJobNumber As String, ByRef strCRNumber As String,
-                                    ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+                                    ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IInvoice.UpdateRecords
         Dim intReturnCode As Integer = 0
 
         Dim sqlDAdapter As SqlDataAdapter

@@ -19,7 +19,7 @@ Partial Public Class InvoiceDC
     ''' a single DELETE with the same three-part key.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Sub DeleteRecords(tr As MySql.Data.MySqlClient.MySqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String)
+    Public Sub DeleteRecords(tr As MySql.Data.MySqlClient.MySqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String) Implements QuareVel.Shared.Interfaces.IInvoice.DeleteRecords
         Dim Command As New MySql.Data.MySqlClient.MySqlCommand
         Try
 
@@ -57,7 +57,7 @@ Partial Public Class InvoiceDC
     End Sub
 
     <CLSCompliant(False)>
-    Public Sub DeleteRecords(tr As System.Data.SqlClient.SqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String)
+    Public Sub DeleteRecords(tr As System.Data.SqlClient.SqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String) Implements QuareVel.Shared.Interfaces.IInvoice.DeleteRecords
         Dim Command As New System.Data.SqlClient.SqlCommand
         Try
 
@@ -98,7 +98,7 @@ Partial Public Class InvoiceDC
     End Sub
 
     <CLSCompliant(False)>
-    Public Sub DeleteRecords(tr As System.Data.SQLite.SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String)
+    Public Sub DeleteRecords(tr As System.Data.SQLite.SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String) Implements QuareVel.Shared.Interfaces.IInvoice.DeleteRecords
         Dim Command As New System.Data.SQLite.SQLiteCommand
         Try
 
@@ -130,7 +130,7 @@ Partial Public Class InvoiceDC
         End Try
     End Sub
 
-    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structInvoice Implements QuareVel.Shared.Interfaces.IInvoice.Load
+    Public Overloads Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structInvoice Implements QuareVel.Shared.Interfaces.IInvoice.Load
         ' The configured database type picks the provider. Each branch opens its own connection,
         ' unlike DeleteRecords, which works inside the caller's transaction.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType

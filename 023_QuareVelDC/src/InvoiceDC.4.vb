@@ -17,7 +17,7 @@ Partial Public Class InvoiceDC
     ''' returns a structInvoice left at its defaults when no row matches.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structInvoice
+    Public Overloads Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structInvoice Implements IInvoice.Load
         Dim cm As New MySqlCommand
         Dim da As New MySqlDataAdapter(cm)
         Dim ds As New DataSet()

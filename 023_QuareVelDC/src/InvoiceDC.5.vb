@@ -15,11 +15,11 @@ Partial Public Class InvoiceDC
     ''' SQLite transaction.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As SQLiteTransaction, _
+    Public Overloads Function Load(ByVal tr As SQLiteTransaction, _
         ByVal strJobNumber As String, _
         ByVal strCRNumber As String, _
         ByVal strUserID As String, _
-        ByVal intSequenceNumber As Integer) As Structures.structInvoice
+        ByVal intSequenceNumber As Integer) As Structures.structInvoice Implements QuareVel.Shared.Interfaces.IInvoice.Load
 
         Dim cmd As New SQLiteCommand
         Dim da As New SQLiteDataAdapter(cmd)
@@ -174,7 +174,7 @@ Partial Public Class InvoiceDC
     ''' </summary>
     Public Function LoadRecords(ByVal strJobNumber As String, _
         ByVal strCRNumber As String, _
-        ByVal strUserID As String) As DataSet
+        ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IInvoice.LoadRecords
 
         Dim ds As DataSet
         ' The database type picks the provider. Only "MySQL", "SQLEXPRESS" and "SQLite" are
@@ -297,7 +297,7 @@ Partial Public Class InvoiceDC
     Public Function LoadRecords(ByVal tr As MySqlTransaction, _
         ByVal strJobNumber As String, _
         ByVal strCRNumber As String, _
-        ByVal strUserID As String) As DataSet
+        ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IInvoice.LoadRecords
 
         Dim cmd As New MySqlCommand
         Dim da As New MySqlDataAdapter(cmd)
@@ -333,7 +333,7 @@ Partial Public Class InvoiceDC
     Public Function LoadRecords(ByVal tr As SqlTransaction, _
         ByVal strJobNumber As String, _
         ByVal strCRNumber As String, _
-        ByVal strUserID As String) As DataSet
+        ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IInvoice.LoadRecords
 
         Dim cmd As New SqlCommand
         Dim da As New SqlDataAdapter(cmd)
@@ -376,7 +376,7 @@ Partial Public Class InvoiceDC
     Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
         ByVal strJobNumber As String, _
         ByVal strCRNumber As String, _
-        ByVal strUserID As String) As DataSet
+        ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IInvoice.LoadRecords
 
         Dim cmd As New SQLiteCommand
         Dim da As New SQLiteDataAdapter(cmd)

@@ -26,7 +26,7 @@ Partial Public Class InvoiceDC
     ''' Server Express and SQLite errors show a message box and are logged. Any other exception
     ''' goes back to the caller.
     ''' </summary>
-    Public Sub Save(ByVal sInvoice As QuareVel.Shared.Structures.structInvoice)
+    Public Sub Save(ByVal sInvoice As QuareVel.Shared.Structures.structInvoice) Implements IInvoice.Save
         ' This string selects the branch below. Any value other than "MySQL", "SQLEXPRESS" or
         ' "SQLite" reaches Case Else, and nothing is written.
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType
@@ -246,7 +246,7 @@ Partial Public Class InvoiceDC
                         .Parameters.Add("?Task_ID", Me.TaskID)
                         ' This is the local time of this machine at the moment of the insert,
                         ' not sInvoice.TimeStamp.
-                        .Parameters.Add("?Time_Stamp", DateTime.Now)
+                        .Parameters.Add("?Time_Stamp", System.DateTime.Now)
                         ' Each call inserts exactly one row, so saving the same invoice twice
                         ' adds two rows unless a key on the table rejects the second. A
                         ' rejection arrives as a MySqlException and is handled below.
@@ -409,7 +409,7 @@ Partial Public Class InvoiceDC
                         End If
                         .Parameters.AddWithValue("@Task_ID", Me.TaskID)
                         ' This is the local time of this machine at the moment of the insert.
-                        .Parameters.AddWithValue("@Time_Stamp", DateTime.Now)
+                        .Parameters.AddWithValue("@Time_Stamp", System.DateTime.Now)
                         .ExecuteNonQuery()
                     End With
                     SelectCommand = Nothing
@@ -576,7 +576,7 @@ Partial Public Class InvoiceDC
                         End If
                         .Parameters.AddWithValue("@Task_ID", Me.TaskID)
                         ' This is the local time of this machine at the moment of the insert.
-                        .Parameters.AddWithValue("@Time_Stamp", DateTime.Now)
+                        .Parameters.AddWithValue("@Time_Stamp", System.DateTime.Now)
                         .ExecuteNonQuery()
                     End With
                     SelectCommand = Nothing

@@ -19,7 +19,7 @@ Partial Public Class InvoiceDC
     ''' <param name="tr"></param>
     ''' <remarks></remarks>
     <CLSCompliant(False)> Public Sub Save(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction,
-                                          ByVal sInvoice As QuareVel.Shared.Structures.structInvoice)
+                                          ByVal sInvoice As QuareVel.Shared.Structures.structInvoice) Implements QuareVel.Shared.Interfaces.IInvoice.Save
 
         ' Inserts one row into TTEC_TED_INVOICE on the caller's transaction. Save never commits or
         ' rolls back, so the row is kept only if the caller commits tr. tr must not be Nothing,
@@ -96,8 +96,7 @@ Partial Public Class InvoiceDC
 
                 ' Each ?name placeholder is matched by name to a parameter added below. Adding or
                 ' renaming a column means changing the column list, the VALUES list and the
-                ' Parameters.Add call together. Column and placeholder names need not be the same:
-                ' the CIFAmount column takes ?CIF_Amount.
+                ' Parameters.Add call together.
                 .CommandText =
 "INSERT INTO TTEC_TED_INVOICE ( Job_Number, " &
 "CR_Number, " &
@@ -146,7 +145,7 @@ Partial Public Class InvoiceDC
 "Other_Taxable_Others_Charge_Percent, " &
 "FOB_Amount, " &
 "CAndF_Amount, " &
-"CIFAmount, " &
+"CIF_Amount, " &
 "Custom_Value, " &
 "Use_Invoice_Indicator, " &
 "Vehicle_Indicator, " &

@@ -17,7 +17,7 @@ Partial Public Class InvoiceDC
     ''' errors are shown to the user and logged; any other error is passed back to the caller.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sInvoice As structInvoice)
+    Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sInvoice As structInvoice) Implements IInvoice.Save
         'Saves a row of data in structure to table TTEC_TED_INVOICE.
 
         Dim cmdSave As New SqlClient.SqlCommand

@@ -241,7 +241,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' IItemCASCProductAdditional.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) As structItemCASCProductAdditional
+    Public Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) As structItemCASCProductAdditional Implements IItemCASCProductAdditional.Load
 
         Dim myCommand As New MySqlCommand
         Dim myAdapter As New MySqlDataAdapter(myCommand)
@@ -332,7 +332,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' the same ownership rules.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) As structItemCASCProductAdditional
+    Public Function Load(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) As structItemCASCProductAdditional Implements IItemCASCProductAdditional.Load
 
         Dim myCommand As New SqlCommand
         Dim myAdapter As New SqlDataAdapter(myCommand)

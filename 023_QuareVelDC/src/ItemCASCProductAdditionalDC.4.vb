@@ -24,7 +24,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' transaction and connection. The connection is neither opened nor closed here.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function Load(tr As SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, intItemNumber As Integer, intSequenceNumber As Integer, strCASCProductCode As String, intAdditionalSequenceNumber As Integer) As structItemCASCProductAdditional
+    Public Function Load(tr As SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, intItemNumber As Integer, intSequenceNumber As Integer, strCASCProductCode As String, intAdditionalSequenceNumber As Integer) As structItemCASCProductAdditional Implements IItemCASCProductAdditional.Load
 
         Dim cmdToExecute As SQLiteCommand = New SQLiteCommand()
         Dim adpToFill As SQLiteDataAdapter = New SQLiteDataAdapter(cmdToExecute)
@@ -105,7 +105,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 	''' closes its own connection for the configured database. A database error is reported to the
 	''' user and logged, and the DataSet is returned with no rows. Any other exception is rethrown.
 	''' </summary>
-	Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+	Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IItemCASCProductAdditional.LoadRecords
 		Dim strDatabaseType As String
         ' The database type and connection string come from the registry on every call, so a
         ' configuration change takes effect without restarting.
@@ -239,7 +239,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 	''' The caller owns the connection and its lifetime, and no message box is shown here.
 	''' </summary>
 	<CLSCompliant(False)> _
-	Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+	Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IItemCASCProductAdditional.LoadRecords
 		Dim cmdToExecute As MySqlCommand = New MySqlCommand
 		Dim adpToFill As MySqlDataAdapter = New MySqlDataAdapter(cmdToExecute)
 		Dim dstRecords As DataSet = New DataSet
@@ -270,7 +270,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 	End Function
 
 	<CLSCompliant(False)> _
-	Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+	Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IItemCASCProductAdditional.LoadRecords
 		Dim cmdToExecute As SqlCommand = New SqlCommand
 		Dim adpToFill As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)
 		Dim dstRecords As DataSet = New DataSet
@@ -311,7 +311,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 	End Function
 
 	<CLSCompliant(False)> _
-	Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+	Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IItemCASCProductAdditional.LoadRecords
 		Dim cmdToExecute As SQLiteCommand = New SQLiteCommand
 		Dim adpToFill As SQLiteDataAdapter = New SQLiteDataAdapter(cmdToExecute)
 		Dim dstRecords As DataSet = New DataSet
@@ -343,7 +343,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 	''' Same as the three-key load but narrowed to one item number. It returns all additional
 	''' records of that item for the job, request and user.
 	''' </summary>
-	Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As DataSet
+	Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As DataSet Implements IItemCASCProductAdditional.LoadRecords
 		Dim strDatabaseType As String
         strDatabaseType = CalnoRixRegReader.getDatabaseType()
 		Dim dstRecords As DataSet = New DataSet
@@ -463,7 +463,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 	End Function
 
 	<CLSCompliant(False)> _
-	Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As DataSet
+	Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As DataSet Implements IItemCASCProductAdditional.LoadRecords
 		Dim cmdToExecute As MySqlCommand = New MySqlCommand
 		Dim adpToFill As MySqlDataAdapter = New MySqlDataAdapter(cmdToExecute)
 		Dim dstRecords As DataSet = New DataSet

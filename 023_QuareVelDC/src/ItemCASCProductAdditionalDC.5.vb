@@ -29,7 +29,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     <CLSCompliant(False)> _
     Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, ByVal strUserID As String, _
-                                ByVal intItemNumber As Integer) As DataSet
+                                ByVal intItemNumber As Integer) As DataSet Implements IItemCASCProductAdditional.LoadRecords
         Dim cmdToExecute As SqlCommand = New SqlCommand
         Dim adapter As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)
         Dim dstTemp As DataSet = New DataSet
@@ -89,7 +89,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     <CLSCompliant(False)> _
     Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, ByVal strUserID As String, _
-                                ByVal intItemNumber As Integer) As DataSet
+                                ByVal intItemNumber As Integer) As DataSet Implements IItemCASCProductAdditional.LoadRecords
         Dim cmdToExecute As SQLiteCommand = New SQLiteCommand
         Dim adapter As SQLiteDataAdapter = New SQLiteDataAdapter(cmdToExecute)
         Dim dstTemp As DataSet = New DataSet
@@ -283,7 +283,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, ByVal strUserID As String, _
                                 ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, _
-                                ByVal strCASCProductCode As String) As DataSet
+                                ByVal strCASCProductCode As String) As DataSet Implements IItemCASCProductAdditional.LoadRecords
         Dim cmdToExecute As MySqlCommand = New MySqlCommand
         Dim adapter As MySqlDataAdapter = New MySqlDataAdapter(cmdToExecute)
         Dim dstTemp As DataSet = New DataSet
@@ -326,7 +326,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, ByVal strUserID As String, _
                                 ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, _
-                                ByVal strCASCProductCode As String) As DataSet
+                                ByVal strCASCProductCode As String) As DataSet Implements IItemCASCProductAdditional.LoadRecords
         Dim cmdToExecute As SqlCommand = New SqlCommand
         Dim adapter As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)
         Dim dstTemp As DataSet = New DataSet
@@ -383,7 +383,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, ByVal strUserID As String, _
                                 ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, _
-                                ByVal strCASCProductCode As String) As DataSet
+                                ByVal strCASCProductCode As String) As DataSet Implements IItemCASCProductAdditional.LoadRecords
         Dim cmdToExecute As SQLiteCommand = New SQLiteCommand
         Dim adapter As SQLiteDataAdapter = New SQLiteDataAdapter(cmdToExecute)
         Dim dstTemp As DataSet = New DataSet

@@ -311,7 +311,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' SQLite overloads, this one has no JobNumber check.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sItemCASCProductAdditional As structItemCASCProductAdditional)
+    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sItemCASCProductAdditional As structItemCASCProductAdditional) Implements IItemCASCProductAdditional.Save
         Dim cmdInsert As MySqlCommand = New MySqlCommand
 
         With sItemCASCProductAdditional
@@ -403,7 +403,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' Nothing, the whole call does nothing: no row, no message, no exception.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SqlTransaction, ByVal sItemCASCProductAdditional As structItemCASCProductAdditional)
+    Public Sub Save(ByVal tr As SqlTransaction, ByVal sItemCASCProductAdditional As structItemCASCProductAdditional) Implements IItemCASCProductAdditional.Save
         Dim cmdInsert As SqlCommand = New SqlCommand
 
         If sItemCASCProductAdditional.JobNumber IsNot Nothing Then
@@ -507,7 +507,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' overload, a JobNumber of Nothing makes the call do nothing at all.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sItemCASCProductAdditional As structItemCASCProductAdditional)
+    Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sItemCASCProductAdditional As structItemCASCProductAdditional) Implements IItemCASCProductAdditional.Save
         Dim cmdInsert As SQLiteCommand = New SQLiteCommand
 
         If sItemCASCProductAdditional.JobNumber IsNot Nothing Then

@@ -260,7 +260,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     Public Overloads Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsItemCASCProductAdditional As DataSet, _
                                           ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, _
                                           ByRef intItemNumber As Integer, _
-                                          ByRef strErrorMessage As String) As Boolean
+                                          ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemCASCProductAdditional.SaveRecords
         Dim l_myCmd As New MySqlCommand
 
         Dim intRows As Integer = 0
@@ -322,7 +322,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     Public Overloads Function SaveRecords(ByVal tr As SqlTransaction, ByVal dsItemCASCProductAdditional As DataSet, _
                                           ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, _
                                           ByRef intItemNumber As Integer, _
-                                          ByRef strErrorMessage As String) As Boolean
+                                          ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemCASCProductAdditional.SaveRecords
         Dim l_myCmd As New SqlCommand
 
         Dim intRows As Integer = 0
@@ -386,7 +386,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     Public Overloads Function SaveRecords(ByVal tr As SQLiteTransaction, ByVal dsItemCASCProductAdditional As DataSet, _
                                           ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, _
                                           ByRef intItemNumber As Integer, _
-                                          ByRef strErrorMessage As String) As Boolean
+                                          ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemCASCProductAdditional.SaveRecords
         Dim l_myCmd As New SQLiteCommand
 
         Dim intRows As Integer = 0

@@ -290,7 +290,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' both open until this returns.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Update(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sItemCASCProductAdditional As [Shared].Structures.structItemCASCProductAdditional, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer, ByRef strCASCProductCode As String, ByRef intAdditionalSequenceNumber As Integer)
+    Public Overloads Sub Update(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sItemCASCProductAdditional As [Shared].Structures.structItemCASCProductAdditional, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer, ByRef strCASCProductCode As String, ByRef intAdditionalSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemCASCProductAdditional.Update
         Dim cmd As New MySql.Data.MySqlClient.MySqlCommand
 
         JobNumber = sItemCASCProductAdditional.JobNumber
@@ -381,7 +381,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' must commit or roll back afterwards.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Update(ByVal tr As SqlTransaction, ByVal sItemCASCProductAdditional As [Shared].Structures.structItemCASCProductAdditional, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer, ByRef strCASCProductCode As String, ByRef intAdditionalSequenceNumber As Integer)
+    Public Overloads Sub Update(ByVal tr As SqlTransaction, ByVal sItemCASCProductAdditional As [Shared].Structures.structItemCASCProductAdditional, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer, ByRef strCASCProductCode As String, ByRef intAdditionalSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemCASCProductAdditional.Update
         Dim cmd As New SqlCommand
 
         JobNumber = sItemCASCProductAdditional.JobNumber
@@ -480,7 +480,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' overloads, the connection and commit or rollback stay with the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Update(ByVal tr As SQLiteTransaction, ByVal sItemCASCProductAdditional As [Shared].Structures.structItemCASCProductAdditional, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer, ByRef strCASCProductCode As String, ByRef intAdditionalSequenceNumber As Integer)
+    Public Overloads Sub Update(ByVal tr As SQLiteTransaction, ByVal sItemCASCProductAdditional As [Shared].Structures.structItemCASCProductAdditional, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer, ByRef strCASCProductCode As String, ByRef intAdditionalSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemCASCProductAdditional.Update
         Dim cmd As New SQLiteCommand
 
         JobNumber = sItemCASCProductAdditional.JobNumber

@@ -15,7 +15,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' This method was written originally used in PLICS, but we only used it in here for 
     ''' pulling the project from UAT/Training to production for rollout.
     ''' </summary>
-    ''' <remarks>Need to select "SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
+    ''' <remarks>Need to select "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
     ''' AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Product_Included_Flag = ?Product_Included_Flag AND Sequence_Number = ?Sequence_Number)" 
     ''' if return parameters do not work correctly</remarks>
     Public Overloads Function UpdateRecords(ByVal dsCASCProductAdditional As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, _
@@ -59,7 +59,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                             .CommandTimeout = 120
                             ' MySQL Connector/NET names parameters with a "?" prefix, while
                             ' the SQL Server and SQLite branches use "@".
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number " _
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number " _
                                             & "AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
                             .Parameters.Add("?Job_Number", strJobNumber)
                             .Parameters.Add("?CR_Number", strCRNumber)
@@ -160,7 +160,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                         With mySQLCommand
                             .Connection = mySQLConnection
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
                                            & "AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                             .Parameters.AddWithValue("@Job_Number", strJobNumber)
                             .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -247,7 +247,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                         With sqliteCommand
                             .Connection = sqliteConnection
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
                                            & "AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                             .Parameters.AddWithValue("@Job_Number", strJobNumber)
                             .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -314,13 +314,13 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' This method was written originally used in PLICS, but we only used it in here for 
     ''' pulling the project from UAT/Training to production for rollout.  
     ''' </summary>
-    ''' <remarks>"SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
+    ''' <remarks>"SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
     ''' AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Product_Included_Flag = ?Product_Included_Flag AND Sequence_Number = ?Sequence_Number)" 
     ''' if return parameters do not work correctly</remarks>
     <CLSCompliant(False)> _
     Public Overloads Function UpdateRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal dsCASCProductAdditional As DataSet, _
                                     ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, _
-                                    ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+                                    ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProductAdditional.UpdateRecords
         ' Saves the first table's added and modified rows on the caller's MySQL transaction
         ' and never commits it.
         Dim mySQLCommandBuilderObj As MySqlCommandBuilder
@@ -339,7 +339,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     ' on. No timeout is set, so the provider's default applies.
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number " _
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number " _
                                     & "AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
                     .Parameters.Add("?Job_Number", strJobNumber)
                     .Parameters.Add("?CR_Number", strCRNumber)
@@ -390,13 +390,13 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' This method was written originally used in PLICS, but we only used it in here for pulling 
     ''' the project from UAT/Training to production for rollout.
     ''' </summary>
-    ''' <remarks>"SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
+    ''' <remarks>"SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
     ''' AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Product_Included_Flag = ?Product_Included_Flag AND Sequence_Number = ?Sequence_Number)" 
     ''' if return parameters do not work correctly</remarks>
     <CLSCompliant(False)> _
     Public Overloads Function UpdateRecords(ByVal tr As SqlClient.SqlTransaction, ByVal dsCASCProductAdditional As DataSet, _
                                      ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, _
-                                     ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+                                     ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProductAdditional.UpdateRecords
         ' Saves the first table's added and modified rows on the caller's SQL Server
         ' transaction and never commits it.
         Dim mySQLCommandBuilderObj As SqlClient.SqlCommandBuilder
@@ -413,7 +413,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 With mySQLCommand
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
                                     & "AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                     .Parameters.AddWithValue("@Job_Number", strJobNumber)
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -474,13 +474,13 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' This method was written originally used in PLICS, but we only used it in here for pulling 
     ''' the project from UAT/Training to production for rollout.
     ''' </summary>
-    ''' <remarks>"SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
+    ''' <remarks>"SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number 
     ''' AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Product_Included_Flag = ?Product_Included_Flag AND Sequence_Number = ?Sequence_Number)" 
     ''' if return parameters do not work correctly</remarks>
     <CLSCompliant(False)> _
     Public Overloads Function UpdateRecords(ByVal tr As SQLite.SQLiteTransaction, ByVal dsCASCProductAdditional As DataSet, _
                                      ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, _
-                                     ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+                                     ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProductAdditional.UpdateRecords
         ' Saves the first table's added and modified rows on the caller's SQLite transaction
         ' and never commits it.
         Dim mySQLCommandBuilderObj As SQLite.SQLiteCommandBuilder
@@ -497,7 +497,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 With mySQLCommand
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL WHERE (Job_Number = @Job_Number " _
                                    & "AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                     .Parameters.AddWithValue("@Job_Number", strJobNumber)
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)

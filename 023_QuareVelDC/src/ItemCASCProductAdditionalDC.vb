@@ -724,7 +724,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' transaction.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) Implements IItemCASCProductAdditional.TRDelete
+    Public Sub Delete(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) Implements IItemCASCProductAdditional.Delete
 
         Dim objCmd As New MySqlCommand
 
@@ -776,7 +776,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' stay with the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) Implements IItemCASCProductAdditional.TRDelete
+    Public Sub Delete(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String, ByVal intAdditionalSequenceNumber As Integer) Implements IItemCASCProductAdditional.Delete
 
         Dim objCmd As New SqlCommand
 

@@ -406,7 +406,7 @@ Partial Public Class ItemCASCProductDC
   ''' caller must commit. On failure the caller's transaction has already been rolled back here.
   ''' </summary>
   <CLSCompliant(False)> _
-  Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+  Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProduct.SaveRecords
 
     Dim my_cmd As MySqlCommand
     Dim mydata_adp As MySqlDataAdapter
@@ -501,7 +501,7 @@ Partial Public Class ItemCASCProductDC
   ''' here, and rollback of tr on any failure.
   ''' </summary>
   <CLSCompliant(False)> _
-  Public Function SaveRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+  Public Function SaveRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProduct.SaveRecords
 
     Dim sql_cmd As SqlClient.SqlCommand
     Dim sqldata_adp As SqlClient.SqlDataAdapter
@@ -607,7 +607,7 @@ Partial Public Class ItemCASCProductDC
   ''' back here on any failure.
   ''' </summary>
   <CLSCompliant(False)> _
-  Public Function SaveRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+  Public Function SaveRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProduct.SaveRecords
 
     Dim sql_cmd As SQLiteCommand
     Dim sqldata_adp As SQLiteDataAdapter

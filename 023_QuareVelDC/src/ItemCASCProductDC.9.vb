@@ -356,7 +356,7 @@ Partial Public Class ItemCASCProductDC
     ''' connection, because both belong to the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function UpdateRecords(ByVal tr As MySqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+    Public Overloads Function UpdateRecords(ByVal tr As MySqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProduct.UpdateRecords
 
         Dim myCommand As New MySqlCommand
         Dim intRecordsAffected As Integer = 0
@@ -440,7 +440,7 @@ Partial Public Class ItemCASCProductDC
     ''' SqlException.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function UpdateRecords(ByVal tr As SqlClient.SqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+    Public Overloads Function UpdateRecords(ByVal tr As SqlClient.SqlTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProduct.UpdateRecords
 
         Dim myCommand As New SqlClient.SqlCommand
         Dim intRecordsAffected As Integer = 0
@@ -532,7 +532,7 @@ Partial Public Class ItemCASCProductDC
     ''' SQLiteException.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+    Public Overloads Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsItemCASCProduct As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemCASCProduct.UpdateRecords
 
         Dim myCommand As New SQLiteCommand
         Dim intRecordsAffected As Integer = 0

@@ -298,7 +298,7 @@ Partial Public Class ItemCASCProductDC
 #Region "Load Methods"
 
 	''' <summary>This method returns a DataSet with the records of table: TTEC_TED_ITEM_CASC_PRODUCT for a CR number and user.</summary>
-       Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+       Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
            ' Rows are selected by CR number and user only, so every job, item and sequence for
            ' that pair is returned.
@@ -415,7 +415,7 @@ Partial Public Class ItemCASCProductDC
 #Region "Delete Methods"
 
 	''' <summary>This method deletes a record and its additional records from table: TTEC_TED_ITEM_CASC_PRODUCT in its own transaction.</summary>
-	Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer) Implements IItemCASCProduct.Delete
+	Public Overloads Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer) Implements IItemCASCProduct.Delete
 
            Dim strDatabase As String = CalnoRixRegReader.getDatabaseType()
            ' Any database type other than the three below shows a configuration message and

@@ -498,4 +498,68 @@ Partial Public Class ItemCertificateDC
 
 #End Region
 
+#Region " Load "
+
+    ''' <summary>
+    ''' The certificate of one item, with its certificate ("CDS") descriptions. An item with no
+    ''' certificate row gives an empty structure.
+    ''' </summary>
+    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As QuareVel.Shared.Structures.structItemCertificate Implements IItemCertificate.Load
+        Dim sItemCertificate As New QuareVel.Shared.Structures.structItemCertificate
+        Dim dsRecords As DataSet = LoadRecords(strJobNumber, strCRNumber, strUserID)
+        If dsRecords.Tables.Count = 0 Then Return sItemCertificate
+        For Each drRecord As DataRow In dsRecords.Tables(0).Rows
+            If Convert.ToInt32(drRecord("Item_Number")) <> intItemNumber Then Continue For
+            With sItemCertificate
+                .JobNumber = Convert.ToString(drRecord("Job_Number"))
+                .CRNumber = Convert.ToString(drRecord("CR_Number"))
+                .UserID = Convert.ToString(drRecord("User_ID"))
+                .ItemNumber = intItemNumber
+                .ItemCertificateQuantity = Convert.ToDouble(drRecord("Item_Certificate_Quantity"))
+                .ItemCertificateUOM = Convert.ToString(drRecord("Item_Certificate_UOM"))
+                .ItemValue = Convert.ToDouble(drRecord("Item_Value"))
+                .CIFFOBAmount = Convert.ToDouble(drRecord("CIF_FOB_Amount"))
+                .ManufacturingCostDate = If(IsDBNull(drRecord("Manufacturing_Cost_Date")), CalnoRixConstant.MinDate, Convert.ToDateTime(drRecord("Manufacturing_Cost_Date")))
+                .TextileCategoryCode = Convert.ToString(drRecord("Textile_Category_Code"))
+                .TextileQuotaQuantity = Convert.ToDouble(drRecord("Textile_Quota_Quantity"))
+                .TextileQuotaUOM = Convert.ToString(drRecord("Textile_Quota_UOM"))
+                .ItemInvoiceNumber = Convert.ToString(drRecord("Item_Invoice_Number"))
+                .ItemInvoiceDate = If(IsDBNull(drRecord("Item_Invoice_Date")), CalnoRixConstant.MinDate, Convert.ToDateTime(drRecord("Item_Invoice_Date")))
+                .OriginCriterion1 = Convert.ToString(drRecord("Origin_Criterion_1"))
+                .OriginCriterion2 = Convert.ToString(drRecord("Origin_Criterion_2"))
+                .OriginCriterion3 = Convert.ToString(drRecord("Origin_Criterion_3"))
+                .CertificateHSCode = Convert.ToString(drRecord("Certificate_HS_Code"))
+                .ContentPercent = Convert.ToInt32(drRecord("Content_Percent"))
+                .CompleteIndicator = Not IsDBNull(drRecord("Complete_Indicator")) AndAlso Convert.ToBoolean(drRecord("Complete_Indicator"))
+                .TaskID = Convert.ToString(drRecord("Task_ID"))
+                .TimeStamp = If(IsDBNull(drRecord("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(drRecord("Time_Stamp")))
+            End With
+            Dim objDescription As IItemDescription = New ItemCertificateDescriptionDC
+            Dim lstDescriptions As New List(Of QuareVel.Shared.Structures.structItemDescription)
+            For Each drDescription As DataRow In objDescription.LoadRecords(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS").Tables(0).Rows
+                lstDescriptions.Add(objDescription.Load(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS", Convert.ToInt32(drDescription("Sequence_Number"))))
+            Next
+            sItemCertificate.ItemDescriptions = lstDescriptions.ToArray
+            Exit For
+        Next
+        Return sItemCertificate
+    End Function
+
+    ''' <summary>
+    ''' The transaction forms read outside the caller's transaction, as ItemDC does for the certificate.
+    ''' </summary>
+    Public Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As QuareVel.Shared.Structures.structItemCertificate Implements IItemCertificate.Load
+        Return Load(strJobNumber, strCRNumber, strUserID, intItemNumber)
+    End Function
+
+    Public Function Load(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As QuareVel.Shared.Structures.structItemCertificate Implements IItemCertificate.Load
+        Return Load(strJobNumber, strCRNumber, strUserID, intItemNumber)
+    End Function
+
+    Public Function Load(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) As QuareVel.Shared.Structures.structItemCertificate Implements IItemCertificate.Load
+        Return Load(strJobNumber, strCRNumber, strUserID, intItemNumber)
+    End Function
+
+#End Region
+
 End Class

@@ -24,7 +24,7 @@ Partial Public Class ItemCertificateDC
     ''' the overload that takes a transaction when the item must be stored together with other
     ''' writes.
     ''' </summary>
-    Public Sub Save(ByVal sItemCertificate As structItemCertificate) Implements IItemCertificate.Save
+    Public Overloads Sub Save(ByVal sItemCertificate As structItemCertificate) Implements IItemCertificate.Save
 
         ' The type string picks the branch below. It must match one of the Case labels ("MySQL",
         ' "SQLEXPRESS", "SQLite") or no data is saved.

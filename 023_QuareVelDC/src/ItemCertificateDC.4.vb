@@ -20,7 +20,7 @@ Partial Public Class ItemCertificateDC
     ''' commit or roll it back again.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sItemCertificate As SCS.structItemCertificate) _
+    Public Overloads Sub Save(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sItemCertificate As SCS.structItemCertificate) _
         Implements [Shared].Interfaces.IItemCertificate.Save
 
         Dim cmd As New System.Data.SqlClient.SqlCommand
@@ -173,7 +173,7 @@ Partial Public Class ItemCertificateDC
     ''' rules, description filter and rollback behaviour.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sItemCertificate As SCS.structItemCertificate) _
+    Public Overloads Sub Save(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sItemCertificate As SCS.structItemCertificate) _
         Implements [Shared].Interfaces.IItemCertificate.Save
 
         Dim cmd As New System.Data.SQLite.SQLiteCommand

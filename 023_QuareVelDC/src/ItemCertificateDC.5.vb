@@ -15,7 +15,9 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
     ''' Set only in the SQL Server Express error path, where it holds the message found for the
     ''' error number.
     ''' </summary>
+#If False Then ' Left out: ItemCertificateDC.vb declares this field.
     Private mstrErrorMessage As String
+#End If
 
 #Region " Update Subroutines "
 
@@ -100,7 +102,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     ' MySQL Connector/NET marks named parameters with "?", while the SQL
                     ' Server and SQLite branches use "@". The names in the text must match the
                     ' Parameters entries exactly.
-                    mcComm.CommandText = "UPDATE TTEC_TED_ITEM_CASC_PRODUCT " & _
+                    mcComm.CommandText = "UPDATE TTEC_TED_ITEM_CERTIFICATE " & _
                                             "SET Item_Certificate_Quantity = ?Item_Certificate_Quantity, " & _
                                                 "Item_Certificate_UOM = ?Item_Certificate_UOM, " & _
                                                 "Item_Value = ?Item_Value, " & _
@@ -243,7 +245,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     ' Allows up to 120 seconds for the UPDATE statement. The description calls
                     ' below create their own commands.
                     seComm.CommandTimeout = 120
-                    seComm.CommandText = "UPDATE TTEC_TED_ITEM_CASC_PRODUCT " & _
+                    seComm.CommandText = "UPDATE TTEC_TED_ITEM_CERTIFICATE " & _
                                             "SET Item_Certificate_Quantity = @Item_Certificate_Quantity, " & _
                                                 "Item_Certificate_UOM = @Item_Certificate_UOM, " & _
                                                 "Item_Value = @Item_Value, " & _
@@ -388,7 +390,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     ' Allows up to 120 seconds for the UPDATE statement. The description calls
                     ' below create their own commands.
                     m_cComm.CommandTimeout = 120
-                    m_cComm.CommandText = "UPDATE TTEC_TED_ITEM_CASC_PRODUCT " & _
+                    m_cComm.CommandText = "UPDATE TTEC_TED_ITEM_CERTIFICATE " & _
                                             "SET Item_Certificate_Quantity = @Item_Certificate_Quantity, " & _
                                                 "Item_Certificate_UOM = @Item_Certificate_UOM, " & _
                                                 "Item_Value = @Item_Value, " & _
@@ -552,7 +554,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
             ' The command is tied to the caller's transaction, so the update lands in the same
             ' unit of work as the caller's other statements.
             m_cComm.Transaction = tr
-            m_cComm.CommandText = "UPDATE TTEC_TED_ITEM_CASC_PRODUCT " & _
+            m_cComm.CommandText = "UPDATE TTEC_TED_ITEM_CERTIFICATE " & _
                                     "SET Item_Certificate_Quantity = ?Item_Certificate_Quantity, " & _
                                         "Item_Certificate_UOM = ?Item_Certificate_UOM, " & _
                                         "Item_Value = ?Item_Value, " & _

@@ -51,7 +51,7 @@ Partial Public Class ItemCertificateDC
             With cmdUpdate
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "UPDATE TTEC_TED_ITEM_CASC_PRODUCT " & _
+                .CommandText = "UPDATE TTEC_TED_ITEM_CERTIFICATE " & _
                                "SET Item_Certificate_Quantity = @Item_Certificate_Quantity, Item_Certificate_UOM = @Item_Certificate_UOM, " & _
                                "Item_Value = @Item_Value, CIF_FOB_Amount = @CIF_FOB_Amount, Manufacturing_Cost_Date = @Manufacturing_Cost_Date, " & _
                                "Textile_Category_Code = @Textile_Category_Code, Textile_Quota_Quantity = @Textile_Quota_Quantity, Textile_Quota_UOM = @Textile_Quota_UOM, " & _
@@ -198,7 +198,7 @@ Partial Public Class ItemCertificateDC
                 .Transaction = tr
                 ' SQLite accepts the same @name parameters, so the statement text matches the SQL
                 ' Server version.
-                .CommandText = "UPDATE TTEC_TED_ITEM_CASC_PRODUCT " & _
+                .CommandText = "UPDATE TTEC_TED_ITEM_CERTIFICATE " & _
                                "SET Item_Certificate_Quantity = @Item_Certificate_Quantity, Item_Certificate_UOM = @Item_Certificate_UOM, " & _
                                "Item_Value = @Item_Value, CIF_FOB_Amount = @CIF_FOB_Amount, Manufacturing_Cost_Date = @Manufacturing_Cost_Date, " & _
                                "Textile_Category_Code = @Textile_Category_Code, Textile_Quota_Quantity = @Textile_Quota_Quantity, Textile_Quota_UOM = @Textile_Quota_UOM, " & _

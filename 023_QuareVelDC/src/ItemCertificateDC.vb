@@ -624,7 +624,7 @@ Partial Public Class ItemCertificateDC
     ''' Deletes the one row matching all four keys, using its own connection. If no row matches,
     ''' nothing happens and no error is reported, because the affected-row count is not read.
     ''' </summary>
-    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements IItemCertificate.Delete
+    Public Overloads Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements IItemCertificate.Delete
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 
         ' Each branch opens and closes its own connection, so this delete cannot join a caller's
@@ -747,7 +747,7 @@ Partial Public Class ItemCertificateDC
     '''  Delete from Item Certificate table.
     ''' </summary>
     <CLSCompliantAttribute(False)> _
-    Public Sub Delete(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements IItemCertificate.Delete
+    Public Overloads Sub Delete(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements IItemCertificate.Delete
 
         ' The caller owns the transaction and its connection. This method neither opens, closes,
         ' commits nor rolls back, and the delete takes effect only when the caller commits.

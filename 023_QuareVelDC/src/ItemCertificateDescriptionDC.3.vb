@@ -253,7 +253,7 @@ Partial Public Class ItemCertificateDescriptionDC
     <CLSCompliant(False)> _
     Public Function Load(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, _
                 ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String, _
-                ByVal intSequenceNumber As Integer) As structItemDescription
+                ByVal intSequenceNumber As Integer) As structItemDescription Implements IItemDescription.Load
         Dim cmd As New MySqlCommand
         Dim da As New MySqlDataAdapter(cmd)
         Dim dt As New DataSet
@@ -336,7 +336,7 @@ Partial Public Class ItemCertificateDescriptionDC
     <CLSCompliant(False)> _
     Public Function Load(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, _
                 ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String, _
-                ByVal intSequenceNumber As Integer) As structItemDescription
+                ByVal intSequenceNumber As Integer) As structItemDescription Implements IItemDescription.Load
         Dim cmd As New SqlCommand
         Dim da As New SqlDataAdapter(cmd)
         Dim dt As New DataSet
@@ -431,7 +431,7 @@ Partial Public Class ItemCertificateDescriptionDC
     <CLSCompliant(False)> _
     Public Function Load(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, _
                 ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String, _
-                ByVal intSequenceNumber As Integer) As structItemDescription
+                ByVal intSequenceNumber As Integer) As structItemDescription Implements IItemDescription.Load
         Dim cmd As New SQLiteCommand
         Dim da As New SQLiteDataAdapter(cmd)
         Dim dt As New DataSet

@@ -171,7 +171,7 @@ Partial Public Class ItemCertificateDescriptionDC
     <CLSCompliant(False)> _
 Public Function LoadRecords(ByVal tr As MySqlTransaction, _
      ByVal strJobNumber As String, ByVal strCRNumber As String, _
-     ByVal strUserID As String) As DataSet
+     ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IItemDescription.LoadRecords
 
         Dim CMD As New MySqlCommand
         Dim da As New MySqlDataAdapter(CMD)
@@ -212,7 +212,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
     <CLSCompliant(False)> _
 Public Function LoadRecords(ByVal tr As SqlTransaction, _
      ByVal strJobNumber As String, ByVal strCRNumber As String, _
-     ByVal strUserID As String) As DataSet
+     ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IItemDescription.LoadRecords
 
         Dim CMD As New SqlCommand
         Dim da As New SqlDataAdapter(CMD)
@@ -262,7 +262,7 @@ Public Function LoadRecords(ByVal tr As SqlTransaction, _
     <CLSCompliant(False)> _
 Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
      ByVal strJobNumber As String, ByVal strCRNumber As String, _
-     ByVal strUserID As String) As DataSet
+     ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IItemDescription.LoadRecords
 
         Dim CMD As New SQLiteCommand
         Dim da As New SQLiteDataAdapter(CMD)
@@ -442,7 +442,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
 Public Function LoadRecords(ByVal tr As MySqlTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
     ByVal strUserID As String, ByVal intItemNumber As Integer, _
-    ByVal strDescriptionType As String) As DataSet
+    ByVal strDescriptionType As String) As DataSet Implements QuareVel.Shared.Interfaces.IItemDescription.LoadRecords
 
         Dim CMD As New MySqlCommand
         Dim da As New MySqlDataAdapter(CMD)
@@ -486,7 +486,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
 Public Function LoadRecords(ByVal tr As SqlTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
     ByVal strUserID As String, ByVal intItemNumber As Integer, _
-    ByVal strDescriptionType As String) As DataSet
+    ByVal strDescriptionType As String) As DataSet Implements QuareVel.Shared.Interfaces.IItemDescription.LoadRecords
 
         Dim CMD As New SqlCommand
         Dim da As New SqlDataAdapter(CMD)
@@ -539,7 +539,7 @@ Public Function LoadRecords(ByVal tr As SqlTransaction, _
 Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
     ByVal strJobNumber As String, ByVal strCRNumber As String, _
     ByVal strUserID As String, ByVal intItemNumber As Integer, _
-    ByVal strDescriptionType As String) As DataSet
+    ByVal strDescriptionType As String) As DataSet Implements QuareVel.Shared.Interfaces.IItemDescription.LoadRecords
 
         Dim CMD As New SQLiteCommand
         Dim da As New SQLiteDataAdapter(CMD)

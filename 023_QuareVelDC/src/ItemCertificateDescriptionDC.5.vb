@@ -44,7 +44,7 @@ Partial Public Class ItemCertificateDescriptionDC
         Select Case mstrDBType
             Case "MySQL"
 
-                Dim strConnString As String = calnorix.utilities.clordregreader.getConnString(mstrDBType, "")
+                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
                 Dim mcn As New MySqlConnection(strConnString)
                 Dim msc As New MySqlCommand
 
@@ -89,7 +89,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     ' The prompt-free exception log runs only when the Windows user is in the
                     ' built-in Administrators role.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                        calnorix.utilities.clordexceptionevent.logNoPrompt(sqlx)
+                        calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
                     End If
                     ' The error database records every caught database error, whatever the user's
                     ' role.
@@ -103,7 +103,7 @@ Partial Public Class ItemCertificateDescriptionDC
             ' SQL Server parameters use the @ prefix, while MySQL uses ?. A name in the command
             ' text must match the name given to AddWithValue.
             Case "SQLEXPRESS"
-                Dim strConnString As String = calnorix.utilities.clordregreader.getConnString(mstrDBType, "")
+                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
 
                 Dim conn As New SqlClient.SqlConnection(strConnString)
                 Dim comm As New SqlClient.SqlCommand
@@ -153,7 +153,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     End If
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                        calnorix.utilities.clordexceptionevent.logNoPrompt(sqlx)
+                        calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
                     End If
                     ' The error is handled here and not rethrown. Save returns normally after a
                     ' SQL Server error.
@@ -163,7 +163,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 End Try
             Case "SQLEite"
 
-                Dim strConnString As String = calnorix.utilities.clordregreader.getConnString(mstrDBType, "")
+                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
 
                 Dim conn As New SQLite.SQLiteConnection(strConnString)
                 Dim comm As New SQLite.SQLiteCommand
@@ -205,7 +205,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     MessageBox.Show("Item Description - " & sqlx.Message, "Save Item Description")
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                        calnorix.utilities.clordexceptionevent.logNoPrompt(sqlx)
+                        calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
                     End If
                     ' As in the other branches, the error is logged and Save returns normally.
                     ErrorDatabase.LogException(sqlx)
@@ -277,7 +277,7 @@ Partial Public Class ItemCertificateDescriptionDC
             comm = Nothing
         Catch sqlx As SqlClient.SqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                calnorix.utilities.clordexceptionevent.logNoPrompt(sqlx)
+                calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
             ErrorDatabase.LogException(sqlx)
         Catch ex As Exception
@@ -349,7 +349,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                calnorix.utilities.clordexceptionevent.logNoPrompt(sqlx)
+                calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
             ' The exception is not rethrown, so the caller's transaction stays open and Save
             ' returns normally.
@@ -418,7 +418,7 @@ Partial Public Class ItemCertificateDescriptionDC
             MessageBox.Show("Item Description - " & sqlx.Message, "Save Item Description")
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                calnorix.utilities.clordexceptionevent.logNoPrompt(sqlx)
+                calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
             ' The error is logged and not rethrown, so the caller decides on its own whether to
             ' roll back.

@@ -24,7 +24,7 @@ Partial Public Class ItemCertificateDescriptionDC
                             ByRef strCRNumber As String, _
                             ByRef strUserID As String, _
                             ByRef intItemNumber As Integer, _
-                            ByRef strErrorMessage As String) As Boolean
+                            ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemDescription.SaveRecords
 
         ' Any value other than "MySQL", "SQLEXPRESS" or "SQLite" goes to Case Else.
         Dim strType As String = CalnoRixRegReader.getDatabaseType
@@ -260,7 +260,7 @@ Partial Public Class ItemCertificateDescriptionDC
                             ByRef strCRNumber As String, _
                             ByRef strUserID As String, _
                             ByRef intItemNumber As Integer, _
-                            ByRef strErrorMessage As String) As Boolean
+                            ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemDescription.SaveRecords
 
         Dim myCmdBuilder As MySql.Data.MySqlClient.MySqlCommandBuilder
         Dim myCommand As New MySql.Data.MySqlClient.MySqlCommand
@@ -327,7 +327,7 @@ Partial Public Class ItemCertificateDescriptionDC
                             ByRef strCRNumber As String, _
                             ByRef strUserID As String, _
                             ByRef intItemNumber As Integer, _
-                            ByRef strErrorMessage As String) As Boolean
+                            ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemDescription.SaveRecords
 
         Dim objCmdBuilder As System.Data.SqlClient.SqlCommandBuilder
         Dim objCommand As New System.Data.SqlClient.SqlCommand
@@ -397,7 +397,7 @@ Partial Public Class ItemCertificateDescriptionDC
                             ByRef strCRNumber As String, _
                             ByRef strUserID As String, _
                             ByRef intItemNumber As Integer, _
-                            ByRef strErrorMessage As String) As Boolean
+                            ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemDescription.SaveRecords
 
         Dim objCmdBuilder As System.Data.SQLite.SQLiteCommandBuilder
         Dim objCommand As New System.Data.SQLite.SQLiteCommand

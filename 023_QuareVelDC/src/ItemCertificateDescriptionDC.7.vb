@@ -54,7 +54,7 @@ Partial Public Class ItemCertificateDescriptionDC
                         ' MySQL placeholders use the ?name form, and each one must match a
                         ' name passed to Parameters.Add below. A mismatched name leaves that
                         ' placeholder unbound.
-                        .CommandText = "UPDATE TTEC_TED_INVOICE SET Description_1 = ?Description_1, Description_2 = ?Description_2, " &
+                        .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION SET Description_1 = ?Description_1, Description_2 = ?Description_2, " &
                             "Description_3 = ?Description_3, Description_4 = ?Description_4, Description_5 = ?Description_5, " &
                             "Complete_Indicator = ?Complete_Indicator, Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND " &
                             "User_ID = ?User_ID AND Item_Number = ?Item_Number AND Description_Type = ?Description_Type AND Sequence_Number = ?Sequence_Number)"
@@ -114,7 +114,7 @@ Partial Public Class ItemCertificateDescriptionDC
                         ' SQL Server uses @name placeholders, and each must match a name given
                         ' to AddWithValue. AddWithValue infers each parameter's type from the
                         ' value's .NET type.
-                        .CommandText = "UPDATE TTEC_TED_INVOICE SET Description_1 = @Description_1, Description_2 = @Description_2, " &
+                        .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION SET Description_1 = @Description_1, Description_2 = @Description_2, " &
                             "Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, " &
                             "Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND " &
                             "User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type AND Sequence_Number = @Sequence_Number)"
@@ -176,7 +176,7 @@ Partial Public Class ItemCertificateDescriptionDC
                         .Connection = myConn
                         .CommandTimeout = 120
 
-                        .CommandText = "UPDATE TTEC_TED_INVOICE SET Description_1 = @Description_1, Description_2 = @Description_2, " &
+                        .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION SET Description_1 = @Description_1, Description_2 = @Description_2, " &
                             "Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, " &
                             "Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND " &
                             "User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type AND Sequence_Number = @Sequence_Number)"
@@ -250,7 +250,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 ' an open transaction that is not enlisted in it is rejected by the provider.
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "UPDATE TTEC_TED_INVOICE SET Description_1 = ?Description_1, Description_2 = ?Description_2, " &
+                .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION SET Description_1 = ?Description_1, Description_2 = ?Description_2, " &
                     "Description_3 = ?Description_3, Description_4 = ?Description_4, Description_5 = ?Description_5, " &
                     "Complete_Indicator = ?Complete_Indicator, Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND " &
                     "User_ID = ?User_ID AND Item_Number = ?Item_Number AND Description_Type = ?Description_Type AND Sequence_Number = ?Sequence_Number)"
@@ -310,7 +310,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 ' committed or rolled back, the provider rejects the command.
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "UPDATE TTEC_TED_INVOICE SET Description_1 = @Description_1, Description_2 = @Description_2, " &
+                .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION SET Description_1 = @Description_1, Description_2 = @Description_2, " &
                     "Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, " &
                     "Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND " &
                     "User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type AND Sequence_Number = @Sequence_Number)"
@@ -382,7 +382,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 .Transaction = tr
                 ' SQLite accepts the same @name placeholders as SQL Server, so this statement
                 ' text matches that branch.
-                .CommandText = "UPDATE TTEC_TED_INVOICE SET Description_1 = @Description_1, Description_2 = @Description_2, " &
+                .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION SET Description_1 = @Description_1, Description_2 = @Description_2, " &
                     "Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, " &
                     "Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND " &
                     "User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type AND Sequence_Number = @Sequence_Number)"

@@ -294,7 +294,17 @@ Partial Public Class ItemCertificateDescriptionDC
         End Set
     End Property
 
-    Public Property TimeStamp() As Date Implements QuareVel.Shared.Interfaces.IItemDescription.TimeStamp
+    ''' <summary>
+    ''' Certificate descriptions hold five lines; these complete IItemDescription and are not stored.
+    ''' </summary>
+    Public Property Description6 As String Implements QuareVel.Shared.Interfaces.IItemDescription.Description6
+    Public Property Description7 As String Implements QuareVel.Shared.Interfaces.IItemDescription.Description7
+    Public Property Description8 As String Implements QuareVel.Shared.Interfaces.IItemDescription.Description8
+    Public Property Description9 As String Implements QuareVel.Shared.Interfaces.IItemDescription.Description9
+    Public Property Description10 As String Implements QuareVel.Shared.Interfaces.IItemDescription.Description10
+    Public Property Description11 As String Implements QuareVel.Shared.Interfaces.IItemDescription.Description11
+
+    Public Property TimeStamp() As Date
         Get
             Return mdteTimeStamp
         End Get

@@ -20,7 +20,7 @@ Partial Public Class ItemDC
     ''' unchanged. On a failure inside the transaction the work is rolled back and the exception is
     ''' rethrown to the caller.
     ''' </summary>
-    Public Sub Update(ByVal sItem As structItem, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    Public Sub Update(ByVal sItem As structItem, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItem.Update
         ' Read once per call. The value must exactly match one of the Case labels below, "MySQL",
         ' "SQLEXPRESS" or "SQLite", for any database work to happen.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType

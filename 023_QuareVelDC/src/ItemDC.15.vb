@@ -30,7 +30,7 @@ Partial Public Class ItemDC
                     ByRef strJobNumber As String, _
                     ByRef strCRNumber As String, _
                     ByRef strUserID As String, _
-                    ByRef intSequenceNumber As Integer)
+                    ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItem.Update
 
         ' Copies the incoming item into this object, rewrites the item row, then replaces its
         ' descriptions, marks and numbers, controlled products and certificate. All of this

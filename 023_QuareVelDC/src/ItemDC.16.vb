@@ -8,6 +8,7 @@ Partial Public Class ItemDC
     Inherits MarshalByRefObject
     Implements IItem
 
+#If False Then ' Left out: these auto-properties repeat the validating properties of ItemDC.vb, which are kept.
     Public Property JobNumber As String Implements IItem.JobNumber
     Public Property CRNumber As String Implements IItem.CRNumber
     Public Property UserID As String Implements IItem.UserID
@@ -83,6 +84,7 @@ Partial Public Class ItemDC
     Public Property TaskID As String Implements IItem.TaskID
     Public Property TimeStamp As Date Implements IItem.TimeStamp
     Public Property ItemCertficateCDSIndicator As Boolean Implements IItem.ItemCertficateCDSIndicator
+#End If
 
     ''' <summary>
     ''' The caller owns the transaction, but on any exception this method has already rolled it back

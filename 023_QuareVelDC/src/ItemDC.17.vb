@@ -19,7 +19,7 @@ Partial Public Class ItemDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sItem As structItem, ByRef strJobNumber As String, _
-    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IItem.Update
         ' The command runs on tr.Connection, so tr must still be open with its connection
         ' attached when this is called.
         Dim cmd As New SQLiteCommand()

@@ -12,7 +12,7 @@ Partial Public Class ItemDC
     ''' transaction on the configured engine. Returns True only when at least one row was
     ''' written and committed; strErrorMessage holds the reason otherwise.
     ''' </summary>
-    Public Function UpdateRecords(ByVal dsItem As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Function UpdateRecords(ByVal dsItem As System.Data.DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItem.UpdateRecords
 
         ' DESCRIPTION:  To insert records from a dataset into the database.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
@@ -45,7 +45,7 @@ Partial Public Class ItemDC
                             ' CommandTimeout is in seconds, so each statement may run for up
                             ' to two minutes.
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM " & _
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM " & _
                                             "WHERE (Job_Number = ?Job_Number " & _
                                                   "AND CR_Number = ?CR_Number " & _
                                                   "AND User_ID = ?User_ID)"
@@ -131,7 +131,7 @@ Partial Public Class ItemDC
                         With objSQLMc
                             .Connection = objSQLCon
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM " & _
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM " & _
                                             "WHERE (Job_Number = @Job_Number " & _
                                                   "AND CR_Number = @CR_Number " & _
                                                   "AND User_ID = @User_ID)"
@@ -210,7 +210,7 @@ Partial Public Class ItemDC
                         With objSLCmd
                             .Connection = objSLCon
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM " & _
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM " & _
                                 "WHERE (Job_Number = @Job_Number " & _
                                       "AND CR_Number = @CR_Number " & _
                                       "AND User_ID = @User_ID)"
@@ -277,7 +277,7 @@ Partial Public Class ItemDC
     Public Function UpdateRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, _
                                     ByVal dsItem As System.Data.DataSet, ByRef strJobNumber As String, _
                                     ByRef strCRNumber As String, ByRef strUserID As String, _
-                                    ByRef strErrorMessage As String) As Boolean
+                                    ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItem.UpdateRecords
         ' DESCRIPTION:  To insert or update records from a dataset into the database.
         Dim objCommand As New MySql.Data.MySqlClient.MySqlCommand
         Dim objMSCb As MySql.Data.MySqlClient.MySqlCommandBuilder
@@ -294,7 +294,7 @@ Partial Public Class ItemDC
                     ' part of the caller's unit of work.
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM " & _
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM " & _
                                     "WHERE (Job_Number = ?Job_Number " & _
                                           "AND CR_Number = ?CR_Number " & _
                                           "AND User_ID = ?User_ID)"
@@ -352,7 +352,7 @@ Partial Public Class ItemDC
     Public Function UpdateRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, _
                                     ByVal dsItem As System.Data.DataSet, ByRef strJobNumber As String, _
                                     ByRef strCRNumber As String, ByRef strUserID As String, _
-                                    ByRef strErrorMessage As String) As Boolean
+                                    ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItem.UpdateRecords
         ' DESCRIPTION:  To insert or update records from a dataset into the database.
         Dim objCommand As New System.Data.SqlClient.SqlCommand
         Dim objSQLCb As System.Data.SqlClient.SqlCommandBuilder
@@ -367,7 +367,7 @@ Partial Public Class ItemDC
                 With objCommand
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM " & _
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM " & _
                                     "WHERE (Job_Number = @Job_Number " & _
                                           "AND CR_Number = @CR_Number " & _
                                           "AND User_ID = @User_ID)"
@@ -426,7 +426,7 @@ Partial Public Class ItemDC
     Public Function UpdateRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, _
                                     ByVal dsItem As System.Data.DataSet, ByRef strJobNumber As String, _
                                     ByRef strCRNumber As String, ByRef strUserID As String, _
-                                    ByRef strErrorMessage As String) As Boolean
+                                    ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItem.UpdateRecords
         ' DESCRIPTION:  To insert or update records from a dataset into the database.
         Dim objCommand As New System.Data.SQLite.SQLiteCommand
         Dim objSLCb As System.Data.SQLite.SQLiteCommandBuilder
@@ -441,7 +441,7 @@ Partial Public Class ItemDC
                 With objCommand
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM " & _
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM " & _
                         "WHERE (Job_Number = @Job_Number " & _
                               "AND CR_Number = @CR_Number " & _
                               "AND User_ID = @User_ID)"

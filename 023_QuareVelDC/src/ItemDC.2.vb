@@ -465,7 +465,7 @@ Partial Public Class ItemDC
     ''' caller. Other exceptions are rethrown. An unrecognised database type shows a
     ''' configuration message and returns the empty DataSet.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements IBaseInterface.LoadProxy
 
         ' Only "MySQL", "SQLEXPRESS" and "SQLite" select a branch, in both methods. Any other
         ' value falls to Case Else.
@@ -652,7 +652,7 @@ Partial Public Class ItemDC
     ''' exceptions are logged, shown to the user except under MySQL, rolled back and rethrown.
     ''' Any other exception is rolled back and rethrown without a message.
     ''' </summary>
-    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, _
+    Public Overloads Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, _
                        ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements IItem.Delete
 
         Dim strDatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()

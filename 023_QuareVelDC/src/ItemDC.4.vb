@@ -338,7 +338,7 @@ Partial Public Class ItemDC
                     structItem.ItemMarksAndNumbers(intCounter).UserID = Convert.ToString(drDR.Item("User_ID"))
                     structItem.ItemMarksAndNumbers(intCounter).ItemNumber = Convert.ToInt32(drDR.Item("Item_Number"))
                     structItem.ItemMarksAndNumbers(intCounter).SequenceNumber = Convert.ToInt32(drDR.Item("Sequence_Number"))
-                    structItem.ItemMarksAndNumbers(intCounter).MarksAndNumbers = Convert.ToString(drDR.Item("MarksAndNumbers"))
+                    structItem.ItemMarksAndNumbers(intCounter).MarksAndNumbers = Convert.ToString(drDR.Item("Marks_And_Numbers"))
                     If IsDBNull(drDR.Item("Complete_Indicator")) Then
                         structItem.ItemMarksAndNumbers(intCounter).CompleteIndicator = False
                     Else
@@ -406,7 +406,7 @@ Partial Public Class ItemDC
                 structItem.ItemCertificate.TextileCategoryCode = structItemCertificate.TextileCategoryCode
                 structItem.ItemCertificate.TextileQuotaQuantity = structItemCertificate.TextileQuotaQuantity
                 structItem.ItemCertificate.TextileQuotaUOM = structItemCertificate.TextileQuotaUOM
-                structItem.ItemCertificate.ItemInvoiceNumber = structItemCertificate.TextileQuotaUOM
+                structItem.ItemCertificate.ItemInvoiceNumber = structItemCertificate.ItemInvoiceNumber
                 structItem.ItemCertificate.ItemInvoiceDate = structItemCertificate.ItemInvoiceDate
                 structItem.ItemCertificate.OriginCriterion1 = structItemCertificate.OriginCriterion1
                 structItem.ItemCertificate.OriginCriterion2 = structItemCertificate.OriginCriterion2

@@ -21,7 +21,7 @@ Partial Public Class ItemDC
                          ByVal strJobNumber As String,
                          ByVal strCRNumber As String,
                          ByVal strUserID As String,
-                         ByVal intSequenceNumber As Integer) As structItem
+                         ByVal intSequenceNumber As Integer) As structItem Implements IItem.Load
         Dim cmd As New MySqlCommand
         Dim da As New MySqlDataAdapter(cmd)
         Dim ds As New DataSet
@@ -219,7 +219,7 @@ Partial Public Class ItemDC
                     M_structItem.ItemMarksAndNumbers(X).UserID = CStr(objRow.Item("User_ID"))
                     M_structItem.ItemMarksAndNumbers(X).ItemNumber = CInt(objRow.Item("Item_Number"))
                     M_structItem.ItemMarksAndNumbers(X).SequenceNumber = CInt(objRow.Item("Sequence_Number"))
-                    M_structItem.ItemMarksAndNumbers(X).MarksAndNumbers = CStr(objRow.Item("MarksAndNumbers"))
+                    M_structItem.ItemMarksAndNumbers(X).MarksAndNumbers = CStr(objRow.Item("Marks_And_Numbers"))
                     If IsDBNull(objRow.Item("Complete_Indicator")) = True Then
                         M_structItem.ItemMarksAndNumbers(X).CompleteIndicator = False
                     Else

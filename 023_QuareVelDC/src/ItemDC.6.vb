@@ -225,7 +225,7 @@ Partial Public Class ItemDC
                         structItem.ItemMarksAndNumbers(intCount).UserID = Convert.ToString(objDataRow.Item("User_ID"))
                         structItem.ItemMarksAndNumbers(intCount).ItemNumber = Convert.ToInt32(objDataRow.Item("Item_Number"))
                         structItem.ItemMarksAndNumbers(intCount).SequenceNumber = Convert.ToInt32(objDataRow.Item("Sequence_Number"))
-                        structItem.ItemMarksAndNumbers(intCount).MarksAndNumbers = Convert.ToString(objDataRow.Item("MarksAndNumbers"))
+                        structItem.ItemMarksAndNumbers(intCount).MarksAndNumbers = Convert.ToString(objDataRow.Item("Marks_And_Numbers"))
                         If IsDBNull(.Item("Complete_Indicator")) Then
                             structItem.ItemMarksAndNumbers(intCount).CompleteIndicator = False
                         Else

@@ -14,7 +14,7 @@ Partial Public Class ItemDC
     ''' the CASC products and the certificate.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function Load(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structItem
+    Public Function Load(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) As structItem Implements QuareVel.Shared.Interfaces.IItem.Load
         Dim cmdSelect As New SQLiteCommand
         Dim daSelect As New SQLiteDataAdapter(cmdSelect)
         Dim dtsRecord As New DataSet
@@ -225,7 +225,7 @@ Partial Public Class ItemDC
                     structRecord.ItemMarksAndNumbers(idxItemMarksAndNumbers).UserID = Convert.ToString(structItemMarksAndNumbers.Item("User_ID"))
                     structRecord.ItemMarksAndNumbers(idxItemMarksAndNumbers).ItemNumber = Convert.ToInt32(structItemMarksAndNumbers.Item("Item_Number"))
                     structRecord.ItemMarksAndNumbers(idxItemMarksAndNumbers).SequenceNumber = Convert.ToInt32(structItemMarksAndNumbers.Item("Sequence_Number"))
-                    structRecord.ItemMarksAndNumbers(idxItemMarksAndNumbers).MarksAndNumbers = Convert.ToString(structItemMarksAndNumbers.Item("MarksAndNumbers"))
+                    structRecord.ItemMarksAndNumbers(idxItemMarksAndNumbers).MarksAndNumbers = Convert.ToString(structItemMarksAndNumbers.Item("Marks_And_Numbers"))
                     If IsDBNull(structItemMarksAndNumbers.Item("Complete_Indicator")) Then
                         structRecord.ItemMarksAndNumbers(idxItemMarksAndNumbers).CompleteIndicator = False
                     Else

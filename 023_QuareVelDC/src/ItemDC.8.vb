@@ -145,7 +145,7 @@ Partial Public Class ItemDC
 #Region "Database Transaction Overloads"
 
     <System.CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IItem.LoadRecords
         Dim myCommand As New MySql.Data.MySqlClient.MySqlCommand
         Dim myDataAdapter As New MySql.Data.MySqlClient.MySqlDataAdapter(myCommand)
         Dim ds As New DataSet
@@ -178,7 +178,7 @@ Partial Public Class ItemDC
     End Function
 
     <System.CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadRecords(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IItem.LoadRecords
         Dim myCommand As New SqlClient.SqlCommand
         Dim myDataAdapter As New SqlClient.SqlDataAdapter(myCommand)
         Dim ds As New DataSet
@@ -217,7 +217,7 @@ Partial Public Class ItemDC
     End Function
 
     <System.CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IItem.LoadRecords
         Dim myCommand As New SQLiteCommand
         Dim myDataAdapter As New SQLiteDataAdapter(myCommand)
         Dim ds As New DataSet

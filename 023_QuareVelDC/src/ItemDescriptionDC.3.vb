@@ -23,7 +23,7 @@ Partial Public Class ItemDescriptionDC
                 .Transaction = tr
                 ' No Sequence_Number in this filter, so every sequence row for the job, change
                 ' request, user, item and description type is removed in one call.
-                .CommandText = "DELETE FROM ZENLAVO_TED_ITEM_DESCRIPTION " & _
+                .CommandText = "DELETE FROM TTEC_TED_ITEM_DESCRIPTION " & _
                     "WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -76,7 +76,7 @@ Partial Public Class ItemDescriptionDC
                         ' Timeout is in seconds and applies to each provider's command.
                         .CommandTimeout = 120
                         ' MySQL parameters use the ? prefix; the other providers here use @.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION " &
+                        .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION " &
                             "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Description_Type = ?Description_Type AND Sequence_Number = ?Sequence_Number)"
                         ' Each parameter is given an explicit type here, so the provider does not
                         ' infer it from the value.
@@ -111,7 +111,7 @@ Partial Public Class ItemDescriptionDC
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) reads without waiting on row locks, so rows written by
                         ' other uncommitted transactions can be returned.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WITH(NOLOCK) " & _
                             "WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type AND Sequence_Number = @Sequence_Number)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -151,7 +151,7 @@ Partial Public Class ItemDescriptionDC
                     With cmd
                         .Connection = lite
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION " & _
                             "WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type AND Sequence_Number = @Sequence_Number)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -237,7 +237,7 @@ Partial Public Class ItemDescriptionDC
             With cmdSelect
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION " & _
+                .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION " & _
                     "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Description_Type = ?Description_Type AND Sequence_Number = ?Sequence_Number)"
                 ' CObj makes each call bind to the overload that takes a value, so the parameter
                 ' type is inferred from the value rather than given as a MySqlDbType.
@@ -314,7 +314,7 @@ Partial Public Class ItemDescriptionDC
             With cmdSelect
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WITH(NOLOCK) " & _
+                .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WITH(NOLOCK) " & _
                     "WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Description_Type = @Description_Type AND Sequence_Number = @Sequence_Number)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)

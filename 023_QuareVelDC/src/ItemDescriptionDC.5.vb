@@ -19,8 +19,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
     ''' callers must check the table count before they read Tables(0).
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String,
-                                 ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String) As DataSet
+    Public Overloads Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String,
+                                 ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String) As DataSet Implements IItemDescription.LoadRecords
 
         Dim cmd As New SqlCommand
         Dim adp As New SqlDataAdapter(cmd)
@@ -32,7 +32,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                 .Transaction = tr
                 ' WITH(NOLOCK) reads without taking shared locks. The query does not wait for
                 ' other writers, but it can return rows that are not yet committed.
-                .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WITH(NOLOCK) WHERE " & _
+                .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WITH(NOLOCK) WHERE " & _
                                 "(Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND " & _
                                 "Description_Type = @Description_Type)"
 
@@ -78,8 +78,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
     ''' rules. The caller owns the transaction and its connection.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String,
-                                 ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String) As DataSet
+    Public Overloads Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String,
+                                 ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String) As DataSet Implements IItemDescription.LoadRecords
 
         Dim cmd As New SQLiteCommand
         Dim adp As New SQLiteDataAdapter(cmd)
@@ -91,7 +91,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                 .Transaction = tr
                 ' The statement has no NOLOCK hint because SQLite has no table lock hints. The
                 ' filter is otherwise the same as the SQL Server query.
-                .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WHERE " & _
+                .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WHERE " & _
                                 "(Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND " & _
                                 "Description_Type = @Description_Type)"
 
@@ -123,7 +123,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
     ''' commits on its own, and it never updates an existing row. The database type is read from
     ''' configuration on every call.
     ''' </summary>
-    Public Sub Save(ByVal sItemDescription As structItemDescription)
+    Public Sub Save(ByVal sItemDescription As structItemDescription) Implements IItemDescription.Save
 
         Dim strSQLDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 
@@ -167,7 +167,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                         .CommandTimeout = 120
                         ' The column list and the ?name list must stay in the same order and
                         ' count. MySQL parameters are named with ? instead of @.
-                        .CommandText = "INSERT INTO ZENLAVO_TED_ITEM_DESCRIPTION ( " & _
+                        .CommandText = "INSERT INTO TTEC_TED_ITEM_DESCRIPTION ( " & _
                         "Job_Number, CR_Number, User_ID, Item_Number, Description_Type, Sequence_Number, Description_1, " & _
                         "Description_2, Description_3, Description_4, Description_5, Complete_Indicator, Task_ID, Time_Stamp) " & _
                         "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Item_Number, ?Description_Type, ?Sequence_Number, " & _
@@ -224,7 +224,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                         .CommandTimeout = 120
                         ' The twenty columns and twenty @ placeholders must stay aligned in the
                         ' same order.
-                        .CommandText = "INSERT INTO ZENLAVO_TED_ITEM_DESCRIPTION ( " & _
+                        .CommandText = "INSERT INTO TTEC_TED_ITEM_DESCRIPTION ( " & _
                         "Job_Number, CR_Number, User_ID, Item_Number, Description_Type, Sequence_Number, Description_1, " & _
                         "Description_2, Description_3, Description_4, Description_5, Description_6, Description_7, Description_8, " & _
                         "Description_9, Description_10,Description_11, Complete_Indicator, Task_ID, Time_Stamp) " & _
@@ -300,7 +300,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                         .CommandTimeout = 120
                         ' This text is the same as the SQL Server statement. Both providers accept
                         ' @ placeholders.
-                        .CommandText = "INSERT INTO ZENLAVO_TED_ITEM_DESCRIPTION ( " & _
+                        .CommandText = "INSERT INTO TTEC_TED_ITEM_DESCRIPTION ( " & _
                         "Job_Number, CR_Number, User_ID, Item_Number, Description_Type, Sequence_Number, Description_1, " & _
                         "Description_2, Description_3, Description_4, Description_5, Description_6, Description_7, Description_8, " & _
                         "Description_9, Description_10,Description_11, Complete_Indicator, Task_ID, Time_Stamp) " & _
@@ -364,7 +364,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
     ''' back and closes it, and nothing here ends the transaction.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sItemDescription As structItemDescription)
+    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sItemDescription As structItemDescription) Implements IItemDescription.Save
 
         Dim Command As MySqlCommand = New MySqlCommand
 
@@ -395,7 +395,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                 .Transaction = tr
                 ' The MySQL statement lists Description_1 to Description_5. Keep the column list
                 ' and the placeholder list in the same order and count.
-                .CommandText = "INSERT INTO ZENLAVO_TED_ITEM_DESCRIPTION ( " & _
+                .CommandText = "INSERT INTO TTEC_TED_ITEM_DESCRIPTION ( " & _
                 "Job_Number, CR_Number, User_ID, Item_Number, Description_Type, Sequence_Number, Description_1, " & _
                 "Description_2, Description_3, Description_4, Description_5, Complete_Indicator, Task_ID, Time_Stamp) " & _
                 "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Item_Number, ?Description_Type, ?Sequence_Number, " & _
@@ -443,7 +443,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
     ''' rollback and the connection.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SqlTransaction, ByVal sItemDescription As structItemDescription)
+    Public Sub Save(ByVal tr As SqlTransaction, ByVal sItemDescription As structItemDescription) Implements IItemDescription.Save
 
         Dim Command As SqlCommand = New SqlCommand
 
@@ -475,7 +475,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                 ' transaction unless that transaction is set on the command.
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "INSERT INTO ZENLAVO_TED_ITEM_DESCRIPTION ( " & _
+                .CommandText = "INSERT INTO TTEC_TED_ITEM_DESCRIPTION ( " & _
                 "Job_Number, CR_Number, User_ID, Item_Number, Description_Type, Sequence_Number, Description_1, " & _
                 "Description_2, Description_3, Description_4, Description_5, Description_6, Description_7, Description_8, " & _
                 "Description_9, Description_10,Description_11, Complete_Indicator, Task_ID, Time_Stamp) " & _

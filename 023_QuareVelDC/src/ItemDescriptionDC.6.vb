@@ -54,7 +54,7 @@ Partial Public Class ItemDescriptionDC
                 .Transaction = tr
 
                 ' Insert the Item Description
-                .CommandText = "INSERT INTO ZENLAVO_TED_ITEM_DESCRIPTION ( Job_Number, CR_Number, User_ID, Item_Number, Description_Type, Sequence_Number, Description_1, Description_2, Description_3, Description_4, Description_5, Description_6, Description_7, Description_8, Description_9, Description_10,Description_11, Complete_Indicator, Task_ID, Time_Stamp) VALUES ( @Job_Number, @CR_Number, @User_ID, @Item_Number, @Description_Type, @Sequence_Number, @Description_1, @Description_2, @Description_3, @Description_4, @Description_5, @Description_6, @Description_7, @Description_8, @Description_9, @Description_10, @Description_11, @Complete_Indicator, @Task_ID, @Time_Stamp)"
+                .CommandText = "INSERT INTO TTEC_TED_ITEM_DESCRIPTION ( Job_Number, CR_Number, User_ID, Item_Number, Description_Type, Sequence_Number, Description_1, Description_2, Description_3, Description_4, Description_5, Description_6, Description_7, Description_8, Description_9, Description_10,Description_11, Complete_Indicator, Task_ID, Time_Stamp) VALUES ( @Job_Number, @CR_Number, @User_ID, @Item_Number, @Description_Type, @Sequence_Number, @Description_1, @Description_2, @Description_3, @Description_4, @Description_5, @Description_6, @Description_7, @Description_8, @Description_9, @Description_10, @Description_11, @Complete_Indicator, @Task_ID, @Time_Stamp)"
 
                 .Parameters.AddWithValue("@Job_Number", JobNumber)
                 .Parameters.AddWithValue("@CR_Number", CRNumber)
@@ -162,7 +162,7 @@ Partial Public Class ItemDescriptionDC
                             ' The timeout is in seconds and also carries over to the generated
                             ' INSERT.
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
                             ' CObj makes each call use the overload of Add that takes a value, so
                             ' the integer item number is not read as a parameter type.
                             .Parameters.Add("?Job_Number", CObj(strJobNumber))
@@ -249,7 +249,7 @@ Partial Public Class ItemDescriptionDC
                         With sqlSaveCmd
                             .Connection = sqlConnection
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                             .Parameters.AddWithValue("@Job_Number", strJobNumber)
                             .Parameters.AddWithValue("@CR_Number", strCRNumber)
                             .Parameters.AddWithValue("@User_ID", strUserID)
@@ -335,7 +335,7 @@ Partial Public Class ItemDescriptionDC
                         With sqliteSaveCmd
                             .Connection = sqliteConnection
                             .CommandTimeout = 120
-                            .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
+                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                             .Parameters.AddWithValue("@Job_Number", strJobNumber)
                             .Parameters.AddWithValue("@CR_Number", strCRNumber)
                             .Parameters.AddWithValue("@User_ID", strUserID)
@@ -407,7 +407,7 @@ Partial Public Class ItemDescriptionDC
     ''' nothing is committed here, so the caller must commit.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsItemDescription As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+    Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsItemDescription As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemDescription.SaveRecords
 
         Dim mySQLCmdBuilder As MySqlCommandBuilder
         Dim cmd As New MySqlCommand
@@ -427,7 +427,7 @@ Partial Public Class ItemDescriptionDC
                     ' The generated INSERT takes this transaction from the select command, so
                     ' every insert joins the caller's work.
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
                     .Parameters.Add("?Job_Number", CObj(strJobNumber))
                     .Parameters.Add("?CR_Number", CObj(strCRNumber))
                     .Parameters.Add("?User_ID", CObj(strUserID))
@@ -475,7 +475,7 @@ Partial Public Class ItemDescriptionDC
     ''' must commit on success.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function SaveRecords(ByVal tr As SqlTransaction, ByVal dsItemDescription As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+    Public Function SaveRecords(ByVal tr As SqlTransaction, ByVal dsItemDescription As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemDescription.SaveRecords
 
         Dim sqlcmdBuilder As SqlCommandBuilder
         Dim cmd As New SqlCommand
@@ -493,7 +493,7 @@ Partial Public Class ItemDescriptionDC
                 With cmd
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                     .Parameters.AddWithValue("@Job_Number", strJobNumber)
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
@@ -549,7 +549,7 @@ Partial Public Class ItemDescriptionDC
     ''' commit on success.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function SaveRecords(ByVal tr As SQLiteTransaction, ByVal dsItemDescription As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+    Public Function SaveRecords(ByVal tr As SQLiteTransaction, ByVal dsItemDescription As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemDescription.SaveRecords
 
         Dim sqliteCmdBuilder As SQLiteCommandBuilder
         Dim cmd As New SQLiteCommand
@@ -567,7 +567,7 @@ Partial Public Class ItemDescriptionDC
                 With cmd
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
+                    .CommandText = "SELECT * FROM TTEC_TED_ITEM_DESCRIPTION WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
                     .Parameters.AddWithValue("@Job_Number", strJobNumber)
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)

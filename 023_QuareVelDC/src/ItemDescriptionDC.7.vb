@@ -21,13 +21,11 @@ Partial Public Class ItemDescriptionDC
 
 #Region "DB"
     ''' <summary>
-    ''' Updates one invoice row on a connection opened for this call only, so the single UPDATE
-    ''' stands on its own with no surrounding transaction. The row is picked by the optional key
-    ''' arguments, not by the struct; nothing is written back to those ByRef arguments. If a caller
-    ''' omits them, the filter uses "" and 0 and matches only rows whose key columns hold exactly
-    ''' those values.
+    ''' Updates one item description row on a connection opened for this call only, so the single
+    ''' UPDATE stands on its own with no surrounding transaction. The row is picked by the key
+    ''' arguments, not by the struct; nothing is written back to those ByRef arguments.
     ''' </summary>
-    Public Sub Update(ByVal sItemDescription As structItemDescription, Optional ByRef strJobNumber As String = "", Optional ByRef strCRNumber As String = "", Optional ByRef strUserID As String = "", Optional ByRef intItemNumber As Integer = 0, Optional ByRef strDescriptionType As String = "", Optional ByRef intSequenceNumber As Integer = 0) Implements IItemDescription.Update
+    Public Sub Update(ByVal sItemDescription As structItemDescription, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strDescriptionType As String, ByRef intSequenceNumber As Integer) Implements IItemDescription.Update
         ' The engine name is read on every call and must be exactly "MySQL", "SQLEXPRESS" or
         ' "SQLite". Any other value goes to Case Else, and nothing is written.
         Dim mstrDBType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
@@ -71,7 +69,7 @@ Partial Public Class ItemDescriptionDC
                         ' This statement sets only Description_1 to Description_5. Description6 to
                         ' Description11 are copied to the properties, but on MySQL those columns
                         ' keep their stored values.
-                        .CommandText = "UPDATE TTEC_TED_INVOICE" _
+                        .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION" _
                         & " SET Description_1 = ?Description_1, Description_2 = ?Description_2, Description_3 = ?Description_3, Description_4 = ?Description_4, Description_5 = ?Description_5," _
                         & " Complete_Indicator = ?Complete_Indicator, Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp" _
                         & " WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND" _
@@ -132,7 +130,7 @@ Partial Public Class ItemDescriptionDC
                     With CMDQUERY
                         .Connection = connSqlLocal
                         .CommandTimeout = 120
-                        .CommandText = "UPDATE TTEC_TED_INVOICE" _
+                        .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION" _
                             & " SET Description_1 = @Description_1, Description_2 = @Description_2, Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, Description_6 = @Description_6, Description_7 = @Description_7, Description_8 = @Description_8, Description_9 = @Description_9, Description_10 = @Description_10, Description_11 = @Description_11," _
                             & " Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp" _
                             & " WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND" _
@@ -199,7 +197,7 @@ Partial Public Class ItemDescriptionDC
                     With CMDQUERY
                         .Connection = connSqlLocal
                         .CommandTimeout = 120
-                        .CommandText = "UPDATE TTEC_TED_INVOICE" _
+                        .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION" _
                             & " SET Description_1 = @Description_1, Description_2 = @Description_2, Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, Description_6 = @Description_6, Description_7 = @Description_7, Description_8 = @Description_8, Description_9 = @Description_9, Description_10 = @Description_10, Description_11 = @Description_11," _
                             & " Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp" _
                             & " WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND" _
@@ -254,7 +252,7 @@ Partial Public Class ItemDescriptionDC
     ''' Connection is used directly.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As MySqlTransaction, ByVal sItemDescription As structItemDescription, Optional ByRef strJobNumber As String = "", Optional ByRef strCRNumber As String = "", Optional ByRef strUserID As String = "", Optional ByRef intItemNumber As Integer = 0, Optional ByRef strDescriptionType As String = "", Optional ByRef intSequenceNumber As Integer = 0) Implements IItemDescription.Update
+    Public Sub Update(ByVal tr As MySqlTransaction, ByVal sItemDescription As structItemDescription, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strDescriptionType As String, ByRef intSequenceNumber As Integer) Implements IItemDescription.Update
         Dim cmdMySQL As MySqlCommand = New MySqlCommand
         JobNumber = sItemDescription.JobNumber
         CRNumber = sItemDescription.CRNumber
@@ -283,7 +281,7 @@ Partial Public Class ItemDescriptionDC
 
                 ' As on MySQL above, only Description_1 to Description_5 are set; the other
                 ' description columns keep their stored values.
-                .CommandText = "UPDATE TTEC_TED_INVOICE" _
+                .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION" _
                 & " SET Description_1 = ?Description_1, Description_2 = ?Description_2, Description_3 = ?Description_3, Description_4 = ?Description_4, Description_5 = ?Description_5," _
                 & " Complete_Indicator = ?Complete_Indicator, Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp" _
                 & " WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND" _
@@ -327,7 +325,7 @@ Partial Public Class ItemDescriptionDC
     ''' nothing is committed. tr must still be active, because its Connection is used directly.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As SqlTransaction, ByVal sItemDescription As structItemDescription, Optional ByRef strJobNumber As String = "", Optional ByRef strCRNumber As String = "", Optional ByRef strUserID As String = "", Optional ByRef intItemNumber As Integer = 0, Optional ByRef strDescriptionType As String = "", Optional ByRef intSequenceNumber As Integer = 0) Implements IItemDescription.Update
+    Public Sub Update(ByVal tr As SqlTransaction, ByVal sItemDescription As structItemDescription, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strDescriptionType As String, ByRef intSequenceNumber As Integer) Implements IItemDescription.Update
         Dim cmdSql As SqlCommand = New SqlCommand
         JobNumber = sItemDescription.JobNumber
         CRNumber = sItemDescription.CRNumber
@@ -356,7 +354,7 @@ Partial Public Class ItemDescriptionDC
                 .Transaction = tr
                 ' No CommandTimeout is set, so the library default applies inside the caller's
                 ' transaction.
-                .CommandText = "UPDATE TTEC_TED_INVOICE" _
+                .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION" _
                     & " SET Description_1 = @Description_1, Description_2 = @Description_2, Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, Description_6 = @Description_6, Description_7 = @Description_7, Description_8 = @Description_8, Description_9 = @Description_9, Description_10 = @Description_10, Description_11 = @Description_11," _
                     & " Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp" _
                     & " WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND" _
@@ -414,7 +412,7 @@ Partial Public Class ItemDescriptionDC
     ''' directly.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sItemDescription As structItemDescription, Optional ByRef strJobNumber As String = "", Optional ByRef strCRNumber As String = "", Optional ByRef strUserID As String = "", Optional ByRef intItemNumber As Integer = 0, Optional ByRef strDescriptionType As String = "", Optional ByRef intSequenceNumber As Integer = 0) Implements IItemDescription.Update
+    Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sItemDescription As structItemDescription, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strDescriptionType As String, ByRef intSequenceNumber As Integer) Implements IItemDescription.Update
         Dim cmdSql As SQLiteCommand = New SQLiteCommand
         JobNumber = sItemDescription.JobNumber
         CRNumber = sItemDescription.CRNumber
@@ -443,7 +441,7 @@ Partial Public Class ItemDescriptionDC
                 .Transaction = tr
                 ' Writes all eleven description columns, the same statement as the stand-alone
                 ' SQLite branch.
-                .CommandText = "UPDATE TTEC_TED_INVOICE" _
+                .CommandText = "UPDATE TTEC_TED_ITEM_DESCRIPTION" _
                     & " SET Description_1 = @Description_1, Description_2 = @Description_2, Description_3 = @Description_3, Description_4 = @Description_4, Description_5 = @Description_5, Description_6 = @Description_6, Description_7 = @Description_7, Description_8 = @Description_8, Description_9 = @Description_9, Description_10 = @Description_10, Description_11 = @Description_11," _
                     & " Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp" _
                     & " WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND" _

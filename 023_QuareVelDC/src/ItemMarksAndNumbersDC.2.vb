@@ -9,7 +9,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' connection this method opens itself. Matching no rows is not an error, and the affected row
     ''' count is discarded.
     ''' </summary>
-    Public Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         ' The database type is read on each call rather than cached.
         Dim strDatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()
 
@@ -148,7 +148,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' caller. No CommandTimeout is set, so the provider's default applies rather than 120 seconds.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub DeleteRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         Dim cmd As MySql.Data.MySqlClient.MySqlCommand = New MySql.Data.MySqlClient.MySqlCommand
 
         Try
@@ -182,7 +182,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' connection and the transaction, and no CommandTimeout is set.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         Dim cmd As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand
 
         Try
@@ -231,7 +231,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' and the transaction, and no CommandTimeout is set.
     ''' </summary>
     <CLSCompliant(False)> _
-   Public Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+   Public Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         Dim cmd As System.Data.SQLite.SQLiteCommand = New System.Data.SQLite.SQLiteCommand
 
         Try
@@ -268,7 +268,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' Item-level variant of the three-key delete, limited to one Item_Number on a connection this
     ''' method opens itself. Matching no rows is not an error.
     ''' </summary>
-    Public Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer)
+    Public Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         Dim strDatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()
 
         Select Case strDatabaseType
@@ -389,7 +389,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' commit and the rollback, and the provider's default timeout applies.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer)
+    Public Sub DeleteRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         Dim cmd As MySql.Data.MySqlClient.MySqlCommand = New MySql.Data.MySqlClient.MySqlCommand
 
         Try
@@ -424,7 +424,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' logged here and not rethrown, so the transaction stays in the caller's hands.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer)
+    Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         Dim cmd As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand
 
         Try
@@ -469,7 +469,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' logged here and not rethrown, and the provider's default timeout applies.
     ''' </summary>
     <CLSCompliant(False)> _
-   Public Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer)
+   Public Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
         Dim cmd As System.Data.SQLite.SQLiteCommand = New System.Data.SQLite.SQLiteCommand
 
         Try

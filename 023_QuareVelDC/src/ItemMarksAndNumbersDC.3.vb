@@ -200,7 +200,7 @@ Partial Public Class ItemMarksAndNumbersDC
       itemItemMarksAndNumbers.ItemNumber = Convert.ToInt32(drwItem("Item_Number"))
       itemItemMarksAndNumbers.SequenceNumber = Convert.ToInt32(drwItem("Sequence_Number"))
 
-      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("MarksAndNumbers"))
+      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("Marks_And_Numbers"))
 
       ' A null Complete_Indicator is read as False instead of being passed to Convert.ToBoolean,
       ' which throws on DBNull.
@@ -236,7 +236,7 @@ Partial Public Class ItemMarksAndNumbersDC
                        ByVal strCRNumber As String, _
                        ByVal strUserID As String, _
                        ByVal intItemNumber As Integer, _
-                       ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structItemMarksAndNumbers
+                       ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structItemMarksAndNumbers Implements IItemMarksAndNumbers.Load
 
     Dim cmdMySQL As MySqlCommand = New MySqlCommand
     Dim datAdapter As MySqlDataAdapter = New MySqlDataAdapter(cmdMySQL)
@@ -289,7 +289,7 @@ Partial Public Class ItemMarksAndNumbersDC
       itemItemMarksAndNumbers.ItemNumber = Convert.ToInt32(drwItem("Item_Number"))
       itemItemMarksAndNumbers.SequenceNumber = Convert.ToInt32(drwItem("Sequence_Number"))
 
-      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("MarksAndNumbers"))
+      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("Marks_And_Numbers"))
 
       If IsDBNull(drwItem("Complete_Indicator")) Then
         itemItemMarksAndNumbers.CompleteIndicator = False
@@ -321,7 +321,7 @@ Partial Public Class ItemMarksAndNumbersDC
                        ByVal strCRNumber As String, _
                        ByVal strUserID As String, _
                        ByVal intItemNumber As Integer, _
-                       ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structItemMarksAndNumbers
+                       ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structItemMarksAndNumbers Implements IItemMarksAndNumbers.Load
 
     Dim cmdSQLExpress As SqlCommand = New SqlCommand
     Dim datAdapter As SqlDataAdapter = New SqlDataAdapter(cmdSQLExpress)
@@ -381,7 +381,7 @@ Partial Public Class ItemMarksAndNumbersDC
       itemItemMarksAndNumbers.ItemNumber = Convert.ToInt32(drwItem("Item_Number"))
       itemItemMarksAndNumbers.SequenceNumber = Convert.ToInt32(drwItem("Sequence_Number"))
 
-      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("MarksAndNumbers"))
+      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("Marks_And_Numbers"))
 
       If IsDBNull(drwItem("Complete_Indicator")) Then
         itemItemMarksAndNumbers.CompleteIndicator = False
@@ -412,7 +412,7 @@ Partial Public Class ItemMarksAndNumbersDC
                        ByVal strCRNumber As String, _
                        ByVal strUserID As String, _
                        ByVal intItemNumber As Integer, _
-                       ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structItemMarksAndNumbers
+                       ByVal intSequenceNumber As Integer) As QuareVel.Shared.Structures.structItemMarksAndNumbers Implements IItemMarksAndNumbers.Load
 
     Dim cmdSQLite As SQLiteCommand = New SQLiteCommand
     Dim datAdapter As SQLiteDataAdapter = New SQLiteDataAdapter(cmdSQLite)
@@ -464,7 +464,7 @@ Partial Public Class ItemMarksAndNumbersDC
       itemItemMarksAndNumbers.ItemNumber = Convert.ToInt32(drwItem("Item_Number"))
       itemItemMarksAndNumbers.SequenceNumber = Convert.ToInt32(drwItem("Sequence_Number"))
 
-      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("MarksAndNumbers"))
+      itemItemMarksAndNumbers.MarksAndNumbers = Convert.ToString(drwItem("Marks_And_Numbers"))
 
       If IsDBNull(drwItem("Complete_Indicator")) Then
         itemItemMarksAndNumbers.CompleteIndicator = False

@@ -234,7 +234,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' owns all of that. No CommandTimeout is set here, so the provider default applies.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Sub Save(tr As MySqlTransaction, sItemMarksAndNumbers As structItemMarksAndNumbers)
+    Public Sub Save(tr As MySqlTransaction, sItemMarksAndNumbers As structItemMarksAndNumbers) Implements IItemMarksAndNumbers.Save
 
         Dim oCommand As New MySqlClient.MySqlCommand
 
@@ -300,7 +300,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' job.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Sub Save(tr As SqlTransaction, sItemMarksAndNumbers As structItemMarksAndNumbers)
+    Public Sub Save(tr As SqlTransaction, sItemMarksAndNumbers As structItemMarksAndNumbers) Implements IItemMarksAndNumbers.Save
 
         Dim oCommand As New SqlClient.SqlCommand
 
@@ -375,7 +375,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' rollback stay with the caller.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Sub Save(tr As SQLiteTransaction, sItemMarksAndNumbers As structItemMarksAndNumbers)
+    Public Sub Save(tr As SQLiteTransaction, sItemMarksAndNumbers As structItemMarksAndNumbers) Implements IItemMarksAndNumbers.Save
 
         Dim oCommand As New SQLiteCommand
 

@@ -595,7 +595,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' <param name="strUserID">Required. Shared primary key field.</param>
     ''' <param name="intItemNumber">Required. Shared primary key field.</param>
     ''' <param name="intSequenceNumber">Required. Shared primary key field.</param>
-    Public Sub Update(ByVal sItemMarksAndNumbers As structItemMarksAndNumbers, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer) Implements IItemMarksAndNumbers.Update
+    Public Overloads Sub Update(ByVal sItemMarksAndNumbers As structItemMarksAndNumbers, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef intSequenceNumber As Integer) Implements IItemMarksAndNumbers.Update
         ' Updates the single row named by the five key arguments. The key fields inside
         ' sItemMarksAndNumbers are copied below but are not used to find the row.
         Dim sCheckDB As String

@@ -26,7 +26,7 @@ Partial Public Class ItemMarksAndNumbersDC
                                 ByRef strCRNumber As String, _
                                 ByRef strUserID As String, _
                                 ByRef intItemNumber As Integer, _
-                                ByRef intSequenceNumber As Integer)
+                                ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.Update
 
         Dim cmd As New MySql.Data.MySqlClient.MySqlCommand
 
@@ -106,7 +106,7 @@ Partial Public Class ItemMarksAndNumbersDC
                                 ByRef strCRNumber As String, _
                                 ByRef strUserID As String, _
                                 ByRef intItemNumber As Integer, _
-                                ByRef intSequenceNumber As Integer)
+                                ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.Update
 
         Dim cmd As New SqlClient.SqlCommand
 
@@ -194,7 +194,7 @@ Partial Public Class ItemMarksAndNumbersDC
                             ByRef strCRNumber As String, _
                             ByRef strUserID As String, _
                             ByRef intItemNumber As Integer, _
-                            ByRef intSequenceNumber As Integer)
+                            ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.Update
 
         Dim cmd As New SQLite.SQLiteCommand
 
@@ -593,7 +593,7 @@ Partial Public Class ItemMarksAndNumbersDC
                                             ByRef strCRNumber As String, _
                                             ByRef strUserID As String, _
                                             ByRef intItemNumber As Integer, _
-                                            ByRef strErrorMessage As String) As Boolean
+                                            ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.UpdateRecords
 
         Dim myCmdBuilder As MySql.Data.MySqlClient.MySqlCommandBuilder
         Dim mycmd As New MySql.Data.MySqlClient.MySqlCommand
@@ -686,7 +686,7 @@ Partial Public Class ItemMarksAndNumbersDC
                                             ByRef strCRNumber As String, _
                                             ByRef strUserID As String, _
                                             ByRef intItemNumber As Integer, _
-                                            ByRef strErrorMessage As String) As Boolean
+                                            ByRef strErrorMessage As String) As Boolean Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.UpdateRecords
 
         Dim myCmdBuilder As SqlClient.SqlCommandBuilder
         Dim mycmd As New SqlClient.SqlCommand

@@ -16,7 +16,7 @@ Partial Public Class ItemMarksAndNumbersDC
 #Region "Declarations"
 
     <CLSCompliant(False)> _
-    Public Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsItemMarksAndNumbers As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean
+    Public Overloads Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsItemMarksAndNumbers As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemMarksAndNumbers.UpdateRecords
         Dim sysCmd As New SQLiteCommand
         Dim sysDA As SQLiteDataAdapter
         Dim sysCB As SQLiteCommandBuilder

@@ -226,7 +226,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' numbers.
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet _
-        Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.Load
+        Implements QuareVel.Shared.Interfaces.IBaseInterface.LoadProxy
 
         ' Only the exact strings "MySQL", "SQLEXPRESS" and "SQLite" select a provider. Any
         ' other value shows a configuration message and returns the empty DataSet.
@@ -589,7 +589,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, _
-                       ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer)
+                       ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.Delete
 
         'create command object
         Dim cmdObject As New MySqlCommand()
@@ -633,7 +633,7 @@ Partial Public Class ItemMarksAndNumbersDC
     '-----------------------------------------------------------------------------
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As SqlTransaction, ByVal strJobNumber As String, _
-                      ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer)
+                      ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.Delete
 
         'create command object
         Dim cmdObject As New SqlCommand()
@@ -683,7 +683,7 @@ Partial Public Class ItemMarksAndNumbersDC
     '-----------------------------------------------------------------------------
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, _
-                       ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer)
+                       ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.Delete
 
         'create command object
         Dim cmdObject As New SQLiteCommand()

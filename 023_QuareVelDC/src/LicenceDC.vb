@@ -260,7 +260,7 @@ Public Class LicenceDC
     ''' not recognised. Check Tables.Count before reading Tables(0).
     ''' </summary>
     Function LoadProxy(ByVal strCRNumber As String, _
-                       ByVal strUserID As String) As DataSet
+                       ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
         Dim strConnection As String
         Dim dsLicence As DataSet
@@ -557,7 +557,7 @@ Public Class LicenceDC
                         ByVal strJobNumber As String, _
                         ByVal strCRNumber As String, _
                         ByVal strUserID As String, _
-                        ByVal intSequenceNumber As Integer)
+                        ByVal intSequenceNumber As Integer) Implements ILicence.Delete
 
         Dim cmd As New MySqlCommand
 
@@ -596,7 +596,7 @@ Public Class LicenceDC
                         ByVal strJobNumber As String, _
                         ByVal strCRNumber As String, _
                         ByVal strUserID As String, _
-                        ByVal intSequenceNumber As Integer)
+                        ByVal intSequenceNumber As Integer) Implements ILicence.Delete
 
         Dim cmd As New SqlCommand
 
@@ -645,7 +645,7 @@ Public Class LicenceDC
                     ByVal strJobNumber As String, _
                     ByVal strCRNumber As String, _
                     ByVal strUserID As String, _
-                    ByVal intSequenceNumber As Integer)
+                    ByVal intSequenceNumber As Integer) Implements ILicence.Delete
 
         Dim cmd As New SQLiteCommand
 
@@ -822,7 +822,7 @@ Public Class LicenceDC
     Overloads Sub DeleteRecords(ByVal tr As MySqlTransaction, _
                                 ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, _
-                                ByVal strUserID As String)
+                                ByVal strUserID As String) Implements ILicence.DeleteRecords
 
         Dim cmd As New MySqlCommand
 
@@ -859,7 +859,7 @@ Public Class LicenceDC
     Overloads Sub DeleteRecords(ByVal tr As SqlTransaction, _
                                 ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, _
-                                ByVal strUserID As String)
+                                ByVal strUserID As String) Implements ILicence.DeleteRecords
 
         Dim cmd As New SqlCommand
 
@@ -903,7 +903,7 @@ Public Class LicenceDC
     Overloads Sub DeleteRecords(ByVal tr As SQLiteTransaction, _
                     ByVal strJobNumber As String, _
                     ByVal strCRNumber As String, _
-                    ByVal strUserID As String)
+                    ByVal strUserID As String) Implements ILicence.DeleteRecords
 
         Dim cmd As New SQLiteCommand
 
@@ -1128,7 +1128,7 @@ Public Class LicenceDC
                             ByVal strJobNumber As String, _
                             ByVal strCRNumber As String, _
                             ByVal strUserID As String, _
-                            ByVal intSequenceNumber As Integer) As structLicence
+                            ByVal intSequenceNumber As Integer) As structLicence Implements ILicence.Load
 
         Dim cmd As New MySqlCommand
         Dim adapter As New MySqlDataAdapter(cmd)
@@ -1193,7 +1193,7 @@ Public Class LicenceDC
                             ByVal strJobNumber As String, _
                             ByVal strCRNumber As String, _
                             ByVal strUserID As String, _
-                            ByVal intSequenceNumber As Integer) As structLicence
+                            ByVal intSequenceNumber As Integer) As structLicence Implements ILicence.Load
 
         Dim cmd As New SqlCommand
         Dim adapter As New SqlDataAdapter(cmd)
@@ -1263,7 +1263,7 @@ Public Class LicenceDC
                             ByVal strJobNumber As String, _
                             ByVal strCRNumber As String, _
                             ByVal strUserID As String, _
-                            ByVal intSequenceNumber As Integer) As structLicence
+                            ByVal intSequenceNumber As Integer) As structLicence Implements ILicence.Load
 
         Dim cmd As New SQLiteCommand
         Dim adapter As New SQLiteDataAdapter(cmd)
@@ -1465,7 +1465,7 @@ Public Class LicenceDC
     Overloads Function LoadRecords(ByVal tr As MySqlTransaction, _
                                    ByVal strJobNumber As String, _
                                    ByVal strCRNumber As String, _
-                                   ByVal strUserID As String) As DataSet
+                                   ByVal strUserID As String) As DataSet Implements ILicence.LoadRecords
 
         Dim cmd As New MySqlCommand
         Dim adapter As New MySqlDataAdapter(cmd)
@@ -1506,7 +1506,7 @@ Public Class LicenceDC
     Overloads Function LoadRecords(ByVal tr As SqlTransaction, _
                                    ByVal strJobNumber As String, _
                                    ByVal strCRNumber As String, _
-                                   ByVal strUserID As String) As DataSet
+                                   ByVal strUserID As String) As DataSet Implements ILicence.LoadRecords
 
         Dim cmd As New SqlCommand
         Dim adapter As New SqlDataAdapter(cmd)
@@ -1554,7 +1554,7 @@ Public Class LicenceDC
     Overloads Function LoadRecords(ByVal tr As SQLiteTransaction, _
                                    ByVal strJobNumber As String, _
                                    ByVal strCRNumber As String, _
-                                   ByVal strUserID As String) As DataSet
+                                   ByVal strUserID As String) As DataSet Implements ILicence.LoadRecords
 
         Dim cmd As New SQLiteCommand
         Dim adapter As New SQLiteDataAdapter(cmd)
@@ -1761,7 +1761,7 @@ Public Class LicenceDC
     ''' </summary>
     <CLSCompliant(False)> _
     Overloads Sub Save(ByVal tr As MySqlTransaction, _
-                        ByVal sLicence As structLicence)
+                        ByVal sLicence As structLicence) Implements ILicence.Save
 
         Dim cmd As New MySqlCommand
 
@@ -1812,7 +1812,7 @@ Public Class LicenceDC
     ''' </summary>
     <CLSCompliant(False)> _
     Overloads Sub Save(ByVal tr As SqlTransaction, _
-                        ByVal sLicence As structLicence)
+                        ByVal sLicence As structLicence) Implements ILicence.Save
 
         Dim cmd As New SqlCommand
 
@@ -1870,7 +1870,7 @@ Public Class LicenceDC
     ''' </summary>
     <CLSCompliant(False)> _
     Overloads Sub Save(ByVal tr As SQLiteTransaction, _
-                        ByVal sLicence As structLicence)
+                        ByVal sLicence As structLicence) Implements ILicence.Save
 
         Dim cmd As New SQLiteCommand
 
@@ -2175,7 +2175,7 @@ Public Class LicenceDC
                                    ByRef strJobNumber As String, _
                                    ByRef strCRNumber As String, _
                                    ByRef strUserID As String, _
-                                   ByRef strErrorMessage As String) As Boolean
+                                   ByRef strErrorMessage As String) As Boolean Implements ILicence.SaveRecords
 
         Dim cmd As New MySqlCommand
         Dim adapter As MySqlDataAdapter
@@ -2243,7 +2243,7 @@ Public Class LicenceDC
                                    ByRef strJobNumber As String, _
                                    ByRef strCRNumber As String, _
                                    ByRef strUserID As String, _
-                                   ByRef strErrorMessage As String) As Boolean
+                                   ByRef strErrorMessage As String) As Boolean Implements ILicence.SaveRecords
 
         Dim cmd As New SqlCommand
         Dim adapter As SqlDataAdapter
@@ -2316,7 +2316,7 @@ Public Class LicenceDC
                                ByRef strJobNumber As String, _
                                ByRef strCRNumber As String, _
                                ByRef strUserID As String, _
-                               ByRef strErrorMessage As String) As Boolean
+                               ByRef strErrorMessage As String) As Boolean Implements ILicence.SaveRecords
 
         Dim cmd As New SQLiteCommand
         Dim adapter As SQLiteDataAdapter
@@ -2579,7 +2579,7 @@ Public Class LicenceDC
                          ByRef strJobNumber As String, _
                          ByRef strCRNumber As String, _
                          ByRef strUserID As String, _
-                         ByRef intSequenceNumber As Integer)
+                         ByRef intSequenceNumber As Integer) Implements ILicence.Update
 
         Dim cmd As New MySqlCommand
 
@@ -2642,7 +2642,7 @@ Public Class LicenceDC
                          ByRef strJobNumber As String, _
                          ByRef strCRNumber As String, _
                          ByRef strUserID As String, _
-                         ByRef intSequenceNumber As Integer)
+                         ByRef intSequenceNumber As Integer) Implements ILicence.Update
 
         Dim cmd As New SqlCommand
 
@@ -2712,7 +2712,7 @@ Public Class LicenceDC
                          ByRef strJobNumber As String, _
                          ByRef strCRNumber As String, _
                          ByRef strUserID As String, _
-                         ByRef intSequenceNumber As Integer)
+                         ByRef intSequenceNumber As Integer) Implements ILicence.Update
 
         Dim cmd As New SQLiteCommand
 
@@ -3005,7 +3005,7 @@ Public Class LicenceDC
                                      ByRef strJobNumber As String, _
                                      ByRef strCRNumber As String, _
                                      ByRef strUserID As String, _
-                                     ByRef strErrorMessage As String) As Boolean
+                                     ByRef strErrorMessage As String) As Boolean Implements ILicence.UpdateRecords
 
         Dim cmd As New MySqlCommand
         Dim adapter As MySqlDataAdapter
@@ -3072,7 +3072,7 @@ Public Class LicenceDC
                                      ByRef strJobNumber As String, _
                                      ByRef strCRNumber As String, _
                                      ByRef strUserID As String, _
-                                     ByRef strErrorMessage As String) As Boolean
+                                     ByRef strErrorMessage As String) As Boolean Implements ILicence.UpdateRecords
 
         Dim cmd As New SqlCommand
         Dim adapter As SqlDataAdapter
@@ -3144,7 +3144,7 @@ Public Class LicenceDC
                                ByRef strJobNumber As String, _
                                ByRef strCRNumber As String, _
                                ByRef strUserID As String, _
-                               ByRef strErrorMessage As String) As Boolean
+                               ByRef strErrorMessage As String) As Boolean Implements ILicence.UpdateRecords
 
         Dim cmd As New SQLiteCommand
         Dim adapter As SQLiteDataAdapter

@@ -92,7 +92,7 @@ Public Class OutwardPermitDC
                         ' MySQL parameters here use a ? prefix, while the SQL Server and
                         ' SQLite branches use @. The names in the text and in Parameters.Add
                         ' must match.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                     End With
@@ -128,7 +128,7 @@ Public Class OutwardPermitDC
                         ' does not wait on open write transactions, but it can return rows
                         ' from transactions that later roll back. The SQLite branch has no
                         ' equivalent hint.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
@@ -173,7 +173,7 @@ Public Class OutwardPermitDC
                     With objLiteCommand
                         .Connection = objLiteConnect
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
@@ -230,7 +230,7 @@ Public Class OutwardPermitDC
                         .Connection = objMyConnect
                         .CommandTimeout = 120
                         ' All three conditions are exact matches and all are required.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
@@ -263,7 +263,7 @@ Public Class OutwardPermitDC
                         .CommandTimeout = 120
                         ' NOLOCK behaves as in the two-key overload: it does not wait on
                         ' writers and may see uncommitted rows.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -301,7 +301,7 @@ Public Class OutwardPermitDC
                     With objLiteCommand
                         .Connection = objLiteConnect
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -365,9 +365,9 @@ Public Class OutwardPermitDC
                         ' fan-out: 2 condition rows, 3 party rows and 1 permit row give 6
                         ' joined rows but a single result row.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type "
-                        .CommandText &= "FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
+                        .CommandText &= "FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
                         ' The parenthesis opened here is closed after the last optional
                         ' filter. Each filter below is appended with a leading " AND " so that
                         ' it attaches to the CR_Number condition.
@@ -467,9 +467,9 @@ Public Class OutwardPermitDC
                         ' WITH(NOLOCK), which SQLite does not accept. The joins and DISTINCT
                         ' behave the same way.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type "
-                        .CommandText &= "FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
+                        .CommandText &= "FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
                         ' The opening parenthesis here pairs with the one appended at the end.
                         ' Optional filters go between the two, each starting with " AND ".
                         .CommandText &= "WHERE ("
@@ -584,17 +584,17 @@ Public Class OutwardPermitDC
                         ' The key columns and DISTINCT match the shorter search, so callers
                         ' can treat both results alike.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type "
-                        .CommandText &= "FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
+                        .CommandText &= "FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
                         ' Transport and header are inner joins too. A message with no
                         ' transport row or no header row never appears, even when no transport
                         ' or header filter is given.
-                        .CommandText &= "JOIN ZENLAVO_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) "
                         ' The header join is needed only for the Declaration_Type filter, but
                         ' as an inner join it also limits every result to messages that have a
                         ' header row.
-                        .CommandText &= "JOIN ZENLAVO_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) "
                         .CommandText &= "WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -736,13 +736,13 @@ Public Class OutwardPermitDC
                         ' This matches the SQL Server query without the NOLOCK hints, and the
                         ' inner joins and DISTINCT behave the same way.
                         .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type "
-                        .CommandText &= "FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
+                        .CommandText &= "FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
                         ' As in the SQL Server branch, transport and header are inner joins,
                         ' so messages lacking either row are excluded.
-                        .CommandText &= "JOIN ZENLAVO_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) "
                         .CommandText &= "WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"
                         Dim parameter1 As SQLite.SQLiteParameter = New SQLite.SQLiteParameter("@CR_Number", strCRNumber)
@@ -2076,7 +2076,7 @@ Public Class OutwardPermitDC
                     With objMyCommand
                         .Connection = objMyConnect
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type ", strMessageType)
@@ -2108,7 +2108,7 @@ Public Class OutwardPermitDC
                         .Connection = objSQLConnect
                         .CommandTimeout = 120
                         ' This reads without shared locks, as in the header loads.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2146,7 +2146,7 @@ Public Class OutwardPermitDC
                     With objSQLCommand
                         .Connection = objSQLConnect
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2195,7 +2195,7 @@ Public Class OutwardPermitDC
                     With objMyCommand
                         .Connection = objMyConnect
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type ", strMessageType)
@@ -2229,7 +2229,7 @@ Public Class OutwardPermitDC
                         .CommandTimeout = 120
                         ' All four conditions are exact and required, and the read uses NOLOCK
                         ' as the other SQL Server loads do.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2269,7 +2269,7 @@ Public Class OutwardPermitDC
                         .Connection = objSQLConnect
                         .CommandTimeout = 120
                         ' This is the same four exact conditions without the NOLOCK hint.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2303,7 +2303,7 @@ Public Class OutwardPermitDC
     ''' in the range. Both dates are always normalised and applied, with no MinDate check as in
     ''' the search overloads.
     ''' </summary>
-    Public Overloads Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet
+    Public Overloads Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements IOutwardPermit.LoadRecords
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dsReturn As New DataSet
         Dim strSQLString As String
@@ -2325,7 +2325,7 @@ Public Class OutwardPermitDC
                     With objMyCommand
                         .Connection = objMyConnect
                         .CommandTimeout = 120
-                        .CommandText = "select * from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText = "(a.CR_number = ?a.CR_number"
                         .CommandText = "and a.Job_Number=?a.Job_Number "
                         .CommandText = "and a.User_ID=?a.User_ID) "
@@ -2372,7 +2372,7 @@ Public Class OutwardPermitDC
                         ' Selecting a.* gives the DataSet the same columns as the other
                         ' LoadRecords overloads. There is no DISTINCT, so a message joined to
                         ' two permit rows in range appears twice.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT b WITH(NOLOCK) on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT b WITH(NOLOCK) on "
                         .CommandText &= "(a.CR_Number = b.CR_number "
                         .CommandText &= "and a.Job_Number = b.Job_Number "
                         .CommandText &= "and a.User_ID = b.User_ID) "
@@ -2428,7 +2428,7 @@ Public Class OutwardPermitDC
                         .CommandTimeout = 120
                         ' This is the same join and selection as the SQL Server branch without
                         ' NOLOCK, so it likewise has no DISTINCT.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText &= "(a.CR_Number = b.CR_number "
                         .CommandText &= "and a.Job_Number = b.Job_Number "
                         .CommandText &= "and a.User_ID = b.User_ID) "

@@ -97,10 +97,10 @@ Public Class OutwardUpdateDC
     End Function
 
     ''' <summary>
-    ''' Reads header rows for one CR number and user from ZENLAVO_TED_HEADER, across every job
+    ''' Reads header rows for one CR number and user from TTEC_TED_HEADER, across every job
     ''' and message type. This overload is not part of IOutwardUpdate.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements IBaseInterface.LoadProxy
         ' The type is read on each call, and the value picks one of the three branches below.
         Dim strDataBase As String = CalnoRixRegReader.getDatabaseType
 
@@ -119,7 +119,7 @@ Public Class OutwardUpdateDC
                         ' 120 seconds, longer than the usual 30-second provider default, for
                         ' slow reads.
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER " & _
                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -154,7 +154,7 @@ Public Class OutwardUpdateDC
                         ' WITH(NOLOCK) reads without taking shared locks, so the result can
                         ' include rows another connection has written but not yet committed.
                         ' Only the SQL Server branches add this hint.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -193,7 +193,7 @@ Public Class OutwardUpdateDC
                     With sqlCommand
                         .Connection = sqlConnection
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -222,7 +222,7 @@ Public Class OutwardUpdateDC
     ''' <summary>
     ''' Same as the overload above, narrowed to one message type.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As System.Data.DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As System.Data.DataSet Implements IOutwardUpdate.LoadProxy
         Dim strDataBase As String = CalnoRixRegReader.getDatabaseType
 
         LoadProxy = New DataSet
@@ -238,7 +238,7 @@ Public Class OutwardUpdateDC
                     With cmdInward
                         .Connection = conInward
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER " & _
                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -268,7 +268,7 @@ Public Class OutwardUpdateDC
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) lets this read see uncommitted rows from other
                         ' connections.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -305,7 +305,7 @@ Public Class OutwardUpdateDC
                     With sqlCommand
                         .Connection = sqlConnection
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1722,7 +1722,7 @@ Public Class OutwardUpdateDC
     End Sub 'Update
 
     ''' <summary>
-    ''' Lists rows from ZENLAVO_TED_TRADENET_MESSAGE for one CR number, user and message type,
+    ''' Lists rows from TTEC_TED_TRADENET_MESSAGE for one CR number, user and message type,
     ''' with no date limit.
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As System.Data.DataSet Implements Interfaces.IOutwardUpdate.LoadRecords
@@ -1741,7 +1741,7 @@ Public Class OutwardUpdateDC
                     With cmdInward
                         .Connection = conInward
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
 
                         .Parameters.Add("?CR_Number", strCRNumber)
@@ -1774,7 +1774,7 @@ Public Class OutwardUpdateDC
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) lets this read see uncommitted rows from other
                         ' connections.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1812,7 +1812,7 @@ Public Class OutwardUpdateDC
                     With sqlCommand
                         .Connection = sqlConnection
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1842,7 +1842,7 @@ Public Class OutwardUpdateDC
     ''' part of IOutwardUpdate.
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, _
-                                ByVal strMessageStatus As String) As System.Data.DataSet
+                                ByVal strMessageStatus As String) As System.Data.DataSet Implements IOutwardUpdate.LoadRecords
 
         Dim strDataBase As String = CalnoRixRegReader.getDatabaseType
         LoadRecords = New DataSet
@@ -1860,7 +1860,7 @@ Public Class OutwardUpdateDC
                     With cmdInward
                         .Connection = conInward
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
 
                         .Parameters.Add("?CR_Number", strCRNumber)
@@ -1893,7 +1893,7 @@ Public Class OutwardUpdateDC
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) lets this read see uncommitted rows from other
                         ' connections.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1931,7 +1931,7 @@ Public Class OutwardUpdateDC
                     With sqlCommand
                         .Connection = sqlConnection
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE " & _
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -1991,7 +1991,7 @@ Public Class OutwardUpdateDC
                         .CommandTimeout = 120
 
                         'replaced inner join with join
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b on (a.CR_Number=b.CR_Number and a.User_ID=b.User_ID and a.Job_Number=b.Job_Number) "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b on (a.CR_Number=b.CR_Number and a.User_ID=b.User_ID and a.Job_Number=b.Job_Number) "
                         ' The join keeps only message rows that have an update row with the
                         ' same CR number, user and job number. A message with no such update
                         ' row is left out. A message matching two update rows with the
@@ -2042,7 +2042,7 @@ Public Class OutwardUpdateDC
                         .CommandTimeout = 120
 
                         'replaced inner join with join
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_UPDATE b WITH(NOLOCK) on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_UPDATE b WITH(NOLOCK) on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
                         ' The join keeps only messages that have an update row on the same
                         ' three keys; the indicator is tested on that row.
                         .CommandText = .CommandText & "WHERE (a.CR_Number = @CR_Number and a.User_ID = @User_ID and a.Message_Type = @Message_Type AND a.Message_Status = @Message_Status "
@@ -2097,7 +2097,7 @@ Public Class OutwardUpdateDC
                     With sqlCommand
                         .Connection = sqlConnection
                         .CommandTimeout = 120
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
                         ' The join keeps only messages that have an update row on the same
                         ' three keys; the indicator is tested on that row.
                         .CommandText = .CommandText & "WHERE (a.CR_Number = @CR_Number and a.User_ID = @User_ID and a.Message_Type = @Message_Type AND a.Message_Status = @Message_Status "
@@ -2158,10 +2158,10 @@ Public Class OutwardUpdateDC
                         .Connection = conManifest
                         .CommandTimeout = 120
                         'replaced inner join with join 
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b on (a.CR_Number=b.CR_Number and a.User_ID=b.User_ID and a.Job_Number=b.Job_Number) "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b on (a.CR_Number=b.CR_Number and a.User_ID=b.User_ID and a.Job_Number=b.Job_Number) "
                         ' Unlike the LoadRecords overload with a date range, there is no
                         ' status or update-indicator filter here. The join to
-                        ' ZENLAVO_TED_UPDATE still drops messages with no update row. It also
+                        ' TTEC_TED_UPDATE still drops messages with no update row. It also
                         ' repeats a message once per matching update row.
                         .CommandText = .CommandText & "WHERE (a.CR_Number=?CR_Number and a.User_ID=?User_ID and a.Message_Type=?Message_Type "
                         .CommandText = .CommandText & "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
@@ -2203,7 +2203,7 @@ Public Class OutwardUpdateDC
                         .CommandTimeout = 120
 
                         'replaced inner join with join
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_UPDATE b WITH(NOLOCK) on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_UPDATE b WITH(NOLOCK) on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
                         ' There is no status or indicator filter; the join alone decides which
                         ' messages appear.
                         .CommandText = .CommandText & "WHERE (a.CR_Number = @CR_Number and a.User_ID = @User_ID and a.Message_Type = @Message_Type "
@@ -2256,7 +2256,7 @@ Public Class OutwardUpdateDC
                     With sqlCommand
                         .Connection = sqlConnection
                         .CommandTimeout = 120
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b on (a.CR_Number = b.CR_Number and a.User_ID = b.User_ID and a.Job_Number = b.Job_Number) "
 
                         ' There is no status or indicator filter; the join alone decides which
                         ' messages appear.

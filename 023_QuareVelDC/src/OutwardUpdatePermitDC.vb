@@ -112,7 +112,7 @@ Public Class OutwardUpdatePermitDC
     ''' Returns the header rows for one CR number and user, across every job and message type. Both
     ''' values are always applied as exact matches.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IBaseInterface.LoadProxy
         ' The database type is read on every call, and each branch builds its own connection from
         ' the connection string for that type.
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
@@ -136,7 +136,7 @@ Public Class OutwardUpdatePermitDC
                         .CommandTimeout = 120
                         ' MySQL Connector/NET takes ?name parameter markers; the SQL Server and
                         ' SQLite branches use @name.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -171,7 +171,7 @@ Public Class OutwardUpdatePermitDC
                         ' WITH(NOLOCK) reads without taking shared locks, so the query is not
                         ' blocked by open write transactions. It can return rows those
                         ' transactions have not yet committed, or later roll back.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -223,7 +223,7 @@ Public Class OutwardUpdatePermitDC
                     With cmd
                         .Connection = conn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -262,7 +262,7 @@ Public Class OutwardUpdatePermitDC
     ''' Same header query as above, narrowed by message type. All three values are applied as exact
     ''' matches, with no blank test.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements QuareVel.Shared.Interfaces.IOutwardUpdatePermit.LoadProxy
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
         Dim myDS As DataSet = New DataSet
@@ -279,7 +279,7 @@ Public Class OutwardUpdatePermitDC
                     With cmd
                         .Connection = conn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -312,7 +312,7 @@ Public Class OutwardUpdatePermitDC
                         .CommandTimeout = 120
                         ' The same no-lock read as the two-argument overload, with Message_Type
                         ' added to the match.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -354,7 +354,7 @@ Public Class OutwardUpdatePermitDC
                         .CommandTimeout = 120
                         ' SQLite has no table hints, so this is the SQL Server query without
                         ' WITH(NOLOCK).
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -390,7 +390,7 @@ Public Class OutwardUpdatePermitDC
     ''' In this overload the To date comes before the From date. That is the reverse of the next
     ''' overload, so callers passing arguments by position must follow each signature's own order.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitApprovalCode As String, ByVal strImporterName As String, ByVal dtePermitApprovalDateTo As Date, ByVal dtePermitApprovalDateFrom As Date) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitApprovalCode As String, ByVal strImporterName As String, ByVal dtePermitApprovalDateTo As Date, ByVal dtePermitApprovalDateFrom As Date) As DataSet Implements QuareVel.Shared.Interfaces.IOutwardUpdatePermit.LoadProxy
 
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
@@ -420,13 +420,13 @@ Public Class OutwardUpdatePermitDC
                         ' joined to three condition rows and two party rows would otherwise come
                         ' back six times. With DISTINCT it comes back once per Job_Number,
                         ' CR_Number, User_ID and Message_Type.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
                         ' Every join is an inner join on the same three-column key. A message with
                         ' no approval condition, party or permit row is therefore never returned,
                         ' even when no filter on that table is requested.
                         .CommandText &= " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
                         ' The opening parenthesis is closed after the last optional clause. Each
                         ' optional clause is appended with a leading " AND " so the CR number
                         ' clause must stay first.
@@ -541,9 +541,9 @@ Public Class OutwardUpdatePermitDC
 
                         ' The same search as the SQL Server branch, without table hints, which
                         ' SQLite does not support.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) WHERE ("
 
                         'CR_Nummber
                         .CommandText &= "a.CR_Number = @CR_Number"
@@ -630,7 +630,7 @@ Public Class OutwardUpdatePermitDC
     ''' header rows for the same key. Every filter except the CR number is optional and is skipped
     ''' when blank. Here the From date comes before the To date.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDeclarationType As String, ByVal strImporterName As String, ByVal strInCarrierAgent As String, ByVal strExporterName As String, ByVal strOutCarrierAgent As String, ByVal strInFlightNumber As String, ByVal strOutFlightNumber As String, ByVal strInVesselName As String, ByVal strOutVesselName As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDeclarationType As String, ByVal strImporterName As String, ByVal strInCarrierAgent As String, ByVal strExporterName As String, ByVal strOutCarrierAgent As String, ByVal strInFlightNumber As String, ByVal strOutFlightNumber As String, ByVal strInVesselName As String, ByVal strOutVesselName As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet Implements QuareVel.Shared.Interfaces.IOutwardUpdatePermit.LoadProxy
 
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
@@ -654,16 +654,16 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
 
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
                         .CommandText &= " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
                         ' The transport join is required for the flight and vessel filters. Being
                         ' an inner join, it also drops messages that have no transport row.
-                        .CommandText &= "JOIN ZENLAVO_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) "
                         ' The header join supplies Declaration_Type. Messages without a header row
                         ' for the same key are dropped.
-                        .CommandText &= "JOIN ZENLAVO_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) "
                         .CommandText &= "WHERE ("
 
                         'CR_Nummber
@@ -828,14 +828,14 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
 
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) "
+                        .CommandText &= "JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID) "
 
 
                         ' Transport and header joins, as in the SQL Server query, without table
                         ' hints.
-                        .CommandText &= "JOIN ZENLAVO_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) JOIN ZENLAVO_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) WHERE ("
+                        .CommandText &= "JOIN TTEC_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID) JOIN TTEC_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID) WHERE ("
 
                         'CR_Nummber
                         .CommandText &= "a.CR_Number = @CR_Number"
@@ -974,7 +974,7 @@ Public Class OutwardUpdatePermitDC
     ''' update row's Task_ID after its first two characters are removed. From comes before To in
     ''' this signature.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitNumber As String, ByVal strJobNumberReference As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitNumber As String, ByVal strJobNumberReference As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet Implements QuareVel.Shared.Interfaces.IOutwardUpdatePermit.LoadProxy
 
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
@@ -998,13 +998,13 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
 
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK)"
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK)"
                         ' In this query the permit table has alias c, not d as in the other
                         ' searches, so the date clause below refers to c.
-                        .CommandText &= " JOIN ZENLAVO_TED_UPDATE b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
+                        .CommandText &= " JOIN TTEC_TED_UPDATE b WITH(NOLOCK) ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) "
                         ' Both joins are inner joins, so only messages that have an update row and
                         ' a permit row for the same key are returned.
-                        .CommandText &= "JOIN ZENLAVO_TED_PERMIT c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
+                        .CommandText &= "JOIN TTEC_TED_PERMIT c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
 
                         'CR_Nummber
                         .CommandText &= "a.CR_Number = @CR_Number"
@@ -1099,8 +1099,8 @@ Public Class OutwardUpdatePermitDC
 
                         ' The same update and permit joins as the SQL Server branch, without table
                         ' hints.
-                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)"
-                        .CommandText &= " JOIN ZENLAVO_TED_PERMIT c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)"
+                        .CommandText &= " JOIN TTEC_TED_PERMIT c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID) WHERE ("
 
                         'CR_Nummber
                         .CommandText &= "a.CR_Number = @CR_Number"
@@ -2141,7 +2141,7 @@ Public Class OutwardUpdatePermitDC
     ''' Update is a replace: it deletes the outward, update, refund and permit records for the given
     ''' keys, then saves the four parts of the passed structure, all under one transaction.
     ''' </summary>
-    Public Sub Update(ByVal sOutwardUpdatePermit As Structures.structOutwardUpdatePermit, Optional ByRef strJobNumber As String = "", Optional ByRef strCRNumber As String = "", Optional ByRef strUserID As String = "") _
+    Public Sub Update(ByVal sOutwardUpdatePermit As Structures.structOutwardUpdatePermit, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) _
       Implements Interfaces.IOutwardUpdatePermit.Update
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
@@ -2385,7 +2385,7 @@ Public Class OutwardUpdatePermitDC
     ''' Same delete-then-save replace as the overload above. The message type narrows only the
     ''' outward delete; update, refund and permit rows are deleted by job, CR number and user alone.
     ''' </summary>
-    Public Sub Update(ByVal sOutwardUpdatePermit As Structures.structOutwardUpdatePermit, Optional ByRef strJobNumber As String = "", Optional ByRef strCRNumber As String = "", Optional ByRef strUserID As String = "", Optional ByRef strMessageType As String = "") _
+    Public Sub Update(ByVal sOutwardUpdatePermit As Structures.structOutwardUpdatePermit, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strMessageType As String) _
      Implements Interfaces.IOutwardUpdatePermit.Update
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
@@ -2621,7 +2621,7 @@ Public Class OutwardUpdatePermitDC
     ''' <summary>
     ''' Returns the message rows for one CR number, user and message type, all matched exactly.
     ''' </summary>
-    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements QuareVel.Shared.Interfaces.IOutwardUpdatePermit.LoadRecords
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
         Dim myDS As DataSet = New DataSet
@@ -2639,7 +2639,7 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
                         ' A plain single-table query, so each matching message row appears once.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type ", strMessageType)
@@ -2671,7 +2671,7 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
                         ' A no-lock read of the message table, which can include uncommitted rows.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2708,7 +2708,7 @@ Public Class OutwardUpdatePermitDC
                     With cmd
                         .Connection = conn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2738,7 +2738,7 @@ Public Class OutwardUpdatePermitDC
     ''' <summary>
     ''' As above, and also matched on Message_Status.
     ''' </summary>
-    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet
+    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet Implements QuareVel.Shared.Interfaces.IOutwardUpdatePermit.LoadRecords
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
         Dim myDS As DataSet = New DataSet
@@ -2755,7 +2755,7 @@ Public Class OutwardUpdatePermitDC
                     With cmd
                         .Connection = conn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -2788,7 +2788,7 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
                         ' Four exact matches on the message table; no blank values are skipped.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2826,7 +2826,7 @@ Public Class OutwardUpdatePermitDC
                     With cmd
                         .Connection = conn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2858,7 +2858,7 @@ Public Class OutwardUpdatePermitDC
     ''' Message rows for one CR number, user and message type whose permit approval date falls
     ''' within whole days from dteDateFrom to dteDateTo.
     ''' </summary>
-    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet
+    Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements QuareVel.Shared.Interfaces.IOutwardUpdatePermit.LoadRecords
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
 
         Dim myDS As DataSet = New DataSet
@@ -2880,7 +2880,7 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
 
-                        .CommandText = "select * from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText = "(a.CR_number = ?a.CR_number"
                         .CommandText = "and a.Job_Number=?a.Job_Number "
                         .CommandText = "and a.User_ID=?a.User_ID) "
@@ -2928,7 +2928,7 @@ Public Class OutwardUpdatePermitDC
 
                         ' Only the message columns are selected, but there is no DISTINCT, so a
                         ' message joined to two permit rows in range comes back twice.
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT b WITH(NOLOCK) on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT b WITH(NOLOCK) on "
                         .CommandText &= "(a.CR_Number = b.CR_number "
                         .CommandText &= "and a.Job_Number = b.Job_Number "
                         .CommandText &= "and a.User_ID = b.User_ID) "
@@ -2983,7 +2983,7 @@ Public Class OutwardUpdatePermitDC
                         .Connection = conn
                         .CommandTimeout = 120
 
-                        .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                         .CommandText &= "(a.CR_Number = b.CR_number "
                         .CommandText &= "and a.Job_Number = b.Job_Number "
                         .CommandText &= "and a.User_ID = b.User_ID) "

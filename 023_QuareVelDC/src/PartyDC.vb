@@ -480,7 +480,7 @@ Public Class PartyDC
     ''' Returns every party row for a CR number and user, across all jobs and Types. The DataSet has
     ''' no tables when the database type is unknown.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
         Dim strConnString As String
         Dim strDatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()
@@ -754,7 +754,7 @@ Public Class PartyDC
     ''' seconds used by the overloads that open their own connection.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String)
+    Public Overloads Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) Implements IParty.Delete
         Dim clsCmd As New MySqlCommand
         Try
 
@@ -797,7 +797,7 @@ Public Class PartyDC
     ''' timeout applies.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Delete(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String)
+    Public Overloads Sub Delete(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) Implements IParty.Delete
         Dim clsCmd As New SqlCommand
         Try
 
@@ -848,7 +848,7 @@ Public Class PartyDC
     ''' and is not closed here. Commit and rollback belong to the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Delete(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String)
+    Public Overloads Sub Delete(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) Implements IParty.Delete
         Dim clsCmd As New SQLiteCommand
         Try
 
@@ -1014,7 +1014,7 @@ Public Class PartyDC
     ''' opened nor closed, and commit or rollback is left to the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub DeleteRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Overloads Sub DeleteRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IParty.DeleteRecords
         Dim clsCmd As New MySqlCommand
         Try
 
@@ -1055,7 +1055,7 @@ Public Class PartyDC
     ''' outcome of tr stay with the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Overloads Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IParty.DeleteRecords
         Dim clsCmd As New SqlCommand
         Try
 
@@ -1105,7 +1105,7 @@ Public Class PartyDC
     ''' outcome of tr stay with the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Overloads Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IParty.DeleteRecords
         Dim clsCmd As New SQLiteCommand
         Try
 
@@ -1342,7 +1342,7 @@ Public Class PartyDC
     ''' here.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) As Structures.structParty
+    Public Overloads Function Load(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) As Structures.structParty Implements IParty.Load
 
         Dim clsCmd As New MySqlCommand
         Dim daAdapter As New MySqlDataAdapter(clsCmd)
@@ -1438,7 +1438,7 @@ Public Class PartyDC
     ''' and the provider's default timeout applies.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function Load(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) As Structures.structParty
+    Public Overloads Function Load(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) As Structures.structParty Implements IParty.Load
 
         Dim clsCmd As New SqlCommand
         Dim daAdapter As New SqlDataAdapter(clsCmd)
@@ -1542,7 +1542,7 @@ Public Class PartyDC
     ''' pending changes.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function Load(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) As Structures.structParty
+    Public Overloads Function Load(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strType As String) As Structures.structParty Implements IParty.Load
 
         Dim clsCmd As New SQLiteCommand
         Dim daAdapter As New SQLiteDataAdapter(clsCmd)
@@ -1773,7 +1773,7 @@ Public Class PartyDC
     ''' opened nor closed here.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function LoadRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Overloads Function LoadRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IParty.LoadRecords
 
         Dim clsCmd As New MySqlCommand
         Dim daAdapter As New MySqlDataAdapter(clsCmd)
@@ -1821,7 +1821,7 @@ Public Class PartyDC
     ''' other sessions' uncommitted rows.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Function LoadRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Overloads Function LoadRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IParty.LoadRecords
 
         Dim clsCmd As New SqlCommand
         Dim daAdapter As New SqlDataAdapter(clsCmd)
@@ -1877,7 +1877,7 @@ Public Class PartyDC
     ''' caller.
     ''' </summary>
     <CLSCompliant(False)> _
-       Public Overloads Function LoadRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+       Public Overloads Function LoadRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IParty.LoadRecords
 
         Dim clsCmd As New SQLiteCommand
         Dim daAdapter As New SQLiteDataAdapter(clsCmd)
@@ -2194,7 +2194,7 @@ Public Class PartyDC
     ''' caller commits tr.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Save(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sParty As Structures.structParty)
+    Public Overloads Sub Save(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sParty As Structures.structParty) Implements IParty.Save
 
         Dim clsCmd As New MySqlCommand
 
@@ -2293,7 +2293,7 @@ Public Class PartyDC
     ''' and the connection stays open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Save(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sParty As Structures.structParty)
+    Public Overloads Sub Save(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sParty As Structures.structParty) Implements IParty.Save
 
         Dim clsCmd As New SqlCommand
 
@@ -2413,7 +2413,7 @@ Public Class PartyDC
     ''' lifetime belong to the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Overloads Sub Save(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sParty As Structures.structParty)
+    Public Overloads Sub Save(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sParty As Structures.structParty) Implements IParty.Save
 
         Dim clsCmd As New SQLiteCommand
 
@@ -2803,7 +2803,7 @@ Public Class PartyDC
     Public Overloads Sub Update(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sParty As Structures.structParty, _
                                ByRef strJobNumber As String, _
                                ByRef strCRNumber As String, ByRef strUserID As String, _
-                               ByRef strType As String)
+                               ByRef strType As String) Implements IParty.Update
 
         Dim clsCmd As New MySqlCommand
 
@@ -2906,7 +2906,7 @@ Public Class PartyDC
     Public Overloads Sub Update(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sParty As Structures.structParty, _
                                ByRef strJobNumber As String, _
                                ByRef strCRNumber As String, ByRef strUserID As String, _
-                               ByRef strType As String)
+                               ByRef strType As String) Implements IParty.Update
 
         Dim clsCmd As New SqlCommand
 
@@ -3030,7 +3030,7 @@ Public Class PartyDC
     Public Overloads Sub Update(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sParty As Structures.structParty, _
                                ByRef strJobNumber As String, _
                                ByRef strCRNumber As String, ByRef strUserID As String, _
-                               ByRef strType As String)
+                               ByRef strType As String) Implements IParty.Update
 
         Dim clsCmd As New SQLiteCommand
 

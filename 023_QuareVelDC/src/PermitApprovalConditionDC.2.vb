@@ -177,7 +177,7 @@ Implements IPermitApprovalCondition
     ''' provider default applies.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(tr As MySqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, strConditionType As String)
+    Public Sub DeleteRecords(tr As MySqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, strConditionType As String) Implements IPermitApprovalCondition.DeleteRecords
         Dim cmd As New MySqlCommand
 
         Try
@@ -210,7 +210,7 @@ Implements IPermitApprovalCondition
     ''' the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(tr As SqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, strConditionType As String)
+    Public Sub DeleteRecords(tr As SqlTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, strConditionType As String) Implements IPermitApprovalCondition.DeleteRecords
         Dim cmd As New SqlCommand
 
         Try
@@ -254,7 +254,7 @@ Implements IPermitApprovalCondition
     ''' caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub DeleteRecords(tr As SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, strConditionType As String)
+    Public Sub DeleteRecords(tr As SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, strConditionType As String) Implements IPermitApprovalCondition.DeleteRecords
         Dim cmd As New SQLite.SQLiteCommand
 
         Try

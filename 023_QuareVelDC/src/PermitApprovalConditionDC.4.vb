@@ -13,7 +13,7 @@ Partial Public Class PermitApprovalConditionDC
     ''' existing SQLite transaction.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strConditionType As String) As DataSet
+    Public Function LoadRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strConditionType As String) As DataSet Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.LoadRecords
         Dim cmd As New SQLiteCommand()
         Dim da As New SQLiteDataAdapter(cmd)
         Dim ds As New DataSet()
@@ -53,7 +53,7 @@ Partial Public Class PermitApprovalConditionDC
     ''' Inserts one condition row on its own connection, choosing the provider from the configured
     ''' database type. Each call opens and uses a new connection.
     ''' </summary>
-    Public Sub Save(ByVal sPermitApprovalCondition As structPermitApprovalCondition)
+    Public Sub Save(ByVal sPermitApprovalCondition As structPermitApprovalCondition) Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.Save
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 
         ' The insert reads these class members, not the struct, so they keep the last saved values
@@ -240,7 +240,7 @@ Partial Public Class PermitApprovalConditionDC
     End Sub
 
     <CLSCompliant(False)>
-    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sPermitApprovalCondition As structPermitApprovalCondition)
+    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sPermitApprovalCondition As structPermitApprovalCondition) Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.Save
         Dim cmd As New MySqlCommand()
 
         JobNumber = sPermitApprovalCondition.JobNumber
@@ -304,7 +304,7 @@ Partial Public Class PermitApprovalConditionDC
     End Sub
 
     <CLSCompliant(False)>
-    Public Sub Save(ByVal tr As SqlTransaction, ByVal sPermitApprovalCondition As structPermitApprovalCondition)
+    Public Sub Save(ByVal tr As SqlTransaction, ByVal sPermitApprovalCondition As structPermitApprovalCondition) Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.Save
         Dim cmd As New SqlCommand()
 
         JobNumber = sPermitApprovalCondition.JobNumber

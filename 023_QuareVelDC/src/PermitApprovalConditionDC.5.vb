@@ -365,7 +365,7 @@ Partial Public Class PermitApprovalConditionDC
     '''          2009-04-14    add strCRNumber as input parameter</remarks>
     <CLSCompliant(False)>
     Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsPermitApprovalCondition As DataSet, ByRef strJobNumber As String,
-                       ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String, ByVal strConditionType As String) As Boolean
+                       ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String, ByVal strConditionType As String) As Boolean Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.SaveRecords
 
         ' Saves added rows inside the caller's MySQL transaction. On success nothing is committed
         ' here; the caller must commit. On row errors or exceptions this method rolls back the
@@ -441,7 +441,7 @@ Partial Public Class PermitApprovalConditionDC
     '''          2009-04-14    add strCRNumber as input parameter</remarks>
     <CLSCompliant(False)>
     Public Function SaveRecords(ByVal tr As SqlTransaction, ByVal dsPermitApprovalCondition As DataSet, ByRef strJobNumber As String,
-                       ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String, ByVal strConditionType As String) As Boolean
+                       ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String, ByVal strConditionType As String) As Boolean Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.SaveRecords
 
         ' This is the same contract as the MySQL overload, for SQL Server: no commit on success,
         ' and a rollback of the caller's transaction on failure.
@@ -520,7 +520,7 @@ Partial Public Class PermitApprovalConditionDC
     '''          2009-04-14    add strCRNumber as input parameter</remarks>
     <CLSCompliant(False)>
     Public Function SaveRecords(ByVal tr As SQLiteTransaction, ByVal dsPermitApprovalCondition As DataSet, ByRef strJobNumber As String,
-                       ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String, ByVal strConditionType As String) As Boolean
+                       ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String, ByVal strConditionType As String) As Boolean Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.SaveRecords
 
         ' This is the same contract as the other transaction overloads, for SQLite: no commit on
         ' success, and a rollback of the caller's transaction on failure.

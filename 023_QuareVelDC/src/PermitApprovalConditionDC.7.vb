@@ -404,7 +404,7 @@ Partial Public Class PermitApprovalConditionDC
                                             ByRef strCRNumber As String, _
                                             ByRef strUserID As String, _
                                             ByRef strErrorMessage As String, _
-                                            ByVal strConditionType As String) As Boolean
+                                            ByVal strConditionType As String) As Boolean Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.UpdateRecords
 
         ' This overload writes inside the caller's MySQL transaction and never commits it;
         ' committing after True is the caller's job. On failure it rolls the transaction back
@@ -503,7 +503,7 @@ Partial Public Class PermitApprovalConditionDC
                                             ByRef strCRNumber As String, _
                                             ByRef strUserID As String, _
                                             ByRef strErrorMessage As String, _
-                                            ByVal strConditionType As String) As Boolean
+                                            ByVal strConditionType As String) As Boolean Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.UpdateRecords
 
         ' Same contract as the MySQL overload, for SQL Server: the caller owns and commits tr,
         ' and this method rolls it back on any failure.
@@ -606,7 +606,7 @@ Partial Public Class PermitApprovalConditionDC
                                             ByRef strCRNumber As String, _
                                             ByRef strUserID As String, _
                                             ByRef strErrorMessage As String, _
-                                            ByVal strConditionType As String) As Boolean
+                                            ByVal strConditionType As String) As Boolean Implements QuareVel.Shared.Interfaces.IPermitApprovalCondition.UpdateRecords
 
         ' Same contract for SQLite: the caller owns and commits tr, and this method rolls it
         ' back on any failure.

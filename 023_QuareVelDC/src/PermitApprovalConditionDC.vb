@@ -485,7 +485,7 @@ Partial Public Class PermitApprovalConditionDC
     ''' based on input parameters.
     ''' </summary>
     ''' <returns>DataSet</returns>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         ' Only "MySQL", "SQLEXPRESS" and "SQLite" have a branch. Any other result falls
         ' through to Case Else.
         Dim strDatabase As String = getDatabaseType()
@@ -629,7 +629,7 @@ Partial Public Class PermitApprovalConditionDC
     ''' <param name="strConditionType"></param>
     Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, _
         ByVal strUserID As String, ByVal intSequenceNumber As Integer, _
-        ByVal strConditionType As String)
+        ByVal strConditionType As String) Implements IPermitApprovalCondition.Delete
 
         Dim strDatabase As String = getDatabaseType()
 
@@ -778,7 +778,7 @@ Partial Public Class PermitApprovalConditionDC
     Public Sub Delete(ByVal tr As MySqlTransaction, _
         ByVal strJobNumber As String, ByVal strCRNumber As String, _
         ByVal strUserID As String, ByVal intSequenceNumber As Integer, _
-        ByVal strConditionType As String)
+        ByVal strConditionType As String) Implements IPermitApprovalCondition.Delete
         ' This overload has no Try, so any exception reaches the caller, which can then roll
         ' back tr.
         Dim cmdDelete As New MySqlCommand
@@ -825,7 +825,7 @@ Partial Public Class PermitApprovalConditionDC
     Public Sub Delete(ByVal tr As SqlTransaction, _
         ByVal strJobNumber As String, ByVal strCRNumber As String, _
             ByVal strUserID As String, ByVal intSequenceNumber As Integer, _
-            ByVal strConditionType As String)
+            ByVal strConditionType As String) Implements IPermitApprovalCondition.Delete
         Dim cmdDelete As New SqlCommand
 
         ' Unlike the MySQL transaction overload, provider errors here are caught and not
@@ -874,7 +874,7 @@ Partial Public Class PermitApprovalConditionDC
     Public Sub Delete(ByVal tr As SQLiteTransaction, _
         ByVal strJobNumber As String, ByVal strCRNumber As String, _
             ByVal strUserID As String, ByVal intSequenceNumber As Integer, _
-            ByVal strConditionType As String)
+            ByVal strConditionType As String) Implements IPermitApprovalCondition.Delete
         Dim cmdDelete As New SQLiteCommand
 
         ' Same handling as the SQL Server transaction overload: SQLite errors are logged and

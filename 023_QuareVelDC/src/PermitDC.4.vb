@@ -51,7 +51,7 @@ Partial Public Class PermitDC
     Public Function Load(ByVal tr As System.Data.SqlClient.SqlTransaction, _
     ByVal strJobNumber As String, _
     ByVal strCRNumber As String, _
-    ByVal strUserID As String) As structPermit
+    ByVal strUserID As String) As structPermit Implements IPermit.Load
         Dim sqlCmd As New System.Data.SqlClient.SqlCommand
         Dim sqlDa As New System.Data.SqlClient.SqlDataAdapter(sqlCmd)
         Dim ds As New System.Data.DataSet

@@ -41,7 +41,7 @@ Partial Public Class PermitDC
                 .Connection = tr.Connection
                 .Transaction = tr
                 .CommandText = "SELECT * " _
-                    & "FROM ZENLAVO_TED_PERMIT " _
+                    & "FROM TTEC_TED_PERMIT " _
                     & "WHERE (Job_Number = @Job_Number" _
                     & " AND CR_Number = @CR_Number" _
                     & " AND User_ID = @User_ID)"

@@ -239,7 +239,7 @@ Partial Public Class PermitDC
                                ByVal strJobNumber As String, _
                                ByVal strCRNumber As String, _
                                ByVal strUserID As String) _
-                               As structFEEMSGPermit
+                               As structFEEMSGPermit Implements QuareVel.Shared.Interfaces.IPermit.LoadFEEMSG
         Dim MySqlCommand As New MySql.Data.MySqlClient.MySqlCommand
         Dim MySqlAdapter As New MySql.Data.MySqlClient.MySqlDataAdapter(MySqlCommand)
         Dim oDS As New DataSet
@@ -345,7 +345,7 @@ Partial Public Class PermitDC
                                ByVal strJobNumber As String, _
                                ByVal strCRNumber As String, _
                                ByVal strUserID As String) _
-                               As structFEEMSGPermit
+                               As structFEEMSGPermit Implements QuareVel.Shared.Interfaces.IPermit.LoadFEEMSG
         Dim SqlCommand As New System.Data.SqlClient.SqlCommand
         Dim SqlAdapter As New System.Data.SqlClient.SqlDataAdapter(SqlCommand)
         Dim oDS As New DataSet

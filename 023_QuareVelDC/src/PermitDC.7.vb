@@ -18,7 +18,7 @@ Partial Public Class PermitDC
     <CLSCompliant(False)> _
     Public Function LoadFEEMSG(ByVal tr As SQLiteTransaction, _
         ByVal strJobNumber As String, ByVal strCRNumber As String, _
-        ByVal strUserID As String) As structFEEMSGPermit
+        ByVal strUserID As String) As structFEEMSGPermit Implements IPermit.LoadFEEMSG
 
         Dim pSelectCmd As New SQLiteCommand
         Dim pDataAdapter As New SQLiteDataAdapter(pSelectCmd)
@@ -129,7 +129,7 @@ Partial Public Class PermitDC
     ''' conditions. It only ever issues an INSERT, so saving the same permit twice sends two
     ''' inserts.
     ''' </summary>
-    Public Sub Save(ByVal sPermit As structPermit) Implements IPermit.Save
+    Public Overloads Sub Save(ByVal sPermit As structPermit) Implements IPermit.Save
         ' The engine name is read once per call. All fields are copied before the branch, so every
         ' engine inserts the same values.
         Dim strProvider = CalnoRixRegReader.getDatabaseType

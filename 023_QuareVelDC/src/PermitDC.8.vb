@@ -14,7 +14,7 @@ Partial Public Class PermitDC
     ''' The fields of sPermit are copied onto this object before the Try, so they stay set even
     ''' when the insert fails.
     ''' </summary>
-    <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit)
+    <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit) Implements QuareVel.Shared.Interfaces.IPermit.Save
         Dim conitem As New MySql.Data.MySqlClient.MySqlCommand
         Dim Lv_PermitApprovalCondition As QuareVel.Shared.Interfaces.IPermitApprovalCondition
         Dim intCA_PA As Integer
@@ -154,7 +154,7 @@ Partial Public Class PermitDC
     ''' Permit_Approval_Date is also stored as NULL when it equals MinDate, and a SqlException
     ''' is reported to the user in a message box before it is logged.
     ''' </summary>
-    <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SqlTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit)
+    <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SqlTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit) Implements QuareVel.Shared.Interfaces.IPermit.Save
         Dim conitem As New SqlCommand
         Dim Lv_PermitApprovalCondition As QuareVel.Shared.Interfaces.IPermitApprovalCondition
         Dim intCA_PA As Integer
@@ -295,7 +295,7 @@ Partial Public Class PermitDC
     ''' SQLite overload, with the same steps, NULL mapping and order as the SQL Server one. On a
     ''' SQLiteException the user sees the exception's own message instead of a looked-up one.
     ''' </summary>
-    <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit)
+    <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit) Implements QuareVel.Shared.Interfaces.IPermit.Save
         Dim conitem As New System.Data.SQLite.SQLiteCommand
         Dim Lv_PermitApprovalCondition As QuareVel.Shared.Interfaces.IPermitApprovalCondition
         Dim intCA_PA As Integer

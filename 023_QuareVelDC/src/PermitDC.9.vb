@@ -35,7 +35,7 @@ Partial Public Class PermitDC
     ''' The old row and conditions are deleted, then the permit and each condition in the three
     ''' arrays are inserted. Provider errors are logged and not passed to the caller.
     ''' </summary>
-    Public Sub Update(ByVal sPermit As structPermit, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IPermit.Update
+    Public Overloads Sub Update(ByVal sPermit As structPermit, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IPermit.Update
 
         Dim strDBConn As String
         Dim intCount As Integer

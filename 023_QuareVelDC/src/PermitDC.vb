@@ -297,7 +297,7 @@ Partial Public Class PermitDC
     ''' those cases the caller gets an empty or partly filled DataSet and cannot tell a failure from
     ''' "no rows". All other exceptions are rethrown.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         'Declare variables
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType
         Dim objDataSet As New DataSet
@@ -544,7 +544,7 @@ Partial Public Class PermitDC
     End Sub
 
     <System.CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IPermit.Delete
 
         ' The caller owns tr and its connection. This overload never commits, rolls back or closes
         ' either, so tr must still be active when it is called. No CommandTimeout is set here, so
@@ -583,7 +583,7 @@ Partial Public Class PermitDC
 
     End Sub
     <System.CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IPermit.Delete
 
         ' Same contract as the MySQL overload: tr must be active, and the caller commits or rolls
         ' back.
@@ -624,7 +624,7 @@ Partial Public Class PermitDC
 
     End Sub
     <System.CLSCompliant(False)> _
-    Public Sub Delete(ByVal tr As SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+    Public Sub Delete(ByVal tr As SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IPermit.Delete
 
         ' Same contract as the other transaction overloads: tr must be active, and the caller
         ' commits or rolls back.

@@ -26,7 +26,7 @@ Partial Public Class TradeNetMessageDC
     ''' type, and after a database error caught here. The class derives from MarshalByRefObject,
     ''' so a caller in another application domain works on this object by reference.
     ''' </summary>
-    Public Function LoadInTrayPermitRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDateParam As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date, Optional ByRef ADT_Table As DataTable = Nothing) As DataTable
+    Public Function LoadInTrayPermitRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDateParam As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date, Optional ByRef ADT_Table As DataTable = Nothing) As DataTable Implements ITradeNetMessage.LoadInTrayPermitRecords
 
         ' Only the exact values "SQLEXPRESS" and "SQLite" select a branch. Any other value
         ' reaches the Case Else at the end, which shows a prompt and returns the empty table.

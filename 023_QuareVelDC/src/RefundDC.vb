@@ -289,7 +289,7 @@ Public Class RefundDC
 
     ' This method is used to obtain the list of records in the
     ' database table. This ds is used to populate the grid.
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
         ' Returns every refund row for this CR number and user across all job numbers, in table 0
         ' of the DataSet. On a logged database error or an unknown database type, the DataSet has

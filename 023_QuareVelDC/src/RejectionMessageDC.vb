@@ -76,7 +76,7 @@ Public Class RejectionMessageDC
                         .Connection = mycnn
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " & _
-                                        "FROM ZENLAVO_TED_HEADER " & _
+                                        "FROM TTEC_TED_HEADER " & _
                                         "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -102,7 +102,7 @@ Public Class RejectionMessageDC
                         .Connection = cnn
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " & _
-                                        "FROM ZENLAVO_TED_HEADER WITH(NOLOCK)" & _
+                                        "FROM TTEC_TED_HEADER WITH(NOLOCK)" & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -135,7 +135,7 @@ Public Class RejectionMessageDC
                         .Connection = mycnn
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " & _
-                                        "FROM ZENLAVO_TED_HEADER " & _
+                                        "FROM TTEC_TED_HEADER " & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -172,7 +172,7 @@ Public Class RejectionMessageDC
                         .Connection = mycnn
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " & _
-                                        "FROM ZENLAVO_TED_HEADER " & _
+                                        "FROM TTEC_TED_HEADER " & _
                                         "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
@@ -199,7 +199,7 @@ Public Class RejectionMessageDC
                         .Connection = cnn
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " & _
-                                        "FROM ZENLAVO_TED_HEADER WITH(NOLOCK)" & _
+                                        "FROM TTEC_TED_HEADER WITH(NOLOCK)" & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -233,7 +233,7 @@ Public Class RejectionMessageDC
                         .Connection = mycnn
                         .CommandTimeout = 120
                         .CommandText = "SELECT * " & _
-                                        "FROM ZENLAVO_TED_HEADER " & _
+                                        "FROM TTEC_TED_HEADER " & _
                                         "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1854,7 +1854,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
@@ -1878,7 +1878,7 @@ Public Class RejectionMessageDC
                     With cmd
                         .Connection = cnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -1909,7 +1909,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -1932,7 +1932,7 @@ Public Class RejectionMessageDC
     Function LoadRecords(ByVal strCRNumber As String, _
          ByVal strUserID As String, _
          ByVal strMessageType As String, _
-         ByVal strMessageStatus As String) As DataSet
+         ByVal strMessageStatus As String) As DataSet Implements IRejectionMessage.LoadRecords
         Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
         Dim dset As New DataSet
         Select Case strTransaction
@@ -1946,7 +1946,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
@@ -1971,7 +1971,7 @@ Public Class RejectionMessageDC
                     With cmd
                         .Connection = cnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2003,7 +2003,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2028,7 +2028,7 @@ Public Class RejectionMessageDC
        ByVal strUserID As String, _
        ByVal strMessageType As String, _
        ByVal strDocumentStatus As String, _
-       ByVal strMessageStatus As String) As DataSet
+       ByVal strMessageStatus As String) As DataSet Implements IRejectionMessage.LoadRecords
         Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
         Dim dset As New DataSet
         Select Case strTransaction
@@ -2042,7 +2042,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Document_Status = ?Document_Status AND Message_Status = ?Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Document_Status = ?Document_Status AND Message_Status = ?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
@@ -2068,7 +2068,7 @@ Public Class RejectionMessageDC
                     With cmd
                         .Connection = cnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2101,7 +2101,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Message_Status = @Message_Status)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2128,7 +2128,7 @@ Public Class RejectionMessageDC
         ByVal strMessageType As String, _
         ByVal strDocumentStatus As String, _
         ByVal dteDateFrom As Date, _
-        ByVal dteDateTo As Date) As DataSet
+        ByVal dteDateTo As Date) As DataSet Implements IRejectionMessage.LoadRecords
         Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
         Dim dset As New DataSet
         Select Case strTransaction
@@ -2144,7 +2144,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Document_Status = ?Document_Status AND Date_Received >= ?Date_From AND Date_Received <= ?Date_To)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Document_Status = ?Document_Status AND Date_Received >= ?Date_From AND Date_Received <= ?Date_To)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
@@ -2173,7 +2173,7 @@ Public Class RejectionMessageDC
                     With cmd
                         .Connection = cnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Date_Received >= @Date_From AND Date_Received <= @Date_To)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Date_Received >= @Date_From AND Date_Received <= @Date_To)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -2209,7 +2209,7 @@ Public Class RejectionMessageDC
                     With mycmd
                         .Connection = mycnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Date_Received >= @Date_From AND Date_Received <= @Date_To)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Document_Status = @Document_Status AND Date_Received >= @Date_From AND Date_Received <= @Date_To)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)

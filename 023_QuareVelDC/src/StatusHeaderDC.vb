@@ -193,7 +193,7 @@ Public Class StatusHeaderDC
     ''' untyped DataSet. For an unrecognised database type, a message is shown and an empty DataSet
     ''' with no tables is returned.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
         ' The value must be exactly MySQL, SQLEXPRESS or SQLite. Anything else falls to Case Else
         ' and no database work is done.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
@@ -435,7 +435,7 @@ Public Class StatusHeaderDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As MySqlTransaction, _
-                      ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+                      ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IStatusHeader.Delete
         Dim cmdMySQL As New MySqlCommand
 
         Try
@@ -467,7 +467,7 @@ Public Class StatusHeaderDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As SqlTransaction, _
-                      ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+                      ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IStatusHeader.Delete
         Dim cmdSQL As New SqlCommand
 
         Try
@@ -512,7 +512,7 @@ Public Class StatusHeaderDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As SQLiteTransaction, _
-                      ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
+                      ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IStatusHeader.Delete
         Dim cmdSQLite As New SQLiteCommand
 
         Try
@@ -700,7 +700,7 @@ Public Class StatusHeaderDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Function Load(ByVal tr As MySqlTransaction, _
-                         ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structStatusHeader
+                         ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structStatusHeader Implements IStatusHeader.Load
         Dim cmdMySQL As New MySqlCommand
         Dim adp As New MySqlDataAdapter(cmdMySQL)
         Dim dscaStatusHeader As New DataSet
@@ -761,7 +761,7 @@ Public Class StatusHeaderDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Function Load(ByVal tr As SqlTransaction, _
-                         ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structStatusHeader
+                         ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structStatusHeader Implements IStatusHeader.Load
         Dim cmdSQL As New SqlCommand
         Dim adp As New SqlDataAdapter(cmdSQL)
         Dim dscaStatusHeader As New DataSet
@@ -833,7 +833,7 @@ Public Class StatusHeaderDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Function Load(ByVal tr As SQLiteTransaction, _
-                         ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structStatusHeader
+                         ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structStatusHeader Implements IStatusHeader.Load
         Dim cmdSQLite As New SQLiteCommand
         Dim adp As New SQLiteDataAdapter(cmdSQLite)
         Dim dscaStatusHeader As New DataSet
@@ -1058,7 +1058,7 @@ Public Class StatusHeaderDC
     ''' timeout and no connection open or close.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sStatusHeader As structStatusHeader)
+    Public Sub Save(ByVal tr As MySqlTransaction, ByVal sStatusHeader As structStatusHeader) Implements IStatusHeader.Save
         Dim cmdMySQL As New MySqlCommand
 
         With sStatusHeader
@@ -1111,7 +1111,7 @@ Public Class StatusHeaderDC
     ''' and logged, and the transaction is left to the caller.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SqlTransaction, ByVal sStatusHeader As structStatusHeader)
+    Public Sub Save(ByVal tr As SqlTransaction, ByVal sStatusHeader As structStatusHeader) Implements IStatusHeader.Save
         Dim cmdSQL As New SqlCommand
 
         With sStatusHeader
@@ -1176,7 +1176,7 @@ Public Class StatusHeaderDC
     ''' The same insert as Save, inside the caller's SQLite transaction. The connection stays open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sStatusHeader As structStatusHeader)
+    Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sStatusHeader As structStatusHeader) Implements IStatusHeader.Save
         Dim cmdSQLite As New SQLiteCommand
 
         With sStatusHeader
@@ -1407,7 +1407,7 @@ Public Class StatusHeaderDC
     ''' default timeout.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As MySqlTransaction, ByVal sStatusHeader As structStatusHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal tr As MySqlTransaction, ByVal sStatusHeader As structStatusHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IStatusHeader.Update
         Dim cmdMySQL As New MySqlCommand
 
         With sStatusHeader
@@ -1464,7 +1464,7 @@ Public Class StatusHeaderDC
     ''' shown and logged but not rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As SqlTransaction, ByVal sStatusHeader As structStatusHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal tr As SqlTransaction, ByVal sStatusHeader As structStatusHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IStatusHeader.Update
         Dim cmdSQL As New SqlCommand
 
         With sStatusHeader
@@ -1533,7 +1533,7 @@ Public Class StatusHeaderDC
     ''' open.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sStatusHeader As structStatusHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String)
+    Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sStatusHeader As structStatusHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IStatusHeader.Update
         Dim cmdSQLite As New SQLiteCommand
 
         With sStatusHeader
@@ -1588,7 +1588,7 @@ Public Class StatusHeaderDC
         End Try
     End Sub
 #End Region
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements IBaseInterface.GetBusinessRules
 
         Return Validation.GetBusinessRules(Me)
 

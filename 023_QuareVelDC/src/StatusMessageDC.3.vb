@@ -50,7 +50,7 @@ Partial Public Class StatusMessageDC
                         .CommandTimeout = 120
                         ' The ?name markers are Connector/NET parameters, so the four values are
                         ' sent as parameters and never spliced into the SQL text.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE " _
+                        .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE " _
                                        & "WHERE (Job_Number = ?Job_Number " _
                                            & "AND CR_Number = ?CR_Number " _
                                            & "AND User_ID = ?User_ID " _
@@ -180,7 +180,7 @@ Partial Public Class StatusMessageDC
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) reads without shared locks, so the query never waits behind
                         ' a writer but can see changes that are not yet committed.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE WITH(NOLOCK) " _
+                        .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE WITH(NOLOCK) " _
                                        & "WHERE (Job_Number = @Job_Number " _
                                            & "AND CR_Number = @CR_Number " _
                                            & "AND User_ID = @User_ID " _
@@ -312,7 +312,7 @@ Partial Public Class StatusMessageDC
                     With comStatusMessage
                         .Connection = conStatusMessage
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE " _
+                        .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE " _
                                        & "WHERE (Job_Number = @Job_Number " _
                                            & "AND CR_Number = @CR_Number " _
                                            & "AND User_ID = @User_ID " _

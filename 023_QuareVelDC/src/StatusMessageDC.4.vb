@@ -33,7 +33,7 @@ Partial Public Class StatusMessageDC
                 .Transaction = tr
                 ' The ?-prefixed names are MySQL placeholders, and each parameter name below must
                 ' match its placeholder.
-                .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Sequence_Number = ?Sequence_Number)"
+                .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Sequence_Number = ?Sequence_Number)"
                 .Parameters.Add("?Job_Number", strJobNumber)
                 .Parameters.Add("?CR_Number", strCRNumber)
                 .Parameters.Add("?User_ID", strUserID)
@@ -164,7 +164,7 @@ Partial Public Class StatusMessageDC
                 .Transaction = tr
                 ' WITH(NOLOCK) lets this read see rows that other transactions have not yet
                 ' committed, and it does not wait on their locks.
-                .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE WITH(NOLOCK) WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
+                .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE WITH(NOLOCK) WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -280,7 +280,7 @@ Partial Public Class StatusMessageDC
             With objSQL
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
+                .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)

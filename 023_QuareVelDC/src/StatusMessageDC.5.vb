@@ -15,7 +15,7 @@ Partial Public Class StatusMessageDC
     ''' error or an unknown provider can give a DataSet with no table at all, so callers should
     ''' check Tables.Count before reading Tables(0).
     ''' </summary>
-    Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IStatusMessage.LoadRecords
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim ds As DataSet = New DataSet()
         Select Case strDatabaseType
@@ -134,7 +134,7 @@ Partial Public Class StatusMessageDC
     ''' default applies here rather than 120 seconds.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadRecords(ByVal tr As MySqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IStatusMessage.LoadRecords
         Dim cmd As MySqlCommand = New MySqlCommand()
         Dim da As MySqlDataAdapter = New MySqlDataAdapter(cmd)
         Dim ds As DataSet = New DataSet()
@@ -168,7 +168,7 @@ Partial Public Class StatusMessageDC
     ''' default timeout applies.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IStatusMessage.LoadRecords
         Dim cmd As SqlCommand = New SqlCommand()
         Dim da As SqlDataAdapter = New SqlDataAdapter(cmd)
         Dim ds As DataSet = New DataSet()
@@ -209,7 +209,7 @@ Partial Public Class StatusMessageDC
     ''' transaction, and errors show the provider's own message.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Function LoadRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IStatusMessage.LoadRecords
         Dim cmd As System.Data.SQLite.SQLiteCommand = New System.Data.SQLite.SQLiteCommand()
         Dim da As System.Data.SQLite.SQLiteDataAdapter = New System.Data.SQLite.SQLiteDataAdapter(cmd)
         Dim ds As DataSet = New DataSet()
@@ -239,7 +239,7 @@ Partial Public Class StatusMessageDC
     ''' Inserts one status message row, then each of its detail rows. No transaction wraps the
     ''' header and the details, so the header row stays stored if a detail save fails.
     ''' </summary>
-    Public Sub Save(ByVal sStatusMessage As QuareVel.Shared.Structures.structStatusMessage)
+    Public Overloads Sub Save(ByVal sStatusMessage As QuareVel.Shared.Structures.structStatusMessage) Implements QuareVel.Shared.Interfaces.IStatusMessage.Save
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         ' Every field is copied onto this instance before the provider is chosen, and the inserts
         ' read these copies rather than the structure.

@@ -656,7 +656,7 @@ Partial Public Class StatusMessageDC
     ''' </Procedure>
     ''' -----------------------------------------------------------------------------------
     <CLSCompliant(False)> Public Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsStatusMessage As DataSet, _
-                            ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+                            ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IStatusMessage.SaveRecords
 
         ' Inserts the Added rows on the caller's transaction without committing. On a row error or
         ' an exception it rolls back tr itself. That also undoes any earlier work the caller did

@@ -22,7 +22,7 @@ Partial Public Class StatusMessageDC
         ByRef strCRNumber As String, _
         ByRef strUserID As String, _
         ByRef strErrorMessage As String _
-        ) As Boolean
+        ) As Boolean Implements QuareVel.Shared.Interfaces.IStatusMessage.SaveRecords
 
         'Refreshes the DataSet with only changed Records
         Dim cmdSelect As SqlCommand = New SqlCommand
@@ -44,7 +44,7 @@ Partial Public Class StatusMessageDC
                     .Transaction = tr
                     ' The command builder reads the table and column schema from this query to
                     ' generate the INSERT. The WHERE values do not limit which rows get inserted.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
+                    .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
                     .Parameters.AddWithValue("@Job_Number", strJobNumber)
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
@@ -127,7 +127,7 @@ Partial Public Class StatusMessageDC
         ByRef strCRNumber As String, _
         ByRef strUserID As String, _
         ByRef strErrorMessage As String _
-        ) As Boolean
+        ) As Boolean Implements QuareVel.Shared.Interfaces.IStatusMessage.SaveRecords
 
         'Refreshes the DataSet with only changed Records
         Dim cmdSelect As SQLiteCommand = New SQLiteCommand
@@ -145,7 +145,7 @@ Partial Public Class StatusMessageDC
                 With cmdSelect
                     .Connection = tr.Connection
                     .Transaction = tr
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
+                    .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
                     .Parameters.AddWithValue("@Job_Number", strJobNumber)
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
@@ -200,11 +200,11 @@ Partial Public Class StatusMessageDC
     ''' database type. Rows are matched on the four key parameters passed in, not on the key fields
     ''' of sStatusMessage. If no row matches, nothing changes and no error is raised.
     ''' </summary>
-    Public Sub Update(ByVal sStatusMessage As structStatusMessage, _
+    Public Overloads Sub Update(ByVal sStatusMessage As structStatusMessage, _
                       ByRef strJobNumber As String, _
                       ByRef strCRNumber As String, _
                       ByRef strUserID As String, _
-                      ByRef intSequenceNumber As Integer)
+                      ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IStatusMessage.Update
 
         Dim cmdMySql As MySqlCommand
         Dim cmnMySql As MySqlConnection
@@ -253,7 +253,7 @@ Partial Public Class StatusMessageDC
                         .CommandTimeout = 120
                         ' MySQL uses ?name parameters. This statement does not set Condition_Code,
                         ' so that column keeps its stored value on MySQL.
-                        .CommandText = "UPDATE ZENLAVO_TED_STATUS_MESSAGE " & _
+                        .CommandText = "UPDATE TTEC_TED_STATUS_MESSAGE " & _
                             "SET Status_Type = ?Status_Type, Error_ID = ?Error_ID, Message_Description_1 = ?Message_Description_1, Message_Description_2 = ?Message_Description_2, " & _
                             "Error_Sequence = ?Error_Sequence, Error_Trace_1 = ?Error_Trace_1, Error_Trace_2 = ?Error_Trace_2, Error_Trace_3 = ?Error_Trace_3, " & _
                             "Complete_Indicator = ?Complete_Indicator, Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp " & _
@@ -307,7 +307,7 @@ Partial Public Class StatusMessageDC
                     With cmdSqlServer
                         .Connection = cmnSqlServer
                         .CommandTimeout = 120
-                        .CommandText = "UPDATE ZENLAVO_TED_STATUS_MESSAGE " & _
+                        .CommandText = "UPDATE TTEC_TED_STATUS_MESSAGE " & _
                             "SET Status_Type = @Status_Type, Error_ID = @Error_ID, Message_Description_1 = @Message_Description_1, Message_Description_2 = @Message_Description_2, " & _
                             "Error_Sequence = @Error_Sequence, Error_Trace_1 = @Error_Trace_1, Error_Trace_2 = @Error_Trace_2, Error_Trace_3 = @Error_Trace_3, " & _
                             "Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp, " & _
@@ -370,7 +370,7 @@ Partial Public Class StatusMessageDC
                     With cmdSQLite
                         .Connection = cmnSQLite
                         .CommandTimeout = 120
-                        .CommandText = "UPDATE ZENLAVO_TED_STATUS_MESSAGE " & _
+                        .CommandText = "UPDATE TTEC_TED_STATUS_MESSAGE " & _
                             "SET Status_Type = @Status_Type, Error_ID = @Error_ID, Message_Description_1 = @Message_Description_1, Message_Description_2 = @Message_Description_2, " & _
                             "Error_Sequence = @Error_Sequence, Error_Trace_1 = @Error_Trace_1, Error_Trace_2 = @Error_Trace_2, Error_Trace_3 = @Error_Trace_3, " & _
                             "Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp, " & _
@@ -428,11 +428,11 @@ Partial Public Class StatusMessageDC
     ''' here.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As MySqlTransaction, ByVal sStatusMessage As structStatusMessage, _
+    Public Overloads Sub Update(ByVal tr As MySqlTransaction, ByVal sStatusMessage As structStatusMessage, _
                       ByRef strJobNumber As String, _
                       ByRef strCRNumber As String, _
                       ByRef strUserID As String, _
-                      ByRef intSequenceNumber As Integer)
+                      ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IStatusMessage.Update
 
         Dim cmdMySql As New MySqlCommand
 
@@ -457,7 +457,7 @@ Partial Public Class StatusMessageDC
             Try
                 .Connection = tr.Connection
                 .Transaction = tr
-                .CommandText = "UPDATE ZENLAVO_TED_STATUS_MESSAGE " & _
+                .CommandText = "UPDATE TTEC_TED_STATUS_MESSAGE " & _
                     "SET Status_Type = ?Status_Type, Error_ID = ?Error_ID, Message_Description_1 = ?Message_Description_1, Message_Description_2 = ?Message_Description_2, " & _
                     "Error_Sequence = ?Error_Sequence, Error_Trace_1 = ?Error_Trace_1, Error_Trace_2 = ?Error_Trace_2, Error_Trace_3 = ?Error_Trace_3, " & _
                     "Complete_Indicator = ?Complete_Indicator, Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp " & _
@@ -505,11 +505,11 @@ Partial Public Class StatusMessageDC
     ''' failed.
     ''' </summary>
     <CLSCompliant(False)> _
-    Public Sub Update(ByVal tr As SqlTransaction, ByVal sStatusMessage As structStatusMessage, _
+    Public Overloads Sub Update(ByVal tr As SqlTransaction, ByVal sStatusMessage As structStatusMessage, _
                       ByRef strJobNumber As String, _
                       ByRef strCRNumber As String, _
                       ByRef strUserID As String, _
-                      ByRef intSequenceNumber As Integer)
+                      ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IStatusMessage.Update
 
         Dim cmdSqlServer As New SqlCommand
 
@@ -536,7 +536,7 @@ Partial Public Class StatusMessageDC
                 .Connection = tr.Connection
                 .Transaction = tr
                 ' Unlike the MySQL statement, this one also sets Condition_Code.
-                .CommandText = "UPDATE ZENLAVO_TED_STATUS_MESSAGE " & _
+                .CommandText = "UPDATE TTEC_TED_STATUS_MESSAGE " & _
                     "SET Status_Type = @Status_Type, Error_ID = @Error_ID, Message_Description_1 = @Message_Description_1, Message_Description_2 = @Message_Description_2, " & _
                     "Error_Sequence = @Error_Sequence, Error_Trace_1 = @Error_Trace_1, Error_Trace_2 = @Error_Trace_2, Error_Trace_3 = @Error_Trace_3, " & _
                     "Complete_Indicator = @Complete_Indicator, Task_ID = @Task_ID, Time_Stamp = @Time_Stamp, Condition_Code = @Condition_Code " & _

@@ -22,7 +22,7 @@ Partial Public Class StatusMessageDC
     ''' <param name="intSequenceNumber">The key value (pass by reference)</param>
     ''' <remarks>The object state is preserved to provide some identifying information.</remarks>
     <CLSCompliant(False)> _
-    Public Overloads Sub Update(ByVal tr As SQLiteTransaction, ByVal sStatusMessage As structStatusMessage, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer)
+    Public Overloads Sub Update(ByVal tr As SQLiteTransaction, ByVal sStatusMessage As structStatusMessage, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IStatusMessage.Update
         ' Runs on the caller's transaction and connection and never commits or rolls back, so the
         ' caller decides whether the change stays.
         Dim sqltCommand As New SQLiteCommand
@@ -352,7 +352,7 @@ Partial Public Class StatusMessageDC
     ''' The methods were organized in this fashion so different provider datasets could be passed to the right method according to our database provider.
     ''' </remarks>
     <CLSCompliant(False)> _
-    Public Overloads Function UpdateRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal dsStatusMessage As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Overloads Function UpdateRecords(ByVal tr As MySql.Data.MySqlClient.MySqlTransaction, ByVal dsStatusMessage As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IStatusMessage.UpdateRecords
         ' Uses the caller's transaction and connection and never commits. On a row error or
         ' exception it rolls back the whole transaction, including work done earlier in it, so the
         ' caller must check the result before committing or using the transaction again.
@@ -422,7 +422,7 @@ Partial Public Class StatusMessageDC
     ''' The methods were organized in this fashion so different provider datasets could be passed to the right method according to our database provider.
     ''' </remarks>
     <CLSCompliant(False)> _
-    Public Overloads Function UpdateRecords(ByVal tr As SqlClient.SqlTransaction, ByVal dsStatusMessage As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Overloads Function UpdateRecords(ByVal tr As SqlClient.SqlTransaction, ByVal dsStatusMessage As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IStatusMessage.UpdateRecords
         ' Uses the caller's transaction and never commits. Any failure rolls back the caller's
         ' whole transaction, including earlier work in it.
         Dim sqlCmd As New SqlCommand
@@ -498,7 +498,7 @@ Partial Public Class StatusMessageDC
     ''' The methods were organized in this fashion so different provider datasets could be passed to the right method according to our database provider.
     ''' </remarks>
     <CLSCompliant(False)> _
-    Public Overloads Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsStatusMessage As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean
+    Public Overloads Function UpdateRecords(ByVal tr As SQLiteTransaction, ByVal dsStatusMessage As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strErrorMessage As String) As Boolean Implements IStatusMessage.UpdateRecords
         ' Uses the caller's transaction and never commits. A row error or exception rolls back the
         ' caller's whole transaction.
         Dim sqltCmd As New SQLiteCommand

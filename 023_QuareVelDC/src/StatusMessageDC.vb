@@ -808,7 +808,7 @@ Partial Public Class StatusMessageDC
                             ByVal strJobNumber As String, _
                                 ByVal strCRNumber As String, _
                                 ByVal strUserID As String, _
-                                ByVal intSequenceNumber As Integer)
+                                ByVal intSequenceNumber As Integer) Implements IStatusMessage.Delete
 
         ' Create instances of Database objects
         Dim command As New MySql.Data.MySqlClient.MySqlCommand
@@ -873,7 +873,7 @@ Partial Public Class StatusMessageDC
                         ByVal strJobNumber As String, _
                             ByVal strCRNumber As String, _
                             ByVal strUserID As String, _
-                            ByVal intSequenceNumber As Integer)
+                            ByVal intSequenceNumber As Integer) Implements IStatusMessage.Delete
 
         ' Create instances of Database objects
         Dim command As New SqlClient.SqlCommand

@@ -269,7 +269,7 @@ Public Class StatusMessageDetailDC
                         ' This reads the header table, not the detail table. It filters only by CR
                         ' number and user ID, so rows for every job under that CR and user come
                         ' back.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE " &
+                        .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE " &
                             "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         ' MySql.Data takes the ? prefix for named parameters, while the SQL Server
                         ' and SQLite branches use @. The names in the SQL text and in Parameters
@@ -306,7 +306,7 @@ Public Class StatusMessageDetailDC
                         .CommandTimeout = 120
                         ' NOLOCK lets SQL Server return rows from transactions that have not yet
                         ' committed. The result can include rows that are later rolled back.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE WITH(NOLOCK) " &
+                        .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE WITH(NOLOCK) " &
                             "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -345,7 +345,7 @@ Public Class StatusMessageDetailDC
                     With objCmdSQLite
                         .Connection = objConSQLite
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_STATUS_MESSAGE " &
+                        .CommandText = "SELECT * FROM TTEC_TED_STATUS_MESSAGE " &
                             "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)

@@ -796,7 +796,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal tr As MySqlTransaction, _
             ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
-            ByVal strUserID As String)
+            ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.ISummary.Delete
         ' The command runs on the transaction's connection, which must already be open. Commit,
         ' rollback and closing stay with the caller.
         Dim objCmdDel As New MySqlCommand
@@ -837,7 +837,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal tr As SqlTransaction, _
             ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
-            ByVal strUserID As String)
+            ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.ISummary.Delete
         ' Same contract as the MySQL overload. The caller opens the connection, owns tr and
         ' decides commit or rollback.
         Dim objCmdDel As New SqlCommand
@@ -883,7 +883,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal tr As SQLiteTransaction, _
             ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
-            ByVal strUserID As String)
+            ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.ISummary.Delete
         ' SQLite form. tr must belong to an open connection, and the caller ends the transaction.
         Dim objCmdDel As New SQLiteCommand
 
@@ -1109,7 +1109,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal tr As MySqlTransaction, _
             ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
-            ByVal strUserID As String) As QuareVel.Shared.Structures.structSummary
+            ByVal strUserID As String) As QuareVel.Shared.Structures.structSummary Implements QuareVel.Shared.Interfaces.ISummary.Load
 
         ' MySQL transaction form. Reading and mapping both happen inside the Try, so a MySQL error
         ' is logged and the default structure is returned.
@@ -1191,7 +1191,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal tr As SqlTransaction, _
             ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
-            ByVal strUserID As String) As QuareVel.Shared.Structures.structSummary
+            ByVal strUserID As String) As QuareVel.Shared.Structures.structSummary Implements QuareVel.Shared.Interfaces.ISummary.Load
         ' SQL Server transaction form. The caller's open connection and transaction are used as
         ' given.
         Dim objCmdSel As New SqlCommand
@@ -1281,7 +1281,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal tr As SQLiteTransaction, _
             ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
-            ByVal strUserID As String) As QuareVel.Shared.Structures.structSummary
+            ByVal strUserID As String) As QuareVel.Shared.Structures.structSummary Implements QuareVel.Shared.Interfaces.ISummary.Load
         ' SQLite transaction form. tr must be active on an open SQLiteConnection.
         Dim objCmdSel As New SQLiteCommand
         Dim objSQLiteDataAdapter As New SQLiteDataAdapter(objCmdSel)
@@ -1722,7 +1722,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
     ''' <param name="sSummary">Summary Structure</param>
     <CLSCompliant(False)> Public Sub Save( _
             ByVal tr As MySqlTransaction, _
-            ByVal sSummary As QuareVel.Shared.Structures.structSummary)
+            ByVal sSummary As QuareVel.Shared.Structures.structSummary) Implements QuareVel.Shared.Interfaces.ISummary.Save
         ' MySQL transaction form of Save. The caller owns the connection and the transaction; this
         ' method only runs the insert.
         Dim objCmdIns As New MySqlCommand
@@ -1849,7 +1849,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
     ''' <param name="sSummary">Summary Structure</param>
     <CLSCompliant(False)> Public Sub Save( _
             ByVal tr As SqlTransaction, _
-            ByVal sSummary As QuareVel.Shared.Structures.structSummary)
+            ByVal sSummary As QuareVel.Shared.Structures.structSummary) Implements QuareVel.Shared.Interfaces.ISummary.Save
         ' SQL Server transaction form. Nothing here opens, commits or closes anything.
         Dim objCmdIns As New SqlCommand
 
@@ -1986,7 +1986,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
     ''' <param name="sSummary">Summary Structure</param>
     <CLSCompliant(False)> Public Sub Save( _
             ByVal tr As SQLiteTransaction, _
-            ByVal sSummary As QuareVel.Shared.Structures.structSummary)
+            ByVal sSummary As QuareVel.Shared.Structures.structSummary) Implements QuareVel.Shared.Interfaces.ISummary.Save
         ' SQLite transaction form. The insert joins tr and becomes visible to other connections
         ' only after the caller commits.
         Dim objCmdIns As New SQLiteCommand
@@ -2420,7 +2420,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal sSummary As QuareVel.Shared.Structures.structSummary, _
             ByRef strJobNumber As String, _
             ByRef strCRNumber As String, _
-            ByRef strUserID As String)
+            ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.ISummary.Update
         ' MySQL transaction form of Update. The caller must supply an active transaction and
         ' decide commit or rollback.
         Dim objCmdUpd As New MySqlCommand
@@ -2535,7 +2535,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal sSummary As QuareVel.Shared.Structures.structSummary, _
             ByRef strJobNumber As String, _
             ByRef strCRNumber As String, _
-            ByRef strUserID As String)
+            ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.ISummary.Update
         ' SQL Server transaction form of Update. No connection is opened or closed here.
         Dim objCmdUpd As New SqlCommand
 
@@ -2661,7 +2661,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             ByVal sSummary As QuareVel.Shared.Structures.structSummary, _
             ByRef strJobNumber As String, _
             ByRef strCRNumber As String, _
-            ByRef strUserID As String)
+            ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.ISummary.Update
         ' SQLite transaction form of Update. The caller's SQLiteTransaction must still be active
         ' when this runs.
         Dim objCmdUpd As New SQLiteCommand

@@ -24,7 +24,7 @@ Partial Public Class TradeNetMessageDC
     ''' error stops the read. The class inherits MarshalByRefObject, so callers in another
     ''' application domain reach it through a proxy.
     ''' </summary>
-    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String,
+    Public Overloads Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String,
                          ByVal strUserID As String) As structTradeNetMessage _
                     Implements QuareVel.Shared.Interfaces.ITradeNetMessage.Load
 
@@ -241,7 +241,7 @@ Partial Public Class TradeNetMessageDC
     ''' row is returned, and a miss, an unknown database type or a handled error returns the empty
     ''' structure.
     ''' </summary>
-    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String,
+    Public Overloads Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String,
                          ByVal strUserID As String, ByVal strMessageType As String) As structTradeNetMessage _
                     Implements ITradeNetMessage.Load
 
@@ -437,10 +437,10 @@ Partial Public Class TradeNetMessageDC
     ''' <param name="strCRNumber">CR Number</param>
     ''' <returns>TradeNet value</returns>
     <CLSCompliant(False)>
-    Public Function Load(ByVal tr As MySqlTransaction,
+    Public Overloads Function Load(ByVal tr As MySqlTransaction,
                          ByVal strJobNumber As String,
                          ByVal strCRNumber As String,
-                         ByVal strUserID As String) As structTradeNetMessage
+                         ByVal strUserID As String) As structTradeNetMessage Implements ITradeNetMessage.Load
 
         ' Reads the same row as the three-argument Load, but inside the caller's MySQL
         ' transaction, so it sees changes that transaction has made but not yet committed. It uses

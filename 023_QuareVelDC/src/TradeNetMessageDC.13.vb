@@ -23,7 +23,7 @@ Partial Public Class TradeNetMessageDC
     ''' </summary>
     <CLSCompliant(False)>
     Public Overloads Function Load(ByVal tr As MySqlTransaction,
-                       ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As Structures.structTradeNetMessage
+                       ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As Structures.structTradeNetMessage Implements QuareVel.Shared.Interfaces.ITradeNetMessage.Load
         Dim cmShare As New MySqlCommand
         Dim dataAdapter As MySqlDataAdapter = New MySqlDataAdapter(cmShare)
         Dim DS As DataSet = New DataSet()
@@ -121,7 +121,7 @@ Partial Public Class TradeNetMessageDC
     ''' </summary>
     <CLSCompliant(False)>
     Public Overloads Function Load(ByVal tr As MySqlTransaction,
-                       ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDocumentStatus As String) As Structures.structTradeNetMessage
+                       ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDocumentStatus As String) As Structures.structTradeNetMessage Implements QuareVel.Shared.Interfaces.ITradeNetMessage.Load
         Dim cmShare As New MySqlCommand
         Dim dataAdapter As MySqlDataAdapter = New MySqlDataAdapter(cmShare)
         Dim DS As DataSet = New DataSet()
@@ -213,7 +213,7 @@ Partial Public Class TradeNetMessageDC
     ''' </summary>
     <CLSCompliant(False)>
     Public Overloads Function Load(ByVal tr As SqlClient.SqlTransaction,
-                       ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As Structures.structTradeNetMessage
+                       ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As Structures.structTradeNetMessage Implements QuareVel.Shared.Interfaces.ITradeNetMessage.Load
         Dim cmShare As New System.Data.SqlClient.SqlCommand
         Dim dataAdapter As SqlDataAdapter = New SqlDataAdapter(cmShare)
         Dim DS As DataSet = New DataSet()
@@ -322,7 +322,7 @@ Partial Public Class TradeNetMessageDC
     ''' </summary>
     <CLSCompliant(False)>
     Public Overloads Function Load(ByVal tr As SqlClient.SqlTransaction,
-                           ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As Structures.structTradeNetMessage
+                           ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As Structures.structTradeNetMessage Implements QuareVel.Shared.Interfaces.ITradeNetMessage.Load
         Dim cmShare As New System.Data.SqlClient.SqlCommand
         Dim dataAdapter As SqlDataAdapter = New SqlDataAdapter(cmShare)
         Dim DS As DataSet = New DataSet()

@@ -23,9 +23,9 @@ Partial Public Class TradeNetMessageDC
     ''' transaction.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function Load(ByVal tr As SqlClient.SqlTransaction,
+    Public Overloads Function Load(ByVal tr As SqlClient.SqlTransaction,
     ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String,
-    ByVal strMessageType As String, ByVal strDocumentStatus As String) As structTradeNetMessage
+    ByVal strMessageType As String, ByVal strDocumentStatus As String) As structTradeNetMessage Implements ITradeNetMessage.Load
         Dim sqlCmd As New SqlCommand
         Dim sqlAdp As New SqlDataAdapter(sqlCmd)
         Dim dt As New DataSet
@@ -138,8 +138,8 @@ Partial Public Class TradeNetMessageDC
     ''' row of any message type or document status can come back.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function Load(ByVal tr As SQLiteTransaction,
-    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structTradeNetMessage
+    Public Overloads Function Load(ByVal tr As SQLiteTransaction,
+    ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As structTradeNetMessage Implements ITradeNetMessage.Load
         Dim sqlCmd As New SQLiteCommand
         Dim sqlAdp As New SQLiteDataAdapter(sqlCmd)
         Dim dt As New DataSet
@@ -225,9 +225,9 @@ Partial Public Class TradeNetMessageDC
     ''' Narrows the SQLite lookup by message type but matches any document status.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function Load(ByVal tr As SQLiteTransaction,
+    Public Overloads Function Load(ByVal tr As SQLiteTransaction,
     ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String,
-    ByVal strMessageType As String) As structTradeNetMessage
+    ByVal strMessageType As String) As structTradeNetMessage Implements ITradeNetMessage.Load
         Dim sqlCmd As New SQLiteCommand
         Dim sqlAdp As New SQLiteDataAdapter(sqlCmd)
         Dim dt As New DataSet
@@ -310,9 +310,9 @@ Partial Public Class TradeNetMessageDC
     ''' The SQLite counterpart of the SQL Server overload, filtering on all five values.
     ''' </summary>
     <CLSCompliant(False)>
-    Public Function Load(ByVal tr As SQLiteTransaction,
+    Public Overloads Function Load(ByVal tr As SQLiteTransaction,
     ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String,
-    ByVal strMessageType As String, ByVal strDocumentStatus As String) As structTradeNetMessage
+    ByVal strMessageType As String, ByVal strDocumentStatus As String) As structTradeNetMessage Implements ITradeNetMessage.Load
         Dim sqlCmd As New SQLiteCommand
         Dim sqlAdp As New SQLiteDataAdapter(sqlCmd)
         Dim dt As New DataSet

@@ -16,7 +16,7 @@ Partial Public Class TradeNetMessageDC
     ''' Job_Number first. Only SQLEXPRESS and SQLite are handled. A caught database error or any
     ''' other configured type yields a DataSet with no rows.
     ''' </summary>
-    Public Function LoadArchieveProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet
+    Public Function LoadArchieveProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements ITradeNetMessage.LoadArchieveProxy
         ' The returned name picks the back end and must match one of the Case strings exactly. Any
         ' other value reaches Case Else.
         Dim strDBServer = CalnoRixRegReader.getDatabaseType()

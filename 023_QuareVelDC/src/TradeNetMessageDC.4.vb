@@ -21,7 +21,7 @@ Partial Public Class TradeNetMessageDC
     ''' and whose header row has the given message type. Only the message table's columns are
     ''' returned.
     ''' </summary>
-    Public Function LoadPreviousPermitRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPreviousPermitNo As String) As DataSet
+    Public Function LoadPreviousPermitRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPreviousPermitNo As String) As DataSet Implements ITradeNetMessage.LoadPreviousPermitRecords
 
         '****************************************************************
         'Purpose: Load TradeNetMessage based on JobNumber and CRNumber 
@@ -177,7 +177,7 @@ Partial Public Class TradeNetMessageDC
     ''' <summary>
     ''' Loads every message row stored for one user and message type, across all jobs.
     ''' </summary>
-    Public Function Load_By_Message_Type(ByVal strUserID As String, ByVal strMessageType As String) As DataSet
+    Public Function Load_By_Message_Type(ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements ITradeNetMessage.Load_By_Message_Type
         Dim strDatabase As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()
         Load_By_Message_Type = New DataSet
         Dim udtStruct As Structures.structTradeNetMessage
@@ -313,7 +313,7 @@ Partial Public Class TradeNetMessageDC
     ''' Deletes the stored messages for one job, CR number, user and message type. Nothing is
     ''' returned, so the caller cannot tell whether any row was removed.
     ''' </summary>
-    Public Sub Delete_By_Message_Type(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
+    Public Sub Delete_By_Message_Type(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements ITradeNetMessage.Delete_By_Message_Type
 
         'sets the database type based on the registry value
         Dim strDatabase As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()

@@ -298,7 +298,7 @@ Partial Public Class TradeNetMessageDC
     ''' Loads message rows that match both the CR number and the user ID exactly. No other filters
     ''' are applied.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements ITradeNetMessage.LoadProxy
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDS As New DataSet
@@ -321,7 +321,7 @@ Partial Public Class TradeNetMessageDC
                         ' MySQL Connector/NET binds "?name" placeholders here, while SQL Server
                         ' and SQLite use "@name". Keep the prefix matching the provider if this
                         ' text is changed.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                     End With
@@ -352,7 +352,7 @@ Partial Public Class TradeNetMessageDC
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) reads without taking shared locks. Rows from uncommitted
                         ' transactions can therefore appear in the result.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
@@ -389,7 +389,7 @@ Partial Public Class TradeNetMessageDC
                         .CommandTimeout = 120
                         ' SQLite has no NOLOCK hint, so this is the plain form of the SQL Server
                         ' query.
-                        .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
@@ -443,7 +443,7 @@ Partial Public Class TradeNetMessageDC
                         .CommandTimeout = 120
                         ' DISTINCT * spans the columns of both tables. It only collapses joined
                         ' rows that match in every column of message and update alike.
-                        .CommandText = "Select DISTINCT * FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_UPDATE b WITH(NOLOCK) " +
+                        .CommandText = "Select DISTINCT * FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_UPDATE b WITH(NOLOCK) " +
                                        "ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) " +
                                        "WHERE ("
                         ' The CR number condition is always added, even when blank, and it comes
@@ -534,7 +534,7 @@ Partial Public Class TradeNetMessageDC
                     With objSQLiteCommand
                         .Connection = objSQLiteConnection
                         .CommandTimeout = 120
-                        .CommandText = "Select DISTINCT * FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_UPDATE b " +
+                        .CommandText = "Select DISTINCT * FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_UPDATE b " +
                                        "ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID) " +
                                        "WHERE ("
                         .CommandText &= "a.CR_Number = @CR_Number"

@@ -384,4 +384,37 @@ Partial Public Class TranshipmentMovementDC
                 MessageBox.Show("Please check configuration.")
         End Select
     End Sub
+#Region " Load "
+
+    ''' <summary>
+    ''' Loads the whole declaration by the three keys, each section through its own data class.
+    ''' </summary>
+    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As QuareVel.Shared.Structures.structTranshipmentMovement Implements ITranshipmentMovement.Load
+        Return Load(strJobNumber, strCRNumber, strUserID, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Same, with the message and the header also selected by message type.
+    ''' </summary>
+    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As QuareVel.Shared.Structures.structTranshipmentMovement Implements ITranshipmentMovement.Load
+        Dim sTranshipmentMovement As New QuareVel.Shared.Structures.structTranshipmentMovement
+        With sTranshipmentMovement
+            .TradeNetMessage = DeclarationSections.TradeNetMessage(strJobNumber, strCRNumber, strUserID, strMessageType)
+            .Header = DeclarationSections.Header(strJobNumber, strCRNumber, strUserID, strMessageType)
+            .HeaderRemarks = DeclarationSections.HeaderRemarks(strJobNumber, strCRNumber, strUserID)
+            .HeaderCustomsProcedureCode = DeclarationSections.HeaderCustomsProcedureCodes(strJobNumber, strCRNumber, strUserID)
+            .Cargo = DeclarationSections.Cargo(strJobNumber, strCRNumber, strUserID)
+            .CargoTransportEquipments = DeclarationSections.CargoTransportEquipments(strJobNumber, strCRNumber, strUserID)
+            .Transports = DeclarationSections.Transports(strJobNumber, strCRNumber, strUserID)
+            .Parties = DeclarationSections.Parties(strJobNumber, strCRNumber, strUserID)
+            .Licences = DeclarationSections.Licences(strJobNumber, strCRNumber, strUserID)
+            .SupportingDocumentReferences = DeclarationSections.SupportingDocumentReferences(strJobNumber, strCRNumber, strUserID)
+            .Items = DeclarationSections.Items(strJobNumber, strCRNumber, strUserID)
+            .Summary = DeclarationSections.Summary(strJobNumber, strCRNumber, strUserID)
+        End With
+        Return sTranshipmentMovement
+    End Function
+
+#End Region
+
 End Class

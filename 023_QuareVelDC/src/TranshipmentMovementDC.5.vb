@@ -19,7 +19,7 @@ Partial Public Class TranshipmentMovementDC
     ''' </summary>
     Public Sub Update(ByVal sTranshipmentMovement As structTranshipmentMovement,
                       ByRef strJobNumber As String, ByRef strCRNumber As String,
-                      ByRef strUserID As String, ByRef strMessageType As String)
+                      ByRef strUserID As String, ByRef strMessageType As String) Implements ITranshipmentMovement.Update
 
         Dim DatabaseType As String
         DatabaseType = CalnoRixRegReader.getDatabaseType

@@ -168,7 +168,7 @@ Public Class TranshipmentMovementDC
     ''' Returns the header rows of the declaration for one registration number and user, with no
     ''' filter on message type.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements ITranshipmentMovement.LoadProxy
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
 
         Dim objMySQLConn As MySqlConnection

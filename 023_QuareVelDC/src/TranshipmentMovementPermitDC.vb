@@ -83,7 +83,7 @@ Public Class TranshipmentMovementPermitDC
     ''' <summary>
     ''' Delegates to Validation.GetBusinessRules with this instance as the subject.
     ''' </summary>
-    Public Function GetBusinessRules() As BusinessErrors
+    Public Function GetBusinessRules() As BusinessErrors Implements IBaseInterface.GetBusinessRules
         Return Validation.GetBusinessRules(Me)
     End Function
 
@@ -97,7 +97,7 @@ Public Class TranshipmentMovementPermitDC
     ''' callers never get Nothing. It comes back empty for an unknown database type, and empty or
     ''' partial when a SQL Server or SQLite error is caught and reported.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
         Dim strDatabaseType As String
 
@@ -127,7 +127,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandTimeout = 120
                     ' Connector/NET parameters are marked with ? in this branch; the SQL Server
                     ' and SQLite branches use @.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                    .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
                 End With
@@ -174,7 +174,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandTimeout = 120
                     ' WITH(NOLOCK) reads without waiting on locks held by writers. The result can
                     ' therefore include rows from transactions that have not committed yet.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                    .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                 End With
@@ -227,7 +227,7 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
+                    .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                 End With
@@ -265,7 +265,7 @@ Public Class TranshipmentMovementPermitDC
     ''' Same as the two-key overload, plus an exact match on message type.
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, _
-                                      ByVal strMessageType As String) As DataSet
+                                      ByVal strMessageType As String) As DataSet Implements ITranshipmentMovementPermit.LoadProxy
 
         Dim strDatabaseType As String
 
@@ -293,7 +293,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandTimeout = 120
                     ' All three keys must match exactly; a blank message type matches only blank
                     ' values.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                    .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
                     .Parameters.Add("?Message_Type", strMessageType)
@@ -338,7 +338,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandTimeout = 120
                     ' NOLOCK again reads without waiting on writers, so uncommitted header rows
                     ' may appear.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                    .CommandText = "SELECT * FROM TTEC_TED_HEADER WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                     .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -390,7 +390,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandTimeout = 120
                     ' SQLite has no table hints, so this branch runs the same filter without
                     ' NOLOCK.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                    .CommandText = "SELECT * FROM TTEC_TED_HEADER WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                     .Parameters.AddWithValue("@Message_Type", strMessageType)
@@ -431,7 +431,7 @@ Public Class TranshipmentMovementPermitDC
                                       ByVal strPermitApprovalCode As String, _
                                       ByVal strImporterName As String, _
                                       ByVal dtePermitApprovalDateTo As Date, _
-                                      ByVal dtePermitApprovalDateFrom As Date) As DataSet
+                                      ByVal dtePermitApprovalDateFrom As Date) As DataSet Implements ITranshipmentMovementPermit.LoadProxy
 
         Dim strDatabaseType As String
 
@@ -472,10 +472,10 @@ Public Class TranshipmentMovementPermitDC
                     ' These are inner joins. A message with no approval-condition, party or permit
                     ' row sharing its job number, CR number and user is never returned, even when
                     ' no criterion touches that table.
-                    .CommandText &= " FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
+                    .CommandText &= " FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
                     .CommandText &= " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
                     .CommandText &= " WHERE ("
                     ' The CR number is always part of the filter, even when it is blank. Every
                     ' other criterion is appended only when it has a value.
@@ -590,10 +590,10 @@ Public Class TranshipmentMovementPermitDC
                     .Connection = dbConnection
                     .CommandTimeout = 120
                     .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type"
-                    .CommandText &= " FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b"
+                    .CommandText &= " FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b"
                     .CommandText &= " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
                     .CommandText &= " WHERE ("
                     .CommandText &= "a.CR_Number = @CR_Number"
                     .Parameters.Add(New SQLite.SQLiteParameter("@CR_Number", strCRNumber))
@@ -679,7 +679,7 @@ Public Class TranshipmentMovementPermitDC
                                       ByVal strInFlightNumber As String, ByVal strOutFlightNumber As String, _
                                       ByVal strInVesselName As String, ByVal strOutVesselName As String, _
                                       ByVal dtePermitApprovalDateFrom As Date, _
-                                      ByVal dtePermitApprovalDateTo As Date) As DataSet
+                                      ByVal dtePermitApprovalDateTo As Date) As DataSet Implements ITranshipmentMovementPermit.LoadProxy
 
         Dim strDatabaseType As String
 
@@ -712,15 +712,15 @@ Public Class TranshipmentMovementPermitDC
                     .Connection = dbConnectionSql
                     .CommandTimeout = 120
                     .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type"
-                    .CommandText &= " FROM ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
+                    .CommandText &= " FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b WITH(NOLOCK)"
                     .CommandText &= " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PARTY c WITH(NOLOCK) ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PERMIT d WITH(NOLOCK) ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
                     ' The transport and header tables are also inner-joined. A message lacking
                     ' either row never appears, and the extra joins multiply the candidate rows
                     ' before DISTINCT collapses them.
-                    .CommandText &= " JOIN ZENLAVO_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_TRANSPORT e WITH(NOLOCK) ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_HEADER f WITH(NOLOCK) ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)"
                     .CommandText &= " WHERE ("
                     .CommandText &= "a.CR_Number = @CR_Number"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -880,12 +880,12 @@ Public Class TranshipmentMovementPermitDC
                     ' Same broad search as the SQL Server branch, without the NOLOCK hints SQLite
                     ' does not accept.
                     .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type"
-                    .CommandText &= " FROM ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT_APPROVAL_CONDITION b"
+                    .CommandText &= " FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b"
                     .CommandText &= " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)"
-                    .CommandText &= " JOIN ZENLAVO_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PARTY c ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_PERMIT d ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_TRANSPORT e ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)"
+                    .CommandText &= " JOIN TTEC_TED_HEADER f ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)"
                     .CommandText &= " WHERE ("
                     .CommandText &= "a.CR_Number = @CR_Number"
                     .Parameters.Add(New SQLite.SQLiteParameter("@CR_Number", strCRNumber))
@@ -2501,7 +2501,7 @@ Public Class TranshipmentMovementPermitDC
     ''' returned.
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, _
-                                    ByVal strMessageType As String) As DataSet Implements ITTECProxyDataRetrieval.LoadRecords
+                                    ByVal strMessageType As String) As DataSet Implements ITranshipmentMovementPermit.LoadRecords
 
         Dim strDatabaseType As String
 
@@ -2531,7 +2531,7 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
+                    .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
                     .Parameters.Add("?Message_Type ", strMessageType)
@@ -2574,7 +2574,7 @@ Public Class TranshipmentMovementPermitDC
                     .Connection = dbConnection
                     .CommandTimeout = 120
                     ' NOLOCK lets this read see trade-message rows that are not yet committed.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                    .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                     .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2626,7 +2626,7 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
+                    .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                     .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2660,7 +2660,7 @@ Public Class TranshipmentMovementPermitDC
     ''' Same as the three-argument LoadRecords, with an exact match on message status added.
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, _
-                                    ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet Implements ITTECProxyDataRetrieval.LoadRecords
+                                    ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet Implements ITranshipmentMovementPermit.LoadRecords
 
         Dim strDatabaseType As String
 
@@ -2686,7 +2686,7 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
+                    .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
                     .Parameters.Add("?Message_Type ", strMessageType)
@@ -2730,7 +2730,7 @@ Public Class TranshipmentMovementPermitDC
                     .Connection = dbConnection
                     .CommandTimeout = 120
                     ' All four values must match exactly, and NOLOCK lets uncommitted rows appear.
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                    .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                     .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2780,7 +2780,7 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "SELECT * FROM ZENLAVO_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
+                    .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
                     .Parameters.AddWithValue("@Message_Type ", strMessageType)
@@ -2817,7 +2817,7 @@ Public Class TranshipmentMovementPermitDC
     ''' not read as "no range"; it is used as given.
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, _
-                                    ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements ITTECProxyDataRetrieval.LoadRecords
+                                    ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements ITranshipmentMovementPermit.LoadRecords
 
         Dim strDatabaseType As String
 
@@ -2848,7 +2848,7 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "select * from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                    .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                     .CommandText = "(a.CR_number = ?a.CR_number"
                     .CommandText = "and a.Job_Number=?a.Job_Number "
                     .CommandText = "and a.User_ID=?a.User_ID) "
@@ -2906,7 +2906,7 @@ Public Class TranshipmentMovementPermitDC
                     ' Only the message columns (a.*) are returned. There is no DISTINCT, so a
                     ' message joined to several permit rows with the same keys appears once per
                     ' matching permit row.
-                    .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN ZENLAVO_TED_PERMIT b WITH(NOLOCK) on "
+                    .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT b WITH(NOLOCK) on "
                     .CommandText &= "(a.CR_Number = b.CR_number "
                     .CommandText &= "and a.Job_Number = b.Job_Number "
                     .CommandText &= "and a.User_ID = b.User_ID) "
@@ -2970,7 +2970,7 @@ Public Class TranshipmentMovementPermitDC
                     .Connection = dbConnectionSQLite
                     .CommandTimeout = 120
                     ' Same join and filter as the SQL Server branch, without the NOLOCK hints.
-                    .CommandText = "select a.* from ZENLAVO_TED_TRADENET_MESSAGE a JOIN ZENLAVO_TED_PERMIT b on "
+                    .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
                     .CommandText &= "(a.CR_Number = b.CR_number "
                     .CommandText &= "and a.Job_Number = b.Job_Number "
                     .CommandText &= "and a.User_ID = b.User_ID) "

@@ -53,7 +53,7 @@ Public Class TranshipmentMovementUpdateDC
     ''' Named TranshipmentMovementUpdate here but implements the interface's Update member, and it
     ''' holds the update part of the declaration.
     ''' </summary>
-    Public Property TranshipmentMovementUpdate() As Structures.structUpdate Implements Interfaces.ITranshipmentMovementUpdate.Update
+    Public Property TranshipmentMovementUpdate() As Structures.structUpdate Implements Interfaces.ITranshipmentMovementUpdate.TranshipmentMovementUpdate
         Get
             Return msUpdate
         End Get
@@ -102,7 +102,7 @@ Public Class TranshipmentMovementUpdateDC
     ''' DataSet, never Nothing. It is empty when the database type is unrecognised or a database
     ''' error has been reported and logged.
     ''' </summary>
-    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements Interfaces.ITranshipmentMovementUpdate.LoadProxy
+    Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements Interfaces.IBaseInterface.LoadProxy
         ' The database type is looked up at the start of each call. Only the three case labels
         ' below are handled.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType

@@ -108,7 +108,7 @@ Public Class TranshipmentMovementUpdatePermitDC
     ''' <summary>
     ''' Load All Records that match the parameters specified.
     ''' </summary>
-    Public Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements ITranshipmentMovementUpdatePermit.LoadProxy
+    Public Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IBaseInterface.LoadProxy
 
         ' The database type is read on every call, so a change in configuration takes effect on
         ' the next call without a new instance.

@@ -875,7 +875,7 @@ Public Class TransportDC
     ''' nothing is removed and no error is raised, because the affected-row count from
     ''' ExecuteNonQuery is not examined.
     ''' </summary>
-    Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) Implements ITransport.Delete
+    Public Overloads Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) Implements ITransport.Delete
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         Select Case mstrDBType
             Case "MySQL"
@@ -1104,7 +1104,7 @@ Public Class TransportDC
     ''' Deletes every row for the job, CR number and user, whichever Direction it has. Zero matching
     ''' rows is not an error.
     ''' </summary>
-    Public Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ITransport.DeleteRecords
+    Public Overloads Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ITransport.DeleteRecords
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         Select Case mstrDBType
             Case "MySQL"
@@ -1321,7 +1321,7 @@ Public Class TransportDC
     ''' Reads one transport row into a structTransport. If nothing matches, the object created at
     ''' the top is returned without any field filled from the database.
     ''' </summary>
-    Public Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) As structTransport Implements ITransport.Load
+    Public Overloads Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) As structTransport Implements ITransport.Load
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
         Dim objDataRow As DataRow
@@ -1803,7 +1803,7 @@ Public Class TransportDC
     ''' Returns all rows for the job, CR number and user, covering both directions. The DataSet
     ''' holds one table when a query ran.
     ''' </summary>
-    Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements ITransport.LoadRecords
+    Public Overloads Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements ITransport.LoadRecords
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
         Select Case mstrDBType
@@ -1917,7 +1917,7 @@ Public Class TransportDC
     ''' Only SQL Server Express and SQLite have branches here. A "MySQL" setting falls through to
     ''' Case Else and gets the configuration message.
     ''' </summary>
-    Public Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) As System.Data.DataSet Implements ITransport.LoadRecords
+    Public Overloads Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) As System.Data.DataSet Implements ITransport.LoadRecords
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
         Select Case mstrDBType
@@ -2001,7 +2001,7 @@ Public Class TransportDC
     ''' inclusive. Only SQL Server Express and SQLite have branches; any other type, "MySQL"
     ''' included, shows the configuration message.
     ''' </summary>
-    Public Function LoadRecords(ByVal dStartDate As Date, ByVal dEndDate As Date) As System.Data.DataSet Implements ITransport.LoadRecords
+    Public Overloads Function LoadRecords(ByVal dStartDate As Date, ByVal dEndDate As Date) As System.Data.DataSet Implements ITransport.LoadRecords
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
         Select Case mstrDBType
@@ -2212,7 +2212,7 @@ Public Class TransportDC
     ''' Inserts a new row built from sTransport. It does not check for an existing row with the same
     ''' key, so whether a duplicate is refused depends on the table's own constraints.
     ''' </summary>
-    Public Sub Save(ByVal sTransport As structTransport) Implements ITransport.Save
+    Public Overloads Sub Save(ByVal sTransport As structTransport) Implements ITransport.Save
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         ' Assigning through the properties runs each length rule. A rejected value is recorded in
         ' the error list and the property keeps whatever it held before. The insert below then
@@ -2844,7 +2844,7 @@ Public Class TransportDC
     ''' row's key. None of the ByRef arguments is assigned here. If no row matches, nothing changes
     ''' and no error is raised.
     ''' </summary>
-    Public Sub Update(ByVal sTransport As structTransport, ByRef strJobNumber As String, ByRef strCRNumber As String, _
+    Public Overloads Sub Update(ByVal sTransport As structTransport, ByRef strJobNumber As String, ByRef strCRNumber As String, _
      ByRef strUserID As String, ByRef strDirection As String) Implements ITransport.Update
         Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
         ' Runs the same setter validation as Save. Job Number, CR Number, User ID and Direction

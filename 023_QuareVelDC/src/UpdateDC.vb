@@ -313,7 +313,7 @@ Public Class UpdateDC
     ''' Runs the shared validation rules against this instance's current property values and returns
     ''' the errors found.
     ''' </summary>
-    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors
+    Public Function GetBusinessRules() As Business.Rules.Base.Errors.BusinessErrors Implements QuareVel.Shared.Interfaces.IBaseInterface.GetBusinessRules
 
         GetBusinessRules = Business.Rules.Base.Validate.Validation.GetBusinessRules(Me)
 
@@ -329,7 +329,7 @@ Public Class UpdateDC
     ''' DataSet may contain no tables. Callers should check Tables.Count before indexing into it.
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, _
-                                ByVal strUserID As String) As DataSet
+                                ByVal strUserID As String) As DataSet Implements QuareVel.Shared.Interfaces.IBaseInterface.LoadProxy
 
         Dim strDatabaseProvider As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
@@ -498,7 +498,7 @@ Public Class UpdateDC
     ''' </summary>
     Public Overloads Sub Delete(ByVal strJobNumber As String, _
                                     ByVal strCRNumber As String, _
-                                    ByVal strUserID As String)
+                                    ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Delete
 
         Dim strDatabaseProvider As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
@@ -637,7 +637,7 @@ Public Class UpdateDC
     Public Overloads Sub Delete(ByVal tr As MySqlTransaction, _
                                         ByVal strJobNumber As String, _
                                         ByVal strCRNumber As String, _
-                                        ByVal strUserID As String)
+                                        ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Delete
 
         Dim cm As New MySqlCommand
 
@@ -676,7 +676,7 @@ Public Class UpdateDC
     Public Overloads Sub Delete(ByVal tr As SqlTransaction, _
                                         ByVal strJobNumber As String, _
                                         ByVal strCRNumber As String, _
-                                        ByVal strUserID As String)
+                                        ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Delete
 
         Dim cm As New SqlCommand
 
@@ -727,7 +727,7 @@ Public Class UpdateDC
     Public Overloads Sub Delete(ByVal tr As SQLiteTransaction, _
                                         ByVal strJobNumber As String, _
                                         ByVal strCRNumber As String, _
-                                        ByVal strUserID As String)
+                                        ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Delete
 
         Dim cm As New SQLiteCommand
 
@@ -771,7 +771,7 @@ Public Class UpdateDC
     ''' </summary>
     Public Overloads Function Load(ByVal strJobNumber As String, _
                             ByVal strCRNumber As String, _
-                            ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate
+                            ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate Implements QuareVel.Shared.Interfaces.IUpdate.Load
 
         Dim strDatabaseProvider As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
@@ -959,7 +959,7 @@ Public Class UpdateDC
     Public Overloads Function Load(ByVal tr As MySqlTransaction, _
                                         ByVal strJobNumber As String, _
                                         ByVal strCRNumber As String, _
-                                        ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate
+                                        ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate Implements QuareVel.Shared.Interfaces.IUpdate.Load
 
         Dim objCommand As New MySqlCommand
         Dim objDataAdapter As New MySqlDataAdapter(objCommand)
@@ -1035,7 +1035,7 @@ Public Class UpdateDC
     Public Overloads Function Load(ByVal tr As SqlTransaction, _
                                         ByVal strJobNumber As String, _
                                         ByVal strCRNumber As String, _
-                                        ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate
+                                        ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate Implements QuareVel.Shared.Interfaces.IUpdate.Load
 
         Dim objCommand As New SqlCommand
         Dim objDataAdapter As New SqlDataAdapter(objCommand)
@@ -1118,7 +1118,7 @@ Public Class UpdateDC
     Public Overloads Function Load(ByVal tr As SQLiteTransaction, _
                                         ByVal strJobNumber As String, _
                                         ByVal strCRNumber As String, _
-                                        ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate
+                                        ByVal strUserID As String) As QuareVel.Shared.Structures.structUpdate Implements QuareVel.Shared.Interfaces.IUpdate.Load
 
         Dim objCommand As New SQLiteCommand
         Dim objDataAdapter As New SQLiteDataAdapter(objCommand)
@@ -1198,7 +1198,7 @@ Public Class UpdateDC
     ''' closed here. Saving a key that already exists depends on the table's constraints and is not
     ''' checked in this method.
     ''' </summary>
-    Public Overloads Sub Save(ByVal sUpdate As QuareVel.Shared.Structures.structUpdate)
+    Public Overloads Sub Save(ByVal sUpdate As QuareVel.Shared.Structures.structUpdate) Implements QuareVel.Shared.Interfaces.IUpdate.Save
 
         Dim strDatabaseProvider As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
@@ -1478,7 +1478,7 @@ Public Class UpdateDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub Save(ByVal tr As MySqlTransaction, _
-                                        ByVal sUpdate As QuareVel.Shared.Structures.structUpdate)
+                                        ByVal sUpdate As QuareVel.Shared.Structures.structUpdate) Implements QuareVel.Shared.Interfaces.IUpdate.Save
 
         Dim cm As New MySqlCommand
 
@@ -1564,7 +1564,7 @@ Public Class UpdateDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub Save(ByVal tr As SqlTransaction, _
-                                       ByVal sUpdate As QuareVel.Shared.Structures.structUpdate)
+                                       ByVal sUpdate As QuareVel.Shared.Structures.structUpdate) Implements QuareVel.Shared.Interfaces.IUpdate.Save
 
         Dim cm As New SqlCommand
 
@@ -1663,7 +1663,7 @@ Public Class UpdateDC
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub Save(ByVal tr As SQLiteTransaction, _
-                                        ByVal sUpdate As QuareVel.Shared.Structures.structUpdate)
+                                        ByVal sUpdate As QuareVel.Shared.Structures.structUpdate) Implements QuareVel.Shared.Interfaces.IUpdate.Save
 
         Dim cm As New SQLiteCommand
 
@@ -1763,7 +1763,7 @@ Public Class UpdateDC
     Public Overloads Sub Update(ByVal sUpdate As QuareVel.Shared.Structures.structUpdate, _
                                             ByRef strJobNumber As String, _
                                             ByRef strCRNumber As String, _
-                                            ByRef strUserID As String)
+                                            ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Update
 
         Dim strDatabaseProvider As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
@@ -1990,7 +1990,7 @@ Public Class UpdateDC
                                             ByVal sUpdate As QuareVel.Shared.Structures.structUpdate, _
                                             ByRef strJobNumber As String, _
                                             ByRef strCRNumber As String, _
-                                            ByRef strUserID As String)
+                                            ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Update
 
         Dim cm As New MySqlCommand
 
@@ -2067,7 +2067,7 @@ Public Class UpdateDC
                                             ByVal sUpdate As QuareVel.Shared.Structures.structUpdate, _
                                             ByRef strJobNumber As String, _
                                             ByRef strCRNumber As String, _
-                                            ByRef strUserID As String)
+                                            ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Update
 
         Dim cm As New SqlCommand
 
@@ -2155,7 +2155,7 @@ Public Class UpdateDC
                                             ByVal sUpdate As QuareVel.Shared.Structures.structUpdate, _
                                             ByRef strJobNumber As String, _
                                             ByRef strCRNumber As String, _
-                                            ByRef strUserID As String)
+                                            ByRef strUserID As String) Implements QuareVel.Shared.Interfaces.IUpdate.Update
 
         Dim cm As New SQLiteCommand
 

@@ -317,7 +317,7 @@ Public Class AmendmentReasons
 
                     ' The event and the clearing of the dirty flag happen only after the data
                     ' layer call returns. If that call throws, the object stays dirty.
-                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.New))
+                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
 
                     mblnDirty = False
                 End If
@@ -361,7 +361,7 @@ Public Class AmendmentReasons
                     iAmendmentReasons.Update(msAmendmentReasons, mstrJobNumber, mstrCRNumber, mstrUserID, mintSequenceNumber)
                     iAmendmentReasons = Nothing
 
-                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Modified))
+                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
 
                     mblnDirty = False
                 End If

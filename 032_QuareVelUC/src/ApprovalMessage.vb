@@ -725,7 +725,7 @@ Public Class ApprovalMessage
 
          ' The changed event and the clearing of the dirty flag come only after the data layer
          ' Save returns. If Save throws, no event is raised and the object stays dirty.
-         CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Save))
+         CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
          mblnDirty = False
 
       Catch ex As Exception

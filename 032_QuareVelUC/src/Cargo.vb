@@ -489,7 +489,7 @@ Public Class Cargo
                     objCargo.Save(msCargo)
                     objCargo = Nothing
 
-                    Call CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.SaveNew))
+                    Call CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                     ' Cleared only after the save and the changed event have both returned.
                     mblnDirty = False
                 End If
@@ -539,7 +539,7 @@ Public Class Cargo
 
                     ' Raises SaveChanged, where Save raises SaveNew, so listeners can tell an
                     ' update from a first save.
-                    Call CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.SaveChanged))
+                    Call CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
                     mblnDirty = False
                 End If
             End If

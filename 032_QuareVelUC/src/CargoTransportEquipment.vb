@@ -424,7 +424,7 @@ Public Property [Key]() As String
 
                     ' The change event fires and the dirty flag clears only after the data layer
                     ' returns.
-                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Insert))
+                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
 
                     mblnDirty = False
 

@@ -435,7 +435,7 @@ Public Class Certificate
                 ' The event fires only after the data component returns without throwing.
                 ' mblnDirty is cleared after the event, so handlers still see the record as dirty.
                 ' An exception leaves it dirty.
-                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.rcSaved))
+                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
 
                 mblnDirty = False
             End If
@@ -520,7 +520,7 @@ Public Class Certificate
                 objCertificate.Update(msCertificate, mstrJobNumber, mstrCRNumber, mstrUserID)
                 objCertificate = Nothing
 
-                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.rcUpdate))
+                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
 
                 mblnDirty = False
             End If

@@ -314,7 +314,7 @@ Public Property TaskID() As String
 
                 'Raise saved and changed (new) events
                 CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs( _
-                                 TradEConnectUC.ChangedEventArgs.eChange.Save))
+                                 TradEConnectUC.ChangedEventArgs.eChange.Added))
 
                 'Reset dirty flag
                 mblnDirty = False

@@ -266,7 +266,7 @@ Public Class CertificateDetailsOthers
                     objCertificateDetailsOthers.Save(msCertificateDetailsOthers)
 
                     objCertificateDetailsOthers = Nothing
-                    Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.INSERT))
+                    Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                     ' Cleared only after the data layer call returns. If that call throws, the
                     ' entry stays dirty and can be saved again.
                     mblnDirty = False

@@ -285,7 +285,7 @@ Partial Public Class CertificateOfOrigin
             ' than derived from the position, so the numbering in the list is exactly what the
             ' source holds.
             For intCtr = 0 To msCertificateOfOrigin.Items.Length - 1
-                objItem = New QuareVel.DC.COO.Item
+                objItem = New Item
                 objItem.JobNumber = msCertificateOfOrigin.Items(intCtr).JobNumber
                 objItem.CRNumber = msCertificateOfOrigin.Items(intCtr).CRNumber
                 objItem.UserID = msCertificateOfOrigin.Items(intCtr).UserID

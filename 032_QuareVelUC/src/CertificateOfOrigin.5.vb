@@ -626,7 +626,7 @@ Partial Public Class CertificateOfOrigin
             ioSaveData.Save(msCertificateOfOrigin)
             ioSaveData = Nothing
             ' Raised only after the data layer's Save returns without throwing.
-            CallChangedEvent(Me, New ChangedEventArgs)
+            CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
             ' The dirty flag is cleared last. If saving or the event handler throws, the form
             ' stays marked as changed.
             mblnDirty = False

@@ -76,7 +76,7 @@ Partial Public Class CertificateOfOrigin
             ' remarks, Count - 1 is -1, which gives a zero-length array rather than Nothing. The
             ' same sizing rule applies to every ReDim in this method.
             Dim iremarksCount As Integer = 0
-            For Each objRemark As QuareVel.DC.HeaderRemarks In mobjHeaderRemarks
+            For Each objRemark As HeaderRemarks In mobjHeaderRemarks
                 Dim sRemark As [Shared].Structures.structHeaderRemarks
                 With sRemark
                     .JobNumber = objRemark.JobNumber
@@ -113,7 +113,7 @@ Partial Public Class CertificateOfOrigin
 
                 ReDim .Certificate.CertificateDetails(mobjCertificate.CertificateDetails.Count - 1)
                 Dim iCertCount As Integer = 0
-                For Each objCert As QuareVel.DC.CertificateDetails In mobjCertificate.CertificateDetails
+                For Each objCert As CertificateDetails In mobjCertificate.CertificateDetails
                     Dim sDetail As [Shared].Structures.structCertificateDetails
                     With sDetail
                         .CertificateType = objCert.CertificateType
@@ -133,7 +133,7 @@ Partial Public Class CertificateOfOrigin
                 '** Add Certificate Details Others
                 ReDim .Certificate.CertificateDetailsOthers(mobjCertificate.CertificateDetailsOthers.Count - 1)
                 Dim iCertOthersCount As Integer = 0
-                For Each objCertOthers As QuareVel.DC.CertificateDetailsOthers In mobjCertificate.CertificateDetailsOthers
+                For Each objCertOthers As CertificateDetailsOthers In mobjCertificate.CertificateDetailsOthers
                     Dim sDetailsOthers As [Shared].Structures.structCertificateDetailsOthers
                     With sDetailsOthers
                         .JobNumber = objCertOthers.JobNumber
@@ -158,7 +158,7 @@ Partial Public Class CertificateOfOrigin
             ' check. Their arrays are exactly full, with one structure per collection entry in
             ' collection order.
             Dim iTransportCount As Integer = 0
-            For Each objTrans As QuareVel.DC.Transport In mobjTransports
+            For Each objTrans As Transport In mobjTransports
                 Dim sTransport As [Shared].Structures.structTransport
                 With sTransport
                     .JobNumber = objTrans.JobNumber
@@ -197,7 +197,7 @@ Partial Public Class CertificateOfOrigin
             '** Add the Parties
             ReDim msCertificateOfOrigin.Parties(mobjParties.Count - 1)
             Dim iPartyCount As Integer = 0
-            For Each objParty As QuareVel.DC.Party In mobjParties
+            For Each objParty As Party In mobjParties
                 Dim sParty As [Shared].Structures.structParty
                 With sParty
                     .JobNumber = objParty.JobNumber
@@ -239,7 +239,7 @@ Partial Public Class CertificateOfOrigin
             ' are packed from index 0. For example, with 3 references where the second has a blank
             ' DocumentID, slots 0 and 1 are filled and slot 2 stays a default structure.
             Dim iSupportingDocRefCount As Integer = 0
-            For Each objSupportingDocRef As QuareVel.DC.SupportingDocRef In mobjSupportingDocRefs
+            For Each objSupportingDocRef As SupportingDocRef In mobjSupportingDocRefs
                 ' VB And does not short-circuit, so the Nothing checks stay in their own If. The
                 ' trimmed-length checks below only run once all four keys are known to be
                 ' non-Nothing.
@@ -277,7 +277,7 @@ Partial Public Class CertificateOfOrigin
             lLoopItemDescriptions = 0
             lLoopItemAdditionals = 0
 
-            For Each objItem As QuareVel.DC.Item In mobjItems
+            For Each objItem As Item In mobjItems
                 ' The item collection may yield Nothing entries. They are skipped and use no
                 ' index, though their slot still counts toward the array size.
                 If Not objItem Is Nothing Then
@@ -361,7 +361,7 @@ Partial Public Class CertificateOfOrigin
                                 ' past the end of the newly sized array.
                                 lLoopItemDescriptions = 0
                                 ReDim .ItemDescriptions(objItem.ItemDescriptions.Count - 1)
-                                For Each objItemDesc As QuareVel.DC.ItemDescription In objItem.ItemDescriptions
+                                For Each objItemDesc As ItemDescription In objItem.ItemDescriptions
                                     Dim sItemDesc As [Shared].Structures.structItemDescription
                                     With sItemDesc
                                         .JobNumber = objItemDesc.JobNumber
@@ -397,7 +397,7 @@ Partial Public Class CertificateOfOrigin
                                 Next
                                 lLoopItemDescriptions = 0
                                 ReDim .ItemMarksAndNumbers(objItem.ItemMarksAndNumbers.Count - 1)
-                                For Each objItemMarks As QuareVel.DC.ItemMarksAndNumbers In objItem.ItemMarksAndNumbers
+                                For Each objItemMarks As ItemMarksAndNumbers In objItem.ItemMarksAndNumbers
                                     Dim sItemMarks As [Shared].Structures.structItemMarksAndNumbers
                                     With sItemMarks
                                         ' Marks and numbers take JobNumber, CRNumber and UserID
@@ -420,7 +420,7 @@ Partial Public Class CertificateOfOrigin
                                 Next
                                 lLoopItemDescriptions = 0
                                 ReDim .ItemCASCProducts(objItem.ItemCASCProducts.Count - 1)
-                                For Each objItemCascProducts As QuareVel.DC.ItemCASCProduct In objItem.ItemCASCProducts
+                                For Each objItemCascProducts As ItemCASCProduct In objItem.ItemCASCProducts
                                     Dim sItemCascProducts As [Shared].Structures.structItemCASCProduct
                                     With sItemCascProducts
                                         .JobNumber = objItemCascProducts.JobNumber
@@ -438,7 +438,7 @@ Partial Public Class CertificateOfOrigin
                                         ' Without the reset, the second product's first additional
                                         ' would be written past the end of its array.
                                         ReDim .ItemCASCProductAdditionals(objItemCascProducts.ItemCASCProductAdditionals.Count - 1)
-                                        For Each objItemCascProductAdditional As QuareVel.DC.ItemCASCProductAdditional In objItemCascProducts.ItemCASCProductAdditionals
+                                        For Each objItemCascProductAdditional As ItemCASCProductAdditional In objItemCascProducts.ItemCASCProductAdditionals
                                             Dim sItemCascProductsAdditionals As [Shared].Structures.structItemCASCProductAdditional
                                             With sItemCascProductsAdditionals
                                                 .JobNumber = objItemCascProductAdditional.JobNumber
@@ -506,7 +506,7 @@ Partial Public Class CertificateOfOrigin
                                     .ItemCertificate.TimeStamp = objItem.ItemCertificate.TimeStamp
                                     ReDim .ItemCertificate.ItemDescriptions(objItem.ItemCertificate.ItemDescriptions.Count - 1)
                                     Dim iCertDesc As Integer = 0
-                                    For Each objItemDesc As QuareVel.DC.ItemCertificateDescription In objItem.ItemCertificate.ItemDescriptions
+                                    For Each objItemDesc As ItemCertificateDescription In objItem.ItemCertificate.ItemDescriptions
                                         Dim sItemDesc As [Shared].Structures.structItemDescription
                                         With sItemDesc
                                             .JobNumber = objItemDesc.JobNumber
@@ -595,7 +595,7 @@ Partial Public Class CertificateOfOrigin
             ' The change is reported only after the data layer returns. mblnDirty is cleared only
             ' after both the store and this event complete. An exception from either skips the
             ' clear and is rethrown, so the permit stays marked as changed.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(Change))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(Updated))
 
             '**************************************************************************************
             '** Do NOT Notify anything to update that will create a loop

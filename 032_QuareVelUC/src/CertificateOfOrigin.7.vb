@@ -43,20 +43,20 @@ Partial Public Class CertificateOfOrigin
         Dim sd As [Shared].Structures.structSupportingDocumentReference
         Dim tp As [Shared].Structures.structTransport
 
-        Dim sh_record As [Shared].UC.HeaderRemarks
-        Dim cd_record As [Shared].UC.CertificateDetails
-        Dim cdo_record As [Shared].UC.CertificateDetailsOthers
-        Dim tp_record As [Shared].UC.Transport
-        Dim pt_record As [Shared].UC.Party
-        Dim sd_record As [Shared].UC.SupportingDocRef
-        Dim it_record As [Shared].UC.Item
-        Dim id_record As [Shared].UC.ItemDescription
-        Dim im_record As [Shared].UC.ItemMarksAndNumbers
-        Dim icp_record As [Shared].UC.ItemCASCProduct
-        Dim icpa_record As [Shared].UC.ItemCASCProductAdditional
+        Dim sh_record As HeaderRemarks
+        Dim cd_record As CertificateDetails
+        Dim cdo_record As CertificateDetailsOthers
+        Dim tp_record As Transport
+        Dim pt_record As Party
+        Dim sd_record As SupportingDocRef
+        Dim it_record As Item
+        Dim id_record As ItemDescription
+        Dim im_record As ItemMarksAndNumbers
+        Dim icp_record As ItemCASCProduct
+        Dim icpa_record As ItemCASCProductAdditional
         Dim nItemCertDescCount As Integer
         Dim idCertDesc As [Shared].Structures.structItemDescription
-        Dim icd_record As [Shared].UC.ItemCertificateDescription
+        Dim icd_record As ItemCertificateDescription
 
         Try
             '#Region "Set Message Header Record"
@@ -687,7 +687,7 @@ Partial Public Class CertificateOfOrigin
             ' This line is reached only when Update returns without throwing. On any failure
             ' the exception goes to the caller, no UpdateSuccess event is raised, and
             ' mblnDirty keeps its earlier value.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.UpdateSuccess))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
             mblnDirty = False
 
         Catch ex As Exception

@@ -11,7 +11,9 @@ Imports QuareVel.DC
 Partial Public Class CertificateOfOrigin
     Inherits TradEConnectUC.BusinessBase
 
+#If False Then ' Left out: the Errs event of the main file declares this delegate already.
     Public Delegate Sub ErrsEventHandler(ByVal obj As BusinessErrors)
+#End If
 End Class
 
 ''' <summary>

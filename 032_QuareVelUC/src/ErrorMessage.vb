@@ -772,7 +772,7 @@ Public Class ErrorMessage
             obj = Nothing
 
             'if there are no errors then fire the Changed event
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Save))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
 
             ' Cleared last, so a failed save leaves the object marked dirty.
             mblnDirty = False

@@ -616,7 +616,7 @@ Public Class FeeMessage
                 ' The changed event is raised before mblnDirty is cleared, so handlers still see
                 ' mblnDirty as True. If the data component throws, neither the event nor the reset
                 ' happens.
-                CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs())
+                CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                 mblnDirty = False
             End If
         Catch ex As Exception
@@ -733,7 +733,7 @@ Public Class FeeMessage
 
             ' The changed event is raised before mblnDirty is cleared, so handlers still see
             ' mblnDirty as True. If the data component throws, neither happens.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs())
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
             mblnDirty = False
 
         Catch ex As Exception

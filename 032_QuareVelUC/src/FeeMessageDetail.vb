@@ -325,7 +325,7 @@ Public Class FeeMessageDetail
 			objFeeMessageDetailDC = Nothing
 			' The changed event is raised before the dirty flag is cleared, so handlers still see
 			' the object as dirty; if the data call throws, the flag stays set.
-			CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(ChangedEventArgs.eChange.Save))
+			CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(ChangedEventArgs.eChange.Added))
 			mblnDirty = False
 
 		Catch e As Exception

@@ -397,7 +397,7 @@ Public Class HeaderCustomsProcedureCode
                 objDC = Nothing
                 ' Handlers run while the object is still marked dirty. The flag is cleared
                 ' only afterwards.
-                CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs)
+                CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                 ' This is reached only if the data-layer Save returned. On an exception the
                 ' object stays dirty and can be saved again.
                 mblnDirty = False

@@ -323,7 +323,7 @@ Public Class HeaderCustomsProcessingCode
 
                     ' The event fires before the dirty flag is cleared, so handlers still see the
                     ' object as dirty.
-                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Save))
+                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                     mblnDirty = False
                 End If
             End If

@@ -88,14 +88,14 @@ Partial Public Class InNonPayment
         ' a reload replaces the remarks instead of adding to them.
         mobjHeaderRemarks.Clear()
         If msInNonPayment.HeaderRemarks IsNot Nothing Then
-            Dim objHeaderRemarks As QuareVel.DC.HeaderRemarks = Nothing
+            Dim objHeaderRemarks As HeaderRemarks = Nothing
             ' An empty array runs the loop zero times and leaves the collection empty, the same
             ' result as a Nothing array.
             For i = 0 To msInNonPayment.HeaderRemarks.Length - 1
                 ' A new instance is made on every pass, so no two list entries share one object.
                 ' Reusing a single instance would leave every entry holding the last remark's
                 ' values.
-                objHeaderRemarks = New QuareVel.DC.HeaderRemarks()
+                objHeaderRemarks = New HeaderRemarks()
                 objHeaderRemarks.JobNumber = msInNonPayment.HeaderRemarks(i).JobNumber
                 objHeaderRemarks.CRNumber = msInNonPayment.HeaderRemarks(i).CRNumber
                 objHeaderRemarks.UserID = msInNonPayment.HeaderRemarks(i).UserID
@@ -117,11 +117,11 @@ Partial Public Class InNonPayment
         ' When the source has no procedure codes, the collection stays empty after the Clear
         ' above.
         If msInNonPayment.HeaderCustomsProcedureCode IsNot Nothing Then
-            Dim objHeaderCustomsProcedureCode As QuareVel.DC.HeaderCustomsProcedureCode = Nothing
+            Dim objHeaderCustomsProcedureCode As HeaderCustomsProcedureCode = Nothing
             For i = 0 To msInNonPayment.HeaderCustomsProcedureCode.Length - 1
                 ' Each procedure code carries its own processing codes, which are filled below
                 ' before the code is added to mobjHeaderCustomsProcedureCodes.
-                objHeaderCustomsProcedureCode = New QuareVel.DC.HeaderCustomsProcedureCode()
+                objHeaderCustomsProcedureCode = New HeaderCustomsProcedureCode()
                 objHeaderCustomsProcedureCode.JobNumber = msInNonPayment.HeaderCustomsProcedureCode(i).JobNumber
                 objHeaderCustomsProcedureCode.CRNumber = msInNonPayment.HeaderCustomsProcedureCode(i).CRNumber
                 objHeaderCustomsProcedureCode.UserID = msInNonPayment.HeaderCustomsProcedureCode(i).UserID
@@ -132,7 +132,7 @@ Partial Public Class InNonPayment
                 '//Start of child mapping
                 'msInNonPayment HeaderCustomsProcedureCode.HeaderCustomsProcessingCodes
                 objHeaderCustomsProcedureCode.HeaderCustomsProcessingCodes.Clear()
-                Dim objHeaderCustomsProcessingCodes As QuareVel.DC.HeaderCustomsProcessingCode = Nothing
+                Dim objHeaderCustomsProcessingCodes As HeaderCustomsProcessingCode = Nothing
                 ' With no processing codes in the source, the child list keeps the empty state
                 ' from the Clear above.
                 If msInNonPayment.HeaderCustomsProcedureCode(i).CustomsProcessingCodes IsNot Nothing Then
@@ -140,7 +140,7 @@ Partial Public Class InNonPayment
                         If msInNonPayment.HeaderCustomsProcedureCode(i).CustomsProcessingCodes.Length = 0 Then
                             Exit For
                         End If
-                        objHeaderCustomsProcessingCodes = New QuareVel.DC.HeaderCustomsProcessingCode()
+                        objHeaderCustomsProcessingCodes = New HeaderCustomsProcessingCode()
                         objHeaderCustomsProcessingCodes.JobNumber = msInNonPayment.HeaderCustomsProcedureCode(i).CustomsProcessingCodes(ii).JobNumber
                         objHeaderCustomsProcessingCodes.CRNumber = msInNonPayment.HeaderCustomsProcedureCode(i).CustomsProcessingCodes(ii).CRNumber
                         objHeaderCustomsProcessingCodes.UserID = msInNonPayment.HeaderCustomsProcedureCode(i).CustomsProcessingCodes(ii).UserID
@@ -204,9 +204,9 @@ Partial Public Class InNonPayment
         ' Each equipment entry is copied independently. A Nothing array and an empty array both
         ' leave the collection empty.
         If msInNonPayment.CargoTransportEquipments IsNot Nothing Then
-            Dim objCargoTransportEquipment As QuareVel.DC.CargoTransportEquipment = Nothing
+            Dim objCargoTransportEquipment As CargoTransportEquipment = Nothing
             For i = 0 To msInNonPayment.CargoTransportEquipments.Length - 1
-                objCargoTransportEquipment = New QuareVel.DC.CargoTransportEquipment()
+                objCargoTransportEquipment = New CargoTransportEquipment()
                 objCargoTransportEquipment.JobNumber = msInNonPayment.CargoTransportEquipments(i).JobNumber
                 objCargoTransportEquipment.CRNumber = msInNonPayment.CargoTransportEquipments(i).CRNumber
                 objCargoTransportEquipment.UserID = msInNonPayment.CargoTransportEquipments(i).UserID
@@ -231,9 +231,9 @@ Partial Public Class InNonPayment
         ' Inbound and outbound transports share one collection and are told apart only by the
         ' copied Direction value. No filtering by direction happens here.
         If msInNonPayment.Transports IsNot Nothing Then
-            Dim objTransport As QuareVel.DC.Transport = Nothing
+            Dim objTransport As Transport = Nothing
             For i = 0 To msInNonPayment.Transports.Length - 1
-                objTransport = New QuareVel.DC.Transport()
+                objTransport = New Transport()
                 objTransport.JobNumber = msInNonPayment.Transports(i).JobNumber
                 objTransport.CRNumber = msInNonPayment.Transports(i).CRNumber
                 objTransport.UserID = msInNonPayment.Transports(i).UserID
@@ -272,9 +272,9 @@ Partial Public Class InNonPayment
         ' Parties are kept in source order and are not keyed by Type. Duplicate types in the
         ' source stay as separate entries.
         If msInNonPayment.Parties IsNot Nothing Then
-            Dim objParty As QuareVel.DC.Party = Nothing
+            Dim objParty As Party = Nothing
             For i = 0 To msInNonPayment.Parties.Length - 1
-                objParty = New QuareVel.DC.Party()
+                objParty = New Party()
                 objParty.JobNumber = msInNonPayment.Parties(i).JobNumber
                 objParty.CRNumber = msInNonPayment.Parties(i).CRNumber
                 objParty.UserID = msInNonPayment.Parties(i).UserID
@@ -311,9 +311,9 @@ Partial Public Class InNonPayment
         ' Licences carry only an ID number besides the keys and sequence, so they are copied one
         ' to one.
         If msInNonPayment.Licences IsNot Nothing Then
-            Dim objLicence As QuareVel.DC.Licence = Nothing
+            Dim objLicence As Licence = Nothing
             For i = 0 To msInNonPayment.Licences.Length - 1
-                objLicence = New QuareVel.DC.Licence()
+                objLicence = New Licence()
                 objLicence.JobNumber = msInNonPayment.Licences(i).JobNumber
                 objLicence.CRNumber = msInNonPayment.Licences(i).CRNumber
                 objLicence.UserID = msInNonPayment.Licences(i).UserID
@@ -332,9 +332,9 @@ Partial Public Class InNonPayment
         mobjSupportingDocRefs.Clear()
         ' Only the document reference and file name are copied; no file is opened or checked here.
         If msInNonPayment.SupportingDocumentReferences IsNot Nothing Then
-            Dim objSupportingDocRef As QuareVel.DC.SupportingDocRef = Nothing
+            Dim objSupportingDocRef As SupportingDocRef = Nothing
             For i = 0 To msInNonPayment.SupportingDocumentReferences.Length - 1
-                objSupportingDocRef = New QuareVel.DC.SupportingDocRef()
+                objSupportingDocRef = New SupportingDocRef()
                 objSupportingDocRef.JobNumber = msInNonPayment.SupportingDocumentReferences(i).JobNumber
                 objSupportingDocRef.CRNumber = msInNonPayment.SupportingDocumentReferences(i).CRNumber
                 objSupportingDocRef.UserID = msInNonPayment.SupportingDocumentReferences(i).UserID
@@ -355,9 +355,9 @@ Partial Public Class InNonPayment
         ' Each invoice is copied field by field, so amounts, currency codes and exchange rates
         ' keep their stored pairing.
         If msInNonPayment.Invoices IsNot Nothing Then
-            Dim objInvoice As QuareVel.DC.Invoice = Nothing
+            Dim objInvoice As Invoice = Nothing
             For i = 0 To msInNonPayment.Invoices.Length - 1
-                objInvoice = New QuareVel.DC.Invoice()
+                objInvoice = New Invoice()
                 objInvoice.JobNumber = msInNonPayment.Invoices(i).JobNumber
                 objInvoice.CRNumber = msInNonPayment.Invoices(i).CRNumber
                 objInvoice.UserID = msInNonPayment.Invoices(i).UserID
@@ -422,9 +422,9 @@ Partial Public Class InNonPayment
         ' Each item's descriptions, marks and CASC products are rebuilt before the item is added
         ' to mobjItems.
         If msInNonPayment.Items IsNot Nothing Then
-            Dim objItem As QuareVel.DC.Item = Nothing
+            Dim objItem As Item = Nothing
             For i = 0 To msInNonPayment.Items.Length - 1
-                objItem = New QuareVel.DC.Item()
+                objItem = New Item()
                 objItem.JobNumber = msInNonPayment.Items(i).JobNumber
                 objItem.CRNumber = msInNonPayment.Items(i).CRNumber
                 objItem.UserID = msInNonPayment.Items(i).UserID
@@ -502,7 +502,7 @@ Partial Public Class InNonPayment
                 objItem.ItemDescriptions.Clear()
                 ' Each item gets its own description list, cleared just above, so descriptions
                 ' from one item never leak into the next.
-                Dim objItemDescriptions As QuareVel.DC.ItemDescription = Nothing
+                Dim objItemDescriptions As ItemDescription = Nothing
                 If msInNonPayment.Items(i).ItemDescriptions IsNot Nothing Then
                     For ii = 0 To msInNonPayment.Items(i).ItemDescriptions.Length - 1
                         ' Copying stops at the first description whose Description1 is empty, so
@@ -512,7 +512,7 @@ Partial Public Class InNonPayment
                         If msInNonPayment.Items(i).ItemDescriptions.Length = 0 OrElse msInNonPayment.Items(i).ItemDescriptions(ii).Description1.Length = 0 Then
                             Exit For
                         End If
-                        objItemDescriptions = New QuareVel.DC.ItemDescription()
+                        objItemDescriptions = New ItemDescription()
                         objItemDescriptions.JobNumber = msInNonPayment.Items(i).ItemDescriptions(ii).JobNumber
                         objItemDescriptions.CRNumber = msInNonPayment.Items(i).ItemDescriptions(ii).CRNumber
                         objItemDescriptions.UserID = msInNonPayment.Items(i).ItemDescriptions(ii).UserID
@@ -546,12 +546,12 @@ Partial Public Class InNonPayment
                 End If
                 'msInNonPayment Items.ItemMarksAndNumbers
                 objItem.ItemMarksAndNumbers.Clear()
-                Dim objItemMarksAndNumbers As QuareVel.DC.ItemMarksAndNumbers = Nothing
+                Dim objItemMarksAndNumbers As ItemMarksAndNumbers = Nothing
                 ' Marks and numbers have no stop-on-empty rule like the descriptions above; every
                 ' entry in the source array is copied.
                 If msInNonPayment.Items(i).ItemMarksAndNumbers IsNot Nothing Then
                     For iv = 0 To msInNonPayment.Items(i).ItemMarksAndNumbers.Length - 1
-                        objItemMarksAndNumbers = New QuareVel.DC.ItemMarksAndNumbers()
+                        objItemMarksAndNumbers = New ItemMarksAndNumbers()
                         objItemMarksAndNumbers.JobNumber = msInNonPayment.Items(i).ItemMarksAndNumbers(iv).JobNumber
                         objItemMarksAndNumbers.CRNumber = msInNonPayment.Items(i).ItemMarksAndNumbers(iv).CRNumber
                         objItemMarksAndNumbers.UserID = msInNonPayment.Items(i).ItemMarksAndNumbers(iv).UserID
@@ -567,14 +567,14 @@ Partial Public Class InNonPayment
                 End If
                 'msInNonPayment Items.ItemCASCProducts
                 objItem.ItemCASCProducts.Clear()
-                Dim objItemCASCProducts As QuareVel.DC.ItemCASCProduct = Nothing
+                Dim objItemCASCProducts As ItemCASCProduct = Nothing
                 ' CASC products, and the additionals under each one, are copied in full with no
                 ' empty-entry check.
                 If msInNonPayment.Items(i).ItemCASCProducts IsNot Nothing Then
                     For iii = 0 To msInNonPayment.Items(i).ItemCASCProducts.Length - 1
                         ' A fresh product instance is built for each pass, so its additionals list
                         ' starts empty before the Clear below.
-                        objItemCASCProducts = New QuareVel.DC.ItemCASCProduct()
+                        objItemCASCProducts = New ItemCASCProduct()
                         objItemCASCProducts.JobNumber = msInNonPayment.Items(i).ItemCASCProducts(iii).JobNumber
                         objItemCASCProducts.CRNumber = msInNonPayment.Items(i).ItemCASCProducts(iii).CRNumber
                         objItemCASCProducts.UserID = msInNonPayment.Items(i).ItemCASCProducts(iii).UserID
@@ -589,12 +589,12 @@ Partial Public Class InNonPayment
                         '//Start of child mapping
                         'msInNonPayment Items.ItemCASCProducts.ItemCASCProductAdditionals
                         objItemCASCProducts.ItemCASCProductAdditionals.Clear()
-                        Dim objItemCASCProductAdditionals As QuareVel.DC.ItemCASCProductAdditional = Nothing
+                        Dim objItemCASCProductAdditionals As ItemCASCProductAdditional = Nothing
                         ' With no additionals in the source, the product keeps an empty
                         ' additionals list.
                         If msInNonPayment.Items(i).ItemCASCProducts(iii).ItemCASCProductAdditionals IsNot Nothing Then
                             For iv = 0 To msInNonPayment.Items(i).ItemCASCProducts(iii).ItemCASCProductAdditionals.Length - 1
-                                objItemCASCProductAdditionals = New QuareVel.DC.ItemCASCProductAdditional()
+                                objItemCASCProductAdditionals = New ItemCASCProductAdditional()
                                 objItemCASCProductAdditionals.JobNumber = msInNonPayment.Items(i).ItemCASCProducts(iii).ItemCASCProductAdditionals(iv).JobNumber
                                 objItemCASCProductAdditionals.CRNumber = msInNonPayment.Items(i).ItemCASCProducts(iii).ItemCASCProductAdditionals(iv).CRNumber
                                 objItemCASCProductAdditionals.UserID = msInNonPayment.Items(i).ItemCASCProducts(iii).ItemCASCProductAdditionals(iv).UserID

@@ -9,6 +9,7 @@ Partial Public Class InNonPayment
 
 #Region "DECLARATIONS"
 
+#If False Then ' Left out: these section properties repeat those of InNonPayment.vb, which are kept (they also mark the object dirty).
 #Region "Trade Net"
 
     ''' <summary>
@@ -149,6 +150,7 @@ Partial Public Class InNonPayment
     End Property
 
 #End Region
+#End If
 
 #End Region
 

@@ -907,7 +907,7 @@ Partial Public Class InNonPayment
             moInNonPaymentDC = Nothing
 
             'Raise the Changed event to update the Root UC
-            Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Changed))
+            Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
 
             'Reset the dirty flag
             mblnDirty = False

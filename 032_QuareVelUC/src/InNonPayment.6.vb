@@ -873,7 +873,7 @@ Partial Public Class InNonPayment
             ' The event is raised only after the store has returned without an exception, and it
             ' reports the whole declaration as changed. The dirty flag is cleared after the event,
             ' so event handlers still see it set.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.entire))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
 
             ' Turn is dirty off
             mblnDirty = False

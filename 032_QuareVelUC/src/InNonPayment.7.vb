@@ -803,7 +803,7 @@ Partial Public Class InNonPayment
             ' The Changed event is raised only after the data-layer Update returns. If Update
             ' throws, no event fires and mblnDirty keeps its value. Handlers run before mblnDirty
             ' is cleared, so a handler reading it still sees the object as dirty.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Save))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
 
             '----------------------------
             '--- Sets the state to unDirty ---'

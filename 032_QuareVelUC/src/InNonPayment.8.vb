@@ -10,7 +10,9 @@ Partial Public Class InNonPayment
 
 #Region " Properties "
 
+#If False Then ' Left out: Items stands in InNonPayment.vb, which is kept.
     Public Overloads Property Items() As Items
+#End If
 #End Region
 
 #Region " Methods "
@@ -59,7 +61,9 @@ Partial Public Class InNonPayment
 
 #Region " Events "
 
+#If False Then ' Left out: the Errs event of the main file declares this delegate already.
     Public Delegate Sub ErrsEventHandler(ByVal obj As Business.Rules.Base.Errors.BusinessErrors)
+#End If
 
 #End Region
 

@@ -1310,7 +1310,7 @@ Public Class InNonPaymentUpdatePermit
         End Try
 
         mobjPermit.Update()
-        mobjUpdate.UpdateRecord()
+        mobjUpdate.Update()
     End Sub
 
     ''' <summary>
@@ -1331,7 +1331,7 @@ Public Class InNonPaymentUpdatePermit
         End Try
 
         mobjPermit.Update()
-        mobjUpdate.UpdateRecord()
+        mobjUpdate.Update()
     End Sub
 #End Region
 

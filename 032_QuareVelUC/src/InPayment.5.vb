@@ -902,7 +902,7 @@ Partial Public Class InPayment
 
             ' Raised only after the data-layer save returns, so listeners never see Saved for
             ' a failed save.
-            CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Saved))
+            CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
 
             ' Cleared last, so an exception from the save or from an event handler leaves the
             ' object marked dirty.

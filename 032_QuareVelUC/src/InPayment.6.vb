@@ -791,7 +791,7 @@ Partial Public Class InPayment
 
             ' The change is reported as All because every section of the record was rewritten.
             ' This line runs only if the data-layer Update above returned without an exception.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.All))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
 
             ' The dirty flag is cleared last. If building the record, storing it or raising the
             ' event throws, the flag stays set and the object still counts as unsaved.

@@ -1012,7 +1012,7 @@ Public Class Invoice
                     objInvoice = Nothing
                     ' Save always reports Inserted, whether or not the record was loaded first.
                     ' Update is the path that reports Updated.
-                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Inserted))
+                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                     ' Cleared only after the write and the event both succeed. If either throws,
                     ' the object stays dirty and a retry writes again.
                     mblnDirty = False

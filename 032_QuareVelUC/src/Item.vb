@@ -1762,7 +1762,7 @@ Public Class Item
                     objData = Nothing
                     ' The event is raised before mblnDirty is cleared, so handlers still see the
                     ' item as dirty.
-                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Saved))
+                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                     mblnDirty = False
                 End If
             End If
@@ -2002,7 +2002,7 @@ Public Class Item
                     objData = Nothing
                     ' As in Save, the event is raised while mblnDirty is still True, and it is
                     ' skipped if ItemDC.Update throws.
-                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Modified))
+                    CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
                     mblnDirty = False
                 End If
             End If

@@ -433,7 +433,7 @@ Public Class ItemCASCProduct : Inherits TradEConnectUC.BusinessBase
                 ' The event is raised before the dirty flag is reset, so listeners still see the
                 ' object as dirty. If the data component throws, no event fires and the flag stays
                 ' set, so a retry saves again.
-                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Insert))
+                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
 
                 mblnDirty = False
 

@@ -424,7 +424,7 @@ Public Event Errs(obj As Business.Rules.Base.Errors.BusinessErrors)
 
                 ' Raised as EDIT only after dc.Update returns. On an exception the dirty flag
                 ' stays set.
-                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.EDIT))
+                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
 
                 mblnDirty = False
             End If

@@ -547,7 +547,7 @@ Public Class ItemCertificate
                ' The Changed event is raised only after the data layer returns, and before
                ' mblnDirty is cleared, so handlers still see the object as dirty. If the data
                ' layer throws, no event is raised and the object stays dirty.
-               CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Save))
+               CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                mblnDirty = False
             End If
          End If

@@ -376,7 +376,7 @@ Public Class ItemCertificateDescription
         objItemCertificateDescription.Save(msItemCertificateDescription)
         objItemCertificateDescription = Nothing
 
-        CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Insert))
+        CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
         ' The dirty flag is cleared only after the save and the change event have both succeeded.
         mblnDirty = False
 

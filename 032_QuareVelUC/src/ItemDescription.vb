@@ -472,7 +472,7 @@ Public Class ItemDescription
 
                     ' The change event fires before the dirty flag is cleared, so handlers still
                     ' see the object as dirty.
-                    MyBase.CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.SaveNew))
+                    MyBase.CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                     mblnDirty = False
                 End If
             End If

@@ -278,7 +278,7 @@ Public Class Licence
                 ' The Saved event is raised before mblnDirty is cleared, so handlers still see the
                 ' object as dirty. If the store call throws, neither the event nor the reset
                 ' happens.
-                Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Saved))
+                Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                 mblnDirty = False
             End If
         Catch Ex As Exception

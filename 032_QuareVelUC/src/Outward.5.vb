@@ -869,7 +869,7 @@ Partial Public Class Outward
 
             ' This runs only when Save returned without throwing. Handlers are called before the
             ' dirty flag is cleared below, so they still see mblnDirty as True.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Save))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
             'No outstanding changes
             mblnDirty = False
         Catch ex As Exception

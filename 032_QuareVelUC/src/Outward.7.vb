@@ -941,7 +941,7 @@ Partial Public Class Outward
             ' This line and the dirty reset run only when Update returns without an exception.
             ' If Update fails, no ObjectPersisted event is raised and mblnDirty keeps its
             ' value.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.ObjectPersisted))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
             ' The flag is cleared after the event is raised, so handlers of the changed event
             ' still see mblnDirty as it was before the save.
             mblnDirty = False

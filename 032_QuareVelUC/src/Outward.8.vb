@@ -12,7 +12,9 @@ Partial Public Class Outward
 
 #Region " Events "
 
+#If False Then ' Left out: the Errs event of the main file declares this delegate already.
     Public Delegate Sub ErrsEventHandler(ByVal obj As BusinessErrors)
+#End If
 
 #End Region
 

@@ -573,7 +573,7 @@ Public Class Party
           sdbSave = Nothing
           ' The change event fires before the dirty flag is cleared, so handlers still see the
           ' object as dirty. It is raised as an add.
-          Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.ccAdd))
+          Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
           mblnDirty = False
         End If
       End If
@@ -618,7 +618,7 @@ Public Class Party
           sdbUpdate.Update(msParty, mstrJobNumber, mstrCRNumber, mstrUserID, mstrType)
           sdbUpdate = Nothing
           ' Raised as an update, again before the dirty flag is cleared.
-          Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.ccUpdate))
+          Call CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
           mblnDirty = False
         End If
       End If

@@ -600,7 +600,7 @@ Public Class Permit
                 c = Nothing
 
                 'raise CHANGE event
-                CallChangedEvent(Me, New ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.SAVE))
+                CallChangedEvent(Me, New ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                 ' Cleared only after both the data call and the SAVE event. If the data call
                 ' throws, no event is raised and the object stays dirty. Handlers of the event
                 ' still see the object as dirty.

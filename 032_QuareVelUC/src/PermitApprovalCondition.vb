@@ -497,7 +497,7 @@ Public Class PermitApprovalCondition
                     objPermitApprovalConditionDC = Nothing
                     ' Modified is raised in the same order as Save's Added: before the dirty flag
                     ' is cleared, and only if the data call succeeds.
-                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Modified))
+                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
                     mblnDirty = False
                 End If
             End If

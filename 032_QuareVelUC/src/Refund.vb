@@ -355,7 +355,7 @@ Public Class Refund
                     ' arguments.
                     objDC.Update(msRefund, mstrJobNumber, mstrCRNumber, mstrUserID)
                     objDC = Nothing
-                CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Modified))
+                CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
                 mblnDirty = False
 
         Catch ex As Exception

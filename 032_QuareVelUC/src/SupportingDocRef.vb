@@ -350,7 +350,7 @@ Public Class SupportingDocRef : Inherits BusinessBase
 
                     ' Raised only after the data layer call returns normally. A failure leaves
                     ' mblnDirty set.
-                    MyBase.CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Change))
+                    MyBase.CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
 
                     mblnDirty = False
 

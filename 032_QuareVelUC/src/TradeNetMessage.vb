@@ -403,7 +403,7 @@ Public Class TradeNetMessage
                     ' saves again.
                     objInterface.Save(msTradeNetMessage)
                     objInterface = Nothing
-                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Insert))
+                    CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                     mblnDirty = False
                 End If
             End If

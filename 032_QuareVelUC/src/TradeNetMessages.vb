@@ -856,6 +856,13 @@ Public Class TradeNetMessages
     End Function
 
     ''' <summary>
+    ''' The stored item at the zero-based position.
+    ''' </summary>
+    Public Function GetItemAt(ByVal index As Integer) As TradeNetMessage
+        Return Me(index)
+    End Function
+
+    ''' <summary>
     ''' Sorts by JobNumber ascending, then reverses, so the list ends in descending JobNumber order.
     ''' For example, "A", "C", "B" becomes "C", "B", "A". List.Sort is not stable, so items sharing
     ''' a JobNumber may end in any order.

@@ -625,7 +625,7 @@ Partial Public Class TranshipmentMovement
             oData = Nothing
 
             'fire our change event
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Save))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Added))
             ' The dirty flag is cleared only after Save has returned and the event has been
             ' raised. A failure in either one leaves the flag set.
             mblnDirty = False

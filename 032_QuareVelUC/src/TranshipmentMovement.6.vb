@@ -693,7 +693,7 @@ Partial Public Class TranshipmentMovement
             ' This is reached only when the save returned without an exception. A failure anywhere
             ' above skips both the success event and the reset of mblnDirty, so the object stays
             ' marked as changed and can be saved again.
-            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.UpdateSucceeded))
+            CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(TradEConnectUC.ChangedEventArgs.eChange.Updated))
 
             'Reset dirty flag
             mblnDirty = False

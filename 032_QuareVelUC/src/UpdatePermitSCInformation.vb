@@ -380,7 +380,7 @@ Public Class UpdatePermitSCInformation
 
                 ' The change event fires before the dirty flag is cleared, so handlers still see
                 ' the object as dirty.
-                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Save))
+                CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
 
                 mblnDirty = False
             End If

@@ -78,3 +78,16 @@ Namespace My
         End Property
     End Class
 End Namespace
+
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.CalnoRix.Windows.Control.QuareVel.My.MySettings
+            Get
+                Return Global.CalnoRix.Windows.Control.QuareVel.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace

@@ -19,6 +19,8 @@ Namespace Interfaces
         ''' This overload adds the CR number to narrow the previous-permit lookup.
         ''' </summary>
         Function LoadByPreviousPermitNumber(ByVal strCRNumber As String, ByVal strPermitNumber As String) As DataSet
+        Function LoadPermitNumberRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strSection As String, ByVal bolLoadAllPermitNo As Boolean) As DataSet
+        Function LoadPermitNumberRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal bolLoadAllPermitNo As Boolean) As DataSet
 
     End Interface
 End Namespace

@@ -49,6 +49,7 @@ Namespace Structures
         Dim CompleteIndicator As Boolean
         Dim TaskID As String
         Dim TimeStamp As Date
+        Dim DutyExemptionIndicator As Boolean
     End Structure
 
     ''' <summary>

@@ -1,0 +1,112 @@
+Imports CalnoRix.Windows.Control.QuareVel
+Imports QuareVel.UC
+Imports QuareVel.Business.Rules
+
+''' <summary>The declaration sections bound to real permit objects, as the forms join them.</summary>
+Public Class SectionTests
+
+    Private Shared Function Box(ByVal ctlSection As Control, ByVal strName As String) As Control
+        Return ctlSection.Controls.Find(strName, True)(0)
+    End Function
+
+    ''' <summary>Types into a box, then leaves it for the next one, which validates it.</summary>
+    Private Shared Sub Enter(ByVal ctlSection As Control, ByVal strName As String, ByVal strText As String, ByVal strNext As String)
+        Dim ctlBox As Control = Box(ctlSection, strName)
+        ctlBox.Focus()
+        ctlBox.Text = strText
+        Box(ctlSection, strNext).Focus()
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceAmountsAtTheirRatesGiveFOBCAndFAndCIF()
+        Dim objInvoice As New Invoice
+        Dim bsInvoices As New BindingSource With {.DataSource = New List(Of Invoice) From {objInvoice}}
+        Using frmHost As New Form, pnlInvoice As New Invoice04
+            frmHost.Controls.Add(pnlInvoice)
+            frmHost.Show()
+            pnlInvoice.Bind_Controls(bsInvoices)
+            Box(pnlInvoice, "txtTotalInvoiceExchangeRate").Text = "1.35"
+            Box(pnlInvoice, "txtFreightChargeExchangeRate").Text = "1.35"
+            Box(pnlInvoice, "txtInsuranceChargeExchangeRate").Text = "2"
+
+            Enter(pnlInvoice, "txtTotalInvoiceAmount", "1000", "txtFreightChargeAmount")
+            Assert.Equal("1350.00", Box(pnlInvoice, "txtFOBAmount").Text)
+            Enter(pnlInvoice, "txtFreightChargeAmount", "100", "txtInsuranceChargeAmount")
+            Enter(pnlInvoice, "txtInsuranceChargeAmount", "10", "txtTotalInvoiceAmount")
+
+            Assert.Equal("1485.00", Box(pnlInvoice, "txtCandFAmount").Text)
+            Assert.Equal("1505.00", Box(pnlInvoice, "txtCIFAmount").Text)
+            Assert.Equal(1505.0, objInvoice.CIFAmount, 2)
+            Assert.Equal(1350.0, objInvoice.FOBAmount, 2)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeclarationTypeTurnsMandatoryForAnInPaymentDeclarationOnly()
+        Dim objHeader As New Header With {.JobNumber = "J0001", .MessageType = "IPTDEC"}
+        Using pnlHeader As New Header01
+            pnlHeader.PermitHeader = objHeader
+            pnlHeader.DeclarationField = New DeclarationField
+            pnlHeader.Bind_Controls()
+            Dim cmbDeclarationType As CalnoRix.Windows.Control.Base.CalnoRixComboBox = CType(Box(pnlHeader, "cmbDeclarationType"), CalnoRix.Windows.Control.Base.CalnoRixComboBox)
+            Assert.True(cmbDeclarationType.Mandatory)
+
+            objHeader.MessageType = "COODEC"
+            pnlHeader.Bind_Controls()
+            Assert.False(cmbDeclarationType.Mandatory)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ItemListRefusesAnItemWithoutHSCode()
+        Dim objItems As New Items
+        objItems.Add(New Item With {.SequenceNumber = 1, .HSCode = "22030000"})
+        Using pnlItems As New CalnoRix.Windows.Control.QuareVel.ItemList
+            pnlItems.PermitBindingSourceItems = New BindingSource With {.DataSource = objItems}
+            pnlItems.Bind_Controls()
+            Assert.False(pnlItems.CheckHSCode_ItemList())
+
+            objItems.Add(New Item With {.SequenceNumber = 2, .HSCode = ""})
+            Assert.True(pnlItems.CheckHSCode_ItemList())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ItemListAsksABrandNameOfInDeclarationsOnlyAndTakesTheLSPForAMissingValue()
+        Dim objHeader As New Header With {.MessageType = "OUTDEC"}
+        Dim objItems As New Items
+        objItems.Add(New Item With {.SequenceNumber = 1, .BrandName = "", .LastSellingPriceAmount = 250})
+        Using pnlItems As New CalnoRix.Windows.Control.QuareVel.ItemList
+            pnlItems.PermitHeader = objHeader
+            pnlItems.PermitBindingSourceItems = New BindingSource With {.DataSource = objItems}
+            pnlItems.Bind_Controls()
+            Assert.False(pnlItems.Check_ItemBrandName())
+            Assert.False(pnlItems.CheckCIFFOBAmount_ItemList())
+
+            objHeader.MessageType = "IPTDEC"
+            objItems(0).LastSellingPriceAmount = 0
+            Assert.True(pnlItems.Check_ItemBrandName())
+            Assert.True(pnlItems.CheckCIFFOBAmount_ItemList())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefundItemsTotalEachDutyIntoItsOwnSummaryAmount()
+        Dim objItems As New Items
+        objItems.Add(New Item With {.SequenceNumber = 1, .GoodsServicesTaxRefundAmount = 7, .ExciseDutyRefundAmount = 20, .CustomsDutyRefundAmount = 3})
+        objItems.Add(New Item With {.SequenceNumber = 2, .GoodsServicesTaxRefundAmount = 1.5, .ExciseDutyRefundAmount = 5, .CustomsDutyRefundAmount = 0.25})
+        Dim objSummary As New Summary
+        Using pnlRefund As New Update04
+            pnlRefund.PermitBindingSourceItems = New BindingSource With {.DataSource = objItems}
+            pnlRefund.PermitSummary = objSummary
+            pnlRefund.Bind_Controls()
+            pnlRefund.Calculate_GSTRefundAmount()
+            pnlRefund.Calculate_ExerciseDutyRefundAmount()
+            pnlRefund.Calculate_CustomDutyRefundAmount()
+        End Using
+        Assert.Equal(8.5, objSummary.TotalGoodsServicesTaxRefundAmount)
+        Assert.Equal(25.0, objSummary.TotalExciseDutyRefundAmount)
+        Assert.Equal(3.25, objSummary.TotalCustomsDutyRefundAmount)
+    End Sub
+
+End Class

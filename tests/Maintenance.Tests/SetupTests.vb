@@ -1,0 +1,79 @@
+''' <summary>The setup dialogs: program password, account type rights, sequence ranges, recipient mailboxes.</summary>
+Public Class SetupTests
+
+    <Fact>
+    Public Sub ChangesTheProgramPasswordOnlyWithTheCurrentOne()
+        Dim objPassword As New CalnoRix.Utilities.CalnoRixPassword With {.PasswordToEncrypt = "old"}
+        Field("DELETE FROM ttec_account WHERE User_ID = 'PWUSER'")
+        Field("INSERT INTO ttec_account (User_ID, Name_1, Password) VALUES ('PWUSER', 'Password User', '" & objPassword.EncryptPassword & "')")
+        For Each strCurrent As String In {"wrong", "old"}
+            Using frm As New TradEConnect.frmChangePassword
+                frm.FormUserID = "PWUSER"
+                frm.Bind_Controls()
+                WithDialogs(Sub() frm.ShowDialog(),
+                            Sub(f)
+                                Fill(f, "txtOldPassword", strCurrent)
+                                Fill(f, "txtNewPassword", "new")
+                                Fill(f, "txtConfirmPassword", "new")
+                                Press(f, "btnOK")
+                                f.Close()
+                            End Sub)
+            End Using
+            If strCurrent = "wrong" Then
+                Assert.Equal(objPassword.EncryptPassword, Field("SELECT Password FROM ttec_account WHERE User_ID = 'PWUSER'"))
+            End If
+        Next
+        objPassword.PasswordToEncrypt = "new"
+        Assert.Equal(objPassword.EncryptPassword, Field("SELECT Password FROM ttec_account WHERE User_ID = 'PWUSER'"))
+    End Sub
+
+    <Fact>
+    Public Sub StoresTheRightsOfAnAccountType()
+        Field("DELETE FROM ttec_menu WHERE Account_Type = 'TSTTYPE'")
+        Field("INSERT INTO ttec_menu (Account_Type, Menu_ID, Menu_Under_ID, Menu_Order, Menu_Caption, Menu_Name, Description, Enabled, Group_Number, Got_Access, For_User_Maintenance) " &
+              "VALUES ('TSTTYPE', 901, NULL, 1, 'Reports', 'mnuReports', 'Report - Audit Trail', 1, 9, 1, 1)")
+        Using frm As New AccountType.frmAccountType("TSTTYPE")
+            WithDialogs(Sub() frm.ShowDialog(),
+                        Sub(f)
+                            Dim dgv As DataGridView = CType(f.Controls.Find("dgvAccessRights", True)(0), DataGridView)
+                            Assert.Equal("Report - Audit Trail", dgv.Rows(0).Cells("Description").Value)
+                            dgv.Rows(0).Cells("GotAccess").Value = False
+                            Press(f, "btnOK")
+                        End Sub)
+        End Using
+        Assert.Equal(0L, Field("SELECT Got_Access FROM ttec_menu WHERE Account_Type = 'TSTTYPE' AND Menu_ID = 901"))
+    End Sub
+
+    <Fact>
+    Public Sub AddsASequenceRangeAndARecipientMailbox()
+        Field("DELETE FROM ttec_sequence_number WHERE Company_CR_Number = 'CR-SEQ'")
+        Field("DELETE FROM ttec_recipient_mailbox WHERE Module_Name = 'TSTMOD'")
+        ' A row typed into each grid, as the user adds one.
+        Using frm As New SequenceNumber.frmSequenceNumber("CR-SEQ")
+            WithDialogs(Sub() frm.ShowDialog(),
+                        Sub(f)
+                            Dim tbl As DataTable = CType(CType(f.Controls.Find("dgvSequenceNumber", True)(0), DataGridView).DataSource, DataTable)
+                            Dim dr As DataRow = tbl.NewRow()
+                            dr("Sequence_Range_Type") = "RANGE9"
+                            dr("Permit_Start_Sequence") = 900
+                            dr("Permit_End_Sequence") = 999
+                            tbl.Rows.Add(dr)
+                            Press(f, "btnOK")
+                        End Sub)
+        End Using
+        Using frm As New RecipientMailbox.frmRecipientMailbox
+            WithDialogs(Sub() frm.ShowDialog(),
+                        Sub(f)
+                            Dim tbl As DataTable = CType(CType(f.Controls.Find("dgvRecipientMailbox", True)(0), DataGridView).DataSource, DataTable)
+                            Dim dr As DataRow = tbl.NewRow()
+                            dr("Module_Name") = "TSTMOD"
+                            dr("Primary_Recipient_Mailbox") = "CUSTOMS1"
+                            tbl.Rows.Add(dr)
+                            Press(f, "btnOK")
+                        End Sub)
+        End Using
+        Assert.Equal(999L, Field("SELECT Permit_End_Sequence FROM ttec_sequence_number WHERE Company_CR_Number = 'CR-SEQ' AND Sequence_Range_Type = 'RANGE9'"))
+        Assert.Equal("CUSTOMS1", Field("SELECT Primary_Recipient_Mailbox FROM ttec_recipient_mailbox WHERE Module_Name = 'TSTMOD'"))
+    End Sub
+
+End Class

@@ -1,0 +1,72 @@
+Imports System.IO
+Imports CalnoRix.Reports
+
+''' <summary>The report screens that read the declarations through QuareVel.UC.</summary>
+Partial Public Class ReportTests
+
+    ''' <summary>Answers the message box titled strTitle with the button strButton while the action runs.</summary>
+    Private Shared Sub Answer(ByVal strTitle As String, ByVal strButton As String, ByVal actDo As Action)
+        Dim tmrDialog As New Timer With {.Interval = 200}
+        AddHandler tmrDialog.Tick, Sub()
+                                       For Each frmOpen As Form In Application.OpenForms
+                                           If frmOpen.Text = strTitle AndAlso frmOpen.Modal Then
+                                               frmOpen.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub
+        tmrDialog.Start()
+        actDo()
+        tmrDialog.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SubmittedDeclarationReportListsThePermitsApprovedInTheRange()
+        ClearMessages()
+        Exec("DELETE FROM TTEC_TED_PARTY")
+        Permit("J1", "USER1", "IPTPMT", Now)
+        Permit("J2", "USER1", "OUTPMT", Now.AddDays(-10))
+        Exec("INSERT INTO TTEC_TED_PARTY (Job_Number, CR_Number, User_ID, Type, Party_Name_1) VALUES ('J1', 'CR1', 'USER1', 'IM', 'Importer One')")
+
+        Using frm As frmSubmittedDeclaration = Open(Of frmSubmittedDeclaration)("USER1")
+            Dim drRow As DataRow = PrintedRows(frm, "SubmittedDeclarationReport").Rows.Cast(Of DataRow).Single
+            Assert.Equal({"J1", "PJ1", "Importer One"}, {drRow("Job_Number"), drRow("Permit_Number"), drRow("ImporterName")})
+
+            CType(frm.Controls.Find("dtpFromPermitApprovedDate", True)(0), Object).Value = Now.Date.AddDays(-20)
+            frm.ValidateChildren()
+            CType(frm.Controls.Find("btnSearch", True)(0), Button).PerformClick()
+            Assert.Equal(2, Grid(frm, "dgvSubmittedDecList").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReplyStatusReportListsTheSentMessagesWithoutReply()
+        ClearMessages()
+        Exec("INSERT INTO TTEC_TED_TRADENET_MESSAGE (Job_Number, CR_Number, User_ID, Message_Type, Message_Status, Date_Submitted) VALUES ('J1', 'CR1', 'USER1', 'IPTPMT', 'S', @p0), ('J2', 'CR1', 'USER1', 'OUTPMT', 'R', @p0)", Now)
+
+        Using frm As frmReplyStatus = Open(Of frmReplyStatus)("USER1")
+            Assert.Equal({"J1"}, PrintedRows(frm, "ReplyStatusReport").Rows.Cast(Of DataRow).Select(Function(r) r("JobNumber")).ToArray)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletionByDateDeletesOnlyTheTickedMessages()
+        ClearMessages()
+        Exec("DELETE FROM TTEC_AUDIT_TRAIL")
+        Permit("J1", "USER1", "IPTPMT", Now)
+        Permit("J2", "USER1", "IPTPMT", Now)
+
+        Using frm As frmDeletion = Open(Of frmDeletion)("USER1")
+            CType(frm.Controls.Find("btnSearch", True)(0), Button).PerformClick()
+            Dim dgvList As DataGridView = Grid(frm, "dgvDeletionList")
+            Assert.Equal(2, dgvList.Rows.Count)
+            dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("Job_Number").Value.ToString = "J1").Cells("Select").Value = True
+            Answer("Deletion by Date", "Yes", Sub() CType(frm.Controls.Find("btnDelete", True)(0), Button).PerformClick())
+
+            Assert.Equal({"J2"}, dgvList.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Job_Number").Value.ToString).ToArray)
+        End Using
+        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM TTEC_TED_TRADENET_MESSAGE"))
+        Assert.Equal("Deleted IPTPMT References : J1", Scalar("SELECT Action FROM TTEC_AUDIT_TRAIL"))
+    End Sub
+
+End Class

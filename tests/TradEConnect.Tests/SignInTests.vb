@@ -1,0 +1,40 @@
+Imports System.Data.SQLite
+Imports System.IO
+
+''' <summary>
+''' The start's sign-in dialog, and the helpers of the start tests (one class, so that they run
+''' one after the other on the one database).
+''' </summary>
+Partial Public Class StartTests
+
+    Private Shared Function Field(ByVal strSQL As String) As Object
+        Using objConn As New SQLiteConnection("Data Source=" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database", "tecsystem.db3") & ";Version=3;")
+            objConn.Open()
+            Using objCmd As New SQLiteCommand(strSQL, objConn)
+                Return objCmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Shared Sub Fill(ByVal frm As Form, ByVal strControl As String, ByVal strText As String)
+        frm.Controls.Find(strControl, True)(0).Text = strText
+    End Sub
+
+    Private Shared Function Press(ByVal frm As Form, ByVal strButton As String) As Form
+        CType(frm.Controls.Find(strButton, True)(0), Button).PerformClick()
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub SignInRefusesAWrongPassword()
+        Using frm As New frmLogin
+            frm.Show()
+            Fill(frm, "txtUserID", "SUPER")
+            Fill(frm, "txtPassword", "wrong")
+            Press(frm, "btnOK")
+            Assert.Equal(DialogResult.None, frm.DialogResult)
+            Assert.Equal("Invalid User ID or Password.", frm.Controls.Find("lblMessage", True)(0).Text)
+        End Using
+    End Sub
+
+End Class
