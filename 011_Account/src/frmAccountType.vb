@@ -5,7 +5,8 @@ Namespace Global.AccountType
 
     ''' <summary>
     ''' Access rights of one account type: every menu function open to user maintenance, with an
-    ''' Enable box per function. OK stores the whole list again under the account type.
+    ''' Enable box per function. OK stores each function's access, and enables or disables its menu
+    ''' item with it; the other menu rows of the account type stay as they are.
     ''' </summary>
     Public Class frmAccountType
         Inherits CalnoRix.Windows.Control.Base.frmEditBase
@@ -86,7 +87,10 @@ Namespace Global.AccountType
             Try
                 Me.Cursor = Cursors.WaitCursor
                 dgvAccessRights.EndEdit()
-                mobjAccessRights.DeleteAndSave(mstrAccountType)
+                For Each objAccessRight As UIMenu In mobjAccessRights
+                    objAccessRight.Enabled = objAccessRight.GotAccess
+                    objAccessRight.Update()
+                Next
                 Me.Close()
             Catch ex As Exception
                 MessageBox.Show("TradEConnect Error: " & ex.Message & ". Error has been logged")
@@ -97,10 +101,6 @@ Namespace Global.AccountType
             Finally
                 Me.Cursor = Cursors.Default
             End Try
-        End Sub
-
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.Close()
         End Sub
 
     End Class

@@ -84,9 +84,6 @@ Namespace Global.RecipientMailbox
             End Try
         End Sub
 
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.Close()
-        End Sub
 
     End Class
 

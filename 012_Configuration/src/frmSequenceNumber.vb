@@ -94,9 +94,6 @@ Namespace Global.SequenceNumber
             End Try
         End Sub
 
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.Close()
-        End Sub
 
     End Class
 

@@ -70,8 +70,8 @@ Public Class frmSystemConfiguration
             With objLargeImageList
                 .Images.Add(My.Resources.config_company_prof)
                 .Images.Add(My.Resources.config_customs_codes)
-                .Images.Add(My.Resources.config_system_dir)
                 .Images.Add(My.Resources.config_others)
+                .Images.Add(My.Resources.config_system_dir)
             End With
             Me.ListView1.LargeImageList = objLargeImageList
             Me.ListView1.SmallImageList = objSmallImagList
@@ -317,8 +317,8 @@ Public Class frmSystemConfiguration
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        ' While the CR number box is disabled, Cancel never closes the form. It only warns when a
-        ' mandatory field is empty.
+        ' While the CR number box is disabled, Cancel first warns when a mandatory field is empty;
+        ' the dialog then closes, as Cancel is the form's cancel button.
         If Not Me.PnlCompanyProfile1.txtCompanyCRNumber.Enabled Then
             If Check_Mandatory() Then
                 MessageBox.Show("Please fill-in Mandatory fields", "System Configuration", _

@@ -66,7 +66,6 @@ Public Class frmChangePassword
         Me.ClientSize = New System.Drawing.Size(292, 173)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblUserID, Me.txtUserID, Me.lblOldPassword, Me.txtOldPassword, _
                              Me.lblNewPassword, Me.txtNewPassword, Me.lblConfirmPassword, Me.txtConfirmPassword})
-        Me.AcceptButton = Me.btnOK
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -114,8 +113,5 @@ Public Class frmChangePassword
         End Try
     End Sub
 
-    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.Close()
-    End Sub
 
 End Class

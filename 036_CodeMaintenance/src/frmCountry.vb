@@ -182,9 +182,6 @@ Namespace Global.Country
             End Try
         End Sub
 
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.Close()
-        End Sub
 
         Private Sub mobjCountry_BrokenRule(ByVal IsBroken As Boolean) Handles mobjCountry.BrokenRule
             btnOK.Enabled = Not IsBroken

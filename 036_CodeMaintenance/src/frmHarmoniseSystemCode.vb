@@ -287,9 +287,6 @@ Namespace Global.HarmoniseSystemCode
             End Try
         End Sub
 
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.Close()
-        End Sub
 
         Private Sub mobjHarmoniseSystemCode_BrokenRule(ByVal IsBroken As Boolean) Handles mobjHarmoniseSystemCode.BrokenRule
             btnOK.Enabled = Not IsBroken

@@ -181,9 +181,6 @@ Namespace Global.InternationalPort
             End Try
         End Sub
 
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.Close()
-        End Sub
 
         Private Sub mobjInternationalPort_BrokenRule(ByVal IsBroken As Boolean) Handles mobjInternationalPort.BrokenRule
             btnOK.Enabled = Not IsBroken

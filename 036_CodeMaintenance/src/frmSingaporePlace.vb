@@ -244,9 +244,6 @@ Namespace Global.SingaporePlace
             End Try
         End Sub
 
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.Close()
-        End Sub
 
         Private Sub mobjSingaporePlace_BrokenRule(ByVal IsBroken As Boolean) Handles mobjSingaporePlace.BrokenRule
             btnOK.Enabled = Not IsBroken

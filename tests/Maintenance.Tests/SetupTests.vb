@@ -5,7 +5,8 @@ Public Class SetupTests
     Public Sub ChangesTheProgramPasswordOnlyWithTheCurrentOne()
         Dim objPassword As New CalnoRix.Utilities.CalnoRixPassword With {.PasswordToEncrypt = "old"}
         Field("DELETE FROM ttec_account WHERE User_ID = 'PWUSER'")
-        Field("INSERT INTO ttec_account (User_ID, Name_1, Password) VALUES ('PWUSER', 'Password User', '" & objPassword.EncryptPassword & "')")
+        Field("INSERT INTO ttec_account (User_ID, Name_1, Password, Password_Change_Date, Password_Change_Count, Role, Account_Type_For_Menu, CR_Number, Mailbox_ID, Mailbox_Type_For_Sequence, Serial_Key, User_Login_Status) " &
+              "VALUES ('PWUSER', 'Password User', '" & objPassword.EncryptPassword & "', '2024-01-01 00:00:00', 0, 'GEN', 'GEN1', '', '', '', '', 0)")
         For Each strCurrent As String In {"wrong", "old"}
             Using frm As New TradEConnect.frmChangePassword
                 frm.FormUserID = "PWUSER"
@@ -41,7 +42,8 @@ Public Class SetupTests
                             Press(f, "btnOK")
                         End Sub)
         End Using
-        Assert.Equal(0L, Field("SELECT Got_Access FROM ttec_menu WHERE Account_Type = 'TSTTYPE' AND Menu_ID = 901"))
+        Assert.Equal(CObj(False), Field("SELECT Got_Access FROM ttec_menu WHERE Account_Type = 'TSTTYPE' AND Menu_ID = 901"))
+        Assert.Equal(CObj(False), Field("SELECT Enabled FROM ttec_menu WHERE Account_Type = 'TSTTYPE' AND Menu_ID = 901"))
     End Sub
 
     <Fact>
