@@ -72,5 +72,12 @@ INSERT INTO ttec_menu (Account_Type, Menu_ID, Menu_Under_ID, Menu_Order, Menu_Ca
 ('SPV1', 702, 7, 2, '&Database Backup/Tuning', 'mnuDatabaseBackup', 'Database Backup/Tuning', 1, 7, 1, 1),
 ('SPV1', 703, 7, 3, '&Deletion By Date', 'mnuDeletionByDate', 'Deletion By Date', 1, 7, 1, 1);
 
+-- The other account types the account screens offer (XML/AccountType*.xml) start with the same menu;
+-- the account-type rights screen narrows it.
+INSERT INTO ttec_menu (Account_Type, Menu_ID, Menu_Under_ID, Menu_Order, Menu_Caption, Menu_Name, Description, Enabled, Group_Number, Got_Access, For_User_Maintenance)
+SELECT t.Account_Type, Menu_ID, Menu_Under_ID, Menu_Order, Menu_Caption, Menu_Name, Description, Enabled, Group_Number, Got_Access, For_User_Maintenance
+FROM ttec_menu, (SELECT 'ADMIN' AS Account_Type UNION SELECT 'SPV2' UNION SELECT 'GEN1' UNION SELECT 'GEN2') t
+WHERE ttec_menu.Account_Type = 'SPV1';
+
 INSERT INTO ttec_account (User_ID, Name_1, Password, Password_Change_Date, Password_Change_Count, Role, Account_Type_For_Menu, CR_Number, Mailbox_ID, Mailbox_Type_For_Sequence, Serial_Key, User_Login_Status) VALUES
 ('SUPER', 'Supervisor', 'c9Gxsbwdq/uX8hbYl7eWjkSwZFeSDwDy3Gwe074lrUw=', '2024-01-01 00:00:00', 0, 'SPV', 'SPV1', '', '', '', '', 0);
