@@ -389,7 +389,7 @@ Public Class frmRetsore
                         ' before cbc:SequenceNumeric. Format pads to four digits but never cuts: 7
                         ' gives "0007", and 12345 stays "12345".
                         Case "cbc:SequenceNumeric"
-                            strDate = strDate & Format(CInt(objXmlCurNode.InnerText.Trim), "0000")
+                            strDate = strDate & Strings.Format(CInt(objXmlCurNode.InnerText.Trim), "0000")
                     End Select
                 Next
             End If

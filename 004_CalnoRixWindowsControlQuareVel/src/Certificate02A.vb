@@ -240,7 +240,7 @@ Public Class Certificate02A
         Using RowNumberBrush As New SolidBrush(dgvCertificateDetails.RowHeadersDefaultCellStyle.ForeColor)
 
             ' Draws the 1-based row number in the row header, 20 pixels in and 4 down.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, RowNumberBrush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), RowNumberBrush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
 
         End Using
 

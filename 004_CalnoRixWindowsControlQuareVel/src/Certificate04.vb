@@ -179,7 +179,7 @@ Public Class Certificate04
         Using b As SolidBrush = New SolidBrush(dgvAdditionalCertificateDetails.RowHeadersDefaultCellStyle.ForeColor)
             ' The row number is 1-based, so row index 0 shows "1", drawn 20 pixels right and 4
             ' down from the row's top-left corner.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
     Private Sub dgvAdditionalCertificateDetails_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dgvAdditionalCertificateDetails.DataError

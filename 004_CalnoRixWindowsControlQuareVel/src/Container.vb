@@ -464,7 +464,7 @@ Public Class Container
         Using b As SolidBrush = New SolidBrush(dgvContainer.RowHeadersDefaultCellStyle.ForeColor)
             ' Right to left reading order may need to be considered when working 
             ' with certain cultures, such as Arabic cultures.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, _
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, _
                     e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
 

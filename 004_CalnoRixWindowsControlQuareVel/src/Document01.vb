@@ -279,7 +279,7 @@ Public Class Document01
             b = New SolidBrush(dgvLicence.RowHeadersDefaultCellStyle.ForeColor)
             ' Draws a 1-based row number into the row header, 20 px right and 4 px down from the
             ' row's corner.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         Catch ex As Exception
             Throw ex
         Finally
@@ -429,7 +429,7 @@ Public Class Document01
         Using b As New SolidBrush(dgvSupportingDocument.RowHeadersDefaultCellStyle.ForeColor)
             ' Draws a 1-based row number into the row header, 20 px right and 4 px down from the
             ' row's corner.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
 
     End Sub

@@ -261,7 +261,7 @@ Public Class Document01A
         Using objbrush As SolidBrush = New SolidBrush(dgvSupportingDocument.RowHeadersDefaultCellStyle.ForeColor)
             ' The row number is drawn into the row header, offset 20 px right and 4 px down from
             ' the row's corner.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, objbrush, _
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), objbrush, _
             e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub

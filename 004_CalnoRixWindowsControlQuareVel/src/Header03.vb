@@ -89,7 +89,7 @@ Public Class Header03
     Public Sub Bind_Controls()
         Load_List(cmbCustomsProcedureCode, New String() {"CustomsProcedureShortCode_List"}, mtblCustomsProcedureCodeLinkHS)
         If mbsCustomsProcedureCodes Is Nothing Then
-            mbsCustomsProcedureCodes = New BindingSource
+            mbsCustomsProcedureCodes = New BindingSource(mobjCustomsProcedureCodes, "")
             mbsCustomsProcessingCodes = New BindingSource(mbsCustomsProcedureCodes, "HeaderCustomsProcessingCodes")
             dgvCustomsProcedureCodes.DataSource = mbsCustomsProcedureCodes
             bnCustomsProcedureCodes.BindingSource = mbsCustomsProcedureCodes

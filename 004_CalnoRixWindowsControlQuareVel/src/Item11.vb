@@ -586,7 +586,7 @@ Public Class Item11
         Using brush As SolidBrush = New SolidBrush(dgvItemDescriptions.RowHeadersDefaultCellStyle.ForeColor)
             ' Draws the 1-based row number in the row header, 20 pixels in and 4 down from the
             ' row's top-left corner, in the header's text colour.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, brush, CSng(e.RowBounds.Location.X + 20), CSng(e.RowBounds.Location.Y + 4))
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), brush, CSng(e.RowBounds.Location.X + 20), CSng(e.RowBounds.Location.Y + 4))
         End Using
     End Sub
 

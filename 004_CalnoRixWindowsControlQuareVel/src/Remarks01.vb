@@ -286,7 +286,7 @@ Public Class Remarks01
 
             ' Row numbers are drawn 1-based in the row header.
             strRowNumber = (e.RowIndex() + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture())
-            e.Graphics.DrawString(strRowNumber, e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString(strRowNumber, If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
 
         End Using
 

@@ -222,7 +222,7 @@ Partial Public Class Remarks01A
             ' Draws the 1-based row number in the row header, 20 px right and 4 px down from the
             ' row's corner; index 0 shows "1".
             e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), _
-                e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+                If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
 

@@ -114,7 +114,7 @@ Partial Public Class Remarks02
         Using brush As New SolidBrush(dgvAmendmentReasons.RowHeadersDefaultCellStyle.ForeColor)
             ' Draws the same one-based number in the row header, 20 pixels in and 4 down from the
             ' row's corner.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, brush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), brush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
 
 

@@ -147,7 +147,7 @@ Public Class Remarks03
 
         Using dgvSolidBrush As SolidBrush = New SolidBrush(dgvExtensionReasons.RowHeadersDefaultCellStyle.ForeColor)
             ' The row header always shows index plus one, whatever SequenceNumber holds.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, dgvSolidBrush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), dgvSolidBrush, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
 

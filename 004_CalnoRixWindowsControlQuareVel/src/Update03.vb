@@ -279,7 +279,7 @@ Public Class Update03
         Using b As System.Drawing.SolidBrush = New SolidBrush(dgvSupportingDocument.RowHeadersDefaultCellStyle.ForeColor)
             ' Drawn 20 px right and 4 px down from the row's top-left corner, in the row header
             ' area.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
 
         End Using
 

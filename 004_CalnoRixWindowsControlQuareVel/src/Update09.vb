@@ -184,7 +184,7 @@ Public Class Update09
 
         Using b As SolidBrush = New SolidBrush(dgvAmendmentReasons.RowHeadersDefaultCellStyle.ForeColor)
             ' Draws the 1-based row number in the row header.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
 
     End Sub

@@ -957,7 +957,7 @@ Public Class MHXSend
 
                     ' ToArray with the String type yields a String array for Join, so "a.pdf" and
                     ' "b.pdf" become "a.pdf,b.pdf".
-                    strAttachedFileList = String.Join(",", oList.ToArray(System.Type.GetType("System.String")))  'multiple String with comma ","
+                    strAttachedFileList = String.Join(",", CType(oList.ToArray(System.Type.GetType("System.String")), String()))  'multiple String with comma ","
 
                     ''Create the command file
                     WR = New StreamWriter(mstrCommunicationDirectory & path & "send.msg", True)

@@ -13,10 +13,12 @@ Partial Public Class frmInPaymentDeclaration
     ''' <summary>
     ''' Win32 call that FlushMemory uses to trim a process's working set.
     ''' </summary>
+#If False Then ' declared twice: the copy in frmInPaymentDeclaration.vb is kept
     Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" ( _
         ByVal process As IntPtr, _
                 ByVal minimumWorkingSetSize As Integer, _
                 ByVal maximumWorkingSetSize As Integer) As Integer
+#End If
 #End Region
 
 #Region "                   PrivateQuareVelDeclarations"
@@ -591,7 +593,7 @@ ShowImage_InPayment:    Me.tabInPayment.TabPages(6).ImageIndex = 0
 
     '----------------------- Close Form -----------------------
     Private Sub frmInPaymentDeclaration_FormClosing(ByVal sender As System.Object, _
-                                                    ByVal e As System.Windows.Forms.FormClosingEventArgs)
+                                                    ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If mbolSaved = False Then
             Dim strResult As DialogResult

@@ -448,7 +448,7 @@ Partial Public Class frmInPaymentExplorer
         End Try
     End Sub
 
-    Private Sub tviewInPayment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tviewInPayment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tviewInPayment.Click
         mbolInPaymentClicked = True
         Timer1.Enabled = True
     End Sub

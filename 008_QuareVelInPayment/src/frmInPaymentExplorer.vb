@@ -144,7 +144,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolJobNumber.Width = 100
             Me.mcolJobNumber.DataPropertyName = "HeaderJobNumber"
             Me.mcolJobNumber.HeaderText = "Job Number"
-            Me.mcolJobNumber.Name = "JobNumber"
+            Me.mcolJobNumber.Name = "Job_Number"
             Me.mcolJobNumber.ReadOnly = True
             Me.dgvInPaymentList.Columns.Add(Me.mcolJobNumber)
 
@@ -153,7 +153,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolUserID.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
             Me.mcolUserID.DataPropertyName = "HeaderUserID"
             Me.mcolUserID.HeaderText = "User ID"
-            Me.mcolUserID.Name = "UserID"
+            Me.mcolUserID.Name = "User_ID"
             Me.mcolUserID.ReadOnly = True
             Me.dgvInPaymentList.Columns.Add(Me.mcolUserID)
 
@@ -162,7 +162,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolMessageType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolMessageType.DataPropertyName = "HeaderMessageType"
             Me.mcolMessageType.HeaderText = "Message Type"
-            Me.mcolMessageType.Name = "MessageType"
+            Me.mcolMessageType.Name = "Message_Type"
             Me.mcolMessageType.ReadOnly = True
             Me.mcolMessageType.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolMessageType)
@@ -172,7 +172,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolDeclarationType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolDeclarationType.DataPropertyName = "HeaderDeclarationType"
             Me.mcolDeclarationType.HeaderText = "Declaration Type"
-            Me.mcolDeclarationType.Name = "DeclarationType"
+            Me.mcolDeclarationType.Name = "Declaration_Type"
             Me.mcolDeclarationType.ReadOnly = True
             Me.mcolDeclarationType.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolDeclarationType)
@@ -181,7 +181,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolPreviousPermitNumber = New System.Windows.Forms.DataGridViewTextBoxColumn
             Me.mcolPreviousPermitNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolPreviousPermitNumber.HeaderText = "Permit Number"
-            Me.mcolPreviousPermitNumber.Name = "PermitNumber"
+            Me.mcolPreviousPermitNumber.Name = "Permit_Number"
             Me.mcolPreviousPermitNumber.ReadOnly = True
             Me.mcolPreviousPermitNumber.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolPreviousPermitNumber)
@@ -191,7 +191,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolSupplierManufacturerName.Width = 250
             Me.mcolSupplierManufacturerName.DataPropertyName = "HeaderSupplierManufacturerName"
             Me.mcolSupplierManufacturerName.HeaderText = "Supplier ManufacturerName"
-            Me.mcolSupplierManufacturerName.Name = "SupplierManufacturerName"
+            Me.mcolSupplierManufacturerName.Name = "Supplier_Manufacturer_Name"
             Me.mcolSupplierManufacturerName.ReadOnly = True
             Me.dgvInPaymentList.Columns.Add(Me.mcolSupplierManufacturerName)
 
@@ -210,9 +210,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolInMAWBOUCROBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolInMAWBOUCROBLNumber.DataPropertyName = "HeaderInMAWBOUCROBLNumber"
             Me.mcolInMAWBOUCROBLNumber.HeaderText = "In MAWBOUCROBL Number"
-            ' Some column names contain spaces. Anything that looks a column up by name must use
-            ' these exact strings.
-            Me.mcolInMAWBOUCROBLNumber.Name = "In MAWBOUCROBLNumber"
+            Me.mcolInMAWBOUCROBLNumber.Name = "InMAWBOUCROBL_Number"
             Me.mcolInMAWBOUCROBLNumber.ReadOnly = True
             Me.mcolInMAWBOUCROBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolInMAWBOUCROBLNumber)
@@ -222,7 +220,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolInHAWBHUCRHBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolInHAWBHUCRHBLNumber.DataPropertyName = "HeaderInHAWBHUCRHBLNumber"
             Me.mcolInHAWBHUCRHBLNumber.HeaderText = "In HAWBHUCRHBL Number"
-            Me.mcolInHAWBHUCRHBLNumber.Name = "In HAWBHUCRHBLNumber"
+            Me.mcolInHAWBHUCRHBLNumber.Name = "InHAWBHUCRHBL_Number"
             Me.mcolInHAWBHUCRHBLNumber.ReadOnly = True
             Me.mcolInHAWBHUCRHBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolInHAWBHUCRHBLNumber)
@@ -232,7 +230,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolInVesselFlight.DataPropertyName = "HeaderInVesselName"
             Me.mcolInVesselFlight.Width = 200
             Me.mcolInVesselFlight.HeaderText = "In Vessel / Flight"
-            Me.mcolInVesselFlight.Name = "In Vessel/Flight"
+            Me.mcolInVesselFlight.Name = "InVesselFlight"
             Me.mcolInVesselFlight.ReadOnly = True
             Me.mcolInVesselFlight.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolInVesselFlight)
@@ -284,7 +282,7 @@ Partial Public Class frmInPaymentExplorer
             ' others.
             Me.mcolMessageStatus.DataPropertyName = "TradeNetMessageStatus"
             Me.mcolMessageStatus.HeaderText = "Message Status"
-            Me.mcolMessageStatus.Name = "MessageStatus"
+            Me.mcolMessageStatus.Name = "Message_Status"
             Me.mcolMessageStatus.ReadOnly = True
             Me.mcolMessageStatus.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolMessageStatus)
@@ -293,7 +291,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolMessageReference = New System.Windows.Forms.DataGridViewTextBoxColumn
             Me.mcolMessageReference.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolMessageReference.HeaderText = "Message Reference"
-            Me.mcolMessageReference.Name = "MessageReference"
+            Me.mcolMessageReference.Name = "Message_Reference"
             Me.mcolMessageReference.ReadOnly = True
             Me.mcolMessageReference.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolMessageReference)
@@ -411,12 +409,12 @@ Partial Public Class frmInPaymentExplorer
 
 #Region "View Menu Toolstrip"
 
-    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolBarToolStripMenuItem.Click
         ToolBarToolStripMenuItem.Checked = Not ToolBarToolStripMenuItem.Checked
         ToolStrip.Visible = ToolBarToolStripMenuItem.Checked
     End Sub
 
-    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusBarToolStripMenuItem.Click
         StatusBarToolStripMenuItem.Checked = Not StatusBarToolStripMenuItem.Checked
         statStripInPayment.Visible = StatusBarToolStripMenuItem.Checked
     End Sub
@@ -429,7 +427,7 @@ Partial Public Class frmInPaymentExplorer
         SplitContainer.Panel1Collapsed = Not FoldersToolStripMenuItem.Checked
     End Sub
 
-    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FoldersToolStripMenuItem.Click
         ToggleFoldersVisible()
     End Sub
 
@@ -481,11 +479,11 @@ Partial Public Class frmInPaymentExplorer
         SetView(Windows.Forms.View.LargeIcon)
     End Sub
 
-    Private Sub SmallIconsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SmallIconsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SmallIconsToolStripMenuItem.Click
         SetView(Windows.Forms.View.SmallIcon)
     End Sub
 
-    Private Sub TileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TileToolStripMenuItem.Click
         SetView(Windows.Forms.View.Tile)
     End Sub
 
@@ -515,7 +513,7 @@ Partial Public Class frmInPaymentExplorer
 
 #Region "Treeview InPayment"
 
-    Private Sub tviewInPayment_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tviewInPayment_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tviewInPayment.AfterSelect
         ' Selection events are ignored unless the click flag is set. Resetting it first means one
         ' click causes at most one load.
         If mbolInPaymentClicked = False Then Exit Sub

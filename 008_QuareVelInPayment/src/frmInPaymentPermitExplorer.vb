@@ -738,7 +738,7 @@ Partial Public Class frmInPaymentPermitExplorer
                 direction = ListSortDirection.Descending
             Else
                 direction = ListSortDirection.Ascending
-                oNewColumn.HeaderCell.SortGlyphDirection = SortOrder.None
+                oNewColumn.HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
             End If
         Else
             direction = ListSortDirection.Ascending
@@ -789,7 +789,7 @@ Partial Public Class frmInPaymentPermitExplorer
                 direction = ListSortDirection.Ascending
             Else
                 direction = ListSortDirection.Descending
-                oNewColumn.HeaderCell.SortGlyphDirection = SortOrder.None
+                oNewColumn.HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
             End If
         Else
             direction = ListSortDirection.Descending

@@ -133,7 +133,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolJobNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolJobNumber.DataPropertyName = "HeaderJobNumber"
             mcolJobNumber.HeaderText = "Job Number"
-            mcolJobNumber.Name = "JobNumber"
+            mcolJobNumber.Name = "Job_Number"
             mcolJobNumber.ReadOnly = True
             mcolJobNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolJobNumber)
@@ -143,7 +143,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolUserID.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolUserID.DataPropertyName = "HeaderUserID"
             mcolUserID.HeaderText = "User ID"
-            mcolUserID.Name = "UserID"
+            mcolUserID.Name = "User_ID"
             mcolUserID.ReadOnly = True
             mcolUserID.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolUserID)
@@ -153,7 +153,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolMessageType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolMessageType.DataPropertyName = "HeaderMessageType"
             mcolMessageType.HeaderText = "Message Type"
-            mcolMessageType.Name = "MessageType"
+            mcolMessageType.Name = "Message_Type"
             mcolMessageType.ReadOnly = True
             mcolMessageType.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolMessageType)
@@ -163,7 +163,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolDeclarationType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolDeclarationType.DataPropertyName = "HeaderDeclarationType"
             mcolDeclarationType.HeaderText = "Declaration Type"
-            mcolDeclarationType.Name = "DeclarationType"
+            mcolDeclarationType.Name = "Declaration_Type"
             mcolDeclarationType.ReadOnly = True
             mcolDeclarationType.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolDeclarationType)
@@ -173,7 +173,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolPreviousPermitNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolPreviousPermitNumber.DataPropertyName = "HeaderPermitNumber"
             mcolPreviousPermitNumber.HeaderText = "Permit Number"
-            mcolPreviousPermitNumber.Name = "PermitNumber"
+            mcolPreviousPermitNumber.Name = "Permit_Number"
             mcolPreviousPermitNumber.ReadOnly = True
             mcolPreviousPermitNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolPreviousPermitNumber)
@@ -183,7 +183,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolSupplierManufacturerName.Width = 250
             mcolSupplierManufacturerName.DataPropertyName = "HeaderSupplierManufacturerName"
             mcolSupplierManufacturerName.HeaderText = "Supplier ManufacturerName"
-            mcolSupplierManufacturerName.Name = "SupplierManufacturerName"
+            mcolSupplierManufacturerName.Name = "Supplier_Manufacturer_Name"
             mcolSupplierManufacturerName.ReadOnly = True
             dgvInPaymentList.Columns.Add(mcolSupplierManufacturerName)
 
@@ -202,9 +202,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolInMAWBOUCROBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolInMAWBOUCROBLNumber.DataPropertyName = "HeaderInMAWBOUCROBLNumber"
             mcolInMAWBOUCROBLNumber.HeaderText = "In MAWBOUCROBL Number"
-            ' This column's Name contains a space, so any lookup by Name must use this exact
-            ' string. The same applies to the other "In"/"Out" columns.
-            mcolInMAWBOUCROBLNumber.Name = "In MAWBOUCROBLNumber"
+            mcolInMAWBOUCROBLNumber.Name = "InMAWBOUCROBL_Number"
             mcolInMAWBOUCROBLNumber.ReadOnly = True
             mcolInMAWBOUCROBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolInMAWBOUCROBLNumber)
@@ -214,7 +212,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolInHAWBHUCRHBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolInHAWBHUCRHBLNumber.DataPropertyName = "HeaderInHAWBHUCRHBLNumber"
             mcolInHAWBHUCRHBLNumber.HeaderText = "In HAWBHUCRHBL Number"
-            mcolInHAWBHUCRHBLNumber.Name = "In HAWBHUCRHBLNumber"
+            mcolInHAWBHUCRHBLNumber.Name = "InHAWBHUCRHBL_Number"
             mcolInHAWBHUCRHBLNumber.ReadOnly = True
             mcolInHAWBHUCRHBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolInHAWBHUCRHBLNumber)
@@ -224,7 +222,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolInVesselFlight.DataPropertyName = "HeaderInVesselName"
             mcolInVesselFlight.Width = 200
             mcolInVesselFlight.HeaderText = "In Vessel / Flight"
-            mcolInVesselFlight.Name = "In Vessel/Flight"
+            mcolInVesselFlight.Name = "InVesselFlight"
             mcolInVesselFlight.ReadOnly = True
             mcolInVesselFlight.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolInVesselFlight)
@@ -274,7 +272,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolMessageStatus.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolMessageStatus.DataPropertyName = "TradeNetMessageStatus"
             mcolMessageStatus.HeaderText = "Message Status"
-            mcolMessageStatus.Name = "MessageStatus"
+            mcolMessageStatus.Name = "Message_Status"
             mcolMessageStatus.ReadOnly = True
             mcolMessageStatus.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolMessageStatus)
@@ -283,7 +281,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolMessageReference = New DataGridViewTextBoxColumn
             mcolMessageReference.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolMessageReference.HeaderText = "Message Reference"
-            mcolMessageReference.Name = "MessageReference"
+            mcolMessageReference.Name = "Message_Reference"
             mcolMessageReference.ReadOnly = True
             mcolMessageReference.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolMessageReference)
@@ -391,12 +389,12 @@ Partial Public Class frmInPaymentPermitExplorer
         Application.Exit()
     End Sub
 
-    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolBarToolStripMenuItem.Click
         ToolBarToolStripMenuItem.Checked = Not ToolBarToolStripMenuItem.Checked
         ToolStrip.Visible = ToolBarToolStripMenuItem.Checked
     End Sub
 
-    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles StatusBarToolStripMenuItem.Click
         StatusBarToolStripMenuItem.Checked = Not StatusBarToolStripMenuItem.Checked
         statStripInPayment.Visible = StatusBarToolStripMenuItem.Checked
     End Sub
@@ -409,11 +407,11 @@ Partial Public Class frmInPaymentPermitExplorer
         SplitContainer.Panel1Collapsed = Not FoldersToolStripMenuItem.Checked
     End Sub
 
-    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FoldersToolStripMenuItem.Click
         ToggleFoldersVisible()
     End Sub
 
-    Private Sub FoldersToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub FoldersToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FoldersToolStripButton.Click
         ToggleFoldersVisible()
     End Sub
 
@@ -449,19 +447,19 @@ Partial Public Class frmInPaymentPermitExplorer
             End If
         Next
     End Sub
-    Private Sub ListToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ListToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ListToolStripMenuItem.Click
         SetView(Windows.Forms.View.List)
     End Sub
-    Private Sub DetailsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DetailsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DetailsToolStripMenuItem.Click
         SetView(Windows.Forms.View.Details)
     End Sub
-    Private Sub LargeIconsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub LargeIconsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LargeIconsToolStripMenuItem.Click
         SetView(Windows.Forms.View.LargeIcon)
     End Sub
-    Private Sub SmallIconsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub SmallIconsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SmallIconsToolStripMenuItem.Click
         SetView(Windows.Forms.View.SmallIcon)
     End Sub
-    Private Sub TileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub TileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TileToolStripMenuItem.Click
         SetView(Windows.Forms.View.Tile)
     End Sub
 
@@ -485,7 +483,7 @@ Partial Public Class frmInPaymentPermitExplorer
 
 #Region " tviewInPayment Click "
 
-    Private Sub tviewInPayment_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tviewInPayment_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tviewInPayment.AfterSelect
         mboltvCCPClicked = False
         tviewInPayment_Select(e.Node.Text)
     End Sub
@@ -495,7 +493,7 @@ Partial Public Class frmInPaymentPermitExplorer
     ''' reloads only when the click did not change the selection. Clicking the node that is already
     ''' selected raises no AfterSelect, and this path refreshes the list instead.
     ''' </summary>
-    Private Sub tviewInPayment_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewInPayment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewInPayment.Click
         mboltvCCPClicked = True
         Timer1.Enabled = True
     End Sub

@@ -466,12 +466,10 @@ Partial Public Class frmRetsore
                         ' after the sixth failure. With six errors the failure message below
                         ' replaces the success message.
                         If intError > 5 Then Exit For
-                        ' The path is taken by position, not by JobNumber. Each row uses
-                        ' TC_RestorePermits(intTempCount), and intTempCount advances only after
-                        ' both the save and the delete succeed, so after a failure the next row
-                        ' uses the same path again.
-                        CreateXML.NewTradeNetResponseXML.saveArchiveOutboundMessage(mstrCRNumber, mstrUserID, TC_RestorePermits(intTempCount))
-                        xmlPermit = New FileInfo(TC_RestorePermits(intTempCount))
+                        ' Each row restores its own file, <JobNumber>.xml in the extract folder.
+                        Dim strPermitFile As String = Trim(strPermitTempPath) & "\" & Trim(objLine.Cells("JobNumber").Value.ToString) & ".xml"
+                        CreateXML.NewTradeNetResponseXML.saveArchiveOutboundMessage(mstrCRNumber, mstrUserID, strPermitFile)
+                        xmlPermit = New FileInfo(strPermitFile)
                         xmlPermit.Delete()
                         intTempCount += 1
                     Catch ex As Exception
@@ -795,6 +793,7 @@ Partial Public Class frmRetsore
             ' Extraction always goes to StartupPath\temp.
             strZipOpenPath = OpenFileDialog1.FileNames(0)
             strZipExtractpath = strAppPath
+            strPermitTempPath = strAppPath
 
             If File.Exists(strZipOpenPath) Then
                 txtArchiveFile.Text = strZipOpenPath
@@ -806,6 +805,20 @@ Partial Public Class frmRetsore
 #End Region
 
 #Region " Extracting Data from Temp xml file "
+
+    ''' <summary>
+    ''' Reads the job number, message type and date received of an archive file, from its first
+    ''' TradeNetMessage row, into the fields that Load_ExtractDatatoGridView lists.
+    ''' </summary>
+    Private Sub LS_GetPermitDetails(ByVal strFileName As String)
+        Dim dsPermit As New DataSet
+        dsPermit.ReadXml(strFileName)
+        With dsPermit.Tables("TradeNetMessage").Rows(0)
+            strJobNumber = Convert.ToString(.Item("JobNumber")).Trim
+            strMessageType = Convert.ToString(.Item("MessageType")).Trim
+            mdteDateReceived = If(IsDBNull(.Item("DateReceived")), Date.MinValue, CDate(.Item("DateReceived")))
+        End With
+    End Sub
 
     Private Function Load_ExtractDatatoGridView() As Boolean
         Dim directorySelected As New DirectoryInfo(strZipExtractpath)

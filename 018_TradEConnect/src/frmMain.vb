@@ -412,6 +412,42 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Archive Restore Permit > Archive: the received messages of the signed-in account go to a zip
+    ''' file; the archive records the mailboxes of the communication screens.
+    ''' </summary>
+    Private Sub Archieve_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Archieve.Click
+        Dim frmArchieve As New CalnoRix.ArchiveRestore.frmArchive
+        Try
+            If mobjRecipientMailbox Is Nothing Then
+                mobjRecipientMailbox = New TradEConnectUC.RecipientMailbox()
+                mobjRecipientMailbox.ModuleName = "IPTDEC"
+                mobjRecipientMailbox.LoadRecord()
+            End If
+            frmArchieve.LabelCRNumber = sbarPanCRNumber.Text
+            frmArchieve.LabelUserID = sbarPanUserID.Text
+            frmArchieve.UserMailbox = sbarPanMailboxID.Text
+            frmArchieve.RecipientMailbox = mobjRecipientMailbox.PrimaryRecipientMailbox
+            frmArchieve.Bind_Controls()
+            frmArchieve.ShowDialog()
+        Finally
+            frmArchieve.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Archive Restore Permit > Restore: an archive zip's messages back under the signed-in account.</summary>
+    Private Sub Restore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Restore.Click
+        Dim frmRestore As New CalnoRix.ArchiveRestore.frmRetsore
+        Try
+            frmRestore.LabelCRNumber = sbarPanCRNumber.Text
+            frmRestore.LabelUserID = sbarPanUserID.Text
+            frmRestore.Bind_Controls()
+            frmRestore.ShowDialog()
+        Finally
+            frmRestore.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Deletes the exchange rates issued more than 30 days ago; a shown old-rate list is read again.
     ''' </summary>
     Private Sub HouseKeepOldExchangeRate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HouseKeepOldExchangeRate.Click

@@ -11,7 +11,7 @@ Partial Public Class frmCOO_CCPExplorer
 
 #Region "CCP COODCI"
 
-    Private Sub dgvCCPList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgvCCPList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvCCPList.DoubleClick
         Dim objCertificateOfOriginApproval As CertificateOfOriginApproval
 
         Try
@@ -182,7 +182,7 @@ Partial Public Class frmCOO_CCPExplorer
 
     End Function
 
-    Private Sub PrintToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PrintToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
 
 
         Dim objCerOfOrigin As New CertificateOfOriginApproval
@@ -261,7 +261,7 @@ Partial Public Class frmCOO_CCPExplorer
 
     End Sub
 
-    Private Sub dtpDateFrom_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub dtpDateFrom_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles dtpDateFrom.ValueChanged
         Dim dtp As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         Try
@@ -293,7 +293,7 @@ Partial Public Class frmCOO_CCPExplorer
     End Sub
 
 
-    Private Sub dtpDateFrom_Validated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub dtpDateFrom_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles dtpDateFrom.Validated
         Dim dtp As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         ' On leaving a picker, the "Received CCPs" node is selected and the date is re-read, but
@@ -312,7 +312,7 @@ Partial Public Class frmCOO_CCPExplorer
         End Try
     End Sub
 
-    Private Sub dtpDateTo_Validated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub dtpDateTo_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles dtpDateTo.Validated
         Dim dtp As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         tviewCCP.SelectedNode = tviewCCP.Nodes("Received CCPs")
@@ -330,7 +330,7 @@ Partial Public Class frmCOO_CCPExplorer
     End Sub
 
 
-    Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles dtpDateTo.ValueChanged
         Dim dtp As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         Try
@@ -358,25 +358,25 @@ Partial Public Class frmCOO_CCPExplorer
     End Sub
 
 
-    Private Sub MnuPrintPreview_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub MnuPrintPreview_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuPrintPreview.Click
 
         dgvCCPList_DoubleClick(PrintPreviewToolStripMenuItem, EventArgs.Empty)
 
     End Sub
 
-    Private Sub MnuPrint_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub MnuPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuPrint.Click
 
         PrintToolStripMenuItem_Click(PrintToolStripMenuItem, EventArgs.Empty)
 
     End Sub
 
-    Private Sub mnuClose_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuClose.Click
 
         Me.Close()
 
     End Sub
 
-    Private Sub dgvCCPList_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dgvCCPList_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.CellMouseClick
 
         ' Clicks on header cells (index -1) are ignored.
         If e.RowIndex = -1 Then Exit Sub
@@ -401,7 +401,7 @@ Partial Public Class frmCOO_CCPExplorer
 
 
     'Find Button
-    Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim rowIndex As Integer = 0
         Dim colIndex As Integer = 0
         Dim found As Boolean = False
@@ -503,7 +503,7 @@ Partial Public Class frmCOO_CCPExplorer
     End Sub
 
 
-    Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
 
         Try
 
@@ -536,7 +536,7 @@ Partial Public Class frmCOO_CCPExplorer
         Return FoundIndex(i)
     End Function
 
-    Private Sub PermitExportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PermitExportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PermitExportToolStripMenuItem.Click
         Dim i As Integer = 0
         Dim rowIndex As Integer = 0
         Dim Counter As Integer = 0
@@ -662,7 +662,7 @@ ExitNow:
 
     End Sub
 
-    Private Sub EmailPermitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub EmailPermitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EmailPermitToolStripMenuItem.Click
         Dim i As Integer = 0
         Dim rowIndex As Integer = 0
         Dim Counter As Integer = 0

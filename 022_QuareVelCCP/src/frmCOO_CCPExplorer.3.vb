@@ -80,7 +80,7 @@ Partial Public Class frmCOO_CCPExplorer
         End Try
     End Sub
 
-    Private Sub RetoreDefaultsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RetoreDefaultsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetoreDefaultsToolStripMenuItem.Click
         ' call this when the user clicks the reset button
         Try
             ' Reset has to read the user settings file, so a corrupted file surfaces here as a
@@ -158,7 +158,7 @@ Partial Public Class frmCOO_CCPExplorer
         End Try
     End Sub
 
-    Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
         Dim Counter As Integer = 0
         Dim objTradeNetMessages As TradeNetMessage
         Dim strCountry As String = ""
@@ -190,7 +190,7 @@ Partial Public Class frmCOO_CCPExplorer
         End Try
     End Sub
 
-    Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
         Dim Counter As Integer = 0
         Dim objTradeNetMessages As TradeNetMessage
         Dim strCountry As String = ""
@@ -239,7 +239,7 @@ Partial Public Class frmCOO_CCPExplorer
         End Try
     End Sub
 
-    Private Sub dgvCCPList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dgvCCPList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
         ' This runs on every header click, whichever button was pressed, before the
         ' right-click check.
         MarkasUnPrintDocuments()
@@ -418,7 +418,7 @@ Partial Public Class frmCOO_CCPExplorer
         All_Load_List_Choices()
     End Sub
 
-    Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Reset restores the default settings. SaveViewColumns then writes the grid's current
         ' layout back, so the column-layout setting ends up holding the current layout rather
         ' than its default.
@@ -427,11 +427,11 @@ Partial Public Class frmCOO_CCPExplorer
         All_Load_List_Choices()
     End Sub
 
-    Private Sub cmdSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectAll.Click
         PnlCOODecColumns1.SelectAllColumns()
     End Sub
 
-    Private Sub btnHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHide.Click
         PnlCOODecColumns1.DeSelectAllColumns()
     End Sub
 End Class

@@ -101,11 +101,11 @@ Partial Public Class frmCOO_CCPExplorer
         End Set
     End Property
 
-    Public Property MyReportSearch() As QuareVel.CCP.COODecColumns
+    Public Property MyReportSearch() As COODecColumns
         Get
             Return mobjReportSearch
         End Get
-        Set(ByVal value As QuareVel.CCP.COODecColumns)
+        Set(ByVal value As COODecColumns)
             mobjReportSearch = value
         End Set
     End Property
@@ -365,7 +365,7 @@ Partial Public Class frmCOO_CCPExplorer
         Dim objItemNode As TreeNode = objNode.Nodes.Add("COODCI - Permit")
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
 
         ' This ends the whole application, not just this window.
         Application.Exit()
@@ -374,7 +374,7 @@ Partial Public Class frmCOO_CCPExplorer
 
 #Region "ToolBar / StatusBar"
 
-    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolBarToolStripMenuItem.Click
 
         ' The check mark is the state. The toolbar's visibility is derived from it after each
         ' toggle.
@@ -383,7 +383,7 @@ Partial Public Class frmCOO_CCPExplorer
 
     End Sub
 
-    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusBarToolStripMenuItem.Click
 
         ' The check mark is the state, as with the toolbar. The status strip's visibility follows
         ' it.
@@ -405,13 +405,13 @@ Partial Public Class frmCOO_CCPExplorer
 
     End Sub
 
-    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FoldersToolStripMenuItem.Click
 
         ToggleFoldersVisible()
 
     End Sub
 
-    Private Sub FoldersToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FoldersToolStripButton.Click
 
         ToggleFoldersVisible()
 
@@ -501,7 +501,7 @@ Partial Public Class frmCOO_CCPExplorer
 
     End Sub
 
-    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tviewCCP.AfterSelect
         ' Whichever handler sees the flag first clears it. That stops a click that also changes
         ' the selection from loading twice.
         If mboltvCCPClicked Then
@@ -517,7 +517,7 @@ Partial Public Class frmCOO_CCPExplorer
     ''' A click only raises a flag and starts the timer. This still lets a click on the already
     ''' selected node reload, because AfterSelect does not fire in that case.
     ''' </summary>
-    Private Sub tviewCCP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tviewCCP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tviewCCP.Click
 
         mboltvCCPClicked = True
         Timer1.Enabled = True
@@ -528,7 +528,7 @@ Partial Public Class frmCOO_CCPExplorer
     ''' The timer is one-shot and is disabled after every tick. If AfterSelect already cleared the
     ''' flag, the tick does nothing.
     ''' </summary>
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
         If mboltvCCPClicked = True Then
             mboltvCCPClicked = False
@@ -614,5 +614,51 @@ Partial Public Class frmCOO_CCPExplorer
         ToolStripProgressBar1.Visible = False
     End Sub
 
+#Region " Permit list "
+
+    Private mobjAccount As TradEConnectUC.Account
+    Private rowIndex As Integer
+    Private mTotRowCount As Integer
+    Private FoundIndex(2000) As Integer
+    Private IntCounter As Integer = 0
+
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+
+    ''' <summary>
+    ''' Lists the received COODCI permits of the CR number and user whose permit approval date lies in the
+    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' </summary>
+    Private Sub LoadCOOPermitData()
+        Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
+        Dim dtPermits As New DataTable
+        Dim strFolders() As String
+        Select Case mstrItemMenuSelect
+            Case "COODCI"
+                strFolders = New String() {"COODCI - Stand-alone Certificate of Origin Permit"}
+            Case Else
+                strFolders = New String() {"COODCI - Stand-alone Certificate of Origin Permit"}
+        End Select
+        For Each strFolder As String In strFolders
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Approval Date From", mdteDateFrom, mdteDateTo)
+            If dtPermits.Rows.Count = 0 Then
+                dtPermits = dtFolder
+            ElseIf dtFolder.Rows.Count <> 0 Then
+                dtPermits.Merge(dtFolder)
+            End If
+        Next
+        mbsCCP = New BindingSource(dtPermits, "")
+        If dtPermits.Columns.Contains("Job_Number") Then mbsCCP.Sort = "Job_Number DESC"
+        Call All_Load_List_Choices()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the listed permits that are not yet printed in bold, from each row's stored print
+    ''' indicator.
+    ''' </summary>
+    Private Sub MarkasUnPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+#End Region
 
 End Class

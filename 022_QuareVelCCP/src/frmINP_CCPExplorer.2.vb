@@ -156,7 +156,7 @@ Partial Public Class frmINP_CCPExplorer
     ''' Prints each selected grid row as a report, choosing the new or amended layout from the
     ''' current selection or, for the received list, from each row's message type.
     ''' </summary>
-    Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
         Try
             Select Case mstrItemMenuSelect
                 Case "INPPMT"

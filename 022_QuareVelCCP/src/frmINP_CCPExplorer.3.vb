@@ -193,7 +193,7 @@ ExitExport:
 
     End Sub
 
-    Private Sub SendToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SendToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SendToolStripMenuItem.Click
         Dim i As Integer
 
         Dim iRowIndex As Integer

@@ -13,13 +13,13 @@ Partial Public Class frmINP_CCPExplorer
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Runs on the Mark as Unprinted menu item and clears the printed flag on each selected permit.
+    ''' Runs on the Mark as Printed menu item and clears the unprinted flag on each selected permit.
     ''' A row whose cell value is Nothing throws, which ends the loop, so rows before it stay
     ''' updated and rows after it are skipped.
     ''' </summary>
     Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, _
                                                    ByVal e As System.EventArgs) _
-                                                   Handles MarkAsUnPrintToolStripMenuItem.Click
+                                                   Handles MarkAsPrintToolStripMenuItem.Click
 
         Dim intCount As Integer = 0
         Dim objMessage As TradeNetMessage
@@ -61,12 +61,12 @@ Partial Public Class frmINP_CCPExplorer
     End Sub
 
     ''' <summary>
-    ''' Runs on the Mark as Printed menu item and sets the printed flag on each selected permit, row
-    ''' by row as above.
+    ''' Runs on the Mark as Unprinted menu item and sets the unprinted flag on each selected permit,
+    ''' row by row as above.
     ''' </summary>
     Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, _
                                                      ByVal e As System.EventArgs) _
-                                                     Handles MarkAsPrintToolStripMenuItem.Click
+                                                     Handles MarkAsUnPrintToolStripMenuItem.Click
 
         Dim intCount As Integer = 0
         Dim objMessage As TradeNetMessage

@@ -355,7 +355,7 @@ Partial Public Class frmINP_CCPExplorer
     ''' <summary>
     ''' This ends the whole application, not only this form.
     ''' </summary>
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Application.Exit()
     End Sub
 
@@ -363,12 +363,12 @@ Partial Public Class frmINP_CCPExplorer
 
 #Region "View"
 
-    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolBarToolStripMenuItem.Click
         Me.ToolBarToolStripMenuItem.Checked = Not Me.ToolBarToolStripMenuItem.Checked
         Me.ToolStrip.Visible = Me.ToolBarToolStripMenuItem.Checked
     End Sub
 
-    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusBarToolStripMenuItem.Click
         Me.StatusBarToolStripMenuItem.Checked = Not Me.StatusBarToolStripMenuItem.Checked
         Me.statStripCCP.Visible = Me.StatusBarToolStripMenuItem.Checked
     End Sub
@@ -383,11 +383,11 @@ Partial Public Class frmINP_CCPExplorer
         Me.SplitContainer.Panel1Collapsed = Not Me.FoldersToolStripMenuItem.Checked
     End Sub
 
-    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FoldersToolStripMenuItem.Click
         Call ToggleFoldersVisible()
     End Sub
 
-    Private Sub FoldersToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FoldersToolStripButton.Click
         Call ToggleFoldersVisible()
     End Sub
 
@@ -474,7 +474,7 @@ Partial Public Class frmINP_CCPExplorer
 #Region " Treeview  "
 
 
-    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tviewCCP.AfterSelect
         If mboltvCCPClicked Then
             mboltvCCPClicked = False
             tviewCCP_Select(e.Node.Text)
@@ -487,7 +487,7 @@ Partial Public Class frmINP_CCPExplorer
     ''' runs first clears the flag and loads the node, so one click loads data once. A selection
     ''' change made without a click loads nothing.
     ''' </summary>
-    Private Sub tviewCCP_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewCCP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewCCP.Click
         mboltvCCPClicked = True
         Timer1.Enabled = True
     End Sub
@@ -651,6 +651,75 @@ Partial Public Class frmINP_CCPExplorer
 
     End Sub
 
+
+#End Region
+
+#Region " Permit list "
+
+    Private mcolJobNumber As DataGridViewTextBoxColumn
+    Private mcolUserID As DataGridViewTextBoxColumn
+    Private mcolMessageType As DataGridViewTextBoxColumn
+    Private mcolDeclarationType As DataGridViewTextBoxColumn
+    Private mcolPreviousPermitNumber As DataGridViewTextBoxColumn
+    Private mcolSupplierManufacturerName As DataGridViewTextBoxColumn
+    Private mcolImporter As DataGridViewTextBoxColumn
+    Private mcolInMAWBOUCROBLNumber As DataGridViewTextBoxColumn
+    Private mcolInHAWBHUCRHBLNumber As DataGridViewTextBoxColumn
+    Private mcolInVesselFlight As DataGridViewTextBoxColumn
+    Private mcolExporter As DataGridViewTextBoxColumn
+    Private mcolOutMAWBOUCROBLNumber As DataGridViewTextBoxColumn
+    Private mcolOutHAWBHUCRHBLNumber As DataGridViewTextBoxColumn
+    Private mcolOutVesselFlight As DataGridViewTextBoxColumn
+    Private mcolMessageStatus As DataGridViewTextBoxColumn
+    Private mcolMessageReference As DataGridViewTextBoxColumn
+    Private mbolListLoaded As Boolean
+
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+
+    ''' <summary>
+    ''' Lists the received INPPMT and INPUPT permits of the CR number and user whose permit approval date lies in the
+    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' </summary>
+    Private Sub LoadINPPermitData()
+        Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
+        Dim dtPermits As New DataTable
+        Dim strFolders() As String
+        Select Case mstrItemMenuSelect
+            Case "INPPMT"
+                strFolders = New String() {"INPPMT - In Non Payment Permit"}
+            Case "INPUPT"
+                strFolders = New String() {"INPUPT - In Non Payment Update Permit (Amendment/CNL)"}
+            Case Else
+                strFolders = New String() {"INPPMT - In Non Payment Permit", "INPUPT - In Non Payment Update Permit (Amendment/CNL)"}
+        End Select
+        For Each strFolder As String In strFolders
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Approval Date From", mdteDateFrom, mdteDateTo)
+            If dtPermits.Rows.Count = 0 Then
+                dtPermits = dtFolder
+            ElseIf dtFolder.Rows.Count <> 0 Then
+                dtPermits.Merge(dtFolder)
+            End If
+        Next
+        mbsCCP = New BindingSource(dtPermits, "")
+        If dtPermits.Columns.Contains("Job_Number") Then mbsCCP.Sort = "Job_Number DESC"
+        Call All_Load_List_Choices()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the listed permits that are not yet printed in bold, from each row's stored print
+    ''' indicator.
+    ''' </summary>
+    Private Sub MarkasUnPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasUnPrintUpdateDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasALLPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
 
 #End Region
 

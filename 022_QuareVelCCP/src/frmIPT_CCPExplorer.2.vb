@@ -45,7 +45,7 @@ Partial Public Class frmIPT_CCPExplorer
 
 #Region "DateTimeControl"
 
-    Private Sub dtpDateFrom_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtpDateFrom_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateFrom.Validated
 
         Dim dtpControl As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
@@ -68,7 +68,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub dtpDateFrom_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtpDateFrom_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateFrom.ValueChanged
 
         Dim dtpControl As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
@@ -113,7 +113,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub dtpDateTo_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtpDateTo_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateTo.Validated
 
         Dim dtpControl As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
@@ -133,7 +133,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateTo.ValueChanged
 
         Dim dtpControl As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
@@ -174,7 +174,7 @@ Partial Public Class frmIPT_CCPExplorer
 
 #Region "DataGridView"
 
-    Private Sub dgvCCPList_CellMouseClick(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs)
+    Private Sub dgvCCPList_CellMouseClick(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles dgvCCPList.CellMouseClick
 
         ' A header click gives -1 for the row or column, so those clicks open no menu.
         If Not ((e.RowIndex = -1) OrElse (e.ColumnIndex = -1)) Then
@@ -200,16 +200,16 @@ Partial Public Class frmIPT_CCPExplorer
 
 #Region "Menu Items"
 
-    Private Sub MnuPrintPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MnuPrintPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuPrintPreview.Click
         ' Print preview goes through the grid's double-click handler.
         dgvCCPList_DoubleClick(PrintPreviewToolStripMenuItem, EventArgs.Empty)
     End Sub
 
-    Private Sub MnuPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MnuPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuPrint.Click
         PrintToolStripMenuItem_Click(PrintToolStripMenuItem, EventArgs.Empty)
     End Sub
 
-    Private Sub mnuClose_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClose.Click
         Me.Close()
     End Sub
 
@@ -217,7 +217,7 @@ Partial Public Class frmIPT_CCPExplorer
 
 #Region "Search and Find Next"
 
-    Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearch.Click
 
         Dim i As Integer = 0
         Dim J As Integer = 0
@@ -317,7 +317,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub btnFindNext_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnFindNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
 
         Try
 

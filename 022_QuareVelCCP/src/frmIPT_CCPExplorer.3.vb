@@ -19,7 +19,7 @@ Partial Public Class frmIPT_CCPExplorer
     ''' depends on mstrItemMenuSelect. The handler then opens a new mail with the permit number in
     ''' the subject and tries to attach the file by keystrokes.
     ''' </summary>
-    Private Sub EmailToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EmailToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EmailToolStripMenuItem.Click
         Dim itmCount As Integer = 0
         Dim intRow As Integer = 0
         Dim strApplicant As String = ""

@@ -70,7 +70,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub frmCCPExplorer_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmCCPExplorer_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Dim ColumnCollection As Specialized.StringCollection
         Dim column As DataGridViewColumn
@@ -114,7 +114,7 @@ Partial Public Class frmIPT_CCPExplorer
         End Try
     End Sub
 
-    Private Sub RetoreDefaultsToolStripMenuItem_Click(sender As Object, e As System.EventArgs)
+    Private Sub RetoreDefaultsToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles RetoreDefaultsToolStripMenuItem.Click
 
         Try
             ' Reset can fail on an unreadable settings file. The same delete-and-reload choice is
@@ -222,7 +222,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub MarkAsPrintToolStripMenuItem_Click(sender As Object, e As System.EventArgs)
+    Private Sub MarkAsPrintToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
 
         Dim i As Integer = 0
         Dim Print_Message_Indicator As QuareVel.UC.TradeNetMessage
@@ -264,7 +264,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub MarkAsUnPrintToolStripMenuItem_Click(sender As Object, e As System.EventArgs)
+    Private Sub MarkAsUnPrintToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
 
         Dim i As Integer = 0
         Dim Print_Message_Indicator As QuareVel.UC.TradeNetMessage
@@ -345,7 +345,7 @@ Partial Public Class frmIPT_CCPExplorer
 
 #Region "Events"
 
-    Private Sub dgvCCPList_ColumnHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dgvCCPList_ColumnHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
 
         ' Every header click, with either mouse button, first runs a marking routine chosen by
         ' mstrItemMenuSelect. "PMT" is tested before "UPT", so a value containing both runs only
@@ -371,7 +371,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub tsbSortAsc_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tsbSortAsc_Click(sender As System.Object, e As System.EventArgs) Handles tsbSortAsc.Click
 
         Dim oCol As DataGridViewColumn
 
@@ -435,7 +435,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub tsbSortDesc_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tsbSortDesc_Click(sender As System.Object, e As System.EventArgs) Handles tsbSortDesc.Click
 
         Dim oCol As DataGridViewColumn
 
@@ -498,7 +498,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub tsbSelectColumns_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tsbSelectColumns_Click(sender As System.Object, e As System.EventArgs) Handles tsbSelectColumns.Click
 
         'Set the Columns for the Permissible Lists
         PnlIPTDecColumns1.MyReportSearch = mobjReportSearch
@@ -512,7 +512,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOK.Click
 
         Dim Columns As Specialized.StringCollection
         Dim column As DataGridViewColumn
@@ -576,7 +576,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
 
         pnlColumns.Visible = False
         pnlColumns.Hide()
@@ -588,7 +588,7 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub btnReset_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnReset_Click(sender As System.Object, e As System.EventArgs) Handles btnReset.Click
 
         ' SaveViewColumns runs right after the reset, so the column setting then holds the grid's
         ' current layout.
@@ -601,13 +601,13 @@ Partial Public Class frmIPT_CCPExplorer
 
     End Sub
 
-    Private Sub cmdSelectAll_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdSelectAll_Click(sender As System.Object, e As System.EventArgs) Handles cmdSelectAll.Click
 
         PnlIPTDecColumns1.SelectAllColumns()
 
     End Sub
 
-    Private Sub btnHide_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnHide_Click(sender As System.Object, e As System.EventArgs) Handles btnHide.Click
 
         PnlIPTDecColumns1.DeSelectAllColumns()
 

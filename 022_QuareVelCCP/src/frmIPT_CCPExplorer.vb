@@ -20,7 +20,7 @@ Partial Public Class frmIPT_CCPExplorer
     ''' afterwards. An exception on any row skips the remaining rows and the completion message, but
     ''' rows already printed stay printed and marked.
     ''' </summary>
-    Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
 
         Try
             ' Any selection not listed below falls through to Case Else, which shows no dialog and
@@ -403,6 +403,238 @@ Partial Public Class frmIPT_CCPExplorer
         End Try
 
     End Sub
+#End Region
+
+#Region " Explorer "
+
+    Private WithEvents mfrmCCP As CalnoRix.Windows.Control.Base.frmReportViewer
+    Private mboltvCCPClicked As Boolean = False
+
+    Public Sub New()
+        InitializeComponent()
+        mobjReportSearch = New IPTDecColumns
+        ReDim FoundIndex(2000)
+        mdteDateFrom = CalnoRixConstant.MinDate
+        mdteDateTo = CalnoRixConstant.MinDate
+    End Sub
+
+    Public WriteOnly Property DisplayCRNumber() As String
+        Set(ByVal value As String)
+            mstrCRNumber = value
+        End Set
+    End Property
+
+    Public WriteOnly Property DisplayUserID() As String
+        Set(ByVal value As String)
+            mstrUserID = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Rebinds the grid to the current list and applies the saved column layout to a list that
+    ''' holds rows.
+    ''' </summary>
+    Private Sub All_Load_List_Choices()
+        Me.dgvCCPList.Columns.Clear()
+        Me.dgvCCPList.DataSource = Me.mbsCCP
+        Me.bnCCPList.BindingSource = Me.mbsCCP
+        If Me.mbsCCP IsNot Nothing AndAlso Me.mbsCCP.Count <> 0 Then
+            Call LoadLastSavedColumns()
+        End If
+        Me.dgvCCPList.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Sets the date range to the last three days; the list is loaded when the form is shown.
+    ''' </summary>
+    Public Sub Bind_Controls()
+        Call All_Load_List_Choices()
+        ToolStripProgressBar1.Visible = False
+        dtpDateTo.Value = DateTime.Now
+        dtpDateFrom.Value = DateTime.Now.AddDays(-3)
+        mdteDateTo = CDate(dtpDateTo.Value)
+        mdteDateFrom = CDate(dtpDateFrom.Value)
+    End Sub
+
+    Private Sub frmCCPExplorer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.tsStatusCRNumber.Text = mstrCRNumber
+        Me.tsStatusUserID.Text = mstrUserID
+        Call LoadTree()
+        Me.tviewCCP.ExpandAll()
+    End Sub
+
+    Private Sub frmIPT_CCPExplorer_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        mstrItemMenuSelect = "Received CCPs"
+        Call tviewCCP_Select(mstrItemMenuSelect)
+        mbolLoaded = True
+    End Sub
+
+    ''' <summary>
+    ''' The node texts are the keys tviewCCP_Select and the date handlers match.
+    ''' </summary>
+    Private Sub LoadTree()
+        Dim nodeRoot As TreeNode = Me.tviewCCP.Nodes.Add("Received CCPs")
+        nodeRoot.Nodes.Add("IPTPMT - In Payment Permit")
+        nodeRoot.Nodes.Add("IPTUPT - In Payment Update Permit")
+        nodeRoot.Nodes.Add("IPTUPT - FRF Full Refund")
+        nodeRoot.Nodes.Add("IPTUPT - PRG Partial Refund General")
+        nodeRoot.Nodes.Add("IPTUPT - PRS Partial Refund Specific")
+    End Sub
+
+    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tviewCCP.AfterSelect
+        If mboltvCCPClicked Then
+            mboltvCCPClicked = False
+            tviewCCP_Select(e.Node.Text)
+        End If
+    End Sub
+
+    Private Sub tviewCCP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewCCP.Click
+        mboltvCCPClicked = True
+        Timer1.Enabled = True
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        If Me.mboltvCCPClicked Then
+            Me.mboltvCCPClicked = False
+            If Me.tviewCCP.SelectedNode IsNot Nothing Then
+                Call Me.tviewCCP_Select(Me.tviewCCP.SelectedNode.Text)
+            End If
+        End If
+        Timer1.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Loads the folder's permits. The two permit folders keep their short code in
+    ''' mstrItemMenuSelect; the refund folders and "Received CCPs" keep the node text, the values
+    ''' the print and e-mail handlers match.
+    ''' </summary>
+    Private Sub tviewCCP_Select(ByVal tvSelectedText As String)
+        If mdteDateTo = CalnoRixConstant.MinDate Or mdteDateFrom = CalnoRixConstant.MinDate Then
+            MessageBox.Show("Please select 'Date From' and 'Date To'.", "In Payment", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+        If mdteDateTo < mdteDateFrom Then
+            MessageBox.Show("'Date FROM' should be earlier or equal 'Date TO'", "In Payment", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+        Select Case tvSelectedText
+            Case "IPTPMT - In Payment Permit"
+                mstrItemMenuSelect = "IPTPMT"
+            Case "IPTUPT - In Payment Update Permit"
+                mstrItemMenuSelect = "IPTUPT"
+            Case "Received CCPs", "IPTUPT - FRF Full Refund", "IPTUPT - PRG Partial Refund General", "IPTUPT - PRS Partial Refund Specific"
+                mstrItemMenuSelect = tvSelectedText
+            Case Else
+                Exit Sub
+        End Select
+        Call LoadIPTPermitData()
+        If mstrItemMenuSelect = "Received CCPs" Then
+            MarkasALLPrintDocuments()
+        ElseIf mstrItemMenuSelect = "IPTPMT" Then
+            MarkasUnPrintDocuments()
+        Else
+            MarkasUnPrintUpdateDocuments()
+        End If
+        lblTotalCount.Text = "There were " & mbsCCP.Count & " record(s) found."
+        lblSearchResultInfo.Visible = (mbsCCP.Count = 0)
+        Me.Cursor = Cursors.Default
+        ToolStripProgressBar1.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Opens the selected permit's report in the report viewer, chosen by the row's message type.
+    ''' </summary>
+    Private Sub dgvCCPList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvCCPList.DoubleClick
+        Try
+            If mfrmCCP IsNot Nothing AndAlso Not mfrmCCP.IsDisposed Then
+                mfrmCCP.Dispose()
+            End If
+            If Me.dgvCCPList.SelectedRows.Count > 1 Then
+                MessageBox.Show("Please select only 1 record.", "Print IPTPMT/IPTUPT", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
+            If Me.mbsCCP Is Nothing OrElse Me.mbsCCP.Current Is Nothing Then Exit Sub
+            Dim strJobNumber As String = Me.dgvCCPList.SelectedRows(0).Cells(0).Value.ToString
+            Select Case Me.dgvCCPList.SelectedRows(0).Cells("Message_Type").Value.ToString
+                Case "IPTPMT"
+                    Dim permit As New QuareVel.UC.InPaymentPermit
+                    permit.LoadRecord(strJobNumber, mstrCRNumber, mstrUserID, "IPTPMT")
+                    CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetDeclarationReport(permit.InPayment.Header, permit.InPayment.HeaderRemarks, permit.InPayment.HeaderCustomsProcedureCodes, New QuareVel.UC.Certificate, permit.InPayment.Cargo, permit.InPayment.CargoTransportEquipments, permit.InPayment.Transports, permit.InPayment.Parties, permit.InPayment.Licences, permit.InPayment.SupportingDocRefs, permit.InPayment.Invoices, permit.InPayment.Items, permit.InPayment.Summary, permit.Permit)
+                    mfrmCCP = New CalnoRix.Windows.Control.Base.frmReportViewer("IPTPMT")
+                Case "IPTUPT"
+                    Dim permit As New QuareVel.UC.InPaymentUpdatePermit
+                    permit.LoadRecord(strJobNumber, mstrCRNumber, mstrUserID, "IPTUPT")
+                    CreateXML.NewTradeNetDeclarationXML.WriteNewTradeNetDeclarationUpdateReport(permit.InPayment.Header, permit.InPayment.HeaderRemarks, permit.InPayment.HeaderCustomsProcedureCodes, New QuareVel.UC.Certificate, permit.InPayment.Cargo, permit.InPayment.CargoTransportEquipments, permit.InPayment.Transports, permit.InPayment.Parties, permit.InPayment.Licences, permit.InPayment.SupportingDocRefs, permit.InPayment.Invoices, permit.InPayment.Items, permit.InPayment.Summary, permit.Permit, permit.UpdateInPayment.Amendment)
+                    mfrmCCP = New CalnoRix.Windows.Control.Base.frmReportViewer("IPTUPT")
+                Case Else
+                    Exit Sub
+            End Select
+            mfrmCCP.WindowState = FormWindowState.Maximized
+            mfrmCCP.Show()
+        Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at IPT_CCP: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        Finally
+            Call FlushMemory()
+        End Try
+    End Sub
+
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+
+    ''' <summary>
+    ''' Lists the received IPTPMT and IPTUPT permits and refunds of the CR number and user whose permit approval date lies in the
+    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' </summary>
+    Private Sub LoadIPTPermitData()
+        Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
+        Dim dtPermits As New DataTable
+        Dim strFolders() As String
+        Select Case mstrItemMenuSelect
+            Case "IPTPMT"
+                strFolders = New String() {"IPTPMT - In Payment Permit"}
+            Case "IPTUPT"
+                strFolders = New String() {"IPTUPT - In Payment Update Permit (Amendment/CNL)"}
+            Case "IPTUPT - FRF Full Refund"
+                strFolders = New String() {"IPTUPT/FRF - In Payment Full Refund"}
+            Case "IPTUPT - PRG Partial Refund General"
+                strFolders = New String() {"IPTUPT/PRG - In Payment Partial Refund General"}
+            Case "IPTUPT - PRS Partial Refund Specific"
+                strFolders = New String() {"IPTUPT/PRS - In Payment Partial Refund Specific"}
+            Case Else
+                strFolders = New String() {"IPTPMT - In Payment Permit", "IPTUPT - In Payment Update Permit (Amendment/CNL)", "IPTUPT/FRF - In Payment Full Refund", "IPTUPT/PRG - In Payment Partial Refund General", "IPTUPT/PRS - In Payment Partial Refund Specific"}
+        End Select
+        For Each strFolder As String In strFolders
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Approval Date From", mdteDateFrom, mdteDateTo)
+            If dtPermits.Rows.Count = 0 Then
+                dtPermits = dtFolder
+            ElseIf dtFolder.Rows.Count <> 0 Then
+                dtPermits.Merge(dtFolder)
+            End If
+        Next
+        mbsCCP = New BindingSource(dtPermits, "")
+        If dtPermits.Columns.Contains("Job_Number") Then mbsCCP.Sort = "Job_Number DESC"
+        Call All_Load_List_Choices()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the listed permits that are not yet printed in bold, from each row's stored print
+    ''' indicator.
+    ''' </summary>
+    Private Sub MarkasUnPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasUnPrintUpdateDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasALLPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
 #End Region
 
 End Class

@@ -138,7 +138,7 @@ Partial Public Class frmOUT_CCPExplorer
 
 #Region "menu"
     Private Sub PrintToolStripMenuItem_Click(ByVal sender As Object, _
-                                        ByVal e As System.EventArgs)
+                                        ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
         Dim objCargoClearanceDeclaration As OutwardPermit
         Dim objCrystalReport As CrystalDecisions.CrystalReports.Engine.ReportDocument
         Dim objRow As DataGridViewRow

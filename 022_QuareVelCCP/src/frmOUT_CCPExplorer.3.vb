@@ -186,7 +186,7 @@ Partial Public Class frmOUT_CCPExplorer
     ''' E-mails one permit. It writes the permit's RTF to C:\CCP, opens a mailto link and then sends
     ''' keystrokes to attach the file. More than one selected row is refused.
     ''' </summary>
-    Private Sub EmailToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EmailToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EmailToolStripMenuItem.Click
 
         Dim i As Integer = 0
         Dim j As Integer = 0

@@ -6,7 +6,7 @@ Partial Public Class frmOUT_CCPExplorer
 
     '<--- Property Variable Defintions --->
 
-    Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
+    Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
         Dim CountIndex As Integer = 0
         Dim My_ICCQList As UC.TradeNetMessage
         Dim strImporter As String = ""
@@ -50,7 +50,7 @@ Partial Public Class frmOUT_CCPExplorer
 
         End Try
     End Sub
-    Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
+    Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
         Dim CountIndex As Integer = 0
         Dim My_ICCQList As UC.TradeNetMessage
         Dim strImporter As String = ""

@@ -316,18 +316,18 @@ Partial Public Class frmOUT_CCPExplorer
     ''' <summary>
     ''' Application.Exit ends the whole application, not only this window.
     ''' </summary>
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click
         Application.Exit()
     End Sub
 
-    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolBarToolStripMenuItem.Click
         ' The check mark is flipped by hand here. If CheckOnClick were also on, the item would
         ' toggle twice and stay as it was.
         ToolBarToolStripMenuItem.Checked = Not ToolBarToolStripMenuItem.Checked
         ToolStrip.Visible = ToolBarToolStripMenuItem.Checked
     End Sub
 
-    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles StatusBarToolStripMenuItem.Click
         StatusBarToolStripMenuItem.Checked = Not StatusBarToolStripMenuItem.Checked
         statStripCCP.Visible = StatusBarToolStripMenuItem.Checked
     End Sub
@@ -342,10 +342,10 @@ Partial Public Class frmOUT_CCPExplorer
         SplitContainer.Panel1Collapsed = Not FoldersToolStripMenuItem.Checked
     End Sub
 
-    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FoldersToolStripMenuItem.Click
         ToggleFoldersVisible()
     End Sub
-    Private Sub FoldersToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub FoldersToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FoldersToolStripButton.Click
         ToggleFoldersVisible()
     End Sub
 
@@ -423,7 +423,7 @@ Partial Public Class frmOUT_CCPExplorer
     ''' not reload the list. The flag is cleared before loading, so whichever of this handler and
     ''' Timer1_Tick runs first does the load and the other skips it.
     ''' </summary>
-    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tviewCCP.AfterSelect
         If mboltvCCPClicked Then
             mboltvCCPClicked = False
 
@@ -435,7 +435,7 @@ Partial Public Class frmOUT_CCPExplorer
     ''' AfterSelect does not fire when the already selected node is clicked again. The timer tick
     ''' covers that case so a re-click still reloads.
     ''' </summary>
-    Private Sub tviewCCP_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewCCP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewCCP.Click
 
         mboltvCCPClicked = True
         Timer1.Enabled = True
@@ -595,6 +595,74 @@ Partial Public Class frmOUT_CCPExplorer
 
 
 #End Region
+
+#End Region
+
+#Region " Permit list "
+
+    Private mcolJobNumber As DataGridViewTextBoxColumn
+    Private mcolUserID As DataGridViewTextBoxColumn
+    Private mcolMessageType As DataGridViewTextBoxColumn
+    Private mcolDeclarationType As DataGridViewTextBoxColumn
+    Private mcolPreviousPermitNumber As DataGridViewTextBoxColumn
+    Private mcolImporter As DataGridViewTextBoxColumn
+    Private mcolInMAWBOUCROBLNumber As DataGridViewTextBoxColumn
+    Private mcolInHAWBHUCRHBLNumber As DataGridViewTextBoxColumn
+    Private mcolInVesselFlight As DataGridViewTextBoxColumn
+    Private mcolExporter As DataGridViewTextBoxColumn
+    Private mcolOutMAWBOUCROBLNumber As DataGridViewTextBoxColumn
+    Private mcolOutHAWBHUCRHBLNumber As DataGridViewTextBoxColumn
+    Private mcolOutVesselFlight As DataGridViewTextBoxColumn
+    Private mcolMessageStatus As DataGridViewTextBoxColumn
+    Private mcolMessageReference As DataGridViewTextBoxColumn
+    Private mbolListLoaded As Boolean
+
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+
+    ''' <summary>
+    ''' Lists the received OUTPMT and OUTUPT permits of the CR number and user whose permit approval date lies in the
+    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' </summary>
+    Private Sub LoadOUTPermitData()
+        Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
+        Dim dtPermits As New DataTable
+        Dim strFolders() As String
+        Select Case mstrItemMenuSelect
+            Case "OUTPMT"
+                strFolders = New String() {"OUTPMT - Outward Permit"}
+            Case "OUTUPT"
+                strFolders = New String() {"OUTUPT - Outward Update Permit (Amendment/CNL)"}
+            Case Else
+                strFolders = New String() {"OUTPMT - Outward Permit", "OUTUPT - Outward Update Permit (Amendment/CNL)"}
+        End Select
+        For Each strFolder As String In strFolders
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Approval Date From", mdteDateFrom, mdteDateTo)
+            If dtPermits.Rows.Count = 0 Then
+                dtPermits = dtFolder
+            ElseIf dtFolder.Rows.Count <> 0 Then
+                dtPermits.Merge(dtFolder)
+            End If
+        Next
+        mbsCCP = New BindingSource(dtPermits, "")
+        If dtPermits.Columns.Contains("Job_Number") Then mbsCCP.Sort = "Job_Number DESC"
+        Call All_Load_List_Choices()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the listed permits that are not yet printed in bold, from each row's stored print
+    ''' indicator.
+    ''' </summary>
+    Private Sub MarkasUnPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasUnPrintUpdateDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasALLPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
 
 #End Region
 

@@ -42,8 +42,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                         tviewCCP_Select("STATUSA - Cancellation Approval Message")
                     Case "STATUSR", "STATUSR - Rejection Message"
                         tviewCCP_Select("STATUSR - Rejection Message")
-                    Case "ERRORM", "ERRORM - CrimsonLogic Error Status Message"
-                        tviewCCP_Select("ERRORM - CrimsonLogic Error Status Message")
+                    Case "ERRORM", "ERRORM - SollaVio Error Status Message"
+                        tviewCCP_Select("ERRORM - SollaVio Error Status Message")
                     Case "FEEMSG", "FEEMSG - C.A Fee Collection Message"
                         tviewCCP_Select("FEEMSG - C.A Fee Collection Message")
                 End Select
@@ -108,8 +108,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                         tviewCCP_Select("STATUSA - Cancellation Approval Message")
                     Case "STATUSR", "STATUSR - Rejection Message"
                         tviewCCP_Select("STATUSR - Rejection Message")
-                    Case "ERRORM", "ERRORM - CrimsonLogic Error Status Message"
-                        tviewCCP_Select("ERRORM - CrimsonLogic Error Status Message")
+                    Case "ERRORM", "ERRORM - SollaVio Error Status Message"
+                        tviewCCP_Select("ERRORM - SollaVio Error Status Message")
                     Case "FEEMSG", "FEEMSG - C.A Fee Collection Message"
                         tviewCCP_Select("FEEMSG - C.A Fee Collection Message")
                 End Select
@@ -360,7 +360,7 @@ Partial Public Class frmSTATUS_CCPExplorer
                         pobjRejection.Delete()
                         mboltvCCPClicked = True
                         Timer1.Enabled = True
-                    Case "ERRORM"    '- CrimsonLogic Error Status Message"
+                    Case "ERRORM"    '- SollaVio Error Status Message"
                         pobjError = New QuareVel.UC.ErrorMessage
                         pobjError.LoadRecord(CType(dgvCCPList.SelectedRows(0).Cells(0).Value, String), mstrCRNumber, mstrUserID, "ERRORM")
                         pobjError.Delete()

@@ -16,7 +16,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     ''' Prints every selected row with the report chosen by mstrItemMenuSelect, using the printer,
     ''' paper, copies and page range from one print dialog.
     ''' </summary>
-    Private Sub PrintToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PrintToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
         Try
             Select Case mstrItemMenuSelect
                 Case "STATUSA"

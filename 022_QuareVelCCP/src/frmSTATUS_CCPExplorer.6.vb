@@ -9,7 +9,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     Private mobjErrorMessages As UC.ErrorMessages
     Private mobjFeeMessages As UC.FeeMessages
 
-    Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
+    Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
         Dim i As Integer = 0
 
         Dim objTradeNetMessages As UC.TradeNetMessage

@@ -362,16 +362,16 @@ Partial Public Class frmSTATUS_CCPExplorer
 
 #Region "Display"
 
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Application.Exit()
     End Sub
 
-    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolBarToolStripMenuItem.Click
         ToolBarToolStripMenuItem.Checked = Not ToolBarToolStripMenuItem.Checked
         ToolStrip.Visible = ToolBarToolStripMenuItem.Checked
     End Sub
 
-    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StatusBarToolStripMenuItem.Click
         StatusBarToolStripMenuItem.Checked = Not StatusBarToolStripMenuItem.Checked
         statStripCCP.Visible = StatusBarToolStripMenuItem.Checked
     End Sub
@@ -387,11 +387,11 @@ Partial Public Class frmSTATUS_CCPExplorer
         SplitContainer.Panel1Collapsed = Not FoldersToolStripMenuItem.Checked
     End Sub
 
-    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FoldersToolStripMenuItem.Click
         ToggleFoldersVisible()
     End Sub
 
-    Private Sub FoldersToolStripButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FoldersToolStripButton.Click
         ToggleFoldersVisible()
     End Sub
 
@@ -478,7 +478,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     ''' Click only raises a flag and starts Timer1. The load happens in AfterSelect or Timer1_Tick,
     ''' and whichever runs first clears the flag, so one click loads a folder once.
     ''' </summary>
-    Private Sub tviewCCP_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewCCP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewCCP.Click
         mboltvCCPClicked = True
         Timer1.Enabled = True
     End Sub
@@ -503,7 +503,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     ''' Loads only when a click raised the flag, so selection changes made in code or by keyboard do
     ''' not reload the grid.
     ''' </summary>
-    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tviewCCP_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tviewCCP.AfterSelect
         If mboltvCCPClicked Then
             mboltvCCPClicked = False
 
@@ -633,6 +633,77 @@ Partial Public Class frmSTATUS_CCPExplorer
         ToolStripProgressBar1.Visible = False
 
     End Sub
+#End Region
+
+#Region " Permit list "
+
+    Private mcolJobNumber As DataGridViewTextBoxColumn
+    Private mcolUserID As DataGridViewTextBoxColumn
+    Private mcolMessageType As DataGridViewTextBoxColumn
+    Private mcolDeclarationType As DataGridViewTextBoxColumn
+    Private mcolPreviousPermitNumber As DataGridViewTextBoxColumn
+    Private mcolImporter As DataGridViewTextBoxColumn
+    Private mcolInMAWBOUCROBLNumber As DataGridViewTextBoxColumn
+    Private mcolInHAWBHUCRHBLNumber As DataGridViewTextBoxColumn
+    Private mcolInVesselFlight As DataGridViewTextBoxColumn
+    Private mcolExporter As DataGridViewTextBoxColumn
+    Private mcolOutMAWBOUCROBLNumber As DataGridViewTextBoxColumn
+    Private mcolOutHAWBHUCRHBLNumber As DataGridViewTextBoxColumn
+    Private mcolOutVesselFlight As DataGridViewTextBoxColumn
+    Private mcolMessageStatus As DataGridViewTextBoxColumn
+    Private mcolMessageReference As DataGridViewTextBoxColumn
+    Private mcolFeeAmount As DataGridViewTextBoxColumn
+    Private mcolFeeCurrency As DataGridViewTextBoxColumn
+    Private mcolFeeDate As DataGridViewTextBoxColumn
+    Private mbolListLoaded As Boolean
+
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+
+    ''' <summary>
+    ''' Lists the received reply messages of the CR number and user whose received date lies in the
+    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' </summary>
+    Private Sub LoadReplyStatusData()
+        Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
+        Dim dtPermits As New DataTable
+        Dim strFolders() As String
+        Select Case mstrItemMenuSelect
+            Case "STATUSA"
+                strFolders = New String() {"STATUSA - Cancellation Approval Message"}
+            Case "STATUSR"
+                strFolders = New String() {"STATUSR - Rejection Message"}
+            Case "ERRORM"
+                strFolders = New String() {"ERRORM - SollaVio Error Status Message"}
+            Case "FEEMSG"
+                strFolders = New String() {"FEEMSG - C.A Fee Collection Message"}
+            Case Else
+                strFolders = New String() {"STATUSA - Cancellation Approval Message", "STATUSR - Rejection Message", "ERRORM - SollaVio Error Status Message", "FEEMSG - C.A Fee Collection Message"}
+        End Select
+        For Each strFolder As String In strFolders
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Received From", mdteDateFrom, mdteDateTo)
+            If dtPermits.Rows.Count = 0 Then
+                dtPermits = dtFolder
+            ElseIf dtFolder.Rows.Count <> 0 Then
+                dtPermits.Merge(dtFolder)
+            End If
+        Next
+        mbsCCP = New BindingSource(dtPermits, "")
+        If dtPermits.Columns.Contains("Job_Number") Then mbsCCP.Sort = "Job_Number DESC"
+        Call All_Load_List_Choices()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the listed permits that are not yet printed in bold, from each row's stored print
+    ''' indicator.
+    ''' </summary>
+    Private Sub MarkasUnPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasALLPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
 #End Region
 
 End Class

@@ -261,7 +261,7 @@ Partial Public Class frmTNP_CCPExplorer
     ''' Exports one selected permit to C:\CCP\ and opens a new mail message through the default
     ''' mailto handler, then sends keystrokes to attach the file.
     ''' </summary>
-    Private Sub EmailToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EmailToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EmailToolStripMenuItem.Click
 
         Dim lintIndex As Integer = 0
         Dim lintDgvRowIndex As Integer = 0

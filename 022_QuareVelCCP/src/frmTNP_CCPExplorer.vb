@@ -377,7 +377,7 @@ Partial Public Class frmTNP_CCPExplorer
     Private Sub FoldersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FoldersToolStripMenuItem.Click
         Me.ToggleFoldersVisible()
     End Sub
-    Private Sub FoldersToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FoldersToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FoldersToolStripButton.Click
         Me.ToggleFoldersVisible()
     End Sub
 
@@ -632,6 +632,58 @@ Partial Public Class frmTNP_CCPExplorer
             ' Finally also runs after the early Return for more than one selected row.
             FlushMemory()
         End Try
+    End Sub
+
+#End Region
+
+#Region " Permit list "
+
+
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+
+    ''' <summary>
+    ''' Lists the received TNPPMT and TNPUPT permits of the CR number and user whose permit approval date lies in the
+    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' </summary>
+    Private Sub LoadTNPPermitData()
+        Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
+        Dim dtPermits As New DataTable
+        Dim strFolders() As String
+        Select Case mstrItemMenuSelect
+            Case "TNPPMT"
+                strFolders = New String() {"TNPPMT - Transhipment/Movement Permit"}
+            Case "TNPUPT"
+                strFolders = New String() {"TNPUPT - Transhipment/Movement Update Permit (Amendment/CNL)"}
+            Case Else
+                strFolders = New String() {"TNPPMT - Transhipment/Movement Permit", "TNPUPT - Transhipment/Movement Update Permit (Amendment/CNL)"}
+        End Select
+        For Each strFolder As String In strFolders
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Approval Date From", mdteDateFrom, mdteDateTo)
+            If dtPermits.Rows.Count = 0 Then
+                dtPermits = dtFolder
+            ElseIf dtFolder.Rows.Count <> 0 Then
+                dtPermits.Merge(dtFolder)
+            End If
+        Next
+        mbsCCP = New BindingSource(dtPermits, "")
+        If dtPermits.Columns.Contains("Job_Number") Then mbsCCP.Sort = "Job_Number DESC"
+        Call All_Load_List_Choices()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the listed permits that are not yet printed in bold, from each row's stored print
+    ''' indicator.
+    ''' </summary>
+    Private Sub MarkasUnPrintDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasUnPrintUpdateDocuments()
+        Call Change_DataGridView_RowFont()
+    End Sub
+
+    Private Sub MarkasALLPrintDocuments()
+        Call Change_DataGridView_RowFont()
     End Sub
 
 #End Region

@@ -675,7 +675,7 @@ Partial Public Class TradeNetMessageDC
                         ' no joins and no DISTINCT, so each message gives one row. There is no
                         ' Message_Status filter: every 'ERRORM' message of the CR number and
                         ' user in the range is listed.
-                        Case "ERRORM - CrimsonLogic Error Status Message"
+                        Case "ERRORM - SollaVio Error Status Message"
 
                             With COM_TRDPM
                                 .Connection = CON_TRDPM
@@ -1371,7 +1371,7 @@ Partial Public Class TradeNetMessageDC
 
                         ' Error status messages, one row per message with no joins. Neither
                         ' Message_Status nor strDateParam affects this list.
-                        Case "ERRORM - CrimsonLogic Error Status Message"
+                        Case "ERRORM - SollaVio Error Status Message"
 
                             With COM_TRDPM
                                 .Connection = CON_TRDPM

@@ -785,7 +785,7 @@ Partial Public Class TradeNetMessageDC
                     ' Error messages are read from the message table alone. The empty-string
                     ' columns provide the same column names the permit queries return.
                     ' Document_Status is always the text 'ERRORM'.
-                    Case "ERRORM - CrimsonLogic Error Status Message"
+                    Case "ERRORM - SollaVio Error Status Message"
                         'message received
                         With mcmdCommand
                             .Connection = mcnDBConnection
@@ -1664,7 +1664,7 @@ Partial Public Class TradeNetMessageDC
 
                     ' SQLite form of the error message list. It uses one table, any message
                     ' status, and always the received date.
-                    Case "ERRORM - CrimsonLogic Error Status Message"
+                    Case "ERRORM - SollaVio Error Status Message"
                         'message received
                         With mcmdCommand
                             .Connection = mcnDBConnection

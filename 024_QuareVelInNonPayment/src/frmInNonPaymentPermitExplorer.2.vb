@@ -121,7 +121,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
 
     Private Sub BindingNavigatorDeleteItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BindingNavigatorDeleteItem.Click, DeleteToolStripMenuItem.Click
 
-        Dim dbConn As SqlConnection
+        Dim dbConn As System.Data.Common.DbConnection
         Dim dbCmd As SqlCommand
         Dim result As Integer
         Dim intRowSelectedcount As Integer = 0
@@ -129,7 +129,11 @@ Partial Public Class frmInNonPaymentPermitExplorer
         Dim databasetype, ConnString As String
         databasetype = CalnoRixRegReader.getDatabaseType
         ConnString = CalnoRixRegReader.getConnString(databasetype, "")
-        dbConn = New SqlConnection(ConnString)
+        If databasetype = "SQLite" Then
+            dbConn = New System.Data.SQLite.SQLiteConnection(ConnString)
+        Else
+            dbConn = New SqlConnection(ConnString)
+        End If
         dbCmd = New SqlCommand
         Dim strRef As String
         Dim strDecNo As String = Nothing
@@ -190,7 +194,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         End Try
     End Sub
 
-    Private Sub tviewInNonPayment_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewInNonPayment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewInNonPayment.Click
         mbolINPPMTClicked = True
         Timer1.Enabled = True
     End Sub
@@ -637,7 +641,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     newListSortDirection = ListSortDirection.Descending
                 Else
                     newListSortDirection = ListSortDirection.Ascending
-                    .HeaderCell.SortGlyphDirection = SortOrder.None
+                    .HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
                 End If
             Else
                 newListSortDirection = ListSortDirection.Ascending
@@ -678,7 +682,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     newListSortDirection = ListSortDirection.Ascending
                 Else
                     newListSortDirection = ListSortDirection.Descending
-                    .HeaderCell.SortGlyphDirection = SortOrder.None
+                    .HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
                 End If
             Else
                 newListSortDirection = ListSortDirection.Descending

@@ -15,7 +15,7 @@ Partial Public Class frmInNonPaymentUpdate
 #Region "Tab Change"
 
     Private Sub tabInNonPaymentUpdate_DrawItem(ByVal sender As Object, _
-                                              ByVal e As System.Windows.Forms.DrawItemEventArgs)
+                                              ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles tabInNonPaymentUpdate.DrawItem
         Try
 
             Dim g As Graphics = e.Graphics
@@ -80,7 +80,7 @@ Partial Public Class frmInNonPaymentUpdate
 
     End Sub
 
-    Private Sub tabInNonPaymentUpdate_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tabInNonPaymentUpdate_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tabInNonPaymentUpdate.SelectedIndexChanged
         ' Static locals keep their values between calls. They are first set when this handler
         ' first runs, and by then SelectedIndex already holds the newly chosen tab. So on the very
         ' first change the two indices match and the Else branch near the end runs instead of the

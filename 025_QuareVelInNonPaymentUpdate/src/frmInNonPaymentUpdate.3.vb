@@ -214,7 +214,7 @@ Partial Public Class frmInNonPaymentUpdate
 
 #Region "Control Events"
 
-    Private Sub tabInvoice_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tabInvoice_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tabInvoice.SelectedIndexChanged
         ' Static locals keep their values between calls, so these hold the tab being left. They
         ' are initialised only on the first call, to the tab just selected, which makes the first
         ' call take the Else branch and check the general info tab.
@@ -330,7 +330,7 @@ Partial Public Class frmInNonPaymentUpdate
         End If
     End Sub
 
-    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsInvoices.CurrentChanged
         Try
             ' PermitHeader is assigned in InvoiceGeneralInfoInitialize, so a change of current
             ' invoice before the general info tab is first bound skips this reset.

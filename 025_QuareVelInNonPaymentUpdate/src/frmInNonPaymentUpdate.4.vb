@@ -71,7 +71,7 @@ Partial Public Class frmInNonPaymentUpdate
 
     '07022012-able to determine the pervious selected tab to handle  require, mandatory field
     '080308-detect previous seleted tab purposely to trigger validation for past tab
-    Private Sub tabItem_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tabItem_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tabItem.SelectedIndexChanged
         ' Static locals keep their value between calls and are initialised only on the first call,
         ' which runs after the selection has already changed. So on that first call the index
         ' equals the current one and the Else branch runs.
@@ -277,8 +277,7 @@ Partial Public Class frmInNonPaymentUpdate
             ' is written only when the user is in the Administrator role.
             MessageBox.Show("TradEConnect Error:tabItem_SelectedIndexChanged " & ex.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
-            If ErrorDatabase.LogException(ex) Then
-            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
@@ -323,7 +322,7 @@ Partial Public Class frmInNonPaymentUpdate
         End If
     End Sub
 
-    Private Sub mbsItems_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsItems_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.CurrentChanged
         Dim counter As Integer = 0
         Try
 
@@ -377,8 +376,7 @@ Partial Public Class frmInNonPaymentUpdate
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error:mbsItems_CurrentChanged " & ex.Message & ". Error has been logged", "InNonPaymentUpdate - Item")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
-            If ErrorDatabase.LogException(ex) Then
-            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
@@ -386,7 +384,7 @@ Partial Public Class frmInNonPaymentUpdate
     ''' Unlike CurrentChanged, this loads only tab 0 for the new position, including when there is
     ''' no current item.
     ''' </summary>
-    Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.PositionChanged
         Dim counter As Integer = 0
 
         Try
@@ -417,8 +415,7 @@ Partial Public Class frmInNonPaymentUpdate
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error:mbsItems_PositionChanged " & ex.Message & ". Error has been logged", "InNonPaymentUpdate - Item")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
-            If ErrorDatabase.LogException(ex) Then
-            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 

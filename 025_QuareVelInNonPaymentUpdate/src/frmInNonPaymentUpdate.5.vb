@@ -126,11 +126,11 @@ Partial Public Class frmInNonPaymentUpdate
 
     End Sub
 
-    Private Sub mnuInNonPayment_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub mnuInNonPayment_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuInNonPaymentUpdate.ItemClicked
 
     End Sub
 
-    Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripMenuItem.Click
         ' This check writes MessageStatus as "C" or "I" from the tab marks. It must run before the
         ' declaration-indicator override below, or the override would be replaced.
         Check_InNonPaymentUpdate_CompleteIndicator()
@@ -193,7 +193,7 @@ Partial Public Class frmInNonPaymentUpdate
     End Sub
 
 
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click, tsbtnExit.Click
         Me.Close()
     End Sub
 

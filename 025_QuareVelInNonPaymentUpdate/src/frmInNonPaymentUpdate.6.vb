@@ -5,10 +5,13 @@ Partial Public Class frmInNonPaymentUpdate
     Inherits System.Windows.Forms.Form
 
 #Region "Flush Memory"
+    ' Declared once, in frmInNonPaymentUpdate.vb (the Public copy is kept).
+#If False Then
     Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+#End If
 #End Region
 #Region "State of Control"
-    Private Sub State_Change(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub State_Change(ByVal sender As Object, ByVal e As EventArgs) Handles mobjDeclarationField.StateChange
 
         Dim strData As String = sender
         Dim strControl As String = ""
@@ -59,10 +62,10 @@ Partial Public Class frmInNonPaymentUpdate
         End Try
     End Sub
 #End Region
-    Private Sub tabInvoice_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs)
+    Private Sub tabInvoice_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles tabInvoice.Selecting
         Exit Sub
     End Sub
-    Private Sub tsbtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnSave.Click
         Check_InNonPaymentUpdate_CompleteIndicator()
         ' A record whose DeclarationIndicator is False is always stored and reported as a partial
         ' save ("I"), whatever the completeness check set.
@@ -105,7 +108,7 @@ Partial Public Class frmInNonPaymentUpdate
 
         Me.Close()
     End Sub
-    Private Sub frmInNonPaymentUpdate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmInNonPaymentUpdate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not mbolSaved Then
             Dim objYesNoCancel As DialogResult = MessageBox.Show("Do you want to SAVE your declaration before you exit?", "In Non-Payment Update - Exit", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
             If objYesNoCancel = Windows.Forms.DialogResult.Yes Then
@@ -129,7 +132,7 @@ Partial Public Class frmInNonPaymentUpdate
     Private Sub frmBWClose(sender As Object, e As EventArgs)
         bolfrmBWClosed = True
     End Sub
-    Private Sub HSCodeOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub HSCodeOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles HSCodeOnlineSearchToolStripMenuItem.Click, tspHSCode.Click
 
         Try
             ' Only one lookup browser opens at a time. The flag is set back to True when that
@@ -145,7 +148,7 @@ Partial Public Class frmInNonPaymentUpdate
 
         End Try
     End Sub
-    Private Sub CompanyUENOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub CompanyUENOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CompanyUENOnlineSearchToolStripMenuItem.Click, tsbUEN.Click
 
         Try
             If bolfrmBWClosed Then
@@ -159,7 +162,7 @@ Partial Public Class frmInNonPaymentUpdate
 
         End Try
     End Sub
-    Private Sub TradeExchangeOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub TradeExchangeOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles TradeExchangeOnlineSearchToolStripMenuItem.Click, tsbTradeExchange.Click
 
         Try
             If bolfrmBWClosed Then
@@ -173,7 +176,7 @@ Partial Public Class frmInNonPaymentUpdate
 
         End Try
     End Sub
-    Private Sub tspStrategicGoods_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tspStrategicGoods_Click(sender As System.Object, e As System.EventArgs) Handles tspStrategicGoods.Click
 
         Try
             If bolfrmBWClosed Then
@@ -187,7 +190,7 @@ Partial Public Class frmInNonPaymentUpdate
 
         End Try
     End Sub
-    Private Sub tsbPrefEstSearch_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tsbPrefEstSearch_Click(sender As System.Object, e As System.EventArgs) Handles tsbPrefEstSearch.Click
 
         Try
             If bolfrmBWClosed Then

@@ -398,7 +398,7 @@ Partial Public Class frmInNonPaymentUpdateExplorer
         End Try
     End Sub
 
-    Private Sub tviewInNonPaymentUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewInNonPaymentUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewInNonPaymentUpdate.Click
         mboltvInNonPaymentUpdate = True
         Timer1.Enabled = True
     End Sub

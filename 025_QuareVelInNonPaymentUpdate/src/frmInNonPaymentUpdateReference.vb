@@ -72,7 +72,7 @@ Partial Public Class frmInNonPaymentUpdateReference
     Friend WithEvents btnReset As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
-    Friend WithEvents PnlDecColumns1 As QuareVel.pnlDecColumns
+    Friend WithEvents PnlDecColumns1 As pnlDecColumns
     Friend WithEvents CmnuColumns As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents tsbSortAsc As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsbSortDesc As System.Windows.Forms.ToolStripMenuItem

@@ -159,7 +159,7 @@ Partial Public Class frmInPaymentUpdate
 
 #Region "Invoice - Tab Selected Index Changed"
 
-    Private Sub tabInvoice_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tabInvoice_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tabInvoice.SelectedIndexChanged
 
         ' Static locals are set once per form instance, on the first run of this handler, and by
         ' then the tab has already changed. So on the first event the index matches and the Else
@@ -319,7 +319,7 @@ Partial Public Class frmInPaymentUpdate
 
     End Sub
 
-    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsInvoices.CurrentChanged
         Try
 
             ' Nothing is done until InvoiceGeneralInfoInitialize has given Invoice011 a header.

@@ -64,7 +64,7 @@ Partial Public Class frmInPaymentUpdate
     ''' </summary>
     Private mstrTestTab As String
 #Region "EventHandler"
-    Private Sub tabItem_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
+    Private Sub tabItem_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles tabItem.SelectedIndexChanged
         ' Static locals are initialised only on the first call, from the selection already in
         ' place. On that first call the index matches, so the Else branch checks tab 0; after that
         ' they hold the tab that was left.
@@ -305,7 +305,7 @@ Partial Public Class frmInPaymentUpdate
 
     End Sub
     ' Item complete requirement ENDS
-    Private Sub mbsItems_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsItems_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.CurrentChanged
         Dim i As Integer = 0
         Try
             'TradEXML Merge 430
@@ -362,7 +362,7 @@ Partial Public Class frmInPaymentUpdate
         End Try
     End Sub
 
-    Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.PositionChanged
         Dim i As Integer = 0
         Try
             'TradEXML Merge 430

@@ -48,7 +48,7 @@ Partial Public Class frmInPaymentUpdate
 
 #Region "Menu Bar Events"
    '13/06/2012 - Show MessageBox after update into database when InPaymentUpdate Declaration saved, rejected, partial saved.
-   Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+   Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbmnuSave.Click, tsbbtnSave.Click
       Check_InPaymentUpdate_CompleteIndicator()
       ' This override runs after the completeness check. Without a set DeclarationIndicator,
       ' the record always saves as partial ("I"), even when every tab passed and the check set
@@ -96,7 +96,7 @@ Partial Public Class frmInPaymentUpdate
 
    End Sub
 
-   Private Sub tsbmnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+   Private Sub tsbmnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbmnuExit.Click, tsbbtnExit.Click
       Me.Close()
    End Sub
 
@@ -580,7 +580,7 @@ Partial Public Class frmInPaymentUpdate
 
    End Sub
 
-   Private Sub frmInPaymentUpdate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+   Private Sub frmInPaymentUpdate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
       Dim objResult As DialogResult
       ' The prompt appears only while nothing has been saved. Yes saves and lets the close go
       ' ahead. No closes without saving and keeps the invalid-code file. Cancel deletes that

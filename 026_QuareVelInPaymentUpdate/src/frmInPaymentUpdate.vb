@@ -60,7 +60,7 @@ Partial Public Class frmInPaymentUpdate
 #End Region
 
 #Region "TabControl's TabPage Events - DoMainTab, SelectedIndexChanged Event"
-    Private Sub tabInPaymentUpdate_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tabInPaymentUpdate_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tabInPaymentUpdate.SelectedIndexChanged
         ' Static locals are set once, on the first call, from the selection at that moment, and
         ' are updated only at the end of each call. Afterwards they hold the tab being left, not
         ' the tab just selected. On the first call they equal the current selection, so the Else

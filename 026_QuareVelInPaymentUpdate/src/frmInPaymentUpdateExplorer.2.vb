@@ -43,14 +43,14 @@ Partial Public Class frmInPaymentUpdateExplorer
     Dim mbolLoaded As Boolean
 
     Private Sub dgvInPaymentUpdateList_Click(ByVal sender As Object, _
-                                             ByVal e As System.EventArgs)
+                                             ByVal e As System.EventArgs) Handles dgvInPaymentUpdateList.Click
 
         ' Any click on the grid disables the navigator's add button.
         bnInPaymentUpdateList.AddNewItem.Enabled = False
 
     End Sub
 
-    Private Sub PrintPreviewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PrintPreviewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuPrintPreview.Click
 
         Try
             ' The previous viewer is disposed before a new report is written, so only one preview
@@ -133,7 +133,7 @@ Partial Public Class frmInPaymentUpdateExplorer
 
     End Sub
 
-    Private Sub BindingNavigatorDeleteItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BindingNavigatorDeleteItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BindingNavigatorDeleteItem.Click, DeleteToolStripMenuItem.Click
         Dim DeleteResult As Integer = 0
         Dim CurrentRow As Integer = 0
         Dim CurrentRecordIndex As Integer
@@ -211,7 +211,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub tviewInPaymentUpdate_Click(ByVal sender As Object, _
-                                           ByVal e As System.EventArgs)
+                                           ByVal e As System.EventArgs) Handles tviewInPaymentUpdate.Click
         mbolInPaymentUpdateClicked = True
         Timer1.Enabled = True
     End Sub
@@ -224,7 +224,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     ''' most one reload.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As Object, _
-                            ByVal e As System.EventArgs)
+                            ByVal e As System.EventArgs) Handles Timer1.Tick
         If mbolInPaymentUpdateClicked Then
             mbolInPaymentUpdateClicked = False
             If Not tviewInPaymentUpdate.SelectedNode Is Nothing Then
@@ -241,7 +241,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub dtpDateFrom_Validated(ByVal sender As Object, _
-                                      ByVal e As System.EventArgs)
+                                      ByVal e As System.EventArgs) Handles dtpDateFrom.Validated
         Dim dtpFrom As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
 
         dtpFrom = DirectCast(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
@@ -267,7 +267,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub dtpDateTo_Validated(ByVal sender As Object, _
-                                    ByVal e As System.EventArgs)
+                                    ByVal e As System.EventArgs) Handles dtpDateTo.Validated
         Dim dtpTo As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
 
         dtpTo = DirectCast(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
@@ -292,7 +292,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub dtpDateFrom_ValueChanged(ByVal sender As Object, _
-                                         ByVal e As System.EventArgs)
+                                         ByVal e As System.EventArgs) Handles dtpDateFrom.ValueChanged
         Dim dtpFrom As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
 
         dtpFrom = DirectCast(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
@@ -361,7 +361,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, _
-                                       ByVal e As System.EventArgs)
+                                       ByVal e As System.EventArgs) Handles dtpDateTo.ValueChanged
         Dim dtpTo As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
 
         dtpTo = DirectCast(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
@@ -424,7 +424,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub btnSearch_Click(ByVal sender As Object, _
-                                ByVal e As System.EventArgs)
+                                ByVal e As System.EventArgs) Handles btnSearch.Click
 
         Dim row As Integer = 0
         Dim blnFound As Boolean
@@ -508,7 +508,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub btnFindNext_Click(ByVal sender As Object, _
-                                  ByVal e As System.EventArgs)
+                                  ByVal e As System.EventArgs) Handles btnFindNext.Click
         Dim intIndex As Integer
         Try
             ' Slot 0 of FoundIndex is never filled by the search and IntCounter is 0 afterwards,
@@ -539,14 +539,14 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Function
 
     Private Sub mnuClose_Click(ByVal sender As System.Object, _
-                               ByVal e As System.EventArgs)
+                               ByVal e As System.EventArgs) Handles mnuClose.Click
 
         Me.Close()
 
     End Sub
 
     Private Sub dgvInPaymentUpdateList_CellMouseClick(ByVal sender As Object, _
-                                                      ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+                                                      ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvInPaymentUpdateList.CellMouseClick
 
 
         ' Header clicks report -1 for the row or column and would make Item fail, so they are

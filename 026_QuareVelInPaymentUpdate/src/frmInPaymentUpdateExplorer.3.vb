@@ -13,12 +13,12 @@ Partial Public Class frmInPaymentUpdateExplorer
     Friend WithEvents CmnuColumns As System.Windows.Forms.ContextMenuStrip
 
 #Region "Module Variables"
-    Private mobjReportSearch As DecColumns
+    Private mobjReportSearch As New DecColumns
 #End Region
 
 #Region "InPaymentUpdate List"
 
-    Private Sub frmCCPExplorer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmCCPExplorer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim col As Windows.Forms.DataGridViewColumn
         Dim columnsCollection As New System.Collections.Specialized.StringCollection
         Try
@@ -55,7 +55,7 @@ Partial Public Class frmInPaymentUpdateExplorer
         End Try
     End Sub
 
-    Private Sub RetoreDefaultsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RetoreDefaultsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetoreDefaultsToolStripMenuItem.Click
         Try
             ' Reset restores the default values and saves them. A corrupt settings file raises
             ' ConfigurationException, which the handler below deals with.
@@ -131,7 +131,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
 
-    Private Sub dgvInNonPaymentList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dgvInNonPaymentList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvInPaymentUpdateList.ColumnHeaderMouseClick
         If e.Button = MouseButtons.Right Then
             ' For a header click RowIndex is -1. e.X and e.Y are relative to the clicked cell, so
             ' they are added to the cell's location to give a point within the grid.
@@ -152,7 +152,7 @@ Partial Public Class frmInPaymentUpdateExplorer
 
 #Region "Toolbar"
 
-    Private Sub tsbSelectColumns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbSelectColumns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSelectColumns.Click
         ' The panel edits this same DecColumns object, and btnOK_Click reads its flags back from
         ' it.
         PnlDecColumns1.MyReportSearch = Me.mobjReportSearch
@@ -164,7 +164,7 @@ Partial Public Class frmInPaymentUpdateExplorer
 
 #Region "pnlColumns"
 
-    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
             Dim col As Windows.Forms.DataGridViewColumn
             Dim columnsCollection As New System.Collections.Specialized.StringCollection
@@ -220,7 +220,7 @@ Partial Public Class frmInPaymentUpdateExplorer
 
     End Sub
 
-    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         pnlColumns.Visible = False
         pnlColumns.Hide()
         ' This saves the grid's current layout, not the choices made in the panel, so Cancel
@@ -229,7 +229,7 @@ Partial Public Class frmInPaymentUpdateExplorer
         New_Load_List_Choices()
     End Sub
 
-    Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Reset also reverts the saved window location and size. SaveViewColumns then writes the
         ' grid's current column layout back over the reset column list.
         My.MySettings.Default.Reset()
@@ -237,12 +237,12 @@ Partial Public Class frmInPaymentUpdateExplorer
         New_Load_List_Choices()
     End Sub
 
-    Private Sub cmdSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectAll.Click
         PnlDecColumns1.SelectAllColumns()
     End Sub
 
 
-    Private Sub btnHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHide.Click
         PnlDecColumns1.DeSelectAllColumns()
     End Sub
 

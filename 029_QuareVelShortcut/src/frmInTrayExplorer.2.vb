@@ -446,4 +446,20 @@ Partial Public Class frmInTrayExplorer
 
     End Sub
 
+    ''' <summary>
+    ''' Finds the day of the last permit received and, when it is earlier, moves 'Date From' back to
+    ''' it, so that the first list shows every permit received since. Returns how many received
+    ''' messages that range holds.
+    ''' </summary>
+    Private Function LoadLastReceivedPermits() As Integer
+        Dim objMessageDC As New TradeNetMessageDC
+        Dim dteLastReceived As Date = MinDate()
+        Dim dtLastReceived As DataTable = objMessageDC.LoadInTrayLastReceivedRecords(mstrCRNumber, mstrUserID, mstrCurrentNode, mstrDateParam, mdteDateFrom, mdteDateTo, dteLastReceived, New DataTable)
+        If dtLastReceived.Rows.Count <> 0 AndAlso dteLastReceived < mdteDateFrom Then
+            Me.dtpDateFrom.Value = dteLastReceived
+            mdteDateFrom = dteLastReceived
+        End If
+        Return dtLastReceived.Rows.Count
+    End Function
+
 End Class

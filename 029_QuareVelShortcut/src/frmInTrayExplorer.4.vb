@@ -103,7 +103,7 @@ Partial Public Class frmInTrayExplorer
                         ' for that row.
                         Select Case strMessageType
                             Case "ERRORM"
-                                strMessageType = "ERRORM - CrimsonLogic Error Status Message"
+                                strMessageType = "ERRORM - SollaVio Error Status Message"
                             Case "STATUS"
                                 If strDocumentStatus = "Rejected" Then
                                     strMessageType = "STATUSR - Rejection Message"
@@ -274,7 +274,7 @@ Partial Public Class frmInTrayExplorer
                             oRejectionMessage = Nothing
                             rs.ReadXml(strPath & "RejectionMessageData.xml")
                             strRptFiles = strPath & "crpRejectionMessage.rpt"
-                        Case "ERRORM - CrimsonLogic Error Status Message"
+                        Case "ERRORM - SollaVio Error Status Message"
                             Dim oErrorMessage As New ErrorMessage
                             oErrorMessage.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "ERRORM")
                             WriteErrorMessageReport(oErrorMessage)
@@ -305,8 +305,8 @@ Partial Public Class frmInTrayExplorer
                         Dim downloadsFolderPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Recent)
 
                         Try
-                            For Each pdfShortcut As String In IO.Directory.GetFiles(downloadsFolderPath, "*.pdf.lnk")
-                                IO.File.Delete(pdfShortcut)
+                            For Each pdfShortcut As String In System.IO.Directory.GetFiles(downloadsFolderPath, "*.pdf.lnk")
+                                System.IO.File.Delete(pdfShortcut)
                             Next
                         Catch ex As Exception
 
@@ -409,5 +409,102 @@ Partial Public Class frmInTrayExplorer
 
     End Sub
 
+    ''' <summary>
+    ''' Gives the print routine a fresh print dialog; the routine resets and disposes it after each
+    ''' run.
+    ''' </summary>
+    Private Sub InitilizePrintDlgControls()
+        PrintDlg = New System.Windows.Forms.PrintDialog
+        PrintDlg.AllowSomePages = True
+        PrintDlg.UseEXDialog = True
+    End Sub
+
+    ''' <summary>
+    ''' Shows the selected row's permit or reply message in the report viewer: its report data is
+    ''' written first, then the viewer reads it under the key of the row's message type.
+    ''' </summary>
+    Private Sub PrintPreviewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripMenuItem.Click
+        Try
+            If dgvInTrayList.SelectedRows.Count <> 1 Then
+                MessageBox.Show("Please select only 1 record.", "Print Preview Permits/Status", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
+            Dim drRow As DataGridViewRow = dgvInTrayList.SelectedRows(0)
+            Dim strJobNo As String = drRow.Cells("Job_Number").Value.ToString
+            Dim strReport As String = drRow.Cells("Message_Type").Value.ToString.Trim
+            Select Case strReport
+                Case "IPTPMT"
+                    Dim o As New InPaymentPermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "IPTPMT")
+                    WriteNewTradeNetDeclarationReport(o.InPayment.Header, o.InPayment.HeaderRemarks, o.InPayment.HeaderCustomsProcedureCodes, New Certificate, o.InPayment.Cargo, o.InPayment.CargoTransportEquipments, o.InPayment.Transports, o.InPayment.Parties, o.InPayment.Licences, o.InPayment.SupportingDocRefs, o.InPayment.Invoices, o.InPayment.Items, o.InPayment.Summary, o.Permit)
+                Case "IPTUPT"
+                    Dim o As New InPaymentUpdatePermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "IPTUPT")
+                    WriteNewTradeNetDeclarationUpdateReport(o.InPayment.Header, o.InPayment.HeaderRemarks, o.InPayment.HeaderCustomsProcedureCodes, New Certificate, o.InPayment.Cargo, o.InPayment.CargoTransportEquipments, o.InPayment.Transports, o.InPayment.Parties, o.InPayment.Licences, o.InPayment.SupportingDocRefs, o.InPayment.Invoices, o.InPayment.Items, o.InPayment.Summary, o.Permit, o.UpdateInPayment.Amendment)
+                Case "INPPMT"
+                    Dim o As New InNonPaymentPermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "INPPMT")
+                    WriteNewTradeNetDeclarationReport(o.InNonPayment.Header, o.InNonPayment.HeaderRemarks, o.InNonPayment.HeaderCustomsProcedureCodes, New Certificate, o.InNonPayment.Cargo, o.InNonPayment.CargoTransportEquipments, o.InNonPayment.Transports, o.InNonPayment.Parties, o.InNonPayment.Licences, o.InNonPayment.SupportingDocRefs, o.InNonPayment.Invoices, o.InNonPayment.Items, o.InNonPayment.Summary, o.Permit)
+                Case "INPUPT"
+                    Dim o As New InNonPaymentUpdatePermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "INPUPT")
+                    WriteNewTradeNetDeclarationUpdateReport(o.InNonPayment.Header, o.InNonPayment.HeaderRemarks, o.InNonPayment.HeaderCustomsProcedureCodes, New Certificate, o.InNonPayment.Cargo, o.InNonPayment.CargoTransportEquipments, o.InNonPayment.Transports, o.InNonPayment.Parties, o.InNonPayment.Licences, o.InNonPayment.SupportingDocRefs, o.InNonPayment.Invoices, o.InNonPayment.Items, o.InNonPayment.Summary, o.Permit, o.UpdateInNonPayment.Amendment)
+                Case "OUTPMT"
+                    Dim o As New OutwardPermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "OUTPMT")
+                    WriteNewTradeNetDeclarationReport(o.Outward.Header, o.Outward.HeaderRemarks, o.Outward.HeaderCustomsProcedureCodes, o.Outward.Certificate, o.Outward.Cargo, o.Outward.CargoTransportEquipments, o.Outward.Transports, o.Outward.Parties, o.Outward.Licences, o.Outward.SupportingDocRefs, New Invoices, o.Outward.Items, o.Outward.Summary, o.Permit)
+                Case "OUTUPT"
+                    Dim o As New OutwardUpdatePermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "OUTUPT")
+                    WriteNewTradeNetDeclarationUpdateReport(o.Outward.Header, o.Outward.HeaderRemarks, o.Outward.HeaderCustomsProcedureCodes, o.Outward.Certificate, o.Outward.Cargo, o.Outward.CargoTransportEquipments, o.Outward.Transports, o.Outward.Parties, o.Outward.Licences, o.Outward.SupportingDocRefs, New Invoices, o.Outward.Items, o.Outward.Summary, o.Permit, o.UpdateOutward.Amendment)
+                Case "TNPPMT"
+                    Dim o As New TranshipmentMovementPermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "TNPPMT")
+                    WriteNewTradeNetDeclarationReport(o.TranshipmentMovement.Header, o.TranshipmentMovement.HeaderRemarks, o.TranshipmentMovement.HeaderCustomsProcedureCodes, New Certificate, o.TranshipmentMovement.Cargo, o.TranshipmentMovement.CargoTransportEquipments, o.TranshipmentMovement.Transports, o.TranshipmentMovement.Parties, o.TranshipmentMovement.Licences, o.TranshipmentMovement.SupportingDocRefs, New Invoices, o.TranshipmentMovement.Items, o.TranshipmentMovement.Summary, o.Permit)
+                Case "TNPUPT"
+                    Dim o As New TranshipmentMovementUpdatePermit
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "TNPUPT")
+                    WriteNewTradeNetDeclarationUpdateReport(o.TranshipmentMovement.Header, o.TranshipmentMovement.HeaderRemarks, o.TranshipmentMovement.HeaderCustomsProcedureCodes, New Certificate, o.TranshipmentMovement.Cargo, o.TranshipmentMovement.CargoTransportEquipments, o.TranshipmentMovement.Transports, o.TranshipmentMovement.Parties, o.TranshipmentMovement.Licences, o.TranshipmentMovement.SupportingDocRefs, New Invoices, o.TranshipmentMovement.Items, o.TranshipmentMovement.Summary, o.Permit, o.UpdateTranshipmentMovement.Amendment)
+                Case "COODCI"
+                    Dim o As New CertificateOfOriginApproval
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "COODCI")
+                    WriteNewTradeNetDeclarationReport(o.CertificateOfOrigin.Header, o.CertificateOfOrigin.HeaderRemarks, New HeaderCustomsProcedureCodes, New Certificate, New Cargo, New CargoTransportEquipments, o.CertificateOfOrigin.Transports, o.CertificateOfOrigin.Parties, New Licences, o.CertificateOfOrigin.SupportingDocRefs, New Invoices, o.CertificateOfOrigin.Items, o.CertificateOfOrigin.Summary, o.Header)
+                Case "STATUS"
+                    If drRow.Cells("Document_Status").Value.ToString.Trim = "Rejected" Then
+                        Dim o As New RejectionMessage
+                        o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "STATUS", "R")
+                        WriteRejectionMessageReport(o)
+                        strReport = "STATUSR"
+                    Else
+                        Dim o As New ApprovalMessage
+                        o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "STATUS", "A")
+                        WriteApprovalMessageReport(o)
+                        strReport = "STATUSA"
+                    End If
+                Case "ERRORM"
+                    Dim o As New ErrorMessage
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID, "ERRORM")
+                    WriteErrorMessageReport(o)
+                Case "FEEMSG"
+                    Dim o As New FeeMessage
+                    o.LoadRecord(strJobNo, mstrCRNumber, mstrUserID)
+                    WriteFeeMessageReport(o)
+                Case Else
+                    Exit Sub
+            End Select
+            If mfrmCCP IsNot Nothing AndAlso Not mfrmCCP.IsDisposed Then mfrmCCP.Dispose()
+            mfrmCCP = New CalnoRix.Windows.Control.Base.frmReportViewer(strReport)
+            mfrmCCP.WindowState = FormWindowState.Maximized
+            mfrmCCP.Show()
+        Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at InTray Print Preview: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        Finally
+            FlushMemory()
+        End Try
+    End Sub
 
 End Class

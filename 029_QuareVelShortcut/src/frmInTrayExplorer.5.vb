@@ -118,7 +118,7 @@ Partial Public Class frmInTrayExplorer
                     ' character, or the row falls into the unloaded-report path.
                     Select Case lstrMessageType
                         Case "ERRORM"
-                            lstrMessageType = "ERRORM - CrimsonLogic Error Status Message"
+                            lstrMessageType = "ERRORM - SollaVio Error Status Message"
                         Case "STATUS"
                             ' A STATUS row whose document status is neither Rejected nor Approved
                             ' keeps the bare "STATUS" value. No report case matches it, so the
@@ -506,7 +506,7 @@ Partial Public Class frmInTrayExplorer
 
                         lobjRejectionMessage = Nothing
 
-                    Case "ERRORM - CrimsonLogic Error Status Message"
+                    Case "ERRORM - SollaVio Error Status Message"
                         Dim lobjErrorMessage As New QuareVel.UC.ErrorMessage
 
                         lobjErrorMessage.LoadRecord(lstrJobNumber, mstrCRNumber, mstrUserID, "ERRORM")

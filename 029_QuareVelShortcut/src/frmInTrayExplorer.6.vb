@@ -109,7 +109,6 @@ Partial Public Class frmInTrayExplorer
                 ' filling and editing are denied.
                 objSecuritySettings.PermitPrint = True
                 objSecuritySettings.PermitFullQualityPrint = True
-                objSecuritySettings.PermitAccessibilityExtractContent = True
                 objSecuritySettings.PermitExtractContent = True
                 objSecuritySettings.PermitAnnotations = False
                 objSecuritySettings.PermitAssembleDocument = False

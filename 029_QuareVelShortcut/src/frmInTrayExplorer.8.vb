@@ -236,4 +236,33 @@ Partial Public Class frmInTrayExplorer
 
     End Sub
 
+    ''' <summary>
+    ''' Deletes the selected received messages from the in-tray after the user confirms, then lists
+    ''' the current folder again.
+    ''' </summary>
+    Private Sub tsmDeletePermit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmDeletePermit.Click, BindingNavigatorDeleteItem.Click
+        Dim objMessage As New TradeNetMessage
+        Try
+            If dgvInTrayList.SelectedRows.Count = 0 Then
+                MessageBox.Show("Please select Job Number(s) to delete.", "InTray Explorer - Delete Permit", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
+            If MessageBox.Show("Are you sure you want to delete the selected Job Number(s)?", "InTray Explorer - Delete Permit", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.Yes Then
+                Exit Sub
+            End If
+            For Each drRow As DataGridViewRow In dgvInTrayList.SelectedRows
+                objMessage.Delete_By_Message_Type(drRow.Cells("Job_Number").Value.ToString.Trim, mstrCRNumber, mstrUserID, drRow.Cells("Message_Type").Value.ToString.Trim)
+            Next
+            tviewInTray_Select(mstrItemMenuSelect)
+        Catch ex As Exception
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        Finally
+            objMessage = Nothing
+            FlushMemory()
+        End Try
+    End Sub
+
 End Class

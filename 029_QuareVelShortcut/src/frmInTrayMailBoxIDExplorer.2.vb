@@ -161,8 +161,8 @@ Partial Class frmInTrayMailBoxIDExplorer
 
                     'Check messagetypes for Permit Status
                     Select Case lstrMessageType
-                        Case "ERRORM" 'Crimson Logic Error
-                            lstrMessageType = "ERRORM - CrimsonLogic Error Status Message" 'Status
+                        Case "ERRORM" 'SollaVio Error
+                            lstrMessageType = "ERRORM - SollaVio Error Status Message" 'Status
                         ' STATUS becomes a rejection or a cancellation approval label only for
                         ' Document_Status "Rejected" or "Approved". Any other value leaves
                         ' "STATUS", which matches no export case.
@@ -474,7 +474,7 @@ Partial Class frmInTrayMailBoxIDExplorer
 
                         lbolIsGenReportDoc = True
 
-                    Case "ERRORM - CrimsonLogic Error Status Message" 'Crimson Logic Error Status Message
+                    Case "ERRORM - SollaVio Error Status Message" 'SollaVio Error Status Message
                         lobjErrorMessage = New ErrorMessage
                         With lobjErrorMessage
                             .LoadRecord(lstrCargoKey, lstrCRNumber, lstrUserID, "ERRORM")
@@ -625,5 +625,26 @@ Partial Class frmInTrayMailBoxIDExplorer
         End Try
     End Sub
 #End Region
+
+    ''' <summary>
+    ''' Deletes the temporary permit RTF files an export leaves in the folder; a failed delete is
+    ''' ignored.
+    ''' </summary>
+    Private Sub ClearTempPermitRTF(ByVal strFilePath As String)
+        Try
+            For Each strFilename As String In System.IO.Directory.GetFiles(strFilePath, "*.rtf")
+                System.IO.File.Delete(strFilename)
+            Next
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Public Sub FlushMemory()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            SetProcessWorkingSetSize(Process.GetCurrentProcess.Handle, -1, -1)
+        End If
+    End Sub
 
 End Class

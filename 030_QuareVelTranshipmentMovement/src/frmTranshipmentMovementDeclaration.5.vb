@@ -357,7 +357,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
         End If
     End Sub
 
-    Private Sub mbsItems_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsItems_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.CurrentChanged
         Dim intTabIndex As Integer
         intTabIndex = 0
         Try
@@ -415,7 +415,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
         End Try
     End Sub
 
-    Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.PositionChanged
         Dim intTabIndex As Integer
         intTabIndex = 0
         Try

@@ -300,7 +300,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
         End Try
     End Sub
 #Region "State Change Notification, tabInvoice_Selecting"
-    Private Sub State_Change(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub State_Change(ByVal sender As Object, ByVal e As EventArgs) Handles mobjDeclarationField.StateChange
         ' sender carries a message of the form "Name=State". For "SaveItem=Enable", InStr returns
         ' 9, so Substring(9) gives "Enable" and Substring(0, 8) gives "SaveItem".
         Dim strMessage As String = sender
@@ -416,7 +416,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
     ''' Yes saves and closes through the save handler. No closes without saving and leaves the
     ''' per-job HS code file in place. Cancel deletes that file and keeps the form open.
     ''' </summary>
-    Private Sub frmTranshipmentMovementDeclaration_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmTranshipmentMovementDeclaration_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim myResult As DialogResult
         If mbolSaved = False Then
             myResult = MessageBox.Show("Do you want to SAVE your declaration before you exit?", "Transhipment Movement - Exit", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)

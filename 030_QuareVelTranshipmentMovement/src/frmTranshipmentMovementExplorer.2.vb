@@ -442,7 +442,7 @@ Partial Public Class frmTranshipmentMovementExplorer
     End Sub
 
 #Region "   tviewPermit"
-    Private Sub tviewTranshipment_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewTranshipment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewTranshipment.Click
         mbolTranshipmentClicked = True
         Timer1.Enabled = True
     End Sub
@@ -664,7 +664,7 @@ ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvTrans
             My.Settings.Save()
 
 
-        Catch confEx As Configuration.ConfigurationException
+        Catch confEx As System.Configuration.ConfigurationException
             Dim strConfFile As String = confEx.Filename.ToString
             ' Prompt to Load from Factory Settings'
             If MessageBox.Show("TNPDEC/TNPPMT - Explorer has detected that your user settings file has become corrupted.This may be due to a crash or improper exiting of the program. TNPDEC/TNPPMT - Explorer must reset your user settings in order to continue." & vbCrLf & vbCrLf & _
@@ -687,7 +687,7 @@ ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvTrans
             ' Reset returns every user setting to its default, including the saved column layout.
             My.Settings.Reset()
 
-        Catch confEx As Configuration.ConfigurationException
+        Catch confEx As System.Configuration.ConfigurationException
             Dim strConfFile As String = confEx.Filename.ToString
             ' Prompt to Load from Factory Settings'
             If MessageBox.Show("TNPDEC/TNPPMT - Explorer has detected that your user settings file has become corrupted.This may be due to a crash or improper exiting of the program. TNPDEC/TNPPMT - Explorer must reset your user settings in order to continue." & vbCrLf & vbCrLf & _

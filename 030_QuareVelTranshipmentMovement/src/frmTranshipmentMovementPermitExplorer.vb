@@ -451,7 +451,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
     ''' Only sets a flag and starts the timer. The reload runs on the next tick, outside the click
     ''' event.
     ''' </summary>
-    Private Sub tviewTranshipment_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewTranshipment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewTranshipment.Click
         mbolTranshipmentPermitClicked = True
         Timer1.Enabled = True
     End Sub
@@ -651,11 +651,11 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         End Try
     End Sub
 
-    Private Sub frmCCPExplorer_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+    Private Sub frmCCPExplorer_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         Dim intIndex As Integer
         Dim Colsize As Windows.Forms.DataGridViewColumn
         Dim objCollection As Specialized.StringCollection
-        Dim ex As Configuration.ConfigurationException
+        Dim ex As System.Configuration.ConfigurationException
 
         Try
             objCollection = New Specialized.StringCollection()
@@ -693,7 +693,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         Try
             ' Resets every user setting to its default, including the saved column layout.
             My.Settings.Reset()
-        Catch ex As Configuration.ConfigurationException
+        Catch ex As System.Configuration.ConfigurationException
             Dim filename As String = ex.Filename.ToString()
 
             If MessageBox.Show("TNPDEC/TNPPMT - Explorer has detected that your user settings file has become corrupted." +

@@ -8,7 +8,6 @@ using CalnoRix.Utilities;
 using TradEConnectShared.Interfaces;
 using CalnoRix.Reports;
 using TradEConnectDC;
-using TradEConnectDC.View;
 using QuareVel.Business.Rules;
 
 namespace QuareVel.TranshipmentMovementUpdate

@@ -48,7 +48,7 @@ Public Class InNonPaymentUpdate
         End Set
     End Property
 
-    Property UpdateRecord() As Update
+    Property InNonPaymentUpdate() As Update
         Get
             Return mobjUpdate
         End Get
@@ -270,7 +270,7 @@ Public Class InNonPaymentUpdate
     ''' </summary>
     Public ReadOnly Property UpdateUpdateIndicator() As String
         Get
-            Return UpdateRecord.UpdateIndicatorCode
+            Return Me.InNonPaymentUpdate.UpdateIndicatorCode
         End Get
     End Property
 
@@ -340,7 +340,7 @@ Public Class InNonPaymentUpdate
 #Region " Construction "
 
     ''' <summary>
-    ''' Leaves the rules, the declaration and the update record unset. InNonPayment and UpdateRecord
+    ''' Leaves the rules, the declaration and the update record unset. InNonPayment and InNonPaymentUpdate
     ''' must be assigned before the read-through properties or the record methods are used.
     ''' </summary>
     Public Sub New()
@@ -422,12 +422,12 @@ Public Class InNonPaymentUpdate
     ''' </summary>
     Public Sub Rollback(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
         InNonPayment.Rollback(strJobNumber, strCRNumber, strUserID)
-        UpdateRecord.Rollback()
+        Me.InNonPaymentUpdate.Rollback()
     End Sub
 
     Public Sub Rollback(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
         InNonPayment.Rollback(strJobNumber, strCRNumber, strUserID, strMessageType)
-        UpdateRecord.Rollback()
+        Me.InNonPaymentUpdate.Rollback()
     End Sub
 
     ''' <summary>
@@ -573,7 +573,7 @@ Public Class InNonPaymentUpdate
     ''' </summary>
     Public Sub Delete()
         InNonPayment.Delete()
-        UpdateRecord.Delete()
+        Me.InNonPaymentUpdate.Delete()
     End Sub
 
     ''' <summary>
@@ -581,7 +581,7 @@ Public Class InNonPaymentUpdate
     ''' declaration. An exception from the first call leaves the second unsaved.
     ''' </summary>
     Public Sub Save()
-        UpdateRecord.Save()
+        Me.InNonPaymentUpdate.Save()
         InNonPayment.Save()
     End Sub
 
@@ -591,7 +591,7 @@ Public Class InNonPaymentUpdate
     ''' </summary>
     Public Sub Update()
         InNonPayment.Update()
-        UpdateRecord.Update()
+        Me.InNonPaymentUpdate.Update()
     End Sub
 
 #End Region

@@ -132,7 +132,7 @@ Public Class InNonPaymentUpdates
 
                 ' This is an exact, case-sensitive match on the header's indicator code. A row
                 ' that fails the match has still paid the cost of LoadRecord.
-                If objInNonPaymentUpdate.UpdateRecord.UpdateIndicatorCode = strUpdateIndicator Then
+                If objInNonPaymentUpdate.InNonPaymentUpdate.UpdateIndicatorCode = strUpdateIndicator Then
                     Add(objInNonPaymentUpdate)
                 End If
             Next
@@ -162,7 +162,7 @@ Public Class InNonPaymentUpdates
                 objInNonPaymentUpdate = New InNonPaymentUpdate(Convert.ToString(objRow("Job_Number")).Trim, Convert.ToString(objRow("CR_Number")).Trim, Convert.ToString(objRow("User_ID")).Trim, Convert.ToString(objRow("Message_Type")).Trim)
                 objInNonPaymentUpdate.LoadRecord(Convert.ToString(objRow("Job_Number")).Trim, Convert.ToString(objRow("CR_Number")).Trim, Convert.ToString(objRow("User_ID")).Trim, Convert.ToString(objRow("Message_Type")).Trim)
 
-                If objInNonPaymentUpdate.UpdateRecord.UpdateIndicatorCode = strUpdateIndicator Then
+                If objInNonPaymentUpdate.InNonPaymentUpdate.UpdateIndicatorCode = strUpdateIndicator Then
                     Add(objInNonPaymentUpdate)
                 End If
 

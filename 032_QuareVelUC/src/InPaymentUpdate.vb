@@ -38,7 +38,7 @@ Public Class InPaymentUpdate
         End Set
     End Property
 
-    Public Property UpdateDetails() As Update
+    Public Property InPaymentUpdate() As Update
         Get
             Return mobjUpdate
         End Get
@@ -287,11 +287,11 @@ Public Class InPaymentUpdate
     End Property
 
     ''' <summary>
-    ''' Reads through UpdateDetails, which the parameterless constructor does not create.
+    ''' Reads through InPaymentUpdate, which the parameterless constructor does not create.
     ''' </summary>
     ReadOnly Property UpdateUpdateIndicator() As String
         Get
-            Return UpdateDetails.UpdateIndicatorCode
+            Return Me.InPaymentUpdate.UpdateIndicatorCode
         End Get
     End Property
 
@@ -365,7 +365,7 @@ Public Class InPaymentUpdate
 #Region "Public Methods"
 
     ''' <summary>
-    ''' Creates no child records here, so InPayment and UpdateDetails must be assigned before
+    ''' Creates no child records here, so InPayment and InPaymentUpdate must be assigned before
     ''' loading, saving or reading the header properties.
     ''' </summary>
     Public Sub New()
@@ -643,16 +643,16 @@ Public Class InPaymentUpdate
     End Sub
 
     ''' <summary>
-    ''' UpdateDetails is saved before InPayment in every branch. In the "Refund" branch the refund
+    ''' InPaymentUpdate is saved before InPayment in every branch. In the "Refund" branch the refund
     ''' and its supporting docs go before InPayment.
     ''' </summary>
     Public Sub Save()
 
         If mstrUpdateType = "Cancellation" Then
-            UpdateDetails.Save()
+            Me.InPaymentUpdate.Save()
             Me.InPayment.Save()
         ElseIf mstrUpdateType = "Refund" Then
-            UpdateDetails.Save()
+            Me.InPaymentUpdate.Save()
             If Not Me.Refund Is Nothing Then
 
                 Me.Refund.Save()
@@ -677,21 +677,21 @@ Public Class InPaymentUpdate
 
             Me.InPayment.Save()
         Else
-            UpdateDetails.Save()
+            Me.InPaymentUpdate.Save()
             Me.InPayment.Save()
         End If
 
     End Sub
 
     ''' <summary>
-    ''' Order is InPayment, then UpdateDetails, then Refund only when one exists.
+    ''' Order is InPayment, then InPaymentUpdate, then Refund only when one exists.
     ''' </summary>
     Sub Update()
 
         Try
 
             Me.InPayment.Update()
-            UpdateDetails.Update()
+            Me.InPaymentUpdate.Update()
 
             If Me.Refund Is Nothing Then
                 Exit Sub

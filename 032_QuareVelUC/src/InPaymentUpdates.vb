@@ -101,7 +101,7 @@ Public Class InPaymentUpdates
                 objInPaymentUpdate.LoadRecord(Convert.ToString(objDR.Item("Job_Number")).Trim, Convert.ToString(objDR.Item("CR_Number")).Trim, Convert.ToString(objDR.Item("User_ID")).Trim, Convert.ToString(objDR.Item("Message_Type")).Trim)
                 ' The match is exact and case-sensitive. Records that do not match are still
                 ' loaded, then dropped.
-                If objInPaymentUpdate.UpdateDetails.UpdateIndicatorCode = strUpdateIndicator Then
+                If objInPaymentUpdate.InPaymentUpdate.UpdateIndicatorCode = strUpdateIndicator Then
                     Me.Add(objInPaymentUpdate)
                 End If
             Next

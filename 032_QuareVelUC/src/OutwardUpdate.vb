@@ -51,7 +51,7 @@ Public Class OutwardUpdate
         End Set
     End Property
 
-    Public Property UpdateInfo() As Update
+    Public Property OutwardUpdate() As Update
         Get
             Return mobjUpdate
         End Get
@@ -261,8 +261,8 @@ Public Class OutwardUpdate
 
     Public ReadOnly Property UpdateUpdateIndicator() As String
         Get
-            ' Comes from the update record, not from Outward, so it needs UpdateInfo to be set.
-            Return Me.UpdateInfo.UpdateIndicatorCode
+            ' Comes from the update record, not from Outward, so it needs OutwardUpdate to be set.
+            Return Me.OutwardUpdate.UpdateIndicatorCode
         End Get
     End Property
 
@@ -334,7 +334,7 @@ Public Class OutwardUpdate
     ' *********************************************
 
     Public Sub New()
-        ' Leaves Outward, UpdateInfo and the rules collection unset. Callers must assign them
+        ' Leaves Outward, OutwardUpdate and the rules collection unset. Callers must assign them
         ' before reading any header property.
         MyBase.New()
 

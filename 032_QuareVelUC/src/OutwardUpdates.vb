@@ -304,7 +304,7 @@ Public Class OutwardUpdates
 
                 '	This is the part that we implement the Update Indicator condition by selecting only the
                 '	records that satisfy the update indicator condition.
-                If oOutwardUpdate.UpdateInfo.UpdateIndicatorCode = strUpdateIndicator Then
+                If oOutwardUpdate.OutwardUpdate.UpdateIndicatorCode = strUpdateIndicator Then
                     '	Add to collection
                     Add(oOutwardUpdate)
                 End If
@@ -372,7 +372,7 @@ Public Class OutwardUpdates
                                     Convert.ToString(odrRecord.Item("Message_Type")).Trim)
                 '	This is the part that we implement the Update Indicator condition by selecting only the
                 '	records that satisfy the update indicator condition.
-                If oOutwardUpdate.UpdateInfo.UpdateIndicatorCode = strUpdateIndicator Then
+                If oOutwardUpdate.OutwardUpdate.UpdateIndicatorCode = strUpdateIndicator Then
                     '	Add to collection
                     Add(oOutwardUpdate)
                 End If

@@ -36,7 +36,7 @@ Public Class TranshipmentMovementUpdate
         End Set
     End Property
 
-    Public Property UpdateDetails() As Update
+    Public Property TranshipmentMovementUpdate() As Update
         Get
             Return mobjUpdate
         End Get
@@ -241,11 +241,11 @@ Public Class TranshipmentMovementUpdate
     End Property
 
     ''' <summary>
-    ''' Reads the indicator code from UpdateDetails, not from the movement header.
+    ''' Reads the indicator code from TranshipmentMovementUpdate, not from the movement header.
     ''' </summary>
     Public ReadOnly Property UpdateUpdateIndicator() As String
         Get
-            Return Me.UpdateDetails.UpdateIndicatorCode
+            Return Me.TranshipmentMovementUpdate.UpdateIndicatorCode
         End Get
     End Property
 
@@ -382,7 +382,7 @@ Public Class TranshipmentMovementUpdate
     End Sub
 
     ''' <summary>
-    ''' Rolls back the movement only. UpdateDetails keeps whatever values it holds.
+    ''' Rolls back the movement only. TranshipmentMovementUpdate keeps whatever values it holds.
     ''' </summary>
     Public Sub Rollback(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
 
@@ -521,7 +521,7 @@ Public Class TranshipmentMovementUpdate
     ''' details have already been saved.
     ''' </summary>
     Public Overloads Sub Save()
-        Me.UpdateDetails.Save()
+        Me.TranshipmentMovementUpdate.Save()
         Me.TranshipmentMovement.Save()
     End Sub
 
@@ -531,7 +531,7 @@ Public Class TranshipmentMovementUpdate
     ''' first, then the movement.
     ''' </summary>
     Public Shadows Sub Update()
-        Me.UpdateDetails.Update()
+        Me.TranshipmentMovementUpdate.Update()
         Me.TranshipmentMovement.Update()
     End Sub
 

@@ -155,7 +155,7 @@ Public Class TranshipmentMovementUpdates
 
                 ' This is where the update indicator is applied for this overload. Only records
                 ' whose header code equals strUpdateIndicator exactly, case included, are kept.
-                If oTranshipmentMovementUpdate.UpdateDetails.UpdateIndicatorCode = strUpdateIndicator Then
+                If oTranshipmentMovementUpdate.TranshipmentMovementUpdate.UpdateIndicatorCode = strUpdateIndicator Then
                     Add(oTranshipmentMovementUpdate)
                 End If
 
@@ -196,7 +196,7 @@ Public Class TranshipmentMovementUpdates
 
                 ' The data layer already received strUpdateIndicator, and this check filters again
                 ' on the loaded header. A record is kept only if both agree.
-                If oTranshipmentMovementUpdate.UpdateDetails.UpdateIndicatorCode = strUpdateIndicator Then
+                If oTranshipmentMovementUpdate.TranshipmentMovementUpdate.UpdateIndicatorCode = strUpdateIndicator Then
                     Add(oTranshipmentMovementUpdate)
                 End If
 

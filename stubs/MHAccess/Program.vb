@@ -1,13 +1,16 @@
 ' Stand-in for the mail-exchange client's command-line program MHAccess.exe, which can't be had here
 ' (its message service can't be reached). It does on this machine what the program expects of it.
 ' Started as "MHAccess.exe [<folder>\]<mailbox>.pro", the profile named relative to this program's
-' folder (the communication directory), it carries out the command files send.msg and then recv.msg
-' in the profile's folder, a command a line, in fields "name=value" split by "|":
+' folder (the communication directory), it carries out the command files send.msg, recv.msg and
+' pwd.msg in the profile's folder, a command a line, in fields "name=value" split by "|":
 '   Command=Submit|filename=<file>|...[|attachment_files=<a>,<b>]  copies the file and its
 '       attachments into the client's outbox, the folder outbox beside this program;
 '   Command=Receive[|dir=<folder>]  moves the files of the client's inbox, the folder inbox beside
-'       this program, into the folder named, or into inmsg in the profile's folder.
-' It then writes pmmout.msg there with a line for each file submitted or received,
+'       this program, into the folder named, or into inmsg in the profile's folder;
+'   Command=ChangePassword|old_pwd=<old>|new_pwd=<new>  keeps the new password in the profile,
+'       refusing when the profile holds another than the old one.
+' It then writes pmmout.msg there with a line for each file submitted or received (for a password,
+' the profile),
 ' "Job No <n>|Command=<command>|filename=<file>|ErrorMsg=null" (the error in place of null when it
 ' failed), and phoenix.sta: 0 when every job went well, else -1; the mailbox; the count of jobs
 ' done. Each job is also added to the trace phoenix.trc. It ends with 0, or 1 after an error.
@@ -20,13 +23,15 @@ Module Program
             Console.Error.WriteLine("Usage: MHAccess.exe <mailbox>.pro")
             Return 1
         End If
-        Dim strHome As String = AppDomain.CurrentDomain.BaseDirectory
+        ' Its own folder, from the path it was started by: the program names it with backslashes, which
+        ' Mono leaves in the path, so that its base directory would be the folder above.
+        Dim strHome As String = Path.GetDirectoryName(LocalPath(Reflection.Assembly.GetEntryAssembly().Location))
         Dim strProfile As String = Path.Combine(strHome, LocalPath(args(0)))
         Dim strWork As String = Path.GetDirectoryName(strProfile)
         Dim lstJobs As New List(Of String)
         Dim intFailed As Integer = 0
 
-        For Each strCommandFile As String In {"send.msg", "recv.msg"}
+        For Each strCommandFile As String In {"send.msg", "recv.msg", "pwd.msg"}
             If Not File.Exists(Path.Combine(strWork, strCommandFile)) Then Continue For
             For Each strLine As String In File.ReadAllLines(Path.Combine(strWork, strCommandFile))
                 If strLine.Trim = "" Then Continue For
@@ -63,6 +68,17 @@ Module Program
                             File.Move(strReceived, strDestination)
                             AddJob(lstJobs, intFailed, strCommand, strDestination, Nothing)
                         Next
+                    Case "changepassword"
+                        Dim lstProfile As List(Of String) = If(File.Exists(strProfile), File.ReadAllLines(strProfile).ToList, New List(Of String) From {"Mailbox=" & Path.GetFileNameWithoutExtension(strProfile)})
+                        Dim strStored As String = lstProfile.FirstOrDefault(Function(l) l.StartsWith("Password="))
+                        If strStored IsNot Nothing AndAlso strStored <> "Password=" & FieldOf(dicFields, "old_pwd") Then
+                            AddJob(lstJobs, intFailed, strCommand, strProfile, "Wrong password")
+                        Else
+                            lstProfile.Remove(strStored)
+                            lstProfile.Add("Password=" & FieldOf(dicFields, "new_pwd"))
+                            File.WriteAllLines(strProfile, lstProfile)
+                            AddJob(lstJobs, intFailed, strCommand, strProfile, Nothing)
+                        End If
                     Case Else
                         AddJob(lstJobs, intFailed, strCommand, "", "Unknown command: " & strCommand)
                 End Select

@@ -13,12 +13,15 @@ Public Class frmMHXWin
     End Sub
 
     Public Sub New()
-        Text = "MHX - " & AppDomain.CurrentDomain.BaseDirectory
+        ' Its own folder, from the path it was started by: the program names it with backslashes, which
+        ' Mono leaves in the path, so that its base directory would be the folder above.
+        Dim strHome As String = Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location.Replace("\"c, Path.DirectorySeparatorChar))
+        Text = "MHX - " & strHome
         Size = New Size(600, 400)
         Controls.Add(txtFolders)
         Dim lstLines As New List(Of String)
         For Each strFolder As String In {"outbox", "inbox"}
-            Dim strPath As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, strFolder)
+            Dim strPath As String = Path.Combine(strHome, strFolder)
             lstLines.Add(strFolder & ":")
             If Directory.Exists(strPath) Then lstLines.AddRange(Directory.GetFiles(strPath).Select(Function(f) "  " & Path.GetFileName(f)))
             lstLines.Add("")

@@ -1,0 +1,269 @@
+' Designer part: the layout of the list form, built the way the other explorers of the
+' program lay theirs out (dates on top, folders left, list right, status bar below).
+
+Partial Class frmInNonPaymentPermitExplorer
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents pnlTop As System.Windows.Forms.Panel
+    Friend WithEvents statStripInNonPayment As System.Windows.Forms.StatusStrip
+    Friend WithEvents SplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents tsStatusCRNumber As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents NewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolBarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusBarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FoldersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DetailsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LargeIconsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ListToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SmallIconsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FoldersToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ListViewToolStripButton As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.dgvInNonPaymentList = New System.Windows.Forms.DataGridView
+        Me.bnInNonPaymentList = New System.Windows.Forms.BindingNavigator(Me.components)
+        Me.tviewInNonPayment = New System.Windows.Forms.TreeView
+        Me.statStripInNonPayment = New System.Windows.Forms.StatusStrip
+        Me.SplitContainer = New System.Windows.Forms.SplitContainer
+        Me.pnlTop = New System.Windows.Forms.Panel
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.lblTotalMatch = New System.Windows.Forms.Label
+        Me.lblSearchResultInfo = New System.Windows.Forms.Label
+        Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.pnlColumns = New System.Windows.Forms.Panel
+        Me.PnlDecColumns1 = New QuareVel.InNonPayment.pnlDecColumns
+        Me.CmnuColumns = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.dtpDateFrom = New CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
+        Me.dtpDateTo = New CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
+        Me.BindingNavigatorMoveFirstItem = New System.Windows.Forms.ToolStripButton
+        Me.BindingNavigatorMovePreviousItem = New System.Windows.Forms.ToolStripButton
+        Me.BindingNavigatorSeparator = New System.Windows.Forms.ToolStripSeparator
+        Me.BindingNavigatorPositionItem = New System.Windows.Forms.ToolStripTextBox
+        Me.BindingNavigatorCountItem = New System.Windows.Forms.ToolStripLabel
+        Me.BindingNavigatorSeparator1 = New System.Windows.Forms.ToolStripSeparator
+        Me.BindingNavigatorMoveNextItem = New System.Windows.Forms.ToolStripButton
+        Me.BindingNavigatorMoveLastItem = New System.Windows.Forms.ToolStripButton
+        Me.BindingNavigatorSeparator2 = New System.Windows.Forms.ToolStripSeparator
+        Me.BindingNavigatorAddNewItem = New System.Windows.Forms.ToolStripButton
+        Me.BindingNavigatorDeleteItem = New System.Windows.Forms.ToolStripButton
+        Me.txtFind = New System.Windows.Forms.ToolStripLabel
+        Me.tspFind = New System.Windows.Forms.ToolStripTextBox
+        Me.btnSearch = New System.Windows.Forms.ToolStripButton
+        Me.btnFindNext = New System.Windows.Forms.ToolStripButton
+        Me.mnuDuplicate = New System.Windows.Forms.ToolStripMenuItem
+        Me.ToolStripSeparator9 = New System.Windows.Forms.ToolStripSeparator
+        Me.MnuPrintPreview = New System.Windows.Forms.ToolStripMenuItem
+        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripSeparator
+        Me.DeleteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripSeparator
+        Me.RetoreDefaultsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuClose = New System.Windows.Forms.ToolStripMenuItem
+        Me.tsbSortAsc = New System.Windows.Forms.ToolStripMenuItem
+        Me.tsbSortDesc = New System.Windows.Forms.ToolStripMenuItem
+        Me.ToolStripMenuItem7 = New System.Windows.Forms.ToolStripSeparator
+        Me.tsbSelectColumns = New System.Windows.Forms.ToolStripMenuItem
+        Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel
+        Me.tsStatusCRNumber = New System.Windows.Forms.ToolStripStatusLabel
+        Me.tsStatusUserID = New System.Windows.Forms.ToolStripStatusLabel
+        Me.tsStatusMailboxID = New System.Windows.Forms.ToolStripStatusLabel
+        Me.tsStatusDateFormat = New System.Windows.Forms.ToolStripStatusLabel
+        Me.ToolStripProgressBar1 = New System.Windows.Forms.ToolStripProgressBar
+        Me.btnOK = New System.Windows.Forms.Button
+        Me.btnCancel = New System.Windows.Forms.Button
+        Me.btnReset = New System.Windows.Forms.Button
+        Me.cmdSelectAll = New System.Windows.Forms.Button
+        Me.btnHide = New System.Windows.Forms.Button
+        Me.NewToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ToolBarToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.StatusBarToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.FoldersToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.DetailsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.LargeIconsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ListToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.SmallIconsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.TileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.FoldersToolStripButton = New System.Windows.Forms.ToolStripButton
+        Me.ListViewToolStripButton = New System.Windows.Forms.ToolStripDropDownButton
+        Me.ToolStrip = New System.Windows.Forms.ToolStrip
+        Me.DuplicateToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.PrintPreviewToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        CType(Me.dgvInNonPaymentList, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.bnInNonPaymentList, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.bnInNonPaymentList.SuspendLayout()
+        Me.SplitContainer.Panel1.SuspendLayout()
+        Me.SplitContainer.Panel2.SuspendLayout()
+        Me.SplitContainer.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'pnlTop: the date range and the search result count
+        '
+        Me.pnlTop.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlTop.Height = 34
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(8, 10)
+        Me.Label1.Text = "Date From :"
+        Me.dtpDateFrom.Location = New System.Drawing.Point(80, 6)
+        Me.dtpDateFrom.Size = New System.Drawing.Size(130, 20)
+        Me.dtpDateFrom.Name = "dtpDateFrom"
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(225, 10)
+        Me.Label2.Text = "Date To :"
+        Me.dtpDateTo.Location = New System.Drawing.Point(285, 6)
+        Me.dtpDateTo.Size = New System.Drawing.Size(130, 20)
+        Me.dtpDateTo.Name = "dtpDateTo"
+        Me.lblTotalMatch.AutoSize = True
+        Me.lblTotalMatch.Location = New System.Drawing.Point(440, 10)
+        Me.pnlTop.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.dtpDateFrom, Me.Label2, Me.dtpDateTo, Me.lblTotalMatch})
+        '
+        'SplitContainer: the tree on the left, the list on the right
+        '
+        Me.SplitContainer.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitContainer.SplitterDistance = 200
+        Me.SplitContainer.Panel1.Controls.Add(Me.tviewInNonPayment)
+        Me.SplitContainer.Panel2.Controls.Add(Me.pnlColumns)
+        Me.SplitContainer.Panel2.Controls.Add(Me.lblSearchResultInfo)
+        Me.SplitContainer.Panel2.Controls.Add(Me.dgvInNonPaymentList)
+        Me.SplitContainer.Panel2.Controls.Add(Me.bnInNonPaymentList)
+        Me.tviewInNonPayment.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tviewInNonPayment.HideSelection = False
+        Me.tviewInNonPayment.Name = "tviewInNonPayment"
+        '
+        'bnInNonPaymentList
+        '
+        Me.bnInNonPaymentList.AddNewItem = Me.BindingNavigatorAddNewItem
+        Me.bnInNonPaymentList.CountItem = Me.BindingNavigatorCountItem
+        Me.bnInNonPaymentList.DeleteItem = Nothing
+        Me.bnInNonPaymentList.MoveFirstItem = Me.BindingNavigatorMoveFirstItem
+        Me.bnInNonPaymentList.MoveLastItem = Me.BindingNavigatorMoveLastItem
+        Me.bnInNonPaymentList.MoveNextItem = Me.BindingNavigatorMoveNextItem
+        Me.bnInNonPaymentList.MovePreviousItem = Me.BindingNavigatorMovePreviousItem
+        Me.bnInNonPaymentList.PositionItem = Me.BindingNavigatorPositionItem
+        Me.bnInNonPaymentList.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BindingNavigatorMoveFirstItem, Me.BindingNavigatorMovePreviousItem, Me.BindingNavigatorSeparator, Me.BindingNavigatorPositionItem, Me.BindingNavigatorCountItem, Me.BindingNavigatorSeparator1, Me.BindingNavigatorMoveNextItem, Me.BindingNavigatorMoveLastItem, Me.BindingNavigatorSeparator2, Me.BindingNavigatorAddNewItem, Me.BindingNavigatorDeleteItem, Me.txtFind, Me.tspFind, Me.btnSearch, Me.btnFindNext})
+        Me.bnInNonPaymentList.Name = "bnInNonPaymentList"
+        Me.BindingNavigatorMoveFirstItem.Text = "Move first"
+        Me.BindingNavigatorMoveFirstItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.BindingNavigatorMovePreviousItem.Text = "Move previous"
+        Me.BindingNavigatorMovePreviousItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.BindingNavigatorCountItem.Text = "of {0}"
+        Me.BindingNavigatorMoveNextItem.Text = "Move next"
+        Me.BindingNavigatorMoveNextItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.BindingNavigatorMoveLastItem.Text = "Move last"
+        Me.BindingNavigatorMoveLastItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.BindingNavigatorAddNewItem.Text = "Add new"
+        Me.BindingNavigatorAddNewItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.BindingNavigatorDeleteItem.Text = "Delete"
+        Me.BindingNavigatorDeleteItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.txtFind.Text = "Find :"
+        Me.btnSearch.Text = "Search"
+        Me.btnFindNext.Text = "Find Next"
+        Me.BindingNavigatorPositionItem.Size = New System.Drawing.Size(40, 23)
+        Me.tspFind.Size = New System.Drawing.Size(150, 23)
+        '
+        'dgvInNonPaymentList
+        '
+        Me.dgvInNonPaymentList.AllowUserToAddRows = False
+        Me.dgvInNonPaymentList.AllowUserToDeleteRows = False
+        Me.dgvInNonPaymentList.AutoGenerateColumns = False
+        Me.dgvInNonPaymentList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvInNonPaymentList.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.dgvInNonPaymentList.Name = "dgvInNonPaymentList"
+        Me.dgvInNonPaymentList.ReadOnly = True
+        Me.dgvInNonPaymentList.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        '
+        'lblSearchResultInfo
+        '
+        Me.lblSearchResultInfo.Dock = System.Windows.Forms.DockStyle.Top
+        Me.lblSearchResultInfo.Text = "No record was found for the selected folder and dates."
+        Me.lblSearchResultInfo.Visible = False
+        '
+        'pnlColumns: the column picker, shown by Select Columns
+        '
+        Me.pnlColumns.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlColumns.Location = New System.Drawing.Point(20, 40)
+        Me.pnlColumns.Size = New System.Drawing.Size(420, 330)
+        Me.pnlColumns.Visible = False
+        Me.PnlDecColumns1.Location = New System.Drawing.Point(4, 4)
+        Me.PnlDecColumns1.Size = New System.Drawing.Size(410, 285)
+        Me.PnlDecColumns1.Name = "PnlDecColumns1"
+        Me.btnOK.Location = New System.Drawing.Point(8, 297)
+        Me.btnOK.Size = New System.Drawing.Size(75, 23)
+        Me.btnOK.Text = "OK"
+        Me.btnCancel.Location = New System.Drawing.Point(89, 297)
+        Me.btnCancel.Size = New System.Drawing.Size(75, 23)
+        Me.btnCancel.Text = "Cancel"
+        Me.btnReset.Location = New System.Drawing.Point(170, 297)
+        Me.btnReset.Size = New System.Drawing.Size(75, 23)
+        Me.btnReset.Text = "Reset"
+        Me.cmdSelectAll.Location = New System.Drawing.Point(251, 297)
+        Me.cmdSelectAll.Size = New System.Drawing.Size(75, 23)
+        Me.cmdSelectAll.Text = "Select All"
+        Me.btnHide.Location = New System.Drawing.Point(332, 297)
+        Me.btnHide.Size = New System.Drawing.Size(75, 23)
+        Me.btnHide.Text = "Clear All"
+        Me.pnlColumns.Controls.AddRange(New System.Windows.Forms.Control() {Me.PnlDecColumns1, Me.btnOK, Me.btnCancel, Me.btnReset, Me.cmdSelectAll, Me.btnHide})
+        '
+        'ContextMenuStrip1, CmnuColumns
+        '
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDuplicate, Me.ToolStripSeparator9, Me.MnuPrintPreview, Me.ToolStripMenuItem2, Me.DeleteToolStripMenuItem, Me.ToolStripMenuItem1, Me.RetoreDefaultsToolStripMenuItem, Me.mnuClose})
+        Me.mnuDuplicate.Text = "Duplicate"
+        Me.MnuPrintPreview.Text = "Print Preview"
+        Me.DeleteToolStripMenuItem.Text = "Delete"
+        Me.RetoreDefaultsToolStripMenuItem.Text = "Restore Default Columns"
+        Me.mnuClose.Text = "Close"
+        Me.tsbSortAsc.Text = "Sort Ascending"
+        Me.tsbSortDesc.Text = "Sort Descending"
+        Me.tsbSelectColumns.Text = "Select Columns..."
+        Me.tsbSortAsc.CheckOnClick = True
+        Me.tsbSortDesc.CheckOnClick = True
+        Me.CmnuColumns.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbSortAsc, Me.tsbSortDesc, Me.ToolStripMenuItem7, Me.tsbSelectColumns})
+        '
+        'statStripInNonPayment
+        '
+        Me.statStripInNonPayment.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel1, Me.tsStatusCRNumber, Me.tsStatusUserID, Me.tsStatusMailboxID, Me.tsStatusDateFormat, Me.ToolStripProgressBar1})
+        Me.ToolStripStatusLabel1.Text = "Ready"
+        Me.ToolStripStatusLabel1.Spring = True
+        Me.ToolStripStatusLabel1.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Timer1.Interval = 100
+        Me.BindingNavigatorAddNewItem.Visible = False
+        ' The view menu and tool bar of the explorer template are kept off the form: their handlers
+        ' are not joined to any event.
+        Me.ListViewToolStripButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DetailsToolStripMenuItem, Me.LargeIconsToolStripMenuItem, Me.ListToolStripMenuItem, Me.SmallIconsToolStripMenuItem, Me.TileToolStripMenuItem})
+        Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FoldersToolStripButton, Me.ListViewToolStripButton})
+        '
+        'frmInNonPaymentPermitExplorer
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1000, 600)
+        Me.Controls.Add(Me.SplitContainer)
+        Me.Controls.Add(Me.pnlTop)
+        Me.Controls.Add(Me.statStripInNonPayment)
+        Me.Name = "frmInNonPaymentPermitExplorer"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "In Non-Payment Permit - Explorer"
+        CType(Me.dgvInNonPaymentList, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.bnInNonPaymentList, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.bnInNonPaymentList.ResumeLayout(False)
+        Me.bnInNonPaymentList.PerformLayout()
+        Me.SplitContainer.Panel1.ResumeLayout(False)
+        Me.SplitContainer.Panel2.ResumeLayout(False)
+        Me.SplitContainer.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+End Class

@@ -1,0 +1,82 @@
+Imports QuareVel.OutwardUpdate
+
+Public Class OutwardUpdateTests
+
+    Public Sub New()
+        EnsureAccount()
+    End Sub
+
+    ''' <summary>
+    ''' A permit chosen in the amendment references (the main window's LoadAmendmentOUTUPD) opens
+    ''' as a new OUTUPD under the next job number; saved, it amends that permit and is listed by the
+    ''' OUTUPD explorer.
+    ''' </summary>
+    <Fact>
+    Public Sub AmendmentIsSavedFromPermit()
+        Dim strPermitJob As String = NewJobNumber()
+        Dim strPermitNumber As String = ReceivedPermit(strPermitJob)
+        Dim lstMessages As List(Of String)
+
+        Using frmReference As New frmOutwardUpdateReference
+            frmReference.DisplayCRNumber = CRNumber
+            frmReference.DisplayUserID = UserID
+            frmReference.DisplayMailboxID = MailboxID
+            frmReference.Bind_Controls()
+            frmReference.tviewOutwardPermit_Select("OUTPMT")
+            Dim dgvList As DataGridView = Find(Of DataGridView)(frmReference, "dgvOutwardList")
+            Dim rowPermit As DataGridViewRow = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strPermitJob)
+            dgvList.CurrentCell = rowPermit.Cells(0)
+            lstMessages = WithDialogs(Sub() dgvList.ContextMenuStrip.Items(0).PerformClick(),
+                                      Sub(frmDialog) CType(Find(Of ToolStrip)(frmDialog, "tsInPayment").Items("tsbtnSave"), ToolStripButton).PerformClick())
+        End Using
+
+        Dim strNewJob As String = CStr(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE CR_Number = @p0 AND Update_Permit_Number = @p1", CRNumber, strPermitNumber))
+        Assert.True(strNewJob IsNot Nothing, String.Join(" | ", lstMessages))
+        Assert.Equal(CObj("AME"), Field("SELECT Update_Indicator_Code FROM TTEC_TED_UPDATE WHERE Job_Number = @p0", strNewJob))
+        Assert.Equal(CObj("OUTUPD"), Field("SELECT Message_Type FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strNewJob))
+        Assert.Equal(CObj("DRT"), Field("SELECT Declaration_Type FROM TTEC_TED_HEADER WHERE Job_Number = @p0", strNewJob))
+
+        Using frmExplorer As New frmOutwardUpdateExplorer
+            frmExplorer.DisplayCRNumber = CRNumber
+            frmExplorer.DisplayUserID = UserID
+            frmExplorer.DisplayMailboxID = MailboxID
+            frmExplorer.TaskName = "Edit"
+            frmExplorer.Bind_Controls()
+            frmExplorer.tviewOutwardUpdate_Select("AME - Partly Completed")
+            Assert.Contains(Find(Of DataGridView)(frmExplorer, "dgvOutwardList").Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("Job_Number").Value) = strNewJob)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Leaving the amendment page marks it incomplete while the amendment has no reason, and
+    ''' complete once one is given.
+    ''' </summary>
+    <Fact>
+    Public Sub TabChangeChecksTheAmendmentReason()
+        Dim strJobNumber As String = NewJobNumber()
+        Dim objUpdate As New QuareVel.UC.OutwardUpdate(strJobNumber, CRNumber, UserID, "OUTUPD")
+        objUpdate.Outward.TradeNetMessage.MessageType = "OUTUPD"
+        objUpdate.Outward.Header.MessageType = "OUTUPD"
+
+        Using frmUpdate As New frmOutwardUpdate(objUpdate)
+            frmUpdate.RecordType = "New"
+            frmUpdate.CRNumber = CRNumber
+            frmUpdate.UserID = UserID
+            frmUpdate.MailboxID = MailboxID
+            frmUpdate.JobNumberRef = strJobNumber
+            frmUpdate.Bind_Controls()
+            frmUpdate.Show()
+            Dim tabMain As TabControl = Find(Of TabControl)(frmUpdate, "tabOutwardUpdate")
+
+            tabMain.SelectedIndex = 1
+            Assert.Equal(0, tabMain.TabPages(0).ImageIndex)
+
+            tabMain.SelectedIndex = 0
+            objUpdate.OutwardUpdate.Amendment.AmendmentReasonsS.Add(New QuareVel.UC.AmendmentReasons With {.Reason = "CORRECT VESSEL"})
+            tabMain.SelectedIndex = 1
+            Assert.Equal(-1, tabMain.TabPages(0).ImageIndex)
+            frmUpdate.Hide()
+        End Using
+    End Sub
+
+End Class

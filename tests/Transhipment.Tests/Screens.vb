@@ -1,0 +1,59 @@
+Imports System.Data.SQLite
+Imports System.IO
+
+''' <summary>
+''' Drives the transhipment screens as a user does and reads back what they wrote.
+''' </summary>
+Friend Module Screens
+
+    Friend Const CRNumber As String = "TNPCR0001"
+    Friend Const UserID As String = "TNPUSER"
+
+    Friend Function Field(ByVal strSQL As String, ParamArray aobjParameters() As Object) As Object
+        Using objConn As New SQLiteConnection("Data Source=" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database", "tecsystem.db3") & ";Version=3;")
+            objConn.Open()
+            Using objCmd As New SQLiteCommand(strSQL, objConn)
+                For intIndex As Integer = 0 To aobjParameters.Length - 1
+                    objCmd.Parameters.AddWithValue("@p" & intIndex, aobjParameters(intIndex))
+                Next
+                Return objCmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>A job number no earlier run has used.</summary>
+    Friend Function NewJobNumber() As String
+        Return DateTime.Now.ToString("yyMMddHHmmssff")
+    End Function
+
+    Friend Function Find(Of T As Control)(ByVal ctlParent As Control, ByVal strName As String) As T
+        Return CType(ctlParent.Controls.Find(strName, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Runs objAction while a timer answers each message box it opens (OK/Yes) and returns their
+    ''' texts, in order.
+    ''' </summary>
+    Friend Function WithDialogs(ByVal objAction As Action) As List(Of String)
+        Dim lstMessages As New List(Of String)
+        Dim lstSeen As New List(Of Form)
+        Dim tmrDialogs As New Timer With {.Interval = 100}
+        AddHandler tmrDialogs.Tick, Sub()
+                                        For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                            If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal OrElse frmOpen.GetType().Name <> "MessageBoxForm" Then Continue For
+                                            lstSeen.Add(frmOpen)
+                                            lstMessages.Add(String.Join(" ", frmOpen.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                            frmOpen.DialogResult = DialogResult.Yes
+                                        Next
+                                    End Sub
+        tmrDialogs.Start()
+        Try
+            objAction()
+        Finally
+            tmrDialogs.Stop()
+            tmrDialogs.Dispose()
+        End Try
+        Return lstMessages
+    End Function
+
+End Module
