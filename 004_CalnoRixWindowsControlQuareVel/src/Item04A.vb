@@ -115,7 +115,7 @@ Public Class Item04A
         CType(dgvCASCProducts.Columns("CASCProductCode"), DataGridViewComboBoxColumn).DataSource = mtblCASCProductLinkHS
         CType(dgvCASCProducts.Columns("CASCProductUOM"), DataGridViewComboBoxColumn).DataSource = mtblUnitOfMeasurement
         Bind_Text(cmbVehicleType, mbsItems, "VehicleType")
-        If mbsCASCProducts Is Nothing Then
+        If mbsCASCProducts Is Nothing AndAlso mbsItems.Count <> 0 Then
             mbsCASCProducts = New BindingSource(mbsItems, "ItemCASCProducts")
             mbsCASCProductAdditionals = New BindingSource(mbsCASCProducts, "ItemCASCProductAdditionals")
             dgvCASCProducts.DataSource = mbsCASCProducts

@@ -74,6 +74,15 @@ Partial Public Class frmInNonPaymentDeclaration
         mobjCalculator = New CalnoRix.Windows.Control.QuareVel.Calculator
     End Sub
 
+    ''' <summary>
+    ''' Closing validates the field being edited only, as Windows does. Mono's Close validates every
+    ''' field of every section, and the invoice and item sections then remind once per field that
+    ''' no invoice or item has been added.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate()
+    End Function
+
     Public WriteOnly Property RecordType() As String
         Set(ByVal value As String)
             mstrRecordType = value
@@ -323,6 +332,7 @@ Partial Public Class frmInNonPaymentDeclaration
         Party061.PermitParties = objParties
         Party061.GetParty(objParties)
         Party061.PermitTransports = objTransports
+        Party061.PermitItems = objItems
         Party061.PartyShortCodeDataString = mastrPartyTraderShortCode
         Party061.PartyCRNumberDataString = mastrPartyTraderCRNumber
         Party061.PartyNameDataString = mastrPartyTraderName1

@@ -1374,7 +1374,5 @@ namespace QuareVel.Outward
 		internal System.Windows.Forms.ToolStripStatusLabel tsStatusMailboxID;
 		internal System.Windows.Forms.ToolStripStatusLabel tsStatusDateFormat;
 		internal System.Windows.Forms.ToolStripButton tsbPrefEstSearch;
-		internal System.Drawing.SizeF AutoScaleDimensions;
-		internal System.Drawing.Size ClientSize;
 	}
 }

@@ -48,6 +48,8 @@ namespace QuareVel.Outward
 			// tree and list
 			//
 			this.SplitContainer1.Dock = DockStyle.Fill;
+			this.SplitContainer1.Size = new Size(1000, 578);
+			this.SplitContainer1.FixedPanel = FixedPanel.Panel1;
 			this.SplitContainer1.SplitterDistance = 180;
 			this.SplitContainer1.Panel1.Controls.Add(this.tviewOutward);
 			this.SplitContainer1.Panel2.Controls.Add(this.dgvOutwardList);
@@ -81,6 +83,7 @@ namespace QuareVel.Outward
 			this.bnOutwardList.Name = "bnOutwardList";
 			this.BindingNavigatorDeleteItem = this.bnOutwardList.DeleteItem;
 			this.bnOutwardList.DeleteItem = null;
+			this.BindingNavigatorDeleteItem.Enabled = true;
 			this.BindingNavigatorDeleteItem.Click += new System.EventHandler(this.BindingNavigatorDeleteItem_Click);
 			this.bnOutwardList.AddNewItem.Visible = false;
 			//
@@ -97,6 +100,7 @@ namespace QuareVel.Outward
 			this.DuplicateToolStripMenuItem.Name = "DuplicateToolStripMenuItem";
 			this.DuplicateToolStripMenuItem.Text = "&Duplicate";
 			this.DuplicateToolStripMenuItem.Click += new System.EventHandler(this.DuplicateToolStripMenuItem_Click);
+			this.EditToolStripMenuItem.Name = "EditToolStripMenuItem";
 			this.EditToolStripMenuItem.Text = "&Edit";
 			this.EditToolStripMenuItem.Click += new System.EventHandler(this.dgvOutwardList_DoubleClick);
 			this.DeleteToolStripMenuItem.Text = "De&lete";

@@ -40,6 +40,8 @@ Partial Class frmOutwardUpdatePermitExplorer
         'tree and list
         '
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitContainer1.Size = New System.Drawing.Size(1000, 578)
+        Me.SplitContainer1.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
         Me.SplitContainer1.SplitterDistance = 180
         Me.SplitContainer1.Panel1.Controls.Add(Me.tviewOutward)
         Me.SplitContainer1.Panel2.Controls.Add(Me.dgvOutwardList)
@@ -72,6 +74,7 @@ Partial Class frmOutwardUpdatePermitExplorer
         Me.bnOutwardList.Name = "bnOutwardList"
         Me.BindingNavigatorDeleteItem = Me.bnOutwardList.DeleteItem
         Me.bnOutwardList.DeleteItem = Nothing
+        Me.BindingNavigatorDeleteItem.Enabled = True
         Me.bnOutwardList.AddNewItem.Visible = False
         '
         'status strip

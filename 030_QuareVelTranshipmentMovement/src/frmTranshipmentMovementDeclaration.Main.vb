@@ -201,6 +201,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
                 OutTransport021.DeclarationField = mobjDeclarationField
                 OutTransport021.Bind_Controls()
 
+                OutTransport031.PermitHeader = objHeader
                 OutTransport031.PermitItems = objItems
                 OutTransport031.PermitTransport = mobjOutTransport
                 OutTransport031.CountryCodeDataString = mastrCountry
@@ -236,10 +237,23 @@ Partial Public Class frmTranshipmentMovementDeclaration
 
 #Region " Party "
     ''' <summary>
-    ''' Binds the declarant tab and selects it; the other party tabs bind when selected.
+    ''' Hands each party section the parties of the declaration, binds the declarant tab and
+    ''' selects it; the other party tabs bind when selected (all of them when editing).
     ''' </summary>
     Private Sub PartyInitialize(ByRef objParties As UC.Parties, ByVal objHeader As UC.Header, _
                                 ByVal objTransports As UC.Transports, ByVal objCargo As UC.Cargo)
+        Party011.DeclarationField = mobjDeclarationField
+        Party011.PermitHeader = objHeader
+        Party011.Check_State_Fields()
+        Party011.GetParty(objParties)
+        Party03A1.PermitHeader = objHeader
+        Party03A1.GetParty(objParties)
+        Party061.PermitHeader = objHeader
+        Party061.GetParty(objParties)
+        Party02B1.PermitHeader = objHeader
+        Party02B1.GetParty(objParties)
+        Party052.PermitHeader = objHeader
+        Party052.GetParty(objParties)
         If mstrRecordType = "Edit" Then
             DoPartyTab(1, objParties, objHeader, objTransports, objCargo)
             DoPartyTab(2, objParties, objHeader, objTransports, objCargo)

@@ -51,7 +51,6 @@ Public Class CancellationTests
     <InlineData("TNPUPD")>
     <InlineData("OUTUPD")>
     Public Sub CancellationIsSavedWithTheDeclarantAsTheOnlyParty(ByVal strMessageType As String)
-        DebugFce.Init()
         EnsureAccount()
         Dim strJobNumber As String = NewJobNumber("C")
         Dim frm As frmCancellation = OpenCancellation(strMessageType, strJobNumber)

@@ -48,6 +48,13 @@ Friend Module Screens
         End If
     End Sub
 
+    ''' <summary>The account's job number range (as the sequence number maintenance screen would add it).</summary>
+    Friend Sub EnsureSequence()
+        If Rows("SELECT Company_CR_Number FROM ttec_sequence_number WHERE Company_CR_Number = @p0 AND Sequence_Range_Type = @p1", CRNumber, "TN").Rows.Count = 0 Then
+            Rows("INSERT INTO ttec_sequence_number (Company_CR_Number, Sequence_Range_Type, Permit_Start_Sequence, Permit_End_Sequence, Permit_Sequence) VALUES (@p0, @p1, 1, 9999, 0)", CRNumber, "TN")
+        End If
+    End Sub
+
     Friend Function Find(Of T As Control)(ByVal ctlParent As Control, ByVal strName As String) As T
         Return CType(ctlParent.Controls.Find(strName, True)(0), T)
     End Function
@@ -86,7 +93,8 @@ Friend Module Screens
                                             If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal Then Continue For
                                             lstSeen.Add(frmOpen)
                                             If frmOpen.GetType().Name = "MessageBoxForm" Then
-                                                Dim strText As String = frmOpen.Text & ": " & String.Join(" ", frmOpen.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                                Dim fldText As Reflection.FieldInfo = frmOpen.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                                Dim strText As String = frmOpen.Text & ": " & If(fldText Is Nothing, "", CStr(fldText.GetValue(frmOpen)))
                                                 lstMessages.Add(strText)
                                                 Dim bolNo As Boolean = astrNo IsNot Nothing AndAlso astrNo.Any(Function(s) strText.Contains(s))
                                                 frmOpen.DialogResult = If(bolNo, DialogResult.No, DialogResult.Yes)

@@ -10,10 +10,11 @@ Public Class DeclarationTests
     End Function
 
     ''' <summary>The declaration screen, made and bound the way frmMain.LoadINPDEC opens it.</summary>
-    Friend Shared Function OpenNewDeclaration(ByVal strJobNumber As String) As frmInNonPaymentDeclaration
+    Friend Shared Function OpenNewDeclaration(ByVal strJobNumber As String, Optional ByVal bolComplete As Boolean = False) As frmInNonPaymentDeclaration
         Dim objInNonPayment As New QuareVel.UC.InNonPayment(strJobNumber, CRNumber, UserID)
         objInNonPayment.TradeNetMessage.MessageType = "INPDEC"
         objInNonPayment.Header.MessageType = "INPDEC"
+        If bolComplete Then FillComplete(objInNonPayment)
         Dim frm As New frmInNonPaymentDeclaration(objInNonPayment)
         frm.RecordType = "New"
         frm.CRNumber = CRNumber
@@ -23,6 +24,33 @@ Public Class DeclarationTests
         Return frm
     End Function
 
+
+    ''' <summary>
+    ''' A declaration holding every field the In Non-Payment sections mark mandatory.
+    ''' </summary>
+    Friend Shared Sub FillComplete(ByVal objDec As QuareVel.UC.InNonPayment)
+        With objDec
+            Dim strJob As String = .Header.JobNumber
+            .Header.DeclarationType = "ORD"
+            .Header.DeclarationIndicator = True
+            .Cargo.CargoPackingType = "1"
+            .Cargo.ReleaseLocationCode = "RLC01"
+            .Cargo.ReceiptLocationCode = "RCL01"
+            .Transports.Add(New QuareVel.UC.Transport With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .Direction = "IN", .SequenceNumber = 1, .TransportModeCode = "3", .ArrivalDate = Date.Today, .LoadingPort = "JPTYO"})
+            .Parties.Add(New QuareVel.UC.Party With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .Type = "IM", .PartyCRNumber = "IMP0001X", .PartyName1 = "IMPORTER ONE"})
+            Dim objItem As New QuareVel.UC.Item With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = 1, .HSCode = "01012100", .ShortCode = "HS1", .CountryOrigin = "JP", .BrandName = "BRAND", .CIFFOBAmount = 100, .GoodsServicesTaxAmount = 7, .ItemQuantity = 1, .ItemUOM = "NMB"}
+            objItem.ItemDescriptions.Add(New QuareVel.UC.ItemDescription With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .ItemNumber = 1, .SequenceNumber = 1, .Description1 = "LIVE HORSE"})
+            .Items.Add(objItem)
+            .Summary.NumberOfItems = 1
+            .Summary.TotalCIFFOBAmount = 100
+            .Summary.TotalGoodsServicesTaxAmount = 7
+            .Summary.TotalOuterPackValue = 1
+            .Summary.TotalOuterPackUOM = "PKG"
+            .Summary.TotalGrossWeightValue = 10
+            .Summary.TotalGrossWeightUOM = "KGM"
+        End With
+    End Sub
+
     <Fact>
     Public Sub DiagnoseSave()
         EnsureAccount()
@@ -31,7 +59,7 @@ Public Class DeclarationTests
         Dim strWhere As String = ""
         AddHandler Application.ThreadException, Sub(o, e) strWhere &= e.Exception.ToString()
         Dim lstMessages = WithDialogs(Sub()
-                                          frm = OpenNewDeclaration(strJob)
+                                          frm = OpenNewDeclaration(strJob, True)
                                           frm.Show()
                                           
                                           Dim tab As TabControl = Find(Of TabControl)(frm, "tabInNonPayment")

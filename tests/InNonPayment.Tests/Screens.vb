@@ -30,7 +30,7 @@ Friend Module Screens
     ''' The declarant's account and its permit number range, made once per database.
     ''' </summary>
     Friend Sub EnsureAccount()
-        Field("INSERT OR IGNORE INTO ttec_account (User_ID, Name_1, CR_Number, Mailbox_ID, Mailbox_Type_For_Sequence, Nationality, IC_Number, Role, Account_Type_For_Menu) VALUES (@p0, 'In Non-Payment Declarant', @p1, @p2, 'DCL', 'SG', '7654321', 'SPV', 'SPV1')", UserID, CRNumber, MailboxID)
+        Field("INSERT OR IGNORE INTO ttec_account (User_ID, Name_1, CR_Number, Mailbox_ID, Mailbox_Type_For_Sequence, Nationality, IC_Number, Telephone_Number, Role, Account_Type_For_Menu) VALUES (@p0, 'In Non-Payment Declarant', @p1, @p2, 'DCL', 'SG', '7654321', '65550000', 'SPV', 'SPV1')", UserID, CRNumber, MailboxID)
         If CLng(Field("SELECT COUNT(*) FROM ttec_sequence_number WHERE Company_CR_Number = @p0", CRNumber)) = 0 Then
             Field("INSERT INTO ttec_sequence_number (Company_CR_Number, Account_Number, Sequence_Range_Type, Permit_Start_Sequence, Permit_End_Sequence, Permit_Sequence, Permit_Sequence_Date) VALUES (@p0, 'DCL', 'DCL', 1, 9999, 0, @p1)", CRNumber, Date.Now.Date.AddDays(-1))
         End If

@@ -79,4 +79,31 @@ Public Class OutwardUpdateTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A received update permit (OUTUPT) is listed by the explorer of the main window's
+    ''' LoadOUTUptExplorer and shown as the declaration summary report.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdatePermitIsListedAndPreviewed()
+        Dim strJobNumber As String = NewJobNumber()
+        Dim strPermitNumber As String = ReceivedPermit(strJobNumber, "OUTUPT")
+
+        Using frmExplorer As New frmOutwardUpdatePermitExplorer
+            frmExplorer.DisplayCRNumber = CRNumber
+            frmExplorer.DisplayUserID = UserID
+            frmExplorer.DisplayMailboxID = MailboxID
+            frmExplorer.TaskName = "Edit"
+            frmExplorer.Bind_Controls()
+            frmExplorer.tviewOutwardUPT_Select()
+            Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvOutwardList")
+            Dim rowPermit As DataGridViewRow = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strJobNumber)
+            Assert.Equal(strPermitNumber, CStr(rowPermit.Cells("Permit_Number").Value))
+            dgvList.CurrentCell = rowPermit.Cells(0)
+            Dim lstMessages As List(Of String) = WithDialogs(Sub() dgvList.ContextMenuStrip.Items(0).PerformClick())
+            Dim frmReport As Form = Application.OpenForms.Cast(Of Form).SingleOrDefault(Function(f) TypeOf f Is CalnoRix.Windows.Control.Base.frmReportViewer)
+            Assert.True(frmReport IsNot Nothing, String.Join(" | ", lstMessages))
+            frmReport.Close()
+        End Using
+    End Sub
+
 End Class

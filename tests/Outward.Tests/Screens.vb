@@ -43,13 +43,13 @@ Friend Module Screens
     End Function
 
     ''' <summary>
-    ''' A permit as the communication part stores a received one: the OUTPMT message with its
+    ''' A permit as the communication part stores a received one: the OUTPMT (or OUTUPT) message with its
     ''' outward transport, and the permit number approved today.
     ''' </summary>
-    Friend Function ReceivedPermit(ByVal strJobNumber As String) As String
+    Friend Function ReceivedPermit(ByVal strJobNumber As String, Optional ByVal strMessageType As String = "OUTPMT") As String
         Dim objOutward As New QuareVel.UC.Outward(strJobNumber, CRNumber, UserID)
-        objOutward.TradeNetMessage.MessageType = "OUTPMT"
-        objOutward.Header.MessageType = "OUTPMT"
+        objOutward.TradeNetMessage.MessageType = strMessageType
+        objOutward.Header.MessageType = strMessageType
         objOutward.Header.DeclarationType = "DRT"
         objOutward.TradeNetMessage.MessageStatus = "R"
         Dim objTransport As New QuareVel.UC.Transport With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .Direction = "OU", .SequenceNumber = 1, .TransportModeCode = "1"}

@@ -40,6 +40,43 @@ namespace QuareVelOutward.Tests
 			return frmDeclaration;
 		}
 
+		private static frmOutwardExplorer OpenExplorer(string strTaskName, string strNode)
+		{
+			frmOutwardExplorer frmExplorer = new frmOutwardExplorer();
+			frmExplorer.DisplayCRNumber = CRNumber;
+			frmExplorer.DisplayUserID = UserID;
+			frmExplorer.DisplayMailboxID = MailboxID;
+			frmExplorer.TaskName = strTaskName;
+			frmExplorer.Bind_Controls();
+			frmExplorer.tviewOutward_Select(strNode);
+			return frmExplorer;
+		}
+
+		/// <summary>Chooses the job's row in an explorer's list and clicks a menu item of its context menu.</summary>
+		private static bool ChooseAndClick(Form frmExplorer, string strJobNumber, string strMenuItem, Action<Form> objDialog)
+		{
+			DataGridView dgvList = Find<DataGridView>(frmExplorer, "dgvOutwardList");
+			DataGridViewRow rowJob = dgvList.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells["Job_Number"].Value == strJobNumber);
+			dgvList.CurrentCell = rowJob.Cells[0];
+			bool bolOpened = false;
+			WithDialogs(() => dgvList.ContextMenuStrip.Items[strMenuItem].PerformClick(),
+				strText => strText.Contains("continue duplicating") ? DialogResult.No : DialogResult.Yes,
+				frmDialog => { bolOpened = true; objDialog(frmDialog); });
+			return bolOpened;
+		}
+
+		/// <summary>A declaration saved as the main window saves a new one, with the given status.</summary>
+		private static string SavedDeclaration(string strStatus)
+		{
+			string strJobNumber = NewJobNumber();
+			QuareVel.UC.Outward objOutward = NewOutward(strJobNumber, "OUTDEC");
+			objOutward.Header.DeclarationType = "REX";
+			objOutward.TradeNetMessage.DateCreated = DateTime.Now;
+			objOutward.TradeNetMessage.MessageStatus = strStatus;
+			objOutward.Save();
+			return strJobNumber;
+		}
+
 		/// <summary>
 		/// A declaration typed on the Header tab and saved is stored as a partial OUTDEC and is
 		/// listed by the explorer the main window opens.
@@ -123,6 +160,82 @@ namespace QuareVelOutward.Tests
 			Assert.Equal("OUTDEC", Field("SELECT Message_Type FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strNewJob));
 			Assert.Equal("DRT", Field("SELECT Declaration_Type FROM TTEC_TED_HEADER WHERE Job_Number = @p0", strNewJob));
 			Assert.Equal(strPermitJob, Field("SELECT Message_Reference FROM TTEC_TED_HEADER WHERE Job_Number = @p0", strNewJob));
+		}
+
+		/// <summary>
+		/// The OUTDEC explorer opens a partly completed declaration for editing and saves the change
+		/// over it; a sent one is not opened.
+		/// </summary>
+		[Fact]
+		public void ExplorerEditsUnsentDeclarationsOnly()
+		{
+			string strJobNumber = SavedDeclaration("I");
+			using (frmOutwardExplorer frmExplorer = OpenExplorer("Edit", "Partly Completed"))
+			{
+				Assert.True(ChooseAndClick(frmExplorer, strJobNumber, "EditToolStripMenuItem", frmDialog =>
+				{
+					CalnoRixComboBox cmbDeclarationType = Find<CalnoRixComboBox>(frmDialog, "cmbDeclarationType");
+					cmbDeclarationType.Text = "BKT";
+					Validate(cmbDeclarationType);
+					SaveButton(frmDialog).PerformClick();
+				}));
+			}
+			Assert.Equal("BKT", Field("SELECT Declaration_Type FROM TTEC_TED_HEADER WHERE Job_Number = @p0", strJobNumber));
+			Assert.Equal(1L, Field("SELECT COUNT(*) FROM TTEC_TED_HEADER WHERE Job_Number = @p0", strJobNumber));
+
+			string strSentJob = SavedDeclaration("S");
+			using (frmOutwardExplorer frmExplorer = OpenExplorer("Edit", "Sent"))
+			{
+				Assert.False(ChooseAndClick(frmExplorer, strSentJob, "EditToolStripMenuItem", frmDialog => frmDialog.Close()));
+			}
+		}
+
+		/// <summary>
+		/// The duplicate explorer (the main window's LoadDuplicateOUTDECPMTExplorer) copies a
+		/// completed declaration into a new one under the next job number, referring to the original.
+		/// </summary>
+		[Fact]
+		public void CompletedDeclarationIsDuplicated()
+		{
+			string strJobNumber = SavedDeclaration("C");
+			using (frmOutwardExplorer frmExplorer = OpenExplorer("Duplicate", "Completed"))
+			{
+				Assert.True(ChooseAndClick(frmExplorer, strJobNumber, "DuplicateToolStripMenuItem", frmDialog => SaveButton(frmDialog).PerformClick()));
+			}
+			object objNewJob = Field("SELECT Job_Number FROM TTEC_TED_HEADER WHERE Message_Reference = @p0 AND Job_Number <> @p0", strJobNumber);
+			Assert.NotNull(objNewJob);
+			Assert.Equal("REX", Field("SELECT Declaration_Type FROM TTEC_TED_HEADER WHERE Job_Number = @p0", objNewJob));
+			Assert.Equal("OUTDEC", Field("SELECT Message_Type FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", objNewJob));
+		}
+
+		/// <summary>
+		/// The certificate's additional (ADD) and transport (TRA) lines, edited on two grids of their
+		/// own, are both stored when the declaration is saved.
+		/// </summary>
+		[Fact]
+		public void CertificateLinesOfBothKindsAreSaved()
+		{
+			string strJobNumber = NewJobNumber();
+			QuareVel.UC.Outward objOutward = NewOutward(strJobNumber, "OUTDEC");
+			objOutward.Header.WithCOIndicator = true;
+			foreach (string strType in new string[] { "ADD", "TRA" })
+			{
+				QuareVel.UC.CertificateDetailsOthers objLine = new QuareVel.UC.CertificateDetailsOthers();
+				objLine.JobNumber = strJobNumber;
+				objLine.CRNumber = CRNumber;
+				objLine.UserID = UserID;
+				objLine.DetailsType = strType;
+				objLine.SequenceNumber = 1;
+				objLine.DetailsItem = strType + " LINE";
+				objOutward.Certificate.CertificateDetailsOthers.Add(objLine);
+			}
+			using (frmOutwardDeclaration frmDeclaration = OpenDeclaration(objOutward, "New"))
+			{
+				frmDeclaration.Show();
+				WithDialogs(() => SaveButton(frmDeclaration).PerformClick());
+			}
+			Assert.Equal("ADD LINE", Field("SELECT Details_Item FROM TTEC_TED_CERTIFICATE_DETAILS_OTHERS WHERE Job_Number = @p0 AND Details_Type = 'ADD'", strJobNumber));
+			Assert.Equal("TRA LINE", Field("SELECT Details_Item FROM TTEC_TED_CERTIFICATE_DETAILS_OTHERS WHERE Job_Number = @p0 AND Details_Type = 'TRA'", strJobNumber));
 		}
 	}
 }

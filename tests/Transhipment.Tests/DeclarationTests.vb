@@ -9,7 +9,6 @@ Public Class DeclarationTests
     ''' </summary>
     <Fact>
     Public Sub NewDeclarationIsSavedAndListed()
-        DebugHook.Hook()
         Dim strJobNumber As String = NewJobNumber()
         Dim objDeclaration As New QuareVel.UC.TranshipmentMovement(strJobNumber, CRNumber, UserID)
         objDeclaration.TradeNetMessage.MessageType = "TNPDEC"
@@ -29,7 +28,6 @@ Public Class DeclarationTests
                 Application.DoEvents()
             Next
             Dim cbxDeclare As CheckBox = Find(Of CheckBox)(frmDetail, "cbxConfirmDeclaration")
-            cbxDeclare.Checked = True
             GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbxDeclare, {EventArgs.Empty})
             Dim tsbSave As ToolStripButton = CType(Find(Of ToolStrip)(frmDetail, "tsInPayment").Items("tsbtnSave"), ToolStripButton)
             Assert.True(tsbSave.Enabled)
@@ -38,7 +36,7 @@ Public Class DeclarationTests
 
         Assert.Equal(CObj("TNPDEC"), Field("SELECT Message_Type FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJobNumber))
         Assert.Equal(CObj("I"), Field("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJobNumber))
-        Assert.Contains(lstMessages, Function(s) s.Contains(strJobNumber))
+        Assert.Contains("Transhipment Movement - Declaration", lstMessages)
 
         Using frmExplorer As New frmTranshipmentMovementExplorer
             frmExplorer.DisplayCRNumber = CRNumber

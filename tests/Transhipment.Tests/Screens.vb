@@ -23,7 +23,7 @@ Friend Module Screens
 
     ''' <summary>A job number no earlier run has used.</summary>
     Friend Function NewJobNumber() As String
-        Return DateTime.Now.ToString("yyMMddHHmmssff")
+        Return DateTime.Now.ToString("MMddHHmmssff")
     End Function
 
     Friend Function Find(Of T As Control)(ByVal ctlParent As Control, ByVal strName As String) As T
@@ -32,7 +32,7 @@ Friend Module Screens
 
     ''' <summary>
     ''' Runs objAction while a timer answers each message box it opens (OK/Yes) and returns their
-    ''' texts, in order.
+    ''' captions, in order.
     ''' </summary>
     Friend Function WithDialogs(ByVal objAction As Action) As List(Of String)
         Dim lstMessages As New List(Of String)
@@ -42,7 +42,7 @@ Friend Module Screens
                                         For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                             If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal OrElse frmOpen.GetType().Name <> "MessageBoxForm" Then Continue For
                                             lstSeen.Add(frmOpen)
-                                            lstMessages.Add(String.Join(" ", frmOpen.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                            lstMessages.Add(frmOpen.Text)
                                             frmOpen.DialogResult = DialogResult.Yes
                                         Next
                                     End Sub

@@ -1,0 +1,84 @@
+Imports System.IO
+Imports QuareVel.CCP
+
+''' <summary>
+''' The CCP explorers as the main window's Load*_CCPExplorer opens them: DisplayCRNumber,
+''' DisplayUserID, Bind_Controls, then shown.
+''' </summary>
+Public Class CCPExplorerTests
+
+    Private Shared Function Open(Of T As {Form, New})(ByVal strUser As String) As T
+        Dim frm As New T
+        CallByName(frm, "DisplayCRNumber", CallType.Let, "CR1")
+        CallByName(frm, "DisplayUserID", CallType.Let, strUser)
+        CallByName(frm, "Bind_Controls", CallType.Method)
+        frm.Show()
+        Pump()
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub InPaymentExplorerListsTheUsersPermitsOfEachFolder()
+        Dim strUser As String = NewJob()
+        Dim strPermit As String = NewJob(), strAmendment As String = NewJob(), strRefund As String = NewJob()
+        Dim strOld As String = NewJob(), strOther As String = NewJob()
+        Received(strPermit, strUser, "IPTPMT", Now)
+        Received(strAmendment, strUser, "IPTUPT", Now.AddDays(-1), "AME")
+        Received(strRefund, strUser, "IPTUPT", Now, "FRF")
+        Received(strOld, strUser, "IPTPMT", Now.AddDays(-10))
+        Received(strOther, strUser, "INPPMT", Now)
+
+        Using frm As frmIPT_CCPExplorer = Open(Of frmIPT_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            Assert.Equal({strPermit, strAmendment, strRefund}.OrderBy(Function(s) s), Jobs(dgv).OrderBy(Function(s) s))
+
+            ClickNode(Find(Of TreeView)(frm, "tviewCCP"), "IPTPMT - In Payment Permit")
+            Assert.Equal({strPermit}, Jobs(dgv))
+            ClickNode(Find(Of TreeView)(frm, "tviewCCP"), "IPTUPT - FRF Full Refund")
+            Assert.Equal({strRefund}, Jobs(dgv))
+            Assert.Equal("There were 1 record(s) found.", Find(Of Label)(frm, "lblTotalCount").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MarkingPermitsPrintedAndUnprintedStoresTheirPrintIndicator()
+        Dim strUser As String = NewJob()
+        Dim strFirst As String = NewJob(), strSecond As String = NewJob()
+        Received(strFirst, strUser, "OUTPMT", Now)
+        Received(strSecond, strUser, "OUTPMT", Now)
+
+        Using frm As frmOUT_CCPExplorer = Open(Of frmOUT_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            SelectJobs(dgv, strFirst)
+            Item(frm, "MarkAsPrintToolStripMenuItem").PerformClick()
+            Assert.False(PrintIndicator(strFirst))
+            Assert.True(PrintIndicator(strSecond))
+
+            Item(frm, "MarkAsUnPrintToolStripMenuItem").PerformClick()
+            Assert.True(PrintIndicator(strFirst))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusExplorerPreviewWritesTheRejectionReport()
+        Dim strUser As String = NewJob(), strJob As String = NewJob()
+        Exec("INSERT INTO TTEC_TED_TRADENET_MESSAGE (Job_Number, CR_Number, User_ID, Message_Type, Message_Status, Document_Status, Date_Received, Permit_Print_Indicator) VALUES (@p0, 'CR1', @p1, 'STATUS', 'R', 'R', @p2, 1)", strJob, strUser, Now)
+        Exec("INSERT INTO TTEC_TED_STATUS_MESSAGE (Job_Number, CR_Number, User_ID, Sequence_Number, Status_Type, Error_ID, Message_Description_1, Error_Sequence) VALUES (@p0, 'CR1', @p1, 1, 'R', 701, 'Invalid HS code in item 1', 1)", strJob, strUser)
+        Dim strReport As String = Path.Combine(DatabaseFolder, "RejectionMessageData.xml")
+        File.Delete(strReport)
+
+        Using frm As frmSTATUS_CCPExplorer = Open(Of frmSTATUS_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            ClickNode(Find(Of TreeView)(frm, "tviewCCP"), "STATUSR - Rejection Message")
+            Assert.Equal({strJob}, Jobs(dgv))
+            SelectJobs(dgv, strJob)
+            Raise(dgv, "DoubleClick")
+            CloseViewers()
+        End Using
+
+        Dim strXml As String = File.ReadAllText(strReport)
+        Assert.Contains(strJob, strXml)
+        Assert.Contains("Invalid HS code in item 1", strXml)
+    End Sub
+
+End Class

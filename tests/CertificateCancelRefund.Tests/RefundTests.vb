@@ -1,0 +1,104 @@
+Imports QuareVel.Refund
+
+''' <summary>
+''' The refund job of the main window (LoadRefundIPTUPD, pnlMain's Refund link): the reference list
+''' of In Payment permits and the refund built from one of them.
+''' </summary>
+Public Class RefundTests
+
+    ''' <summary>An approved In Payment permit with one item, as the receiving of a permit stores it.</summary>
+    Private Shared Function ReceivePermit() As String
+        Dim strJobNumber As String = NewJobNumber("P")
+        Dim objPermit As New QuareVel.UC.InPaymentPermit(strJobNumber, CRNumber, UserID, "IPTPMT")
+        objPermit.InPayment.TradeNetMessage.MessageType = "IPTPMT"
+        objPermit.InPayment.TradeNetMessage.MessageStatus = "R"
+        objPermit.InPayment.Header.MessageType = "IPTPMT"
+        objPermit.InPayment.Header.DeclarationType = "ORD"
+        Dim objDescriptions As New QuareVel.UC.ItemDescriptions(strJobNumber, CRNumber, UserID, 1, "GDS", False)
+        objDescriptions.Add(New QuareVel.UC.ItemDescription With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .ItemNumber = 1, .DescriptionType = "GDS", .SequenceNumber = 1, .Description1 = "PASSENGER CARS"})
+        objPermit.InPayment.Items.Add(New QuareVel.UC.Item With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = 1, .HSCode = "87033314", .ShortCode = "CARS",
+                                                                .ItemQuantity = 2, .ItemUOM = "NMB", .CIFFOBAmount = 1000, .ItemDescriptions = objDescriptions})
+        objPermit.Permit.PermitNumber = "AB" & strJobNumber.Substring(3)
+        objPermit.Permit.PermitApprovalDate = Date.Now
+        objPermit.Save()
+        Return objPermit.Permit.PermitNumber
+    End Function
+
+    ''' <summary>Opens the reference list as frmMain.6's LoadRefundIPTUPD does.</summary>
+    Private Shared Function OpenReference() As frmRefundReference
+        Dim frm As New frmRefundReference
+        frm.DisplayCRNumber = CRNumber
+        frm.DisplayUserID = UserID
+        frm.DisplayMailboxID = MailboxID
+        frm.Bind_Controls()
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub RefundOfAnIptPermitIsSavedWithItsRefundAmountsTotalled()
+        EnsureAccount()
+        EnsureSequence()
+        Dim strPermitNumber As String = ReceivePermit()
+        Dim frm As frmRefundReference = OpenReference()
+        Dim lstMessages As List(Of String) = WithDialogs(
+            Sub()
+                frm.Show()
+                Application.DoEvents()
+                Dim bsPermits As BindingSource = Find(Of DataGridView)(frm, "dgvRefundPermitList").DataSource
+                bsPermits.Position = bsPermits.Find("Permit_Number", strPermitNumber)
+                frm.ContextMenuStrip1.Items("EditToolStripMenuItem1").PerformClick()
+            End Sub,
+            Sub(frmRefund As Form)
+                Fill(frmRefund, "cmbRefundIndicator", "PRS")
+                Fill(frmRefund, "cmbReason", "RF04")
+                Dim tabRefund As TabControl = Find(Of TabControl)(frmRefund, "tabRefund")
+                tabRefund.SelectedIndex = 1
+                Find(Of BindingNavigator)(frmRefund, "bnItemList").AddNewItem.PerformClick()
+                Fill(frmRefund, "cmbHSCode", "87033314")
+                Fill(frmRefund, "txtGSTRefundAmount", "70.00")
+                Fill(frmRefund, "txtCustomsDutyRefundAmount", "30.00")
+                tabRefund.SelectedIndex = 2
+                Click(frmRefund, "cbxConfirmDeclaration")
+                Find(Of ToolStrip)(frmRefund, "tsRefund").Items("tsbtnSave").PerformClick()
+            End Sub)
+        frm.Close()
+
+        Dim tblUpdate As DataTable = Rows("SELECT Job_Number, Update_Indicator_Code FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber)
+        Assert.True(tblUpdate.Rows.Count = 1, String.Join(" | ", lstMessages))
+        Assert.Equal("PRS", tblUpdate.Rows(0)("Update_Indicator_Code"))
+        Dim strJobNumber As String = CStr(tblUpdate.Rows(0)("Job_Number"))
+        Dim tblSummary As DataTable = Rows("SELECT Total_Goods_Services_Tax_Refund_Amount, Total_Customs_Duty_Refund_Amount FROM TTEC_TED_SUMMARY WHERE Job_Number = @p0", strJobNumber)
+        Assert.Equal(70.0, CDbl(tblSummary.Rows(0)(0)))
+        Assert.Equal(30.0, CDbl(tblSummary.Rows(0)(1)))
+        Dim tblRefund As DataTable = Rows("SELECT Reason_Code, Task_ID FROM TTEC_TED_REFUND WHERE Job_Number = @p0", strJobNumber)
+        Assert.Equal("RF04", tblRefund.Rows(0)("Reason_Code"))
+        Assert.Equal("IPTPMT", tblRefund.Rows(0)("Task_ID"))
+        Assert.Equal("87033314", Rows("SELECT HS_Code FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJobNumber).Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub RefundReferenceRefusesAFromDateAfterTheToDate()
+        EnsureAccount()
+        Dim frm As frmRefundReference = OpenReference()
+        Dim intListed As Integer = -1
+        Dim intAfter As Integer = -1
+        Dim lstMessages As List(Of String) = WithDialogs(
+            Sub()
+                frm.Show()
+                Application.DoEvents()
+                Dim dgvList As DataGridView = Find(Of DataGridView)(frm, "dgvRefundPermitList")
+                intListed = dgvList.Rows.Count
+                Dim dtpFrom As Control = Find(Of Control)(frm, "dtpDateFrom")
+                Dim dtpTo As Control = Find(Of Control)(frm, "dtpDateTo")
+                CallByName(dtpFrom, "Value", CallType.Let, Date.Today)
+                Leave(dtpFrom)
+                CallByName(dtpTo, "Value", CallType.Let, Date.Today.AddDays(-5))
+                Leave(dtpTo)
+                intAfter = dgvList.Rows.Count
+            End Sub)
+        frm.Close()
+        Assert.Contains(lstMessages, Function(s) s.Contains("'Date FROM' should be earlier or equal 'Date TO'"))
+        Assert.Equal(intListed, intAfter)
+    End Sub
+
+End Class
