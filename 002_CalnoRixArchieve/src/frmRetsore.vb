@@ -687,7 +687,7 @@ Public Class frmRetsore
     ''' </summary>
     Private Sub dgvSelected_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAvailable.RowPostPaint
         Using b As SolidBrush = New SolidBrush(Me.dgvAvailable.RowHeadersDefaultCellStyle.ForeColor)
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, CType((e.RowBounds.Location.X + 20), Single), CType((e.RowBounds.Location.Y + 4), Single))
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, CType((e.RowBounds.Location.X + 20), Single), CType((e.RowBounds.Location.Y + 4), Single))
         End Using
     End Sub
 
@@ -696,7 +696,7 @@ Public Class frmRetsore
     ''' </summary>
     Private Sub dgvList_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSelected.RowPostPaint
         Using b As SolidBrush = New SolidBrush(Me.dgvSelected.RowHeadersDefaultCellStyle.ForeColor)
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, CType((e.RowBounds.Location.X + 20), Single), CType((e.RowBounds.Location.Y + 4), Single))
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, CType((e.RowBounds.Location.X + 20), Single), CType((e.RowBounds.Location.Y + 4), Single))
         End Using
     End Sub
 End Class

@@ -56,7 +56,8 @@ Partial Public Class frmInPaymentDeclaration
     End Property
 
     ''' <summary>
-    ''' Called by the opener once the properties are set; binds the header tab, which shows first.
+    ''' Called by the opener once the properties are set: stamps the declaration as created now by
+    ''' this mailbox and binds the header tab, which shows first.
     ''' </summary>
     Public Sub Bind_Controls()
         mstrXMLPath = CalnoRixRegReader.getXMLDirectory()
@@ -67,9 +68,37 @@ Partial Public Class frmInPaymentDeclaration
         tsStatusCRNumber.Text = mstrCRNumber
         tsStatusUserID.Text = mstrUserID
         tsStatusMailboxID.Text = mstrMailboxID
+        tsStatusDateFormat.Text = Date.Now.ToString
+        mobjInPayment.TradeNetMessage.DateCreated = Date.Now
+        mobjInPayment.Header.DeclarantID = tsStatusMailboxID.Text
 
         tabInPayment.SelectTab(0)
         DoMainTab(0)
+    End Sub
+
+    ''' <summary>
+    ''' Mono validates every child control of a form that closes, where Windows validates only the
+    ''' focused one; every section would then remind of the invoices and items that a partly
+    ''' completed declaration lacks. (Mono's Validate() does nothing, so the focused control is
+    ''' kept by leaving the others out.)
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Dim lstQuiet As New List(Of Control)
+        QuietUnfocused(Me, lstQuiet)
+        ValidateChildren = MyBase.ValidateChildren()
+        For Each ctl As Control In lstQuiet
+            ctl.CausesValidation = True
+        Next
+    End Function
+
+    Private Shared Sub QuietUnfocused(ByVal ctlParent As Control, ByVal lstQuiet As List(Of Control))
+        For Each ctl As Control In ctlParent.Controls
+            If ctl.CausesValidation AndAlso Not ctl.ContainsFocus Then
+                ctl.CausesValidation = False
+                lstQuiet.Add(ctl)
+            End If
+            QuietUnfocused(ctl, lstQuiet)
+        Next
     End Sub
 
     Private Sub DoMainTab(ByVal iMainTab As Integer)
@@ -1347,7 +1376,8 @@ Partial Public Class frmInPaymentDeclaration
 
     End Sub
 
-    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsInvoices.CurrentChanged
+    ' Mono's BindingSource raises only PositionChanged when the first invoice is added.
+    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsInvoices.CurrentChanged, mbsInvoices.PositionChanged
         Try
 
             If Invoice011.PermitHeader Is Nothing Then Exit Sub

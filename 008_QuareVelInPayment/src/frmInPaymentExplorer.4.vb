@@ -35,7 +35,8 @@ Partial Public Class frmInPaymentExplorer
     ''' <summary>
     ''' Loads the declarations of the selected folder in the chosen date range: Partly Completed
     ''' is status "I", Completed "C" and Sent "S". The IPTDEC root loads nothing. Sent ones cannot
-    ''' be duplicated.
+    ''' be duplicated. The list shows one row a declaration, under the column names that the
+    ''' column chooser, the edit, delete and print read.
     ''' </summary>
     Private Sub LoadInPaymentRecords()
         Dim objInPayments As InPayments
@@ -63,15 +64,21 @@ Partial Public Class frmInPaymentExplorer
         objInPayments.DoSort()
         ToolStripProgressBar1.Visible = False
 
-        If mbsInPayments Is Nothing Then
-            mbsInPayments = New BindingSource
-        Else
-            mbsInPayments.DataSource = Nothing
-        End If
-        mbsInPayments.DataSource = objInPayments
-        lblTotalMatch.Text = "There were " & objInPayments.Count & " record(s) found."
-        lblSearchResultInfo.Visible = (mbsInPayments.Count = 0)
-        New_Load_List_Choices()
+        Dim tblInPayments As New DataTable
+        For Each strColumn As String In New String() {"Job_Number", "User_ID", "Message_Type", "Declaration_Type", "Permit_Number", "Supplier_Manufacturer_Name", "Importer", _
+                                                      "InMAWBOUCROBL_Number", "InHAWBHUCRHBL_Number", "InVesselFlight", "Total_Outer_Pack_Value", "Message_Status", "Message_Reference"}
+            tblInPayments.Columns.Add(strColumn)
+        Next
+        For Each objInPayment As QuareVel.UC.InPayment In objInPayments
+            With objInPayment
+                tblInPayments.Rows.Add(.HeaderJobNumber, .HeaderUserID, .HeaderMessageType, .HeaderDeclarationType, .HeaderPermitNumber, .HeaderSupplierManufacturerName, .HeaderImporterName, _
+                                       .HeaderInMAWBOUCROBLNumber, .HeaderInHAWBHUCRHBLNumber, .HeaderInVesselName, .Summary.TotalOuterPackValue, .TradeNetMessageStatus, .HeaderMessageReference)
+            End With
+        Next
+        mbsInPayments = New BindingSource(tblInPayments, "")
+        All_Load_List_Choices()
+        lblTotalMatch.Text = "There were " & tblInPayments.Rows.Count & " record(s) found."
+        lblSearchResultInfo.Visible = (tblInPayments.Rows.Count = 0)
     End Sub
 
 End Class

@@ -144,7 +144,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolJobNumber.Width = 100
             Me.mcolJobNumber.DataPropertyName = "HeaderJobNumber"
             Me.mcolJobNumber.HeaderText = "Job Number"
-            Me.mcolJobNumber.Name = "Job_Number"
+            Me.mcolJobNumber.Name = "JobNumber"
             Me.mcolJobNumber.ReadOnly = True
             Me.dgvInPaymentList.Columns.Add(Me.mcolJobNumber)
 
@@ -153,7 +153,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolUserID.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
             Me.mcolUserID.DataPropertyName = "HeaderUserID"
             Me.mcolUserID.HeaderText = "User ID"
-            Me.mcolUserID.Name = "User_ID"
+            Me.mcolUserID.Name = "UserID"
             Me.mcolUserID.ReadOnly = True
             Me.dgvInPaymentList.Columns.Add(Me.mcolUserID)
 
@@ -162,7 +162,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolMessageType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolMessageType.DataPropertyName = "HeaderMessageType"
             Me.mcolMessageType.HeaderText = "Message Type"
-            Me.mcolMessageType.Name = "Message_Type"
+            Me.mcolMessageType.Name = "MessageType"
             Me.mcolMessageType.ReadOnly = True
             Me.mcolMessageType.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolMessageType)
@@ -172,7 +172,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolDeclarationType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolDeclarationType.DataPropertyName = "HeaderDeclarationType"
             Me.mcolDeclarationType.HeaderText = "Declaration Type"
-            Me.mcolDeclarationType.Name = "Declaration_Type"
+            Me.mcolDeclarationType.Name = "DeclarationType"
             Me.mcolDeclarationType.ReadOnly = True
             Me.mcolDeclarationType.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolDeclarationType)
@@ -181,7 +181,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolPreviousPermitNumber = New System.Windows.Forms.DataGridViewTextBoxColumn
             Me.mcolPreviousPermitNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolPreviousPermitNumber.HeaderText = "Permit Number"
-            Me.mcolPreviousPermitNumber.Name = "Permit_Number"
+            Me.mcolPreviousPermitNumber.Name = "PermitNumber"
             Me.mcolPreviousPermitNumber.ReadOnly = True
             Me.mcolPreviousPermitNumber.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolPreviousPermitNumber)
@@ -191,7 +191,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolSupplierManufacturerName.Width = 250
             Me.mcolSupplierManufacturerName.DataPropertyName = "HeaderSupplierManufacturerName"
             Me.mcolSupplierManufacturerName.HeaderText = "Supplier ManufacturerName"
-            Me.mcolSupplierManufacturerName.Name = "Supplier_Manufacturer_Name"
+            Me.mcolSupplierManufacturerName.Name = "SupplierManufacturerName"
             Me.mcolSupplierManufacturerName.ReadOnly = True
             Me.dgvInPaymentList.Columns.Add(Me.mcolSupplierManufacturerName)
 
@@ -210,7 +210,9 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolInMAWBOUCROBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolInMAWBOUCROBLNumber.DataPropertyName = "HeaderInMAWBOUCROBLNumber"
             Me.mcolInMAWBOUCROBLNumber.HeaderText = "In MAWBOUCROBL Number"
-            Me.mcolInMAWBOUCROBLNumber.Name = "InMAWBOUCROBL_Number"
+            ' Some column names contain spaces. Anything that looks a column up by name must use
+            ' these exact strings.
+            Me.mcolInMAWBOUCROBLNumber.Name = "In MAWBOUCROBLNumber"
             Me.mcolInMAWBOUCROBLNumber.ReadOnly = True
             Me.mcolInMAWBOUCROBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolInMAWBOUCROBLNumber)
@@ -220,7 +222,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolInHAWBHUCRHBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolInHAWBHUCRHBLNumber.DataPropertyName = "HeaderInHAWBHUCRHBLNumber"
             Me.mcolInHAWBHUCRHBLNumber.HeaderText = "In HAWBHUCRHBL Number"
-            Me.mcolInHAWBHUCRHBLNumber.Name = "InHAWBHUCRHBL_Number"
+            Me.mcolInHAWBHUCRHBLNumber.Name = "In HAWBHUCRHBLNumber"
             Me.mcolInHAWBHUCRHBLNumber.ReadOnly = True
             Me.mcolInHAWBHUCRHBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolInHAWBHUCRHBLNumber)
@@ -230,7 +232,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolInVesselFlight.DataPropertyName = "HeaderInVesselName"
             Me.mcolInVesselFlight.Width = 200
             Me.mcolInVesselFlight.HeaderText = "In Vessel / Flight"
-            Me.mcolInVesselFlight.Name = "InVesselFlight"
+            Me.mcolInVesselFlight.Name = "In Vessel/Flight"
             Me.mcolInVesselFlight.ReadOnly = True
             Me.mcolInVesselFlight.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolInVesselFlight)
@@ -282,7 +284,7 @@ Partial Public Class frmInPaymentExplorer
             ' others.
             Me.mcolMessageStatus.DataPropertyName = "TradeNetMessageStatus"
             Me.mcolMessageStatus.HeaderText = "Message Status"
-            Me.mcolMessageStatus.Name = "Message_Status"
+            Me.mcolMessageStatus.Name = "MessageStatus"
             Me.mcolMessageStatus.ReadOnly = True
             Me.mcolMessageStatus.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolMessageStatus)
@@ -291,7 +293,7 @@ Partial Public Class frmInPaymentExplorer
             Me.mcolMessageReference = New System.Windows.Forms.DataGridViewTextBoxColumn
             Me.mcolMessageReference.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             Me.mcolMessageReference.HeaderText = "Message Reference"
-            Me.mcolMessageReference.Name = "Message_Reference"
+            Me.mcolMessageReference.Name = "MessageReference"
             Me.mcolMessageReference.ReadOnly = True
             Me.mcolMessageReference.SortMode = DataGridViewColumnSortMode.Automatic
             Me.dgvInPaymentList.Columns.Add(Me.mcolMessageReference)

@@ -40,7 +40,9 @@ Partial Public Class frmInPaymentPermitExplorer
     Private mcolMessageReference As DataGridViewTextBoxColumn
 
     ''' <summary>
-    ''' Loads the received In Payment permits of the chosen date range into the list.
+    ''' Loads the received In Payment permits of the chosen date range into the list, one row a
+    ''' permit under the column names that the column chooser, the delete and the print read. The
+    ''' columns are those of the declaration explorer, which keeps its layout in the same setting.
     ''' </summary>
     Private Sub LoadInPaymentPermit()
         ToolStripProgressBar1.Visible = True
@@ -50,15 +52,21 @@ Partial Public Class frmInPaymentPermitExplorer
         mobjInPaymentPermits.DoSort()
         ToolStripProgressBar1.Visible = False
 
-        If mbsInPayments Is Nothing Then
-            mbsInPayments = New BindingSource
-        Else
-            mbsInPayments.DataSource = Nothing
-        End If
-        mbsInPayments.DataSource = mobjInPaymentPermits
-        lblTotalMatch.Text = "There were " & mobjInPaymentPermits.Count & " record(s) found."
-        lblSearchResultInfo.Visible = (mbsInPayments.Count = 0)
-        New_Load_List_Choices()
+        Dim tblPermits As New DataTable
+        For Each strColumn As String In New String() {"Job_Number", "User_ID", "Message_Type", "Declaration_Type", "Permit_Number", "Supplier_Manufacturer_Name", "Importer", _
+                                                      "InMAWBOUCROBL_Number", "InHAWBHUCRHBL_Number", "InVesselFlight", "Total_Outer_Pack_Value", "Message_Status", "Message_Reference"}
+            tblPermits.Columns.Add(strColumn)
+        Next
+        For Each objPermit As InPaymentPermit In mobjInPaymentPermits
+            With objPermit
+                tblPermits.Rows.Add(.HeaderJobNumber, .HeaderUserID, .HeaderMessageType, .HeaderDeclarationType, .HeaderPermitNumber, .HeaderSupplierManufacturerName, .HeaderImporterName, _
+                                    .HeaderInMAWBOUCROBLNumber, .HeaderInHAWBHUCRHBLNumber, .HeaderInVesselName, .InPayment.Summary.TotalOuterPackValue, .TradeNetMessageStatus, .HeaderMessageReference)
+            End With
+        Next
+        mbsInPayments = New BindingSource(tblPermits, "")
+        All_Load_List_Choices()
+        lblTotalMatch.Text = "There were " & tblPermits.Rows.Count & " record(s) found."
+        lblSearchResultInfo.Visible = (tblPermits.Rows.Count = 0)
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click

@@ -213,6 +213,7 @@ Partial Class frmInPaymentPermitExplorer
         '
         Me.SplitContainer.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SplitContainer.Name = "SplitContainer"
+        Me.SplitContainer.Size = New System.Drawing.Size(1000, 570)
         Me.SplitContainer.SplitterDistance = 200
         Me.SplitContainer.Panel1.Controls.Add(Me.tviewInPayment)
         Me.SplitContainer.Panel1.Controls.Add(Me.Label5)

@@ -133,7 +133,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolJobNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolJobNumber.DataPropertyName = "HeaderJobNumber"
             mcolJobNumber.HeaderText = "Job Number"
-            mcolJobNumber.Name = "Job_Number"
+            mcolJobNumber.Name = "JobNumber"
             mcolJobNumber.ReadOnly = True
             mcolJobNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolJobNumber)
@@ -143,7 +143,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolUserID.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolUserID.DataPropertyName = "HeaderUserID"
             mcolUserID.HeaderText = "User ID"
-            mcolUserID.Name = "User_ID"
+            mcolUserID.Name = "UserID"
             mcolUserID.ReadOnly = True
             mcolUserID.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolUserID)
@@ -153,7 +153,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolMessageType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolMessageType.DataPropertyName = "HeaderMessageType"
             mcolMessageType.HeaderText = "Message Type"
-            mcolMessageType.Name = "Message_Type"
+            mcolMessageType.Name = "MessageType"
             mcolMessageType.ReadOnly = True
             mcolMessageType.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolMessageType)
@@ -163,7 +163,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolDeclarationType.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolDeclarationType.DataPropertyName = "HeaderDeclarationType"
             mcolDeclarationType.HeaderText = "Declaration Type"
-            mcolDeclarationType.Name = "Declaration_Type"
+            mcolDeclarationType.Name = "DeclarationType"
             mcolDeclarationType.ReadOnly = True
             mcolDeclarationType.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolDeclarationType)
@@ -173,7 +173,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolPreviousPermitNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolPreviousPermitNumber.DataPropertyName = "HeaderPermitNumber"
             mcolPreviousPermitNumber.HeaderText = "Permit Number"
-            mcolPreviousPermitNumber.Name = "Permit_Number"
+            mcolPreviousPermitNumber.Name = "PermitNumber"
             mcolPreviousPermitNumber.ReadOnly = True
             mcolPreviousPermitNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolPreviousPermitNumber)
@@ -183,7 +183,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolSupplierManufacturerName.Width = 250
             mcolSupplierManufacturerName.DataPropertyName = "HeaderSupplierManufacturerName"
             mcolSupplierManufacturerName.HeaderText = "Supplier ManufacturerName"
-            mcolSupplierManufacturerName.Name = "Supplier_Manufacturer_Name"
+            mcolSupplierManufacturerName.Name = "SupplierManufacturerName"
             mcolSupplierManufacturerName.ReadOnly = True
             dgvInPaymentList.Columns.Add(mcolSupplierManufacturerName)
 
@@ -202,7 +202,9 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolInMAWBOUCROBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolInMAWBOUCROBLNumber.DataPropertyName = "HeaderInMAWBOUCROBLNumber"
             mcolInMAWBOUCROBLNumber.HeaderText = "In MAWBOUCROBL Number"
-            mcolInMAWBOUCROBLNumber.Name = "InMAWBOUCROBL_Number"
+            ' This column's Name contains a space, so any lookup by Name must use this exact
+            ' string. The same applies to the other "In"/"Out" columns.
+            mcolInMAWBOUCROBLNumber.Name = "In MAWBOUCROBLNumber"
             mcolInMAWBOUCROBLNumber.ReadOnly = True
             mcolInMAWBOUCROBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolInMAWBOUCROBLNumber)
@@ -212,7 +214,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolInHAWBHUCRHBLNumber.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolInHAWBHUCRHBLNumber.DataPropertyName = "HeaderInHAWBHUCRHBLNumber"
             mcolInHAWBHUCRHBLNumber.HeaderText = "In HAWBHUCRHBL Number"
-            mcolInHAWBHUCRHBLNumber.Name = "InHAWBHUCRHBL_Number"
+            mcolInHAWBHUCRHBLNumber.Name = "In HAWBHUCRHBLNumber"
             mcolInHAWBHUCRHBLNumber.ReadOnly = True
             mcolInHAWBHUCRHBLNumber.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolInHAWBHUCRHBLNumber)
@@ -222,7 +224,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolInVesselFlight.DataPropertyName = "HeaderInVesselName"
             mcolInVesselFlight.Width = 200
             mcolInVesselFlight.HeaderText = "In Vessel / Flight"
-            mcolInVesselFlight.Name = "InVesselFlight"
+            mcolInVesselFlight.Name = "In Vessel/Flight"
             mcolInVesselFlight.ReadOnly = True
             mcolInVesselFlight.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolInVesselFlight)
@@ -272,7 +274,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolMessageStatus.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolMessageStatus.DataPropertyName = "TradeNetMessageStatus"
             mcolMessageStatus.HeaderText = "Message Status"
-            mcolMessageStatus.Name = "Message_Status"
+            mcolMessageStatus.Name = "MessageStatus"
             mcolMessageStatus.ReadOnly = True
             mcolMessageStatus.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolMessageStatus)
@@ -281,7 +283,7 @@ Partial Public Class frmInPaymentPermitExplorer
             mcolMessageReference = New DataGridViewTextBoxColumn
             mcolMessageReference.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
             mcolMessageReference.HeaderText = "Message Reference"
-            mcolMessageReference.Name = "Message_Reference"
+            mcolMessageReference.Name = "MessageReference"
             mcolMessageReference.ReadOnly = True
             mcolMessageReference.SortMode = DataGridViewColumnSortMode.Automatic
             dgvInPaymentList.Columns.Add(mcolMessageReference)

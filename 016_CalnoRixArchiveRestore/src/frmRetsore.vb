@@ -626,14 +626,14 @@ Partial Public Class frmRetsore
         ' despite its name.
         Dim rowNumber As String = (e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture)
         Using b As New SolidBrush(dgvAvailable.RowHeadersDefaultCellStyle.ForeColor)
-            e.Graphics.DrawString(rowNumber, e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString(rowNumber, If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
 
     Private Sub dgvList_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSelected.RowPostPaint
         Dim rowNumber As String = (e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture)
         Using b As New SolidBrush(dgvSelected.RowHeadersDefaultCellStyle.ForeColor)
-            e.Graphics.DrawString(rowNumber, e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString(rowNumber, If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
 

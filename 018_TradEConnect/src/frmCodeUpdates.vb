@@ -260,7 +260,7 @@ Public Class frmCodeUpdates
             Select Case i
                 Case 1
                     URL = "http://www.codeupdates.example/tradenet/codes/AllProductCode.xls"
-                    whereToSave = mstrDatabasePath & "CASCProductCode.xls"
+                    whereToSave = mstrDatabasePath & "AllProductCode.xls"
 
                     mstrDownloadingFileNameInfo = "CASCProductCode..."
 

@@ -1308,13 +1308,13 @@ Public Class frmImportExportFunction
         Using b As SolidBrush = New SolidBrush(DGVExportList.RowHeadersDefaultCellStyle.ForeColor)
             ' Draws a 1-based row number in the row header, 20 px right and 4 px down from the
             ' row's top-left corner.
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
 
     Private Sub DGVImportList_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles DGVImportList.RowPostPaint
         Using b As SolidBrush = New SolidBrush(DGVImportList.RowHeadersDefaultCellStyle.ForeColor)
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
 

@@ -300,4 +300,144 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
 #End Region
 
+#Region "PerformUpdateHSCode"
+
+    ''' <summary>
+    ''' Applies the staged tariff codes of ttec_harmonise_system_code_temp whose EffectiveDate is
+    ''' before mdteDateTo, as the other code sets are applied: ADD saves a code not held yet, UPD
+    ''' rewrites a held code, DEL deletes it. Every staged row of a handled code then leaves staging.
+    ''' </summary>
+    Private Function PerformUpdateHSCode(ByVal mdteDateFrom As Date, ByVal mdteDateTo As Date) As Boolean
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
+        Dim objConn As Common.DbConnection
+
+        Select Case strDatabaseType
+            Case "SQLEXPRESS"
+                objConn = New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
+            Case "SQLite"
+                objConn = New SQLite.SQLiteConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
+            Case Else
+                Return False
+        End Select
+
+        Try
+            Dim dtStaged As New DataTable
+            objConn.Open()
+            Using objCmd As Common.DbCommand = NewCommand(objConn, "SELECT * FROM ttec_harmonise_system_code_temp WHERE EffectiveDate < @EffectiveDate", "@EffectiveDate", mdteDateTo)
+                dtStaged.Load(objCmd.ExecuteReader())
+            End Using
+
+            For Each drStaged As DataRow In dtStaged.Rows
+                Dim strCode As String = Convert.ToString(drStaged("Inhouse_Short_Code")).Trim()
+                Dim objHSCode As New HarmoniseSystemCodeDC
+                Dim sHSCode As TradEConnectShared.Structures.structHarmoniseSystemCode = objHSCode.LoadRecordByShCd(strCode)
+
+                Select Case Convert.ToString(drStaged("OperationCode")).Trim()
+                    Case "ADD"
+                        ' A code already held is left as it is.
+                        If sHSCode.InhouseShortCode <> strCode Then
+                            sHSCode = StagedHSCode(drStaged, New TradEConnectShared.Structures.structHarmoniseSystemCode)
+                            sHSCode.CASCProductLinkHS = New TradEConnectShared.Structures.structCASCProductLinkHS() {}
+                            sHSCode.LicenseLinkHS = New TradEConnectShared.Structures.structLicenseLinkHS() {}
+                            objHSCode.Save(sHSCode, strCode)
+                        End If
+                    Case "UPD"
+                        ' An update of a code not held is dropped.
+                        If sHSCode.InhouseShortCode IsNot Nothing Then
+                            objHSCode.UpdateHSOnly(StagedHSCode(drStaged, sHSCode), strCode)
+                        End If
+                    Case "DEL"
+                        objHSCode.Delete(strCode)
+                End Select
+
+                Using objCmd As Common.DbCommand = NewCommand(objConn, "DELETE FROM ttec_harmonise_system_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code", "@Inhouse_Short_Code", strCode)
+                    objCmd.ExecuteNonQuery()
+                End Using
+                Me.TradeEProgressBar.PerformStep()
+            Next
+            Return True
+        Catch ex As Exception
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            Return False
+        Finally
+            objConn.Close()
+        End Try
+    End Function
+
+    Private Shared Function NewCommand(ByVal objConn As Common.DbConnection, ByVal strSQL As String, ByVal strParameter As String, ByVal objValue As Object) As Common.DbCommand
+        Dim objCmd As Common.DbCommand = objConn.CreateCommand()
+        Dim objParameter As Common.DbParameter = objCmd.CreateParameter()
+        objCmd.CommandTimeout = 120
+        objCmd.CommandText = strSQL
+        objParameter.ParameterName = strParameter
+        objParameter.Value = objValue
+        objCmd.Parameters.Add(objParameter)
+        Return objCmd
+    End Function
+
+    ''' <summary>
+    ''' sHSCode with the fields of a staged row; a staged date that is empty or Date.MinValue becomes
+    ''' CalnoRixConstant.MinDate, as in the other code sets.
+    ''' </summary>
+    Private Shared Function StagedHSCode(ByVal dr As DataRow, ByVal sHSCode As TradEConnectShared.Structures.structHarmoniseSystemCode) As TradEConnectShared.Structures.structHarmoniseSystemCode
+        Dim fnText As Func(Of String, String) = Function(strColumn) Convert.ToString(dr(strColumn)).Trim()
+        Dim fnFlag As Func(Of String, Boolean) = Function(strColumn) Not IsDBNull(dr(strColumn)) AndAlso CBool(dr(strColumn))
+        Dim fnRate As Func(Of String, Double) = Function(strColumn) If(IsDBNull(dr(strColumn)), 0, CDbl(dr(strColumn)))
+        Dim fnDate As Func(Of String, Date) = Function(strColumn) If(IsDBNull(dr(strColumn)) OrElse CDate(dr(strColumn)) = Date.MinValue, CalnoRixConstant.MinDate, CDate(dr(strColumn)))
+
+        With sHSCode
+            .InhouseShortCode = fnText("Inhouse_Short_Code")
+            .HSCode = fnText("HS_Code")
+            .SITCCode = fnText("SITC_Code")
+            .Description1 = fnText("Description_1")
+            .Description2 = fnText("Description_2")
+            .Description3 = fnText("Description_3")
+            .Description4 = fnText("Description_4")
+            .Description5 = fnText("Description_5")
+            .Description6 = fnText("Description_6")
+            .Description7 = fnText("Description_7")
+            .Description8 = fnText("Description_8")
+            .Description9 = fnText("Description_9")
+            .Description10 = fnText("Description_10")
+            .Description11 = fnText("Description_11")
+            .HSUOM = fnText("HS_UOM")
+            .HSType = fnText("HS_Type")
+            .SixDigitAHTNIndicator = fnFlag("Six_Digit_AHTN_Indicator")
+            .Brand = fnText("Brand")
+            .Model = fnText("Model")
+            .ControlledIndicator = fnFlag("Controlled_Indicator")
+            .ImportIndicator = fnFlag("Import_Indicator")
+            .ImportCADescription = fnText("IM_CA_Description")
+            .ExportIndicator = fnFlag("Export_Indicator")
+            .ExportCADescription = fnText("EX_CA_Description")
+            .TranshipmentIndicator = fnFlag("Transhipment_Indicator")
+            .TranshipmentCADescription = fnText("TP_CA_Description")
+            .DutyRateDescription = fnText("Duty_Rate_Description")
+            .DutyRateUOM = fnText("Duty_Rate_UOM")
+            .DutyRateType = fnText("Duty_Rate_Type")
+            .DutyRate1Full = fnRate("Duty_Rate_1_Full")
+            .DutyRate2Excise = fnRate("Duty_Rate_2_Excise")
+            .DutyRate3 = fnRate("Duty_Rate_3")
+            .OtherTaxRate = fnRate("Other_Tax_Rate")
+            .PreferentialRate = fnRate("Preferential_Rate")
+            .POImportIndicator = fnFlag("PO_Import_Indicator")
+            .POExportIndicator = fnFlag("PO_Export_Indicator")
+            .POBothIndicator = fnFlag("PO_Both_Indicator")
+            .PODescription = fnText("PO_Description")
+            .ReleaseNumber = fnText("ReleaseNumber")
+            .ReleaseDate = fnDate("ReleaseDate")
+            .PreviousReleaseNumber = fnText("PreviousReleaseNumber")
+            .PreviousReleaseDate = fnDate("PreviousReleaseDate")
+            .ReferenceID = fnText("ReferenceID")
+            .EffectiveDate = fnDate("EffectiveDate")
+            .ExpiryDate = fnDate("ExpiryDate")
+            .TimeStamp = If(IsDBNull(dr("Time_Stamp")), CalnoRixConstant.MinDate, CDate(dr("Time_Stamp")))
+        End With
+        Return sHSCode
+    End Function
+
+#End Region
+
 End Class

@@ -69,7 +69,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                 ' is still deleted below.
                                 Select Case Trim(oDs.Tables(0).Rows(intLoop).Item("OperationCode").ToString)
                                     Case "ADD"
-                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecordByHSShCd(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecord(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                         If fstrCPCLinkHS.InhouseShortCode IsNot Nothing Then
                                             If fstrCPCLinkHS.InhouseShortCode = Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim() And fstrCPCLinkHS.CustomsProcedureCode = Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim() Then
                                                 ' A link that already exists jumps past Save to
@@ -107,7 +107,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         ' The lookup uses only short code and procedure code,
                                         ' while Update below receives the staged
                                         ' AdditionalProcedureCode as one of its three key values.
-                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecordByHSShCd(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecord(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                         ' An existing record is detected by a non-Nothing
                                         ' InhouseShortCode. An UPD with no matching link applies
                                         ' nothing, but its staged row is still removed.
@@ -215,7 +215,7 @@ Skip:
                                 Dim foCPCLinkHS As New CustomsProcedureCodeLinkHSDC
                                 Select Case Trim(oDs.Tables(0).Rows(intLoop).Item("OperationCode").ToString)
                                     Case "ADD"
-                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecordByHSShCd(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecord(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                         If fstrCPCLinkHS.InhouseShortCode IsNot Nothing Then
                                             If fstrCPCLinkHS.InhouseShortCode = Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim() And fstrCPCLinkHS.CustomsProcedureCode = Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim() Then
                                                 ' Existing links jump past Save to SkipLite, so the
@@ -241,7 +241,7 @@ Skip:
 
                                         foCPCLinkHS.Save(fstrCPCLinkHS, fstrCPCLinkHS.InhouseShortCode, fstrCPCLinkHS.AdditionalProcedureCode, fstrCPCLinkHS.CustomsProcedureCode)
                                     Case "UPD"
-                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecordByHSShCd(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                        fstrCPCLinkHS = foCPCLinkHS.LoadRecord(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                         If fstrCPCLinkHS.InhouseShortCode IsNot Nothing Then
                                             With oDs.Tables(0).Rows(intLoop)
                                                 fstrCPCLinkHS.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code")).Trim()

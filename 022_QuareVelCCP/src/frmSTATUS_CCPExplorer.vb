@@ -661,30 +661,28 @@ Partial Public Class frmSTATUS_CCPExplorer
 
     ''' <summary>
     ''' Lists the received reply messages of the CR number and user whose received date lies in the
-    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' chosen range: the selected folder's, or every folder's for "Received CCPs". Every folder is
+    ''' read, so that each list has the same columns in the same order, as the column layout is
+    ''' saved and restored by position.
     ''' </summary>
     Private Sub LoadReplyStatusData()
         Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
         Dim dtPermits As New DataTable
-        Dim strFolders() As String
-        Select Case mstrItemMenuSelect
-            Case "STATUSA"
-                strFolders = New String() {"STATUSA - Cancellation Approval Message"}
-            Case "STATUSR"
-                strFolders = New String() {"STATUSR - Rejection Message"}
-            Case "ERRORM"
-                strFolders = New String() {"ERRORM - SollaVio Error Status Message"}
-            Case "FEEMSG"
-                strFolders = New String() {"FEEMSG - C.A Fee Collection Message"}
-            Case Else
-                strFolders = New String() {"STATUSA - Cancellation Approval Message", "STATUSR - Rejection Message", "ERRORM - SollaVio Error Status Message", "FEEMSG - C.A Fee Collection Message"}
-        End Select
-        For Each strFolder As String In strFolders
-            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Received From", mdteDateFrom, mdteDateTo)
-            If dtPermits.Rows.Count = 0 Then
-                dtPermits = dtFolder
-            ElseIf dtFolder.Rows.Count <> 0 Then
-                dtPermits.Merge(dtFolder)
+        Dim strCodes() As String = {"STATUSA", "STATUSR", "ERRORM", "FEEMSG"}
+        Dim strFolders() As String = {"STATUSA - Cancellation Approval Message", "STATUSR - Rejection Message", "ERRORM - SollaVio Error Status Message", "FEEMSG - C.A Fee Collection Message"}
+        For intFolder As Integer = 0 To strFolders.Length - 1
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolders(intFolder), "Permit Received From", mdteDateFrom, mdteDateTo)
+            For Each dcFolder As DataColumn In dtFolder.Columns
+                If Not dtPermits.Columns.Contains(dcFolder.ColumnName) Then dtPermits.Columns.Add(dcFolder.ColumnName, GetType(Object))
+            Next
+            If mstrItemMenuSelect = strCodes(intFolder) OrElse Not strCodes.Contains(mstrItemMenuSelect) Then
+                For Each drFolder As DataRow In dtFolder.Rows
+                    Dim drPermit As DataRow = dtPermits.NewRow()
+                    For Each dcFolder As DataColumn In dtFolder.Columns
+                        drPermit(dcFolder.ColumnName) = drFolder(dcFolder)
+                    Next
+                    dtPermits.Rows.Add(drPermit)
+                Next
             End If
         Next
         mbsCCP = New BindingSource(dtPermits, "")

@@ -642,27 +642,29 @@ Partial Public Class frmTNP_CCPExplorer
     Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
 
     ''' <summary>
-    ''' Lists the received TNPPMT and TNPUPT permits of the CR number and user whose permit approval date lies in the
-    ''' chosen range: the selected folder's kind, or every kind for "Received CCPs".
+    ''' Lists the received TNPPMT and TNPUPT permits of the CR number and user whose permit approval
+    ''' date lies in the chosen range: the selected folder's, or every folder's for "Received CCPs".
+    ''' Every folder is read, so that each list has the same columns in the same order, as the
+    ''' column layout is saved and restored by position.
     ''' </summary>
     Private Sub LoadTNPPermitData()
         Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
         Dim dtPermits As New DataTable
-        Dim strFolders() As String
-        Select Case mstrItemMenuSelect
-            Case "TNPPMT"
-                strFolders = New String() {"TNPPMT - Transhipment/Movement Permit"}
-            Case "TNPUPT"
-                strFolders = New String() {"TNPUPT - Transhipment/Movement Update Permit (Amendment/CNL)"}
-            Case Else
-                strFolders = New String() {"TNPPMT - Transhipment/Movement Permit", "TNPUPT - Transhipment/Movement Update Permit (Amendment/CNL)"}
-        End Select
-        For Each strFolder As String In strFolders
-            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolder, "Permit Approval Date From", mdteDateFrom, mdteDateTo)
-            If dtPermits.Rows.Count = 0 Then
-                dtPermits = dtFolder
-            ElseIf dtFolder.Rows.Count <> 0 Then
-                dtPermits.Merge(dtFolder)
+        Dim strCodes() As String = {"TNPPMT", "TNPUPT"}
+        Dim strFolders() As String = {"TNPPMT - Transhipment/Movement Permit", "TNPUPT - Transhipment/Movement Update Permit (Amendment/CNL)"}
+        For intFolder As Integer = 0 To strFolders.Length - 1
+            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolders(intFolder), "Permit Approval Date From", mdteDateFrom, mdteDateTo)
+            For Each dcFolder As DataColumn In dtFolder.Columns
+                If Not dtPermits.Columns.Contains(dcFolder.ColumnName) Then dtPermits.Columns.Add(dcFolder.ColumnName, GetType(Object))
+            Next
+            If mstrItemMenuSelect = strCodes(intFolder) OrElse Not strCodes.Contains(mstrItemMenuSelect) Then
+                For Each drFolder As DataRow In dtFolder.Rows
+                    Dim drPermit As DataRow = dtPermits.NewRow()
+                    For Each dcFolder As DataColumn In dtFolder.Columns
+                        drPermit(dcFolder.ColumnName) = drFolder(dcFolder)
+                    Next
+                    dtPermits.Rows.Add(drPermit)
+                Next
             End If
         Next
         mbsCCP = New BindingSource(dtPermits, "")

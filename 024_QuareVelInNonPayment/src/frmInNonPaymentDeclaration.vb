@@ -289,11 +289,13 @@ Partial Public Class frmInNonPaymentDeclaration
         OutTransport041.Bind_Controls()
     End Sub
 
+    ''' <summary>
+    ''' The saved transport of the direction, or a new one keyed on the header. GetItem hands back a
+    ''' blank transport (no direction) when none is saved.
+    ''' </summary>
     Private Function FindTransport(ByVal objTransports As Transports, ByVal objHeader As Header, ByVal strDirection As String, ByVal intSequence As Integer) As Transport
-        Dim objTransport As Transport = Nothing
-        If objTransports.Count <> 0 Then objTransport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & strDirection)
-        If objTransport Is Nothing Then
-            objTransport = New Transport
+        Dim objTransport As Transport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & strDirection)
+        If Len(Trim(objTransport.Direction)) = 0 Then
             objTransport.JobNumber = objHeader.JobNumber
             objTransport.CRNumber = objHeader.CRNumber
             objTransport.UserID = objHeader.UserID

@@ -94,6 +94,31 @@ Partial Class frmInNonPaymentExplorer
         Me.tsStatusMailboxID = New System.Windows.Forms.ToolStripStatusLabel
         Me.tsStatusDateFormat = New System.Windows.Forms.ToolStripStatusLabel
         Me.ToolStripProgressBar1 = New System.Windows.Forms.ToolStripProgressBar
+        Me.BindingNavigatorMoveFirstItem.Name = "BindingNavigatorMoveFirstItem"
+        Me.BindingNavigatorMovePreviousItem.Name = "BindingNavigatorMovePreviousItem"
+        Me.BindingNavigatorSeparator.Name = "BindingNavigatorSeparator"
+        Me.BindingNavigatorPositionItem.Name = "BindingNavigatorPositionItem"
+        Me.BindingNavigatorCountItem.Name = "BindingNavigatorCountItem"
+        Me.BindingNavigatorSeparator1.Name = "BindingNavigatorSeparator1"
+        Me.BindingNavigatorMoveNextItem.Name = "BindingNavigatorMoveNextItem"
+        Me.BindingNavigatorMoveLastItem.Name = "BindingNavigatorMoveLastItem"
+        Me.BindingNavigatorSeparator2.Name = "BindingNavigatorSeparator2"
+        Me.BindingNavigatorAddNewItem.Name = "BindingNavigatorAddNewItem"
+        Me.BindingNavigatorDeleteItem.Name = "BindingNavigatorDeleteItem"
+        Me.EditToolStripMenuItem1.Name = "EditToolStripMenuItem1"
+        Me.DuplicateToolStripMenuItem.Name = "DuplicateToolStripMenuItem"
+        Me.ToolStripSeparator9.Name = "ToolStripSeparator9"
+        Me.MnuPrintPreview.Name = "MnuPrintPreview"
+        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
+        Me.DeleteToolStripMenuItem.Name = "DeleteToolStripMenuItem"
+        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
+        Me.mnuClose.Name = "mnuClose"
+        Me.ToolStripStatusLabel1.Name = "ToolStripStatusLabel1"
+        Me.tsStatusCRNumber.Name = "tsStatusCRNumber"
+        Me.tsStatusUserID.Name = "tsStatusUserID"
+        Me.tsStatusMailboxID.Name = "tsStatusMailboxID"
+        Me.tsStatusDateFormat.Name = "tsStatusDateFormat"
+        Me.ToolStripProgressBar1.Name = "ToolStripProgressBar1"
         CType(Me.dgvInNonPaymentList, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.bnInNonPaymentList, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.bnInNonPaymentList.SuspendLayout()

@@ -217,12 +217,13 @@ Partial Public Class frmInNonPaymentUpdate
 
     ''' <summary>
     ''' Finds the stored inward ("IN") and outward ("OU") transports, or starts them from the
-    ''' header, loads the lookups both sides use and binds both transport tabs.
+    ''' header, loads the lookups both sides use and binds both transport tabs. The same two objects
+    ''' stay bound while the form is open.
     ''' </summary>
     Private Sub TransportInitialize(ByRef objTransports As UC.Transports, ByVal objHeader As UC.Header, _
                                     ByVal objParties As UC.Parties, ByVal objCargo As UC.Cargo, ByVal objItems As UC.Items)
-        mobjInTransport = FindTransport(objTransports, objHeader, "IN", 1)
-        mobjOutTransport = FindTransport(objTransports, objHeader, "OU", 2)
+        If mobjInTransport Is Nothing Then mobjInTransport = FindTransport(objTransports, objHeader, "IN", 1)
+        If mobjOutTransport Is Nothing Then mobjOutTransport = FindTransport(objTransports, objHeader, "OU", 2)
 
         If mdaTransportMode Is Nothing Then
             mdaTransportMode = New CalnoRixDataAccess
@@ -249,14 +250,13 @@ Partial Public Class frmInNonPaymentUpdate
         DoTransportTab(1, objTransports, objHeader, objParties, objCargo, objItems)
     End Sub
 
-    Private Function FindTransport(ByVal objTransports As UC.Transports, ByVal objHeader As UC.Header, _
-                                   ByVal strDirection As String, ByVal intSequence As Integer) As UC.Transport
-        Dim objTransport As UC.Transport = Nothing
-        If objTransports.Count <> 0 Then
-            objTransport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & strDirection)
-        End If
-        If objTransport Is Nothing Then
-            objTransport = New UC.Transport
+    ''' <summary>
+    ''' The saved transport of the direction, or a new one keyed on the header. GetItem hands back a
+    ''' blank transport (no direction) when none is saved.
+    ''' </summary>
+    Private Function FindTransport(ByVal objTransports As UC.Transports, ByVal objHeader As UC.Header, ByVal strDirection As String, ByVal intSequence As Integer) As UC.Transport
+        Dim objTransport As UC.Transport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & strDirection)
+        If Len(Trim(objTransport.Direction)) = 0 Then
             objTransport.JobNumber = objHeader.JobNumber
             objTransport.CRNumber = objHeader.CRNumber
             objTransport.UserID = objHeader.UserID

@@ -319,7 +319,8 @@ Partial Public Class frmInPaymentUpdate
 
     End Sub
 
-    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsInvoices.CurrentChanged
+    ' Mono's BindingSource raises only PositionChanged when the first invoice is added.
+    Private Sub mbsInvoices_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsInvoices.CurrentChanged, mbsInvoices.PositionChanged
         Try
 
             ' Nothing is done until InvoiceGeneralInfoInitialize has given Invoice011 a header.

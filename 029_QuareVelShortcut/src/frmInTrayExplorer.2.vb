@@ -133,8 +133,8 @@ Partial Public Class frmInTrayExplorer
         tviewInTray.ExpandAll()
         ToolStripProgressBar1.Visible = False
         Me.CmbDateParam.Text = "Permit Received From"
-        Me.dtpDateTo.Value = DateTime.Now()
         Me.dtpDateFrom.Value = DateTime.Now()
+        Me.dtpDateTo.Value = DateTime.Now()
         mdteDateTo = Me.dtpDateTo.Value
         mdteDateFrom = Me.dtpDateFrom.Value
 

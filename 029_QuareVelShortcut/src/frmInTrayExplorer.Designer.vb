@@ -238,6 +238,7 @@ Partial Class frmInTrayExplorer
         Me.dgvInTrayList.Location = New System.Drawing.Point(0, 52)
         Me.dgvInTrayList.Size = New System.Drawing.Size(547, 558)
         Me.dgvInTrayList.Name = "dgvInTrayList"
+        Me.dgvInTrayList.RowTemplate.DefaultCellStyle.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)
         Me.dgvInTrayList.ReadOnly = True
         Me.dgvInTrayList.RowHeadersWidth = 60
         Me.dgvInTrayList.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect

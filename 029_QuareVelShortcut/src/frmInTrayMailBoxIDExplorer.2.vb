@@ -73,7 +73,7 @@ Partial Class frmInTrayMailBoxIDExplorer
         Dim lobjOutwardUpdatePermit As OutwardUpdatePermit
         Dim lobjTranshipmentMovement As TranshipmentMovementPermit
         Dim lobjTranshipmentMovementUpdate As TranshipmentMovementUpdatePermit
-        Dim lobjCertificateOfOrigin As CertificateOfOrigin
+        Dim lobjCertificateOfOrigin As UC.CertificateOfOrigin
         Dim lobjApprovalMessage As ApprovalMessage
         Dim lobjRejectionMessage As RejectionMessage
         Dim lobjErrorMessage As ErrorMessage
@@ -425,7 +425,7 @@ Partial Class frmInTrayMailBoxIDExplorer
 
                         lbolIsGenReportDoc = False
                     Case "COODCI - Stand-alone Certificate of Origin Permit" 'Stand-alone Certificate of Origin (COO) Permit
-                        lobjCertificateOfOrigin = New CertificateOfOrigin
+                        lobjCertificateOfOrigin = New UC.CertificateOfOrigin
                         With lobjCertificateOfOrigin
 
                             .LoadRecord(lstrCargoKey, lstrCRNumber, lstrUserID)

@@ -65,6 +65,14 @@ Partial Public Class frmTranshipmentMovementDeclaration
         tsbtnSave.Enabled = False
     End Sub
 
+    ''' <summary>
+    ''' Closing validates the active field only, as on Windows; Mono's Close would validate every
+    ''' field of every section and raise their reminders for fields never entered.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate()
+    End Function
+
     Private Sub DoMainTab(ByVal iMainTab As Integer)
         With mobjTranshipmentMovement
             Select Case iMainTab

@@ -161,6 +161,8 @@ Partial Class frmTranshipmentMovementExplorer
         '
         Me.SplitContainer.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SplitContainer.Name = "SplitContainer"
+        Me.SplitContainer.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
+        Me.SplitContainer.Size = New System.Drawing.Size(1000, 600)
         Me.SplitContainer.SplitterDistance = 180
         Me.SplitContainer.Panel1.Controls.Add(Me.tviewTranshipment)
         Me.SplitContainer.Panel2.Controls.Add(Me.pnlColumns)
@@ -187,6 +189,7 @@ Partial Class frmTranshipmentMovementExplorer
         Me.Label1.Name = "Label1"
         Me.Label1.Text = "Date From"
         Me.dtpDateFrom.Location = New System.Drawing.Point(75, 8)
+        Me.dtpDateFrom.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.dtpDateFrom.Name = "dtpDateFrom"
         Me.dtpDateFrom.Size = New System.Drawing.Size(110, 20)
         Me.Label2.AutoSize = True
@@ -194,6 +197,7 @@ Partial Class frmTranshipmentMovementExplorer
         Me.Label2.Name = "Label2"
         Me.Label2.Text = "Date To"
         Me.dtpDateTo.Location = New System.Drawing.Point(255, 8)
+        Me.dtpDateTo.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.dtpDateTo.Name = "dtpDateTo"
         Me.dtpDateTo.Size = New System.Drawing.Size(110, 20)
         Me.Label5.AutoSize = True
@@ -239,6 +243,7 @@ Partial Class frmTranshipmentMovementExplorer
         Me.ToolStripLabel1.Name = "ToolStripLabel1"
         Me.ToolStripLabel1.Text = "Find:"
         Me.tspFind.Name = "tspFind"
+        Me.tspFind.Size = New System.Drawing.Size(100, 25)
         Me.btnSearch.Name = "btnSearch"
         Me.btnSearch.Text = "Search"
         Me.btnFindNext.Name = "btnFindNext"

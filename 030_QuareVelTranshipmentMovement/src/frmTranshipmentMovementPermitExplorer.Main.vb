@@ -111,6 +111,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
 
     Private Sub All_Load_List_Choices()
         dgvTranshipmentMovementList.Columns.Clear()
+        dgvTranshipmentMovementList.DataSource = Nothing
         dgvTranshipmentMovementList.DataSource = mbsTranshipmentMovements
         bnTranshipmentMovementList.BindingSource = mbsTranshipmentMovements
         If mbsTranshipmentMovements IsNot Nothing AndAlso mbsTranshipmentMovements.Count <> 0 Then

@@ -28,14 +28,11 @@ Public Class ArchiveRestoreTests
         frm.LabelUserID = UserID
         frm.UserMailbox = "MBX0019"
         frm.RecipientMailbox = "TRADENET"
-        AddHandler Application.ThreadException, Sub(o, ev) IO.File.AppendAllText("/tmp/msgs.txt", ev.Exception.ToString & vbLf)
         frm.Bind_Controls()
         Try
             frm.Show()
             Return WithDialogs(strZip, Sub()
-                                           IO.File.AppendAllText("/tmp/msgs.txt", "before " & frm.IsDisposed & frm.Controls.Count & vbLf)
                                            Click(frm, "btnFilter")
-                                           IO.File.AppendAllText("/tmp/msgs.txt", "after " & frm.IsDisposed & frm.Controls.Count & vbLf)
                                            Assert.Equal(2, Grid(frm, "dgvList").RowCount)
                                            Click(frm, "btnAAR")
                                            Click(frm, "btnBrowse")

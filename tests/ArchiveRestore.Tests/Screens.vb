@@ -57,8 +57,7 @@ Friend Module Screens
     End Sub
 
     Friend Function Grid(ByVal frm As Form, ByVal strName As String) As DataGridView
-        Dim a = frm.Controls.Find(strName, True) : If a.Length = 0 Then Throw New Exception(String.Join(",", frm.Controls.Cast(Of Control).Select(Function(c) c.Name & "[" & c.Controls.Count & "]")))
-        Return CType(a(0), DataGridView)
+        Return CType(frm.Controls.Find(strName, True)(0), DataGridView)
     End Function
 
     ''' <summary>
@@ -75,9 +74,8 @@ Friend Module Screens
                                             If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal Then Continue For
                                             lstSeen.Add(frmOpen)
                                             If frmOpen.GetType().Name = "MessageBoxForm" Then
-                                                Dim strText As String = String.Join(" ", frmOpen.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                                Dim strText As String = CStr(frmOpen.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmOpen))
                                                 lstMessages.Add(strText)
-                                                IO.File.AppendAllText("/tmp/msgs.txt", strText & vbLf)
                                                 frmOpen.DialogResult = If(strNo IsNot Nothing AndAlso strText.Contains(strNo), DialogResult.No, DialogResult.Yes)
                                             Else
                                                 ' The file dialog: the file name box beside its "File name:" label, then Open/Save.

@@ -111,4 +111,36 @@ Public Module Db
         Next
     End Sub
 
+    ''' <summary>
+    ''' Runs objAction while a timer hands each modal window it opens to objHandler, and answers
+    ''' each message box No; returns the message boxes' texts.
+    ''' </summary>
+    Public Function WithDialogs(ByVal objAction As Action, ByVal objHandler As Action(Of Form)) As List(Of String)
+        Dim lstMessages As New List(Of String)
+        Dim lstSeen As New List(Of Form)
+        Dim tmrDialogs As New Timer With {.Interval = 100}
+        AddHandler tmrDialogs.Tick, Sub()
+                                        For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                            If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal Then Continue For
+                                            lstSeen.Add(frmOpen)
+                                            If frmOpen.GetType().Name = "MessageBoxForm" Then
+                                                Dim objText As FieldInfo = frmOpen.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                                lstMessages.Add(If(objText Is Nothing, frmOpen.Text, CStr(objText.GetValue(frmOpen))))
+                                                frmOpen.DialogResult = DialogResult.No
+                                            Else
+                                                Dim frmDialog As Form = frmOpen
+                                                frmDialog.BeginInvoke(Sub() objHandler(frmDialog))
+                                            End If
+                                        Next
+                                    End Sub
+        tmrDialogs.Start()
+        Try
+            objAction()
+        Finally
+            tmrDialogs.Stop()
+            tmrDialogs.Dispose()
+        End Try
+        Return lstMessages
+    End Function
+
 End Module

@@ -44,9 +44,10 @@ Public Class RefundTests
             Sub()
                 frm.Show()
                 Application.DoEvents()
-                Dim bsPermits As BindingSource = Find(Of DataGridView)(frm, "dgvRefundPermitList").DataSource
+                Dim dgvList As DataGridView = Find(Of DataGridView)(frm, "dgvRefundPermitList")
+                Dim bsPermits As BindingSource = dgvList.DataSource
                 bsPermits.Position = bsPermits.Find("Permit_Number", strPermitNumber)
-                frm.ContextMenuStrip1.Items("EditToolStripMenuItem1").PerformClick()
+                DoubleClick(dgvList)
             End Sub,
             Sub(frmRefund As Form)
                 Fill(frmRefund, "cmbRefundIndicator", "PRS")

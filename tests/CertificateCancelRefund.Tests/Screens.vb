@@ -51,7 +51,7 @@ Friend Module Screens
     ''' <summary>The account's job number range (as the sequence number maintenance screen would add it).</summary>
     Friend Sub EnsureSequence()
         If Rows("SELECT Company_CR_Number FROM ttec_sequence_number WHERE Company_CR_Number = @p0 AND Sequence_Range_Type = @p1", CRNumber, "TN").Rows.Count = 0 Then
-            Rows("INSERT INTO ttec_sequence_number (Company_CR_Number, Sequence_Range_Type, Permit_Start_Sequence, Permit_End_Sequence, Permit_Sequence) VALUES (@p0, @p1, 1, 9999, 0)", CRNumber, "TN")
+            Rows("INSERT INTO ttec_sequence_number VALUES (@p0, '', @p1, 1, 9999, 0, @p2, 0, 0, 0, @p2, 0, 0, 0, @p2, 0, 0, 0, @p2, 0, 0, 0, @p2, @p2)", CRNumber, "TN", New Date(2000, 1, 1))
         End If
     End Sub
 
@@ -71,6 +71,10 @@ Friend Module Screens
         Dim ctl As Control = ctlParent.Controls.Find(strControl, True)(0)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
         Leave(ctl)
+    End Sub
+
+    Friend Sub DoubleClick(ByVal ctl As Control)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
     Friend Sub Leave(ByVal ctl As Control)

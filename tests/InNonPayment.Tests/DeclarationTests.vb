@@ -1,5 +1,9 @@
 Imports QuareVel.InNonPayment
 
+''' <summary>
+''' The In Non-Payment declaration as frmMain.LoadINPDEC opens it, saved through its Save button,
+''' and the declaration explorer as frmMain.LoadINPDecExplorer opens it.
+''' </summary>
 Public Class DeclarationTests
 
     Private Shared mintJob As Integer
@@ -9,30 +13,14 @@ Public Class DeclarationTests
         Return Date.Now.ToString("MMddHHmmss") & mintJob.ToString("00")
     End Function
 
-    ''' <summary>The declaration screen, made and bound the way frmMain.LoadINPDEC opens it.</summary>
-    Friend Shared Function OpenNewDeclaration(ByVal strJobNumber As String, Optional ByVal bolComplete As Boolean = False) As frmInNonPaymentDeclaration
-        Dim objInNonPayment As New QuareVel.UC.InNonPayment(strJobNumber, CRNumber, UserID)
-        objInNonPayment.TradeNetMessage.MessageType = "INPDEC"
-        objInNonPayment.Header.MessageType = "INPDEC"
-        If bolComplete Then FillComplete(objInNonPayment)
-        Dim frm As New frmInNonPaymentDeclaration(objInNonPayment)
-        frm.RecordType = "New"
-        frm.CRNumber = CRNumber
-        frm.UserID = UserID
-        frm.MailboxID = MailboxID
-        frm.Bind_Controls()
-        Return frm
-    End Function
-
-
     ''' <summary>
-    ''' A declaration holding every field the In Non-Payment sections mark mandatory.
+    ''' A declaration holding every field the In Non-Payment sections mark mandatory for a road
+    ''' import of one item.
     ''' </summary>
-    Friend Shared Sub FillComplete(ByVal objDec As QuareVel.UC.InNonPayment)
-        With objDec
+    Friend Shared Sub FillComplete(ByVal objDeclaration As QuareVel.UC.InNonPayment)
+        With objDeclaration
             Dim strJob As String = .Header.JobNumber
             .Header.DeclarationType = "ORD"
-            .Header.DeclarationIndicator = True
             .Cargo.CargoPackingType = "1"
             .Cargo.ReleaseLocationCode = "RLC01"
             .Cargo.ReceiptLocationCode = "RCL01"
@@ -51,26 +39,80 @@ Public Class DeclarationTests
         End With
     End Sub
 
-    <Fact>
-    Public Sub DiagnoseSave()
-        EnsureAccount()
-        Dim strJob As String = NewJobNumber()
-        Dim frm As frmInNonPaymentDeclaration = Nothing
-        Dim strWhere As String = ""
-        AddHandler Application.ThreadException, Sub(o, e) strWhere &= e.Exception.ToString()
+    ''' <summary>
+    ''' Opens a new declaration as frmMain.LoadINPDEC does, goes through every tab, ticks the
+    ''' declaration on the Summary tab and presses Save; returns the message boxes shown.
+    ''' </summary>
+    Friend Shared Function SaveNewDeclaration(ByVal strJobNumber As String, ByVal bolComplete As Boolean, Optional ByVal lstFlaggedTabs As List(Of String) = Nothing) As List(Of String)
         Dim lstMessages = WithDialogs(Sub()
-                                          frm = OpenNewDeclaration(strJob, True)
+                                          Dim objInNonPayment As New QuareVel.UC.InNonPayment(strJobNumber, CRNumber, UserID)
+                                          objInNonPayment.TradeNetMessage.MessageType = "INPDEC"
+                                          objInNonPayment.Header.MessageType = "INPDEC"
+                                          If bolComplete Then FillComplete(objInNonPayment)
+                                          Dim frm As New frmInNonPaymentDeclaration(objInNonPayment)
+                                          frm.RecordType = "New"
+                                          frm.CRNumber = CRNumber
+                                          frm.UserID = UserID
+                                          frm.MailboxID = MailboxID
+                                          frm.Bind_Controls()
                                           frm.Show()
-                                          
-                                          Dim tab As TabControl = Find(Of TabControl)(frm, "tabInNonPayment")
-                                          For i As Integer = 1 To 7
-                                              tab.SelectedIndex = i
-                                              If strWhere <> "" Then Throw New Exception("at " & i & strWhere)
+                                          Dim tabMain As TabControl = Find(Of TabControl)(frm, "tabInNonPayment")
+                                          AddHandler frm.FormClosing, Sub()
+                                                                          If lstFlaggedTabs IsNot Nothing Then lstFlaggedTabs.AddRange(tabMain.TabPages.Cast(Of TabPage).Where(Function(t) t.ImageIndex = 0).Select(Function(t) t.Name))
+                                                                      End Sub
+                                          For intTab As Integer = 1 To tabMain.TabCount - 1
+                                              tabMain.SelectedIndex = intTab
                                           Next
-                                          If frm.IsDisposed Then Throw New Exception("disposed after")
+                                          Click(Find(Of CheckBox)(frm, "cbxConfirmDeclaration"))
                                           Find(Of ToolStrip)(frm, "tsInNonPayment").Items("tsbtnSave").PerformClick()
                                       End Sub)
-        Throw New Exception(String.Join(" | ", lstMessages) & " status=" & CStr(Field("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJob)))
+        Return lstMessages
+    End Function
+
+    Private Shared Function ListedJobs(ByVal strFolder As String) As List(Of String)
+        Dim lstJobs As New List(Of String)
+        WithDialogs(Sub()
+                        Using frmExplorer As New frmInNonPaymentExplorer
+                            frmExplorer.DisplayCRNumber = CRNumber
+                            frmExplorer.DisplayUserID = UserID
+                            frmExplorer.DisplayMailboxID = MailboxID
+                            frmExplorer.TaskName = "Edit"
+                            frmExplorer.Bind_Controls()
+                            frmExplorer.Show()
+                            Application.DoEvents()
+                            frmExplorer.tviewInNonPayment_Select(strFolder)
+                            For Each dgvRow As DataGridViewRow In Find(Of DataGridView)(frmExplorer, "dgvInNonPaymentList").Rows
+                                lstJobs.Add(CStr(dgvRow.Cells("Job_Number").Value))
+                            Next
+                        End Using
+                    End Sub)
+        Return lstJobs
+    End Function
+
+    <Fact>
+    Public Sub CompleteDeclarationIsSavedCompletedAndListedInTheExplorer()
+        EnsureAccount()
+        Dim strJob As String = NewJobNumber()
+        Dim lstMessages = SaveNewDeclaration(strJob, True)
+
+        Assert.Equal("C", Field("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0 AND Message_Type = 'INPDEC'", strJob))
+        Assert.Contains(lstMessages, Function(s) s.StartsWith("Saved Successful") AndAlso s.Contains(strJob))
+        Assert.Contains(strJob, ListedJobs("Completed"))
+        Assert.DoesNotContain(strJob, ListedJobs("Partly Completed"))
+    End Sub
+
+    <Fact>
+    Public Sub DeclarationMissingMandatoryFieldsIsSavedPartlyCompleted()
+        EnsureAccount()
+        Dim strJob As String = NewJobNumber()
+        Dim lstFlagged As New List(Of String)
+        Dim lstMessages = SaveNewDeclaration(strJob, False, lstFlagged)
+
+        Assert.Equal("I", Field("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0 AND Message_Type = 'INPDEC'", strJob))
+        Assert.Contains(lstMessages, Function(s) s.StartsWith("Partial Saved Successful"))
+        Assert.Contains("tpgHeader", lstFlagged)
+        Assert.Contains("tpgItems", lstFlagged)
+        Assert.Contains(strJob, ListedJobs("Partly Completed"))
     End Sub
 
 End Class

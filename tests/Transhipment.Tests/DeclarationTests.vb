@@ -49,6 +49,8 @@ Public Class DeclarationTests
             frmExplorer.tviewTranshipmentDec_Select("Partly Completed")
             Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvTranshipmentMovementList")
             Assert.Contains(dgvList.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("Job_Number").Value) = strJobNumber)
+            frmExplorer.tviewTranshipmentDec_Select("Completed")
+            Assert.DoesNotContain(dgvList.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("Job_Number").Value) = strJobNumber)
         End Using
     End Sub
 

@@ -26,6 +26,21 @@ Friend Module Screens
         Return DateTime.Now.ToString("MMddHHmmssff")
     End Function
 
+    ''' <summary>
+    ''' A transhipment permit received now: the declaration as TNPPMT, status R, and its permit.
+    ''' </summary>
+    Friend Function ReceivePermit() As String
+        Dim strJobNumber As String = NewJobNumber()
+        Dim objPermit As New QuareVel.UC.TranshipmentMovement(strJobNumber, CRNumber, UserID, "TNPPMT")
+        objPermit.TradeNetMessage.MessageType = "TNPPMT"
+        objPermit.Header.MessageType = "TNPPMT"
+        objPermit.TradeNetMessage.MessageStatus = "R"
+        objPermit.TradeNetMessage.DateReceived = DateTime.Now
+        objPermit.Save()
+        Field("INSERT INTO TTEC_TED_PERMIT (Job_Number, CR_Number, User_ID, Permit_Number, Permit_Approval_Date) VALUES (@p0, @p1, @p2, @p3, @p4)", strJobNumber, CRNumber, UserID, "TP" & strJobNumber.Substring(3), DateTime.Now)
+        Return strJobNumber
+    End Function
+
     Friend Function Find(Of T As Control)(ByVal ctlParent As Control, ByVal strName As String) As T
         Return CType(ctlParent.Controls.Find(strName, True)(0), T)
     End Function

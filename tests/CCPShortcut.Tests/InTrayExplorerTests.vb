@@ -1,0 +1,85 @@
+Imports QuareVel.Shortcut
+
+''' <summary>
+''' The In-Tray explorer as the main window's LoadInTrayExplorer(view, type) opens it: the
+''' account's CR number, user, mailbox and account type, the view, Bind_Controls, then shown.
+''' </summary>
+Public Class InTrayExplorerTests
+
+    Private Shared Function Open(ByVal strUser As String, ByVal intView As Integer) As frmInTrayExplorer
+        Dim frm As New frmInTrayExplorer
+        frm.DisplayCRNumber = "CR1"
+        frm.DisplayUserID = strUser
+        frm.DisplayMailboxID = "MBX1"
+        frm.DisplayAccountType = "SPV1"
+        frm.ViewType = intView
+        frm.Bind_Controls()
+        frm.Show()
+        Pump()
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub EachViewListsTheReceivedMessagesOfItsType()
+        Dim strUser As String = NewJob()
+        Dim astrTypes() As String = {"IPTPMT", "INPPMT", "TNPPMT", "OUTPMT", "COODCI", "ERRORM"}
+        Dim astrJobs(5) As String
+        For intType As Integer = 0 To 5
+            astrJobs(intType) = NewJob()
+            Received(astrJobs(intType), strUser, astrTypes(intType), Now)
+        Next
+
+        For intView As Integer = 1 To 6
+            Using frm As frmInTrayExplorer = Open(strUser, intView)
+                Assert.Equal({astrJobs(intView - 1)}, Jobs(Find(Of DataGridView)(frm, "dgvInTrayList")))
+            End Using
+        Next
+        Using frm As frmInTrayExplorer = Open(strUser, 0)
+            Assert.Equal(astrJobs.OrderBy(Function(s) s), Jobs(Find(Of DataGridView)(frm, "dgvInTrayList")).OrderBy(Function(s) s))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MarkingAPermitPrintedThenUnprintedStoresItsPrintIndicator()
+        Dim strUser As String = NewJob(), strJob As String = NewJob(), strOther As String = NewJob()
+        Received(strJob, strUser, "OUTPMT", Now)
+        Received(strOther, strUser, "OUTPMT", Now)
+
+        Using frm As frmInTrayExplorer = Open(strUser, 4)
+            SelectJobs(Find(Of DataGridView)(frm, "dgvInTrayList"), strJob)
+            Item(frm, "MarkAsPrintToolStripMenuItem").PerformClick()
+            Assert.False(PrintIndicator(strJob))
+            Assert.True(PrintIndicator(strOther))
+
+            Item(frm, "MarkAsUnPrintToolStripMenuItem").PerformClick()
+            Assert.True(PrintIndicator(strJob))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateOpensANewDeclarationUnderANewJobNumber()
+        Dim strUser As String = NewJob(), strJob As String = NewJob()
+        Exec("INSERT INTO ttec_account (User_ID, Name_1, CR_Number, Mailbox_ID, Mailbox_Type_For_Sequence, Account_Type_For_Menu) VALUES (@p0, 'Declarant', 'CR1', 'MBX1', 'DUP', 'SPV1')", strUser)
+        Exec("DELETE FROM ttec_sequence_number WHERE Company_CR_Number = 'CR1' AND Sequence_Range_Type = 'DUP'")
+        Exec("INSERT INTO ttec_sequence_number VALUES ('CR1', 'DUP', 'DUP', 1, 9999, 0, @p0, 0, 0, 0, @p0, 0, 0, 0, @p0, 0, 0, 0, @p0, 0, 0, 0, @p0, @p0)", Date.Now.Date.AddDays(-1))
+        Received(strJob, strUser, "IPTPMT", Now)
+        Dim lstOpened As New List(Of Form)
+        Dim lstMessages As List(Of String) = Nothing
+
+        Using frm As frmInTrayExplorer = Open(strUser, 1)
+            SelectJobs(Find(Of DataGridView)(frm, "dgvInTrayList"), strJob)
+            lstMessages = WithDialogs(Sub() Item(frm, "tsmDuplicate").PerformClick(),
+                        Sub(frmDialog)
+                            lstOpened.Add(frmDialog)
+                            frmDialog.Close()
+                        End Sub)
+        End Using
+
+        Dim strNewJob As String = Date.Now.ToString("yyyyMMdd") & "0001"
+        Assert.True(lstOpened.Count = 1, String.Join(" | ", lstMessages))
+        Assert.Equal("frmInPaymentDeclaration", lstOpened(0).Name)
+        Assert.Equal(1L, Scalar("SELECT Permit_Sequence FROM ttec_sequence_number WHERE Company_CR_Number = 'CR1' AND Sequence_Range_Type = 'DUP'"))
+        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM ttec_audit_trail WHERE User_ID = @p0 AND Action = @p1", strUser, "Duplicate IPTPMT Declaration : " & strNewJob))
+    End Sub
+
+End Class
