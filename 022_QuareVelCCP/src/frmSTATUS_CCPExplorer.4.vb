@@ -56,6 +56,9 @@ Partial Public Class frmSTATUS_CCPExplorer
                 ' Cell 2 holds the line type and cell 0 the record ID. A type other than the four
                 ' below writes no file, but the row still counts as a progress step.
                 SelectedLineType = Me.dgvCCPList.Rows(SelectedRowIndex).Cells(2).FormattedValue.ToString.Trim
+                ' Approval and rejection replies are stored as message type STATUS; the document
+                ' status tells them apart, as in the preview.
+                If SelectedLineType = "STATUS" Then SelectedLineType = If(Me.dgvCCPList.Rows(SelectedRowIndex).Cells("Document_Status").FormattedValue.ToString = "Rejected", "STATUSR", "STATUSA")
                 SelectedRecord = Me.dgvCCPList.Rows(SelectedRowIndex).Cells(0).FormattedValue.ToString.Trim
                 Me.dgvCCPList.SelectedRows(I).Selected = True
 

@@ -147,12 +147,13 @@ Public Class DeclarationTests
     <Fact>
     Public Sub DuplicateOpensACopyUnderANewJobNumber()
         EnsureAccount()
-        Dim strJob As String = SaveDeclaration("txtBrandName")
+        EnsureCodes()
+        Dim strJob As String = SaveDeclaration("")
         Dim frm As frmInPaymentExplorer = OpenExplorer("Duplicate")
 
         ' A new declaration under the next job number of the account's range opens, referring
         ' to the one it was copied from.
-        frm.tviewInPayment_Select("Partly Completed")
+        frm.tviewInPayment_Select("Completed")
         SelectJob(frm, "dgvInPaymentList", strJob)
         WithDialogs(Sub() Item(frm, "mnuDuplicate").PerformClick(), Sub(frmDeclaration) PressSave(frmDeclaration))
         frm.Close()
