@@ -25,7 +25,7 @@ Partial Public Class frmRetsore
 
     Private Delegate Sub ZipProgress(ByVal e As Ionic.Zip.ExtractProgressEventArgs)
 
-    Private WithEvents mobjReportSearch As SelectionCriteria
+    Private WithEvents mobjReportSearch As New SelectionCriteria
 
     Private mcolJobNumber As DataGridViewTextBoxColumn
     Private mcolMessageType As DataGridViewTextBoxColumn

@@ -336,7 +336,7 @@ Partial Public Class frmIPT_CCPExplorer
                             End If
                             Me.Cursor = Cursors.Default
 
-                        Case "IPTUPT-FRF Full Refund"
+                        Case "IPTUPT - FRF Full Refund"
                             Dim obj As New InPaymentUpdatePermit
                             Dim exportOptions As CrystalDecisions.Shared.ExportOptions
                             Dim Diskfileoption As New CrystalDecisions.Shared.DiskFileDestinationOptions
@@ -353,7 +353,7 @@ Partial Public Class frmIPT_CCPExplorer
                             ' nothing is exported or mailed, and only the cursor is reset.
                             If Len(ref.RefundReferenceNumber.Trim) > 0 Then
                                 Dim header As New Header(strChk, mstrCRNumber, mstrUserID, True)
-                                ' Takes the first six characters of the menu key, so "IPTUPT-FRF
+                                ' Takes the first six characters of the menu key, so "IPTUPT - FRF
                                 ' Full Refund" gives "IPTUPT". MessageType is set before
                                 ' header.LoadRecord runs.
                                 header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
@@ -431,7 +431,7 @@ Partial Public Class frmIPT_CCPExplorer
                             End If
                             Me.Cursor = Cursors.Default
 
-                        Case "IPTUPT-PRG Partial Refund General"
+                        Case "IPTUPT - PRG Partial Refund General"
                             Dim obj As New InPaymentUpdatePermit
                             Dim exportOptions As CrystalDecisions.Shared.ExportOptions
                             Dim Diskfileoption As New CrystalDecisions.Shared.DiskFileDestinationOptions
@@ -447,7 +447,7 @@ Partial Public Class frmIPT_CCPExplorer
                             ref.LoadRecord()
                             If Len(ref.RefundReferenceNumber.Trim) > 0 Then
                                 Dim header As New Header(strChk, mstrCRNumber, mstrUserID, True)
-                                ' Same six-character cut as the Full Refund case. "IPTUPT-PRG
+                                ' Same six-character cut as the Full Refund case. "IPTUPT - PRG
                                 ' Partial Refund General" also gives "IPTUPT".
                                 header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
                                 header.LoadRecord()
@@ -516,7 +516,7 @@ Partial Public Class frmIPT_CCPExplorer
                                 End Try
                             End If
                             Me.Cursor = Cursors.Default
-                        Case "IPTUPT-PRS Partial Refund Specific"
+                        Case "IPTUPT - PRS Partial Refund Specific"
                             Dim obj As New InPaymentUpdatePermit
                             Dim exportOptions As CrystalDecisions.Shared.ExportOptions
                             Dim Diskfileoption As New CrystalDecisions.Shared.DiskFileDestinationOptions
@@ -531,7 +531,7 @@ Partial Public Class frmIPT_CCPExplorer
                             ref.LoadRecord()
                             If Len(ref.RefundReferenceNumber.Trim) > 0 Then
                                 Dim header As New Header(strChk, mstrCRNumber, mstrUserID, True)
-                                ' Same six-character cut. "IPTUPT-PRS Partial Refund Specific"
+                                ' Same six-character cut. "IPTUPT - PRS Partial Refund Specific"
                                 ' gives "IPTUPT".
                                 header.MessageType = Mid(mstrItemMenuSelect, 1, 6)
                                 header.LoadRecord()

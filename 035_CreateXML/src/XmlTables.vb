@@ -43,15 +43,16 @@ Friend Module XmlTables
         tbl.Rows.Add(row)
     End Sub
 
-    ''' <summary>Adds one row of named values to the table of that name, making it when needed.</summary>
+    ''' <summary>Adds one row of named values (Nothing as empty text) to the table of that name, making it when needed.</summary>
     Friend Sub AddValues(ByVal ds As DataSet, ByVal strTable As String, ByVal ParamArray aobjNamesAndValues() As Object)
         If Not ds.Tables.Contains(strTable) Then ds.Tables.Add(strTable)
         Dim tbl As DataTable = ds.Tables(strTable)
         Dim row As DataRow = tbl.NewRow
         For i As Integer = 0 To aobjNamesAndValues.Length - 2 Step 2
             Dim strName As String = CStr(aobjNamesAndValues(i))
-            If Not tbl.Columns.Contains(strName) Then tbl.Columns.Add(strName, aobjNamesAndValues(i + 1).GetType)
-            row(strName) = aobjNamesAndValues(i + 1)
+            Dim objValue As Object = If(aobjNamesAndValues(i + 1), "")
+            If Not tbl.Columns.Contains(strName) Then tbl.Columns.Add(strName, objValue.GetType)
+            row(strName) = objValue
         Next
         tbl.Rows.Add(row)
     End Sub

@@ -115,11 +115,34 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Sub
 
         ''' <summary>
+        ''' The XML data file each of the program's layouts is bound to, in the layout's folder, where the
+        ''' program writes it before loading the layout.
+        ''' </summary>
+        Private Shared ReadOnly mdicLayoutData As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+            {"CargoClearancePermit", "Data.xml"}, {"CargoClearancePermitPreview", "Data.xml"}, {"CertificateReceipt", "Data.xml"},
+            {"DeclarationSummary", "Data.xml"}, {"CargoClearanceAmendmentPermit", "AmendmentData.xml"}, {"RefundInformation", "RefundData.xml"},
+            {"crpApprovalMessage", "ApprovalMessageData.xml"}, {"crpRejectionMessage", "RejectionMessageData.xml"},
+            {"crpErrorMessage", "ErrorMessageData.xml"}, {"crpFeeMessage", "FeeMessageData.xml"}}
+
+        ''' <summary>
+        ''' A report given no data set reads its layout's data file, as the layout's own data connection does.
+        ''' </summary>
+        Private Function LayoutData() As DataSet
+            If Not mdicLayoutData.ContainsKey(ReportName) Then Return Nothing
+            Dim strFile As String = mstrFileName.Substring(0, mstrFileName.LastIndexOfAny({"\"c, "/"c}) + 1) & mdicLayoutData(ReportName)
+            If Not File.Exists(strFile) Then Return Nothing
+            Dim dsLayout As New DataSet
+            dsLayout.ReadXml(strFile)
+            Return dsLayout
+        End Function
+
+        ''' <summary>
         ''' The data set's tables, each ordered by the group fields and then the sort fields that name
         ''' one of its columns.
         ''' </summary>
         Friend Function RenderTables() As List(Of DataTable)
             Dim lstTables As New List(Of DataTable)
+            If mobjData Is Nothing Then mobjData = LayoutData()
             If mobjData Is Nothing Then Return lstTables
             For Each dtTable As DataTable In mobjData.Tables
                 Dim lstKeys As New List(Of String)

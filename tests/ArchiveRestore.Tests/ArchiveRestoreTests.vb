@@ -17,7 +17,6 @@ Public Class ArchiveRestoreTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        IO.File.AppendAllText("/tmp/ar.log", "dispose" & vbLf)
         Directory.Delete(mstrDirectory, True)
     End Sub
 
@@ -35,8 +34,7 @@ Public Class ArchiveRestoreTests
             Return WithDialogs(strZip, Sub()
                                            Click(frm, "btnFilter")
                                            Assert.Equal(2, Grid(frm, "dgvList").RowCount)
-                                           IO.File.AppendAllText("/tmp/ar.log", "step " & "            Click(fr" & vbLf)
-            Click(frm, "btnAAR")
+                                           Click(frm, "btnAAR")
                                            Click(frm, "btnBrowse")
                                            Click(frm, "btnArchive")
                                        End Sub, Function() frm.Controls.Find("lblStatus", True)(0).Text.StartsWith("Done"), strNo)
@@ -100,13 +98,10 @@ Public Class ArchiveRestoreTests
             Assert.Equal(0, JobRows(strOther))
 
             ' Then the rest: both permits are back.
-            IO.File.AppendAllText("/tmp/ar.log", "step " & "            Click(fr" & vbLf)
             Click(frm, "btnAAR")
             WithDialogs(Nothing, Sub() Click(frm, "btnRestore"), Function() True)
-            IO.File.AppendAllText("/tmp/ar.log", "step " & "            Assert.E" & vbLf)
             Assert.Equal(2, JobRows(strOther))
             Assert.Equal("IPTPMT", Sql("SELECT Message_Type FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strOther).Rows(0)(0))
-            IO.File.AppendAllText("/tmp/ar.log", "step " & "        Finally\n    " & vbLf)
         Finally
             frm.Close()
         End Try

@@ -73,7 +73,6 @@ Friend Module Screens
                                         For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                             If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal Then Continue For
                                             lstSeen.Add(frmOpen)
-                                            IO.File.AppendAllText("/tmp/ar.log", Now.ToString("HH:mm:ss ") & frmOpen.GetType.Name & " " & frmOpen.Text & " " & CStr(frmOpen.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(frmOpen)) & vbLf)
                                             If frmOpen.GetType().Name = "MessageBoxForm" Then
                                                 Dim strText As String = CStr(frmOpen.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmOpen))
                                                 lstMessages.Add(strText)

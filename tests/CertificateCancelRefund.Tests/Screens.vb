@@ -94,15 +94,18 @@ Friend Module Screens
         Dim tmrDialogs As New Timer With {.Interval = 100}
         AddHandler tmrDialogs.Tick, Sub()
                                         For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                            If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal Then Continue For
-                                            lstSeen.Add(frmOpen)
+                                            If Not frmOpen.Modal Then Continue For
                                             If frmOpen.GetType().Name = "MessageBoxForm" Then
+                                                ' Answered on every tick while it stays open: an answer given before its
+                                                ' modal loop starts is reset by the loop.
                                                 Dim fldText As Reflection.FieldInfo = frmOpen.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                                 Dim strText As String = frmOpen.Text & ": " & If(fldText Is Nothing, "", CStr(fldText.GetValue(frmOpen)))
-                                                lstMessages.Add(strText)
+                                                If Not lstSeen.Contains(frmOpen) Then lstMessages.Add(strText)
+                                                lstSeen.Add(frmOpen)
                                                 Dim bolNo As Boolean = astrNo IsNot Nothing AndAlso astrNo.Any(Function(s) strText.Contains(s))
                                                 frmOpen.DialogResult = If(bolNo, DialogResult.No, DialogResult.Yes)
-                                            ElseIf objHandler IsNot Nothing Then
+                                            ElseIf objHandler IsNot Nothing AndAlso Not lstSeen.Contains(frmOpen) Then
+                                                lstSeen.Add(frmOpen)
                                                 Dim frmDialog As Form = frmOpen
                                                 frmDialog.BeginInvoke(Sub() objHandler(frmDialog))
                                             End If
