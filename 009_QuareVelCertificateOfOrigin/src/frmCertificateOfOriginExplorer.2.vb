@@ -70,7 +70,7 @@ Partial Public Class frmCertificateOfOriginExplorer
 
 #Region "Private Method(s)"
 
-    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
         ' Any exception is swallowed. A failure part way leaves column visibility changed,
         ' settings possibly unsaved and the panel still shown.
@@ -140,7 +140,7 @@ Partial Public Class frmCertificateOfOriginExplorer
 
 
 
-    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.pnlColumns.Visible = False
         Me.pnlColumns.Hide()
         Call SaveViewColumns()

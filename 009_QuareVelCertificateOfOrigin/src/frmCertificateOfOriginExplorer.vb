@@ -26,7 +26,7 @@ Partial Public Class frmCertificateOfOriginExplorer
     Private WithEvents frmRptViewer As CalnoRix.Windows.Control.Base.frmReportViewer
 
 #Region "Menu Strips Events"
-    Private Sub tsmItemPrintPreviewCO_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PrintPreviewToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripMenuItem.Click
         Try
             ' Only one preview window is kept: any earlier viewer is disposed before a new one is
             ' built, so repeated previews do not stack windows.
@@ -285,7 +285,7 @@ Partial Public Class frmCertificateOfOriginExplorer
         End Try
     End Sub
 
-    Private Sub tviewCertificateOfOrigin_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tviewCertificateOfOrigin_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tviewCertificateOfOrigin.Click
         ' The load is deferred to the next Timer1 tick, which reads SelectedNode at that moment
         ' rather than at click time.
         mbolCertificateOfOriginClicked = True

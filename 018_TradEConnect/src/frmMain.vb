@@ -157,6 +157,7 @@ Partial Public Class frmMain
         If Len(mobjAccount.SerialKey.Trim) = 0 Then LoadActivationKey()
 
         LoadMenus()
+        LoadTradeNetUpdates()
         mstrHTMLPath = CalnoRix.Utilities.CalnoRixRegReader.getHTMLDirectory()
         UpdateNotifier = New TaskBarNotifier
         PnlMain1.Visible = True
@@ -454,6 +455,163 @@ Partial Public Class frmMain
         Dim objRate As New TradEConnectUC.CurrencyExchangeRate
         objRate.DeleteOldCurrencyCodes()
         If Panel1.Controls(0) Is PnlOldCurrencyExchangeRate1 Then LoadCodeMaintenance(PnlOldCurrencyExchangeRate1)
+    End Sub
+
+#End Region
+
+#Region "Tools, help and links"
+
+    Private Sub tsmItemDatabaseBackup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmItemDatabaseBackup.Click
+        Dim objBackup As New frmDBBackup
+        Try
+            objBackup.DisplayCRNumber = sbarPanCRNumber.Text
+            objBackup.DisplayUserID = sbarPanUserID.Text
+            objBackup.DisplayDateTime = Now
+            objBackup.ReadDefaultPath = "\Backup\TECSYSTEM_FULL_BACKUP.BAK"
+            objBackup.Bind_Controls()
+            objBackup.ShowDialog()
+        Finally
+            objBackup.Dispose()
+        End Try
+    End Sub
+
+    Private Sub tsmItemImportExportFunction_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmItemImportExportFunction.Click
+        Dim objImportExport As New frmImportExportFunction
+        Try
+            objImportExport.DisplayCRNumber = sbarPanCRNumber.Text
+            objImportExport.DisplayUserID = sbarPanUserID.Text
+            objImportExport.Bind_Controls()
+            objImportExport.ShowDialog()
+        Finally
+            objImportExport.Dispose()
+        End Try
+    End Sub
+
+    Private Sub tsmOnlineCodeMaintenanceUpdates_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmOnlineCodeMaintenanceUpdates.Click
+        Dim objCodeUpdates As New frmCodeUpdates
+        Try
+            objCodeUpdates.DisplayCRNumber = sbarPanCRNumber.Text
+            objCodeUpdates.DisplayUserID = sbarPanUserID.Text
+            objCodeUpdates.DisplayDateTime = Now
+            objCodeUpdates.ShowDialog()
+        Finally
+            objCodeUpdates.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Applies the customs code updates staged in the *_TEMP tables that take effect by the end of
+    ''' today; frmTradeNetUpdates opens only when some are staged. Runs at sign-in and from
+    ''' TradeNet Live Update.
+    ''' </summary>
+    Private Sub LoadTradeNetUpdates()
+        Dim dsCount As DataSet = _IsCUSCOMUpdateAvailable(Today.AddDays(1).AddSeconds(-1))
+        If dsCount.Tables.Count < 6 Then Exit Sub
+        Dim objUpdates As New frmTradeNetUpdates
+        Try
+            objUpdates.CASCCount = dsCount.Tables(0).Rows(0)("RecCount")
+            objUpdates.CountryCodeCount = dsCount.Tables(1).Rows(0)("RecCount")
+            objUpdates.CPCCodeCount = dsCount.Tables(2).Rows(0)("RecCount")
+            objUpdates.HSCCodeCount = dsCount.Tables(3).Rows(0)("RecCount")
+            objUpdates.PortCodeCount = dsCount.Tables(4).Rows(0)("RecCount")
+            objUpdates.SGPlaceCodeCount = dsCount.Tables(5).Rows(0)("RecCount")
+            If dsCount.Tables.Cast(Of DataTable).Any(Function(t) CLng(t.Rows(0)("RecCount")) <> 0) Then objUpdates.ShowDialog()
+        Finally
+            objUpdates.Dispose()
+        End Try
+    End Sub
+
+    Private Sub tsmItemTradeNetLiveUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmItemTradeNetLiveUpdate.Click
+        LoadTradeNetUpdates()
+    End Sub
+
+    Private Sub tsmItemPermitDeletion_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmItemPermitDeletion.Click
+        Dim frmDeletion As New CalnoRix.Reports.frmDeletion
+        Try
+            frmDeletion.DisplayCRNumber = sbarPanCRNumber.Text
+            frmDeletion.DisplayUserID = sbarPanUserID.Text
+            frmDeletion.Bind_Controls()
+            frmDeletion.ShowDialog()
+        Finally
+            frmDeletion.Dispose()
+        End Try
+    End Sub
+
+    Private Sub tsmItemPrinterSetup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmItemPrinterSetup.Click
+        Try
+            TradeConnectPrintDlg.ShowDialog()
+        Catch ex As Exception
+            MessageBox.Show("TradeConnect Error: " + ex.Message, "Printer Setup", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    Private Sub tsmItemChange90DaysPassword_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmItemChange90DaysPassword.Click
+        Dim objChangePwd As New QuavoVex.MHXChangePassword(sbarPanMailboxID.Text)
+        objChangePwd.ShowDialog()
+        objChangePwd.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Purge Files > AuditTrailLog File: audit trail entries older than 30 days are deleted, as
+    ''' Delete Old ExchangeRates does with old rates.
+    ''' </summary>
+    Private Sub PurgeAuditTrailLogsFiles_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PurgeAuditTrailLogsFiles.Click
+        Dim objAuditTrail As New TradEConnectUC.AuditTrail
+        objAuditTrail.Delete_By_Date_Range(Date.MinValue, Today.AddDays(-30))
+    End Sub
+
+    ''' <summary>Purge Files > Temp File: the files left in the program's temp folder (archive and restore work there).</summary>
+    Private Sub PurgeTempFiles_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PurgeTempFiles.Click
+        Dim objTemp As New IO.DirectoryInfo(Application.StartupPath & "\temp")
+        If objTemp.Exists Then
+            For Each objFile As IO.FileInfo In objTemp.GetFiles()
+                objFile.Delete()
+            Next
+        End If
+    End Sub
+
+    ''' <summary>Purge Files > EventLog File: the event log that the program's errors are written to is cleared.</summary>
+    Private Sub PurgeEventLogFiles_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PurgeEventLogFiles.Click
+        If EventLog.SourceExists(EVENTLOGNAME) Then
+            Using objLog As New EventLog(EventLog.LogNameFromSourceName(EVENTLOGNAME, "."))
+                objLog.Clear()
+            End Using
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The useful links and the help items open the web address saved under their key in the
+    ''' settings file, in the program's browser window; Email Us opens its mail address.
+    ''' </summary>
+    Private Sub UsefulLink_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbHSCode.Click, tsbTradExchange.Click, _
+            tsbUEN.Click, tsmItemCertificateofOrigin.Click, tsmItemFreightArrivalDeparture.Click, tsmItemHSCodeClassification.Click, _
+            tsmItemSearchYourUEN.Click, tsmItemSingaporeCustoms.Click, tsmItemSingaporeCustomsExchangeRate.Click, _
+            tsmItemStrategicGoodsControl.Click, tsmItemTradeExchange.Click, tsmItemVesselArrivalDepartureFromSingapore.Click, _
+            tsmItemInstantLiveSupport.Click, tsmItemEmailUs.Click
+        Dim strKey As String = ""
+        Select Case True
+            Case sender Is tsbHSCode, sender Is tsmItemHSCodeClassification : strKey = "TradEConnect_HSCode"
+            Case sender Is tsbTradExchange, sender Is tsmItemTradeExchange : strKey = "TradEConnect_TradExchange"
+            Case sender Is tsbUEN, sender Is tsmItemSearchYourUEN : strKey = "TradEConnect_UENSearch"
+            Case sender Is tsmItemStrategicGoodsControl : strKey = "TradEConnect_StrategicGoods"
+            Case sender Is tsmItemCertificateofOrigin : strKey = "TradEConnect_CertificateOfOrigin"
+            Case sender Is tsmItemFreightArrivalDeparture : strKey = "TradEConnect_FreightArrivalDeparture"
+            Case sender Is tsmItemSingaporeCustoms : strKey = "TradEConnect_SingaporeCustoms"
+            Case sender Is tsmItemSingaporeCustomsExchangeRate : strKey = "TradEConnect_ExchangeRate"
+            Case sender Is tsmItemVesselArrivalDepartureFromSingapore : strKey = "TradEConnect_VesselArrivalDeparture"
+            Case sender Is tsmItemInstantLiveSupport : strKey = "TradEConnect_LiveSupport"
+            Case sender Is tsmItemEmailUs : strKey = "TradEConnect_EmailUs"
+        End Select
+        Try
+            If sender Is tsmItemEmailUs Then
+                Dim objNavigateWebURL As New CalnoRix.Windows.Control.Base.CalnoRixNavigateWebURL()
+                objNavigateWebURL.NavigateWebURL(CalnoRix.Utilities.CalnoRixRegReader.getUsefulLink(strKey), "default")
+            Else
+                Dim objfrmWebBrowser As New CalnoRix.Windows.Control.Base.frmWebBrowser(CalnoRix.Utilities.CalnoRixRegReader.getUsefulLink(strKey))
+                objfrmWebBrowser.Show()
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
 #End Region

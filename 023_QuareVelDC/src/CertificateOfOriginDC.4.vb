@@ -614,7 +614,7 @@ Partial Public Class CertificateOfOriginDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     myAdapter.Fill(dsCertificateOriginDetails)

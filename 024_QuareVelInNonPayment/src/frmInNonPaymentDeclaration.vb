@@ -545,7 +545,7 @@ Partial Public Class frmInNonPaymentDeclaration
             DoMainTab(tabInNonPayment.SelectedIndex)
             mintPreviousTab = tabInNonPayment.SelectedIndex
         Catch ex As Exception
-            MessageBox.Show("TradEConnect Error:tabInNonPayment_SelectedIndexChanged " & ex.ToString & ". Error has been logged")
+            MessageBox.Show("TradEConnect Error:tabInNonPayment_SelectedIndexChanged " & ex.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
             ErrorDatabase.LogException(ex)
         End Try
@@ -716,7 +716,7 @@ Partial Public Class frmInNonPaymentDeclaration
             Close()
         Catch ex As Exception
             Cursor = Cursors.Default
-            MessageBox.Show("TradEConnect Error at tsbtnSave_Click: " & ex.ToString & ". Error has been logged")
+            MessageBox.Show("TradEConnect Error at tsbtnSave_Click: " & ex.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
             ErrorDatabase.LogException(ex)
         End Try

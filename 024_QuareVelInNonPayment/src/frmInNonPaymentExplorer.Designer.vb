@@ -137,12 +137,14 @@ Partial Class frmInNonPaymentExplorer
         Me.dtpDateFrom.Location = New System.Drawing.Point(80, 6)
         Me.dtpDateFrom.Size = New System.Drawing.Size(130, 20)
         Me.dtpDateFrom.Name = "dtpDateFrom"
+        Me.dtpDateFrom.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.Label2.AutoSize = True
         Me.Label2.Location = New System.Drawing.Point(225, 10)
         Me.Label2.Text = "Date To :"
         Me.dtpDateTo.Location = New System.Drawing.Point(285, 6)
         Me.dtpDateTo.Size = New System.Drawing.Size(130, 20)
         Me.dtpDateTo.Name = "dtpDateTo"
+        Me.dtpDateTo.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.lblTotalMatch.AutoSize = True
         Me.lblTotalMatch.Location = New System.Drawing.Point(440, 10)
         Me.pnlTop.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.dtpDateFrom, Me.Label2, Me.dtpDateTo, Me.lblTotalMatch})
@@ -150,7 +152,7 @@ Partial Class frmInNonPaymentExplorer
         'SplitContainer: the tree on the left, the list on the right
         '
         Me.SplitContainer.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.SplitContainer.SplitterDistance = 200
+        Me.SplitContainer.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
         Me.SplitContainer.Panel1.Controls.Add(Me.tviewInNonPayment)
         Me.SplitContainer.Panel2.Controls.Add(Me.lblSearchResultInfo)
         Me.SplitContainer.Panel2.Controls.Add(Me.dgvInNonPaymentList)
@@ -229,6 +231,7 @@ Partial Class frmInNonPaymentExplorer
         Me.Controls.Add(Me.SplitContainer)
         Me.Controls.Add(Me.pnlTop)
         Me.Controls.Add(Me.statStripInNonPayment)
+        Me.SplitContainer.SplitterDistance = 200
         Me.Name = "frmInNonPaymentExplorer"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "In Non-Payment Declaration - Explorer"

@@ -610,7 +610,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
 
                 strNewJobNumber = CreateNewJobNumber()
 
-                Duplicated = mobjCurrentInNonPayment.DuplicateRecord(strNewJobNumber)
+                Duplicated = mobjCurrentInNonPayment.DuplicateRecord(strNewJobNumber, mstrCRNumber, mstrUserID)
 
                 ' Points the copy back at the job it was duplicated from.
                 Duplicated.Header.MessageReference = strOldJobNumber

@@ -123,12 +123,14 @@ Partial Class frmInNonPaymentUpdateExplorer
         Me.dtpDateFrom.Location = New System.Drawing.Point(80, 6)
         Me.dtpDateFrom.Size = New System.Drawing.Size(130, 20)
         Me.dtpDateFrom.Name = "dtpDateFrom"
+        Me.dtpDateFrom.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.Label2.AutoSize = True
         Me.Label2.Location = New System.Drawing.Point(225, 10)
         Me.Label2.Text = "Date To :"
         Me.dtpDateTo.Location = New System.Drawing.Point(285, 6)
         Me.dtpDateTo.Size = New System.Drawing.Size(130, 20)
         Me.dtpDateTo.Name = "dtpDateTo"
+        Me.dtpDateTo.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.lblTotalMatch.AutoSize = True
         Me.lblTotalMatch.Location = New System.Drawing.Point(440, 10)
         Me.pnlTop.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.dtpDateFrom, Me.Label2, Me.dtpDateTo, Me.lblTotalMatch})
@@ -136,7 +138,7 @@ Partial Class frmInNonPaymentUpdateExplorer
         'SplitContainer1: the tree on the left, the list on the right
         '
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.SplitContainer1.SplitterDistance = 200
+        Me.SplitContainer1.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
         Me.SplitContainer1.Panel1.Controls.Add(Me.tviewInNonPaymentUpdate)
         Me.SplitContainer1.Panel2.Controls.Add(Me.pnlColumns)
         Me.SplitContainer1.Panel2.Controls.Add(Me.lblSearchResultInfo)
@@ -248,6 +250,7 @@ Partial Class frmInNonPaymentUpdateExplorer
         Me.Controls.Add(Me.SplitContainer1)
         Me.Controls.Add(Me.pnlTop)
         Me.Controls.Add(Me.statStripInNonPaymentUpdate)
+        Me.SplitContainer1.SplitterDistance = 200
         Me.Name = "frmInNonPaymentUpdateExplorer"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "In Non-Payment Update - Explorer"

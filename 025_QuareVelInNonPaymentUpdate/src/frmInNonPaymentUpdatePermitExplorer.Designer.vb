@@ -122,12 +122,14 @@ Partial Class frmInNonPaymentUpdatePermitExplorer
         Me.dtpDateFrom.Location = New System.Drawing.Point(80, 6)
         Me.dtpDateFrom.Size = New System.Drawing.Size(130, 20)
         Me.dtpDateFrom.Name = "dtpDateFrom"
+        Me.dtpDateFrom.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.Label2.AutoSize = True
         Me.Label2.Location = New System.Drawing.Point(225, 10)
         Me.Label2.Text = "Date To :"
         Me.dtpDateTo.Location = New System.Drawing.Point(285, 6)
         Me.dtpDateTo.Size = New System.Drawing.Size(130, 20)
         Me.dtpDateTo.Name = "dtpDateTo"
+        Me.dtpDateTo.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.lblTotalMatch.AutoSize = True
         Me.lblTotalMatch.Location = New System.Drawing.Point(440, 10)
         Me.pnlTop.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.dtpDateFrom, Me.Label2, Me.dtpDateTo, Me.lblTotalMatch})
@@ -135,7 +137,7 @@ Partial Class frmInNonPaymentUpdatePermitExplorer
         'SplitContainer: the tree on the left, the list on the right
         '
         Me.SplitContainer.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.SplitContainer.SplitterDistance = 200
+        Me.SplitContainer.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
         Me.SplitContainer.Panel1.Controls.Add(Me.tviewInNonPaymentUpdatePermit)
         Me.SplitContainer.Panel2.Controls.Add(Me.lblSearchResultInfo)
         Me.SplitContainer.Panel2.Controls.Add(Me.dgvInNonPaymentUpdatePermitList)
@@ -212,6 +214,7 @@ Partial Class frmInNonPaymentUpdatePermitExplorer
         Me.Controls.Add(Me.SplitContainer)
         Me.Controls.Add(Me.pnlTop)
         Me.Controls.Add(Me.statStripInNonPaymentUpdatePermit)
+        Me.SplitContainer.SplitterDistance = 200
         Me.Name = "frmInNonPaymentUpdatePermitExplorer"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "In Non-Payment Update Permit - Explorer"

@@ -62,7 +62,7 @@ Public Class RefundTests
                 Click(frmRefund, "cbxConfirmDeclaration")
                 Find(Of ToolStrip)(frmRefund, "tsRefund").Items("tsbtnSave").PerformClick()
             End Sub)
-        frm.Close()
+        WithDialogs(Sub() frm.Close())
 
         Dim tblUpdate As DataTable = Rows("SELECT Job_Number, Update_Indicator_Code FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber)
         Assert.True(tblUpdate.Rows.Count = 1, String.Join(" | ", lstMessages))
@@ -96,9 +96,9 @@ Public Class RefundTests
                 CallByName(dtpTo, "Value", CallType.Let, Date.Today.AddDays(-5))
                 Leave(dtpTo)
                 intAfter = dgvList.Rows.Count
+                frm.Close()
             End Sub)
-        frm.Close()
-        Assert.Contains(lstMessages, Function(s) s.Contains("'Date FROM' should be earlier or equal 'Date TO'"))
+        Assert.True(lstMessages.Any(Function(s) s.Contains("'Date FROM' should be earlier or equal 'Date TO'")), String.Join(" | ", lstMessages))
         Assert.Equal(intListed, intAfter)
     End Sub
 

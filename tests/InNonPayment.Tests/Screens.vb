@@ -52,12 +52,13 @@ Friend Module Screens
         Dim tmrDialogs As New Timer With {.Interval = 100}
         Dim swRun As Stopwatch = Stopwatch.StartNew()
         AddHandler tmrDialogs.Tick, Sub()
-                                        If swRun.Elapsed.TotalSeconds > 90 Then
+                                        If swRun.Elapsed.TotalSeconds > 60 Then
                                             ' A screen left waiting: the test fails instead of hanging.
                                             swRun.Reset()
                                             exHandler = New TimeoutException("still open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name & "/" & f.Text)))
                                             For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-                                                frmOpen.DialogResult = DialogResult.Cancel
+                                                Dim frmStuck As Form = frmOpen
+                                                frmStuck.BeginInvoke(Sub() frmStuck.DialogResult = DialogResult.Cancel)
                                             Next
                                         End If
                                         For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
