@@ -236,6 +236,7 @@ Partial Public Class frmCertificateOfOriginDeclaration
         Party02D1.GetParty(objParties)
 
         Party061.PermitHeader = objHeader
+        Party061.PermitItems = mobjCertificateOfOrigin.Items
         Party061.GetParty(objParties)
 
         Party041.DeclarationField = mobjDeclarationField
@@ -270,6 +271,30 @@ Partial Public Class frmCertificateOfOriginDeclaration
             For Each objParty As QuareVel.UC.Party In aobjSections(intSection)
                 If objParty IsNot Nothing Then objParties.Add(objParty)
             Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Mono validates every child control of a form that closes, where Windows validates only the
+    ''' focused one; every item section would then report the item a declaration lacks. (Mono's
+    ''' Validate() does nothing, so the focused control is kept by leaving the others out.)
+    ''' </summary>
+    Public Function ValidateChildrenX() As Boolean
+        Dim lstQuiet As New List(Of Control)
+        QuietUnfocused(Me, lstQuiet)
+        ValidateChildrenX = MyBase.ValidateChildren()
+        For Each ctl As Control In lstQuiet
+            ctl.CausesValidation = True
+        Next
+    End Function
+
+    Private Shared Sub QuietUnfocused(ByVal ctlParent As Control, ByVal lstQuiet As List(Of Control))
+        For Each ctl As Control In ctlParent.Controls
+            If ctl.CausesValidation AndAlso Not ctl.ContainsFocus Then
+                ctl.CausesValidation = False
+                lstQuiet.Add(ctl)
+            End If
+            QuietUnfocused(ctl, lstQuiet)
         Next
     End Sub
 

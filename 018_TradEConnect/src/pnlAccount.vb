@@ -87,10 +87,10 @@ Public Class pnlAccount
             If mfrmAccount Is Nothing Then
                 If lvList.SelectedItems.Count > 0 Then
                     mobjAccountMgr = TradEConnectUC.AccountMgr.GetInstance()
-                    mobjAcccount = mobjAccountMgr(lvList.SelectedItems.Item(0).Tag)
+                    mobjAcccount = mobjAccountMgr.Item(lvList.SelectedItems.Item(0).Tag)
                     ' Assigning to the WithEvents field hooks ObjectChanged, so saving the edit
                     ' updates this row through the eUnCommit branch of ObjectHasChange.
-                    mobjAccount = mobjAccountMgr(lvList.SelectedItems.Item(0).Tag)
+                    mobjAccount = mobjAccountMgr.Item(lvList.SelectedItems.Item(0).Tag)
                     ' The full record is loaded before the form opens, since the list is filled
                     ' from the manager's entries.
                     mobjAccount.LoadRecord()
@@ -126,7 +126,7 @@ Public Class pnlAccount
         Try
             If lvList.SelectedItems.Count > 0 Then
                 ' The row Tag holds the UserID set in LoadList and is the key into the manager.
-                mobjAcccount = mobjAccountMgr(lvList.SelectedItems.Item(0).Tag)
+                mobjAcccount = mobjAccountMgr.Item(lvList.SelectedItems.Item(0).Tag)
                 ' Mid takes the first three characters of the role, so any role starting with
                 ' "GEN" is denied. Users can never delete their own account, whatever their role.
                 If mobjAcccount.UserID = pstrUserID Or Mid(pstrAccountType, 1, 3) = "GEN" Then

@@ -36,7 +36,6 @@ Public Class CertificateOfOriginTests
         Dim lstMessages As List(Of String) = WithDialogs(Sub()
                                                              frmNew.Show()
                                                              Fill(frmNew, "cmbDeclarationType", "ORG")
-                                                             Find(Of TabControl)(frmNew, "tabCertificateOfOrigin").SelectedIndex = 3
                                                              Find(Of TabControl)(frmNew, "tabCertificateOfOrigin").SelectedIndex = 5
                                                              Find(Of BindingNavigator)(frmNew, "bnItemList").AddNewItem.PerformClick()
                                                              Fill(frmNew, "cmbHSCode", "87033314")
@@ -71,6 +70,7 @@ Public Class CertificateOfOriginTests
                                   Sub(frmCopy As Form) ConfirmAndSave(frmCopy))
         Dim tblCopies As DataTable = Rows("SELECT Job_Number FROM TTEC_TED_HEADER WHERE Message_Reference = @p0 AND Message_Type = 'COODEC' AND Job_Number <> @p0", strJobNumber)
         Assert.True(tblCopies.Rows.Count = 1, String.Join(" | ", lstMessages))
+        Assert.DoesNotContain(lstMessages, Function(strMessage) strMessage.Contains("Error has been logged") OrElse strMessage.Contains("Reminder"))
         Dim strCopy As String = CStr(tblCopies.Rows(0)(0))
         Assert.Equal("ORG", Rows("SELECT Declaration_Type FROM TTEC_TED_HEADER WHERE Job_Number = @p0", strCopy).Rows(0)(0))
         Assert.Equal("87033314", Rows("SELECT HS_Code FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strCopy).Rows(0)(0))
