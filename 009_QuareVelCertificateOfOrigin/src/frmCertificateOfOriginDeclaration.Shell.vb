@@ -248,6 +248,7 @@ Partial Public Class frmCertificateOfOriginDeclaration
         For intPartyTab As Integer = 0 To 3
             DoPartyTab(intPartyTab, objParties, objHeader, objTransports, objCertificate)
         Next
+        Store_Parties(objParties, objHeader)
     End Sub
 
     ''' <summary>
@@ -279,10 +280,10 @@ Partial Public Class frmCertificateOfOriginDeclaration
     ''' focused one; every item section would then report the item a declaration lacks. (Mono's
     ''' Validate() does nothing, so the focused control is kept by leaving the others out.)
     ''' </summary>
-    Public Function ValidateChildrenX() As Boolean
+    Public Overrides Function ValidateChildren() As Boolean
         Dim lstQuiet As New List(Of Control)
         QuietUnfocused(Me, lstQuiet)
-        ValidateChildrenX = MyBase.ValidateChildren()
+        ValidateChildren = MyBase.ValidateChildren()
         For Each ctl As Control In lstQuiet
             ctl.CausesValidation = True
         Next

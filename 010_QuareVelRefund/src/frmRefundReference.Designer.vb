@@ -86,7 +86,7 @@ Partial Class frmRefundReference
         '
         Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         Me.Label5.Location = New System.Drawing.Point(8, 32)
-        Me.Label5.Size = New System.Drawing.Size(330, 20)
+        Me.Label5.Size = New System.Drawing.Size(450, 20)
         Me.Label5.Text = "IPTPMT / IPTUPT - In Payment Permits for Refund"
         Me.Label1.Location = New System.Drawing.Point(8, 60)
         Me.Label1.Size = New System.Drawing.Size(70, 20)

@@ -214,7 +214,8 @@ CREATE TABLE ttec_sequence_number (
     Freight_Booking_End_Sequence INTEGER,
     Freight_Booking_Sequence INTEGER,
     Freight_Booking_Sequence_Date DATETIME,
-    Time_Stamp DATETIME
+    Time_Stamp DATETIME,
+    PRIMARY KEY (Company_CR_Number, Sequence_Range_Type)
 );
 
 CREATE TABLE ttec_recipient_mailbox (
