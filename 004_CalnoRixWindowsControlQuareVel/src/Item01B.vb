@@ -286,21 +286,24 @@ Partial Public Class Item01B
         Bind_Text(txtDutyTypeCode, mbsItems, "DutyRateType")
         Bind_Text(cmbCountryOfOrigin, mbsItems, "CountryOrigin")
 
-        If mbsItemGridDescriptions Is Nothing Then
-            mbsItemGridDescriptions = New BindingSource(mbsItems, "ItemDescriptions")
-            dgvItemDescriptions.AutoGenerateColumns = False
-            dgvItemDescriptions.Columns.Clear()
-            dgvItemDescriptions.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = "Description1", .HeaderText = "Description", .Name = "Description1", .MaxInputLength = 70, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
-            dgvItemDescriptions.DataSource = mbsItemGridDescriptions
-            bnItemDescriptions.BindingSource = mbsItemGridDescriptions
+        ' Made anew on each call: a BindingSource on a member of mbsItems holds the list of the item
+        ' current when it is made. New lines come from the navigators' Add, as the grids' own new row
+        ' adds a second line and then throws under Mono.
+        mbsItemGridDescriptions = New BindingSource(mbsItems, "ItemDescriptions")
+        dgvItemDescriptions.AutoGenerateColumns = False
+        dgvItemDescriptions.AllowUserToAddRows = False
+        dgvItemDescriptions.Columns.Clear()
+        dgvItemDescriptions.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = "Description1", .HeaderText = "Description", .Name = "Description1", .MaxInputLength = 70, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
+        dgvItemDescriptions.DataSource = mbsItemGridDescriptions
+        bnItemDescriptions.BindingSource = mbsItemGridDescriptions
 
-            mbsItemMarksAndNumbers = New BindingSource(mbsItems, "ItemMarksAndNumbers")
-            dgvItemMarksAndNumbers.AutoGenerateColumns = False
-            dgvItemMarksAndNumbers.Columns.Clear()
-            dgvItemMarksAndNumbers.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = "MarksAndNumbers", .HeaderText = "Marks And Numbers", .Name = "MarksAndNumbers", .MaxInputLength = 70, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
-            dgvItemMarksAndNumbers.DataSource = mbsItemMarksAndNumbers
-            bnItemMarksAndNumbers.BindingSource = mbsItemMarksAndNumbers
-        End If
+        mbsItemMarksAndNumbers = New BindingSource(mbsItems, "ItemMarksAndNumbers")
+        dgvItemMarksAndNumbers.AutoGenerateColumns = False
+        dgvItemMarksAndNumbers.AllowUserToAddRows = False
+        dgvItemMarksAndNumbers.Columns.Clear()
+        dgvItemMarksAndNumbers.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = "MarksAndNumbers", .HeaderText = "Marks And Numbers", .Name = "MarksAndNumbers", .MaxInputLength = 70, .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
+        dgvItemMarksAndNumbers.DataSource = mbsItemMarksAndNumbers
+        bnItemMarksAndNumbers.BindingSource = mbsItemMarksAndNumbers
         If mobjCurrentItem IsNot Nothing Then mstrHSShortCodeValue = mobjCurrentItem.ShortCode
         Check_State_Fields()
     End Sub

@@ -30,7 +30,7 @@ Public Class AmendmentDC
 
 #Region " Data Members "
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 #End Region
 

@@ -32,7 +32,7 @@ Public Class AmendmentReasonsDC
     ''' Holds the last looked-up SQL Server message and is reset before each lookup.
     ''' </summary>
     Private mstrErrorMessage As String = "" 'Error Message
-    Private mobjBusErr As BusinessErrors 'Errors collection
+    Private mobjBusErr As New BusinessErrors 'Errors collection
     Private mobjVal As Validation 'Business Rules
 
     ''' <summary>

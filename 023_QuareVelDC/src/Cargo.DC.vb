@@ -20,7 +20,7 @@ Public Class CargoDC
     '   Tracks error code and message
     Private mstrErrorMessage As String = ""
     '   Business errors
-    Private mobjBusErr As Errors.BusinessErrors
+    Private mobjBusErr As New Errors.BusinessErrors
     '   Validation routines
     Private mobjVal As Validation
 

@@ -39,7 +39,7 @@ Public Class CargoTransportEquipmentDC
     ''' Receives the messages from the property setters when a value is rejected. Setters report
     ''' through it rather than throwing.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     ''' <summary>

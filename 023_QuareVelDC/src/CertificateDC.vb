@@ -30,7 +30,7 @@ Public Class CertificateDC
     ''' <summary>
     ''' Collects the property setters' validation failures in place of exceptions.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
 #Region "Declarations"

@@ -26,7 +26,7 @@ Public Class CertificateDetailsDC
     ''' <summary>
     ''' Collects the messages the property setters record instead of throwing.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
 #Region "Properties"

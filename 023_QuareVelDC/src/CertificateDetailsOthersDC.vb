@@ -30,7 +30,7 @@ Public Class CertificateDetailsOthersDC
     ''' Collects the validation failures raised by the property setters, keyed by the field's
     ''' display name.
     ''' </summary>
-    Private mobjBusErr As Errors.BusinessErrors
+    Private mobjBusErr As New Errors.BusinessErrors
     Private mobjVal As Validate.Validation
     ''' <summary>
     ''' These backing fields hold instance state. Save and Update stage the incoming structure here

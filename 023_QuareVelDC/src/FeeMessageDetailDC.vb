@@ -35,7 +35,7 @@ Public Class FeeMessageDetailDC
     Dim mstrErrorMessage As String = ""
 
     'Create object for Business Errors
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     'Create object for Validate Common Class
     Private mobjVal As Validation
 

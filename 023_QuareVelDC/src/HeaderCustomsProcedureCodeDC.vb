@@ -52,7 +52,7 @@ Public Class HeaderCustomsProcedureCodeDC
     ''' Collects the validation messages the property setters catch, each under a readable field
     ''' label.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
 #End Region

@@ -34,7 +34,7 @@ Public Class HeaderCustomsProcessingCodeDC
     ''' <summary>
     ''' Receives the validation messages from the property setters, keyed by field label.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     ''' <summary>

@@ -27,7 +27,7 @@ Partial Public Class HeaderDC
     ''' <summary>
     ''' Every validating setter writes here, so it must exist before any property is assigned.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
 #End Region

@@ -41,7 +41,7 @@ Public Class HeaderRemarksDC
     ''' only inside the SQL Server catch blocks.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     ''' <summary>

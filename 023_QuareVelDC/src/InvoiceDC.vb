@@ -25,7 +25,7 @@ Partial Public Class InvoiceDC
     ''' BusinessErrors instance before the first property is set. Otherwise the error path
     ''' itself throws, and that exception reaches the caller instead of being recorded.
     ''' </summary>
-    Dim mobjBusErr As BusinessErrors
+    Dim mobjBusErr As New BusinessErrors
     Dim mobjVal As Validation
 
 #End Region

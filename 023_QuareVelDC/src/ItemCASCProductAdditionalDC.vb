@@ -25,7 +25,7 @@ Partial Public Class ItemCASCProductAdditionalDC
     ''' </summary>
     Private mstrErrorMessage As String
 
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     Private mstrJobNumber As String

@@ -46,7 +46,7 @@ Partial Public Class ItemCASCProductDC
 	''' </summary>
 	Private mstrErrorMessage As String = ""
 
-	Private mobjBusErr As BusinessErrors
+	Private mobjBusErr As New BusinessErrors
 	Private mobjVal As Validation
 
 	''' <summary>

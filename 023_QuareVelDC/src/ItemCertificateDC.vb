@@ -21,7 +21,7 @@ Partial Public Class ItemCertificateDC
     ''' collected errors after assigning values.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As Business.Rules.Base.Errors.BusinessErrors
+    Private mobjBusErr As New Business.Rules.Base.Errors.BusinessErrors
     Private mobjVal As Business.Rules.Base.Validate.Validation
 
 

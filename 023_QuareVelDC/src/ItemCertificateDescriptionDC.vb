@@ -18,7 +18,7 @@ Partial Public Class ItemCertificateDescriptionDC
     ''' instead of throwing, so a caller must inspect the collected errors after setting values.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As Business.Rules.Base.Errors.BusinessErrors
+    Private mobjBusErr As New Business.Rules.Base.Errors.BusinessErrors
     Private mobjVal As Business.Rules.Base.Validate.Validation
 
 #Region " IItemDescription members "

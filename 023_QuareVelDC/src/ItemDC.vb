@@ -20,7 +20,7 @@ Partial Public Class ItemDC
     ''' instance before any property is set. The setters add to it from inside their Catch
     ''' blocks, where nothing else would catch a further exception.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     ''' <summary>

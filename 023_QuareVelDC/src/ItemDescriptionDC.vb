@@ -28,7 +28,7 @@ Partial Public Class ItemDescriptionDC
     ''' last message after the call returns.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
     Private mstrJobNumber As String
     Private mstrCRNumber As String

@@ -23,7 +23,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ''' check the collected errors before saving.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
 
     Private mobjVal As Validation
 

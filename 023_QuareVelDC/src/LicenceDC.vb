@@ -36,7 +36,7 @@ Public Class LicenceDC
     ''' mobjBusErr.Add under a field label. A rejected value is therefore reported there, not thrown
     ''' to the code that assigned it.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
     ''' <summary>
     ''' The fields from here down hold the values copied in by the last Save or Update call. The SQL

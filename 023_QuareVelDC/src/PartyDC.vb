@@ -30,7 +30,7 @@ Public Class PartyDC
     ''' Collects one message per rejected property value, under a field label. The setters add to it
     ''' instead of throwing.
     ''' </summary>
-    Private mobjBusErr As Errors.BusinessErrors
+    Private mobjBusErr As New Errors.BusinessErrors
     Private mobjVal As Validate.Validation
 
     ''' <summary>

@@ -36,7 +36,7 @@ Partial Public Class PermitApprovalConditionDC
     ''' must exist before any validated setter runs, or the Add call inside a Catch would itself
     ''' throw.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors 'Declare a Private variable of Business Error class.
+    Private mobjBusErr As New BusinessErrors 'Declare a Private variable of Business Error class.
     Private mobjVal As Validation 'Declare a Private variable of the Business Rules validation class.
 
     Private mstrJobNumber As String

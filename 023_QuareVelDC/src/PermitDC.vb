@@ -15,7 +15,7 @@ Partial Public Class PermitDC
     ''' <summary>
     ''' This collects the setters' validation messages, keyed by field label.
     ''' </summary>
-    Private mobjBusErr As Business.Rules.Base.Errors.BusinessErrors
+    Private mobjBusErr As New Business.Rules.Base.Errors.BusinessErrors
     Private mobjVal As Business.Rules.Base.Validate.Validation
 #End Region
 

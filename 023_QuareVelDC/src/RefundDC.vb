@@ -22,7 +22,7 @@ Public Class RefundDC
     Implements IRefund
 
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
     Private mstrJobNumber As String
     Private mstrCRNumber As String

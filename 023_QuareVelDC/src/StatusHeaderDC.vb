@@ -28,7 +28,7 @@ Public Class StatusHeaderDC
     ''' lookup.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     ''' <summary>

@@ -25,7 +25,7 @@ Partial Public Class StatusMessageDC
     ''' keeps its previous value, so GetBusinessRules is where rejected input shows up.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
     Private mstrJobNumber As String
     Private mstrCRNumber As String

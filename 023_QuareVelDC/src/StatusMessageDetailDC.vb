@@ -23,7 +23,7 @@ Public Class StatusMessageDetailDC
     ''' This holds the business-rule failures recorded by the property setters, instead of
     ''' exceptions being raised from them.
     ''' </summary>
-    Private mobjBusErr As Business.Rules.Base.Errors.BusinessErrors
+    Private mobjBusErr As New Business.Rules.Base.Errors.BusinessErrors
     Private mobjVal As Business.Rules.Base.Validate.Validation
     Private mstrJobNumber As String
     Private mstrCRNumber As String

@@ -20,7 +20,7 @@ Public Class SubmittedDeclarationDC
     ''' each lookup.
     ''' </summary>
     Private mstrErrorMessage As String = ""  'database error message
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     Private mstrJobNumber As String

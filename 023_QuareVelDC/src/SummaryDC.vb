@@ -22,7 +22,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
     ''' Setter rejections are collected here, keyed by a readable field label. Assignments never
     ''' throw to the caller.
     ''' </summary>
-    Private mobjBusErr As Business.Rules.Base.Errors.BusinessErrors
+    Private mobjBusErr As New Business.Rules.Base.Errors.BusinessErrors
     Private mobjVal As Business.Rules.Base.Validate.Validation
 
 #Region "Constructor"

@@ -32,7 +32,7 @@ Public Class SupportingDocRefDC
     ''' <summary>
     ''' Collects the messages of values the property setters rejected, keyed by field label.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
 
     ''' <summary>

@@ -19,7 +19,7 @@ Partial Public Class TradeNetMessageDC
     Private mstrErrorMessage As String = ""
 
     'Errors Collection
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
 
     'Create the business rules property
     Private mobjVal As Validation

@@ -31,7 +31,7 @@ Public Class TransportDC
     ''' The property setters add field-level validation messages here instead of throwing. A
     ''' rejected value never reaches the caller as an exception.
     ''' </summary>
-    Private mobjBusErr As BusinessErrors
+    Private mobjBusErr As New BusinessErrors
     Private mobjVal As Validation
     'TED_TRANSPORT
     Private mstrJobNumber As String

@@ -25,7 +25,7 @@ Public Class UpdateDC
     ''' Collects field-level validation failures raised inside the property setters. The setters add
     ''' an entry here instead of letting the exception reach the caller.
     ''' </summary>
-    Private mobjBusErr As Business.Rules.Base.Errors.BusinessErrors
+    Private mobjBusErr As New Business.Rules.Base.Errors.BusinessErrors
     Private mobjVal As Business.Rules.Base.Validate.Validation
 #End Region
 

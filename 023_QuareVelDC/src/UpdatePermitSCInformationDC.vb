@@ -26,7 +26,7 @@ Public Class UpdatePermitSCInformationDC
     ''' reset before each lookup.
     ''' </summary>
     Private mstrErrorMessage As String = ""
-    Private mobjBusErr As Rules.Base.Errors.BusinessErrors
+    Private mobjBusErr As New Rules.Base.Errors.BusinessErrors
     Private mobjVal As Rules.Base.Validate.Validation
     Private mstrJobNumber As String
     Private mstrCRNumber As String

@@ -91,6 +91,35 @@ Public Class SectionTests
     End Sub
 
     <Fact>
+    Public Sub ItemDescriptionTypedInTheGridIsKeptOnTheItemAddedAfterBinding()
+        Dim objItems As New Items
+        Dim bsItems As New BindingSource With {.DataSource = objItems}
+        Using frmHost As New Form, pnlItem As New Item01B, txtOther As New TextBox
+            frmHost.Controls.Add(pnlItem)
+            frmHost.Controls.Add(txtOther)
+            frmHost.Show()
+            ' As the declaration forms do: bound while the item list is empty, bound again once
+            ' "Add new" made the current item.
+            pnlItem.ItemsBindingSource = bsItems
+            pnlItem.Bind_Controls()
+            bsItems.AddNew()
+            pnlItem.Bind_Controls()
+            Dim dgvDescriptions As DataGridView = CType(Box(pnlItem, "dgvItemDescriptions"), DataGridView)
+            CType(Box(pnlItem, "bnItemDescriptions"), BindingNavigator).AddNewItem.PerformClick()
+            dgvDescriptions.Focus()
+            dgvDescriptions.CurrentCell = dgvDescriptions.Rows(0).Cells(0)
+            dgvDescriptions.BeginEdit(True)
+            dgvDescriptions.EditingControl.Text = "BEER MADE FROM MALT"
+            dgvDescriptions.EndEdit()
+            txtOther.Focus()
+            Application.DoEvents()
+
+            Assert.Equal(1, objItems(0).ItemDescriptions.Count)
+            Assert.Equal("BEER MADE FROM MALT", objItems(0).ItemDescriptions(0).Description1)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RefundItemsTotalEachDutyIntoItsOwnSummaryAmount()
         Dim objItems As New Items
         objItems.Add(New Item With {.SequenceNumber = 1, .GoodsServicesTaxRefundAmount = 7, .ExciseDutyRefundAmount = 20, .CustomsDutyRefundAmount = 3})

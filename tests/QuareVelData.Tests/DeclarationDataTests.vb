@@ -99,6 +99,20 @@ Public Class DeclarationDataTests
     End Sub
 
     <Fact>
+    Public Sub OverLongValueIsRecordedByTheDataClassAndTheRestIsSaved()
+        Dim strJobNumber As String = NewJobNumber()
+        Dim objInPayment As InPayment = NewInPayment(strJobNumber, "I")
+        ' 101 characters: PartyDC's Name1 takes at most 100 and records the rest as a business error.
+        objInPayment.Parties(0).Name1 = New String("N"c, 101)
+        objInPayment.Save()
+
+        Dim objLoaded As New InPayment()
+        objLoaded.LoadRecord(strJobNumber, CRNumber, UserID, "IPTDEC")
+        Assert.Equal("DECL01", objLoaded.Header.DeclarantID)
+        Assert.Equal("", Assert.Single(objLoaded.Parties).Name1)
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesTheDeclarationRows()
         Dim strJobNumber As String = NewJobNumber()
         NewInPayment(strJobNumber, "I").Save()

@@ -7,10 +7,13 @@ Imports System.IO
 ''' </summary>
 Partial Public Class StartTests
 
-    Private Shared Function Field(ByVal strSQL As String) As Object
+    Private Shared Function Field(ByVal strSQL As String, ByVal ParamArray objValues() As Object) As Object
         Using objConn As New SQLiteConnection("Data Source=" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database", "tecsystem.db3") & ";Version=3;")
             objConn.Open()
             Using objCmd As New SQLiteCommand(strSQL, objConn)
+                For intValue As Integer = 0 To objValues.Length - 1
+                    objCmd.Parameters.AddWithValue("@p" & intValue, objValues(intValue))
+                Next
                 Return objCmd.ExecuteScalar()
             End Using
         End Using

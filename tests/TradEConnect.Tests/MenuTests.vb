@@ -1,0 +1,53 @@
+''' <summary>
+''' The menu's dispatch to the declaration screens, with the job number drawn from the account's
+''' sequence range.
+''' </summary>
+Partial Public Class StartTests
+
+    <Fact>
+    Public Sub MenuOpensANewDeclarationUnderTheNextJobNumberOfTheDay()
+        Field("UPDATE ttec_account SET CR_Number = @p0, Mailbox_ID = 'MBX0012345', Mailbox_Type_For_Sequence = 'GEN' WHERE User_ID = 'SUPER'", "199912345A")
+        Field("DELETE FROM ttec_sequence_number")
+        Field("DELETE FROM ttec_audit_trail WHERE Action LIKE 'Created New IPTDEC%'")
+        ' Six job numbers were drawn today already.
+        Field("INSERT INTO ttec_sequence_number VALUES (@p0, 'A1', 'GEN', 1, 9999, 6, @p1, 0, 0, 0, NULL, 0, 0, 0, NULL, 0, 0, 0, NULL, 0, 0, 0, NULL, NULL)", "199912345A", Date.Now.Date)
+        Dim strJobNumber As String = Date.Now.ToString("yyyyMMdd") & "0007"
+
+        Dim frm As New frmMain
+        Dim strOpened As String = ""
+        Dim tmrDialogs As New Timer With {.Interval = 200}
+        AddHandler tmrDialogs.Tick, Sub()
+                                        For Each frmOpen As Form In Application.OpenForms
+                                            If TypeOf frmOpen Is frmLogin Then
+                                                Fill(frmOpen, "txtUserID", "SUPER")
+                                                Fill(frmOpen, "txtPassword", "super")
+                                                Press(frmOpen, "btnOK")
+                                                Exit For
+                                            ElseIf TypeOf frmOpen Is frmSerialKey Then
+                                                Press(frmOpen, "btnCancel")
+                                                Exit For
+                                            ElseIf TypeOf frmOpen Is QuareVel.InPayment.frmInPaymentDeclaration AndAlso strOpened = "" Then
+                                                Dim frmDeclaration As Form = frmOpen
+                                                strOpened = frmDeclaration.Text
+                                                frm.BeginInvoke(Sub() frmDeclaration.Close())
+                                                Exit For
+                                            ElseIf frmOpen.GetType().Name = "MessageBoxForm" Then
+                                                ' The prompt to save before leaving: No.
+                                                frmOpen.DialogResult = DialogResult.No
+                                                Exit For
+                                            End If
+                                        Next
+                                    End Sub
+        tmrDialogs.Start()
+        frm.Show()
+        frm.Menu.MenuItems(1).MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = "&IPTDEC - In Payment Declaration").PerformClick()
+        tmrDialogs.Stop()
+        ' Closing would end the application (frmMain_FormClosed), and the other tests run in it.
+        frm.Dispose()
+
+        Assert.NotEqual("", strOpened)
+        Assert.Equal(7L, Field("SELECT Permit_Sequence FROM ttec_sequence_number WHERE Sequence_Range_Type = 'GEN'"))
+        Assert.Equal(1L, Field("SELECT COUNT(*) FROM ttec_audit_trail WHERE Action = @p0", "Created New IPTDEC Declaration : " & strJobNumber))
+    End Sub
+
+End Class
