@@ -32,11 +32,13 @@ Public Class ExplorerTests
                             frmExplorer.DisplayUserID = UserID
                             frmExplorer.DisplayMailboxID = MailboxID
                             frmExplorer.TaskName = "Edit"
-                            frmExplorer.DisplayAccountType = "SPV"
+                            frmExplorer.DisplayAccountType = "SPV1"
                             frmExplorer.Bind_Controls()
                             frmExplorer.Show()
                             Application.DoEvents()
                             SelectJob(frmExplorer, "dgvInNonPaymentList", strJob)
+                            ' The seeded supervisor type holds the permit delete right.
+                            Assert.True(MenuItem(frmExplorer, "ContextMenuStrip1", "DeleteToolStripMenuItem").Enabled)
                             MenuItem(frmExplorer, "ContextMenuStrip1", "mnuDuplicate").PerformClick()
                         End Using
                     End Sub,

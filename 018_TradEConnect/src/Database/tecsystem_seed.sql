@@ -70,7 +70,15 @@ INSERT INTO ttec_menu (Account_Type, Menu_ID, Menu_Under_ID, Menu_Order, Menu_Ca
 ('SPV1', 711, 701, 1, '&Archive', 'mnuArchive', 'Archive', 1, 7, 1, 0),
 ('SPV1', 712, 701, 2, '&Restore', 'mnuRestore', 'Restore', 1, 7, 1, 0),
 ('SPV1', 702, 7, 2, '&Database Backup/Tuning', 'mnuDatabaseBackup', 'Database Backup/Tuning', 1, 7, 1, 1),
-('SPV1', 703, 7, 3, '&Deletion By Date', 'mnuDeletionByDate', 'Deletion By Date', 1, 7, 1, 1);
+('SPV1', 703, 7, 3, '&Deletion By Date', 'mnuDeletionByDate', 'Deletion By Date', 1, 7, 1, 1),
+-- Rights without a menu item (their parent, 8, is no menu): the permit explorers' Delete, read by
+-- MenuDC.GetRightForDelete and granted on the account-type rights screen.
+('SPV1', 801, 8, 1, 'Delete - In Payment Permit/Update Permit', 'mnuDeleteIPT', 'Delete - In Payment Permit/Update Permit', 1, 8, 1, 1),
+('SPV1', 802, 8, 2, 'Delete - In Non Payment Permit/Update Permit', 'mnuDeleteINP', 'Delete - In Non Payment Permit/Update Permit', 1, 8, 1, 1),
+('SPV1', 803, 8, 3, 'Delete - Outward Permit/Update Permit', 'mnuDeleteOUT', 'Delete - Outward Permit/Update Permit', 1, 8, 1, 1),
+('SPV1', 804, 8, 4, 'Delete - Transhipment Permit/Update Permit', 'mnuDeleteTNP', 'Delete - Transhipment Permit/Update Permit', 1, 8, 1, 1),
+('SPV1', 805, 8, 5, 'Delete - Certificate of Origin Permit', 'mnuDeleteCOO', 'Delete - Certificate of Origin Permit', 1, 8, 1, 1),
+('SPV1', 806, 8, 6, 'Delete - FEEMSG', 'mnuDeleteFEEMSG', 'Delete - FEEMSG', 1, 8, 1, 1);
 
 -- The other account types the account screens offer (XML/AccountType*.xml) start with the same menu;
 -- the account-type rights screen narrows it.
