@@ -620,31 +620,12 @@ Partial Public Class frmOUT_CCPExplorer
     Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
 
     ''' <summary>
-    ''' Lists the received OUTPMT and OUTUPT permits of the CR number and user whose permit approval
-    ''' date lies in the chosen range: the selected folder's, or every folder's for "Received CCPs".
-    ''' Every folder is read, so that each list has the same columns in the same order, as the
-    ''' column layout is saved and restored by position.
+    ''' Lists the received OUTPMT and OUTUPT permits by permit approval date, through CCPPermitList.LoadFolders.
     ''' </summary>
     Private Sub LoadOUTPermitData()
-        Dim objMessageDC As New QuareVel.DC.TradeNetMessageDC
-        Dim dtPermits As New DataTable
-        Dim strCodes() As String = {"OUTPMT", "OUTUPT"}
-        Dim strFolders() As String = {"OUTPMT - Outward Permit", "OUTUPT - Outward Update Permit (Amendment/CNL)"}
-        For intFolder As Integer = 0 To strFolders.Length - 1
-            Dim dtFolder As DataTable = objMessageDC.LoadInTrayPermitRecords(mstrCRNumber, mstrUserID, strFolders(intFolder), "Permit Approval Date From", mdteDateFrom, mdteDateTo)
-            For Each dcFolder As DataColumn In dtFolder.Columns
-                If Not dtPermits.Columns.Contains(dcFolder.ColumnName) Then dtPermits.Columns.Add(dcFolder.ColumnName, GetType(Object))
-            Next
-            If mstrItemMenuSelect = strCodes(intFolder) OrElse Not strCodes.Contains(mstrItemMenuSelect) Then
-                For Each drFolder As DataRow In dtFolder.Rows
-                    Dim drPermit As DataRow = dtPermits.NewRow()
-                    For Each dcFolder As DataColumn In dtFolder.Columns
-                        drPermit(dcFolder.ColumnName) = drFolder(dcFolder)
-                    Next
-                    dtPermits.Rows.Add(drPermit)
-                Next
-            End If
-        Next
+        Dim dtPermits As DataTable = CCPPermitList.LoadFolders(mstrCRNumber, mstrUserID, {"OUTPMT", "OUTUPT"}, _
+                                                               {"OUTPMT - Outward Permit", "OUTUPT - Outward Update Permit (Amendment/CNL)"}, _
+                                                               mstrItemMenuSelect, "Permit Approval Date From", mdteDateFrom, mdteDateTo)
         mbsCCP = New BindingSource(dtPermits, "")
         If dtPermits.Columns.Contains("Job_Number") Then mbsCCP.Sort = "Job_Number DESC"
         Call All_Load_List_Choices()
