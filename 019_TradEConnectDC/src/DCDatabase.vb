@@ -6,8 +6,8 @@ Imports System.Data.SQLite
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The three database branches of AccountDC and SingaporePlaceDC, written as in the other data
-''' classes: the type comes from getDatabaseType on every call, each call opens and closes its own
+''' The three database branches of AccountDC and SingaporePlaceDC, as the other data classes run
+''' them: the type comes from getDatabaseType on every call, each call opens and closes its own
 ''' connection, and a SQL Server or SQLite error is shown and logged, not rethrown.
 ''' </summary>
 Friend Class DCDatabase
@@ -21,75 +21,11 @@ Friend Class DCDatabase
     ''' pairs. A reported error returns a DataSet with no tables.
     ''' </summary>
     Public Shared Function GetData(ByVal strSubject As String, ByVal strSQL As String, ByVal strCaption As String, ByVal ParamArray aobjParameters() As Object) As DataSet
-        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim dsTemp As New DataSet
-        Select Case strDBType
-            Case "MySQL"
-                Dim myoConn As New MySqlConnection(CalnoRixRegReader.getConnString(strDBType, ""))
-                Dim moSQLComm As New MySqlCommand
-                Dim myoDA As New MySqlDataAdapter(moSQLComm)
-                Try
-                    myoConn.Open()
-                    With moSQLComm
-                        .Connection = myoConn
-                        .CommandText = strSQL.Replace("@", "?")
-                        For i As Integer = 0 To aobjParameters.Length - 1 Step 2
-                            .Parameters.AddWithValue("?" & aobjParameters(i), aobjParameters(i + 1))
-                        Next
-                        myoDA.Fill(dsTemp)
-                    End With
-                    moSQLComm = Nothing
-                    myoConn.Close()
-                Catch ex As Exception
-                    Throw ex
-                End Try
-            Case "SQLEXPRESS"
-                Dim soSQLConn As New SqlConnection(CalnoRixRegReader.getConnString(strDBType, ""))
-                Dim soSQLComm As New SqlCommand
-                Dim soADO As New SqlDataAdapter(soSQLComm)
-                Try
-                    soSQLConn.Open()
-                    With soSQLComm
-                        .Connection = soSQLConn
-                        .CommandTimeout = 120
-                        .CommandText = strSQL
-                        For i As Integer = 0 To aobjParameters.Length - 1 Step 2
-                            .Parameters.AddWithValue("@" & aobjParameters(i), aobjParameters(i + 1))
-                        Next
-                        soADO.Fill(dsTemp)
-                    End With
-                    soSQLComm = Nothing
-                    soSQLConn.Close()
-                Catch ex As SqlException
-                    ShowSqlError(ex, strSubject, strCaption)
-                Catch ex As Exception
-                    Throw ex
-                End Try
-            Case "SQLite"
-                Dim soSQLiteConn As New SQLiteConnection(CalnoRixRegReader.getConnString(strDBType, ""))
-                Dim soSQLiteComm As New SQLiteCommand
-                Dim soADO As New SQLiteDataAdapter(soSQLiteComm)
-                Try
-                    soSQLiteConn.Open()
-                    With soSQLiteComm
-                        .Connection = soSQLiteConn
-                        .CommandTimeout = 120
-                        .CommandText = strSQL
-                        For i As Integer = 0 To aobjParameters.Length - 1 Step 2
-                            .Parameters.AddWithValue("@" & aobjParameters(i), aobjParameters(i + 1))
-                        Next
-                        soADO.Fill(dsTemp)
-                    End With
-                    soSQLiteComm = Nothing
-                    soSQLiteConn.Close()
-                Catch ex As SQLiteException
-                    ShowSQLiteError(ex, strSubject, strCaption)
-                Catch ex As Exception
-                    Throw ex
-                End Try
-            Case Else
-                MessageBox.Show("Please check configuration.")
-        End Select
+        Run(strSubject, strSQL, strCaption, aobjParameters, Sub(objComm, objAdapter)
+                                                                objAdapter.SelectCommand = objComm
+                                                                objAdapter.Fill(dsTemp)
+                                                            End Sub)
         Return dsTemp
     End Function
 
@@ -97,71 +33,55 @@ Friend Class DCDatabase
     ''' Runs an INSERT, UPDATE or DELETE, with parameters as in GetData.
     ''' </summary>
     Public Shared Sub Execute(ByVal strSubject As String, ByVal strSQL As String, ByVal strCaption As String, ByVal ParamArray aobjParameters() As Object)
+        Run(strSubject, strSQL, strCaption, aobjParameters, Sub(objComm, objAdapter) objComm.ExecuteNonQuery())
+    End Sub
+
+    ''' <summary>
+    ''' Opens a connection of the configured type, hands objWork the command with its parameters
+    ''' (MySQL names them with ?) and an adapter of the same type, and closes it. A SQL Server or
+    ''' SQLite error is shown and logged; any other is rethrown.
+    ''' </summary>
+    Private Shared Sub Run(ByVal strSubject As String, ByVal strSQL As String, ByVal strCaption As String, ByVal aobjParameters() As Object, _
+                           ByVal objWork As Action(Of Common.DbCommand, Common.DbDataAdapter))
         Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim objConn As Common.DbConnection
+        Dim objAdapter As Common.DbDataAdapter
+        Dim strPrefix As String = "@"
         Select Case strDBType
             Case "MySQL"
-                Dim myoConn As New MySqlConnection(CalnoRixRegReader.getConnString(strDBType, ""))
-                Dim moSQLComm As New MySqlCommand
-                Try
-                    myoConn.Open()
-                    With moSQLComm
-                        .Connection = myoConn
-                        .CommandText = strSQL.Replace("@", "?")
-                        For i As Integer = 0 To aobjParameters.Length - 1 Step 2
-                            .Parameters.AddWithValue("?" & aobjParameters(i), aobjParameters(i + 1))
-                        Next
-                        .ExecuteNonQuery()
-                    End With
-                    moSQLComm = Nothing
-                    myoConn.Close()
-                Catch ex As Exception
-                    Throw ex
-                End Try
+                objConn = New MySqlConnection(CalnoRixRegReader.getConnString(strDBType, ""))
+                objAdapter = New MySqlDataAdapter
+                strSQL = strSQL.Replace("@", "?")
+                strPrefix = "?"
             Case "SQLEXPRESS"
-                Dim soSQLConn As New SqlConnection(CalnoRixRegReader.getConnString(strDBType, ""))
-                Dim soSQLComm As New SqlCommand
-                Try
-                    soSQLConn.Open()
-                    With soSQLComm
-                        .Connection = soSQLConn
-                        .CommandTimeout = 120
-                        .CommandText = strSQL
-                        For i As Integer = 0 To aobjParameters.Length - 1 Step 2
-                            .Parameters.AddWithValue("@" & aobjParameters(i), aobjParameters(i + 1))
-                        Next
-                        .ExecuteNonQuery()
-                    End With
-                    soSQLComm = Nothing
-                    soSQLConn.Close()
-                Catch ex As SqlException
-                    ShowSqlError(ex, strSubject, strCaption)
-                Catch ex As Exception
-                    Throw ex
-                End Try
+                objConn = New SqlConnection(CalnoRixRegReader.getConnString(strDBType, ""))
+                objAdapter = New SqlDataAdapter
             Case "SQLite"
-                Dim soSQLiteConn As New SQLiteConnection(CalnoRixRegReader.getConnString(strDBType, ""))
-                Dim soSQLiteComm As New SQLiteCommand
-                Try
-                    soSQLiteConn.Open()
-                    With soSQLiteComm
-                        .Connection = soSQLiteConn
-                        .CommandTimeout = 120
-                        .CommandText = strSQL
-                        For i As Integer = 0 To aobjParameters.Length - 1 Step 2
-                            .Parameters.AddWithValue("@" & aobjParameters(i), aobjParameters(i + 1))
-                        Next
-                        .ExecuteNonQuery()
-                    End With
-                    soSQLiteComm = Nothing
-                    soSQLiteConn.Close()
-                Catch ex As SQLiteException
-                    ShowSQLiteError(ex, strSubject, strCaption)
-                Catch ex As Exception
-                    Throw ex
-                End Try
+                objConn = New SQLiteConnection(CalnoRixRegReader.getConnString(strDBType, ""))
+                objAdapter = New SQLiteDataAdapter
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Exit Sub
         End Select
+        Try
+            Using objConn
+                objConn.Open()
+                Dim objComm As Common.DbCommand = objConn.CreateCommand
+                objComm.CommandText = strSQL
+                If strPrefix = "@" Then objComm.CommandTimeout = 120
+                For i As Integer = 0 To aobjParameters.Length - 1 Step 2
+                    Dim objParameter As Common.DbParameter = objComm.CreateParameter
+                    objParameter.ParameterName = strPrefix & aobjParameters(i)
+                    objParameter.Value = aobjParameters(i + 1)
+                    objComm.Parameters.Add(objParameter)
+                Next
+                objWork(objComm, objAdapter)
+            End Using
+        Catch ex As SqlException
+            ShowSqlError(ex, strSubject, strCaption)
+        Catch ex As SQLiteException
+            ShowSQLiteError(ex, strSubject, strCaption)
+        End Try
     End Sub
 
     ''' <summary>
