@@ -15,30 +15,18 @@ Partial Public Class StartTests
 
         Dim frm As New frmMain
         Dim strOpened As String = ""
-        Dim tmrDialogs As New Timer With {.Interval = 200}
-        AddHandler tmrDialogs.Tick, Sub()
-                                        For Each frmOpen As Form In Application.OpenForms
-                                            If TypeOf frmOpen Is frmLogin Then
-                                                Fill(frmOpen, "txtUserID", "SUPER")
-                                                Fill(frmOpen, "txtPassword", "super")
-                                                Press(frmOpen, "btnOK")
-                                                Exit For
-                                            ElseIf TypeOf frmOpen Is frmSerialKey Then
-                                                Press(frmOpen, "btnCancel")
-                                                Exit For
-                                            ElseIf TypeOf frmOpen Is QuareVel.InPayment.frmInPaymentDeclaration AndAlso strOpened = "" Then
-                                                Dim frmDeclaration As Form = frmOpen
-                                                strOpened = frmDeclaration.Text
-                                                frm.BeginInvoke(Sub() frmDeclaration.Close())
-                                                Exit For
-                                            ElseIf frmOpen.GetType().Name = "MessageBoxForm" Then
-                                                ' The prompt to save before leaving: No.
-                                                frmOpen.DialogResult = DialogResult.No
-                                                Exit For
-                                            End If
-                                        Next
-                                    End Sub
-        tmrDialogs.Start()
+        Dim tmrDialogs As Timer = StartDialogs(Function(frmOpen)
+                                                   If TypeOf frmOpen Is QuareVel.InPayment.frmInPaymentDeclaration AndAlso strOpened = "" Then
+                                                       strOpened = frmOpen.Text
+                                                       frm.BeginInvoke(Sub() frmOpen.Close())
+                                                       Return True
+                                                   ElseIf frmOpen.GetType().Name = "MessageBoxForm" Then
+                                                       ' The prompt to save before leaving: No.
+                                                       frmOpen.DialogResult = DialogResult.No
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
         frm.Show()
         frm.Menu.MenuItems(1).MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = "&IPTDEC - In Payment Declaration").PerformClick()
         tmrDialogs.Stop()

@@ -28,6 +28,32 @@ Partial Public Class StartTests
         Return frm
     End Function
 
+    ''' <summary>
+    ''' A running timer that answers the dialogs of the start: signs in as SUPER and cancels the
+    ''' activation key (none is stored, and none is entered). Any other open form goes to
+    ''' objOther, which says whether it took it.
+    ''' </summary>
+    Private Shared Function StartDialogs(Optional ByVal objOther As Func(Of Form, Boolean) = Nothing) As Timer
+        Dim tmrDialogs As New Timer With {.Interval = 200}
+        AddHandler tmrDialogs.Tick, Sub()
+                                        For Each frmOpen As Form In Application.OpenForms
+                                            If TypeOf frmOpen Is frmLogin Then
+                                                Fill(frmOpen, "txtUserID", "SUPER")
+                                                Fill(frmOpen, "txtPassword", "super")
+                                                Press(frmOpen, "btnOK")
+                                                Exit For
+                                            ElseIf TypeOf frmOpen Is frmSerialKey Then
+                                                Press(frmOpen, "btnCancel")
+                                                Exit For
+                                            ElseIf objOther IsNot Nothing AndAlso objOther(frmOpen) Then
+                                                Exit For
+                                            End If
+                                        Next
+                                    End Sub
+        tmrDialogs.Start()
+        Return tmrDialogs
+    End Function
+
     <Fact>
     Public Sub SignInRefusesAWrongPassword()
         Using frm As New frmLogin

@@ -7,23 +7,8 @@ Partial Public Class StartTests
     <Fact>
     Public Sub StartSignsInBuildsTheMenuAndShowsTheModulePages()
         Dim frm As New frmMain
-        Dim tmrDialogs As New Timer With {.Interval = 200}
-        ' The dialogs of the start: the sign-in, then the activation key (none is stored, and
-        ' none is entered).
-        AddHandler tmrDialogs.Tick, Sub()
-                                        For Each frmOpen As Form In Application.OpenForms
-                                            If TypeOf frmOpen Is frmLogin Then
-                                                Fill(frmOpen, "txtUserID", "SUPER")
-                                                Fill(frmOpen, "txtPassword", "super")
-                                                Press(frmOpen, "btnOK")
-                                                Exit For
-                                            ElseIf TypeOf frmOpen Is frmSerialKey Then
-                                                Press(frmOpen, "btnCancel")
-                                                Exit For
-                                            End If
-                                        Next
-                                    End Sub
-        tmrDialogs.Start()
+        ' The dialogs of the start: the sign-in, then the activation key.
+        Dim tmrDialogs As Timer = StartDialogs()
         frm.Show()
         tmrDialogs.Stop()
 
