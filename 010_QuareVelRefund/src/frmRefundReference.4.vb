@@ -170,25 +170,9 @@ Partial Public Class frmRefundReference
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The next job number of the account's daily sequence (yyyyMMdd and four digits); the new
-    ''' sequence value is stored.
-    ''' </summary>
+    ''' <summary>The next job number of the account's sequence range (SequenceNumber.NextJobNumber).</summary>
     Private Function CreateNewJobNumber() As String
-        Dim objSequence As New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
-        Dim intSequence As Integer
-        objSequence.LoadRecord()
-        If objSequence.PermitSequenceDate = Date.Now.Date Then
-            intSequence = objSequence.PermitSequence + 1
-        Else
-            objSequence.PermitSequenceDate = Date.Now.Date
-            intSequence = objSequence.PermitStartSequence
-        End If
-        Dim strJobNumber As String = Date.Now.ToString("yyyyMMdd") & intSequence.ToString("0000")
-        If Len(strJobNumber) <> 12 Then Throw New CalnoRixException("Invalid Job Number. Please check User Profile.")
-        objSequence.PermitSequence = intSequence
-        objSequence.Update()
-        Return strJobNumber
+        Return New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence).NextJobNumber()
     End Function
 
 End Class

@@ -778,4 +778,24 @@ Public Class SequenceNumber
    End Sub
 
 
+   ''' <summary>
+   ''' Draws the next job number of this sequence row and stores it: today as yyyyMMdd and the
+   ''' day's next sequence in four digits, a new day starting again at the start sequence.
+   ''' </summary>
+   Public Function NextJobNumber() As String
+      Dim intSequence As Integer
+      LoadRecord()
+      If PermitSequenceDate = Date.Now.Date Then
+         intSequence = PermitSequence + 1
+      Else
+         PermitSequenceDate = Date.Now.Date
+         intSequence = PermitStartSequence
+      End If
+      Dim strJobNumber As String = Date.Now.ToString("yyyyMMdd") & intSequence.ToString("0000")
+      If Len(strJobNumber) <> 12 Then Throw New CalnoRixException("Invalid Job Number. Please check User Profile.")
+      PermitSequence = intSequence
+      Update()
+      Return strJobNumber
+   End Function
+
 End Class

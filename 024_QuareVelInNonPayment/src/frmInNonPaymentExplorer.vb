@@ -274,25 +274,9 @@ Partial Public Class frmInNonPaymentExplorer
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The next job number of the account's sequence: today's date (yyyyMMdd) and a four-digit
-    ''' sequence that starts again each day. The sequence is stored only for a valid number.
-    ''' </summary>
+    ''' <summary>The next job number of the account's sequence range (SequenceNumber.NextJobNumber).</summary>
     Private Function CreateNewJobNumber() As String
-        Dim objSeqNo As New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
-        objSeqNo.LoadRecord()
-        Dim intNewSequence As Integer
-        If objSeqNo.PermitSequenceDate = Date.Now.Date Then
-            intNewSequence = objSeqNo.PermitSequence + 1
-        Else
-            objSeqNo.PermitSequenceDate = Date.Now.Date
-            intNewSequence = objSeqNo.PermitStartSequence
-        End If
-        Dim strNewJobNumber As String = Date.Now.ToString("yyyyMMdd") & intNewSequence.ToString("0000")
-        If Len(strNewJobNumber) <> 12 Then Throw New CalnoRixException("Invalid Job Number. Please check User Profile.")
-        objSeqNo.PermitSequence = intNewSequence
-        objSeqNo.Update()
-        Return strNewJobNumber
+        Return New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence).NextJobNumber()
     End Function
 
     ''' <summary>

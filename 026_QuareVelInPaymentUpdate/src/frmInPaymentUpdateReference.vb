@@ -310,95 +310,12 @@ Partial Public Class frmInPaymentUpdateReference
 
     End Sub
 
+    ''' <summary>The next job number of the account's sequence range (SequenceNumber.NextJobNumber).</summary>
     Private Function CreateNewJobNumber() As String
-        Dim clException As CalnoRix.Utilities.CalnoRixException
-        Dim intResult As Integer
-        Dim mobjSequenceNumber As TradEConnectUC.SequenceNumber
-        intResult = 0
-        Dim strSequenceNumberPad As String = ""
-        Dim strStartTime As String = ""
-        Dim strJobNumber As String = ""
-
-        Try
-            If Me.mobjAccount IsNot Nothing Then
-                If Len(Me.mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
-                    clException = New CalnoRix.Utilities.CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
-                    Throw clException
-                End If
-            End If
-            mobjSequenceNumber = New TradEConnectUC.SequenceNumber(Me.tsStatusCRNumber.Text, Me.mobjAccount.MailboxTypeForSequence)
-            mobjSequenceNumber.LoadRecord()
-            If mobjSequenceNumber.PermitSequenceDate = Date.Now.Date Then
-                intResult = mobjSequenceNumber.PermitSequence + 1
-            Else
-                mobjSequenceNumber.PermitSequenceDate = Date.Now.Date
-                intResult = mobjSequenceNumber.PermitStartSequence
-            End If
-            strStartTime = Me.StringFormatDateNow
-
-            Select Case Len(intResult.ToString)
-                Case 1
-                    strSequenceNumberPad = "000" & intResult.ToString
-                Case 2
-                    strSequenceNumberPad = "00" & intResult.ToString
-                Case 3
-                    strSequenceNumberPad = "0" & intResult.ToString
-                Case 4
-                    strSequenceNumberPad = intResult.ToString
-            End Select
-
-            strJobNumber = strStartTime & strSequenceNumberPad
-
-            If Len(strJobNumber.Trim) <> 12 Then
-                clException = New CalnoRix.Utilities.CalnoRixException("Invalid Job Number. Please check User Profile.")
-                Throw clException
-            End If
-
-            mobjSequenceNumber.PermitSequence = intResult
-            mobjSequenceNumber.Update()
-
-        Catch ex As Exception
-            Throw ex
-        Finally
-            mobjSequenceNumber = Nothing
-            intResult = Nothing
-            strSequenceNumberPad = Nothing
-            strStartTime = Nothing
-            clException = Nothing
-        End Try
-        Return strJobNumber
-    End Function
-    Private Function StringFormatDateNow() As String
-
-        Dim strStartTime As String = ""
-        Dim intTime1 As String = ""
-        Dim intTime2 As String = ""
-        Dim strTime1 As String = ""
-        Dim strTime2 As String = ""
-
-        Try
-            intTime1 = Date.Now.Month.ToString
-            intTime2 = Date.Now.Day.ToString
-            If Len(intTime1) = 1 Then
-                strTime1 = "0" & intTime1
-            Else
-                strTime1 = intTime1
-            End If
-            If Len(intTime2) = 1 Then
-                strTime2 = "0" & intTime2
-            Else
-                strTime2 = intTime2
-            End If
-
-            strStartTime = Date.Now.Year.ToString & strTime1 & strTime2
-
-        Catch ex As Exception
-            Throw ex
-        Finally
-            intTime1 = Nothing
-            intTime2 = Nothing
-        End Try
-        Return strStartTime
+        If Me.mobjAccount IsNot Nothing AndAlso Len(Me.mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
+            Throw New CalnoRix.Utilities.CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+        End If
+        Return New TradEConnectUC.SequenceNumber(Me.tsStatusCRNumber.Text, Me.mobjAccount.MailboxTypeForSequence).NextJobNumber()
     End Function
 
 

@@ -209,36 +209,14 @@ namespace QuareVel.Outward
 			}
 		}
 
-		/// <summary>
-		/// The next job number of the account's sequence range: the date (yyyyMMdd) and a
-		/// four-digit sequence that starts again each day.
-		/// </summary>
+		/// <summary>The next job number of the account's sequence range (SequenceNumber.NextJobNumber).</summary>
 		private string CreateNewJobNumber()
 		{
 			if (Strings.Len(this.mobjAccount.MailboxTypeForSequence.Trim()) == 0)
 			{
 				throw new CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.");
 			}
-			TradEConnectUC.SequenceNumber objSequence = new TradEConnectUC.SequenceNumber(this.tsStatusCRNumber.Text, this.mobjAccount.MailboxTypeForSequence);
-			objSequence.LoadRecord();
-			int intSequence;
-			if (DateTime.Compare(objSequence.PermitSequenceDate, DateTime.Now.Date) == 0)
-			{
-				intSequence = checked(objSequence.PermitSequence + 1);
-			}
-			else
-			{
-				objSequence.PermitSequenceDate = DateTime.Now.Date;
-				intSequence = objSequence.PermitStartSequence;
-			}
-			string strJobNumber = DateTime.Now.ToString("yyyyMMdd") + intSequence.ToString("D4");
-			if (strJobNumber.Length != 12)
-			{
-				throw new CalnoRixException("Invalid Job Number. Please check User Profile.");
-			}
-			objSequence.PermitSequence = intSequence;
-			objSequence.Update();
-			return strJobNumber;
+			return new TradEConnectUC.SequenceNumber(this.tsStatusCRNumber.Text, this.mobjAccount.MailboxTypeForSequence).NextJobNumber();
 		}
 
 		private void BindingNavigatorDeleteItem_Click(object sender, EventArgs e)

@@ -145,28 +145,12 @@ Partial Public Class frmOutwardUpdateReference
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The next job number of the account's sequence range: the date (yyyyMMdd) and a four-digit
-    ''' sequence that starts again each day.
-    ''' </summary>
+    ''' <summary>The next job number of the account's sequence range (SequenceNumber.NextJobNumber).</summary>
     Private Function CreateNewJobNumber() As String
         If Len(mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
             Throw New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
         End If
-        Dim objSequence As New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
-        objSequence.LoadRecord()
-        Dim intSequence As Integer
-        If objSequence.PermitSequenceDate = Date.Now.Date Then
-            intSequence = objSequence.PermitSequence + 1
-        Else
-            objSequence.PermitSequenceDate = Date.Now.Date
-            intSequence = objSequence.PermitStartSequence
-        End If
-        Dim strJobNumber As String = Date.Now.ToString("yyyyMMdd") & intSequence.ToString("D4")
-        If Len(strJobNumber) <> 12 Then Throw New CalnoRixException("Invalid Job Number. Please check User Profile.")
-        objSequence.PermitSequence = intSequence
-        objSequence.Update()
-        Return strJobNumber
+        Return New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence).NextJobNumber()
     End Function
 
     Private Sub mnuClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClose.Click

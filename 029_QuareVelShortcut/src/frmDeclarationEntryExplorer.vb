@@ -136,26 +136,9 @@ Partial Public Class frmDeclarationEntryExplorer
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The job number is today's date as yyyyMMdd and a four-digit sequence, which restarts at the
-    ''' range's start sequence each day; the sequence used is stored back.
-    ''' </summary>
+    ''' <summary>The next job number of the account's sequence range (SequenceNumber.NextJobNumber).</summary>
     Private Function CreateNewJobNumber() As String
-        Dim objSequenceNumber As New SequenceNumber(mstrCRNumber, mobjAccount.MailboxTypeForSequence)
-        Dim intSeq As Integer
-        objSequenceNumber.LoadRecord()
-        If objSequenceNumber.PermitSequenceDate = Date.Now.Date Then
-            intSeq = objSequenceNumber.PermitSequence + 1
-        Else
-            objSequenceNumber.PermitSequenceDate = Date.Now.Date
-            intSeq = objSequenceNumber.PermitStartSequence
-        End If
-        If intSeq > 9999 Then
-            Throw New CalnoRixException("Invalid Job Number. Please check User Profile.")
-        End If
-        objSequenceNumber.PermitSequence = intSeq
-        objSequenceNumber.Update()
-        Return Date.Now.ToString("yyyyMMdd") & intSeq.ToString("0000")
+        Return New SequenceNumber(mstrCRNumber, mobjAccount.MailboxTypeForSequence).NextJobNumber()
     End Function
 
 End Class

@@ -86,30 +86,10 @@ namespace QuareVel.TranshipmentMovementUpdate
             List_Select(mstrCurrentNode);
         }
 
-        /// <summary>
-        /// The next job number of the account's sequence: today as yyyyMMdd and a four-digit
-        /// sequence, which starts again each day.
-        /// </summary>
+        /// <summary>The next job number of the account's sequence range (SequenceNumber.NextJobNumber).</summary>
         private string CreateNewJobNumber()
         {
-            TradEConnectUC.SequenceNumber objSequence = new TradEConnectUC.SequenceNumber(mstrCRNumber, mobjAccount.MailboxTypeForSequence);
-            objSequence.LoadRecord();
-            int intSequence;
-            if (objSequence.PermitSequenceDate == DateTime.Now.Date)
-            {
-                intSequence = objSequence.PermitSequence + 1;
-            }
-            else
-            {
-                objSequence.PermitSequenceDate = DateTime.Now.Date;
-                intSequence = objSequence.PermitStartSequence;
-            }
-            string strJobNumber = DateTime.Now.ToString("yyyyMMdd") + intSequence.ToString("0000");
-            if (strJobNumber.Length != 12)
-                throw new CalnoRix.Utilities.CalnoRixException("Invalid Job Number. Please check User Profile.");
-            objSequence.PermitSequence = intSequence;
-            objSequence.Update();
-            return strJobNumber;
+            return new TradEConnectUC.SequenceNumber(mstrCRNumber, mobjAccount.MailboxTypeForSequence).NextJobNumber();
         }
     }
 }
