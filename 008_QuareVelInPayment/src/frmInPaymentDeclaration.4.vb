@@ -77,29 +77,11 @@ Partial Public Class frmInPaymentDeclaration
     End Sub
 
     ''' <summary>
-    ''' Mono validates every child control of a form that closes, where Windows validates only the
-    ''' focused one; every section would then remind of the invoices and items that a partly
-    ''' completed declaration lacks. (Mono's Validate() does nothing, so the focused control is
-    ''' kept by leaving the others out.)
+    ''' Closing validates the focused control only, as on Windows (FocusedValidation).
     ''' </summary>
     Public Overrides Function ValidateChildren() As Boolean
-        Dim lstQuiet As New List(Of Control)
-        QuietUnfocused(Me, lstQuiet)
-        ValidateChildren = MyBase.ValidateChildren()
-        For Each ctl As Control In lstQuiet
-            ctl.CausesValidation = True
-        Next
+        Return CalnoRix.Windows.Control.Base.ValidateFocusedChild(Me, Function() MyBase.ValidateChildren())
     End Function
-
-    Private Shared Sub QuietUnfocused(ByVal ctlParent As Control, ByVal lstQuiet As List(Of Control))
-        For Each ctl As Control In ctlParent.Controls
-            If ctl.CausesValidation AndAlso Not ctl.ContainsFocus Then
-                ctl.CausesValidation = False
-                lstQuiet.Add(ctl)
-            End If
-            QuietUnfocused(ctl, lstQuiet)
-        Next
-    End Sub
 
     Private Sub DoMainTab(ByVal iMainTab As Integer)
         Select Case iMainTab

@@ -54,27 +54,10 @@ Public Class frmEditBase
     End Sub
 
     ''' <summary>
-    ''' Mono validates every child when the dialog closes, where Windows validates only the
-    ''' focused one: the other controls are left out of the call. (Mono's Validate() does
-    ''' nothing, so the focused control is kept by leaving the others out.)
+    ''' Closing validates the focused control only, as on Windows (FocusedValidation).
     ''' </summary>
     Public Overrides Function ValidateChildren() As Boolean
-        Dim lstQuiet As New List(Of System.Windows.Forms.Control)
-        QuietUnfocused(Me, lstQuiet)
-        ValidateChildren = MyBase.ValidateChildren()
-        For Each ctl As System.Windows.Forms.Control In lstQuiet
-            ctl.CausesValidation = True
-        Next
+        Return CalnoRix.Windows.Control.Base.ValidateFocusedChild(Me, Function() MyBase.ValidateChildren())
     End Function
-
-    Private Shared Sub QuietUnfocused(ByVal ctlParent As System.Windows.Forms.Control, ByVal lstQuiet As List(Of System.Windows.Forms.Control))
-        For Each ctl As System.Windows.Forms.Control In ctlParent.Controls
-            If ctl.CausesValidation AndAlso Not ctl.ContainsFocus Then
-                ctl.CausesValidation = False
-                lstQuiet.Add(ctl)
-            End If
-            QuietUnfocused(ctl, lstQuiet)
-        Next
-    End Sub
 
 End Class
