@@ -10,20 +10,6 @@ Friend Module Screens
     Friend Const CRNumber As String = "TESTCR0019"
     Friend Const UserID As String = "ARCUSER19"
 
-    Friend Function Sql(ByVal strSQL As String, ByVal ParamArray aobjValues() As Object) As DataTable
-        Using cn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cn.Open()
-            Using cmd As New SQLiteCommand(strSQL, cn)
-                For i As Integer = 0 To aobjValues.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, aobjValues(i))
-                Next
-                Dim tbl As New DataTable
-                tbl.Load(cmd.ExecuteReader)
-                Return tbl
-            End Using
-        End Using
-    End Function
-
     ''' <summary>The job's rows in the message list and in the declaration header.</summary>
     Friend Function JobRows(ByVal strJobNumber As String) As Integer
         Return Sql("SELECT Job_Number FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0 AND CR_Number = @p1 UNION ALL " & _

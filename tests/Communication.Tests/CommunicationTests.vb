@@ -49,37 +49,6 @@ Public Class CommunicationTests
         Next
     End Sub
 
-    Private Shared Function Sql(ByVal strSQL As String, ByVal ParamArray aobjValues() As Object) As DataTable
-        Using cn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cn.Open()
-            Using cmd As New SQLiteCommand(strSQL, cn)
-                For i As Integer = 0 To aobjValues.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, aobjValues(i))
-                Next
-                Dim tbl As New DataTable
-                tbl.Load(cmd.ExecuteReader)
-                Return tbl
-            End Using
-        End Using
-    End Function
-
-    ''' <summary>A row with every column set (text empty, numbers 0, dates a fixed day), then the named ones.</summary>
-    Private Shared Sub InsertRow(ByVal strTable As String, ByVal ParamArray aobjNamesAndValues() As Object)
-        Dim colValues As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
-        For Each row As DataRow In Sql("PRAGMA table_info(" & strTable & ")").Rows
-            Select Case CStr(row("type")).ToUpperInvariant
-                Case "TEXT" : colValues(CStr(row("name"))) = ""
-                Case "DATETIME" : colValues(CStr(row("name"))) = New Date(2024, 3, 4, 5, 6, 7)
-                Case Else : colValues(CStr(row("name"))) = 0
-            End Select
-        Next
-        For i As Integer = 0 To aobjNamesAndValues.Length - 2 Step 2
-            colValues(CStr(aobjNamesAndValues(i))) = aobjNamesAndValues(i + 1)
-        Next
-        Sql("INSERT INTO " & strTable & " (" & String.Join(", ", colValues.Keys) & ") VALUES (" & _
-            String.Join(", ", Enumerable.Range(0, colValues.Count).Select(Function(i) "@p" & i)) & ")", colValues.Values.ToArray)
-    End Sub
-
     ''' <summary>A declaration as the entry screens leave it, in status strStatus.</summary>
     Private Shared Sub StoreDeclaration(ByVal strJob As String, ByVal strMessageType As String, ByVal strStatus As String)
         InsertRow("TTEC_TED_TRADENET_MESSAGE", "Job_Number", strJob, "CR_Number", CR, "User_ID", USR, "Message_Type", strMessageType, "Message_Status", strStatus)

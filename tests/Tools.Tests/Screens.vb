@@ -4,20 +4,6 @@ Imports CalnoRix.Utilities
 ''' <summary>Reads and writes the program's database, and lets a shown screen work until it is done.</summary>
 Friend Module Screens
 
-    Friend Function Sql(ByVal strSQL As String, ByVal ParamArray aobjValues() As Object) As DataTable
-        Using cn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cn.Open()
-            Using cmd As New SQLiteCommand(strSQL, cn)
-                For i As Integer = 0 To aobjValues.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, aobjValues(i))
-                Next
-                Dim tbl As New DataTable
-                tbl.Load(cmd.ExecuteReader)
-                Return tbl
-            End Using
-        End Using
-    End Function
-
     Friend Sub WaitUntil(ByVal fnDone As Func(Of Boolean))
         Dim dteUntil As Date = Now.AddMinutes(1)
         Do Until fnDone() OrElse Now > dteUntil
