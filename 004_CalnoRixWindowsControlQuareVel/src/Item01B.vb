@@ -298,6 +298,7 @@ Partial Public Class Item01B
         bnItemDescriptions.BindingSource = mbsItemGridDescriptions
 
         mbsItemMarksAndNumbers = New BindingSource(mbsItems, "ItemMarksAndNumbers")
+        AddHandler mbsItemMarksAndNumbers.AddingNew, AddressOf mbsItemMarksAndNumbers_AddingNew
         dgvItemMarksAndNumbers.AutoGenerateColumns = False
         dgvItemMarksAndNumbers.AllowUserToAddRows = False
         dgvItemMarksAndNumbers.Columns.Clear()
@@ -338,7 +339,7 @@ Partial Public Class Item01B
                     .ControlledIndicator = objHSCode.ControlledIndicator
                     .DutiableIndicator = objHSCode.DutyRate1Full > 0 OrElse objHSCode.DutyRate2Excise > 0
                     If .ItemDescriptions IsNot Nothing AndAlso .ItemDescriptions.Count = 0 Then
-                        Dim objDescription As New Global.QuareVel.UC.ItemDescription
+                        Dim objDescription As Global.QuareVel.UC.ItemDescription = New_Description()
                         objDescription.Description1 = objHSCode.Description1
                         objDescription.Description2 = objHSCode.Description2
                         objDescription.Description3 = objHSCode.Description3
@@ -357,6 +358,27 @@ Partial Public Class Item01B
         Catch ex As Exception
             Report_Error("HS Short Code", ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A goods description (GDS) line of the current item, keyed to it as the save requires.
+    ''' </summary>
+    Private Function New_Description() As Global.QuareVel.UC.ItemDescription
+        Return New Global.QuareVel.UC.ItemDescription With {.JobNumber = mobjCurrentItem.JobNumber, .CRNumber = mobjCurrentItem.CRNumber, .UserID = mobjCurrentItem.UserID, .ItemNumber = mobjCurrentItem.SequenceNumber, .DescriptionType = "GDS", .SequenceNumber = mobjCurrentItem.ItemDescriptions.Count + 1}
+    End Function
+
+    ''' <summary>
+    ''' A line added through the description grid's "+".
+    ''' </summary>
+    Private Sub mbsItemGridDescriptions_AddingNew(ByVal sender As Object, ByVal e As System.ComponentModel.AddingNewEventArgs) Handles mbsItemGridDescriptions.AddingNew
+        If mobjCurrentItem IsNot Nothing Then e.NewObject = New_Description()
+    End Sub
+
+    ''' <summary>
+    ''' A marks and numbers line added through its grid's "+", keyed to the current item.
+    ''' </summary>
+    Private Sub mbsItemMarksAndNumbers_AddingNew(ByVal sender As Object, ByVal e As System.ComponentModel.AddingNewEventArgs)
+        If mobjCurrentItem IsNot Nothing Then e.NewObject = New Global.QuareVel.UC.ItemMarksAndNumbers With {.JobNumber = mobjCurrentItem.JobNumber, .CRNumber = mobjCurrentItem.CRNumber, .UserID = mobjCurrentItem.UserID, .ItemNumber = mobjCurrentItem.SequenceNumber, .SequenceNumber = mobjCurrentItem.ItemMarksAndNumbers.Count + 1}
     End Sub
 
     ''' <summary>

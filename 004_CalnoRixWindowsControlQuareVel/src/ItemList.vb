@@ -31,6 +31,7 @@ Public Class ItemList
     Private mdblItemTotalNetWeightKGM As Double
     Private mdblItemTotalNetWeightTNE As Double
     Private mbolColumnsLoaded As Boolean
+    Private mbolAddingNew As Boolean
 
     Public Sub New()
         InitializeComponent()
@@ -163,7 +164,7 @@ Public Class ItemList
         For intIndex As Integer = 0 To PermitItems.Count - 1
             PermitItems(intIndex).SequenceNumber = intIndex + 1
         Next
-        If mbsItems IsNot Nothing Then mbsItems.ResetBindings(False)
+        dgvItemList.Refresh()
     End Sub
 
     Public Function CheckHSCode_ItemList() As Boolean
@@ -220,6 +221,18 @@ Public Class ItemList
         End If
         objItem.SequenceNumber = mbsItems.Count + 1
         e.NewObject = objItem
+        mbolAddingNew = True
+    End Sub
+
+    ''' <summary>
+    ''' The new item becomes the current one and CurrentChanged tells the form to bind its sections
+    ''' to it: Mono's AddNew leaves the position where it was, and moves to a first item without
+    ''' CurrentChanged.
+    ''' </summary>
+    Private Sub mbsItems_ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs) Handles mbsItems.ListChanged
+        If e.ListChangedType <> ListChangedType.ItemAdded OrElse Not mbolAddingNew Then Exit Sub
+        mbolAddingNew = False
+        If mbsItems.Position = e.NewIndex Then mbsItems.ResetBindings(False) Else mbsItems.Position = e.NewIndex
     End Sub
 
     ''' <summary>

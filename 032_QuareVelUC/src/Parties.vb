@@ -130,8 +130,8 @@ Public Class Parties
     End Function
 
     Public Overloads Function GetItem(ByVal key As Object) As Party
-        ' Returns a new Party copied from the match, so changes to it do not touch the list. When
-        ' nothing matches, a blank Party is returned, never Nothing.
+        ' Returns the matching party itself, so the section that shows it edits the declaration's
+        ' own party. When nothing matches, a blank Party is returned, never Nothing.
         Dim objItem As New Party
         Try
             With objItem
@@ -143,32 +143,7 @@ Public Class Parties
                            & objTmp.CRNumber.ToLower() _
                            & objTmp.UserID.ToLower() _
                            & objTmp.Type.ToLower() = CType(key, String).ToLower() Then
-                            .JobNumber = objTmp.JobNumber.Trim
-                            .CRNumber = objTmp.CRNumber.Trim
-                            .UserID = objTmp.UserID.Trim
-                            .Type = objTmp.Type
-                            .ShortCode = objTmp.ShortCode
-                            .ICNumber = objTmp.ICNumber
-                            .Name1 = objTmp.Name1
-                            .Name2 = objTmp.Name2
-                            .Name3 = objTmp.Name3
-                            .TelephoneNumber = objTmp.TelephoneNumber
-                            .PartyCRNumber = objTmp.PartyCRNumber
-                            .PartyName1 = objTmp.PartyName1
-                            .PartyName2 = objTmp.PartyName2
-                            .PartyName3 = objTmp.PartyName3
-                            .PartyAddress1 = objTmp.PartyAddress1
-                            .PartyAddress2 = objTmp.PartyAddress2
-                            .PartyAddress3 = objTmp.PartyAddress3
-                            .CityName = objTmp.CityName
-                            .CountrySubentityCode = objTmp.CountrySubentityCode
-                            .CountrySubentity = objTmp.CountrySubentity
-                            .PostalZone = objTmp.PostalZone
-                            .CountryCode = objTmp.CountryCode
-                            .CompleteIndicator = objTmp.CompleteIndicator
-                            .TaskID = objTmp.TaskID
-                            .TimeStamp = objTmp.TimeStamp
-                            Exit For
+                            Return objTmp
                         End If
                     End If
                 Next

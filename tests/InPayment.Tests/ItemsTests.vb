@@ -1,0 +1,98 @@
+Imports QuareVel.InPayment
+
+''' <summary>
+''' The items of an In Payment declaration (frmMain.LoadIPTDEC) entered through the item tab, and
+''' a party edited on a declaration reopened from the explorer.
+''' </summary>
+Public Class ItemsTests
+
+    Private Shared Function Find(Of T As Control)(ByVal frm As Form, ByVal strName As String) As T
+        Return CType(frm.Controls.Find(strName, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' A filled declaration (item 1 from Malaysia) and a second item from China added through the
+    ''' item list's "+", with a description line typed through the description grid's "+".
+    ''' </summary>
+    Private Shared Function OpenWithTwoItems(ByVal strJob As String) As frmInPaymentDeclaration
+        Dim frm As frmInPaymentDeclaration = DeclarationTests.OpenNewDeclaration(strJob)
+        frm.Show()
+        DeclarationTests.FillDeclaration(frm)
+        Find(Of TabControl)(frm, "tabInPayment").SelectedIndex = 6
+        Find(Of BindingNavigator)(frm, "bnItemList").AddNewItem.PerformClick()
+        Fill(frm, "cmbHSShortCode", "IPTBEER")
+        Fill(frm, "cmbCountryOfOrigin", "CN")
+        Find(Of BindingNavigator)(frm, "bnItemDescriptions").AddNewItem.PerformClick()
+        Dim dgvDescriptions As DataGridView = Find(Of DataGridView)(frm, "dgvItemDescriptions")
+        dgvDescriptions.Rows(dgvDescriptions.Rows.Count - 1).Cells(0).Value = "CANNED"
+        Return frm
+    End Function
+
+    ''' <summary>The country and description lines the item sections show.</summary>
+    Private Shared Function Shown(ByVal frm As Form) As String
+        Return Find(Of Control)(frm, "cmbCountryOfOrigin").Text & ":" & String.Join("/", Find(Of DataGridView)(frm, "dgvItemDescriptions").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+    End Function
+
+    <Fact>
+    Public Sub TwoItemsAddedThroughTheItemListAreBothSaved()
+        EnsureAccount()
+        EnsureCodes()
+        Dim strJob As String = DeclarationTests.NewJobNumber()
+        WithDialogs(Sub() DeclarationTests.PressSave(OpenWithTwoItems(strJob)))
+
+        Assert.Equal("1=MY,2=CN", Field("SELECT group_concat(Sequence_Number || '=' || Country_Origin) FROM (SELECT * FROM TTEC_TED_ITEM WHERE Job_Number = @p0 AND HS_Code = '22030000' ORDER BY Sequence_Number)", strJob))
+    End Sub
+
+    <Fact>
+    Public Sub MovingBetweenItemsShowsEachItemsOwnValues()
+        EnsureAccount()
+        EnsureCodes()
+        WithDialogs(Sub()
+                        Dim frm As frmInPaymentDeclaration = OpenWithTwoItems(DeclarationTests.NewJobNumber())
+                        Dim dgvItems As DataGridView = Find(Of DataGridView)(frm, "dgvItemList")
+                        dgvItems.CurrentCell = dgvItems.Rows(0).Cells(0)
+                        Assert.Equal("MY:BEER MADE FROM MALT", Shown(frm))
+                        Find(Of BindingNavigator)(frm, "bnItemList").MoveNextItem.PerformClick()
+                        Assert.Equal("CN:BEER MADE FROM MALT/CANNED", Shown(frm))
+                        frm.Dispose()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DescriptionAndMarksLinesAddedThroughTheirGridsAreSaved()
+        EnsureAccount()
+        EnsureCodes()
+        Dim strJob As String = DeclarationTests.NewJobNumber()
+        WithDialogs(Sub()
+                        Dim frm As frmInPaymentDeclaration = OpenWithTwoItems(strJob)
+                        Find(Of BindingNavigator)(frm, "bnItemMarksAndNumbers").AddNewItem.PerformClick()
+                        Find(Of DataGridView)(frm, "dgvItemMarksAndNumbers").Rows(0).Cells(0).Value = "NO MARKS"
+                        DeclarationTests.PressSave(frm)
+                    End Sub)
+
+        Assert.Equal("2/GDS/CANNED", Field("SELECT Item_Number || '/' || Description_Type || '/' || Description_1 FROM TTEC_TED_ITEM_DESCRIPTION WHERE Job_Number = @p0 AND Sequence_Number = 2", strJob))
+        Assert.Equal("2/NO MARKS", Field("SELECT Item_Number || '/' || Marks_And_Numbers FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS WHERE Job_Number = @p0", strJob))
+    End Sub
+
+    <Fact>
+    Public Sub PartyEditOfAReopenedDeclarationIsStored()
+        EnsureAccount()
+        EnsureCodes()
+        Dim strJob As String = DeclarationTests.SaveDeclaration("")
+        Dim frm As frmInPaymentExplorer = DeclarationTests.OpenExplorer("Edit")
+        frm.tviewInPayment_Select("Completed")
+        DeclarationTests.SelectJob(frm, "dgvInPaymentList", strJob)
+        ' The new name is typed and saved on the party tab itself.
+        WithDialogs(Sub() Item(frm, "EditToolStripMenuItem1").PerformClick(),
+                    Sub(frmDeclaration)
+                        Find(Of TabControl)(frmDeclaration, "tabInPayment").SelectedIndex = 3
+                        Find(Of TabControl)(frmDeclaration, "tabParty").SelectedIndex = 1
+                        Fill(frmDeclaration, "cmbImporterName1", "RENAMED IMPORTER")
+                        DeclarationTests.PressSave(frmDeclaration)
+                    End Sub)
+        frm.Close()
+
+        Assert.Equal("RENAMED IMPORTER", Field("SELECT Party_Name_1 FROM TTEC_TED_PARTY WHERE Job_Number = @p0 AND Type = 'IM'", strJob))
+    End Sub
+
+End Class
