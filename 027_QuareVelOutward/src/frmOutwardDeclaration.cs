@@ -808,6 +808,13 @@ namespace QuareVel.Outward
 				}
 				this.SetImage(tpgOld, bolIncomplete);
 				this.mintMainTab = this.tabOutward.SelectedIndex;
+				// The summary is bound again as it is shown: its totals follow the items, and the gross
+				// weight unit the outward transport mode sets is the one the user sees and saves.
+				if (this.tabOutward.SelectedTab == this.tpgSummary)
+				{
+					QuareVel.UC.Outward o = this.mobjOutward;
+					this.SummaryInitialize(o.Summary, o.Header, o.HeaderRemarks, o.Items, o.Transports, o.Cargo);
+				}
 			}
 			catch (Exception ex)
 			{
