@@ -113,6 +113,7 @@ Partial Public Class frmInNonPaymentUpdateExplorer
             If objSelected.TradeNetMessageStatus = "S" Then Exit Sub
 
             mobjCurrentInNonPaymentUpdate = New UC.InNonPaymentUpdate(objSelected.HeaderJobNumber, mstrCRNumber, mstrUserID, "INPUPD")
+            mobjCurrentInNonPaymentUpdate.LoadRecord(objSelected.HeaderJobNumber, mstrCRNumber, mstrUserID, "INPUPD")
             Dim frmUpdate As New frmInNonPaymentUpdate(mobjCurrentInNonPaymentUpdate)
             frmUpdate.RecordType = "Edit"
             frmUpdate.CRNumber = tsStatusCRNumber.Text

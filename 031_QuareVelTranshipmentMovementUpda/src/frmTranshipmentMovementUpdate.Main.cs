@@ -417,7 +417,11 @@ namespace QuareVel.TranshipmentMovementUpdate
         {
             mobjHeader = objHeader;
             if (mastrUnitOfMeasurement == null) mastrUnitOfMeasurement = new string[] { "UOM_Code", "UOM_Description" };
-            if (mbsItems == null) mbsItems = new BindingSource();
+            if (mbsItems == null)
+            {
+                mbsItems = new BindingSource();
+                mbsItems.CurrentChanged += mbsItems_CurrentChanged;
+            }
             mbsItems.DataSource = objItems;
 
             ItemList1.PermitBindingSourceItems = mbsItems;
@@ -514,6 +518,20 @@ namespace QuareVel.TranshipmentMovementUpdate
             CalnoRixCalculator1.Calculator = mobjCalculator;
 
             tabItem.SelectTab(0);
+        }
+
+        /// <summary>
+        /// Another item chosen: the sections that hold the current item are bound to it.
+        /// </summary>
+        private void mbsItems_CurrentChanged(object sender, EventArgs e)
+        {
+            if (Item01B1.PermitHeader == null || mbsItems.Current == null) return;
+            BindingSource bsNone = null;
+            Item01B1.Bind_Controls(ref bsNone);
+            Item031.Bind_Controls(ref bsNone);
+            Item051.Bind_Controls(ref mbsItems);
+            Item06C1.Bind_Controls(ref mbsItems);
+            ItemList1.UpdateSequenceNumber();
         }
 
         private void SummaryInitialize(ref UC.Summary objSummary, ref UC.Header objHeader, ref UC.HeaderRemarksS objHeaderRemarks, UC.Items objItems, UC.Transports objTransports, UC.Cargo objCargo)
