@@ -240,11 +240,15 @@ Public Class MHXResetStatus
         Me.Dispose()
     End Sub
     Private Sub dgvSent_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSent.RowPostPaint
-        Using b As SolidBrush = New SolidBrush(dgvSent.RowHeadersDefaultCellStyle.ForeColor)
-            ' Draws the 1-based row number in the row header, 20 px right of and 4 px below the
-            ' row's corner. Row index 0 shows "1" and index 9 shows "10".
-            e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
-        End Using
+        Try
+            Using b As SolidBrush = New SolidBrush(dgvSent.RowHeadersDefaultCellStyle.ForeColor)
+                ' Draws the 1-based row number in the row header, 20 px right of and 4 px below the
+                ' row's corner. Row index 0 shows "1" and index 9 shows "10".
+                e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), e.InheritedRowStyle.Font, b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
+            End Using
+        Catch
+            ' Paint errors are ignored so the grid keeps drawing, as in MHXSend.
+        End Try
     End Sub
     Private Sub dgvSent_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dgvSent.DataError
         ' Cancelling stops the grid from raising its default error dialog when a cell value cannot

@@ -137,6 +137,7 @@ Public Class CommunicationTests
         Dim frm As New QuavoVex.MHXResetStatus(CR, USR, "S")
         frm.Show()
         Dim dgvSent As DataGridView = Find(Of DataGridView)(frm, "dgvSent")
+        dgvSent.Refresh() ' draws the row numbers, whose row style has no font under Mono
         Assert.Equal({"TSTRSET2", "TSTRSET1"}, dgvSent.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Job_Number").Value)))
 
         dgvSent.ClearSelection()
