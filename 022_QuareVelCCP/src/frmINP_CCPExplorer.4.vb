@@ -39,8 +39,8 @@ Partial Public Class frmINP_CCPExplorer
                 objMessage.LoadRecord()
 
                 objMessage.PermitPrintIndicator = False
-                objMessage.Update_MessageType()
-                ' The font is picked from the indicator after Update_MessageType, so the row shows
+                objMessage.Update()
+                ' The font is picked from the indicator after Update, so the row shows
                 ' the value as it stands after the update. Bold means the indicator is still True.
                 If objMessage.PermitPrintIndicator = True Then
                     dgvCCPList.SelectedRows.Item(intCount).DefaultCellStyle.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -82,7 +82,7 @@ Partial Public Class frmINP_CCPExplorer
                 objMessage.LoadRecord()
 
                 objMessage.PermitPrintIndicator = True
-                objMessage.Update_MessageType()
+                objMessage.Update()
                 If objMessage.PermitPrintIndicator = True Then
                     dgvCCPList.SelectedRows.Item(intCount).DefaultCellStyle.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
                 Else
