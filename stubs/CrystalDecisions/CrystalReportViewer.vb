@@ -104,9 +104,13 @@ Namespace CrystalDecisions.Windows.Forms
             Using dlgPrint As New System.Windows.Forms.PrintDialog With {.AllowSomePages = True}
                 If dlgPrint.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Return
                 mobjReport.PrintOptions.PrinterName = dlgPrint.PrinterSettings.PrinterName
-                With dlgPrint.PrinterSettings
-                    mobjReport.PrintToPrinter(.Copies, .Collate, .FromPage, .ToPage)
-                End With
+                Try
+                    With dlgPrint.PrinterSettings
+                        mobjReport.PrintToPrinter(.Copies, .Collate, .FromPage, .ToPage)
+                    End With
+                Catch ex As System.Drawing.Printing.InvalidPrinterException
+                    System.Windows.Forms.MessageBox.Show(ex.Message, "Print Report", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                End Try
             End Using
         End Sub
 
