@@ -471,6 +471,9 @@ Public Class frmCodeUpdates
         Dim lexception As New Exception
         lblStatusinfo.Text = "Verifying Excel Data file..."
         Try
+            ' Jet is Windows only. Mono's OleDbConnection throws from its constructor, and the half-made
+            ' object's finalizer throws again later and ends the program, so none is made here.
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Throw New PlatformNotSupportedException("Excel files need the Jet OLE DB provider, which is Windows only.")
             connection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + vstrFileName + ";Extended Properties=Excel 8.0;")
             LoadDataAdapter = New OleDbDataAdapter("Select top 1 * FROM [Sheet 1$]", connection)
             LoadDataAdapter.Fill(LoadDataTable)
@@ -547,6 +550,8 @@ Public Class frmCodeUpdates
     Private Function fn_DirectFetchExcelFile(ByVal vstrFileName As String, Optional ByRef LDT_Table As DataTable = Nothing) As Boolean
         Dim connection As OleDbConnection = Nothing
         Try
+            ' As in fn_VerifyExcelDataFile, no connection is made where Jet can't be had.
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Throw New PlatformNotSupportedException("Excel files need the Jet OLE DB provider, which is Windows only.")
             connection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + vstrFileName + ";Extended Properties=Excel 8.0;")
             Dim LoadDataAdapter As New OleDbDataAdapter("Select * FROM [Sheet 1$]", connection)
             LDT_Table = New DataTable
@@ -557,7 +562,7 @@ Public Class frmCodeUpdates
             LoadDataAdapter.Dispose()
 
         Catch ex As Exception
-            connection.Close()
+            If connection IsNot Nothing Then connection.Close()
             TradeEProgressBar.Visible = False
             lblDownload.Text = ""
             lblDownload.Update()
