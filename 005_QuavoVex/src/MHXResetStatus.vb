@@ -236,8 +236,9 @@ Public Class MHXResetStatus
         End Try
     End Sub
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
-        ' Dispose closes the form and releases its controls.
-        Me.Dispose()
+        ' Close ends the dialog and gives the window below it back (disposing a shown dialog leaves
+        ' that window disabled under Mono); the main window's LoadResetSend disposes it.
+        Me.Close()
     End Sub
     Private Sub dgvSent_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSent.RowPostPaint
         Try
