@@ -69,7 +69,7 @@ Public Class frmLogin
         Try
             objAccount.LoadRecord()
             objPassword.PasswordToEncrypt = txtPassword.Text
-            If objAccount.UserID.Length = 0 OrElse objAccount.Password <> objPassword.EncryptPassword Then
+            If Len(objAccount.UserID) = 0 OrElse objAccount.Password <> objPassword.EncryptPassword Then
                 lblMessage.Text = "Invalid User ID or Password."
                 txtPassword.Clear()
                 txtPassword.Focus()

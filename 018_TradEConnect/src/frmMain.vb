@@ -140,9 +140,9 @@ Partial Public Class frmMain
 
         TradeNet_DBSettings()
         If Not Verify_TradeConnect_DBConfiguration() OrElse frmSignIn.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-            frmSignIn.Dispose()
-            Me.Close()
-            Exit Sub
+            ' Ends the program at once, as frmDatabaseConfiguration's Cancel does (a form closed in
+            ' its Load fails as it is shown under Mono).
+            End
         End If
         frmSignIn.Dispose()
 
