@@ -79,7 +79,7 @@ Public Class pnlAccount
 
 #Region "Edit Button Sub Proc"
 
-    Protected Overrides Sub EditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
+    Protected Overrides Sub EditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim mobjAcccount As TradEConnectUC.Account
         Try
             ' The form field is reset to Nothing after each dialog, so this guard stops a second
