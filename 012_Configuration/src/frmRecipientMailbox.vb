@@ -14,6 +14,7 @@ Namespace Global.RecipientMailbox
 
         Friend WithEvents PaneCaption1 As CalnoRix.Windows.Control.Base.PaneCaption
         Friend WithEvents dgvRecipientMailbox As System.Windows.Forms.DataGridView
+        Friend WithEvents bnRecipientMailbox As System.Windows.Forms.BindingNavigator
 
         Public Sub New()
             MyBase.New()
@@ -36,9 +37,14 @@ Namespace Global.RecipientMailbox
             Me.dgvRecipientMailbox.Size = New System.Drawing.Size(536, 340)
             Me.dgvRecipientMailbox.Name = "dgvRecipientMailbox"
             Me.dgvRecipientMailbox.AllowUserToDeleteRows = False
+            ' New lines come from the navigator's Add, as in frmSequenceNumber.
+            Me.dgvRecipientMailbox.AllowUserToAddRows = False
+            Me.bnRecipientMailbox = New System.Windows.Forms.BindingNavigator(True) With {.Name = "bnRecipientMailbox", .Dock = DockStyle.None, .Location = New System.Drawing.Point(8, 380)}
+            Me.bnRecipientMailbox.Items.Remove(Me.bnRecipientMailbox.DeleteItem)
             Me.dgvRecipientMailbox.TabIndex = 0
             Me.ClientSize = New System.Drawing.Size(552, 412)
             Me.Controls.Add(Me.dgvRecipientMailbox)
+            Me.Controls.Add(Me.bnRecipientMailbox)
             Me.Controls.Add(Me.PaneCaption1)
             Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
             Me.MaximizeBox = False
@@ -55,7 +61,8 @@ Namespace Global.RecipientMailbox
                 PaneCaption1.Caption = "Recipient Mailboxes"
                 mobjRecipientMailbox = New TradEConnectUC.RecipientMailbox
                 mdsRecipientMailbox = mobjRecipientMailbox.LoadRecords()
-                dgvRecipientMailbox.DataSource = mdsRecipientMailbox.Tables(0)
+                bnRecipientMailbox.BindingSource = New BindingSource(mdsRecipientMailbox.Tables(0), "")
+                dgvRecipientMailbox.DataSource = bnRecipientMailbox.BindingSource
                 dgvRecipientMailbox.Columns("Time_Stamp").Visible = False
             Catch ex As Exception
                 MessageBox.Show("TradEConnect Error: " & ex.Message & ". Error has been logged")
@@ -70,7 +77,7 @@ Namespace Global.RecipientMailbox
             Try
                 Me.Cursor = Cursors.WaitCursor
                 dgvRecipientMailbox.EndEdit()
-                BindingContext(mdsRecipientMailbox.Tables(0)).EndCurrentEdit()
+                bnRecipientMailbox.BindingSource.EndEdit()
                 mobjRecipientMailbox.UpdateRecipientMailboxes(mdsRecipientMailbox)
                 Me.Close()
             Catch ex As Exception

@@ -4,8 +4,8 @@ Namespace Global.SequenceNumber
 
     ''' <summary>
     ''' Sequence ranges of one company, one row per sequence range type, edited in a grid. OK writes
-    ''' the added and changed rows back. Without a CR number the company of the signed-in user is
-    ''' taken.
+    ''' the added and changed rows back. Without a CR number the company of the open system
+    ''' configuration is taken, saved or not yet.
     ''' </summary>
     Public Class frmSequenceNumber
         Inherits CalnoRix.Windows.Control.Base.frmEditBase
@@ -16,9 +16,10 @@ Namespace Global.SequenceNumber
 
         Friend WithEvents PaneCaption1 As CalnoRix.Windows.Control.Base.PaneCaption
         Friend WithEvents dgvSequenceNumber As System.Windows.Forms.DataGridView
+        Friend WithEvents bnSequenceNumber As System.Windows.Forms.BindingNavigator
 
         Public Sub New()
-            Me.New(TradEConnectUC.pstrCRNumber)
+            Me.New(Application.OpenForms.OfType(Of Global.Configuration.frmSystemConfiguration)().First().CompanyRegistrationNumber)
         End Sub
 
         Public Sub New(ByVal strCompanyCRNumber As String)
@@ -43,9 +44,15 @@ Namespace Global.SequenceNumber
             Me.dgvSequenceNumber.Size = New System.Drawing.Size(696, 340)
             Me.dgvSequenceNumber.Name = "dgvSequenceNumber"
             Me.dgvSequenceNumber.AllowUserToDeleteRows = False
+            ' New lines come from the navigator's Add: under Mono the grid's own new row adds an empty
+            ' line and then takes no more input.
+            Me.dgvSequenceNumber.AllowUserToAddRows = False
+            Me.bnSequenceNumber = New System.Windows.Forms.BindingNavigator(True) With {.Name = "bnSequenceNumber", .Dock = DockStyle.None, .Location = New System.Drawing.Point(8, 380)}
+            Me.bnSequenceNumber.Items.Remove(Me.bnSequenceNumber.DeleteItem)
             Me.dgvSequenceNumber.TabIndex = 0
             Me.ClientSize = New System.Drawing.Size(712, 412)
             Me.Controls.Add(Me.dgvSequenceNumber)
+            Me.Controls.Add(Me.bnSequenceNumber)
             Me.Controls.Add(Me.PaneCaption1)
             Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
             Me.MaximizeBox = False
@@ -62,9 +69,13 @@ Namespace Global.SequenceNumber
                 PaneCaption1.Caption = "Company CR Number : " & mstrCompanyCRNumber
                 mobjSequenceNumber = New TradEConnectUC.SequenceNumber
                 mdsSequenceNumber = mobjSequenceNumber.LoadRecords(mstrCompanyCRNumber)
-                ' New rows belong to this company.
+                ' New rows belong to this company, their sequences at 0 (the data layer reads no empty one).
                 mdsSequenceNumber.Tables(0).Columns("Company_CR_Number").DefaultValue = mstrCompanyCRNumber
-                dgvSequenceNumber.DataSource = mdsSequenceNumber.Tables(0)
+                For Each dcSequence As DataColumn In mdsSequenceNumber.Tables(0).Columns
+                    If dcSequence.ColumnName.EndsWith("Sequence") Then dcSequence.DefaultValue = 0
+                Next
+                bnSequenceNumber.BindingSource = New BindingSource(mdsSequenceNumber.Tables(0), "")
+                dgvSequenceNumber.DataSource = bnSequenceNumber.BindingSource
                 dgvSequenceNumber.Columns("Company_CR_Number").Visible = False
                 dgvSequenceNumber.Columns("Time_Stamp").Visible = False
             Catch ex As Exception
@@ -80,7 +91,7 @@ Namespace Global.SequenceNumber
             Try
                 Me.Cursor = Cursors.WaitCursor
                 dgvSequenceNumber.EndEdit()
-                BindingContext(mdsSequenceNumber.Tables(0)).EndCurrentEdit()
+                bnSequenceNumber.BindingSource.EndEdit()
                 mobjSequenceNumber.UpdateSequenceNumbers(mdsSequenceNumber, mstrCompanyCRNumber)
                 Me.Close()
             Catch ex As Exception

@@ -27,9 +27,10 @@ Public Class pnlSystemDirectories
 
     ''' <summary>
     ''' Fills the boxes from the configuration. A system, database or communication directory that
-    ''' is Nothing, empty or only spaces falls back to the registry value. That fallback is only
-    ''' shown here; it reaches the configuration once the box is validated. The add-in names and
-    ''' paths have no fallback and are copied as they are.
+    ''' is Nothing, empty or only spaces falls back to the registry value. The communication
+    ''' directory's fallback goes into the configuration too (Send reads it there); the other two
+    ''' reach it once their box is validated. The add-in names and paths have no fallback and are
+    ''' copied as they are.
     ''' </summary>
     Public Sub Bind_Controls()
         Try
@@ -52,6 +53,7 @@ Public Class pnlSystemDirectories
             If Len(Trim(mobjConfiguration.CommunicationDirectory)) = 0 Then
                 Dim strCommunicationDirectory As String = CalnoRixRegReader.getCommunicationDirectory
                 txtCommunicationDirectory.Text = strCommunicationDirectory
+                mobjConfiguration.CommunicationDirectory = strCommunicationDirectory
             Else
                 txtCommunicationDirectory.Text = mobjConfiguration.CommunicationDirectory
             End If

@@ -226,6 +226,8 @@ Partial Public Class frmMain
             If Len(sbarPanCRNumber.Text.Trim) <> 0 Then
                 objConfiguration.CompanyCRNumber = sbarPanCRNumber.Text.Trim()
                 objConfiguration.LoadRecord()
+                ' A CR number typed and cancelled, never saved, has no record: the company is new.
+                If objConfiguration.CompanyCRNumber Is Nothing Then objConfiguration = New TradEConnectUC.Configuration
             End If
 
             frmSystemConfiguration = New Configuration.frmSystemConfiguration(objConfiguration)
@@ -241,6 +243,9 @@ Partial Public Class frmMain
                 objAccount.LoadRecord()
                 objAccount.CRNumber = frmSystemConfiguration.CompanyRegistrationNumber()
                 objAccount.Update()
+                ' The company saved is the signed-in user's from now on.
+                sbarPanCRNumber.Text = objAccount.CRNumber
+                AppPublicVariables.pstrCRNumber = objAccount.CRNumber
             End If
 
             Me.Cursor = Cursors.Default

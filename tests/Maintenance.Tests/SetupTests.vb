@@ -46,36 +46,36 @@ Public Class SetupTests
         Assert.Equal(CObj(False), Field("SELECT Enabled FROM ttec_menu WHERE Account_Type = 'TSTTYPE' AND Menu_ID = 901"))
     End Sub
 
+    ''' <summary>
+    ''' A line added through each grid's navigator, then a click into the grid below it (under Mono
+    ''' the grid's own new row stored an empty line): the added line alone is stored.
+    ''' </summary>
     <Fact>
     Public Sub AddsASequenceRangeAndARecipientMailbox()
         Field("DELETE FROM ttec_sequence_number WHERE Company_CR_Number = 'CR-SEQ'")
-        Field("DELETE FROM ttec_recipient_mailbox WHERE Module_Name = 'TSTMOD'")
-        ' A row typed into each grid, as the user adds one.
+        Field("DELETE FROM ttec_recipient_mailbox WHERE Module_Name = 'TSTMOD' OR Module_Name IS NULL")
         Using frm As New SequenceNumber.frmSequenceNumber("CR-SEQ")
-            WithDialogs(Sub() frm.ShowDialog(),
-                        Sub(f)
-                            Dim tbl As DataTable = CType(CType(f.Controls.Find("dgvSequenceNumber", True)(0), DataGridView).DataSource, DataTable)
-                            Dim dr As DataRow = tbl.NewRow()
-                            dr("Sequence_Range_Type") = "RANGE9"
-                            dr("Permit_Start_Sequence") = 900
-                            dr("Permit_End_Sequence") = 999
-                            tbl.Rows.Add(dr)
-                            Press(f, "btnOK")
-                        End Sub)
+            WithDialogs(Sub() frm.ShowDialog(), Sub(f) AddLine(f, "dgvSequenceNumber", "bnSequenceNumber", "Sequence_Range_Type", "RANGE9", "Permit_Start_Sequence", 900, "Permit_End_Sequence", 999))
         End Using
         Using frm As New RecipientMailbox.frmRecipientMailbox
-            WithDialogs(Sub() frm.ShowDialog(),
-                        Sub(f)
-                            Dim tbl As DataTable = CType(CType(f.Controls.Find("dgvRecipientMailbox", True)(0), DataGridView).DataSource, DataTable)
-                            Dim dr As DataRow = tbl.NewRow()
-                            dr("Module_Name") = "TSTMOD"
-                            dr("Primary_Recipient_Mailbox") = "CUSTOMS1"
-                            tbl.Rows.Add(dr)
-                            Press(f, "btnOK")
-                        End Sub)
+            WithDialogs(Sub() frm.ShowDialog(), Sub(f) AddLine(f, "dgvRecipientMailbox", "bnRecipientMailbox", "Module_Name", "TSTMOD", "Primary_Recipient_Mailbox", "CUSTOMS1"))
         End Using
         Assert.Equal(999L, Field("SELECT Permit_End_Sequence FROM ttec_sequence_number WHERE Company_CR_Number = 'CR-SEQ' AND Sequence_Range_Type = 'RANGE9'"))
+        Assert.Equal(1L, Field("SELECT COUNT(*) FROM ttec_sequence_number WHERE Company_CR_Number = 'CR-SEQ'"))
         Assert.Equal("CUSTOMS1", Field("SELECT Primary_Recipient_Mailbox FROM ttec_recipient_mailbox WHERE Module_Name = 'TSTMOD'"))
+        Assert.Equal(0L, Field("SELECT COUNT(*) FROM ttec_recipient_mailbox WHERE Module_Name IS NULL"))
+    End Sub
+
+    Private Shared Sub AddLine(ByVal frm As Form, ByVal strGrid As String, ByVal strNavigator As String, ByVal ParamArray aobjNamesAndValues() As Object)
+        Dim dgv As DataGridView = CType(frm.Controls.Find(strGrid, True)(0), DataGridView)
+        Dim bn As BindingNavigator = CType(frm.Controls.Find(strNavigator, True)(0), BindingNavigator)
+        bn.AddNewItem.PerformClick()
+        For i As Integer = 0 To aobjNamesAndValues.Length - 2 Step 2
+            CType(bn.BindingSource.Current, DataRowView)(CStr(aobjNamesAndValues(i))) = aobjNamesAndValues(i + 1)
+        Next
+        dgv.CurrentCell = dgv.Rows(dgv.RowCount - 1).Cells(0)
+        dgv.BeginEdit(True)
+        Press(frm, "btnOK")
     End Sub
 
 End Class
