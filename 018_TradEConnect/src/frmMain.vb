@@ -140,9 +140,9 @@ Partial Public Class frmMain
 
         TradeNet_DBSettings()
         If Not Verify_TradeConnect_DBConfiguration() OrElse frmSignIn.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-            frmSignIn.Dispose()
-            Me.Close()
-            Exit Sub
+            ' Ends the program at once, as frmDatabaseConfiguration's Cancel does (a form closed in
+            ' its Load fails as it is shown under Mono).
+            End
         End If
         frmSignIn.Dispose()
 
@@ -250,8 +250,8 @@ Partial Public Class frmMain
                 Case "Reply Status" : LoadReplyStatus()
                 Case "Customs Common Codes" : LoadCustomsCommonCodeReport()
                 Case "&System Configuration" : LoadSystemConfiguration()
-                Case "&Party/Trader Profile" : LoadPartyTraderProfile()
-                Case "&Harmonise System Code" : LoadHarmoniseSystemCode()
+                Case "&Party/Trader Profile" : LoadCodeMaintenance(PnlPartyTrader1)
+                Case "&Harmonise System Code" : LoadCodeMaintenance(PnlHarmoniseSystemCode1)
                 Case "&User Profile" : LoadCodeMaintenance(PnlAccount1)
                 Case "&Current Exchange Rate" : LoadCodeMaintenance(PnlCurrencyExchangeRate1)
                 Case "&Old Exchange Rate" : LoadCodeMaintenance(PnlOldCurrencyExchangeRate1)
