@@ -225,12 +225,10 @@ Public Class Update10
 
                 mbsAmendmentReasons = New BindingSource
                 mbsAmendmentReasons.DataSource = mobjAmendmentReasonsS
-                ' A list that already holds four reasons opens without a blank new row.
-                If mbsAmendmentReasons.Count >= 4 Then
-                    dgvAmendmentReasons.AllowUserToAddRows = False
-                Else
-                    dgvAmendmentReasons.AllowUserToAddRows = True
-                End If
+                ' New reasons come from the navigator's Add: the grid's own new row adds a second
+                ' reason and then throws under Mono. Only the Reason column below is shown.
+                dgvAmendmentReasons.AllowUserToAddRows = False
+                dgvAmendmentReasons.AutoGenerateColumns = False
 
 
                 dgvAmendmentReasons.DataSource = mbsAmendmentReasons

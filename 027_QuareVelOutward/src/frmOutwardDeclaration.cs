@@ -923,6 +923,14 @@ namespace QuareVel.Outward
 		}
 
 		/// <summary>
+		/// Closing validates the focused control only, as on Windows (FocusedValidation).
+		/// </summary>
+		public override bool ValidateChildren()
+		{
+			return FocusedValidation.ValidateFocusedChild(this, () => base.ValidateChildren());
+		}
+
+		/// <summary>
 		/// Yes marks the declaration ready and saves it, No closes without saving, Cancel stays.
 		/// </summary>
 		private void frmOutwardDeclaration_FormClosing(object sender, FormClosingEventArgs e)

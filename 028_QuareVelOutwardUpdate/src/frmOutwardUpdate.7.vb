@@ -84,6 +84,13 @@ Partial Public Class frmOutwardUpdate
 
 #End Region
 
+    ''' <summary>
+    ''' Closing validates the focused control only, as on Windows (FocusedValidation).
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return CalnoRix.Windows.Control.Base.ValidateFocusedChild(Me, Function() MyBase.ValidateChildren())
+    End Function
+
     Public Sub FlushMemory()
         Try
             '// Prevents the current Windows Foreground Application from
