@@ -91,6 +91,7 @@ Partial Public Class frmInPaymentUpdateExplorer
     ''' the delete and the search read.
     ''' </summary>
     Private Sub New_Load_List_Choices()
+        dgvInPaymentUpdateList.AutoGenerateColumns = False
         dgvInPaymentUpdateList.DataSource = mbsInPaymentUpdates
         bnInPaymentUpdateList.BindingSource = mbsInPaymentUpdates
         dgvInPaymentUpdateList.Columns.Clear()

@@ -1,0 +1,31 @@
+Imports QuareVel.InPaymentUpdate
+
+Public Class UpdateExplorerTests
+
+    ''' <summary>
+    ''' The IPTUPD explorer (frmMain.LoadIPTUpdExplorer) lists a saved amendment under the fourteen
+    ''' columns it builds, and no column of the update object's own properties.
+    ''' </summary>
+    <Fact>
+    Public Sub ListsAmendmentsUnderItsOwnColumnsOnly()
+        EnsureAccount()
+        Dim strJobNumber As String = DeclarationTests.NewJobNumber()
+        Dim objUpdate As New QuareVel.UC.InPaymentUpdate(strJobNumber, CRNumber, UserID, "IPTUPD")
+        objUpdate.InPayment.TradeNetMessage.DateCreated = Date.Now
+        objUpdate.InPaymentUpdate.UpdateIndicatorCode = "AME"
+        objUpdate.Save()
+
+        Using frm As New frmInPaymentUpdateExplorer
+            frm.DisplayCRNumber = CRNumber
+            frm.DisplayUserID = UserID
+            frm.DisplayMailboxID = "IPTMBX"
+            frm.TaskName = "Edit"
+            frm.Bind_Controls()
+            frm.Show()
+            Application.DoEvents()
+            Assert.Contains(strJobNumber, DeclarationTests.ListedJobs(frm, "dgvInPaymentUpdateList"))
+            Assert.Equal(14, CType(frm.Controls.Find("dgvInPaymentUpdateList", True)(0), DataGridView).Columns.Count)
+        End Using
+    End Sub
+
+End Class
