@@ -55,7 +55,7 @@ Partial Public Class frmTranshipmentMovementExplorer
                 '//Create New Job Number
                 strNewJobNo = CreateNewJobNumber()
                 '//Duplicate Transhipment
-                objNewTranshipmentMovement = mobjCurrentTranshipment.DuplicateRecord(strNewJobNo)
+                objNewTranshipmentMovement = mobjCurrentTranshipment.DuplicateRecord(strNewJobNo, mstrCRNumber, mstrUserID)
                 ' The new record keeps the source job number as its message reference.
                 objNewTranshipmentMovement.Header.MessageReference = strOldJobNo
                 'Clear SizeTypeCode to avoid SQL error
@@ -329,9 +329,9 @@ Partial Public Class frmTranshipmentMovementExplorer
             'Update List
             bnTranshipmentMovementList.Refresh()
             dgvTranshipmentMovementList.Refresh()
-            ' The list is reloaded from the selected tree node on the next timer tick, not here.
-            mbolTranshipmentClicked = True
-            Timer1.Enabled = True
+            ' The folder shown is read again, as after a duplicate: the tree may have no node
+            ' selected.
+            tviewTranshipmentDec_Select(mstrCurrentNode)
 
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error at BindingNavigatorDeleteItem_Click : " & ex.Message & ". Error has been logged")

@@ -81,7 +81,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 currentJobRef = CreateNewJobNumber()
 
                 Dim newTranshipmentMovementPermit As UC.TranshipmentMovement
-                newTranshipmentMovementPermit = mobjCurrentTranshipment.DuplicateRecord(currentJobRef)
+                newTranshipmentMovementPermit = mobjCurrentTranshipment.DuplicateRecord(currentJobRef, mstrCRNumber, mstrUserID)
                 ' The copy's message reference is set to the source job number.
                 newTranshipmentMovementPermit.Header.MessageReference = JobReference
                 ' The received date is reset to MinDate() so the copy does not carry the source's

@@ -27,15 +27,19 @@ Friend Module Screens
     End Function
 
     ''' <summary>
-    ''' A transhipment permit received now: the declaration as TNPPMT, status R, and its permit.
+    ''' A transhipment permit received now: the declaration as TNPPMT, status R, with intItems
+    ''' items, and its permit.
     ''' </summary>
-    Friend Function ReceivePermit() As String
+    Friend Function ReceivePermit(Optional ByVal intItems As Integer = 0) As String
         Dim strJobNumber As String = NewJobNumber()
         Dim objPermit As New QuareVel.UC.TranshipmentMovement(strJobNumber, CRNumber, UserID, "TNPPMT")
         objPermit.TradeNetMessage.MessageType = "TNPPMT"
         objPermit.Header.MessageType = "TNPPMT"
         objPermit.TradeNetMessage.MessageStatus = "R"
         objPermit.TradeNetMessage.DateReceived = DateTime.Now
+        For intItem As Integer = 1 To intItems
+            objPermit.Items.Add(New QuareVel.UC.Item With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = intItem, .HSCode = "0101210" & intItem})
+        Next
         objPermit.Save()
         Field("INSERT INTO TTEC_TED_PERMIT (Job_Number, CR_Number, User_ID, Permit_Number, Permit_Approval_Date) VALUES (@p0, @p1, @p2, @p3, @p4)", strJobNumber, CRNumber, UserID, "TP" & strJobNumber.Substring(3), DateTime.Now)
         Return strJobNumber
@@ -46,19 +50,24 @@ Friend Module Screens
     End Function
 
     ''' <summary>
-    ''' Runs objAction while a timer answers each message box it opens (OK/Yes) and returns their
-    ''' captions, in order.
+    ''' Runs objAction while a timer answers each message box it opens (OK/Yes; No to duplicating
+    ''' again) and hands any other dialog to objDialog; returns the boxes' captions, in order.
     ''' </summary>
-    Friend Function WithDialogs(ByVal objAction As Action) As List(Of String)
+    Friend Function WithDialogs(ByVal objAction As Action, Optional ByVal objDialog As Action(Of Form) = Nothing) As List(Of String)
         Dim lstMessages As New List(Of String)
         Dim lstSeen As New List(Of Form)
         Dim tmrDialogs As New Timer With {.Interval = 100}
         AddHandler tmrDialogs.Tick, Sub()
                                         For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                            If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal OrElse frmOpen.GetType().Name <> "MessageBoxForm" Then Continue For
+                                            If lstSeen.Contains(frmOpen) OrElse Not frmOpen.Modal Then Continue For
                                             lstSeen.Add(frmOpen)
+                                            Dim frmDialog As Form = frmOpen
+                                            If frmOpen.GetType().Name <> "MessageBoxForm" Then
+                                                If objDialog IsNot Nothing Then frmDialog.BeginInvoke(Sub() objDialog(frmDialog))
+                                                Continue For
+                                            End If
                                             lstMessages.Add(frmOpen.Text)
-                                            frmOpen.DialogResult = DialogResult.Yes
+                                            frmOpen.DialogResult = If(frmOpen.Text = "Duplicate", DialogResult.No, DialogResult.Yes)
                                         Next
                                     End Sub
         tmrDialogs.Start()
