@@ -194,7 +194,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
             mcolPreviousPermitNumber = New DataGridViewTextBoxColumn
             With mcolPreviousPermitNumber
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
-                ' This column has no DataPropertyName, so binding does not fill it.
+                .DataPropertyName = "HeaderPermitNumber"
                 .HeaderText = "Permit Number"
                 .Name = "PermitNumber"
                 .ReadOnly = True
