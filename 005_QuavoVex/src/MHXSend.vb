@@ -1013,10 +1013,11 @@ Public Class MHXSend
         Catch ex As Exception
 
         Finally
-            ' Runs on every path, including errors and the early Exit Sub. The form is then
-            ' disposed and cannot be reused.
+            ' Runs on every path, including errors and the early Exit Sub. Close ends the dialog and
+            ' gives the window below it back (disposing it while shown leaves that window disabled
+            ' under Mono); the main window's LoadCommunicationSend disposes it.
             CheckPermitAndZipXMLFiles(objTradeNetMessagesOut)
-            Me.Dispose()
+            Me.Close()
         End Try
 
     End Sub

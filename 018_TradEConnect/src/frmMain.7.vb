@@ -649,7 +649,7 @@ Partial Public Class frmMain
             objReports = Nothing
 
             objCommunication.ShowDialog()
-            objCommunication = Nothing
+            objCommunication.Dispose()
         Catch ex As Exception
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
