@@ -341,7 +341,7 @@ Public Class pnlCompanyInfo
         End Try
     End Sub
 
-    Private Sub cbxSupplierManufacturer_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbxSupplierManufacturer_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxSupplierManufacturer.Validated
         Dim cbxCurrent As CheckBox = CType(sender, CheckBox)
         Try
             mobjPartyTraderCode.SupplierManufacturerIndicator = cbxCurrent.Checked
