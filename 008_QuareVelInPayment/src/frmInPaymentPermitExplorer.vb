@@ -271,9 +271,8 @@ Partial Public Class frmInPaymentPermitExplorer
             bnInPaymentList.Refresh()
             dgvInPaymentList.Refresh()
 
-            'to display TimerRefreshNode
-            mboltvCCPClicked = True
-            Timer1.Enabled = True
+            ' The folder shown is read again: the tree may have no node selected.
+            tviewInPayment_Select(mstrCurrentNode)
 
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error at BindingNavigatorDeleteItem_Click : " & ex.Message & ". Error has been logged")

@@ -204,7 +204,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
                 ' The job number and message type were read from the row before the delete, so the
                 ' audit entry still names the record, e.g. "Deleted COODCI References :
                 ' <type>-<job>". One entry is written per deleted record.
-                objRpt.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "COODCI", "Deleted COODCI References : " & strMessageType & "-" & strJobNumber)
+                objRpt.Write_Audit_Trail(mstrCRNumber, mstrUserID, "COODCI", "Deleted COODCI References : " & strMessageType & "-" & strJobNumber)
                 objRpt = Nothing
             Next
             'then refresh the binding navigator
@@ -212,10 +212,9 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
 
             'Now Refesh the list
             dgvCertificateOfOriginList.Refresh()
-            ' The grid is not rebound here. Setting this flag lets the next Timer1 tick reload the
-            ' selected tree node, which drops the deleted rows.
-            mbolCertificateOfOriginApprovalClicked = True
-            Timer1.Enabled = True
+            ' The folder shown is read again, which drops the deleted rows: the tree may have no
+            ' node selected.
+            tviewCertificateOfOrigin_Select(mstrCurrentNode)
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error at BindingNavigatorDeleteItem_Click : " & ex.Message & ". Error has been logged")
             ' ErrorDatabase always receives the exception. The extra CalnoRixExceptionEvent log is

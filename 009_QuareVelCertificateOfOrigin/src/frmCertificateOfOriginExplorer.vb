@@ -153,10 +153,9 @@ Partial Public Class frmCertificateOfOriginExplorer
             bnCertificateOfOriginList.Refresh()
             dgvCertificateOfOriginList.Refresh()
 
-            ' The list is reloaded through the same timer path as a tree click, so the deleted
-            ' rows disappear on the next tick.
-            mbolCertificateOfOriginClicked = True
-            Timer1.Enabled = True
+            ' The folder shown is read again, so the deleted rows disappear: the tree may have no
+            ' node selected.
+            tviewCertificateOfOrigin_Select(mstrCurrentNode)
 
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error at BindingNavigatorDeleteItem_Click : " & ex.Message & ". Error has been logged")

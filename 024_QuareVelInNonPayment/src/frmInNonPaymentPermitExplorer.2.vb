@@ -178,10 +178,8 @@ Partial Public Class frmInNonPaymentPermitExplorer
                 dbConn.Close()
                 bnInNonPaymentList.Refresh()
                 dgvInNonPaymentList.Refresh()
-                ' The list is reloaded through the timer tick, which reselects the current tree
-                ' node.
-                mbolINPPMTClicked = True
-                Timer1.Enabled = True
+                ' The folder shown is read again: the tree may have no node selected.
+                tviewInNonPayment_Select(mstrCurrentNode)
             End If
         Catch ex As Exception
 

@@ -381,10 +381,9 @@ Partial Public Class frmInNonPaymentUpdateExplorer
             bnInNonPaymentUpdateList.Refresh()
             dgvInNonPaymentUpdateList.Refresh()
 
-            ' The grid is not reloaded here. The flag and timer make Timer1_Tick reload the
-            ' selected node on its next tick, so deleted rows stay visible until then.
-            mboltvInNonPaymentUpdate = True
-            Timer1.Enabled = True
+            ' The folder shown is read again, so the deleted rows go: the tree may have no node
+            ' selected.
+            tviewInNonpaymentUpdate_Select(mstrCurrentNode)
         Catch objException As Exception
             MessageBox.Show("TradEConnect Error at BindingNavigatorDeleteItem : " & objException.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

@@ -194,9 +194,9 @@ Partial Public Class frmInPaymentUpdateExplorer
             bnInPaymentUpdateList.Refresh()
             dgvInPaymentUpdateList.Refresh()
 
-            ' Reuses the deferred tree reload in Timer1_Tick so the grid reflects the deletions.
-            mbolInPaymentUpdateClicked = True
-            Timer1.Enabled = True
+            ' The folder shown is read again, so the grid reflects the deletions: the tree may
+            ' have no node selected.
+            tviewInpaymentUpdate_Select(mstrCurrentNode)
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error at BindingNavigatorDeleteItem : " & ex.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

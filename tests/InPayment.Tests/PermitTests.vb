@@ -11,7 +11,7 @@ Public Class PermitTests
     ''' A permit as the communication screens store one that Customs approved: the declaration
     ''' under message type IPTPMT and its permit number.
     ''' </summary>
-    Private Shared Function ReceivePermit(ByVal strPermitNumber As String) As String
+    Friend Shared Function ReceivePermit(ByVal strPermitNumber As String) As String
         Dim strJob As String = DeclarationTests.NewJobNumber()
         Dim objDeclaration As New QuareVel.UC.InPayment(strJob, CRNumber, UserID, "IPTPMT")
         objDeclaration.TradeNetMessage.MessageType = "IPTPMT"
