@@ -298,7 +298,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
             mcolMessageReference = New DataGridViewTextBoxColumn
             With mcolMessageReference
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
-                ' This column has no DataPropertyName, so binding does not fill it.
+                .DataPropertyName = "HeaderMessageReference"
                 .HeaderText = "Message Reference"
                 .Name = "MessageReference"
                 .ReadOnly = True
