@@ -73,18 +73,14 @@ Public Class Certificate04
             If mobjAdditionalCertificateDetailsS IsNot Nothing Then
                 mbsAdditionalCertificateDetails.DataSource = mobjAdditionalCertificateDetailsS
 
-                ' The grid's new-row placeholder is only offered while fewer than 5 records exist.
-                If mbsAdditionalCertificateDetails.Count >= 5 Then
-                    dgvAdditionalCertificateDetails.AllowUserToAddRows = False
-                Else
-                    dgvAdditionalCertificateDetails.AllowUserToAddRows = True
-                End If
+                ' New lines come from the navigator's Add: the grid's own new row throws under
+                ' Mono. Only the DetailsItem column added below is shown.
+                dgvAdditionalCertificateDetails.AllowUserToAddRows = False
+                dgvAdditionalCertificateDetails.AutoGenerateColumns = False
 
                 dgvAdditionalCertificateDetails.DataSource = mbsAdditionalCertificateDetails
                 bnAdditionalCertificateDetails.BindingSource = mbsAdditionalCertificateDetails
                 dgvAdditionalCertificateDetails.Refresh()
-                ' Setting the data source generates a column for every property. Clearing them
-                ' leaves only the DetailsItem column added below.
                 dgvAdditionalCertificateDetails.Columns.Clear()
             End If
 

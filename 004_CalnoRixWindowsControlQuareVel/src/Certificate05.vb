@@ -66,13 +66,10 @@ Public Class Certificate05
             End If
             If Not mobjAdditionalTransportDetailsS Is Nothing Then
                 mbsAdditionalTransportDetails.DataSource = mobjAdditionalTransportDetailsS
-                ' Five is the record limit shown in the caption. At five or more the grid offers
-                ' no new-row line.
-                If mbsAdditionalTransportDetails.Count >= 5 Then
-                    dgvAdditionalTransportDetails.AllowUserToAddRows = False
-                Else
-                    dgvAdditionalTransportDetails.AllowUserToAddRows = True
-                End If
+                ' New lines come from the navigator's Add: the grid's own new row throws under
+                ' Mono. Only the DetailsItem column added below is shown.
+                dgvAdditionalTransportDetails.AllowUserToAddRows = False
+                dgvAdditionalTransportDetails.AutoGenerateColumns = False
                 dgvAdditionalTransportDetails.DataSource = mbsAdditionalTransportDetails
                 bnAdditionalTransportDetails.BindingSource = mbsAdditionalTransportDetails
                 dgvAdditionalTransportDetails.Columns.Clear()

@@ -78,12 +78,10 @@ Partial Public Class Remarks01A
                 mbsCertificateAdditionalInformation = New BindingSource
                 mbsCertificateAdditionalInformation.DataSource = mobjHeaderRemarks
 
-                'NOT ALLOWED INSERT MORE THAN 5
-                If mbsCertificateAdditionalInformation.Count >= 5 Then
-                    dgvCertificateAdditionalInformation.AllowUserToAddRows = False
-                Else
-                    dgvCertificateAdditionalInformation.AllowUserToAddRows = True
-                End If
+                ' New lines come from the navigator's Add: the grid's own new row throws under
+                ' Mono. Only the Remarks column below is shown.
+                dgvCertificateAdditionalInformation.AllowUserToAddRows = False
+                dgvCertificateAdditionalInformation.AutoGenerateColumns = False
 
                 dgvCertificateAdditionalInformation.DataSource = mbsCertificateAdditionalInformation
                 bnCertificateAdditionalInformation.BindingSource = mbsCertificateAdditionalInformation
