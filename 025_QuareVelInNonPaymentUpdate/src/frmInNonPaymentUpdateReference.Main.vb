@@ -58,10 +58,12 @@ Partial Public Class frmInNonPaymentUpdateReference
             Exit Sub
         End If
 
+        ' The columns and their order are the INPUPD explorer's, which keeps its layout in the same
+        ' setting that LoadLastSavedColumns applies here by position.
         Dim tblPermits As New DataTable
-        For Each strColumn As String In New String() {"Job_Number", "Message_Type", "Update_Indicator", "Permit_Number", "Declaration_Type", "User_ID", _
+        For Each strColumn As String In New String() {"Job_Number", "User_ID", "Message_Type", "Declaration_Type", "Update_Indicator", "Permit_Number", _
                                                       "Supplier_Manufacturer_Name", "Importer", "InMAWBOUCROBL_Number", "InHAWBHUCRHBL_Number", "InVesselFlight", _
-                                                      "Exporter", "OutMAWBOUCROBL_Number", "OutHAWBHUCRHBL_Number", "OutVesselFlight", "Message_Reference"}
+                                                      "Exporter", "OutMAWBOUCROBL_Number", "OutHAWBHUCRHBL_Number", "OutVesselFlight", "Total_Outer_Pack_Value", "Message_Status", "Message_Reference"}
             tblPermits.Columns.Add(strColumn)
         Next
         ToolStripProgressBar1.Visible = True
@@ -69,17 +71,17 @@ Partial Public Class frmInNonPaymentUpdateReference
         If tvSelectedText = "INPUPT" Then
             For Each objPermit As QuareVel.UC.InNonPaymentUpdatePermit In New QuareVel.UC.InNonPaymentUpdatePermits(mstrCRNumber, mstrUserID, "INPUPT", mdteDateFrom, mdteDateTo, ToolStripProgressBar1)
                 With objPermit
-                    tblPermits.Rows.Add(.HeaderJobNumber, .HeaderMessageType, UpdateIndicatorName(.HeaderUpdateIndicatorCode), .HeaderPermitNumber, .HeaderDeclarationType, .HeaderUserID, _
+                    tblPermits.Rows.Add(.HeaderJobNumber, .HeaderUserID, .HeaderMessageType, .HeaderDeclarationType, UpdateIndicatorName(.HeaderUpdateIndicatorCode), .HeaderPermitNumber, _
                                         .HeaderSupplierManufacturerName, .HeaderImporterName, .HeaderInMAWBOUCROBLNumber, .HeaderInHAWBHUCRHBLNumber, .HeaderInVesselName, _
-                                        .HeaderExporterName, .HeaderOutMAWBOUCROBLNumber, .HeaderOutHAWBHUCRHBLNumber, .HeaderOutVesselName, .HeaderMessageReference)
+                                        .HeaderExporterName, .HeaderOutMAWBOUCROBLNumber, .HeaderOutHAWBHUCRHBLNumber, .HeaderOutVesselName, .InNonPayment.Summary.TotalOuterPackValue, .TradeNetMessageStatus, .HeaderMessageReference)
                 End With
             Next
         Else
             For Each objPermit As QuareVel.UC.InNonPaymentPermit In New QuareVel.UC.InNonPaymentPermits(mstrCRNumber, mstrUserID, "INPPMT", mdteDateFrom, mdteDateTo, ToolStripProgressBar1)
                 With objPermit
-                    tblPermits.Rows.Add(.HeaderJobNumber, .HeaderMessageType, "", .HeaderPermitNumber, .HeaderDeclarationType, .HeaderUserID, _
+                    tblPermits.Rows.Add(.HeaderJobNumber, .HeaderUserID, .HeaderMessageType, .HeaderDeclarationType, "", .HeaderPermitNumber, _
                                         .HeaderSupplierManufacturerName, .HeaderImporterName, .HeaderInMAWBOUCROBLNumber, .HeaderInHAWBHUCRHBLNumber, .HeaderInVesselName, _
-                                        .HeaderExporterName, .HeaderOutMAWBOUCROBLNumber, .HeaderOutHAWBHUCRHBLNumber, .HeaderOutVesselName, .HeaderMessageReference)
+                                        .HeaderExporterName, .HeaderOutMAWBOUCROBLNumber, .HeaderOutHAWBHUCRHBLNumber, .HeaderOutVesselName, .InNonPayment.Summary.TotalOuterPackValue, .TradeNetMessageStatus, .HeaderMessageReference)
                 End With
             Next
         End If
