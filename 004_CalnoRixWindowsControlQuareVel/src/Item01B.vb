@@ -354,6 +354,11 @@ Partial Public Class Item01B
             lblControlled.Visible = mobjCurrentItem.ControlledIndicator
             lblDutiable.Visible = mobjCurrentItem.DutiableIndicator
             mbsItems.ResetCurrentItem()
+            ' Mono's ResetCurrentItem leaves the boxes as they were: they read the code's values
+            ' themselves, or leaving the blank HS code box would clear the item's HS code.
+            For Each ctlBox As System.Windows.Forms.Control In New System.Windows.Forms.Control() {cmbHSCode, txtItemTypeCode, txtDutyTypeCode}
+                ctlBox.DataBindings(0).ReadValue()
+            Next
             If mobjDeclarationFieldChanged IsNot Nothing Then mobjDeclarationFieldChanged.ChangedValueHSShortCode(mstrHSShortCodeValue)
         Catch ex As Exception
             Report_Error("HS Short Code", ex)

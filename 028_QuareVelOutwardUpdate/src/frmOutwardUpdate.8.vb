@@ -114,7 +114,9 @@ Partial Public Class frmOutwardUpdate
         Try
             If tabOutwardUpdate.SelectedIndex <> intOldTab AndAlso mobjOutwardUpdate IsNot Nothing Then
                 Dim tpgOld As TabPage = tabOutwardUpdate.TabPages(intOldTab)
-                mbolRequiredMandatory = RequiredMandatory(tpgOld)
+                ' RequiredMandatory reads a page of sections; the transport, party and item pages
+                ' hold tab controls, whose own pages are checked below.
+                If tpgOld.Controls.OfType(Of TabControl).Count = 0 Then mbolRequiredMandatory = RequiredMandatory(tpgOld)
                 Select Case tpgOld.Name
                     Case "tpgAmendment"
                         With mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS
@@ -131,11 +133,20 @@ Partial Public Class frmOutwardUpdate
                         Next
                     Case "tpgDocuments"
                         If RequiredMandatory(mobjOutwardUpdate.Outward.SupportingDocRefs) Then mbolRequiredMandatory = True
+                    Case "tpgItems"
+                        mbolRequiredMandatory = mbsItems.Count = 0 OrElse tabItem.TabPages.Cast(Of TabPage).Any(Function(tpg) tpg.ImageIndex = 0)
                 End Select
                 tpgOld.ImageIndex = If(mbolRequiredMandatory, 0, -1)
                 mbolRequiredMandatory = False
             End If
             intOldTab = tabOutwardUpdate.SelectedIndex
+            ' The summary is bound again as it is shown, as OUTDEC's is: its totals follow the items,
+            ' and the gross weight unit the outward transport mode sets is the one shown and saved.
+            If tabOutwardUpdate.SelectedTab Is tpgSummary AndAlso mobjOutwardUpdate IsNot Nothing Then
+                With mobjOutwardUpdate.Outward
+                    SummaryInitialize(.Summary, .Header, .HeaderRemarks, .Items, .Transports, .Cargo)
+                End With
+            End If
         Catch ex As Exception
             MessageBox.Show("TradEConnect Error:tabOutwardUpdate_SelectedIndexChanged " & ex.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -143,6 +154,21 @@ Partial Public Class frmOutwardUpdate
         End Try
     End Sub
 #End Region
+
+    ''' <summary>
+    ''' Puts the parties the five party pages hold back into the amendment, each under its type, as
+    ''' leaving a party page does; a page not yet bound holds none and changes nothing.
+    ''' </summary>
+    Private Sub StoreParties()
+        With mobjOutwardUpdate.Outward
+            For Each objParty As QuareVel.UC.Party In New QuareVel.UC.Party() {Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter, Party061.PermitPartyFreightForwarder,
+                                                                           Party02C1.PermitPartyOutCarrier, Party02C1.PermitPartyExporter, Party02C1.PermitPartyConsignee, Party02C1.PermitPartyUltimateConsignee, Party041.PermitPartyManufacturer}
+                If objParty Is Nothing Then Continue For
+                .Parties.RemoveItem(.Header.JobNumber & .Header.CRNumber & .Header.UserID & objParty.Type)
+                .Parties.Add(objParty)
+            Next
+        End With
+    End Sub
 
 #Region " Page initialisers "
     Private Sub AmendmentInitialize(ByRef objUpdate As QuareVel.UC.Update, ByVal objHeader As QuareVel.UC.Header, ByVal objAmendment As QuareVel.UC.Amendment, ByVal objAmendmentReasonsS As QuareVel.UC.AmendmentReasonsS)

@@ -66,6 +66,15 @@ Friend Module Screens
         Return CType(ctlParent.Controls.Find(strName, True)(0), T)
     End Function
 
+    ''' <summary>Types strText into a box and leaves it, as the user does.</summary>
+    Friend Sub Fill(ByVal ctlParent As Control, ByVal strName As String, ByVal strText As String)
+        Dim ctl As Control = Find(Of Control)(ctlParent, strName)
+        ctl.Text = strText
+        Dim objFlags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Control).GetMethod("OnValidating", objFlags).Invoke(ctl, {New System.ComponentModel.CancelEventArgs})
+        GetType(Control).GetMethod("OnValidated", objFlags).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>
     ''' Runs objAction while a timer answers each message box it opens (Yes) and hands any other
     ''' modal form to objDialog; returns the message texts in order.
