@@ -1,0 +1,35 @@
+Imports QuareVel.TranshipmentMovement
+
+Public Class PartyEntryTests
+
+    ''' <summary>
+    ''' A consignee typed on the party page of a new TNPDEC (the main window's LoadTNPDEC) is stored
+    ''' when the declaration is saved from that page (Exit, Yes).
+    ''' </summary>
+    <Fact>
+    Public Sub PartyTypedOnThePageOpenAtSaveIsStored()
+        Dim strJobNumber As String = NewJobNumber()
+        Dim objDeclaration As New QuareVel.UC.TranshipmentMovement(strJobNumber, CRNumber, UserID)
+        objDeclaration.TradeNetMessage.MessageType = "TNPDEC"
+        objDeclaration.Header.MessageType = "TNPDEC"
+        Dim frmDetail As New frmTranshipmentMovementDeclaration(objDeclaration)
+        frmDetail.RecordType = "New"
+        frmDetail.CRNumber = CRNumber
+        frmDetail.UserID = UserID
+        frmDetail.MailboxID = "MBX01"
+        frmDetail.Bind_Controls()
+        WithDialogs(Sub()
+                        frmDetail.Show()
+                        Find(Of TabControl)(frmDetail, "tabTranshipmentMovement").SelectedTab = Find(Of TabPage)(frmDetail, "tpgParty")
+                        Find(Of TabControl)(frmDetail, "tabParty").SelectedIndex = 3
+                        Dim ctlName As Control = Find(Of Control)(frmDetail, "cmbConsigneeName1")
+                        ctlName.Text = "TNP CONSIGNEE"
+                        GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctlName, {EventArgs.Empty})
+                        Find(Of ToolStrip)(frmDetail, "tsInPayment").Items("tsbtnExit").PerformClick()
+                    End Sub)
+
+        Assert.True(frmDetail.IsDisposed)
+        Assert.Equal(CObj("TNP CONSIGNEE"), Field("SELECT Party_Name_1 FROM TTEC_TED_PARTY WHERE Job_Number = @p0 AND Type = 'CN'", strJobNumber))
+    End Sub
+
+End Class
