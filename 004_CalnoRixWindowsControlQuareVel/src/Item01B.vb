@@ -366,6 +366,15 @@ Partial Public Class Item01B
     End Sub
 
     ''' <summary>
+    ''' A code box left blank for another item keeps its list selection under Mono, and choosing
+    ''' that same row again would change nothing: the selection goes as the list opens.
+    ''' </summary>
+    Private Sub Code_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbHSShortCode.DropDown, cmbHSCode.DropDown, cmbCountryOfOrigin.DropDown
+        Dim cmbCode As System.Windows.Forms.ComboBox = CType(sender, System.Windows.Forms.ComboBox)
+        If Len(cmbCode.Text) = 0 Then cmbCode.SelectedIndex = -1
+    End Sub
+
+    ''' <summary>
     ''' A goods description (GDS) line of the current item, keyed to it as the save requires.
     ''' </summary>
     Private Function New_Description() As Global.QuareVel.UC.ItemDescription
