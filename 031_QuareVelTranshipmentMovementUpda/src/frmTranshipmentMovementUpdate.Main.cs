@@ -348,6 +348,16 @@ namespace QuareVel.TranshipmentMovementUpdate
             if (mastrPartyTraderCRNumber == null) mastrPartyTraderCRNumber = new string[] { "Company_CR_Number", "Inhouse_Short_Code", "Company_Name_1" };
             if (mastrPartyTraderName1 == null) mastrPartyTraderName1 = new string[] { "Company_Name_1", "Inhouse_Short_Code", "Company_CR_Number" };
 
+            // The parties the pages hold go back into the amendment first, as leaving a party page
+            // puts them: a party typed on the page still open is not replaced by a blank one.
+            foreach (UC.Party objParty in new UC.Party[] { Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter,
+                Party02B1.PermitPartyOutCarrier, Party02B1.PermitPartyConsignee, Party02B1.PermitPartyUltimateConsignee, Party061.PermitPartyFreightForwarder, Party052.PermitPartyHandlingAgent })
+            {
+                if (objParty == null) continue;
+                objParties.RemoveItem(objHeader.JobNumber + objHeader.CRNumber + objHeader.UserID + objParty.Type);
+                objParties.Add(objParty);
+            }
+
             Party011.DeclarationField = mobjDeclarationField;
             Party011.PermitHeader = objHeader;
             Party011.Check_State_Fields();

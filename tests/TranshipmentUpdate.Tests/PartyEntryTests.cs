@@ -1,0 +1,48 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using QuareVel.TranshipmentMovementUpdate;
+using Xunit;
+using static TranshipmentUpdate.Tests.Screens;
+
+namespace TranshipmentUpdate.Tests
+{
+    public class PartyEntryTests
+    {
+        /// <summary>
+        /// A consignee typed on the party page of a new TNPUPD (from LoadAmendmentTNPUPD) is stored
+        /// when the amendment is saved from that page.
+        /// </summary>
+        [Fact]
+        public void PartyTypedOnThePageOpenAtSaveIsStored()
+        {
+            EnsureAccount();
+            string strPermitNumber = "TP" + DateTime.Now.ToString("ddHHmmssf");
+            string strPermitJob = ReceivePermit(strPermitNumber);
+            using (frmTranshipmentMovementUpdateReference frmReference = new frmTranshipmentMovementUpdateReference())
+            {
+                frmReference.DisplayCRNumber = CRNumber;
+                frmReference.DisplayUserID = UserID;
+                frmReference.DisplayMailboxID = MailboxID;
+                frmReference.Bind_Controls();
+                frmReference.Show();
+                Application.DoEvents();
+                frmReference.List_Select("TNPPMT");
+                DataGridView dgvList = Find<DataGridView>(frmReference, "dgvList");
+                dgvList.CurrentCell = dgvList.Rows.Cast<DataGridViewRow>().First(r => Convert.ToString(r.Cells[0].Value) == strPermitJob).Cells[0];
+                WithDialogs(() => Raise(dgvList, "DoubleClick"), frmEditor =>
+                {
+                    Find<TabControl>(frmEditor, "tabTranshipmentUpdate").SelectedTab = Find<TabPage>(frmEditor, "tpgParty");
+                    Find<TabControl>(frmEditor, "tabParty").SelectedTab = Find<TabPage>(frmEditor, "tpgOutwardCarrierParties");
+                    Control ctlName = Find<Control>(frmEditor, "cmbConsigneeName1");
+                    ctlName.Text = "TNPUPD CONSIGNEE";
+                    Raise(ctlName, "Validated");
+                    ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
+                });
+            }
+
+            string strJobNumber = Convert.ToString(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber));
+            Assert.Equal("TNPUPD CONSIGNEE", Field("SELECT Party_Name_1 FROM TTEC_TED_PARTY WHERE Job_Number = @p0 AND Type = 'CN'", strJobNumber));
+        }
+    }
+}
