@@ -354,10 +354,24 @@ Partial Public Class Item01B
             lblControlled.Visible = mobjCurrentItem.ControlledIndicator
             lblDutiable.Visible = mobjCurrentItem.DutiableIndicator
             mbsItems.ResetCurrentItem()
+            ' Mono's ResetCurrentItem leaves the boxes as they were: they read the code's values
+            ' themselves, or leaving the blank HS code box would clear the item's HS code.
+            For Each ctlBox As System.Windows.Forms.Control In New System.Windows.Forms.Control() {cmbHSCode, txtItemTypeCode, txtDutyTypeCode}
+                ctlBox.DataBindings(0).ReadValue()
+            Next
             If mobjDeclarationFieldChanged IsNot Nothing Then mobjDeclarationFieldChanged.ChangedValueHSShortCode(mstrHSShortCodeValue)
         Catch ex As Exception
             Report_Error("HS Short Code", ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A code box left blank for another item keeps its list selection under Mono, and choosing
+    ''' that same row again would change nothing: the selection goes as the list opens.
+    ''' </summary>
+    Private Sub Code_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbHSShortCode.DropDown, cmbHSCode.DropDown, cmbCountryOfOrigin.DropDown
+        Dim cmbCode As System.Windows.Forms.ComboBox = CType(sender, System.Windows.Forms.ComboBox)
+        If Len(cmbCode.Text) = 0 Then cmbCode.SelectedIndex = -1
     End Sub
 
     ''' <summary>
