@@ -354,6 +354,11 @@ Partial Public Class Item01B
             lblControlled.Visible = mobjCurrentItem.ControlledIndicator
             lblDutiable.Visible = mobjCurrentItem.DutiableIndicator
             mbsItems.ResetCurrentItem()
+            ' Mono's binding manager hands a changed item to its bound boxes only during an edit,
+            ' so the boxes filled from the code read the item again.
+            For Each ctlBox As System.Windows.Forms.Control In New System.Windows.Forms.Control() {cmbHSCode, txtItemTypeCode, txtDutyTypeCode}
+                ctlBox.DataBindings("Text").ReadValue()
+            Next
             If mobjDeclarationFieldChanged IsNot Nothing Then mobjDeclarationFieldChanged.ChangedValueHSShortCode(mstrHSShortCodeValue)
         Catch ex As Exception
             Report_Error("HS Short Code", ex)
