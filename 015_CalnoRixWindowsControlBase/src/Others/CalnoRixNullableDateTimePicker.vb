@@ -11,6 +11,7 @@ Namespace Others
 
         Private mbolIsNull As Boolean
         Private mbolSettingNull As Boolean
+        Private mbolDroppedDown As Boolean
         Private mobjFormat As DateTimePickerFormat = DateTimePickerFormat.Long
         Private mstrCustomFormat As String
         Private mbolMandatory As Boolean
@@ -102,6 +103,8 @@ Namespace Others
                 MyBase.Format = mobjFormat
                 MyBase.CustomFormat = mstrCustomFormat
             End If
+            ' Mono repaints on a new Format, not on a new CustomFormat.
+            Me.Invalidate()
         End Sub
 
         ''' <summary>
@@ -119,8 +122,22 @@ Namespace Others
         ''' Closing the calendar on the date it showed fills an empty picker as well.
         ''' </summary>
         Protected Overrides Sub OnCloseUp(ByVal eventargs As EventArgs)
+            mbolDroppedDown = False
             MyBase.OnCloseUp(eventargs)
             If mbolIsNull Then Me.Value = MyBase.Value
+        End Sub
+
+        ''' <summary>
+        ''' Mono raises DropDown but no CloseUp: its calendar hands the focus back to the picker as
+        ''' it closes, and that is taken as the close.
+        ''' </summary>
+        Private Sub CalnoRixNullableDateTimePicker_DropDown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.DropDown
+            mbolDroppedDown = True
+        End Sub
+
+        Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
+            MyBase.OnGotFocus(e)
+            If mbolDroppedDown Then OnCloseUp(EventArgs.Empty)
         End Sub
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
