@@ -29,6 +29,9 @@ Public Class CommunicationTests
         For Each strTable As String In {"TTEC_TED_TRADENET_MESSAGE", "TTEC_TED_HEADER", "TTEC_TED_PERMIT", "TTEC_TED_SUPPORTING_DOC_REF"}
             Sql("DELETE FROM " & strTable & " WHERE CR_Number = @p0", CR)
         Next
+        ' Mono's file dialog opens in its last folder, else the desktop folder, and stops at a message
+        ' box when neither exists (a new home).
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         mtmrDialogs.Start()
     End Sub
 

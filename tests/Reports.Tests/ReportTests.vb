@@ -97,6 +97,9 @@ Partial Public Class ReportTests
                                            End If
                                        Next
                                    End Sub
+        ' Mono's file dialog opens in its last folder, else the desktop folder, and stops at a message
+        ' box when neither exists (a new home).
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         File.Delete(strFile)
         tmrDialog.Start()
         CType(frm.GetType.GetProperty(strMenuItem, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), ToolStripItem).PerformClick()

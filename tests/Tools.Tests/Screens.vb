@@ -39,6 +39,9 @@ Friend Module Screens
                                             End If
                                         Next
                                     End Sub
+        ' Mono's file dialog opens in its last folder, else the desktop folder, and stops at a message
+        ' box when neither exists (a new home).
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         tmrDialogs.Start()
         Try
             objAction()
