@@ -161,12 +161,8 @@ Partial Public Class frmOutwardUpdate
     ''' </summary>
     Private Sub StoreParties()
         With mobjOutwardUpdate.Outward
-            For Each objParty As QuareVel.UC.Party In New QuareVel.UC.Party() {Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter, Party061.PermitPartyFreightForwarder,
-                                                                           Party02C1.PermitPartyOutCarrier, Party02C1.PermitPartyExporter, Party02C1.PermitPartyConsignee, Party02C1.PermitPartyUltimateConsignee, Party041.PermitPartyManufacturer}
-                If objParty Is Nothing Then Continue For
-                .Parties.RemoveItem(.Header.JobNumber & .Header.CRNumber & .Header.UserID & objParty.Type)
-                .Parties.Add(objParty)
-            Next
+            .Parties.PutBack(.Header.JobNumber & .Header.CRNumber & .Header.UserID, Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter, Party061.PermitPartyFreightForwarder,
+                             Party02C1.PermitPartyOutCarrier, Party02C1.PermitPartyExporter, Party02C1.PermitPartyConsignee, Party02C1.PermitPartyUltimateConsignee, Party041.PermitPartyManufacturer)
         End With
     End Sub
 

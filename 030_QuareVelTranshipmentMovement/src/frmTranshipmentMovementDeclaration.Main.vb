@@ -252,12 +252,8 @@ Partial Public Class frmTranshipmentMovementDeclaration
                                 ByVal objTransports As UC.Transports, ByVal objCargo As UC.Cargo)
         ' The parties the pages hold go back into the declaration first, as leaving a party page
         ' puts them: a party typed on the page still open is not replaced by a blank one.
-        For Each objParty As UC.Party In New UC.Party() {Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter, _
-                                                           Party02B1.PermitPartyOutCarrier, Party02B1.PermitPartyConsignee, Party02B1.PermitPartyUltimateConsignee, Party061.PermitPartyFreightForwarder, Party052.PermitPartyHandlingAgent}
-            If objParty Is Nothing Then Continue For
-            objParties.RemoveItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & objParty.Type)
-            objParties.Add(objParty)
-        Next
+        objParties.PutBack(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID, Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter, _
+                           Party02B1.PermitPartyOutCarrier, Party02B1.PermitPartyConsignee, Party02B1.PermitPartyUltimateConsignee, Party061.PermitPartyFreightForwarder, Party052.PermitPartyHandlingAgent)
         Party011.DeclarationField = mobjDeclarationField
         Party011.PermitHeader = objHeader
         Party011.Check_State_Fields()

@@ -350,13 +350,8 @@ namespace QuareVel.TranshipmentMovementUpdate
 
             // The parties the pages hold go back into the amendment first, as leaving a party page
             // puts them: a party typed on the page still open is not replaced by a blank one.
-            foreach (UC.Party objParty in new UC.Party[] { Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter,
-                Party02B1.PermitPartyOutCarrier, Party02B1.PermitPartyConsignee, Party02B1.PermitPartyUltimateConsignee, Party061.PermitPartyFreightForwarder, Party052.PermitPartyHandlingAgent })
-            {
-                if (objParty == null) continue;
-                objParties.RemoveItem(objHeader.JobNumber + objHeader.CRNumber + objHeader.UserID + objParty.Type);
-                objParties.Add(objParty);
-            }
+            objParties.PutBack(objHeader.JobNumber + objHeader.CRNumber + objHeader.UserID, Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter,
+                Party02B1.PermitPartyOutCarrier, Party02B1.PermitPartyConsignee, Party02B1.PermitPartyUltimateConsignee, Party061.PermitPartyFreightForwarder, Party052.PermitPartyHandlingAgent);
 
             Party011.DeclarationField = mobjDeclarationField;
             Party011.PermitHeader = objHeader;

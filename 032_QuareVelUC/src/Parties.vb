@@ -179,6 +179,19 @@ Public Class Parties
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Puts the parties that the party pages hold back in place of those of their types under
+    ''' strKey (job, CR number and user), as leaving a party page does; a page not yet bound holds
+    ''' none and changes nothing.
+    ''' </summary>
+    Public Sub PutBack(ByVal strKey As String, ByVal ParamArray aobjParties() As Party)
+        For Each objParty As Party In aobjParties
+            If objParty Is Nothing Then Continue For
+            RemoveItem(strKey & objParty.Type)
+            Add(objParty)
+        Next
+    End Sub
+
     Public Overloads Function ItemFound(ByVal key As Object) As Boolean
         Dim blnFound As Boolean = False
         Try
