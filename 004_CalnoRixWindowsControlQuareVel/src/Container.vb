@@ -133,6 +133,11 @@ Public Class Container
 
 #Region "Methods"
     Private Sub Container_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Mono lays a tool strip out left to right whatever its RightToLeft, under the caption
+        ' label: the navigator's items go to its right end, clear of the label, as on Windows.
+        For Each tsiItem As ToolStripItem In bnContainer.Items
+            tsiItem.Alignment = ToolStripItemAlignment.Right
+        Next
     End Sub
     ''' ------------------------------------------------------------------------
     ''' <summary>
@@ -150,13 +155,10 @@ Public Class Container
             ' bindings.
             If mbolListLoaded = False Then
 
-                ' Adding through the grid's new-row line is allowed only when the list starts
-                ' empty; any existing container turns it off.
-                If Me.mobjContainers.Count > 0 Or Me.mobjContainers.Count >= 99 Then
-                    Me.dgvContainer.AllowUserToAddRows = False
-                Else
-                    Me.dgvContainer.AllowUserToAddRows = True
-                End If
+                ' New containers come from the navigator's Add, which throws under Mono while the
+                ' grid has its own new-row line. Only the columns created below are shown.
+                Me.dgvContainer.AllowUserToAddRows = False
+                Me.dgvContainer.AutoGenerateColumns = False
 
                 If mbsCargoTransportEquipment Is Nothing Then
                     mbsCargoTransportEquipment = New BindingSource

@@ -280,6 +280,9 @@ Partial Public Class Item06
         If mobjCurrentItem IsNot Nothing AndAlso mobjCurrentItem.GoodsServicesTaxPercent = 0 AndAlso Val(mstrGSTRate) > 0 Then
             mobjCurrentItem.GoodsServicesTaxPercent = CInt(Val(mstrGSTRate) * 100)
             mbsItems.ResetCurrentItem()
+            ' Mono's binding manager hands a changed item to its bound boxes only during an edit,
+            ' so the box reads the item again.
+            txtGSTRateModified.DataBindings("Text").ReadValue()
         End If
         Check_State_Fields()
     End Sub
@@ -391,6 +394,11 @@ Partial Public Class Item06
             mobjCurrentItem.UnitPriceAmount = Val(mobjCalculator.UnitPriceAmount)
             mobjCurrentItem.UnitPriceCurrencyCode = mobjCalculator.UnitPriceUOM
             mbsItems.ResetCurrentItem()
+            ' The boxes read the posted values themselves (Mono's ResetCurrentItem leaves them as
+            ' they were), so the GST is computed on the new value and leaving a box keeps it.
+            For Each ctlBox As System.Windows.Forms.Control In New System.Windows.Forms.Control() {mtxtCalculatorTarget, txtUnitPriceAmount, cmbUnitPriceCurrency}
+                ctlBox.DataBindings("Text").ReadValue()
+            Next
             Compute_GSTAmount()
         Catch ex As Exception
             Report_Error("Calculator", ex)

@@ -665,6 +665,12 @@ Partial Public Class frmInPaymentDeclaration
         , ByVal objParties As QuareVel.UC.Parties _
         , ByVal objCargo As QuareVel.UC.Cargo)
         Try
+            ' The transport the pages hold goes back into the declaration first, as leaving the
+            ' Transport page puts it: a transport typed on the page open at save is kept.
+            If mobjInTransport IsNot Nothing Then
+                objTransports.Clear()
+                objTransports.Add(mobjInTransport)
+            End If
             If objTransports.Count <> 0 Then
                 If objHeader Is Nothing Then
 

@@ -168,6 +168,10 @@ Partial Public Class frmCertificateOfOriginDeclaration
     Private Sub TransportInitialize(ByRef objTransports As QuareVel.UC.Transports, ByVal objHeader As QuareVel.UC.Header, ByVal objParties As QuareVel.UC.Parties)
         If objTransports.Count <> 0 AndAlso objTransports.ThereIsOutTransportMode() Then
             mobjOutTransport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou")
+            ' GetItem hands back a copy: it takes the stored transport's place, so what the
+            ' sections edit is what is saved.
+            objTransports.RemoveItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou")
+            objTransports.Add(mobjOutTransport)
         ElseIf mobjOutTransport Is Nothing Then
             mobjOutTransport = New QuareVel.UC.Transport
             mobjOutTransport.JobNumber = objHeader.JobNumber

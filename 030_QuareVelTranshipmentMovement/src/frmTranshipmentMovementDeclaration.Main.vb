@@ -99,6 +99,13 @@ Partial Public Class frmTranshipmentMovementDeclaration
     ''' </summary>
     Private Sub TransportInitialize(ByRef objTransports As UC.Transports, ByVal objHeader As UC.Header, _
                                     ByVal objParties As UC.Parties, ByVal objCargo As UC.Cargo, ByVal objItems As UC.Items)
+        ' The transports the pages hold go back into the declaration first, as leaving the
+        ' Transport page puts them: a transport typed on the page open at save is kept.
+        If InTransport011.PermitTransport IsNot Nothing Then
+            objTransports.Clear()
+            objTransports.Add(InTransport011.PermitTransport)
+            If OutTransport011.PermitTransport IsNot Nothing Then objTransports.Add(OutTransport011.PermitTransport)
+        End If
         mobjInTransport = FindTransport(objTransports, objHeader, "in", 1)
         mobjOutTransport = FindTransport(objTransports, objHeader, "ou", 2)
 

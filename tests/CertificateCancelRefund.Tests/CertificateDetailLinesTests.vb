@@ -12,7 +12,7 @@ Public Class CertificateDetailLinesTests
                                                        New String() {"1", "dgvAdditionalTransportDetails", "DetailsItem"},
                                                        New String() {"6", "dgvCertificateAdditionalInformation", "Remarks"}}
 
-    Private Shared Function OpenDeclaration(ByVal objDeclaration As QuareVel.UC.CertificateOfOrigin, ByVal strRecordType As String) As frmCertificateOfOriginDeclaration
+    Friend Shared Function OpenDeclaration(ByVal objDeclaration As QuareVel.UC.CertificateOfOrigin, ByVal strRecordType As String) As frmCertificateOfOriginDeclaration
         Dim frm As New frmCertificateOfOriginDeclaration(objDeclaration)
         frm.RecordType = strRecordType
         frm.CRNumber = CRNumber

@@ -94,4 +94,27 @@ Public Class CertificateOfOriginTests
         Assert.Equal(1, Rows("SELECT COUNT(*) FROM TTEC_TED_HEADER WHERE Job_Number = @p0", strJobNumber).Rows(0)(0))
     End Sub
 
+    <Fact>
+    Public Sub TransportChangedOnTheTransportTabAgainIsStored()
+        EnsureAccount()
+        Dim strJobNumber As String = NewJobNumber("T")
+        Dim objNew As New QuareVel.UC.CertificateOfOrigin(strJobNumber, CRNumber, UserID)
+        objNew.TradeNetMessage.MessageType = "COODEC"
+        objNew.Header.MessageType = "COODEC"
+        WithDialogs(Sub()
+                        Dim frm As frmCertificateOfOriginDeclaration = CertificateDetailLinesTests.OpenDeclaration(objNew, "New")
+                        Dim tabMain As TabControl = Find(Of TabControl)(frm, "tabCertificateOfOrigin")
+                        tabMain.SelectedIndex = 2
+                        Fill(frm, "cmbTransportMode", "1")
+                        Fill(frm, "txtTransportID", "SHIP1")
+                        ' Back to the transport tab, where the vessel is corrected and saved.
+                        tabMain.SelectedIndex = 0
+                        tabMain.SelectedIndex = 2
+                        Fill(frm, "txtTransportID", "SHIP2")
+                        Find(Of ToolStrip)(frm, "tsInPayment").Items("tsbtnSave").PerformClick()
+                    End Sub)
+
+        Assert.Equal("OU:1:SHIP2", Rows("SELECT Direction || ':' || Transport_Mode_Code || ':' || Transport_ID FROM TTEC_TED_TRANSPORT WHERE Job_Number = @p0", strJobNumber).Rows(0)(0))
+    End Sub
+
 End Class

@@ -145,6 +145,49 @@ Public Class DeclarationTests
     End Sub
 
     <Fact>
+    Public Sub TransportTypedOnThePageOpenAtSaveIsStored()
+        EnsureAccount()
+        Dim strJob As String = NewJobNumber()
+        WithDialogs(Sub()
+                        Dim frm As frmInPaymentDeclaration = OpenNewDeclaration(strJob)
+                        frm.Show()
+                        CType(frm.Controls.Find("tabInPayment", True)(0), TabControl).SelectedIndex = 2
+                        Fill(frm, "cmbTransportMode", "3")
+                        Fill(frm, "txtTransportID", "TRUCK9")
+                        PressSave(frm)
+                    End Sub)
+
+        Assert.Equal("IN:3:TRUCK9", Field("SELECT Direction || ':' || Transport_Mode_Code || ':' || Transport_ID FROM TTEC_TED_TRANSPORT WHERE Job_Number = @p0", strJob))
+    End Sub
+
+    <Fact>
+    Public Sub ContainersAddedThroughTheNavigatorAreStored()
+        EnsureAccount()
+        Dim strJob As String = NewJobNumber()
+        WithDialogs(Sub()
+                        Dim frm As frmInPaymentDeclaration = OpenNewDeclaration(strJob)
+                        frm.Show()
+                        CType(frm.Controls.Find("tabInPayment", True)(0), TabControl).SelectedIndex = 1
+                        Fill(frm, "cmbCargoPackingType", "1")
+                        Application.DoEvents()
+                        Dim bnContainer As BindingNavigator = CType(frm.Controls.Find("bnContainer", True)(0), BindingNavigator)
+                        Dim dgvContainer As DataGridView = CType(frm.Controls.Find("dgvContainer", True)(0), DataGridView)
+                        ' The grid shows its own five columns, and the Add button stands clear of the caption.
+                        Assert.Equal(5, dgvContainer.Columns.Count)
+                        Assert.False(frm.Controls.Find("lblContainerInformation", True)(0).Bounds.IntersectsWith(bnContainer.AddNewItem.Bounds))
+                        For Each strID As String In {"ABCU1234560", "ABCU1234561"}
+                            bnContainer.AddNewItem.PerformClick()
+                            ' Painting the new row stamps it with the declaration's job (RowPostPaint).
+                            Application.DoEvents()
+                            dgvContainer.Rows(dgvContainer.Rows.Count - 1).Cells("EquipmentID").Value = strID
+                        Next
+                        PressSave(frm)
+                    End Sub)
+
+        Assert.Equal("1:ABCU1234560,2:ABCU1234561", Field("SELECT group_concat(Sequence_Number || ':' || Equipment_ID) FROM (SELECT * FROM TTEC_TED_CARGO_TRANSPORT_EQUIPMENT WHERE Job_Number = @p0 ORDER BY Sequence_Number)", strJob))
+    End Sub
+
+    <Fact>
     Public Sub DuplicateOpensACopyUnderANewJobNumber()
         EnsureAccount()
         EnsureCodes()

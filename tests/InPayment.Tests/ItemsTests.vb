@@ -74,6 +74,57 @@ Public Class ItemsTests
         Assert.Equal("2/NO MARKS", Field("SELECT Item_Number || '/' || Marks_And_Numbers FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS WHERE Job_Number = @p0", strJob))
     End Sub
 
+    ''' <summary>A filled declaration shown on its item's charges tab.</summary>
+    Private Shared Function OpenOnChargesTab(ByVal strJob As String) As frmInPaymentDeclaration
+        Dim frm As frmInPaymentDeclaration = DeclarationTests.OpenNewDeclaration(strJob)
+        frm.Show()
+        DeclarationTests.FillDeclaration(frm)
+        Find(Of TabControl)(frm, "tabInPayment").SelectedIndex = 6
+        Find(Of TabControl)(frm, "tabItem").SelectedIndex = 4
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub NewItemShowsThePermitGSTRateAndLeavingItsBoxKeepsIt()
+        EnsureAccount()
+        EnsureCodes()
+        Dim strJob As String = DeclarationTests.NewJobNumber()
+        WithDialogs(Sub()
+                        Dim frm As frmInPaymentDeclaration = OpenOnChargesTab(strJob)
+                        Dim txtRate As Control = Find(Of Control)(frm, "txtGSTRateModified")
+                        Assert.Equal("9", txtRate.Text)
+                        Leave(txtRate)
+                        DeclarationTests.PressSave(frm)
+                    End Sub)
+
+        Assert.Equal("9/90.0", Field("SELECT Goods_Services_Tax_Percent || '/' || Goods_Services_Tax_Amount FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJob))
+    End Sub
+
+    <Fact>
+    Public Sub CalculatorTotalAndUnitPriceArePostedToTheItem()
+        EnsureAccount()
+        EnsureCodes()
+        Field("INSERT INTO ttec_currency_exchange_rate_code (Start_Date, End_Date, Currency_Code, Currency_Exchange_Rate) VALUES (@p0, @p1, 'XIP', 2)", Date.Now.AddDays(-1), Date.Now.AddDays(1))
+        Dim strJob As String = DeclarationTests.NewJobNumber()
+        WithDialogs(Sub()
+                        Dim frm As frmInPaymentDeclaration = OpenOnChargesTab(strJob)
+                        ' 10 units at 250 XIP, at an exchange rate of 2.
+                        Find(Of Button)(frm, "btnCIFFOBCalculator").PerformClick()
+                        Fill(frm, "txtNumberOfUnits", "10")
+                        Fill(frm, "txtUnitPrice", "250")
+                        Fill(frm, "cmbExchangeRateCode", "XIP")
+                        Find(Of Button)(frm, "btnCalculate").PerformClick()
+                        Find(Of Button)(frm, "btnOK").PerformClick()
+                        Assert.Equal("5000", Find(Of Control)(frm, "txtCIFFOB").Text)
+                        Leave(Find(Of Control)(frm, "txtCIFFOB"))
+                        Leave(Find(Of Control)(frm, "txtUnitPriceAmount"))
+                        Leave(Find(Of Control)(frm, "cmbUnitPriceCurrency"))
+                        DeclarationTests.PressSave(frm)
+                    End Sub)
+
+        Assert.Equal("5000.0/250.0/XIP/450.0", Field("SELECT CIF_FOB_Amount || '/' || Unit_Price_Amount || '/' || Unit_Price_Currency_Code || '/' || Goods_Services_Tax_Amount FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJob))
+    End Sub
+
     <Fact>
     Public Sub PartyEditOfAReopenedDeclarationIsStored()
         EnsureAccount()

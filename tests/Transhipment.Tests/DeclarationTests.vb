@@ -54,4 +54,24 @@ Public Class DeclarationTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An inward transport typed on the transport page of a new TNPDEC is stored when the
+    ''' declaration is saved from that page (Exit, Yes).
+    ''' </summary>
+    <Fact>
+    Public Sub TransportTypedOnThePageOpenAtSaveIsStored()
+        Dim strJobNumber As String = NewJobNumber()
+        Dim frmDetail As frmTranshipmentMovementDeclaration = OpenNewDeclaration(strJobNumber)
+        WithDialogs(Sub()
+                        frmDetail.Show()
+                        Find(Of TabControl)(frmDetail, "tabTranshipmentMovement").SelectedTab = Find(Of TabPage)(frmDetail, "tpgTransport")
+                        Dim ctlInward As Control = Find(Of Control)(frmDetail, "InTransport011")
+                        Fill(ctlInward, "cmbTransportMode", "3")
+                        Fill(ctlInward, "txtTransportID", "TRUCK1")
+                        Find(Of ToolStrip)(frmDetail, "tsInPayment").Items("tsbtnExit").PerformClick()
+                    End Sub)
+
+        Assert.Equal(CObj("IN:3:TRUCK1"), Field("SELECT Direction || ':' || Transport_Mode_Code || ':' || Transport_ID FROM TTEC_TED_TRANSPORT WHERE Job_Number = @p0", strJobNumber))
+    End Sub
+
 End Class

@@ -9,15 +9,7 @@ Public Class PartyEntryTests
     <Fact>
     Public Sub PartyTypedOnThePageOpenAtSaveIsStored()
         Dim strJobNumber As String = NewJobNumber()
-        Dim objDeclaration As New QuareVel.UC.TranshipmentMovement(strJobNumber, CRNumber, UserID)
-        objDeclaration.TradeNetMessage.MessageType = "TNPDEC"
-        objDeclaration.Header.MessageType = "TNPDEC"
-        Dim frmDetail As New frmTranshipmentMovementDeclaration(objDeclaration)
-        frmDetail.RecordType = "New"
-        frmDetail.CRNumber = CRNumber
-        frmDetail.UserID = UserID
-        frmDetail.MailboxID = "MBX01"
-        frmDetail.Bind_Controls()
+        Dim frmDetail As frmTranshipmentMovementDeclaration = OpenNewDeclaration(strJobNumber)
         WithDialogs(Sub()
                         frmDetail.Show()
                         Find(Of TabControl)(frmDetail, "tabTranshipmentMovement").SelectedTab = Find(Of TabPage)(frmDetail, "tpgParty")

@@ -1,3 +1,4 @@
+Imports QuareVel.TranshipmentMovement
 Imports System.Data.SQLite
 Imports System.IO
 
@@ -44,6 +45,29 @@ Friend Module Screens
         Field("INSERT INTO TTEC_TED_PERMIT (Job_Number, CR_Number, User_ID, Permit_Number, Permit_Approval_Date) VALUES (@p0, @p1, @p2, @p3, @p4)", strJobNumber, CRNumber, UserID, "TP" & strJobNumber.Substring(3), DateTime.Now)
         Return strJobNumber
     End Function
+
+    ''' <summary>A new TNPDEC opened as the main window's LoadTNPDEC opens it.</summary>
+    Friend Function OpenNewDeclaration(ByVal strJobNumber As String) As frmTranshipmentMovementDeclaration
+        Dim objDeclaration As New QuareVel.UC.TranshipmentMovement(strJobNumber, CRNumber, UserID)
+        objDeclaration.TradeNetMessage.MessageType = "TNPDEC"
+        objDeclaration.Header.MessageType = "TNPDEC"
+        Dim frmDetail As New frmTranshipmentMovementDeclaration(objDeclaration)
+        frmDetail.RecordType = "New"
+        frmDetail.CRNumber = CRNumber
+        frmDetail.UserID = UserID
+        frmDetail.MailboxID = "MBX01"
+        frmDetail.Bind_Controls()
+        Return frmDetail
+    End Function
+
+    ''' <summary>Types strText into the control and leaves it, which runs its Validating and Validated handlers.</summary>
+    Friend Sub Fill(ByVal ctlParent As Control, ByVal strControl As String, ByVal strText As String)
+        Dim ctl As Control = Find(Of Control)(ctlParent, strControl)
+        ctl.Text = strText
+        Dim objFlags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Control).GetMethod("OnValidating", objFlags).Invoke(ctl, {New System.ComponentModel.CancelEventArgs})
+        GetType(Control).GetMethod("OnValidated", objFlags).Invoke(ctl, {EventArgs.Empty})
+    End Sub
 
     Friend Function Find(Of T As Control)(ByVal ctlParent As Control, ByVal strName As String) As T
         Return CType(ctlParent.Controls.Find(strName, True)(0), T)
