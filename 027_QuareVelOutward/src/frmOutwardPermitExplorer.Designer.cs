@@ -305,8 +305,8 @@ namespace QuareVel.Outward
 						}
 						this.bnOutwardList.Refresh();
 						this.dgvOutwardList.Refresh();
-						this.mbolOutwardPermitClicked = true;
-						this.Timer1.Enabled = true;
+						// The folder shown is read again: the tree may have no node selected.
+						this.tviewOutwardPMT_Select(this.mstrCurrentNode);
 					}
 				}
 			}

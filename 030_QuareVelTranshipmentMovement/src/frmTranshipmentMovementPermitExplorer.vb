@@ -312,8 +312,6 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         Dim lngResult As Integer = 0
         Dim strVendorDBtype As String = CalnoRixRegReader.getDatabaseType
         Dim strConnection As String = CalnoRixRegReader.getConnString(strVendorDBtype, "")
-        Dim SqlConn As New SqlClient.SqlConnection(strConnection)
-        Dim SqlCmd As New SqlClient.SqlCommand()
         Dim strJobReference As String = ""
         Dim strTradeOrderNumber As String = ""
         Dim lngRowIndex As Integer
@@ -322,8 +320,6 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 mobjAccount = New TradEConnectUC.Account(Me.tsStatusUserID.Text)
                 mobjAccount.LoadRecord()
             End If
-
-            SqlConn.Open()
 
             ' Answering No leaves before anything is deleted.
             lngResult = MessageBox.Show("Do you want to delete Selected Job Number(s)?", "Delete Transhipment Movement Permit", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
@@ -340,7 +336,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 Me.dgvTranshipmentMovementList.SelectedRows(Icnt).Selected = True
 
                 Dim objCurrentTranshipment As New UC.TranshipmentMovement
-                objCurrentTranshipment.LoadRecord(strTradeOrderNumber, mstrCRNumber, mstrUserID)
+                objCurrentTranshipment.LoadRecord(strTradeOrderNumber, mstrCRNumber, mstrUserID, "TNPPMT")
                 objCurrentTranshipment.Delete()
 
                 Dim objReport As CalnoRix.Reports.Reports
@@ -352,13 +348,11 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 objReport = Nothing
 
             Next
-            SqlConn.Close()
             bnTranshipmentMovementList.Refresh()
             dgvTranshipmentMovementList.Refresh()
 
-            ' The list reloads for the selected node on the next timer tick.
-            mbolTranshipmentPermitClicked = True
-            Timer1.Enabled = True
+            ' The folder shown is read again: the tree may have no node selected.
+            tviewTranshipmentPmt_Select(mstrCurrentNode)
 
         Catch ex As Exception
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
