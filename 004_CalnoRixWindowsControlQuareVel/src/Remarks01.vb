@@ -97,13 +97,10 @@ Public Class Remarks01
             If Not mbolListLoaded Then
                 mbsHeaderRemarks = New BindingSource
                 mbsHeaderRemarks.DataSource = mobjHeaderRemarks
-                ' An add row is offered only while the list is empty and the cap is above zero.
-                ' Once any remark exists, new rows come only from the navigator's add button.
-                If (mbsHeaderRemarks.Count > 0 Or mbsHeaderRemarks.Count >= mintRemarksCount) Then
-                    dgvHeaderRemarks.AllowUserToAddRows = False
-                Else
-                    dgvHeaderRemarks.AllowUserToAddRows = True
-                End If
+                ' New remarks come from the navigator's add button alone: with the grid's own new
+                ' row, Add throws under Mono. Only the Remarks column below is shown.
+                dgvHeaderRemarks.AllowUserToAddRows = False
+                dgvHeaderRemarks.AutoGenerateColumns = False
                 dgvHeaderRemarks.DataSource = mbsHeaderRemarks
                 bnHeaderRemarks.BindingSource = mbsHeaderRemarks
 
@@ -212,8 +209,7 @@ Public Class Remarks01
     Public Sub Bind_Controls()
 
         Try
-            ' Init_State must run first because it sets mintRemarksCount, which Load_List_Choices
-            ' reads to decide AllowUserToAddRows.
+            ' Init_State sets mintRemarksCount, the cap that the add button checks.
             Call Init_State()
             Call Load_List_Choices()
         Catch ex As Exception

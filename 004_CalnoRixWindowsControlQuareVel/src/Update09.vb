@@ -110,13 +110,10 @@ Public Class Update09
                 mbsAmendmentReasons.DataSource = mobjAmendmentReasonsS
 
 
-                ' With four or more reasons the new-row placeholder is hidden, so the user cannot
-                ' type a fifth reason.
-                If mbsAmendmentReasons.Count >= 4 Then
-                    dgvAmendmentReasons.AllowUserToAddRows = False
-                Else
-                    dgvAmendmentReasons.AllowUserToAddRows = True
-                End If
+                ' New reasons come from the navigator's Add alone: with the grid's own new row, Add
+                ' throws under Mono. Only the Reason column below is shown.
+                dgvAmendmentReasons.AllowUserToAddRows = False
+                dgvAmendmentReasons.AutoGenerateColumns = False
 
                 dgvAmendmentReasons.DataSource = mbsAmendmentReasons
                 bnAmendmentReasons.BindingSource = mbsAmendmentReasons

@@ -25,6 +25,8 @@ Public Class Update11
         updAmendmentReasons = Place(Me, "updAmendmentReasons", New Update09, 0, 46, 810, 158)
         Add_Label(Me, "Extension Reasons :", 3, 208)
         updExtensionReasons = Place(Me, "updExtensionReasons", New Update09, 0, 224, 810, 158)
+        AddHandler updAmendmentReasons.BindingNavigatorAddNewItem.Click, Sub() Key_New_Reasons(updAmendmentReasons.PermitAmendmentReasons, "AME")
+        AddHandler updExtensionReasons.BindingNavigatorAddNewItem.Click, Sub() Key_New_Reasons(updExtensionReasons.PermitAmendmentReasons, "EXT")
         Me.Font = New Font("Arial", 8.25!, FontStyle.Bold)
         Me.Name = "Update11"
         Me.Size = New Size(810, 385)
@@ -61,6 +63,21 @@ Public Class Update11
             updExtensionReasons.PermitAmendmentReasons = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' A reason added through a grid's Add takes the amendment's keys and its list's qualifier,
+    ''' under which the reasons are saved and read again.
+    ''' </summary>
+    Private Sub Key_New_Reasons(ByVal objReasons As Global.QuareVel.UC.AmendmentReasonsS, ByVal strQualifier As String)
+        For Each objReason As Global.QuareVel.UC.AmendmentReasons In objReasons
+            If objReason.JobNumber.Trim.Length = 0 Then
+                objReason.JobNumber = mobjHeader.JobNumber
+                objReason.CRNumber = mobjHeader.CRNumber
+                objReason.UserID = mobjHeader.UserID
+                objReason.Qualifier = strQualifier
+            End If
+        Next
+    End Sub
 
     Public Sub Bind_Controls()
         updAmendmentReasons.Bind_Controls()

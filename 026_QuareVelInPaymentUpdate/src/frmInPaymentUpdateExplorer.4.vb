@@ -101,7 +101,7 @@ Partial Public Class frmInPaymentUpdateExplorer
                 New String() {"Message_Type", "Message Type", "HeaderMessageType"}, _
                 New String() {"Declaration_Type", "Declaration Type", "HeaderDeclarationType"}, _
                 New String() {"Update_Indicator", "Update Indicator", "UpdateUpdateIndicator"}, _
-                New String() {"Permit_Number", "Permit Number", "HeaderPermitNumber"}, _
+                New String() {"Permit_Number", "Permit Number", "UpdateUpdatePermitNumber"}, _
                 New String() {"Supplier_Manufacturer_Name", "Supplier Manufacturer Name", "HeaderSupplierManufacturerName"}, _
                 New String() {"Importer", "Importer", "HeaderImporterName"}, _
                 New String() {"InMAWBOUCROBL_Number", "In MAWB/OUCR/OBL Number", "HeaderInMAWBOUCROBLNumber"}, _

@@ -274,6 +274,13 @@ Public Class InNonPaymentUpdate
         End Get
     End Property
 
+    ''' <summary>The permit that the update is for, as the update record holds it.</summary>
+    Public ReadOnly Property UpdateUpdatePermitNumber() As String
+        Get
+            Return Me.InNonPaymentUpdate.UpdatePermitNumber
+        End Get
+    End Property
+
     Public ReadOnly Property HeaderImporterName() As String
         Get
             Return InNonPayment.HeaderImporterName

@@ -295,6 +295,13 @@ Public Class InPaymentUpdate
         End Get
     End Property
 
+    ''' <summary>The permit that the update is for, as the update record holds it.</summary>
+    ReadOnly Property UpdateUpdatePermitNumber() As String
+        Get
+            Return Me.InPaymentUpdate.UpdatePermitNumber
+        End Get
+    End Property
+
     ReadOnly Property HeaderImporterName() As String
         Get
             Return Me.InPayment.HeaderImporterName

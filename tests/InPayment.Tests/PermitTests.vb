@@ -86,6 +86,8 @@ Public Class PermitTests
         frmExplorer.Bind_Controls()
         frmExplorer.Show()
         Assert.Contains(strUpdateJob, DeclarationTests.ListedJobs(frmExplorer, "dgvInPaymentUpdateList"))
+        ' The Permit Number column shows the permit that the update amends.
+        Assert.Equal(strPermitNumber, CStr(CType(frmExplorer.Controls.Find("dgvInPaymentUpdateList", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Job_Number").Value) = strUpdateJob).Cells("Permit_Number").Value))
         frmExplorer.Close()
     End Sub
 
