@@ -16,14 +16,7 @@ Public Class AmendmentItemsTests
         Dim strShown As String = Nothing
 
         WithDialogs(Sub()
-                        Using frmExplorer As New frmInNonPaymentUpdateExplorer
-                            frmExplorer.DisplayCRNumber = CRNumber
-                            frmExplorer.DisplayUserID = UserID
-                            frmExplorer.DisplayMailboxID = MailboxID
-                            frmExplorer.TaskName = "Edit"
-                            frmExplorer.Bind_Controls()
-                            frmExplorer.Show()
-                            Application.DoEvents()
+                        Using frmExplorer As frmInNonPaymentUpdateExplorer = OpenUpdateExplorer()
                             Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvInNonPaymentUpdateList")
                             dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = strAmendment).Cells(0)
                             DoubleClick(dgvList)

@@ -38,13 +38,7 @@ Public Class AmendmentReasonsTests
         Dim bolCovered As Boolean = True
 
         WithDialogs(Sub()
-                        Using frmReference As New frmInNonPaymentUpdateReference
-                            frmReference.DisplayCRNumber = CRNumber
-                            frmReference.DisplayUserID = UserID
-                            frmReference.DisplayMailboxID = MailboxID
-                            frmReference.Bind_Controls()
-                            frmReference.Show()
-                            Application.DoEvents()
+                        Using frmReference As frmInNonPaymentUpdateReference = UpdateTests.OpenReference()
                             frmReference.tviewInNonPaymentPermit_Select("INPPMT")
                             Dim dgvPermits As DataGridView = Find(Of DataGridView)(frmReference, "dgvInNonPaymentPermitList")
                             dgvPermits.CurrentCell = dgvPermits.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Job_Number").Value) = strJob).Cells(0)
@@ -78,14 +72,7 @@ Public Class AmendmentReasonsTests
         Dim astrShown(2) As String
         Dim strListedPermit As String = Nothing
         WithDialogs(Sub()
-                        Using frmExplorer As New frmInNonPaymentUpdateExplorer
-                            frmExplorer.DisplayCRNumber = CRNumber
-                            frmExplorer.DisplayUserID = UserID
-                            frmExplorer.DisplayMailboxID = MailboxID
-                            frmExplorer.TaskName = "Edit"
-                            frmExplorer.Bind_Controls()
-                            frmExplorer.Show()
-                            Application.DoEvents()
+                        Using frmExplorer As frmInNonPaymentUpdateExplorer = OpenUpdateExplorer()
                             Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvInNonPaymentUpdateList")
                             Dim rowAmendment As DataGridViewRow = dgvList.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Job_Number").Value) = strAmendment)
                             strListedPermit = CStr(rowAmendment.Cells("Permit_Number").Value)

@@ -105,14 +105,7 @@ Public Class ExplorerTests
         Dim strAmendment As String = CStr(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber))
 
         WithDialogs(Sub()
-                        Using frmExplorer As New frmInNonPaymentUpdateExplorer
-                            frmExplorer.DisplayCRNumber = CRNumber
-                            frmExplorer.DisplayUserID = UserID
-                            frmExplorer.DisplayMailboxID = MailboxID
-                            frmExplorer.TaskName = "Edit"
-                            frmExplorer.Bind_Controls()
-                            frmExplorer.Show()
-                            Application.DoEvents()
+                        Using frmExplorer As frmInNonPaymentUpdateExplorer = OpenUpdateExplorer()
                             Assert.Contains(strAmendment, GridJobs(frmExplorer, "dgvInNonPaymentUpdateList"))
                         End Using
                     End Sub)

@@ -108,6 +108,19 @@ Friend Module Screens
         Return mnuMenu.Items(strItem)
     End Function
 
+    ''' <summary>The update explorer (INPUPD) as frmMain.LoadINPUpdExplorer opens it, shown.</summary>
+    Friend Function OpenUpdateExplorer() As QuareVel.InNonPaymentUpdate.frmInNonPaymentUpdateExplorer
+        Dim frmExplorer As New QuareVel.InNonPaymentUpdate.frmInNonPaymentUpdateExplorer
+        frmExplorer.DisplayCRNumber = CRNumber
+        frmExplorer.DisplayUserID = UserID
+        frmExplorer.DisplayMailboxID = MailboxID
+        frmExplorer.TaskName = "Edit"
+        frmExplorer.Bind_Controls()
+        frmExplorer.Show()
+        Application.DoEvents()
+        Return frmExplorer
+    End Function
+
     Friend Function Find(Of T As Control)(ByVal ctlParent As Control, ByVal strName As String) As T
         Return CType(ctlParent.Controls.Find(strName, True)(0), T)
     End Function

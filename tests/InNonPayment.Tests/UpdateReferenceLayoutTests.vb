@@ -19,14 +19,7 @@ Public Class UpdateReferenceLayoutTests
         objUpdate.InNonPaymentUpdate.UpdateIndicatorCode = "AME"
         objUpdate.Save()
         WithDialogs(Sub()
-                        Using frm As New frmInNonPaymentUpdateExplorer
-                            frm.DisplayCRNumber = CRNumber
-                            frm.DisplayUserID = UserID
-                            frm.DisplayMailboxID = MailboxID
-                            frm.TaskName = "Edit"
-                            frm.Bind_Controls()
-                            frm.Show()
-                            Application.DoEvents()
+                        Using frm As frmInNonPaymentUpdateExplorer = OpenUpdateExplorer()
                             frm.Close()
                         End Using
                     End Sub)

@@ -29,7 +29,7 @@ Public Class UpdateTests
         objPermit.Save()
     End Sub
 
-    Private Shared Function OpenReference() As frmInNonPaymentUpdateReference
+    Friend Shared Function OpenReference() As frmInNonPaymentUpdateReference
         Dim frmReference As New frmInNonPaymentUpdateReference
         frmReference.DisplayCRNumber = CRNumber
         frmReference.DisplayUserID = UserID
