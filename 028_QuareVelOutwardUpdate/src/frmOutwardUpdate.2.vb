@@ -353,6 +353,10 @@ Partial Public Class frmOutwardUpdate
         '-------------------------------------------------------------------------------
 
         Try
+            ' The parties the pages hold go back into the amendment first, as leaving a party page
+            ' puts them: a party typed on the page still open is not replaced by a blank one.
+            objParties.PutBack(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID, Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter, Party061.PermitPartyFreightForwarder,
+                               Party02C1.PermitPartyOutCarrier, Party02C1.PermitPartyExporter, Party02C1.PermitPartyConsignee, Party02C1.PermitPartyUltimateConsignee, Party041.PermitPartyManufacturer)
             If mobjConfiguration Is Nothing Then
                 ' The configuration is read once, for the CR number shown in the status bar, so
                 ' that label must be filled before this runs.

@@ -111,7 +111,6 @@ Partial Public Class frmOutwardUpdate
             Else
                 tabOutwardUpdate.TabPages(4).ImageIndex = 0
             End If
-            StoreParties()
             PartyInitialize(mobjOutwardUpdate.Outward.Parties, mobjOutwardUpdate.Outward.Header, mobjOutwardUpdate.Outward.Transports, mobjOutwardUpdate.Outward.Cargo, mobjOutwardUpdate.Outward.Certificate)
             mbolRequiredMandatory = RequiredMandatory(tabParty.TabPages(0))
             If mbolRequiredMandatory = True Then

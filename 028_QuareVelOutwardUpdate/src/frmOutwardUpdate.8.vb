@@ -155,17 +155,6 @@ Partial Public Class frmOutwardUpdate
     End Sub
 #End Region
 
-    ''' <summary>
-    ''' Puts the parties the five party pages hold back into the amendment, each under its type, as
-    ''' leaving a party page does; a page not yet bound holds none and changes nothing.
-    ''' </summary>
-    Private Sub StoreParties()
-        With mobjOutwardUpdate.Outward
-            .Parties.PutBack(.Header.JobNumber & .Header.CRNumber & .Header.UserID, Party011.PermitPartyDeclarant, Party011.PermitPartyDeclaring, Party03A1.PermitPartyInCarrier, Party03A1.PermitPartyImporter, Party061.PermitPartyFreightForwarder,
-                             Party02C1.PermitPartyOutCarrier, Party02C1.PermitPartyExporter, Party02C1.PermitPartyConsignee, Party02C1.PermitPartyUltimateConsignee, Party041.PermitPartyManufacturer)
-        End With
-    End Sub
-
 #Region " Page initialisers "
     Private Sub AmendmentInitialize(ByRef objUpdate As QuareVel.UC.Update, ByVal objHeader As QuareVel.UC.Header, ByVal objAmendment As QuareVel.UC.Amendment, ByVal objAmendmentReasonsS As QuareVel.UC.AmendmentReasonsS)
         Update071.PermitHeader = objHeader
