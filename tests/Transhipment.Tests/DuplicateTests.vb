@@ -2,25 +2,12 @@ Imports QuareVel.TranshipmentMovement
 
 Public Class DuplicateTests
 
-    ''' <summary>Chooses strJobNumber's row in an explorer's list.</summary>
-    Private Shared Sub Choose(ByVal frmExplorer As Form, ByVal strJobNumber As String)
-        Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvTranshipmentMovementList")
-        Dim rowJob As DataGridViewRow = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strJobNumber)
-        dgvList.ClearSelection()
-        dgvList.CurrentCell = rowJob.Cells(0)
-        rowJob.Selected = True
-    End Sub
-
     ''' <summary>Duplicates the chosen job and saves the copy through Exit; returns the copy's job number.</summary>
     Private Shared Function Duplicate(ByVal frmExplorer As Form, ByVal strJobNumber As String) As String
         Choose(frmExplorer, strJobNumber)
         WithDialogs(Sub() Find(Of ToolStrip)(frmExplorer, "ToolStrip").Items("DuplicateToolStripMenuItem").PerformClick(),
                     Sub(frmCopy) Find(Of ToolStrip)(frmCopy, "tsInPayment").Items("tsbtnExit").PerformClick())
         Return CStr(Field("SELECT Job_Number FROM TTEC_TED_HEADER WHERE Message_Reference = @p0 AND Message_Type = 'TNPDEC' AND Job_Number <> @p0", strJobNumber))
-    End Function
-
-    Private Shared Function Listed(ByVal frmExplorer As Form) As List(Of String)
-        Return Find(Of DataGridView)(frmExplorer, "dgvTranshipmentMovementList").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Job_Number").Value)).ToList()
     End Function
 
     ''' <summary>
@@ -36,15 +23,7 @@ Public Class DuplicateTests
         Field("INSERT INTO ttec_sequence_number SELECT @p0, 'TNP1', 'TNP1', 1, 9999, 0, @p1, 0, 0, 0, @p1, 0, 0, 0, @p1, 0, 0, 0, @p1, 0, 0, 0, @p1, @p1 WHERE NOT EXISTS (SELECT 1 FROM ttec_sequence_number WHERE Company_CR_Number = @p0)", CRNumber, Date.Now.Date.AddDays(-1))
         Dim strPermit As String = ReceivePermit(2)
         Dim strCopy As String
-        Using frmPermits As New frmTranshipmentMovementPermitExplorer
-            frmPermits.DisplayCRNumber = CRNumber
-            frmPermits.DisplayUserID = UserID
-            frmPermits.DisplayMailboxID = "MBX01"
-            frmPermits.TaskName = "Edit"
-            frmPermits.DisplayAccountType = "SPV1"
-            frmPermits.Bind_Controls()
-            frmPermits.Show()
-            Application.DoEvents()
+        Using frmPermits As frmTranshipmentMovementPermitExplorer = OpenPermitExplorer()
             strCopy = Duplicate(frmPermits, strPermit)
         End Using
 

@@ -37,20 +37,8 @@ Public Class PermitDeleteTests
     <Fact>
     Public Sub DeleteRemovesThePermitOnlyAndReadsTheListAgain()
         Dim astrJobs() As String = {SentAndPermitted(), SentAndPermitted()}
-        Using frmExplorer As New frmTranshipmentMovementPermitExplorer
-            frmExplorer.DisplayCRNumber = CRNumber
-            frmExplorer.DisplayUserID = UserID
-            frmExplorer.DisplayMailboxID = "MBX01"
-            frmExplorer.TaskName = "Edit"
-            frmExplorer.DisplayAccountType = "SPV1"
-            frmExplorer.Bind_Controls()
-            frmExplorer.Show()
-            Application.DoEvents()
-            Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvTranshipmentMovementList")
-            Dim rowJob As DataGridViewRow = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = astrJobs(1))
-            dgvList.ClearSelection()
-            dgvList.CurrentCell = rowJob.Cells(0)
-            rowJob.Selected = True
+        Using frmExplorer As frmTranshipmentMovementPermitExplorer = OpenPermitExplorer()
+            Choose(frmExplorer, astrJobs(1))
             WithDialogs(Sub()
                             Find(Of BindingNavigator)(frmExplorer, "bnTranshipmentMovementList").Items("BindingNavigatorDeleteItem").PerformClick()
                             For intTick As Integer = 1 To 5
@@ -58,7 +46,7 @@ Public Class PermitDeleteTests
                                 Application.DoEvents()
                             Next
                         End Sub)
-            Dim lstListed As List(Of String) = dgvList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Job_Number").Value)).ToList()
+            Dim lstListed As List(Of String) = Listed(frmExplorer)
             Assert.DoesNotContain(astrJobs(1), lstListed)
             Assert.Contains(astrJobs(0), lstListed)
         End Using

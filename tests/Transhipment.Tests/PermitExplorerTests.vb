@@ -2,19 +2,6 @@ Imports QuareVel.TranshipmentMovement
 
 Public Class PermitExplorerTests
 
-    Private Function OpenExplorer() As frmTranshipmentMovementPermitExplorer
-        Dim frmExplorer As New frmTranshipmentMovementPermitExplorer
-        frmExplorer.DisplayCRNumber = CRNumber
-        frmExplorer.DisplayUserID = UserID
-        frmExplorer.DisplayMailboxID = "MBX01"
-        frmExplorer.TaskName = "Edit"
-        frmExplorer.DisplayAccountType = "SPV1"
-        frmExplorer.Bind_Controls()
-        frmExplorer.Show()
-        Application.DoEvents()
-        Return frmExplorer
-    End Function
-
     Private Function JobNumbers(ByVal dgvList As DataGridView) As List(Of String)
         Return dgvList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Job_Number").Value)).ToList()
     End Function
@@ -30,7 +17,7 @@ Public Class PermitExplorerTests
         Threading.Thread.Sleep(20)
         Dim strSecond As String = ReceivePermit()
 
-        Using frmExplorer As frmTranshipmentMovementPermitExplorer = OpenExplorer()
+        Using frmExplorer As frmTranshipmentMovementPermitExplorer = OpenPermitExplorer()
             Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvTranshipmentMovementList")
             Assert.Contains(strFirst, JobNumbers(dgvList))
             Assert.Contains(strSecond, JobNumbers(dgvList))

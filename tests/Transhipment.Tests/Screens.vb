@@ -60,6 +60,34 @@ Friend Module Screens
         Return frmDetail
     End Function
 
+    ''' <summary>The TNPPMT explorer as the main window's LoadTNPPmtExplorer opens it, shown.</summary>
+    Friend Function OpenPermitExplorer() As frmTranshipmentMovementPermitExplorer
+        Dim frmExplorer As New frmTranshipmentMovementPermitExplorer
+        frmExplorer.DisplayCRNumber = CRNumber
+        frmExplorer.DisplayUserID = UserID
+        frmExplorer.DisplayMailboxID = "MBX01"
+        frmExplorer.TaskName = "Edit"
+        frmExplorer.DisplayAccountType = "SPV1"
+        frmExplorer.Bind_Controls()
+        frmExplorer.Show()
+        Application.DoEvents()
+        Return frmExplorer
+    End Function
+
+    ''' <summary>Chooses strJobNumber's row in an explorer's list.</summary>
+    Friend Sub Choose(ByVal frmExplorer As Form, ByVal strJobNumber As String)
+        Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvTranshipmentMovementList")
+        Dim rowJob As DataGridViewRow = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strJobNumber)
+        dgvList.ClearSelection()
+        dgvList.CurrentCell = rowJob.Cells(0)
+        rowJob.Selected = True
+    End Sub
+
+    ''' <summary>The job numbers an explorer's list shows.</summary>
+    Friend Function Listed(ByVal frmExplorer As Form) As List(Of String)
+        Return Find(Of DataGridView)(frmExplorer, "dgvTranshipmentMovementList").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Job_Number").Value)).ToList()
+    End Function
+
     ''' <summary>Types strText into the control and leaves it, which runs its Validating and Validated handlers.</summary>
     Friend Sub Fill(ByVal ctlParent As Control, ByVal strControl As String, ByVal strText As String)
         Dim ctl As Control = Find(Of Control)(ctlParent, strControl)
