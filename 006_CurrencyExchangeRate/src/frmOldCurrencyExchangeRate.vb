@@ -55,8 +55,8 @@ Public Class frmOldCurrencyExchangeRate
                 Exit Sub
             End If
 
-            ' Save versus Update is chosen by whether the country code box is enabled.
-            If Me.pnlCurrencyExchangeRate.txtCountryCode.Enabled Then
+            ' Save versus Update is chosen by whether the currency code box is enabled.
+            If Me.pnlCurrencyExchangeRate.txtCurrencyCode.Enabled Then
                 ' A record on the Save path is written only when changed.
                 If mobjCurrencyExchangeRate.IsDirty Then
                     mblnErrors = False

@@ -51,4 +51,32 @@ Public Class ExchangeRateTests
         frmHost.Close()
     End Sub
 
+    <Fact>
+    Public Sub AnOldRateEditedIsUpdatedInPlaceAndTheOldListOpensAgain()
+        Field("DELETE FROM ttec_currency_exchange_rate_code WHERE Currency_Code = 'XED'")
+        Dim pnlCurrent As New TradEConnect.pnlCurrencyExchangeRate
+        Dim frmHost As Form = Host(pnlCurrent)
+        pnlCurrent.LoadTitle()
+        pnlCurrent.LoadList()
+        AddRate(pnlCurrent, "XED", Date.Today.AddDays(-20), Date.Today.AddDays(-20), Date.Today.AddDays(-3))
+
+        Dim pnlOld As New TradEConnect.pnlOldCurrencyExchangeRate
+        frmHost.Controls.Add(pnlOld)
+        pnlOld.BringToFront()
+        pnlOld.LoadTitle()
+        pnlOld.LoadList()
+        Dim lvList As ListView = CType(pnlOld.Controls.Find("lvList", True)(0), ListView)
+        lvList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "XED").Selected = True
+        Dim lstMessages As List(Of String) = WithDialogs(Sub() Press(pnlOld, "btnEdit"),
+                                                         Sub(frm)
+                                                             Fill(frm, "txtExchangeRate", "1.75")
+                                                             Press(frm, "btnOK")
+                                                         End Sub)
+        Assert.Empty(lstMessages)
+        Assert.Equal(1L, Field("SELECT COUNT(*) FROM ttec_currency_exchange_rate_code WHERE Currency_Code = 'XED'"))
+        Assert.Equal(1.75, CDbl(Field("SELECT Currency_Exchange_Rate FROM ttec_currency_exchange_rate_code WHERE Currency_Code = 'XED'")))
+        Assert.Contains("XED", Codes(pnlOld))
+        frmHost.Close()
+    End Sub
+
 End Class
