@@ -96,7 +96,7 @@ Partial Public Class frmOutwardUpdateExplorer
                 New String() {"Message_Type", "Message Type", "HeaderMessageType"}, _
                 New String() {"Declaration_Type", "Declaration Type", "HeaderDeclarationType"}, _
                 New String() {"Update_Indicator", "Update Indicator", "UpdateUpdateIndicator"}, _
-                New String() {"Permit_Number", "Permit Number", "HeaderPreviousPermitNumber"}, _
+                New String() {"Permit_Number", "Permit Number", "UpdateUpdatePermitNumber"}, _
                 New String() {"Exporter", "Exporter", "HeaderExporterName"}, _
                 New String() {"Message_Status", "Message Status", "TradeNetMessageStatus"}, _
                 New String() {"Message_Reference", "Message Reference", "HeaderMessageReference"}}
@@ -125,7 +125,6 @@ Partial Public Class frmOutwardUpdateExplorer
                 frmUpdate.CRNumber = tsStatusCRNumber.Text
                 frmUpdate.UserID = tsStatusUserID.Text
                 frmUpdate.MailboxID = tsStatusMailboxID.Text
-                frmUpdate.JobNumberRef = objUpdate.Outward.Header.MessageReference
                 frmUpdate.Bind_Controls()
 
                 Dim objReports As New CalnoRix.Reports.Reports

@@ -6,8 +6,9 @@ using QuareVel.DC;
 namespace QuareVel.TranshipmentMovementUpdate
 {
     /// <summary>
-    /// TNPUPD explorer: the amendments of transhipment permits, by folder (Partly Completed,
-    /// Completed, Sent); a double-click opens an amendment that is not sent in the editor.
+    /// TNPUPD explorer: the amendments and cancellations of transhipment permits, by folder (AME
+    /// or CNL, and Partly Completed, Completed, Sent); a double-click opens an update that is not
+    /// sent in the editor.
     /// </summary>
     public class frmTranshipmentMovementUpdateExplorer : TranshipmentListForm
     {
@@ -21,22 +22,23 @@ namespace QuareVel.TranshipmentMovementUpdate
         protected override void LoadTree(TreeNodeCollection objNodes)
         {
             TreeNode objRoot = objNodes.Add("TNPUPD");
-            objRoot.Nodes.Add("Partly Completed");
-            objRoot.Nodes.Add("Completed");
-            objRoot.Nodes.Add("Sent");
+            foreach (string strUpdate in new[] { "AME", "CNL" })
+                foreach (string strStatus in new[] { "Partly Completed", "Completed", "Sent" })
+                    objRoot.Nodes.Add(strUpdate + " - " + strStatus);
         }
 
-        /// <summary>The TNPUPD root lists every folder under it.</summary>
+        /// <summary>
+        /// A folder ("AME" amendment, "CNL" cancellation, and a status) lists its updates; the
+        /// TNPUPD root lists every folder under it.
+        /// </summary>
         protected override DataTable LoadList(string strNode, DateTime dteDateFrom, DateTime dteDateTo)
         {
             DataSet dsList = new DataSet();
             TranshipmentMovementUpdateDC objDC = new TranshipmentMovementUpdateDC();
-            foreach (string strFolder in strNode == "TNPUPD" ? new[] { "Partly Completed", "Completed", "Sent" } : new[] { strNode })
-            {
-                string strStatus = strFolder == "Partly Completed" ? "I" : strFolder == "Completed" ? "C" : strFolder == "Sent" ? "S" : null;
-                if (strStatus != null)
-                    dsList.Merge(objDC.LoadRecords(mstrCRNumber, mstrUserID, "TNPUPD", "AME", strStatus, dteDateFrom, dteDateTo));
-            }
+            foreach (string strUpdate in new[] { "AME", "CNL" })
+                foreach (string strFolder in new[] { "Partly Completed", "Completed", "Sent" })
+                    if (strNode == "TNPUPD" || strNode == strUpdate + " - " + strFolder)
+                        dsList.Merge(objDC.LoadRecords(mstrCRNumber, mstrUserID, "TNPUPD", strUpdate, strFolder == "Partly Completed" ? "I" : strFolder == "Completed" ? "C" : "S", dteDateFrom, dteDateTo));
             return dsList.Tables.Count == 0 ? new DataTable() : dsList.Tables[0];
         }
 

@@ -266,6 +266,13 @@ Public Class OutwardUpdate
         End Get
     End Property
 
+    ''' <summary>The permit that the update is for, as the update record holds it.</summary>
+    Public ReadOnly Property UpdateUpdatePermitNumber() As String
+        Get
+            Return Me.OutwardUpdate.UpdatePermitNumber
+        End Get
+    End Property
+
     Public ReadOnly Property HeaderImporterName() As String
         Get
             Return Me.Outward.HeaderImporterName
