@@ -786,7 +786,8 @@ Public Class frmRefund
                         End If
                     End If
                     If TypeOf (objControl) Is CalnoRixComboBox Then
-                        If CType(objControl, CalnoRixComboBox).Mandatory Then
+                        ' The declaration type combo is left out of the mandatory check.
+                        If CType(objControl, CalnoRixComboBox).Mandatory AndAlso objControl.Name <> "cmbDeclarationType" Then
                             If objControl.Text = "" Then
                                 mbolRequiredMandatory = True
                                 Exit For

@@ -6,7 +6,7 @@ Imports QuareVel.Refund
 ''' </summary>
 Public Class RefundTests
 
-    ''' <summary>An approved In Payment permit with one item, as the receiving of a permit stores it.</summary>
+    ''' <summary>An approved In Payment permit with two items, as the receiving of a permit stores it.</summary>
     Private Shared Function ReceivePermit() As String
         Dim strJobNumber As String = NewJobNumber("P")
         Dim objPermit As New QuareVel.UC.InPaymentPermit(strJobNumber, CRNumber, UserID, "IPTPMT")
@@ -18,6 +18,8 @@ Public Class RefundTests
         objDescriptions.Add(New QuareVel.UC.ItemDescription With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .ItemNumber = 1, .DescriptionType = "GDS", .SequenceNumber = 1, .Description1 = "PASSENGER CARS"})
         objPermit.InPayment.Items.Add(New QuareVel.UC.Item With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = 1, .HSCode = "87033314", .ShortCode = "CARS",
                                                                 .ItemQuantity = 2, .ItemUOM = "NMB", .CIFFOBAmount = 1000, .ItemDescriptions = objDescriptions})
+        objPermit.InPayment.Items.Add(New QuareVel.UC.Item With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = 2, .HSCode = "87033315", .ShortCode = "VANS",
+                                                                .ItemQuantity = 1, .ItemUOM = "NMB", .CIFFOBAmount = 800, .ItemDescriptions = objDescriptions})
         objPermit.Permit.PermitNumber = "AB" & strJobNumber.Substring(3)
         objPermit.Permit.PermitApprovalDate = Date.Now
         objPermit.Save()
@@ -75,6 +77,58 @@ Public Class RefundTests
         Assert.Equal("RF04", tblRefund.Rows(0)("Reason_Code"))
         Assert.Equal("IPTPMT", tblRefund.Rows(0)("Task_ID"))
         Assert.Equal("87033314", Rows("SELECT HS_Code FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJobNumber).Rows(0)(0))
+    End Sub
+
+    ''' <summary>
+    ''' A complete refund (PRS, reason, two items with their refund amounts, confirmed) is saved
+    ''' Completed, ready for the Out-Tray, whether it refunds a permit chosen from the list
+    ''' (strPermitNumber Nothing) or is added new with the permit number typed in; with that box
+    ''' left empty it stays partial. Both save their two items.
+    ''' </summary>
+    <Theory>
+    <InlineData(Nothing, "C")>
+    <InlineData("AB12345678C", "C")>
+    <InlineData("", "I")>
+    Public Sub CompleteRefundIsSavedCompletedAndOneWithAnEmptyBoxPartial(ByVal strPermitNumber As String, ByVal strStatus As String)
+        EnsureAccount()
+        EnsureSequence()
+        Dim strPermitChosen As String = If(strPermitNumber Is Nothing, ReceivePermit(), Nothing)
+        Dim frm As frmRefundReference = OpenReference()
+        Dim lstMessages As List(Of String) = WithDialogs(
+            Sub()
+                frm.Show()
+                Application.DoEvents()
+                If strPermitChosen IsNot Nothing Then
+                    Dim dgvList As DataGridView = Find(Of DataGridView)(frm, "dgvRefundPermitList")
+                    Dim bsPermits As BindingSource = dgvList.DataSource
+                    bsPermits.Position = bsPermits.Find("Permit_Number", strPermitChosen)
+                    DoubleClick(dgvList)
+                Else
+                    Find(Of BindingNavigator)(frm, "bnRefundPermitList").Items("BindingNavigatorAddNewRefund").PerformClick()
+                End If
+            End Sub,
+            Sub(frmRefund As Form)
+                If strPermitNumber IsNot Nothing Then Fill(frmRefund, "txtPermitNumber", strPermitNumber)
+                Fill(frmRefund, "cmbRefundIndicator", "PRS")
+                Fill(frmRefund, "cmbReason", "RF04")
+                Dim tabRefund As TabControl = Find(Of TabControl)(frmRefund, "tabRefund")
+                tabRefund.SelectedIndex = 1
+                For Each strHSCode As String In {"87033314", "87033315"}
+                    Find(Of BindingNavigator)(frmRefund, "bnItemList").AddNewItem.PerformClick()
+                    Fill(frmRefund, "cmbHSCode", strHSCode)
+                    Fill(frmRefund, "txtGSTRefundAmount", "70.00")
+                    Fill(frmRefund, "txtCustomsDutyRefundAmount", "30.00")
+                Next
+                tabRefund.SelectedIndex = 2
+                Click(frmRefund, "cbxConfirmDeclaration")
+                Find(Of ToolStrip)(frmRefund, "tsRefund").Items("tsbtnSave").PerformClick()
+            End Sub)
+        WithDialogs(Sub() frm.Close())
+
+        ' The save message names the refund's job.
+        Dim strJobNumber As String = lstMessages.Single(Function(m) m.Contains("Saved Successful")).Split(" "c).Last.TrimEnd("."c)
+        Assert.True(strStatus = CStr(Rows("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJobNumber).Rows(0)(0)), String.Join(" | ", lstMessages))
+        Assert.Equal(2, Rows("SELECT HS_Code FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJobNumber).Rows.Count)
     End Sub
 
     <Fact>
