@@ -107,13 +107,13 @@ Public Module NewTradeNetDeclarationXML
         Dim objDeclaration As Object
         Select Case objTradeNetMessage.MessageType.Trim
             Case "IPTDEC" : objDeclaration = New InPayment
-            Case "IPTUPD" : objDeclaration = New InPaymentUpdate
+            Case "IPTUPD" : objDeclaration = New InPaymentUpdate(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, objTradeNetMessage.MessageType)
             Case "INPDEC" : objDeclaration = New InNonPayment
-            Case "INPUPD" : objDeclaration = New InNonPaymentUpdate
+            Case "INPUPD" : objDeclaration = New InNonPaymentUpdate(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, objTradeNetMessage.MessageType)
             Case "OUTDEC" : objDeclaration = New Outward
-            Case "OUTUPD" : objDeclaration = New OutwardUpdate
+            Case "OUTUPD" : objDeclaration = New OutwardUpdate(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, objTradeNetMessage.MessageType)
             Case "TNPDEC" : objDeclaration = New TranshipmentMovement
-            Case "TNPUPD" : objDeclaration = New TranshipmentMovementUpdate
+            Case "TNPUPD" : objDeclaration = New TranshipmentMovementUpdate(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, objTradeNetMessage.MessageType)
             Case "COODEC" : objDeclaration = New CertificateOfOrigin
             Case Else
                 AddObject(ds, objTradeNetMessage)
