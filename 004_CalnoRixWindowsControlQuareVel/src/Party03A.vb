@@ -498,7 +498,7 @@ Public Class Party03A
 
         Try
             If Len(cmbCRNumber.Text.Trim) <> 0 Then
-                mobjPartyInCarrier.CRNumber = cmbCRNumber.Text
+                mobjPartyInCarrier.PartyCRNumber = cmbCRNumber.Text
             End If
 
             objPartyTraderDC = New PartyTraderDC
@@ -797,7 +797,7 @@ Public Class Party03A
 
         Try
             If Len(cmbCRNumber.Text.Trim) <> 0 Then
-                mobjPartyImporter.CRNumber = cmbCRNumber.Text
+                mobjPartyImporter.PartyCRNumber = cmbCRNumber.Text
             End If
 
             objPartyTraderDC = New PartyTraderDC
