@@ -102,10 +102,10 @@ Partial Public Class frmInNonPaymentUpdateExplorer
     End Sub
 
     ''' <summary>
-    ''' Opens the selected update for editing (double-click or the Edit menu item); a sent update
-    ''' stays as it is. The folder is read again after the editor closes.
+    ''' Opens the selected update for editing (double-click); a sent update stays as it is. The
+    ''' folder is read again after the editor closes.
     ''' </summary>
-    Private Sub dgvInNonPaymentUpdateList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvInNonPaymentUpdateList.DoubleClick, mnuDuplicate.Click
+    Private Sub dgvInNonPaymentUpdateList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvInNonPaymentUpdateList.DoubleClick
         Dim strTreeNode As String = mstrCurrentNode
         Try
             If mbsInNonPaymentUpdates Is Nothing OrElse mbsInNonPaymentUpdates.Current Is Nothing Then Exit Sub
@@ -132,6 +132,62 @@ Partial Public Class frmInNonPaymentUpdateExplorer
         Catch ex As Exception
             Cursor = Cursors.Default
             MessageBox.Show("TradEConnect Error at dgvInNonPaymentUpdateList_DoubleClick: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        Finally
+            FlushMemory()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Copies the selected update under the next job number of the account's sequence range, for
+    ''' the same permit and amended declaration (Task ID), and opens the copy as a new update.
+    ''' </summary>
+    Private Sub mnuDuplicate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDuplicate.Click
+        Dim strTreeNode As String = mstrCurrentNode
+        Try
+            If mbsInNonPaymentUpdates Is Nothing OrElse mbsInNonPaymentUpdates.Current Is Nothing Then Exit Sub
+            Dim strOriJobNumber As String = CType(mbsInNonPaymentUpdates.Current, UC.InNonPaymentUpdate).HeaderJobNumber
+            Dim objOriginal As New UC.InNonPaymentUpdate(strOriJobNumber, mstrCRNumber, mstrUserID, "INPUPD")
+            objOriginal.LoadRecord(strOriJobNumber, mstrCRNumber, mstrUserID, "INPUPD")
+
+            Dim objAccount As New TradEConnectUC.Account(tsStatusUserID.Text)
+            objAccount.LoadRecord()
+            If Len(objAccount.MailboxTypeForSequence.Trim) = 0 Then
+                Throw New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+            End If
+            Dim strJobNumber As String = New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, objAccount.MailboxTypeForSequence).NextJobNumber()
+
+            Dim objDuplicate As New UC.InNonPaymentUpdate(strJobNumber, tsStatusCRNumber.Text, tsStatusUserID.Text, "INPUPD")
+            objDuplicate.InNonPaymentUpdate.UpdatePermitNumber = objOriginal.InNonPaymentUpdate.UpdatePermitNumber
+            objDuplicate.InNonPaymentUpdate.UpdateRequestNumber = objOriginal.InNonPaymentUpdate.UpdateRequestNumber
+            objDuplicate.InNonPaymentUpdate.TaskID = objOriginal.InNonPaymentUpdate.TaskID
+            objDuplicate.InNonPayment = objOriginal.DuplicateRecord(strJobNumber)
+            objDuplicate.InNonPayment.Header.MessageReference = strOriJobNumber
+            For intCte As Integer = 0 To objDuplicate.InNonPayment.CargoTransportEquipments.Count - 1
+                objDuplicate.InNonPayment.CargoTransportEquipments(intCte).SizeTypeCode = String.Empty
+            Next
+
+            Dim frmUpdate As New frmInNonPaymentUpdate(objDuplicate)
+            frmUpdate.RecordType = "New"
+            frmUpdate.CRNumber = tsStatusCRNumber.Text
+            frmUpdate.UserID = tsStatusUserID.Text
+            frmUpdate.MailboxID = tsStatusMailboxID.Text
+            frmUpdate.Bind_Controls()
+
+            Dim objReports As New CalnoRix.Reports.Reports
+            objReports.Write_Audit_Trail(mstrCRNumber, mstrUserID, "INPUPD", "Selected INPUPD References : " & strOriJobNumber)
+            objReports.Write_Audit_Trail(mstrCRNumber, mstrUserID, "INPUPD", "Duplicate INPUPD Declaration : " & strJobNumber)
+            objReports = Nothing
+
+            frmUpdate.ShowDialog()
+            frmUpdate.Dispose()
+            tviewInNonpaymentUpdate_Select(strTreeNode)
+        Catch ex As Exception
+            Cursor = Cursors.Default
+            MessageBox.Show("TradEConnect Error at mnuDuplicate_Click: " & ex.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

@@ -124,10 +124,10 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     ''' <summary>
-    ''' Opens the selected update for editing (double-click or Edit); a sent update stays as it
-    ''' is. The folder is read again after the editor closes.
+    ''' Opens the selected update for editing (double-click); a sent update stays as it is. The
+    ''' folder is read again after the editor closes.
     ''' </summary>
-    Private Sub dgvInPaymentUpdateList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvInPaymentUpdateList.DoubleClick, mnuDuplicate.Click
+    Private Sub dgvInPaymentUpdateList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvInPaymentUpdateList.DoubleClick
         Dim strTreeNode As String = mstrCurrentNode
         Try
             If mbsInPaymentUpdates Is Nothing OrElse mbsInPaymentUpdates.Current Is Nothing Then Exit Sub
@@ -152,6 +152,62 @@ Partial Public Class frmInPaymentUpdateExplorer
         Catch ex As Exception
             Cursor = Cursors.Default
             MessageBox.Show("TradEConnect Error at dgvInPaymentUpdateList_DoubleClick: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+        Finally
+            FlushMemory()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Copies the selected update under the next job number of the account's sequence range, for
+    ''' the same permit and amended declaration (Task ID), and opens the copy as a new update.
+    ''' </summary>
+    Private Sub mnuDuplicate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDuplicate.Click
+        Dim strTreeNode As String = mstrCurrentNode
+        Try
+            If mbsInPaymentUpdates Is Nothing OrElse mbsInPaymentUpdates.Current Is Nothing Then Exit Sub
+            Dim strOriJobNumber As String = CType(mbsInPaymentUpdates.Current, UC.InPaymentUpdate).HeaderJobNumber
+            Dim objOriginal As New UC.InPaymentUpdate(strOriJobNumber, mstrCRNumber, mstrUserID, "IPTUPD")
+            objOriginal.LoadRecord(strOriJobNumber, mstrCRNumber, mstrUserID, "IPTUPD")
+
+            Dim objAccount As New TradEConnectUC.Account(tsStatusUserID.Text)
+            objAccount.LoadRecord()
+            If Len(objAccount.MailboxTypeForSequence.Trim) = 0 Then
+                Throw New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+            End If
+            Dim strJobNumber As String = New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, objAccount.MailboxTypeForSequence).NextJobNumber()
+
+            Dim objDuplicate As New UC.InPaymentUpdate(strJobNumber, tsStatusCRNumber.Text, tsStatusUserID.Text, "IPTUPD")
+            objDuplicate.InPaymentUpdate.UpdatePermitNumber = objOriginal.InPaymentUpdate.UpdatePermitNumber
+            objDuplicate.InPaymentUpdate.UpdateRequestNumber = objOriginal.InPaymentUpdate.UpdateRequestNumber
+            objDuplicate.InPaymentUpdate.TaskID = objOriginal.InPaymentUpdate.TaskID
+            objDuplicate.InPayment = objOriginal.DuplicateRecord(strJobNumber)
+            objDuplicate.InPayment.Header.MessageReference = strOriJobNumber
+            For intCte As Integer = 0 To objDuplicate.InPayment.CargoTransportEquipments.Count - 1
+                objDuplicate.InPayment.CargoTransportEquipments(intCte).SizeTypeCode = String.Empty
+            Next
+
+            Dim frmUpdate As New frmInPaymentUpdate(objDuplicate)
+            frmUpdate.RecordType = "New"
+            frmUpdate.CRNumber = tsStatusCRNumber.Text
+            frmUpdate.UserID = tsStatusUserID.Text
+            frmUpdate.MailboxID = tsStatusMailboxID.Text
+            frmUpdate.Bind_Controls()
+
+            Dim objReports As New CalnoRix.Reports.Reports
+            objReports.Write_Audit_Trail(mstrCRNumber, mstrUserID, "IPTUPD", "Selected IPTUPD References : " & strOriJobNumber)
+            objReports.Write_Audit_Trail(mstrCRNumber, mstrUserID, "IPTUPD", "Duplicate IPTUPD Declaration : " & strJobNumber)
+            objReports = Nothing
+
+            frmUpdate.ShowDialog()
+            frmUpdate.Dispose()
+            tviewInpaymentUpdate_Select(strTreeNode)
+        Catch ex As Exception
+            Cursor = Cursors.Default
+            MessageBox.Show("TradEConnect Error at mnuDuplicate_Click: " & ex.Message & ". Error has been logged")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

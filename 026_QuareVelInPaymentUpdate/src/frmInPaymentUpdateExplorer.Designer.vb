@@ -227,7 +227,7 @@ Partial Class frmInPaymentUpdateExplorer
         Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDuplicate, Me.DeleteToolStripMenuItem, Me.MnuPrintPreview, Me.mnuClose})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
         Me.mnuDuplicate.Name = "mnuDuplicate"
-        Me.mnuDuplicate.Text = "&Edit"
+        Me.mnuDuplicate.Text = "Duplicate"
         Me.DeleteToolStripMenuItem.Text = "&Delete"
         Me.MnuPrintPreview.Name = "MnuPrintPreview"
         Me.MnuPrintPreview.Text = "&Print Preview"
