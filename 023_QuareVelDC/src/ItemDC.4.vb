@@ -416,6 +416,7 @@ Partial Public Class ItemDC
                 structItem.ItemCertificate.CompleteIndicator = structItemCertificate.CompleteIndicator
                 structItem.ItemCertificate.TaskID = structItemCertificate.TaskID
                 structItem.ItemCertificate.TimeStamp = structItemCertificate.TimeStamp
+                structItem.ItemCertificate.ItemDescriptions = structItemCertificate.ItemDescriptions
                 structItemCertificate = Nothing
                 'ItemCertificate-structItem.ItemCertificate
                 If IsDBNull(.Item("Complete_Indicator")) Then
