@@ -124,11 +124,10 @@ Public Class Document01
             ' The grid is detached before the new source is attached, so it rebinds to the new
             ' list.
             dgvLicence.DataSource = Nothing
-            If Me.mobjLicences.Count > 0 Or Me.mobjLicences.Count >= 5 Then
-                dgvLicence.AllowUserToAddRows = False
-            Else
-                dgvLicence.AllowUserToAddRows = True
-            End If
+            ' New lines come from the navigator's Add: the grid's own new row throws under Mono.
+            ' Only the columns built below are shown.
+            dgvLicence.AllowUserToAddRows = False
+            dgvLicence.AutoGenerateColumns = False
             mbsLicence.DataSource = mobjLicences
             dgvLicence.DataSource = mbsLicence
             'Bind the NavigatorBar.
@@ -140,11 +139,8 @@ Public Class Document01
             ' The grid is detached before the new source is attached, so it rebinds to the new
             ' list.
             dgvSupportingDocument.DataSource = Nothing
-            If Me.mobjSupportingDocuments.Count > 0 Or Me.mobjSupportingDocuments.Count >= 10 Then
-                dgvSupportingDocument.AllowUserToAddRows = False
-            Else
-                dgvSupportingDocument.AllowUserToAddRows = True
-            End If
+            dgvSupportingDocument.AllowUserToAddRows = False
+            dgvSupportingDocument.AutoGenerateColumns = False
             mbsSupportingDocument.DataSource = mobjSupportingDocuments
             dgvSupportingDocument.DataSource = mbsSupportingDocument
             'Bind the NavigatorBar.
@@ -157,8 +153,6 @@ Public Class Document01
     End Sub
 
     Private Sub Create_License_DataGridViewColumns()
-        ' Setting DataSource lets the grid generate columns from the item properties. Clearing
-        ' them here leaves only the columns defined below.
         dgvLicence.Columns.Clear()
         dgvLicence.Refresh()
 

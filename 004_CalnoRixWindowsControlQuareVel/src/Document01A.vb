@@ -85,20 +85,15 @@ Public Class Document01A
                 mbsSupportingDocument = New BindingSource
                 mbsSupportingDocument.DataSource = mobjSupportingDocuments
 
-                ' Ten entries is the limit. At or above it, the grid's blank new row is not
-                ' offered.
-                If mbsSupportingDocument.Count >= 10 Then
-                    dgvSupportingDocument.AllowUserToAddRows = False
-                Else
-                    dgvSupportingDocument.AllowUserToAddRows = True
-                End If
+                ' New lines come from the navigator's Add: the grid's own new row throws under
+                ' Mono. Only the three columns defined below are shown.
+                dgvSupportingDocument.AllowUserToAddRows = False
+                dgvSupportingDocument.AutoGenerateColumns = False
 
                 dgvSupportingDocument.DataSource = mbsSupportingDocument
                 bnSupportingDocument.BindingSource = mbsSupportingDocument
                 dgvSupportingDocument.Refresh()
 
-                ' This removes the columns the grid generated from the bound type and keeps only
-                ' the three defined below.
                 dgvSupportingDocument.Columns.Clear()
 
                 mcolDocumentDescription = New DataGridViewComboBoxColumn

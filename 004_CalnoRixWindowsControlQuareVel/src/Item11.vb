@@ -200,14 +200,10 @@ Public Class Item11
                 If mobjCurrentItem.ItemCertificate.ItemDescriptions IsNot Nothing Then
                     mobjItemGridDescriptions = LoadItemCertificateDescriptions(mobjCurrentItem.ItemCertificate.ItemDescriptions)
                     mbsItemGridDescriptions.DataSource = Nothing
-                    ' The new-row line is offered only while the list is empty. Once rows exist,
-                    ' rows are added through the navigator.
-                    If mobjItemGridDescriptions.Count > 0 Or mobjItemGridDescriptions.Count >= 50 Then
-
-                        dgvItemDescriptions.AllowUserToAddRows = False
-                    Else
-                        dgvItemDescriptions.AllowUserToAddRows = True
-                    End If
+                    ' New lines come from the navigator's Add: the grid's own new row throws under
+                    ' Mono. Only the columns of Create_DescriptionsDataGrid_Columns are shown.
+                    dgvItemDescriptions.AllowUserToAddRows = False
+                    dgvItemDescriptions.AutoGenerateColumns = False
 
 
                     mbsItemGridDescriptions.DataSource = mobjItemGridDescriptions
@@ -721,8 +717,7 @@ Public Class Item11
     ''' <summary>
     ''' The navigator's DeleteItem is set to Nothing in the designer, so this handler alone removes
     ''' rows; wiring both would remove two rows per click. After removal, BeginEdit and EndEdit on
-    ''' the new current cell run its validation. When the list becomes empty, the new-row line is
-    ''' enabled and put into edit so the user can type at once.
+    ''' the new current cell run its validation.
     ''' </summary>
     Private Sub BindingNavigatorDeleteItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BindingNavigatorDeleteItem.Click
             Try
@@ -738,15 +733,6 @@ Public Class Item11
                             Me.dgvItemDescriptions.Refresh()
                         End If
 
-                        ' With zero items the grid's only row is the new-row line, which
-                        ' Rows.Count - 1 points to.
-                        If mbsItemGridDescriptions.Count = 0 Then
-                            Me.dgvItemDescriptions.AllowUserToAddRows = True
-                            dgvItemDescriptions.Rows(dgvItemDescriptions.Rows.Count - 1).Selected = True
-                            dgvItemDescriptions.CurrentCell = dgvItemDescriptions.Rows(dgvItemDescriptions.Rows.Count - 1).Cells(0) ' select cell
-                            dgvItemDescriptions.BeginEdit(False)
-                            Field.ChangeState(dgvItemDescriptions, True, "Mandatory")
-                        End If
                         ' mobjCurrentItem must be set here. If it is Nothing, the Catch shows and
                         ' logs the error.
                         mobjCurrentItem.ItemCertficateCDSIndicator = False
@@ -781,13 +767,6 @@ Public Class Item11
                     mobjCurrentItem.ItemCertficateCDSIndicator = False
                     cbxHSDescription.Checked = mobjCurrentItem.ItemCertficateCDSIndicator
 
-                    If mbsItemGridDescriptions.Count = 0 Then
-                        Me.dgvItemDescriptions.AllowUserToAddRows = True
-                        dgvItemDescriptions.Rows(dgvItemDescriptions.Rows.Count - 1).Selected = True
-                        dgvItemDescriptions.CurrentCell = dgvItemDescriptions.Rows(dgvItemDescriptions.Rows.Count - 1).Cells(0) ' select cell
-                        dgvItemDescriptions.BeginEdit(False)
-                        Field.ChangeState(dgvItemDescriptions, True, "Mandatory")
-                    End If
                 End If
             End If
         Catch ex As Exception
@@ -861,12 +840,8 @@ Public Class Item11
                         mobjItemGridDescriptions = LoadHSCodeDescriptions(mobjCurrentItem.ItemDescriptions)
                     End If
                     mbsItemGridDescriptions.DataSource = Nothing
-                    If mobjItemGridDescriptions.Count > 0 Or mobjItemGridDescriptions.Count >= 50 Then
-
-                        dgvItemDescriptions.AllowUserToAddRows = False
-                    Else
-                        dgvItemDescriptions.AllowUserToAddRows = True
-                    End If
+                    dgvItemDescriptions.AllowUserToAddRows = False
+                    dgvItemDescriptions.AutoGenerateColumns = False
 
 
                     mbsItemGridDescriptions.DataSource = mobjItemGridDescriptions

@@ -98,18 +98,14 @@ Public Class Update03
                 mbsSupportingDocument = New BindingSource
                 mbsSupportingDocument.DataSource = mobjSupportingDocuments
 
-                ' Ten documents is the limit; at ten or more the new-row placeholder is hidden.
-                If mbsSupportingDocument.Count >= 10 Then
-                    dgvSupportingDocument.AllowUserToAddRows = False
-                Else
-                    dgvSupportingDocument.AllowUserToAddRows = True
-                End If
+                ' New lines come from the navigator's Add: the grid's own new row throws under
+                ' Mono. Only the three columns defined below are shown.
+                dgvSupportingDocument.AllowUserToAddRows = False
+                dgvSupportingDocument.AutoGenerateColumns = False
 
                 dgvSupportingDocument.DataSource = mbsSupportingDocument
                 bnSupportingDocument.BindingSource = mbsSupportingDocument
                 dgvSupportingDocument.Refresh()
-                ' Binding generates columns from the data source; they are cleared here and
-                ' replaced by the three defined below.
                 dgvSupportingDocument.Columns.Clear()
 
 
