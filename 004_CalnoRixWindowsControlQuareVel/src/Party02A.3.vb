@@ -519,7 +519,7 @@ Partial Public Class Party02A
         Dim dtbSource As DataTable = Nothing
 
         Try
-            If Len(ctlComboBox.Text.Trim()) <> 0 Then mobjPartyOutCarrier.CRNumber = ctlComboBox.Text
+            If Len(ctlComboBox.Text.Trim()) <> 0 Then mobjPartyOutCarrier.PartyCRNumber = ctlComboBox.Text
 
             iPartyTrader = New PartyTraderDC
             dstDataSet = iPartyTrader.LoadProxy

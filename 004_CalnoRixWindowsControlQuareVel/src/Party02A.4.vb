@@ -269,7 +269,7 @@ Partial Public Class Party02A
 
         Try
             If Len(lobj_CordComboBox.Text.Trim) Then
-                mobjPartyExporter.CRNumber = lobj_CordComboBox.Text
+                mobjPartyExporter.PartyCRNumber = lobj_CordComboBox.Text
             End If
 
             lio_PartyTrader = New PartyTraderDC()

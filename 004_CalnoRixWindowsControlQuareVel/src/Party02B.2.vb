@@ -20,7 +20,7 @@ Partial Public Class Party02B
 			' Non-blank typed text is stored before the list is reloaded. Blank text leaves the
 			' stored value as it was.
 			If Len(objCmb.Text.Trim) <> 0 Then
-				mobjPartyOutCarrier.CRNumber = objCmb.Text
+				mobjPartyOutCarrier.PartyCRNumber = objCmb.Text
 			End If
 
 			' A new data access object is made for each call, and the reference is dropped right

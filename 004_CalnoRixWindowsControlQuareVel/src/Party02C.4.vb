@@ -323,7 +323,7 @@ Partial Public Class Party02C
 
         Try
             If (Len(objComboBox.Text.Trim) <> 0) Then
-                mobjPartyExporter.CRNumber = objComboBox.Text
+                mobjPartyExporter.PartyCRNumber = objComboBox.Text
             End If
 
             objIPartyTrader = New PartyTraderDC

@@ -679,7 +679,7 @@ Public Class Party02D
         tblTempTable = Nothing
         Try
             If Len(cmbCurrent.Text.Trim) <> 0 Then
-                mobjPartyOutCarrier.CRNumber = cmbCurrent.Text
+                mobjPartyOutCarrier.PartyCRNumber = cmbCurrent.Text
             End If
             trdrDC = New PartyTraderDC
             trdrDS = trdrDC.LoadProxy
@@ -1034,7 +1034,7 @@ Public Class Party02D
         tblTempTable = Nothing
         Try
             If Len(cmbCurrent.Text.Trim) <> 0 Then
-                mobjPartyExporter.CRNumber = cmbCurrent.Text
+                mobjPartyExporter.PartyCRNumber = cmbCurrent.Text
             End If
             trdrDC = New PartyTraderDC
             trdrDS = trdrDC.LoadProxy

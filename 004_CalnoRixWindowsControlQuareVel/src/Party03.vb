@@ -603,7 +603,7 @@ Public Class Party03
 
         Try
             If Len(objComboBox.Text.Trim) <> 0 Then
-                mobjPartyInCarrier.CRNumber = objComboBox.Text
+                mobjPartyInCarrier.PartyCRNumber = objComboBox.Text
             End If
             objPartyTrader = New TradEConnectDC.PartyTraderDC
             objDS = objPartyTrader.LoadProxy
@@ -906,7 +906,7 @@ Public Class Party03
 
         Try
             If Len(objComboBox.Text.Trim) <> 0 Then
-                mobjPartyImporter.CRNumber = objComboBox.Text
+                mobjPartyImporter.PartyCRNumber = objComboBox.Text
             End If
             objPartyTrader = New TradEConnectDC.PartyTraderDC
             objDS = objPartyTrader.LoadProxy
@@ -1231,7 +1231,7 @@ Public Class Party03
 
         Try
             If Len(objComboBox.Text.Trim) <> 0 Then
-                mobjPartyClaimant.CRNumber = objComboBox.Text
+                mobjPartyClaimant.PartyCRNumber = objComboBox.Text
             End If
             objPartyTrader = New TradEConnectDC.PartyTraderDC
             objDS = objPartyTrader.LoadProxy

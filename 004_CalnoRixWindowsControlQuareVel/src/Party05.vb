@@ -459,7 +459,7 @@ Public Class Party05
         Try
             'User can input his own data
             If Len(objCombo.Text.Trim) <> 0 Then
-                mobjPartyHandlingAgent.CRNumber = objCombo.Text    'CRNumber
+                mobjPartyHandlingAgent.PartyCRNumber = objCombo.Text
             End If
 
             iPartyTrader = New TradEConnectDC.PartyTraderDC
