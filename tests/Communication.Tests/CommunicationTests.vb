@@ -26,7 +26,7 @@ Public Class CommunicationTests
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MHAccess.exe"), Path.Combine(mstrComm, "MHAccess.exe"))
         Sql("DELETE FROM ttec_configuration_code")
         InsertRow("ttec_configuration_code", "Company_CR_Number", CR, "Communication_Directory", mstrComm)
-        For Each strTable As String In {"TTEC_TED_TRADENET_MESSAGE", "TTEC_TED_HEADER", "TTEC_TED_PERMIT", "TTEC_TED_SUPPORTING_DOC_REF"}
+        For Each strTable As String In {"TTEC_TED_TRADENET_MESSAGE", "TTEC_TED_HEADER", "TTEC_TED_PERMIT", "TTEC_TED_SUPPORTING_DOC_REF", "TTEC_TED_UPDATE", "TTEC_TED_REFUND"}
             Sql("DELETE FROM " & strTable & " WHERE CR_Number = @p0", CR)
         Next
         ' Mono's file dialog opens in its last folder, else the desktop folder, and stops at a message
@@ -78,6 +78,10 @@ Public Class CommunicationTests
     Public Sub OutTraySendsTheDeclarationsMovedToItThroughTheClient()
         StoreDeclaration("TSTSEND1", "IPTDEC", "C")
         StoreDeclaration("TSTSEND2", "OUTDEC", "C")
+        ' A refund: an update of a permit, whose update record holds the refund.
+        StoreDeclaration("TSTSEND3", "IPTUPD", "C")
+        InsertRow("TTEC_TED_UPDATE", "Job_Number", "TSTSEND3", "CR_Number", CR, "User_ID", USR, "Update_Indicator_Code", "PRS", "Update_Permit_Number", "AB12345678C")
+        InsertRow("TTEC_TED_REFUND", "Job_Number", "TSTSEND3", "CR_Number", CR, "User_ID", USR, "Reason_Code", "RF04")
         Dim frm As Form = OpenOutTray()
         Find(Of Button)(frm, "btnAAR").PerformClick()
         Find(Of Button)(frm, "btnSend").PerformClick()
@@ -85,15 +89,18 @@ Public Class CommunicationTests
         Dim strSent As String = File.ReadAllText(Path.Combine(mstrComm, "send.xml"))
         Assert.Contains("TSTSEND1", strSent)
         Assert.Contains("TSTSEND2", strSent)
+        Assert.Contains("AB12345678C", strSent)
+        Assert.Contains("RF04", strSent)
         Assert.Single(Directory.GetFiles(Path.Combine(mstrComm, "outbox"), "*_send.xml"))
         Assert.Equal("S", Status("TSTSEND1"))
         Assert.Equal("S", Status("TSTSEND2"))
+        Assert.Equal("S", Status("TSTSEND3"))
         Using zip As ZipArchive = ZipFile.OpenRead(Directory.GetFiles(Path.Combine(mstrComm, "outmsg"), "Archive.*.zip").Single)
             Assert.Contains("send.xml", zip.Entries.Select(Function(z) z.Name))
         End Using
         ' The send report was shown over MHXData.xml, one message element for each job.
         Assert.Contains(mlstDialogs, Function(s) s.StartsWith("frmReportViewer"))
-        Assert.Equal(3, Xml.Linq.XDocument.Load(Path.Combine(CalnoRixRegReader.getDatabaseDirectory, "MHXData.xml")).Root.Elements.Count)
+        Assert.Equal(4, Xml.Linq.XDocument.Load(Path.Combine(CalnoRixRegReader.getDatabaseDirectory, "MHXData.xml")).Root.Elements.Count)
         Assert.True(frm.IsDisposed)
     End Sub
 

@@ -65,14 +65,10 @@ Public Class CreateXMLTests
         For Each strMessageType As String In {"IPTUPD", "INPUPD", "OUTUPD", "TNPUPD"}
             Dim strJob As String = "TST" & strMessageType
             StoreDeclaration(strJob, strMessageType)
-            For Each strTable As String In {"TTEC_TED_UPDATE", "TTEC_TED_REFUND"}
-                Sql("DELETE FROM " & strTable & " WHERE Job_Number = @p0", strJob)
-            Next
+            Sql("DELETE FROM TTEC_TED_UPDATE WHERE Job_Number = @p0", strJob)
             InsertRow("TTEC_TED_UPDATE", {"Job_Number", strJob, "CR_Number", CR, "User_ID", USR, "Update_Indicator_Code", "AME", "Update_Permit_Number", "P" & strMessageType})
             objMessages.Add(New TradeNetMessage(strJob, CR, USR, strMessageType, False))
         Next
-        ' A refund is an IPTUPD whose update record holds the refund.
-        InsertRow("TTEC_TED_REFUND", {"Job_Number", "TSTIPTUPD", "CR_Number", CR, "User_ID", USR, "Reason_Code", "RF04"})
 
         NewTradeNetDeclarationXML.WriteNewTradeNetDeclaration("041", "SENDER01", "TRADENET", 4, objMessages, mstrDirectory, "24030405060702")
         Dim ds As New DataSet
@@ -80,7 +76,6 @@ Public Class CreateXMLTests
 
         Assert.Equal({"PINPUPD", "PIPTUPD", "POUTUPD", "PTNPUPD"}, ds.Tables("Update").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("UpdatePermitNumber"))).OrderBy(Function(s) s).ToArray)
         Assert.Equal(8, ds.Tables("Party").Rows.Count)
-        Assert.Contains("RF04", ds.Tables("Refund").Rows.Cast(Of DataRow).Select(Function(r) Convert.ToString(r("ReasonCode"))))
     End Sub
 
     <Fact>
