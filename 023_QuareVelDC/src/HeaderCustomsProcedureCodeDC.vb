@@ -1898,51 +1898,51 @@ Public Class HeaderCustomsProcedureCodeDC
             ' A local Integer starts at 0, so filling begins at index 0 on every call.
             Dim intCounter As Integer
 
-            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(1).Rows
+            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(0).Rows
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).JobNumber = _
-                                Convert.ToString(objDataRow.Item("Job_Number"))
+                                Convert.ToString(objSubDataRow.Item("Job_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CRNumber = _
-                                Convert.ToString(objDataRow.Item("CR_Number"))
+                                Convert.ToString(objSubDataRow.Item("CR_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).UserID = _
-                                Convert.ToString(objDataRow.Item("User_ID"))
+                                Convert.ToString(objSubDataRow.Item("User_ID"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).SequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Sequence_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CustomsProcedureCode = _
-                                Convert.ToString(objDataRow.Item("CustomsProcedureCode"))
+                                Convert.ToString(objSubDataRow.Item("CustomsProcedureCode"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).AdditionalSequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Additional_Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Additional_Sequence_Number"))
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeOne = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_One"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_One"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeTwo = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Two"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Two"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeThree = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Three"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Three"))
 
                 ' A NULL Complete_Indicator reads as False instead of reaching
                 ' Convert.ToBoolean.
-                If IsDBNull(objDataRow.Item("Complete_Indicator")) Then
+                If IsDBNull(objSubDataRow.Item("Complete_Indicator")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = False
 
                 Else
-                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objDataRow.Item("Complete_Indicator"))
+                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objSubDataRow.Item("Complete_Indicator"))
                 End If
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TaskID = _
-                                Convert.ToString(objDataRow.Item("Task_ID"))
+                                Convert.ToString(objSubDataRow.Item("Task_ID"))
 
                 ' Date cannot hold NULL, so a NULL Time_Stamp becomes
                 ' CalnoRixConstant.MinDate().
-                If IsDBNull(objDataRow.Item("Time_Stamp")) Then
+                If IsDBNull(objSubDataRow.Item("Time_Stamp")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = CalnoRixConstant.MinDate()
 
                 Else
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = _
-                                    Convert.ToDateTime(objDataRow.Item("Time_Stamp"))
+                                    Convert.ToDateTime(objSubDataRow.Item("Time_Stamp"))
 
                 End If
 
@@ -2101,47 +2101,47 @@ Public Class HeaderCustomsProcedureCodeDC
             Dim objSubDataRow As DataRow
             Dim intCounter As Integer
 
-            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(1).Rows
+            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(0).Rows
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).JobNumber = _
-                                Convert.ToString(objDataRow.Item("Job_Number"))
+                                Convert.ToString(objSubDataRow.Item("Job_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CRNumber = _
-                                Convert.ToString(objDataRow.Item("CR_Number"))
+                                Convert.ToString(objSubDataRow.Item("CR_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).UserID = _
-                                Convert.ToString(objDataRow.Item("User_ID"))
+                                Convert.ToString(objSubDataRow.Item("User_ID"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).SequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Sequence_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CustomsProcedureCode = _
-                                Convert.ToString(objDataRow.Item("CustomsProcedureCode"))
+                                Convert.ToString(objSubDataRow.Item("CustomsProcedureCode"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).AdditionalSequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Additional_Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Additional_Sequence_Number"))
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeOne = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_One"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_One"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeTwo = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Two"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Two"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeThree = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Three"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Three"))
 
-                If IsDBNull(objDataRow.Item("Complete_Indicator")) Then
+                If IsDBNull(objSubDataRow.Item("Complete_Indicator")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = False
 
                 Else
-                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objDataRow.Item("Complete_Indicator"))
+                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objSubDataRow.Item("Complete_Indicator"))
                 End If
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TaskID = _
-                                Convert.ToString(objDataRow.Item("Task_ID"))
+                                Convert.ToString(objSubDataRow.Item("Task_ID"))
 
-                If IsDBNull(objDataRow.Item("Time_Stamp")) Then
+                If IsDBNull(objSubDataRow.Item("Time_Stamp")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = CalnoRixConstant.MinDate()
 
                 Else
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = _
-                                    Convert.ToDateTime(objDataRow.Item("Time_Stamp"))
+                                    Convert.ToDateTime(objSubDataRow.Item("Time_Stamp"))
 
                 End If
 
@@ -2281,47 +2281,47 @@ Public Class HeaderCustomsProcedureCodeDC
             Dim objSubDataRow As DataRow
             Dim intCounter As Integer
 
-            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(1).Rows
+            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(0).Rows
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).JobNumber = _
-                                Convert.ToString(objDataRow.Item("Job_Number"))
+                                Convert.ToString(objSubDataRow.Item("Job_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CRNumber = _
-                                Convert.ToString(objDataRow.Item("CR_Number"))
+                                Convert.ToString(objSubDataRow.Item("CR_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).UserID = _
-                                Convert.ToString(objDataRow.Item("User_ID"))
+                                Convert.ToString(objSubDataRow.Item("User_ID"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).SequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Sequence_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CustomsProcedureCode = _
-                                Convert.ToString(objDataRow.Item("CustomsProcedureCode"))
+                                Convert.ToString(objSubDataRow.Item("CustomsProcedureCode"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).AdditionalSequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Additional_Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Additional_Sequence_Number"))
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeOne = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_One"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_One"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeTwo = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Two"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Two"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeThree = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Three"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Three"))
 
-                If IsDBNull(objDataRow.Item("Complete_Indicator")) Then
+                If IsDBNull(objSubDataRow.Item("Complete_Indicator")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = False
 
                 Else
-                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objDataRow.Item("Complete_Indicator"))
+                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objSubDataRow.Item("Complete_Indicator"))
                 End If
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TaskID = _
-                                Convert.ToString(objDataRow.Item("Task_ID"))
+                                Convert.ToString(objSubDataRow.Item("Task_ID"))
 
-                If IsDBNull(objDataRow.Item("Time_Stamp")) Then
+                If IsDBNull(objSubDataRow.Item("Time_Stamp")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = CalnoRixConstant.MinDate()
 
                 Else
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = _
-                                    Convert.ToDateTime(objDataRow.Item("Time_Stamp"))
+                                    Convert.ToDateTime(objSubDataRow.Item("Time_Stamp"))
 
                 End If
 
@@ -2477,47 +2477,47 @@ Public Class HeaderCustomsProcedureCodeDC
             ' Starts at 0 for each call, so the array is filled from its first element.
             Dim intCounter As Integer = 0
 
-            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(1).Rows
+            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(0).Rows
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).JobNumber = _
-                                Convert.ToString(objDataRow.Item("Job_Number"))
+                                Convert.ToString(objSubDataRow.Item("Job_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CRNumber = _
-                                Convert.ToString(objDataRow.Item("CR_Number"))
+                                Convert.ToString(objSubDataRow.Item("CR_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).UserID = _
-                                Convert.ToString(objDataRow.Item("User_ID"))
+                                Convert.ToString(objSubDataRow.Item("User_ID"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).SequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Sequence_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CustomsProcedureCode = _
-                                Convert.ToString(objDataRow.Item("CustomsProcedureCode"))
+                                Convert.ToString(objSubDataRow.Item("CustomsProcedureCode"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).AdditionalSequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Additional_Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Additional_Sequence_Number"))
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeOne = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_One"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_One"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeTwo = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Two"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Two"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeThree = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Three"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Three"))
 
-                If IsDBNull(objDataRow.Item("Complete_Indicator")) Then
+                If IsDBNull(objSubDataRow.Item("Complete_Indicator")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = False
 
                 Else
-                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objDataRow.Item("Complete_Indicator"))
+                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objSubDataRow.Item("Complete_Indicator"))
                 End If
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TaskID = _
-                                Convert.ToString(objDataRow.Item("Task_ID"))
+                                Convert.ToString(objSubDataRow.Item("Task_ID"))
 
-                If IsDBNull(objDataRow.Item("Time_Stamp")) Then
+                If IsDBNull(objSubDataRow.Item("Time_Stamp")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = CalnoRixConstant.MinDate()
 
                 Else
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = _
-                                    Convert.ToDateTime(objDataRow.Item("Time_Stamp"))
+                                    Convert.ToDateTime(objSubDataRow.Item("Time_Stamp"))
 
                 End If
 
@@ -2657,47 +2657,47 @@ Public Class HeaderCustomsProcedureCodeDC
             Dim objSubDataRow As DataRow
             Dim intCounter As Integer = 0
 
-            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(1).Rows
+            For Each objSubDataRow In dsHeaderCustomsProcessingCode.Tables(0).Rows
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).JobNumber = _
-                                Convert.ToString(objDataRow.Item("Job_Number"))
+                                Convert.ToString(objSubDataRow.Item("Job_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CRNumber = _
-                                Convert.ToString(objDataRow.Item("CR_Number"))
+                                Convert.ToString(objSubDataRow.Item("CR_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).UserID = _
-                                Convert.ToString(objDataRow.Item("User_ID"))
+                                Convert.ToString(objSubDataRow.Item("User_ID"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).SequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Sequence_Number"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CustomsProcedureCode = _
-                                Convert.ToString(objDataRow.Item("CustomsProcedureCode"))
+                                Convert.ToString(objSubDataRow.Item("CustomsProcedureCode"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).AdditionalSequenceNumber = _
-                                Convert.ToInt32(objDataRow.Item("Additional_Sequence_Number"))
+                                Convert.ToInt32(objSubDataRow.Item("Additional_Sequence_Number"))
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeOne = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_One"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_One"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeTwo = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Two"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Two"))
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).ProcessingCodeThree = _
-                                Convert.ToString(objDataRow.Item("Processing_Code_Three"))
+                                Convert.ToString(objSubDataRow.Item("Processing_Code_Three"))
 
-                If IsDBNull(objDataRow.Item("Complete_Indicator")) Then
+                If IsDBNull(objSubDataRow.Item("Complete_Indicator")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = False
 
                 Else
-                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objDataRow.Item("Complete_Indicator"))
+                    sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).CompleteIndicator = Convert.ToBoolean(objSubDataRow.Item("Complete_Indicator"))
                 End If
 
                 sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TaskID = _
-                                Convert.ToString(objDataRow.Item("Task_ID"))
+                                Convert.ToString(objSubDataRow.Item("Task_ID"))
 
-                If IsDBNull(objDataRow.Item("Time_Stamp")) Then
+                If IsDBNull(objSubDataRow.Item("Time_Stamp")) Then
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = CalnoRixConstant.MinDate()
 
                 Else
 
                     sHeaderCustomsProcedureCode.CustomsProcessingCodes(intCounter).TimeStamp = _
-                                    Convert.ToDateTime(objDataRow.Item("Time_Stamp"))
+                                    Convert.ToDateTime(objSubDataRow.Item("Time_Stamp"))
 
                 End If
 

@@ -1958,7 +1958,7 @@ Public Class HeaderCustomsProcessingCodeDC
                                             " FROM ttec_ted_header_customs_processing_code" & _
                                             " WHERE (Job_Number = @Job_Number" & _
                                             " AND CR_Number = @CR_Number" & _
-                                            " AND User_ID = @User_ID )"
+                                            " AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -2071,7 +2071,7 @@ Public Class HeaderCustomsProcessingCodeDC
                                " FROM ttec_ted_header_customs_processing_code" & _
                                " WHERE (Job_Number = @Job_Number" & _
                                " AND CR_Number = @CR_Number" & _
-                               " AND User_ID = @User_ID )"
+                               " AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)

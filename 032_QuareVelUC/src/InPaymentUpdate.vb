@@ -555,6 +555,15 @@ Public Class InPaymentUpdate
                 Next
             End If
 
+            If objForm.HeaderCustomsProcedureCodes Is Nothing = False Then
+                For i = 0 To objForm.HeaderCustomsProcedureCodes.Count - 1
+                    objForm.HeaderCustomsProcedureCodes.Item(i).JobNumber = strJobNumber
+                    For j = 0 To objForm.HeaderCustomsProcedureCodes.Item(i).HeaderCustomsProcessingCodes.Count - 1
+                        objForm.HeaderCustomsProcedureCodes.Item(i).HeaderCustomsProcessingCodes.Item(j).JobNumber = strJobNumber
+                    Next
+                Next
+            End If
+
             If Not objForm.Cargo Is Nothing Then
                 objForm.Cargo.JobNumber = strJobNumber
                 ' The packing type is remapped as well: "1", "2" and "4" become "5", "3" becomes
