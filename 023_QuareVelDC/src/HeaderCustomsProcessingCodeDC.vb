@@ -1958,13 +1958,17 @@ Public Class HeaderCustomsProcessingCodeDC
                                             " FROM ttec_ted_header_customs_processing_code" & _
                                             " WHERE (Job_Number = @Job_Number" & _
                                             " AND CR_Number = @CR_Number" & _
-                                            " AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
+                                            " AND User_ID = @User_ID )"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
                     End With
                     sqliteAdapter.Fill(dsHeaderCustomsProcessingCode)
+                    ' The query keys on the job; only this sequence number's processing codes are kept.
+                    For Each objRow As DataRow In dsHeaderCustomsProcessingCode.Tables(0).Select("Sequence_Number <> " & intSequenceNumber)
+                        dsHeaderCustomsProcessingCode.Tables(0).Rows.Remove(objRow)
+                    Next
 
                     sqliteCmd = Nothing
 
@@ -2071,13 +2075,17 @@ Public Class HeaderCustomsProcessingCodeDC
                                " FROM ttec_ted_header_customs_processing_code" & _
                                " WHERE (Job_Number = @Job_Number" & _
                                " AND CR_Number = @CR_Number" & _
-                               " AND User_ID = @User_ID AND Sequence_Number = @Sequence_Number)"
+                               " AND User_ID = @User_ID )"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
                 .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
             End With
             sqliteAdapter.Fill(dsHeaderCustomsProcessingCode)
+            ' The query keys on the job; only this sequence number's processing codes are kept.
+            For Each objRow As DataRow In dsHeaderCustomsProcessingCode.Tables(0).Select("Sequence_Number <> " & intSequenceNumber)
+                dsHeaderCustomsProcessingCode.Tables(0).Rows.Remove(objRow)
+            Next
             sqliteCmd = Nothing
         Catch sqliteEx As SQLiteException
             MessageBox.Show("Customs Processing Code - " & sqliteEx.Message, "Load Customs Processing Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
