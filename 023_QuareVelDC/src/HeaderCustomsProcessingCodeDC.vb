@@ -1965,6 +1965,10 @@ Public Class HeaderCustomsProcessingCodeDC
                         .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
                     End With
                     sqliteAdapter.Fill(dsHeaderCustomsProcessingCode)
+                    ' The query keys on the job; only this sequence number's processing codes are kept.
+                    For Each objRow As DataRow In dsHeaderCustomsProcessingCode.Tables(0).Select("Sequence_Number <> " & intSequenceNumber)
+                        dsHeaderCustomsProcessingCode.Tables(0).Rows.Remove(objRow)
+                    Next
 
                     sqliteCmd = Nothing
 
@@ -2078,6 +2082,10 @@ Public Class HeaderCustomsProcessingCodeDC
                 .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
             End With
             sqliteAdapter.Fill(dsHeaderCustomsProcessingCode)
+            ' The query keys on the job; only this sequence number's processing codes are kept.
+            For Each objRow As DataRow In dsHeaderCustomsProcessingCode.Tables(0).Select("Sequence_Number <> " & intSequenceNumber)
+                dsHeaderCustomsProcessingCode.Tables(0).Rows.Remove(objRow)
+            Next
             sqliteCmd = Nothing
         Catch sqliteEx As SQLiteException
             MessageBox.Show("Customs Processing Code - " & sqliteEx.Message, "Load Customs Processing Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
