@@ -13,6 +13,7 @@ Public Class Header03
     Friend WithEvents bnCustomsProcedureCodes As BindingNavigator
     Friend WithEvents dgvCustomsProcedureCodes As DataGridView
     Friend WithEvents dgvCustomsProcessingCodes As DataGridView
+    Friend WithEvents bnCustomsProcessingCodes As BindingNavigator
 
     Private mobjHeader As Global.QuareVel.UC.Header
     Private mobjCustomsProcedureCodes As Global.QuareVel.UC.HeaderCustomsProcedureCodes
@@ -36,7 +37,9 @@ Public Class Header03
             dgvCustomsProcedureCodes.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = astrColumn(0), .HeaderText = astrColumn(1), .Name = astrColumn(0), .Width = CInt(astrColumn(2))})
         Next
         Add_Label(Me, "Processing Codes of the Customs Procedure Code :", 6, 218)
-        dgvCustomsProcessingCodes = Place(Me, "dgvCustomsProcessingCodes", New DataGridView With {.AutoGenerateColumns = False}, 6, 236, 835, 110)
+        ' New processing codes come from the navigator's "+": the grid's own new row throws under Mono.
+        bnCustomsProcessingCodes = Place(Me, "bnCustomsProcessingCodes", New BindingNavigator(True) With {.Dock = DockStyle.None}, 330, 210, 300, 25)
+        dgvCustomsProcessingCodes = Place(Me, "dgvCustomsProcessingCodes", New DataGridView With {.AutoGenerateColumns = False, .AllowUserToAddRows = False}, 6, 236, 835, 110)
         For Each strMember As String In New String() {"ProcessingCodeOne", "ProcessingCodeTwo", "ProcessingCodeThree"}
             dgvCustomsProcessingCodes.Columns.Add(New DataGridViewTextBoxColumn With {.DataPropertyName = strMember, .HeaderText = "Processing Code " & strMember.Substring(14), .Name = strMember, .Width = 250, .MaxInputLength = 10})
         Next
@@ -90,10 +93,13 @@ Public Class Header03
         Load_List(cmbCustomsProcedureCode, New String() {"CustomsProcedureShortCode_List"}, mtblCustomsProcedureCodeLinkHS)
         If mbsCustomsProcedureCodes Is Nothing Then
             mbsCustomsProcedureCodes = New BindingSource(mobjCustomsProcedureCodes, "")
-            mbsCustomsProcessingCodes = New BindingSource(mbsCustomsProcedureCodes, "HeaderCustomsProcessingCodes")
+            ' The processing codes are those of the current code (CurrentChanged): Mono makes a
+            ' BindingSource chained through the list property a list of lists.
+            mbsCustomsProcessingCodes = New BindingSource(New Global.QuareVel.UC.HeaderCustomsProcessingCodes, "")
             dgvCustomsProcedureCodes.DataSource = mbsCustomsProcedureCodes
             bnCustomsProcedureCodes.BindingSource = mbsCustomsProcedureCodes
             dgvCustomsProcessingCodes.DataSource = mbsCustomsProcessingCodes
+            bnCustomsProcessingCodes.BindingSource = mbsCustomsProcessingCodes
         End If
         mbsCustomsProcedureCodes.DataSource = mobjCustomsProcedureCodes
         mbsCustomsProcedureCodes_CurrentChanged(mbsCustomsProcedureCodes, EventArgs.Empty)
@@ -103,6 +109,7 @@ Public Class Header03
         Dim objCode As Global.QuareVel.UC.HeaderCustomsProcedureCode = TryCast(mbsCustomsProcedureCodes.Current, Global.QuareVel.UC.HeaderCustomsProcedureCode)
         mobjCustomsProcessingCodes = Nothing
         cmbCustomsProcedureCode.Text = ""
+        mbsCustomsProcessingCodes.DataSource = If(objCode Is Nothing, New Global.QuareVel.UC.HeaderCustomsProcessingCodes, objCode.HeaderCustomsProcessingCodes)
         If objCode Is Nothing Then Exit Sub
         mobjCustomsProcessingCodes = objCode.HeaderCustomsProcessingCodes
         cmbCustomsProcedureCode.Text = Join(New String() {objCode.CustomsProcedureShortCode, objCode.CustomsProcedureCode, objCode.AdditionalProcedureCode, objCode.Description}, "|")
@@ -120,6 +127,15 @@ Public Class Header03
         End If
         objCode.SequenceNumber = mbsCustomsProcedureCodes.Count + 1
         e.NewObject = objCode
+    End Sub
+
+    ''' <summary>
+    ''' The new customs procedure code becomes the current one: Mono's AddNew leaves the position
+    ''' where it was, and moves to a first code without CurrentChanged.
+    ''' </summary>
+    Private Sub mbsCustomsProcedureCodes_ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs) Handles mbsCustomsProcedureCodes.ListChanged
+        If e.ListChangedType <> ListChangedType.ItemAdded Then Exit Sub
+        If mbsCustomsProcedureCodes.Position = e.NewIndex Then mbsCustomsProcedureCodes_CurrentChanged(sender, EventArgs.Empty) Else mbsCustomsProcedureCodes.Position = e.NewIndex
     End Sub
 
     Private Sub mbsCustomsProcessingCodes_AddingNew(ByVal sender As Object, ByVal e As AddingNewEventArgs) Handles mbsCustomsProcessingCodes.AddingNew

@@ -15,15 +15,16 @@ Public Class CustomsProcedureCodeTests
         WithDialogs(Sub()
                         Dim frm As frmInPaymentDeclaration = DeclarationTests.OpenNewDeclaration(strJob)
                         frm.Show()
-                        Dim dgvCodes As DataGridView = CType(frm.Controls.Find("dgvCustomsProcedureCodes", True)(0), DataGridView)
+                        Dim dgvProcessing As DataGridView = CType(frm.Controls.Find("dgvCustomsProcessingCodes", True)(0), DataGridView)
                         For i As Integer = 0 To 1
                             CType(frm.Controls.Find("bnCustomsProcedureCodes", True)(0), BindingNavigator).AddNewItem.PerformClick()
-                            dgvCodes.CurrentCell = dgvCodes.Rows(i).Cells(0)
                             Fill(frm, "cmbCustomsProcedureCode", astrCode(i))
-                            ' Its processing code, with the keys the section gives one (under Mono the
-                            ' section's processing code grid is bound to a list of lists and adds no row).
-                            Dim objCode As QuareVel.UC.HeaderCustomsProcedureCode = CType(CType(dgvCodes.DataSource, BindingSource).Current, QuareVel.UC.HeaderCustomsProcedureCode)
-                            objCode.HeaderCustomsProcessingCodes.Add(New QuareVel.UC.HeaderCustomsProcessingCode With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = objCode.SequenceNumber, .CustomsProcedureCode = objCode.CustomsProcedureCode, .AdditionalSequenceNumber = 1, .ProcessingCodeOne = "PC" & (i + 1)})
+                            ' Its processing code: "+" above the processing code grid, then the new line.
+                            CType(frm.Controls.Find("bnCustomsProcessingCodes", True)(0), BindingNavigator).AddNewItem.PerformClick()
+                            dgvProcessing.CurrentCell = dgvProcessing.Rows(0).Cells(0)
+                            dgvProcessing.BeginEdit(True)
+                            dgvProcessing.EditingControl.Text = "PC" & (i + 1)
+                            dgvProcessing.EndEdit()
                         Next
                         DeclarationTests.PressSave(frm)
                     End Sub)
@@ -37,10 +38,10 @@ Public Class CustomsProcedureCodeTests
         Dim lstMessages As List(Of String) = WithDialogs(Sub() Item(frmExplorer, "EditToolStripMenuItem1").PerformClick(),
                                                          Sub(frmDeclaration)
                                                              Dim dgvCodes As DataGridView = CType(frmDeclaration.Controls.Find("dgvCustomsProcedureCodes", True)(0), DataGridView)
-                                                             Dim objSection As CalnoRix.Windows.Control.QuareVel.Header03 = CType(frmDeclaration.Controls.Find("Header031", True)(0), CalnoRix.Windows.Control.QuareVel.Header03)
+                                                             Dim dgvProcessing As DataGridView = CType(frmDeclaration.Controls.Find("dgvCustomsProcessingCodes", True)(0), DataGridView)
                                                              For i As Integer = 0 To dgvCodes.Rows.Count - 1
                                                                  dgvCodes.CurrentCell = dgvCodes.Rows(i).Cells(0)
-                                                                 lstShown.Add(frmDeclaration.Controls.Find("cmbCustomsProcedureCode", True)(0).Text & ":" & String.Join(",", objSection.PermitCustomsProcedureCodes(i).HeaderCustomsProcessingCodes.Select(Function(c) c.ProcessingCodeOne)))
+                                                                 lstShown.Add(frmDeclaration.Controls.Find("cmbCustomsProcedureCode", True)(0).Text & ":" & String.Join(",", dgvProcessing.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value)))
                                                              Next
                                                              frmDeclaration.Close()
                                                          End Sub, "SAVE your declaration")
