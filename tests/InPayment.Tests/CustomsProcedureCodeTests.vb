@@ -1,9 +1,8 @@
 Imports QuareVel.InPayment
-Imports QuareVel.InPaymentUpdate
 
 ''' <summary>
 ''' The customs procedure codes of the IPTDEC header section (Header03): chosen, saved and reopened
-''' from the explorer, and carried into amendments (IPTUPD).
+''' from the explorer (their duplicate in amendments: UpdateDuplicateTests).
 ''' </summary>
 Public Class CustomsProcedureCodeTests
 
@@ -47,50 +46,6 @@ Public Class CustomsProcedureCodeTests
                                                          End Sub, "SAVE your declaration")
         frmExplorer.Close()
         Assert.True(lstShown.SequenceEqual({astrCode(0) & ":PC1", astrCode(1) & ":PC2"}), String.Join(" / ", lstShown) & " | " & String.Join(" | ", lstMessages))
-    End Sub
-
-    Private Shared Sub PressUpdateSave(ByVal frmUpdate As Form)
-        CType(frmUpdate.Controls.Find("tsInPaymentUpdate", True)(0), ToolStrip).Items("tsbbtnSave").PerformClick()
-    End Sub
-
-    ''' <summary>
-    ''' A permit with a customs procedure code is listed for amendment; the amendment, and its
-    ''' duplicate in the update explorer, each keep the code under their own job.
-    ''' </summary>
-    <Fact>
-    Public Sub AmendmentAndItsDuplicateKeepTheCustomsProcedureCodeUnderTheirOwnJob()
-        EnsureAccount()
-        Dim strPermitNumber As String = "C" & Date.Now.ToString("MMddHHmmss")
-        Dim strPermitJob As String = PermitTests.ReceivePermit(strPermitNumber)
-        Dim objCode As New QuareVel.UC.HeaderCustomsProcedureCode With {.JobNumber = strPermitJob, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = 1, .CustomsProcedureShortCode = "IPTCPC1", .CustomsProcedureCode = "C4000", .AdditionalProcedureCode = "A01", .Description = "RELEASE"}
-        objCode.HeaderCustomsProcessingCodes.Add(New QuareVel.UC.HeaderCustomsProcessingCode With {.JobNumber = strPermitJob, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = 1, .CustomsProcedureCode = "C4000", .AdditionalSequenceNumber = 1, .ProcessingCodeOne = "PC1"})
-        objCode.Save()
-        Using frm As New frmInPaymentUpdateReference
-            frm.DisplayCRNumber = CRNumber
-            frm.DisplayUserID = UserID
-            frm.DisplayMailboxID = "IPTMBX"
-            frm.Bind_Controls()
-            frm.Show()
-            DeclarationTests.SelectJob(frm, "dgvInPaymentPermitList", strPermitJob)
-            WithDialogs(Sub() Item(frm, "mnuDuplicate").PerformClick(), AddressOf PressUpdateSave)
-        End Using
-        Dim strJob As String = CStr(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber))
-        Using frmExplorer As New frmInPaymentUpdateExplorer
-            frmExplorer.DisplayCRNumber = CRNumber
-            frmExplorer.DisplayUserID = UserID
-            frmExplorer.DisplayMailboxID = "IPTMBX"
-            frmExplorer.TaskName = "Edit"
-            frmExplorer.Bind_Controls()
-            frmExplorer.Show()
-            Application.DoEvents()
-            DeclarationTests.SelectJob(frmExplorer, "dgvInPaymentUpdateList", strJob)
-            WithDialogs(Sub() Item(frmExplorer, "mnuDuplicate").PerformClick(), AddressOf PressUpdateSave)
-        End Using
-        Dim strCopy As String = CStr(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0 AND Job_Number <> @p1", strPermitNumber, strJob))
-
-        For Each strEach As String In {strJob, strCopy}
-            Assert.Equal("1:C4000:PC1", Field("SELECT group_concat(p.Sequence_Number || ':' || p.CustomsProcedureCode || ':' || Processing_Code_One) FROM TTEC_TED_HEADER_CUSTOMS_PROCEDURE_CODE p JOIN TTEC_TED_HEADER_CUSTOMS_PROCESSING_CODE c USING (Job_Number, Sequence_Number) WHERE Job_Number = @p0", strEach))
-        Next
     End Sub
 
 End Class

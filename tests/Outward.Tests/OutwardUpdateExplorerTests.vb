@@ -12,32 +12,11 @@ Public Class OutwardUpdateExplorerTests
 
     ''' <summary>Saves a new amendment of the permit of strPermitJob as the user does; returns its job number.</summary>
     Private Shared Function SavedAmendment(ByVal strPermitJob As String, ByVal strPermitNumber As String) As String
-        Using frmReference As New frmOutwardUpdateReference
-            frmReference.DisplayCRNumber = CRNumber
-            frmReference.DisplayUserID = UserID
-            frmReference.DisplayMailboxID = MailboxID
-            frmReference.Bind_Controls()
-            frmReference.tviewOutwardPermit_Select("OUTPMT")
-            Dim dgvList As DataGridView = Find(Of DataGridView)(frmReference, "dgvOutwardList")
-            dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strPermitJob).Cells(0)
-            WithDialogs(Sub() dgvList.ContextMenuStrip.Items(0).PerformClick(),
+        Using frmReference As frmOutwardUpdateReference = ReferenceAt(strPermitJob)
+            WithDialogs(Sub() Find(Of DataGridView)(frmReference, "dgvOutwardList").ContextMenuStrip.Items(0).PerformClick(),
                         Sub(frmDialog) CType(Find(Of ToolStrip)(frmDialog, "tsInPayment").Items("tsbtnSave"), ToolStripButton).PerformClick())
         End Using
         Return CStr(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE CR_Number = @p0 AND Update_Permit_Number = @p1", CRNumber, strPermitNumber))
-    End Function
-
-    ''' <summary>The explorer listing the amendments, with the row of strJobNumber chosen.</summary>
-    Private Shared Function ExplorerAt(ByVal strJobNumber As String) As frmOutwardUpdateExplorer
-        Dim frmExplorer As New frmOutwardUpdateExplorer
-        frmExplorer.DisplayCRNumber = CRNumber
-        frmExplorer.DisplayUserID = UserID
-        frmExplorer.DisplayMailboxID = MailboxID
-        frmExplorer.TaskName = "Edit"
-        frmExplorer.Bind_Controls()
-        frmExplorer.tviewOutwardUpdate_Select("AME - Partly Completed")
-        Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvOutwardList")
-        dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strJobNumber).Cells(0)
-        Return frmExplorer
     End Function
 
     ''' <summary>The Permit Number column shows the permit the amendment amends.</summary>

@@ -15,15 +15,8 @@ Public Class OutwardUpdateReasonTests
         Dim astrColumns() As String = Nothing
         Dim lstMessages As List(Of String)
 
-        Using frmReference As New frmOutwardUpdateReference
-            frmReference.DisplayCRNumber = CRNumber
-            frmReference.DisplayUserID = UserID
-            frmReference.DisplayMailboxID = MailboxID
-            frmReference.Bind_Controls()
-            frmReference.tviewOutwardPermit_Select("OUTPMT")
-            Dim dgvList As DataGridView = Find(Of DataGridView)(frmReference, "dgvOutwardList")
-            dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strPermitJob).Cells(0)
-            lstMessages = WithDialogs(Sub() dgvList.ContextMenuStrip.Items(0).PerformClick(),
+        Using frmReference As frmOutwardUpdateReference = ReferenceAt(strPermitJob)
+            lstMessages = WithDialogs(Sub() Find(Of DataGridView)(frmReference, "dgvOutwardList").ContextMenuStrip.Items(0).PerformClick(),
                                       Sub(frmUpdate)
                                           Try
                                               Find(Of BindingNavigator)(frmUpdate, "bnAmendmentReasons").AddNewItem.PerformClick()

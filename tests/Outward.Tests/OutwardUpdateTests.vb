@@ -17,16 +17,8 @@ Public Class OutwardUpdateTests
         Dim strPermitNumber As String = ReceivedPermit(strPermitJob)
         Dim lstMessages As List(Of String)
 
-        Using frmReference As New frmOutwardUpdateReference
-            frmReference.DisplayCRNumber = CRNumber
-            frmReference.DisplayUserID = UserID
-            frmReference.DisplayMailboxID = MailboxID
-            frmReference.Bind_Controls()
-            frmReference.tviewOutwardPermit_Select("OUTPMT")
-            Dim dgvList As DataGridView = Find(Of DataGridView)(frmReference, "dgvOutwardList")
-            Dim rowPermit As DataGridViewRow = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strPermitJob)
-            dgvList.CurrentCell = rowPermit.Cells(0)
-            lstMessages = WithDialogs(Sub() dgvList.ContextMenuStrip.Items(0).PerformClick(),
+        Using frmReference As frmOutwardUpdateReference = ReferenceAt(strPermitJob)
+            lstMessages = WithDialogs(Sub() Find(Of DataGridView)(frmReference, "dgvOutwardList").ContextMenuStrip.Items(0).PerformClick(),
                                       Sub(frmDialog) CType(Find(Of ToolStrip)(frmDialog, "tsInPayment").Items("tsbtnSave"), ToolStripButton).PerformClick())
         End Using
 

@@ -36,15 +36,8 @@ Public Class PartyListTests
         For Each strType As String In {"CG", "IM"}
             Field("INSERT INTO TTEC_TED_PARTY (Job_Number, CR_Number, User_ID, Type, Short_Code, Party_CR_Number, Party_Name_1) VALUES (@p0, @p1, @p2, @p3, 'OUOLD', 'OUOLDCR', 'OUOLD PARTY')", strPermitJob, CRNumber, UserID, strType)
         Next
-        Using frmReference As New frmOutwardUpdateReference
-            frmReference.DisplayCRNumber = CRNumber
-            frmReference.DisplayUserID = UserID
-            frmReference.DisplayMailboxID = MailboxID
-            frmReference.Bind_Controls()
-            frmReference.tviewOutwardPermit_Select("OUTPMT")
-            Dim dgvList As DataGridView = Find(Of DataGridView)(frmReference, "dgvOutwardList")
-            dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strPermitJob).Cells(0)
-            OnInCarrierPage(Sub() dgvList.ContextMenuStrip.Items(0).PerformClick(),
+        Using frmReference As frmOutwardUpdateReference = ReferenceAt(strPermitJob)
+            OnInCarrierPage(Sub() Find(Of DataGridView)(frmReference, "dgvOutwardList").ContextMenuStrip.Items(0).PerformClick(),
                             Sub(frmUpdate)
                                 For Each strBox As String In {"cmbInCarrierCRNumber", "cmbImporterCRNumber"}
                                     Dim cmbCRNumber As ComboBox = Find(Of ComboBox)(frmUpdate, strBox)
@@ -61,16 +54,8 @@ Public Class PartyListTests
                      Field("SELECT group_concat(Type || '/' || CR_Number || '/' || Party_CR_Number || '/' || Party_Name_1) FROM (SELECT * FROM TTEC_TED_PARTY WHERE Job_Number = @p0 AND Type IN ('CG', 'IM') ORDER BY Type)", strNewJob))
 
         Dim strShown As String = Nothing
-        Using frmExplorer As New frmOutwardUpdateExplorer
-            frmExplorer.DisplayCRNumber = CRNumber
-            frmExplorer.DisplayUserID = UserID
-            frmExplorer.DisplayMailboxID = MailboxID
-            frmExplorer.TaskName = "Edit"
-            frmExplorer.Bind_Controls()
-            frmExplorer.tviewOutwardUpdate_Select("AME - Partly Completed")
-            Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvOutwardList")
-            dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strNewJob).Cells(0)
-            OnInCarrierPage(Sub() GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgvList, {EventArgs.Empty}),
+        Using frmExplorer As frmOutwardUpdateExplorer = ExplorerAt(strNewJob)
+            OnInCarrierPage(Sub() GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Find(Of DataGridView)(frmExplorer, "dgvOutwardList"), {EventArgs.Empty}),
                             Sub(frmUpdate) strShown = String.Join(",", {"InCarrier", "Importer"}.Select(Function(s) Find(Of Control)(frmUpdate, "cmb" & s & "CRNumber").Text & "/" & Find(Of Control)(frmUpdate, "cmb" & s & "Name1").Text)))
         End Using
         Assert.Equal("OUNEWCR/OUNEW PARTY,OUNEWCR/OUNEW PARTY", strShown)

@@ -107,4 +107,34 @@ Friend Module Screens
         Return lstMessages
     End Function
 
+    ''' <summary>
+    ''' The amendment references (the main window's LoadAmendmentOUTUPD) listing the OUTPMT
+    ''' permits, with the permit of strPermitJob chosen: the list's first menu item amends it.
+    ''' </summary>
+    Friend Function ReferenceAt(ByVal strPermitJob As String) As QuareVel.OutwardUpdate.frmOutwardUpdateReference
+        Dim frmReference As New QuareVel.OutwardUpdate.frmOutwardUpdateReference
+        frmReference.DisplayCRNumber = CRNumber
+        frmReference.DisplayUserID = UserID
+        frmReference.DisplayMailboxID = MailboxID
+        frmReference.Bind_Controls()
+        frmReference.tviewOutwardPermit_Select("OUTPMT")
+        Dim dgvList As DataGridView = Find(Of DataGridView)(frmReference, "dgvOutwardList")
+        dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strPermitJob).Cells(0)
+        Return frmReference
+    End Function
+
+    ''' <summary>The OUTUPD explorer listing the amendments, with the row of strJobNumber chosen.</summary>
+    Friend Function ExplorerAt(ByVal strJobNumber As String) As QuareVel.OutwardUpdate.frmOutwardUpdateExplorer
+        Dim frmExplorer As New QuareVel.OutwardUpdate.frmOutwardUpdateExplorer
+        frmExplorer.DisplayCRNumber = CRNumber
+        frmExplorer.DisplayUserID = UserID
+        frmExplorer.DisplayMailboxID = MailboxID
+        frmExplorer.TaskName = "Edit"
+        frmExplorer.Bind_Controls()
+        frmExplorer.tviewOutwardUpdate_Select("AME - Partly Completed")
+        Dim dgvList As DataGridView = Find(Of DataGridView)(frmExplorer, "dgvOutwardList")
+        dgvList.CurrentCell = dgvList.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Job_Number").Value) = strJobNumber).Cells(0)
+        Return frmExplorer
+    End Function
+
 End Module

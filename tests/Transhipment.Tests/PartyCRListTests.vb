@@ -32,12 +32,12 @@ Public Class PartyCRListTests
     End Sub
 
     ''' <summary>
-    ''' On a reopened TTF TNPDEC whose party strType (boxes cmb &lt;strBox&gt;CRNumber and Name1 on
-    ''' strPage) holds an old party, another party is chosen from the CR number list opened while
+    ''' On a reopened TNPDEC of type strDeclarationType whose party strType (boxes
+    ''' cmb &lt;strBox&gt;CRNumber and Name1 on strPage) holds an old party, another party is chosen from the CR number list opened while
     ''' the box shows the old number and the declaration is closed with a save; returns the party
     ''' row saved (CR number/party CR number/name) and, after "|", what the boxes show on reopening.
     ''' </summary>
-    Private Shared Function ChosenFromTheList(ByVal strType As String, ByVal strPage As String, ByVal strBox As String) As String
+    Private Shared Function ChosenFromTheList(ByVal strType As String, ByVal strPage As String, ByVal strBox As String, ByVal strDeclarationType As String) As String
         For Each strCode As String In {"OLD", "NEW"}
             Field("INSERT OR REPLACE INTO ttec_party (Inhouse_Short_Code, Company_CR_Number, Company_Name_1) VALUES (@p0, @p1, @p2)", "T" & strType & strCode, "T" & strType & strCode & "CR", "T" & strType & strCode & " PARTY")
         Next
@@ -47,8 +47,7 @@ Public Class PartyCRListTests
         objDeclaration.TradeNetMessage.MessageStatus = "I"
         objDeclaration.TradeNetMessage.DateCreated = Date.Now
         objDeclaration.Header.MessageType = "TNPDEC"
-        ' TTF leaves the out carrier and the handling agent open.
-        objDeclaration.Header.DeclarationType = "TTF"
+        objDeclaration.Header.DeclarationType = strDeclarationType
         objDeclaration.Parties.Add(New QuareVel.UC.Party With {.JobNumber = strJobNumber, .CRNumber = CRNumber, .UserID = UserID, .Type = strType, .ShortCode = "T" & strType & "OLD", .PartyCRNumber = "T" & strType & "OLDCR", .PartyName1 = "T" & strType & "OLD PARTY"})
         objDeclaration.Save()
 
@@ -65,16 +64,22 @@ Public Class PartyCRListTests
         Return strShown
     End Function
 
-    ''' <summary>Party02B: the out carrier.</summary>
+    ''' <summary>Party03A: the importer, open to TNP declarations of type REM, BRE and IGM only.</summary>
     <Fact>
-    Public Sub OutCarrierChosenFromTheListIsSavedAndShownOnReopening()
-        Assert.Equal(CRNumber & "/TCANEWCR/TCANEW PARTY|TCANEWCR/TCANEW PARTY", ChosenFromTheList("CA", "tpgOutwardCarrierParties", "OutCarrier"))
+    Public Sub ImporterChosenFromTheListIsSavedAndShownOnReopening()
+        Assert.Equal(CRNumber & "/TIMNEWCR/TIMNEW PARTY|TIMNEWCR/TIMNEW PARTY", ChosenFromTheList("IM", "tpgInCarrierParties", "Importer", "REM"))
     End Sub
 
-    ''' <summary>Party05: the handling agent.</summary>
+    ''' <summary>Party02B: the out carrier (TTF leaves it open).</summary>
+    <Fact>
+    Public Sub OutCarrierChosenFromTheListIsSavedAndShownOnReopening()
+        Assert.Equal(CRNumber & "/TCANEWCR/TCANEW PARTY|TCANEWCR/TCANEW PARTY", ChosenFromTheList("CA", "tpgOutwardCarrierParties", "OutCarrier", "TTF"))
+    End Sub
+
+    ''' <summary>Party05: the handling agent (TTF leaves it open).</summary>
     <Fact>
     Public Sub HandlingAgentChosenFromTheListIsSavedAndShownOnReopening()
-        Assert.Equal(CRNumber & "/TAHNEWCR/TAHNEW PARTY|TAHNEWCR/TAHNEW PARTY", ChosenFromTheList("AH", "tpgHandlingAgentParties", "HandlingAgent"))
+        Assert.Equal(CRNumber & "/TAHNEWCR/TAHNEW PARTY|TAHNEWCR/TAHNEW PARTY", ChosenFromTheList("AH", "tpgHandlingAgentParties", "HandlingAgent", "TTF"))
     End Sub
 
 End Class
