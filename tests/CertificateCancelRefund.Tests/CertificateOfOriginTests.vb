@@ -7,7 +7,7 @@ Imports QuareVel.CertificateOfOrigin
 Public Class CertificateOfOriginTests
 
     ''' <summary>Confirms the declaration on the summary tab and saves it, as a user finishes one.</summary>
-    Private Shared Sub ConfirmAndSave(ByVal frm As Form)
+    Friend Shared Sub ConfirmAndSave(ByVal frm As Form)
         Find(Of TabControl)(frm, "tabCertificateOfOrigin").SelectedIndex = 6
         Click(frm, "cbxConfirmDeclaration")
         Find(Of ToolStrip)(frm, "tsInPayment").Items("tsbtnSave").PerformClick()
