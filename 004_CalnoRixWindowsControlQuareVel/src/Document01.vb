@@ -147,6 +147,7 @@ Public Class Document01
             bnSupportingDocument.BindingSource = mbsSupportingDocument
             'Bind the DatagridView Columns.
             Create_SupportingDoc_DataGridViewColumns()
+            Bind_Code_Columns(dgvSupportingDocument)
         Catch ex As Exception
             Throw ex
         End Try

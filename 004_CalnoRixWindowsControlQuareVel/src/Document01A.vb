@@ -109,6 +109,7 @@ Public Class Document01A
                 mcolDocumentDescription.ValueMember = "Code"
                 mcolDocumentDescription.DisplayMember = "Description"
                 dgvSupportingDocument.Columns.Add(mcolDocumentDescription)
+                Bind_Code_Columns(dgvSupportingDocument)
 
                 mcolFilename = New DataGridViewTextBoxColumn
                 mcolFilename.Width = 250

@@ -123,6 +123,7 @@ Public Class Update03
                 mcolDocumentDescription.ValueMember = "Code"
                 mcolDocumentDescription.DisplayMember = "Description"
                 dgvSupportingDocument.Columns.Add(mcolDocumentDescription)
+                Bind_Code_Columns(dgvSupportingDocument)
 
                 mcolFilename = New DataGridViewTextBoxColumn
                 mcolFilename.Width = 250

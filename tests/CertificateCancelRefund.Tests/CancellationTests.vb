@@ -7,7 +7,7 @@ Imports QuareVel.Cancel
 Public Class CancellationTests
 
     ''' <summary>Builds the update object and the form exactly as frmMain.6's LoadCancellation* methods do.</summary>
-    Private Shared Function OpenCancellation(ByVal strMessageType As String, ByVal strJobNumber As String) As frmCancellation
+    Friend Shared Function OpenCancellation(ByVal strMessageType As String, ByVal strJobNumber As String) As frmCancellation
         Dim frm As frmCancellation
         Select Case strMessageType
             Case "IPTUPD"
