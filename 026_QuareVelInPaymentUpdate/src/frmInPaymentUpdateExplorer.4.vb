@@ -134,6 +134,25 @@ Partial Public Class frmInPaymentUpdateExplorer
             mobjCurrentInPaymentUpdate = CType(mbsInPaymentUpdates.Current, UC.InPaymentUpdate)
             If mobjCurrentInPaymentUpdate.TradeNetMessageStatus = "S" Then Exit Sub
 
+            ' A refund (the refund screen's indicators) opens in the refund screen, for editing.
+            If Array.IndexOf(New String() {"AMR", "FRF", "PRG", "PRS"}, mobjCurrentInPaymentUpdate.UpdateUpdateIndicator) >= 0 Then
+                Dim frmRefund As New QuareVel.Refund.frmRefund(mobjCurrentInPaymentUpdate)
+                frmRefund.UpdateType = "Refund"
+                frmRefund.RecordType = "Edit"
+                frmRefund.CRNumber = tsStatusCRNumber.Text
+                frmRefund.UserID = tsStatusUserID.Text
+                frmRefund.MailboxID = tsStatusMailboxID.Text
+                frmRefund.Bind_Controls()
+                With New CalnoRix.Reports.Reports
+                    .Write_Audit_Trail(mstrCRNumber, mstrUserID, "IPTUPD", "Edit IPTUPD Refund : " & mobjCurrentInPaymentUpdate.HeaderJobNumber)
+                End With
+                frmRefund.ShowDialog()
+                frmRefund.Dispose()
+                mobjCurrentInPaymentUpdate = Nothing
+                tviewInpaymentUpdate_Select(strTreeNode)
+                Exit Sub
+            End If
+
             Dim frmUpdate As New frmInPaymentUpdate(mobjCurrentInPaymentUpdate)
             frmUpdate.RecordType = "Edit"
             frmUpdate.CRNumber = tsStatusCRNumber.Text

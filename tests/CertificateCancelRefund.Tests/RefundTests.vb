@@ -92,9 +92,21 @@ Public Class RefundTests
     Public Sub CompleteRefundIsSavedCompletedAndOneWithAnEmptyBoxPartial(ByVal strPermitNumber As String, ByVal strStatus As String)
         EnsureAccount()
         EnsureSequence()
+        Dim lstMessages As New List(Of String)
+        Dim strJobNumber As String = SaveRefund(strPermitNumber, lstMessages)
+        Assert.True(strStatus = CStr(Rows("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJobNumber).Rows(0)(0)), String.Join(" | ", lstMessages))
+        Assert.Equal(2, Rows("SELECT HS_Code FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJobNumber).Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Saves a PRS refund (reason, two items with their refund amounts, confirmed) through the
+    ''' reference list, of a permit chosen from the list (strPermitNumber Nothing) or added new with
+    ''' strPermitNumber typed in; returns its job, named by the save message.
+    ''' </summary>
+    Friend Shared Function SaveRefund(ByVal strPermitNumber As String, Optional ByVal lstMessages As List(Of String) = Nothing) As String
         Dim strPermitChosen As String = If(strPermitNumber Is Nothing, ReceivePermit(), Nothing)
         Dim frm As frmRefundReference = OpenReference()
-        Dim lstMessages As List(Of String) = WithDialogs(
+        Dim lstShown As List(Of String) = WithDialogs(
             Sub()
                 frm.Show()
                 Application.DoEvents()
@@ -124,12 +136,9 @@ Public Class RefundTests
                 Find(Of ToolStrip)(frmRefund, "tsRefund").Items("tsbtnSave").PerformClick()
             End Sub)
         WithDialogs(Sub() frm.Close())
-
-        ' The save message names the refund's job.
-        Dim strJobNumber As String = lstMessages.Single(Function(m) m.Contains("Saved Successful")).Split(" "c).Last.TrimEnd("."c)
-        Assert.True(strStatus = CStr(Rows("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJobNumber).Rows(0)(0)), String.Join(" | ", lstMessages))
-        Assert.Equal(2, Rows("SELECT HS_Code FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJobNumber).Rows.Count)
-    End Sub
+        If lstMessages IsNot Nothing Then lstMessages.AddRange(lstShown)
+        Return lstShown.Single(Function(m) m.Contains("Saved Successful")).Split(" "c).Last.TrimEnd("."c)
+    End Function
 
     <Fact>
     Public Sub RefundReferenceRefusesAFromDateAfterTheToDate()
