@@ -114,6 +114,21 @@ Partial Public Class frmInNonPaymentUpdateExplorer
 
             mobjCurrentInNonPaymentUpdate = New UC.InNonPaymentUpdate(objSelected.HeaderJobNumber, mstrCRNumber, mstrUserID, "INPUPD")
             mobjCurrentInNonPaymentUpdate.LoadRecord(objSelected.HeaderJobNumber, mstrCRNumber, mstrUserID, "INPUPD")
+            ' A cancellation (CNL) opens in the cancellation screen, which updates it as a cancellation.
+            If mobjCurrentInNonPaymentUpdate.InNonPaymentUpdate.UpdateIndicatorCode = "CNL" Then
+                Using frmCancel As New QuareVel.Cancel.frmCancellation(mobjCurrentInNonPaymentUpdate)
+                    frmCancel.UpdateType = "Cancellation"
+                    frmCancel.RecordType = "Edit"
+                    frmCancel.CRNumber = tsStatusCRNumber.Text
+                    frmCancel.UserID = tsStatusUserID.Text
+                    frmCancel.MailboxID = tsStatusMailboxID.Text
+                    frmCancel.MessageType = "INPUPD"
+                    frmCancel.Bind_Controls()
+                    frmCancel.ShowDialog()
+                End Using
+                tviewInNonpaymentUpdate_Select(strTreeNode)
+                Exit Sub
+            End If
             Dim frmUpdate As New frmInNonPaymentUpdate(mobjCurrentInNonPaymentUpdate)
             frmUpdate.RecordType = "Edit"
             frmUpdate.CRNumber = tsStatusCRNumber.Text

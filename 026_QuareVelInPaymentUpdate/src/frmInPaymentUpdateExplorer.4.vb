@@ -133,6 +133,21 @@ Partial Public Class frmInPaymentUpdateExplorer
             If mbsInPaymentUpdates Is Nothing OrElse mbsInPaymentUpdates.Current Is Nothing Then Exit Sub
             mobjCurrentInPaymentUpdate = CType(mbsInPaymentUpdates.Current, UC.InPaymentUpdate)
             If mobjCurrentInPaymentUpdate.TradeNetMessageStatus = "S" Then Exit Sub
+            ' A cancellation (CNL) opens in the cancellation screen, which updates it as a cancellation.
+            If mobjCurrentInPaymentUpdate.InPaymentUpdate.UpdateIndicatorCode = "CNL" Then
+                Using frmCancel As New QuareVel.Cancel.frmCancellation(mobjCurrentInPaymentUpdate)
+                    frmCancel.UpdateType = "Cancellation"
+                    frmCancel.RecordType = "Edit"
+                    frmCancel.CRNumber = tsStatusCRNumber.Text
+                    frmCancel.UserID = tsStatusUserID.Text
+                    frmCancel.MailboxID = tsStatusMailboxID.Text
+                    frmCancel.MessageType = "IPTUPD"
+                    frmCancel.Bind_Controls()
+                    frmCancel.ShowDialog()
+                End Using
+                tviewInpaymentUpdate_Select(strTreeNode)
+                Exit Sub
+            End If
 
             Dim frmUpdate As New frmInPaymentUpdate(mobjCurrentInPaymentUpdate)
             frmUpdate.RecordType = "Edit"

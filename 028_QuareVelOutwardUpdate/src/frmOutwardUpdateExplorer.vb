@@ -113,12 +113,27 @@ Partial Public Class frmOutwardUpdateExplorer
         Cursor = Cursors.Default
     End Sub
 
-    ''' <summary>Opens the chosen update in frmOutwardUpdate; a sent one stays as it is.</summary>
+    ''' <summary>Opens the chosen update in frmOutwardUpdate, a cancellation in frmCancellation; a sent one stays as it is.</summary>
     Private Sub dgvOutwardList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvOutwardList.DoubleClick, mnuOpen.Click
         Try
             If mbsOutwardUpdates Is Nothing OrElse mbsOutwardUpdates.Current Is Nothing Then Exit Sub
             Dim objUpdate As QuareVel.UC.OutwardUpdate = CType(mbsOutwardUpdates.Current, QuareVel.UC.OutwardUpdate)
             If objUpdate.TradeNetMessageStatus = "S" Then Exit Sub
+            ' A cancellation (CNL) opens in the cancellation screen, which updates it as a cancellation.
+            If objUpdate.OutwardUpdate.UpdateIndicatorCode = "CNL" Then
+                Using frmCancel As New QuareVel.Cancel.frmCancellation(objUpdate)
+                    frmCancel.UpdateType = "Cancellation"
+                    frmCancel.RecordType = "Edit"
+                    frmCancel.CRNumber = tsStatusCRNumber.Text
+                    frmCancel.UserID = tsStatusUserID.Text
+                    frmCancel.MailboxID = tsStatusMailboxID.Text
+                    frmCancel.MessageType = "OUTUPD"
+                    frmCancel.Bind_Controls()
+                    frmCancel.ShowDialog()
+                End Using
+                tviewOutwardUpdate_Select(mstrCurrentNode)
+                Exit Sub
+            End If
 
             Using frmUpdate As New frmOutwardUpdate(objUpdate)
                 frmUpdate.RecordType = "Edit"

@@ -43,7 +43,8 @@ namespace QuareVel.TranshipmentMovementUpdate
         }
 
         /// <summary>
-        /// Opens the amendment in the editor; a sent one is not edited.
+        /// Opens the amendment in the editor, a cancellation in the cancellation screen; a sent one is
+        /// not edited.
         /// </summary>
         protected override void OpenRow(DataGridViewRow objRow)
         {
@@ -51,6 +52,23 @@ namespace QuareVel.TranshipmentMovementUpdate
             string strJobNumber = Convert.ToString(objRow.Cells[0].Value).Trim();
             UC.TranshipmentMovementUpdate objUpdate = new UC.TranshipmentMovementUpdate(strJobNumber, mstrCRNumber, mstrUserID, "TNPUPD");
             objUpdate.LoadRecord(strJobNumber, mstrCRNumber, mstrUserID, "TNPUPD");
+            // A cancellation (CNL) opens in the cancellation screen, which updates it as a cancellation.
+            if (objUpdate.TranshipmentMovementUpdate.UpdateIndicatorCode == "CNL")
+            {
+                using (QuareVel.Cancel.frmCancellation frmCancel = new QuareVel.Cancel.frmCancellation(ref objUpdate))
+                {
+                    frmCancel.UpdateType = "Cancellation";
+                    frmCancel.RecordType = "Edit";
+                    frmCancel.CRNumber = mstrCRNumber;
+                    frmCancel.UserID = mstrUserID;
+                    frmCancel.MailboxID = mstrMailboxID;
+                    frmCancel.MessageType = "TNPUPD";
+                    frmCancel.Bind_Controls();
+                    frmCancel.ShowDialog();
+                }
+                List_Select(mstrCurrentNode);
+                return;
+            }
             using (frmTranshipmentMovementUpdate frmEdit = new frmTranshipmentMovementUpdate(ref objUpdate))
             {
                 frmEdit.RecordType = "Edit";

@@ -8,7 +8,7 @@ Imports QuareVel.CertificateOfOrigin
 Public Class DocumentGridsTests
 
     ''' <summary>Presses the navigator's "+" once a line and types the line's values into astrColumns.</summary>
-    Private Shared Sub AddLines(ByVal ctlParent As Control, ByVal strNavigator As String, ByVal astrColumns() As String, ByVal ParamArray aastrLines()() As String)
+    Friend Shared Sub AddLines(ByVal ctlParent As Control, ByVal strNavigator As String, ByVal astrColumns() As String, ByVal ParamArray aastrLines()() As String)
         Dim bnLines As BindingNavigator = Find(Of BindingNavigator)(ctlParent, strNavigator)
         Dim dgvLines As DataGridView = bnLines.Parent.Controls.OfType(Of DataGridView).Single()
         For intLine As Integer = 0 To aastrLines.Length - 1
@@ -20,13 +20,13 @@ Public Class DocumentGridsTests
         Next
     End Sub
 
-    Private Shared ReadOnly mastrDocumentColumns() As String = {"Description", "AttachFileName"}
+    Friend Shared ReadOnly mastrDocumentColumns() As String = {"Description", "AttachFileName"}
 
     Private Shared Function Lines(ByVal strSQL As String, ByVal strJobNumber As String) As IEnumerable(Of String)
         Return Rows(strSQL, strJobNumber).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
     End Function
 
-    Private Shared Function Documents(ByVal strJobNumber As String) As IEnumerable(Of String)
+    Friend Shared Function Documents(ByVal strJobNumber As String) As IEnumerable(Of String)
         Return Lines("SELECT Sequence_Number || ' ' || Document_ID || ' ' || File_Name FROM TTEC_TED_SUPPORTING_DOC_REF WHERE Job_Number = @p0 ORDER BY Sequence_Number", strJobNumber)
     End Function
 
