@@ -20,7 +20,7 @@ Public Class DocumentGridsTests
         Next
     End Sub
 
-    Private Shared ReadOnly mastrDocumentColumns() As String = {"Description", "AttachFileName"}
+    Friend Shared ReadOnly mastrDocumentColumns() As String = {"Description", "AttachFileName"}
 
     Private Shared Function Lines(ByVal strSQL As String, ByVal strJobNumber As String) As IEnumerable(Of String)
         Return Rows(strSQL, strJobNumber).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
