@@ -845,7 +845,7 @@ Partial Class frmInNonPaymentDeclaration
         Me.Document011.PermitHeader = Nothing
         Me.Document011.PermitLicences = Nothing
         Me.Document011.PermitSupportDocRefs = Nothing
-        Me.Document011.Size = New System.Drawing.Size(843, 183)
+        Me.Document011.Size = New System.Drawing.Size(661, 480)
         Me.Document011.TabIndex = 0
         '
         'tpgInvoices

@@ -903,7 +903,7 @@ Partial Class frmOutwardUpdate
         Me.Document011.PermitHeader = Nothing
         Me.Document011.PermitLicences = Nothing
         Me.Document011.PermitSupportDocRefs = Nothing
-        Me.Document011.Size = New System.Drawing.Size(845, 183)
+        Me.Document011.Size = New System.Drawing.Size(661, 480)
         Me.Document011.TabIndex = 0
         '
         'tpgItems

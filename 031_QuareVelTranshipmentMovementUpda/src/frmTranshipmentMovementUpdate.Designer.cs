@@ -953,7 +953,7 @@ namespace QuareVel.TranshipmentMovementUpdate
             this.Document011.PermitHeader = null;
             this.Document011.PermitLicences = null;
             this.Document011.PermitSupportDocRefs = null;
-            this.Document011.Size = new System.Drawing.Size(845, 183);
+            this.Document011.Size = new System.Drawing.Size(661, 480);
             this.Document011.TabIndex = 0;
             //
             //tpgItems

@@ -4,7 +4,8 @@
 ' folder (the communication directory), it carries out the command files send.msg, recv.msg and
 ' pwd.msg in the profile's folder, a command a line, in fields "name=value" split by "|":
 '   Command=Submit|filename=<file>|...[|attachment_files=<a>,<b>]  copies the file and its
-'       attachments into the client's outbox, the folder outbox beside this program;
+'       attachments, found whatever the case of their names, into the client's outbox, the folder
+'       outbox beside this program;
 '   Command=Receive[|dir=<folder>]  moves the files of the client's inbox, the folder inbox beside
 '       this program, into the folder named, or into inmsg in the profile's folder;
 '   Command=ChangePassword|old_pwd=<old>|new_pwd=<new>  keeps the new password in the profile,
@@ -49,9 +50,10 @@ Module Program
                         Next
                         For Each strSubmit As String In lstFiles
                             Dim strError As String = Nothing
-                            If File.Exists(strSubmit) Then
+                            Dim strFound As String = FoundPath(strSubmit)
+                            If File.Exists(strFound) Then
                                 Directory.CreateDirectory(Path.Combine(strHome, "outbox"))
-                                File.Copy(strSubmit, Path.Combine(strHome, "outbox", Date.Now.ToString("yyyyMMddHHmmssfff") & "_" & Path.GetFileName(strSubmit)))
+                                File.Copy(strFound, Path.Combine(strHome, "outbox", Date.Now.ToString("yyyyMMddHHmmssfff") & "_" & Path.GetFileName(strFound)))
                             Else
                                 strError = "File not found: " & strSubmit
                             End If
@@ -99,6 +101,23 @@ Module Program
 
     Private Function FieldOf(ByVal dicFields As Dictionary(Of String, String), ByVal strName As String) As String
         Return If(dicFields.ContainsKey(strName), dicFields(strName).Trim, "")
+    End Function
+
+    ''' <summary>
+    ''' The file strPath names, found whatever the case of its name, as on Windows (the program keeps
+    ''' chosen names upper-cased): each part of the path that is not there as written is the entry of
+    ''' its folder of that name in any case.
+    ''' </summary>
+    Private Function FoundPath(ByVal strPath As String) As String
+        Dim strFound As String = Path.GetPathRoot(Path.GetFullPath(strPath))
+        For Each strPart As String In Path.GetFullPath(strPath).Substring(strFound.Length).Split(Path.DirectorySeparatorChar)
+            Dim strNext As String = Path.Combine(strFound, strPart)
+            If Not File.Exists(strNext) AndAlso Not Directory.Exists(strNext) AndAlso Directory.Exists(strFound) Then
+                strNext = If(Directory.GetFileSystemEntries(strFound).FirstOrDefault(Function(e) String.Equals(Path.GetFileName(e), strPart, StringComparison.OrdinalIgnoreCase)), strNext)
+            End If
+            strFound = strNext
+        Next
+        Return strFound
     End Function
 
     ''' <summary>A path the program wrote with Windows separators, in this machine's form.</summary>
