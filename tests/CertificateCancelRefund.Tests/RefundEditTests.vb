@@ -1,4 +1,3 @@
-Imports System.IO
 Imports QuareVel.InPaymentUpdate
 
 ''' <summary>
@@ -58,33 +57,12 @@ Public Class RefundEditTests
         Assert.Equal("C", Rows("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJob).Rows(0)(0))
         Assert.Equal(2, Rows("SELECT HS_Code FROM TTEC_TED_ITEM WHERE Job_Number = @p0", strJob).Rows.Count)
 
-        ' The Out-Tray (frmMain's LoadCommunicationSend) sends it through the mail-exchange client
-        ' in the company's communication directory.
-        Dim strComm As String = Path.Combine(Path.GetTempPath, "RefundEditTests" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(strComm)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MHAccess.exe"), Path.Combine(strComm, "MHAccess.exe"))
-        Rows("INSERT INTO ttec_configuration_code (Company_CR_Number, Declaring_Agent_Indicator, IBG_Limit, GST_Relief_Amount, Cargo_Removal_Duration_Import, Cargo_Removal_Duration_Export, GST_Rate, Communication_Directory) VALUES (@p0, 0, 0, 0, 0, 0, 0, @p1)", CRNumber, strComm)
-        Try
-            WithDialogs(
-                Sub()
-                    Dim frmOutTray As New QuavoVex.MHXSend(CRNumber, UserID, "TRADENET01", "MBOX01234567", "C")
-                    frmOutTray.Show()
-                    Application.DoEvents()
-                    Dim dgvDoc As DataGridView = Find(Of DataGridView)(frmOutTray, "dgvDoc")
-                    dgvDoc.ClearSelection()
-                    dgvDoc.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("JobNumber").Value) = strJob).Selected = True
-                    Find(Of Button)(frmOutTray, "btnAR").PerformClick()
-                    Find(Of Button)(frmOutTray, "btnSend").PerformClick()
-                End Sub, Sub(frmReport As Form) frmReport.Close())
-            Dim strSent As String = File.ReadAllText(Path.Combine(strComm, "send.xml"))
-            Assert.Contains(strJob, strSent)
-            Assert.Contains("AB12345678C", strSent)
-            Assert.Contains("RF04", strSent)
-            Assert.Equal("S", Rows("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJob).Rows(0)(0))
-        Finally
-            Rows("DELETE FROM ttec_configuration_code WHERE Company_CR_Number = @p0", CRNumber)
-            Directory.Delete(strComm, True)
-        End Try
+        ' The Out-Tray sends it through the mail-exchange client.
+        Dim strSent As String = SendThroughOutTray(strJob)
+        Assert.Contains(strJob, strSent)
+        Assert.Contains("AB12345678C", strSent)
+        Assert.Contains("RF04", strSent)
+        Assert.Equal("S", Rows("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strJob).Rows(0)(0))
     End Sub
 
 End Class

@@ -121,4 +121,33 @@ Friend Module Screens
         Return lstMessages
     End Function
 
+    ''' <summary>
+    ''' Sends the job through the Out-Tray (frmMain's LoadCommunicationSend) to the mail-exchange
+    ''' client in a new communication directory of the company, and returns the message the client
+    ''' put in its outbox (the directory is deleted after).
+    ''' </summary>
+    Friend Function SendThroughOutTray(ByVal strJobNumber As String) As String
+        Dim strComm As String = Path.Combine(Path.GetTempPath, "OutTray" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(strComm)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MHAccess.exe"), Path.Combine(strComm, "MHAccess.exe"))
+        InsertRow("ttec_configuration_code", "Company_CR_Number", CRNumber, "Communication_Directory", strComm)
+        Try
+            WithDialogs(Sub()
+                            Dim frmOut As New QuavoVex.MHXSend(CRNumber, UserID, "TRADENET01", MailboxID, "C")
+                            frmOut.Show()
+                            Application.DoEvents()
+                            Dim dgvDoc As DataGridView = Find(Of DataGridView)(frmOut, "dgvDoc")
+                            dgvDoc.ClearSelection()
+                            dgvDoc.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("JobNumber").Value) = strJobNumber).Selected = True
+                            Find(Of Button)(frmOut, "btnAR").PerformClick()
+                            Find(Of Button)(frmOut, "btnSend").PerformClick()
+                        End Sub,
+                        Sub(frmReport As Form) frmReport.Close())
+            Return File.ReadAllText(Directory.GetFiles(Path.Combine(strComm, "outbox"), "*_send.xml").Single)
+        Finally
+            Rows("DELETE FROM ttec_configuration_code WHERE Company_CR_Number = @p0", CRNumber)
+            Directory.Delete(strComm, True)
+        End Try
+    End Function
+
 End Module
