@@ -11,6 +11,9 @@ Public Class DocumentGridsTests
     Friend Shared Sub AddLines(ByVal ctlParent As Control, ByVal strNavigator As String, ByVal astrColumns() As String, ByVal ParamArray aastrLines()() As String)
         Dim bnLines As BindingNavigator = Find(Of BindingNavigator)(ctlParent, strNavigator)
         Dim dgvLines As DataGridView = bnLines.Parent.Controls.OfType(Of DataGridView).Single()
+        ' The "+" lies clear of the section's caption, where a user can click it.
+        Dim rctPlus As New Rectangle(bnLines.Location + CType(bnLines.AddNewItem.Bounds.Location, Size), bnLines.AddNewItem.Bounds.Size)
+        Assert.DoesNotContain(bnLines.Parent.Controls.OfType(Of Label), Function(lbl) lbl.Bounds.IntersectsWith(rctPlus))
         For intLine As Integer = 0 To aastrLines.Length - 1
             bnLines.AddNewItem.PerformClick()
             For intColumn As Integer = 0 To astrColumns.Length - 1
