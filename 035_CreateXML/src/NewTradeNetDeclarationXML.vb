@@ -120,6 +120,8 @@ Public Module NewTradeNetDeclarationXML
                 Exit Sub
         End Select
         objDeclaration.LoadRecord(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, objTradeNetMessage.MessageType)
+        ' An IPTUPD's own supporting document list is loaded from the declaration's rows: they go once.
+        If TypeOf objDeclaration Is InPaymentUpdate Then objDeclaration.SupportingDocs = Nothing
         AddObject(ds, objDeclaration)
     End Sub
 

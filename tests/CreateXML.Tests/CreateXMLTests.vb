@@ -67,6 +67,10 @@ Public Class CreateXMLTests
             StoreDeclaration(strJob, strMessageType)
             Sql("DELETE FROM TTEC_TED_UPDATE WHERE Job_Number = @p0", strJob)
             InsertRow("TTEC_TED_UPDATE", {"Job_Number", strJob, "CR_Number", CR, "User_ID", USR, "Update_Indicator_Code", "AME", "Update_Permit_Number", "P" & strMessageType})
+            Sql("DELETE FROM TTEC_TED_SUPPORTING_DOC_REF WHERE Job_Number = @p0", strJob)
+            For Each strDocument As String In {"INV", "PKL"}
+                InsertRow("TTEC_TED_SUPPORTING_DOC_REF", {"Job_Number", strJob, "CR_Number", CR, "User_ID", USR, "Sequence_Number", If(strDocument = "INV", 1, 2), "Document_ID", strDocument})
+            Next
             objMessages.Add(New TradeNetMessage(strJob, CR, USR, strMessageType, False))
         Next
 
@@ -76,6 +80,8 @@ Public Class CreateXMLTests
 
         Assert.Equal({"PINPUPD", "PIPTUPD", "POUTUPD", "PTNPUPD"}, ds.Tables("Update").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("UpdatePermitNumber"))).OrderBy(Function(s) s).ToArray)
         Assert.Equal(8, ds.Tables("Party").Rows.Count)
+        ' Each update's two supporting documents, once.
+        Assert.Equal(8, ds.Tables("SupportingDocRef").Rows.Count)
     End Sub
 
     <Fact>
