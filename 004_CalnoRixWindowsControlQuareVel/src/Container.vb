@@ -133,11 +133,7 @@ Public Class Container
 
 #Region "Methods"
     Private Sub Container_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Mono lays a tool strip out left to right whatever its RightToLeft, under the caption
-        ' label: the navigator's items go to its right end, clear of the label, as on Windows.
-        For Each tsiItem As ToolStripItem In bnContainer.Items
-            tsiItem.Alignment = ToolStripItemAlignment.Right
-        Next
+        Align_Right(bnContainer)
     End Sub
     ''' ------------------------------------------------------------------------
     ''' <summary>

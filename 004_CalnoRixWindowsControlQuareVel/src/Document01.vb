@@ -103,11 +103,7 @@ Public Class Document01
 
 
     Private Sub Document01_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Mono lays a tool strip out left to right whatever its RightToLeft, under the caption
-        ' labels: the navigators' items go to their right end, clear of the labels, as on Windows.
-        For Each tsiItem As ToolStripItem In bnLicence.Items.Cast(Of ToolStripItem).Concat(bnSupportingDocument.Items.Cast(Of ToolStripItem))
-            tsiItem.Alignment = ToolStripItemAlignment.Right
-        Next
+        Align_Right(bnLicence, bnSupportingDocument)
     End Sub
 
     ''' <summary>

@@ -73,11 +73,7 @@ Public Class Document01A
 #End Region
 
     Private Sub Document01_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Mono lays a tool strip out left to right whatever its RightToLeft, under the caption
-        ' label: the navigator's items go to its right end, clear of the label, as on Windows.
-        For Each tsiItem As ToolStripItem In bnSupportingDocument.Items
-            tsiItem.Alignment = ToolStripItemAlignment.Right
-        Next
+        Align_Right(bnSupportingDocument)
     End Sub
 
     Private Sub Load_List_Choices()

@@ -87,6 +87,18 @@ Friend Module SectionHelper
         Return ctlControl
     End Function
 
+    ''' <summary>
+    ''' Puts the navigators' items at their right end, clear of the caption label they lie under:
+    ''' Mono lays a tool strip out left to right whatever its RightToLeft.
+    ''' </summary>
+    Friend Sub Align_Right(ByVal ParamArray atsNavigators() As ToolStrip)
+        For Each tsNavigator As ToolStrip In atsNavigators
+            For Each tsiItem As ToolStripItem In tsNavigator.Items
+                tsiItem.Alignment = ToolStripItemAlignment.Right
+            Next
+        Next
+    End Sub
+
     Friend Sub Add_Label(ByVal ctlParent As System.Windows.Forms.Control, ByVal strText As String, ByVal intLeft As Integer, ByVal intTop As Integer)
         ctlParent.Controls.Add(New Label With {.Text = strText, .AutoSize = True, .BackColor = Color.Transparent, .Location = New Point(intLeft, intTop)})
     End Sub
