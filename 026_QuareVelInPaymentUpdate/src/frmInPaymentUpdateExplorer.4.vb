@@ -150,19 +150,19 @@ Partial Public Class frmInPaymentUpdateExplorer
             End If
 
             ' A refund (the refund screen's indicators) opens in the refund screen, for editing.
-            If Array.IndexOf(New String() {"AMR", "FRF", "PRG", "PRS"}, mobjCurrentInPaymentUpdate.UpdateUpdateIndicator) >= 0 Then
-                Dim frmRefund As New QuareVel.Refund.frmRefund(mobjCurrentInPaymentUpdate)
-                frmRefund.UpdateType = "Refund"
-                frmRefund.RecordType = "Edit"
-                frmRefund.CRNumber = tsStatusCRNumber.Text
-                frmRefund.UserID = tsStatusUserID.Text
-                frmRefund.MailboxID = tsStatusMailboxID.Text
-                frmRefund.Bind_Controls()
-                With New CalnoRix.Reports.Reports
-                    .Write_Audit_Trail(mstrCRNumber, mstrUserID, "IPTUPD", "Edit IPTUPD Refund : " & mobjCurrentInPaymentUpdate.HeaderJobNumber)
-                End With
-                frmRefund.ShowDialog()
-                frmRefund.Dispose()
+            If Array.IndexOf(New String() {"AMR", "FRF", "PRG", "PRS"}, mobjCurrentInPaymentUpdate.InPaymentUpdate.UpdateIndicatorCode) >= 0 Then
+                Using frmRefund As New QuareVel.Refund.frmRefund(mobjCurrentInPaymentUpdate)
+                    frmRefund.UpdateType = "Refund"
+                    frmRefund.RecordType = "Edit"
+                    frmRefund.CRNumber = tsStatusCRNumber.Text
+                    frmRefund.UserID = tsStatusUserID.Text
+                    frmRefund.MailboxID = tsStatusMailboxID.Text
+                    frmRefund.Bind_Controls()
+                    With New CalnoRix.Reports.Reports
+                        .Write_Audit_Trail(mstrCRNumber, mstrUserID, "IPTUPD", "Edit IPTUPD Refund : " & mobjCurrentInPaymentUpdate.HeaderJobNumber)
+                    End With
+                    frmRefund.ShowDialog()
+                End Using
                 mobjCurrentInPaymentUpdate = Nothing
                 tviewInpaymentUpdate_Select(strTreeNode)
                 Exit Sub
