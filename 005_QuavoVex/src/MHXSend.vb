@@ -411,8 +411,8 @@ Public Class MHXSend
                                 strSupportingDoc = Trim(objDocRef.FileName.Trim)
 
                                 Try
-                                    If (System.IO.File.Exists(strSupportingDoc)) Then
-                                        fInfo = New System.IO.FileInfo(strSupportingDoc)
+                                    If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
+                                        fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
                                         ' Only files that exist on disk add to the count and size.
                                         ' A missing reference adds nothing.
                                         longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
@@ -447,8 +447,8 @@ Public Class MHXSend
                             strSupportingDoc = Trim(objDocRef.FileName.Trim)
 
                             Try
-                                If (System.IO.File.Exists(strSupportingDoc)) Then
-                                    fInfo = New System.IO.FileInfo(strSupportingDoc)
+                                If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
+                                    fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
                                     longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
                                     longTotalCount = longTotalCount + 1
                                 End If
@@ -480,8 +480,8 @@ Public Class MHXSend
                         strSupportingDoc = Trim(objDocRef.FileName.Trim)
 
                         Try
-                            If (System.IO.File.Exists(strSupportingDoc)) Then
-                                fInfo = New System.IO.FileInfo(strSupportingDoc)
+                            If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
+                                fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
                                 longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
                                 longTotalCount = longTotalCount + 1
                             End If
@@ -751,8 +751,8 @@ Public Class MHXSend
 
                 Try
 
-                    If (System.IO.File.Exists(strSupportingDoc)) Then
-                        fInfo = New System.IO.FileInfo(strSupportingDoc)
+                    If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
+                        fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
                         longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
                         longTotalCount = longTotalCount + 1
                     End If

@@ -103,23 +103,6 @@ Module Program
         Return If(dicFields.ContainsKey(strName), dicFields(strName).Trim, "")
     End Function
 
-    ''' <summary>
-    ''' The file strPath names, found whatever the case of its name, as on Windows (the program keeps
-    ''' chosen names upper-cased): each part of the path that is not there as written is the entry of
-    ''' its folder of that name in any case.
-    ''' </summary>
-    Private Function FoundPath(ByVal strPath As String) As String
-        Dim strFound As String = Path.GetPathRoot(Path.GetFullPath(strPath))
-        For Each strPart As String In Path.GetFullPath(strPath).Substring(strFound.Length).Split(Path.DirectorySeparatorChar)
-            Dim strNext As String = Path.Combine(strFound, strPart)
-            If Not File.Exists(strNext) AndAlso Not Directory.Exists(strNext) AndAlso Directory.Exists(strFound) Then
-                strNext = If(Directory.GetFileSystemEntries(strFound).FirstOrDefault(Function(e) String.Equals(Path.GetFileName(e), strPart, StringComparison.OrdinalIgnoreCase)), strNext)
-            End If
-            strFound = strNext
-        Next
-        Return strFound
-    End Function
-
     ''' <summary>A path the program wrote with Windows separators, in this machine's form.</summary>
     Private Function LocalPath(ByVal strPath As String) As String
         Return strPath.Replace("\"c, Path.DirectorySeparatorChar)

@@ -74,6 +74,40 @@ Public Class ItemsTests
         Assert.Equal("2/NO MARKS", Field("SELECT Item_Number || '/' || Marks_And_Numbers FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS WHERE Job_Number = @p0", strJob))
     End Sub
 
+    ''' <summary>
+    ''' The outer pack unit picked from its list on both items, the second time while the list still
+    ''' shows the first item's entry as selected: both items keep it.
+    ''' </summary>
+    <Fact>
+    Public Sub UnitPickedFromTheListAgainOnTheNextItemIsStored()
+        EnsureAccount()
+        EnsureCodes()
+        Field("INSERT OR IGNORE INTO ttec_unit_of_measurement_code (UOM_Code, UOM_Description, Time_Stamp) VALUES ('CTN', 'CARTON', @p0)", Date.Now)
+        Dim strJob As String = DeclarationTests.NewJobNumber()
+        WithDialogs(Sub()
+                        Dim frm As frmInPaymentDeclaration = DeclarationTests.OpenNewDeclaration(strJob)
+                        frm.Show()
+                        DeclarationTests.FillDeclaration(frm)
+                        Find(Of TabControl)(frm, "tabInPayment").SelectedIndex = 6
+                        Dim tabItem As TabControl = Find(Of TabControl)(frm, "tabItem")
+                        Dim cmbUnit As ComboBox = Find(Of ComboBox)(frm, "cmbOuterPackQuantity")
+                        For intItem As Integer = 1 To 2
+                            If intItem = 2 Then
+                                tabItem.SelectedIndex = 0
+                                Find(Of BindingNavigator)(frm, "bnItemList").AddNewItem.PerformClick()
+                                Fill(frm, "cmbHSShortCode", "IPTBEER")
+                                Fill(frm, "cmbCountryOfOrigin", "CN")
+                            End If
+                            tabItem.SelectedIndex = 3
+                            cmbUnit.SelectedIndex = cmbUnit.FindStringExact("CTN")
+                            Leave(cmbUnit)
+                        Next
+                        DeclarationTests.PressSave(frm)
+                    End Sub)
+
+        Assert.Equal("1=CTN,2=CTN", Field("SELECT group_concat(Sequence_Number || '=' || Outer_Pack_UOM) FROM (SELECT * FROM TTEC_TED_ITEM WHERE Job_Number = @p0 ORDER BY Sequence_Number)", strJob))
+    End Sub
+
     ''' <summary>A filled declaration shown on its item's charges tab.</summary>
     Private Shared Function OpenOnChargesTab(ByVal strJob As String) As frmInPaymentDeclaration
         Dim frm As frmInPaymentDeclaration = DeclarationTests.OpenNewDeclaration(strJob)

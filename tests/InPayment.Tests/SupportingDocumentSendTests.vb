@@ -3,7 +3,7 @@ Imports System.IO
 ''' <summary>
 ''' An In Payment declaration whose supporting documents are picked through the Documents tab's
 ''' "File Path...", sent through the Out-Tray (QuavoVex.MHXSend, as the main window opens it) by the
-''' mail-exchange client stand-in in a communication directory of its own.
+''' mail-exchange client stand-in in a communication directory of its own; the Send list counts them.
 ''' </summary>
 Public Class SupportingDocumentSendTests
 
@@ -55,6 +55,7 @@ Public Class SupportingDocumentSendTests
             dgvDocuments.CurrentCell = rowDocument.Cells("FilenamePath")
             WithDialogs(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgvDocuments, {New DataGridViewCellEventArgs(2, rowDocument.Index)}), objAnswer)
         Next
+        Dim strListed As String = ""
         Dim lstMessages As List(Of String) = WithDialogs(
             Sub()
                 DeclarationTests.PressSave(frm)
@@ -64,14 +65,19 @@ Public Class SupportingDocumentSendTests
                     Application.DoEvents()
                     Dim dgvDoc As DataGridView = CType(frmOutTray.Controls.Find("dgvDoc", True)(0), DataGridView)
                     dgvDoc.ClearSelection()
-                    dgvDoc.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("JobNumber").Value) = strJob).Selected = True
+                    Dim rowJob As DataGridViewRow = dgvDoc.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("JobNumber").Value) = strJob)
+                    strListed = rowJob.Cells("TotalSupportingDoc").Value & " " & rowJob.Cells("TotalSupportingDocSize").Value
+                    rowJob.Selected = True
                     CType(frmOutTray.Controls.Find("btnAR", True)(0), Button).PerformClick()
+                    strListed &= "; " & frmOutTray.Controls.Find("lblTotalSupportDocSize", True)(0).Text
                     CType(frmOutTray.Controls.Find("btnSend", True)(0), Button).PerformClick()
                 End Using
             End Sub, objAnswer)
 
         Try
             Assert.DoesNotContain(lstMessages, Function(s) s.Contains("MHAccess Error"))
+            ' The Send list counts both documents, found whatever the case of their names, and their size.
+            Assert.Equal("2 32 bytes; 32 bytes", strListed)
             Assert.Equal({"invoice-a100.pdf", "packing-a100.pdf"}, Directory.GetFiles(Path.Combine(strComm, "outbox"), "*.pdf").Select(Function(f) Path.GetFileName(f).Substring(18)).OrderBy(Function(s) s))
             Assert.Equal("S", Field("SELECT Message_Status FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0 AND Message_Type = 'IPTDEC'", strJob))
         Finally
