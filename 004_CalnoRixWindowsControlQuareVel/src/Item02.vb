@@ -11,8 +11,6 @@ Public Class Item02
     Friend WithEvents txtItemQuantity As CalnoRixNumericTextBox
     Friend WithEvents cmbItemQuantity As CalnoRixComboBox
 
-    Private mtblUnitOfMeasurement As DataTable
-    Private mastrUnitOfMeasurement As String()
     Private mbolQuantityListLoaded As Boolean
 
     Public Sub New()
@@ -28,20 +26,13 @@ Public Class Item02
         btnCIFFOBCalculator.Location = New Point(686, 12)
     End Sub
 
-    Public Shadows WriteOnly Property UnitOfMeasurementDataString() As String()
-        Set(ByVal value As String())
-            MyBase.UnitOfMeasurementDataString = value
-            mastrUnitOfMeasurement = value
-        End Set
-    End Property
-
     ''' <summary>
-    ''' Binds the value rows, and the quantity and its unit as Item05 binds them.
+    ''' Binds the value rows, and the quantity and its unit as Item05 binds them (the units Item06
+    ''' has read for its lists).
     ''' </summary>
     Public Shadows Sub Bind_Controls(Optional ByRef bsItems As BindingSource = Nothing)
         MyBase.Bind_Controls(bsItems)
         If Not mbolQuantityListLoaded AndAlso mastrUnitOfMeasurement IsNot Nothing Then
-            mtblUnitOfMeasurement = CType(New TradEConnectDC.UnitOfMeasurementDC, TradEConnectShared.Interfaces.IUnitOfMeasurement).LoadProxy.Tables(0)
             Load_List(cmbItemQuantity, mastrUnitOfMeasurement, mtblUnitOfMeasurement)
             mbolQuantityListLoaded = True
         End If

@@ -38,8 +38,8 @@ Partial Public Class Item06
     Private mastrInvoice As String()
     Private mtblCurrency As DataTable
     Private mastrCurrency As String()
-    Private mtblUnitOfMeasurement As DataTable
-    Private mastrUnitOfMeasurement As String()
+    Protected mtblUnitOfMeasurement As DataTable
+    Protected mastrUnitOfMeasurement As String()
     Private mdblCustomValue As Double
     Private mstrGSTRate As String
     Private mbolListLoaded As Boolean

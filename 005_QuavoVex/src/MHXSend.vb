@@ -411,8 +411,9 @@ Public Class MHXSend
                                 strSupportingDoc = Trim(objDocRef.FileName.Trim)
 
                                 Try
-                                    If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
-                                        fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
+                                    strSupportingDoc = FoundPath(strSupportingDoc)
+                                    If (System.IO.File.Exists(strSupportingDoc)) Then
+                                        fInfo = New System.IO.FileInfo(strSupportingDoc)
                                         ' Only files that exist on disk add to the count and size.
                                         ' A missing reference adds nothing.
                                         longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
@@ -447,8 +448,9 @@ Public Class MHXSend
                             strSupportingDoc = Trim(objDocRef.FileName.Trim)
 
                             Try
-                                If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
-                                    fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
+                                strSupportingDoc = FoundPath(strSupportingDoc)
+                                If (System.IO.File.Exists(strSupportingDoc)) Then
+                                    fInfo = New System.IO.FileInfo(strSupportingDoc)
                                     longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
                                     longTotalCount = longTotalCount + 1
                                 End If
@@ -480,8 +482,9 @@ Public Class MHXSend
                         strSupportingDoc = Trim(objDocRef.FileName.Trim)
 
                         Try
-                            If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
-                                fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
+                            strSupportingDoc = FoundPath(strSupportingDoc)
+                            If (System.IO.File.Exists(strSupportingDoc)) Then
+                                fInfo = New System.IO.FileInfo(strSupportingDoc)
                                 longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
                                 longTotalCount = longTotalCount + 1
                             End If
@@ -751,8 +754,9 @@ Public Class MHXSend
 
                 Try
 
-                    If (System.IO.File.Exists(FoundPath(strSupportingDoc))) Then
-                        fInfo = New System.IO.FileInfo(FoundPath(strSupportingDoc))
+                    strSupportingDoc = FoundPath(strSupportingDoc)
+                    If (System.IO.File.Exists(strSupportingDoc)) Then
+                        fInfo = New System.IO.FileInfo(strSupportingDoc)
                         longTotalSupportingDocSize = longTotalSupportingDocSize + fInfo.Length
                         longTotalCount = longTotalCount + 1
                     End If

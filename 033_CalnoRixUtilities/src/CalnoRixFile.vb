@@ -12,8 +12,9 @@ Public Module CalnoRixFile
     ''' its folder of that name in any case.
     ''' </summary>
     Public Function FoundPath(ByVal strPath As String) As String
-        Dim strFound As String = Path.GetPathRoot(Path.GetFullPath(strPath))
-        For Each strPart As String In Path.GetFullPath(strPath).Substring(strFound.Length).Split(Path.DirectorySeparatorChar)
+        Dim strFull As String = Path.GetFullPath(strPath)
+        Dim strFound As String = Path.GetPathRoot(strFull)
+        For Each strPart As String In strFull.Substring(strFound.Length).Split(Path.DirectorySeparatorChar)
             Dim strNext As String = Path.Combine(strFound, strPart)
             If Not File.Exists(strNext) AndAlso Not Directory.Exists(strNext) AndAlso Directory.Exists(strFound) Then
                 strNext = If(Directory.GetFileSystemEntries(strFound).FirstOrDefault(Function(e) String.Equals(Path.GetFileName(e), strPart, StringComparison.OrdinalIgnoreCase)), strNext)
