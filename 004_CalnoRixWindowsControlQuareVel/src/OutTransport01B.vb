@@ -67,9 +67,11 @@ Partial Public Class OutTransport01B
     Private Sub OutTransport01_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Today is written before the clear so the picker no longer holds its design-time date
-            ' when it is emptied.
+            ' when it is emptied. Load runs when the tab is first shown, after Bind_Controls, so the
+            ' transport's own date is put back.
             Me.dtpDepartureDate.Value = Now.Date
             Me.dtpDepartureDate.Value = DBNull.Value
+            Call Bind_Controls()
         Catch exp As Exception
             MessageBox.Show("TradEConnect Error at " + "OutTransport01-Load" + ": " + exp.Message + ". Error has been logged")
 

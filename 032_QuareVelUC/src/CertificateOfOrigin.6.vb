@@ -482,9 +482,11 @@ Partial Public Class CertificateOfOrigin
                                 ' default is only reliable because sItem is reset at the end of
                                 ' every pass.
                                 If Not objItem.ItemCertificate Is Nothing Then
-                                    .ItemCertificate.JobNumber = objItem.ItemCertificate.JobNumber
-                                    .ItemCertificate.CRNumber = objItem.ItemCertificate.CRNumber
-                                    .ItemCertificate.UserID = objItem.ItemCertificate.UserID
+                                    ' As on the first save, the keys come from the message: an item
+                                    ' added after reopening has none on its certificate.
+                                    .ItemCertificate.JobNumber = mobjTradeNetMessage.JobNumber
+                                    .ItemCertificate.CRNumber = mobjTradeNetMessage.CRNumber
+                                    .ItemCertificate.UserID = mobjTradeNetMessage.UserID
                                     .ItemCertificate.ItemNumber = objItem.SequenceNumber
                                     .ItemCertificate.ItemCertificateQuantity = objItem.ItemCertificate.ItemCertificateQuantity
                                     .ItemCertificate.ItemCertificateUOM = objItem.ItemCertificate.ItemCertificateUOM
