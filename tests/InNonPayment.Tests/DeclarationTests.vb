@@ -89,6 +89,61 @@ Public Class DeclarationTests
         Return lstJobs
     End Function
 
+    ''' <summary>
+    ''' A declaration opened as frmMain.LoadINPDEC (New) or the explorer's double-click (Edit) does,
+    ''' shown on its Outward Transport tab; returns the Departure Date picker.
+    ''' </summary>
+    Private Shared Function ShowDepartureDate(ByVal objInNonPayment As QuareVel.UC.InNonPayment, ByVal strRecordType As String) As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
+        Dim frm As New frmInNonPaymentDeclaration(objInNonPayment)
+        frm.RecordType = strRecordType
+        frm.CRNumber = CRNumber
+        frm.UserID = UserID
+        frm.MailboxID = MailboxID
+        frm.Bind_Controls()
+        frm.Show()
+        Find(Of TabControl)(frm, "tabInNonPayment").SelectedIndex = 2
+        Find(Of TabControl)(frm, "tabTransport").SelectedIndex = 1
+        Return Find(Of CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)(frm, "dtpDepartureDate")
+    End Function
+
+    ''' <summary>
+    ''' The outward transport's Departure Date, picked on a new declaration (blank until then) and
+    ''' saved, is shown again when the declaration is reopened and its Outward Transport tab is shown.
+    ''' </summary>
+    <Fact>
+    Public Sub ReopenedDeclarationShowsItsDepartureDate()
+        EnsureAccount()
+        Dim strJob As String = NewJobNumber()
+        Dim dteDeparture As Date = Date.Today.AddDays(3)
+        Dim objNewShown As Object = "", objReopenedShown As Object = Nothing
+        WithDialogs(Sub()
+                        Dim objNew As New QuareVel.UC.InNonPayment(strJob, CRNumber, UserID)
+                        objNew.TradeNetMessage.MessageType = "INPDEC"
+                        objNew.Header.MessageType = "INPDEC"
+                        ' A re-export is carried out again: its outward transport is open.
+                        objNew.Header.DeclarationType = "REX"
+                        objNew.Transports.Add(New QuareVel.UC.Transport With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .Direction = "OU", .SequenceNumber = 2, .TransportModeCode = "1"})
+                        Dim dtpNew = ShowDepartureDate(objNew, "New")
+                        objNewShown = dtpNew.Value
+                        dtpNew.Value = dteDeparture
+                        Leave(dtpNew)
+                        Dim frmNew As Form = dtpNew.FindForm()
+                        Find(Of TabControl)(frmNew, "tabInNonPayment").SelectedIndex = 7
+                        Click(Find(Of CheckBox)(frmNew, "cbxConfirmDeclaration"))
+                        Find(Of ToolStrip)(frmNew, "tsInNonPayment").Items("tsbtnSave").PerformClick()
+
+                        Dim objSaved As New QuareVel.UC.InNonPayment
+                        objSaved.LoadRecord(strJob, CRNumber, UserID, "INPDEC")
+                        Dim dtpReopened = ShowDepartureDate(objSaved, "Edit")
+                        objReopenedShown = dtpReopened.Value
+                        dtpReopened.FindForm().Close()
+                    End Sub, , "SAVE")
+
+        Assert.Null(objNewShown)
+        Assert.Equal(dteDeparture, CDate(Field("SELECT Departure_Date FROM TTEC_TED_TRANSPORT WHERE Job_Number = @p0 AND Direction = 'OU'", strJob)).Date)
+        Assert.Equal(dteDeparture, objReopenedShown)
+    End Sub
+
     <Fact>
     Public Sub CompleteDeclarationIsSavedCompletedAndListedInTheExplorer()
         EnsureAccount()

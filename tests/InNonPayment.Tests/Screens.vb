@@ -98,6 +98,12 @@ Friend Module Screens
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctlTarget, New Object() {EventArgs.Empty})
     End Sub
 
+    ''' <summary>Leaving the control: its Validating and Validated handlers run.</summary>
+    Friend Sub Leave(ByVal ctlTarget As Control)
+        GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctlTarget, New Object() {New System.ComponentModel.CancelEventArgs})
+        GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctlTarget, New Object() {EventArgs.Empty})
+    End Sub
+
     Friend Sub DoubleClick(ByVal ctlTarget As Control)
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctlTarget, New Object() {EventArgs.Empty})
     End Sub
