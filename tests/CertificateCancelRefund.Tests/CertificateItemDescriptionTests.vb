@@ -7,7 +7,7 @@ Imports QuareVel.CertificateOfOrigin
 Public Class CertificateItemDescriptionTests
 
     ''' <summary>The Certificate item tab of the declaration, shown, and its description grid.</summary>
-    Private Shared Function CertificateGrid(ByVal frm As Form) As DataGridView
+    Friend Shared Function CertificateGrid(ByVal frm As Form) As DataGridView
         Find(Of TabControl)(frm, "tabItem").SelectedIndex = 2
         Application.DoEvents()
         Return Find(Of DataGridView)(Find(Of Control)(frm, "Item111"), "dgvItemDescriptions")

@@ -49,13 +49,7 @@ Public Class DeclarationTests
                                           objInNonPayment.TradeNetMessage.MessageType = "INPDEC"
                                           objInNonPayment.Header.MessageType = "INPDEC"
                                           If bolComplete Then FillComplete(objInNonPayment)
-                                          Dim frm As New frmInNonPaymentDeclaration(objInNonPayment)
-                                          frm.RecordType = "New"
-                                          frm.CRNumber = CRNumber
-                                          frm.UserID = UserID
-                                          frm.MailboxID = MailboxID
-                                          frm.Bind_Controls()
-                                          frm.Show()
+                                          Dim frm As frmInNonPaymentDeclaration = OpenDeclaration(objInNonPayment, "New")
                                           Dim tabMain As TabControl = Find(Of TabControl)(frm, "tabInNonPayment")
                                           AddHandler frm.FormClosing, Sub()
                                                                           If lstFlaggedTabs IsNot Nothing Then lstFlaggedTabs.AddRange(tabMain.TabPages.Cast(Of TabPage).Where(Function(t) t.ImageIndex = 0).Select(Function(t) t.Name))
@@ -89,11 +83,8 @@ Public Class DeclarationTests
         Return lstJobs
     End Function
 
-    ''' <summary>
-    ''' A declaration opened as frmMain.LoadINPDEC (New) or the explorer's double-click (Edit) does,
-    ''' shown on its Outward Transport tab; returns the Departure Date picker.
-    ''' </summary>
-    Private Shared Function ShowDepartureDate(ByVal objInNonPayment As QuareVel.UC.InNonPayment, ByVal strRecordType As String) As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
+    ''' <summary>A declaration opened as frmMain.LoadINPDEC (New) or the explorer's double-click (Edit) does.</summary>
+    Private Shared Function OpenDeclaration(ByVal objInNonPayment As QuareVel.UC.InNonPayment, ByVal strRecordType As String) As frmInNonPaymentDeclaration
         Dim frm As New frmInNonPaymentDeclaration(objInNonPayment)
         frm.RecordType = strRecordType
         frm.CRNumber = CRNumber
@@ -101,6 +92,12 @@ Public Class DeclarationTests
         frm.MailboxID = MailboxID
         frm.Bind_Controls()
         frm.Show()
+        Return frm
+    End Function
+
+    ''' <summary>The declaration opened, shown on its Outward Transport tab; returns the Departure Date picker.</summary>
+    Private Shared Function ShowDepartureDate(ByVal objInNonPayment As QuareVel.UC.InNonPayment, ByVal strRecordType As String) As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
+        Dim frm As frmInNonPaymentDeclaration = OpenDeclaration(objInNonPayment, strRecordType)
         Find(Of TabControl)(frm, "tabInNonPayment").SelectedIndex = 2
         Find(Of TabControl)(frm, "tabTransport").SelectedIndex = 1
         Return Find(Of CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)(frm, "dtpDepartureDate")
