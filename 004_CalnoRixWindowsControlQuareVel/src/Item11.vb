@@ -104,6 +104,7 @@ Public Class Item11
 
 #Region " Barring Events "
     Private Sub Item11_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Align_Right(bnItemDescriptions)
     End Sub
 
 #End Region

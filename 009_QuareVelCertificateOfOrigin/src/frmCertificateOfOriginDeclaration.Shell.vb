@@ -166,8 +166,11 @@ Partial Public Class frmCertificateOfOriginDeclaration
     ''' a new one in its Transports, so the transport sections always edit what is saved.
     ''' </summary>
     Private Sub TransportInitialize(ByRef objTransports As QuareVel.UC.Transports, ByVal objHeader As QuareVel.UC.Header, ByVal objParties As QuareVel.UC.Parties)
-        If objTransports.Count <> 0 AndAlso objTransports.ThereIsOutTransportMode() Then
-            mobjOutTransport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou")
+        Dim objStoredTransport As QuareVel.UC.Transport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou")
+        ' A stored outward transport is taken with or without its mode (a declaration saved with its
+        ' header only holds one without), so no second one is added.
+        If Len(Trim(objStoredTransport.Direction)) <> 0 Then
+            mobjOutTransport = objStoredTransport
             ' GetItem hands back a copy: it takes the stored transport's place, so what the
             ' sections edit is what is saved.
             objTransports.RemoveItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou")
