@@ -95,9 +95,8 @@ Public Class DeclarationTests
         Return frm
     End Function
 
-    ''' <summary>The declaration opened, shown on its Outward Transport tab; returns the Departure Date picker.</summary>
-    Private Shared Function ShowDepartureDate(ByVal objInNonPayment As QuareVel.UC.InNonPayment, ByVal strRecordType As String) As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
-        Dim frm As frmInNonPaymentDeclaration = OpenDeclaration(objInNonPayment, strRecordType)
+    ''' <summary>The declaration shown on its Outward Transport tab; returns the Departure Date picker.</summary>
+    Private Shared Function ShowDepartureDate(ByVal frm As Form) As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker
         Find(Of TabControl)(frm, "tabInNonPayment").SelectedIndex = 2
         Find(Of TabControl)(frm, "tabTransport").SelectedIndex = 1
         Return Find(Of CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)(frm, "dtpDepartureDate")
@@ -117,23 +116,25 @@ Public Class DeclarationTests
                         Dim objNew As New QuareVel.UC.InNonPayment(strJob, CRNumber, UserID)
                         objNew.TradeNetMessage.MessageType = "INPDEC"
                         objNew.Header.MessageType = "INPDEC"
-                        ' A re-export is carried out again: its outward transport is open.
-                        objNew.Header.DeclarationType = "REX"
                         objNew.Transports.Add(New QuareVel.UC.Transport With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .Direction = "OU", .SequenceNumber = 2, .TransportModeCode = "1"})
-                        Dim dtpNew = ShowDepartureDate(objNew, "New")
+                        Dim frmNew As Form = OpenDeclaration(objNew, "New")
+                        ' A re-export, picked from the list, is carried out again: its outward transport is open.
+                        Dim cmbType As ComboBox = Find(Of ComboBox)(frmNew, "cmbDeclarationType")
+                        cmbType.SelectedIndex = cmbType.FindStringExact("REX")
+                        Leave(cmbType)
+                        Dim dtpNew = ShowDepartureDate(frmNew)
                         objNewShown = dtpNew.Value
                         dtpNew.Value = dteDeparture
                         Leave(dtpNew)
-                        Dim frmNew As Form = dtpNew.FindForm()
                         Find(Of TabControl)(frmNew, "tabInNonPayment").SelectedIndex = 7
                         Click(Find(Of CheckBox)(frmNew, "cbxConfirmDeclaration"))
                         Find(Of ToolStrip)(frmNew, "tsInNonPayment").Items("tsbtnSave").PerformClick()
 
                         Dim objSaved As New QuareVel.UC.InNonPayment
                         objSaved.LoadRecord(strJob, CRNumber, UserID, "INPDEC")
-                        Dim dtpReopened = ShowDepartureDate(objSaved, "Edit")
-                        objReopenedShown = dtpReopened.Value
-                        dtpReopened.FindForm().Close()
+                        Dim frmSaved As Form = OpenDeclaration(objSaved, "Edit")
+                        objReopenedShown = ShowDepartureDate(frmSaved).Value
+                        frmSaved.Close()
                     End Sub, , "SAVE")
 
         Assert.Null(objNewShown)
