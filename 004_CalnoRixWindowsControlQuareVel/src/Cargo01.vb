@@ -156,9 +156,11 @@ Public Class Cargo01
 
     Private Sub Cargo01_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' The last assignment wins, so the picker opens empty. Bind_Controls later sets the
-        ' cargo's date, or DBNull again.
+        ' cargo's date, or DBNull again; a form that bound the cargo before its tab was shown
+        ' (OUTUPD) has it put back here.
         dtpExhibitionTemporaryImportPeriodStart.Value = Now.Date
         dtpExhibitionTemporaryImportPeriodStart.Value = DBNull.Value
+        If mobjCargo IsNot Nothing Then Call Bind_Controls()
     End Sub
 
     ''' <summary>

@@ -72,6 +72,40 @@ Public Class OutwardUpdateTests
     End Sub
 
     ''' <summary>
+    ''' A saved amendment reopened as its explorer opens it shows its cargo's exhibition start date
+    ''' on the Cargo tab (the section's Load, run when the tab is first shown, emptied it after the
+    ''' form had bound it).
+    ''' </summary>
+    <Fact>
+    Public Sub ReopenedAmendmentShowsItsExhibitionStartDate()
+        Dim strJobNumber As String = NewJobNumber()
+        Dim dteStart As Date = Date.Today.AddDays(5)
+        Dim objUpdate As New QuareVel.UC.OutwardUpdate(strJobNumber, CRNumber, UserID, "OUTUPD")
+        objUpdate.Outward.TradeNetMessage.MessageType = "OUTUPD"
+        objUpdate.Outward.Header.MessageType = "OUTUPD"
+        objUpdate.Outward.Cargo.ExhibitionTemporaryImportPeriodStart = dteStart
+        objUpdate.Save()
+
+        Dim objSaved As New QuareVel.UC.OutwardUpdate(strJobNumber, CRNumber, UserID, "OUTUPD")
+        objSaved.LoadRecord(strJobNumber, CRNumber, UserID, "OUTUPD")
+        Dim objShown As Object = Nothing
+        WithDialogs(Sub()
+                        Using frmUpdate As New frmOutwardUpdate(objSaved)
+                            frmUpdate.RecordType = "Edit"
+                            frmUpdate.CRNumber = CRNumber
+                            frmUpdate.UserID = UserID
+                            frmUpdate.MailboxID = MailboxID
+                            frmUpdate.Bind_Controls()
+                            frmUpdate.Show()
+                            Find(Of TabControl)(frmUpdate, "tabOutwardUpdate").SelectedTab = Find(Of TabPage)(frmUpdate, "tpgCargo")
+                            objShown = Find(Of CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)(frmUpdate, "dtpExhibitionTemporaryImportPeriodStart").Value
+                            frmUpdate.Hide()
+                        End Using
+                    End Sub)
+        Assert.Equal(dteStart, objShown)
+    End Sub
+
+    ''' <summary>
     ''' A received update permit (OUTUPT) is listed by the explorer of the main window's
     ''' LoadOUTUptExplorer and shown as the declaration summary report.
     ''' </summary>
