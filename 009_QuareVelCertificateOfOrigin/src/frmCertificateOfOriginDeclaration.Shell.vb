@@ -166,14 +166,15 @@ Partial Public Class frmCertificateOfOriginDeclaration
     ''' a new one in its Transports, so the transport sections always edit what is saved.
     ''' </summary>
     Private Sub TransportInitialize(ByRef objTransports As QuareVel.UC.Transports, ByVal objHeader As QuareVel.UC.Header, ByVal objParties As QuareVel.UC.Parties)
-        Dim objStoredTransport As QuareVel.UC.Transport = objTransports.GetItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou")
+        Dim strOutKey As String = objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou"
+        Dim objStoredTransport As QuareVel.UC.Transport = objTransports.GetItem(strOutKey)
         ' A stored outward transport is taken with or without its mode (a declaration saved with its
         ' header only holds one without), so no second one is added.
         If Len(Trim(objStoredTransport.Direction)) <> 0 Then
             mobjOutTransport = objStoredTransport
             ' GetItem hands back a copy: it takes the stored transport's place, so what the
             ' sections edit is what is saved.
-            objTransports.RemoveItem(objHeader.JobNumber & objHeader.CRNumber & objHeader.UserID & "ou")
+            objTransports.RemoveItem(strOutKey)
             objTransports.Add(mobjOutTransport)
         ElseIf mobjOutTransport Is Nothing Then
             mobjOutTransport = New QuareVel.UC.Transport
