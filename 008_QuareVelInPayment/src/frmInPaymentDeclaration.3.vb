@@ -465,7 +465,7 @@ ShowImage_InPayment:    Me.tabInPayment.TabPages(6).ImageIndex = 0
     ''' it toggles the "&amp;Save" menu item.
     ''' </summary>
     Private Sub State_Change(ByVal sender As System.Object, _
-                            ByVal e As System.EventArgs)
+                            ByVal e As System.EventArgs) Handles mobjDeclarationField.StateChange
         Dim strMessage As String
         Dim strButtonType As String
         Dim strValue As String

@@ -74,6 +74,7 @@ Partial Public Class frmInPaymentDeclaration
 
         tabInPayment.SelectTab(0)
         DoMainTab(0)
+        ChangeState_MenuItem("&Save", mobjInPayment.Header.DeclarationIndicator)
     End Sub
 
     ''' <summary>

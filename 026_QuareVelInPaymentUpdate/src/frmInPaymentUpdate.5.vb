@@ -521,7 +521,7 @@ Partial Public Class frmInPaymentUpdate
 #Region "State"
 
    ' Changed In-Payment Update Toolbar and Menu button Status Control
-   Private Sub State_Change(ByVal sender As Object, ByVal e As System.EventArgs)
+   Private Sub State_Change(ByVal sender As Object, ByVal e As System.EventArgs) Handles mobjDeclarationField.StateChange
       Dim objStateParent, tempstring As String
       Dim bolEnable As Boolean = False
 

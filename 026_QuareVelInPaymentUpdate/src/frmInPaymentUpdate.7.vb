@@ -72,6 +72,7 @@ Partial Public Class frmInPaymentUpdate
 
         tabInPaymentUpdate.SelectTab(0)
         DoMainTab(0)
+        ChangeState_MenuItem("&Save", mobjInPaymentUpdate.InPayment.Header.DeclarationIndicator)
     End Sub
 
     ''' <summary>

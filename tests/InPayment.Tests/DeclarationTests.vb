@@ -75,10 +75,14 @@ Public Class DeclarationTests
         objFill("cmbTotalGrossWeight", "KGM")
         objFill("txtTotalOuterPack", "2")
         objFill("cmbTotalOuterPack", "PK")
-        Dim cbxConfirm As CheckBox = CType(frm.Controls.Find("cbxConfirmDeclaration", True)(0), CheckBox)
-        ' A click ticks the box (its Click handler reads the new state).
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbxConfirm, {EventArgs.Empty})
+        ClickDeclarationBox(frm)
         tabMain.SelectedIndex = 0
+    End Sub
+
+    ''' <summary>Clicks the Summary's "I/We declare" box, which ticks or unticks it (its Click handler reads the new state).</summary>
+    Private Shared Sub ClickDeclarationBox(ByVal frm As Form)
+        Dim cbxConfirm As CheckBox = CType(frm.Controls.Find("cbxConfirmDeclaration", True)(0), CheckBox)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbxConfirm, {EventArgs.Empty})
     End Sub
 
     Private Shared Sub SetDate(ByVal frm As Form, ByVal strControl As String)
@@ -142,6 +146,23 @@ Public Class DeclarationTests
         frm.tviewInPayment_Select("Partly Completed")
         Assert.Contains(strNoBrand, ListedJobs(frm, "dgvInPaymentList"))
         frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FileSaveFollowsTheDeclarationBox()
+        EnsureAccount()
+        Dim frm As frmInPaymentDeclaration = OpenNewDeclaration(NewJobNumber())
+        frm.Show()
+        Dim mnuSave As ToolStripItem = Item(frm, "SaveToolStripMenuItem")
+        Dim lstStates As New List(Of Boolean) From {mnuSave.Enabled}
+        CType(frm.Controls.Find("tabInPayment", True)(0), TabControl).SelectedIndex = 7
+        lstStates.Add(mnuSave.Enabled)
+        ClickDeclarationBox(frm)
+        lstStates.Add(mnuSave.Enabled)
+        ClickDeclarationBox(frm)
+        lstStates.Add(mnuSave.Enabled)
+
+        Assert.Equal({False, False, True, False}, lstStates.ToArray())
     End Sub
 
     <Fact>
