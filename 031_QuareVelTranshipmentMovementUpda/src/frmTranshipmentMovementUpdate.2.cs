@@ -45,11 +45,11 @@ namespace QuareVel.TranshipmentMovementUpdate
                     // A clean amendment tab still counts as incomplete when there is no amendment
                     // reason, or when the first reason's text is empty. Only the first reason is
                     // examined.
-                    if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS.Count == 0)
+                    if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS == null || mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS.Count == 0)
                     {
                         mbolRequiredMandatory = true;
                     }
-                    else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS == null || mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
+                    else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
                     {
                         mbolRequiredMandatory = true;
                     }
@@ -235,11 +235,10 @@ namespace QuareVel.TranshipmentMovementUpdate
                 }
                 mbolRequiredMandatory = false;
 
-                // The party parent tab is only ever set here, never cleared. Its current icon is
-                // part of the condition, so once it is flagged it stays flagged until something
-                // else resets it.
-                if (tabParty.TabPages[0].ImageIndex == -1 & tabParty.TabPages[1].ImageIndex == -1 & tabParty.TabPages[2].ImageIndex == -1 & tabParty.TabPages[3].ImageIndex == -1 & tabParty.TabPages[4].ImageIndex == -1 & tabTranshipmentUpdate.TabPages[4].ImageIndex == -1)
+                // The party parent tab stays clear only when all five party sub-tabs are clear.
+                if (tabParty.TabPages[0].ImageIndex == -1 & tabParty.TabPages[1].ImageIndex == -1 & tabParty.TabPages[2].ImageIndex == -1 & tabParty.TabPages[3].ImageIndex == -1 & tabParty.TabPages[4].ImageIndex == -1)
                 {
+                    tabTranshipmentUpdate.TabPages[4].ImageIndex = -1;
                 }
                 else
                 {

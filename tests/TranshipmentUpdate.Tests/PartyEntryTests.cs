@@ -44,5 +44,27 @@ namespace TranshipmentUpdate.Tests
             string strJobNumber = Convert.ToString(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber));
             Assert.Equal("TNPUPD CONSIGNEE", Field("SELECT Party_Name_1 FROM TTEC_TED_PARTY WHERE Job_Number = @p0 AND Type = 'CN'", strJobNumber));
         }
+
+        /// <summary>
+        /// The Party tab, marked incomplete while the declarant's account has no telephone, is
+        /// cleared when the account has one (the declarant panel reads it again on every bind)
+        /// and the amendment is saved from the party page.
+        /// </summary>
+        [Fact]
+        public void PartyTabIsClearedWhenThePartiesAreCompletedBeforeSave()
+        {
+            EnsureAccount();
+            Field("UPDATE ttec_account SET Telephone_Number = '' WHERE User_ID = @p0", UserID);
+            AmendPermit(ReceivePermit("TQ" + DateTime.Now.ToString("ddHHmmssf")), frmEditor =>
+            {
+                TabControl tabMain = Find<TabControl>(frmEditor, "tabTranshipmentUpdate");
+                tabMain.SelectedTab = Find<TabPage>(frmEditor, "tpgParty");
+                Assert.Equal(0, tabMain.SelectedTab.ImageIndex);
+                Field("UPDATE ttec_account SET Telephone_Number = '61234567' WHERE User_ID = @p0", UserID);
+                ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
+                Assert.All(Find<TabControl>(frmEditor, "tabParty").TabPages.Cast<TabPage>(), t => Assert.Equal(-1, t.ImageIndex));
+                Assert.Equal(-1, tabMain.TabPages["tpgParty"].ImageIndex);
+            });
+        }
     }
 }

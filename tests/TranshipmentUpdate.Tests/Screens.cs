@@ -61,6 +61,27 @@ namespace TranshipmentUpdate.Tests
             return strJobNumber;
         }
 
+        /// <summary>
+        /// Opens the amendment list the main window opens (LoadAmendmentTNPUPD) and double-clicks
+        /// the permit, handing the new TNPUPD editor to objEditor.
+        /// </summary>
+        internal static void AmendPermit(string strPermitJob, Action<Form> objEditor)
+        {
+            using (QuareVel.TranshipmentMovementUpdate.frmTranshipmentMovementUpdateReference frmReference = new QuareVel.TranshipmentMovementUpdate.frmTranshipmentMovementUpdateReference())
+            {
+                frmReference.DisplayCRNumber = CRNumber;
+                frmReference.DisplayUserID = UserID;
+                frmReference.DisplayMailboxID = MailboxID;
+                frmReference.Bind_Controls();
+                frmReference.Show();
+                Application.DoEvents();
+                frmReference.List_Select("TNPPMT");
+                DataGridView dgvList = Find<DataGridView>(frmReference, "dgvList");
+                dgvList.CurrentCell = dgvList.Rows.Cast<DataGridViewRow>().First(r => Convert.ToString(r.Cells[0].Value) == strPermitJob).Cells[0];
+                WithDialogs(() => Raise(dgvList, "DoubleClick"), objEditor);
+            }
+        }
+
         internal static T Find<T>(Control ctlParent, string strName) where T : Control
         {
             return (T)ctlParent.Controls.Find(strName, true)[0];
