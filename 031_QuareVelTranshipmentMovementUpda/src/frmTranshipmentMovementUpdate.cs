@@ -121,12 +121,11 @@ namespace QuareVel.TranshipmentMovementUpdate
                             // Even when the controls are filled in, the amendment is incomplete if
                             // there is no reason, or the first reason is empty. Only the first
                             // reason is inspected.
-                            if ((mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS.Count == 0))
+                            if ((mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS == null) || (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS.Count == 0))
                             {
                                 mbolRequiredMandatory = true;
                             }
-                            else if (((mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS == null)
-                                     || (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)))
+                            else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
                             {
                                 mbolRequiredMandatory = true;
                             }
@@ -609,12 +608,11 @@ namespace QuareVel.TranshipmentMovementUpdate
                     }
                     else
                     {
-                        if ((mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS.Count == 0))
+                        if ((mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS == null) || (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS.Count == 0))
                         {
                             mbolRequiredMandatory = true;
                         }
-                        else if (((mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS == null)
-                                    || (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)))
+                        else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
                         {
                             mbolRequiredMandatory = true;
                         }
