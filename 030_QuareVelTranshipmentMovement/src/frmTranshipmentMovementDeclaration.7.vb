@@ -108,9 +108,9 @@ Partial Public Class frmTranshipmentMovementDeclaration
             End If
             mbolRequiredMandatory = False
 
-            ' The Then branch is empty, so this step can raise the Party tab flag but never clears
-            ' it. The condition includes tab 3's own state, so a flag already set stays set.
-            If (tabParty.TabPages(0).ImageIndex = -1 And tabParty.TabPages(1).ImageIndex = -1 And tabParty.TabPages(2).ImageIndex = -1 And tabParty.TabPages(3).ImageIndex = -1 And tabParty.TabPages(4).ImageIndex = -1 And Me.tabTranshipmentMovement.TabPages(3).ImageIndex = -1) Then
+            ' The Party tab is clear only when all five party sub-tabs are clear.
+            If (tabParty.TabPages(0).ImageIndex = -1 And tabParty.TabPages(1).ImageIndex = -1 And tabParty.TabPages(2).ImageIndex = -1 And tabParty.TabPages(3).ImageIndex = -1 And tabParty.TabPages(4).ImageIndex = -1) Then
+                Me.tabTranshipmentMovement.TabPages(3).ImageIndex = -1
             Else
                 Me.tabTranshipmentMovement.TabPages(3).ImageIndex = 0
             End If
