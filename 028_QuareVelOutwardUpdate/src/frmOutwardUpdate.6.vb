@@ -149,11 +149,10 @@ Partial Public Class frmOutwardUpdate
             End If
             mbolRequiredMandatory = False
 
-            ' This block can only set the party tab to incomplete. It never clears it, so an
-            ' earlier mark stays.
+            ' The party tab is clear only when all five party sub-tabs are clear.
             If tabParty.TabPages(0).ImageIndex = -1 And tabParty.TabPages(1).ImageIndex = -1 And tabParty.TabPages(2).ImageIndex = -1 And _
-                      tabParty.TabPages(3).ImageIndex = -1 And tabParty.TabPages(4).ImageIndex = -1 _
-                      And tabOutwardUpdate.TabPages(5).ImageIndex = -1 Then
+                      tabParty.TabPages(3).ImageIndex = -1 And tabParty.TabPages(4).ImageIndex = -1 Then
+                tabOutwardUpdate.TabPages(5).ImageIndex = -1
             Else : tabOutwardUpdate.TabPages(5).ImageIndex = 0
             End If
 
