@@ -24,10 +24,10 @@ namespace QuareVel.TranshipmentMovementUpdate
         private static extern int SetProcessWorkingSetSize(IntPtr process, int minimumWorkingSetSize, int maximumWorkingSetSize);
 
         // Run-once flags and values of the main tab handler's two static locals.
-        private readonly StaticLocalInitFlag a = new StaticLocalInitFlag();
-        private readonly StaticLocalInitFlag b = new StaticLocalInitFlag();
-        private int q;
-        private string r;
+        private readonly StaticLocalInitFlag mobjPreviousTabIndexInit = new StaticLocalInitFlag();
+        private readonly StaticLocalInitFlag mobjPreviousTabNameInit = new StaticLocalInitFlag();
+        private int mintPreviousTab;
+        private string mstrPreviousTabName;
 
         private UC.TranshipmentMovementUpdate mobjTranshipmentUpdate;
         private DeclarationField mobjDeclarationField;

@@ -23,16 +23,16 @@ namespace QuareVel.TranshipmentMovementUpdate
             // The first call takes the index that is current at that moment, so the first change
             // compares against the tab the form opened on. State 0 runs the body once and 1 skips
             // it. A nested re-entry while the state is 2 throws IncompleteInitialization.
-            lock (a)
+            lock (mobjPreviousTabIndexInit)
             {
                 try
                 {
-                    if (a.State == 0)
+                    if (mobjPreviousTabIndexInit.State == 0)
                     {
-                        a.State = 2;
-                        q = tabTranshipmentUpdate.SelectedIndex;
+                        mobjPreviousTabIndexInit.State = 2;
+                        mintPreviousTab = tabTranshipmentUpdate.SelectedIndex;
                     }
-                    else if (a.State == 2)
+                    else if (mobjPreviousTabIndexInit.State == 2)
                     {
                         throw new Microsoft.VisualBasic.CompilerServices.IncompleteInitialization();
                     }
@@ -41,28 +41,28 @@ namespace QuareVel.TranshipmentMovementUpdate
                 {
                     // Setting the state to 1 even when an exception is thrown keeps this block
                     // from running a second time.
-                    a.State = 1;
+                    mobjPreviousTabIndexInit.State = 1;
                 }
             }
             // This uses the same run-once guard as above, for the name of the tab that is being
             // left.
-            lock (b)
+            lock (mobjPreviousTabNameInit)
             {
                 try
                 {
-                    if (b.State == 0)
+                    if (mobjPreviousTabNameInit.State == 0)
                     {
-                        b.State = 2;
-                        r = tabTranshipmentUpdate.SelectedTab.Name;
+                        mobjPreviousTabNameInit.State = 2;
+                        mstrPreviousTabName = tabTranshipmentUpdate.SelectedTab.Name;
                     }
-                    else if (b.State == 2)
+                    else if (mobjPreviousTabNameInit.State == 2)
                     {
                         throw new Microsoft.VisualBasic.CompilerServices.IncompleteInitialization();
                     }
                 }
                 finally
                 {
-                    b.State = 1;
+                    mobjPreviousTabNameInit.State = 1;
                 }
             }
             System.Windows.Forms.BindingSource itemsBindingSource;
@@ -74,22 +74,22 @@ namespace QuareVel.TranshipmentMovementUpdate
                 // Before validating, the Check_GotFocus controls on the page being left are
                 // refreshed. The numbers are positions in the main tab control, so this breaks if
                 // the pages are reordered.
-                if ((q == 1))
+                if ((mintPreviousTab == 1))
                 {
                     Header021.Check_GotFocus();
                 }
-                if ((q == 2))
+                if ((mintPreviousTab == 2))
                 {
                     Cargo011.Check_GotFocus();
                 }
-                if ((q == 3))
+                if ((mintPreviousTab == 3))
                 {
                     OutTransport011.Check_GotFocus();
                     OutTransport031.Check_GotFocus();
                     OutTransport041.Check_GotFocus();
                     InTransport011.Check_GotFocus();
                 }
-                if ((q == 4))
+                if ((mintPreviousTab == 4))
                 {
                     Party011.Check_GotFocus();
                     Party03A1.Check_GotFocus();
@@ -97,24 +97,23 @@ namespace QuareVel.TranshipmentMovementUpdate
                     Party052.Check_GotFocus();
                     Party02B1.Check_GotFocus();
                 }
-                if ((q == 6))
+                if ((mintPreviousTab == 6))
                 {
                     Item01B1.Check_GotFocus();
                 }
                 // Validation only runs when the tab really changed. Otherwise the else branch
                 // checks the first tab.
-                if ((tabTranshipmentUpdate.SelectedIndex != q))
+                if ((tabTranshipmentUpdate.SelectedIndex != mintPreviousTab))
                 {
                     // Branches are chosen by the page name, not its index. Renaming a tab page
                     // means updating the string here.
-                    string str = r;
-                    if ((str.CompareTo("tpgAmendment") == 0))
+                    if ((mstrPreviousTabName.CompareTo("tpgAmendment") == 0))
                     {
                         // In this method, ImageIndex 0 shows the warning icon and -1 removes it.
-                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[q]);
+                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[mintPreviousTab]);
                         if (mbolRequiredMandatory)
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         else
                         {
@@ -131,35 +130,35 @@ namespace QuareVel.TranshipmentMovementUpdate
                             }
                             if (mbolRequiredMandatory)
                             {
-                                tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                             }
                             else
                             {
-                                tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                             }
                         }
                         // The flag is reset after each block so the next check starts clear.
                         mbolRequiredMandatory = false;
                     }
-                    else if ((str.CompareTo("tpgHeader") == 0))
+                    else if ((mstrPreviousTabName.CompareTo("tpgHeader") == 0))
                     {
-                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[q]);
+                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[mintPreviousTab]);
                         if (mbolRequiredMandatory)
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         else
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                         }
                         mbolRequiredMandatory = false;
                     }
-                    else if ((str.CompareTo("tpgCargo") == 0))
+                    else if ((mstrPreviousTabName.CompareTo("tpgCargo") == 0))
                     {
-                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[q]);
+                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[mintPreviousTab]);
                         if (mbolRequiredMandatory)
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         else
                         {
@@ -172,16 +171,16 @@ namespace QuareVel.TranshipmentMovementUpdate
                             }
                             if (mbolRequiredMandatory)
                             {
-                                tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                             }
                             else
                             {
-                                tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                             }
                         }
                         mbolRequiredMandatory = false;
                     }
-                    else if ((str.CompareTo("tpgTransport") == 0))
+                    else if ((mstrPreviousTabName.CompareTo("tpgTransport") == 0))
                     {
                         // Each transport sub-tab gets its own icon. The main Transport tab is
                         // marked only if either sub-tab is marked.
@@ -209,11 +208,11 @@ namespace QuareVel.TranshipmentMovementUpdate
                         if (((tabTransport.TabPages[0].ImageIndex == -1)
                                     && (tabTransport.TabPages[1].ImageIndex == -1)))
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                         }
                         else
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         // Transports are rebuilt from the controls every time this tab is left, so
                         // edits are not added twice. Only the inbound and outbound transports are
@@ -231,7 +230,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                             mobjTranshipmentUpdate.TranshipmentMovement.Transports.Add(OutTransport011.PermitTransport);
                         }
                     }
-                    else if ((str.CompareTo("tpgParty") == 0))
+                    else if ((mstrPreviousTabName.CompareTo("tpgParty") == 0))
                     {
                         // The five party sub-tabs are checked one by one. The main Party tab is
                         // clear only when all five are clear.
@@ -295,11 +294,11 @@ namespace QuareVel.TranshipmentMovementUpdate
                                     && (tabParty.TabPages[3].ImageIndex == -1))
                                     && (tabParty.TabPages[4].ImageIndex == -1)))
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                         }
                         else
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         // The party list is cleared and refilled from the controls, and missing
                         // parties are skipped. The add order fixes the order of the parties in the
@@ -345,30 +344,30 @@ namespace QuareVel.TranshipmentMovementUpdate
                             mobjTranshipmentUpdate.TranshipmentMovement.Parties.Add(Party052.PermitPartyHandlingAgent);
                         }
                     }
-                    else if ((str.CompareTo("tpgDocuments") == 0))
+                    else if ((mstrPreviousTabName.CompareTo("tpgDocuments") == 0))
                     {
                         // Documents need both the page controls and every supporting document row
                         // to pass.
-                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[q]);
+                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[mintPreviousTab]);
                         if (mbolRequiredMandatory)
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         else
                         {
                             mbolRequiredMandatory = RequiredMandatory(mobjTranshipmentUpdate.TranshipmentMovement.SupportingDocRefs);
                             if (mbolRequiredMandatory)
                             {
-                                tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                             }
                             else
                             {
-                                tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                             }
                         }
                         mbolRequiredMandatory = false;
                     }
-                    else if ((str.CompareTo("tpgItems") == 0))
+                    else if ((mstrPreviousTabName.CompareTo("tpgItems") == 0))
                     {
                         // The items tab is validated per item. The first item that fails a
                         // blocking check stops the loop and leaves the main tab marked.
@@ -423,7 +422,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                                         // so Check_Item_CompleteIndicator sees the item from that
                                         // sub-tab's control.
                                         mobjCurrentItem = Item01B1.PermitCurrentItem;
-                                        tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                        tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                                         break;
                                     }
                                     else
@@ -453,7 +452,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                                         {
                                             tabItem.TabPages[1].ImageIndex = 0;
                                             mobjCurrentItem = Item04A1.PermitCurrentItem;
-                                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                                             break;
                                         }
                                         else
@@ -478,7 +477,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                                             {
                                                 tabItem.TabPages[1].ImageIndex = 0;
                                                 mobjCurrentItem = Item04A1.PermitCurrentItem;
-                                                tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                                                 break;
                                             }
                                             else
@@ -564,34 +563,34 @@ namespace QuareVel.TranshipmentMovementUpdate
                                                 && (tabItem.TabPages[3].ImageIndex == -1))
                                                 && (tabItem.TabPages[4].ImageIndex == -1)))
                                     {
-                                        tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                                        tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                                     }
                                     else
                                     {
-                                        tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                        tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                                     }
                                 }
                             }
                             else
                             {
-                                tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                                tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                             }
                         }
                         else
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                     }
-                    else if ((str.CompareTo("tpgSummary") == 0))
+                    else if ((mstrPreviousTabName.CompareTo("tpgSummary") == 0))
                     {
-                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[q]);
+                        mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[mintPreviousTab]);
                         if (mbolRequiredMandatory)
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         else
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                         }
                         mbolRequiredMandatory = false;
                     }
@@ -604,7 +603,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                     mbolRequiredMandatory = RequiredMandatory(tabTranshipmentUpdate.TabPages[0]);
                     if (mbolRequiredMandatory)
                     {
-                        tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                        tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                     }
                     else
                     {
@@ -618,11 +617,11 @@ namespace QuareVel.TranshipmentMovementUpdate
                         }
                         if (mbolRequiredMandatory)
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = 0;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = 0;
                         }
                         else
                         {
-                            tabTranshipmentUpdate.TabPages[q].ImageIndex = -1;
+                            tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                         }
                     }
                     mbolRequiredMandatory = false;
@@ -641,8 +640,8 @@ namespace QuareVel.TranshipmentMovementUpdate
                 }
                 // The new tab is recorded here as the one to validate when the user leaves it next
                 // time.
-                q = tabTranshipmentUpdate.SelectedIndex;
-                r = tabTranshipmentUpdate.SelectedTab.Name;
+                mintPreviousTab = tabTranshipmentUpdate.SelectedIndex;
+                mstrPreviousTabName = tabTranshipmentUpdate.SelectedTab.Name;
             }
             catch (System.Exception ex)
             {
