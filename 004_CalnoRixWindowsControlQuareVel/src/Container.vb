@@ -38,10 +38,9 @@ Public Class Container
     Private mstrUpdateType As String = ""
     Private mbolFirstLoadUpdateType As Boolean = False
     ''' <summary>
-    ''' Boolean despite its prefix. It is only ever set to True, and only when an amendment opens
-    ''' with no containers.
+    ''' It is only ever set to True, and only when an amendment opens with no containers.
     ''' </summary>
-    Private mstrFirstContainerAdded As Boolean = False
+    Private mbolFirstContainerAdded As Boolean = False
     Private dsCargoTransportSeqNos As DataSet
 #End Region
 
@@ -171,7 +170,7 @@ Public Class Container
                 ' with a row-based number and "Amendment".
                 If Me.mobjContainers.Count = 0 AndAlso mstrUpdateType = "Amendment" Then
                     'Set the First Container Added for amendment
-                    mstrFirstContainerAdded = True
+                    mbolFirstContainerAdded = True
                 End If
 
                 Create_ContainerDataGridView_Columns()
@@ -423,7 +422,7 @@ Public Class Container
                     'This section will decide if the first container is added on the amendment screen, each subsequent rows
                     'update type will be updated to the next.
                     'In this case, the first row will not be updated as Amendment
-                    If mstrFirstContainerAdded Then
+                    If mbolFirstContainerAdded Then
                         mobjCurrentCargoTransportEquipment = CType(mbsCargoTransportEquipment.Item(e.RowIndex), UC.CargoTransportEquipment)
                         mobjCurrentCargoTransportEquipment.SequenceNumber = e.RowIndex + 1
                         mobjCurrentCargoTransportEquipment.UpdateType = "Amendment"

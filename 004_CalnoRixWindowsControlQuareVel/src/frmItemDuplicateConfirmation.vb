@@ -18,16 +18,16 @@ Public Class frmItemDuplicateConfirmation
     Private mintRemainItemCount As Integer
     Private mintDuplicateCount As Integer
 
-    Private mstrCurrentSequenceNumber As Integer
+    Private mintCurrentSequenceNumber As Integer
     Private mstrCurrentHSCode As String
 
 #Region " Class Properties "
     Public Property CurrentItemNumber() As Integer
         Get
-            Return mstrCurrentSequenceNumber
+            Return mintCurrentSequenceNumber
         End Get
         Set(ByVal Value As Integer)
-            mstrCurrentSequenceNumber = Value
+            mintCurrentSequenceNumber = Value
         End Set
     End Property
 
@@ -76,7 +76,7 @@ Public Class frmItemDuplicateConfirmation
 #End Region
 
     Private Sub frmItemDuplicateConfirmation_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.txtItemNumber.Text = mstrCurrentSequenceNumber
+        Me.txtItemNumber.Text = mintCurrentSequenceNumber
         Me.txtHSCode.Text = mstrCurrentHSCode
         ' Shows the room left, not the current count. For example, a maximum of 50 with 12 items
         ' gives 38. Every later range check compares against this text.
