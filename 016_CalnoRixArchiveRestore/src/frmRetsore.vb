@@ -620,17 +620,16 @@ Partial Public Class frmRetsore
 
 #End Region
 
-    Private Sub dgvSelected_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAvailable.RowPostPaint
+    Private Sub dgvAvailable_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAvailable.RowPostPaint
         ' RowIndex is zero-based, so the first row shows "1". The number is drawn 20 pixels right
-        ' of and 4 pixels below the row's top-left corner. This handler serves dgvAvailable
-        ' despite its name.
+        ' of and 4 pixels below the row's top-left corner.
         Dim rowNumber As String = (e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture)
         Using b As New SolidBrush(dgvAvailable.RowHeadersDefaultCellStyle.ForeColor)
             e.Graphics.DrawString(rowNumber, If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
         End Using
     End Sub
 
-    Private Sub dgvList_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSelected.RowPostPaint
+    Private Sub dgvSelected_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSelected.RowPostPaint
         Dim rowNumber As String = (e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture)
         Using b As New SolidBrush(dgvSelected.RowHeadersDefaultCellStyle.ForeColor)
             e.Graphics.DrawString(rowNumber, If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, e.RowBounds.Location.X + 20, e.RowBounds.Location.Y + 4)
