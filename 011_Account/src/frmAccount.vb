@@ -206,7 +206,6 @@ Public Class frmAccount
 #Region "Buttons"
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim intResult As Boolean = False
         Dim objAccount As TradEConnectUC.Account
         Try
             Me.Cursor = Cursors.WaitCursor
@@ -338,13 +337,13 @@ Public Class frmAccount
         ' That first switch compares equal and reloads nothing; later calls compare against the
         ' tab being left.
         Static intTabPageIndex As Integer = tabcAccount.SelectedIndex
-        Static intTabPageName As String = tabcAccount.SelectedTab.Name
+        Static strTabPageName As String = tabcAccount.SelectedTab.Name
         Try
             If tabcAccount.SelectedIndex <> intTabPageIndex Then
                 ' Reload happens on leaving the Account tab, since the role chosen there decides
                 ' which account type list applies. Any role other than GEN or SPV, including an
                 ' empty one, gets the ADMIN list.
-                Select Case intTabPageName
+                Select Case strTabPageName
                     Case "tabpUserAccount"
                         'Generate Access Right
                         Select Case mobjAccount.Role
@@ -364,7 +363,7 @@ Public Class frmAccount
             End If
             ' Remember the current tab so the next change knows which tab was left.
             intTabPageIndex = tabcAccount.SelectedIndex
-            intTabPageName = tabcAccount.SelectedTab.Name
+            strTabPageName = tabcAccount.SelectedTab.Name
         Catch oException As Exception
             MessageBox.Show("Account Error: " & oException.Message & ". Error has been logged")
             'Log Error
@@ -402,7 +401,7 @@ Public Class frmAccount
     ''' not trimmed: Nothing counts as empty, but "  " passes.
     ''' </summary>
     Private Function Required_Mandatory() As Boolean
-        Dim intResult As Boolean = False
+        Dim bolResult As Boolean = False
         If Len(mobjAccount.UserID.Trim) = 0 _
                     Or Len(mobjAccount.Name1.Trim()) = 0 _
                     Or Len(mobjAccount.Password.Trim()) = 0 _
@@ -412,9 +411,9 @@ Public Class frmAccount
                     Or Len(mobjAccount.MailboxID) = 0 _
                     Or Len(mobjAccount.MailboxTypeForSequence) = 0 _
                     Or Len(mobjAccount.AccountTypeForMenu) = 0 Then
-            intResult = True
+            bolResult = True
         End If
-        Return intResult
+        Return bolResult
     End Function
 
     Private Function RequiredMandatory(ByVal tabpageControl As TabPage) As Boolean
