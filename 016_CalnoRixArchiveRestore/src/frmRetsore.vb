@@ -826,7 +826,7 @@ Partial Public Class frmRetsore
         Dim zipXMLFiles() As System.IO.FileInfo = directorySelected.GetFiles("*.xml")
         Dim xmlfile As FileInfo
         Dim intRow As Integer
-        Dim strReturnMDAData As Boolean
+        Dim bolReturnMDAData As Boolean
         Dim strTempXMLFileName As String
 
         Try
@@ -862,7 +862,7 @@ Partial Public Class frmRetsore
             btnExtractDirBrowse.Enabled = True
         End Try
 
-        Return strReturnMDAData
+        Return bolReturnMDAData
     End Function
 #End Region
 
