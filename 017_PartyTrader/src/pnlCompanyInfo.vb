@@ -436,15 +436,15 @@ Public Class pnlCompanyInfo
 
 #Region "Load Combo"
     ''' <summary>
-    ''' Handles the country code box despite its name. On every drop-down it reloads the full
-    ''' country list from CountryDC. If no party object is set, it only clears the box.
+    ''' On every drop-down it reloads the full country list from CountryDC. If no party object is
+    ''' set, it only clears the box.
     ''' </summary>
-    Private Sub cmbCountryOfOrigin_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCountryCode.DropDown
+    Private Sub cmbCountryCode_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCountryCode.DropDown
         Dim cmbCurrent As CalnoRixComboBox = CType(sender, CalnoRixComboBox)
         Dim arrColumnBindings As String() = Nothing
         Dim tableSource As DataTable = Nothing
         Dim dsSource As DataSet = Nothing
-        Dim objSharedInterfaceCharacteristic As ICountry
+        Dim objCountry As ICountry
         Try
             If Not mobjPartyTraderCode Is Nothing Then
                 ' A blank box does not overwrite the stored code. Any non-blank text is stored
@@ -453,9 +453,9 @@ Public Class pnlCompanyInfo
                     mobjPartyTraderCode.CountryCode = CType(cmbCurrent, ComboBox).Text
                 End If
                 'Load Country of Origin
-                objSharedInterfaceCharacteristic = New CountryDC
-                dsSource = objSharedInterfaceCharacteristic.LoadProxy()
-                objSharedInterfaceCharacteristic = Nothing
+                objCountry = New CountryDC
+                dsSource = objCountry.LoadProxy()
+                objCountry = Nothing
                 ' Both locals start as Nothing, so these checks always pass and each drop-down
                 ' rebuilds from a fresh LoadProxy result. Only the first table of the returned set
                 ' is used.
@@ -487,7 +487,7 @@ Public Class pnlCompanyInfo
     ''' Handles the country code box. Whitespace-only text is stored as String.Empty, and any other
     ''' text is stored untrimmed. MaxLength limits typing to 2 characters.
     ''' </summary>
-    Private Sub cmbCountryOfOrigin_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCountryCode.Validated
+    Private Sub cmbCountryCode_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCountryCode.Validated
         Dim cmbCurrent As CalnoRixComboBox = CType(sender, CalnoRixComboBox)
         Try
             If Not mobjPartyTraderCode Is Nothing Then
