@@ -48,10 +48,10 @@ Public Class frmAuditTrail
     End Property
 
     ''' <summary>
-    ''' Despite its name, this handles this form's Load event. It copies the display values into the
-    ''' status labels that the queries and the XML header read.
+    ''' It copies the display values into the status labels that the queries and the XML header
+    ''' read.
     ''' </summary>
-    Private Sub frmGSTDutyPayment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAuditTrail_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         tsStatusCRNumber.Text = mstrCRNumber
         tsStatusUserID.Text = mstrUserID
 
