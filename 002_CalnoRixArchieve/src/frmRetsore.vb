@@ -443,7 +443,7 @@ Public Class frmRetsore
         Return strFinalCombination
     End Function
 
-    Private Sub btnFilter_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnselect.Click
+    Private Sub btnselect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnselect.Click
         Dim strMessagetype As String
         Dim strCRNumber As String
         Dim strMT400 As String
@@ -685,7 +685,7 @@ Public Class frmRetsore
     ''' <summary>
     ''' Draws a 1-based row number in the row header of dgvAvailable, 20 px in and 4 px down.
     ''' </summary>
-    Private Sub dgvSelected_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAvailable.RowPostPaint
+    Private Sub dgvAvailable_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAvailable.RowPostPaint
         Using b As SolidBrush = New SolidBrush(Me.dgvAvailable.RowHeadersDefaultCellStyle.ForeColor)
             e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, CType((e.RowBounds.Location.X + 20), Single), CType((e.RowBounds.Location.Y + 4), Single))
         End Using
@@ -694,7 +694,7 @@ Public Class frmRetsore
     ''' <summary>
     ''' Draws a 1-based row number in the row header of dgvSelected, 20 px in and 4 px down.
     ''' </summary>
-    Private Sub dgvList_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSelected.RowPostPaint
+    Private Sub dgvSelected_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvSelected.RowPostPaint
         Using b As SolidBrush = New SolidBrush(Me.dgvSelected.RowHeadersDefaultCellStyle.ForeColor)
             e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), If(e.InheritedRowStyle.Font, CType(sender, System.Windows.Forms.Control).Font), b, CType((e.RowBounds.Location.X + 20), Single), CType((e.RowBounds.Location.Y + 4), Single))
         End Using
