@@ -172,7 +172,7 @@ Partial Public Class Remarks01A
         End If
     End Sub
 
-    Private Sub dgvHeaderRemarks_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvCertificateAdditionalInformation.EditingControlShowing
+    Private Sub dgvCertificateAdditionalInformation_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvCertificateAdditionalInformation.EditingControlShowing
         If TypeOf e.Control Is TextBox Then
             ' Upper-cases text as it is typed, not after commit.
             CType(e.Control, TextBox).CharacterCasing = CharacterCasing.Upper

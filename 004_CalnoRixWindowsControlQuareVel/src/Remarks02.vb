@@ -95,7 +95,7 @@ Partial Public Class Remarks02
     ''' redrawn. Outside "Amendment" mode, each item gets its row index plus one, e.g. row 0 is 1
     ''' and row 2 is 3.
     ''' </summary>
-    Private Sub dgvSupportingDocument_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAmendmentReasons.RowPostPaint
+    Private Sub dgvAmendmentReasons_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAmendmentReasons.RowPostPaint
         ' The new-row placeholder has an index but no item in the binding source, so the count
         ' check skips it.
         If mbsAmendmentReasons IsNot Nothing AndAlso mbsAmendmentReasons.Count > e.RowIndex Then

@@ -162,7 +162,7 @@ Public Class Update01A
         End Try
     End Sub
 
-    Private Sub txtPreviousPermitNumber_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtReplacementPermitNumber.Validated
+    Private Sub txtReplacementPermitNumber_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtReplacementPermitNumber.Validated
         Dim txt As CalnoRixTextBox = DirectCast(sender, CalnoRixTextBox)
         Try
 

@@ -578,7 +578,7 @@ Public Class Update05
             ErrorDatabase.LogException(ex)
         End Try
     End Sub
-    Private Sub txtCustomsDutyAmount_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCustomsDutyRefundAmount.TextChanged
+    Private Sub txtCustomsDutyRefundAmount_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCustomsDutyRefundAmount.TextChanged
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixNumericTextBox = sender
         Try
             If Len(Trim(txt.Text)) > 0 Then

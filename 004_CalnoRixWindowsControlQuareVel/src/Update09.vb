@@ -157,7 +157,7 @@ Public Class Update09
         End If
     End Sub
 
-    Private Sub dgvSupportingDocument_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAmendmentReasons.RowPostPaint
+    Private Sub dgvAmendmentReasons_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles dgvAmendmentReasons.RowPostPaint
         ' This also fires for the new-row placeholder, whose index equals Count, so that row is
         ' skipped here.
         If (mbsAmendmentReasons.Count > e.RowIndex) Then

@@ -75,7 +75,7 @@ Public Class Update10
     ''' Runs on every repaint, so sequence numbers follow the current row order and close up after a
     ''' delete.
     ''' </summary>
-    Private Sub dgvSupportingDocument_RowPostPaint(ByVal sender As Object, ByVal e As DataGridViewRowPostPaintEventArgs) Handles dgvAmendmentReasons.RowPostPaint
+    Private Sub dgvAmendmentReasons_RowPostPaint(ByVal sender As Object, ByVal e As DataGridViewRowPostPaintEventArgs) Handles dgvAmendmentReasons.RowPostPaint
 
         ' The grid's blank new row has index equal to Count and is skipped here, so no item is
         ' touched for it.

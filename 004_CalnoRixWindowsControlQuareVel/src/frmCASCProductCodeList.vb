@@ -15,7 +15,7 @@ Public Class frmCASCProductCodeList
     Private mtblCASCProductLinkHS As DataTable
     Private mastrCASCProductLinkHS() As String
 
-    Private Sub frmCalculator_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCASCProductCodeList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
 
@@ -94,7 +94,7 @@ Public Class frmCASCProductCodeList
     ''' Wired to cmbCASCProductCode.Validated, so it runs each time that combo passes validation on
     ''' losing focus.
     ''' </summary>
-    Private Sub cmbExchangeRateCode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCASCProductCode.Validated
+    Private Sub cmbCASCProductCode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCASCProductCode.Validated
         Dim objCustomerControl As CalnoRix.Windows.Control.Base.CalnoRixComboBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
 
 
