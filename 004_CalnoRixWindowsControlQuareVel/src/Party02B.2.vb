@@ -322,20 +322,20 @@ Partial Public Class Party02B
 
 					txtConsigneeName2.Text = strParty2
 
-					Dim str1 As String
-					str1 = mobjPartyConsignee.PartyAddress1
-					If str1.Length > 35 Then
-						str1 = str1.Substring(0, 35)
+					Dim strAddress1 As String
+					strAddress1 = mobjPartyConsignee.PartyAddress1
+					If strAddress1.Length > 35 Then
+						strAddress1 = strAddress1.Substring(0, 35)
 					End If
 
-					txtConsigneeAddress1.Text = str1
+					txtConsigneeAddress1.Text = strAddress1
 
-					Dim str2 As String
-					str2 = mobjPartyConsignee.PartyAddress2
-					If str2.Length > 35 Then
-						str2 = str2.Substring(0, 35)
+					Dim strAddress2 As String
+					strAddress2 = mobjPartyConsignee.PartyAddress2
+					If strAddress2.Length > 35 Then
+						strAddress2 = strAddress2.Substring(0, 35)
 					End If
-					txtConsigneeAddress2.Text = str2
+					txtConsigneeAddress2.Text = strAddress2
 					txtConsigneeCityName.Text = mobjPartyConsignee.CityName
 					txtConsigneeSubentity.Text = mobjPartyConsignee.CountrySubentity
 					txtConsigneeSubentityCode.Text = mobjPartyConsignee.CountrySubentityCode
