@@ -561,8 +561,8 @@ Public Class CalnoRixCalculator
     Private Sub Panel_Open(ByVal sender As Object, ByVal e As System.EventArgs) Handles mobjCalculator.Panel_Open
         Try
             Me.Visible = True
-            Dim obj As String = sender
-            Call Bind_Controls(obj)
+            Dim strSender As String = sender
+            Call Bind_Controls(strSender)
             txtTotal.Text = ""
             txtNumberOfUnits.Select(0, 0)
         Catch ex As Exception

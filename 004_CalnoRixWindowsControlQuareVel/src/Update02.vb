@@ -1203,25 +1203,25 @@ Public Class Update02
     ''' <remarks></remarks>
     Private Sub State_Change(ByVal sender As Object, ByVal e As System.EventArgs) Handles mobjDeclarationField.StateChange
         Dim strEventCode As String
-        Dim str As String
+        Dim strSender As String
         Dim strCodP As String
 
         Try
             '-- Cast
-            str = CStr(sender)
+            strSender = CStr(sender)
             strEventCode = ""
             strCodP = ""
             ' A blank or Nothing sender leaves both parts empty and falls through to Case Else.
-            If Len(Trim(str)) > 0 Then
+            If Len(Trim(strSender)) > 0 Then
                 ' Splits "Code=Value" at the first "=". InStr is 1-based, so using its result as a
                 ' 0-based start skips the "=" itself. For "PreviousReplacementPermitNumber=C",
                 ' InStr returns 32, so strCodP is "C" and strEventCode is the 31 characters before
                 ' it.
-                strCodP = str.Substring(InStr(1, str, "="))
+                strCodP = strSender.Substring(InStr(1, strSender, "="))
                 ' With no "=" InStr returns 0, and Substring(0, -1) throws
                 ' ArgumentOutOfRangeException. That lands in the Catch below and shows the error
                 ' box. Any further "=" stays inside strCodP.
-                strEventCode = str.Substring(0, InStr(1, str, "=") - 1)
+                strEventCode = strSender.Substring(0, InStr(1, strSender, "=") - 1)
             End If
 
             ' Only "PreviousReplacementPermitNumber" is acted on. Other codes raised by
