@@ -373,24 +373,24 @@ Public Class Update05
     End Sub
     Private Sub cmbHSCode_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles cmbHSCode.Validated
         Dim cmbEvent As CalnoRix.Windows.Control.Base.CalnoRixComboBox = sender
-        Dim tmp As String
+        Dim strHSCode As String
         Dim hscodeTbl As DataTable = Nothing
 
-        tmp = cmbEvent.Text
+        strHSCode = cmbEvent.Text
         Try
             If mobjCurrentItem IsNot Nothing Then
                 If mbsItems.Count <> 0 Then
                     ' A blank HS code is ignored, so the item keeps its previous HS code and short
                     ' code.
                     If Len(Trim(cmbEvent.Text)) <> 0 Then
-                        If mobjCurrentItem.HSCode <> tmp Then
+                        If mobjCurrentItem.HSCode <> strHSCode Then
                             ClearItemDetailsInfo()
 
-                            mobjCurrentItem.HSCode = tmp
+                            mobjCurrentItem.HSCode = strHSCode
                             ' The short code is set to the same value as the HS code, and
                             ' ClearItemDetailsInfo above has already blanked the short code box
                             ' and zeroed the amounts.
-                            mobjCurrentItem.ShortCode = tmp
+                            mobjCurrentItem.ShortCode = strHSCode
                             Me.cmbHSCode.Text = mobjCurrentItem.HSCode
                             Me.cmbHSShortCode.Text = mobjCurrentItem.ShortCode
 
@@ -410,8 +410,8 @@ Public Class Update05
                         End If
                         ' Whichever branch ran, both combos and both item fields end holding the
                         ' text as entered (untrimmed), and the edit is committed once more.
-                        Me.cmbHSCode.Text = tmp
-                        Me.cmbHSShortCode.Text = tmp
+                        Me.cmbHSCode.Text = strHSCode
+                        Me.cmbHSShortCode.Text = strHSCode
                         mobjCurrentItem.HSCode = Me.cmbHSCode.Text
                         mobjCurrentItem.ShortCode = Me.cmbHSShortCode.Text
                         mbsItems.EndEdit()
@@ -440,7 +440,7 @@ Public Class Update05
             End If
             ErrorDatabase.LogException(ex)
         Finally
-            tmp = Nothing
+            strHSCode = Nothing
         End Try
     End Sub
     Private Sub cmbHSShortCode_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles cmbHSShortCode.Validated
