@@ -318,7 +318,7 @@ Public Class frmArchive
 
         Dim objcmbUserID As CalnoRix.Windows.Control.Base.CalnoRixComboBox = DirectCast(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
         Try
-            mobjSelCriteria.SearchUserID = CType(objcmbUserID.Text, String)
+            mobjSelCriteria.SearchUserID = objcmbUserID.Text
         Catch ex As Exception
             MessageBox.Show("User ID: " & ex.Message & ". " & "Error has been logged", "Archive")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -373,7 +373,7 @@ Public Class frmArchive
     Private Sub cmbMessageType_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbMessageType.Validated
         Dim cmbMessageType As CalnoRix.Windows.Control.Base.CalnoRixComboBox = DirectCast(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
         Try
-            mobjSelCriteria.SearchMessageType = CType(cmbMessageType.Text, String)
+            mobjSelCriteria.SearchMessageType = cmbMessageType.Text
         Catch ex As Exception
             MessageBox.Show("Message Type: " & ex.Message & ". " & "Error has been logged", "Archive")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
