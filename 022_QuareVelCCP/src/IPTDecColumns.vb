@@ -13,7 +13,7 @@ Public Class IPTDecColumns
     ''' <summary>
     ''' If column set/unset, this property will be set
     ''' </summary>
-    Private mstrColumnsChanged As Boolean
+    Private mbolColumnsChanged As Boolean
 
     ''' <summary>
     ''' Gets set for total number of selected columns.
@@ -33,126 +33,126 @@ Public Class IPTDecColumns
 
     Public Property ColumnsChanged() As Boolean
         Get
-            ColumnsChanged = mstrColumnsChanged
+            ColumnsChanged = mbolColumnsChanged
         End Get
         Set(ByVal Value As Boolean)
             ' Nothing in this class sets or clears this flag. It stays False until a caller
             ' assigns it, and reading it does not reset it.
-            mstrColumnsChanged = Value
+            mbolColumnsChanged = Value
         End Set
     End Property
 
     ''' <summary>
     ''' Every column flag starts False, so a new instance selects no columns until flags are set.
     ''' </summary>
-    Private mstrUserID As Boolean
-    Private mstrUpdateIndicator As Boolean
-    Private mstrDeclarationType As Boolean
-    Private mstrSupplierManufacturerName As Boolean
-    Private mstrPermitNumber As Boolean
-    Private mstrImporterName As Boolean
-    Private mstrInMAWBOUCROBLNumber As Boolean
-    Private mstrInHAWBHUCRHBLNumber As Boolean
-    Private mstrInVesselFlightNumber As Boolean
-    Private mstrTotalOuterPackValue As Boolean
-    Private mstrMessageReference As Boolean
+    Private mbolUserID As Boolean
+    Private mbolUpdateIndicator As Boolean
+    Private mbolDeclarationType As Boolean
+    Private mbolSupplierManufacturerName As Boolean
+    Private mbolPermitNumber As Boolean
+    Private mbolImporterName As Boolean
+    Private mbolInMAWBOUCROBLNumber As Boolean
+    Private mbolInHAWBHUCRHBLNumber As Boolean
+    Private mbolInVesselFlightNumber As Boolean
+    Private mbolTotalOuterPackValue As Boolean
+    Private mbolMessageReference As Boolean
 
     Public Property UserID() As Boolean
         Get
-            Return mstrUserID
+            Return mbolUserID
         End Get
         Set(ByVal Value As Boolean)
-            mstrUserID = Value
+            mbolUserID = Value
         End Set
     End Property
 
     Public Property UpdateIndicator() As Boolean
         Get
-            Return mstrUpdateIndicator
+            Return mbolUpdateIndicator
         End Get
         Set(ByVal Value As Boolean)
-            mstrUpdateIndicator = Value
+            mbolUpdateIndicator = Value
         End Set
     End Property
 
     Public Property DeclarationType() As Boolean
         Get
-            Return mstrDeclarationType
+            Return mbolDeclarationType
         End Get
         Set(ByVal Value As Boolean)
-            mstrDeclarationType = Value
+            mbolDeclarationType = Value
         End Set
     End Property
 
     Public Property SupplierManufacturerName() As Boolean
         Get
-            Return mstrSupplierManufacturerName
+            Return mbolSupplierManufacturerName
         End Get
         Set(ByVal Value As Boolean)
-            mstrSupplierManufacturerName = Value
+            mbolSupplierManufacturerName = Value
         End Set
     End Property
 
     Public Property PermitNumber() As Boolean
         Get
-            Return mstrPermitNumber
+            Return mbolPermitNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrPermitNumber = Value
+            mbolPermitNumber = Value
         End Set
     End Property
 
     Public Property ImporterName() As Boolean
         Get
-            Return mstrImporterName
+            Return mbolImporterName
         End Get
         Set(ByVal Value As Boolean)
-            mstrImporterName = Value
+            mbolImporterName = Value
         End Set
     End Property
 
     Public Property InMAWBOUCROBLNumber() As Boolean
         Get
-            Return mstrInMAWBOUCROBLNumber
+            Return mbolInMAWBOUCROBLNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrInMAWBOUCROBLNumber = Value
+            mbolInMAWBOUCROBLNumber = Value
         End Set
     End Property
 
     Public Property InHAWBHUCRHBLNumber() As Boolean
         Get
-            Return mstrInHAWBHUCRHBLNumber
+            Return mbolInHAWBHUCRHBLNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrInHAWBHUCRHBLNumber = Value
+            mbolInHAWBHUCRHBLNumber = Value
         End Set
     End Property
 
     Public Property InVesselFlightNumber() As Boolean
         Get
-            Return mstrInVesselFlightNumber
+            Return mbolInVesselFlightNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrInVesselFlightNumber = Value
+            mbolInVesselFlightNumber = Value
         End Set
     End Property
 
     Public Property TotalOuterPackValue() As Boolean
         Get
-            Return mstrTotalOuterPackValue
+            Return mbolTotalOuterPackValue
         End Get
         Set(ByVal Value As Boolean)
-            mstrTotalOuterPackValue = Value
+            mbolTotalOuterPackValue = Value
         End Set
     End Property
 
     Public Property MessageReference() As Boolean
         Get
-            Return mstrMessageReference
+            Return mbolMessageReference
         End Get
         Set(ByVal Value As Boolean)
-            mstrMessageReference = Value
+            mbolMessageReference = Value
         End Set
     End Property
 

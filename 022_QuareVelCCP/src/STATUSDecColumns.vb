@@ -6,34 +6,34 @@ Public Class STATUSDecColumns
     ''' Each field flag is a Boolean that defaults to False, so a new instance has no fields
     ''' selected until the caller turns them on.
     ''' </summary>
-    Private mstrUserID As Boolean
-    Private mstrDeclarationType As Boolean
-    Private mstrSupplierManufacturerName As Boolean
-    Private mstrPermitNumber As Boolean
-    Private mstrImporterName As Boolean
+    Private mbolUserID As Boolean
+    Private mbolDeclarationType As Boolean
+    Private mbolSupplierManufacturerName As Boolean
+    Private mbolPermitNumber As Boolean
+    Private mbolImporterName As Boolean
 
     ''' <summary>
     ''' The In and Out references are separate flags. Choosing an inbound field does not choose
     ''' its outbound match.
     ''' </summary>
-    Private mstrInMAWBOUCROBLNumber As Boolean
-    Private mstrInHAWBHUCRHBLNumber As Boolean
-    Private mstrInVesselFlightNumber As Boolean
-    Private mstrExporterName As Boolean
-    Private mstrOutMAWBOUCROBLNumber As Boolean
+    Private mbolInMAWBOUCROBLNumber As Boolean
+    Private mbolInHAWBHUCRHBLNumber As Boolean
+    Private mbolInVesselFlightNumber As Boolean
+    Private mbolExporterName As Boolean
+    Private mbolOutMAWBOUCROBLNumber As Boolean
 
-    Private mstrOutHAWBHUCRHBLNumber As Boolean
-    Private mstrOutVesselFlightNumber As Boolean
-    Private mstrTotalOuterPackValue As Boolean
-    Private mstrMessageReference As Boolean
-    Private mstrUpdateIndicator As Boolean
+    Private mbolOutHAWBHUCRHBLNumber As Boolean
+    Private mbolOutVesselFlightNumber As Boolean
+    Private mbolTotalOuterPackValue As Boolean
+    Private mbolMessageReference As Boolean
+    Private mbolUpdateIndicator As Boolean
 
     ''' <summary>
     ''' Kept apart from the flags. Setting a flag never changes this count, so whoever toggles a
     ''' flag must adjust it too. It starts at 0, which matches all fifteen flags starting False.
     ''' </summary>
     Private mintTotalSelectedColumnsCount As Integer = 0
-    Private mstrColumnsChanged As Boolean
+    Private mbolColumnsChanged As Boolean
 
     ''' <summary>
     ''' Accepts any Integer without checking it against the flags. Nothing here keeps it between
@@ -54,10 +54,10 @@ Public Class STATUSDecColumns
     ''' </summary>
     Public Property ColumnsChanged() As Boolean
         Get
-            Return mstrColumnsChanged
+            Return mbolColumnsChanged
         End Get
         Set(ByVal value As Boolean)
-            mstrColumnsChanged = value
+            mbolColumnsChanged = value
         End Set
     End Property
 
@@ -65,137 +65,137 @@ Public Class STATUSDecColumns
         Get
             ' Assigning to the property name sets the getter's return value, the same as
             ' Return. The other flag getters follow the same pattern.
-            UserID = mstrUserID
+            UserID = mbolUserID
         End Get
         Set(ByVal value As Boolean)
-            mstrUserID = value
+            mbolUserID = value
         End Set
     End Property
 
     Public Property UpdateIndicator() As Boolean
         Get
-            UpdateIndicator = mstrUpdateIndicator
+            UpdateIndicator = mbolUpdateIndicator
         End Get
         Set(ByVal value As Boolean)
-            mstrUpdateIndicator = value
+            mbolUpdateIndicator = value
         End Set
     End Property
 
     Public Property DeclarationType() As Boolean
         Get
-            DeclarationType = mstrDeclarationType
+            DeclarationType = mbolDeclarationType
         End Get
         Set(ByVal value As Boolean)
-            mstrDeclarationType = value
+            mbolDeclarationType = value
         End Set
     End Property
 
     Public Property SupplierManufacturerName() As Boolean
         Get
-            SupplierManufacturerName = mstrSupplierManufacturerName
+            SupplierManufacturerName = mbolSupplierManufacturerName
         End Get
         Set(ByVal value As Boolean)
-            mstrSupplierManufacturerName = value
+            mbolSupplierManufacturerName = value
         End Set
     End Property
 
     Public Property PermitNumber() As Boolean
         Get
-            PermitNumber = mstrPermitNumber
+            PermitNumber = mbolPermitNumber
         End Get
         Set(ByVal value As Boolean)
-            mstrPermitNumber = value
+            mbolPermitNumber = value
         End Set
     End Property
 
     Public Property ImporterName() As Boolean
         Get
-            ImporterName = mstrImporterName
+            ImporterName = mbolImporterName
         End Get
         Set(ByVal value As Boolean)
-            mstrImporterName = value
+            mbolImporterName = value
         End Set
     End Property
 
     Public Property InMAWBOUCROBLNumber() As Boolean
         Get
-            InMAWBOUCROBLNumber = mstrInMAWBOUCROBLNumber
+            InMAWBOUCROBLNumber = mbolInMAWBOUCROBLNumber
         End Get
         Set(ByVal value As Boolean)
-            mstrInMAWBOUCROBLNumber = value
+            mbolInMAWBOUCROBLNumber = value
         End Set
     End Property
 
     Public Property InHAWBHUCRHBLNumber() As Boolean
         Get
-            InHAWBHUCRHBLNumber = mstrInHAWBHUCRHBLNumber
+            InHAWBHUCRHBLNumber = mbolInHAWBHUCRHBLNumber
         End Get
         Set(ByVal value As Boolean)
-            mstrInHAWBHUCRHBLNumber = value
+            mbolInHAWBHUCRHBLNumber = value
         End Set
     End Property
 
     Public Property InVesselFlightNumber() As Boolean
         Get
-            InVesselFlightNumber = mstrInVesselFlightNumber
+            InVesselFlightNumber = mbolInVesselFlightNumber
         End Get
         Set(ByVal value As Boolean)
-            mstrInVesselFlightNumber = value
+            mbolInVesselFlightNumber = value
         End Set
     End Property
 
     Public Property ExporterName() As Boolean
         Get
-            ExporterName = mstrExporterName
+            ExporterName = mbolExporterName
         End Get
         Set(ByVal value As Boolean)
-            mstrExporterName = value
+            mbolExporterName = value
         End Set
     End Property
 
     Public Property OutMAWBOUCROBLNumber() As Boolean
         Get
-            OutMAWBOUCROBLNumber = mstrOutMAWBOUCROBLNumber
+            OutMAWBOUCROBLNumber = mbolOutMAWBOUCROBLNumber
         End Get
         Set(ByVal value As Boolean)
-            mstrOutMAWBOUCROBLNumber = value
+            mbolOutMAWBOUCROBLNumber = value
         End Set
     End Property
 
 
     Public Property OutHAWBHUCRHBLNumber() As Boolean
         Get
-            OutHAWBHUCRHBLNumber = mstrOutHAWBHUCRHBLNumber
+            OutHAWBHUCRHBLNumber = mbolOutHAWBHUCRHBLNumber
         End Get
         Set(ByVal value As Boolean)
-            mstrOutHAWBHUCRHBLNumber = value
+            mbolOutHAWBHUCRHBLNumber = value
         End Set
     End Property
 
     Public Property OutVesselFlightNumber() As Boolean
         Get
-            OutVesselFlightNumber = mstrOutVesselFlightNumber
+            OutVesselFlightNumber = mbolOutVesselFlightNumber
         End Get
         Set(ByVal value As Boolean)
-            mstrOutVesselFlightNumber = value
+            mbolOutVesselFlightNumber = value
         End Set
     End Property
 
     Public Property TotalOuterPackValue() As Boolean
         Get
-            TotalOuterPackValue = mstrTotalOuterPackValue
+            TotalOuterPackValue = mbolTotalOuterPackValue
         End Get
         Set(ByVal value As Boolean)
-            mstrTotalOuterPackValue = value
+            mbolTotalOuterPackValue = value
         End Set
     End Property
 
     Public Property MessageReference() As Boolean
         Get
-            MessageReference = mstrMessageReference
+            MessageReference = mbolMessageReference
         End Get
         Set(ByVal value As Boolean)
-            mstrMessageReference = value
+            mbolMessageReference = value
         End Set
     End Property
 

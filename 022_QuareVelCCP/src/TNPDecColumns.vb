@@ -15,23 +15,23 @@ Public Class TNPDecColumns
     ''' Fourteen column flags follow. Each is Boolean and starts False, so a column counts as shown
     ''' only after it is set True.
     ''' </summary>
-    Private mstrUserID As Boolean
-    Private mstrDeclarationType As Boolean
-    Private mstrPermitNumber As Boolean
-    Private mstrImporterName As Boolean
-    Private mstrInMAWBOUCROBLNumber As Boolean
-    Private mstrInHAWBHUCRHBLNumber As Boolean
-    Private mstrInVesselFlightNumber As Boolean
-    Private mstrExporterName As Boolean
-    Private mstrOutMAWBOUCROBLNumber As Boolean
-    Private mstrOutHAWBHUCRHBLNumber As Boolean
-    Private mstrOutVesselFlightNumber As Boolean
-    Private mstrTotalOuterPackValue As Boolean
-    Private mstrMessageReference As Boolean
-    Private mstrUpdateIndicator As Boolean
+    Private mbolUserID As Boolean
+    Private mbolDeclarationType As Boolean
+    Private mbolPermitNumber As Boolean
+    Private mbolImporterName As Boolean
+    Private mbolInMAWBOUCROBLNumber As Boolean
+    Private mbolInHAWBHUCRHBLNumber As Boolean
+    Private mbolInVesselFlightNumber As Boolean
+    Private mbolExporterName As Boolean
+    Private mbolOutMAWBOUCROBLNumber As Boolean
+    Private mbolOutHAWBHUCRHBLNumber As Boolean
+    Private mbolOutVesselFlightNumber As Boolean
+    Private mbolTotalOuterPackValue As Boolean
+    Private mbolMessageReference As Boolean
+    Private mbolUpdateIndicator As Boolean
 
     Private mintTotalSelectedColumnsCount As Integer = 0
-    Private mstrColumnsChanged As Boolean
+    Private mbolColumnsChanged As Boolean
 
     #Region "Property Declaration"
     ''' <summary>
@@ -54,135 +54,135 @@ Public Class TNPDecColumns
     ''' </summary>
     Public Property ColumnsChanged() As Boolean
         Get
-            Return mstrColumnsChanged
+            Return mbolColumnsChanged
         End Get
         Set(ByVal Value As Boolean)
-            mstrColumnsChanged = Value
+            mbolColumnsChanged = Value
         End Set
     End Property
 
     Public Property UserID() As Boolean
         Get
-            Return mstrUserID
+            Return mbolUserID
         End Get
         Set(ByVal Value As Boolean)
-            mstrUserID = Value
+            mbolUserID = Value
         End Set
     End Property
 
     Public Property UpdateIndicator() As Boolean
         Get
-            Return mstrUpdateIndicator
+            Return mbolUpdateIndicator
         End Get
         Set(ByVal Value As Boolean)
-            mstrUpdateIndicator = Value
+            mbolUpdateIndicator = Value
         End Set
     End Property
 
     Public Property DeclarationType() As Boolean
         Get
-            Return mstrDeclarationType
+            Return mbolDeclarationType
         End Get
         Set(ByVal Value As Boolean)
-            mstrDeclarationType = Value
+            mbolDeclarationType = Value
         End Set
     End Property
 
     Public Property PermitNumber() As Boolean
         Get
-            Return mstrPermitNumber
+            Return mbolPermitNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrPermitNumber = Value
+            mbolPermitNumber = Value
         End Set
     End Property
 
     Public Property ImporterName() As Boolean
         Get
-            Return mstrImporterName
+            Return mbolImporterName
         End Get
         Set(ByVal Value As Boolean)
-            mstrImporterName = Value
+            mbolImporterName = Value
         End Set
     End Property
     Public Property InMAWBOUCROBLNumber() As Boolean
         Get
-            Return mstrInMAWBOUCROBLNumber
+            Return mbolInMAWBOUCROBLNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrInMAWBOUCROBLNumber = Value
+            mbolInMAWBOUCROBLNumber = Value
         End Set
     End Property
 
     Public Property InHAWBHUCRHBLNumber() As Boolean
         Get
-            Return mstrInHAWBHUCRHBLNumber
+            Return mbolInHAWBHUCRHBLNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrInHAWBHUCRHBLNumber = Value
+            mbolInHAWBHUCRHBLNumber = Value
         End Set
     End Property
 
     Public Property InVesselFlightNumber() As Boolean
         Get
-            Return mstrInVesselFlightNumber
+            Return mbolInVesselFlightNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrInVesselFlightNumber = Value
+            mbolInVesselFlightNumber = Value
         End Set
     End Property
 
     Public Property ExporterName() As Boolean
         Get
-            Return mstrExporterName
+            Return mbolExporterName
         End Get
         Set(ByVal Value As Boolean)
-            mstrExporterName = Value
+            mbolExporterName = Value
         End Set
     End Property
 
     Public Property OutMAWBOUCROBLNumber() As Boolean
         Get
-            Return mstrOutMAWBOUCROBLNumber
+            Return mbolOutMAWBOUCROBLNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrOutMAWBOUCROBLNumber = Value
+            mbolOutMAWBOUCROBLNumber = Value
         End Set
     End Property
 
     Public Property OutHAWBHUCRHBLNumber() As Boolean
         Get
-            Return mstrOutHAWBHUCRHBLNumber
+            Return mbolOutHAWBHUCRHBLNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrOutHAWBHUCRHBLNumber = Value
+            mbolOutHAWBHUCRHBLNumber = Value
         End Set
     End Property
 
     Public Property OutVesselFlightNumber() As Boolean
         Get
-            Return mstrOutVesselFlightNumber
+            Return mbolOutVesselFlightNumber
         End Get
         Set(ByVal Value As Boolean)
-            mstrOutVesselFlightNumber = Value
+            mbolOutVesselFlightNumber = Value
         End Set
     End Property
 
     Public Property TotalOuterPackValue() As Boolean
         Get
-            Return mstrTotalOuterPackValue
+            Return mbolTotalOuterPackValue
         End Get
         Set(ByVal Value As Boolean)
-            mstrTotalOuterPackValue = Value
+            mbolTotalOuterPackValue = Value
         End Set
     End Property
 
     Public Property MessageReference() As Boolean
         Get
-            Return mstrMessageReference
+            Return mbolMessageReference
         End Get
         Set(ByVal Value As Boolean)
-            mstrMessageReference = Value
+            mbolMessageReference = Value
         End Set
     End Property
 
