@@ -596,16 +596,16 @@ ShowImage_InPayment:    Me.tabInPayment.TabPages(6).ImageIndex = 0
                                                     ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If mbolSaved = False Then
-            Dim strResult As DialogResult
+            Dim objResult As DialogResult
 
-            strResult = MessageBox.Show("Do you want to SAVE your declaration before you exit?", _
+            objResult = MessageBox.Show("Do you want to SAVE your declaration before you exit?", _
                                         "InPayment Declaration - Exit", _
                                          MessageBoxButtons.YesNoCancel, _
                                          MessageBoxIcon.Question)
 
             ' Yes saves before closing, No closes without saving, and Cancel keeps the form
             ' open.
-            If strResult = DialogResult.Yes Then
+            If objResult = DialogResult.Yes Then
                 e.Cancel = False
                 ' Setting DeclarationIndicator first keeps tsbtnSave_Click from forcing the
                 ' status to "I", so the status then comes only from the tab checks.
@@ -613,7 +613,7 @@ ShowImage_InPayment:    Me.tabInPayment.TabPages(6).ImageIndex = 0
                 ' tsbtnSave_Click sets mbolSaved and calls Me.Close again. Because mbolSaved
                 ' is already True by then, that nested FormClosing skips this prompt.
                 Call tsbtnSave_Click(tsbtnSave, System.EventArgs.Empty)
-            ElseIf strResult = DialogResult.Cancel Then
+            ElseIf objResult = DialogResult.Cancel Then
                 e.Cancel = True
             End If
 

@@ -167,10 +167,10 @@ Partial Public Class frmCertificateOfOriginDeclaration
     Private Sub Check_Item_CompleteIndicator()
         ' DutiableIndicator is captured before ItemList1.Refresh_CompleteIndicator runs and
         ' written back afterwards. Anything the refresh does to it on the current item is undone.
-        Dim strDutiableIndicator As Boolean = False
+        Dim bolDutiableIndicator As Boolean = False
         If tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And tabItem.TabPages(2).ImageIndex = -1 Then
             If Not mobjCurrentItem Is Nothing Then
-                strDutiableIndicator = mobjCurrentItem.DutiableIndicator
+                bolDutiableIndicator = mobjCurrentItem.DutiableIndicator
                 mobjCurrentItem.CompleteIndicator = True
                 ' EndEdit commits the changed indicator to the binding source before the item list
                 ' is refreshed.
@@ -178,7 +178,7 @@ Partial Public Class frmCertificateOfOriginDeclaration
             End If
             ItemList1.Refresh_CompleteIndicator()
             If Not mobjCurrentItem Is Nothing Then
-                mobjCurrentItem.DutiableIndicator = strDutiableIndicator
+                mobjCurrentItem.DutiableIndicator = bolDutiableIndicator
                 ' The second EndEdit commits the restored DutiableIndicator.
                 mbsItems.EndEdit()
             End If
@@ -186,13 +186,13 @@ Partial Public Class frmCertificateOfOriginDeclaration
         Else
 
             If Not mobjCurrentItem Is Nothing Then
-                strDutiableIndicator = mobjCurrentItem.DutiableIndicator
+                bolDutiableIndicator = mobjCurrentItem.DutiableIndicator
                 mobjCurrentItem.CompleteIndicator = False
                 mbsItems.EndEdit()
             End If
             ItemList1.Refresh_CompleteIndicator()
             If Not mobjCurrentItem Is Nothing Then
-                mobjCurrentItem.DutiableIndicator = strDutiableIndicator
+                mobjCurrentItem.DutiableIndicator = bolDutiableIndicator
                 mbsItems.EndEdit()
             End If
         End If

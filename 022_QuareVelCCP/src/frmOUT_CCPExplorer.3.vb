@@ -436,7 +436,7 @@ Partial Public Class frmOUT_CCPExplorer
     ''' parsing in LoadLastSavedColumns.
     ''' </summary>
     Private Sub frmCCPExplorer_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        Dim strCtr As Integer
+        Dim intCtr As Integer
         Dim strList As Specialized.StringCollection
         Dim column As DataGridViewColumn
         Dim ConfigFileName As String
@@ -444,15 +444,15 @@ Partial Public Class frmOUT_CCPExplorer
         Try
             strList = New Specialized.StringCollection
 
-            strCtr = 0
+            intCtr = 0
             For Each column In dgvCCPList.Columns
                 ' Field order must match what LoadLastSavedColumns parses. "D2" turns 3 into "03"
-                ' so the loader's string sort stays numeric. strCtr is the column's position in
+                ' so the loader's string sort stays numeric. intCtr is the column's position in
                 ' Columns, which the loader uses as the index. Visible is written as "True" or
                 ' "False", which Boolean.Parse reads back. A comma in a column name would shift
                 ' every later field when split.
-                strList.Add(String.Format("{0},{1},{2},{3},{4}", column.DisplayIndex.ToString("D2"), column.Name.ToString, column.Width, column.Visible, strCtr))
-                strCtr = strCtr + 1
+                strList.Add(String.Format("{0},{1},{2},{3},{4}", column.DisplayIndex.ToString("D2"), column.Name.ToString, column.Width, column.Visible, intCtr))
+                intCtr = intCtr + 1
             Next
 
             My.MySettings.Default.OUTDataGridViewFormColumnName = strList
@@ -504,7 +504,7 @@ Partial Public Class frmOUT_CCPExplorer
     ''' corrupt settings file the same way.
     ''' </summary>
     Public Sub SaveViewColumns()
-        Dim strCtr As Integer
+        Dim intCtr As Integer
         Dim strList As Specialized.StringCollection
         Dim column As DataGridViewColumn
         Dim ConfigFileName As String
@@ -512,10 +512,10 @@ Partial Public Class frmOUT_CCPExplorer
         Try
             strList = New Specialized.StringCollection
 
-            strCtr = 0
+            intCtr = 0
             For Each column In dgvCCPList.Columns
-                strList.Add(String.Format("{0},{1},{2},{3},{4}", column.DisplayIndex.ToString("D2"), column.Name.ToString, column.Width, column.Visible, strCtr))
-                strCtr = strCtr + 1
+                strList.Add(String.Format("{0},{1},{2},{3},{4}", column.DisplayIndex.ToString("D2"), column.Name.ToString, column.Width, column.Visible, intCtr))
+                intCtr = intCtr + 1
             Next
 
             My.MySettings.Default.OUTDataGridViewFormColumnName = strList

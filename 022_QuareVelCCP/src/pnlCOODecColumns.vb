@@ -93,7 +93,7 @@ Public Class pnlCOODecColumns
         Dim Counter As Integer
         Dim blnResult As Boolean
         Dim strArray As String() 'this will contian the column name and the result an array
-        Dim strOrderColumn As Integer 'this will contian the column value
+        Dim intOrderColumn As Integer 'this will contian the column value
         Try
             If Not My.Settings.COODataGridViewFormColumnName Is Nothing Then
                 MySavedColumns = My.Settings.COODataGridViewFormColumnName
@@ -113,7 +113,7 @@ Public Class pnlCOODecColumns
                     ' is the column name, field 3 must parse as a Boolean and field 4 as an
                     ' Integer. A short or unparsable entry throws, and the Catch below ends the
                     ' whole loop, so later entries are not applied.
-                    strOrderColumn = Integer.Parse(strArray(4))
+                    intOrderColumn = Integer.Parse(strArray(4))
                     SelectedColumnValue = Trim(strArray(1).ToString())
                     blnResult = Boolean.Parse(strArray(3))
                     ' Names that match no case are skipped, and their flags keep whatever value
