@@ -12,10 +12,10 @@ Partial Public Class frmRefundReference
 
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         'RE-WRITTEN SEARCH FOR BETTER MATCH AND SPEED
-        Dim flag As Boolean
-        Dim mIntX As Integer = 0
-        flag = False
-        Dim mIntPreviousRowIndex As Integer = 0
+        Dim blnFound As Boolean
+        Dim intRowIndex As Integer = 0
+        blnFound = False
+        Dim intPreviousRowIndex As Integer = 0
         Try
             mSearchFoundRowCount = 0
             ' A VB array declared with the row count has Rows.Count + 1 slots. Matches are stored
@@ -38,11 +38,11 @@ Partial Public Class frmRefundReference
                     Array.Clear(mSearchFoundIndex, 0, Me.dgvRefundPermitList.Rows.Count)
                 End If
                 'SEARCH RECORDSET
-                Do While mIntX < Me.dgvRefundPermitList.Rows.Count
-                    Me.dgvRefundPermitList.Rows(mIntX).DefaultCellStyle.BackColor = Color.White
+                Do While intRowIndex < Me.dgvRefundPermitList.Rows.Count
+                    Me.dgvRefundPermitList.Rows(intRowIndex).DefaultCellStyle.BackColor = Color.White
                     Dim j As Integer = 0
-                    Do While j < Me.dgvRefundPermitList.Rows(mIntX).Cells.Count
-                        Dim cell As DataGridViewCell = Me.dgvRefundPermitList.Rows(mIntX).Cells(j)
+                    Do While j < Me.dgvRefundPermitList.Rows(intRowIndex).Cells.Count
+                        Dim cell As DataGridViewCell = Me.dgvRefundPermitList.Rows(intRowIndex).Cells(j)
                         If (1 <> 0) And (cell.Value IsNot DBNull.Value) Then
                             ' Empty cells are skipped before ToString is called.
                             If cell.Value Is Nothing Then
@@ -52,20 +52,20 @@ Partial Public Class frmRefundReference
                             ' not match "ABC".
                             If cell.Value.ToString().Contains(Me.tspFind.Text) Then
                                 cell.Style.BackColor = Color.BurlyWood
-                                flag = True
+                                blnFound = True
                                 ' set first match row
-                                Me.dgvRefundPermitList.CurrentCell = Me.dgvRefundPermitList.Rows(mIntX).Cells(j)
+                                Me.dgvRefundPermitList.CurrentCell = Me.dgvRefundPermitList.Rows(intRowIndex).Cells(j)
                                 Me.dgvRefundPermitList.CurrentCell.Selected = True
                                 ' A row is recorded once even when several of its cells match,
-                                ' because those matches share the same mIntX. For example, matches
-                                ' in rows 3 and 7 give mSearchFoundIndex(1) = 3,
+                                ' because those matches share the same intRowIndex. For example,
+                                ' matches in rows 3 and 7 give mSearchFoundIndex(1) = 3,
                                 ' mSearchFoundIndex(2) = 7 and mSearchFoundRowCount = 2.
-                                If mIntPreviousRowIndex <> mIntX Then
+                                If intPreviousRowIndex <> intRowIndex Then
                                     mSearchRowIndex = mSearchRowIndex + 1
-                                    mSearchFoundIndex(mSearchRowIndex) = mIntX
+                                    mSearchFoundIndex(mSearchRowIndex) = intRowIndex
                                     mSearchFoundRowCount = mSearchFoundRowCount + 1
                                 End If
-                                mIntPreviousRowIndex = mIntX
+                                intPreviousRowIndex = intRowIndex
                             End If
                         End If
 NextCell:
@@ -73,9 +73,9 @@ NextCell:
                         ' discarded.
                         Math.Min(System.Threading.Interlocked.Increment(j), j - 1)
                     Loop
-                    Math.Min(System.Threading.Interlocked.Increment(mIntX), mIntX - 1)
+                    Math.Min(System.Threading.Interlocked.Increment(intRowIndex), intRowIndex - 1)
                 Loop
-                If Not flag Then
+                If Not blnFound Then
                     mSearchFoundRowCount = 0
                     mIntCounter = 0
                     mstrSearchOldValue = ""
