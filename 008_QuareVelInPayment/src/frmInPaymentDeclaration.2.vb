@@ -75,7 +75,6 @@ Partial Public Class frmInPaymentDeclaration
     ''' no current item. The sequence number is updated only for a non-blank HSCode.
     ''' </summary>
     Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.PositionChanged
-        Dim lngIndex As Integer
 
         Try
             If Not Item01B1.PermitHeader Is Nothing Then

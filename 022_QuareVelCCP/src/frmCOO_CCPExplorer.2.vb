@@ -542,7 +542,6 @@ Partial Public Class frmCOO_CCPExplorer
         Dim Counter As Integer = 0
         Dim strMessType As String = ""
 
-        Dim strFullPath As String
         Dim strParentFolder As String
         Dim intProcess As Integer = 0
         Dim strCRno As String = ""

@@ -512,7 +512,6 @@ Partial Public Class frmINP_CCPExplorer
     ''' check, then the last check rejects them.
     ''' </summary>
     Private Sub tviewCCP_Select(ByVal tvSelectedText As String)
-        Dim mlngID As Int32 = 0
         mstrItemMenuSelect = tvSelectedText
         If mdteDateTo = CalnoRixConstant.MinDate And mdteDateFrom <> CalnoRixConstant.MinDate Then
             MessageBox.Show("Please select 'Date To'.", "In Non-Payment", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -470,8 +470,6 @@ Partial Public Class frmOUT_CCPExplorer
         Dim iColIndex As Integer = 0
         Dim intOldRowIndex As Integer = 0
 
-        Dim dgr As DataGridViewRow
-
         ' The match count is rebuilt on every search.
         mTotRowCount = 0
 

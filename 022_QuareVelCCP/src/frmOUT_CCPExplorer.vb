@@ -455,7 +455,6 @@ Partial Public Class frmOUT_CCPExplorer
 
     End Sub
     Private Sub tviewCCP_Select(ByVal tvSelectedText As String)
-        Dim mintAdd As Integer = 0
 
         ' For the two permit nodes this full text is replaced by the short code below. For
         ' "Received CCPs" it stays as the node text, and for any other text nothing is loaded.

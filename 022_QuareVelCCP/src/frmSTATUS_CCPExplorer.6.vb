@@ -13,8 +13,6 @@ Partial Public Class frmSTATUS_CCPExplorer
         Dim i As Integer = 0
 
         Dim objTradeNetMessages As UC.TradeNetMessage
-        Dim strSo As String = ""
-        Dim strSo2 As String = ""
         Try
             ' An exception on any row ends the loop. Rows already updated keep their saved state
             ' and font; the rest stay unchanged.
