@@ -613,12 +613,12 @@ Partial Public Class frmInPaymentPermitExplorer
         Dim objInPayment As UC.InPayment
         Dim objInPayment_New As UC.InPayment
         Dim aintCargoTransportEquipmentsIndex As Integer
-        Dim mstrNewJobNumber As String = ""
-        Dim mstrOldJobNumber As String = ""
+        Dim strNewJobNumber As String = ""
+        Dim strOldJobNumber As String = ""
         Dim strSaveJobNumber As String = ""
         ' This flag is local and starts as False on every call, including the nested one, so the
         ' saving step below runs on every entry.
-        Dim mboolDuplicat As Boolean = False
+        Dim bolDuplicate As Boolean = False
         Dim intSavePosition As Integer = 0
         Dim objReports As CalnoRix.Reports.Reports
 
@@ -632,7 +632,7 @@ Partial Public Class frmInPaymentPermitExplorer
                 objInPayment.LoadRecord(Me.dgvInPaymentList.SelectedRows(0).Cells(0).Value, mstrCRNumber, mstrUserID, "IPTPMT")
                 mobjCurrentInPayment = objInPayment
 
-                mstrOldJobNumber = mobjCurrentInPayment.Header.JobNumber
+                strOldJobNumber = mobjCurrentInPayment.Header.JobNumber
 
                 If mobjAccount Is Nothing Then
                     mobjAccount = New TradEConnectUC.Account(tsStatusUserID.Text)
@@ -640,8 +640,8 @@ Partial Public Class frmInPaymentPermitExplorer
                 End If
 
                 'saving first old job number so when duplicate all record for that party, we can start from here.
-                If mboolDuplicat = False Then
-                    strSaveJobNumber = mstrOldJobNumber
+                If bolDuplicate = False Then
+                    strSaveJobNumber = strOldJobNumber
                     intSavePosition = mbsInPayments.Position
                 End If
 
@@ -657,12 +657,12 @@ Partial Public Class frmInPaymentPermitExplorer
 
                 ' A new number is generated on every duplicate, including each repeat. Two copies
                 ' of the same source never share a job number.
-                mstrNewJobNumber = CreateNewJobNumber()
+                strNewJobNumber = CreateNewJobNumber()
 
-                objInPayment_New = mobjCurrentInPayment.DuplicateRecord(mstrNewJobNumber, mstrCRNumber, mstrUserID)
+                objInPayment_New = mobjCurrentInPayment.DuplicateRecord(strNewJobNumber, mstrCRNumber, mstrUserID)
 
                 'change the masterblnumber into messageref
-                objInPayment_New.Header.MessageReference = mstrOldJobNumber
+                objInPayment_New.Header.MessageReference = strOldJobNumber
 
                 'because user duplicate,trade net massage status must be blank.so set status to date recived blank
                 objInPayment_New.TradeNetMessage.DateReceived = CalnoRix.Utilities.CalnoRixConstant.MinDate()
@@ -688,8 +688,8 @@ Partial Public Class frmInPaymentPermitExplorer
                 objReports = New CalnoRix.Reports.Reports
                 ' Both audit entries are written once the dialog closes, whatever the user did in
                 ' it. The job number has already been taken by this point.
-                objReports.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "IPTPMT", "Selected IPTPMT References : " & mstrOldJobNumber)
-                objReports.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "IPTPMT", "Duplicate IPTPMT Declaration : " & mstrNewJobNumber)
+                objReports.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "IPTPMT", "Selected IPTPMT References : " & strOldJobNumber)
+                objReports.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "IPTPMT", "Duplicate IPTPMT Declaration : " & strNewJobNumber)
                 objReports = Nothing
 
                 ' The job number in this prompt is the source permit, not the copy just made. On
@@ -697,7 +697,7 @@ Partial Public Class frmInPaymentPermitExplorer
                 ' copies the same row again.
                 If MessageBox.Show("Do you want to continue duplicating same Job Number : " & strSaveJobNumber & "?", _
                     "Duplicate", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                    mboolDuplicat = True
+                    bolDuplicate = True
                     mbsInPayments.Position = intSavePosition
 
                     ' References are dropped and the dialog is disposed before the nested call, so
@@ -725,7 +725,7 @@ Partial Public Class frmInPaymentPermitExplorer
                 End If
                 strSaveJobNumber = ""
                 intSavePosition = 0
-                mboolDuplicat = False
+                bolDuplicate = False
             End If
         Catch ex As Exception
             ' Every failure is shown to the user and written to ErrorDatabase. Only users in the
