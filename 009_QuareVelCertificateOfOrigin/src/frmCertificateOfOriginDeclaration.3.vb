@@ -256,7 +256,6 @@ Partial Public Class frmCertificateOfOriginDeclaration
     ''' Nothing, always landing on the first tab.
     ''' </summary>
     Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim i As Integer = 0
         Try
             If Item01B1.PermitHeader Is Nothing Then
                 Exit Sub

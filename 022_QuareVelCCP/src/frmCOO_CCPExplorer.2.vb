@@ -539,11 +539,9 @@ Partial Public Class frmCOO_CCPExplorer
     Private Sub PermitExportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PermitExportToolStripMenuItem.Click
         Dim i As Integer = 0
         Dim rowIndex As Integer = 0
-        Dim Counter As Integer = 0
         Dim strMessType As String = ""
 
         Dim strParentFolder As String
-        Dim intProcess As Integer = 0
         Dim strCRno As String = ""
         Dim intY As Integer
         Dim objCerOfOrigin As QuareVel.UC.CertificateOfOrigin
@@ -669,9 +667,7 @@ ExitNow:
 
         Dim strFullPath As String
         Dim strParentFolder As String
-        Dim intProcess As Integer = 0
         Dim strCRno As String = ""
-        Dim intY As Integer = 0
         Dim objCerOfOrigin As QuareVel.UC.CertificateOfOrigin
         Dim objReportDocument As CrystalDecisions.CrystalReports.Engine.ReportDocument 'Crystal Report
         Dim strFileName As String

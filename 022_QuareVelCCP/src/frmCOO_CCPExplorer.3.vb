@@ -161,8 +161,6 @@ Partial Public Class frmCOO_CCPExplorer
     Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
         Dim Counter As Integer = 0
         Dim objTradeNetMessages As TradeNetMessage
-        Dim strCountry As String = ""
-        Dim strAgencyReopenDateRcd As String = ""
         Try
             ' A failure on one selected row stops processing of the rest. Rows already updated
             ' keep their change.
@@ -193,8 +191,6 @@ Partial Public Class frmCOO_CCPExplorer
     Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
         Dim Counter As Integer = 0
         Dim objTradeNetMessages As TradeNetMessage
-        Dim strCountry As String = ""
-        Dim strAgencyReopenDateRcd As String = ""
         Try
             For Counter = 0 To dgvCCPList.SelectedRows.Count - 1
                 objTradeNetMessages = New TradeNetMessage(dgvCCPList.SelectedRows(Counter).Cells("Job_Number").Value.ToString, mstrCRNumber, mstrUserID, dgvCCPList.SelectedRows(Counter).Cells("Message_Type").Value.ToString, True)

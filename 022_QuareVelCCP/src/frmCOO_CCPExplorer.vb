@@ -547,8 +547,6 @@ Partial Public Class frmCOO_CCPExplorer
         'Choice Item
         mstrItemMenuSelect = tvSelectedText
 
-        Dim mboolDateEntered As Boolean = False
-
         ' The order of these checks matters. A lone MinDate is caught first, so the range test
         ' only compares real dates. When both are MinDate the range test is false, which leaves
         ' the last branch to report it. The fields hold MinDate until Bind_Controls copies the

@@ -444,7 +444,6 @@ Partial Public Class frmINP_CCPExplorer
 
     Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim row_cnt As Integer = 0
-        Dim col_cnt As Integer = 0
         Dim IsFound As Boolean = False
         Dim prevRow As Integer = 0
 

@@ -22,7 +22,6 @@ Partial Public Class frmINP_CCPExplorer
 
     Private Sub ExportPermitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportPermitToolStripMenuItem.Click
         Dim i As Integer, iRowIndex As Integer
-        Dim iCount As Integer = 0
         iRowIndex = 0
         Dim iTotalRecords As Integer
         Dim strAction As String = ""

@@ -23,8 +23,6 @@ Partial Public Class frmINP_CCPExplorer
 
         Dim intCount As Integer = 0
         Dim objMessage As TradeNetMessage
-        Dim strCRNumber As String = ""
-        Dim strUserID As String = ""
 
         Try
             For intCount = 0 To dgvCCPList.SelectedRows.Count - 1
@@ -70,8 +68,6 @@ Partial Public Class frmINP_CCPExplorer
 
         Dim intCount As Integer = 0
         Dim objMessage As TradeNetMessage
-        Dim strCRNumber As String = ""
-        Dim strUserID As String = ""
         Try
             For intCount = 0 To dgvCCPList.SelectedRows.Count - 1
                 objMessage = New TradeNetMessage(dgvCCPList.SelectedRows.Item(intCount).Cells(0).Value.ToString(), _

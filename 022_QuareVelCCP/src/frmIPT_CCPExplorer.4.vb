@@ -226,8 +226,6 @@ Partial Public Class frmIPT_CCPExplorer
 
         Dim i As Integer = 0
         Dim Print_Message_Indicator As QuareVel.UC.TradeNetMessage
-        Dim Last_CCP_Job_Number As String = ""
-        Dim Last_CCP_Permit_Number As String = ""
 
         Try
 
@@ -268,8 +266,6 @@ Partial Public Class frmIPT_CCPExplorer
 
         Dim i As Integer = 0
         Dim Print_Message_Indicator As QuareVel.UC.TradeNetMessage
-        Dim Last_CCP_Job_Number As String = ""
-        Dim Last_CCP_Permit_Number As String = ""
 
         Try
 

@@ -467,7 +467,6 @@ Partial Public Class frmOUT_CCPExplorer
         Dim intRowCounter As Integer = 0
         Dim intColCounter As Integer = 0
         Dim IsFoundTextBox As Boolean = False
-        Dim iColIndex As Integer = 0
         Dim intOldRowIndex As Integer = 0
 
         ' The match count is rebuilt on every search.

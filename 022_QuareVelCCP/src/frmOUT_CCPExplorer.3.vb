@@ -23,15 +23,11 @@ Partial Public Class frmOUT_CCPExplorer
     ''' but still advance the progress bar.
     ''' </summary>
     Private Sub ExportPermitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportPermitToolStripMenuItem.Click
-        Dim i As Integer = 0
         Dim j As Integer = 0
         Dim k As Integer
         Dim strItemMenuSelect As String = ""
         Dim ReportPath, strPermitNumber As String
-        Dim strRecStatus As String = ""
         Dim iCtr As Integer = 0
-        Dim customPath As String = ""
-        Dim desktopPath As String = ""
         ' The folder is created before any export because the disk export writes straight to
         ' C:\CCP\.
         ReportPath = "C:\CCP\"
@@ -193,10 +189,7 @@ Partial Public Class frmOUT_CCPExplorer
         Dim k As Integer
         Dim strItemMenuSelect As String = ""
         Dim ReportPath, strPermitNumber As String
-        Dim strRecStatus As String = ""
         Dim iCtr As Integer = 0
-        Dim customPath As String = ""
-        Dim desktopPath As String = ""
         ReportPath = "C:\CCP\"
         If Not (IO.Directory.Exists("C:\CCP")) Then
             System.IO.Directory.CreateDirectory("C:\CCP")

@@ -9,8 +9,6 @@ Partial Public Class frmOUT_CCPExplorer
     Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
         Dim CountIndex As Integer = 0
         Dim My_ICCQList As UC.TradeNetMessage
-        Dim strImporter As String = ""
-        Dim strCertificateType As String = ""
 
         Try
             For CountIndex = 0 To Me.dgvCCPList.SelectedRows.Count - 1
@@ -53,8 +51,6 @@ Partial Public Class frmOUT_CCPExplorer
     Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
         Dim CountIndex As Integer = 0
         Dim My_ICCQList As UC.TradeNetMessage
-        Dim strImporter As String = ""
-        Dim strCertificateType As String = ""
         Try
             For CountIndex = 0 To Me.dgvCCPList.SelectedRows.Count - 1
                 My_ICCQList = New UC.TradeNetMessage(Me.dgvCCPList.SelectedRows(CountIndex).Cells("Job_Number").Value.ToString, _

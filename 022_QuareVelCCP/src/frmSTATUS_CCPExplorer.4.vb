@@ -29,7 +29,6 @@ Partial Public Class frmSTATUS_CCPExplorer
         Dim SelectedRowCount As Integer = 0
         Dim SelectedRowIndex As Integer = 0
         Dim SelectedLineType As String = ""
-        Dim SelectedRecordID As Integer = 0
         Dim SelectedRecord As String = ""
 
         Dim I As Integer = 0

@@ -457,7 +457,6 @@ Partial Public Class frmTNP_CCPExplorer
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim i As Integer = 0
         Dim j As Integer = 0
-        Dim m As Integer = 0
         Dim bolFound As Boolean = False
         mTotRowCount = 0
         Dim lngPrevRow As Integer = 0

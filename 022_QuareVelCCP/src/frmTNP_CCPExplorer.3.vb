@@ -22,9 +22,6 @@ Partial Public Class frmTNP_CCPExplorer
         Dim lstrMessageType As String = ""
         Dim lstrExportFolderPath As String = ""
         Dim lstrCCPNumber As String = ""
-        Dim lintCounter As Integer = 0
-
-        Dim lstrFileName As String = ""
 
         lstrExportFolderPath = "C:\CCP\"
 
@@ -271,8 +268,6 @@ Partial Public Class frmTNP_CCPExplorer
         Dim lstrExportFolderPath As String = ""
         Dim lstrCCPNumber As String = ""
         Dim lintCounter As Integer = 0
-
-        Dim lstrFileName As String = ""
 
         lstrExportFolderPath = "C:\CCP\"
 

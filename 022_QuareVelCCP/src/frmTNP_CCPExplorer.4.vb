@@ -16,8 +16,6 @@ Partial Public Class frmTNP_CCPExplorer
     Private Sub MarkAsPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsPrintToolStripMenuItem.Click
         Dim intCount As Int32 = 0
         Dim objTradeNetMesage As TradeNetMessage = Nothing
-        Dim strMessageType As String = ""
-        Dim strJobNumber As String = ""
         Try
             For intCount = 0 To dgvCCPList.SelectedRows.Count - 1
                 ' Both the Job_Number and Message_Type cells must hold a value. A Nothing value
@@ -53,8 +51,6 @@ Partial Public Class frmTNP_CCPExplorer
     Private Sub MarkAsUnPrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAsUnPrintToolStripMenuItem.Click
         Dim intCount As Int32 = 0
         Dim objTradeNetMesage As TradeNetMessage = Nothing
-        Dim strMessageType As String = ""
-        Dim strJobNumber As String = ""
         Try
             For intCount = 0 To dgvCCPList.SelectedRows.Count - 1
                 objTradeNetMesage = New TradeNetMessage(dgvCCPList.SelectedRows(intCount).Cells("Job_Number").Value.ToString, mstrCRNumber, mstrUserID, dgvCCPList.SelectedRows(intCount).Cells("Message_Type").Value.ToString, True)
