@@ -122,7 +122,7 @@ Partial Public Class frmInPaymentExplorer
             ' This is keyed by the CR number in the status bar and the account's sequence mailbox
             ' type. The account must already be loaded, because a Nothing account gets past the
             ' check above and fails here.
-            objSeqNumber = New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, CType(mobjAccount.MailboxTypeForSequence, String))
+            objSeqNumber = New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
 
 
             objSeqNumber.LoadRecord()

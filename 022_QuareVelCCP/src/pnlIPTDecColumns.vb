@@ -95,7 +95,7 @@ Public Class pnlIPTDecColumns
                 mobjReportSearch.TotalSelectedColumnsCount = strSelectedColumns.Count
 
                 For iCtr = 0 To arrStr.Length - 1
-                    strArray = CType(arrStr(iCtr), String).Split(CChar(","))
+                    strArray = arrStr(iCtr).Split(CChar(","))
 
                     ' An entry with fewer than five fields, or with unparsable numbers or
                     ' booleans, throws here. The outer Catch then stops the loop, so earlier
