@@ -169,7 +169,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
     Private Sub BindingNavigatorDeleteItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BindingNavigatorDeleteItem.Click, DeleteToolStripMenuItem.Click
         Try
             Dim cntRow As Integer = dgvCertificateOfOriginList.Rows.GetRowCount(DataGridViewElementStates.Selected)
-            Dim mRowIndex As Integer
+            Dim intRowIndex As Integer
             Dim strJobNumber As String
             Dim strMessageType As String
 
@@ -190,12 +190,12 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
             ' Each selected row is loaded by the key in its first cell and then deleted on its
             ' own.
             For index As Integer = 0 To cntRow - 1
-                mRowIndex = dgvCertificateOfOriginList.Rows.IndexOf(dgvCertificateOfOriginList.SelectedRows(index))
-                strJobNumber = dgvCertificateOfOriginList.Rows(mRowIndex).Cells("Job_Number").FormattedValue.ToString
-                strMessageType = dgvCertificateOfOriginList.Rows(mRowIndex).Cells("Message_Type").FormattedValue.ToString
+                intRowIndex = dgvCertificateOfOriginList.Rows.IndexOf(dgvCertificateOfOriginList.SelectedRows(index))
+                strJobNumber = dgvCertificateOfOriginList.Rows(intRowIndex).Cells("Job_Number").FormattedValue.ToString
+                strMessageType = dgvCertificateOfOriginList.Rows(intRowIndex).Cells("Message_Type").FormattedValue.ToString
                 dgvCertificateOfOriginList.SelectedRows(index).Selected = True
                 Dim objeDeclaration As New UC.CertificateOfOriginApproval
-                objeDeclaration.LoadRecord(CType(dgvCertificateOfOriginList.Rows(mRowIndex).Cells(0).Value, String), mstrCRNumber, mstrUserID, "COODCI")
+                objeDeclaration.LoadRecord(CType(dgvCertificateOfOriginList.Rows(intRowIndex).Cells(0).Value, String), mstrCRNumber, mstrUserID, "COODCI")
                 objeDeclaration.Delete()
                 'delete it from database
                 objeDeclaration = Nothing
@@ -464,7 +464,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
 
     Private Sub LoadLastSavedColumns()
         'Load saved columns
-        Dim YourColIndexName As Integer
+        Dim intColIndex As Integer
         Dim strRead As System.Collections.Specialized.StringCollection
         Dim strColumnList() As String
         Dim strColumn As String
@@ -492,11 +492,11 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
                     ' Field 4 is the column's position in the Columns collection when it was
                     ' saved, so the saved layout only fits a grid with the same columns in the
                     ' same order.
-                    YourColIndexName = Integer.Parse(SplitValue(4))
-                    dgvCertificateOfOriginList.Columns.Item(YourColIndexName).DisplayIndex = Integer.Parse(SplitValue(0))
-                    dgvCertificateOfOriginList.Columns.Item(YourColIndexName).Name = SplitValue(1).ToString
-                    dgvCertificateOfOriginList.Columns.Item(YourColIndexName).Width = Integer.Parse(SplitValue(2))
-                    dgvCertificateOfOriginList.Columns.Item(YourColIndexName).Visible = Boolean.Parse(SplitValue(3))
+                    intColIndex = Integer.Parse(SplitValue(4))
+                    dgvCertificateOfOriginList.Columns.Item(intColIndex).DisplayIndex = Integer.Parse(SplitValue(0))
+                    dgvCertificateOfOriginList.Columns.Item(intColIndex).Name = SplitValue(1).ToString
+                    dgvCertificateOfOriginList.Columns.Item(intColIndex).Width = Integer.Parse(SplitValue(2))
+                    dgvCertificateOfOriginList.Columns.Item(intColIndex).Visible = Boolean.Parse(SplitValue(3))
                 Next
             End If
         Catch ex As Exception

@@ -20,11 +20,11 @@ Partial Public Class frmCOO_CCPExplorer
         Try
 
             If My.Settings.COODataGridViewFormColumnName IsNot Nothing Then
-                Dim _tempaaStringCollection As System.Collections.Specialized.StringCollection = My.Settings.COODataGridViewFormColumnName
+                Dim _tempStringCollection As System.Collections.Specialized.StringCollection = My.Settings.COODataGridViewFormColumnName
                 ' An empty saved collection gives an array with upper bound -1, so the loop
                 ' does not run and the designer layout stays.
-                Dim _tempStringArray(_tempaaStringCollection.Count - 1) As String
-                _tempaaStringCollection.CopyTo(_tempStringArray, 0)
+                Dim _tempStringArray(_tempStringCollection.Count - 1) As String
+                _tempStringCollection.CopyTo(_tempStringArray, 0)
                 ' DisplayIndex is written zero-padded to two digits, so a plain string sort
                 ' orders the records by display index: "02,..." sorts before "10,...".
                 ' Applying them in that order keeps each DisplayIndex assignment from shifting

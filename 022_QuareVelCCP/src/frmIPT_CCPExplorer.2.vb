@@ -221,7 +221,7 @@ Partial Public Class frmIPT_CCPExplorer
 
         Dim i As Integer = 0
         Dim J As Integer = 0
-        Dim mbFound As Boolean = False
+        Dim bolFound As Boolean = False
         Dim k As Integer = 0
         mTotRowCount = 0
 
@@ -264,7 +264,7 @@ Partial Public Class frmIPT_CCPExplorer
                                 ' find "ABC".
                                 If (.Value.ToString.Contains(tspFind.Text)) Then
                                     .Style.BackColor = Color.BurlyWood 'set style for found cell
-                                    mbFound = True
+                                    bolFound = True
                                     ' The current cell ends up on the last matching cell in the
                                     ' grid.
                                     dgvCCPList.CurrentCell = dgvCCPList.Rows(i).Cells(J)
@@ -287,7 +287,7 @@ Partial Public Class frmIPT_CCPExplorer
                     i += 1
                 Loop
 
-                If mbFound = False Then
+                If bolFound = False Then
 
                     mTotRowCount = 0
                     IntCounter = 0
