@@ -1914,28 +1914,28 @@ Partial Public Class frmInPaymentDeclaration
         End Try
     End Sub
     Private Sub Check_Item_CompleteIndicator()
-        Dim boolCheckTemp As Boolean = False
+        Dim bolDutiableIndicator As Boolean = False
         If tabItem.TabPages.Item(0).ImageIndex = -1 And tabItem.TabPages.Item(1).ImageIndex = -1 And tabItem.TabPages.Item(2).ImageIndex = -1 And tabItem.TabPages.Item(3).ImageIndex = -1 And tabItem.TabPages.Item(4).ImageIndex = -1 Then
             If mobjCurrentItem IsNot Nothing Then
 
-                boolCheckTemp = mobjCurrentItem.DutiableIndicator
+                bolDutiableIndicator = mobjCurrentItem.DutiableIndicator
                 mobjCurrentItem.CompleteIndicator = True
                 mbsItems.EndEdit()
             End If
             ItemList1.Refresh_CompleteIndicator()
             If mobjCurrentItem IsNot Nothing Then
-                mobjCurrentItem.DutiableIndicator = boolCheckTemp
+                mobjCurrentItem.DutiableIndicator = bolDutiableIndicator
                 mbsItems.EndEdit()
             End If
         Else
             If mobjCurrentItem IsNot Nothing Then
-                boolCheckTemp = mobjCurrentItem.DutiableIndicator
+                bolDutiableIndicator = mobjCurrentItem.DutiableIndicator
                 mobjCurrentItem.CompleteIndicator = False
                 mbsItems.EndEdit()
             End If
             ItemList1.Refresh_CompleteIndicator()
             If mobjCurrentItem IsNot Nothing Then
-                mobjCurrentItem.DutiableIndicator = boolCheckTemp
+                mobjCurrentItem.DutiableIndicator = bolDutiableIndicator
                 mbsItems.EndEdit()
             End If
         End If

@@ -476,7 +476,7 @@ Partial Public Class frmCertificateOfOriginExplorer
         Dim pArray() As String
         Dim i As Integer
         Dim pref() As String
-        Dim lint As Integer
+        Dim intColIndex As Integer
 
         Try
             'Verify that the Settings object's property was set
@@ -497,11 +497,11 @@ Partial Public Class frmCertificateOfOriginExplorer
                     pref = pArray(i).Split(CChar(","))
                     ' Field 4 is the column's position when it was saved, so the layout assumes
                     ' the same columns in the same order.
-                    lint = Integer.Parse(pref(4))
-                    dgvCertificateOfOriginList.Columns(lint).DisplayIndex = Integer.Parse(pref(0))
-                    dgvCertificateOfOriginList.Columns(lint).Name = pref(1).ToString()
-                    dgvCertificateOfOriginList.Columns(lint).Width = Integer.Parse(pref(2))
-                    dgvCertificateOfOriginList.Columns(lint).Visible = Boolean.Parse(pref(3))
+                    intColIndex = Integer.Parse(pref(4))
+                    dgvCertificateOfOriginList.Columns(intColIndex).DisplayIndex = Integer.Parse(pref(0))
+                    dgvCertificateOfOriginList.Columns(intColIndex).Name = pref(1).ToString()
+                    dgvCertificateOfOriginList.Columns(intColIndex).Width = Integer.Parse(pref(2))
+                    dgvCertificateOfOriginList.Columns(intColIndex).Visible = Boolean.Parse(pref(3))
                 Next
             End If
 
