@@ -29,17 +29,17 @@ Partial Public Class frmMain
 #Region " Local Functions and Procedures "
 
     Private Sub Create_Permit_Code_Table()
-        Dim objSystemDirectory As String
-        Dim objDatabaseType As String
-        objSystemDirectory = CalnoRixRegReader.getSystemDirectory
-        objDatabaseType = CalnoRixRegReader.getDatabaseType
+        Dim strSystemDirectory As String
+        Dim strDatabaseType As String
+        strSystemDirectory = CalnoRixRegReader.getSystemDirectory
+        strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim strErrorMessage As String = ""
 
         If System.IO.File.Exists(CalnoRixRegReader.getSystemDirectory & "CreatedPermitCode.txt") = False Then
-            Select Case objDatabaseType
+            Select Case strDatabaseType
                 Case "MySQL"
                 Case "SQLEXPRESS"
-                    Dim strConnString As String = CalnoRixRegReader.getConnString(objDatabaseType, "")
+                    Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                     Dim cnnDatabase As New SqlClient.SqlConnection(strConnString)
                     Dim cmdDatabase As New SqlClient.SqlCommand
                     Dim daDatabase As New SqlClient.SqlDataAdapter(cmdDatabase)
@@ -60,7 +60,7 @@ Partial Public Class frmMain
                         cmdDatabase = Nothing
                         cnnDatabase.Close()
 
-                        System.IO.File.Create(objSystemDirectory & "CreatedPermitCode.txt")
+                        System.IO.File.Create(strSystemDirectory & "CreatedPermitCode.txt")
                     Catch objSQLEx As SqlClient.SqlException
                         strErrorMessage = ""
                         strErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objSQLEx.Number.ToString)
@@ -88,34 +88,32 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub Permit_Code_UpdateData()
-        Dim objSystemDirectory As String = CalnoRixRegReader.getSystemDirectory
-        Dim objDatabaseType As String
-        Dim objFile As String
-        Dim objServer As String
+        Dim strSystemDirectory As String = CalnoRixRegReader.getSystemDirectory
+        Dim strDatabaseType As String
+        Dim strFilePath As String
 
-        objFile = ""
-        objServer = ""
+        strFilePath = ""
 
-        objDatabaseType = CalnoRixRegReader.getDatabaseType
+        strDatabaseType = CalnoRixRegReader.getDatabaseType
         'full path of the file
-        If System.IO.File.Exists(objSystemDirectory & "UpdatePermitCode.txt") = False Then
+        If System.IO.File.Exists(strSystemDirectory & "UpdatePermitCode.txt") = False Then
             If System.IO.File.Exists(CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt") = False Then
                 MessageBox.Show("File " & CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt does not exists.", "Update PermitCondition Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             Else
                 Me.Cursor = Cursors.WaitCursor
 
-                objFile = CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt"
+                strFilePath = CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt"
 
-                Dim objSR As New System.IO.StreamReader(objFile)
+                Dim objSR As New System.IO.StreamReader(strFilePath)
 
                 If Not objSR.Peek = -1 Then
                     Dim strFirstLine As String = objSR.ReadLine
                     If strFirstLine.Length > 39 Then
                         If strFirstLine.Substring(0, 39).Equals("INSERT INTO ttec_permit_approval_code (") = True Then
-                            Select Case objDatabaseType
+                            Select Case strDatabaseType
                                 Case "SQLEXPRESS"
-                                    Dim strConnString As String = CalnoRixRegReader.getConnString(objDatabaseType, "")
+                                    Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                                     Dim cnnDatabase As New SqlClient.SqlConnection(strConnString)
                                     Dim cmdDatabase As New SqlClient.SqlCommand
                                     Dim daDatabase As New SqlClient.SqlDataAdapter(cmdDatabase)
@@ -136,7 +134,7 @@ Partial Public Class frmMain
                                         .Connection = cnnDatabase
                                         .CommandTimeout = 120
 
-                                        objSR1 = New System.IO.StreamReader(objFile)
+                                        objSR1 = New System.IO.StreamReader(strFilePath)
 
                                         While Not objSR1.Peek = -1
                                             .CommandText = objSR1.ReadLine
