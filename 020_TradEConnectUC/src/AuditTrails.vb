@@ -265,22 +265,22 @@ Public Class AuditTrails
         ' Sorts ascending by ExecutionDateTime, then reverses, giving newest first with Nothing
         ' entries last. List.Sort is unstable, so entries with equal times may come out in any
         ' order.
-        Sort(New Comparison(Of AuditTrail)(AddressOf SortInPayment))
+        Sort(New Comparison(Of AuditTrail)(AddressOf SortAuditTrail))
         Reverse()
     End Sub
 
-    Private Function SortInPayment(ByVal firstInPayment As AuditTrail, ByVal secondInPayment As AuditTrail) As Integer
-        If firstInPayment Is Nothing Then
-            If secondInPayment Is Nothing Then
+    Private Function SortAuditTrail(ByVal firstAuditTrail As AuditTrail, ByVal secondAuditTrail As AuditTrail) As Integer
+        If firstAuditTrail Is Nothing Then
+            If secondAuditTrail Is Nothing Then
                 Return 0
             Else
                 Return -1
             End If
         Else
-            If secondInPayment Is Nothing Then
+            If secondAuditTrail Is Nothing Then
                 Return 1
             Else
-                Dim intResult As Integer = firstInPayment.ExecutionDateTime.CompareTo(secondInPayment.ExecutionDateTime)
+                Dim intResult As Integer = firstAuditTrail.ExecutionDateTime.CompareTo(secondAuditTrail.ExecutionDateTime)
                 Return intResult
             End If
         End If
