@@ -12,7 +12,7 @@ Public Class CASCProductLinkHS
 	''' Snapshot from the last LoadRecord. LoadObject and Rollback read from it.
 	''' </summary>
 	Private msCASCProductLinkHS As TradEConnectShared.Structures.structCASCProductLinkHS
-	Private msCASCProductLinkHS1 As TradEConnectShared.Structures.structCASCProductLinkHSTemp
+	Private msCASCProductLinkHSTemp As TradEConnectShared.Structures.structCASCProductLinkHSTemp
 	Private mstrInhouseShortCode As String = ""
 	Private mstrCASCProductCode As String = ""
 	Private mdblCASCProductQuantity As Double = 0
@@ -44,7 +44,7 @@ Public Class CASCProductLinkHS
 	''' call does not assign keep their earlier contents.
 	''' </summary>
 	Private sCASCProductLinkHS As TradEConnectShared.Structures.structCASCProductLinkHS
-	Private sCASCProductLinkHS1 As TradEConnectShared.Structures.structCASCProductLinkHSTemp
+	Private sCASCProductLinkHSTemp As TradEConnectShared.Structures.structCASCProductLinkHSTemp
 #End Region
 
 #Region " Public Properties "
@@ -455,7 +455,7 @@ Public Class CASCProductLinkHS
 	Public Sub LoadRecordCusCom()
 		Try
 			Dim obj As TradEConnectShared.Interfaces.ICASCProductLinkHS = New CASCProductLinkHSDC
-			msCASCProductLinkHS1 = obj.LoadRecordCusCom(mstrInhouseShortCode, mstrCASCProductCode)
+			msCASCProductLinkHSTemp = obj.LoadRecordCusCom(mstrInhouseShortCode, mstrCASCProductCode)
 			Call LoadObject1()
 			obj = Nothing
 		Catch ex As Exception
@@ -497,30 +497,30 @@ Public Class CASCProductLinkHS
 	''' returns to the state from the last LoadRecord.
 	''' </summary>
 	Private Sub LoadObject1()
-		mstrInhouseShortCode = msCASCProductLinkHS1.InhouseShortCode
-		mstrCASCProductCode = msCASCProductLinkHS1.CASCProductCode
-		mdblCASCProductQuantity = msCASCProductLinkHS1.CASCProductQuantity
-		mstrCASCProductUOM = msCASCProductLinkHS1.CASCProductUOM
-		mstrDescription1 = msCASCProductLinkHS1.Description1
-		mbolImportIndicator = msCASCProductLinkHS1.ImportIndicator
-		mbolExportIndicator = msCASCProductLinkHS1.ExportIndicator
-		mbolTranshipmentIndicator = msCASCProductLinkHS1.TranshipmentIndicator
-		mstrIMControlDepartement = msCASCProductLinkHS1.ImportControlDepartement
-		mstrEXControlDepartement = msCASCProductLinkHS1.ExportControlDepartement
-		mstrTPControlDepartement = msCASCProductLinkHS1.TranshipmentControlDepartement
-		mstrIMCDDescription = msCASCProductLinkHS1.ImportCDDescription
-		mstrEXCDDescription = msCASCProductLinkHS1.ExportCDDescription
-		mstrTPCDDescription = msCASCProductLinkHS1.TranshipmentCDDescription
-		mstrReleaseNumber = msCASCProductLinkHS1.ReleaseNumber
-		mdteReleaseDate = msCASCProductLinkHS1.ReleaseDate
-		mstrPreviousReleaseNumber = msCASCProductLinkHS1.PreviousReleaseNumber
-		mdtePreviousReleaseDate = msCASCProductLinkHS1.PreviousReleaseDate
-		mstrReferenceID = msCASCProductLinkHS1.ReferenceID
-		mdteEffectiveDate = msCASCProductLinkHS1.EffectiveDate
-		mdteExpiryDate = msCASCProductLinkHS1.ExpiryDate
+		mstrInhouseShortCode = msCASCProductLinkHSTemp.InhouseShortCode
+		mstrCASCProductCode = msCASCProductLinkHSTemp.CASCProductCode
+		mdblCASCProductQuantity = msCASCProductLinkHSTemp.CASCProductQuantity
+		mstrCASCProductUOM = msCASCProductLinkHSTemp.CASCProductUOM
+		mstrDescription1 = msCASCProductLinkHSTemp.Description1
+		mbolImportIndicator = msCASCProductLinkHSTemp.ImportIndicator
+		mbolExportIndicator = msCASCProductLinkHSTemp.ExportIndicator
+		mbolTranshipmentIndicator = msCASCProductLinkHSTemp.TranshipmentIndicator
+		mstrIMControlDepartement = msCASCProductLinkHSTemp.ImportControlDepartement
+		mstrEXControlDepartement = msCASCProductLinkHSTemp.ExportControlDepartement
+		mstrTPControlDepartement = msCASCProductLinkHSTemp.TranshipmentControlDepartement
+		mstrIMCDDescription = msCASCProductLinkHSTemp.ImportCDDescription
+		mstrEXCDDescription = msCASCProductLinkHSTemp.ExportCDDescription
+		mstrTPCDDescription = msCASCProductLinkHSTemp.TranshipmentCDDescription
+		mstrReleaseNumber = msCASCProductLinkHSTemp.ReleaseNumber
+		mdteReleaseDate = msCASCProductLinkHSTemp.ReleaseDate
+		mstrPreviousReleaseNumber = msCASCProductLinkHSTemp.PreviousReleaseNumber
+		mdtePreviousReleaseDate = msCASCProductLinkHSTemp.PreviousReleaseDate
+		mstrReferenceID = msCASCProductLinkHSTemp.ReferenceID
+		mdteEffectiveDate = msCASCProductLinkHSTemp.EffectiveDate
+		mdteExpiryDate = msCASCProductLinkHSTemp.ExpiryDate
 		' Unlike the lines above, this goes through the property setter. It runs Validate when
 		' Loading is false, and it skips the assignment when the value is unchanged.
-		OperationCode = msCASCProductLinkHS1.OperationCode
+		OperationCode = msCASCProductLinkHSTemp.OperationCode
 	End Sub
 
 	''' <summary>
@@ -613,31 +613,31 @@ Public Class CASCProductLinkHS
 				If mblnDirty Then
 					Dim strInhouseShortCode As String = mstrInhouseShortCode
 					Dim strCASCProductCode As String = mstrCASCProductCode
-					sCASCProductLinkHS1.InhouseShortCode = mstrInhouseShortCode
-					sCASCProductLinkHS1.CASCProductCode = mstrCASCProductCode
-					sCASCProductLinkHS1.CASCProductQuantity = mdblCASCProductQuantity
-					sCASCProductLinkHS1.CASCProductUOM = mstrCASCProductUOM
-					sCASCProductLinkHS1.Description1 = mstrDescription1
-					sCASCProductLinkHS1.ImportIndicator = mbolImportIndicator
-					sCASCProductLinkHS1.ExportIndicator = mbolExportIndicator
-					sCASCProductLinkHS1.TranshipmentIndicator = mbolTranshipmentIndicator
-					sCASCProductLinkHS1.ImportControlDepartement = mstrIMControlDepartement
-					sCASCProductLinkHS1.ExportControlDepartement = mstrEXControlDepartement
-					sCASCProductLinkHS1.TranshipmentControlDepartement = mstrTPControlDepartement
-					sCASCProductLinkHS1.ImportCDDescription = mstrIMCDDescription
-					sCASCProductLinkHS1.ExportCDDescription = mstrEXCDDescription
-					sCASCProductLinkHS1.TranshipmentCDDescription = mstrTPCDDescription
-					sCASCProductLinkHS1.ReleaseNumber = mstrReleaseNumber
-					sCASCProductLinkHS1.ReleaseDate = mdteReleaseDate
-					sCASCProductLinkHS1.PreviousReleaseNumber = mstrPreviousReleaseNumber
-					sCASCProductLinkHS1.PreviousReleaseDate = mdtePreviousReleaseDate
-					sCASCProductLinkHS1.ReferenceID = mstrReferenceID
-					sCASCProductLinkHS1.EffectiveDate = mdteEffectiveDate
-					sCASCProductLinkHS1.ExpiryDate = mdteExpiryDate
-					sCASCProductLinkHS1.OperationCode = mstrOperationCode
+					sCASCProductLinkHSTemp.InhouseShortCode = mstrInhouseShortCode
+					sCASCProductLinkHSTemp.CASCProductCode = mstrCASCProductCode
+					sCASCProductLinkHSTemp.CASCProductQuantity = mdblCASCProductQuantity
+					sCASCProductLinkHSTemp.CASCProductUOM = mstrCASCProductUOM
+					sCASCProductLinkHSTemp.Description1 = mstrDescription1
+					sCASCProductLinkHSTemp.ImportIndicator = mbolImportIndicator
+					sCASCProductLinkHSTemp.ExportIndicator = mbolExportIndicator
+					sCASCProductLinkHSTemp.TranshipmentIndicator = mbolTranshipmentIndicator
+					sCASCProductLinkHSTemp.ImportControlDepartement = mstrIMControlDepartement
+					sCASCProductLinkHSTemp.ExportControlDepartement = mstrEXControlDepartement
+					sCASCProductLinkHSTemp.TranshipmentControlDepartement = mstrTPControlDepartement
+					sCASCProductLinkHSTemp.ImportCDDescription = mstrIMCDDescription
+					sCASCProductLinkHSTemp.ExportCDDescription = mstrEXCDDescription
+					sCASCProductLinkHSTemp.TranshipmentCDDescription = mstrTPCDDescription
+					sCASCProductLinkHSTemp.ReleaseNumber = mstrReleaseNumber
+					sCASCProductLinkHSTemp.ReleaseDate = mdteReleaseDate
+					sCASCProductLinkHSTemp.PreviousReleaseNumber = mstrPreviousReleaseNumber
+					sCASCProductLinkHSTemp.PreviousReleaseDate = mdtePreviousReleaseDate
+					sCASCProductLinkHSTemp.ReferenceID = mstrReferenceID
+					sCASCProductLinkHSTemp.EffectiveDate = mdteEffectiveDate
+					sCASCProductLinkHSTemp.ExpiryDate = mdteExpiryDate
+					sCASCProductLinkHSTemp.OperationCode = mstrOperationCode
 
 					Dim obj As TradEConnectShared.Interfaces.ICASCProductLinkHS = New CASCProductLinkHSDC
-					obj.SaveCusCom(sCASCProductLinkHS1, mstrInhouseShortCode, mstrCASCProductCode)
+					obj.SaveCusCom(sCASCProductLinkHSTemp, mstrInhouseShortCode, mstrCASCProductCode)
 					obj = Nothing
 					Call CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
 					mblnDirty = False
@@ -704,30 +704,30 @@ Public Class CASCProductLinkHS
 					Dim strCASCProductCode As String = mstrCASCProductCode
 					' InhouseShortCode is not copied into the structure here. The row is
 					' located by the two key arguments passed to UpdateCuscom.
-					sCASCProductLinkHS1.CASCProductCode = mstrCASCProductCode
-					sCASCProductLinkHS1.CASCProductQuantity = mdblCASCProductQuantity
-					sCASCProductLinkHS1.CASCProductUOM = mstrCASCProductUOM
-					sCASCProductLinkHS1.Description1 = mstrDescription1
-					sCASCProductLinkHS1.ImportIndicator = mbolImportIndicator
-					sCASCProductLinkHS1.ExportIndicator = mbolExportIndicator
-					sCASCProductLinkHS1.TranshipmentIndicator = mbolTranshipmentIndicator
-					sCASCProductLinkHS1.ImportControlDepartement = mstrIMControlDepartement
-					sCASCProductLinkHS1.ExportControlDepartement = mstrEXControlDepartement
-					sCASCProductLinkHS1.TranshipmentControlDepartement = mstrTPControlDepartement
-					sCASCProductLinkHS1.ImportCDDescription = mstrIMCDDescription
-					sCASCProductLinkHS1.ExportCDDescription = mstrEXCDDescription
-					sCASCProductLinkHS1.TranshipmentCDDescription = mstrTPCDDescription
-					sCASCProductLinkHS1.ReleaseNumber = mstrReleaseNumber
-					sCASCProductLinkHS1.ReleaseDate = mdteReleaseDate
-					sCASCProductLinkHS1.PreviousReleaseNumber = mstrPreviousReleaseNumber
-					sCASCProductLinkHS1.PreviousReleaseDate = mdtePreviousReleaseDate
-					sCASCProductLinkHS1.ReferenceID = mstrReferenceID
-					sCASCProductLinkHS1.EffectiveDate = mdteEffectiveDate
-					sCASCProductLinkHS1.ExpiryDate = mdteExpiryDate
-					sCASCProductLinkHS1.OperationCode = mstrOperationCode
+					sCASCProductLinkHSTemp.CASCProductCode = mstrCASCProductCode
+					sCASCProductLinkHSTemp.CASCProductQuantity = mdblCASCProductQuantity
+					sCASCProductLinkHSTemp.CASCProductUOM = mstrCASCProductUOM
+					sCASCProductLinkHSTemp.Description1 = mstrDescription1
+					sCASCProductLinkHSTemp.ImportIndicator = mbolImportIndicator
+					sCASCProductLinkHSTemp.ExportIndicator = mbolExportIndicator
+					sCASCProductLinkHSTemp.TranshipmentIndicator = mbolTranshipmentIndicator
+					sCASCProductLinkHSTemp.ImportControlDepartement = mstrIMControlDepartement
+					sCASCProductLinkHSTemp.ExportControlDepartement = mstrEXControlDepartement
+					sCASCProductLinkHSTemp.TranshipmentControlDepartement = mstrTPControlDepartement
+					sCASCProductLinkHSTemp.ImportCDDescription = mstrIMCDDescription
+					sCASCProductLinkHSTemp.ExportCDDescription = mstrEXCDDescription
+					sCASCProductLinkHSTemp.TranshipmentCDDescription = mstrTPCDDescription
+					sCASCProductLinkHSTemp.ReleaseNumber = mstrReleaseNumber
+					sCASCProductLinkHSTemp.ReleaseDate = mdteReleaseDate
+					sCASCProductLinkHSTemp.PreviousReleaseNumber = mstrPreviousReleaseNumber
+					sCASCProductLinkHSTemp.PreviousReleaseDate = mdtePreviousReleaseDate
+					sCASCProductLinkHSTemp.ReferenceID = mstrReferenceID
+					sCASCProductLinkHSTemp.EffectiveDate = mdteEffectiveDate
+					sCASCProductLinkHSTemp.ExpiryDate = mdteExpiryDate
+					sCASCProductLinkHSTemp.OperationCode = mstrOperationCode
 
 					Dim obj As TradEConnectShared.Interfaces.ICASCProductLinkHS = New CASCProductLinkHSDC
-					obj.UpdateCuscom(sCASCProductLinkHS1, mstrInhouseShortCode, mstrCASCProductCode)
+					obj.UpdateCuscom(sCASCProductLinkHSTemp, mstrInhouseShortCode, mstrCASCProductCode)
 					obj = Nothing
 					Call CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
 					mblnDirty = False

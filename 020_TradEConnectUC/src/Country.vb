@@ -15,11 +15,11 @@ Public Class Country
 
     ''' <summary>
     ''' msCountry keeps the last main-table load and is what Rollback restores from. sCountry below
-    ''' is only the outgoing copy for Save and Update. msCountry1 and sCountry1 pair the same way
+    ''' is only the outgoing copy for Save and Update. msCountryTemp and sCountryTemp pair the same way
     ''' for the staging table.
     ''' </summary>
     Private msCountry As structCountry
-    Private msCountry1 As structCountryTemp
+    Private msCountryTemp As structCountryTemp
 
 #Region "Property"
     Private mstrCountryCode As String = ""
@@ -233,7 +233,7 @@ Public Class Country
 
     Private mdteTimeStamp As Date = Date.MinValue
     Private sCountry As structCountry
-    Private sCountry1 As structCountryTemp
+    Private sCountryTemp As structCountryTemp
 
     ''' <summary>
     ''' Only this constructor flags CountryCode in mobjRules. The save and update methods return
@@ -272,7 +272,7 @@ Public Class Country
     Public Sub LoadRecordCusCom()
         Try
             With CType(New TradEConnectDC.CountryDC, ICountry)
-                msCountry1 = .LoadRecordCusCom(Me.mstrCountryCode)
+                msCountryTemp = .LoadRecordCusCom(Me.mstrCountryCode)
             End With
             LoadObject1()
         Catch ex As System.Exception
@@ -300,22 +300,22 @@ Public Class Country
     End Sub
 
     Private Sub LoadObject1()
-        mstrCountryCode = msCountry1.CountryCode
-        mstrCountryName = msCountry1.CountryName
-        mbolPOImportIndicator = msCountry1.POImportIndicator
-        mbolPOExportIndicator = msCountry1.POExportIndicator
-        mbolPOBothIndicator = msCountry1.POBothIndicator
-        mstrPODescription = msCountry1.PODescription
-        mstrReleaseNumber = msCountry1.ReleaseNumber
-        mdteReleaseDate = msCountry1.ReleaseDate
-        mstrPreviousReleaseNumber = msCountry1.PreviousReleaseNumber
-        mdtePreviousReleaseDate = msCountry1.PreviousReleaseDate
-        mstrReferenceID = msCountry1.ReferenceID
-        mdteEffectiveDate = msCountry1.EffectiveDate
-        mdteExpiryDate = msCountry1.ExpiryDate
+        mstrCountryCode = msCountryTemp.CountryCode
+        mstrCountryName = msCountryTemp.CountryName
+        mbolPOImportIndicator = msCountryTemp.POImportIndicator
+        mbolPOExportIndicator = msCountryTemp.POExportIndicator
+        mbolPOBothIndicator = msCountryTemp.POBothIndicator
+        mstrPODescription = msCountryTemp.PODescription
+        mstrReleaseNumber = msCountryTemp.ReleaseNumber
+        mdteReleaseDate = msCountryTemp.ReleaseDate
+        mstrPreviousReleaseNumber = msCountryTemp.PreviousReleaseNumber
+        mdtePreviousReleaseDate = msCountryTemp.PreviousReleaseDate
+        mstrReferenceID = msCountryTemp.ReferenceID
+        mdteEffectiveDate = msCountryTemp.EffectiveDate
+        mdteExpiryDate = msCountryTemp.ExpiryDate
         ' Unlike the fields above, OperationCode is set through its setter, so it validates when
         ' the value changes and Loading is False.
-        Me.OperationCode = msCountry1.OperationCode
+        Me.OperationCode = msCountryTemp.OperationCode
     End Sub
 
     ''' <summary>
@@ -389,24 +389,24 @@ Public Class Country
             If mblnDirty = True Then
                 Dim strTempNumber As String = mstrCountryCode
 
-                sCountry1.CountryCode = mstrCountryCode
-                sCountry1.CountryName = mstrCountryName
-                sCountry1.POImportIndicator = mbolPOImportIndicator
-                sCountry1.POExportIndicator = mbolPOExportIndicator
-                sCountry1.POBothIndicator = mbolPOBothIndicator
-                sCountry1.PODescription = mstrPODescription
-                sCountry1.ReleaseNumber = mstrReleaseNumber
-                sCountry1.ReleaseDate = mdteReleaseDate
-                sCountry1.PreviousReleaseNumber = mstrPreviousReleaseNumber
-                sCountry1.PreviousReleaseDate = mdtePreviousReleaseDate
-                sCountry1.ReferenceID = mstrReferenceID
-                sCountry1.EffectiveDate = mdteEffectiveDate
-                sCountry1.ExpiryDate = mdteExpiryDate
+                sCountryTemp.CountryCode = mstrCountryCode
+                sCountryTemp.CountryName = mstrCountryName
+                sCountryTemp.POImportIndicator = mbolPOImportIndicator
+                sCountryTemp.POExportIndicator = mbolPOExportIndicator
+                sCountryTemp.POBothIndicator = mbolPOBothIndicator
+                sCountryTemp.PODescription = mstrPODescription
+                sCountryTemp.ReleaseNumber = mstrReleaseNumber
+                sCountryTemp.ReleaseDate = mdteReleaseDate
+                sCountryTemp.PreviousReleaseNumber = mstrPreviousReleaseNumber
+                sCountryTemp.PreviousReleaseDate = mdtePreviousReleaseDate
+                sCountryTemp.ReferenceID = mstrReferenceID
+                sCountryTemp.EffectiveDate = mdteEffectiveDate
+                sCountryTemp.ExpiryDate = mdteExpiryDate
                 ' OperationCode is sent only to the staging table, and Save never writes it.
-                sCountry1.OperationCode = mstrOperationCode
+                sCountryTemp.OperationCode = mstrOperationCode
 
                 With CType(New TradEConnectDC.CountryDC, ICountry)
-                    .SaveCusCom(sCountry1, mstrCountryCode)
+                    .SaveCusCom(sCountryTemp, mstrCountryCode)
                 End With
                 MyBase.CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                 MyBase.mblnDirty = False
@@ -459,24 +459,24 @@ Public Class Country
             If mblnDirty = True Then
                 Dim strTempNumber As String = mstrCountryCode
 
-                ' As in Update, sCountry1.CountryCode is not refreshed, and mstrCountryCode
+                ' As in Update, sCountryTemp.CountryCode is not refreshed, and mstrCountryCode
                 ' selects the row.
-                sCountry1.CountryName = mstrCountryName
-                sCountry1.POImportIndicator = mbolPOImportIndicator
-                sCountry1.POExportIndicator = mbolPOExportIndicator
-                sCountry1.POBothIndicator = mbolPOBothIndicator
-                sCountry1.PODescription = mstrPODescription
-                sCountry1.ReleaseNumber = mstrReleaseNumber
-                sCountry1.ReleaseDate = mdteReleaseDate
-                sCountry1.PreviousReleaseNumber = mstrPreviousReleaseNumber
-                sCountry1.PreviousReleaseDate = mdtePreviousReleaseDate
-                sCountry1.ReferenceID = mstrReferenceID
-                sCountry1.EffectiveDate = mdteEffectiveDate
-                sCountry1.ExpiryDate = mdteExpiryDate
-                sCountry1.OperationCode = mstrOperationCode
+                sCountryTemp.CountryName = mstrCountryName
+                sCountryTemp.POImportIndicator = mbolPOImportIndicator
+                sCountryTemp.POExportIndicator = mbolPOExportIndicator
+                sCountryTemp.POBothIndicator = mbolPOBothIndicator
+                sCountryTemp.PODescription = mstrPODescription
+                sCountryTemp.ReleaseNumber = mstrReleaseNumber
+                sCountryTemp.ReleaseDate = mdteReleaseDate
+                sCountryTemp.PreviousReleaseNumber = mstrPreviousReleaseNumber
+                sCountryTemp.PreviousReleaseDate = mdtePreviousReleaseDate
+                sCountryTemp.ReferenceID = mstrReferenceID
+                sCountryTemp.EffectiveDate = mdteEffectiveDate
+                sCountryTemp.ExpiryDate = mdteExpiryDate
+                sCountryTemp.OperationCode = mstrOperationCode
 
                 With CType(New TradEConnectDC.CountryDC, ICountry)
-                    .UpdateCusCom(sCountry1, mstrCountryCode)
+                    .UpdateCusCom(sCountryTemp, mstrCountryCode)
                 End With
                 MyBase.CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
                 MyBase.mblnDirty = False

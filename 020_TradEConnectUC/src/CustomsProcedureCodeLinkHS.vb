@@ -21,7 +21,7 @@ Public Class CustomsProcedureCodeLinkHS
     Public Shadows Event Errs(ByVal obj As Business.Rules.Base.Errors.BusinessErrors)
 
     Private msCustomsProcedureCode As structCustomsProcedureCodeLinkHS
-    Private msCustomsProcedureCode1 As structCustomsProcedureCodeLinkHSTemp
+    Private msCustomsProcedureCodeTemp As structCustomsProcedureCodeLinkHSTemp
     Private mstrInhouseShortCode As String = ""
     Private mstrCustomsProcedureCode As String = ""
     Private mstrAdditionalProcedureCode As String = ""
@@ -287,7 +287,7 @@ Public Class CustomsProcedureCodeLinkHS
     ''' re-dimensioned each time, so no entries are carried over from an earlier call.
     ''' </summary>
     Private sCustomsProcedureCode As structCustomsProcedureCodeLinkHS
-    Private sCustomsProcedureCode1 As structCustomsProcedureCodeLinkHSTemp
+    Private sCustomsProcedureCodeTemp As structCustomsProcedureCodeLinkHSTemp
 
     ''' <summary>
     ''' Loads by all three keys, then overwrites every field with the result. This struct is also
@@ -311,7 +311,7 @@ Public Class CustomsProcedureCodeLinkHS
     Public Sub LoadRecordCusCom()
         Try
             Dim dc As ICustomsProcedureCodeLinkHS = New TradEConnectDC.CustomsProcedureCodeLinkHSDC
-            msCustomsProcedureCode1 = dc.LoadRecordCusCom(mstrInhouseShortCode, mstrCustomsProcedureCode)
+            msCustomsProcedureCodeTemp = dc.LoadRecordCusCom(mstrInhouseShortCode, mstrCustomsProcedureCode)
             dc = Nothing
             LoadObjectCusCom()
         Catch ex As Exception
@@ -374,20 +374,20 @@ Public Class CustomsProcedureCodeLinkHS
     ''' </summary>
     Private Sub LoadObjectCusCom()
         With Me
-            mstrInhouseShortCode = msCustomsProcedureCode1.InhouseShortCode
-            mstrAdditionalProcedureCode = msCustomsProcedureCode1.AdditionalProcedureCode
-            mstrCustomsProcedureCode = msCustomsProcedureCode1.CustomsProcedureCode
-            mstrDescription = msCustomsProcedureCode1.Description
-            mstrReleaseNumber = msCustomsProcedureCode1.ReleaseNumber
-            mdteReleaseDate = msCustomsProcedureCode1.ReleaseDate
-            mstrPreviousReleaseNumber = msCustomsProcedureCode1.PreviousReleaseNumber
-            mdtePreviousReleaseDate = msCustomsProcedureCode1.PreviousReleaseDate
-            mstrReferenceID = msCustomsProcedureCode1.ReferenceID
-            mdteEffectiveDate = msCustomsProcedureCode1.EffectiveDate
-            mdteExpiryDate = msCustomsProcedureCode1.ExpiryDate
+            mstrInhouseShortCode = msCustomsProcedureCodeTemp.InhouseShortCode
+            mstrAdditionalProcedureCode = msCustomsProcedureCodeTemp.AdditionalProcedureCode
+            mstrCustomsProcedureCode = msCustomsProcedureCodeTemp.CustomsProcedureCode
+            mstrDescription = msCustomsProcedureCodeTemp.Description
+            mstrReleaseNumber = msCustomsProcedureCodeTemp.ReleaseNumber
+            mdteReleaseDate = msCustomsProcedureCodeTemp.ReleaseDate
+            mstrPreviousReleaseNumber = msCustomsProcedureCodeTemp.PreviousReleaseNumber
+            mdtePreviousReleaseDate = msCustomsProcedureCodeTemp.PreviousReleaseDate
+            mstrReferenceID = msCustomsProcedureCodeTemp.ReferenceID
+            mdteEffectiveDate = msCustomsProcedureCodeTemp.EffectiveDate
+            mdteExpiryDate = msCustomsProcedureCodeTemp.ExpiryDate
             ' This is the only field here set through its property, so it is compared and
             ' validated unless Loading is set.
-            OperationCode = msCustomsProcedureCode1.OperationCode
+            OperationCode = msCustomsProcedureCodeTemp.OperationCode
 
             If mobjCustomsProcessingCodeLinkHSs IsNot Nothing Then
                 mobjCustomsProcessingCodeLinkHSs.Clear()
@@ -396,17 +396,17 @@ Public Class CustomsProcedureCodeLinkHS
             End If
             Dim i As Integer
             Dim oCustomsProcessingCodeLinkHS As CustomsProcessingCodeLinkHS
-            If msCustomsProcedureCode1.CustomsProcessingCodeLinkHS IsNot Nothing Then
-                For i = 0 To msCustomsProcedureCode1.CustomsProcessingCodeLinkHS.Length - 1
+            If msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS IsNot Nothing Then
+                For i = 0 To msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS.Length - 1
                     oCustomsProcessingCodeLinkHS = New CustomsProcessingCodeLinkHS
                     With oCustomsProcessingCodeLinkHS
                         .Loading = True
-                        .InhouseShortCode = msCustomsProcedureCode1.CustomsProcessingCodeLinkHS(i).InhouseShortCode
-                        .CustomsProcedureCode = msCustomsProcedureCode1.CustomsProcessingCodeLinkHS(i).CustomsProcedureCode
-                        .SequenceNumber = msCustomsProcedureCode1.CustomsProcessingCodeLinkHS(i).SequenceNumber
-                        .ProcessingCodeOne = msCustomsProcedureCode1.CustomsProcessingCodeLinkHS(i).ProcessingCodeOne
-                        .ProcessingCodeTwo = msCustomsProcedureCode1.CustomsProcessingCodeLinkHS(i).ProcessingCodeTwo
-                        .ProcessingCodeThree = msCustomsProcedureCode1.CustomsProcessingCodeLinkHS(i).ProcessingCodeThree
+                        .InhouseShortCode = msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS(i).InhouseShortCode
+                        .CustomsProcedureCode = msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS(i).CustomsProcedureCode
+                        .SequenceNumber = msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS(i).SequenceNumber
+                        .ProcessingCodeOne = msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS(i).ProcessingCodeOne
+                        .ProcessingCodeTwo = msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS(i).ProcessingCodeTwo
+                        .ProcessingCodeThree = msCustomsProcedureCodeTemp.CustomsProcessingCodeLinkHS(i).ProcessingCodeThree
                         .Loading = False
                         mobjCustomsProcessingCodeLinkHSs.Add(oCustomsProcessingCodeLinkHS)
                     End With
@@ -549,7 +549,7 @@ Public Class CustomsProcedureCodeLinkHS
         If mobjRules.Count = 0 Then
             Try
                 If mblnDirty Then
-                    With sCustomsProcedureCode1
+                    With sCustomsProcedureCodeTemp
                         .InhouseShortCode = mstrInhouseShortCode
                         .AdditionalProcedureCode = mstrAdditionalProcedureCode
                         .CustomsProcedureCode = mstrCustomsProcedureCode
@@ -587,7 +587,7 @@ Public Class CustomsProcedureCodeLinkHS
                     Dim dc As ICustomsProcedureCodeLinkHS = New TradEConnectDC.CustomsProcedureCodeLinkHSDC
                     ' The additional procedure code is sent inside the struct but not as part of
                     ' the key.
-                    dc.SaveCusCom(sCustomsProcedureCode1, mstrInhouseShortCode, mstrCustomsProcedureCode)
+                    dc.SaveCusCom(sCustomsProcedureCodeTemp, mstrInhouseShortCode, mstrCustomsProcedureCode)
                     dc = Nothing
                     CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                     mblnDirty = False
@@ -666,7 +666,7 @@ Public Class CustomsProcedureCodeLinkHS
             Try
                 If mblnDirty Then
                     Dim oldStrInhouseShortCode As String = mstrInhouseShortCode
-                    With sCustomsProcedureCode1
+                    With sCustomsProcedureCodeTemp
                         .InhouseShortCode = mstrInhouseShortCode
                         .AdditionalProcedureCode = mstrAdditionalProcedureCode
                         .CustomsProcedureCode = mstrCustomsProcedureCode
@@ -701,7 +701,7 @@ Public Class CustomsProcedureCodeLinkHS
                         End If
                     End With
                     Dim dc As ICustomsProcedureCodeLinkHS = New TradEConnectDC.CustomsProcedureCodeLinkHSDC
-                    dc.UpdateCusCom(sCustomsProcedureCode1, mstrInhouseShortCode, mstrCustomsProcedureCode)
+                    dc.UpdateCusCom(sCustomsProcedureCodeTemp, mstrInhouseShortCode, mstrCustomsProcedureCode)
                     dc = Nothing
                     CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
                     mblnDirty = False

@@ -19,7 +19,7 @@ Public Class HarmoniseSystemCode
     ''' Used only by LoadRecordCusCom, SaveCusCom and UpdateCusCom. Unlike the struct above, it
     ''' carries OperationCode.
     ''' </summary>
-    Private msHarmoniseSystemCode1 As TradEConnectShared.Structures.structHarmoniseSystemCodeTemp
+    Private msHarmoniseSystemCodeTemp As TradEConnectShared.Structures.structHarmoniseSystemCodeTemp
 
     'Private variable declaration
     Private mstrInhouseShortCode As String = ""
@@ -837,7 +837,7 @@ Public Class HarmoniseSystemCode
     End Sub
 
     ''' <summary>
-    ''' Fills from msHarmoniseSystemCode1, the struct returned by LoadRecordCusCom. Fields go
+    ''' Fills from msHarmoniseSystemCodeTemp, the struct returned by LoadRecordCusCom. Fields go
     ''' straight to the backing variables, so no setter change check or validation runs, except
     ''' for OperationCode below.
     ''' </summary>
@@ -847,60 +847,60 @@ Public Class HarmoniseSystemCode
         Dim objLicenseLinkHS As LicenseLinkHS
 
         Try
-            mstrInhouseShortCode = msHarmoniseSystemCode1.InhouseShortCode
-            mstrHSCode = msHarmoniseSystemCode1.HSCode
-            mstrSITCCode = msHarmoniseSystemCode1.SITCCode
-            mstrDescription1 = msHarmoniseSystemCode1.Description1
-            mstrDescription2 = msHarmoniseSystemCode1.Description2
-            mstrDescription3 = msHarmoniseSystemCode1.Description3
-            mstrDescription4 = msHarmoniseSystemCode1.Description4
-            mstrDescription5 = msHarmoniseSystemCode1.Description5
-            mstrDescription6 = msHarmoniseSystemCode1.Description6
-            mstrDescription7 = msHarmoniseSystemCode1.Description7
-            mstrDescription8 = msHarmoniseSystemCode1.Description8
-            mstrDescription9 = msHarmoniseSystemCode1.Description9
-            mstrDescription10 = msHarmoniseSystemCode1.Description10
-            mstrDescription11 = msHarmoniseSystemCode1.Description11
-            mstrHSUOM = msHarmoniseSystemCode1.HSUOM
-            mstrHSType = msHarmoniseSystemCode1.HSType
-            mbolSixDigitAHTNIndicator = msHarmoniseSystemCode1.SixDigitAHTNIndicator
-            mstrBrand = msHarmoniseSystemCode1.Brand
-            mstrModel = msHarmoniseSystemCode1.Model
-            mbolControlledIndicator = msHarmoniseSystemCode1.ControlledIndicator
-            mbolImportIndicator = msHarmoniseSystemCode1.ImportIndicator
-            mbolExportIndicator = msHarmoniseSystemCode1.ExportIndicator
-            mbolTranshipmentIndicator = msHarmoniseSystemCode1.TranshipmentIndicator
-            mstrDutyRateDescription = msHarmoniseSystemCode1.DutyRateDescription
-            mstrDutyRateUOM = msHarmoniseSystemCode1.DutyRateUOM
-            mstrDutyRateType = msHarmoniseSystemCode1.DutyRateType
-            mdblDutyRate1Full = msHarmoniseSystemCode1.DutyRate1Full
-            mdblDutyRate2Excise = msHarmoniseSystemCode1.DutyRate2Excise
-            mdblDutyRate3 = msHarmoniseSystemCode1.DutyRate3
-            mdblOtherTaxRate = msHarmoniseSystemCode1.OtherTaxRate
-            mdblPreferentialRate = msHarmoniseSystemCode1.PreferentialRate
-            mbolPOImportIndicator = msHarmoniseSystemCode1.POImportIndicator
-            mbolPOExportIndicator = msHarmoniseSystemCode1.POExportIndicator
-            mbolPOBothIndicator = msHarmoniseSystemCode1.POBothIndicator
-            mstrPODescription = msHarmoniseSystemCode1.PODescription
-            mstrImportCADescription = msHarmoniseSystemCode1.ImportCADescription
-            mstrExportCADescription = msHarmoniseSystemCode1.ExportCADescription
-            mstrTranshipmentCADescription = msHarmoniseSystemCode1.TranshipmentCADescription
-            mstrReleaseNumber = msHarmoniseSystemCode1.ReleaseNumber
-            mdteReleaseDate = msHarmoniseSystemCode1.ReleaseDate
-            mstrPreviousReleaseNumber = msHarmoniseSystemCode1.PreviousReleaseNumber
-            mdtePreviousReleaseDate = msHarmoniseSystemCode1.PreviousReleaseDate
-            mstrReferenceID = msHarmoniseSystemCode1.ReferenceID
-            mstrReleaseNumber = msHarmoniseSystemCode1.ReleaseNumber
-            mdteReleaseDate = msHarmoniseSystemCode1.ReleaseDate
-            mstrPreviousReleaseNumber = msHarmoniseSystemCode1.PreviousReleaseNumber
-            mdtePreviousReleaseDate = msHarmoniseSystemCode1.PreviousReleaseDate
-            mstrReferenceID = msHarmoniseSystemCode1.ReferenceID
-            mdteEffectiveDate = msHarmoniseSystemCode1.EffectiveDate
-            mdteExpiryDate = msHarmoniseSystemCode1.ExpiryDate
+            mstrInhouseShortCode = msHarmoniseSystemCodeTemp.InhouseShortCode
+            mstrHSCode = msHarmoniseSystemCodeTemp.HSCode
+            mstrSITCCode = msHarmoniseSystemCodeTemp.SITCCode
+            mstrDescription1 = msHarmoniseSystemCodeTemp.Description1
+            mstrDescription2 = msHarmoniseSystemCodeTemp.Description2
+            mstrDescription3 = msHarmoniseSystemCodeTemp.Description3
+            mstrDescription4 = msHarmoniseSystemCodeTemp.Description4
+            mstrDescription5 = msHarmoniseSystemCodeTemp.Description5
+            mstrDescription6 = msHarmoniseSystemCodeTemp.Description6
+            mstrDescription7 = msHarmoniseSystemCodeTemp.Description7
+            mstrDescription8 = msHarmoniseSystemCodeTemp.Description8
+            mstrDescription9 = msHarmoniseSystemCodeTemp.Description9
+            mstrDescription10 = msHarmoniseSystemCodeTemp.Description10
+            mstrDescription11 = msHarmoniseSystemCodeTemp.Description11
+            mstrHSUOM = msHarmoniseSystemCodeTemp.HSUOM
+            mstrHSType = msHarmoniseSystemCodeTemp.HSType
+            mbolSixDigitAHTNIndicator = msHarmoniseSystemCodeTemp.SixDigitAHTNIndicator
+            mstrBrand = msHarmoniseSystemCodeTemp.Brand
+            mstrModel = msHarmoniseSystemCodeTemp.Model
+            mbolControlledIndicator = msHarmoniseSystemCodeTemp.ControlledIndicator
+            mbolImportIndicator = msHarmoniseSystemCodeTemp.ImportIndicator
+            mbolExportIndicator = msHarmoniseSystemCodeTemp.ExportIndicator
+            mbolTranshipmentIndicator = msHarmoniseSystemCodeTemp.TranshipmentIndicator
+            mstrDutyRateDescription = msHarmoniseSystemCodeTemp.DutyRateDescription
+            mstrDutyRateUOM = msHarmoniseSystemCodeTemp.DutyRateUOM
+            mstrDutyRateType = msHarmoniseSystemCodeTemp.DutyRateType
+            mdblDutyRate1Full = msHarmoniseSystemCodeTemp.DutyRate1Full
+            mdblDutyRate2Excise = msHarmoniseSystemCodeTemp.DutyRate2Excise
+            mdblDutyRate3 = msHarmoniseSystemCodeTemp.DutyRate3
+            mdblOtherTaxRate = msHarmoniseSystemCodeTemp.OtherTaxRate
+            mdblPreferentialRate = msHarmoniseSystemCodeTemp.PreferentialRate
+            mbolPOImportIndicator = msHarmoniseSystemCodeTemp.POImportIndicator
+            mbolPOExportIndicator = msHarmoniseSystemCodeTemp.POExportIndicator
+            mbolPOBothIndicator = msHarmoniseSystemCodeTemp.POBothIndicator
+            mstrPODescription = msHarmoniseSystemCodeTemp.PODescription
+            mstrImportCADescription = msHarmoniseSystemCodeTemp.ImportCADescription
+            mstrExportCADescription = msHarmoniseSystemCodeTemp.ExportCADescription
+            mstrTranshipmentCADescription = msHarmoniseSystemCodeTemp.TranshipmentCADescription
+            mstrReleaseNumber = msHarmoniseSystemCodeTemp.ReleaseNumber
+            mdteReleaseDate = msHarmoniseSystemCodeTemp.ReleaseDate
+            mstrPreviousReleaseNumber = msHarmoniseSystemCodeTemp.PreviousReleaseNumber
+            mdtePreviousReleaseDate = msHarmoniseSystemCodeTemp.PreviousReleaseDate
+            mstrReferenceID = msHarmoniseSystemCodeTemp.ReferenceID
+            mstrReleaseNumber = msHarmoniseSystemCodeTemp.ReleaseNumber
+            mdteReleaseDate = msHarmoniseSystemCodeTemp.ReleaseDate
+            mstrPreviousReleaseNumber = msHarmoniseSystemCodeTemp.PreviousReleaseNumber
+            mdtePreviousReleaseDate = msHarmoniseSystemCodeTemp.PreviousReleaseDate
+            mstrReferenceID = msHarmoniseSystemCodeTemp.ReferenceID
+            mdteEffectiveDate = msHarmoniseSystemCodeTemp.EffectiveDate
+            mdteExpiryDate = msHarmoniseSystemCodeTemp.ExpiryDate
             ' This line goes through the property, so the change check runs and, unless
             ' Loading is set, so does validation. LoadObject does not set OperationCode at
             ' all, so after LoadRecord it keeps its previous value.
-            OperationCode = msHarmoniseSystemCode1.OperationCode
+            OperationCode = msHarmoniseSystemCodeTemp.OperationCode
 
 
             ' The existing collection is cleared and refilled rather than replaced, so
@@ -913,39 +913,39 @@ Public Class HarmoniseSystemCode
             End If
             ' A Nothing array from the data component leaves the collection empty instead of
             ' failing.
-            If Not msHarmoniseSystemCode1.CASCProductLinkHS Is Nothing Then
-                For intIdx = 0 To msHarmoniseSystemCode1.CASCProductLinkHS.Length - 1
+            If Not msHarmoniseSystemCodeTemp.CASCProductLinkHS Is Nothing Then
+                For intIdx = 0 To msHarmoniseSystemCodeTemp.CASCProductLinkHS.Length - 1
 
                     objCASCProductLinkHS = New CASCProductLinkHS()
                     ' Loading is set on each child before its fields are copied and cleared
                     ' afterwards, so the child's own setters do not validate during the copy.
                     objCASCProductLinkHS.Loading = True
-                    objCASCProductLinkHS.InhouseShortCode = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).InhouseShortCode
-                    objCASCProductLinkHS.CASCProductCode = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).CASCProductCode
-                    objCASCProductLinkHS.CASCProductQuantity = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).CASCProductQuantity
-                    objCASCProductLinkHS.CASCProductUOM = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).CASCProductUOM
-                    objCASCProductLinkHS.Description1 = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).Description1
-                    objCASCProductLinkHS.ImportIndicator = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ImportIndicator
-                    objCASCProductLinkHS.ExportIndicator = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ExportIndicator
-                    objCASCProductLinkHS.TranshipmentIndicator = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).TranshipmentIndicator
+                    objCASCProductLinkHS.InhouseShortCode = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).InhouseShortCode
+                    objCASCProductLinkHS.CASCProductCode = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).CASCProductCode
+                    objCASCProductLinkHS.CASCProductQuantity = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).CASCProductQuantity
+                    objCASCProductLinkHS.CASCProductUOM = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).CASCProductUOM
+                    objCASCProductLinkHS.Description1 = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).Description1
+                    objCASCProductLinkHS.ImportIndicator = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ImportIndicator
+                    objCASCProductLinkHS.ExportIndicator = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ExportIndicator
+                    objCASCProductLinkHS.TranshipmentIndicator = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).TranshipmentIndicator
                     ' The struct names these ImportControlDepartement,
                     ' ExportControlDepartement and TranshipmentControlDepartement, and the CD
                     ' descriptions likewise, while the child uses IM, EX and TP prefixes.
                     ' Save, SaveCusCom, Update and UpdateCusCom map them back the same way, so
                     ' a rename has to change every copy.
-                    objCASCProductLinkHS.IMControlDepartement = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ImportControlDepartement
-                    objCASCProductLinkHS.EXControlDepartement = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ExportControlDepartement
-                    objCASCProductLinkHS.TPControlDepartement = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).TranshipmentControlDepartement
-                    objCASCProductLinkHS.IMCDDescription = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ImportCDDescription
-                    objCASCProductLinkHS.EXCDDescription = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ExportCDDescription
-                    objCASCProductLinkHS.TPCDDescription = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).TranshipmentCDDescription
-                    objCASCProductLinkHS.ReleaseNumber = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ReleaseNumber
-                    objCASCProductLinkHS.ReleaseDate = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ReleaseDate
-                    objCASCProductLinkHS.PreviousReleaseNumber = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).PreviousReleaseNumber
-                    objCASCProductLinkHS.PreviousReleaseDate = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).PreviousReleaseDate
-                    objCASCProductLinkHS.ReferenceID = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ReferenceID
-                    objCASCProductLinkHS.EffectiveDate = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).EffectiveDate
-                    objCASCProductLinkHS.ExpiryDate = msHarmoniseSystemCode1.CASCProductLinkHS(intIdx).ExpiryDate
+                    objCASCProductLinkHS.IMControlDepartement = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ImportControlDepartement
+                    objCASCProductLinkHS.EXControlDepartement = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ExportControlDepartement
+                    objCASCProductLinkHS.TPControlDepartement = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).TranshipmentControlDepartement
+                    objCASCProductLinkHS.IMCDDescription = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ImportCDDescription
+                    objCASCProductLinkHS.EXCDDescription = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ExportCDDescription
+                    objCASCProductLinkHS.TPCDDescription = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).TranshipmentCDDescription
+                    objCASCProductLinkHS.ReleaseNumber = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ReleaseNumber
+                    objCASCProductLinkHS.ReleaseDate = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ReleaseDate
+                    objCASCProductLinkHS.PreviousReleaseNumber = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).PreviousReleaseNumber
+                    objCASCProductLinkHS.PreviousReleaseDate = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).PreviousReleaseDate
+                    objCASCProductLinkHS.ReferenceID = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ReferenceID
+                    objCASCProductLinkHS.EffectiveDate = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).EffectiveDate
+                    objCASCProductLinkHS.ExpiryDate = msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx).ExpiryDate
 
                     objCASCProductLinkHS.Loading = False
 
@@ -963,14 +963,14 @@ Public Class HarmoniseSystemCode
                 'load without new        
                 mobjLicenseLinkHSs = New LicenseLinkHSs(False)
             End If
-            If Not (msHarmoniseSystemCode1.LicenseLinkHS Is Nothing) Then
-                For intIdx = 0 To msHarmoniseSystemCode1.LicenseLinkHS.Length - 1
+            If Not (msHarmoniseSystemCodeTemp.LicenseLinkHS Is Nothing) Then
+                For intIdx = 0 To msHarmoniseSystemCodeTemp.LicenseLinkHS.Length - 1
                     objLicenseLinkHS = New LicenseLinkHS()
                     objLicenseLinkHS.Loading = True
 
-                    objLicenseLinkHS.InhouseShortCode = msHarmoniseSystemCode1.LicenseLinkHS(intIdx).InhouseShortCode
-                    objLicenseLinkHS.License = msHarmoniseSystemCode1.LicenseLinkHS(intIdx).License
-                    objLicenseLinkHS.Remarks = msHarmoniseSystemCode1.LicenseLinkHS(intIdx).Remarks
+                    objLicenseLinkHS.InhouseShortCode = msHarmoniseSystemCodeTemp.LicenseLinkHS(intIdx).InhouseShortCode
+                    objLicenseLinkHS.License = msHarmoniseSystemCodeTemp.LicenseLinkHS(intIdx).License
+                    objLicenseLinkHS.Remarks = msHarmoniseSystemCodeTemp.LicenseLinkHS(intIdx).Remarks
 
                     objLicenseLinkHS.Loading = False
 
@@ -1153,12 +1153,12 @@ Public Class HarmoniseSystemCode
     End Sub
 
     Public Sub LoadRecordCusCom()
-        ' Uses the CusCom lookup and fills msHarmoniseSystemCode1, which also carries
+        ' Uses the CusCom lookup and fills msHarmoniseSystemCodeTemp, which also carries
         ' OperationCode. Rollback does not read this struct.
         Try
             Dim IHarmoniseSystemCode As IHarmoniseSystemCode
             IHarmoniseSystemCode = New TradEConnectDC.HarmoniseSystemCodeDC()
-            msHarmoniseSystemCode1 = IHarmoniseSystemCode.LoadRecordByShCdCusCom(mstrInhouseShortCode)
+            msHarmoniseSystemCodeTemp = IHarmoniseSystemCode.LoadRecordByShCdCusCom(mstrInhouseShortCode)
             IHarmoniseSystemCode = Nothing
 
             LoadObject1()
@@ -1520,7 +1520,7 @@ Public Class HarmoniseSystemCode
     End Sub
 
     ''' <summary>
-    ''' Same flow as Save, but into msHarmoniseSystemCode1, and it also sends OperationCode.
+    ''' Same flow as Save, but into msHarmoniseSystemCodeTemp, and it also sends OperationCode.
     ''' </summary>
     Public Sub SaveCusCom()
         Dim IHarmoniseSystemCode As IHarmoniseSystemCode
@@ -1535,55 +1535,55 @@ Public Class HarmoniseSystemCode
             Try
                 If mblnDirty Then
                     strInhouseShortCode = mstrInhouseShortCode
-                    msHarmoniseSystemCode1.InhouseShortCode = mstrInhouseShortCode
-                    msHarmoniseSystemCode1.HSCode = mstrHSCode
-                    msHarmoniseSystemCode1.SITCCode = mstrSITCCode
-                    msHarmoniseSystemCode1.Description1 = mstrDescription1
-                    msHarmoniseSystemCode1.Description2 = mstrDescription2
-                    msHarmoniseSystemCode1.Description3 = mstrDescription3
-                    msHarmoniseSystemCode1.Description4 = mstrDescription4
-                    msHarmoniseSystemCode1.Description5 = mstrDescription5
-                    msHarmoniseSystemCode1.Description6 = mstrDescription6
-                    msHarmoniseSystemCode1.Description7 = mstrDescription7
-                    msHarmoniseSystemCode1.Description8 = mstrDescription8
-                    msHarmoniseSystemCode1.Description9 = mstrDescription9
-                    msHarmoniseSystemCode1.Description10 = mstrDescription10
-                    msHarmoniseSystemCode1.Description11 = mstrDescription11
-                    msHarmoniseSystemCode1.HSUOM = mstrHSUOM
-                    msHarmoniseSystemCode1.HSType = mstrHSType
-                    msHarmoniseSystemCode1.SixDigitAHTNIndicator = mbolSixDigitAHTNIndicator
-                    msHarmoniseSystemCode1.Brand = mstrBrand
-                    msHarmoniseSystemCode1.Model = mstrModel
-                    msHarmoniseSystemCode1.ControlledIndicator = mbolControlledIndicator
-                    msHarmoniseSystemCode1.ImportIndicator = mbolImportIndicator
-                    msHarmoniseSystemCode1.ExportIndicator = mbolExportIndicator
-                    msHarmoniseSystemCode1.TranshipmentIndicator = mbolTranshipmentIndicator
-                    msHarmoniseSystemCode1.DutyRateDescription = mstrDutyRateDescription
-                    msHarmoniseSystemCode1.DutyRateUOM = mstrDutyRateUOM
-                    msHarmoniseSystemCode1.DutyRateType = mstrDutyRateType
-                    msHarmoniseSystemCode1.DutyRate1Full = mdblDutyRate1Full
-                    msHarmoniseSystemCode1.DutyRate2Excise = mdblDutyRate2Excise
-                    msHarmoniseSystemCode1.DutyRate3 = mdblDutyRate3
-                    msHarmoniseSystemCode1.OtherTaxRate = mdblOtherTaxRate
-                    msHarmoniseSystemCode1.PreferentialRate = mdblPreferentialRate
-                    msHarmoniseSystemCode1.POImportIndicator = mbolPOImportIndicator
-                    msHarmoniseSystemCode1.POExportIndicator = mbolPOExportIndicator
-                    msHarmoniseSystemCode1.POBothIndicator = mbolPOBothIndicator
-                    msHarmoniseSystemCode1.PODescription = mstrPODescription
-                    msHarmoniseSystemCode1.ImportCADescription = mstrImportCADescription
-                    msHarmoniseSystemCode1.ExportCADescription = mstrExportCADescription
-                    msHarmoniseSystemCode1.TranshipmentCADescription = mstrTranshipmentCADescription
-                    msHarmoniseSystemCode1.ReleaseNumber = mstrReleaseNumber
-                    msHarmoniseSystemCode1.ReleaseDate = mdteReleaseDate
-                    msHarmoniseSystemCode1.PreviousReleaseNumber = mstrPreviousReleaseNumber
-                    msHarmoniseSystemCode1.PreviousReleaseDate = mdtePreviousReleaseDate
-                    msHarmoniseSystemCode1.ReferenceID = mstrReferenceID
-                    msHarmoniseSystemCode1.EffectiveDate = mdteEffectiveDate
-                    msHarmoniseSystemCode1.ExpiryDate = mdteExpiryDate
-                    msHarmoniseSystemCode1.OperationCode = mstrOperationCode
+                    msHarmoniseSystemCodeTemp.InhouseShortCode = mstrInhouseShortCode
+                    msHarmoniseSystemCodeTemp.HSCode = mstrHSCode
+                    msHarmoniseSystemCodeTemp.SITCCode = mstrSITCCode
+                    msHarmoniseSystemCodeTemp.Description1 = mstrDescription1
+                    msHarmoniseSystemCodeTemp.Description2 = mstrDescription2
+                    msHarmoniseSystemCodeTemp.Description3 = mstrDescription3
+                    msHarmoniseSystemCodeTemp.Description4 = mstrDescription4
+                    msHarmoniseSystemCodeTemp.Description5 = mstrDescription5
+                    msHarmoniseSystemCodeTemp.Description6 = mstrDescription6
+                    msHarmoniseSystemCodeTemp.Description7 = mstrDescription7
+                    msHarmoniseSystemCodeTemp.Description8 = mstrDescription8
+                    msHarmoniseSystemCodeTemp.Description9 = mstrDescription9
+                    msHarmoniseSystemCodeTemp.Description10 = mstrDescription10
+                    msHarmoniseSystemCodeTemp.Description11 = mstrDescription11
+                    msHarmoniseSystemCodeTemp.HSUOM = mstrHSUOM
+                    msHarmoniseSystemCodeTemp.HSType = mstrHSType
+                    msHarmoniseSystemCodeTemp.SixDigitAHTNIndicator = mbolSixDigitAHTNIndicator
+                    msHarmoniseSystemCodeTemp.Brand = mstrBrand
+                    msHarmoniseSystemCodeTemp.Model = mstrModel
+                    msHarmoniseSystemCodeTemp.ControlledIndicator = mbolControlledIndicator
+                    msHarmoniseSystemCodeTemp.ImportIndicator = mbolImportIndicator
+                    msHarmoniseSystemCodeTemp.ExportIndicator = mbolExportIndicator
+                    msHarmoniseSystemCodeTemp.TranshipmentIndicator = mbolTranshipmentIndicator
+                    msHarmoniseSystemCodeTemp.DutyRateDescription = mstrDutyRateDescription
+                    msHarmoniseSystemCodeTemp.DutyRateUOM = mstrDutyRateUOM
+                    msHarmoniseSystemCodeTemp.DutyRateType = mstrDutyRateType
+                    msHarmoniseSystemCodeTemp.DutyRate1Full = mdblDutyRate1Full
+                    msHarmoniseSystemCodeTemp.DutyRate2Excise = mdblDutyRate2Excise
+                    msHarmoniseSystemCodeTemp.DutyRate3 = mdblDutyRate3
+                    msHarmoniseSystemCodeTemp.OtherTaxRate = mdblOtherTaxRate
+                    msHarmoniseSystemCodeTemp.PreferentialRate = mdblPreferentialRate
+                    msHarmoniseSystemCodeTemp.POImportIndicator = mbolPOImportIndicator
+                    msHarmoniseSystemCodeTemp.POExportIndicator = mbolPOExportIndicator
+                    msHarmoniseSystemCodeTemp.POBothIndicator = mbolPOBothIndicator
+                    msHarmoniseSystemCodeTemp.PODescription = mstrPODescription
+                    msHarmoniseSystemCodeTemp.ImportCADescription = mstrImportCADescription
+                    msHarmoniseSystemCodeTemp.ExportCADescription = mstrExportCADescription
+                    msHarmoniseSystemCodeTemp.TranshipmentCADescription = mstrTranshipmentCADescription
+                    msHarmoniseSystemCodeTemp.ReleaseNumber = mstrReleaseNumber
+                    msHarmoniseSystemCodeTemp.ReleaseDate = mdteReleaseDate
+                    msHarmoniseSystemCodeTemp.PreviousReleaseNumber = mstrPreviousReleaseNumber
+                    msHarmoniseSystemCodeTemp.PreviousReleaseDate = mdtePreviousReleaseDate
+                    msHarmoniseSystemCodeTemp.ReferenceID = mstrReferenceID
+                    msHarmoniseSystemCodeTemp.EffectiveDate = mdteEffectiveDate
+                    msHarmoniseSystemCodeTemp.ExpiryDate = mdteExpiryDate
+                    msHarmoniseSystemCodeTemp.OperationCode = mstrOperationCode
 
                     If Not mobjCASCProductLinkHSs Is Nothing Then
-                        ReDim msHarmoniseSystemCode1.CASCProductLinkHS(mobjCASCProductLinkHSs.Count - 1)
+                        ReDim msHarmoniseSystemCodeTemp.CASCProductLinkHS(mobjCASCProductLinkHSs.Count - 1)
                         intIdx = 0
                         For Each objCASCProductLinkHS In mobjCASCProductLinkHSs
                             sCASCProductLinkHS = New TradEConnectShared.Structures.structCASCProductLinkHS
@@ -1609,7 +1609,7 @@ Public Class HarmoniseSystemCode
                             sCASCProductLinkHS.EffectiveDate = objCASCProductLinkHS.EffectiveDate
                             sCASCProductLinkHS.ExpiryDate = objCASCProductLinkHS.ExpiryDate
 
-                            msHarmoniseSystemCode1.CASCProductLinkHS(intIdx) = sCASCProductLinkHS
+                            msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx) = sCASCProductLinkHS
                             sCASCProductLinkHS = Nothing
                             intIdx = intIdx + 1
                         Next
@@ -1619,14 +1619,14 @@ Public Class HarmoniseSystemCode
 
                     If Not (mobjLicenseLinkHSs Is Nothing) Then
 
-                        ReDim msHarmoniseSystemCode1.LicenseLinkHS(mobjLicenseLinkHSs.Count - 1)
+                        ReDim msHarmoniseSystemCodeTemp.LicenseLinkHS(mobjLicenseLinkHSs.Count - 1)
                         intIdx = 0
                         For Each objLicenseLinkHS In mobjLicenseLinkHSs
                             sLicenseLinkHS = New TradEConnectShared.Structures.structLicenseLinkHS
                             sLicenseLinkHS.InhouseShortCode = objLicenseLinkHS.InhouseShortCode
                             sLicenseLinkHS.License = objLicenseLinkHS.License
                             sLicenseLinkHS.Remarks = objLicenseLinkHS.Remarks
-                            msHarmoniseSystemCode1.LicenseLinkHS(intIdx) = sLicenseLinkHS
+                            msHarmoniseSystemCodeTemp.LicenseLinkHS(intIdx) = sLicenseLinkHS
                             sLicenseLinkHS = Nothing
                             intIdx = intIdx + 1
                         Next
@@ -1635,7 +1635,7 @@ Public Class HarmoniseSystemCode
                     End If
 
                     IHarmoniseSystemCode = New TradEConnectDC.HarmoniseSystemCodeDC()
-                    IHarmoniseSystemCode.SaveCusCom(msHarmoniseSystemCode1, mstrInhouseShortCode)
+                    IHarmoniseSystemCode.SaveCusCom(msHarmoniseSystemCodeTemp, mstrInhouseShortCode)
                     IHarmoniseSystemCode = Nothing
 
 
@@ -1793,7 +1793,7 @@ Public Class HarmoniseSystemCode
     End Sub
 
     ''' <summary>
-    ''' Copies into msHarmoniseSystemCode1, including OperationCode, with the same preconditions
+    ''' Copies into msHarmoniseSystemCodeTemp, including OperationCode, with the same preconditions
     ''' as Update: no broken rules, dirty, and both collections set.
     ''' </summary>
     Public Sub UpdateCusCom(ByVal strOption As String)
@@ -1809,55 +1809,55 @@ Public Class HarmoniseSystemCode
             Try
                 If mblnDirty Then
                     strInhouseShortCode = mstrInhouseShortCode
-                    msHarmoniseSystemCode1.HSCode = mstrHSCode
-                    msHarmoniseSystemCode1.SITCCode = mstrSITCCode
-                    msHarmoniseSystemCode1.Description1 = mstrDescription1
-                    msHarmoniseSystemCode1.Description2 = mstrDescription2
-                    msHarmoniseSystemCode1.Description3 = mstrDescription3
-                    msHarmoniseSystemCode1.Description4 = mstrDescription4
-                    msHarmoniseSystemCode1.Description5 = mstrDescription5
-                    msHarmoniseSystemCode1.Description6 = mstrDescription6
-                    msHarmoniseSystemCode1.Description7 = mstrDescription7
-                    msHarmoniseSystemCode1.Description8 = mstrDescription8
-                    msHarmoniseSystemCode1.Description9 = mstrDescription9
-                    msHarmoniseSystemCode1.Description10 = mstrDescription10
-                    msHarmoniseSystemCode1.Description11 = mstrDescription11
-                    msHarmoniseSystemCode1.HSUOM = mstrHSUOM
-                    msHarmoniseSystemCode1.HSType = mstrHSType
-                    msHarmoniseSystemCode1.SixDigitAHTNIndicator = mbolSixDigitAHTNIndicator
-                    msHarmoniseSystemCode1.Brand = mstrBrand
-                    msHarmoniseSystemCode1.Model = mstrModel
-                    msHarmoniseSystemCode1.ControlledIndicator = mbolControlledIndicator
-                    msHarmoniseSystemCode1.ImportIndicator = mbolImportIndicator
-                    msHarmoniseSystemCode1.ExportIndicator = mbolExportIndicator
-                    msHarmoniseSystemCode1.TranshipmentIndicator = mbolTranshipmentIndicator
-                    msHarmoniseSystemCode1.DutyRateDescription = mstrDutyRateDescription
-                    msHarmoniseSystemCode1.DutyRateUOM = mstrDutyRateUOM
-                    msHarmoniseSystemCode1.DutyRateType = mstrDutyRateType
-                    msHarmoniseSystemCode1.DutyRate1Full = mdblDutyRate1Full
-                    msHarmoniseSystemCode1.DutyRate2Excise = mdblDutyRate2Excise
-                    msHarmoniseSystemCode1.DutyRate3 = mdblDutyRate3
-                    msHarmoniseSystemCode1.OtherTaxRate = mdblOtherTaxRate
-                    msHarmoniseSystemCode1.PreferentialRate = mdblPreferentialRate
-                    msHarmoniseSystemCode1.POImportIndicator = mbolPOImportIndicator
-                    msHarmoniseSystemCode1.POExportIndicator = mbolPOExportIndicator
-                    msHarmoniseSystemCode1.POBothIndicator = mbolPOBothIndicator
-                    msHarmoniseSystemCode1.PODescription = mstrPODescription
-                    msHarmoniseSystemCode1.ImportCADescription = mstrImportCADescription
-                    msHarmoniseSystemCode1.ExportCADescription = mstrExportCADescription
-                    msHarmoniseSystemCode1.TranshipmentCADescription = mstrTranshipmentCADescription
-                    msHarmoniseSystemCode1.ReleaseNumber = mstrReleaseNumber
-                    msHarmoniseSystemCode1.ReleaseDate = mdteReleaseDate
-                    msHarmoniseSystemCode1.PreviousReleaseNumber = mstrPreviousReleaseNumber
-                    msHarmoniseSystemCode1.PreviousReleaseDate = mdtePreviousReleaseDate
-                    msHarmoniseSystemCode1.ReferenceID = mstrReferenceID
-                    msHarmoniseSystemCode1.EffectiveDate = mdteEffectiveDate
-                    msHarmoniseSystemCode1.ExpiryDate = mdteExpiryDate
-                    msHarmoniseSystemCode1.OperationCode = mstrOperationCode
+                    msHarmoniseSystemCodeTemp.HSCode = mstrHSCode
+                    msHarmoniseSystemCodeTemp.SITCCode = mstrSITCCode
+                    msHarmoniseSystemCodeTemp.Description1 = mstrDescription1
+                    msHarmoniseSystemCodeTemp.Description2 = mstrDescription2
+                    msHarmoniseSystemCodeTemp.Description3 = mstrDescription3
+                    msHarmoniseSystemCodeTemp.Description4 = mstrDescription4
+                    msHarmoniseSystemCodeTemp.Description5 = mstrDescription5
+                    msHarmoniseSystemCodeTemp.Description6 = mstrDescription6
+                    msHarmoniseSystemCodeTemp.Description7 = mstrDescription7
+                    msHarmoniseSystemCodeTemp.Description8 = mstrDescription8
+                    msHarmoniseSystemCodeTemp.Description9 = mstrDescription9
+                    msHarmoniseSystemCodeTemp.Description10 = mstrDescription10
+                    msHarmoniseSystemCodeTemp.Description11 = mstrDescription11
+                    msHarmoniseSystemCodeTemp.HSUOM = mstrHSUOM
+                    msHarmoniseSystemCodeTemp.HSType = mstrHSType
+                    msHarmoniseSystemCodeTemp.SixDigitAHTNIndicator = mbolSixDigitAHTNIndicator
+                    msHarmoniseSystemCodeTemp.Brand = mstrBrand
+                    msHarmoniseSystemCodeTemp.Model = mstrModel
+                    msHarmoniseSystemCodeTemp.ControlledIndicator = mbolControlledIndicator
+                    msHarmoniseSystemCodeTemp.ImportIndicator = mbolImportIndicator
+                    msHarmoniseSystemCodeTemp.ExportIndicator = mbolExportIndicator
+                    msHarmoniseSystemCodeTemp.TranshipmentIndicator = mbolTranshipmentIndicator
+                    msHarmoniseSystemCodeTemp.DutyRateDescription = mstrDutyRateDescription
+                    msHarmoniseSystemCodeTemp.DutyRateUOM = mstrDutyRateUOM
+                    msHarmoniseSystemCodeTemp.DutyRateType = mstrDutyRateType
+                    msHarmoniseSystemCodeTemp.DutyRate1Full = mdblDutyRate1Full
+                    msHarmoniseSystemCodeTemp.DutyRate2Excise = mdblDutyRate2Excise
+                    msHarmoniseSystemCodeTemp.DutyRate3 = mdblDutyRate3
+                    msHarmoniseSystemCodeTemp.OtherTaxRate = mdblOtherTaxRate
+                    msHarmoniseSystemCodeTemp.PreferentialRate = mdblPreferentialRate
+                    msHarmoniseSystemCodeTemp.POImportIndicator = mbolPOImportIndicator
+                    msHarmoniseSystemCodeTemp.POExportIndicator = mbolPOExportIndicator
+                    msHarmoniseSystemCodeTemp.POBothIndicator = mbolPOBothIndicator
+                    msHarmoniseSystemCodeTemp.PODescription = mstrPODescription
+                    msHarmoniseSystemCodeTemp.ImportCADescription = mstrImportCADescription
+                    msHarmoniseSystemCodeTemp.ExportCADescription = mstrExportCADescription
+                    msHarmoniseSystemCodeTemp.TranshipmentCADescription = mstrTranshipmentCADescription
+                    msHarmoniseSystemCodeTemp.ReleaseNumber = mstrReleaseNumber
+                    msHarmoniseSystemCodeTemp.ReleaseDate = mdteReleaseDate
+                    msHarmoniseSystemCodeTemp.PreviousReleaseNumber = mstrPreviousReleaseNumber
+                    msHarmoniseSystemCodeTemp.PreviousReleaseDate = mdtePreviousReleaseDate
+                    msHarmoniseSystemCodeTemp.ReferenceID = mstrReferenceID
+                    msHarmoniseSystemCodeTemp.EffectiveDate = mdteEffectiveDate
+                    msHarmoniseSystemCodeTemp.ExpiryDate = mdteExpiryDate
+                    msHarmoniseSystemCodeTemp.OperationCode = mstrOperationCode
 
                     ' An empty collection gives a zero-length array here as well; a Nothing
                     ' collection makes Count fail.
-                    ReDim msHarmoniseSystemCode1.CASCProductLinkHS(mobjCASCProductLinkHSs.Count - 1)
+                    ReDim msHarmoniseSystemCodeTemp.CASCProductLinkHS(mobjCASCProductLinkHSs.Count - 1)
                     intIdx = 0
                     For Each objCASCProductLinkHS In mobjCASCProductLinkHSs
                         sCASCProductLinkHS = New TradEConnectShared.Structures.structCASCProductLinkHS
@@ -1883,20 +1883,20 @@ Public Class HarmoniseSystemCode
                         sCASCProductLinkHS.EffectiveDate = objCASCProductLinkHS.EffectiveDate
                         sCASCProductLinkHS.ExpiryDate = objCASCProductLinkHS.ExpiryDate
 
-                        msHarmoniseSystemCode1.CASCProductLinkHS(intIdx) = sCASCProductLinkHS
+                        msHarmoniseSystemCodeTemp.CASCProductLinkHS(intIdx) = sCASCProductLinkHS
                         sCASCProductLinkHS = Nothing
                         intIdx = intIdx + 1
                     Next
                     sCASCProductLinkHS = Nothing
 
-                    ReDim msHarmoniseSystemCode1.LicenseLinkHS(mobjLicenseLinkHSs.Count - 1)
+                    ReDim msHarmoniseSystemCodeTemp.LicenseLinkHS(mobjLicenseLinkHSs.Count - 1)
                     intIdx = 0
                     For Each objLicenseLinkHS In mobjLicenseLinkHSs
                         sLicenseLinkHS = New TradEConnectShared.Structures.structLicenseLinkHS
                         sLicenseLinkHS.InhouseShortCode = objLicenseLinkHS.InhouseShortCode
                         sLicenseLinkHS.License = objLicenseLinkHS.License
                         sLicenseLinkHS.Remarks = objLicenseLinkHS.Remarks
-                        msHarmoniseSystemCode1.LicenseLinkHS(intIdx) = sLicenseLinkHS
+                        msHarmoniseSystemCodeTemp.LicenseLinkHS(intIdx) = sLicenseLinkHS
                         sLicenseLinkHS = Nothing
 
                         intIdx = intIdx + 1
@@ -1909,7 +1909,7 @@ Public Class HarmoniseSystemCode
                     ' Updated and clears dirty.
                     Select Case strOption
                         Case "HSOnly"
-                            IHarmoniseSystemCode.UpdateHSOnlyCusCom(msHarmoniseSystemCode1, mstrInhouseShortCode)
+                            IHarmoniseSystemCode.UpdateHSOnlyCusCom(msHarmoniseSystemCodeTemp, mstrInhouseShortCode)
                         Case "WithCASCProductLink"
                             IHarmoniseSystemCode.UpdateWithCASCProductLink(msHarmoniseSystemCode, mstrInhouseShortCode)
                         Case "WithLicenseLink"

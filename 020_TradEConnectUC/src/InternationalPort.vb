@@ -21,7 +21,7 @@ Public Class InternationalPort
     ''' Snapshots of the last load. Rollback reads only msInternationalPort.
     ''' </summary>
     Private msInternationalPort As structInternationalPort
-    Private msInternationalPort1 As structInternationalPortTemp
+    Private msInternationalPortTemp As structInternationalPortTemp
 
     ' local variables to hold property values
 
@@ -47,7 +47,7 @@ Public Class InternationalPort
     ''' Outgoing buffers for Save and Update. They keep their values between calls, so Update leaves
     ''' PortCode as the last Save set it and passes the key separately.
     ''' </summary>
-    Dim sInternationalPort1 As structInternationalPortTemp
+    Dim sInternationalPortTemp As structInternationalPortTemp
 
     ''' <summary>
     ''' PortCode and PortName validate on every assignment, even when the value is unchanged. The
@@ -322,7 +322,7 @@ Public Class InternationalPort
 
             Dim objRef As IInternationalPort = New InternationalPortDC
 
-            msInternationalPort1 = objRef.LoadRecordCusCom(mstrPortCode)
+            msInternationalPortTemp = objRef.LoadRecordCusCom(mstrPortCode)
             objRef = Nothing
             LoadObject1()
 
@@ -362,7 +362,7 @@ Public Class InternationalPort
 
     Private Sub LoadObject1()
 
-        With msInternationalPort1
+        With msInternationalPortTemp
 
             mstrPortCode = .PortCode
             mstrPortName = .PortName
@@ -485,7 +485,7 @@ Public Class InternationalPort
                     Dim objRef As IInternationalPort
                     Dim strPortCode As String = mstrPortCode
 
-                    With sInternationalPort1
+                    With sInternationalPortTemp
 
                         .PortCode = mstrPortCode
                         .PortName = mstrPortName
@@ -505,7 +505,7 @@ Public Class InternationalPort
                     End With
 
                     objRef = New InternationalPortDC
-                    objRef.SaveCusCom(sInternationalPort1, mstrPortCode)
+                    objRef.SaveCusCom(sInternationalPortTemp, mstrPortCode)
 
                     objRef = Nothing
 
@@ -586,7 +586,7 @@ Public Class InternationalPort
                     Dim strPortCode As String = mstrPortCode
 
 
-                    With sInternationalPort1
+                    With sInternationalPortTemp
 
                         .PortName = mstrPortName
                         .POImportIndicator = mbolPOImportIndicator
@@ -604,7 +604,7 @@ Public Class InternationalPort
                     End With
 
                     objRef = New InternationalPortDC
-                    objRef.UpdateCusCom(sInternationalPort1, mstrPortCode)
+                    objRef.UpdateCusCom(sInternationalPortTemp, mstrPortCode)
 
                     objRef = Nothing
 

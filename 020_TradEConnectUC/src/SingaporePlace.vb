@@ -11,7 +11,7 @@ Public Class SingaporePlace
     Public Event Errs(ByVal obj As Business.Rules.Base.Errors.BusinessErrors)
 
     Private msSingaporePlace As structSingaporePlace
-    Private msSingaporePlace1 As structSingaporePlaceTemp
+    Private msSingaporePlaceTemp As structSingaporePlaceTemp
 
     ''' <summary>
     ''' The rule attributes on each property are what Validate checks against when the property is
@@ -281,7 +281,7 @@ Public Class SingaporePlace
     Private mdteTimeStamp As Date = Date.MinValue
 
     Private sSingaporePlace As structSingaporePlace
-    Private sSingaporePlace1 As structSingaporePlaceTemp
+    Private sSingaporePlaceTemp As structSingaporePlaceTemp
 
     ''' <summary>
     ''' InhouseShortCode is registered as a broken rule from the start. Save and Update only proceed
@@ -335,7 +335,7 @@ Public Class SingaporePlace
     Public Sub LoadRecordCusCom()
         Try
             Dim pSingaporePlace As ISingaporePlace = New SingaporePlaceDC
-            msSingaporePlace1 = pSingaporePlace.LoadRecordByShCdCusCom(Me.mstrInhouseShortCode)
+            msSingaporePlaceTemp = pSingaporePlace.LoadRecordByShCdCusCom(Me.mstrInhouseShortCode)
             pSingaporePlace = Nothing
             LoadObject1()
         Catch Excp As Exception
@@ -371,22 +371,22 @@ Public Class SingaporePlace
     ''' Validate("OperationCode") runs unless Loading is true.
     ''' </summary>
     Private Sub LoadObject1()
-        With msSingaporePlace1
-            Me.mstrInhouseShortCode = msSingaporePlace1.InhouseShortCode
-            Me.mstrPlaceCode = msSingaporePlace1.PlaceCode
-            Me.mstrPlaceDescription = msSingaporePlace1.PlaceDescription
-            Me.mstrPlaceNameAddress1 = msSingaporePlace1.PlaceNameAddress1
-            Me.mstrPlaceNameAddress2 = msSingaporePlace1.PlaceNameAddress2
-            Me.mstrPlaceNameAddress3 = msSingaporePlace1.PlaceNameAddress3
-            Me.mstrPlaceCategory = msSingaporePlace1.PlaceCategory
-            Me.mstrReleaseNumber = msSingaporePlace1.ReleaseNumber
-            Me.mdteReleaseDate = msSingaporePlace1.ReleaseDate
-            Me.mstrPreviousReleaseNumber = msSingaporePlace1.PreviousReleaseNumber
-            Me.mdtePreviousReleaseDate = msSingaporePlace1.PreviousReleaseDate
-            Me.mstrReferenceID = msSingaporePlace1.ReferenceID
-            Me.mdteEffectiveDate = msSingaporePlace1.EffectiveDate
-            Me.mdteExpiryDate = msSingaporePlace1.ExpiryDate
-            Me.OperationCode = msSingaporePlace1.OperationCode
+        With msSingaporePlaceTemp
+            Me.mstrInhouseShortCode = msSingaporePlaceTemp.InhouseShortCode
+            Me.mstrPlaceCode = msSingaporePlaceTemp.PlaceCode
+            Me.mstrPlaceDescription = msSingaporePlaceTemp.PlaceDescription
+            Me.mstrPlaceNameAddress1 = msSingaporePlaceTemp.PlaceNameAddress1
+            Me.mstrPlaceNameAddress2 = msSingaporePlaceTemp.PlaceNameAddress2
+            Me.mstrPlaceNameAddress3 = msSingaporePlaceTemp.PlaceNameAddress3
+            Me.mstrPlaceCategory = msSingaporePlaceTemp.PlaceCategory
+            Me.mstrReleaseNumber = msSingaporePlaceTemp.ReleaseNumber
+            Me.mdteReleaseDate = msSingaporePlaceTemp.ReleaseDate
+            Me.mstrPreviousReleaseNumber = msSingaporePlaceTemp.PreviousReleaseNumber
+            Me.mdtePreviousReleaseDate = msSingaporePlaceTemp.PreviousReleaseDate
+            Me.mstrReferenceID = msSingaporePlaceTemp.ReferenceID
+            Me.mdteEffectiveDate = msSingaporePlaceTemp.EffectiveDate
+            Me.mdteExpiryDate = msSingaporePlaceTemp.ExpiryDate
+            Me.OperationCode = msSingaporePlaceTemp.OperationCode
         End With
 
     End Sub
@@ -521,7 +521,7 @@ Public Class SingaporePlace
                     Dim pSingaporePlace As ISingaporePlace
                     Dim strInhouseShortCode As String = Me.mstrInhouseShortCode
 
-                    With sSingaporePlace1
+                    With sSingaporePlaceTemp
                         .InhouseShortCode = Me.mstrInhouseShortCode
                         .PlaceCode = Me.mstrPlaceCode
                         .PlaceDescription = Me.mstrPlaceDescription
@@ -540,7 +540,7 @@ Public Class SingaporePlace
 
                     End With
                     pSingaporePlace = New SingaporePlaceDC
-                    pSingaporePlace.SaveCusCom(sSingaporePlace1, Me.mstrInhouseShortCode)
+                    pSingaporePlace.SaveCusCom(sSingaporePlaceTemp, Me.mstrInhouseShortCode)
                     pSingaporePlace = Nothing
                     CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
                     mblnDirty = False
@@ -602,7 +602,7 @@ Public Class SingaporePlace
                     Dim pSingaporePlace As ISingaporePlace
                     Dim strInhouseShortCode As String = Me.mstrInhouseShortCode
 
-                    With sSingaporePlace1
+                    With sSingaporePlaceTemp
                         .PlaceCode = Me.mstrPlaceCode
                         .PlaceDescription = Me.mstrPlaceDescription
                         .PlaceNameAddress1 = Me.mstrPlaceNameAddress1
@@ -620,7 +620,7 @@ Public Class SingaporePlace
 
                     End With
                     pSingaporePlace = New SingaporePlaceDC
-                    pSingaporePlace.UpdateCusCom(sSingaporePlace1, Me.mstrInhouseShortCode)
+                    pSingaporePlace.UpdateCusCom(sSingaporePlaceTemp, Me.mstrInhouseShortCode)
                     pSingaporePlace = Nothing
                     CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
                     mblnDirty = False
