@@ -153,10 +153,9 @@ Public Class CustomsProcedureCodes
     ''' </summary>
     Public Function GetItem(ByVal key As Object) As CustomsProcedureCodeLinkHS
 
-        Dim objCustomsProcedureCodes As CustomsProcedureCodes = Me
         Dim objCustomsProcedureCodeLinkHS As New CustomsProcedureCodeLinkHS
 
-        Dim Enumerator As List(Of CustomsProcedureCodeLinkHS).Enumerator = objCustomsProcedureCodes.GetEnumerator
+        Dim Enumerator As List(Of CustomsProcedureCodeLinkHS).Enumerator = Me.GetEnumerator
         Try
             While Enumerator.MoveNext
                 Dim objTmpCustomsProcedureCodeLinkHS As CustomsProcedureCodeLinkHS = Enumerator.Current()

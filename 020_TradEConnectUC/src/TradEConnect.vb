@@ -280,9 +280,8 @@ Public Class CurrencyExchangeRates
     ''' </summary>
     Public Function GetItem(ByVal key As Object) As CurrencyExchangeRate
         Try
-            Dim lObjSource As CurrencyExchangeRates = Me
             Dim lObjCurrencyExchangeRate As New CurrencyExchangeRate()
-            For Each lObjSourceCurrencyExchangeRate As CurrencyExchangeRate In lObjSource
+            For Each lObjSourceCurrencyExchangeRate As CurrencyExchangeRate In Me
                 If lObjSourceCurrencyExchangeRate.IssueDate.ToString.ToLower = CStr(key).ToLower Then
                     lObjCurrencyExchangeRate.IssueDate = lObjSourceCurrencyExchangeRate.IssueDate
                     lObjCurrencyExchangeRate.StartDate = lObjSourceCurrencyExchangeRate.StartDate

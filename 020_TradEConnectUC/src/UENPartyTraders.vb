@@ -187,12 +187,11 @@ Public Class UENPartyTraders
     ''' nothing matches, the result is a freshly constructed UENPartyTrader, not Nothing.
     ''' </summary>
     Public Function GetItem(ByVal key As Object) As UENPartyTrader
-        Dim C As UENPartyTraders = Me
         Dim currentObject As UENPartyTrader
         Dim required As New UENPartyTrader
 
         Try
-            For Each currentObject In C
+            For Each currentObject In Me
                 If currentObject.InhouseShortCode.ToLower = CType(key, String).ToLower Then
                     With required
                         .InhouseShortCode = currentObject.InhouseShortCode

@@ -130,12 +130,11 @@ Public Class UIMenus
     ''' Returns a copy of the first matching entry, or a new UIMenu with MenuID 0 when none matches.
     ''' </summary>
     Public Function GetItem(ByVal key As Object) As UIMenu
-        Dim C As UIMenus = Me
         Dim currentObject As UIMenu
         Dim required As New UIMenu
 
         Try
-            For Each currentObject In C
+            For Each currentObject In Me
                 If currentObject.MenuID.ToString.ToLower = CType(key, String).ToLower Then
                     With required
                         .AccountType = currentObject.AccountType.Trim
@@ -165,7 +164,6 @@ Public Class UIMenus
     ''' If an insert throws, the entries inserted before it remain and the rest are absent.
     ''' </summary>
     Public Sub DeleteAndSave(ByVal strAccountType As String)
-        Dim C As UIMenus = Me
         Dim currentObject As UIMenu
         Dim blnGotAccess As Boolean
         Dim intGroupNumber As Integer
@@ -173,7 +171,7 @@ Public Class UIMenus
 
         Try
             objUIMenu.DeleteAll(strAccountType)
-            For Each currentObject In C
+            For Each currentObject In Me
                 currentObject.AccountType = strAccountType
                 ' Group inheritance depends on list order: a group head (GroupNumber not 0,
                 ' ForUserMaintenance 1, GotAccess True) must come before its members. Example: a
@@ -206,13 +204,12 @@ Public Class UIMenus
     ''' updates its stored row under its own AccountType.
     ''' </summary>
     Public Sub Save()
-        Dim C As UIMenus = Me
         Dim currentObject As UIMenu
         Dim blnGotAccess As Boolean
         Dim intGroupNumber As Integer
 
         Try
-            For Each currentObject In C
+            For Each currentObject In Me
                 If currentObject.GroupNumber <> 0 And currentObject.ForUserMaintenance = 1 And currentObject.GotAccess = True Then
                     intGroupNumber = currentObject.GroupNumber
                     blnGotAccess = currentObject.GotAccess

@@ -58,9 +58,8 @@ Public Class UnitOfMeasurements
   ''' Nothing.
   ''' </summary>
   Public Function GetItem(ByVal key As Object) As UnitOfMeasurement
-    Dim objUnitOfMeasurements As UnitOfMeasurements = Me
     Dim objUnitOfMeasurement As New UnitOfMeasurement
-    For Each obj As UnitOfMeasurement In objUnitOfMeasurements
+    For Each obj As UnitOfMeasurement In Me
       ' The match ignores case, so "kg" finds "KG".
       If obj.UOMCode.ToLower = CStr(key).ToLower Then
         objUnitOfMeasurement.UOMCode = obj.UOMCode.Trim
