@@ -16,7 +16,7 @@ Public Class frmCodeUpdates
     Dim bolError As Boolean
     Dim mstrCRNumber As String
     Dim mstrUserID As String
-    Dim mstrDate As DateTime
+    Dim mdteDate As DateTime
     Dim mstrDatabaseName As String
     Dim dtExcelList As DataTable
 
@@ -45,7 +45,7 @@ Public Class frmCodeUpdates
 
     Public WriteOnly Property DisplayDateTime() As DateTime
         Set(ByVal value As DateTime)
-            mstrDate = value
+            mdteDate = value
         End Set
     End Property
 

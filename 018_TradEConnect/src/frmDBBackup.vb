@@ -17,7 +17,7 @@ Public Class frmDBBackup
 
     Private mstrCRNumber As String
     Private mstrUserID As String
-    Private mstrDate As Date
+    Private mdteDate As Date
     Private frmscr As New frmBackupSplash
     Private CheckDefaultPath As String
     ''' <summary>
@@ -25,15 +25,15 @@ Public Class frmDBBackup
     ''' upper-cased name.
     ''' </summary>
     Private mstrDatabaseName As String = CalnoRixRegReader.getDatabaseName()
-    Private mstrScanTime As Date
+    Private mdteScanTime As Date
     Private mdteDBScanTime As Date
     Private mstrDbLogDefaultPath As String
 
     Private mstrDBBackLocation As String = String.Empty
     Private mstrDBLOGBackLocation As String = String.Empty
-    Private mstrDBIndicator As Integer
+    Private mintDBIndicator As Integer
     Private mstrDBSetPath As String
-    Private mstrMnlScanIndicator As Integer
+    Private mintMnlScanIndicator As Integer
 
     Private mbolDBDailyScan As Boolean = False
     Private mbolSettingChanged As Boolean = False
@@ -54,7 +54,7 @@ Public Class frmDBBackup
 
     Public WriteOnly Property DisplayDateTime() As Date
         Set(ByVal value As Date)
-            mstrDate = value
+            mdteDate = value
         End Set
     End Property
 
@@ -80,11 +80,11 @@ Public Class frmDBBackup
     ''' </summary>
     Public Property DisplayScanTime() As Date
         Get
-            Return mstrScanTime
+            Return mdteScanTime
         End Get
         Set(ByVal value As Date)
-            mstrScanTime = value
-            dtpScanTime.Value = mstrScanTime
+            mdteScanTime = value
+            dtpScanTime.Value = mdteScanTime
         End Set
     End Property
 
@@ -372,21 +372,21 @@ Public Class frmDBBackup
                         If ds.Tables(0).Rows.Count > 0 Then
                             ' The value is converted implicitly from text. A null column gives an
                             ' empty string, which fails the conversion and lands in the Catch.
-                            mstrDBIndicator = ds.Tables(0).Rows(0).Item("Scan_Indicator").ToString
+                            mintDBIndicator = ds.Tables(0).Rows(0).Item("Scan_Indicator").ToString
                             mstrDBSetPath = ds.Tables(0).Rows(0).Item("BackUp_Location").ToString
 
                             ' DataRow lookup by name ignores case when no exact match exists, so
-                            ' backup_time finds Backup_Time. An empty value leaves mstrScanTime
+                            ' backup_time finds Backup_Time. An empty value leaves mdteScanTime
                             ' unchanged.
                             If ds.Tables(0).Rows(0).Item("backup_time").ToString = "" Then
                             Else
                                 ' The text is converted to a date using the current culture's date
                                 ' rules.
-                                mstrScanTime = ds.Tables(0).Rows(0).Item("backup_time").ToString
-                                mstrScanTime.ToString("hh:mm tt")
+                                mdteScanTime = ds.Tables(0).Rows(0).Item("backup_time").ToString
+                                mdteScanTime.ToString("hh:mm tt")
                             End If
 
-                            mstrMnlScanIndicator = (ds.Tables(0).Rows(0).Item("ManualBK_Indicator").ToString)
+                            mintMnlScanIndicator = (ds.Tables(0).Rows(0).Item("ManualBK_Indicator").ToString)
                             mbolDBDailyScan = True
                         End If
                     End If
@@ -413,16 +413,16 @@ Public Class frmDBBackup
                     txtDBPath.Text = mstrDBSetPath
                     ''method to show whether the backup is using default locaion.
 
-                    If mstrDBIndicator = 1 Then
+                    If mintDBIndicator = 1 Then
                         cbxEnableScan.Checked = True
                         dtpScanTime.Enabled = True
                         ' Only the time of day is kept. For example, 2:30 PM on any day becomes
                         ' "02:30 PM", which converts back with the date part at Date.MinValue.
-                        mdteDBScanTime = CDate(mstrScanTime.ToString("hh:mm tt"))
-                        ' DateTimePicker rejects values earlier than its MinDate, so mstrScanTime
+                        mdteDBScanTime = CDate(mdteScanTime.ToString("hh:mm tt"))
+                        ' DateTimePicker rejects values earlier than its MinDate, so mdteScanTime
                         ' must hold a real date here. With an empty stored backup_time, it keeps
                         ' whatever value it held before.
-                        dtpScanTime.Value = mstrScanTime
+                        dtpScanTime.Value = mdteScanTime
                     Else
                         cbxEnableScan.Checked = False
                         dtpScanTime.Enabled = False
@@ -441,7 +441,7 @@ Public Class frmDBBackup
 
                     ' This block runs after the default-path block, so its choice for btnBackup is
                     ' the one that stays.
-                    txtMnlIndicator.Text = mstrMnlScanIndicator
+                    txtMnlIndicator.Text = mintMnlScanIndicator
                     If txtMnlIndicator.Text = "1" Then
                         cbxAutoBackup.Checked = True
                         btnBackup.Enabled = False
@@ -746,15 +746,15 @@ Public Class frmDBBackup
     Private Sub UpdateDatabase()
 
         If cbxEnableScan.Checked = True Then
-            mstrDBIndicator = 1
+            mintDBIndicator = 1
         Else
-            mstrDBIndicator = 0
+            mintDBIndicator = 0
         End If
 
         If cbxAutoBackup.Checked = True Then
-            mstrMnlScanIndicator = 1
+            mintMnlScanIndicator = 1
         Else
-            mstrMnlScanIndicator = 0
+            mintMnlScanIndicator = 0
         End If
 
         btnBackup.Enabled = True
@@ -785,7 +785,7 @@ Public Class frmDBBackup
                         .AddWithValue("@BackupPath", txtDBPath.Text)
                         ' The full picker value is stored, date part included.
                         .AddWithValue("@Time_Stamp", dtpScanTime.Value)
-                        .AddWithValue("@DBAuto_Indicator", mstrDBIndicator)
+                        .AddWithValue("@DBAuto_Indicator", mintDBIndicator)
                         .AddWithValue("@DBManual_Indicator", txtMnlIndicator.Text)
                     End With
                     cmd.ExecuteNonQuery()
