@@ -26,17 +26,17 @@ Partial Public Class frmMain
     ''' back without its tables, so callers must check Tables.Count before indexing.
     ''' </summary>
     Private Function _IsCUSCOMUpdateAvailable(ByVal dteDateTo As DateTime) As DataSet
-        Dim pstr_DatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()
-        Dim lngDataSet As DataSet = New DataSet()
-        If pstr_DatabaseType = "SQLEXPRESS" Then
-            Dim strConn1 As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(pstr_DatabaseType, "")
+        Dim strDatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType()
+        Dim dsRecordCounts As DataSet = New DataSet()
+        If strDatabaseType = "SQLEXPRESS" Then
+            Dim strConn1 As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
             Dim SqlConn1 As SqlClient.SqlConnection = New SqlClient.SqlConnection(strConn1)
-            Dim lngcmd As SqlCommand = New SqlCommand
-            Dim dtb As SqlDataAdapter = New SqlDataAdapter(lngcmd)
+            Dim cmdCount As SqlCommand = New SqlCommand
+            Dim daCount As SqlDataAdapter = New SqlDataAdapter(cmdCount)
 
             Try
                 SqlConn1.Open()
-                With lngcmd
+                With cmdCount
                     .Connection = SqlConn1
                     .CommandTimeout = 120
                     ' NOLOCK lets the counts run without waiting on locks held by an update in
@@ -50,25 +50,25 @@ Partial Public Class frmMain
                                    "SELECT COUNT(*) As RecCount FROM ttec_singapore_place_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate;"
                     .Parameters.AddWithValue("@EffectiveDate", dteDateTo)
                 End With
-                dtb.Fill(lngDataSet)
+                daCount.Fill(dsRecordCounts)
                 SqlConn1.Close()
-                dtb.Dispose()
-                lngcmd.Dispose()
+                daCount.Dispose()
+                cmdCount.Dispose()
 
             Catch ex As Exception
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                 End If
             End Try
-        ElseIf pstr_DatabaseType = "SQLite" Then
-            Dim strConn2 As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(pstr_DatabaseType, "")
+        ElseIf strDatabaseType = "SQLite" Then
+            Dim strConn2 As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
             Dim SqlConn2 As New SQLiteConnection(strConn2)
-            Dim lngcmd As New SQLiteCommand
-            Dim dtb As New SQLiteDataAdapter(lngcmd)
+            Dim cmdCount As New SQLiteCommand
+            Dim daCount As New SQLiteDataAdapter(cmdCount)
 
             Try
                 SqlConn2.Open()
-                With lngcmd
+                With cmdCount
                     .Connection = SqlConn2
                     .CommandTimeout = 120
                     ' Same six tables in the same order as the SQL Server batch, so callers can
@@ -82,10 +82,10 @@ Partial Public Class frmMain
                                    "SELECT COUNT(*) As RecCount FROM ttec_singapore_place_code_temp WHERE EffectiveDate < @EffectiveDate;"
                     .Parameters.AddWithValue("@EffectiveDate", dteDateTo)
                 End With
-                dtb.Fill(lngDataSet)
+                daCount.Fill(dsRecordCounts)
                 SqlConn2.Close()
-                dtb.Dispose()
-                lngcmd.Dispose()
+                daCount.Dispose()
+                cmdCount.Dispose()
             Catch ex As Exception
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -95,7 +95,7 @@ Partial Public Class frmMain
 
         ' An empty DataSet is also returned when the configured type is neither SQLEXPRESS nor
         ' SQLite.
-        Return lngDataSet
+        Return dsRecordCounts
 
     End Function
 
