@@ -341,8 +341,7 @@ Partial Public Class frmMain
     Private Sub LoadIPTDEC()
         Dim mobjException As CalnoRixException
         Dim _UserInterface As QuareVel.UC.InPayment
-        Dim objNewJobNumber As String = ""
-        Dim objTotalContainer As Integer = 0
+        Dim strNewJobNumber As String = ""
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -353,14 +352,14 @@ Partial Public Class frmMain
                 End If
             End If
 
-            objNewJobNumber = CreateNewJobNumber()
+            strNewJobNumber = CreateNewJobNumber()
 
             If mobjAccount Is Nothing = True Then
                 ' after create new job number if there is still no value then something might be wrong
                 mobjAccount = New TradEConnectUC.Account(sbarPanUserID.Text)
             End If
 
-            _UserInterface = New QuareVel.UC.InPayment(objNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
+            _UserInterface = New QuareVel.UC.InPayment(strNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
             _UserInterface.TradeNetMessage.MessageType = "IPTDEC"
             _UserInterface.Header.MessageType = "IPTDEC"
 
@@ -373,7 +372,7 @@ Partial Public Class frmMain
 
             'IPTDEC write audit trail
             Dim objReports As New Reports
-            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "IPTDEC", "Created New IPTDEC Declaration : " & objNewJobNumber)
+            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "IPTDEC", "Created New IPTDEC Declaration : " & strNewJobNumber)
             objReports = Nothing
 
             frmDetail.ShowDialog()
@@ -382,7 +381,7 @@ Partial Public Class frmMain
 
             frmDetail.Dispose()
             _UserInterface = Nothing
-            objNewJobNumber = Nothing
+            strNewJobNumber = Nothing
             mobjException = Nothing
         Catch exc As Exception
             Me.Cursor = Cursors.Default
@@ -470,8 +469,7 @@ Partial Public Class frmMain
     Private Sub LoadINPDEC()
         Dim mobjException As CalnoRixException
         Dim _UserInterface As QuareVel.UC.InNonPayment
-        Dim objNewJobNumber As String = ""
-        Dim objTotalContainer As Integer = 0
+        Dim strNewJobNumber As String = ""
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -482,14 +480,14 @@ Partial Public Class frmMain
                 End If
             End If
 
-            objNewJobNumber = CreateNewJobNumber()
+            strNewJobNumber = CreateNewJobNumber()
 
             If mobjAccount Is Nothing = True Then
                 ' after create new job number if there is still no value then something might be wrong
                 mobjAccount = New TradEConnectUC.Account(sbarPanUserID.Text)
             End If
 
-            _UserInterface = New QuareVel.UC.InNonPayment(objNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
+            _UserInterface = New QuareVel.UC.InNonPayment(strNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
             _UserInterface.TradeNetMessage.MessageType = "INPDEC"
             _UserInterface.Header.MessageType = "INPDEC"
 
@@ -502,7 +500,7 @@ Partial Public Class frmMain
 
             'INPDEC write audit trail
             Dim objReports As New Reports
-            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "INPDEC", "Created New INPDEC Declaration : " & objNewJobNumber)
+            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "INPDEC", "Created New INPDEC Declaration : " & strNewJobNumber)
             objReports = Nothing
 
             frmDetail.ShowDialog()
@@ -511,7 +509,7 @@ Partial Public Class frmMain
 
             _UserInterface = Nothing
             frmDetail.Dispose()
-            objNewJobNumber = Nothing
+            strNewJobNumber = Nothing
             mobjException = Nothing
         Catch exc As Exception
             Me.Cursor = Cursors.Default
@@ -600,8 +598,7 @@ Partial Public Class frmMain
     Private Sub LoadTNPDEC()
         Dim mobjException As CalnoRixException
         Dim _UserInterface As QuareVel.UC.TranshipmentMovement
-        Dim objNewJobNumber As String = ""
-        Dim objTotalContainer As Integer = 0
+        Dim strNewJobNumber As String = ""
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -612,7 +609,7 @@ Partial Public Class frmMain
                 End If
             End If
 
-            objNewJobNumber = CreateNewJobNumber()
+            strNewJobNumber = CreateNewJobNumber()
 
             If mobjAccount Is Nothing = True Then
                 ' after create new job number if there is still no value then something might be wrong
@@ -620,7 +617,7 @@ Partial Public Class frmMain
             End If
 
 
-            _UserInterface = New QuareVel.UC.TranshipmentMovement(objNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
+            _UserInterface = New QuareVel.UC.TranshipmentMovement(strNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
             _UserInterface.TradeNetMessage.MessageType = "TNPDEC"
             _UserInterface.Header.MessageType = "TNPDEC"
 
@@ -634,7 +631,7 @@ Partial Public Class frmMain
 
             'TNPDEC write audit trail
             Dim objReports As New Reports
-            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "TNPDEC", "Created New TNPDEC Declaration : " & objNewJobNumber)
+            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "TNPDEC", "Created New TNPDEC Declaration : " & strNewJobNumber)
             objReports = Nothing
 
             frmDetail.ShowDialog()
