@@ -18,7 +18,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 Dim cnIn As New SqlConnection(_ConnString)
                 Dim cmdIn As New SqlCommand
                 Dim adapIn As New SqlDataAdapter(cmdIn)
-                Dim dtIn As New DataSet
+                Dim dsIn As New DataSet
 
                 Try
                     cnIn.Open()
@@ -33,7 +33,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
-                    adapIn.Fill(dtIn)
+                    adapIn.Fill(dsIn)
                     ' The DataSet keeps a disconnected copy of the rows, so deleting staged rows
                     ' further down does not disturb the loop. The connection is reopened once per
                     ' row.
@@ -42,9 +42,9 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                     cmdIn.Dispose()
 
                     Dim intIn As Integer = 0
-                    If dtIn.Tables.Count > 0 Then
-                        If dtIn.Tables(0).Rows.Count > 0 Then
-                            For intIn = 0 To dtIn.Tables(0).Rows.Count - 1
+                    If dsIn.Tables.Count > 0 Then
+                        If dsIn.Tables(0).Rows.Count > 0 Then
+                            For intIn = 0 To dsIn.Tables(0).Rows.Count - 1
                                 ' A new structure and data class for every row, so no field values
                                 ' carry over from the previous row.
                                 Dim structIn As New TradEConnectShared.Structures.structSingaporePlace
@@ -53,19 +53,19 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                 ' The code is trimmed before matching. A blank, DBNull or unknown
                                 ' code matches no case, and the row is still removed from staging
                                 ' below without touching the place list.
-                                Select Case Trim(dtIn.Tables(0).Rows(intIn).Item("OperationCode").ToString)
+                                Select Case Trim(dsIn.Tables(0).Rows(intIn).Item("OperationCode").ToString)
                                     Case "ADD"
                                         ' ADD never overwrites. If a record with the same trimmed
                                         ' short code already exists, the row is skipped, but it is
                                         ' still deleted from staging.
-                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                         If Not structIn.InhouseShortCode Is Nothing Then
-                                            If structIn.InhouseShortCode = Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim Then
+                                            If structIn.InhouseShortCode = Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim Then
                                                 GoTo continueSingaporePlace
                                             End If
                                         End If
 
-                                        With dtIn.Tables(0).Rows(intIn)
+                                        With dsIn.Tables(0).Rows(intIn)
 
                                             ' ADD writes every column as staged, blanks included.
                                             ' Compare UPD, which keeps stored text when the staged
@@ -128,12 +128,12 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         ' UPD only changes an existing record. If no record has
                                         ' this short code, the row is skipped and still removed
                                         ' from staging.
-                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                         If structIn.InhouseShortCode Is Nothing Then
                                             GoTo continueSingaporePlace
                                         End If
 
-                                        With dtIn.Tables(0).Rows(intIn)
+                                        With dsIn.Tables(0).Rows(intIn)
 
                                             structIn.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code")).Trim
                                             ' PlaceCode is always overwritten, even with a blank
@@ -194,7 +194,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         SingaporePlaceDC.Update(structIn, structIn.InhouseShortCode)
                                     Case "DEL"
                                         ' DEL does not check first whether the record exists.
-                                        SingaporePlaceDC.Delete(Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                        SingaporePlaceDC.Delete(Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                 End Select
 ' Every loaded row reaches this point, whether it was applied, skipped or unrecognised. That way
 ' each staged entry is handled once.
@@ -208,11 +208,11 @@ continueSingaporePlace:
                                     ' The delete matches on short code only. It removes every
                                     ' staged row with that code, including rows not yet due, so
                                     ' they are not applied in a later run. Rows with the same code
-                                    ' that are already in dtIn are still processed, in the order
+                                    ' that are already in dsIn are still processed, in the order
                                     ' the query returned them. The query has no ORDER BY, so that
                                     ' order is not guaranteed.
                                     .CommandText = "DELETE FROM ttec_singapore_place_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code"
-                                    .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                    .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                     .ExecuteNonQuery()
                                 End With
                                 cnIn.Close()
@@ -241,7 +241,7 @@ continueSingaporePlace:
                 Dim cnIn As New System.Data.SQLite.SQLiteConnection(_ConnString)
                 Dim cmdIn As New System.Data.SQLite.SQLiteCommand
                 Dim adapIn As New System.Data.SQLite.SQLiteDataAdapter(cmdIn)
-                Dim dtIn As New DataSet
+                Dim dsIn As New DataSet
 
                 Try
                     cnIn.Open()
@@ -253,26 +253,26 @@ continueSingaporePlace:
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
-                    adapIn.Fill(dtIn)
+                    adapIn.Fill(dsIn)
                     cnIn.Close()
                     adapIn.Dispose()
                     cmdIn.Dispose()
 
                     Dim intIn As Integer = 0
-                    If dtIn.Tables.Count > 0 Then
-                        If dtIn.Tables(0).Rows.Count > 0 Then
-                            For intIn = 0 To dtIn.Tables(0).Rows.Count - 1
+                    If dsIn.Tables.Count > 0 Then
+                        If dsIn.Tables(0).Rows.Count > 0 Then
+                            For intIn = 0 To dsIn.Tables(0).Rows.Count - 1
                                 Dim structIn As New TradEConnectShared.Structures.structSingaporePlace
                                 Dim SingaporePlaceDC As New TradEConnectDC.SingaporePlaceDC
 
-                                Select Case Trim(dtIn.Tables(0).Rows(intIn).Item("OperationCode").ToString)
+                                Select Case Trim(dsIn.Tables(0).Rows(intIn).Item("OperationCode").ToString)
                                     Case "ADD"
                                         ' ADD never overwrites. If a record with the same trimmed
                                         ' short code already exists, the row is skipped, but it is
                                         ' still deleted from staging.
-                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                         If Not structIn.InhouseShortCode Is Nothing Then
-                                            If structIn.InhouseShortCode = Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim Then
+                                            If structIn.InhouseShortCode = Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim Then
                                                 ' The label name differs from the SQL Server branch
                                                 ' because Visual Basic labels must be unique within
                                                 ' the whole method.
@@ -280,7 +280,7 @@ continueSingaporePlace:
                                             End If
                                         End If
 
-                                        With dtIn.Tables(0).Rows(intIn)
+                                        With dsIn.Tables(0).Rows(intIn)
 
                                             structIn.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code")).Trim
                                             structIn.PlaceCode = Convert.ToString(.Item("Place_Code")).Trim
@@ -329,12 +329,12 @@ continueSingaporePlace:
                                         ' UPD only changes an existing record. If no record has
                                         ' this short code, the row is skipped and still removed
                                         ' from staging.
-                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                        structIn = SingaporePlaceDC.LoadRecordByShCd(Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                         If structIn.InhouseShortCode Is Nothing Then
                                             GoTo continueSingaporePlaceSQL
                                         End If
 
-                                        With dtIn.Tables(0).Rows(intIn)
+                                        With dsIn.Tables(0).Rows(intIn)
 
                                             structIn.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code")).Trim
                                             structIn.PlaceCode = Convert.ToString(.Item("Place_Code")).Trim
@@ -389,7 +389,7 @@ continueSingaporePlace:
 
                                         SingaporePlaceDC.Update(structIn, structIn.InhouseShortCode)
                                     Case "DEL"
-                                        SingaporePlaceDC.Delete(Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                        SingaporePlaceDC.Delete(Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                 End Select
 continueSingaporePlaceSQL:
                                 cnIn.Open()
@@ -400,7 +400,7 @@ continueSingaporePlaceSQL:
                                     ' Removes every staged row with this short code, including
                                     ' rows not yet due.
                                     .CommandText = "DELETE FROM ttec_singapore_place_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code"
-                                    .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(dtIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                    .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
                                     .ExecuteNonQuery()
                                 End With
                                 cnIn.Close()
