@@ -43,7 +43,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' staged until a later run. The first date parameter plays no part in the
                         ' filter.
                         .CommandText = "SELECT * FROM ttec_country_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
-                        .Parameters.AddWithValue("@EffectiveDate", CDate(mdteDateTo))
+                        .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
                     ' The whole result is loaded into memory and the connection is closed before
@@ -298,7 +298,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' The date is bound as a parameter. How it compares with the stored
                         ' EffectiveDate depends on the format the staging rows were written in,
                         ' since SQLite keeps dates as text or numbers.
-                        .Parameters.AddWithValue("@EffectiveDate", CDate(mdteDateTo))
+                        .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
                     daDB.Fill(dsDB)

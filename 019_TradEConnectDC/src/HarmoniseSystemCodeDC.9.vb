@@ -400,7 +400,7 @@ Partial Public Class HarmoniseSystemCodeDC
                         ' the value cannot be read as a date; that lands in the general catch and
                         ' rolls back. Or evaluates both comparisons.
                         If ReleaseDate = Nothing Or ReleaseDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@ReleaseDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@ReleaseDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@ReleaseDate", Convert.ToDateTime(ReleaseDate))
                         End If
@@ -408,7 +408,7 @@ Partial Public Class HarmoniseSystemCodeDC
                         .Parameters.AddWithValue("@PreviousReleaseNumber", PreviousReleaseNumber)
 
                         If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@PreviousReleaseDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@PreviousReleaseDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@PreviousReleaseDate", Convert.ToDateTime(PreviousReleaseDate))
                         End If
@@ -416,19 +416,19 @@ Partial Public Class HarmoniseSystemCodeDC
                         .Parameters.AddWithValue("@ReferenceID", ReferenceID)
 
                         If EffectiveDate = Nothing Or EffectiveDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@EffectiveDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@EffectiveDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@EffectiveDate", Convert.ToDateTime(EffectiveDate))
                         End If
 
                         If ExpiryDate = Nothing Or ExpiryDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@ExpiryDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@ExpiryDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@ExpiryDate", Convert.ToDateTime(ExpiryDate))
                         End If
 
-                        .Parameters.AddWithValue("@Time_Stamp", CType(Date.Now, Date))
-                        .Parameters.AddWithValue("@Inhouse_Short_Code", CType(strInhouseShortCode, String))
+                        .Parameters.AddWithValue("@Time_Stamp", Date.Now)
+                        .Parameters.AddWithValue("@Inhouse_Short_Code", strInhouseShortCode)
                         .ExecuteNonQuery()
                     End With
 
@@ -627,7 +627,7 @@ Partial Public Class HarmoniseSystemCodeDC
                         .Parameters.AddWithValue("@ReleaseNumber", ReleaseNumber)
 
                         If ReleaseDate = Nothing Or ReleaseDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@ReleaseDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@ReleaseDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@ReleaseDate", Convert.ToDateTime(ReleaseDate))
                         End If
@@ -635,7 +635,7 @@ Partial Public Class HarmoniseSystemCodeDC
                         .Parameters.AddWithValue("@PreviousReleaseNumber", PreviousReleaseNumber)
 
                         If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@PreviousReleaseDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@PreviousReleaseDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@PreviousReleaseDate", Convert.ToDateTime(PreviousReleaseDate))
                         End If
@@ -643,19 +643,19 @@ Partial Public Class HarmoniseSystemCodeDC
                         .Parameters.AddWithValue("@ReferenceID", ReferenceID)
 
                         If EffectiveDate = Nothing Or EffectiveDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@EffectiveDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@EffectiveDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@EffectiveDate", Convert.ToDateTime(EffectiveDate))
                         End If
 
                         If ExpiryDate = Nothing Or ExpiryDate = CalnoRixConstant.MinDate Then
-                            .Parameters.AddWithValue("@ExpiryDate", CType(CalnoRixConstant.MinDate, Date))
+                            .Parameters.AddWithValue("@ExpiryDate", CalnoRixConstant.MinDate)
                         Else
                             .Parameters.AddWithValue("@ExpiryDate", Convert.ToDateTime(ExpiryDate))
                         End If
 
-                        .Parameters.AddWithValue("@Time_Stamp", CType(Date.Now, Date))
-                        .Parameters.AddWithValue("@Inhouse_Short_Code", CType(strInhouseShortCode, String))
+                        .Parameters.AddWithValue("@Time_Stamp", Date.Now)
+                        .Parameters.AddWithValue("@Inhouse_Short_Code", strInhouseShortCode)
                         .ExecuteNonQuery()
                     End With
 

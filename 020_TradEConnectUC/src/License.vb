@@ -29,7 +29,7 @@ Public Class License
     <MaxLengthAttribute(35)> _
     Public Property License() As String
         Get
-            Return CStr(mstrLicense)
+            Return mstrLicense
         End Get
         Set(ByVal Value As String)
                 ' Assigned and validated on every set, even when the value is unchanged, unless
