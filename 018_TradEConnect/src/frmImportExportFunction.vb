@@ -968,7 +968,7 @@ Public Class frmImportExportFunction
 
         Dim currentDatabase As String = CalnoRixRegReader.getDatabaseType()
         Dim oleDs As New DataSet
-        Dim sqlCount As Int32
+        Dim intColumnCount As Int32
 
         Select Case currentDatabase
 
@@ -979,7 +979,6 @@ Public Class frmImportExportFunction
                 Dim plxConnection As New SqlConnection(strConnectionString)
                 Dim plxCommand As New SqlCommand
                 Dim plxAdapter As New SqlDataAdapter(plxCommand)
-                Dim oleDt As New DataTable
 
                 Try
 
@@ -999,7 +998,7 @@ Public Class frmImportExportFunction
                     plxCommand = Nothing
                     plxConnection.Close()
 
-                    sqlCount = CInt(oleDs.Tables(0).Rows(0).Item(0).ToString())
+                    intColumnCount = CInt(oleDs.Tables(0).Rows(0).Item(0).ToString())
 
                 Catch SQLexcept As SqlClient.SqlException
 
@@ -1012,7 +1011,6 @@ Public Class frmImportExportFunction
                 Dim liteConnection As New SQLiteConnection(strConnectionString)
                 Dim liteCommand As New SQLiteCommand
                 Dim liteAdapter As New SQLiteDataAdapter(liteCommand)
-                Dim oleDt As New DataTable
 
                 Try
 
@@ -1027,7 +1025,7 @@ Public Class frmImportExportFunction
                     liteCommand = Nothing
                     liteConnection.Close()
 
-                    sqlCount = oleDs.Tables(0).Columns.Count
+                    intColumnCount = oleDs.Tables(0).Columns.Count
 
                 Catch SQLexcept As SQLiteException
 
@@ -1035,7 +1033,7 @@ Public Class frmImportExportFunction
 
         End Select
 
-        Return sqlCount
+        Return intColumnCount
 
     End Function
 
