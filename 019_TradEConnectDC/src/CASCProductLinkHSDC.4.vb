@@ -56,9 +56,9 @@ Partial Public Class CASCProductLinkHSDC
                 Dim SqlConnTemp As System.Data.SqlClient.SqlConnection
                 Dim SqlCommTemp As System.Data.SqlClient.SqlCommand
                 Dim dtaAdapTemp As System.Data.SqlClient.SqlDataAdapter
-                Dim sqlString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
 
-                SqlConnTemp = New System.Data.SqlClient.SqlConnection(sqlString)
+                SqlConnTemp = New System.Data.SqlClient.SqlConnection(strConnString)
                 SqlCommTemp = New System.Data.SqlClient.SqlCommand
                 dtaAdapTemp = New System.Data.SqlClient.SqlDataAdapter(SqlCommTemp)
 
@@ -113,9 +113,9 @@ Partial Public Class CASCProductLinkHSDC
                 Dim SQLiteConnTemp As System.Data.SQLite.SQLiteConnection
                 Dim SQLiteCommTemp As System.Data.SQLite.SQLiteCommand
                 Dim SQLiteDataAdapTemp As System.Data.SQLite.SQLiteDataAdapter
-                Dim sqlString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
 
-                SQLiteConnTemp = New System.Data.SQLite.SQLiteConnection(sqlString)
+                SQLiteConnTemp = New System.Data.SQLite.SQLiteConnection(strConnString)
                 SQLiteCommTemp = New System.Data.SQLite.SQLiteCommand
                 SQLiteDataAdapTemp = New System.Data.SQLite.SQLiteDataAdapter(SQLiteCommTemp)
 
@@ -258,9 +258,9 @@ Partial Public Class CASCProductLinkHSDC
                 Dim SqlConnTemp As System.Data.SqlClient.SqlConnection
                 Dim SqlCommTemp As System.Data.SqlClient.SqlCommand
                 Dim dtaAdapTemp As System.Data.SqlClient.SqlDataAdapter
-                Dim sqlString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
 
-                SqlConnTemp = New System.Data.SqlClient.SqlConnection(sqlString)
+                SqlConnTemp = New System.Data.SqlClient.SqlConnection(strConnString)
                 SqlCommTemp = New System.Data.SqlClient.SqlCommand
                 dtaAdapTemp = New System.Data.SqlClient.SqlDataAdapter(SqlCommTemp)
 
@@ -305,9 +305,9 @@ Partial Public Class CASCProductLinkHSDC
                 Dim SQLiteConnTemp As System.Data.SQLite.SQLiteConnection
                 Dim SQLiteCommTemp As System.Data.SQLite.SQLiteCommand
                 Dim SQLiteDataAdapTemp As System.Data.SQLite.SQLiteDataAdapter
-                Dim sqlString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
 
-                SQLiteConnTemp = New System.Data.SQLite.SQLiteConnection(sqlString)
+                SQLiteConnTemp = New System.Data.SQLite.SQLiteConnection(strConnString)
                 SQLiteCommTemp = New System.Data.SQLite.SQLiteCommand
                 SQLiteDataAdapTemp = New System.Data.SQLite.SQLiteDataAdapter(SQLiteCommTemp)
 

@@ -59,8 +59,8 @@ Partial Public Class CASCProductLinkHSDC
 
         Select Case appSetting
             Case "SQLEXPRESS"
-                Dim sqlConnection1 As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(appSetting, "")
-                Dim cnn1 As New System.Data.SqlClient.SqlConnection(sqlConnection1)
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(appSetting, "")
+                Dim cnn1 As New System.Data.SqlClient.SqlConnection(strConnString)
                 Dim cmd1 As New System.Data.SqlClient.SqlCommand
 
                 Try
@@ -178,8 +178,8 @@ Partial Public Class CASCProductLinkHSDC
             ' This branch runs the same UPDATE as the SQL Server branch against the same _TEMP
             ' table. It uses the same date and flag rules, with SQLite types.
             Case "SQLite"
-                Dim sqlConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(appSetting, "")
-                Dim cnn As New System.Data.SQLite.SQLiteConnection(sqlConnection)
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(appSetting, "")
+                Dim cnn As New System.Data.SQLite.SQLiteConnection(strConnString)
                 Dim cmd As New System.Data.SQLite.SQLiteCommand
 
                 Try
