@@ -280,8 +280,7 @@ Public Class AuditTrails
             If secondAuditTrail Is Nothing Then
                 Return 1
             Else
-                Dim intResult As Integer = firstAuditTrail.ExecutionDateTime.CompareTo(secondAuditTrail.ExecutionDateTime)
-                Return intResult
+                Return firstAuditTrail.ExecutionDateTime.CompareTo(secondAuditTrail.ExecutionDateTime)
             End If
         End If
     End Function

@@ -280,8 +280,7 @@ Public Class SequenceNumbers
             Else
                 ' String.CompareTo uses the current culture, so the order can differ between
                 ' machines with different culture settings.
-                Dim intResult As Integer = firstSequenceNumber.SequenceRangeType.CompareTo(secondSequenceNumber.SequenceRangeType)
-                Return intResult
+                Return firstSequenceNumber.SequenceRangeType.CompareTo(secondSequenceNumber.SequenceRangeType)
             End If
         End If
     End Function
