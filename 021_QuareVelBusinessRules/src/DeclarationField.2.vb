@@ -112,11 +112,11 @@ Partial Public Class DeclarationField
     '---- Current Lot Number ----
     Public Sub ChangeStateCurrentLotNumberRule01(ByVal strMessageType As String, ByVal strDeclarationType As String, _
     ByVal strReceiptCategory As String, ByVal strHSType As String)
-        Dim objString As New StringFunction
+        Dim objStringFunction As New StringFunction
         Try
             Select Case Mid(strMessageType, 1, 3)
                 Case ("IPT"), ("INP"), ("OUT"), ("TNP")
-                    If objString.Inside(strHSType, "L,T,C,V") Then
+                    If objStringFunction.Inside(strHSType, "L,T,C,V") Then
                         ' When the receipt category is not BW, LW or CP, this branch assigns
                         ' nothing and the event carries the shared field unchanged.
                         If strReceiptCategory = "BW" Or _
@@ -145,11 +145,11 @@ Partial Public Class DeclarationField
 
             ' The helper is disposed on both the success and the failure path, before the event is
             ' raised.
-            objString.Dispose()
+            objStringFunction.Dispose()
             RaiseEvent StateChange("CurrentLotNumber=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
-            objString.Dispose()
+            objStringFunction.Dispose()
             Throw New Exception("Unable to validate rule : ChangeStateCurrentLotNumberRule01", vException)
         End Try
     End Sub
@@ -158,7 +158,7 @@ Partial Public Class DeclarationField
     ''' "OUT" can make the field Mandatory and "OUTX" gives Optional.
     ''' </summary>
     Public Sub ChangeStateCurrentLotNumberRule01(ByVal strMessageType As String, ByVal bolIsCLTV As Boolean, ByVal strReceiptCategory As String)
-        Dim objString As New StringFunction
+        Dim objStringFunction As New StringFunction
         Try
             If bolIsCLTV And strMessageType = "OUT" And strReceiptCategory = "LW" Then
                 mstrState = "Mandatory"
@@ -166,16 +166,16 @@ Partial Public Class DeclarationField
                 mstrState = "Optional"
             End If
 
-            objString.Dispose()
+            objStringFunction.Dispose()
             RaiseEvent StateChange("CurrentLotNumber=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
-            objString.Dispose()
+            objStringFunction.Dispose()
             Throw New Exception("Unable to validate rule : ChangeStateCurrentLotNumberRule01", vException)
         End Try
     End Sub
     Public Sub ChangeStateCurrentLotNumberRule02(ByVal strMessageType As String, ByVal bolIsCLTV As Boolean, ByVal strReleaseCategory As String)
-        Dim objString As New StringFunction
+        Dim objStringFunction As New StringFunction
         Try
             ' Compares the whole message type with "IPT" and looks at the release category, where
             ' the previous overload uses "OUT" and the receipt category.
@@ -185,11 +185,11 @@ Partial Public Class DeclarationField
                 mstrState = "Optional"
             End If
 
-            objString.Dispose()
+            objStringFunction.Dispose()
             RaiseEvent StateChange("CurrentLotNumber=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
-            objString.Dispose()
+            objStringFunction.Dispose()
             Throw New Exception("Unable to validate rule : ChangeStateCurrentLotNumberRule02", vException)
         End Try
     End Sub
@@ -201,7 +201,7 @@ Partial Public Class DeclarationField
      ByVal strDGIndicator As String, _
      Optional ByVal strPlaceOfRelease As String = "", _
      Optional ByVal strPlaceOfReceipt As String = "")
-        Dim objString As New StringFunction
+        Dim objStringFunction As New StringFunction
         Try
             ' There is no Case Else, so a message type other than IPT, INP, OUT or TNP leaves the
             ' shared state as it was.
@@ -230,7 +230,7 @@ Partial Public Class DeclarationField
                     mstrState = "Disable"
                 Case ("TNP")
                     If bolDutiableIndicator Then
-                        If objString.BondedWarehouse(strPlaceOfRelease) Or objString.BondedWarehouse(strPlaceOfReceipt) Then
+                        If objStringFunction.BondedWarehouse(strPlaceOfRelease) Or objStringFunction.BondedWarehouse(strPlaceOfReceipt) Then
                             mstrState = "Optional"
                         Else
                             mstrState = "Optional"
@@ -239,7 +239,7 @@ Partial Public Class DeclarationField
                         mstrState = "Disable"
                     End If
             End Select
-            objString = Nothing
+            objStringFunction = Nothing
             RaiseEvent StateChange("CustomsDutyAmount=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
@@ -256,7 +256,7 @@ Partial Public Class DeclarationField
      Optional ByVal bolWithCOIndicator As Boolean = False, _
      Optional ByVal bolIsStrategicGoods As Boolean = False, _
      Optional ByVal bolIsSeaStore As Boolean = False)
-        Dim objString As New StringFunction
+        Dim objStringFunction As New StringFunction
         Try
             Select Case Mid(strMessageType, 1, 3)
                 Case ("INP")
@@ -314,11 +314,11 @@ Partial Public Class DeclarationField
                     ' consignee party.
                     mstrState = "Disable"
             End Select
-            objString.Dispose()
+            objStringFunction.Dispose()
             RaiseEvent StateChange("ConsigneeParty=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
-            objString.Dispose()
+            objStringFunction.Dispose()
             Throw New Exception("Unable to validate rule : ChangeStateConsigneePartyRule01", vException)
         End Try
     End Sub
@@ -402,30 +402,30 @@ Partial Public Class DeclarationField
 
     '---- Declaration Type ----
     Public Sub ChangeStateDeclarationTypeRule00(ByVal strMessageType As String)
-        Dim objString As New StringFunction
+        Dim objStringFunction As New StringFunction
         Try
             ' The three-character prefix is checked against the list "IPT,INP,OUT,TNP", and
             ' anything else makes the declaration type Optional.
-            If objString.Inside(Mid(strMessageType, 1, 3), "IPT,INP,OUT,TNP") Then
+            If objStringFunction.Inside(Mid(strMessageType, 1, 3), "IPT,INP,OUT,TNP") Then
                 mstrState = "Mandatory"
             Else
                 mstrState = "Optional"
             End If
-            objString.Dispose()
+            objStringFunction.Dispose()
             RaiseEvent StateChange("DeclarationType=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
-            objString.Dispose()
+            objStringFunction.Dispose()
             Throw New Exception("Unable to validate rule : ChangeStateDeclarationTypeRule00", vException)
         End Try
     End Sub
     '---- Discharge Port ----
     Public Sub ChangeStateDischargePortRule01(ByVal strMessageType As String, ByVal bolIsSeaStore As Boolean, ByVal strOutTransportMode As String)
-        Dim objString As New StringFunction
+        Dim objStringFunction As New StringFunction
         Try
             ' A non-blank mode with a message type outside INP, OUT, TNP and COO assigns nothing.
             If Len(strOutTransportMode.Trim) Then
-                If objString.Inside(Mid(strMessageType, 1, 3), "INP,OUT,TNP,COO") Then
+                If objStringFunction.Inside(Mid(strMessageType, 1, 3), "INP,OUT,TNP,COO") Then
                     If bolIsSeaStore Then
                         mstrState = "Optional"
                     Else
@@ -435,11 +435,11 @@ Partial Public Class DeclarationField
             Else
                 mstrState = "Disable"
             End If
-            objString.Dispose()
+            objStringFunction.Dispose()
             RaiseEvent StateChange("DischargePort=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
-            objString.Dispose()
+            objStringFunction.Dispose()
             Throw New Exception("Unable to validate rule : ChangeStateDischargePortRule01", vException)
         End Try
     End Sub

@@ -168,7 +168,7 @@ Partial Public Class DeclarationField
         ByVal strReleaseCategory As String, _
         ByVal strPlaceOfReceipt As String, _
         ByVal strReceiptCategory As String)
-        Dim oString As New StringFunction
+        Dim objStringFunction As New StringFunction
 
         Try
             ' Only the first three characters choose the branch, so message types are grouped by
@@ -263,7 +263,7 @@ Partial Public Class DeclarationField
             mstrState = ""
             Throw New Exception("Unable to validate rule : ChangeStateInTransportRule", ex)
         Finally
-            oString = Nothing
+            objStringFunction = Nothing
         End Try
 
     End Sub
@@ -465,14 +465,14 @@ Partial Public Class DeclarationField
         Optional ByVal strPlaceofRelease As String = "", _
         Optional ByVal strPlaceOfReceipt As String = "")
 
-        Dim oString As New StringFunction
+        Dim objStringFunction As New StringFunction
 
         Try
             Select Case Mid(strMessageType, 1, 3)
                 Case "IPT", "INP"
                     ' The transport mode is trimmed before the check.
                     ' ChangeStateInwardCarrierPartyRule02 compares it untrimmed.
-                    If oString.Inside(Trim(strInTransportMode), "1,4") Then
+                    If objStringFunction.Inside(Trim(strInTransportMode), "1,4") Then
                         If strDeclarationType = "BKT" Then
                             mstrState = "Optional"
                         Else
@@ -487,7 +487,7 @@ Partial Public Class DeclarationField
                     If strDeclarationType = "DRT" Then
                         ' For OUT, only DRT declarations reach this check. Any other declaration
                         ' type disables the carrier party.
-                        If oString.Inside(Trim(strInTransportMode), "1,4") Then
+                        If objStringFunction.Inside(Trim(strInTransportMode), "1,4") Then
                             mstrState = "Mandatory"
                         Else
                             mstrState = "Optional"
@@ -501,7 +501,7 @@ Partial Public Class DeclarationField
                     If strDeclarationType = "REM" Or strDeclarationType = "BRE" Then
                         mstrState = "Disable"
                     Else
-                        If oString.Inside(Trim(strInTransportMode), "1,4") Then
+                        If objStringFunction.Inside(Trim(strInTransportMode), "1,4") Then
                             mstrState = "Mandatory"
                         Else
                             mstrState = "Optional"
@@ -548,23 +548,23 @@ Partial Public Class DeclarationField
     Public Sub ChangeStateItemDescription1Rule00 _
         (ByVal strMessageType As String)
 
-        Dim oString As New StringFunction
+        Dim objStringFunction As New StringFunction
 
         Try
             ' Only the four listed prefixes assign a state. Any other message type raises the
             ' previous rule's state.
-            If oString.Inside(Mid(strMessageType, 1, 3), "IPT,INP,OUT,TNP") Then
+            If objStringFunction.Inside(Mid(strMessageType, 1, 3), "IPT,INP,OUT,TNP") Then
                 mstrState = "Mandatory"
             End If
             ' Dispose is called on both paths because there is no Finally. An exception from a
             ' StateChange handler also lands in the Catch, which then calls Dispose a second time.
-            oString.Dispose()
+            objStringFunction.Dispose()
 
             'WindowsForm
             RaiseEvent StateChange("ItemDescription1=" + mstrState, EventArgs.Empty)
         Catch ex As Exception
             mstrState = ""
-            oString.Dispose()
+            objStringFunction.Dispose()
             Throw New Exception("Unable to validate rule : ChangeStateItemDescription1Rule00", ex)
         End Try
 

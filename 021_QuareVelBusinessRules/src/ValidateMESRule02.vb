@@ -22,10 +22,10 @@ Public Class ValidateMESRule02
             ' When the flag is False the fields keep their initial values: valid, with an empty
             ' message.
             If bolForImplementation Then
-                Dim oString As New Utilities.StringFunction
+                Dim objStringFunction As New Utilities.StringFunction
                 ' The accepted types are one comma-separated string passed to
                 ' StringFunction.Inside. A further type goes inside that string.
-                If oString.Inside(strDeclarationType, "APS,MC") Then
+                If objStringFunction.Inside(strDeclarationType, "APS,MC") Then
                     ' Any other declaration type passes whatever bolIsMES holds.
                     If Not bolIsMES Then
                         mbolIsValid = False
@@ -40,7 +40,7 @@ Public Class ValidateMESRule02
                     mbolIsValid = True
                     mstrValidationError = ""
                 End If
-                oString = Nothing
+                objStringFunction = Nothing
             End If
 
 

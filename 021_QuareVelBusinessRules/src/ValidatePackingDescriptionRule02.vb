@@ -22,18 +22,18 @@ Public Class ValidatePackingDescriptionRule02
             ' When the flag is False the fields keep their initial values: valid, with an empty
             ' message.
             If bolForImplementation Then
-                Dim oString As New Utilities.StringFunction
+                Dim objStringFunction As New Utilities.StringFunction
                 ' The code is trimmed first, so " KGM " still matches. The refused codes are one
                 ' comma-separated string passed to StringFunction.Inside. A code is added inside
                 ' that string.
-                If oString.Inside(Trim(strUOM), "LTR,DAL,KGM,TNE,-") Then
+                If objStringFunction.Inside(Trim(strUOM), "LTR,DAL,KGM,TNE,-") Then
                     mbolIsValid = False
                     mstrValidationError = "Invalid Unit of Measurement."
                 Else
                     mbolIsValid = True
                     mstrValidationError = ""
                 End If
-                oString = Nothing
+                objStringFunction = Nothing
             End If
 
             bussRulesAttr = Nothing

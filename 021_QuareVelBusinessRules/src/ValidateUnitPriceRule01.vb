@@ -25,17 +25,17 @@ Public Class ValidateUnitPriceRule01
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then
-                Dim myString As New StringFunction
+                Dim objStringFunction As New StringFunction
                 ' The result depends only on the declaration type. Only exact list items match, so
                 ' " GST" with a space passes.
-                If myString.Inside(strDeclarationType, "GST,DNG,BKT") = True Then
+                If objStringFunction.Inside(strDeclarationType, "GST,DNG,BKT") = True Then
                     mbolIsValid = False
                     mstrValidationError = "Unit of Unit Price used should tally with unit of Unit Price quoted."
                 Else
                     mbolIsValid = True
                     mstrValidationError = ""
                 End If
-                myString = Nothing
+                objStringFunction = Nothing
             End If
 
             bussRulesAttr = Nothing

@@ -25,10 +25,10 @@ Public Class ValidateVesselLocationRule01
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then
-                Dim myString As New StringFunction
+                Dim objStringFunction As New StringFunction
                 ' Inside matches whole items only, so a code that merely contains "KZ" is not
                 ' rejected.
-                If myString.Inside(Trim(strLocationOfVessel), "KZ,PPZ,JZ,SZ") = True Then
+                If objStringFunction.Inside(Trim(strLocationOfVessel), "KZ,PPZ,JZ,SZ") = True Then
                     mbolIsValid = False
                     mstrValidationError = "Invalid Location Code.  The Code cannot be a Location in FTZ."
                 Else
@@ -37,7 +37,7 @@ Public Class ValidateVesselLocationRule01
 
                 End If
 
-                myString = Nothing
+                objStringFunction = Nothing
             End If
 
             bussRulesAttr = Nothing

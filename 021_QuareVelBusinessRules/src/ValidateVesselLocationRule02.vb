@@ -24,16 +24,16 @@ Public Class ValidateVesselLocationRule02
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then
-                Dim myString As New StringFunction
+                Dim objStringFunction As New StringFunction
                 ' Only exact list items match, so "SY1" or "S" pass.
-                If myString.Inside(Trim(strVesselLocation), "O,SY,SC") = True Then
+                If objStringFunction.Inside(Trim(strVesselLocation), "O,SY,SC") = True Then
                     mbolIsValid = False
                     mstrValidationError = "Please provide specific Vessel Location."
                 Else
                     mbolIsValid = True
                     mstrValidationError = ""
                 End If
-                myString = Nothing
+                objStringFunction = Nothing
             End If
 
             bussRulesAttr = Nothing

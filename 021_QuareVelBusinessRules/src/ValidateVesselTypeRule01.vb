@@ -29,12 +29,12 @@ Public Class ValidateVesselTypeRule01
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then
-                Dim myString As New StringFunction
+                Dim objStringFunction As New StringFunction
                 ' Message type, transport mode, vessel type and purpose are compared
                 ' case-sensitively and untrimmed. Only the item type check ignores case.
                 If strMessageType = "IPT" Or strMessageType = "INP" Or strMessageType = "TNP" Or strMessageType = "OUT" Then
                     'STVLiquor
-                    If strOutTransportMode = "1" And myString.Inside(strItemType, "L,T,C") = True _
+                    If strOutTransportMode = "1" And objStringFunction.Inside(strItemType, "L,T,C") = True _
                     And strVesselType <> "CV" And strPurposeType <> "X" Then
                         mbolIsValid = False
                         ' The error text includes the vessel type that was given, so the user sees
@@ -48,7 +48,7 @@ Public Class ValidateVesselTypeRule01
                     mbolIsValid = True
                     mstrValidationError = ""
                 End If
-                myString = Nothing
+                objStringFunction = Nothing
             End If
 
             bussRulesAttr = Nothing
