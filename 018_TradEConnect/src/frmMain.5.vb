@@ -29,17 +29,17 @@ Partial Public Class frmMain
 #Region " Local Functions and Procedures "
 
     Private Sub Create_Permit_Code_Table()
-        Dim objSystemDirectory As String
-        Dim objDatabaseType As String
-        objSystemDirectory = CalnoRixRegReader.getSystemDirectory
-        objDatabaseType = CalnoRixRegReader.getDatabaseType
+        Dim strSystemDirectory As String
+        Dim strDatabaseType As String
+        strSystemDirectory = CalnoRixRegReader.getSystemDirectory
+        strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim strErrorMessage As String = ""
 
         If System.IO.File.Exists(CalnoRixRegReader.getSystemDirectory & "CreatedPermitCode.txt") = False Then
-            Select Case objDatabaseType
+            Select Case strDatabaseType
                 Case "MySQL"
                 Case "SQLEXPRESS"
-                    Dim strConnString As String = CalnoRixRegReader.getConnString(objDatabaseType, "")
+                    Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                     Dim cnnDatabase As New SqlClient.SqlConnection(strConnString)
                     Dim cmdDatabase As New SqlClient.SqlCommand
                     Dim daDatabase As New SqlClient.SqlDataAdapter(cmdDatabase)
@@ -60,7 +60,7 @@ Partial Public Class frmMain
                         cmdDatabase = Nothing
                         cnnDatabase.Close()
 
-                        System.IO.File.Create(objSystemDirectory & "CreatedPermitCode.txt")
+                        System.IO.File.Create(strSystemDirectory & "CreatedPermitCode.txt")
                     Catch objSQLEx As SqlClient.SqlException
                         strErrorMessage = ""
                         strErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objSQLEx.Number.ToString)
@@ -88,34 +88,32 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub Permit_Code_UpdateData()
-        Dim objSystemDirectory As String = CalnoRixRegReader.getSystemDirectory
-        Dim objDatabaseType As String
-        Dim objFile As String
-        Dim objServer As String
+        Dim strSystemDirectory As String = CalnoRixRegReader.getSystemDirectory
+        Dim strDatabaseType As String
+        Dim strFilePath As String
 
-        objFile = ""
-        objServer = ""
+        strFilePath = ""
 
-        objDatabaseType = CalnoRixRegReader.getDatabaseType
+        strDatabaseType = CalnoRixRegReader.getDatabaseType
         'full path of the file
-        If System.IO.File.Exists(objSystemDirectory & "UpdatePermitCode.txt") = False Then
+        If System.IO.File.Exists(strSystemDirectory & "UpdatePermitCode.txt") = False Then
             If System.IO.File.Exists(CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt") = False Then
                 MessageBox.Show("File " & CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt does not exists.", "Update PermitCondition Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             Else
                 Me.Cursor = Cursors.WaitCursor
 
-                objFile = CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt"
+                strFilePath = CalnoRixRegReader.getDatabaseDirectory & "New_Permit_Codes.txt"
 
-                Dim objSR As New System.IO.StreamReader(objFile)
+                Dim objSR As New System.IO.StreamReader(strFilePath)
 
                 If Not objSR.Peek = -1 Then
                     Dim strFirstLine As String = objSR.ReadLine
                     If strFirstLine.Length > 39 Then
                         If strFirstLine.Substring(0, 39).Equals("INSERT INTO ttec_permit_approval_code (") = True Then
-                            Select Case objDatabaseType
+                            Select Case strDatabaseType
                                 Case "SQLEXPRESS"
-                                    Dim strConnString As String = CalnoRixRegReader.getConnString(objDatabaseType, "")
+                                    Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                                     Dim cnnDatabase As New SqlClient.SqlConnection(strConnString)
                                     Dim cmdDatabase As New SqlClient.SqlCommand
                                     Dim daDatabase As New SqlClient.SqlDataAdapter(cmdDatabase)
@@ -136,7 +134,7 @@ Partial Public Class frmMain
                                         .Connection = cnnDatabase
                                         .CommandTimeout = 120
 
-                                        objSR1 = New System.IO.StreamReader(objFile)
+                                        objSR1 = New System.IO.StreamReader(strFilePath)
 
                                         While Not objSR1.Peek = -1
                                             .CommandText = objSR1.ReadLine
@@ -343,8 +341,7 @@ Partial Public Class frmMain
     Private Sub LoadIPTDEC()
         Dim mobjException As CalnoRixException
         Dim _UserInterface As QuareVel.UC.InPayment
-        Dim objNewJobNumber As String = ""
-        Dim objTotalContainer As Integer = 0
+        Dim strNewJobNumber As String = ""
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -355,14 +352,14 @@ Partial Public Class frmMain
                 End If
             End If
 
-            objNewJobNumber = CreateNewJobNumber()
+            strNewJobNumber = CreateNewJobNumber()
 
             If mobjAccount Is Nothing = True Then
                 ' after create new job number if there is still no value then something might be wrong
                 mobjAccount = New TradEConnectUC.Account(sbarPanUserID.Text)
             End If
 
-            _UserInterface = New QuareVel.UC.InPayment(objNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
+            _UserInterface = New QuareVel.UC.InPayment(strNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
             _UserInterface.TradeNetMessage.MessageType = "IPTDEC"
             _UserInterface.Header.MessageType = "IPTDEC"
 
@@ -375,7 +372,7 @@ Partial Public Class frmMain
 
             'IPTDEC write audit trail
             Dim objReports As New Reports
-            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "IPTDEC", "Created New IPTDEC Declaration : " & objNewJobNumber)
+            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "IPTDEC", "Created New IPTDEC Declaration : " & strNewJobNumber)
             objReports = Nothing
 
             frmDetail.ShowDialog()
@@ -384,7 +381,7 @@ Partial Public Class frmMain
 
             frmDetail.Dispose()
             _UserInterface = Nothing
-            objNewJobNumber = Nothing
+            strNewJobNumber = Nothing
             mobjException = Nothing
         Catch exc As Exception
             Me.Cursor = Cursors.Default
@@ -472,8 +469,7 @@ Partial Public Class frmMain
     Private Sub LoadINPDEC()
         Dim mobjException As CalnoRixException
         Dim _UserInterface As QuareVel.UC.InNonPayment
-        Dim objNewJobNumber As String = ""
-        Dim objTotalContainer As Integer = 0
+        Dim strNewJobNumber As String = ""
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -484,14 +480,14 @@ Partial Public Class frmMain
                 End If
             End If
 
-            objNewJobNumber = CreateNewJobNumber()
+            strNewJobNumber = CreateNewJobNumber()
 
             If mobjAccount Is Nothing = True Then
                 ' after create new job number if there is still no value then something might be wrong
                 mobjAccount = New TradEConnectUC.Account(sbarPanUserID.Text)
             End If
 
-            _UserInterface = New QuareVel.UC.InNonPayment(objNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
+            _UserInterface = New QuareVel.UC.InNonPayment(strNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
             _UserInterface.TradeNetMessage.MessageType = "INPDEC"
             _UserInterface.Header.MessageType = "INPDEC"
 
@@ -504,7 +500,7 @@ Partial Public Class frmMain
 
             'INPDEC write audit trail
             Dim objReports As New Reports
-            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "INPDEC", "Created New INPDEC Declaration : " & objNewJobNumber)
+            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "INPDEC", "Created New INPDEC Declaration : " & strNewJobNumber)
             objReports = Nothing
 
             frmDetail.ShowDialog()
@@ -513,7 +509,7 @@ Partial Public Class frmMain
 
             _UserInterface = Nothing
             frmDetail.Dispose()
-            objNewJobNumber = Nothing
+            strNewJobNumber = Nothing
             mobjException = Nothing
         Catch exc As Exception
             Me.Cursor = Cursors.Default
@@ -602,8 +598,7 @@ Partial Public Class frmMain
     Private Sub LoadTNPDEC()
         Dim mobjException As CalnoRixException
         Dim _UserInterface As QuareVel.UC.TranshipmentMovement
-        Dim objNewJobNumber As String = ""
-        Dim objTotalContainer As Integer = 0
+        Dim strNewJobNumber As String = ""
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -614,7 +609,7 @@ Partial Public Class frmMain
                 End If
             End If
 
-            objNewJobNumber = CreateNewJobNumber()
+            strNewJobNumber = CreateNewJobNumber()
 
             If mobjAccount Is Nothing = True Then
                 ' after create new job number if there is still no value then something might be wrong
@@ -622,7 +617,7 @@ Partial Public Class frmMain
             End If
 
 
-            _UserInterface = New QuareVel.UC.TranshipmentMovement(objNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
+            _UserInterface = New QuareVel.UC.TranshipmentMovement(strNewJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
             _UserInterface.TradeNetMessage.MessageType = "TNPDEC"
             _UserInterface.Header.MessageType = "TNPDEC"
 
@@ -636,7 +631,7 @@ Partial Public Class frmMain
 
             'TNPDEC write audit trail
             Dim objReports As New Reports
-            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "TNPDEC", "Created New TNPDEC Declaration : " & objNewJobNumber)
+            objReports.Write_Audit_Trail(sbarPanCRNumber.Text, sbarPanUserID.Text, "TNPDEC", "Created New TNPDEC Declaration : " & strNewJobNumber)
             objReports = Nothing
 
             frmDetail.ShowDialog()
