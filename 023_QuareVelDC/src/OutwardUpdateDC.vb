@@ -109,13 +109,13 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New MySqlConnection(mSQL)
-                Dim cmdInward As New MySqlCommand
-                Dim adpInward As New MySqlDataAdapter(cmdInward)
+                Dim conOutward As New MySqlConnection(mSQL)
+                Dim cmdOutward As New MySqlCommand
+                Dim adpOutward As New MySqlDataAdapter(cmdOutward)
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         ' 120 seconds, longer than the usual 30-second provider default, for
                         ' slow reads.
                         .CommandTimeout = 120
@@ -124,9 +124,9 @@ Public Class OutwardUpdateDC
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
                     End With
-                    adpInward.Fill(LoadProxy)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadProxy)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     ' The extra event log entry is written only when the Windows user is in
                     ' the built-in Administrators role. ErrorDatabase.LogException runs for
@@ -143,13 +143,13 @@ Public Class OutwardUpdateDC
 
             Case "SQLEXPRESS"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New SqlClient.SqlConnection(mSQL)
-                Dim cmdInward As New SqlClient.SqlCommand
-                Dim adpInward As New SqlClient.SqlDataAdapter(cmdInward)
+                Dim conOutward As New SqlClient.SqlConnection(mSQL)
+                Dim cmdOutward As New SqlClient.SqlCommand
+                Dim adpOutward As New SqlClient.SqlDataAdapter(cmdOutward)
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) reads without taking shared locks, so the result can
                         ' include rows another connection has written but not yet committed.
@@ -159,9 +159,9 @@ Public Class OutwardUpdateDC
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
-                    adpInward.Fill(LoadProxy)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadProxy)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     ' A SQL Server error is shown and logged here, not rethrown. The method
                     ' then returns the DataSet as it stood; if Fill never ran, it holds no
@@ -230,13 +230,13 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New MySqlConnection(mSQL)
-                Dim cmdInward As New MySqlCommand
-                Dim adpInward As New MySqlDataAdapter(cmdInward)
+                Dim conOutward As New MySqlConnection(mSQL)
+                Dim cmdOutward As New MySqlCommand
+                Dim adpOutward As New MySqlDataAdapter(cmdOutward)
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         .CommandTimeout = 120
                         .CommandText = "SELECT * FROM TTEC_TED_HEADER " & _
                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
@@ -244,9 +244,9 @@ Public Class OutwardUpdateDC
                         .Parameters.Add("?User_ID", strUserID)
                         .Parameters.Add("?Message_Type", strMessageType)
                     End With
-                    adpInward.Fill(LoadProxy)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadProxy)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -258,13 +258,13 @@ Public Class OutwardUpdateDC
 
             Case "SQLEXPRESS"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New SqlClient.SqlConnection(mSQL)
-                Dim cmdInward As New SqlClient.SqlCommand
-                Dim adpInward As New SqlClient.SqlDataAdapter(cmdInward)
+                Dim conOutward As New SqlClient.SqlConnection(mSQL)
+                Dim cmdOutward As New SqlClient.SqlCommand
+                Dim adpOutward As New SqlClient.SqlDataAdapter(cmdOutward)
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) lets this read see uncommitted rows from other
                         ' connections.
@@ -274,9 +274,9 @@ Public Class OutwardUpdateDC
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
-                    adpInward.Fill(LoadProxy)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadProxy)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     ' The text is looked up by SQL Server error number; a blank result falls
                     ' back to the general message.
@@ -340,20 +340,20 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New MySqlClient.MySqlConnection(mySQL)
+                Dim myConOutward As New MySqlClient.MySqlConnection(mySQL)
                 Dim myTrans As MySqlClient.MySqlTransaction = Nothing
                 Dim myCommand As New MySqlClient.MySqlCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     ' Only the update delete is handed the transaction; the other four deletes
                     ' run with the keys alone.
@@ -373,7 +373,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -383,32 +383,32 @@ Public Class OutwardUpdateDC
                     ' failure and this transaction commits nothing.
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     ' Any other failure is also rolled back, closed and rethrown.
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
             Case "SQLEXPRESS"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New SqlClient.SqlConnection(mySQL)
+                Dim myConOutward As New SqlClient.SqlConnection(mySQL)
                 Dim myTrans As SqlClient.SqlTransaction = Nothing
                 Dim myCommand As New SqlClient.SqlCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -424,7 +424,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
@@ -441,12 +441,12 @@ Public Class OutwardUpdateDC
                     ' rethrown to the caller.
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
@@ -455,7 +455,7 @@ Public Class OutwardUpdateDC
                 Dim sqlConnection As New SQLite.SQLiteConnection(sqlConnectionString)
                 Dim sqlTrans As SQLite.SQLiteTransaction = Nothing
                 Dim sqlCommand As New SQLite.SQLiteCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -463,9 +463,9 @@ Public Class OutwardUpdateDC
                 Try
                     sqlConnection.Open()
                     sqlTrans = sqlConnection.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -517,23 +517,23 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New MySqlClient.MySqlConnection(mySQL)
+                Dim myConOutward As New MySqlClient.MySqlConnection(mySQL)
                 Dim myTrans As MySqlClient.MySqlTransaction = Nothing
                 Dim myCommand As New MySqlClient.MySqlCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
                     ' Only the outward and header deletes take strMessageType. The update,
                     ' refund and amendment deletes run on job, CR number and user alone, so
                     ' they are not narrowed by message type.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -550,7 +550,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -558,33 +558,33 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
             Case "SQLEXPRESS"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New SqlClient.SqlConnection(mySQL)
+                Dim myConOutward As New SqlClient.SqlConnection(mySQL)
                 Dim myTrans As SqlClient.SqlTransaction = Nothing
                 Dim myCommand As New SqlClient.SqlCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
                     ' The outward and header deletes take the message type; the other three
                     ' parts are deleted on the three keys alone.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -600,7 +600,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
@@ -615,12 +615,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
@@ -629,7 +629,7 @@ Public Class OutwardUpdateDC
                 Dim sqlConnection As New SQLite.SQLiteConnection(sqlConnectionString)
                 Dim sqlTrans As SQLite.SQLiteTransaction = Nothing
                 Dim sqlCommand As New SQLite.SQLiteCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -637,11 +637,11 @@ Public Class OutwardUpdateDC
                 Try
                     sqlConnection.Open()
                     sqlTrans = sqlConnection.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    OutwardDC = New OutwardDC
                     ' The outward and header deletes take the message type; the other three
                     ' parts are deleted on the three keys alone.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -697,7 +697,7 @@ Public Class OutwardUpdateDC
                 Dim dtsDataSet As New DataSet
                 Dim myTrans As MySqlClient.MySqlTransaction = Nothing
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -706,9 +706,9 @@ Public Class OutwardUpdateDC
                 Try
                     myConOutwardUpdate.Open()
                     myTrans = myConOutwardUpdate.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    msReturn.Outward = InwardDC.Load(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    msReturn.Outward = OutwardDC.Load(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     ' Only the update load is handed the transaction; the other four load on
                     ' the keys alone.
@@ -753,7 +753,7 @@ Public Class OutwardUpdateDC
                 Dim dtsDataSet As New DataSet
                 Dim myTrans As SqlClient.SqlTransaction = Nothing
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -762,9 +762,9 @@ Public Class OutwardUpdateDC
                 Try
                     myConOutwardUpdate.Open()
                     myTrans = myConOutwardUpdate.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    msReturn.Outward = InwardDC.Load(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    msReturn.Outward = OutwardDC.Load(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     msReturn.Update = UpdateDC.Load(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -811,7 +811,7 @@ Public Class OutwardUpdateDC
                 Dim sqlAdapter As New SQLite.SQLiteDataAdapter(sqlCommand)
                 Dim dtsDataSet As New DataSet
                 Dim myTrans As SQLite.SQLiteTransaction = Nothing
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -819,9 +819,9 @@ Public Class OutwardUpdateDC
                 Try
                     sqlConnection.Open()
                     myTrans = sqlConnection.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    msReturn.Outward = InwardDC.Load(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    msReturn.Outward = OutwardDC.Load(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     msReturn.Update = UpdateDC.Load(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -884,7 +884,7 @@ Public Class OutwardUpdateDC
                 Dim dtsDataSet As New DataSet
                 Dim myTrans As MySqlClient.MySqlTransaction = Nothing
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -893,11 +893,11 @@ Public Class OutwardUpdateDC
                 Try
                     myConOutwardUpdate.Open()
                     myTrans = myConOutwardUpdate.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    OutwardDC = New OutwardDC
                     ' The outward and header loads are narrowed to strMessageType. The update,
                     ' refund and amendment parts load on job, CR number and user alone.
-                    msReturn.Outward = InwardDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    msReturn.Outward = OutwardDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     msReturn.Update = UpdateDC.Load(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -936,7 +936,7 @@ Public Class OutwardUpdateDC
                 Dim dtsDataSet As New DataSet
                 Dim myTrans As SqlClient.SqlTransaction = Nothing
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -945,11 +945,11 @@ Public Class OutwardUpdateDC
                 Try
                     myConOutwardUpdate.Open()
                     myTrans = myConOutwardUpdate.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    OutwardDC = New OutwardDC
                     ' The outward and header loads take the message type; the other three
                     ' parts do not.
-                    msReturn.Outward = InwardDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    msReturn.Outward = OutwardDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     msReturn.Update = UpdateDC.Load(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -994,7 +994,7 @@ Public Class OutwardUpdateDC
                 Dim sqlAdapter As New SQLite.SQLiteDataAdapter(sqlCommand)
                 Dim dtsDataSet As New DataSet
                 Dim myTrans As SQLite.SQLiteTransaction = Nothing
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -1002,11 +1002,11 @@ Public Class OutwardUpdateDC
                 Try
                     sqlConnection.Open()
                     myTrans = sqlConnection.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    OutwardDC = New OutwardDC
                     ' The outward and header loads take the message type; the other three
                     ' parts do not.
-                    msReturn.Outward = InwardDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    msReturn.Outward = OutwardDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     msReturn.Update = UpdateDC.Load(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -1070,24 +1070,24 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New MySqlClient.MySqlConnection(mySQL)
+                Dim myConOutward As New MySqlClient.MySqlConnection(mySQL)
                 Dim myTrans As MySqlClient.MySqlTransaction = Nothing
                 Dim myCommand As New MySqlClient.MySqlCommand()
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
 
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
                     ' The outward save is the one part called without the transaction. The
                     ' update, refund, amendment and header saves all receive it.
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(myTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1105,7 +1105,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -1115,33 +1115,33 @@ Public Class OutwardUpdateDC
                     ' through this transaction and the caller sees the failure.
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
             Case "SQLEXPRESS"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New SqlClient.SqlConnection(mySQL)
+                Dim myConOutward As New SqlClient.SqlConnection(mySQL)
                 Dim myTrans As SqlClient.SqlTransaction = Nothing
                 Dim myCommand As New SqlClient.SqlCommand()
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
 
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(myTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1157,7 +1157,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
@@ -1172,12 +1172,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
@@ -1186,7 +1186,7 @@ Public Class OutwardUpdateDC
                 Dim sqlConnection As New SQLite.SQLiteConnection(sqlConnectionString)
                 Dim sqlTrans As SQLite.SQLiteTransaction = Nothing
                 Dim sqlCommand As New SQLite.SQLiteCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -1194,9 +1194,9 @@ Public Class OutwardUpdateDC
                 Try
                     sqlConnection.Open()
                     sqlTrans = sqlConnection.BeginTransaction()
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(sqlTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1258,27 +1258,27 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New MySqlClient.MySqlConnection(mySQL)
+                Dim myConOutward As New MySqlClient.MySqlConnection(mySQL)
                 Dim myTrans As MySqlClient.MySqlTransaction = Nothing
                 Dim myCommand As New MySqlClient.MySqlCommand()
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
 
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
                     ' Update clears every part under the keys passed in and then saves the
                     ' parts from the record, all before one commit. The deletes use
                     ' strJobNumber, strCRNumber and strUserID, while the saves use whatever
                     ' keys the record carries. So if the record holds different keys, the old
                     ' rows are removed and rows under the new keys are written.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     ' Of the five deletes, only the update part is handed the transaction. The
                     ' commit and rollback below act on that transaction.
@@ -1296,9 +1296,9 @@ Public Class OutwardUpdateDC
                     ' The saves start only after all five deletes have run. When the record's
                     ' keys match the ones passed in, the rows being replaced are already gone
                     ' before anything is written back.
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     ' The update, refund, amendment and header saves receive the transaction;
                     ' the outward save on the line above is called with the record alone.
@@ -1318,7 +1318,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -1329,35 +1329,35 @@ Public Class OutwardUpdateDC
                     ' there.
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
             Case "SQLEXPRESS"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New SqlClient.SqlConnection(mySQL)
+                Dim myConOutward As New SqlClient.SqlConnection(mySQL)
                 Dim myTrans As SqlClient.SqlTransaction = Nothing
                 Dim myCommand As New SqlClient.SqlCommand()
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
 
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
                     ' Same delete-then-save order as the MySQL branch. The deletes take the
                     ' keys passed in; the saves take the keys inside the record.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -1372,9 +1372,9 @@ Public Class OutwardUpdateDC
                     HeaderDC = Nothing
                     ' The saves begin only after every delete has run, so matching rows are
                     ' cleared first.
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(myTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1390,7 +1390,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
@@ -1405,12 +1405,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
@@ -1419,7 +1419,7 @@ Public Class OutwardUpdateDC
                 Dim sqlConnection As New SQLite.SQLiteConnection(sqlConnectionString)
                 Dim sqlTrans As SQLite.SQLiteTransaction = Nothing
                 Dim sqlCommand As New SQLite.SQLiteCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -1427,11 +1427,11 @@ Public Class OutwardUpdateDC
                 Try
                     sqlConnection.Open()
                     sqlTrans = sqlConnection.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    OutwardDC = New OutwardDC
                     ' Same delete-then-save order as the other two branches, under one SQLite
                     ' transaction.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -1446,9 +1446,9 @@ Public Class OutwardUpdateDC
                     HeaderDC = Nothing
                     ' The saves begin only after every delete has run, so matching rows are
                     ' cleared first.
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(sqlTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1506,26 +1506,26 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New MySqlClient.MySqlConnection(mySQL)
+                Dim myConOutward As New MySqlClient.MySqlConnection(mySQL)
                 Dim myTrans As MySqlClient.MySqlTransaction = Nothing
                 Dim myCommand As New MySqlClient.MySqlCommand()
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
 
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
                     ' The outward and header deletes are narrowed to strMessageType. The
                     ' update, refund and amendment deletes get no message type, so they remove
                     ' that job's rows whatever the message type. After that, all five parts
                     ' are saved from the record.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -1541,9 +1541,9 @@ Public Class OutwardUpdateDC
                     HeaderDC = Nothing
                     ' The saves begin only after every delete has run. The message type of the
                     ' saved rows comes from the record, not from strMessageType.
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(myTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1561,7 +1561,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -1569,34 +1569,34 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
             Case "SQLEXPRESS"
                 Dim mySQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim myConInward As New SqlClient.SqlConnection(mySQL)
+                Dim myConOutward As New SqlClient.SqlConnection(mySQL)
                 Dim myTrans As SqlClient.SqlTransaction = Nothing
                 Dim myCommand As New SqlClient.SqlCommand()
 
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
                 Dim HeaderDC As IHeader
 
                 Try
-                    myConInward.Open()
-                    myTrans = myConInward.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    myConOutward.Open()
+                    myTrans = myConOutward.BeginTransaction()
+                    OutwardDC = New OutwardDC
                     ' Same order and the same message-type narrowing as the MySQL branch.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -1609,9 +1609,9 @@ Public Class OutwardUpdateDC
                     HeaderDC = New HeaderDC
                     HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(myTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1627,7 +1627,7 @@ Public Class OutwardUpdateDC
                     myTrans.Commit()
                     myTrans = Nothing
                     myCommand = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
@@ -1642,12 +1642,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     myTrans.Rollback()
                     myTrans = Nothing
-                    myConInward.Close()
+                    myConOutward.Close()
                     Throw exc
                 End Try
 
@@ -1656,7 +1656,7 @@ Public Class OutwardUpdateDC
                 Dim sqlConnection As New SQLite.SQLiteConnection(sqlConnectionString)
                 Dim sqlTrans As SQLite.SQLiteTransaction = Nothing
                 Dim sqlCommand As New SQLite.SQLiteCommand()
-                Dim InwardDC As IOutward
+                Dim OutwardDC As IOutward
                 Dim RefundDC As IRefund
                 Dim UpdateDC As IUpdate
                 Dim AmendmentDC As IAmendment
@@ -1664,10 +1664,10 @@ Public Class OutwardUpdateDC
                 Try
                     sqlConnection.Open()
                     sqlTrans = sqlConnection.BeginTransaction()
-                    InwardDC = New OutwardDC
+                    OutwardDC = New OutwardDC
                     ' Same order and the same message-type narrowing as the MySQL branch.
-                    InwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
-                    InwardDC = Nothing
+                    OutwardDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
@@ -1680,9 +1680,9 @@ Public Class OutwardUpdateDC
                     HeaderDC = New HeaderDC
                     HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
-                    InwardDC = New OutwardDC
-                    InwardDC.Save(Outward)
-                    InwardDC = Nothing
+                    OutwardDC = New OutwardDC
+                    OutwardDC.Save(Outward)
+                    OutwardDC = Nothing
                     UpdateDC = New UpdateDC
                     UpdateDC.Save(sqlTrans, OutwardUpdate)
                     UpdateDC = Nothing
@@ -1732,14 +1732,14 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New MySqlClient.MySqlConnection(mSQL)
-                Dim cmdInward As New MySqlClient.MySqlCommand
-                Dim adpInward As New MySqlClient.MySqlDataAdapter(cmdInward)
+                Dim conOutward As New MySqlClient.MySqlConnection(mSQL)
+                Dim cmdOutward As New MySqlClient.MySqlCommand
+                Dim adpOutward As New MySqlClient.MySqlDataAdapter(cmdOutward)
 
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         .CommandTimeout = 120
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
@@ -1750,9 +1750,9 @@ Public Class OutwardUpdateDC
                     End With
                     ' On a SQL error the exception is logged and swallowed below, and the
                     ' DataSet comes back without tables.
-                    adpInward.Fill(LoadRecords)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadRecords)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -1764,13 +1764,13 @@ Public Class OutwardUpdateDC
 
             Case "SQLEXPRESS"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New SqlClient.SqlConnection(mSQL)
-                Dim cmdInward As New SqlClient.SqlCommand
-                Dim adpInward As New SqlClient.SqlDataAdapter(cmdInward)
+                Dim conOutward As New SqlClient.SqlConnection(mSQL)
+                Dim cmdOutward As New SqlClient.SqlCommand
+                Dim adpOutward As New SqlClient.SqlDataAdapter(cmdOutward)
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) lets this read see uncommitted rows from other
                         ' connections.
@@ -1780,9 +1780,9 @@ Public Class OutwardUpdateDC
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
                     End With
-                    adpInward.Fill(LoadRecords)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadRecords)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     ' The error is shown and logged but not rethrown, so the caller gets the
                     ' DataSet as it stood.
@@ -1851,14 +1851,14 @@ Public Class OutwardUpdateDC
         Select Case strDataBase
             Case "MySQL"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New MySqlClient.MySqlConnection(mSQL)
-                Dim cmdInward As New MySqlClient.MySqlCommand
-                Dim adpInward As New MySqlClient.MySqlDataAdapter(cmdInward)
+                Dim conOutward As New MySqlClient.MySqlConnection(mSQL)
+                Dim cmdOutward As New MySqlClient.MySqlCommand
+                Dim adpOutward As New MySqlClient.MySqlDataAdapter(cmdOutward)
 
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         .CommandTimeout = 120
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE " & _
                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
@@ -1868,9 +1868,9 @@ Public Class OutwardUpdateDC
                         .Parameters.Add("?Message_Type ", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
-                    adpInward.Fill(LoadRecords)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadRecords)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
@@ -1882,14 +1882,14 @@ Public Class OutwardUpdateDC
 
             Case "SQLEXPRESS"
                 Dim mSQL As String = CalnoRixRegReader.getConnString(strDataBase, "")
-                Dim conInward As New SqlClient.SqlConnection(mSQL)
-                Dim cmdInward As New SqlClient.SqlCommand
-                Dim adpInward As New SqlClient.SqlDataAdapter(cmdInward)
+                Dim conOutward As New SqlClient.SqlConnection(mSQL)
+                Dim cmdOutward As New SqlClient.SqlCommand
+                Dim adpOutward As New SqlClient.SqlDataAdapter(cmdOutward)
 
                 Try
-                    conInward.Open()
-                    With cmdInward
-                        .Connection = conInward
+                    conOutward.Open()
+                    With cmdOutward
+                        .Connection = conOutward
                         .CommandTimeout = 120
                         ' WITH(NOLOCK) lets this read see uncommitted rows from other
                         ' connections.
@@ -1901,9 +1901,9 @@ Public Class OutwardUpdateDC
                         .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                     End With
-                    adpInward.Fill(LoadRecords)
-                    cmdInward = Nothing
-                    conInward.Close()
+                    adpOutward.Fill(LoadRecords)
+                    cmdOutward = Nothing
+                    conOutward.Close()
                 Catch SQLexc As SqlClient.SqlException
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
