@@ -101,7 +101,7 @@ Public Class InNonPaymentUpdatePermitDC
         ' This value is read from configuration on every call. It must equal one of the Case
         ' labels below, or only the Case Else message runs.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -131,7 +131,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     ' The adapter finds the connection already open and leaves it open, so the
                     ' explicit Close below is what releases it.
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -174,7 +174,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -223,7 +223,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@User_ID", strUserID)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -251,7 +251,7 @@ Public Class InNonPaymentUpdatePermitDC
 
         ' Every path that does not throw returns a DataSet. It is empty when the type was unknown
         ' or when a caught query error was logged.
-        LoadProxy = objTable
+        LoadProxy = objDataSet
 
     End Function
 
@@ -260,7 +260,7 @@ Public Class InNonPaymentUpdatePermitDC
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdatePermit.LoadProxy
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -288,7 +288,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.Add("?Message_Type", strMessageType)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -327,7 +327,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -373,7 +373,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -397,7 +397,7 @@ Public Class InNonPaymentUpdatePermitDC
         End Select
 
         ' Returns an empty DataSet when the type is unknown or a caught database error occurred.
-        LoadProxy = objTable
+        LoadProxy = objDataSet
 
     End Function
 
@@ -409,7 +409,7 @@ Public Class InNonPaymentUpdatePermitDC
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitApprovalCode As String, ByVal strImporterName As String, ByVal dtePermitApprovalDateTo As Date, ByVal dtePermitApprovalDateFrom As Date) As DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdatePermit.LoadProxy
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -504,9 +504,9 @@ Public Class InNonPaymentUpdatePermitDC
 
                     End With
 
-                    ' Fill puts the result in objTable as one table, with one row per distinct
+                    ' Fill puts the result in objDataSet as one table, with one row per distinct
                     ' message key.
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -600,7 +600,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -622,7 +622,7 @@ Public Class InNonPaymentUpdatePermitDC
 
         End Select
 
-        LoadProxy = objTable
+        LoadProxy = objDataSet
 
     End Function
 
@@ -633,7 +633,7 @@ Public Class InNonPaymentUpdatePermitDC
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDeclarationType As String, ByVal strImporterName As String, ByVal strInCarrierAgent As String, ByVal strExporterName As String, ByVal strOutCarrierAgent As String, ByVal strInFlightNumber As String, ByVal strOutFlightNumber As String, ByVal strInVesselName As String, ByVal strOutVesselName As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdatePermit.LoadProxy
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -768,7 +768,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -906,7 +906,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -928,7 +928,7 @@ Public Class InNonPaymentUpdatePermitDC
 
         End Select
 
-        LoadProxy = objTable
+        LoadProxy = objDataSet
 
     End Function
     ''' <summary>
@@ -937,7 +937,7 @@ Public Class InNonPaymentUpdatePermitDC
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strPermitNumber As String, ByVal strJobNumberReference As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date) As DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdatePermit.LoadProxy
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -1016,7 +1016,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -1101,7 +1101,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -1123,7 +1123,7 @@ Public Class InNonPaymentUpdatePermitDC
 
         End Select
 
-        LoadProxy = objTable
+        LoadProxy = objDataSet
 
     End Function
 
@@ -1546,7 +1546,7 @@ Public Class InNonPaymentUpdatePermitDC
                 Dim objConn As MySqlConnection = New MySqlConnection(strconnstring)
                 Dim objCmd As MySqlCommand = New MySqlCommand
                 Dim objAdapter As New MySqlDataAdapter(objCmd)
-                Dim objTable As New DataSet
+                Dim objDataSet As New DataSet
                 Dim objTrans As MySqlTransaction = Nothing
 
                 Try
@@ -1585,14 +1585,14 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTable = Nothing
+                    objDataSet = Nothing
                     ' On a read failure the rollback only ends the transaction. The exception is
                     ' rethrown, so no partly filled structure reaches the caller.
                     objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1607,7 +1607,7 @@ Public Class InNonPaymentUpdatePermitDC
                 Dim objConn As SqlConnection = New SqlConnection(strconnstring)
                 Dim objCmd As SqlCommand = New SqlCommand
                 Dim objAdapter As New SqlDataAdapter(objCmd)
-                Dim objTable As New DataSet
+                Dim objDataSet As New DataSet
                 Dim objTrans As SqlTransaction = Nothing
 
                 Try
@@ -1649,12 +1649,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1669,7 +1669,7 @@ Public Class InNonPaymentUpdatePermitDC
                 Dim objConn As System.Data.SQLite.SQLiteConnection = New System.Data.SQLite.SQLiteConnection(strconnstring)
                 Dim objCmd As System.Data.SQLite.SQLiteCommand = New System.Data.SQLite.SQLiteCommand
                 Dim objAdapter As New System.Data.SQLite.SQLiteDataAdapter(objCmd)
-                Dim objTable As New DataSet
+                Dim objDataSet As New DataSet
                 Dim objTrans As System.Data.SQLite.SQLiteTransaction = Nothing
 
                 Try
@@ -1704,12 +1704,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1743,7 +1743,7 @@ Public Class InNonPaymentUpdatePermitDC
                 Dim objConn As MySqlConnection = New MySqlConnection(strconnstring)
                 Dim objCmd As MySqlCommand = New MySqlCommand
                 Dim objAdapter As New MySqlDataAdapter(objCmd)
-                Dim objTable As New DataSet
+                Dim objDataSet As New DataSet
                 Dim objTrans As MySqlTransaction = Nothing
 
                 Try
@@ -1779,12 +1779,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1799,7 +1799,7 @@ Public Class InNonPaymentUpdatePermitDC
                 Dim objConn As SqlConnection = New SqlConnection(strconnstring)
                 Dim objCmd As SqlCommand = New SqlCommand
                 Dim objAdapter As New SqlDataAdapter(objCmd)
-                Dim objTable As New DataSet
+                Dim objDataSet As New DataSet
                 Dim objTrans As SqlTransaction = Nothing
 
                 Try
@@ -1840,12 +1840,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1860,7 +1860,7 @@ Public Class InNonPaymentUpdatePermitDC
                 Dim objConn As System.Data.SQLite.SQLiteConnection = New System.Data.SQLite.SQLiteConnection(strconnstring)
                 Dim objCmd As System.Data.SQLite.SQLiteCommand = New System.Data.SQLite.SQLiteCommand
                 Dim objAdapter As New System.Data.SQLite.SQLiteDataAdapter(objCmd)
-                Dim objTable As New DataSet
+                Dim objDataSet As New DataSet
                 Dim objTrans As System.Data.SQLite.SQLiteTransaction = Nothing
 
                 Try
@@ -1895,12 +1895,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTable = Nothing
+                    objDataSet = Nothing
                     objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2635,7 +2635,7 @@ Public Class InNonPaymentUpdatePermitDC
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdatePermit.LoadRecords
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -2660,7 +2660,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.Add("?Message_Type ", strMessageType)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -2698,7 +2698,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -2743,7 +2743,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@Message_Type ", strMessageType)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -2766,7 +2766,7 @@ Public Class InNonPaymentUpdatePermitDC
         End Select
 
         ' The DataSet is empty when the type is unknown or a caught error was logged.
-        LoadRecords = objTable
+        LoadRecords = objDataSet
 
     End Function
 
@@ -2775,7 +2775,7 @@ Public Class InNonPaymentUpdatePermitDC
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdatePermit.LoadRecords
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -2801,7 +2801,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -2841,7 +2841,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -2887,7 +2887,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -2910,7 +2910,7 @@ Public Class InNonPaymentUpdatePermitDC
         End Select
 
         ' The DataSet is empty when the type is unknown or a caught error was logged.
-        LoadRecords = objTable
+        LoadRecords = objDataSet
 
     End Function
 
@@ -2921,7 +2921,7 @@ Public Class InNonPaymentUpdatePermitDC
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdatePermit.LoadRecords
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
-        Dim objTable As New DataSet
+        Dim objDataSet As New DataSet
 
         Select Case strDatabaseType
 
@@ -2956,7 +2956,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -3017,7 +3017,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.AddWithValue("@DateTo", dteDateTo)
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -3078,7 +3078,7 @@ Public Class InNonPaymentUpdatePermitDC
                         .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Date_To", dteDateTo))
                     End With
 
-                    objAdapter.Fill(objTable)
+                    objAdapter.Fill(objDataSet)
 
                     objCmd = Nothing
 
@@ -3101,7 +3101,7 @@ Public Class InNonPaymentUpdatePermitDC
         End Select
 
         ' The DataSet is empty when the type is unknown or a caught error was logged.
-        LoadRecords = objTable
+        LoadRecords = objDataSet
 
     End Function
 
