@@ -104,12 +104,12 @@ Public Class InNonPaymentUpdateDC
     ''' type, and it may then hold no table. Check Tables.Count before reading Tables(0).
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements QuareVel.Shared.Interfaces.IBaseInterface.LoadProxy
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
                 Try
@@ -138,8 +138,8 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLEXPRESS"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConSQL As New SqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
                 Try
@@ -180,7 +180,7 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqliteAdapter As New SQLiteDataAdapter(sqliteDb)
@@ -222,12 +222,12 @@ Public Class InNonPaymentUpdateDC
     ''' Same as the two-argument LoadProxy, with Message_Type added to the filter.
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As System.Data.DataSet Implements QuareVel.Shared.Interfaces.IInNonPaymentUpdate.LoadProxy
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
                 Try
@@ -255,8 +255,8 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLEXPRESS"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConSQL As New SqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
                 Try
@@ -296,7 +296,7 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqliteAdapter As New SQLiteDataAdapter(sqliteDb)
@@ -341,12 +341,12 @@ Public Class InNonPaymentUpdateDC
     ''' back and the exception is rethrown in every branch, so the caller always sees the failure.
     ''' </summary>
     Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements [Shared].Interfaces.IInNonPaymentUpdate.Delete
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
 
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim trans As MySqlTransaction = Nothing
                 Try
@@ -397,7 +397,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLEXPRESS"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim trans As SqlTransaction = Nothing
@@ -458,7 +458,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqlTrans As SQLiteTransaction = Nothing
@@ -525,12 +525,12 @@ Public Class InNonPaymentUpdateDC
     ''' number and user alone, whatever their message type.
     ''' </summary>
     Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements [Shared].Interfaces.IInNonPaymentUpdate.Delete
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
 
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim trans As MySqlTransaction = Nothing
                 Try
@@ -580,7 +580,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLEXPRESS"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim trans As SqlTransaction = Nothing
@@ -638,7 +638,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqlTrans As SQLiteTransaction = Nothing
@@ -704,11 +704,11 @@ Public Class InNonPaymentUpdateDC
                           ByVal strCRNumber As String, _
                           ByVal strUserID As String) As Structures.structInNonPaymentUpdate Implements [Shared].Interfaces.IInNonPaymentUpdate.Load
         Dim sInNonPaymentUpdate As New Structures.structInNonPaymentUpdate
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
 
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
@@ -763,7 +763,7 @@ Public Class InNonPaymentUpdateDC
                 End Try
 
             Case "SQLEXPRESS"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
@@ -825,7 +825,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQLite As New SQLiteConnection(strConString)
                 Dim objCmdSQLite As New SQLiteCommand
                 Dim objDataAdapter As New SQLiteDataAdapter(objCmdSQLite)
@@ -894,11 +894,11 @@ Public Class InNonPaymentUpdateDC
                          ByVal strUserID As String, _
                          ByVal strMessageType As String) As Structures.structInNonPaymentUpdate Implements [Shared].Interfaces.IInNonPaymentUpdate.Load
         Dim sInNonPaymentUpdate As New Structures.structInNonPaymentUpdate
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
 
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
@@ -948,7 +948,7 @@ Public Class InNonPaymentUpdateDC
                 End Try
 
             Case "SQLEXPRESS"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
@@ -1006,7 +1006,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQLite As New SQLiteConnection(strConString)
                 Dim objCmdSQLite As New SQLiteCommand
                 Dim objDataAdapter As New SQLiteDataAdapter(objCmdSQLite)
@@ -1069,7 +1069,7 @@ Public Class InNonPaymentUpdateDC
     ''' them even when the save fails.
     ''' </summary>
     Public Sub Save(ByVal sInNonPaymentUpdate As [Shared].Structures.structInNonPaymentUpdate) Implements [Shared].Interfaces.IInNonPaymentUpdate.Save
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
         ' These assignments happen before the database type is checked and before any connection
         ' opens. They stay in effect after a failed save and after an unknown database type.
         Me.InNonPayment = sInNonPaymentUpdate.InNonPayment
@@ -1077,10 +1077,10 @@ Public Class InNonPaymentUpdateDC
         Me.Amendment = sInNonPaymentUpdate.Amendment
         Me.Header = sInNonPaymentUpdate.Header
         Me.InNonPaymentUpdate = sInNonPaymentUpdate.Update
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objTrans As MySqlTransaction = Nothing
                 Try
@@ -1131,7 +1131,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLEXPRESS"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objTrans As SqlTransaction = Nothing
@@ -1192,7 +1192,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQLite As New SQLiteConnection(strConString)
                 Dim objCmdSQLite As New SQLiteCommand
                 Dim objTrans As SQLiteTransaction = Nothing
@@ -1258,7 +1258,7 @@ Public Class InNonPaymentUpdateDC
     ''' caller's variables come back unchanged.
     ''' </summary>
     Public Sub Update(ByVal sInNonPaymentUpdate As [Shared].Structures.structInNonPaymentUpdate, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements [Shared].Interfaces.IInNonPaymentUpdate.Update
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
 
         ' Copied into the properties before the database type is checked. They keep these values
         ' even if the update fails.
@@ -1267,9 +1267,9 @@ Public Class InNonPaymentUpdateDC
         Me.Amendment = sInNonPaymentUpdate.Amendment
         Me.Header = sInNonPaymentUpdate.Header
         Me.InNonPaymentUpdate = sInNonPaymentUpdate.Update
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim trans As MySqlTransaction = Nothing
@@ -1353,7 +1353,7 @@ Public Class InNonPaymentUpdateDC
                 End Try
 
             Case "SQLEXPRESS"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim trans As SqlTransaction = Nothing
@@ -1439,7 +1439,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQLite As New SQLiteConnection(strConString)
                 Dim objCmdSQLite As New SQLiteCommand
                 Dim trans As SQLiteTransaction = Nothing
@@ -1535,16 +1535,16 @@ Public Class InNonPaymentUpdateDC
                       ByRef strUserID As String, _
                       ByRef strMessageType As String) _
     Implements [Shared].Interfaces.IInNonPaymentUpdate.Update
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
 
         Me.InNonPayment = sInNonPaymentUpdate.InNonPayment
         Me.Refund = sInNonPaymentUpdate.Refund
         Me.Amendment = sInNonPaymentUpdate.Amendment
         Me.Header = sInNonPaymentUpdate.Header
         Me.InNonPaymentUpdate = sInNonPaymentUpdate.Update
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim trans As MySqlTransaction = Nothing
@@ -1623,7 +1623,7 @@ Public Class InNonPaymentUpdateDC
                 End Try
 
             Case "SQLEXPRESS"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim trans As SqlTransaction = Nothing
@@ -1706,7 +1706,7 @@ Public Class InNonPaymentUpdateDC
                     Throw (objExcep)
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim objConSQLite As New SQLiteConnection(strConString)
                 Dim objCmdSQLite As New SQLiteCommand
                 Dim trans As SQLiteTransaction = Nothing
@@ -1794,12 +1794,12 @@ Public Class InNonPaymentUpdateDC
     ''' then hold no table.
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As System.Data.DataSet Implements [Shared].Interfaces.IInNonPaymentUpdate.LoadRecords
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
                 Try
@@ -1824,8 +1824,8 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLEXPRESS"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConSQL As New SqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
                 Try
@@ -1862,7 +1862,7 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqliteAdapter As New SQLiteDataAdapter(sqliteDb)
@@ -1900,12 +1900,12 @@ Public Class InNonPaymentUpdateDC
     ''' Like the three-argument LoadRecords, with Message_Status added to the filter.
     ''' </summary>
     Public Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String) As System.Data.DataSet Implements [Shared].Interfaces.IInNonPaymentUpdate.LoadRecords
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
                 Try
@@ -1931,8 +1931,8 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLEXPRESS"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConSQL As New SqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
                 Try
@@ -1968,7 +1968,7 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqliteAdapter As New SQLiteDataAdapter(sqliteDb)
@@ -2013,12 +2013,12 @@ Public Class InNonPaymentUpdateDC
                                 ByVal strMessageStatus As String, _
                                 ByVal dteDateFrom As Date, _
                                 ByVal dteDateTo As Date) As System.Data.DataSet Implements [Shared].Interfaces.IInNonPaymentUpdate.LoadRecords
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
                 ' This widens the range to whole days. From moves to 00:00:00 and To to 23:59:59
@@ -2058,8 +2058,8 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLEXPRESS"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConSQL As New SqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
                 ' The same whole-day widening is done before the Try, so the bounds are set before
@@ -2106,7 +2106,7 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqliteAdapter As New SQLiteDataAdapter(sqliteDb)
@@ -2166,12 +2166,12 @@ Public Class InNonPaymentUpdateDC
                                 ByVal strMessageType As String, _
                                 ByVal dteDateFrom As Date, _
                                 ByVal dteDateTo As Date) As System.Data.DataSet Implements [Shared].Interfaces.IInNonPaymentUpdate.LoadAllRecords
-        Dim strSqlConnection = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType = CalnoRixRegReader.getDatabaseType
         Dim dsHeader As New DataSet
-        Select Case strSqlConnection
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConMySQL As New MySqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConMySQL As New MySqlConnection(strConString)
                 Dim objCmdMySQL As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCmdMySQL)
                 ' Whole-day range again. The time part of From is zeroed and To is pushed to
@@ -2207,8 +2207,8 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLEXPRESS"
-                Dim objConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
-                Dim objConSQL As New SqlConnection(objConString)
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
+                Dim objConSQL As New SqlConnection(strConString)
                 Dim objCmdSQL As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCmdSQL)
                 ' The bounds are widened to full days before binding, so the time portions of the
@@ -2252,7 +2252,7 @@ Public Class InNonPaymentUpdateDC
                     Throw objExcep
                 End Try
             Case "SQLite"
-                Dim strConString As String = CalnoRixRegReader.getConnString(strSqlConnection, "")
+                Dim strConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqliteConn As New SQLiteConnection(strConString)
                 Dim sqliteDb As New SQLiteCommand
                 Dim sqliteAdapter As New SQLiteDataAdapter(sqliteDb)
