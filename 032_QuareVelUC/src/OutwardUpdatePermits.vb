@@ -73,10 +73,10 @@ Public Class OutwardUpdatePermits : Inherits List(Of OutwardUpdatePermit)
     Private Sub Load(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
 
         Try
-            Dim dbConnection As IOutwardUpdatePermit = New OutwardUpdatePermitDC
-            Dim dsPermits As DataSet = dbConnection.LoadRecords(strCRNumber, strUserID, strMessageType)
+            Dim objOutwardUpdatePermitDC As IOutwardUpdatePermit = New OutwardUpdatePermitDC
+            Dim dsPermits As DataSet = objOutwardUpdatePermitDC.LoadRecords(strCRNumber, strUserID, strMessageType)
 
-            dbConnection = Nothing
+            objOutwardUpdatePermitDC = Nothing
 
             ' Only the first table of the DataSet is read, and an empty table leaves the list
             ' unchanged. Convert.ToString turns DBNull into an empty string, so Trim does not fail
@@ -105,10 +105,10 @@ Public Class OutwardUpdatePermits : Inherits List(Of OutwardUpdatePermit)
                      ByVal dteDateFrom As Date, ByVal dteDateTo As Date, ByVal objProgressBar As System.Windows.Forms.ToolStripProgressBar)
 
         Try
-            Dim dbConnection As IOutwardUpdatePermit = New OutwardUpdatePermitDC
-            Dim dsPermits As DataSet = dbConnection.LoadRecords(strCRNumber, strUserID, strMessageType, dteDateFrom, dteDateTo)
+            Dim objOutwardUpdatePermitDC As IOutwardUpdatePermit = New OutwardUpdatePermitDC
+            Dim dsPermits As DataSet = objOutwardUpdatePermitDC.LoadRecords(strCRNumber, strUserID, strMessageType, dteDateFrom, dteDateTo)
 
-            dbConnection = Nothing
+            objOutwardUpdatePermitDC = Nothing
 
             ' Maximum is set to the row count, but Value, Minimum and Step are left to the caller.
             ' With Value 0 and Step 1, 40 rows move the bar from 0 to 40, and zero rows set
@@ -137,10 +137,10 @@ Public Class OutwardUpdatePermits : Inherits List(Of OutwardUpdatePermit)
     Private Sub Load(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String)
 
         Try
-            Dim dbConnection As IOutwardUpdatePermit = New OutwardUpdatePermitDC
-            Dim dsPermits As DataSet = dbConnection.LoadRecords(strCRNumber, strUserID, strMessageType, strMessageStatus)
+            Dim objOutwardUpdatePermitDC As IOutwardUpdatePermit = New OutwardUpdatePermitDC
+            Dim dsPermits As DataSet = objOutwardUpdatePermitDC.LoadRecords(strCRNumber, strUserID, strMessageType, strMessageStatus)
 
-            dbConnection = Nothing
+            objOutwardUpdatePermitDC = Nothing
 
             For Each dRow As DataRow In dsPermits.Tables(0).Rows
 
@@ -168,10 +168,10 @@ Public Class OutwardUpdatePermits : Inherits List(Of OutwardUpdatePermit)
                     ByVal strImporterName1 As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date)
 
         Try
-            Dim dbConnection As IOutwardUpdatePermit = New OutwardUpdatePermitDC
-            Dim dsPermits As DataSet = dbConnection.LoadProxy(strCRNumber, strUserID, strMessageType, strPermitApprovalCode, strImporterName1, dtePermitApprovalDateTo, dtePermitApprovalDateFrom)
+            Dim objOutwardUpdatePermitDC As IOutwardUpdatePermit = New OutwardUpdatePermitDC
+            Dim dsPermits As DataSet = objOutwardUpdatePermitDC.LoadProxy(strCRNumber, strUserID, strMessageType, strPermitApprovalCode, strImporterName1, dtePermitApprovalDateTo, dtePermitApprovalDateFrom)
 
-            dbConnection = Nothing
+            objOutwardUpdatePermitDC = Nothing
 
             For Each dRow As DataRow In dsPermits.Tables(0).Rows
 
@@ -201,11 +201,11 @@ Public Class OutwardUpdatePermits : Inherits List(Of OutwardUpdatePermit)
                     ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date, ByRef objProgressBar As System.Windows.Forms.ToolStripProgressBar)
 
         Try
-            Dim dbConnection As IOutwardUpdatePermit = New OutwardUpdatePermitDC
-            Dim dsPermits As DataSet = dbConnection.LoadProxy(strCRNumber, strJobNumber, strUserID, strMessageType, strDeclarationType, strImporterName, strInCarrierAgent, strExporterName, strOutCarrierAgent, _
+            Dim objOutwardUpdatePermitDC As IOutwardUpdatePermit = New OutwardUpdatePermitDC
+            Dim dsPermits As DataSet = objOutwardUpdatePermitDC.LoadProxy(strCRNumber, strJobNumber, strUserID, strMessageType, strDeclarationType, strImporterName, strInCarrierAgent, strExporterName, strOutCarrierAgent, _
                                                              strInFlightNumber, strOutFlightNumber, strInVesselName, strOutVesselName, dtePermitApprovalDateFrom, dtePermitApprovalDateTo)
 
-            dbConnection = Nothing
+            objOutwardUpdatePermitDC = Nothing
             ' As in the other progress overload, Maximum is the row count and each row advances
             ' the bar by the caller's Step.
             objProgressBar.Maximum = dsPermits.Tables(0).Rows.Count
@@ -237,10 +237,10 @@ Public Class OutwardUpdatePermits : Inherits List(Of OutwardUpdatePermit)
                     ByVal strPermitNumber As String, ByVal strJobNumberReference As String, ByVal dtePermitApprovalDateFrom As Date, ByVal dtePermitApprovalDateTo As Date)
 
         Try
-            Dim dbConnection As IOutwardUpdatePermit = New OutwardUpdatePermitDC
-            Dim dsPermits As DataSet = dbConnection.LoadProxy(strCRNumber, strJobNumber, strUserID, strMessageType, strPermitNumber, strJobNumberReference, dtePermitApprovalDateFrom, dtePermitApprovalDateTo)
+            Dim objOutwardUpdatePermitDC As IOutwardUpdatePermit = New OutwardUpdatePermitDC
+            Dim dsPermits As DataSet = objOutwardUpdatePermitDC.LoadProxy(strCRNumber, strJobNumber, strUserID, strMessageType, strPermitNumber, strJobNumberReference, dtePermitApprovalDateFrom, dtePermitApprovalDateTo)
 
-            dbConnection = Nothing
+            objOutwardUpdatePermitDC = Nothing
 
             For Each dRow As DataRow In dsPermits.Tables(0).Rows
 
