@@ -158,12 +158,11 @@ Public Class InPayments
     ''' regard to case. Only the header fields listed below are copied.
     ''' </summary>
     Public Function GetItem(ByVal key As Object) As InPayment
-        Dim Dataset As InPayments = Me
         ' When nothing matches, this blank InPayment is returned, never Nothing, so callers
         ' must check its fields to tell that no item was found.
         Dim objInbox As New InPayment
         Try
-            For Each objInPayment As InPayment In Dataset
+            For Each objInPayment As InPayment In Me
                 If (objInPayment.Header.JobNumber.ToLower & objInPayment.Header.CRNumber.ToLower & objInPayment.Header.UserID.ToLower & objInPayment.Header.MessageType.ToLower) = CType(key, String).ToLower Then
                     ' Only the three key fields are trimmed. The other header fields are
                     ' copied as stored.

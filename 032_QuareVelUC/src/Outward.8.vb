@@ -451,12 +451,11 @@ Public Class Outwards
     ''' Outward is returned rather than Nothing.
     ''' </summary>
     Public Function GetItem(ByVal key As Object) As Outward
-        Dim objOutwards As Outwards = Me
         ' Created before the search so an unmatched key still returns an object.
         Dim objOutward As New Outward
 
         Try
-            For Each tmpOutward As Outward In objOutwards
+            For Each tmpOutward As Outward In Me
                 If tmpOutward.Header.JobNumber.ToLower & _
                    tmpOutward.Header.CRNumber.ToLower & _
                    tmpOutward.Header.UserID.ToLower & _
