@@ -449,11 +449,6 @@ Public Class ItemCASCProduct : Inherits TradEConnectUC.BusinessBase
 
     Public Sub Update()
 
-        Dim fintOriginalJobNumber As String
-        Dim fintOriginalCRNumber As String
-        Dim fintOriginalUserID As String
-        Dim fintOriginalItemNumber As Integer
-        Dim fintOriginalSequenceNumber As Integer
         Dim fintItemCASCProductAdditionalsIndex As Integer
         Dim fobjItemCASCProductAdditional As [Shared].Structures.structItemCASCProductAdditional
         Dim fclsItemCASCProductAdditionals As ItemCASCProductAdditional
@@ -463,12 +458,6 @@ Public Class ItemCASCProduct : Inherits TradEConnectUC.BusinessBase
 
             ' Like Save, this does nothing unless the object has no broken rules and has changed.
             If mobjRules.Count = 0 AndAlso mblnDirty Then
-
-                fintOriginalJobNumber = mstrUserID
-                fintOriginalCRNumber = mstrCRNumber
-                fintOriginalUserID = mstrUserID
-                fintOriginalItemNumber = mintItemNumber
-                fintOriginalSequenceNumber = mintSequenceNumber
 
                 msItemCASCProduct.CASCProductCode = mstrCASCProductCode
                 msItemCASCProduct.CASCProductQuantity = mdblCASCProductQuantity
