@@ -222,23 +222,23 @@ Public Class ErrorMessages
 
     Public Function GetItem(key As Object) As ErrorMessage
         ' When nothing matches, this empty ErrorMessage is returned, never Nothing.
-        Dim existingOrderDetail As New ErrorMessage
+        Dim objErrorMessage As New ErrorMessage
         Try
 
-            For Each orderDetail As ErrorMessage In Me
+            For Each objItem As ErrorMessage In Me
 
                 ' Only the search key is lowered, so a stored Key containing capital letters never
                 ' matches.
-                If orderDetail.Key = CStr(key).ToLower Then
+                If objItem.Key = CStr(key).ToLower Then
                     ' Only StatusMessage is carried over from the matching item. No other property
                     ' is set on the result.
-                    existingOrderDetail.StatusMessage = orderDetail.StatusMessage
+                    objErrorMessage.StatusMessage = objItem.StatusMessage
                     Exit For
                 End If
 
             Next
 
-            Return existingOrderDetail
+            Return objErrorMessage
         Catch exError As Exception
             Throw exError
         End Try
