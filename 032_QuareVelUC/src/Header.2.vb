@@ -93,15 +93,15 @@ Public Class HeaderMgr
             ByVal strUserID As String)
         Try
             Dim objHeaderDC As Interfaces.IHeader = New HeaderDC
-            Dim strHeader As Structures.structHeader =
+            Dim sHeader As Structures.structHeader =
                 objHeaderDC.Load(strJobNumber, strCRNumber, strUserID)
             objHeaderDC = Nothing
             ' The same concatenation is passed here and assigned to Key below. Keep the two in
             ' step if the key format changes.
             Dim objUCRB As Header = New Header(
-                strHeader.JobNumber.Trim +
-                strHeader.CRNumber.Trim +
-                strHeader.UserID.Trim)
+                sHeader.JobNumber.Trim +
+                sHeader.CRNumber.Trim +
+                sHeader.UserID.Trim)
 
             With objUCRB
                 ' Every field is assigned between Loading = True and Loading = False. Put any
@@ -110,48 +110,48 @@ Public Class HeaderMgr
                 ' The parts are joined with no separator. For example, "J1 ", "C2" and " U3"
                 ' give "J1C2U3".
                 .Key =
-                    strHeader.JobNumber.Trim +
-                    strHeader.CRNumber.Trim +
-                    strHeader.UserID.Trim
-                .JobNumber = strHeader.JobNumber.Trim
-                .CRNumber = strHeader.CRNumber.Trim
-                .UserID = strHeader.UserID.Trim
-                .UCRID = strHeader.UCRID.Trim
-                .UCRDate = strHeader.UCRDate.Trim
-                .UCRSequence = strHeader.UCRSequence.Trim
-                .DeclarantID = strHeader.DeclarantID.Trim
-                .IssuingAuthorityID = strHeader.IssuingAuthorityID.Trim
-                .MessageType = strHeader.MessageType.Trim
-                .DeclarationType = strHeader.DeclarationType.Trim
-                .ApplicationType = strHeader.ApplicationType.Trim
+                    sHeader.JobNumber.Trim +
+                    sHeader.CRNumber.Trim +
+                    sHeader.UserID.Trim
+                .JobNumber = sHeader.JobNumber.Trim
+                .CRNumber = sHeader.CRNumber.Trim
+                .UserID = sHeader.UserID.Trim
+                .UCRID = sHeader.UCRID.Trim
+                .UCRDate = sHeader.UCRDate.Trim
+                .UCRSequence = sHeader.UCRSequence.Trim
+                .DeclarantID = sHeader.DeclarantID.Trim
+                .IssuingAuthorityID = sHeader.IssuingAuthorityID.Trim
+                .MessageType = sHeader.MessageType.Trim
+                .DeclarationType = sHeader.DeclarationType.Trim
+                .ApplicationType = sHeader.ApplicationType.Trim
                 ' Fields without Trim, such as the indicators and the two date values, are
                 ' copied unchanged.
-                .DeclarationIndicator = strHeader.DeclarationIndicator
-                .PreviousPermitNumber = strHeader.PreviousPermitNumber.Trim
-                .CertificateAdditionalInformation1 = strHeader.CertificateAdditionalInformation1.Trim
-                .CertificateAdditionalInformation2 = strHeader.CertificateAdditionalInformation2.Trim
-                .CertificateAdditionalInformation3 = strHeader.CertificateAdditionalInformation3.Trim
-                .CertificateAdditionalInformation4 = strHeader.CertificateAdditionalInformation4.Trim
-                .CertificateAdditionalInformation5 = strHeader.CertificateAdditionalInformation5.Trim
-                .AdditionalRecipientID1 = strHeader.AdditionalRecipientID1.Trim
-                .AdditionalRecipientID2 = strHeader.AdditionalRecipientID2.Trim
-                .AdditionalRecipientID3 = strHeader.AdditionalRecipientID3.Trim
-                .BankerGuaranteeCode = strHeader.BankerGuaranteeCode.Trim
-                .CancellationReasonCode = strHeader.CancellationReasonCode.Trim
-                .StrategicGoodsIndicator = strHeader.StrategicGoodsIndicator
-                .SeastoreGoodsIndicator = strHeader.SeastoreGoodsIndicator
-                .WithCOIndicator = strHeader.WithCOIndicator
-                .CompleteIndicator = strHeader.CompleteIndicator
-                .TaskID = strHeader.TaskID.Trim
-                .TimeStamp = strHeader.TimeStamp
-                .SubmissionDatetime = strHeader.SubmissionDatetime
-                .DutyExemptionIndicator = strHeader.DutyExemptionIndicator
+                .DeclarationIndicator = sHeader.DeclarationIndicator
+                .PreviousPermitNumber = sHeader.PreviousPermitNumber.Trim
+                .CertificateAdditionalInformation1 = sHeader.CertificateAdditionalInformation1.Trim
+                .CertificateAdditionalInformation2 = sHeader.CertificateAdditionalInformation2.Trim
+                .CertificateAdditionalInformation3 = sHeader.CertificateAdditionalInformation3.Trim
+                .CertificateAdditionalInformation4 = sHeader.CertificateAdditionalInformation4.Trim
+                .CertificateAdditionalInformation5 = sHeader.CertificateAdditionalInformation5.Trim
+                .AdditionalRecipientID1 = sHeader.AdditionalRecipientID1.Trim
+                .AdditionalRecipientID2 = sHeader.AdditionalRecipientID2.Trim
+                .AdditionalRecipientID3 = sHeader.AdditionalRecipientID3.Trim
+                .BankerGuaranteeCode = sHeader.BankerGuaranteeCode.Trim
+                .CancellationReasonCode = sHeader.CancellationReasonCode.Trim
+                .StrategicGoodsIndicator = sHeader.StrategicGoodsIndicator
+                .SeastoreGoodsIndicator = sHeader.SeastoreGoodsIndicator
+                .WithCOIndicator = sHeader.WithCOIndicator
+                .CompleteIndicator = sHeader.CompleteIndicator
+                .TaskID = sHeader.TaskID.Trim
+                .TimeStamp = sHeader.TimeStamp
+                .SubmissionDatetime = sHeader.SubmissionDatetime
+                .DutyExemptionIndicator = sHeader.DutyExemptionIndicator
                 .Loading = False
             End With
             ' Added only after Loading is reset. A record whose key is already in the store
             ' makes Add throw.
             Add(objUCRB)
-            strHeader = Nothing
+            sHeader = Nothing
         Catch ex As Exception
             Throw ex
         End Try
@@ -165,58 +165,58 @@ Public Class HeaderMgr
             ByVal strUserID As String, ByVal strMessageType As String)
         Try
             Dim objHeaderDC As Interfaces.IHeader = New HeaderDC
-            Dim strHeader As Structures.structHeader =
+            Dim sHeader As Structures.structHeader =
                 objHeaderDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
             objHeaderDC = Nothing
             Dim objUCRB As Header = New Header(
-                strHeader.JobNumber.Trim +
-                strHeader.CRNumber.Trim +
-                strHeader.UserID.Trim +
-                strHeader.MessageType.Trim)
+                sHeader.JobNumber.Trim +
+                sHeader.CRNumber.Trim +
+                sHeader.UserID.Trim +
+                sHeader.MessageType.Trim)
 
             With objUCRB
                 .Loading = True
                 ' For example, "J1", "C2", "U3" and "M4" give "J1C2U3M4".
                 .Key =
-                    strHeader.JobNumber.Trim +
-                    strHeader.CRNumber.Trim +
-                    strHeader.UserID.Trim +
-                    strHeader.MessageType.Trim
-                .JobNumber = strHeader.JobNumber.Trim
-                .CRNumber = strHeader.CRNumber.Trim
-                .UserID = strHeader.UserID.Trim
-                .UCRID = strHeader.UCRID.Trim
-                .UCRDate = strHeader.UCRDate.Trim
-                .UCRSequence = strHeader.UCRSequence.Trim
-                .DeclarantID = strHeader.DeclarantID.Trim
-                .IssuingAuthorityID = strHeader.IssuingAuthorityID.Trim
-                .MessageType = strHeader.MessageType.Trim
-                .DeclarationType = strHeader.DeclarationType.Trim
-                .ApplicationType = strHeader.ApplicationType.Trim
-                .DeclarationIndicator = strHeader.DeclarationIndicator
-                .PreviousPermitNumber = strHeader.PreviousPermitNumber.Trim
-                .CertificateAdditionalInformation1 = strHeader.CertificateAdditionalInformation1.Trim
-                .CertificateAdditionalInformation2 = strHeader.CertificateAdditionalInformation2.Trim
-                .CertificateAdditionalInformation3 = strHeader.CertificateAdditionalInformation3.Trim
-                .CertificateAdditionalInformation4 = strHeader.CertificateAdditionalInformation4.Trim
-                .CertificateAdditionalInformation5 = strHeader.CertificateAdditionalInformation5.Trim
-                .AdditionalRecipientID1 = strHeader.AdditionalRecipientID1.Trim
-                .AdditionalRecipientID2 = strHeader.AdditionalRecipientID2.Trim
-                .AdditionalRecipientID3 = strHeader.AdditionalRecipientID3.Trim
-                .BankerGuaranteeCode = strHeader.BankerGuaranteeCode.Trim
-                .CancellationReasonCode = strHeader.CancellationReasonCode.Trim
-                .StrategicGoodsIndicator = strHeader.StrategicGoodsIndicator
-                .SeastoreGoodsIndicator = strHeader.SeastoreGoodsIndicator
-                .WithCOIndicator = strHeader.WithCOIndicator
-                .CompleteIndicator = strHeader.CompleteIndicator
-                .TaskID = strHeader.TaskID.Trim
-                .TimeStamp = strHeader.TimeStamp
-                .SubmissionDatetime = strHeader.SubmissionDatetime
-                .DutyExemptionIndicator = strHeader.DutyExemptionIndicator
+                    sHeader.JobNumber.Trim +
+                    sHeader.CRNumber.Trim +
+                    sHeader.UserID.Trim +
+                    sHeader.MessageType.Trim
+                .JobNumber = sHeader.JobNumber.Trim
+                .CRNumber = sHeader.CRNumber.Trim
+                .UserID = sHeader.UserID.Trim
+                .UCRID = sHeader.UCRID.Trim
+                .UCRDate = sHeader.UCRDate.Trim
+                .UCRSequence = sHeader.UCRSequence.Trim
+                .DeclarantID = sHeader.DeclarantID.Trim
+                .IssuingAuthorityID = sHeader.IssuingAuthorityID.Trim
+                .MessageType = sHeader.MessageType.Trim
+                .DeclarationType = sHeader.DeclarationType.Trim
+                .ApplicationType = sHeader.ApplicationType.Trim
+                .DeclarationIndicator = sHeader.DeclarationIndicator
+                .PreviousPermitNumber = sHeader.PreviousPermitNumber.Trim
+                .CertificateAdditionalInformation1 = sHeader.CertificateAdditionalInformation1.Trim
+                .CertificateAdditionalInformation2 = sHeader.CertificateAdditionalInformation2.Trim
+                .CertificateAdditionalInformation3 = sHeader.CertificateAdditionalInformation3.Trim
+                .CertificateAdditionalInformation4 = sHeader.CertificateAdditionalInformation4.Trim
+                .CertificateAdditionalInformation5 = sHeader.CertificateAdditionalInformation5.Trim
+                .AdditionalRecipientID1 = sHeader.AdditionalRecipientID1.Trim
+                .AdditionalRecipientID2 = sHeader.AdditionalRecipientID2.Trim
+                .AdditionalRecipientID3 = sHeader.AdditionalRecipientID3.Trim
+                .BankerGuaranteeCode = sHeader.BankerGuaranteeCode.Trim
+                .CancellationReasonCode = sHeader.CancellationReasonCode.Trim
+                .StrategicGoodsIndicator = sHeader.StrategicGoodsIndicator
+                .SeastoreGoodsIndicator = sHeader.SeastoreGoodsIndicator
+                .WithCOIndicator = sHeader.WithCOIndicator
+                .CompleteIndicator = sHeader.CompleteIndicator
+                .TaskID = sHeader.TaskID.Trim
+                .TimeStamp = sHeader.TimeStamp
+                .SubmissionDatetime = sHeader.SubmissionDatetime
+                .DutyExemptionIndicator = sHeader.DutyExemptionIndicator
                 .Loading = False
             End With
             Add(objUCRB)
-            strHeader = Nothing
+            sHeader = Nothing
         Catch ex As Exception
             Throw ex
         End Try
@@ -275,59 +275,59 @@ Public Class HeaderList
             ByVal strUserID As String)
         Try
             Dim objHeaderDC As Interfaces.IHeader = New HeaderDC
-            Dim strHeader As Structures.structHeader =
+            Dim sHeader As Structures.structHeader =
                 objHeaderDC.Load(strJobNumber, strCRNumber, strUserID)
             objHeaderDC = Nothing
             ' The constructor argument and Key use the same three-part concatenation and must
             ' stay in step.
             Dim objHeader As Header = New Header(
-                strHeader.JobNumber.Trim +
-                strHeader.CRNumber.Trim +
-                strHeader.UserID.Trim)
+                sHeader.JobNumber.Trim +
+                sHeader.CRNumber.Trim +
+                sHeader.UserID.Trim)
 
             With objHeader
                 .Loading = True
                 .Key =
-                    strHeader.JobNumber.Trim +
-                    strHeader.CRNumber.Trim +
-                    strHeader.UserID.Trim
-                .JobNumber = strHeader.JobNumber.Trim
-                .CRNumber = strHeader.CRNumber.Trim
-                .UserID = strHeader.UserID.Trim
-                .UCRID = strHeader.UCRID.Trim
-                .UCRDate = strHeader.UCRDate.Trim
-                .UCRSequence = strHeader.UCRSequence.Trim
-                .DeclarantID = strHeader.DeclarantID.Trim
-                .IssuingAuthorityID = strHeader.IssuingAuthorityID.Trim
-                .MessageType = strHeader.MessageType.Trim
-                .DeclarationType = strHeader.DeclarationType.Trim
-                .ApplicationType = strHeader.ApplicationType.Trim
-                .DeclarationIndicator = strHeader.DeclarationIndicator
-                .PreviousPermitNumber = strHeader.PreviousPermitNumber.Trim
-                .CertificateAdditionalInformation1 = strHeader.CertificateAdditionalInformation1.Trim
-                .CertificateAdditionalInformation2 = strHeader.CertificateAdditionalInformation2.Trim
-                .CertificateAdditionalInformation3 = strHeader.CertificateAdditionalInformation3.Trim
-                .CertificateAdditionalInformation4 = strHeader.CertificateAdditionalInformation4.Trim
-                .CertificateAdditionalInformation5 = strHeader.CertificateAdditionalInformation5.Trim
-                .AdditionalRecipientID1 = strHeader.AdditionalRecipientID1.Trim
-                .AdditionalRecipientID2 = strHeader.AdditionalRecipientID2.Trim
-                .AdditionalRecipientID3 = strHeader.AdditionalRecipientID3.Trim
-                .BankerGuaranteeCode = strHeader.BankerGuaranteeCode.Trim
-                .CancellationReasonCode = strHeader.CancellationReasonCode.Trim
-                .StrategicGoodsIndicator = strHeader.StrategicGoodsIndicator
-                .SeastoreGoodsIndicator = strHeader.SeastoreGoodsIndicator
-                .WithCOIndicator = strHeader.WithCOIndicator
-                .CompleteIndicator = strHeader.CompleteIndicator
-                .TaskID = strHeader.TaskID.Trim
-                .TimeStamp = strHeader.TimeStamp
-                .SubmissionDatetime = strHeader.SubmissionDatetime
-                .DutyExemptionIndicator = strHeader.DutyExemptionIndicator
+                    sHeader.JobNumber.Trim +
+                    sHeader.CRNumber.Trim +
+                    sHeader.UserID.Trim
+                .JobNumber = sHeader.JobNumber.Trim
+                .CRNumber = sHeader.CRNumber.Trim
+                .UserID = sHeader.UserID.Trim
+                .UCRID = sHeader.UCRID.Trim
+                .UCRDate = sHeader.UCRDate.Trim
+                .UCRSequence = sHeader.UCRSequence.Trim
+                .DeclarantID = sHeader.DeclarantID.Trim
+                .IssuingAuthorityID = sHeader.IssuingAuthorityID.Trim
+                .MessageType = sHeader.MessageType.Trim
+                .DeclarationType = sHeader.DeclarationType.Trim
+                .ApplicationType = sHeader.ApplicationType.Trim
+                .DeclarationIndicator = sHeader.DeclarationIndicator
+                .PreviousPermitNumber = sHeader.PreviousPermitNumber.Trim
+                .CertificateAdditionalInformation1 = sHeader.CertificateAdditionalInformation1.Trim
+                .CertificateAdditionalInformation2 = sHeader.CertificateAdditionalInformation2.Trim
+                .CertificateAdditionalInformation3 = sHeader.CertificateAdditionalInformation3.Trim
+                .CertificateAdditionalInformation4 = sHeader.CertificateAdditionalInformation4.Trim
+                .CertificateAdditionalInformation5 = sHeader.CertificateAdditionalInformation5.Trim
+                .AdditionalRecipientID1 = sHeader.AdditionalRecipientID1.Trim
+                .AdditionalRecipientID2 = sHeader.AdditionalRecipientID2.Trim
+                .AdditionalRecipientID3 = sHeader.AdditionalRecipientID3.Trim
+                .BankerGuaranteeCode = sHeader.BankerGuaranteeCode.Trim
+                .CancellationReasonCode = sHeader.CancellationReasonCode.Trim
+                .StrategicGoodsIndicator = sHeader.StrategicGoodsIndicator
+                .SeastoreGoodsIndicator = sHeader.SeastoreGoodsIndicator
+                .WithCOIndicator = sHeader.WithCOIndicator
+                .CompleteIndicator = sHeader.CompleteIndicator
+                .TaskID = sHeader.TaskID.Trim
+                .TimeStamp = sHeader.TimeStamp
+                .SubmissionDatetime = sHeader.SubmissionDatetime
+                .DutyExemptionIndicator = sHeader.DutyExemptionIndicator
                 .Loading = False
             End With
             ' Added only after every field is set and Loading is False, so listeners receive a
             ' complete record.
             Add(objHeader)
-            strHeader = Nothing
+            sHeader = Nothing
         Catch ex As Exception
             Throw ex
         End Try
@@ -337,58 +337,58 @@ Public Class HeaderList
             ByVal strUserID As String, ByVal strMessageType As String)
         Try
             Dim objHeaderDC As Interfaces.IHeader = New HeaderDC
-            Dim strHeader As Structures.structHeader =
+            Dim sHeader As Structures.structHeader =
                 objHeaderDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
             objHeaderDC = Nothing
             ' The four-part key includes MessageType, for example "J1C2U3M4".
             Dim objHeader As Header = New Header(
-                strHeader.JobNumber.Trim +
-                strHeader.CRNumber.Trim +
-                strHeader.UserID.Trim +
-                strHeader.MessageType.Trim)
+                sHeader.JobNumber.Trim +
+                sHeader.CRNumber.Trim +
+                sHeader.UserID.Trim +
+                sHeader.MessageType.Trim)
 
             With objHeader
                 .Loading = True
                 .Key =
-                    strHeader.JobNumber.Trim +
-                    strHeader.CRNumber.Trim +
-                    strHeader.UserID.Trim +
-                    strHeader.MessageType.Trim
-                .JobNumber = strHeader.JobNumber.Trim
-                .CRNumber = strHeader.CRNumber.Trim
-                .UserID = strHeader.UserID.Trim
-                .UCRID = strHeader.UCRID.Trim
-                .UCRDate = strHeader.UCRDate.Trim
-                .UCRSequence = strHeader.UCRSequence.Trim
-                .DeclarantID = strHeader.DeclarantID.Trim
-                .IssuingAuthorityID = strHeader.IssuingAuthorityID.Trim
-                .MessageType = strHeader.MessageType.Trim
-                .DeclarationType = strHeader.DeclarationType.Trim
-                .ApplicationType = strHeader.ApplicationType.Trim
-                .DeclarationIndicator = strHeader.DeclarationIndicator
-                .PreviousPermitNumber = strHeader.PreviousPermitNumber.Trim
-                .CertificateAdditionalInformation1 = strHeader.CertificateAdditionalInformation1.Trim
-                .CertificateAdditionalInformation2 = strHeader.CertificateAdditionalInformation2.Trim
-                .CertificateAdditionalInformation3 = strHeader.CertificateAdditionalInformation3.Trim
-                .CertificateAdditionalInformation4 = strHeader.CertificateAdditionalInformation4.Trim
-                .CertificateAdditionalInformation5 = strHeader.CertificateAdditionalInformation5.Trim
-                .AdditionalRecipientID1 = strHeader.AdditionalRecipientID1.Trim
-                .AdditionalRecipientID2 = strHeader.AdditionalRecipientID2.Trim
-                .AdditionalRecipientID3 = strHeader.AdditionalRecipientID3.Trim
-                .BankerGuaranteeCode = strHeader.BankerGuaranteeCode.Trim
-                .CancellationReasonCode = strHeader.CancellationReasonCode.Trim
-                .StrategicGoodsIndicator = strHeader.StrategicGoodsIndicator
-                .SeastoreGoodsIndicator = strHeader.SeastoreGoodsIndicator
-                .WithCOIndicator = strHeader.WithCOIndicator
-                .CompleteIndicator = strHeader.CompleteIndicator
-                .TaskID = strHeader.TaskID.Trim
-                .TimeStamp = strHeader.TimeStamp
-                .SubmissionDatetime = strHeader.SubmissionDatetime
-                .DutyExemptionIndicator = strHeader.DutyExemptionIndicator
+                    sHeader.JobNumber.Trim +
+                    sHeader.CRNumber.Trim +
+                    sHeader.UserID.Trim +
+                    sHeader.MessageType.Trim
+                .JobNumber = sHeader.JobNumber.Trim
+                .CRNumber = sHeader.CRNumber.Trim
+                .UserID = sHeader.UserID.Trim
+                .UCRID = sHeader.UCRID.Trim
+                .UCRDate = sHeader.UCRDate.Trim
+                .UCRSequence = sHeader.UCRSequence.Trim
+                .DeclarantID = sHeader.DeclarantID.Trim
+                .IssuingAuthorityID = sHeader.IssuingAuthorityID.Trim
+                .MessageType = sHeader.MessageType.Trim
+                .DeclarationType = sHeader.DeclarationType.Trim
+                .ApplicationType = sHeader.ApplicationType.Trim
+                .DeclarationIndicator = sHeader.DeclarationIndicator
+                .PreviousPermitNumber = sHeader.PreviousPermitNumber.Trim
+                .CertificateAdditionalInformation1 = sHeader.CertificateAdditionalInformation1.Trim
+                .CertificateAdditionalInformation2 = sHeader.CertificateAdditionalInformation2.Trim
+                .CertificateAdditionalInformation3 = sHeader.CertificateAdditionalInformation3.Trim
+                .CertificateAdditionalInformation4 = sHeader.CertificateAdditionalInformation4.Trim
+                .CertificateAdditionalInformation5 = sHeader.CertificateAdditionalInformation5.Trim
+                .AdditionalRecipientID1 = sHeader.AdditionalRecipientID1.Trim
+                .AdditionalRecipientID2 = sHeader.AdditionalRecipientID2.Trim
+                .AdditionalRecipientID3 = sHeader.AdditionalRecipientID3.Trim
+                .BankerGuaranteeCode = sHeader.BankerGuaranteeCode.Trim
+                .CancellationReasonCode = sHeader.CancellationReasonCode.Trim
+                .StrategicGoodsIndicator = sHeader.StrategicGoodsIndicator
+                .SeastoreGoodsIndicator = sHeader.SeastoreGoodsIndicator
+                .WithCOIndicator = sHeader.WithCOIndicator
+                .CompleteIndicator = sHeader.CompleteIndicator
+                .TaskID = sHeader.TaskID.Trim
+                .TimeStamp = sHeader.TimeStamp
+                .SubmissionDatetime = sHeader.SubmissionDatetime
+                .DutyExemptionIndicator = sHeader.DutyExemptionIndicator
                 .Loading = False
             End With
             Add(objHeader)
-            strHeader = Nothing
+            sHeader = Nothing
         Catch ex As Exception
             Throw ex
         End Try
@@ -535,59 +535,59 @@ Public Class Headers : Inherits List(Of Header)
            ByVal strUserID As String)
         Try
             Dim objHeaderDC As Interfaces.IHeader = New HeaderDC
-            Dim strHeader As Structures.structHeader =
+            Dim sHeader As Structures.structHeader =
                 objHeaderDC.Load(strJobNumber, strCRNumber, strUserID)
             objHeaderDC = Nothing
             ' The constructor argument and Key use the same three-part concatenation and must
             ' stay in step.
             Dim objUCRB As Header = New Header(
-                strHeader.JobNumber.Trim +
-                strHeader.CRNumber.Trim +
-                strHeader.UserID.Trim)
+                sHeader.JobNumber.Trim +
+                sHeader.CRNumber.Trim +
+                sHeader.UserID.Trim)
 
             ' Every field is assigned between Loading = True and Loading = False. Put any new
             ' field inside this span.
             With objUCRB
                 .Loading = True
                 .Key =
-                    strHeader.JobNumber.Trim +
-                    strHeader.CRNumber.Trim +
-                    strHeader.UserID.Trim
-                .JobNumber = strHeader.JobNumber.Trim
-                .CRNumber = strHeader.CRNumber.Trim
-                .UserID = strHeader.UserID.Trim
-                .UCRID = strHeader.UCRID.Trim
-                .UCRDate = strHeader.UCRDate.Trim
-                .UCRSequence = strHeader.UCRSequence.Trim
-                .DeclarantID = strHeader.DeclarantID.Trim
-                .IssuingAuthorityID = strHeader.IssuingAuthorityID.Trim
-                .MessageType = strHeader.MessageType.Trim
-                .DeclarationType = strHeader.DeclarationType.Trim
-                .ApplicationType = strHeader.ApplicationType.Trim
-                .DeclarationIndicator = strHeader.DeclarationIndicator
-                .PreviousPermitNumber = strHeader.PreviousPermitNumber.Trim
-                .CertificateAdditionalInformation1 = strHeader.CertificateAdditionalInformation1.Trim
-                .CertificateAdditionalInformation2 = strHeader.CertificateAdditionalInformation2.Trim
-                .CertificateAdditionalInformation3 = strHeader.CertificateAdditionalInformation3.Trim
-                .CertificateAdditionalInformation4 = strHeader.CertificateAdditionalInformation4.Trim
-                .CertificateAdditionalInformation5 = strHeader.CertificateAdditionalInformation5.Trim
-                .AdditionalRecipientID1 = strHeader.AdditionalRecipientID1.Trim
-                .AdditionalRecipientID2 = strHeader.AdditionalRecipientID2.Trim
-                .AdditionalRecipientID3 = strHeader.AdditionalRecipientID3.Trim
-                .BankerGuaranteeCode = strHeader.BankerGuaranteeCode.Trim
-                .CancellationReasonCode = strHeader.CancellationReasonCode.Trim
-                .StrategicGoodsIndicator = strHeader.StrategicGoodsIndicator
-                .SeastoreGoodsIndicator = strHeader.SeastoreGoodsIndicator
-                .WithCOIndicator = strHeader.WithCOIndicator
-                .CompleteIndicator = strHeader.CompleteIndicator
-                .TaskID = strHeader.TaskID.Trim
-                .TimeStamp = strHeader.TimeStamp
-                .SubmissionDatetime = strHeader.SubmissionDatetime
-                .DutyExemptionIndicator = strHeader.DutyExemptionIndicator
+                    sHeader.JobNumber.Trim +
+                    sHeader.CRNumber.Trim +
+                    sHeader.UserID.Trim
+                .JobNumber = sHeader.JobNumber.Trim
+                .CRNumber = sHeader.CRNumber.Trim
+                .UserID = sHeader.UserID.Trim
+                .UCRID = sHeader.UCRID.Trim
+                .UCRDate = sHeader.UCRDate.Trim
+                .UCRSequence = sHeader.UCRSequence.Trim
+                .DeclarantID = sHeader.DeclarantID.Trim
+                .IssuingAuthorityID = sHeader.IssuingAuthorityID.Trim
+                .MessageType = sHeader.MessageType.Trim
+                .DeclarationType = sHeader.DeclarationType.Trim
+                .ApplicationType = sHeader.ApplicationType.Trim
+                .DeclarationIndicator = sHeader.DeclarationIndicator
+                .PreviousPermitNumber = sHeader.PreviousPermitNumber.Trim
+                .CertificateAdditionalInformation1 = sHeader.CertificateAdditionalInformation1.Trim
+                .CertificateAdditionalInformation2 = sHeader.CertificateAdditionalInformation2.Trim
+                .CertificateAdditionalInformation3 = sHeader.CertificateAdditionalInformation3.Trim
+                .CertificateAdditionalInformation4 = sHeader.CertificateAdditionalInformation4.Trim
+                .CertificateAdditionalInformation5 = sHeader.CertificateAdditionalInformation5.Trim
+                .AdditionalRecipientID1 = sHeader.AdditionalRecipientID1.Trim
+                .AdditionalRecipientID2 = sHeader.AdditionalRecipientID2.Trim
+                .AdditionalRecipientID3 = sHeader.AdditionalRecipientID3.Trim
+                .BankerGuaranteeCode = sHeader.BankerGuaranteeCode.Trim
+                .CancellationReasonCode = sHeader.CancellationReasonCode.Trim
+                .StrategicGoodsIndicator = sHeader.StrategicGoodsIndicator
+                .SeastoreGoodsIndicator = sHeader.SeastoreGoodsIndicator
+                .WithCOIndicator = sHeader.WithCOIndicator
+                .CompleteIndicator = sHeader.CompleteIndicator
+                .TaskID = sHeader.TaskID.Trim
+                .TimeStamp = sHeader.TimeStamp
+                .SubmissionDatetime = sHeader.SubmissionDatetime
+                .DutyExemptionIndicator = sHeader.DutyExemptionIndicator
                 .Loading = False
             End With
             Add(objUCRB)
-            strHeader = Nothing
+            sHeader = Nothing
         Catch ex As Exception
             Throw ex
         End Try
@@ -597,58 +597,58 @@ Public Class Headers : Inherits List(Of Header)
             ByVal strUserID As String, ByVal strMessageType As String)
         Try
             Dim objHeaderDC As Interfaces.IHeader = New HeaderDC
-            Dim strHeader As Structures.structHeader =
+            Dim sHeader As Structures.structHeader =
                 objHeaderDC.Load(strJobNumber, strCRNumber, strUserID, strMessageType)
             objHeaderDC = Nothing
             ' The four-part key includes MessageType, for example "J1C2U3M4".
             Dim objUCRB As Header = New Header(
-                strHeader.JobNumber.Trim +
-                strHeader.CRNumber.Trim +
-                strHeader.UserID.Trim +
-                strHeader.MessageType.Trim)
+                sHeader.JobNumber.Trim +
+                sHeader.CRNumber.Trim +
+                sHeader.UserID.Trim +
+                sHeader.MessageType.Trim)
 
             With objUCRB
                 .Loading = True
                 .Key =
-                    strHeader.JobNumber.Trim +
-                    strHeader.CRNumber.Trim +
-                    strHeader.UserID.Trim +
-                    strHeader.MessageType.Trim
-                .JobNumber = strHeader.JobNumber.Trim
-                .CRNumber = strHeader.CRNumber.Trim
-                .UserID = strHeader.UserID.Trim
-                .UCRID = strHeader.UCRID.Trim
-                .UCRDate = strHeader.UCRDate.Trim
-                .UCRSequence = strHeader.UCRSequence.Trim
-                .DeclarantID = strHeader.DeclarantID.Trim
-                .IssuingAuthorityID = strHeader.IssuingAuthorityID.Trim
-                .MessageType = strHeader.MessageType.Trim
-                .DeclarationType = strHeader.DeclarationType.Trim
-                .ApplicationType = strHeader.ApplicationType.Trim
-                .DeclarationIndicator = strHeader.DeclarationIndicator
-                .PreviousPermitNumber = strHeader.PreviousPermitNumber.Trim
-                .CertificateAdditionalInformation1 = strHeader.CertificateAdditionalInformation1.Trim
-                .CertificateAdditionalInformation2 = strHeader.CertificateAdditionalInformation2.Trim
-                .CertificateAdditionalInformation3 = strHeader.CertificateAdditionalInformation3.Trim
-                .CertificateAdditionalInformation4 = strHeader.CertificateAdditionalInformation4.Trim
-                .CertificateAdditionalInformation5 = strHeader.CertificateAdditionalInformation5.Trim
-                .AdditionalRecipientID1 = strHeader.AdditionalRecipientID1.Trim
-                .AdditionalRecipientID2 = strHeader.AdditionalRecipientID2.Trim
-                .AdditionalRecipientID3 = strHeader.AdditionalRecipientID3.Trim
-                .BankerGuaranteeCode = strHeader.BankerGuaranteeCode.Trim
-                .CancellationReasonCode = strHeader.CancellationReasonCode.Trim
-                .StrategicGoodsIndicator = strHeader.StrategicGoodsIndicator
-                .SeastoreGoodsIndicator = strHeader.SeastoreGoodsIndicator
-                .WithCOIndicator = strHeader.WithCOIndicator
-                .CompleteIndicator = strHeader.CompleteIndicator
-                .TaskID = strHeader.TaskID.Trim
-                .TimeStamp = strHeader.TimeStamp
-                .SubmissionDatetime = strHeader.SubmissionDatetime
-                .DutyExemptionIndicator = strHeader.DutyExemptionIndicator
+                    sHeader.JobNumber.Trim +
+                    sHeader.CRNumber.Trim +
+                    sHeader.UserID.Trim +
+                    sHeader.MessageType.Trim
+                .JobNumber = sHeader.JobNumber.Trim
+                .CRNumber = sHeader.CRNumber.Trim
+                .UserID = sHeader.UserID.Trim
+                .UCRID = sHeader.UCRID.Trim
+                .UCRDate = sHeader.UCRDate.Trim
+                .UCRSequence = sHeader.UCRSequence.Trim
+                .DeclarantID = sHeader.DeclarantID.Trim
+                .IssuingAuthorityID = sHeader.IssuingAuthorityID.Trim
+                .MessageType = sHeader.MessageType.Trim
+                .DeclarationType = sHeader.DeclarationType.Trim
+                .ApplicationType = sHeader.ApplicationType.Trim
+                .DeclarationIndicator = sHeader.DeclarationIndicator
+                .PreviousPermitNumber = sHeader.PreviousPermitNumber.Trim
+                .CertificateAdditionalInformation1 = sHeader.CertificateAdditionalInformation1.Trim
+                .CertificateAdditionalInformation2 = sHeader.CertificateAdditionalInformation2.Trim
+                .CertificateAdditionalInformation3 = sHeader.CertificateAdditionalInformation3.Trim
+                .CertificateAdditionalInformation4 = sHeader.CertificateAdditionalInformation4.Trim
+                .CertificateAdditionalInformation5 = sHeader.CertificateAdditionalInformation5.Trim
+                .AdditionalRecipientID1 = sHeader.AdditionalRecipientID1.Trim
+                .AdditionalRecipientID2 = sHeader.AdditionalRecipientID2.Trim
+                .AdditionalRecipientID3 = sHeader.AdditionalRecipientID3.Trim
+                .BankerGuaranteeCode = sHeader.BankerGuaranteeCode.Trim
+                .CancellationReasonCode = sHeader.CancellationReasonCode.Trim
+                .StrategicGoodsIndicator = sHeader.StrategicGoodsIndicator
+                .SeastoreGoodsIndicator = sHeader.SeastoreGoodsIndicator
+                .WithCOIndicator = sHeader.WithCOIndicator
+                .CompleteIndicator = sHeader.CompleteIndicator
+                .TaskID = sHeader.TaskID.Trim
+                .TimeStamp = sHeader.TimeStamp
+                .SubmissionDatetime = sHeader.SubmissionDatetime
+                .DutyExemptionIndicator = sHeader.DutyExemptionIndicator
                 .Loading = False
             End With
             Add(objUCRB)
-            strHeader = Nothing
+            sHeader = Nothing
         Catch ex As Exception
             Throw ex
         End Try
