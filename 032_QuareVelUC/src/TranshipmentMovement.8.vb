@@ -248,23 +248,23 @@ Public Class TranshipmentMovements
 
     Private Sub Load(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
         Dim dtr As DataRow
-        Dim dtaTable As DataSet
+        Dim dsRecords As DataSet
         Dim dc As ITranshipmentMovement
         Dim bo As TranshipmentMovement
 
         Try
             dc = New TranshipmentMovementDC()
-            dtaTable = dc.LoadRecords(strCRNumber, strUserID, strMessageType)
+            dsRecords = dc.LoadRecords(strCRNumber, strUserID, strMessageType)
             dc = Nothing
 
-            For Each dtr In dtaTable.Tables(0).Rows
+            For Each dtr In dsRecords.Tables(0).Rows
                 bo = New TranshipmentMovement()
                 ' Only the four key columns are read from each row. The rest of the record
                 ' comes from LoadRecord.
                 bo.LoadRecord(CStr(dtr("Job_Number")).Trim, CStr(dtr("CR_Number")).Trim, CStr(dtr("User_ID")).Trim, CStr(dtr("Message_Type")).Trim)
                 Me.Add(bo)
             Next
-            dtaTable = Nothing
+            dsRecords = Nothing
 
         Catch ex As Exception
             Throw ex
@@ -273,21 +273,21 @@ Public Class TranshipmentMovements
 
     Private Sub Load(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String)
         Dim dtr As DataRow
-        Dim dtaTable As DataSet
+        Dim dsRecords As DataSet
         Dim dc As ITranshipmentMovement
         Dim bo As TranshipmentMovement
 
         Try
             dc = New TranshipmentMovementDC()
-            dtaTable = dc.LoadRecords(strCRNumber, strUserID, strMessageType, strMessageStatus)
+            dsRecords = dc.LoadRecords(strCRNumber, strUserID, strMessageType, strMessageStatus)
             dc = Nothing
 
-            For Each dtr In dtaTable.Tables(0).Rows
+            For Each dtr In dsRecords.Tables(0).Rows
                 bo = New TranshipmentMovement()
                 bo.LoadRecord(CStr(dtr("Job_Number")).Trim, CStr(dtr("CR_Number")).Trim, CStr(dtr("User_ID")).Trim, CStr(dtr("Message_Type")).Trim)
                 Me.Add(bo)
             Next
-            dtaTable = Nothing
+            dsRecords = Nothing
 
         Catch ex As Exception
             Throw ex
@@ -296,25 +296,25 @@ Public Class TranshipmentMovements
 
     Private Sub Load(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strMessageStatus As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date, ByRef objProgressBar As ToolStripProgressBar)
         Dim dtr As DataRow
-        Dim dtaTable As DataSet
+        Dim dsRecords As DataSet
         Dim dc As ITranshipmentMovement
         Dim bo As TranshipmentMovement
 
         Try
             dc = New TranshipmentMovementDC()
-            dtaTable = dc.LoadRecords(strCRNumber, strUserID, strMessageType, strMessageStatus, dteDateFrom, dteDateTo)
+            dsRecords = dc.LoadRecords(strCRNumber, strUserID, strMessageType, strMessageStatus, dteDateFrom, dteDateTo)
             dc = Nothing
             ' Maximum is set to the row count before the loop so that one PerformStep per row
             ' fills the bar. Value is not reset here, and each step adds the bar's Step
             ' setting.
-            objProgressBar.Maximum = dtaTable.Tables(0).Rows.Count
-            For Each dtr In dtaTable.Tables(0).Rows
+            objProgressBar.Maximum = dsRecords.Tables(0).Rows.Count
+            For Each dtr In dsRecords.Tables(0).Rows
                 bo = New TranshipmentMovement()
                 bo.LoadRecord(CStr(dtr("Job_Number")).Trim, CStr(dtr("CR_Number")).Trim, CStr(dtr("User_ID")).Trim, CStr(dtr("Message_Type")).Trim)
                 Me.Add(bo)
                 objProgressBar.PerformStep()
             Next
-            dtaTable = Nothing
+            dsRecords = Nothing
 
         Catch ex As Exception
             Throw ex
