@@ -262,7 +262,7 @@ Public Class Amendment
         mbolCompleteIndicator = msAmendment.CompleteIndicator
         mstrTaskID = msAmendment.TaskID
         mdteTimeStamp = msAmendment.TimeStamp
-        Dim objExtentioReason As AmendmentReasons = Nothing
+        Dim objExtensionReason As AmendmentReasons = Nothing
         ' Each list is cleared before refilling, so calling LoadRecord or Rollback again does not
         ' duplicate entries. The clear and refill happen on the current collection instance, so a
         ' reference obtained from the getter sees the reload.
@@ -270,45 +270,45 @@ Public Class Amendment
         If Not msAmendment.ExtensionReason Is Nothing Then
             ' A zero-length array gives an upper bound of -1, so the loop body never runs.
             For intIndex As Integer = 0 To CInt(msAmendment.ExtensionReason.Length) - 1
-                objExtentioReason = New AmendmentReasons
-                objExtentioReason.JobNumber = msAmendment.ExtensionReason(intIndex).JobNumber
-                objExtentioReason.CRNumber = msAmendment.ExtensionReason(intIndex).CRNumber
-                objExtentioReason.UserID = msAmendment.ExtensionReason(intIndex).UserID
-                objExtentioReason.SequenceNumber = msAmendment.ExtensionReason(intIndex).SequenceNumber
-                objExtentioReason.Qualifier = msAmendment.ExtensionReason(intIndex).Qualifier
-                objExtentioReason.Reason = msAmendment.ExtensionReason(intIndex).Reason
-                objExtentioReason.NewSegment = msAmendment.ExtensionReason(intIndex).NewSegment
-                objExtentioReason.ApprovalCode = msAmendment.ExtensionReason(intIndex).ApprovalCode
-                objExtentioReason.CompleteIndicator = msAmendment.ExtensionReason(intIndex).CompleteIndicator
-                objExtentioReason.TaskID = msAmendment.ExtensionReason(intIndex).TaskID
-                objExtentioReason.TimeStamp = msAmendment.ExtensionReason(intIndex).TimeStamp
-                Me.mobjExtensionReasonsS.Add(objExtentioReason)
-                objExtentioReason = Nothing
+                objExtensionReason = New AmendmentReasons
+                objExtensionReason.JobNumber = msAmendment.ExtensionReason(intIndex).JobNumber
+                objExtensionReason.CRNumber = msAmendment.ExtensionReason(intIndex).CRNumber
+                objExtensionReason.UserID = msAmendment.ExtensionReason(intIndex).UserID
+                objExtensionReason.SequenceNumber = msAmendment.ExtensionReason(intIndex).SequenceNumber
+                objExtensionReason.Qualifier = msAmendment.ExtensionReason(intIndex).Qualifier
+                objExtensionReason.Reason = msAmendment.ExtensionReason(intIndex).Reason
+                objExtensionReason.NewSegment = msAmendment.ExtensionReason(intIndex).NewSegment
+                objExtensionReason.ApprovalCode = msAmendment.ExtensionReason(intIndex).ApprovalCode
+                objExtensionReason.CompleteIndicator = msAmendment.ExtensionReason(intIndex).CompleteIndicator
+                objExtensionReason.TaskID = msAmendment.ExtensionReason(intIndex).TaskID
+                objExtensionReason.TimeStamp = msAmendment.ExtensionReason(intIndex).TimeStamp
+                Me.mobjExtensionReasonsS.Add(objExtensionReason)
+                objExtensionReason = Nothing
             Next intIndex
         End If
-        objExtentioReason = Nothing
+        objExtensionReason = Nothing
 
-        Dim objAmendmentResaons As AmendmentReasons = Nothing
+        Dim objAmendmentReasons As AmendmentReasons = Nothing
         mobjAmendmentReasonsS.Clear()
         If Not msAmendment.AmendmentReason Is Nothing Then
             For intIndex As Integer = 0 To CInt(msAmendment.AmendmentReason.Length) - 1
-                objAmendmentResaons = New AmendmentReasons
-                objAmendmentResaons.JobNumber = msAmendment.AmendmentReason(intIndex).JobNumber
-                objAmendmentResaons.CRNumber = msAmendment.AmendmentReason(intIndex).CRNumber
-                objAmendmentResaons.UserID = msAmendment.AmendmentReason(intIndex).UserID
-                objAmendmentResaons.SequenceNumber = msAmendment.AmendmentReason(intIndex).SequenceNumber
-                objAmendmentResaons.Qualifier = msAmendment.AmendmentReason(intIndex).Qualifier
-                objAmendmentResaons.Reason = msAmendment.AmendmentReason(intIndex).Reason
-                objAmendmentResaons.NewSegment = msAmendment.AmendmentReason(intIndex).NewSegment
-                objAmendmentResaons.ApprovalCode = msAmendment.AmendmentReason(intIndex).ApprovalCode
-                objAmendmentResaons.CompleteIndicator = msAmendment.AmendmentReason(intIndex).CompleteIndicator
-                objAmendmentResaons.TaskID = msAmendment.AmendmentReason(intIndex).TaskID
-                objAmendmentResaons.TimeStamp = msAmendment.AmendmentReason(intIndex).TimeStamp
-                mobjAmendmentReasonsS.Add(objAmendmentResaons)
-                objAmendmentResaons = Nothing
+                objAmendmentReasons = New AmendmentReasons
+                objAmendmentReasons.JobNumber = msAmendment.AmendmentReason(intIndex).JobNumber
+                objAmendmentReasons.CRNumber = msAmendment.AmendmentReason(intIndex).CRNumber
+                objAmendmentReasons.UserID = msAmendment.AmendmentReason(intIndex).UserID
+                objAmendmentReasons.SequenceNumber = msAmendment.AmendmentReason(intIndex).SequenceNumber
+                objAmendmentReasons.Qualifier = msAmendment.AmendmentReason(intIndex).Qualifier
+                objAmendmentReasons.Reason = msAmendment.AmendmentReason(intIndex).Reason
+                objAmendmentReasons.NewSegment = msAmendment.AmendmentReason(intIndex).NewSegment
+                objAmendmentReasons.ApprovalCode = msAmendment.AmendmentReason(intIndex).ApprovalCode
+                objAmendmentReasons.CompleteIndicator = msAmendment.AmendmentReason(intIndex).CompleteIndicator
+                objAmendmentReasons.TaskID = msAmendment.AmendmentReason(intIndex).TaskID
+                objAmendmentReasons.TimeStamp = msAmendment.AmendmentReason(intIndex).TimeStamp
+                mobjAmendmentReasonsS.Add(objAmendmentReasons)
+                objAmendmentReasons = Nothing
             Next intIndex
         End If
-        objAmendmentResaons = Nothing
+        objAmendmentReasons = Nothing
 
         Dim objSCInfo As UpdatePermitSCInformation = Nothing
         mobjSCUpdateInformations.Clear()
@@ -382,8 +382,8 @@ Public Class Amendment
 
 
 
-            Dim objExtentioReason As AmendmentReasons = Nothing
-            Dim sExtentioReason As structAmendmentReasons = Nothing
+            Dim objExtensionReason As AmendmentReasons = Nothing
+            Dim sExtensionReason As structAmendmentReasons = Nothing
             ' When the collection is empty, Count - 1 is -1, and ReDim with an upper bound of -1
             ' yields a zero-length array rather than Nothing. For example, 0 items gives
             ' ExtensionReason.Length = 0. LoadObject handles both an empty array and Nothing by
@@ -392,47 +392,47 @@ Public Class Amendment
             Dim intIndex As Integer = 0
             ' Array positions follow the collection's enumeration order. LoadObject rebuilds the
             ' list in array order, so the order survives a save and reload.
-            For Each objExtentioReason In mobjExtensionReasonsS
-                sExtentioReason = New structAmendmentReasons
-                sExtentioReason.JobNumber = objExtentioReason.JobNumber
-                sExtentioReason.CRNumber = objExtentioReason.CRNumber
-                sExtentioReason.UserID = objExtentioReason.UserID
-                sExtentioReason.SequenceNumber = objExtentioReason.SequenceNumber
-                sExtentioReason.Qualifier = objExtentioReason.Qualifier
-                sExtentioReason.Reason = objExtentioReason.Reason
-                sExtentioReason.NewSegment = objExtentioReason.NewSegment
-                sExtentioReason.ApprovalCode = objExtentioReason.ApprovalCode
-                sExtentioReason.CompleteIndicator = objExtentioReason.CompleteIndicator
-                sExtentioReason.TaskID = objExtentioReason.TaskID
-                sExtentioReason.TimeStamp = objExtentioReason.TimeStamp
-                msAmendment.ExtensionReason(intIndex) = sExtentioReason
-                sExtentioReason = Nothing
+            For Each objExtensionReason In mobjExtensionReasonsS
+                sExtensionReason = New structAmendmentReasons
+                sExtensionReason.JobNumber = objExtensionReason.JobNumber
+                sExtensionReason.CRNumber = objExtensionReason.CRNumber
+                sExtensionReason.UserID = objExtensionReason.UserID
+                sExtensionReason.SequenceNumber = objExtensionReason.SequenceNumber
+                sExtensionReason.Qualifier = objExtensionReason.Qualifier
+                sExtensionReason.Reason = objExtensionReason.Reason
+                sExtensionReason.NewSegment = objExtensionReason.NewSegment
+                sExtensionReason.ApprovalCode = objExtensionReason.ApprovalCode
+                sExtensionReason.CompleteIndicator = objExtensionReason.CompleteIndicator
+                sExtensionReason.TaskID = objExtensionReason.TaskID
+                sExtensionReason.TimeStamp = objExtensionReason.TimeStamp
+                msAmendment.ExtensionReason(intIndex) = sExtensionReason
+                sExtensionReason = Nothing
                 intIndex += 1
             Next
-            objExtentioReason = Nothing
-            sExtentioReason = Nothing
-            Dim objAmendmentResaons As AmendmentReasons = Nothing
+            objExtensionReason = Nothing
+            sExtensionReason = Nothing
+            Dim objAmendmentReasons As AmendmentReasons = Nothing
             Dim sAmendmentRegions As structAmendmentReasons = Nothing
             ReDim msAmendment.AmendmentReason(mobjAmendmentReasonsS.Count - 1)
             intIndex = 0
-            For Each objAmendmentResaons In Me.mobjAmendmentReasonsS
+            For Each objAmendmentReasons In Me.mobjAmendmentReasonsS
                 sAmendmentRegions = New structAmendmentReasons
-                sAmendmentRegions.JobNumber = objAmendmentResaons.JobNumber
-                sAmendmentRegions.CRNumber = objAmendmentResaons.CRNumber
-                sAmendmentRegions.UserID = objAmendmentResaons.UserID
-                sAmendmentRegions.SequenceNumber = objAmendmentResaons.SequenceNumber
-                sAmendmentRegions.Qualifier = objAmendmentResaons.Qualifier
-                sAmendmentRegions.Reason = objAmendmentResaons.Reason
-                sAmendmentRegions.NewSegment = objAmendmentResaons.NewSegment
-                sAmendmentRegions.ApprovalCode = objAmendmentResaons.ApprovalCode
-                sAmendmentRegions.CompleteIndicator = objAmendmentResaons.CompleteIndicator
-                sAmendmentRegions.TaskID = objAmendmentResaons.TaskID
-                sAmendmentRegions.TimeStamp = objAmendmentResaons.TimeStamp
+                sAmendmentRegions.JobNumber = objAmendmentReasons.JobNumber
+                sAmendmentRegions.CRNumber = objAmendmentReasons.CRNumber
+                sAmendmentRegions.UserID = objAmendmentReasons.UserID
+                sAmendmentRegions.SequenceNumber = objAmendmentReasons.SequenceNumber
+                sAmendmentRegions.Qualifier = objAmendmentReasons.Qualifier
+                sAmendmentRegions.Reason = objAmendmentReasons.Reason
+                sAmendmentRegions.NewSegment = objAmendmentReasons.NewSegment
+                sAmendmentRegions.ApprovalCode = objAmendmentReasons.ApprovalCode
+                sAmendmentRegions.CompleteIndicator = objAmendmentReasons.CompleteIndicator
+                sAmendmentRegions.TaskID = objAmendmentReasons.TaskID
+                sAmendmentRegions.TimeStamp = objAmendmentReasons.TimeStamp
                 msAmendment.AmendmentReason(intIndex) = sAmendmentRegions
                 sAmendmentRegions = Nothing
                 intIndex += 1
             Next
-            objAmendmentResaons = Nothing
+            objAmendmentReasons = Nothing
             sAmendmentRegions = Nothing
             Dim objSCInfo As UpdatePermitSCInformation = Nothing
             Dim sSCInfo As structUpdatePermitSCInformation = Nothing
@@ -499,53 +499,53 @@ Public Class Amendment
 
 
 
-            Dim objExtentioReason As AmendmentReasons = Nothing
-            Dim sExtentioReason As structAmendmentReasons = Nothing
+            Dim objExtensionReason As AmendmentReasons = Nothing
+            Dim sExtensionReason As structAmendmentReasons = Nothing
             ' An empty list produces a zero-length array here too, so Update with no extension
             ' reasons sends an empty array rather than Nothing.
             ReDim msAmendment.ExtensionReason(Me.mobjExtensionReasonsS.Count - 1)
             Dim intIndex As Integer = 0
-            For Each objExtentioReason In mobjExtensionReasonsS
-                sExtentioReason = New structAmendmentReasons
-                sExtentioReason.JobNumber = objExtentioReason.JobNumber
-                sExtentioReason.CRNumber = objExtentioReason.CRNumber
-                sExtentioReason.UserID = objExtentioReason.UserID
-                sExtentioReason.SequenceNumber = objExtentioReason.SequenceNumber
-                sExtentioReason.Qualifier = objExtentioReason.Qualifier
-                sExtentioReason.Reason = objExtentioReason.Reason
-                sExtentioReason.NewSegment = objExtentioReason.NewSegment
-                sExtentioReason.ApprovalCode = objExtentioReason.ApprovalCode
-                sExtentioReason.CompleteIndicator = objExtentioReason.CompleteIndicator
-                sExtentioReason.TaskID = objExtentioReason.TaskID
-                sExtentioReason.TimeStamp = objExtentioReason.TimeStamp
-                msAmendment.ExtensionReason(intIndex) = sExtentioReason
-                sExtentioReason = Nothing
+            For Each objExtensionReason In mobjExtensionReasonsS
+                sExtensionReason = New structAmendmentReasons
+                sExtensionReason.JobNumber = objExtensionReason.JobNumber
+                sExtensionReason.CRNumber = objExtensionReason.CRNumber
+                sExtensionReason.UserID = objExtensionReason.UserID
+                sExtensionReason.SequenceNumber = objExtensionReason.SequenceNumber
+                sExtensionReason.Qualifier = objExtensionReason.Qualifier
+                sExtensionReason.Reason = objExtensionReason.Reason
+                sExtensionReason.NewSegment = objExtensionReason.NewSegment
+                sExtensionReason.ApprovalCode = objExtensionReason.ApprovalCode
+                sExtensionReason.CompleteIndicator = objExtensionReason.CompleteIndicator
+                sExtensionReason.TaskID = objExtensionReason.TaskID
+                sExtensionReason.TimeStamp = objExtensionReason.TimeStamp
+                msAmendment.ExtensionReason(intIndex) = sExtensionReason
+                sExtensionReason = Nothing
                 intIndex += 1
             Next
-            objExtentioReason = Nothing
-            sExtentioReason = Nothing
-            Dim objAmendmentResaons As AmendmentReasons = Nothing
+            objExtensionReason = Nothing
+            sExtensionReason = Nothing
+            Dim objAmendmentReasons As AmendmentReasons = Nothing
             Dim sAmendmentRegions As structAmendmentReasons = Nothing
             ReDim msAmendment.AmendmentReason(mobjAmendmentReasonsS.Count - 1)
             intIndex = 0
-            For Each objAmendmentResaons In Me.mobjAmendmentReasonsS
+            For Each objAmendmentReasons In Me.mobjAmendmentReasonsS
                 sAmendmentRegions = New structAmendmentReasons
-                sAmendmentRegions.JobNumber = objAmendmentResaons.JobNumber
-                sAmendmentRegions.CRNumber = objAmendmentResaons.CRNumber
-                sAmendmentRegions.UserID = objAmendmentResaons.UserID
-                sAmendmentRegions.SequenceNumber = objAmendmentResaons.SequenceNumber
-                sAmendmentRegions.Qualifier = objAmendmentResaons.Qualifier
-                sAmendmentRegions.Reason = objAmendmentResaons.Reason
-                sAmendmentRegions.NewSegment = objAmendmentResaons.NewSegment
-                sAmendmentRegions.ApprovalCode = objAmendmentResaons.ApprovalCode
-                sAmendmentRegions.CompleteIndicator = objAmendmentResaons.CompleteIndicator
-                sAmendmentRegions.TaskID = objAmendmentResaons.TaskID
-                sAmendmentRegions.TimeStamp = objAmendmentResaons.TimeStamp
+                sAmendmentRegions.JobNumber = objAmendmentReasons.JobNumber
+                sAmendmentRegions.CRNumber = objAmendmentReasons.CRNumber
+                sAmendmentRegions.UserID = objAmendmentReasons.UserID
+                sAmendmentRegions.SequenceNumber = objAmendmentReasons.SequenceNumber
+                sAmendmentRegions.Qualifier = objAmendmentReasons.Qualifier
+                sAmendmentRegions.Reason = objAmendmentReasons.Reason
+                sAmendmentRegions.NewSegment = objAmendmentReasons.NewSegment
+                sAmendmentRegions.ApprovalCode = objAmendmentReasons.ApprovalCode
+                sAmendmentRegions.CompleteIndicator = objAmendmentReasons.CompleteIndicator
+                sAmendmentRegions.TaskID = objAmendmentReasons.TaskID
+                sAmendmentRegions.TimeStamp = objAmendmentReasons.TimeStamp
                 msAmendment.AmendmentReason(intIndex) = sAmendmentRegions
                 sAmendmentRegions = Nothing
                 intIndex += 1
             Next
-            objAmendmentResaons = Nothing
+            objAmendmentReasons = Nothing
             sAmendmentRegions = Nothing
             Dim objSCInfo As UpdatePermitSCInformation = Nothing
             Dim sSCInfo As structUpdatePermitSCInformation = Nothing
