@@ -324,8 +324,8 @@ Partial Public Class ItemCASCProductDC
                            ' below must match these markers exactly, while the other branches use
                            ' @.
                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
-                           .Parameters.Add("?CR_Number", CStr(strCRNumber))
-                           .Parameters.Add("?User_ID", CStr(strUserID))
+                           .Parameters.Add("?CR_Number", strCRNumber)
+                           .Parameters.Add("?User_ID", strUserID)
                        End With
                        ' The connection is already open, so Fill leaves it open, and the explicit
                        ' Close below is what releases it.
@@ -354,8 +354,8 @@ Partial Public Class ItemCASCProductDC
                            ' WITH(NOLOCK) reads without taking shared locks, so rows written by
                            ' transactions that have not yet committed can appear in the result.
                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
-                           .Parameters.AddWithValue("@CR_Number", CStr(strCRNumber))
-                           .Parameters.AddWithValue("@User_ID", CStr(strUserID))
+                           .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                           .Parameters.AddWithValue("@User_ID", strUserID)
                        End With
                        pSqlDataAdapter.Fill(dsTed)
                        pSQLCommand = Nothing
@@ -387,8 +387,8 @@ Partial Public Class ItemCASCProductDC
                            .Connection = mConnection
                            .CommandTimeout = 120
                            .CommandText = "SELECT * FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
-                           .Parameters.AddWithValue("@CR_Number", CStr(strCRNumber))
-                           .Parameters.AddWithValue("@User_ID", CStr(strUserID))
+                           .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                           .Parameters.AddWithValue("@User_ID", strUserID)
                        End With
                        pSQLiteDataAdapter.Fill(dsTed)
                        pSQLCommand = Nothing
@@ -439,11 +439,11 @@ Partial Public Class ItemCASCProductDC
                            .CommandText = "DELETE FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE " &
                                           "(Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Sequence_Number = ?Sequence_Number)"
 
-                           .Parameters.Add("?Job_Number", CStr(strJobNumber))
-                           .Parameters.Add("?CR_Number", CStr(strCRNumber))
-                           .Parameters.Add("?User_ID", CStr(strUserID))
-                           .Parameters.Add("?Item_Number", CInt(intItemNumber))
-                           .Parameters.Add("?Sequence_Number", CInt(intSequenceNumber))
+                           .Parameters.Add("?Job_Number", strJobNumber)
+                           .Parameters.Add("?CR_Number", strCRNumber)
+                           .Parameters.Add("?User_ID", strUserID)
+                           .Parameters.Add("?Item_Number", intItemNumber)
+                           .Parameters.Add("?Sequence_Number", intSequenceNumber)
 
                            .ExecuteNonQuery()
                        End With
@@ -496,11 +496,11 @@ Partial Public Class ItemCASCProductDC
                            .CommandText = "DELETE FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE " &
                                           "(Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Sequence_Number = @Sequence_Number)"
 
-                           .Parameters.AddWithValue("@Job_Number", CStr(strJobNumber))
-                           .Parameters.AddWithValue("@CR_Number", CStr(strCRNumber))
-                           .Parameters.AddWithValue("@User_ID", CStr(strUserID))
-                           .Parameters.AddWithValue("@Item_Number", CInt(intItemNumber))
-                           .Parameters.AddWithValue("@Sequence_Number", CInt(intSequenceNumber))
+                           .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                           .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                           .Parameters.AddWithValue("@User_ID", strUserID)
+                           .Parameters.AddWithValue("@Item_Number", intItemNumber)
+                           .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
 
                            .ExecuteNonQuery()
                        End With
@@ -558,11 +558,11 @@ Partial Public Class ItemCASCProductDC
                            .CommandText = "DELETE FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE " &
                                           "(Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Sequence_Number = @Sequence_Number)"
 
-                           .Parameters.AddWithValue("@Job_Number", CStr(strJobNumber))
-                           .Parameters.AddWithValue("@CR_Number", CStr(strCRNumber))
-                           .Parameters.AddWithValue("@User_ID", CStr(strUserID))
-                           .Parameters.AddWithValue("@Item_Number", CInt(intItemNumber))
-                           .Parameters.AddWithValue("@Sequence_Number", CInt(intSequenceNumber))
+                           .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                           .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                           .Parameters.AddWithValue("@User_ID", strUserID)
+                           .Parameters.AddWithValue("@Item_Number", intItemNumber)
+                           .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
 
                            .ExecuteNonQuery()
                        End With
@@ -614,11 +614,11 @@ Partial Public Class ItemCASCProductDC
 				.CommandText = "DELETE FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE " & _
 							   "(Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number AND Sequence_Number = ?Sequence_Number)"
 
-				.Parameters.Add("?Job_Number", CStr(strJobNumber))
-				.Parameters.Add("?CR_Number", CStr(strCRNumber))
-				.Parameters.Add("?User_ID", CStr(strUserID))
-				.Parameters.Add("?Item_Number", CInt(intItemNumber))
-				.Parameters.Add("?Sequence_Number", CInt(intSequenceNumber))
+				.Parameters.Add("?Job_Number", strJobNumber)
+				.Parameters.Add("?CR_Number", strCRNumber)
+				.Parameters.Add("?User_ID", strUserID)
+				.Parameters.Add("?Item_Number", intItemNumber)
+				.Parameters.Add("?Sequence_Number", intSequenceNumber)
 
 				.ExecuteNonQuery()
 			End With
@@ -654,11 +654,11 @@ Partial Public Class ItemCASCProductDC
 				.CommandText = "DELETE FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE " & _
 							   "(Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Sequence_Number = @Sequence_Number)"
 
-				.Parameters.AddWithValue("@Job_Number", CStr(strJobNumber))
-				.Parameters.AddWithValue("@CR_Number", CStr(strCRNumber))
-				.Parameters.AddWithValue("@User_ID", CStr(strUserID))
-				.Parameters.AddWithValue("@Item_Number", CInt(intItemNumber))
-				.Parameters.AddWithValue("@Sequence_Number", CInt(intSequenceNumber))
+				.Parameters.AddWithValue("@Job_Number", strJobNumber)
+				.Parameters.AddWithValue("@CR_Number", strCRNumber)
+				.Parameters.AddWithValue("@User_ID", strUserID)
+				.Parameters.AddWithValue("@Item_Number", intItemNumber)
+				.Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
 
 				.ExecuteNonQuery()
 			End With
@@ -704,11 +704,11 @@ Partial Public Class ItemCASCProductDC
 				.CommandText = "DELETE FROM TTEC_TED_ITEM_CASC_PRODUCT WHERE " & _
 							   "(Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number AND Sequence_Number = @Sequence_Number)"
 
-				.Parameters.AddWithValue("@Job_Number", CStr(strJobNumber))
-				.Parameters.AddWithValue("@CR_Number", CStr(strCRNumber))
-				.Parameters.AddWithValue("@User_ID", CStr(strUserID))
-				.Parameters.AddWithValue("@Item_Number", CInt(intItemNumber))
-				.Parameters.AddWithValue("@Sequence_Number", CInt(intSequenceNumber))
+				.Parameters.AddWithValue("@Job_Number", strJobNumber)
+				.Parameters.AddWithValue("@CR_Number", strCRNumber)
+				.Parameters.AddWithValue("@User_ID", strUserID)
+				.Parameters.AddWithValue("@Item_Number", intItemNumber)
+				.Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
 
 				.ExecuteNonQuery()
 			End With

@@ -290,10 +290,10 @@ Partial Public Class ItemDC
                 ' Stamps the local time of this call, not sItem.TimeStamp.
                 .Parameters.Add("?Time_Stamp", Date.Now)
                 ' The row key comes from these arguments, not from sItem.
-                .Parameters.Add("?Job_Number", CStr(strJobNumber))
-                .Parameters.Add("?CR_Number", CStr(strCRNumber))
-                .Parameters.Add("?User_ID", CStr(strUserID))
-                .Parameters.Add("?Sequence_Number", CInt(intSequenceNumber))
+                .Parameters.Add("?Job_Number", strJobNumber)
+                .Parameters.Add("?CR_Number", strCRNumber)
+                .Parameters.Add("?User_ID", strUserID)
+                .Parameters.Add("?Sequence_Number", intSequenceNumber)
                 ' The affected-row count is not checked. When no row matches the key, the
                 ' child lists below are still deleted and saved.
                 .ExecuteNonQuery()

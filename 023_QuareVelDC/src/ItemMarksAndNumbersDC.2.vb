@@ -34,9 +34,9 @@ Partial Public Class ItemMarksAndNumbersDC
                         .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                                 " WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
 
-                        .Parameters.Add("?Job_Number", CType(strJobNumber, String))
-                        .Parameters.Add("?CR_Number", CType(strCRNumber, String))
-                        .Parameters.Add("?User_ID", CType(strUserID, String))
+                        .Parameters.Add("?Job_Number", strJobNumber)
+                        .Parameters.Add("?CR_Number", strCRNumber)
+                        .Parameters.Add("?User_ID", strUserID)
                         .ExecuteNonQuery()
                     End With
 
@@ -71,9 +71,9 @@ Partial Public Class ItemMarksAndNumbersDC
 
                         ' AddWithValue infers the SQL type from the .NET value: NVarChar for these
                         ' strings and Int for an Integer item number.
-                        .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                        .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                        .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
+                        .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                        .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                        .Parameters.AddWithValue("@User_ID", strUserID)
                         .ExecuteNonQuery()
                     End With
 
@@ -114,9 +114,9 @@ Partial Public Class ItemMarksAndNumbersDC
                         .CommandTimeout = 120
                         .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                                 " WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
-                        .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                        .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                        .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
+                        .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                        .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                        .Parameters.AddWithValue("@User_ID", strUserID)
                         .ExecuteNonQuery()
                     End With
 
@@ -158,9 +158,9 @@ Partial Public Class ItemMarksAndNumbersDC
                 .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                         " WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
 
-                .Parameters.Add("?Job_Number", CType(strJobNumber, String))
-                .Parameters.Add("?CR_Number", CType(strCRNumber, String))
-                .Parameters.Add("?User_ID", CType(strUserID, String))
+                .Parameters.Add("?Job_Number", strJobNumber)
+                .Parameters.Add("?CR_Number", strCRNumber)
+                .Parameters.Add("?User_ID", strUserID)
                 .ExecuteNonQuery()
             End With
 
@@ -195,9 +195,9 @@ Partial Public Class ItemMarksAndNumbersDC
                 .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                         " WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
 
-                .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
+                .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                .Parameters.AddWithValue("@User_ID", strUserID)
                 .ExecuteNonQuery()
             End With
 
@@ -241,9 +241,9 @@ Partial Public Class ItemMarksAndNumbersDC
                 .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                         " WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
 
-                .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
+                .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                .Parameters.AddWithValue("@User_ID", strUserID)
                 .ExecuteNonQuery()
             End With
 
@@ -287,10 +287,10 @@ Partial Public Class ItemMarksAndNumbersDC
                         .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                                 " WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
 
-                        .Parameters.Add("?Job_Number", CType(strJobNumber, String))
-                        .Parameters.Add("?CR_Number", CType(strCRNumber, String))
-                        .Parameters.Add("?User_ID", CType(strUserID, String))
-                        .Parameters.Add("?Item_Number", CType(intItemNumber, Integer))
+                        .Parameters.Add("?Job_Number", strJobNumber)
+                        .Parameters.Add("?CR_Number", strCRNumber)
+                        .Parameters.Add("?User_ID", strUserID)
+                        .Parameters.Add("?Item_Number", intItemNumber)
                         .ExecuteNonQuery()
                     End With
 
@@ -319,11 +319,11 @@ Partial Public Class ItemMarksAndNumbersDC
                         .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                                 " WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
 
-                        .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                        .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                        .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
+                        .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                        .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                        .Parameters.AddWithValue("@User_ID", strUserID)
                         ' Bound as Int, so Item_Number is compared as a number and not as text.
-                        .Parameters.AddWithValue("@Item_Number", CType(intItemNumber, Integer))
+                        .Parameters.AddWithValue("@Item_Number", intItemNumber)
                         .ExecuteNonQuery()
                     End With
 
@@ -359,10 +359,10 @@ Partial Public Class ItemMarksAndNumbersDC
                         .CommandTimeout = 120
                         .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                                 " WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
-                        .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                        .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                        .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
-                        .Parameters.AddWithValue("@Item_Number", CType(intItemNumber, Integer))
+                        .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                        .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                        .Parameters.AddWithValue("@User_ID", strUserID)
+                        .Parameters.AddWithValue("@Item_Number", intItemNumber)
                         .ExecuteNonQuery()
                     End With
 
@@ -399,10 +399,10 @@ Partial Public Class ItemMarksAndNumbersDC
                 .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                         " WHERE (Job_Number =  ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Item_Number = ?Item_Number)"
 
-                .Parameters.Add("?Job_Number", CType(strJobNumber, String))
-                .Parameters.Add("?CR_Number", CType(strCRNumber, String))
-                .Parameters.Add("?User_ID", CType(strUserID, String))
-                .Parameters.Add("?Item_Number", CType(intItemNumber, Integer))
+                .Parameters.Add("?Job_Number", strJobNumber)
+                .Parameters.Add("?CR_Number", strCRNumber)
+                .Parameters.Add("?User_ID", strUserID)
+                .Parameters.Add("?Item_Number", intItemNumber)
                 .ExecuteNonQuery()
             End With
 
@@ -436,10 +436,10 @@ Partial Public Class ItemMarksAndNumbersDC
                 .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                         " WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
 
-                .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
-                .Parameters.AddWithValue("@Item_Number", CType(intItemNumber, Integer))
+                .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                .Parameters.AddWithValue("@User_ID", strUserID)
+                .Parameters.AddWithValue("@Item_Number", intItemNumber)
                 .ExecuteNonQuery()
             End With
 
@@ -479,10 +479,10 @@ Partial Public Class ItemMarksAndNumbersDC
                 .CommandText = "DELETE FROM TTEC_TED_ITEM_MARKS_AND_NUMBERS" & _
                         " WHERE (Job_Number =  @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Item_Number = @Item_Number)"
 
-                .Parameters.AddWithValue("@Job_Number", CType(strJobNumber, String))
-                .Parameters.AddWithValue("@CR_Number", CType(strCRNumber, String))
-                .Parameters.AddWithValue("@User_ID", CType(strUserID, String))
-                .Parameters.AddWithValue("@Item_Number", CType(intItemNumber, Integer))
+                .Parameters.AddWithValue("@Job_Number", strJobNumber)
+                .Parameters.AddWithValue("@CR_Number", strCRNumber)
+                .Parameters.AddWithValue("@User_ID", strUserID)
+                .Parameters.AddWithValue("@Item_Number", intItemNumber)
                 .ExecuteNonQuery()
             End With
 
