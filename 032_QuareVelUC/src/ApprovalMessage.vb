@@ -291,8 +291,8 @@ Public Class ApprovalMessage
    Private Sub LoadObject(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
       Dim intCounter As Int32
       Dim objStatusMessage As StatusMessage
-      Dim lngUpperBound As Int32
-      Dim lngLowerBound As Int32
+      Dim intUpperBound As Int32
+      Dim intLowerBound As Int32
 
       mobjTradeNetMessage = New TradeNetMessage
       mobjTradeNetMessage.JobNumber = msApprovalMessage.TradeNetMessage.JobNumber
@@ -312,9 +312,9 @@ Public Class ApprovalMessage
 
       ' A null status message array means no lines; nothing is added in that case.
       If (msApprovalMessage.StatusMessage IsNot Nothing) Then
-         lngUpperBound = msApprovalMessage.StatusMessage.Length - 1
-         lngLowerBound = 0
-         For intCounter = lngLowerBound To lngUpperBound
+         intUpperBound = msApprovalMessage.StatusMessage.Length - 1
+         intLowerBound = 0
+         For intCounter = intLowerBound To intUpperBound
             objStatusMessage = New StatusMessage
             objStatusMessage.CompleteIndicator = msApprovalMessage.StatusMessage(intCounter).CompleteIndicator
             objStatusMessage.CRNumber = msApprovalMessage.StatusMessage(intCounter).CRNumber
@@ -394,8 +394,8 @@ Public Class ApprovalMessage
    Private Sub LoadObject(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
       Dim intCounter As Int32
       Dim objStatusMessage As StatusMessage
-      Dim lngUpperBound As Int32
-      Dim lngLowerBound As Int32
+      Dim intUpperBound As Int32
+      Dim intLowerBound As Int32
 
       mobjTradeNetMessage = New TradeNetMessage
       mobjTradeNetMessage.JobNumber = msApprovalMessage.TradeNetMessage.JobNumber
@@ -414,9 +414,9 @@ Public Class ApprovalMessage
       mobjTradeNetMessage.TimeStamp = msApprovalMessage.TradeNetMessage.TimeStamp
 
       If (msApprovalMessage.StatusMessage IsNot Nothing) Then
-         lngUpperBound = msApprovalMessage.StatusMessage.Length - 1
-         lngLowerBound = 0
-         For intCounter = lngLowerBound To lngUpperBound
+         intUpperBound = msApprovalMessage.StatusMessage.Length - 1
+         intLowerBound = 0
+         For intCounter = intLowerBound To intUpperBound
             objStatusMessage = New StatusMessage
             objStatusMessage.CompleteIndicator = msApprovalMessage.StatusMessage(intCounter).CompleteIndicator
             objStatusMessage.CRNumber = msApprovalMessage.StatusMessage(intCounter).CRNumber
@@ -491,8 +491,8 @@ Public Class ApprovalMessage
    Private Sub LoadObject(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal strDocumentType As String)
       Dim intCounter As Int32
       Dim objStatusMessage As StatusMessage
-      Dim lngUpperBound As Int32
-      Dim lngLowerBound As Int32
+      Dim intUpperBound As Int32
+      Dim intLowerBound As Int32
 
       mobjTradeNetMessage = New TradeNetMessage
       mobjTradeNetMessage.JobNumber = msApprovalMessage.TradeNetMessage.JobNumber
@@ -511,9 +511,9 @@ Public Class ApprovalMessage
       mobjTradeNetMessage.TimeStamp = msApprovalMessage.TradeNetMessage.TimeStamp
 
       If (msApprovalMessage.StatusMessage IsNot Nothing) Then
-         lngUpperBound = msApprovalMessage.StatusMessage.Length - 1
-         lngLowerBound = 0
-         For intCounter = lngLowerBound To lngUpperBound
+         intUpperBound = msApprovalMessage.StatusMessage.Length - 1
+         intLowerBound = 0
+         For intCounter = intLowerBound To intUpperBound
             ' All three keys must be non-null for a status line to be kept; a line with any one
             ' of them missing is skipped without error.
             If (msApprovalMessage.StatusMessage(intCounter).JobNumber IsNot Nothing) _
