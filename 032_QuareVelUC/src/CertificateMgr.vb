@@ -52,30 +52,30 @@ Public Class CertificateMgr
         Try
             'This area for loading Header information'
             Dim objCertificate As ICertificate = New CertificateDC
-            Dim dtrCertificate As structCertificate = objCertificate.Load(strJobNumber, strCRNumber, strUserID)
+            Dim sCertificate As structCertificate = objCertificate.Load(strJobNumber, strCRNumber, strUserID)
             objCertificate = Nothing
 
             ' The key is the trimmed job, CR and user values joined with no separator, e.g.
             ' "J1" + "CR2" + "U3" gives "J1CR2U3". Each header string must be non-null or Trim
             ' throws.
-            Dim oCertificate As New Certificate(dtrCertificate.JobNumber.Trim() + dtrCertificate.CRNumber.Trim() + dtrCertificate.UserID.Trim())
+            Dim oCertificate As New Certificate(sCertificate.JobNumber.Trim() + sCertificate.CRNumber.Trim() + sCertificate.UserID.Trim())
             With oCertificate
                 ' Loading stays True while the header and all child lists are populated and is
                 ' cleared only at the end. Keep new assignments inside this span.
                 .Loading = True
 
-                .Key = dtrCertificate.JobNumber.Trim() + dtrCertificate.CRNumber.Trim() + dtrCertificate.UserID.Trim()
-                .JobNumber = dtrCertificate.JobNumber.Trim()
-                .CRNumber = dtrCertificate.CRNumber.Trim()
-                .UserID = dtrCertificate.UserID.Trim()
-                .ApplicationProductType = dtrCertificate.ApplicationProductType.Trim()
-                .EntryYear = dtrCertificate.EntryYear
-                .GSPDonorCountry = dtrCertificate.GSPDonorCountry.Trim()
-                .PreferenceContentPercent = dtrCertificate.PreferenceContentPercent
-                .CurrencyCode = dtrCertificate.CurrencyCode.Trim()
-                .CompleteIndicator = dtrCertificate.CompleteIndicator
-                .TaskID = dtrCertificate.TaskID.Trim()
-                .TimeStamp = dtrCertificate.TimeStamp
+                .Key = sCertificate.JobNumber.Trim() + sCertificate.CRNumber.Trim() + sCertificate.UserID.Trim()
+                .JobNumber = sCertificate.JobNumber.Trim()
+                .CRNumber = sCertificate.CRNumber.Trim()
+                .UserID = sCertificate.UserID.Trim()
+                .ApplicationProductType = sCertificate.ApplicationProductType.Trim()
+                .EntryYear = sCertificate.EntryYear
+                .GSPDonorCountry = sCertificate.GSPDonorCountry.Trim()
+                .PreferenceContentPercent = sCertificate.PreferenceContentPercent
+                .CurrencyCode = sCertificate.CurrencyCode.Trim()
+                .CompleteIndicator = sCertificate.CompleteIndicator
+                .TaskID = sCertificate.TaskID.Trim()
+                .TimeStamp = sCertificate.TimeStamp
 
                 'This area for loading Detail information'
                 Dim objCertificateDetails As ICertificateDetails = New CertificateDetailsDC
@@ -178,7 +178,7 @@ Public Class CertificateMgr
             ' anywhere above leaves no partly filled certificate in the collection.
             Add(oCertificate)
 
-            dtrCertificate = Nothing
+            sCertificate = Nothing
         Catch ex As Exception
             Throw ex
         End Try
