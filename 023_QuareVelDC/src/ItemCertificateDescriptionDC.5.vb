@@ -17,11 +17,11 @@ Partial Public Class ItemCertificateDescriptionDC
     ''' </summary>
     Public Overloads Sub Save(ByVal sItemDescription As Structures.structItemDescription) Implements IItemDescription.Save
 
-        Dim mstrDBType As String
+        Dim strDBType As String
 
         ' The engine is chosen on every call from the configured type. The value must match a Case
         ' label exactly, or the Case Else branch runs and no row is written.
-        mstrDBType = CalnoRixRegReader.getDatabaseType()
+        strDBType = CalnoRixRegReader.getDatabaseType()
 
         ' The item is copied into this instance before any database work, so these properties hold
         ' the latest item even when the insert then fails.
@@ -41,10 +41,10 @@ Partial Public Class ItemCertificateDescriptionDC
         Me.TaskID = sItemDescription.TaskID
         Me.TimeStamp = sItemDescription.TimeStamp
 
-        Select Case mstrDBType
+        Select Case strDBType
             Case "MySQL"
 
-                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim mcn As New MySqlConnection(strConnString)
                 Dim msc As New MySqlCommand
 
@@ -103,7 +103,7 @@ Partial Public Class ItemCertificateDescriptionDC
             ' SQL Server parameters use the @ prefix, while MySQL uses ?. A name in the command
             ' text must match the name given to AddWithValue.
             Case "SQLEXPRESS"
-                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(strDBType, "")
 
                 Dim conn As New SqlClient.SqlConnection(strConnString)
                 Dim comm As New SqlClient.SqlCommand
@@ -163,7 +163,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 End Try
             Case "SQLEite"
 
-                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(strDBType, "")
 
                 Dim conn As New SQLite.SQLiteConnection(strConnString)
                 Dim comm As New SQLite.SQLiteCommand

@@ -28,7 +28,7 @@ Partial Public Class ItemDescriptionDC
     Public Sub Update(ByVal sItemDescription As structItemDescription, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strDescriptionType As String, ByRef intSequenceNumber As Integer) Implements IItemDescription.Update
         ' The engine name is read on every call and must be exactly "MySQL", "SQLEXPRESS" or
         ' "SQLite". Any other value goes to Case Else, and nothing is written.
-        Dim mstrDBType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
+        Dim strDBType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
         ' The struct's key fields are only copied into the properties. The row that changes is the
         ' one the arguments name, so the two sets of keys can differ without any error.
         JobNumber = sItemDescription.JobNumber
@@ -51,12 +51,12 @@ Partial Public Class ItemDescriptionDC
         CompleteIndicator = sItemDescription.CompleteIndicator
         TaskID = sItemDescription.TaskID
         TimeStamp = sItemDescription.TimeStamp
-        Select Case mstrDBType
+        Select Case strDBType
             Case "MySQL"
                 Dim connMySqlLocal As MySqlConnection
                 Dim sConnString As String
                 Dim cmdMySQL As MySqlCommand
-                sConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                sConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 connMySqlLocal = New MySqlConnection(sConnString)
                 cmdMySQL = New MySqlCommand
                 Try
@@ -122,7 +122,7 @@ Partial Public Class ItemDescriptionDC
                 Dim connSqlLocal As SqlConnection
                 Dim sConnString As String
                 Dim CMDQUERY As SqlCommand
-                sConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                sConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 connSqlLocal = New SqlConnection(sConnString)
                 CMDQUERY = New SqlCommand
                 Try
@@ -189,7 +189,7 @@ Partial Public Class ItemDescriptionDC
                 Dim connSqlLocal As SQLiteConnection
                 Dim sConnString As String
                 Dim CMDQUERY As SQLiteCommand
-                sConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                sConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 connSqlLocal = New SQLiteConnection(sConnString)
                 CMDQUERY = New SQLiteCommand
                 Try

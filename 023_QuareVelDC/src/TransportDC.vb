@@ -741,11 +741,11 @@ Public Class TransportDC
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements ITransport.LoadProxy
         ' The branch below compares this string against three exact literals. Each operation reads
         ' it again on every call instead of storing it on the instance.
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
-        Select Case mstrDBType
+        Select Case strDBType
             Case "MySQL"
-                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New MySqlConnection(sql_Connection)
                 Dim objCommand As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCommand)
@@ -781,7 +781,7 @@ Public Class TransportDC
             ' SQL Server Express branch. The same query as above, with "@" parameter markers.
             Case "SQLEXPRESS"
 
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCommand)
@@ -830,7 +830,7 @@ Public Class TransportDC
             ' SQLite branch. It uses "@" markers like SQL Server but has no lock hint and no
             ' message lookup.
             Case "SQLite"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
                 Dim objDataAdapter As New SQLiteDataAdapter(objCommand)
@@ -876,10 +876,10 @@ Public Class TransportDC
     ''' ExecuteNonQuery is not examined.
     ''' </summary>
     Public Overloads Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) Implements ITransport.Delete
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
-        Select Case mstrDBType
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
+        Select Case strDBType
             Case "MySQL"
-                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New MySqlConnection(sql_Connection)
                 Dim objCommand As New MySqlCommand
 
@@ -911,7 +911,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
 
@@ -951,7 +951,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
 
@@ -1105,10 +1105,10 @@ Public Class TransportDC
     ''' rows is not an error.
     ''' </summary>
     Public Overloads Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ITransport.DeleteRecords
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
-        Select Case mstrDBType
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
+        Select Case strDBType
             Case "MySQL"
-                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New MySqlConnection(sql_Connection)
                 Dim objCommand As New MySqlCommand
 
@@ -1138,7 +1138,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
 
@@ -1174,7 +1174,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
 
@@ -1322,15 +1322,15 @@ Public Class TransportDC
     ''' the top is returned without any field filled from the database.
     ''' </summary>
     Public Overloads Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) As structTransport Implements ITransport.Load
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
         Dim objDataRow As DataRow
         ' This object is the return value when no row is found. The mapping below fills it only
         ' when at least one row came back.
         Dim objStructure As New structTransport
-        Select Case mstrDBType
+        Select Case strDBType
             Case "MySQL"
-                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New MySqlConnection(sql_Connection)
                 Dim objCommand As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCommand)
@@ -1361,7 +1361,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCommand)
@@ -1402,7 +1402,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
                 Dim objDataAdapter As New SQLiteDataAdapter(objCommand)
@@ -1804,11 +1804,11 @@ Public Class TransportDC
     ''' holds one table when a query ran.
     ''' </summary>
     Public Overloads Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) As System.Data.DataSet Implements ITransport.LoadRecords
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
-        Select Case mstrDBType
+        Select Case strDBType
             Case "MySQL"
-                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New MySqlConnection(sql_Connection)
                 Dim objCommand As New MySqlCommand
                 Dim objDataAdapter As New MySqlDataAdapter(objCommand)
@@ -1838,7 +1838,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCommand)
@@ -1876,7 +1876,7 @@ Public Class TransportDC
                 End Try
             Case "SQLite"
 
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
                 Dim objDataAdapter As New SQLiteDataAdapter(objCommand)
@@ -1918,11 +1918,11 @@ Public Class TransportDC
     ''' Case Else and gets the configuration message.
     ''' </summary>
     Public Overloads Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strDirection As String) As System.Data.DataSet Implements ITransport.LoadRecords
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
-        Select Case mstrDBType
+        Select Case strDBType
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCommand)
@@ -1959,7 +1959,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
                 Dim objDataAdapter As New SQLiteDataAdapter(objCommand)
@@ -2002,11 +2002,11 @@ Public Class TransportDC
     ''' included, shows the configuration message.
     ''' </summary>
     Public Overloads Function LoadRecords(ByVal dStartDate As Date, ByVal dEndDate As Date) As System.Data.DataSet Implements ITransport.LoadRecords
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         Dim objDataSet As New DataSet()
-        Select Case mstrDBType
+        Select Case strDBType
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
                 Dim objDataAdapter As New SqlDataAdapter(objCommand)
@@ -2050,7 +2050,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
                 Dim objDataAdapter As New SQLiteDataAdapter(objCommand)
@@ -2213,7 +2213,7 @@ Public Class TransportDC
     ''' key, so whether a duplicate is refused depends on the table's own constraints.
     ''' </summary>
     Public Overloads Sub Save(ByVal sTransport As structTransport) Implements ITransport.Save
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         ' Assigning through the properties runs each length rule. A rejected value is recorded in
         ' the error list and the property keeps whatever it held before. The insert below then
         ' writes that earlier value instead of the rejected one.
@@ -2258,9 +2258,9 @@ Public Class TransportDC
         ' The value is copied to the property, but the statement below writes Date.Now to
         ' Time_Stamp instead.
         TimeStamp = sTransport.TimeStamp
-        Select Case mstrDBType
+        Select Case strDBType
             Case "MySQL"
-                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New MySqlConnection(sql_Connection)
                 Dim objCommand As New MySqlCommand
 
@@ -2337,7 +2337,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
 
@@ -2417,7 +2417,7 @@ Public Class TransportDC
                 End Try
             Case "SQLite"
 
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
 
@@ -2846,7 +2846,7 @@ Public Class TransportDC
     ''' </summary>
     Public Overloads Sub Update(ByVal sTransport As structTransport, ByRef strJobNumber As String, ByRef strCRNumber As String, _
      ByRef strUserID As String, ByRef strDirection As String) Implements ITransport.Update
-        Dim mstrDBType As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDBType As String = CalnoRixRegReader.getDatabaseType()
         ' Runs the same setter validation as Save. Job Number, CR Number, User ID and Direction
         ' from sTransport pass through the checks but appear nowhere in the UPDATE below.
         JobNumber = sTransport.JobNumber
@@ -2888,9 +2888,9 @@ Public Class TransportDC
         TaskID = sTransport.TaskID
         TimeStamp = sTransport.TimeStamp
 
-        Select Case mstrDBType
+        Select Case strDBType
             Case "MySQL"
-                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim sql_Connection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New MySqlConnection(sql_Connection)
                 Dim objCommand As New MySqlCommand
 
@@ -2965,7 +2965,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SqlConnection(strConnection)
                 Dim objCommand As New SqlCommand
 
@@ -3045,7 +3045,7 @@ Public Class TransportDC
                     Throw ex
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(mstrDBType, "")
+                Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
                 Dim conn As New SQLiteConnection(strConnection)
                 Dim objCommand As New SQLiteCommand
 
