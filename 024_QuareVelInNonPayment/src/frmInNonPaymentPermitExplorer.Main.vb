@@ -14,7 +14,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
     ''' <summary>
     ''' The list position of the permit a duplicate chain started from.
     ''' </summary>
-    Private mstrMbsPosotion As Integer
+    Private mintDuplicatePosition As Integer
     Private clExc As CalnoRixException
 
     ''' <summary>

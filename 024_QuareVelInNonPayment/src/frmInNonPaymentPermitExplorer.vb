@@ -49,7 +49,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
     Public mobjReportSearch As New DecColumns
     Private mdteDateFrom As Date = CalnoRixConstant.MinDate()
     Private mdteDateTo As Date = CalnoRixConstant.MinDate()
-    Private flag As Boolean = False
+    Private mbolContinueDuplicate As Boolean = False
     Private strOriginalJobRef As String = ""
     Private strOldValue As String = ""
     ''' <summary>
@@ -588,12 +588,12 @@ Partial Public Class frmInNonPaymentPermitExplorer
                 mobjCurrentInNonPayment = Original
                 strOldJobNumber = mobjCurrentInNonPayment.Header.JobNumber
 
-                ' flag is False only on the first pass of a duplicate chain. The source job
+                ' mbolContinueDuplicate is False only on the first pass of a duplicate chain. The source job
                 ' reference and list position are captured then and kept through every recursive
                 ' pass, so the prompt below always names the first job.
-                If flag = False Then
+                If mbolContinueDuplicate = False Then
                     strOriginalJobRef = strOldJobNumber
-                    mstrMbsPosotion = Me.mbsInNonPayments.Position
+                    mintDuplicatePosition = Me.mbsInNonPayments.Position
                 End If
 
                 If mobjAccount Is Nothing Then
@@ -643,8 +643,8 @@ Partial Public Class frmInNonPaymentPermitExplorer
                 ' reloads, and re-enters this handler. The resets below run only after that whole
                 ' chain returns.
                 If MessageBox.Show("Do you want to continue duplicating same Job Number : " & strOriginalJobRef & "?", "Duplicate", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                    flag = True
-                    mbsInNonPayments.Position = mstrMbsPosotion
+                    mbolContinueDuplicate = True
+                    mbsInNonPayments.Position = mintDuplicatePosition
                     Original = Nothing
                     mobjAccount = Nothing
                     mobjCurrentInNonPayment = Nothing
@@ -660,10 +660,10 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     myfrmTXFN.Dispose()
                     FlushMemory()
                 End If
-                ' Clears the chain state so the next duplicate starts fresh with flag False.
+                ' Clears the chain state so the next duplicate starts fresh with mbolContinueDuplicate False.
                 strOriginalJobRef = ""
-                mstrMbsPosotion = 0
-                flag = False
+                mintDuplicatePosition = 0
+                mbolContinueDuplicate = False
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Default

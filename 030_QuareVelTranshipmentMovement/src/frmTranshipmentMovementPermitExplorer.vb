@@ -29,13 +29,13 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
     Private mdteDateTo As Date
     Private mbolTranshipmentPermitClicked As Boolean
     Private strOriginalJobRef As String
-    Private flag As Boolean
+    Private mbolContinueDuplicate As Boolean
     Private strOldValue As String
     Private FoundIndex() As Integer
     Private rowIndex As Integer
     Private IntCounter As Integer
     Private mTotRowCount As Integer
-    Private mstrMbsPosotion As Integer
+    Private mintDuplicatePosition As Integer
 
     Private mbolLoaded As Boolean
     ''' <summary>
@@ -63,9 +63,9 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
 
                 ' Only the first pass records the source. Later passes keep the original job
                 ' number for the prompt and the position to return to.
-                If Not flag Then
+                If Not mbolContinueDuplicate Then
                     strOriginalJobRef = JobReference
-                    mstrMbsPosotion = mbsTranshipmentMovements.Position
+                    mintDuplicatePosition = mbsTranshipmentMovements.Position
                 End If
                 ' An account with no sequence mailbox type cannot produce job numbers. Stop before
                 ' any sequence value is used.
@@ -115,10 +115,10 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 objReport = Nothing
 
                 If MessageBox.Show("Do you want to continue duplicating same Job Number : " + strOriginalJobRef + "?", "Duplicate", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                    flag = True
+                    mbolContinueDuplicate = True
 
                     'TNPPMT duplicates
-                    mbsTranshipmentMovements.Position = mstrMbsPosotion
+                    mbsTranshipmentMovements.Position = mintDuplicatePosition
 
                     objCurrentTranshipment = Nothing
                     mobjAccount = Nothing
@@ -142,8 +142,8 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
 
                 ' Clears the repeat state so the next menu click starts a new duplicate cycle.
                 strOriginalJobRef = ""
-                mstrMbsPosotion = 0
-                flag = False
+                mintDuplicatePosition = 0
+                mbolContinueDuplicate = False
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Default
