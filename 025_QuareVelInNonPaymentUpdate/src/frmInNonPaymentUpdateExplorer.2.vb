@@ -330,12 +330,12 @@ Partial Public Class frmInNonPaymentUpdateExplorer
     End Sub
 
     Private Sub BindingNavigatorDeleteItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BindingNavigatorDeleteItem.Click, DeleteToolStripMenuItem.Click
-        Dim intCount As Integer = 0
+        Dim intDialogResult As Integer = 0
         Dim intI As Integer = 0
-        Dim intS As Integer
-        Dim strParam1, strParam2 As String
+        Dim intRowIndex As Integer
+        Dim strJobNumber, strMessageType As String
 
-        strParam1 = ""
+        strJobNumber = ""
         Try
             Dim intSelected As Integer
             ' The number of selected rows sets both the loop bound and the progress bar maximum.
@@ -346,10 +346,10 @@ Partial Public Class frmInNonPaymentUpdateExplorer
             End If
 
             ' MessageBox.Show returns a DialogResult, stored here as an Integer. Only No cancels.
-            intCount = MessageBox.Show("Are you sure you want to delete Selected Job Number(s)?",
+            intDialogResult = MessageBox.Show("Are you sure you want to delete Selected Job Number(s)?",
                                        "Delete In Non-Payment Update",
                                        MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If intCount = Windows.Forms.DialogResult.No Then Exit Sub
+            If intDialogResult = Windows.Forms.DialogResult.No Then Exit Sub
 
             ToolStripProgressBar1.Visible = True
             ToolStripProgressBar1.Step = 1
@@ -357,23 +357,23 @@ Partial Public Class frmInNonPaymentUpdateExplorer
             ToolStripProgressBar1.Maximum = intSelected
 
             For intI = 0 To intSelected - 1
-                intS = dgvInNonPaymentUpdateList.Rows.IndexOf(dgvInNonPaymentUpdateList.SelectedRows(intI))
+                intRowIndex = dgvInNonPaymentUpdateList.Rows.IndexOf(dgvInNonPaymentUpdateList.SelectedRows(intI))
                 ' The grid must have columns named "Job_Number" and "Message_Type". The displayed
                 ' (formatted) text is used as the key and in the audit message.
-                strParam1 = dgvInNonPaymentUpdateList.Rows(intS).Cells("Job_Number").FormattedValue.ToString()
-                strParam2 = dgvInNonPaymentUpdateList.Rows(intS).Cells("Message_Type").FormattedValue.ToString()
+                strJobNumber = dgvInNonPaymentUpdateList.Rows(intRowIndex).Cells("Job_Number").FormattedValue.ToString()
+                strMessageType = dgvInNonPaymentUpdateList.Rows(intRowIndex).Cells("Message_Type").FormattedValue.ToString()
 
                 dgvInNonPaymentUpdateList.SelectedRows(intI).Selected = True
                 ' The update is identified by job number together with mstrCRNumber and
                 ' mstrUserID, not by the status bar text used when loading.
-                Dim objInNonPaymentUpdate As New UC.InNonPaymentUpdate(strParam1, mstrCRNumber, mstrUserID, "INPUPD")
+                Dim objInNonPaymentUpdate As New UC.InNonPaymentUpdate(strJobNumber, mstrCRNumber, mstrUserID, "INPUPD")
                 objInNonPaymentUpdate.Delete()
                 objInNonPaymentUpdate = Nothing
                 Dim objReports As New CalnoRix.Reports.Reports
                 ' The audit entry is written only after Delete returns. If a Delete throws, the
                 ' loop stops there: rows already deleted keep their audit entries, and later
                 ' selected rows are neither deleted nor audited.
-                objReports.Write_Audit_Trail(Me.mstrCRNumber, Me.mstrUserID, "INPUPD", "Deleted INPUPD References : " & strParam2 & "-" & strParam1)
+                objReports.Write_Audit_Trail(Me.mstrCRNumber, Me.mstrUserID, "INPUPD", "Deleted INPUPD References : " & strMessageType & "-" & strJobNumber)
                 objReports = Nothing
                 ToolStripProgressBar1.PerformStep()
             Next
