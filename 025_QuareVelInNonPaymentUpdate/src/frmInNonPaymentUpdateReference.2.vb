@@ -203,7 +203,7 @@ Partial Public Class frmInNonPaymentUpdateReference
         Dim mobjSequenceNumber As TradEConnectUC.SequenceNumber
         intResult = 0
         Dim strSequenceNumberPad As String = ""
-        Dim strStartTime As String = ""
+        Dim strDateNow As String = ""
         Dim strJobNumber As String = ""
 
         Try
@@ -224,7 +224,7 @@ Partial Public Class frmInNonPaymentUpdateReference
                 mobjSequenceNumber.PermitSequenceDate = Date.Now.Date
                 intResult = mobjSequenceNumber.PermitStartSequence
             End If
-            strStartTime = Me.StringFormatDateNow
+            strDateNow = Me.StringFormatDateNow
 
             ' Pads to 4 digits, so 7 becomes "0007" and 0 becomes "0000". A sequence of 10000 or
             ' more matches no case and leaves the pad empty.
@@ -239,7 +239,7 @@ Partial Public Class frmInNonPaymentUpdateReference
                     strSequenceNumberPad = intResult.ToString
             End Select
 
-            strJobNumber = strStartTime & strSequenceNumberPad
+            strJobNumber = strDateNow & strSequenceNumberPad
 
             ' 8 date digits plus 4 sequence digits must make 12. An empty pad gives 8, so this
             ' throws.
@@ -259,7 +259,7 @@ Partial Public Class frmInNonPaymentUpdateReference
             mobjSequenceNumber = Nothing
             intResult = Nothing
             strSequenceNumberPad = Nothing
-            strStartTime = Nothing
+            strDateNow = Nothing
             clException = Nothing
         End Try
         Return strJobNumber
@@ -270,35 +270,35 @@ Partial Public Class frmInNonPaymentUpdateReference
     ''' </summary>
     Private Function StringFormatDateNow() As String
 
-        Dim strStartTime As String = ""
-        Dim intTime1 As String = ""
-        Dim intTime2 As String = ""
-        Dim strTime1 As String = ""
-        Dim strTime2 As String = ""
+        Dim strDateNow As String = ""
+        Dim strMonth As String = ""
+        Dim strDay As String = ""
+        Dim strPaddedMonth As String = ""
+        Dim strPaddedDay As String = ""
 
         Try
-            intTime1 = Date.Now.Month.ToString
-            intTime2 = Date.Now.Day.ToString
-            If Len(intTime1) = 1 Then
-                strTime1 = "0" & intTime1
+            strMonth = Date.Now.Month.ToString
+            strDay = Date.Now.Day.ToString
+            If Len(strMonth) = 1 Then
+                strPaddedMonth = "0" & strMonth
             Else
-                strTime1 = intTime1
+                strPaddedMonth = strMonth
             End If
-            If Len(intTime2) = 1 Then
-                strTime2 = "0" & intTime2
+            If Len(strDay) = 1 Then
+                strPaddedDay = "0" & strDay
             Else
-                strTime2 = intTime2
+                strPaddedDay = strDay
             End If
 
-            strStartTime = Date.Now.Year.ToString & strTime1 & strTime2
+            strDateNow = Date.Now.Year.ToString & strPaddedMonth & strPaddedDay
 
         Catch ex As Exception
             Throw ex
         Finally
-            intTime1 = Nothing
-            intTime2 = Nothing
+            strMonth = Nothing
+            strDay = Nothing
         End Try
-        Return strStartTime
+        Return strDateNow
     End Function
 
     ''' <summary>
