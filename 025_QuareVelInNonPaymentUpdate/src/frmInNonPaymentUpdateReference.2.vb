@@ -451,9 +451,9 @@ Partial Public Class frmInNonPaymentUpdateReference
         'get the ColumnOrder from the last session and set the grid
         Try
             If My.MySettings.Default.DataGridViewFormColumnName IsNot Nothing Then
-                Dim mstrLastSavedColumns As StringCollection = My.MySettings.Default.DataGridViewFormColumnName
-                Dim getColumns() As String = New String(mstrLastSavedColumns.Count - 1) {}
-                mstrLastSavedColumns.CopyTo(getColumns, 0)
+                Dim colLastSavedColumns As StringCollection = My.MySettings.Default.DataGridViewFormColumnName
+                Dim getColumns() As String = New String(colLastSavedColumns.Count - 1) {}
+                colLastSavedColumns.CopyTo(getColumns, 0)
                 ' A string sort orders entries by display index only while indexes stay below 100.
                 ' Display indexes are then assigned lowest first.
                 Array.Sort(getColumns)
@@ -479,15 +479,15 @@ Partial Public Class frmInNonPaymentUpdateReference
     ''' </summary>
     Private Sub frmCCPExplorer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            Dim mstrLastSavedColumns As New StringCollection
+            Dim colLastSavedColumns As New StringCollection
             Dim CurrentColumn As DataGridViewColumn
             Dim columnIndex As Integer = 0
             For Each CurrentColumn In Me.dgvInNonPaymentPermitList.Columns
-                mstrLastSavedColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
+                colLastSavedColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
                                                                 CurrentColumn.Width, CurrentColumn.Visible, columnIndex))
                 columnIndex += 1
             Next
-            My.MySettings.Default.DataGridViewFormColumnName = mstrLastSavedColumns
+            My.MySettings.Default.DataGridViewFormColumnName = colLastSavedColumns
             My.MySettings.Default.Save()
         Catch ex As ConfigurationException
             ' A corrupt user settings file is reported with its path. Choosing Yes deletes it and
@@ -531,15 +531,15 @@ Partial Public Class frmInNonPaymentUpdateReference
     ''' </summary>
     Public Sub SaveViewColumns()
         Try
-            Dim mstrSaveColumns As New StringCollection
+            Dim colSaveColumns As New StringCollection
             Dim CurrentColumn As DataGridViewColumn
             Dim i As Integer = 0
             For Each CurrentColumn In Me.dgvInNonPaymentPermitList.Columns
-                mstrSaveColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
+                colSaveColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
                                                                 CurrentColumn.Width, CurrentColumn.Visible, i))
                 i += 1
             Next
-            My.MySettings.Default.DataGridViewFormColumnName = mstrSaveColumns
+            My.MySettings.Default.DataGridViewFormColumnName = colSaveColumns
             My.MySettings.Default.Save()
         Catch ex As ConfigurationException
             Dim strFile As String = ex.Filename.ToString
