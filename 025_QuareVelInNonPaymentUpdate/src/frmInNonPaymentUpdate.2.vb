@@ -183,11 +183,9 @@ Partial Public Class frmInNonPaymentUpdate
                                 mbolRequiredMandatory = RequiredMandatory(mobjInNonPaymentUpdate.InNonPayment.CargoTransportEquipments)
 
                                 ' If not in list() but still an entry in Container control then error
-                                Dim f As Boolean
                                 ' Check_Container returning True flags the Cargo tab even when the
                                 ' list itself passes.
-                                f = Container1.Check_Container
-                                If f = True Then mbolRequiredMandatory = True
+                                If Container1.Check_Container = True Then mbolRequiredMandatory = True
 
                                 If mbolRequiredMandatory Then
                                     tabInNonPaymentUpdate.TabPages(intPreviousTabIndex).ImageIndex = 0
