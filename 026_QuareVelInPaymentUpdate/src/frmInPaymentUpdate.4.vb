@@ -262,7 +262,7 @@ Partial Public Class frmInPaymentUpdate
     End Sub
     ' Item complete requirement
     Private Sub Check_Item_CompleteIndicator()
-        Dim boolCheckTemp As Boolean = False
+        Dim bolDutiableIndicator As Boolean = False
         ' This needs at least five tab pages. The item is complete only when all five show no
         ' image (-1); ImageIndex 0 is the incomplete mark set by the tab handler. And evaluates
         ' every operand.
@@ -272,7 +272,7 @@ Partial Public Class frmInPaymentUpdate
 
                 ' The dutiable indicator is saved here and written back after the list refresh, so
                 ' the refresh leaves the item's value as it was before.
-                boolCheckTemp = mobjCurrentItem.DutiableIndicator
+                bolDutiableIndicator = mobjCurrentItem.DutiableIndicator
                 'Update the complete indicator and force to update the data 
                 mobjCurrentItem.CompleteIndicator = True
                 ' EndEdit commits the change to the bound item before ItemList1 rereads the
@@ -283,13 +283,13 @@ Partial Public Class frmInPaymentUpdate
             ItemList1.Refresh_CompleteIndicator()
             'Set back the dutiable indicator
             If mobjCurrentItem IsNot Nothing Then
-                mobjCurrentItem.DutiableIndicator = boolCheckTemp
+                mobjCurrentItem.DutiableIndicator = bolDutiableIndicator
                 mbsItems.EndEdit()
             End If
         Else
             'Get the item current dutiable indicator
             If mobjCurrentItem IsNot Nothing Then
-                boolCheckTemp = mobjCurrentItem.DutiableIndicator
+                bolDutiableIndicator = mobjCurrentItem.DutiableIndicator
                 'Update the complete indicator and force to update the data 
                 mobjCurrentItem.CompleteIndicator = False
                 mbsItems.EndEdit()
@@ -298,7 +298,7 @@ Partial Public Class frmInPaymentUpdate
             ItemList1.Refresh_CompleteIndicator()
             'Set back the dutiable indicator
             If mobjCurrentItem IsNot Nothing Then
-                mobjCurrentItem.DutiableIndicator = boolCheckTemp
+                mobjCurrentItem.DutiableIndicator = bolDutiableIndicator
                 mbsItems.EndEdit()
             End If
         End If
