@@ -306,7 +306,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
         Dim strMessage As String = sender
         Dim strCtrlArray As String = ""
         Dim strState As String = ""
-        Dim bolFlag As Boolean = False
+        Dim bolEnable As Boolean = False
         Try
             ' A blank or Nothing message leaves strCtrlArray empty, so no case matches and nothing
             ' changes. A message without "=" makes InStr return 0, and Substring(0, -1) throws
@@ -317,14 +317,14 @@ Partial Public Class frmTranshipmentMovementDeclaration
             End If
             Select Case strCtrlArray
                 Case "SaveItem"
-                    ' A state other than "Enable" or "Disable" leaves bolFlag False, which
+                    ' A state other than "Enable" or "Disable" leaves bolEnable False, which
                     ' disables Save.
                     If strState = "Enable" Then
-                        bolFlag = True
+                        bolEnable = True
                     ElseIf strState = "Disable" Then
-                        bolFlag = False
+                        bolEnable = False
                     End If
-                    Call ChangeState_MenuItem("&Save", bolFlag)
+                    Call ChangeState_MenuItem("&Save", bolEnable)
             End Select
             strState = Nothing
             strCtrlArray = Nothing
@@ -337,7 +337,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
             End If
             Call ErrorDatabase.LogException(ex)
         Finally
-            bolFlag = Nothing
+            bolEnable = Nothing
         End Try
     End Sub
 
