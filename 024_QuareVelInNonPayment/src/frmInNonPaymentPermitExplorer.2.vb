@@ -312,7 +312,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         Dim k As Integer = 0
         Dim blnResultsFound As Boolean = False
         mTotRowCount = 0
-        Dim lastFirstFind As Integer = 0
+        Dim intLastFoundRow As Integer = 0
 
 
         Try
@@ -357,12 +357,12 @@ Partial Public Class frmInNonPaymentPermitExplorer
                                         dgvInNonPaymentList.CurrentCell.Selected = True
                                         ' A row is recorded once, however many of its cells
                                         ' contain the text in a row.
-                                        If lastFirstFind <> i Then
+                                        If intLastFoundRow <> i Then
                                             rowIndex += 1
                                             FoundIndex(rowIndex) = i
                                             mTotRowCount += 1
                                         End If
-                                        lastFirstFind = i
+                                        intLastFoundRow = i
                                     End If
                                 End If
                             End If

@@ -64,7 +64,7 @@ Partial Public Class frmInNonPaymentUpdateExplorer
         Dim j As Integer = 0
         Dim flg_found As Boolean = False
         mTotRowCount = 0
-        Dim xRowCount As Integer = 0
+        Dim intLastFoundRow As Integer = 0
         Dim cell As DataGridViewCell
 
         Try
@@ -109,12 +109,12 @@ Partial Public Class frmInNonPaymentUpdateExplorer
                                     dgvInNonPaymentUpdateList.CurrentCell.Selected = True
                                     ' Compares with the last matched row, so a row with
                                     ' several matching cells is stored and counted once.
-                                    If xRowCount <> i Then
+                                    If intLastFoundRow <> i Then
                                         rowIndex = rowIndex + 1
                                         FoundIndex(rowIndex) = i
                                         mTotRowCount = mTotRowCount + 1
                                     End If
-                                    xRowCount = i
+                                    intLastFoundRow = i
                                 End If
                             End If
                         End If

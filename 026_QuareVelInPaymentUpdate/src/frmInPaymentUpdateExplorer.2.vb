@@ -429,11 +429,11 @@ Partial Public Class frmInPaymentUpdateExplorer
         Dim row As Integer = 0
         Dim blnFound As Boolean
         Dim col As Integer
-        Dim rowIndex1 As Integer
+        Dim intLastFoundRow As Integer
 
         blnFound = False
         mTotRowCount = 0
-        rowIndex1 = 0
+        intLastFoundRow = 0
 
         Try
             ' ReDim takes an upper bound, so FoundIndex holds Rows.Count + 1 slots. rowIndex is
@@ -473,14 +473,14 @@ Partial Public Class frmInPaymentUpdateExplorer
                                     ' in the grid is current when the scan ends.
                                     dgvInPaymentUpdateList.CurrentCell = dgvInPaymentUpdateList.Rows(row).Cells(col)
                                     dgvInPaymentUpdateList.CurrentCell.Selected = True
-                                    ' rowIndex1 holds the row of the previous match, so a row with
+                                    ' intLastFoundRow holds the row of the previous match, so a row with
                                     ' several matching cells is recorded and counted only once.
-                                    If (rowIndex1 <> row) Then
+                                    If (intLastFoundRow <> row) Then
                                         rowIndex = rowIndex + 1
                                         FoundIndex(rowIndex) = row
                                         mTotRowCount = mTotRowCount + 1
                                     End If
-                                    rowIndex1 = row
+                                    intLastFoundRow = row
                                 End If
                             End If
                         End If

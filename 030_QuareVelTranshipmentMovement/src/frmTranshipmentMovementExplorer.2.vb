@@ -471,7 +471,7 @@ Partial Public Class frmTranshipmentMovementExplorer
         Dim intRowCtr As Integer = 0
         Dim intCtr As Integer = 0
         Dim bFound As Boolean = False
-        Dim intTempCheck As Integer = 0
+        Dim intLastFoundRow As Integer = 0
         mTotRowCount = 0
         Try
             ' The upper bound equals the row count, one slot more than the rows, because matches
@@ -514,12 +514,12 @@ Partial Public Class frmTranshipmentMovementExplorer
                                     ' A row with several matching cells is counted once. Rows are
                                     ' stored from index 1 of FoundIndex, and index 0 is left as
                                     ' cleared.
-                                    If intTempCheck <> intRowCtr Then
+                                    If intLastFoundRow <> intRowCtr Then
                                         rowIndex = rowIndex + 1
                                         FoundIndex(rowIndex) = intRowCtr
                                         mTotRowCount = mTotRowCount + 1
                                     End If
-                                    intTempCheck = intRowCtr
+                                    intLastFoundRow = intRowCtr
                                 End If
                             End If
                         End If

@@ -474,7 +474,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         Dim bolIsFound As Boolean = False
 
         mTotRowCount = 0
-        Dim z As Integer = 0
+        Dim intLastFoundRow As Integer = 0
 
         Try
             ' ReDim takes an upper bound, so this gives Rows.Count + 1 slots. Matches are stored
@@ -514,15 +514,15 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                                     Me.dgvTranshipmentMovementList.CurrentCell = Me.dgvTranshipmentMovementList.Rows(rowCnt).Cells(cellCnt)
                                     Me.dgvTranshipmentMovementList.CurrentCell.Selected = True
 
-                                    ' z holds the last matching row. A row is added again only
+                                    ' intLastFoundRow holds the last matching row. A row is added again only
                                     ' when it differs from that row, so several matching cells in
                                     ' one row count once.
-                                    If z <> rowCnt Then
+                                    If intLastFoundRow <> rowCnt Then
                                         rowIndex = rowIndex + 1
                                         FoundIndex(rowIndex) = rowCnt
                                         mTotRowCount = mTotRowCount + 1
                                     End If
-                                    z = rowCnt
+                                    intLastFoundRow = rowCnt
                                 End If
                             End If
                         End If
