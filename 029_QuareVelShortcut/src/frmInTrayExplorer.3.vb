@@ -261,16 +261,16 @@ Partial Public Class frmInTrayExplorer
         Try
 
             If e.RowIndex > -1 And e.ColumnIndex >= -1 Then
-                Dim _strCellValue As Object = dgvInTrayList.Item("Permit_Print_Indicator", e.RowIndex).Value
+                Dim _objCellValue As Object = dgvInTrayList.Item("Permit_Print_Indicator", e.RowIndex).Value
 
-                If _strCellValue IsNot Nothing Then
+                If _objCellValue IsNot Nothing Then
                     ' The column is looked up by the same name it is matched against, so this Case
                     ' always applies while the column exists.
                     Select Case dgvInTrayList.Columns("Permit_Print_Indicator").Name
                         Case "Permit_Print_Indicator"
-                            If _strCellValue.ToString = "1" Then
+                            If _objCellValue.ToString = "1" Then
                                 e.CellStyle.Font = New System.Drawing.Font(dgvInTrayList.Font.FontFamily, dgvInTrayList.Font.Size, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point, CType(0, Byte))
-                            ElseIf _strCellValue.ToString = "0" Then
+                            ElseIf _objCellValue.ToString = "0" Then
                                 e.CellStyle.Font = New System.Drawing.Font(dgvInTrayList.Font.FontFamily, dgvInTrayList.Font.Size, Drawing.FontStyle.Regular, Drawing.GraphicsUnit.Point, CType(0, Byte))
                             End If
 

@@ -567,7 +567,7 @@ Partial Public Class frmInTrayExplorer
                         ' A separate Word instance is started and quit for every exported row. The
                         ' Finally block is what keeps these instances from accumulating.
                         Dim lwdApp As New Word.Application
-                        Dim lstrDocSaved As Microsoft.Office.Interop.Word.Document = Nothing
+                        Dim lwdDocument As Microsoft.Office.Interop.Word.Document = Nothing
                         ' Any error while opening or converting in Word is caught and dropped
                         ' here. The row still advances the progress bar and the final success
                         ' message still appears, even if no XPS file was written.
@@ -577,19 +577,19 @@ Partial Public Class frmInTrayExplorer
                                 ' ReadOnly and AddToRecentFiles, all False. This opens the RTF
                                 ' without a conversion prompt and without adding it to Word's
                                 ' recent files.
-                                lstrDocSaved = lwdApp.Documents.Open(lstrReportFileNameExport, False, False, False)
+                                lwdDocument = lwdApp.Documents.Open(lstrReportFileNameExport, False, False, False)
                                 ' Word writes the XPS to lstrFileName, the job-numbered path built
                                 ' at the start of the row.
-                                lstrDocSaved.ExportAsFixedFormat(lstrFileName, Microsoft.Office.Interop.Word.WdExportFormat.wdExportFormatXPS)
+                                lwdDocument.ExportAsFixedFormat(lstrFileName, Microsoft.Office.Interop.Word.WdExportFormat.wdExportFormatXPS)
                             End If
                         Catch ex As Exception
                         Finally
                             ' The document is closed before Word quits, and Word quits before the
                             ' RTF is deleted. The delete at the end needs Word to have released
                             ' the file.
-                            If Not lstrDocSaved Is Nothing Then
-                                lstrDocSaved.Close()
-                                lstrDocSaved = Nothing
+                            If Not lwdDocument Is Nothing Then
+                                lwdDocument.Close()
+                                lwdDocument = Nothing
                             End If
                             If Not lwdApp Is Nothing Then
                                 lwdApp.Quit()
