@@ -205,7 +205,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         If mbolINPPMTClicked = True Then
             mbolINPPMTClicked = False
             If tviewInNonPayment.SelectedNode IsNot Nothing Then
-                tviewInNonPayment_Select(CType(tviewInNonPayment.SelectedNode.Text, String))
+                tviewInNonPayment_Select(tviewInNonPayment.SelectedNode.Text)
             End If
         End If
         Timer1.Enabled = False

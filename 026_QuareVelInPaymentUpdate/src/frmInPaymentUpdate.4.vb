@@ -249,7 +249,7 @@ Partial Public Class frmInPaymentUpdate
             ' These are updated only after the checks succeed. If an exception is thrown earlier
             ' they stay on the older tab, and the next change checks that tab again.
             intPreviousTabIndex = tabItem.SelectedIndex
-            strPreviousTabName = CStr(tabItem.SelectedTab.Name)
+            strPreviousTabName = tabItem.SelectedTab.Name
         Catch ex As Exception
             ' Every error is shown and written to the error database. The local log is added only
             ' when the user runs as an administrator.

@@ -299,18 +299,17 @@ Partial Public Class frmInTrayExplorer
         mobjReportSearch.InFlightNumber = ""
         mobjReportSearch.OutFlightNumber = ""
 
-        ' SelectedIndex -1 clears the combo box selection. DirectCast throws if the control is not
-        ' a ComboBox.
-        DirectCast(PnlInTraySearch1.cmbExporterName, ComboBox).SelectedIndex = -1
-        DirectCast(PnlInTraySearch1.cmbImporterName, ComboBox).SelectedIndex = -1
-        DirectCast(PnlInTraySearch1.cmbPermitNumber, ComboBox).SelectedIndex = -1
-        DirectCast(PnlInTraySearch1.cmbSupplierManufacturerName, ComboBox).SelectedIndex = -1
-        DirectCast(PnlInTraySearch1.cmbJobNumber, ComboBox).SelectedIndex = -1
+        ' SelectedIndex -1 clears the combo box selection.
+        PnlInTraySearch1.cmbExporterName.SelectedIndex = -1
+        PnlInTraySearch1.cmbImporterName.SelectedIndex = -1
+        PnlInTraySearch1.cmbPermitNumber.SelectedIndex = -1
+        PnlInTraySearch1.cmbSupplierManufacturerName.SelectedIndex = -1
+        PnlInTraySearch1.cmbJobNumber.SelectedIndex = -1
 
-        DirectCast(PnlInTraySearch1.txtInFlightNumber, TextBox).Text = ""
-        DirectCast(PnlInTraySearch1.txtInVesselName, TextBox).Text = ""
-        DirectCast(PnlInTraySearch1.txtOutFlightNumber, TextBox).Text = ""
-        DirectCast(PnlInTraySearch1.txtOutVesselName, TextBox).Text = ""
+        PnlInTraySearch1.txtInFlightNumber.Text = ""
+        PnlInTraySearch1.txtInVesselName.Text = ""
+        PnlInTraySearch1.txtOutFlightNumber.Text = ""
+        PnlInTraySearch1.txtOutVesselName.Text = ""
     End Sub
 
     Private Sub dgvContextMenuStrip_Opened(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvContextMenuStrip.Opened

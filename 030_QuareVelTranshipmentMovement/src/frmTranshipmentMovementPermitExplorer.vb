@@ -109,8 +109,8 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 objReport = New CalnoRix.Reports.Reports
 
                 ' Two audit lines are written: the source job number and the new job number.
-                objReport.Write_Audit_Trail(CType(mobjAccount.CRNumber, String), mobjAccount.UserID, "TNPPMT", "Selected TNPPMT References : " & JobReference)
-                objReport.Write_Audit_Trail(CType(mobjAccount.CRNumber, String), mobjAccount.UserID, "TNPPMT", "Duplicate TNPPMT Declaration : " & currentJobRef)
+                objReport.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "TNPPMT", "Selected TNPPMT References : " & JobReference)
+                objReport.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "TNPPMT", "Duplicate TNPPMT Declaration : " & currentJobRef)
 
                 objReport = Nothing
 
@@ -502,7 +502,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                     While cellCnt < Me.dgvTranshipmentMovementList.Rows(rowCnt).Cells.Count
                         Dim cellValue As DataGridViewCell
                         cellValue = Me.dgvTranshipmentMovementList.Rows(rowCnt).Cells(cellCnt)
-                        If CBool(cellValue.Value IsNot DBNull.Value) Then
+                        If cellValue.Value IsNot DBNull.Value Then
                             If cellValue.Value IsNot Nothing Then
                                 ' Contains is a case-sensitive substring match against each cell's
                                 ' text.
