@@ -643,38 +643,38 @@ namespace QuareVel.Outward
 		/// </summary>
 		private void Check_Outward_CompleteIndicator()
 		{
-			QuareVel.UC.Outward o = this.mobjOutward;
+			QuareVel.UC.Outward objOutward = this.mobjOutward;
 
-			this.HeaderInitialize(o.Header, o.Cargo, o.Items, o.HeaderCustomsProcedureCodes);
+			this.HeaderInitialize(objOutward.Header, objOutward.Cargo, objOutward.Items, objOutward.HeaderCustomsProcedureCodes);
 			this.SetImage(this.tabOutward.TabPages[0], this.RequiredMandatory(this.tabOutward.TabPages[0]));
 
-			if (!o.Header.WithCOIndicator)
+			if (!objOutward.Header.WithCOIndicator)
 			{
-				o.Certificate = new QuareVel.UC.Certificate();
-				o.Certificate.CertificateDetails = new CertificateDetailsS();
-				o.Certificate.CertificateDetailsOthers = new CertificateDetailsOthersS();
+				objOutward.Certificate = new QuareVel.UC.Certificate();
+				objOutward.Certificate.CertificateDetails = new CertificateDetailsS();
+				objOutward.Certificate.CertificateDetailsOthers = new CertificateDetailsOthersS();
 			}
-			this.CertificateInitialize(o.Certificate, o.Header);
+			this.CertificateInitialize(objOutward.Certificate, objOutward.Header);
 			this.SetImage(this.tabOutward.TabPages[1], this.RequiredMandatory(this.tabOutward.TabPages[1]));
 
-			this.CargoInitialize(o.Cargo, o.CargoTransportEquipments, o.Header, o.Items);
-			this.SetImage(this.tabOutward.TabPages[2], this.RequiredMandatory(this.tabOutward.TabPages[2]) || o.CargoTransportEquipments.RequiredMandatory());
+			this.CargoInitialize(objOutward.Cargo, objOutward.CargoTransportEquipments, objOutward.Header, objOutward.Items);
+			this.SetImage(this.tabOutward.TabPages[2], this.RequiredMandatory(this.tabOutward.TabPages[2]) || objOutward.CargoTransportEquipments.RequiredMandatory());
 
-			this.TransportInitialize(o.Transports, o.Header, o.Parties, o.Cargo, o.Items);
-			this.OutwardTransportInitialize(o.Transports, o.Header, o.Parties, o.Cargo, o.Items);
+			this.TransportInitialize(objOutward.Transports, objOutward.Header, objOutward.Parties, objOutward.Cargo, objOutward.Items);
+			this.OutwardTransportInitialize(objOutward.Transports, objOutward.Header, objOutward.Parties, objOutward.Cargo, objOutward.Items);
 			this.SetImage(this.tabOutward.TabPages[3], this.CheckSubTabs(this.tabTransport));
 
-			this.PartyInitialize(o.Parties, o.Header, o.Transports, o.Cargo, o.Certificate);
+			this.PartyInitialize(objOutward.Parties, objOutward.Header, objOutward.Transports, objOutward.Cargo, objOutward.Certificate);
 			this.StoreParties();
 			this.SetImage(this.tabOutward.TabPages[4], this.CheckSubTabs(this.tabParty) || this.Party02C1.CheckConsigeeAddress());
 
-			this.DocumentsInitialize(o.Header, o.Licences, o.SupportingDocRefs);
-			this.SetImage(this.tabOutward.TabPages[5], this.RequiredMandatory(this.tabOutward.TabPages[5]) || o.SupportingDocRefs.RequiredMandatory());
+			this.DocumentsInitialize(objOutward.Header, objOutward.Licences, objOutward.SupportingDocRefs);
+			this.SetImage(this.tabOutward.TabPages[5], this.RequiredMandatory(this.tabOutward.TabPages[5]) || objOutward.SupportingDocRefs.RequiredMandatory());
 
-			this.ItemsInitialize(o.Items, o.Header, o.Cargo, o.Transports, o.Parties, o.Certificate);
-			this.SetImage(this.tabOutward.TabPages[6], o.Items.Count == 0 || this.CheckItems());
+			this.ItemsInitialize(objOutward.Items, objOutward.Header, objOutward.Cargo, objOutward.Transports, objOutward.Parties, objOutward.Certificate);
+			this.SetImage(this.tabOutward.TabPages[6], objOutward.Items.Count == 0 || this.CheckItems());
 
-			this.SummaryInitialize(o.Summary, o.Header, o.HeaderRemarks, o.Items, o.Transports, o.Cargo);
+			this.SummaryInitialize(objOutward.Summary, objOutward.Header, objOutward.HeaderRemarks, objOutward.Items, objOutward.Transports, objOutward.Cargo);
 			this.SetImage(this.tabOutward.TabPages[7], this.RequiredMandatory(this.tabOutward.TabPages[7]));
 
 			bool bolComplete = true;
@@ -682,7 +682,7 @@ namespace QuareVel.Outward
 			{
 				if (tpgPage.ImageIndex != -1) bolComplete = false;
 			}
-			o.TradeNetMessage.MessageStatus = bolComplete ? "C" : "I";
+			objOutward.TradeNetMessage.MessageStatus = bolComplete ? "C" : "I";
 		}
 
 		private void SetImage(TabPage tpgPage, bool bolIncomplete)
@@ -812,8 +812,8 @@ namespace QuareVel.Outward
 				// weight unit the outward transport mode sets is the one the user sees and saves.
 				if (this.tabOutward.SelectedTab == this.tpgSummary)
 				{
-					QuareVel.UC.Outward o = this.mobjOutward;
-					this.SummaryInitialize(o.Summary, o.Header, o.HeaderRemarks, o.Items, o.Transports, o.Cargo);
+					QuareVel.UC.Outward objOutward = this.mobjOutward;
+					this.SummaryInitialize(objOutward.Summary, objOutward.Header, objOutward.HeaderRemarks, objOutward.Items, objOutward.Transports, objOutward.Cargo);
 				}
 			}
 			catch (Exception ex)
