@@ -334,7 +334,7 @@ namespace QuareVel.Outward
 			this.tviewOutward.SelectedNode = this.tviewOutward.Nodes[0];
 			try
 			{
-				if ((object)calnorixNullableDateTimePicker.Value != null)
+				if (calnorixNullableDateTimePicker.Value != null)
 				{
 					this.mdteDateFrom = Conversions.ToDate(calnorixNullableDateTimePicker.Value);
 				}
@@ -356,7 +356,7 @@ namespace QuareVel.Outward
 			this.tviewOutward.SelectedNode = this.tviewOutward.Nodes[0];
 			try
 			{
-				if ((object)calnorixNullableDateTimePicker.Value != null)
+				if (calnorixNullableDateTimePicker.Value != null)
 				{
 					this.mdteDateTo = Conversions.ToDate(calnorixNullableDateTimePicker.Value);
 				}
@@ -406,7 +406,7 @@ namespace QuareVel.Outward
 			try
 			{
 				this.dtpDateTo.MinDate = Conversions.ToDate(this.dtpDateFrom.Value);
-				if ((object)calnorixNullableDateTimePicker.Value != null)
+				if (calnorixNullableDateTimePicker.Value != null)
 				{
 					this.mdteDateFrom = Conversions.ToDate(calnorixNullableDateTimePicker.Value);
 				}
@@ -440,7 +440,7 @@ namespace QuareVel.Outward
 			try
 			{
 				this.dtpDateFrom.MaxDate = Conversions.ToDate(this.dtpDateTo.Value);
-				if ((object)calnorixNullableDateTimePicker.Value != null)
+				if (calnorixNullableDateTimePicker.Value != null)
 				{
 					this.mdteDateTo = Conversions.ToDate(calnorixNullableDateTimePicker.Value);
 				}
