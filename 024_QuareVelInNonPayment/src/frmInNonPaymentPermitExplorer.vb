@@ -573,7 +573,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         Dim strNewJobNumber As String = ""
         Dim strOldJobNumber As String = ""
 
-        Dim myfrmTXFN As frmInNonPaymentDeclaration
+        Dim frmDeclaration As frmInNonPaymentDeclaration
         Dim myReport As Reports
 
         Try
@@ -623,16 +623,16 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     Next
                 End If
 
-                myfrmTXFN = New frmInNonPaymentDeclaration(Duplicated)
-                myfrmTXFN.RecordType = "New"
-                myfrmTXFN.CRNumber = tsStatusCRNumber.Text
-                myfrmTXFN.UserID = tsStatusUserID.Text
-                myfrmTXFN.MailboxID = tsStatusMailboxID.Text
+                frmDeclaration = New frmInNonPaymentDeclaration(Duplicated)
+                frmDeclaration.RecordType = "New"
+                frmDeclaration.CRNumber = tsStatusCRNumber.Text
+                frmDeclaration.UserID = tsStatusUserID.Text
+                frmDeclaration.MailboxID = tsStatusMailboxID.Text
 
-                myfrmTXFN.Bind_Controls()
+                frmDeclaration.Bind_Controls()
                 ' Blocks until the declaration window closes. The audit entries below are written
                 ' whether or not the user saved the copy.
-                myfrmTXFN.ShowDialog()
+                frmDeclaration.ShowDialog()
 
                 myReport = New Reports
                 ' Two entries, in this order: the source job, then the new job number.
@@ -649,7 +649,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     mobjAccount = Nothing
                     mobjCurrentInNonPayment = Nothing
                     Duplicated = Nothing
-                    myfrmTXFN.Dispose()
+                    frmDeclaration.Dispose()
                     FlushMemory()
                     DuplicateToolStripMenuItem_Click(DuplicateToolStripMenuItem, EventArgs.Empty)
                 Else
@@ -657,7 +657,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     mobjCurrentInNonPayment = Nothing
                     Duplicated = Nothing
                     mobjAccount = Nothing
-                    myfrmTXFN.Dispose()
+                    frmDeclaration.Dispose()
                     FlushMemory()
                 End If
                 ' Clears the chain state so the next duplicate starts fresh with mbolContinueDuplicate False.
