@@ -309,7 +309,6 @@ Partial Public Class frmInNonPaymentPermitExplorer
 
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim i As Integer = 0
-        Dim k As Integer = 0
         Dim blnResultsFound As Boolean = False
         mTotRowCount = 0
         Dim intLastFoundRow As Integer = 0
