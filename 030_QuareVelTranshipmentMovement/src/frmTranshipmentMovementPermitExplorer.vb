@@ -29,13 +29,13 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
     Private mdteDateTo As Date
     Private mbolTranshipmentPermitClicked As Boolean
     Private strOriginalJobRef As String
-    Private flag As Boolean
+    Private mbolContinueDuplicate As Boolean
     Private strOldValue As String
     Private FoundIndex() As Integer
     Private rowIndex As Integer
     Private IntCounter As Integer
     Private mTotRowCount As Integer
-    Private mstrMbsPosotion As Integer
+    Private mintDuplicatePosition As Integer
 
     Private mbolLoaded As Boolean
     ''' <summary>
@@ -63,9 +63,9 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
 
                 ' Only the first pass records the source. Later passes keep the original job
                 ' number for the prompt and the position to return to.
-                If Not flag Then
+                If Not mbolContinueDuplicate Then
                     strOriginalJobRef = JobReference
-                    mstrMbsPosotion = mbsTranshipmentMovements.Position
+                    mintDuplicatePosition = mbsTranshipmentMovements.Position
                 End If
                 ' An account with no sequence mailbox type cannot produce job numbers. Stop before
                 ' any sequence value is used.
@@ -109,16 +109,16 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 objReport = New CalnoRix.Reports.Reports
 
                 ' Two audit lines are written: the source job number and the new job number.
-                objReport.Write_Audit_Trail(CType(mobjAccount.CRNumber, String), mobjAccount.UserID, "TNPPMT", "Selected TNPPMT References : " & JobReference)
-                objReport.Write_Audit_Trail(CType(mobjAccount.CRNumber, String), mobjAccount.UserID, "TNPPMT", "Duplicate TNPPMT Declaration : " & currentJobRef)
+                objReport.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "TNPPMT", "Selected TNPPMT References : " & JobReference)
+                objReport.Write_Audit_Trail(mobjAccount.CRNumber, mobjAccount.UserID, "TNPPMT", "Duplicate TNPPMT Declaration : " & currentJobRef)
 
                 objReport = Nothing
 
                 If MessageBox.Show("Do you want to continue duplicating same Job Number : " + strOriginalJobRef + "?", "Duplicate", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                    flag = True
+                    mbolContinueDuplicate = True
 
                     'TNPPMT duplicates
-                    mbsTranshipmentMovements.Position = mstrMbsPosotion
+                    mbsTranshipmentMovements.Position = mintDuplicatePosition
 
                     objCurrentTranshipment = Nothing
                     mobjAccount = Nothing
@@ -142,8 +142,8 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
 
                 ' Clears the repeat state so the next menu click starts a new duplicate cycle.
                 strOriginalJobRef = ""
-                mstrMbsPosotion = 0
-                flag = False
+                mintDuplicatePosition = 0
+                mbolContinueDuplicate = False
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Default
@@ -474,7 +474,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         Dim bolIsFound As Boolean = False
 
         mTotRowCount = 0
-        Dim z As Integer = 0
+        Dim intLastFoundRow As Integer = 0
 
         Try
             ' ReDim takes an upper bound, so this gives Rows.Count + 1 slots. Matches are stored
@@ -502,7 +502,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                     While cellCnt < Me.dgvTranshipmentMovementList.Rows(rowCnt).Cells.Count
                         Dim cellValue As DataGridViewCell
                         cellValue = Me.dgvTranshipmentMovementList.Rows(rowCnt).Cells(cellCnt)
-                        If CBool(cellValue.Value IsNot DBNull.Value) Then
+                        If cellValue.Value IsNot DBNull.Value Then
                             If cellValue.Value IsNot Nothing Then
                                 ' Contains is a case-sensitive substring match against each cell's
                                 ' text.
@@ -514,15 +514,15 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                                     Me.dgvTranshipmentMovementList.CurrentCell = Me.dgvTranshipmentMovementList.Rows(rowCnt).Cells(cellCnt)
                                     Me.dgvTranshipmentMovementList.CurrentCell.Selected = True
 
-                                    ' z holds the last matching row. A row is added again only
+                                    ' intLastFoundRow holds the last matching row. A row is added again only
                                     ' when it differs from that row, so several matching cells in
                                     ' one row count once.
-                                    If z <> rowCnt Then
+                                    If intLastFoundRow <> rowCnt Then
                                         rowIndex = rowIndex + 1
                                         FoundIndex(rowIndex) = rowCnt
                                         mTotRowCount = mTotRowCount + 1
                                     End If
-                                    z = rowCnt
+                                    intLastFoundRow = rowCnt
                                 End If
                             End If
                         End If
