@@ -205,7 +205,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         If mbolINPPMTClicked = True Then
             mbolINPPMTClicked = False
             If tviewInNonPayment.SelectedNode IsNot Nothing Then
-                tviewInNonPayment_Select(CType(tviewInNonPayment.SelectedNode.Text, String))
+                tviewInNonPayment_Select(tviewInNonPayment.SelectedNode.Text)
             End If
         End If
         Timer1.Enabled = False
@@ -309,10 +309,9 @@ Partial Public Class frmInNonPaymentPermitExplorer
 
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim i As Integer = 0
-        Dim k As Integer = 0
         Dim blnResultsFound As Boolean = False
         mTotRowCount = 0
-        Dim lastFirstFind As Integer = 0
+        Dim intLastFoundRow As Integer = 0
 
 
         Try
@@ -357,12 +356,12 @@ Partial Public Class frmInNonPaymentPermitExplorer
                                         dgvInNonPaymentList.CurrentCell.Selected = True
                                         ' A row is recorded once, however many of its cells
                                         ' contain the text in a row.
-                                        If lastFirstFind <> i Then
+                                        If intLastFoundRow <> i Then
                                             rowIndex += 1
                                             FoundIndex(rowIndex) = i
                                             mTotRowCount += 1
                                         End If
-                                        lastFirstFind = i
+                                        intLastFoundRow = i
                                     End If
                                 End If
                             End If

@@ -49,7 +49,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
     Public mobjReportSearch As New DecColumns
     Private mdteDateFrom As Date = CalnoRixConstant.MinDate()
     Private mdteDateTo As Date = CalnoRixConstant.MinDate()
-    Private flag As Boolean = False
+    Private mbolContinueDuplicate As Boolean = False
     Private strOriginalJobRef As String = ""
     Private strOldValue As String = ""
     ''' <summary>
@@ -573,7 +573,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         Dim strNewJobNumber As String = ""
         Dim strOldJobNumber As String = ""
 
-        Dim myfrmTXFN As frmInNonPaymentDeclaration
+        Dim frmDeclaration As frmInNonPaymentDeclaration
         Dim myReport As Reports
 
         Try
@@ -588,12 +588,12 @@ Partial Public Class frmInNonPaymentPermitExplorer
                 mobjCurrentInNonPayment = Original
                 strOldJobNumber = mobjCurrentInNonPayment.Header.JobNumber
 
-                ' flag is False only on the first pass of a duplicate chain. The source job
+                ' mbolContinueDuplicate is False only on the first pass of a duplicate chain. The source job
                 ' reference and list position are captured then and kept through every recursive
                 ' pass, so the prompt below always names the first job.
-                If flag = False Then
+                If mbolContinueDuplicate = False Then
                     strOriginalJobRef = strOldJobNumber
-                    mstrMbsPosotion = Me.mbsInNonPayments.Position
+                    mintDuplicatePosition = Me.mbsInNonPayments.Position
                 End If
 
                 If mobjAccount Is Nothing Then
@@ -623,16 +623,16 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     Next
                 End If
 
-                myfrmTXFN = New frmInNonPaymentDeclaration(Duplicated)
-                myfrmTXFN.RecordType = "New"
-                myfrmTXFN.CRNumber = tsStatusCRNumber.Text
-                myfrmTXFN.UserID = tsStatusUserID.Text
-                myfrmTXFN.MailboxID = tsStatusMailboxID.Text
+                frmDeclaration = New frmInNonPaymentDeclaration(Duplicated)
+                frmDeclaration.RecordType = "New"
+                frmDeclaration.CRNumber = tsStatusCRNumber.Text
+                frmDeclaration.UserID = tsStatusUserID.Text
+                frmDeclaration.MailboxID = tsStatusMailboxID.Text
 
-                myfrmTXFN.Bind_Controls()
+                frmDeclaration.Bind_Controls()
                 ' Blocks until the declaration window closes. The audit entries below are written
                 ' whether or not the user saved the copy.
-                myfrmTXFN.ShowDialog()
+                frmDeclaration.ShowDialog()
 
                 myReport = New Reports
                 ' Two entries, in this order: the source job, then the new job number.
@@ -643,13 +643,13 @@ Partial Public Class frmInNonPaymentPermitExplorer
                 ' reloads, and re-enters this handler. The resets below run only after that whole
                 ' chain returns.
                 If MessageBox.Show("Do you want to continue duplicating same Job Number : " & strOriginalJobRef & "?", "Duplicate", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                    flag = True
-                    mbsInNonPayments.Position = mstrMbsPosotion
+                    mbolContinueDuplicate = True
+                    mbsInNonPayments.Position = mintDuplicatePosition
                     Original = Nothing
                     mobjAccount = Nothing
                     mobjCurrentInNonPayment = Nothing
                     Duplicated = Nothing
-                    myfrmTXFN.Dispose()
+                    frmDeclaration.Dispose()
                     FlushMemory()
                     DuplicateToolStripMenuItem_Click(DuplicateToolStripMenuItem, EventArgs.Empty)
                 Else
@@ -657,13 +657,13 @@ Partial Public Class frmInNonPaymentPermitExplorer
                     mobjCurrentInNonPayment = Nothing
                     Duplicated = Nothing
                     mobjAccount = Nothing
-                    myfrmTXFN.Dispose()
+                    frmDeclaration.Dispose()
                     FlushMemory()
                 End If
-                ' Clears the chain state so the next duplicate starts fresh with flag False.
+                ' Clears the chain state so the next duplicate starts fresh with mbolContinueDuplicate False.
                 strOriginalJobRef = ""
-                mstrMbsPosotion = 0
-                flag = False
+                mintDuplicatePosition = 0
+                mbolContinueDuplicate = False
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Default

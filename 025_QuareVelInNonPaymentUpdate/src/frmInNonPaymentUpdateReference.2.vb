@@ -203,7 +203,7 @@ Partial Public Class frmInNonPaymentUpdateReference
         Dim mobjSequenceNumber As TradEConnectUC.SequenceNumber
         intResult = 0
         Dim strSequenceNumberPad As String = ""
-        Dim strStartTime As String = ""
+        Dim strDateNow As String = ""
         Dim strJobNumber As String = ""
 
         Try
@@ -224,7 +224,7 @@ Partial Public Class frmInNonPaymentUpdateReference
                 mobjSequenceNumber.PermitSequenceDate = Date.Now.Date
                 intResult = mobjSequenceNumber.PermitStartSequence
             End If
-            strStartTime = Me.StringFormatDateNow
+            strDateNow = Me.StringFormatDateNow
 
             ' Pads to 4 digits, so 7 becomes "0007" and 0 becomes "0000". A sequence of 10000 or
             ' more matches no case and leaves the pad empty.
@@ -239,7 +239,7 @@ Partial Public Class frmInNonPaymentUpdateReference
                     strSequenceNumberPad = intResult.ToString
             End Select
 
-            strJobNumber = strStartTime & strSequenceNumberPad
+            strJobNumber = strDateNow & strSequenceNumberPad
 
             ' 8 date digits plus 4 sequence digits must make 12. An empty pad gives 8, so this
             ' throws.
@@ -259,7 +259,7 @@ Partial Public Class frmInNonPaymentUpdateReference
             mobjSequenceNumber = Nothing
             intResult = Nothing
             strSequenceNumberPad = Nothing
-            strStartTime = Nothing
+            strDateNow = Nothing
             clException = Nothing
         End Try
         Return strJobNumber
@@ -270,35 +270,35 @@ Partial Public Class frmInNonPaymentUpdateReference
     ''' </summary>
     Private Function StringFormatDateNow() As String
 
-        Dim strStartTime As String = ""
-        Dim intTime1 As String = ""
-        Dim intTime2 As String = ""
-        Dim strTime1 As String = ""
-        Dim strTime2 As String = ""
+        Dim strDateNow As String = ""
+        Dim strMonth As String = ""
+        Dim strDay As String = ""
+        Dim strPaddedMonth As String = ""
+        Dim strPaddedDay As String = ""
 
         Try
-            intTime1 = Date.Now.Month.ToString
-            intTime2 = Date.Now.Day.ToString
-            If Len(intTime1) = 1 Then
-                strTime1 = "0" & intTime1
+            strMonth = Date.Now.Month.ToString
+            strDay = Date.Now.Day.ToString
+            If Len(strMonth) = 1 Then
+                strPaddedMonth = "0" & strMonth
             Else
-                strTime1 = intTime1
+                strPaddedMonth = strMonth
             End If
-            If Len(intTime2) = 1 Then
-                strTime2 = "0" & intTime2
+            If Len(strDay) = 1 Then
+                strPaddedDay = "0" & strDay
             Else
-                strTime2 = intTime2
+                strPaddedDay = strDay
             End If
 
-            strStartTime = Date.Now.Year.ToString & strTime1 & strTime2
+            strDateNow = Date.Now.Year.ToString & strPaddedMonth & strPaddedDay
 
         Catch ex As Exception
             Throw ex
         Finally
-            intTime1 = Nothing
-            intTime2 = Nothing
+            strMonth = Nothing
+            strDay = Nothing
         End Try
-        Return strStartTime
+        Return strDateNow
     End Function
 
     ''' <summary>
@@ -451,9 +451,9 @@ Partial Public Class frmInNonPaymentUpdateReference
         'get the ColumnOrder from the last session and set the grid
         Try
             If My.MySettings.Default.DataGridViewFormColumnName IsNot Nothing Then
-                Dim mstrLastSavedColumns As StringCollection = My.MySettings.Default.DataGridViewFormColumnName
-                Dim getColumns() As String = New String(mstrLastSavedColumns.Count - 1) {}
-                mstrLastSavedColumns.CopyTo(getColumns, 0)
+                Dim colLastSavedColumns As StringCollection = My.MySettings.Default.DataGridViewFormColumnName
+                Dim getColumns() As String = New String(colLastSavedColumns.Count - 1) {}
+                colLastSavedColumns.CopyTo(getColumns, 0)
                 ' A string sort orders entries by display index only while indexes stay below 100.
                 ' Display indexes are then assigned lowest first.
                 Array.Sort(getColumns)
@@ -479,15 +479,15 @@ Partial Public Class frmInNonPaymentUpdateReference
     ''' </summary>
     Private Sub frmCCPExplorer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            Dim mstrLastSavedColumns As New StringCollection
+            Dim colLastSavedColumns As New StringCollection
             Dim CurrentColumn As DataGridViewColumn
             Dim columnIndex As Integer = 0
             For Each CurrentColumn In Me.dgvInNonPaymentPermitList.Columns
-                mstrLastSavedColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
+                colLastSavedColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
                                                                 CurrentColumn.Width, CurrentColumn.Visible, columnIndex))
                 columnIndex += 1
             Next
-            My.MySettings.Default.DataGridViewFormColumnName = mstrLastSavedColumns
+            My.MySettings.Default.DataGridViewFormColumnName = colLastSavedColumns
             My.MySettings.Default.Save()
         Catch ex As ConfigurationException
             ' A corrupt user settings file is reported with its path. Choosing Yes deletes it and
@@ -531,15 +531,15 @@ Partial Public Class frmInNonPaymentUpdateReference
     ''' </summary>
     Public Sub SaveViewColumns()
         Try
-            Dim mstrSaveColumns As New StringCollection
+            Dim colSaveColumns As New StringCollection
             Dim CurrentColumn As DataGridViewColumn
             Dim i As Integer = 0
             For Each CurrentColumn In Me.dgvInNonPaymentPermitList.Columns
-                mstrSaveColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
+                colSaveColumns.Add(String.Format("{0},{1},{2},{3},{4}", CurrentColumn.DisplayIndex.ToString("D2"), CurrentColumn.Name.ToString, _
                                                                 CurrentColumn.Width, CurrentColumn.Visible, i))
                 i += 1
             Next
-            My.MySettings.Default.DataGridViewFormColumnName = mstrSaveColumns
+            My.MySettings.Default.DataGridViewFormColumnName = colSaveColumns
             My.MySettings.Default.Save()
         Catch ex As ConfigurationException
             Dim strFile As String = ex.Filename.ToString

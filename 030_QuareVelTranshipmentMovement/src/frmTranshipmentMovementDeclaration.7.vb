@@ -108,9 +108,9 @@ Partial Public Class frmTranshipmentMovementDeclaration
             End If
             mbolRequiredMandatory = False
 
-            ' The Then branch is empty, so this step can raise the Party tab flag but never clears
-            ' it. The condition includes tab 3's own state, so a flag already set stays set.
-            If (tabParty.TabPages(0).ImageIndex = -1 And tabParty.TabPages(1).ImageIndex = -1 And tabParty.TabPages(2).ImageIndex = -1 And tabParty.TabPages(3).ImageIndex = -1 And tabParty.TabPages(4).ImageIndex = -1 And Me.tabTranshipmentMovement.TabPages(3).ImageIndex = -1) Then
+            ' The Party tab is clear only when all five party sub-tabs are clear.
+            If (tabParty.TabPages(0).ImageIndex = -1 And tabParty.TabPages(1).ImageIndex = -1 And tabParty.TabPages(2).ImageIndex = -1 And tabParty.TabPages(3).ImageIndex = -1 And tabParty.TabPages(4).ImageIndex = -1) Then
+                Me.tabTranshipmentMovement.TabPages(3).ImageIndex = -1
             Else
                 Me.tabTranshipmentMovement.TabPages(3).ImageIndex = 0
             End If
@@ -306,7 +306,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
         Dim strMessage As String = sender
         Dim strCtrlArray As String = ""
         Dim strState As String = ""
-        Dim bolFlag As Boolean = False
+        Dim bolEnable As Boolean = False
         Try
             ' A blank or Nothing message leaves strCtrlArray empty, so no case matches and nothing
             ' changes. A message without "=" makes InStr return 0, and Substring(0, -1) throws
@@ -317,14 +317,14 @@ Partial Public Class frmTranshipmentMovementDeclaration
             End If
             Select Case strCtrlArray
                 Case "SaveItem"
-                    ' A state other than "Enable" or "Disable" leaves bolFlag False, which
+                    ' A state other than "Enable" or "Disable" leaves bolEnable False, which
                     ' disables Save.
                     If strState = "Enable" Then
-                        bolFlag = True
+                        bolEnable = True
                     ElseIf strState = "Disable" Then
-                        bolFlag = False
+                        bolEnable = False
                     End If
-                    Call ChangeState_MenuItem("&Save", bolFlag)
+                    Call ChangeState_MenuItem("&Save", bolEnable)
             End Select
             strState = Nothing
             strCtrlArray = Nothing
@@ -337,7 +337,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
             End If
             Call ErrorDatabase.LogException(ex)
         Finally
-            bolFlag = Nothing
+            bolEnable = Nothing
         End Try
     End Sub
 
