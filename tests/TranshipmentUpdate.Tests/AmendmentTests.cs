@@ -22,27 +22,14 @@ namespace TranshipmentUpdate.Tests
             string strPermitJob = ReceivePermit(strPermitNumber);
             long lngBefore = Convert.ToInt64(Field("SELECT COUNT(*) FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber));
 
-            using (frmTranshipmentMovementUpdateReference frmReference = new frmTranshipmentMovementUpdateReference())
+            AmendPermit(strPermitJob, frmEditor =>
             {
-                frmReference.DisplayCRNumber = CRNumber;
-                frmReference.DisplayUserID = UserID;
-                frmReference.DisplayMailboxID = MailboxID;
-                frmReference.Bind_Controls();
-                frmReference.Show();
-                Application.DoEvents();
-                frmReference.List_Select("TNPPMT");
-                DataGridView dgvList = Find<DataGridView>(frmReference, "dgvList");
-                dgvList.CurrentCell = dgvList.Rows.Cast<DataGridViewRow>().First(r => Convert.ToString(r.Cells[0].Value) == strPermitJob).Cells[0];
-
-                WithDialogs(() => Raise(dgvList, "DoubleClick"), frmEditor =>
-                {
-                    TabControl tabMain = Find<TabControl>(frmEditor, "tabTranshipmentUpdate");
-                    Assert.Equal(strPermitNumber, Find<TextBox>(frmEditor, "txtPermitNumber").Text);
-                    tabMain.SelectedIndex = tabMain.TabCount - 1;
-                    Raise(Find<CheckBox>(frmEditor, "cbxConfirmDeclaration"), "Click");
-                    ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
-                });
-            }
+                TabControl tabMain = Find<TabControl>(frmEditor, "tabTranshipmentUpdate");
+                Assert.Equal(strPermitNumber, Find<TextBox>(frmEditor, "txtPermitNumber").Text);
+                tabMain.SelectedIndex = tabMain.TabCount - 1;
+                Raise(Find<CheckBox>(frmEditor, "cbxConfirmDeclaration"), "Click");
+                ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
+            });
 
             Assert.Equal(lngBefore + 1, Convert.ToInt64(Field("SELECT COUNT(*) FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0 AND Update_Indicator_Code = 'AME'", strPermitNumber)));
             string strJobNumber = Convert.ToString(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0 ORDER BY rowid DESC", strPermitNumber));

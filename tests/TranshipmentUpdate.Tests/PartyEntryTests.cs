@@ -19,27 +19,15 @@ namespace TranshipmentUpdate.Tests
             EnsureAccount();
             string strPermitNumber = "TP" + DateTime.Now.ToString("ddHHmmssf");
             string strPermitJob = ReceivePermit(strPermitNumber);
-            using (frmTranshipmentMovementUpdateReference frmReference = new frmTranshipmentMovementUpdateReference())
+            AmendPermit(strPermitJob, frmEditor =>
             {
-                frmReference.DisplayCRNumber = CRNumber;
-                frmReference.DisplayUserID = UserID;
-                frmReference.DisplayMailboxID = MailboxID;
-                frmReference.Bind_Controls();
-                frmReference.Show();
-                Application.DoEvents();
-                frmReference.List_Select("TNPPMT");
-                DataGridView dgvList = Find<DataGridView>(frmReference, "dgvList");
-                dgvList.CurrentCell = dgvList.Rows.Cast<DataGridViewRow>().First(r => Convert.ToString(r.Cells[0].Value) == strPermitJob).Cells[0];
-                WithDialogs(() => Raise(dgvList, "DoubleClick"), frmEditor =>
-                {
-                    Find<TabControl>(frmEditor, "tabTranshipmentUpdate").SelectedTab = Find<TabPage>(frmEditor, "tpgParty");
-                    Find<TabControl>(frmEditor, "tabParty").SelectedTab = Find<TabPage>(frmEditor, "tpgOutwardCarrierParties");
-                    Control ctlName = Find<Control>(frmEditor, "cmbConsigneeName1");
-                    ctlName.Text = "TNPUPD CONSIGNEE";
-                    Raise(ctlName, "Validated");
-                    ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
-                });
-            }
+                Find<TabControl>(frmEditor, "tabTranshipmentUpdate").SelectedTab = Find<TabPage>(frmEditor, "tpgParty");
+                Find<TabControl>(frmEditor, "tabParty").SelectedTab = Find<TabPage>(frmEditor, "tpgOutwardCarrierParties");
+                Control ctlName = Find<Control>(frmEditor, "cmbConsigneeName1");
+                ctlName.Text = "TNPUPD CONSIGNEE";
+                Raise(ctlName, "Validated");
+                ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
+            });
 
             string strJobNumber = Convert.ToString(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber));
             Assert.Equal("TNPUPD CONSIGNEE", Field("SELECT Party_Name_1 FROM TTEC_TED_PARTY WHERE Job_Number = @p0 AND Type = 'CN'", strJobNumber));

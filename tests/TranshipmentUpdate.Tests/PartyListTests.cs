@@ -25,29 +25,17 @@ namespace TranshipmentUpdate.Tests
             // The importer is open to TNP declarations of type REM, BRE and IGM only.
             Field("UPDATE TTEC_TED_HEADER SET Declaration_Type = 'REM' WHERE Job_Number = @p0", strPermitJob);
             Field("INSERT INTO TTEC_TED_PARTY (Job_Number, CR_Number, User_ID, Type, Short_Code, Party_CR_Number, Party_Name_1) VALUES (@p0, @p1, @p2, 'IM', 'TUOLD', 'TUOLDCR', 'TUOLD IMPORTER')", strPermitJob, CRNumber, UserID);
-            using (frmTranshipmentMovementUpdateReference frmReference = new frmTranshipmentMovementUpdateReference())
+            AmendPermit(strPermitJob, frmEditor =>
             {
-                frmReference.DisplayCRNumber = CRNumber;
-                frmReference.DisplayUserID = UserID;
-                frmReference.DisplayMailboxID = MailboxID;
-                frmReference.Bind_Controls();
-                frmReference.Show();
-                Application.DoEvents();
-                frmReference.List_Select("TNPPMT");
-                DataGridView dgvList = Find<DataGridView>(frmReference, "dgvList");
-                dgvList.CurrentCell = dgvList.Rows.Cast<DataGridViewRow>().First(r => Convert.ToString(r.Cells[0].Value) == strPermitJob).Cells[0];
-                WithDialogs(() => Raise(dgvList, "DoubleClick"), frmEditor =>
-                {
-                    Find<TabControl>(frmEditor, "tabTranshipmentUpdate").SelectedTab = Find<TabPage>(frmEditor, "tpgParty");
-                    Find<TabControl>(frmEditor, "tabParty").SelectedTab = Find<TabPage>(frmEditor, "tpgInCarrierParties");
-                    ComboBox cmbCRNumber = Find<ComboBox>(frmEditor, "cmbImporterCRNumber");
-                    Assert.Equal("TUOLDCR", cmbCRNumber.Text);
-                    typeof(ComboBox).GetMethod("OnDropDown", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(cmbCRNumber, new object[] { EventArgs.Empty });
-                    cmbCRNumber.SelectedIndex = cmbCRNumber.FindStringExact("TUNEWCR");
-                    Raise(cmbCRNumber, "Validated");
-                    ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
-                });
-            }
+                Find<TabControl>(frmEditor, "tabTranshipmentUpdate").SelectedTab = Find<TabPage>(frmEditor, "tpgParty");
+                Find<TabControl>(frmEditor, "tabParty").SelectedTab = Find<TabPage>(frmEditor, "tpgInCarrierParties");
+                ComboBox cmbCRNumber = Find<ComboBox>(frmEditor, "cmbImporterCRNumber");
+                Assert.Equal("TUOLDCR", cmbCRNumber.Text);
+                typeof(ComboBox).GetMethod("OnDropDown", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(cmbCRNumber, new object[] { EventArgs.Empty });
+                cmbCRNumber.SelectedIndex = cmbCRNumber.FindStringExact("TUNEWCR");
+                Raise(cmbCRNumber, "Validated");
+                ((ToolStripButton)Find<ToolStrip>(frmEditor, "tsInPayment").Items["tsbtnSave"]).PerformClick();
+            });
 
             string strJobNumber = Convert.ToString(Field("SELECT Job_Number FROM TTEC_TED_UPDATE WHERE Update_Permit_Number = @p0", strPermitNumber));
             Assert.Equal(CRNumber + "/TUNEWCR/TUNEW IMPORTER", Field("SELECT CR_Number || '/' || Party_CR_Number || '/' || Party_Name_1 FROM TTEC_TED_PARTY WHERE Job_Number = @p0 AND Type = 'IM'", strJobNumber));
