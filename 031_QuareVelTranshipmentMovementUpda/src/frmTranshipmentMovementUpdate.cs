@@ -397,6 +397,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                                     // Description, HS code and country of origin failures break
                                     // out of the loop. Later sub-tab failures only set their icon
                                     // and move on to the next item.
+                                    mbsItems.Position = i;
                                     mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages[0]);
                                     if (ItemList1.CheckHSCode_ItemList())
                                     {
