@@ -12,9 +12,10 @@ Public Class ZipUtility
     Public Shared Function CreateZip(ByVal FileNames As String(), ByVal ZipFileName As String) As Boolean
         ' Paths that do not exist are skipped silently. Any failure is rethrown, so the result
         ' is never False.
+        Dim Zipped As ZipOutputStream = Nothing
         Try
             ' Create a zip output stream
-            Dim Zipped As New ZipOutputStream(New FileOutputStream(ZipFileName))
+            Zipped = New ZipOutputStream(New FileOutputStream(ZipFileName))
             ' Create a data buffer
             Dim data As SByte() = New SByte(1023) {}
 
@@ -35,17 +36,19 @@ Public Class ZipUtility
 
                     ' Create a file stream linked to the current file
                     Dim file As New FileInputStream(sFile)
-
-                    ' Write the contents of the file to the Zip output stream
-                    Dim count As Integer = 0
-                    ' read returns -1 at end of file, which ends the loop. Each pass copies at
-                    ' most 1024 bytes.
-                    count = file.read(data, 0, data.Length)
-                    While (count > 0)
-                        Zipped.write(data, 0, count)
+                    Try
+                        ' Write the contents of the file to the Zip output stream
+                        Dim count As Integer = 0
+                        ' read returns -1 at end of file, which ends the loop. Each pass copies at
+                        ' most 1024 bytes.
                         count = file.read(data, 0, data.Length)
-                    End While
-                    file.close()
+                        While (count > 0)
+                            Zipped.write(data, 0, count)
+                            count = file.read(data, 0, data.Length)
+                        End While
+                    Finally
+                        file.close()
+                    End Try
                     Zipped.closeEntry()
 
                 End If
@@ -56,6 +59,12 @@ Public Class ZipUtility
             Zipped.close()
             Return True
         Catch ex As Exception
+            If Zipped IsNot Nothing Then
+                Try
+                    Zipped.close()
+                Catch
+                End Try
+            End If
             Throw ex
         End Try
     End Function
