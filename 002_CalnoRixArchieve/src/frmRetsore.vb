@@ -301,8 +301,8 @@ Public Class frmRetsore
     End Sub
 
     ''' <summary>
-    ''' Only top-level files are deleted. The parameterless Delete() needs the folder to be empty by
-    ''' then.
+    ''' Top-level files are deleted first, then the folder is removed together with anything still
+    ''' inside it.
     ''' </summary>
     Private Sub ClearTemp()
         ' The temp folder sits under the startup path, so that location must be writable.
@@ -314,7 +314,7 @@ Public Class frmRetsore
             For Each fri In fiArr
                 fri.Delete()
             Next
-            DirInfo.Delete()
+            DirInfo.Delete(True)
         End If
     End Sub
 
@@ -347,9 +347,9 @@ Public Class frmRetsore
             strHeader = strHeader.Replace("&quot;", Chr(34)).Replace("&apos;", Chr(39)).Replace("&lt;", Chr(60)).Replace("&gt;", Chr(62)).Replace("&#37;", Chr(37)).Trim
             objStreamReader.Close()
         Catch ex As Exception
-            ' On a read failure the text is treated as empty, no blocks are found and an empty
-            ' string is returned.
-            MsgBox(Application.StartupPath)
+            ' On a read failure the error is shown, the text is treated as empty, no blocks are
+            ' found and an empty string is returned.
+            MessageBox.Show("Error reading " & strFolPath & ": " & ex.Message, "Load Restore", MessageBoxButtons.OK, MessageBoxIcon.Error)
             strHeader = String.Empty
         End Try
 
@@ -488,6 +488,10 @@ Public Class frmRetsore
                     strCRNumber = Path.GetFileNameWithoutExtension(strFilePath)
 
                     strMT400 = GetRestoreHeaders(strFilePath)
+                    If strMT400.Length = 0 Then
+                        ToolStripProgressBar1.PerformStep()
+                        Continue For
+                    End If
 
                     ' STATUS codes are one character longer, so the date starts at 7 instead of 6.
                     ' The 12 characters taken are the eight-digit date plus the four-digit
@@ -536,10 +540,11 @@ Public Class frmRetsore
         Try
             Me.dgvAvailable.Rows.Clear()
             Me.dgvSelected.Rows.Clear()
-            Call ClearTemp()
             Call Load_List_Choices()
+            Call ClearTemp()
 
         Catch strErr As Exception
+            MessageBox.Show("Error at :" & strErr.Message & ".", "Clear Restore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
