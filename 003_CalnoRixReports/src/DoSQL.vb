@@ -40,7 +40,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -96,6 +96,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -172,7 +173,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -201,6 +202,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -268,7 +270,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -298,6 +300,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -366,7 +369,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -395,6 +398,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -458,7 +462,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -487,6 +491,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -552,7 +557,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -579,6 +584,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -645,7 +651,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -673,6 +679,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -737,7 +744,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -766,6 +773,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -828,7 +836,7 @@ Public Class DoSQL
 
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As New SqlClient.SqlCommand
                     myConnection.Open()
                     With myCommand
@@ -857,6 +865,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
 
@@ -919,9 +928,9 @@ Public Class DoSQL
             Select Case ConnStringType
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection(strConnString)
-                    Dim myCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand
-                    Dim myAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(myCommand)
+                    Using myConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection(strConnString)
+                    Using myCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand
+                    Using myAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(myCommand)
                     myConnection.Open()
                     With myCommand
                         .Connection = myConnection
@@ -948,6 +957,9 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
+                    End Using
+                    End Using
 
                 ' The SQLite query text must be kept the same as the SQL Server text above so that
                 ' both databases count alike.
@@ -1020,7 +1032,7 @@ Public Class DoSQL
             Select Case ConnStringType
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand
                     Dim myAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(myCommand)
                     myConnection.Open()
@@ -1051,6 +1063,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
@@ -1117,7 +1130,7 @@ Public Class DoSQL
             Select Case ConnStringType
                 Case "SQLEXPRESS"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
-                    Dim myConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection(strConnString)
+                    Using myConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection(strConnString)
                     Dim myCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand
                     Dim myAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(myCommand)
                     myConnection.Open()
@@ -1147,6 +1160,7 @@ Public Class DoSQL
                     End With
                     myConnection.Close()
                     myCommand.Dispose()
+                    End Using
 
                 Case "SQLite"
                     Dim strConnString As String = CalnoRixRegReader.getConnString(ConnStringType, "")
