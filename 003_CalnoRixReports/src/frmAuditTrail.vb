@@ -228,6 +228,8 @@ Public Class frmAuditTrail
                     clsprint.PrintReport(ReportDoc)
                     ds = Nothing
                     clsprint = Nothing
+                    ReportDoc.Close()
+                    ReportDoc.Dispose()
                     ReportDoc = Nothing
                 End If
             End If
@@ -310,6 +312,8 @@ Public Class frmAuditTrail
                     clsexcel.ExportFormatTo(ReportDoc)
 
                     ds = Nothing
+                    ReportDoc.Close()
+                    ReportDoc.Dispose()
                     ReportDoc = Nothing
 
 
@@ -404,6 +408,7 @@ Public Class frmAuditTrail
                     myAdapt = New SqlDataAdapter(myCmd)
 
                     myConn.Open()
+                    Try
 
                     ' "ALL" in User ID or Function means no filter on that column. Each of the
                     ' four combinations has its own query, and the SQLite block repeats them, so a
@@ -477,8 +482,9 @@ Public Class frmAuditTrail
 
                     myAdapt.Fill(mdtAuditTrail)
 
-
-                    myConn.Close()
+                    Finally
+                        myConn.Close()
+                    End Try
                     myCmd.Dispose()
                     myAdapt.Dispose()
 
@@ -582,6 +588,8 @@ Public Class frmAuditTrail
 
         Catch ex As Exception
             lblSearchResultInfo.Visible = False
+            mbsAudit = Nothing
+            lblTotalRecord.Text = ""
 
             MessageBox.Show("Error at LoadAuditTrail: " & ex.Message & ". Error has been logged", "AuditTrail Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
