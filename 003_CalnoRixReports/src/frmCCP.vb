@@ -163,6 +163,10 @@ Public Class frmCCP
 
         Catch ex As Exception
             MessageBox.Show("Error at ReportViewer: " & ex.Message & ". Error has been logged", "Report Viewer", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If crvCCP.ReportSource IsNot crsCCP Then
+                crsCCP.Close()
+                crsCCP.Dispose()
+            End If
             ' The error is written to the log only for members of the built-in Administrators
             ' role; other users just see the message.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -171,5 +175,14 @@ Public Class frmCCP
             dsReport.Dispose()
         End Try
 
+    End Sub
+
+    Private Sub ReleaseReport_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        Dim rpt As ReportDocument = TryCast(crvCCP.ReportSource, ReportDocument)
+        If rpt IsNot Nothing Then
+            crvCCP.ReportSource = Nothing
+            rpt.Close()
+            rpt.Dispose()
+        End If
     End Sub
 End Class
