@@ -195,7 +195,7 @@ Public Class frmCustomsCommonCodes
             Me.Cursor = System.Windows.Forms.Cursors.Default
         Finally
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            lblSearchResultInfo.Visible = False
+            If mbsMessages Is Nothing OrElse mbsMessages.Count <> 0 Then lblSearchResultInfo.Visible = False
         End Try
     End Sub
 
@@ -243,6 +243,7 @@ Public Class frmCustomsCommonCodes
                     Dim objPrinter As New clsPrinter
                     Dim rpt As New CrystalDecisions.CrystalReports.Engine.ReportDocument
                     Dim dsReportSource As New DataSet
+                    Try
                     WriteCusComReportXML(dtCusComCode)
                     ' The XML must be written before it is read back here. ReadXml infers the
                     ' table layout from the file itself.
@@ -250,9 +251,11 @@ Public Class frmCustomsCommonCodes
                     rpt.Load(CalnoRixRegReader.getDatabaseDirectory & "CusComReport.rpt")
                     rpt.SetDataSource(dsReportSource)
                     objPrinter.PrintReport(rpt)
+                    Finally
                     rpt.Dispose()
                     dsReportSource.Dispose()
                     objPrinter = Nothing
+                    End Try
                 End If
             End If
         Catch ex As Exception
@@ -293,6 +296,7 @@ Public Class frmCustomsCommonCodes
                     Dim sConn As New SqlConnection(strConn)
                     Dim sCmd As New SqlCommand
                     Dim sDA As New SqlDataAdapter(sCmd)
+                    Try
                     sConn.Open()
 
                     With sCmd
@@ -322,9 +326,11 @@ Public Class frmCustomsCommonCodes
                     End With
 
                     sDA.Fill(dtCusComCode)
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
                     sDA.Dispose()
+                    End Try
 
                 Case "SQLite"
                     Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -420,6 +426,7 @@ Public Class frmCustomsCommonCodes
                     Dim sConn As New SqlConnection(strConn)
                     Dim sCmd As New SqlCommand
 
+                    Try
                     sConn.Open()
                     With sCmd
                         .Connection = sConn
@@ -430,8 +437,10 @@ Public Class frmCustomsCommonCodes
                         .Parameters.AddWithValue("@Company_CR_Number", tsStatusCRNumber.Text.Trim)
                         strCompanyName = .ExecuteScalar
                     End With
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
+                    End Try
 
                 Case "SQLite"
                     Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -542,11 +551,12 @@ Public Class frmCustomsCommonCodes
 
             ' StreamWriter with only a path writes UTF-8 without a byte order mark, matching the
             ' encoding declared in the header.
-            Dim sw As StreamWriter = New StreamWriter(strFile)
-            sw.Write(strBuilder)
+            Using sw As StreamWriter = New StreamWriter(strFile)
+                sw.Write(strBuilder)
 
-            sw.Close()
-            sw.Dispose()
+                sw.Close()
+                sw.Dispose()
+            End Using
 
 
         Catch ex As Exception
