@@ -61,6 +61,7 @@ Partial Public Class frmDeletion
                     ' The connection is opened here, before Fill. DataAdapter.Fill leaves an
                     ' already open connection open, so the explicit Close below is what releases
                     ' it.
+                    Try
                     conSQL.Open()
 
                     ' Trim removes stray spaces around the selected type. The match is against the
@@ -431,7 +432,7 @@ Partial Public Class frmDeletion
                                 .CommandText = .CommandText & "CASE WHEN F.DIRECTION = 'OU' THEN (F.VESSEL_NAME + '/' + F.Transport_ID) ELSE '' END AS OutVesselFlight, "
                                 .CommandText = .CommandText & "A.Message_Status,B.Message_Reference FROM TTEC_TED_TRADENET_MESSAGE A left JOIN TTEC_TED_HEADER B ON A.JOB_NUMBER = B.JOB_NUMBER AND A.CR_NUMBER = B.CR_NUMBER AND A.USER_ID = B.USER_ID AND A.MESSAGE_TYPE = B.MESSAGE_TYPE "
                                 .CommandText = .CommandText & "LEFT JOIN TTEC_TED_PARTY C ON B.JOB_NUMBER = C.JOB_NUMBER AND B.CR_NUMBER = C.CR_NUMBER AND B.USER_ID = C.USER_ID AND C.TYPE = 'IM' LEFT JOIN TTEC_TED_PARTY D ON A.JOB_NUMBER = D.JOB_NUMBER AND A.CR_NUMBER = D.CR_NUMBER AND A.USER_ID = D.USER_ID AND D.TYPE = 'EX' LEFT JOIN TTEC_TED_TRANSPORT E "
-                                .CommandText = .CommandText & "ON A.JOB_NUMBER = E.JOB_NUMBER AND A.CR_NUMBER = E.CR_NUMBER AND A.USER_ID = E.USER_ID AND E.DIRECTION = 'IN' LEFT JOIN TTEC_TED_TRANSPORT F ON E.JOB_NUMBER = F.JOB_NUMBER AND E.CR_NUMBER = F.CR_NUMBER AND E.USER_ID = F.USER_ID AND F.DIRECTION = 'OU' "
+                                .CommandText = .CommandText & "ON A.JOB_NUMBER = E.JOB_NUMBER AND A.CR_NUMBER = E.CR_NUMBER AND A.USER_ID = E.USER_ID AND E.DIRECTION = 'IN' LEFT JOIN TTEC_TED_TRANSPORT F ON A.JOB_NUMBER = F.JOB_NUMBER AND A.CR_NUMBER = F.CR_NUMBER AND A.USER_ID = F.USER_ID AND F.DIRECTION = 'OU' "
                                 .CommandText = .CommandText & "LEFT JOIN TTEC_TED_PERMIT G ON A.JOB_NUMBER = G.JOB_NUMBER AND A.CR_NUMBER = G.CR_NUMBER AND A.USER_ID = G.USER_ID "
                                 .CommandText = .CommandText & "WHERE (A.CR_Number = @CR_Number AND A.User_ID = @User_ID AND A.Message_Type = @Message_Type AND A.Message_Status = @Message_Status "
                                 .CommandText = .CommandText & "AND G.Permit_Approval_Date >= @Date_From and G.Permit_Approval_Date <=  @Date_To ) ORDER BY A.Job_Number " & mstrSortDirection & ""
@@ -542,10 +543,12 @@ Partial Public Class frmDeletion
 
                     ' Close is needed because the connection was opened by hand above. Fill does
                     ' not close a connection it did not open.
+                    Finally
                     conSQL.Close()
                     conSQL.Dispose()
                     cmdsql.Dispose()
                     adpsql.Dispose()
+                    End Try
 
                 ' SQLite branch. It repeats the SQL Server queries case for case, with the SQLite
                 ' provider classes and string concatenation written as ||.
@@ -557,6 +560,7 @@ Partial Public Class frmDeletion
                     ' text is set and uses the command's final state at Fill time.
                     Dim adpsqllite As SQLiteDataAdapter = New SQLiteDataAdapter(cmdsqlite)
                     ' Opened by hand, so the adapter leaves it open, and it is closed after Fill.
+                    Try
                     conSQLite.Open()
 
                     With Me.mobjReportSearch
@@ -891,7 +895,7 @@ Partial Public Class frmDeletion
                                 .CommandText = .CommandText & "CASE WHEN F.DIRECTION = 'OU' THEN (F.VESSEL_NAME || '/' || F.Transport_ID) ELSE '' END AS OutVesselFlight, "
                                 .CommandText = .CommandText & "A.Message_Status,B.Message_Reference FROM TTEC_TED_TRADENET_MESSAGE A left JOIN TTEC_TED_HEADER B ON A.JOB_NUMBER = B.JOB_NUMBER AND A.CR_NUMBER = B.CR_NUMBER AND A.USER_ID = B.USER_ID AND A.MESSAGE_TYPE = B.MESSAGE_TYPE "
                                 .CommandText = .CommandText & "LEFT JOIN TTEC_TED_PARTY C ON B.JOB_NUMBER = C.JOB_NUMBER AND B.CR_NUMBER = C.CR_NUMBER AND B.USER_ID = C.USER_ID AND C.TYPE = 'IM' LEFT JOIN TTEC_TED_PARTY D ON A.JOB_NUMBER = D.JOB_NUMBER AND A.CR_NUMBER = D.CR_NUMBER AND A.USER_ID = D.USER_ID AND D.TYPE = 'EX' LEFT JOIN TTEC_TED_TRANSPORT E "
-                                .CommandText = .CommandText & "ON A.JOB_NUMBER = E.JOB_NUMBER AND A.CR_NUMBER = E.CR_NUMBER AND A.USER_ID = E.USER_ID AND E.DIRECTION = 'IN' LEFT JOIN TTEC_TED_TRANSPORT F ON E.JOB_NUMBER = F.JOB_NUMBER AND E.CR_NUMBER = F.CR_NUMBER AND E.USER_ID = F.USER_ID AND F.DIRECTION = 'OU' "
+                                .CommandText = .CommandText & "ON A.JOB_NUMBER = E.JOB_NUMBER AND A.CR_NUMBER = E.CR_NUMBER AND A.USER_ID = E.USER_ID AND E.DIRECTION = 'IN' LEFT JOIN TTEC_TED_TRANSPORT F ON A.JOB_NUMBER = F.JOB_NUMBER AND A.CR_NUMBER = F.CR_NUMBER AND A.USER_ID = F.USER_ID AND F.DIRECTION = 'OU' "
                                 .CommandText = .CommandText & "LEFT JOIN TTEC_TED_PERMIT G ON A.JOB_NUMBER = G.JOB_NUMBER AND A.CR_NUMBER = G.CR_NUMBER AND A.USER_ID = G.USER_ID "
                                 .CommandText = .CommandText & "WHERE (A.CR_Number = @CR_Number AND A.User_ID = @User_ID AND A.Message_Type = @Message_Type AND A.Message_Status = @Message_Status "
                                 .CommandText = .CommandText & "AND G.Permit_Approval_Date >= @Date_From and G.Permit_Approval_Date <=  @Date_To ) ORDER BY A.Job_Number " & mstrSortDirection & ""
@@ -981,15 +985,18 @@ Partial Public Class frmDeletion
                     ' As in the SQL Server branch, the columns produced depend on which SELECT
                     ' ran.
                     adpsqllite.Fill(dtMessages)
+                    Finally
                     conSQLite.Close()
                     conSQLite.Dispose()
                     cmdsqlite.Dispose()
                     adpsqllite.Dispose()
+                    End Try
 
-                ' No query runs. dtMessages stays a table with no columns and no rows, and the
-                ' code below still runs against it.
+                ' No query runs. The method returns here, and the grid keeps whatever
+                ' mbsMessages held before.
                 Case Else
                     MessageBox.Show("Please check configuration.")
+                    Exit Sub
             End Select
 
             ' BindingSource over a DataTable shows the table's DefaultView, so this sort decides
