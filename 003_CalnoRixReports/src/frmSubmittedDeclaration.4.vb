@@ -268,6 +268,8 @@ Partial Public Class frmSubmittedDeclaration
                 ' write must come first and both files must be in getDatabaseDirectory.
                 objCR.SetDataSource(objds)
                 prtPrinter.PrintReport(objCR)
+                objCR.Close()
+                objCR.Dispose()
                 objCR = Nothing
                 objds = Nothing
                 prtPrinter = Nothing
@@ -391,6 +393,8 @@ Partial Public Class frmSubmittedDeclaration
                 objCR.SetDataSource(objds)
                 'Export result
                 objExcelRep.ExportFormatTo(objCR)
+                objCR.Close()
+                objCR.Dispose()
                 objCR = Nothing
                 objds = Nothing
 
