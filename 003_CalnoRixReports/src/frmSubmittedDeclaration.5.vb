@@ -132,7 +132,7 @@ Partial Public Class frmSubmittedDeclaration
                             If objItemMarkColl.Count > 0 Then
                                 strMarksAndNumbers = String.Empty
                                 For Each itemMark As ItemMarksAndNumbers In objItemMarkColl
-                                    strMarksAndNumbers = itemMark.MarksAndNumbers + itemMark.MarksAndNumbers + itemMark.MarksAndNumbers + itemMark.MarksAndNumbers + itemMark.MarksAndNumbers
+                                    strMarksAndNumbers = strMarksAndNumbers + itemMark.MarksAndNumbers
                                 Next
                                 rowItem("MarkAndNumbers") = strMarksAndNumbers
                             End If
@@ -208,7 +208,7 @@ Partial Public Class frmSubmittedDeclaration
                             If objItemMarkColl.Count > 0 Then
                                 strMarksAndNumbers = String.Empty
                                 For Each itemMark As ItemMarksAndNumbers In objItemMarkColl
-                                    strMarksAndNumbers = itemMark.MarksAndNumbers + itemMark.MarksAndNumbers + itemMark.MarksAndNumbers + itemMark.MarksAndNumbers + itemMark.MarksAndNumbers
+                                    strMarksAndNumbers = strMarksAndNumbers + itemMark.MarksAndNumbers
                                 Next
                                 rowItem("MarkAndNumbers") = strMarksAndNumbers
                             End If
