@@ -84,6 +84,7 @@ Partial Public Class frmSubmittedDeclaration
                     objCmd = New SqlClient.SqlCommand
 
                     objConn.Open()
+                    Try
                     With objCmd
                         .Connection = objConn
                         .CommandTimeout = 120
@@ -95,8 +96,10 @@ Partial Public Class frmSubmittedDeclaration
                         .Parameters.AddWithValue("@CRNumber", tsStatusCRNumber.Text.Trim)
                         strCompanyName = CStr(.ExecuteScalar)
                     End With
+                    Finally
                     objConn.Close()
                     objCmd.Dispose()
+                    End Try
                 Case "SQLite"
                     strSQLiteSQL = CalnoRixRegReader.getConnString(strDBType, "")
 
@@ -308,6 +311,7 @@ Partial Public Class frmSubmittedDeclaration
                             objCmd = New SqlClient.SqlCommand
 
                             objConn.Open()
+                            Try
                             With objCmd
                                 .Connection = objConn
                                 .CommandTimeout = 120
@@ -317,8 +321,10 @@ Partial Public Class frmSubmittedDeclaration
                                 .Parameters.AddWithValue("@JobNumber", dr("Job_Number").ToString)
                                 strPlaceOfRelateCode = CStr(.ExecuteScalar)
                             End With
+                            Finally
                             objConn.Close()
                             objCmd.Dispose()
+                            End Try
                         Case "SQLite"
                             strSQLiteSQL = CalnoRixRegReader.getConnString(strDBType, "")
 
@@ -349,7 +355,7 @@ Partial Public Class frmSubmittedDeclaration
                     End If
 
                 Else
-                    strXMLData = strXMLData.Replace("&", "&amp;").Trim
+                    strXMLData = strXMLData.Trim
                     strXMLData = strXMLData.Replace("""", "&quot;")
                     strXMLData = strXMLData.Replace("'", "&apos;")
                     strXMLData = strXMLData.Replace("<", "&lt;")
@@ -408,7 +414,7 @@ Partial Public Class frmSubmittedDeclaration
                         sbr.Append("<PlaceOfReceipt>" + "" + "</PlaceOfReceipt>")
                     End If
                 Else
-                    strXMLData = strXMLData.Replace("&", "&amp;").Trim
+                    strXMLData = strXMLData.Trim
                     strXMLData = strXMLData.Replace("""", "&quot;")
                     strXMLData = strXMLData.Replace("'", "&apos;")
                     strXMLData = strXMLData.Replace("<", "&lt;")
@@ -452,14 +458,14 @@ Partial Public Class frmSubmittedDeclaration
                     ' Running totals are kept as strings and read back with Val on every row. For
                     ' example, Val("0.00") + 12.5 gives 12.5, stored as "12.5"; the next row adds
                     ' to that value.
-                    strTotalCustDuty = (Val(strTotalCustDuty) + Val(dr("TotalCustomsDutyAmount"))).ToString
-                    strTotalExDuty = (Val(strTotalExDuty) + Val(dr("TotalExciseDutyAmount"))).ToString
-                    strTotalCIFFOBAmt = (Val(strTotalCIFFOBAmt) + Val(dr("TotalCIFFOBAmount"))).ToString
-                    strTotalGSTAmt = (Val(strTotalGSTAmt) + Val(dr("TotalGSTAmount"))).ToString
-                    strTotalAmtPaid = (Val(strTotalAmtPaid) + Val(dr("TotalAmountPaid"))).ToString
-                    strTotalOtherTaxAmt = (Val(strTotalOtherTaxAmt) + Val(dr("TotalOtherTaxAmount"))).ToString
-                    strTotalOuterPackValue = (Val(strTotalOuterPackValue) + Val(dr("TotalOuterPackValue"))).ToString
-                    strTotalGrossWeightValue = (Val(strTotalGrossWeightValue) + Val(dr("TotalGrossWeightValue"))).ToString
+                    strTotalCustDuty = (Val(strTotalCustDuty) + Val(dr("TotalCustomsDutyAmount"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    strTotalExDuty = (Val(strTotalExDuty) + Val(dr("TotalExciseDutyAmount"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    strTotalCIFFOBAmt = (Val(strTotalCIFFOBAmt) + Val(dr("TotalCIFFOBAmount"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    strTotalGSTAmt = (Val(strTotalGSTAmt) + Val(dr("TotalGSTAmount"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    strTotalAmtPaid = (Val(strTotalAmtPaid) + Val(dr("TotalAmountPaid"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    strTotalOtherTaxAmt = (Val(strTotalOtherTaxAmt) + Val(dr("TotalOtherTaxAmount"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    strTotalOuterPackValue = (Val(strTotalOuterPackValue) + Val(dr("TotalOuterPackValue"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    strTotalGrossWeightValue = (Val(strTotalGrossWeightValue) + Val(dr("TotalGrossWeightValue"))).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 'Add to string collection
