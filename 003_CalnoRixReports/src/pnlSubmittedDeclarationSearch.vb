@@ -112,10 +112,10 @@ Public Class pnlSubmittedDeclarationSearch
     ''' Rebuilds the declaration type list so it follows the chosen message type.
     ''' </summary>
     Private Sub Change_Declaration_Type(ByVal strMessageType As String)
-        ' The old code belongs to the previous message type's list, so it is cleared first. This
-        ' only clears the combo: the search object's DeclarationType keeps its value until
-        ' cmbDeclarationType validates again.
+        ' The old code belongs to the previous message type's list, so it is cleared first, in
+        ' the combo and in the search object's DeclarationType.
         Me.cmbDeclarationType.Text = ""
+        Me.mobjReportSearch.DeclarationType = ""
         Me.cmbDeclarationType.Refresh()
         Dim strCode As String = Trim(Me.cmbDeclarationType.Text)
         mdaDeclarationType = New CalnoRix.Utilities.CalnoRixDataAccess
