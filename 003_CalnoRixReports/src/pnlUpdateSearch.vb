@@ -268,8 +268,7 @@ Public Class pnlUpdateSearch
             If objtextBox.Text.Length Then
                 ' Drops the first two characters and keeps the rest untrimmed, e.g. "AB12345" is
                 ' stored as "12345".
-                mobjReportSearch.JobNumberReference = Mid(objtextBox.Text, 3, _
-                                          Len(objtextBox.Text) - 2)
+                mobjReportSearch.JobNumberReference = Mid(objtextBox.Text, 3)
             Else
                 mobjReportSearch.JobNumberReference = Trim(objtextBox.Text)
             End If
