@@ -481,6 +481,7 @@ Public Class CalnoRixCalculator
 
             If Len(Trim(txtNumberOfUnits.Text)) = 0 Or Len(Trim(txtUnitPrice.Text)) = 0 Then
                 objMessageManager.CriticalBox("'Number of Units' or 'Unit Price' field(s) cannot be left blank.", "Item")
+                Exit Sub
             End If
 
             If Len(Trim(txtInvoiceNumber.Text)) <> 0 Then
