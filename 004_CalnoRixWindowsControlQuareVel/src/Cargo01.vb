@@ -959,6 +959,7 @@ Public Class Cargo01
                     txtReceiptLocationNameAddress1.Text = strSingaporePlace.PlaceNameAddress1
                     txtReceiptLocationNameAddress2.Text = strSingaporePlace.PlaceNameAddress2
                     txtReceiptLocationNameAddress3.Text = strSingaporePlace.PlaceNameAddress3
+                    mobjCargo.ReceiptLocationCode = cmbReceiptLocationCode.Text
 
                     mobjCargo.ReceiptLocationNameAddress = txtReceiptLocationNameAddress1.Text.PadRight(86, " ") & txtReceiptLocationNameAddress2.Text.PadRight(85, " ") & txtReceiptLocationNameAddress3.Text.PadRight(85, " ")
                     mobjCargo.ReceiptLocationCategory = strSingaporePlace.PlaceCategory
@@ -1135,7 +1136,7 @@ Public Class Cargo01
                 'Fill Short Code
                 cmbStorageLocationShortCode.Items.Clear()
                 cmbStorageLocationShortCode.LoadingType = 1
-                cmbStorageLocationShortCode.SourceDataString = mastrSingaporePlaceCode
+                cmbStorageLocationShortCode.SourceDataString = mastrSingaporePlaceShortCode
                 cmbStorageLocationShortCode.SourceDataTable = tblSingaporePlaceCode
                 cmbStorageLocationShortCode.Invalidate()
 
@@ -1226,6 +1227,7 @@ Public Class Cargo01
                 ' No PlaceCode means no match, and the code and category are then cleared.
                 If Not strSingaporePlace.PlaceCode Is Nothing Then
                     cmbStorageLocationCode.Text = strSingaporePlace.PlaceCode
+                    mobjCargo.StorageLocationCode = cmbStorageLocationCode.Text
                     mobjCargo.StorageLocationCategory = strSingaporePlace.PlaceCategory
                 Else
                     cmbStorageLocationCode.Text = ""
@@ -1403,7 +1405,7 @@ Public Class Cargo01
             cmbReleaseLocationCode.SelectedIndex = -1
             cmbReleaseLocationCode.Items.Clear()
             cmbReleaseLocationCode.LoadingType = 1
-            cmbReleaseLocationCode.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReleaseLocationCode.SourceDataString = mastrSingaporePlaceCode
             cmbReleaseLocationCode.SourceDataTable = tblSingaporePlaceCode
             cmbReleaseLocationCode.Invalidate()
 
@@ -1417,7 +1419,7 @@ Public Class Cargo01
             cmbReleaseLocationDescription.SelectedIndex = -1
             cmbReleaseLocationDescription.Items.Clear()
             cmbReleaseLocationDescription.LoadingType = 1
-            cmbReleaseLocationDescription.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReleaseLocationDescription.SourceDataString = mastrSingaporePlaceDescription
             cmbReleaseLocationDescription.SourceDataTable = tblSingaporePlaceCode
             cmbReleaseLocationDescription.Invalidate()
 
@@ -1441,7 +1443,7 @@ Public Class Cargo01
             cmbReceiptLocationCode.SelectedIndex = -1
             cmbReceiptLocationCode.Items.Clear()
             cmbReceiptLocationCode.LoadingType = 1
-            cmbReceiptLocationCode.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReceiptLocationCode.SourceDataString = mastrSingaporePlaceCode
             cmbReceiptLocationCode.SourceDataTable = tblSingaporePlaceCode
             cmbReceiptLocationCode.Invalidate()
 
@@ -1455,7 +1457,7 @@ Public Class Cargo01
             cmbReceiptLocationDescription.SelectedIndex = -1
             cmbReceiptLocationDescription.Items.Clear()
             cmbReceiptLocationDescription.LoadingType = 1
-            cmbReceiptLocationDescription.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReceiptLocationDescription.SourceDataString = mastrSingaporePlaceDescription
             cmbReceiptLocationDescription.SourceDataTable = tblSingaporePlaceCode
             cmbReceiptLocationDescription.Invalidate()
 
@@ -1484,7 +1486,7 @@ Public Class Cargo01
             cmbStorageLocationCode.SelectedIndex = -1
             cmbStorageLocationCode.Items.Clear()
             cmbStorageLocationCode.LoadingType = 1
-            cmbStorageLocationCode.SourceDataString = mastrSingaporePlaceShortCode
+            cmbStorageLocationCode.SourceDataString = mastrSingaporePlaceCode
             cmbStorageLocationCode.SourceDataTable = tblSingaporePlaceCode
             cmbStorageLocationCode.Invalidate()
 
