@@ -301,8 +301,8 @@ Public Class Cargo01A
                     Me.txtReleaseLocationNameAddress2.Text = .ReleaseLocationNameAddress.Substring(86, 85).Trim
                     Me.txtReleaseLocationNameAddress3.Text = .ReleaseLocationNameAddress.Substring(171, (.ReleaseLocationNameAddress.Length - 171)).Trim
                 ElseIf intLen > 85 Then
-                    Me.txtReleaseLocationNameAddress1.Text = .ReleaseLocationNameAddress.Substring(0, 85).Trim
-                    Me.txtReleaseLocationNameAddress2.Text = .ReleaseLocationNameAddress.Substring(85, (.ReleaseLocationNameAddress.Length - 85)).Trim
+                    Me.txtReleaseLocationNameAddress1.Text = .ReleaseLocationNameAddress.Substring(0, 86).Trim
+                    Me.txtReleaseLocationNameAddress2.Text = .ReleaseLocationNameAddress.Substring(86, (.ReleaseLocationNameAddress.Length - 86)).Trim
                 Else
                     Me.txtReleaseLocationNameAddress1.Text = .ReleaseLocationNameAddress.Trim
                 End If
@@ -317,8 +317,8 @@ Public Class Cargo01A
                     Me.txtReceiptLocationNameAddress2.Text = .ReceiptLocationNameAddress.Substring(86, 85).Trim
                     Me.txtReceiptLocationNameAddress3.Text = .ReceiptLocationNameAddress.Substring(171, (.ReceiptLocationNameAddress.Length - 171)).Trim
                 ElseIf intLen > 85 Then
-                    Me.txtReceiptLocationNameAddress1.Text = .ReceiptLocationNameAddress.Substring(0, 85).Trim
-                    Me.txtReceiptLocationNameAddress2.Text = .ReceiptLocationNameAddress.Substring(85, (.ReceiptLocationNameAddress.Length - 85)).Trim
+                    Me.txtReceiptLocationNameAddress1.Text = .ReceiptLocationNameAddress.Substring(0, 86).Trim
+                    Me.txtReceiptLocationNameAddress2.Text = .ReceiptLocationNameAddress.Substring(86, (.ReceiptLocationNameAddress.Length - 86)).Trim
                 Else
                     Me.txtReceiptLocationNameAddress1.Text = .ReceiptLocationNameAddress.Trim
                 End If
@@ -634,8 +634,10 @@ Public Class Cargo01A
     Private Sub txtReleaseLocationNameAddress1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtReleaseLocationNameAddress1.Validated
         Dim objControl As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
         Try
-            If Len(Trim(objControl.Text)) <> 0 Then
+            If Len(Trim(Me.txtReleaseLocationNameAddress1.Text & Me.txtReleaseLocationNameAddress2.Text & Me.txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = objControl.Text & Space((86 - objControl.Text.Length)) & Me.txtReleaseLocationNameAddress2.Text & Space((85 - Me.txtReleaseLocationNameAddress2.Text.Length)) & Me.txtReleaseLocationNameAddress3.Text & Space(85 - (Me.txtReleaseLocationNameAddress3.Text.Length)).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch Ex As Exception
             MessageBox.Show("Release Location Name/Address 1: " & Ex.Message & ". Error has been logged")
@@ -647,8 +649,10 @@ Public Class Cargo01A
     Private Sub txtReleaseLocationNameAddress2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtReleaseLocationNameAddress2.Validated
         Dim objControl As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
         Try
-            If Len(Trim(objControl.Text)) <> 0 Then
+            If Len(Trim(Me.txtReleaseLocationNameAddress1.Text & Me.txtReleaseLocationNameAddress2.Text & Me.txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = Me.txtReleaseLocationNameAddress1.Text & Space((86 - Me.txtReleaseLocationNameAddress1.Text.Length)) & objControl.Text & Space((85 - objControl.Text.Length)) & Me.txtReleaseLocationNameAddress3.Text & Space(85 - (Me.txtReleaseLocationNameAddress3.Text.Length)).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch Ex As Exception
             MessageBox.Show("Release Location Name/Address 2: " & Ex.Message & ". Error has been logged")
@@ -660,8 +664,10 @@ Public Class Cargo01A
     Private Sub txtReleaseLocationNameAddress3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtReleaseLocationNameAddress3.Validated
         Dim objControl As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
         Try
-            If Len(Trim(objControl.Text)) <> 0 Then
+            If Len(Trim(Me.txtReleaseLocationNameAddress1.Text & Me.txtReleaseLocationNameAddress2.Text & Me.txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = Me.txtReleaseLocationNameAddress1.Text & Space(86 - Me.txtReleaseLocationNameAddress1.Text.Length) & Me.txtReleaseLocationNameAddress2.Text & Space(85 - (Me.txtReleaseLocationNameAddress2.Text.Length)) & objControl.Text & Space(85 - objControl.Text.Length).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch Ex As Exception
             MessageBox.Show("Release Location Name/Address 3: " & Ex.Message & ". Error has been logged")
@@ -896,8 +902,10 @@ Public Class Cargo01A
     Private Sub txtReceiptLocationNameAddress1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtReceiptLocationNameAddress1.Validated
         Dim objControl As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
         Try
-            If Len(Trim(objControl.Text)) <> 0 Then
+            If Len(Trim(Me.txtReceiptLocationNameAddress1.Text & Me.txtReceiptLocationNameAddress2.Text & Me.txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = objControl.Text & Space((86 - objControl.Text.Length)) & Me.txtReceiptLocationNameAddress2.Text & Space((85 - Me.txtReceiptLocationNameAddress2.Text.Length)) & Me.txtReceiptLocationNameAddress3.Text & Space(85 - (Me.txtReceiptLocationNameAddress3.Text.Length)).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch Ex As Exception
             MessageBox.Show("Receipt Location Name/Address 1: " & Ex.Message & ". Error has been logged")
@@ -909,8 +917,10 @@ Public Class Cargo01A
     Private Sub txtReceiptLocationNameAddress2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtReceiptLocationNameAddress2.Validated
         Dim objControl As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
         Try
-            If Len(Trim(objControl.Text)) <> 0 Then
+            If Len(Trim(Me.txtReceiptLocationNameAddress1.Text & Me.txtReceiptLocationNameAddress2.Text & Me.txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = Me.txtReceiptLocationNameAddress1.Text & Space((86 - Me.txtReceiptLocationNameAddress1.Text.Length)) & objControl.Text & Space((85 - objControl.Text.Length)) & Me.txtReceiptLocationNameAddress3.Text & Space(85 - (Me.txtReceiptLocationNameAddress3.Text.Length)).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch Ex As Exception
             MessageBox.Show("Receipt Location Name/Address 2: " & Ex.Message & ". Error has been logged")
@@ -922,8 +932,10 @@ Public Class Cargo01A
     Private Sub txtReceiptLocationNameAddress3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtReceiptLocationNameAddress3.Validated
         Dim objControl As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
         Try
-            If Len(Trim(objControl.Text)) <> 0 Then
+            If Len(Trim(Me.txtReceiptLocationNameAddress1.Text & Me.txtReceiptLocationNameAddress2.Text & Me.txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = Me.txtReceiptLocationNameAddress1.Text & Space(86 - Me.txtReceiptLocationNameAddress1.Text.Length) & Me.txtReceiptLocationNameAddress2.Text & Space(85 - (Me.txtReceiptLocationNameAddress2.Text.Length)) & objControl.Text & Space(85 - objControl.Text.Length).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch Ex As Exception
             MessageBox.Show("Receipt Location Name/Address 3: " & Ex.Message & ". Error has been logged")
@@ -1020,7 +1032,7 @@ Public Class Cargo01A
                 Me.cmbReleaseLocationCode.SelectedIndex = -1
                 Me.cmbReleaseLocationCode.Items.Clear()
                 .LoadingType = CalnoRix.Windows.Control.Base.CalnoRixComboBox.CaricamentoCombo.Manual
-                .SourceDataString = mastrSingaporePlaceShortCode
+                .SourceDataString = mastrSingaporePlaceCode
                 .SourceDataTable = dtblData
                 Me.cmbReleaseLocationCode.Invalidate()
             End With
@@ -1029,7 +1041,7 @@ Public Class Cargo01A
                 Me.cmbReleaseLocationDescription.SelectedIndex = -1
                 Me.cmbReleaseLocationDescription.Items.Clear()
                 .LoadingType = CalnoRix.Windows.Control.Base.CalnoRixComboBox.CaricamentoCombo.Manual
-                .SourceDataString = mastrSingaporePlaceShortCode
+                .SourceDataString = mastrSingaporePlaceDescription
                 .SourceDataTable = dtblData
                 Me.cmbReleaseLocationDescription.Invalidate()
             End With
@@ -1058,7 +1070,7 @@ Public Class Cargo01A
                 Me.cmbReceiptLocationCode.SelectedIndex = -1
                 Me.cmbReceiptLocationCode.Items.Clear()
                 .LoadingType = CalnoRix.Windows.Control.Base.CalnoRixComboBox.CaricamentoCombo.Manual
-                .SourceDataString = mastrSingaporePlaceShortCode
+                .SourceDataString = mastrSingaporePlaceCode
                 .SourceDataTable = dtblData
                 Me.cmbReceiptLocationCode.Invalidate()
             End With
@@ -1067,7 +1079,7 @@ Public Class Cargo01A
                 Me.cmbReceiptLocationDescription.SelectedIndex = -1
                 Me.cmbReceiptLocationDescription.Items.Clear()
                 .LoadingType = CalnoRix.Windows.Control.Base.CalnoRixComboBox.CaricamentoCombo.Manual
-                .SourceDataString = mastrSingaporePlaceShortCode
+                .SourceDataString = mastrSingaporePlaceDescription
                 .SourceDataTable = dtblData
                 Me.cmbReceiptLocationDescription.Invalidate()
             End With
