@@ -188,8 +188,8 @@ Public Class Certificate01
             Me.cmbGSPDonorCountry.Text = mobjCertificate.GSPDonorCountry
             cmbGSPDonorCountry_Validated(Me.cmbGSPDonorCountry, EventArgs.Empty)
 
-            ' A stored year of 0 is shown as "0", not as a blank.
-            Me.txtEntryYear.Text = mobjCertificate.EntryYear.ToString
+            ' A stored year of 0 is shown as a blank.
+            Me.txtEntryYear.Text = If(mobjCertificate.EntryYear = 0, "", mobjCertificate.EntryYear.ToString)
 
         Catch ex As Exception
             Throw ex
