@@ -172,7 +172,8 @@ Public Class Certificate01A
             Init_State()
 
             Me.cmbGSPDonorCountry.Text = mobjCertificate.GSPDonorCountry
-            Me.txtEntryYear.Text = mobjCertificate.EntryYear.ToString()
+            Call cmbGSPDonorCountry_Validated(Me.cmbGSPDonorCountry, System.EventArgs.Empty)
+            Me.txtEntryYear.Text = If(mobjCertificate.EntryYear = 0, "", mobjCertificate.EntryYear.ToString())
         Catch ex As Exception
             Throw ex
         End Try
