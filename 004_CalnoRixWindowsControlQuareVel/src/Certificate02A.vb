@@ -137,7 +137,7 @@ Public Class Certificate02A
             mcolDescription = New DataGridViewTextBoxColumn
             With mcolDescription
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
-                .DataPropertyName = "CertificateType" 'DataMember
+                .DataPropertyName = "" 'Unbound
                 .HeaderText = "Description"
                 .Name = "Description"
             End With
@@ -214,6 +214,8 @@ Public Class Certificate02A
         If mbsCertificateDetails.Count > e.RowIndex Then
 
             If mbsCertificateDetails.Item(e.RowIndex) IsNot Nothing Then 'Prevent index out of range
+
+                mobjCurrentCertificateDetails = CType(mbsCertificateDetails.Item(e.RowIndex), CertificateDetails)
 
                 ' Set Sequence Number
                 If mstrUpdateType = "Amendment" Then
