@@ -148,12 +148,12 @@ Public Class Certificate04
             If mbsAdditionalCertificateDetails(e.RowIndex) IsNot Nothing Then
                 ' Outside amendments the sequence number follows display order, so the third row
                 ' gets 3 and deleting a row renumbers the rows below it on the next repaint.
+                mobjCurrentAdditionalCertificateDetail = CType(mbsAdditionalCertificateDetails.Item(e.RowIndex), CertificateDetailsOthers)
                 If mstrUpdateType <> "Amendment" Then
-                    mobjCurrentAdditionalCertificateDetail = CType(mbsAdditionalCertificateDetails.Item(e.RowIndex), CertificateDetailsOthers)
                     mobjCurrentAdditionalCertificateDetail.SequenceNumber = e.RowIndex + 1
                 Else 'Always 1 more than the previous row
-                    If dgvAdditionalCertificateDetails.Rows.Count > 1 Then
-                        mobjCurrentAdditionalCertificateDetail.SequenceNumber = CType(dgvAdditionalCertificateDetails.Rows(dgvAdditionalCertificateDetails.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value, Integer) + 1
+                    If e.RowIndex > 0 Then
+                        mobjCurrentAdditionalCertificateDetail.SequenceNumber = CType(mbsAdditionalCertificateDetails.Item(e.RowIndex - 1), CertificateDetailsOthers).SequenceNumber + 1
                     End If
                 End If
                 ' Blank job, reference and user values are taken from the permit header, so
