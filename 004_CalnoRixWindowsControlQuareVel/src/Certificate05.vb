@@ -153,11 +153,13 @@ Public Class Certificate05
                     ' becomes sequence 1, and numbers close up after a delete.
                     mobjCurrentAdditionalTransportDetail.SequenceNumber = e.RowIndex + 1
                 Else
-                    ' In amendments the number is one more than the first cell of the last
-                    ' displayed row, and only when the grid has more than one row.
+                    mobjCurrentAdditionalTransportDetail = CType(mbsAdditionalTransportDetails(e.RowIndex), UC.CertificateDetailsOthers)
+                    ' In amendments the number is one more than the sequence number of the item in
+                    ' the last displayed row, and only when the grid has more than one row.
                     If dgvAdditionalTransportDetails.Rows.Count > 1 Then
+                        Dim intLastRow As Integer = Math.Min(dgvAdditionalTransportDetails.Rows.GetLastRow(DataGridViewElementStates.Displayed), mbsAdditionalTransportDetails.Count - 1)
                         mobjCurrentAdditionalTransportDetail.SequenceNumber = _
-                        Convert.ToInt32(dgvAdditionalTransportDetails.Rows(dgvAdditionalTransportDetails.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
+                        CType(mbsAdditionalTransportDetails(intLastRow), UC.CertificateDetailsOthers).SequenceNumber + 1
                     End If
                 End If
 
