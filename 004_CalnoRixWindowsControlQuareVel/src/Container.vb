@@ -737,12 +737,13 @@ Public Class Container
         If Not Me.mbsCargoTransportEquipment Is Nothing AndAlso mbsCargoTransportEquipment.Count > 0 Then
             ' An item with no number but with an ID gets the previous item's number plus one and
             ' the header details. An item with neither is removed.
-            For i = 1 To mbsCargoTransportEquipment.Count
+            i = 1
+            Do While i <= mbsCargoTransportEquipment.Count
                 mobjCargoTransportEquipmentTemp = CType(mbsCargoTransportEquipment.Item(i - 1), UC.CargoTransportEquipment)
 
                 If mobjCargoTransportEquipmentTemp.SequenceNumber = 0 And Not mobjCargoTransportEquipmentTemp.EquipmentID = ("") Then
-                    mobjCargoTransportEquipmentTemp2 = CType(mbsCargoTransportEquipment.Item(i - 2), UC.CargoTransportEquipment)
-                    CType(mbsCargoTransportEquipment.Item(i - 1), UC.CargoTransportEquipment).SequenceNumber = mobjCargoTransportEquipmentTemp2.SequenceNumber + 1
+                    If i > 1 Then mobjCargoTransportEquipmentTemp2 = CType(mbsCargoTransportEquipment.Item(i - 2), UC.CargoTransportEquipment)
+                    CType(mbsCargoTransportEquipment.Item(i - 1), UC.CargoTransportEquipment).SequenceNumber = If(i > 1, mobjCargoTransportEquipmentTemp2.SequenceNumber, 0) + 1
                     CType(mbsCargoTransportEquipment.Item(i - 1), UC.CargoTransportEquipment).JobNumber = Me.mobjHeader.JobNumber
                     CType(mbsCargoTransportEquipment.Item(i - 1), UC.CargoTransportEquipment).CRNumber = Me.mobjHeader.CRNumber
                     CType(mbsCargoTransportEquipment.Item(i - 1), UC.CargoTransportEquipment).UserID = Me.mobjHeader.UserID
@@ -752,9 +753,11 @@ Public Class Container
                 ElseIf mobjCargoTransportEquipmentTemp.SequenceNumber = 0 And mobjCargoTransportEquipmentTemp.EquipmentID = ("") Then
                     Me.mbsCargoTransportEquipment.RemoveAt(i - 1)
                     Me.mbsCargoTransportEquipment.ResetBindings(False)
+                    i -= 1
                 End If
 
-            Next
+                i += 1
+            Loop
 
         End If
 
