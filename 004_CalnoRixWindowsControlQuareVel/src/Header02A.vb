@@ -13,7 +13,7 @@ Public Class Header02A
     ''' Passing -1 for both sizes asks Windows to remove as many pages as possible from the working
     ''' set.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Int32, ByVal maximumWorkingSetSize As Int32) As Int32
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Int32
     'Declarations"
     Private mstrXMLPath As String = CalnoRixRegReader.getXMLDirectory()
     Private WithEvents mobjDeclarationField As DeclarationField
@@ -347,17 +347,16 @@ Public Class Header02A
                             objCertificateOfOrigin = Nothing
                         ' IPTUPT is tried as a refund first. A blank RefundReferenceNumber throws
                         ' on purpose so the Catch below renders the in-payment update instead. Any
-                        ' other exception in the refund path also lands in that Catch and gives
-                        ' the update report, whether it comes from a load, the writer or the
-                        ' viewer constructor.
+                        ' other exception in the refund path goes to the outer handler, whether
+                        ' it comes from a load, the writer or the viewer constructor.
                         Case "IPTUPT"
                             Try
                                 Dim objRefund As Refund
                                 objRefund = New Refund(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, True)
                                 objRefund.LoadRecord()
-                                ' A Nothing RefundReferenceNumber throws on Trim and so also falls
+                                ' A Nothing RefundReferenceNumber counts as blank and so also falls
                                 ' back to the update report.
-                                If Len(objRefund.RefundReferenceNumber.Trim) > 0 Then
+                                If Len(Trim(objRefund.RefundReferenceNumber)) > 0 Then
                                     Dim objHeader As Header
                                     objHeader = New Header(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, True)
                                     objHeader.LoadRecord()
@@ -389,7 +388,7 @@ Public Class Header02A
                                     Throw clExc
 
                                 End If
-                            Catch ex As Exception
+                            Catch ex As Exception When ex Is clExc
                                 ' Fallback for IPTUPT. An exception thrown here is not caught
                                 ' locally. It reaches the outer handler and stops the remaining
                                 ' messages from being shown.
@@ -712,14 +711,14 @@ Public Class Header02A
             ' collection runs.
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 Dim objProcess As System.Diagnostics.Process
-                SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+                SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
                 ' If this process is itself named TradeConnect it is trimmed twice, once above and
                 ' once in the loop.
                 Dim allProcesses() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessesByName("TradeConnect")
                 ' Reading Handle of another process can throw, for example when access is refused.
                 ' The empty Catch then ends the loop without a message.
                 For Each objProcess In allProcesses
-                    SetProcessWorkingSetSize(objProcess.Handle, -1, -1)
+                    SetProcessWorkingSetSize(objProcess.Handle, New IntPtr(-1), New IntPtr(-1))
                 Next
             End If
         Catch ex As Exception
