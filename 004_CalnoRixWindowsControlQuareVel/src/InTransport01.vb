@@ -619,10 +619,11 @@ Public Class InTransport01
         txtMAWBOUCROBLNumber = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
         Try
             If Not mobjTransport Is Nothing Then
-                ' A blank box leaves the stored number unchanged. Clearing it in the model is left
-                ' to ClearValues and the state rules.
+                ' A blank box clears the stored number.
                 If Len(txtMAWBOUCROBLNumber.Text.Trim) <> 0 Then
                     mobjTransport.MAWBOUCROBLNumber = txtMAWBOUCROBLNumber.Text
+                Else
+                    mobjTransport.MAWBOUCROBLNumber = ""
                 End If
             End If
         Catch ex As Exception
@@ -938,10 +939,11 @@ Public Class InTransport01
                             End If
 
                             cmbMAWBOUCROBLNumber.Text = ""
+                            txtMAWBOUCROBLNumber.Text = ""
                             If Not mobjTransport Is Nothing Then
                                 mobjTransport.MAWBOUCROBLNumber = ""
                             End If
-                            txtMAWBOUCROBLNumber_Validated(Me.txtTransportID, EventArgs.Empty)
+                            txtMAWBOUCROBLNumber_Validated(Me.txtMAWBOUCROBLNumber, EventArgs.Empty)
 
 
                         Case Else
