@@ -1039,7 +1039,7 @@ Public Class Invoice01
          Me.cmbSupplierManufacturerCode.SelectedIndex = -1
          Me.cmbSupplierManufacturerCode.Items.Clear()
          Me.cmbSupplierManufacturerCode.LoadingType = CalnoRixComboBox.CaricamentoCombo.DataTable
-         Me.cmbSupplierManufacturerShortCode.SourceDataString = mastrPartyShortCode
+         Me.cmbSupplierManufacturerCode.SourceDataString = mastrPartyCode
          If Not Me.mtblParty Is Nothing Then
             Me.cmbSupplierManufacturerCode.SourceDataTable = Me.mtblParty
          End If
