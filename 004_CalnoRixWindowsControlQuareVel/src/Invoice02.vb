@@ -376,11 +376,10 @@ Public Class Invoice02
             If CDate(dtpInvoiceDate.Value) = CalnoRixConstant.MinDate Then
                 Result = True
             End If
-        Else
-            If txtInvoiceNumber.Mandatory Then
-                If Len(txtInvoiceNumber.Text.Trim) = 0 Then
-                    Result = True
-                End If
+        End If
+        If txtInvoiceNumber.Mandatory Then
+            If Len(txtInvoiceNumber.Text.Trim) = 0 Then
+                Result = True
             End If
         End If
 
