@@ -54,9 +54,12 @@ Partial Public Class Invoice03
                     ' digit before the point, so 0.5 shows as ".50".
                     txtOtherTaxableCommissionChargeAmount.Text = Format(Val(txtTotalInvoiceAmount.Text) * Val(txtTotalInvoiceExchangeRate.Text) * (Val(txtSender.Text) / 100) / CDbl(txtOtherTaxableCommissionChargeExchangeRate.Text), "#############.00")
                 End If
-                ' Only the percent total is recomputed here, not the amount total or FOB, C&F and
-                ' CIF.
+                ' The percent total is recomputed, then the amount total and FOB, C&F and CIF.
                 Compute_TotalOtherTaxablePercent()
+                Compute_TotalOtherTaxableAmount()
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
             Else
                 MessageBox.Show("Please click 'Add New Invoice' icon found in the Invoice grid before entering data.", "Reminder Before Entering Data : Other Taxable Commission Charge Percent", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -106,14 +109,13 @@ Partial Public Class Invoice03
                 If Val(txtOtherTaxableCommissionChargeExchangeRate.Text) > 0 Then
                     txtOtherTaxableCommissionChargeAmount.Text = Format(Val(txtTotalInvoiceAmount.Text) * Val(txtTotalInvoiceExchangeRate.Text) * (Val(txtOtherTaxableCommissionChargePercent.Text) / 100) / CDbl(txtOtherTaxableCommissionChargeExchangeRate.Text), "#############.00")
                 Else
-                    ' Only this zero-rate branch recomputes the totals. A positive rate updates
-                    ' the amount alone.
                     txtOtherTaxableCommissionChargeAmount.Text = Format(0, "#############.00")
-                    Compute_TotalOtherTaxableAmount()
-                    Compute_FOBAmount()
-                    Compute_CAndFAmount()
-                    Compute_CIFAmount()
                 End If
+                ' Either branch then recomputes the totals.
+                Compute_TotalOtherTaxableAmount()
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
 
                 'Save Other Taxable Commission Charge Currency Code
                 Dim objCurrentInvoice As Global.QuareVel.UC.Invoice = CType(mbsInvoices.Current, Global.QuareVel.UC.Invoice)
@@ -301,17 +303,17 @@ Partial Public Class Invoice03
                     txtOtherTaxableDiscountChargeExchangeRate.Text = strCommisionChargeExhRate
                 End If
 
-                ' Uses the discount percent already in the box. Only a zero or unreadable rate
-                ' also recomputes the totals.
+                ' Uses the discount percent already in the box. Either branch then recomputes
+                ' the totals.
                 If Val(txtOtherTaxableDiscountChargeExchangeRate.Text) > 0 Then
                     txtOtherTaxableDiscountChargeAmount.Text = Format(Val(txtTotalInvoiceAmount.Text) * Val(txtTotalInvoiceExchangeRate.Text) * (Val(txtOtherTaxableDiscountChargePercent.Text) / 100) / CDbl(txtOtherTaxableDiscountChargeExchangeRate.Text), "#############.00")
                 Else
                     txtOtherTaxableDiscountChargeAmount.Text = Format(0, "#############.00")
-                    Compute_TotalOtherTaxableAmount()
-                    Compute_FOBAmount()
-                    Compute_CAndFAmount()
-                    Compute_CIFAmount()
                 End If
+                Compute_TotalOtherTaxableAmount()
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
 
                 'Save Other Taxable Discount Charge Currency Code
                 Dim objCurrentInvoice As Global.QuareVel.UC.Invoice = CType(mbsInvoices.Current, Global.QuareVel.UC.Invoice)
