@@ -75,12 +75,17 @@ Partial Public Class Invoice03 : Inherits CalnoRix.Windows.Control.Base.PaneCapt
                     ' rounded to two places. Example: 10,000 × 1.25 × 4 / 100 ÷ 2.5 = 200.00.
                     Me.txtOtherTaxableOthersChargeAmount.Text = Format(Val(Me.txtTotalInvoiceAmount.Text) * Val(Me.txtTotalInvoiceExchangeRate.Text) * (Val(Me.txtOtherTaxableOthersChargePercent.Text) / 100) / Me.txtOtherTaxableOthersChargeExchangeRate.Text, "#############.00")
 
+                    Compute_TotalOtherTaxableAmount()
+                    Compute_FOBAmount()
+                    Compute_CAndFAmount()
+                    Compute_CIFAmount()
+
                 Else
                     Me.txtOtherTaxableOthersChargeAmount.Text = Format(0, "#############.00")
 
                     ' Setting Text from code does not raise Validated on the amount box, so
                     ' the totals are recalculated here when the amount is forced to zero. The
-                    ' positive-rate branch above makes no such calls.
+                    ' positive-rate branch above makes the same calls.
                     Compute_TotalOtherTaxableAmount()
                     Compute_FOBAmount()
                     Compute_CAndFAmount()
