@@ -889,8 +889,7 @@ Public Class Invoice03A
                     objMcurrencyExchangeRateDataSet = objCurrencyExchangeRate.LoadCurrentProxy()
                     objCurrencyExchangeRate = Nothing
                     ' After the rate lookup, this handler bases the other-taxable amount on the
-                    ' total invoice amount and its rate, not on the CIF box used by the percent
-                    ' handler.
+                    ' CIF box, as the percent handler does.
                     strCurrentRate = objEzData.GetValue(objComboBox.Text, 3, 6, , objMcurrencyExchangeRateDataSet)
                     Me.txtOtherTaxableChargeExchangeRate.Text = strCurrentRate
                 End If
@@ -898,8 +897,7 @@ Public Class Invoice03A
                 Me.txtOtherTaxableChargeAmount.Text = Compute_OtherTaxableChargeAmount(objComboBox.Text, _
                                                                         Me.txtOtherTaxableChargeExchangeRate.Text, _
                                                                         Me.txtOtherTaxableChargePercent.Text, _
-                                                                        Me.txtTotalInvoiceAmount.Text, _
-                                                                        Me.txtTotalInvoiceExchangeRate.Text)
+                                                                        Me.txtCIFAmount.Text, "1")
             Else
                 MessageBox.Show("Please click 'Add New Invoice' icon found in the Invoice grid before entering data.", "Reminder Before Entering Data : Other Taxable Charge Currency Code", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
