@@ -240,7 +240,7 @@ Public Class Item03
                 If Len(ctlTextBox.Text.Trim()) Then
                     mobjCurrentItem.OutHAWBHUCRHBLNumber = ctlTextBox.Text
                     If Not mobjDeclarationField Is Nothing Then
-                        mobjDeclarationField.ChangeStateFreightPartyRule03(mobjTransports.IsInTransAirSea(), ctlTextBox.Text, "", "")
+                        mobjDeclarationField.ChangeStateFreightPartyRule03(mobjTransports.IsOuTransAirSea(), ctlTextBox.Text, "", "")
                     End If
                 End If
             Else
