@@ -13,7 +13,7 @@ Partial Public Class Item06
     ''' <summary>
     ''' The Win32 HideCaret call hides the caret of the window whose handle is passed.
     ''' </summary>
-    Public Declare Auto Function HideCaret Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Auto Function HideCaret Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
     Private mobjHeader As Global.QuareVel.UC.Header
     Private mobjCargo As Global.QuareVel.UC.Cargo
