@@ -61,8 +61,8 @@ Public Class Item11
     End Property
 
     ''' <summary>
-    ''' Bind_Controls overwrites this with mbsItems.Current, and CheckCertificate_ItemList leaves it
-    ''' on the last item of the list.
+    ''' Bind_Controls overwrites this with mbsItems.Current, and CheckCertificate_ItemList puts it
+    ''' back to the item it held before its loop.
     ''' </summary>
     Public Property PermitCurrentItem() As Item
         Get
@@ -505,8 +505,8 @@ Public Class Item11
 
             mbsItemGridDescriptions.DataSource = Nothing
             dgvItemDescriptions.DataSource = mbsItemGridDescriptions
-            If mobjCurrentItem.ItemDescriptions IsNot Nothing Then
-                If mobjCurrentItem.ItemDescriptions.Count = 0 Then
+            If mobjCurrentItem.ItemCertificate.ItemDescriptions IsNot Nothing Then
+                If mobjCurrentItem.ItemCertificate.ItemDescriptions.Count = 0 Then
                 Else
                     mobjItemGridDescriptions = LoadItemCertificateDescriptions(mobjCurrentItem.ItemCertificate.ItemDescriptions)
                     mbsItemGridDescriptions.DataSource = mobjItemGridDescriptions
@@ -610,6 +610,7 @@ Public Class Item11
             End Select
             If e.Control.GetType().[Name].ToString() = "DataGridViewTextBoxEditingControl" Then
                 dgvItemDescTxtBox = DirectCast(e.Control, DataGridViewTextBoxEditingControl)
+                RemoveHandler dgvItemDescTxtBox.KeyPress, AddressOf dgvItemDescriptions_KeyPress
                 AddHandler dgvItemDescTxtBox.KeyPress, AddressOf dgvItemDescriptions_KeyPress
             End If
             objType = Nothing
@@ -1080,6 +1081,7 @@ Public Class Item11
             If objItemDescriptions.Count > 0 Then
                 For intCounter = 1 To objItemDescriptions.Count
                     intCountDescriptions = mobjItemGridDescriptions.Count
+                    strTemp = String.Empty
                     If Not IsNothing(objItemDescriptions.Item(intCounter - 1)) AndAlso Not objItemDescriptions.Item(intCounter - 1).Description1 Is Nothing Then
                         If Len(objItemDescriptions(intCounter - 1).Description1.Trim()) <> 0 Then
 
@@ -1098,7 +1100,7 @@ Public Class Item11
                                 strTemp = strTemp & " " & objItemDescriptions(intCounter - 1).Description4.Trim
                             End If
 
-                            If Len(objItemDescriptions(intCounter - 1).Description5) <> 0 Then
+                            If Len(objItemDescriptions(intCounter - 1).Description5.Trim) <> 0 Then
                                 strTemp = strTemp & " " & objItemDescriptions(intCounter - 1).Description5.Trim
                             End If
 
@@ -1528,10 +1530,11 @@ Public Class Item11
         If mobjHeader IsNot Nothing AndAlso mobjHeader.WithCOIndicator AndAlso mobjCurrentItem IsNot Nothing AndAlso mbsItems.Count <> 0 Then
             Dim intNumItems As Integer
             Dim intCounter As Integer
+            Dim objSavedItem As Item = mobjCurrentItem
 
             For intCounter = 1 To mbsItems.Count
-                ' mobjCurrentItem is reused as the loop variable, so afterwards it refers to the
-                ' last item of the list, not mbsItems.Current.
+                ' mobjCurrentItem is reused as the loop variable and is put back to the item it
+                ' held before the loop once the loop ends.
                 mobjCurrentItem = CType(mbsItems(intCounter - 1), Item)
                 If mobjCurrentItem.ItemCertificate.CIFFOBAmount = 0.0 Or _
                     mobjCurrentItem.ItemCertificate.ItemInvoiceNumber.ToString() = "" Or _
@@ -1541,6 +1544,7 @@ Public Class Item11
                     mobjCurrentItem.CompleteIndicator = True
                 End If
             Next intCounter
+            mobjCurrentItem = objSavedItem
         End If
     End Sub
     ''' <summary>
@@ -1553,7 +1557,7 @@ Public Class Item11
         If mbsItems IsNot Nothing AndAlso mbsItems.Count <> 0 AndAlso mobjHeader IsNot Nothing AndAlso mobjHeader.WithCOIndicator AndAlso mobjItemGridDescriptions.Count <> 0 Then
             For i As Integer = 0 To Me.dgvItemDescriptions.Rows.Count - 1
 
-                If String.IsNullOrEmpty(dgvItemDescriptions.Rows(i).Cells("Description").Value.ToString().Trim()) Then
+                If String.IsNullOrEmpty(Convert.ToString(dgvItemDescriptions.Rows(i).Cells("Description").Value).Trim()) Then
                     Return True
                 End If
             Next
