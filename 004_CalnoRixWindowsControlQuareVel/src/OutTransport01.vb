@@ -510,7 +510,7 @@ Public Class OutTransport01
 
                     objClsData = Nothing
 
-                    If Not mbolCheckPortOfDischargeCodeOnLoad Then
+                    If Not mbolCheckPortOfDischargeCodeOnLoad AndAlso Len(mobjTransport.DischargePort) <> 0 Then
                         If Not IsNothing(mobjTransport.FinalDestinationCountry) Then
                             If Not Len(Trim(mobjTransport.FinalDestinationCountry)) <= 0 Then
                                 ' The first two characters of the port code are compared with the
@@ -645,10 +645,11 @@ Public Class OutTransport01
         txtText = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
         Try
             If Not (mobjTransport Is Nothing) Then
-                ' An empty box leaves the stored master number unchanged. The model's value is
-                ' emptied only by ClearValues or by the State_Change paths.
+                ' An empty box also empties the stored master number.
                 If Len(txtText.Text.Trim) <> 0 Then
                     mobjTransport.MAWBOUCROBLNumber = txtText.Text
+                Else
+                    mobjTransport.MAWBOUCROBLNumber = ""
                 End If
             End If
         Catch exc As Exception
@@ -873,7 +874,7 @@ Public Class OutTransport01
                             Field.ChangeState(cmbPortOfDischargeCode, "Optional")
                             cmbPortOfDischargeCode.Text = ""
                             If Not (mobjTransport Is Nothing) Then
-                                mobjTransport.LoadingPort = ""
+                                mobjTransport.DischargePort = ""
                             End If
                             cmbPortOfDischargeName.Text = ""
                             Field.ChangeState(txtMAWBOUCROBLNumber, "Optional")
@@ -1119,6 +1120,7 @@ Public Class OutTransport01
                 mobjTransport.LoadingNextPort = ""
                 mobjTransport.MAWBOUCROBLNumber = ""
                 mobjTransport.NetRegisterTonnage = 0
+                mobjTransport.TransportID = ""
                 mobjTransport.TowingVesselID = ""
                 mobjTransport.TowingVesselName = ""
                 mobjTransport.VesselLocationCode = ""
