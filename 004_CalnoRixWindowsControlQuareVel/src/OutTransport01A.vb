@@ -346,7 +346,7 @@ Public Class OutTransport01A
                     End If
 
                     objData = Nothing
-                    If mbolCheckPortOfDischargeCodeOnLoad = False Then
+                    If mbolCheckPortOfDischargeCodeOnLoad = False AndAlso Len(mobjTransport.DischargePort) > 0 Then
                         ' Only the first two characters of the stored port code are compared with
                         ' the final destination country. With the 5-character limit on the code,
                         ' "ABCDE" is compared as "AB". This only informs the user and does not
@@ -752,6 +752,7 @@ Public Class OutTransport01A
                 mobjTransport.VesselNationality = ""
 
                 Me.txtTransportID.Text = ""
+                mobjTransport.TransportID = ""
                 ' Setting Checked in code does not raise Click, so the record's TransportID is not
                 ' rewritten by this line.
                 Me.cbxVoyageNumber.Checked = False
