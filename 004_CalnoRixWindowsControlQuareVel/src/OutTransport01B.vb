@@ -232,7 +232,7 @@ Partial Public Class OutTransport01B
                                 End If
                             Else
                                 If GetOSVersion.StartsWith("Vista") Then
-                                    Me.tbxDepatureDateValidator.Visible = True
+                                    Me.tbxDepatureDateValidator.Visible = False
                                 End If
                             End If
                         Case "Disable"
