@@ -464,9 +464,9 @@ Partial Public Class Party02
         Try
 
             If Len(objCombo.Text.Trim) <> 0 Then
-                ' Non-blank text goes into CRNumber, one of the four fields that make up the party
-                ' key in GetParty, not into PartyCRNumber.
-                mobjPartyOutCarrier.CRNumber = objCombo.Text
+                ' Non-blank text goes into PartyCRNumber, not into CRNumber, which is one of the
+                ' four fields that make up the party key in GetParty.
+                mobjPartyOutCarrier.PartyCRNumber = objCombo.Text
             End If
             Dim ootr As IPartyTrader = New PartyTraderDC
             Dim ds As DataSet = ootr.LoadProxy
