@@ -356,7 +356,7 @@ Partial Public Class Party02
         objCalnoRixComboBox = DirectCast(sender, Base.CalnoRixComboBox)
         rdtPartyCB = Nothing
         Try
-            If Len(objCalnoRixComboBox.Text.Trim) Then mobjPartyUltimateConsignee.Name1 = objCalnoRixComboBox.Text
+            If Len(objCalnoRixComboBox.Text.Trim) Then mobjPartyUltimateConsignee.PartyName1 = objCalnoRixComboBox.Text
             objPartyBL = New TradEConnectDC.PartyTraderDC
             rdsPartyBL = objPartyBL.LoadProxy
             objPartyBL = Nothing
