@@ -108,6 +108,7 @@ Partial Public Class Party02A
                     mobjPartyConsignee.PostalZone = ""
                     mobjPartyConsignee.CountryCode = ""
 
+                    mobjPartyConsignee.ShortCode = ""
                     objCL.Text = ""
 
                     cmbConsigneeName1.Text = mobjPartyConsignee.PartyName1
@@ -266,6 +267,7 @@ Partial Public Class Party02A
                     ' consignee field.
                     If MessageBox.Show("The Party is not found in Party Code Maintenance.  Is this a new Party?", "Party Not Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                         objCL.Text = ""
+                        mobjPartyConsignee.ShortCode = ""
                         mobjPartyConsignee.PartyName1 = ""
                         mobjPartyConsignee.PartyName2 = ""
                         mobjPartyConsignee.PartyAddress1 = ""
