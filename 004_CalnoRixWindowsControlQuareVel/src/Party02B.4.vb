@@ -54,12 +54,12 @@ Partial Public Class Party02B
                     txtUltimateConsigneeName2.Text = mobjPartyUltimateConsignee.PartyName2
                     strFirstLine = mobjPartyUltimateConsignee.PartyAddress1
                     ' *************************************** begin CFULL 12276 
-                    If Len(strFirstLine) > 50 Then strFirstLine = strFirstLine.Substring(0, 35)
+                    If Len(strFirstLine) > 35 Then strFirstLine = strFirstLine.Substring(0, 35)
                     ' *************************************** end CFULL 12276 
                     txtUltimateConsigneeAddress1.Text = strFirstLine
                     strSecondLine = mobjPartyUltimateConsignee.PartyAddress2
                     ' *************************************** begin CFULL 12276 
-                    If Len(strSecondLine) > 50 Then strSecondLine = strSecondLine.Substring(0, 35)
+                    If Len(strSecondLine) > 35 Then strSecondLine = strSecondLine.Substring(0, 35)
                     ' *************************************** end CFULL 12276 
                     txtUltimateConsigneeAddress2.Text = strSecondLine
                     txtEndUserCityName.Text = mobjPartyUltimateConsignee.CityName
