@@ -381,11 +381,11 @@ Partial Public Class Party02B
             'End User Address
             Dim mstrPartyAddressEndUser As String
             mstrPartyAddressEndUser = mobjPartyUltimateConsignee.PartyAddress1
-            If Len(mstrPartyAddressEndUser) > 50 Then mstrPartyAddressEndUser = mstrPartyAddressEndUser.Substring(0, 35)
+            If Len(mstrPartyAddressEndUser) > 35 Then mstrPartyAddressEndUser = mstrPartyAddressEndUser.Substring(0, 35)
             txtUltimateConsigneeAddress1.Text = mstrPartyAddressEndUser
             Dim mstrPartyAddressEndUser2 As String
             mstrPartyAddressEndUser2 = mobjPartyUltimateConsignee.PartyAddress2
-            If Len(mstrPartyAddressEndUser2) > 50 Then mstrPartyAddressEndUser2 = mstrPartyAddressEndUser2.Substring(0, 35)
+            If Len(mstrPartyAddressEndUser2) > 35 Then mstrPartyAddressEndUser2 = mstrPartyAddressEndUser2.Substring(0, 35)
             txtUltimateConsigneeAddress2.Text = mstrPartyAddressEndUser2
             'End User City
             txtEndUserCityName.Text = mobjPartyUltimateConsignee.CityName
