@@ -68,7 +68,9 @@ Partial Public Class Party02C
                     ' were. Only No clears them along with the name.
                     If MessageBox.Show("The Party is not found in Party Code Maintenance.  Is this a new Party?", "Party Not Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.No Then
                         objCalnoRixComboBox.Text = ""
+                        mobjPartyExporter.PartyName1 = ""
                         mobjPartyExporter.ShortCode = ""
+                        mobjPartyExporter.PartyName3 = ""
                         mobjPartyExporter.PartyCRNumber = ""
                         mobjPartyExporter.PartyName2 = ""
                         mobjPartyExporter.PartyAddress1 = ""
@@ -95,6 +97,7 @@ Partial Public Class Party02C
                 ' Name 1 was already set to the blank text above, so only the dependent fields are
                 ' reset here.
                 mobjPartyExporter.ShortCode = ""
+                mobjPartyExporter.PartyName3 = ""
                 mobjPartyExporter.PartyCRNumber = ""
                 mobjPartyExporter.PartyName2 = ""
                 mobjPartyExporter.PartyAddress1 = ""
