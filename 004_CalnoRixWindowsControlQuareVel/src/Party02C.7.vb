@@ -121,6 +121,7 @@ Partial Public Class Party02C
                     ' party object and on screen.
                     If MessageBox.Show("The Party is not found in Party Code Maintenance.  Is this a new Party?", "Party Not Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.No Then
                         objCalnorixCombo.Text = ""
+                        Me.mobjPartyUltimateConsignee.PartyName1 = ""
                         Me.mobjPartyUltimateConsignee.ShortCode = ""
                         Me.mobjPartyUltimateConsignee.PartyName2 = ""
                         Me.mobjPartyUltimateConsignee.PartyAddress1 = ""
