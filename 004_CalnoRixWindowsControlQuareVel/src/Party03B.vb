@@ -415,7 +415,7 @@ Partial Public Class Party03B
 
         Try
             If Len(objControl.Text.Trim) Then
-                mobjPartyInCarrier.CRNumber = objControl.Text
+                mobjPartyInCarrier.PartyCRNumber = objControl.Text
             End If
 
             objPartyTrader = New PartyTraderDC
@@ -694,6 +694,7 @@ Partial Public Class Party03B
 
                 cmbImporterShortCode.Text = mobjPartyImporter.ShortCode
                 cmbImporterCRNumber.Text = mobjPartyImporter.PartyCRNumber
+                cmbImporterName1.Text = mobjPartyImporter.PartyName1
                 txtImporterName2.Text = mobjPartyImporter.PartyName2
             End If
         Catch ex As Exception
@@ -714,7 +715,7 @@ Partial Public Class Party03B
 
         Try
             If Len(objControl.Text.Trim) Then
-                mobjPartyImporter.CRNumber = objControl.Text
+                mobjPartyImporter.PartyCRNumber = objControl.Text
             End If
 
             objPartyTrader = New PartyTraderDC
@@ -851,6 +852,7 @@ Partial Public Class Party03B
                     mobjPartyImporter.PartyName2 = objPartyTraders.CompanyName2
 
                     cmbImporterShortCode.Text = mobjPartyImporter.ShortCode
+                    cmbImporterCRNumber.Text = mobjPartyImporter.PartyCRNumber
                     txtImporterName2.Text = mobjPartyImporter.PartyName2
                 Else
                     txtImporterName2.Focus()
