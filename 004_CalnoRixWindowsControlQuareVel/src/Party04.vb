@@ -578,6 +578,7 @@ Public Class Party04
                 End If
             Else
                 ' A blank business number clears the short code box and the address fields shown.
+                mobjPartyManufacturer.ShortCode = ""
                 mobjPartyManufacturer.PartyName1 = ""
                 mobjPartyManufacturer.PartyName2 = ""
                 mobjPartyManufacturer.PartyAddress1 = ""
