@@ -156,11 +156,11 @@ Public Class Party04A
     Public Sub Bind_Controls()
 
         Try
-            ' The short-code combo is filled from PartyCRNumber here, not from ShortCode.
+            ' The short-code combo is filled from ShortCode here.
             Call Load_List_Choices()
             ' bind data to controls
             ' Bind Short Code
-            cmbEndUserShortCode.Text = mobjPartyEndUser.PartyCRNumber
+            cmbEndUserShortCode.Text = mobjPartyEndUser.ShortCode
             ' Bind Name 1
             Me.cmbEndUserName1.Text = mobjPartyEndUser.PartyName1
             ' Bind Name 2
@@ -249,6 +249,8 @@ Public Class Party04A
         Dim objstructPartyTrader As structPartyTrader
         Try
 
+
+            mobjPartyEndUser.ShortCode = cmb.Text
 
             ' Getting User's info by using shortcode
             objPartyTrader = New PartyTraderDC
@@ -355,8 +357,8 @@ Public Class Party04A
 
             ' If the length of string in the combobox is 0, it means the on the form-Party04 combobox(Controls)was changed, causing the event to call twice
             If Len(cmb.Text.Trim) <> 0 Then
-                ' other wise, assign the string at the combo box to the party's shortcode
-                mobjPartyEndUser.ShortCode = cmb.Text
+                ' other wise, assign the string at the combo box to the party's name 1
+                mobjPartyEndUser.PartyName1 = cmb.Text
             End If
 
             ' Binding DataTable Source to Combo Box List
