@@ -220,7 +220,7 @@ Public Class Party06
 
             End If
 
-            If Not mobjParties Is Nothing Then
+            If Not mobjItems Is Nothing Then
 
                 bolIsHAWBHUCRHBL = mobjItems.IsHAWBHUCRHBL()
 
@@ -738,11 +738,10 @@ Public Class Party06
                         ' never keeps stale text or stale values in mobjPartyFreightForwarder.
                         Call Clear_Values_FreightForwarderParty()
 
-                        ' Name 2 changes state here only on "Disable". Any other state reaches the
-                        ' three combo boxes below but leaves Name 2 as it was.
                         Call ChangeState(Me.txtFreightForwarderName2, strState)
 
-
+                    Else
+                        Call ChangeState(Me.txtFreightForwarderName2, "Optional")
                     End If
                     Call ChangeState(Me.cmbFreightForwarderShortCode, strState)
                     Call ChangeState(Me.cmbFreightForwarderCRNumber, strState)
