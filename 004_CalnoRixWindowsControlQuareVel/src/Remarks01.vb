@@ -167,7 +167,7 @@ Public Class Remarks01
 
                         If mobjHeader.WithCOIndicator Then
                             Me.lblRemarks.Text = "[max 5]"
-                            mintRemarksCount = 25
+                            mintRemarksCount = 5
                         Else
                             Me.lblRemarks.Text = "[max 2]"
                             mintRemarksCount = 2
@@ -250,11 +250,11 @@ Public Class Remarks01
 
                 Else
 
-                    If dgvHeaderRemarks.Rows.Count > 1 Then
+                    mobjCurrentHeaderRemarks = Me.mbsHeaderRemarks(e.RowIndex)
 
-                        mobjCurrentHeaderRemarks.SequenceNumber = Convert.ToInt32(Me.dgvHeaderRemarks.Rows(Me.dgvHeaderRemarks.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value()) + 1
+                    If dgvHeaderRemarks.Rows.Count > 1 AndAlso e.RowIndex > 0 Then
 
-                        mobjCurrentHeaderRemarks.SequenceNumber = Convert.ToInt32(Me.dgvHeaderRemarks.Rows(Me.dgvHeaderRemarks.Rows.Count - 1).Cells(0).Value()) + 1
+                        mobjCurrentHeaderRemarks.SequenceNumber = CType(Me.mbsHeaderRemarks(e.RowIndex - 1), HeaderRemarks).SequenceNumber + 1
 
                     End If
 
