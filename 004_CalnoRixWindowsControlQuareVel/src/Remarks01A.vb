@@ -195,6 +195,7 @@ Partial Public Class Remarks01A
                     ' sequence 2.
                     mobjCurrentHeaderRemarks.SequenceNumber = e.RowIndex + 1
                 Else
+                    mobjCurrentHeaderRemarks = mbsCertificateAdditionalInformation.Item(e.RowIndex)
                     'Incase no line is inserted and you save and amend.
                     If dgvCertificateAdditionalInformation.Rows.Count > 1 Then
                         mobjCurrentHeaderRemarks.SequenceNumber = Convert.ToInt32(dgvCertificateAdditionalInformation.Rows(dgvCertificateAdditionalInformation.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
