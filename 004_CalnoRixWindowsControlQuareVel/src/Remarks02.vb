@@ -100,8 +100,8 @@ Partial Public Class Remarks02
         ' check skips it.
         If mbsAmendmentReasons IsNot Nothing AndAlso mbsAmendmentReasons.Count > e.RowIndex Then
             If Not mbsAmendmentReasons(e.RowIndex) Is Nothing Then
+                mobjCurrentAmendmentReasons = mbsAmendmentReasons(e.RowIndex)
                 If Not mstrUpdateType = "Amendment" Then
-                    mobjCurrentAmendmentReasons = mbsAmendmentReasons(e.RowIndex)
                     mobjCurrentAmendmentReasons.SequenceNumber = e.RowIndex + 1
                 Else
                     If dgvAmendmentReasons.Rows.Count > 1 Then
