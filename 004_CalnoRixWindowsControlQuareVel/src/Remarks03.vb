@@ -55,6 +55,7 @@ Public Class Remarks03
     Private Sub Remarks03_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles MyBase.Load
 
+        Load_List_Choices()
     End Sub
 
 #End Region
