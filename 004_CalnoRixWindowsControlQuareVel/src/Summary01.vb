@@ -480,7 +480,7 @@ Public Class Summary01
                 Me.txtTotalGrossWeight.Text = Format(CType(txt.Text, Double), "###########.000")
             End If
 
-            If txt.Text <> "0" Then
+            If CType(txt.Text, Double) <> 0 Then
                 Select Case Trim(mobjSummary.TotalGrossWeightUOM)
                     Case "TNE"
                         Dim dblTotalAllowTNETotalGW As Double = 0
