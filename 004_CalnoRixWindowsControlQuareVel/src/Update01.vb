@@ -57,7 +57,7 @@ Public Class Update01
     Private mstrUpdateType As String
     Private mastrPermitNumber As String()
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Int32, ByVal maximumWorkingSetSize As Int32) As Int32
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Int32
 #End Region
 
     Public Sub New()
@@ -1023,7 +1023,7 @@ Public Class Update01
                 ' Passing -1 for both sizes asks Windows to trim the working set. Pages move out
                 ' of physical memory and are faulted back in when used again, so later work may
                 ' run slower at first.
-                SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+                SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
 
                 ' This also matches other running instances, not only the current one. Reading
                 ' Handle of a process this user cannot open throws; the Catch swallows it, and the
@@ -1031,7 +1031,7 @@ Public Class Update01
                 Dim objProcesses As Process() = System.Diagnostics.Process.GetProcessesByName("TradeConnect")
                 Dim objProcess As Process
                 For Each objProcess In objProcesses
-                    SetProcessWorkingSetSize(objProcess.Handle, -1, -1)
+                    SetProcessWorkingSetSize(objProcess.Handle, New IntPtr(-1), New IntPtr(-1))
                 Next
             End If
 
