@@ -165,7 +165,8 @@ Public Class Update02
             Return cbxConfirmDeclaration.Checked
         End Get
         Set(ByVal Value As Boolean)
-            mbolConfirmDeclaration = cbxConfirmDeclaration.Checked
+            mbolConfirmDeclaration = Value
+            cbxConfirmDeclaration.Checked = Value
         End Set
     End Property
 
