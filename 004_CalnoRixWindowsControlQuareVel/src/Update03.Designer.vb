@@ -183,7 +183,7 @@ Partial Class Update03
         '
         'OpenFileDlgSupportingDoc
         '
-        Me.OpenFileDlgSupportingDoc.DefaultExt = "MS Word (*.doc)|*.doc"
+        Me.OpenFileDlgSupportingDoc.DefaultExt = "doc"
         Me.OpenFileDlgSupportingDoc.Filter = resources.GetString("OpenFileDlgSupportingDoc.Filter")
         Me.OpenFileDlgSupportingDoc.InitialDirectory = "C:\"
         Me.OpenFileDlgSupportingDoc.ShowHelp = True
