@@ -244,8 +244,8 @@ Public Class Update03
 
                 ' Outside amendments the number follows grid position, so row index 2 gets 3, and
                 ' the numbers close up after a delete on the next paint.
+                mobjCurrentSupportingDocument = mbsSupportingDocument.Item(e.RowIndex)
                 If mstrUpdateType <> "Amendment" Then
-                    mobjCurrentSupportingDocument = mbsSupportingDocument.Item(e.RowIndex)
                     mobjCurrentSupportingDocument.SequenceNumber = e.RowIndex + 1
                 Else
                     ' For an amendment the number is the first cell of the last row plus one, so a
@@ -284,10 +284,12 @@ Public Class Update03
 
     Private Sub dgvSupportingDocument_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles _
     dgvSupportingDocument.DataError
-        dgvSupportingDocument.CurrentRow.Cells(1).Value = ""
+        If e.ColumnIndex = 1 Then
+            dgvSupportingDocument.CurrentRow.Cells(1).Value = ""
+        End If
         dgvSupportingDocument.CurrentRow.Cells(1).Selected = True
-        ' Cancelling stops the grid from raising the error as an exception; the current row's
-        ' second cell is blanked first.
+        ' Cancelling stops the grid from raising the error as an exception; when the error is in
+        ' the current row's second cell, that cell is blanked first.
         e.Cancel = True
     End Sub
 
