@@ -293,6 +293,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                         // Items. The two must have the same count, or Items[_Index] will throw.
                         for (int _Index = 0, loopTo = mbsItems.Count - 1; _Index <= loopTo; _Index++)
                         {
+                            mbsItems.Position = _Index;
                             // This result is overwritten straight away by the HS code check below,
                             // so that check alone decides the first sub-tab's starting state.
                             mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages[0]);
