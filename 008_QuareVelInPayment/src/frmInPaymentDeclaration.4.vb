@@ -357,6 +357,7 @@ Partial Public Class frmInPaymentDeclaration
                     If Not bsTempBindingSource Is Nothing Then
                         If bsTempBindingSource.Count <> 0 Then
                             For intLoop As Integer = 0 To mbsItems.Count - 1
+                                mbsItems.Position = intLoop
                                 mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
                                 If ItemList1.CheckHSCode_ItemList Then
                                     mbolRequiredMandatory = True
