@@ -150,6 +150,7 @@ Partial Public Class frmCertificateOfOriginDeclaration
                     ' The loop counts over the binding source but reads items by the same index
                     ' from the declaration's Items collection, so the two must stay aligned.
                     For intCount = 0 To mbsItems.Count - 1
+                        mbsItems.Position = intCount
                         'Item
                         mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
                         'item List
