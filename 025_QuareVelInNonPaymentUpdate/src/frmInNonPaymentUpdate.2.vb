@@ -402,6 +402,7 @@ Partial Public Class frmInNonPaymentUpdate
                                     If .Count <> 0 Then
                                         'Check each item one at a time
                                         For i As Integer = 0 To mbsItems.Count - 1
+                                            mbsItems.Position = i
                                             mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
 
                                             ' Beyond the page's required fields, the first item
