@@ -552,6 +552,7 @@ Partial Public Class frmInNonPaymentUpdate
                     ' collection. Tab 7 is written on every pass, so after the loop it reflects
                     ' only the last pass.
                     For intA = 0 To mbsItems.Count - 1
+                        mbsItems.Position = intA
 
                         'Item (38)
                         '---------------------------------------------------------------------------------------------------
