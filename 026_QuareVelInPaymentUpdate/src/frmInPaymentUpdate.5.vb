@@ -374,6 +374,7 @@ Partial Public Class frmInPaymentUpdate
          If Not objItems Is Nothing Then
             If objItems.Count <> 0 Then
                For i As Integer = 0 To mbsItems.Count - 1
+                  mbsItems.Position = i
                   ' Check 01B Item
                   mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
                   If ItemList1.CheckHSCode_ItemList = True Then
