@@ -373,6 +373,7 @@ Partial Public Class frmInPaymentUpdate
                             ' the same index. Items must therefore hold at least mbsItems.Count
                             ' entries.
                             For intLoop As Integer = 0 To mbsItems.Count - 1
+                                mbsItems.Position = intLoop
                                 'Find Database Item's Mandatory
                                 mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
                                 'Check Item List (Override Database Mandatory Flag Above)
