@@ -178,6 +178,7 @@ Partial Public Class frmOutwardUpdate
                 ' Loops over the binding source count but indexes Outward.Items, so both must hold
                 ' the same items in the same order.
                 For i = 0 To mbsItems.Count - 1
+                    mbsItems.Position = i
                     ' Without a certificate of origin, each item's certificate descriptions are
                     ' reset to empty.
                     If mobjHeader.WithCOIndicator = False Then
