@@ -223,6 +223,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
                                 ' used here without the Nothing guard above, so it must be set
                                 ' whenever bsItem has rows.
                                 For j As Integer = 0 To mbsItems.Count - 1
+                                    mbsItems.Position = j
                                     'Check Item01 tab, always "True"
                                     mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
 
