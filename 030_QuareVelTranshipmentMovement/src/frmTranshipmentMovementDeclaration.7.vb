@@ -139,6 +139,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
                     ' The loop counts mbsItems but indexes mobjTranshipmentMovement.Items, so both
                     ' must hold the same items in the same order.
                     For intCntr = 0 To mbsItems.Count - 1
+                        mbsItems.Position = intCntr
                         mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
                         ' The HS code result replaces the tab check from the line above. The later
                         ' checks in this block can only add a flag.
