@@ -337,6 +337,7 @@ Public Class frmCustomsCommonCodes
                     Dim sConn As New SQLite.SQLiteConnection(strConn)
                     Dim sCmd As New SQLite.SQLiteCommand
                     Dim sDA As New SQLite.SQLiteDataAdapter(sCmd)
+                    Try
                     sConn.Open()
 
                     With sCmd
@@ -359,10 +360,11 @@ Public Class frmCustomsCommonCodes
                     End With
 
                     sDA.Fill(dtCusComCode)
-
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
                     sDA.Dispose()
+                    End Try
             End Select
 
             ' Only DefaultView is sorted, which orders the grid. dt.Rows keeps fetch order, so the
@@ -447,6 +449,7 @@ Public Class frmCustomsCommonCodes
                     Dim sConn As New SQLite.SQLiteConnection(strConn)
                     Dim sCmd As New SQLite.SQLiteCommand
 
+                    Try
                     sConn.Open()
                     With sCmd
                         .Connection = sConn
@@ -455,8 +458,10 @@ Public Class frmCustomsCommonCodes
                         .Parameters.Add(New SQLite.SQLiteParameter("@Company_CR_Number", tsStatusCRNumber.Text.Trim))
                         strCompanyName = .ExecuteScalar
                     End With
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
+                    End Try
             End Select
 
             If String.IsNullOrEmpty(strCompanyName) = True Then
