@@ -107,6 +107,7 @@ Partial Public Class frmSubmittedDeclaration
                     objSQLiteCmd = New SQLite.SQLiteCommand
 
                     objSQLiteConn.Open()
+                    Try
                     With objSQLiteCmd
                         .Connection = objSQLiteConn
                         .CommandTimeout = 120
@@ -114,8 +115,10 @@ Partial Public Class frmSubmittedDeclaration
                         .Parameters.AddWithValue("@CRNumber", tsStatusCRNumber.Text.Trim)
                         strCompanyName = CStr(.ExecuteScalar)
                     End With
+                    Finally
                     objSQLiteConn.Close()
                     objSQLiteCmd.Dispose()
+                    End Try
             End Select
 
             ' An empty CompanyName element is still written, so the header always has the same set
@@ -332,6 +335,7 @@ Partial Public Class frmSubmittedDeclaration
                             objSQLiteCmd = New SQLite.SQLiteCommand
 
                             objSQLiteConn.Open()
+                            Try
                             With objSQLiteCmd
                                 .Connection = objSQLiteConn
                                 .CommandTimeout = 120
@@ -339,8 +343,10 @@ Partial Public Class frmSubmittedDeclaration
                                 .Parameters.AddWithValue("@JobNumber", dr("Job_Number").ToString)
                                 strPlaceOfRelateCode = CStr(.ExecuteScalar)
                             End With
+                            Finally
                             objSQLiteConn.Close()
                             objSQLiteCmd.Dispose()
+                            End Try
                     End Select
 
                     If String.IsNullOrEmpty(strPlaceOfRelateCode) = False Then
@@ -376,6 +382,7 @@ Partial Public Class frmSubmittedDeclaration
                             objCmd = New SqlClient.SqlCommand
 
                             objConn.Open()
+                            Try
                             With objCmd
                                 .Connection = objConn
                                 .CommandTimeout = 120
@@ -383,8 +390,10 @@ Partial Public Class frmSubmittedDeclaration
                                 .Parameters.AddWithValue("@JobNumber", dr("Job_Number").ToString)
                                 strPlaceOfRelateCode = CStr(.ExecuteScalar)
                             End With
+                            Finally
                             objConn.Close()
                             objCmd.Dispose()
+                            End Try
                         Case "SQLite"
                             strSQLiteSQL = CalnoRixRegReader.getConnString(strDBType, "")
 
@@ -392,6 +401,7 @@ Partial Public Class frmSubmittedDeclaration
                             objSQLiteCmd = New SQLite.SQLiteCommand
 
                             objSQLiteConn.Open()
+                            Try
                             With objSQLiteCmd
                                 .Connection = objSQLiteConn
                                 .CommandTimeout = 120
@@ -399,8 +409,10 @@ Partial Public Class frmSubmittedDeclaration
                                 .Parameters.AddWithValue("@JobNumber", dr("Job_Number").ToString)
                                 strPlaceOfRelateCode = CStr(.ExecuteScalar)
                             End With
+                            Finally
                             objSQLiteConn.Close()
                             objSQLiteCmd.Dispose()
+                            End Try
                     End Select
 
                     If String.IsNullOrEmpty(strPlaceOfRelateCode) = False Then
