@@ -122,7 +122,7 @@ Partial Public Class frmSubmittedDeclaration
                             If objItemDescColl.Count > 0 Then
                                 strMarksAndNumbers = String.Empty
                                 For Each itemDesc As ItemDescription In objItemDescColl
-                                    strMarksAndNumbers = itemDesc.Description1 + itemDesc.Description2 + itemDesc.Description3 + itemDesc.Description4 + itemDesc.Description5 + itemDesc.Description6 + itemDesc.Description7 + itemDesc.Description8 + itemDesc.Description9 + itemDesc.Description10 + itemDesc.Description11
+                                    strMarksAndNumbers = strMarksAndNumbers + itemDesc.Description1 + itemDesc.Description2 + itemDesc.Description3 + itemDesc.Description4 + itemDesc.Description5 + itemDesc.Description6 + itemDesc.Description7 + itemDesc.Description8 + itemDesc.Description9 + itemDesc.Description10 + itemDesc.Description11
                                 Next
                                 rowItem("ItemDescriptions") = strMarksAndNumbers
                             End If
@@ -198,7 +198,7 @@ Partial Public Class frmSubmittedDeclaration
                             If objItemDescColl.Count > 0 Then
                                 strMarksAndNumbers = String.Empty
                                 For Each itemDesc As ItemDescription In objItemDescColl
-                                    strMarksAndNumbers = itemDesc.Description1 + itemDesc.Description2 + itemDesc.Description3 + itemDesc.Description4 + itemDesc.Description5 + itemDesc.Description6 + itemDesc.Description7 + itemDesc.Description8 + itemDesc.Description9 + itemDesc.Description10 + itemDesc.Description11
+                                    strMarksAndNumbers = strMarksAndNumbers + itemDesc.Description1 + itemDesc.Description2 + itemDesc.Description3 + itemDesc.Description4 + itemDesc.Description5 + itemDesc.Description6 + itemDesc.Description7 + itemDesc.Description8 + itemDesc.Description9 + itemDesc.Description10 + itemDesc.Description11
                                 Next
                                 rowItem("ItemDescriptions") = strMarksAndNumbers
                             End If
