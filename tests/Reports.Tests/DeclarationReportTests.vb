@@ -40,6 +40,38 @@ Partial Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub SubmittedDeclarationReportDropsTheDeclarationTypeOfAnEarlierMessageType()
+        ClearMessages()
+        Exec("DELETE FROM TTEC_TED_HEADER")
+        Permit("J1", "USER1", "IPTPMT", Now)
+        Permit("J2", "USER1", "OUTPMT", Now)
+        Exec("INSERT INTO TTEC_TED_HEADER (Job_Number, CR_Number, User_ID, Message_Type, Declaration_Type) VALUES ('J1', 'CR1', 'USER1', 'IPTPMT', 'GTR'), ('J2', 'CR1', 'USER1', 'OUTPMT', 'EXP')")
+
+        Using frm As frmSubmittedDeclaration = Open(Of frmSubmittedDeclaration)("USER1")
+            ' Each box validates as the user leaves it: the declaration type first, then the message type.
+            For Each astrBox As String() In {New String() {"cmbDeclarationType", "GTR"}, New String() {"cmbMessageType", "ALL"}}
+                Dim ctlBox As Control = frm.Controls.Find(astrBox(0), True)(0)
+                ctlBox.Text = astrBox(1)
+                GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctlBox, {EventArgs.Empty})
+            Next
+            CType(frm.Controls.Find("btnSearch", True)(0), Button).PerformClick()
+            Assert.Equal(2, Grid(frm, "dgvSubmittedDecList").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SubmittedDeclarationReportPrintsAPlaceOfReleaseWithAnAmpersand()
+        ClearMessages()
+        Exec("DELETE FROM TTEC_TED_CARGO")
+        Permit("J1", "USER1", "IPTPMT", Now)
+        Exec("INSERT INTO TTEC_TED_CARGO (Job_Number, CR_Number, User_ID, Release_Location_Code, Release_Location_Name_Address, Receipt_Location_Code, Receipt_Location_Name_Address) VALUES ('J1', 'CR1', 'USER1', '', 'LIM & TAN WAREHOUSE', '', '')")
+
+        Using frm As frmSubmittedDeclaration = Open(Of frmSubmittedDeclaration)("USER1")
+            Assert.Equal("LIM & TAN WAREHOUSE", PrintedRows(frm, "SubmittedDeclarationReport").Rows(0)("PlaceOfRelease"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ReplyStatusReportListsTheSentMessagesWithoutReply()
         ClearMessages()
         Exec("INSERT INTO TTEC_TED_TRADENET_MESSAGE (Job_Number, CR_Number, User_ID, Message_Type, Message_Status, Date_Submitted) VALUES ('J1', 'CR1', 'USER1', 'IPTPMT', 'S', @p0), ('J2', 'CR1', 'USER1', 'OUTPMT', 'R', @p0)", Now)
