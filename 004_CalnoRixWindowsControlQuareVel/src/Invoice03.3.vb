@@ -265,6 +265,10 @@ Partial Public Class Invoice03
                     txtOtherTaxableDiscountChargeAmount.Text = Format(Val(txtTotalInvoiceAmount.Text) * Val(txtTotalInvoiceExchangeRate.Text) * (Val(txtSender.Text) / 100) / CDbl(txtOtherTaxableDiscountChargeExchangeRate.Text), "#############.00")
                 End If
                 Compute_TotalOtherTaxablePercent()
+                Compute_TotalOtherTaxableAmount()
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
             Else
                 MessageBox.Show("Please click 'Add New Invoice' icon found in the Invoice grid before entering data.", "Reminder Before Entering Data : Other Taxable Discount Charge Percent", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -451,8 +455,12 @@ Partial Public Class Invoice03
                 If cmbOtherTaxableOthersChargeCurrencyCode.Text <> "" And Val(txtOtherTaxableOthersChargeExchangeRate.Text) > 0 Then
                     txtOtherTaxableOthersChargeAmount.Text = Format(Val(txtTotalInvoiceAmount.Text) * Val(txtTotalInvoiceExchangeRate.Text) * (Val(txtSender.Text) / 100) / CDbl(txtOtherTaxableOthersChargeExchangeRate.Text), "#############.00")
                 End If
-                ' Only the percent total is recomputed, as in the other percent handlers.
+                ' The totals are recomputed, as in the other percent handlers.
                 Compute_TotalOtherTaxablePercent()
+                Compute_TotalOtherTaxableAmount()
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
             Else
                 MessageBox.Show("Please click 'Add New Invoice' icon found in the Invoice grid before entering data.", "Reminder Before Entering Data : Other Taxable Others Charge Percent", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
