@@ -984,7 +984,7 @@ Public Class InTransport01
                             If Not mobjTransport Is Nothing Then
                                 mobjTransport.MAWBOUCROBLNumber = ""
                             End If
-                            txtMAWBOUCROBLNumber_Validated(Me.txtTransportID, EventArgs.Empty)
+                            txtMAWBOUCROBLNumber_Validated(Me.txtMAWBOUCROBLNumber, EventArgs.Empty)
 
                     End Select
 
