@@ -999,7 +999,7 @@ Public Class OutTransport01
                             End If
                             ' This is the last step, after both master number controls and the
                             ' model have been cleared.
-                            txtMAWBOUCROBLNumber_Validated(txtTransportID, EventArgs.Empty)
+                            txtMAWBOUCROBLNumber_Validated(txtMAWBOUCROBLNumber, EventArgs.Empty)
                     End Select
 
             End Select
