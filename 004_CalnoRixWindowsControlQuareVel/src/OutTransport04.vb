@@ -831,12 +831,12 @@ Public Class OutTransport04
 
                     ' Skipped while Bind_Controls replays stored values, so the message appears
                     ' only after the user edits the field.
-                    If mbolCheckCountryOfFinalDestinationCodeOnLoad = False Then
+                    If mbolCheckCountryOfFinalDestinationCodeOnLoad = False AndAlso Len(mobjTransport.FinalDestinationCountry) <> 0 Then
                         ' Compares the first two characters of the discharge port with the country
                         ' code. For example, a discharge port "XY123" with country "XY" gives no
-                        ' message, while the same port with "ZZ" does. A failed lookup leaves
-                        ' FinalDestinationCountry empty, so any discharge port then differs. The
-                        ' message is informational only and the value is kept.
+                        ' message, while the same port with "ZZ" does. A country the lookup
+                        ' rejected has been blanked and is not compared. The message is
+                        ' informational only and the value is kept.
                         If IsNothing(Me.mobjTransport.DischargePort) = False _
                         AndAlso Len(Trim(Me.mobjTransport.DischargePort)) > 0 _
                         AndAlso Trim(Mid(Me.mobjTransport.DischargePort, 1, 2)) <> Trim(mobjTransport.FinalDestinationCountry) Then
