@@ -450,8 +450,8 @@ Partial Public Class Party02B
         Dim objData As DataSet
         Dim objtable As DataTable = Nothing
         Try
-            ' The typed name goes to Name1, not PartyName1, and only when it is nonblank.
-            If Len(cmbUltimateConsigneeName1.Text.Trim) Then Me.mobjPartyUltimateConsignee.Name1 = cmbUltimateConsigneeName1.Text
+            ' The typed name goes to PartyName1, and only when it is nonblank.
+            If Len(cmbUltimateConsigneeName1.Text.Trim) Then Me.mobjPartyUltimateConsignee.PartyName1 = cmbUltimateConsigneeName1.Text
             Dim objPartyTrader As IPartyTrader = New PartyTraderDC
             objData = objPartyTrader.LoadProxy()
             objPartyTrader = Nothing
