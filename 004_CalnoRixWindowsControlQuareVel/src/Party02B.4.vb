@@ -81,9 +81,9 @@ Partial Public Class Party02B
                     ' there with the entered name. The other fields keep whatever they held
                     ' before.
                     If MessageBox.Show("The Party is not found in Party Code Maintenance.  Is this a new Party?", "Party Not Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
-                        ' On No every party value is blanked except ShortCode, which keeps its
-                        ' value and is shown again as it is.
+                        ' On No every party value is blanked.
                         myCalnorixCombo.Text = ""
+                        mobjPartyUltimateConsignee.ShortCode = ""
                         mobjPartyUltimateConsignee.PartyName1 = ""
                         mobjPartyUltimateConsignee.PartyName2 = ""
                         mobjPartyUltimateConsignee.PartyName3 = ""
