@@ -695,6 +695,7 @@ Public Class Party04
 
                         cmbManufacturerName1.Text = ""
 
+                        mobjPartyManufacturer.PartyName1 = ""
                         mobjPartyManufacturer.ShortCode = ""
                         mobjPartyManufacturer.PartyCRNumber = ""
                         mobjPartyManufacturer.PartyName2 = ""
