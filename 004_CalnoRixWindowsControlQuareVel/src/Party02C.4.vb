@@ -253,6 +253,7 @@ Partial Public Class Party02C
                 Else
                     ' No match by short code: every exporter detail and every exporter box is
                     ' blanked, including the short-code box itself.
+                    mobjPartyExporter.ShortCode = ""
                     mobjPartyExporter.PartyCRNumber = ""
                     mobjPartyExporter.PartyName1 = ""
                     mobjPartyExporter.PartyName2 = ""
