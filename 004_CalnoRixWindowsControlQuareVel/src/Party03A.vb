@@ -759,8 +759,9 @@ Public Class Party03A
                     txtImporterName2.Text = strName2
                 Else
                     ' The sender's own text is cleared too, so an unknown code disappears from the
-                    ' combo. The party keeps the typed code that was stored above.
+                    ' combo and from the party.
                     cmbShortCode.Text = ""
+                    mobjPartyImporter.ShortCode = ""
                     mobjPartyImporter.PartyCRNumber = ""
                     mobjPartyImporter.PartyName1 = ""
                     mobjPartyImporter.PartyName2 = ""
