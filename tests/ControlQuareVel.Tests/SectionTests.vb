@@ -138,4 +138,23 @@ Public Class SectionTests
         Assert.Equal(3.25, objSummary.TotalCustomsDutyRefundAmount)
     End Sub
 
+    <Fact>
+    Public Sub AnUnknownConsigneeShortCodeIsClearedFromTheParty()
+        Dim objHeader As New Header With {.JobNumber = "J0002", .CRNumber = "C1", .UserID = "U1", .MessageType = "INPDEC"}
+        Dim objParties As New Parties
+        objParties.Add(New Party With {.JobNumber = "J0002", .CRNumber = "C1", .UserID = "U1", .Type = "CN", .ShortCode = "OLD", .PartyName1 = "OLD PARTY"})
+        Using frmHost As New Form, pnlParty As New Party02A
+            frmHost.Controls.Add(pnlParty)
+            frmHost.Show()
+            pnlParty.PermitHeader = objHeader
+            pnlParty.PermitParties = objParties
+            pnlParty.GetParty(objParties)
+            pnlParty.Bind_Controls()
+            Enter(pnlParty, "cmbConsigneeShortCode", "NOSUCHCODE", "txtConsigneeCityName")
+
+            Assert.Equal("", Box(pnlParty, "cmbConsigneeShortCode").Text)
+            Assert.Equal("", objParties(0).ShortCode)
+        End Using
+    End Sub
+
 End Class
