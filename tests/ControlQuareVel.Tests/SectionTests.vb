@@ -157,4 +157,21 @@ Public Class SectionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FreightForwarderName2OpensAgainAsOptionalWithTheParty()
+        Dim objHeader As New Header With {.JobNumber = "J0003", .CRNumber = "C1", .UserID = "U1", .MessageType = "INPDEC"}
+        Dim objParties As New Parties
+        objParties.Add(New Party With {.JobNumber = "J0003", .CRNumber = "C1", .UserID = "U1", .Type = "FW"})
+        Dim objRules As New DeclarationField
+        Using pnlParty As New Party06(objHeader, objParties)
+            pnlParty.DeclarationField = objRules
+            objRules.ChangeStateFreightForwarderPartyRule02("INPDEC", False, False, False)
+            objRules.ChangeStateFreightForwarderPartyRule01(True)
+
+            Dim txtName2 As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(Box(pnlParty, "txtFreightForwarderName2"), CalnoRix.Windows.Control.Base.CalnoRixTextBox)
+            Assert.True(txtName2.Enabled)
+            Assert.False(txtName2.Mandatory)
+        End Using
+    End Sub
+
 End Class
