@@ -174,4 +174,34 @@ Public Class SectionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ZeroGrossWeightGivesNoNetWeightWarning()
+        Dim objSummary As New Summary With {.TotalGrossWeightUOM = "KGM"}
+        Dim intWarnings As Integer = 0
+        Dim objIdle As EventHandler = Sub(s, e)
+                                          For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                              If TypeOf frmOpen Is DialogInvoive Then
+                                                  intWarnings += 1
+                                                  frmOpen.Close()
+                                              End If
+                                          Next
+                                      End Sub
+        Using frmHost As New Form, pnlSummary As New Summary01
+            frmHost.Controls.Add(pnlSummary)
+            frmHost.Show()
+            pnlSummary.PermitHeader = New Header With {.MessageType = "OUTDEC"}
+            pnlSummary.PermitItems = New Items
+            pnlSummary.PermitSummary = objSummary
+            pnlSummary.Bind_Controls()
+            pnlSummary.TotalNetWeightKGMInfo = 100
+            AddHandler Application.Idle, objIdle
+            Try
+                Enter(pnlSummary, "txtTotalGrossWeight", "0", "txtTotalOuterPack")
+            Finally
+                RemoveHandler Application.Idle, objIdle
+            End Try
+        End Using
+        Assert.Equal(0, intWarnings)
+    End Sub
+
 End Class
