@@ -741,10 +741,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            ' Only a non-blank line rebuilds the stored value. Blanking a line leaves the cargo
-            ' value as it was.
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReleaseLocationNameAddress1.Text & txtReleaseLocationNameAddress2.Text & txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = txt.Text & Space(86 - txt.Text.Length) & txtReleaseLocationNameAddress2.Text & Space(85 - txtReleaseLocationNameAddress2.Text.Length) & txtReleaseLocationNameAddress3.Text & Space(85 - txtReleaseLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Release Location Name/Address 1: " & ex.Message & ". Error has been logged")
@@ -759,8 +759,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReleaseLocationNameAddress1.Text & txtReleaseLocationNameAddress2.Text & txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = txtReleaseLocationNameAddress1.Text & Space(86 - txtReleaseLocationNameAddress1.Text.Length) & txt.Text & Space(85 - txt.Text.Length) & txtReleaseLocationNameAddress3.Text & Space(85 - txtReleaseLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Release Location Name/Address 2: " & ex.Message & ". Error has been logged")
@@ -775,8 +777,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReleaseLocationNameAddress1.Text & txtReleaseLocationNameAddress2.Text & txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = txtReleaseLocationNameAddress1.Text & Space(86 - txtReleaseLocationNameAddress1.Text.Length) & txtReleaseLocationNameAddress2.Text & Space(85 - txtReleaseLocationNameAddress2.Text.Length) & txt.Text & Space(85 - txt.Text.Length).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Release Location Name/Address 3: " & ex.Message & ". Error has been logged")
@@ -1039,8 +1043,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReceiptLocationNameAddress1.Text & txtReceiptLocationNameAddress2.Text & txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = txt.Text & Space(86 - txt.Text.Length) & txtReceiptLocationNameAddress2.Text & Space(85 - txtReceiptLocationNameAddress2.Text.Length) & txtReceiptLocationNameAddress3.Text & Space(85 - txtReceiptLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Receipt Location Name/Address 1: " & ex.Message & ". Error has been logged")
@@ -1055,8 +1061,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReceiptLocationNameAddress1.Text & txtReceiptLocationNameAddress2.Text & txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = txtReceiptLocationNameAddress1.Text & Space(86 - txtReceiptLocationNameAddress1.Text.Length) & txt.Text & Space(85 - txt.Text.Length) & txtReceiptLocationNameAddress3.Text & Space(85 - txtReceiptLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Receipt Location Name/Address 2: " & ex.Message & ". Error has been logged")
@@ -1071,8 +1079,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReceiptLocationNameAddress1.Text & txtReceiptLocationNameAddress2.Text & txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = txtReceiptLocationNameAddress1.Text & Space(86 - txtReceiptLocationNameAddress1.Text.Length) & txtReceiptLocationNameAddress2.Text & Space(85 - txtReceiptLocationNameAddress2.Text.Length) & txt.Text & Space(85 - txt.Text.Length).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Receipt Location Name/Address 3: " & ex.Message & ". Error has been logged")
