@@ -204,4 +204,20 @@ Public Class SectionTests
         Assert.Equal(0, intWarnings)
     End Sub
 
+    <Fact>
+    Public Sub ReceiptAddressComesBackWholeAndALineClearedInTheCargoSectionIsClearedOnTheCargo()
+        Dim objCargo As New Cargo With {.ReceiptLocationNameAddress = New String("A"c, 86) & "LINE TWO".PadRight(85)}
+        Using frmHost As New Form, pnlCargo As New Cargo01A
+            frmHost.Controls.Add(pnlCargo)
+            frmHost.Show()
+            pnlCargo.PermitCargo = objCargo
+            pnlCargo.Bind_Controls()
+            Assert.Equal(New String("A"c, 86), Box(pnlCargo, "txtReceiptLocationNameAddress1").Text)
+            Assert.Equal("LINE TWO", Box(pnlCargo, "txtReceiptLocationNameAddress2").Text)
+
+            Enter(pnlCargo, "txtReceiptLocationNameAddress2", "", "txtReceiptLocationNameAddress1")
+            Assert.Equal(New String("A"c, 86), objCargo.ReceiptLocationNameAddress.Trim)
+        End Using
+    End Sub
+
 End Class
