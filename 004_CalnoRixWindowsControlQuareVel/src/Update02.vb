@@ -1264,7 +1264,7 @@ Public Class Update02
     '   the minimum and maximum working set sizes, causing the OS to remove as much of the 
     '   process's working set as possible from memory.
     Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" ( _
-        ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+        ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
     ''' <summary>
     ''' Forces a full collection, waits for finalizers, then asks Windows to trim working sets. The
     ''' Check Permit handler calls it from its Finally, so it runs after every click.

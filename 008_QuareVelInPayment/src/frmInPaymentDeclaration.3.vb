@@ -16,8 +16,8 @@ Partial Public Class frmInPaymentDeclaration
 #If False Then ' declared twice: the copy in frmInPaymentDeclaration.vb is kept
     Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" ( _
         ByVal process As IntPtr, _
-                ByVal minimumWorkingSetSize As Integer, _
-                ByVal maximumWorkingSetSize As Integer) As Integer
+                ByVal minimumWorkingSetSize As IntPtr, _
+                ByVal maximumWorkingSetSize As IntPtr) As Integer
 #End If
 #End Region
 

@@ -55,7 +55,7 @@ Partial Public Class frmInPaymentDeclaration
     ''' working set of the given process. That pages memory out but does not shrink the managed
     ''' heap. A zero return means the call failed.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
     Private mstrXMLPath As String
     Private mobjInPayment As QuareVel.UC.InPayment
     Private mobjInTransport As QuareVel.UC.Transport

@@ -6,7 +6,7 @@ Imports QuareVel.UC
 ''' </summary>
 Partial Public Class frmInPaymentPermitExplorer
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private mobjCurrentInPayment As QuareVel.UC.InPayment
     Private mobjAccount As TradEConnectUC.Account

@@ -5,7 +5,7 @@
 ''' </summary>
 Partial Public Class frmCertificateOfOriginApprovalExplorer
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private mSearchRowIndex As Integer
     Private mSearchFoundRowCount As Integer

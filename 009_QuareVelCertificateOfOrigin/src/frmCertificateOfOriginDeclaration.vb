@@ -224,6 +224,6 @@ Partial Public Class frmCertificateOfOriginDeclaration
     ''' form. It reports failure by returning zero rather than by raising an exception, so callers
     ''' must check the result. Being Public, it can be called from outside the form.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 #End Region
 End Class

@@ -12,7 +12,7 @@ Public Class frmRefund
 
     Private WithEvents frmRefundRPT As frmReportViewer
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private mobjCurrentInPaymentPermit As InPaymentPermit
     Private mobjInPaymentUpdate As InPaymentUpdate

@@ -9,7 +9,7 @@ Imports QuareVel.UC
 Partial Public Class frmRefundReference
     Inherits System.Windows.Forms.Form
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private mstrCRNumber As String
     Private mstrUserID As String

@@ -1321,8 +1321,8 @@ Public Class frmCancellation
     End Sub
 
     Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, _
-       ByVal minimumWorkingSetSize As Integer, _
-       ByVal maximumWorkingSetSize As Integer) As Integer
+       ByVal minimumWorkingSetSize As IntPtr, _
+       ByVal maximumWorkingSetSize As IntPtr) As Integer
 
 #End Region
 

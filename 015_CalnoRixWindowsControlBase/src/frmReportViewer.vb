@@ -14,7 +14,7 @@ Public Class frmReportViewer
     ''' <summary>
     ''' Passing -1 for both sizes asks Windows to trim as much of the process working set as it can.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
     Public Shared Sub Main()
         Application.EnableVisualStyles()
         Application.Run(New frmReportViewer())

@@ -92,7 +92,7 @@ Public Class frmDBBackup
     ''' This Win32 call is used by FlushMemory. Passing -1 for both sizes asks Windows to trim the
     ''' process working set as far as it can.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
 #Region " Form Events "
     ''' <summary>

@@ -620,7 +620,7 @@ Partial Public Class frmCOO_CCPExplorer
     Private FoundIndex(2000) As Integer
     Private IntCounter As Integer = 0
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     ''' <summary>
     ''' Lists the received COODCI permits of the CR number and user whose permit approval date lies

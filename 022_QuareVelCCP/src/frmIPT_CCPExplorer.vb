@@ -582,7 +582,7 @@ Partial Public Class frmIPT_CCPExplorer
         End Try
     End Sub
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     ''' <summary>
     ''' Lists the received IPTPMT and IPTUPT permits and refunds by permit approval date, through CCPPermitList.LoadFolders.

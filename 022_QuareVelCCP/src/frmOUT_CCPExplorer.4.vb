@@ -98,13 +98,13 @@ Partial Public Class frmOUT_CCPExplorer
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 ' With -1, -1, Windows trims the working set. Pages are moved out of RAM, not
                 ' released, so they can fault back in.
-                SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess().Handle, -1, -1)
+                SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess().Handle, New IntPtr(-1), New IntPtr(-1))
                 ' This also trims every process named "TradeConnect" that this user can open. A
                 ' failure such as access denied lands in the empty Catch and stops the remaining
                 ' trims.
                 objProcesses = System.Diagnostics.Process.GetProcessesByName("TradeConnect")
                 For Each objProcess In objProcesses
-                    SetProcessWorkingSetSize(objProcess.Handle, -1, -1)
+                    SetProcessWorkingSetSize(objProcess.Handle, New IntPtr(-1), New IntPtr(-1))
                 Next
             End If
         Catch ex As Exception

@@ -616,7 +616,7 @@ Partial Public Class frmOUT_CCPExplorer
     Private mcolMessageReference As DataGridViewTextBoxColumn
     Private mbolListLoaded As Boolean
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     ''' <summary>
     ''' Lists the received OUTPMT and OUTUPT permits by permit approval date, through CCPPermitList.LoadFolders.

@@ -657,7 +657,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     Private mcolFeeDate As DataGridViewTextBoxColumn
     Private mbolListLoaded As Boolean
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     ''' <summary>
     ''' Lists the received reply messages by received date, through CCPPermitList.LoadFolders.

@@ -639,7 +639,7 @@ Partial Public Class frmTNP_CCPExplorer
 #Region " Permit list "
 
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     ''' <summary>
     ''' Lists the received TNPPMT and TNPUPT permits by permit approval date, through CCPPermitList.LoadFolders.

@@ -18,7 +18,7 @@ Imports TradEConnectShared.Structures
 Partial Public Class frmInNonPaymentDeclaration
 
 #Region " Data Members "
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private mstrXMLPath As String
     Private mobjInNonPayment As QuareVel.UC.InNonPayment

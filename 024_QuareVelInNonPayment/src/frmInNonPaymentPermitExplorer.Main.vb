@@ -6,7 +6,7 @@ Imports CalnoRix.Utilities
 ''' </summary>
 Partial Public Class frmInNonPaymentPermitExplorer
 
-    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private mstrMailboxID As String
     Private mstrTaskName As String

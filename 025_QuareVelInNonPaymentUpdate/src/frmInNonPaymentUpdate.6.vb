@@ -7,7 +7,7 @@ Partial Public Class frmInNonPaymentUpdate
 #Region "Flush Memory"
     ' Declared once, in frmInNonPaymentUpdate.vb (the Public copy is kept).
 #If False Then
-    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 #End If
 #End Region
 #Region "State of Control"

@@ -137,7 +137,7 @@ Partial Public Class frmInNonPaymentUpdate
     ''' effect has to check the result. Being Public, it can be called from outside this form as
     ''' well.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
 #Region "private declarations=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-="
 

@@ -13,8 +13,8 @@ Partial Public Class frmInNonPaymentUpdateExplorer
 
     Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" ( _
     ByVal process As IntPtr, _
-    ByVal minimumWorkingSetSize As Integer, _
-    ByVal maximumWorkingSetSize As Integer) As Integer
+    ByVal minimumWorkingSetSize As IntPtr, _
+    ByVal maximumWorkingSetSize As IntPtr) As Integer
 
 #End Region
 

@@ -8,7 +8,7 @@ Imports CalnoRix.Windows.Control.Base.Others
 ''' </summary>
 Partial Public Class frmInNonPaymentUpdateReference
 
-    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private mstrCurrentNode As String = "INPPMT"
     Private mboltvInNonPaymentPermit As Boolean

@@ -10,7 +10,7 @@ Imports QuareVel.UC
 Partial Public Class frmInPaymentUpdateReference
     Inherits System.Windows.Forms.Form
 
-    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     Private WithEvents mbsInPaymentPermits As BindingSource
     Private mobjCurrentInPaymentPermit As QuareVel.UC.InPaymentPermit

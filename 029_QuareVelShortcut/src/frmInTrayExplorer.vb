@@ -81,7 +81,7 @@ Partial Public Class frmInTrayExplorer
     ''' Win32 call from kernel32. Passing -1 for both sizes asks Windows to trim the process working
     ''' set; this moves pages out of memory but frees no managed objects.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

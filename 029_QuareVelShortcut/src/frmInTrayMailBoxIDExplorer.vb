@@ -172,6 +172,6 @@ Partial Class frmInTrayMailBoxIDExplorer
     ''' for both sizes as a request to trim the process working set. A zero return means the call
     ''' failed.
     ''' </summary>
-    Public Declare Ansi Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Integer, ByVal maximumWorkingSetSize As Integer) As Integer
+    Public Declare Ansi Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Integer
 
 End Class

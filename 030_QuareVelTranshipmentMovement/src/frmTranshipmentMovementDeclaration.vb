@@ -59,7 +59,7 @@ Partial Public Class frmTranshipmentMovementDeclaration
     ''' Win32 call declared Public, so code outside the form can reach it through this class. A zero
     ''' return means the call failed; the process working set is left unchanged in that case.
     ''' </summary>
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Int32, ByVal maximumWorkingSetSize As Int32) As Int32
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Int32
 
     ''' <summary>
     ''' Starts as Nothing, so tests should use String.IsNullOrEmpty rather than comparing with an

@@ -9,7 +9,7 @@ Imports CalnoRix.Utilities
 ''' </summary>
 Partial Public Class frmTranshipmentMovementExplorer
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Int32, ByVal maximumWorkingSetSize As Int32) As Int32
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Int32
 
     Private mcolJobNumber, mcolUserID, mcolMessageType, mcolDeclarationType, mcolPreviousPermitNumber, mcolImporter, _
         mcolInMAWBOUCROBLNumber, mcolInHAWBHUCRHBLNumber, mcolInVesselFlight, mcolExporter, mcolOutMAWBOUCROBLNumber, _

@@ -13,7 +13,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents PnlDecColumns1 As QuareVel.TranshipmentMovement.pnlDecColumns
 
-    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As Int32, ByVal maximumWorkingSetSize As Int32) As Int32
+    Public Declare Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal process As IntPtr, ByVal minimumWorkingSetSize As IntPtr, ByVal maximumWorkingSetSize As IntPtr) As Int32
 
     Private mstrMailboxID As String
     Private mstrTaskName As String

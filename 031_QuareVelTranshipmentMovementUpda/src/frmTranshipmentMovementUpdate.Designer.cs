@@ -55,10 +55,10 @@ namespace QuareVel.TranshipmentMovementUpdate
                 GC.WaitForPendingFinalizers();
                 if (Environment.OSVersion.Platform == PlatformID.Win32NT)
                 {
-                    SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, -1, -1);
+                    SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, new IntPtr(-1), new IntPtr(-1));
                     foreach (Process pr in Process.GetProcessesByName("TradeConnect"))
                     {
-                        SetProcessWorkingSetSize(pr.Handle, -1, -1);
+                        SetProcessWorkingSetSize(pr.Handle, new IntPtr(-1), new IntPtr(-1));
                     }
                 }
             }

@@ -21,7 +21,7 @@ namespace QuareVel.TranshipmentMovementUpdate
     public partial class frmTranshipmentMovementUpdate
     {
         [DllImport("kernel32.dll")]
-        private static extern int SetProcessWorkingSetSize(IntPtr process, int minimumWorkingSetSize, int maximumWorkingSetSize);
+        private static extern int SetProcessWorkingSetSize(IntPtr process, IntPtr minimumWorkingSetSize, IntPtr maximumWorkingSetSize);
 
         // Run-once flags and values of the main tab handler's two static locals.
         private readonly StaticLocalInitFlag mobjPreviousTabIndexInit = new StaticLocalInitFlag();
