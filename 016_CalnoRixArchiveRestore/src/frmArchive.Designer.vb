@@ -411,7 +411,7 @@ Partial Class frmArchive
         '
         'SaveFileDialog1
         '
-        Me.SaveFileDialog1.DefaultExt = "*.Zip"
+        Me.SaveFileDialog1.DefaultExt = "Zip"
         Me.SaveFileDialog1.FileName = "TradeNet Archive"
         Me.SaveFileDialog1.Filter = "Zip files (*.Zip)|*.Zip|All files (*.*)|*.*)"
         Me.SaveFileDialog1.InitialDirectory = """C:\"""

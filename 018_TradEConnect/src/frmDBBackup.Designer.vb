@@ -111,7 +111,7 @@ Partial Class frmDBBackup
         '
         'SaveFiledlg
         '
-        Me.SaveFiledlg.DefaultExt = "*.BAK"
+        Me.SaveFiledlg.DefaultExt = "BAK"
         Me.SaveFiledlg.DereferenceLinks = False
         Me.SaveFiledlg.FileName = "TECSYSTEM_FULL_BACKUP"
         Me.SaveFiledlg.Filter = "BAK files (*.BAK)|*.BAK|All files (*.*)|*.*)"
