@@ -195,7 +195,7 @@ Public Class frmCustomsCommonCodes
             Me.Cursor = System.Windows.Forms.Cursors.Default
         Finally
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            lblSearchResultInfo.Visible = False
+            If mbsMessages Is Nothing OrElse mbsMessages.Count <> 0 Then lblSearchResultInfo.Visible = False
         End Try
     End Sub
 
@@ -243,6 +243,7 @@ Public Class frmCustomsCommonCodes
                     Dim objPrinter As New clsPrinter
                     Dim rpt As New CrystalDecisions.CrystalReports.Engine.ReportDocument
                     Dim dsReportSource As New DataSet
+                    Try
                     WriteCusComReportXML(dtCusComCode)
                     ' The XML must be written before it is read back here. ReadXml infers the
                     ' table layout from the file itself.
@@ -250,9 +251,11 @@ Public Class frmCustomsCommonCodes
                     rpt.Load(CalnoRixRegReader.getDatabaseDirectory & "CusComReport.rpt")
                     rpt.SetDataSource(dsReportSource)
                     objPrinter.PrintReport(rpt)
+                    Finally
                     rpt.Dispose()
                     dsReportSource.Dispose()
                     objPrinter = Nothing
+                    End Try
                 End If
             End If
         Catch ex As Exception
@@ -293,6 +296,7 @@ Public Class frmCustomsCommonCodes
                     Dim sConn As New SqlConnection(strConn)
                     Dim sCmd As New SqlCommand
                     Dim sDA As New SqlDataAdapter(sCmd)
+                    Try
                     sConn.Open()
 
                     With sCmd
@@ -322,15 +326,18 @@ Public Class frmCustomsCommonCodes
                     End With
 
                     sDA.Fill(dtCusComCode)
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
                     sDA.Dispose()
+                    End Try
 
                 Case "SQLite"
                     Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
                     Dim sConn As New SQLite.SQLiteConnection(strConn)
                     Dim sCmd As New SQLite.SQLiteCommand
                     Dim sDA As New SQLite.SQLiteDataAdapter(sCmd)
+                    Try
                     sConn.Open()
 
                     With sCmd
@@ -353,10 +360,11 @@ Public Class frmCustomsCommonCodes
                     End With
 
                     sDA.Fill(dtCusComCode)
-
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
                     sDA.Dispose()
+                    End Try
             End Select
 
             ' Only DefaultView is sorted, which orders the grid. dt.Rows keeps fetch order, so the
@@ -420,6 +428,7 @@ Public Class frmCustomsCommonCodes
                     Dim sConn As New SqlConnection(strConn)
                     Dim sCmd As New SqlCommand
 
+                    Try
                     sConn.Open()
                     With sCmd
                         .Connection = sConn
@@ -430,14 +439,17 @@ Public Class frmCustomsCommonCodes
                         .Parameters.AddWithValue("@Company_CR_Number", tsStatusCRNumber.Text.Trim)
                         strCompanyName = .ExecuteScalar
                     End With
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
+                    End Try
 
                 Case "SQLite"
                     Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
                     Dim sConn As New SQLite.SQLiteConnection(strConn)
                     Dim sCmd As New SQLite.SQLiteCommand
 
+                    Try
                     sConn.Open()
                     With sCmd
                         .Connection = sConn
@@ -446,8 +458,10 @@ Public Class frmCustomsCommonCodes
                         .Parameters.Add(New SQLite.SQLiteParameter("@Company_CR_Number", tsStatusCRNumber.Text.Trim))
                         strCompanyName = .ExecuteScalar
                     End With
+                    Finally
                     sConn.Close()
                     sCmd.Dispose()
+                    End Try
             End Select
 
             If String.IsNullOrEmpty(strCompanyName) = True Then
@@ -542,11 +556,12 @@ Public Class frmCustomsCommonCodes
 
             ' StreamWriter with only a path writes UTF-8 without a byte order mark, matching the
             ' encoding declared in the header.
-            Dim sw As StreamWriter = New StreamWriter(strFile)
-            sw.Write(strBuilder)
+            Using sw As StreamWriter = New StreamWriter(strFile)
+                sw.Write(strBuilder)
 
-            sw.Close()
-            sw.Dispose()
+                sw.Close()
+                sw.Dispose()
+            End Using
 
 
         Catch ex As Exception

@@ -741,10 +741,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            ' Only a non-blank line rebuilds the stored value. Blanking a line leaves the cargo
-            ' value as it was.
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReleaseLocationNameAddress1.Text & txtReleaseLocationNameAddress2.Text & txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = txt.Text & Space(86 - txt.Text.Length) & txtReleaseLocationNameAddress2.Text & Space(85 - txtReleaseLocationNameAddress2.Text.Length) & txtReleaseLocationNameAddress3.Text & Space(85 - txtReleaseLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Release Location Name/Address 1: " & ex.Message & ". Error has been logged")
@@ -759,8 +759,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReleaseLocationNameAddress1.Text & txtReleaseLocationNameAddress2.Text & txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = txtReleaseLocationNameAddress1.Text & Space(86 - txtReleaseLocationNameAddress1.Text.Length) & txt.Text & Space(85 - txt.Text.Length) & txtReleaseLocationNameAddress3.Text & Space(85 - txtReleaseLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Release Location Name/Address 2: " & ex.Message & ". Error has been logged")
@@ -775,8 +777,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReleaseLocationNameAddress1.Text & txtReleaseLocationNameAddress2.Text & txtReleaseLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReleaseLocationNameAddress = txtReleaseLocationNameAddress1.Text & Space(86 - txtReleaseLocationNameAddress1.Text.Length) & txtReleaseLocationNameAddress2.Text & Space(85 - txtReleaseLocationNameAddress2.Text.Length) & txt.Text & Space(85 - txt.Text.Length).Trim
+            Else
+                mobjCargo.ReleaseLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Release Location Name/Address 3: " & ex.Message & ". Error has been logged")
@@ -959,6 +963,7 @@ Public Class Cargo01
                     txtReceiptLocationNameAddress1.Text = strSingaporePlace.PlaceNameAddress1
                     txtReceiptLocationNameAddress2.Text = strSingaporePlace.PlaceNameAddress2
                     txtReceiptLocationNameAddress3.Text = strSingaporePlace.PlaceNameAddress3
+                    mobjCargo.ReceiptLocationCode = cmbReceiptLocationCode.Text
 
                     mobjCargo.ReceiptLocationNameAddress = txtReceiptLocationNameAddress1.Text.PadRight(86, " ") & txtReceiptLocationNameAddress2.Text.PadRight(85, " ") & txtReceiptLocationNameAddress3.Text.PadRight(85, " ")
                     mobjCargo.ReceiptLocationCategory = strSingaporePlace.PlaceCategory
@@ -1038,8 +1043,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReceiptLocationNameAddress1.Text & txtReceiptLocationNameAddress2.Text & txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = txt.Text & Space(86 - txt.Text.Length) & txtReceiptLocationNameAddress2.Text & Space(85 - txtReceiptLocationNameAddress2.Text.Length) & txtReceiptLocationNameAddress3.Text & Space(85 - txtReceiptLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Receipt Location Name/Address 1: " & ex.Message & ". Error has been logged")
@@ -1054,8 +1061,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReceiptLocationNameAddress1.Text & txtReceiptLocationNameAddress2.Text & txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = txtReceiptLocationNameAddress1.Text & Space(86 - txtReceiptLocationNameAddress1.Text.Length) & txt.Text & Space(85 - txt.Text.Length) & txtReceiptLocationNameAddress3.Text & Space(85 - txtReceiptLocationNameAddress3.Text.Length).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Receipt Location Name/Address 2: " & ex.Message & ". Error has been logged")
@@ -1070,8 +1079,10 @@ Public Class Cargo01
         Dim txt As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixTextBox)
 
         Try
-            If Len(txt.Text.Trim) <> 0 Then
+            If Len(Trim(txtReceiptLocationNameAddress1.Text & txtReceiptLocationNameAddress2.Text & txtReceiptLocationNameAddress3.Text)) <> 0 Then
                 mobjCargo.ReceiptLocationNameAddress = txtReceiptLocationNameAddress1.Text & Space(86 - txtReceiptLocationNameAddress1.Text.Length) & txtReceiptLocationNameAddress2.Text & Space(85 - txtReceiptLocationNameAddress2.Text.Length) & txt.Text & Space(85 - txt.Text.Length).Trim
+            Else
+                mobjCargo.ReceiptLocationNameAddress = ""
             End If
         Catch ex As Exception
             MessageBox.Show("Receipt Location Name/Address 3: " & ex.Message & ". Error has been logged")
@@ -1135,7 +1146,7 @@ Public Class Cargo01
                 'Fill Short Code
                 cmbStorageLocationShortCode.Items.Clear()
                 cmbStorageLocationShortCode.LoadingType = 1
-                cmbStorageLocationShortCode.SourceDataString = mastrSingaporePlaceCode
+                cmbStorageLocationShortCode.SourceDataString = mastrSingaporePlaceShortCode
                 cmbStorageLocationShortCode.SourceDataTable = tblSingaporePlaceCode
                 cmbStorageLocationShortCode.Invalidate()
 
@@ -1226,6 +1237,7 @@ Public Class Cargo01
                 ' No PlaceCode means no match, and the code and category are then cleared.
                 If Not strSingaporePlace.PlaceCode Is Nothing Then
                     cmbStorageLocationCode.Text = strSingaporePlace.PlaceCode
+                    mobjCargo.StorageLocationCode = cmbStorageLocationCode.Text
                     mobjCargo.StorageLocationCategory = strSingaporePlace.PlaceCategory
                 Else
                     cmbStorageLocationCode.Text = ""
@@ -1403,7 +1415,7 @@ Public Class Cargo01
             cmbReleaseLocationCode.SelectedIndex = -1
             cmbReleaseLocationCode.Items.Clear()
             cmbReleaseLocationCode.LoadingType = 1
-            cmbReleaseLocationCode.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReleaseLocationCode.SourceDataString = mastrSingaporePlaceCode
             cmbReleaseLocationCode.SourceDataTable = tblSingaporePlaceCode
             cmbReleaseLocationCode.Invalidate()
 
@@ -1417,7 +1429,7 @@ Public Class Cargo01
             cmbReleaseLocationDescription.SelectedIndex = -1
             cmbReleaseLocationDescription.Items.Clear()
             cmbReleaseLocationDescription.LoadingType = 1
-            cmbReleaseLocationDescription.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReleaseLocationDescription.SourceDataString = mastrSingaporePlaceDescription
             cmbReleaseLocationDescription.SourceDataTable = tblSingaporePlaceCode
             cmbReleaseLocationDescription.Invalidate()
 
@@ -1441,7 +1453,7 @@ Public Class Cargo01
             cmbReceiptLocationCode.SelectedIndex = -1
             cmbReceiptLocationCode.Items.Clear()
             cmbReceiptLocationCode.LoadingType = 1
-            cmbReceiptLocationCode.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReceiptLocationCode.SourceDataString = mastrSingaporePlaceCode
             cmbReceiptLocationCode.SourceDataTable = tblSingaporePlaceCode
             cmbReceiptLocationCode.Invalidate()
 
@@ -1455,7 +1467,7 @@ Public Class Cargo01
             cmbReceiptLocationDescription.SelectedIndex = -1
             cmbReceiptLocationDescription.Items.Clear()
             cmbReceiptLocationDescription.LoadingType = 1
-            cmbReceiptLocationDescription.SourceDataString = mastrSingaporePlaceShortCode
+            cmbReceiptLocationDescription.SourceDataString = mastrSingaporePlaceDescription
             cmbReceiptLocationDescription.SourceDataTable = tblSingaporePlaceCode
             cmbReceiptLocationDescription.Invalidate()
 
@@ -1484,7 +1496,7 @@ Public Class Cargo01
             cmbStorageLocationCode.SelectedIndex = -1
             cmbStorageLocationCode.Items.Clear()
             cmbStorageLocationCode.LoadingType = 1
-            cmbStorageLocationCode.SourceDataString = mastrSingaporePlaceShortCode
+            cmbStorageLocationCode.SourceDataString = mastrSingaporePlaceCode
             cmbStorageLocationCode.SourceDataTable = tblSingaporePlaceCode
             cmbStorageLocationCode.Invalidate()
 

@@ -54,12 +54,12 @@ Partial Public Class Party02B
                     txtUltimateConsigneeName2.Text = mobjPartyUltimateConsignee.PartyName2
                     strFirstLine = mobjPartyUltimateConsignee.PartyAddress1
                     ' *************************************** begin CFULL 12276 
-                    If Len(strFirstLine) > 50 Then strFirstLine = strFirstLine.Substring(0, 35)
+                    If Len(strFirstLine) > 35 Then strFirstLine = strFirstLine.Substring(0, 35)
                     ' *************************************** end CFULL 12276 
                     txtUltimateConsigneeAddress1.Text = strFirstLine
                     strSecondLine = mobjPartyUltimateConsignee.PartyAddress2
                     ' *************************************** begin CFULL 12276 
-                    If Len(strSecondLine) > 50 Then strSecondLine = strSecondLine.Substring(0, 35)
+                    If Len(strSecondLine) > 35 Then strSecondLine = strSecondLine.Substring(0, 35)
                     ' *************************************** end CFULL 12276 
                     txtUltimateConsigneeAddress2.Text = strSecondLine
                     txtEndUserCityName.Text = mobjPartyUltimateConsignee.CityName
@@ -81,9 +81,9 @@ Partial Public Class Party02B
                     ' there with the entered name. The other fields keep whatever they held
                     ' before.
                     If MessageBox.Show("The Party is not found in Party Code Maintenance.  Is this a new Party?", "Party Not Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
-                        ' On No every party value is blanked except ShortCode, which keeps its
-                        ' value and is shown again as it is.
+                        ' On No every party value is blanked.
                         myCalnorixCombo.Text = ""
+                        mobjPartyUltimateConsignee.ShortCode = ""
                         mobjPartyUltimateConsignee.PartyName1 = ""
                         mobjPartyUltimateConsignee.PartyName2 = ""
                         mobjPartyUltimateConsignee.PartyName3 = ""

@@ -138,4 +138,86 @@ Public Class SectionTests
         Assert.Equal(3.25, objSummary.TotalCustomsDutyRefundAmount)
     End Sub
 
+    <Fact>
+    Public Sub AnUnknownConsigneeShortCodeIsClearedFromTheParty()
+        Dim objHeader As New Header With {.JobNumber = "J0002", .CRNumber = "C1", .UserID = "U1", .MessageType = "INPDEC"}
+        Dim objParties As New Parties
+        objParties.Add(New Party With {.JobNumber = "J0002", .CRNumber = "C1", .UserID = "U1", .Type = "CN", .ShortCode = "OLD", .PartyName1 = "OLD PARTY"})
+        Using frmHost As New Form, pnlParty As New Party02A
+            frmHost.Controls.Add(pnlParty)
+            frmHost.Show()
+            pnlParty.PermitHeader = objHeader
+            pnlParty.PermitParties = objParties
+            pnlParty.GetParty(objParties)
+            pnlParty.Bind_Controls()
+            Enter(pnlParty, "cmbConsigneeShortCode", "NOSUCHCODE", "txtConsigneeCityName")
+
+            Assert.Equal("", Box(pnlParty, "cmbConsigneeShortCode").Text)
+            Assert.Equal("", objParties(0).ShortCode)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FreightForwarderName2OpensAgainAsOptionalWithTheParty()
+        Dim objHeader As New Header With {.JobNumber = "J0003", .CRNumber = "C1", .UserID = "U1", .MessageType = "INPDEC"}
+        Dim objParties As New Parties
+        objParties.Add(New Party With {.JobNumber = "J0003", .CRNumber = "C1", .UserID = "U1", .Type = "FW"})
+        Dim objRules As New DeclarationField
+        Using pnlParty As New Party06(objHeader, objParties)
+            pnlParty.DeclarationField = objRules
+            objRules.ChangeStateFreightForwarderPartyRule02("INPDEC", False, False, False)
+            objRules.ChangeStateFreightForwarderPartyRule01(True)
+
+            Dim txtName2 As CalnoRix.Windows.Control.Base.CalnoRixTextBox = CType(Box(pnlParty, "txtFreightForwarderName2"), CalnoRix.Windows.Control.Base.CalnoRixTextBox)
+            Assert.True(txtName2.Enabled)
+            Assert.False(txtName2.Mandatory)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZeroGrossWeightGivesNoNetWeightWarning()
+        Dim objSummary As New Summary With {.TotalGrossWeightUOM = "KGM"}
+        Dim intWarnings As Integer = 0
+        Dim objIdle As EventHandler = Sub(s, e)
+                                          For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                              If TypeOf frmOpen Is DialogInvoive Then
+                                                  intWarnings += 1
+                                                  frmOpen.Close()
+                                              End If
+                                          Next
+                                      End Sub
+        Using frmHost As New Form, pnlSummary As New Summary01
+            frmHost.Controls.Add(pnlSummary)
+            frmHost.Show()
+            pnlSummary.PermitHeader = New Header With {.MessageType = "OUTDEC"}
+            pnlSummary.PermitItems = New Items
+            pnlSummary.PermitSummary = objSummary
+            pnlSummary.Bind_Controls()
+            pnlSummary.TotalNetWeightKGMInfo = 100
+            AddHandler Application.Idle, objIdle
+            Try
+                Enter(pnlSummary, "txtTotalGrossWeight", "0", "txtTotalOuterPack")
+            Finally
+                RemoveHandler Application.Idle, objIdle
+            End Try
+        End Using
+        Assert.Equal(0, intWarnings)
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptAddressComesBackWholeAndALineClearedInTheCargoSectionIsClearedOnTheCargo()
+        Dim objCargo As New Cargo With {.ReceiptLocationNameAddress = New String("A"c, 86) & "LINE TWO".PadRight(85)}
+        Using frmHost As New Form, pnlCargo As New Cargo01A
+            frmHost.Controls.Add(pnlCargo)
+            frmHost.Show()
+            pnlCargo.PermitCargo = objCargo
+            pnlCargo.Bind_Controls()
+            Assert.Equal(New String("A"c, 86), Box(pnlCargo, "txtReceiptLocationNameAddress1").Text)
+            Assert.Equal("LINE TWO", Box(pnlCargo, "txtReceiptLocationNameAddress2").Text)
+
+            Enter(pnlCargo, "txtReceiptLocationNameAddress2", "", "txtReceiptLocationNameAddress1")
+            Assert.Equal(New String("A"c, 86), objCargo.ReceiptLocationNameAddress.Trim)
+        End Using
+    End Sub
+
 End Class
