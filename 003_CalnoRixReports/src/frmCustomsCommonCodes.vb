@@ -558,9 +558,6 @@ Public Class frmCustomsCommonCodes
             ' encoding declared in the header.
             Using sw As StreamWriter = New StreamWriter(strFile)
                 sw.Write(strBuilder)
-
-                sw.Close()
-                sw.Dispose()
             End Using
 
 

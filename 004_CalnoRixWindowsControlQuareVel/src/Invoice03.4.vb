@@ -75,23 +75,15 @@ Partial Public Class Invoice03 : Inherits CalnoRix.Windows.Control.Base.PaneCapt
                     ' rounded to two places. Example: 10,000 × 1.25 × 4 / 100 ÷ 2.5 = 200.00.
                     Me.txtOtherTaxableOthersChargeAmount.Text = Format(Val(Me.txtTotalInvoiceAmount.Text) * Val(Me.txtTotalInvoiceExchangeRate.Text) * (Val(Me.txtOtherTaxableOthersChargePercent.Text) / 100) / Me.txtOtherTaxableOthersChargeExchangeRate.Text, "#############.00")
 
-                    Compute_TotalOtherTaxableAmount()
-                    Compute_FOBAmount()
-                    Compute_CAndFAmount()
-                    Compute_CIFAmount()
-
                 Else
                     Me.txtOtherTaxableOthersChargeAmount.Text = Format(0, "#############.00")
-
-                    ' Setting Text from code does not raise Validated on the amount box, so
-                    ' the totals are recalculated here when the amount is forced to zero. The
-                    ' positive-rate branch above makes the same calls.
-                    Compute_TotalOtherTaxableAmount()
-                    Compute_FOBAmount()
-                    Compute_CAndFAmount()
-                    Compute_CIFAmount()
-
                 End If
+                ' Setting Text from code does not raise Validated on the amount box, so the
+                ' totals are recalculated here after either branch.
+                Compute_TotalOtherTaxableAmount()
+                Compute_FOBAmount()
+                Compute_CAndFAmount()
+                Compute_CIFAmount()
 
                 local_objCurrentInvoice = CType(mbsInvoices.Current, Global.QuareVel.UC.Invoice)
                 local_objCurrentInvoice.OtherTaxableOthersChargeCurrencyCode = local_CalnoRixComboBox.Text
