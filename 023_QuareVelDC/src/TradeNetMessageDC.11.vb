@@ -55,7 +55,7 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                     ' Close connection.
                     connMySQL.Close()
 
-                Catch sqlexException As SqlException
+                Catch sqlexException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlexException)
                     End If
@@ -65,6 +65,8 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                 Catch ex As Exception
                     ' Exceptions not handled above go back to the caller.
                     Throw ex
+                Finally
+                    connMySQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -117,6 +119,8 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                     ErrorDatabase.LogException(sqlexException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connSql.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -156,6 +160,8 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                     ErrorDatabase.LogException(sqliteException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connSQLite.Close()
                 End Try
             ' An unrecognised database type only shows this prompt. No exception is raised, so the
             ' caller cannot tell from the result that nothing was deleted.
@@ -205,13 +211,15 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                     ' Close connection.
                     connMySQL.Close()
 
-                Catch sqlexException As SqlException
+                Catch sqlexException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlexException)
                     End If
                     ErrorDatabase.LogException(sqlexException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connMySQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -258,6 +266,8 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                     ErrorDatabase.LogException(sqlexException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connSql.Close()
                 End Try
 
             Case "SQLite"
@@ -298,6 +308,8 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                     ErrorDatabase.LogException(sqliteException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connSQLite.Close()
                 End Try
 
             Case Else
@@ -336,7 +348,7 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                 .ExecuteNonQuery()
             End With
             cm = Nothing
-        Catch sqlexException As SqlException
+        Catch sqlexException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlexException)
             End If
@@ -374,7 +386,7 @@ Partial Public Class TradeNetMessageDC : Inherits MarshalByRefObject : Implement
                 .ExecuteNonQuery()
             End With
             cm = Nothing
-        Catch sqlexException As SqlException
+        Catch sqlexException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlexException)
             End If
