@@ -50,12 +50,13 @@ Partial Public Class TradeNetMessageDC
             ' open, so commit, rollback and closing stay with the caller.
             dataAdapter.Fill(DS)
             cmShare.Dispose()
-        Catch ex As SqlException
+        Catch ex As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As Exception
 
@@ -146,12 +147,13 @@ Partial Public Class TradeNetMessageDC
             End With
             dataAdapter.Fill(DS)
             cmShare.Dispose()
-        Catch ex As SqlException
+        Catch ex As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As Exception
 
@@ -260,6 +262,7 @@ Partial Public Class TradeNetMessageDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             ' Only SqlException is reported here; any other exception goes back to the caller.
             Throw ex
@@ -362,6 +365,7 @@ Partial Public Class TradeNetMessageDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
