@@ -70,6 +70,7 @@ Partial Public Class TradeNetMessageDC
                 Call CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             Call ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -168,6 +169,7 @@ Partial Public Class TradeNetMessageDC
                 Call CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             Call ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -253,6 +255,7 @@ Partial Public Class TradeNetMessageDC
                 Call CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             Call ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -340,6 +343,7 @@ Partial Public Class TradeNetMessageDC
                 Call CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             Call ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
