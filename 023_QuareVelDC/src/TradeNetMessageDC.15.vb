@@ -103,13 +103,15 @@ Partial Public Class TradeNetMessageDC
                     End With
                     objCommand = Nothing
                     objConn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -193,6 +195,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -265,6 +269,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             ' Reached for an empty or unknown database type. The user is asked to check the
             ' configuration and no exception is thrown.
@@ -355,20 +361,20 @@ Partial Public Class TradeNetMessageDC
                 .ExecuteNonQuery()
             End With
             objCommand = Nothing
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' SQL Server counterpart of the transactional save. A SqlException is shown to the user
-    ''' and logged but not thrown again, so the caller gets no exception and decides on commit
-    ''' or rollback without hearing of the failure.
+    ''' SQL Server counterpart of the transactional save. A SqlException is shown to the user,
+    ''' logged and thrown again, so the caller can roll back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sTradeNetMessage As QuareVel.Shared.Structures.structTradeNetMessage) Implements QuareVel.Shared.Interfaces.ITradeNetMessage.Save
@@ -459,6 +465,7 @@ Partial Public Class TradeNetMessageDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
