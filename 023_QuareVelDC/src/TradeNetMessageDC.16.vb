@@ -130,9 +130,9 @@ Partial Public Class TradeNetMessageDC
                 .Parameters.AddWithValue("@Time_Stamp", DateTime.Now)
 
 
-                ' An SQLiteException raised here is shown and logged below but not rethrown. The
-                ' caller's transaction therefore stays open and can still be committed, and the
-                ' caller gets no sign that the row was not added.
+                ' An SQLiteException raised here is shown and logged below and then rethrown, so
+                ' the caller learns that the row was not added and should not commit the
+                ' transaction.
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
@@ -145,6 +145,7 @@ Partial Public Class TradeNetMessageDC
                 CalnoRixExceptionEvent.LogNoPrompt(EX)
             End If
             ErrorDatabase.LogException(EX)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -283,13 +284,15 @@ Partial Public Class TradeNetMessageDC
                     End With
                     mySqlCmd = Nothing
                     MySqlconn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlconn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim sqlexpressdb As String = CalnoRixRegReader.getConnString(strCalnoRixDatabaseType, "")
@@ -382,6 +385,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlExpressconn.Close()
                 End Try
             Case "SQLite"
                 Dim sqliteConnectionString As String = CalnoRixRegReader.getConnString(strCalnoRixDatabaseType, "")
@@ -466,6 +471,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(EX)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteconn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
