@@ -114,13 +114,13 @@ Partial Public Class TradeNetMessageDC
                         .Parameters.Add("?Job_Number", strJobNumber)
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type", MessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         ' An update that matches no row affects zero rows and does not fail.
                         .ExecuteNonQuery()
                     End With
                     objCommand = Nothing
                     objConnect.Close()
-                Catch mysqlException As SqlClient.SqlException
+                Catch mysqlException As MySql.Data.MySqlClient.MySqlException
                     ' Only administrators also get the no-prompt event log entry. The error
                     ' database log below is written for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -129,6 +129,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(mysqlException)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConnect.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -216,6 +218,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(expSQL)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConnect.Close()
                 End Try
             ' SQLite accepts @-prefixed names, so this text matches the SQL Server one.
             Case "SQLite"
@@ -290,6 +294,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(expSQLite)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConnect.Close()
                 End Try
 
             Case Else
@@ -390,11 +396,12 @@ Partial Public Class TradeNetMessageDC
                 .ExecuteNonQuery()
             End With
             objCommand = Nothing
-        Catch mysqlException As SqlClient.SqlException
+        Catch mysqlException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(mysqlException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(mysqlException)
+            Throw
         Catch exp As Exception
             Throw exp
         End Try
@@ -477,15 +484,16 @@ Partial Public Class TradeNetMessageDC
                 .Parameters.Add("?Job_Number", strJobNumber)
                 .Parameters.Add("?CR_Number", strCRNumber)
                 .Parameters.Add("?User_ID", strUserID)
-                .Parameters.Add("?Message_Type", MessageType)
+                .Parameters.Add("?Message_Type", strMessageType)
                 .ExecuteNonQuery()
             End With
             objCommand = Nothing
-        Catch mysqlException As SqlClient.SqlException
+        Catch mysqlException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(mysqlException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(mysqlException)
+            Throw
         Catch exp As Exception
             Throw exp
         End Try
