@@ -133,9 +133,9 @@ Partial Public Class TradeNetMessageDC
 
         Catch exSQL As SqlException
 
-            ' A SqlException is shown and logged here but not rethrown. The method then returns
-            ' normally, so the caller cannot tell the update failed. Nothing here rolls the
-            ' transaction back, so commit or rollback stays with the caller.
+            ' A SqlException is shown and logged here, then rethrown so the caller can tell the
+            ' update failed. Nothing here rolls the transaction back, so commit or rollback stays
+            ' with the caller.
             mstrErrorMessage = ""
             ' The error text is looked up by the SQL Server error number, passed as a string. A
             ' blank or whitespace-only result falls back to the general message below.
@@ -152,6 +152,7 @@ Partial Public Class TradeNetMessageDC
             End If
             ' log error
             TradEConnectDC.ErrorDatabase.LogException(exSQL)
+            Throw
 
         Catch ex As Exception
 
@@ -250,8 +251,8 @@ Partial Public Class TradeNetMessageDC
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
-                ' The Message_Type match uses the value copied from the structure.
-                .Parameters.AddWithValue("@Message_Type", MessageType)
+                ' The Message_Type match uses the strMessageType argument.
+                .Parameters.AddWithValue("@Message_Type", strMessageType)
 
                 .ExecuteNonQuery()
 
@@ -259,8 +260,8 @@ Partial Public Class TradeNetMessageDC
 
         Catch exSQL As SqlException
 
-            ' Same handling as the three-key overload. The error is shown and logged, then the
-            ' method returns normally.
+            ' Same handling as the three-key overload. The error is shown and logged, then
+            ' rethrown.
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", exSQL.Number.ToString)
             If Len(mstrErrorMessage.Trim) = 0 Then
@@ -273,6 +274,7 @@ Partial Public Class TradeNetMessageDC
             End If
             ' log error
             TradEConnectDC.ErrorDatabase.LogException(exSQL)
+            Throw
 
         Catch ex As Exception
 
@@ -383,13 +385,14 @@ Partial Public Class TradeNetMessageDC
         Catch exSQLite As SQLiteException
 
             ' SQLite errors have no lookup table here, so the exception's own message is shown. As
-            ' with SQL Server, it is logged and not rethrown.
+            ' with SQL Server, it is logged and rethrown.
             MessageBox.Show("TradeNet Message - " & exSQLite.Message, "Update TradeNet Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exSQLite)
             End If
             ' log error
             TradEConnectDC.ErrorDatabase.LogException(exSQLite)
+            Throw
 
         Catch ex As Exception
 
@@ -482,8 +485,8 @@ Partial Public Class TradeNetMessageDC
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
-                ' The Message_Type match uses the value copied from the structure.
-                .Parameters.AddWithValue("@Message_Type", MessageType)
+                ' The Message_Type match uses the strMessageType argument.
+                .Parameters.AddWithValue("@Message_Type", strMessageType)
 
                 ' No error is raised when no row matches, and the affected-row count is discarded.
                 .ExecuteNonQuery()
@@ -492,14 +495,15 @@ Partial Public Class TradeNetMessageDC
 
         Catch exSQLite As SQLiteException
 
-            ' The SQLite error is shown and logged, then the method returns normally, leaving the
-            ' transaction to the caller.
+            ' The SQLite error is shown and logged, then rethrown, leaving the transaction to the
+            ' caller.
             MessageBox.Show("TradeNet Message - " & exSQLite.Message, "Update TradeNet Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exSQLite)
             End If
             ' log error
             TradEConnectDC.ErrorDatabase.LogException(exSQLite)
+            Throw
 
         Catch ex As Exception
 
