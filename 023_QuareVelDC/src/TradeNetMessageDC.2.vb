@@ -91,6 +91,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(oExc)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -135,6 +137,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
         End Select
         ' The returned DataSet is never Nothing. It holds no table when no query ran.
@@ -197,6 +201,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(oExc)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -229,6 +235,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -279,7 +287,7 @@ Partial Public Class TradeNetMessageDC
                             .CommandTimeout = 120
                             .CommandText = "SELECT a.* FROM TTEC_TED_TRADENET_MESSAGE a WITH(NOLOCK) JOIN TTEC_TED_PERMIT b WITH(NOLOCK) ON " & _
                                             "(a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID AND " & _
-                                            "a.Job_Number = b.Job_Number AND Message_Status = @Message_Status"
+                                            "a.Job_Number = b.Job_Number AND a.CR_Number = @CR_Number AND Message_Status = @Message_Status"
                             .CommandText &= " AND a.User_ID = @User_ID AND b.Permit_Approval_Date >= @Date_From AND " & _
                                             "b.Permit_Approval_Date <= @Date_To)"
                             .Parameters.AddWithValue("@CR_Number", strCRNumber)
@@ -305,6 +313,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(oExc)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -337,7 +347,7 @@ Partial Public Class TradeNetMessageDC
                             .CommandTimeout = 120
                             .CommandText = "SELECT a.* FROM TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b ON " & _
                                             "(a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID AND " & _
-                                            "a.Job_Number = b.Job_Number AND Message_Status = @Message_Status"
+                                            "a.Job_Number = b.Job_Number AND a.CR_Number = @CR_Number AND Message_Status = @Message_Status"
                             ' User_ID is compared both in the join condition and here. Both refer
                             ' to a.User_ID, which the join has already tied to b.User_ID.
                             .CommandText &= " AND a.User_ID = @User_ID AND b.Permit_Approval_Date >= @Date_From AND " & _
@@ -358,6 +368,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -417,6 +429,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(oExc)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -448,6 +462,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch oExc As Exception
                     Throw oExc
+                Finally
+                    MyConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
