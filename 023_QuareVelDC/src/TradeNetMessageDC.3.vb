@@ -147,6 +147,8 @@ Partial Public Class TradeNetMessageDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBServer, "")
@@ -234,6 +236,8 @@ Partial Public Class TradeNetMessageDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Dispose()
                 End Try
             ' An unrecognised database type shows a prompt and returns the empty DataSet created
             ' above.
@@ -275,9 +279,10 @@ Partial Public Class TradeNetMessageDC
                         .CommandTimeout = 120
                         ' Connector/NET binds parameters named with a ? prefix here, unlike the @
                         ' names used for SQL Server and SQLite.
-                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
+                        .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Status = ?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
+                        .Parameters.AddWithValue("?Message_Status", strMessageStatus)
 
 
                         MySqlda.Fill(dsData)
@@ -299,6 +304,8 @@ Partial Public Class TradeNetMessageDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlconn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBServer, "")
@@ -348,6 +355,8 @@ Partial Public Class TradeNetMessageDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBServer, "")
@@ -388,6 +397,8 @@ Partial Public Class TradeNetMessageDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Dispose()
                 End Try
             ' Same fallback as in LoadArchieveProxy: a prompt and an empty DataSet.
             Case Else
