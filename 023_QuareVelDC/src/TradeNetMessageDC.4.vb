@@ -85,10 +85,10 @@ Partial Public Class TradeNetMessageDC
                     DA.Fill(LoadPreviousPermitRecords)
                     Cmd = Nothing
                     ' Fill leaves a connection that was already open still open, so it has to be
-                    ' closed here. When Fill fails, the catch blocks below are reached without
-                    ' this line running.
+                    ' closed here. When Fill fails, the database error handler below closes it.
                     Conn.Close()
                 Catch ex As SqlException
+                    Conn.Close()
 
                     mstrErrorMessage = ""
                     ' The SQL Server error number is used to look up a friendly message. An empty
@@ -155,6 +155,7 @@ Partial Public Class TradeNetMessageDC
                     Cmd = Nothing
                     Conn.Close()
                 Catch ex As SQLiteException
+                    Conn.Close()
 
                     ' SQLite errors are not mapped by number, so the user sees the provider's own
                     ' message text.
@@ -212,6 +213,8 @@ Partial Public Class TradeNetMessageDC
                     Cmd = Nothing
                     Conn.Close()
                 Catch ex As MySqlException
+                    Conn.Close()
+                    MessageBox.Show("TradeNet Message" & " - " & ex.Message, "Load TradeNet Message")
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         LogNoPrompt(ex)
                     End If
@@ -248,6 +251,7 @@ Partial Public Class TradeNetMessageDC
                     Cmd = Nothing
                     Conn.Close()
                 Catch ex As SqlException
+                    Conn.Close()
 
                     mstrErrorMessage = ""
                     mstrErrorMessage = GetXMLMessage("SQLEXPRESS", ex.Number.ToString)
@@ -294,7 +298,7 @@ Partial Public Class TradeNetMessageDC
                     Cmd = Nothing
                     Conn.Close()
                 Catch ex As SQLiteException
-
+                    Conn.Close()
                     MessageBox.Show("TradeNet Message" & " - " & ex.Message, "Load TradeNet Message")
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         LogNoPrompt(ex)
@@ -349,7 +353,8 @@ Partial Public Class TradeNetMessageDC
                     Cmd = Nothing
                     Conn.Close()
                 Catch ex As MySqlException
-                    ' As when loading, a MySQL delete error is logged without showing a dialog.
+                    Conn.Close()
+                    ' A MySQL delete error is logged without showing a dialog.
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         LogNoPrompt(ex)
                     End If
@@ -386,6 +391,7 @@ Partial Public Class TradeNetMessageDC
                     Cmd = Nothing
                     Conn.Close()
                 Catch ex As SqlException
+                    Conn.Close()
 
                     mstrErrorMessage = ""
                     ' The lookup is the same as when loading. A blank result shows the generic
@@ -434,6 +440,7 @@ Partial Public Class TradeNetMessageDC
                     Cmd = Nothing
                     Conn.Close()
                 Catch ex As SQLiteException
+                    Conn.Close()
 
                     ' The provider's message is shown as is, because no number-based lookup is
                     ' used for SQLite.
