@@ -56,13 +56,15 @@ Partial Public Class TradeNetMessageDC : Inherits System.MarshalByRefObject
                     dAMySQL.Fill(ds)
                     cmdMySQL = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 str = CalnoRixRegReader.getConnString(type, "")
@@ -109,6 +111,8 @@ Partial Public Class TradeNetMessageDC : Inherits System.MarshalByRefObject
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLite"
                 str = CalnoRixRegReader.getConnString(type, "")
@@ -140,6 +144,8 @@ Partial Public Class TradeNetMessageDC : Inherits System.MarshalByRefObject
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
