@@ -179,6 +179,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLSScon.Close()
                 End Try
 
             ' This branch runs the same two queries as the SQL Server branch, using || for
@@ -283,6 +285,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLSQLcon.Close()
                 End Try
 
             ' An unrecognised database type only shows a message, and the empty table created
