@@ -204,6 +204,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    sqlConnection1.Close()
                 End Try
 
             ' This branch must stay in step with the SQL Server query. It differs only in the '||'
@@ -324,6 +326,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    sqlLiteConnection1.Close()
                 End Try
 
             ' An unknown type shows a message and returns the empty table made above.
