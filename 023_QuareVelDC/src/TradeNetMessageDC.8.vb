@@ -619,7 +619,7 @@ Partial Public Class TradeNetMessageDC
                             .CommandText = .CommandText & _
                                 "LEFT JOIN ttec_ted_item I WITH(NOLOCK) ON A.JOB_NUMBER = I.JOB_NUMBER AND A.CR_NUMBER = I.CR_NUMBER AND A.USER_ID = I.USER_ID AND I.Sequence_Number = '1' "
                             .CommandText = .CommandText & _
-                                "LEFT JOIN ttec_ted_certificate_details J WITH(NOLOCK) ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND I.Sequence_Number = '1' "
+                                "LEFT JOIN ttec_ted_certificate_details J WITH(NOLOCK) ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND J.Sequence_Number = '1' "
                             .CommandText = .CommandText & _
                                 "LEFT JOIN ttec_ted_summary K WITH(NOLOCK) ON A.JOB_NUMBER = K.JOB_NUMBER AND A.CR_NUMBER = K.CR_NUMBER AND A.USER_ID = K.USER_ID "
                             ' Requiring H.Update_Indicator_Code drops jobs with no update row.
@@ -936,6 +936,7 @@ Partial Public Class TradeNetMessageDC
                 mcnDBConnection = Nothing 'Dispose Connection
 
             Catch objSQLError As System.Data.SqlClient.SqlException
+                mcnDBConnection.Close()
                 ' Cleared first so that text from an earlier error is never shown for this
                 ' one.
                 mstrErrorMessage = ""
@@ -1501,7 +1502,7 @@ Partial Public Class TradeNetMessageDC
                             .CommandText = .CommandText & _
                                 "LEFT JOIN ttec_ted_item I ON A.JOB_NUMBER = I.JOB_NUMBER AND A.CR_NUMBER = I.CR_NUMBER AND A.USER_ID = I.USER_ID AND I.Sequence_Number = '1' "
                             .CommandText = .CommandText & _
-                                "LEFT JOIN ttec_ted_certificate_details J ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND I.Sequence_Number = '1' "
+                                "LEFT JOIN ttec_ted_certificate_details J ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND J.Sequence_Number = '1' "
                             .CommandText = .CommandText & _
                                 "LEFT JOIN ttec_ted_summary K ON A.JOB_NUMBER = K.JOB_NUMBER AND A.CR_NUMBER = K.CR_NUMBER AND A.USER_ID = K.USER_ID "
                             ' Requiring H.Update_Indicator_Code drops jobs with no update row.
@@ -1806,6 +1807,7 @@ Partial Public Class TradeNetMessageDC
                 mcnDBConnection = Nothing 'Dispose Connection
 
             Catch objSQLError As SQLiteException
+                mcnDBConnection.Close()
                 ' SQLite errors show the exception text directly. There is no lookup by error
                 ' number as in the SQL Server branch.
                 MessageBox.Show("InTrayPermits - " & objSQLError.Message, "Load InTrayPermits Explorer")
