@@ -159,6 +159,8 @@ Partial Public Class TradeNetMessageDC
                     ' Errors that are not SqlException reach the caller with no message box and no
                     ' logging.
                     Throw oEx
+                Finally
+                    myConn.Close()
                 End Try
 
             Case "SQLite"
@@ -251,6 +253,8 @@ Partial Public Class TradeNetMessageDC
                 Catch oEx As Exception
 
                     Throw oEx
+                Finally
+                    myConn.Close()
                 End Try
 
             ' An unrecognised database type shows a message and returns the empty table created
