@@ -56,7 +56,7 @@ Partial Public Class TradeNetMessageDC
                     cmdMySQL = Nothing
                     cnnMySQL.Close()
 
-                Catch SQLex As System.Data.SqlClient.SqlException
+                Catch SQLex As MySql.Data.MySqlClient.MySqlException
                     ' The extra log entry is written only for members of the local Administrators
                     ' role. ErrorDatabase logs the exception for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -65,6 +65,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnMySQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -119,6 +121,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnSQLE.Close()
                 End Try
 
             Case "SQLite"
@@ -163,6 +167,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLiteex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnSQLite.Close()
                 End Try
 
             ' An unrecognised database type shows a message and returns an empty DataSet.
@@ -275,6 +281,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnSQLE.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -351,6 +359,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLiteEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnSQLite.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -414,6 +424,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnSQLE.Close()
                 End Try
 
             Case "SQLite"
@@ -448,6 +460,8 @@ Partial Public Class TradeNetMessageDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLiteEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnSQLite.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
