@@ -122,7 +122,7 @@ Partial Public Class TranshipmentMovementDC
                     tran = Nothing
                     cmd_MyData = Nothing
                     conn_MySql.Close()
-                Catch myException As System.Data.SqlClient.SqlException
+                Catch myException As MySqlException
                     ' Administrator users also get an event log entry. The error database
                     ' entry below is written for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
