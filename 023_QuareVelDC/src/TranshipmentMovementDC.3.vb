@@ -168,12 +168,12 @@ Partial Public Class TranshipmentMovementDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                     ' Logging runs before the rollback, so a logged error still leaves no partial
                     ' declaration behind.
-                    _trans.Rollback()
+                    If _trans IsNot Nothing Then _trans.Rollback()
                     _trans = Nothing
                     _conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    _trans.Rollback()
+                    If _trans IsNot Nothing Then _trans.Rollback()
                     _trans = Nothing
                     _conn.Close()
                     Throw ex
@@ -352,12 +352,12 @@ Partial Public Class TranshipmentMovementDC
                     ' logging always runs.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     TradEConnectDC.ErrorDatabase.LogException(ex)
-                    _trans.Rollback()
+                    If _trans IsNot Nothing Then _trans.Rollback()
                     _trans = Nothing
                     _conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    _trans.Rollback()
+                    If _trans IsNot Nothing Then _trans.Rollback()
                     _trans = Nothing
                     _conn.Close()
                     Throw ex
@@ -506,12 +506,12 @@ Partial Public Class TranshipmentMovementDC
                     MessageBox.Show("Transhipment Movement - " & ex.Message, "Save Transhipment Movement")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     TradEConnectDC.ErrorDatabase.LogException(ex)
-                    _trans.Rollback()
+                    If _trans IsNot Nothing Then _trans.Rollback()
                     _trans = Nothing
                     _conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    _trans.Rollback()
+                    If _trans IsNot Nothing Then _trans.Rollback()
                     _trans = Nothing
                     _conn.Close()
                     Throw ex
