@@ -200,7 +200,7 @@ Partial Public Class TranshipmentMovementDC
                     cmd = Nothing
                     objMySQLConn.Close()
 
-                Catch sqlExcept As SqlClient.SqlException
+                Catch sqlExcept As MySql.Data.MySqlClient.MySqlException
                     ' Event log entry for administrators only. ErrorDatabase.LogException is
                     ' written for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -208,14 +208,14 @@ Partial Public Class TranshipmentMovementDC
                     End If
                     ErrorDatabase.LogException(sqlExcept)
                     ' Rollback restores the job's previous rows before the exception is rethrown.
-                    transactionScope.Rollback()
+                    If transactionScope IsNot Nothing Then transactionScope.Rollback()
                     transactionScope = Nothing
                     objMySQLConn.Close()
                     Throw sqlExcept
                 Catch ex As Exception
                     ' Any other failure, such as a failed save or a Nothing array, is rolled back
                     ' and rethrown without a message box.
-                    transactionScope.Rollback()
+                    If transactionScope IsNot Nothing Then transactionScope.Rollback()
                     transactionScope = Nothing
                     objMySQLConn.Close()
                     Throw ex
@@ -498,13 +498,13 @@ Partial Public Class TranshipmentMovementDC
 
                     ' Rollback undoes every delete and save since BeginTransaction, so the job's
                     ' previous rows are left as they were.
-                    transactionScope.Rollback()
+                    If transactionScope IsNot Nothing Then transactionScope.Rollback()
                     transactionScope = Nothing
                     objSQLExpressConn.Close()
                     Throw sqlExcept
                 Catch ex As Exception
                     'An error occured during the save process.  Rollback the transaction.
-                    transactionScope.Rollback()
+                    If transactionScope IsNot Nothing Then transactionScope.Rollback()
                     transactionScope = Nothing
                     objSQLExpressConn.Close()
                     Throw ex
@@ -766,13 +766,13 @@ Partial Public Class TranshipmentMovementDC
                     End If
                     ErrorDatabase.LogException(sqliteExcept)
                     ' Rollback restores the job's previous rows before the exception is rethrown.
-                    transactionScope.Rollback()
+                    If transactionScope IsNot Nothing Then transactionScope.Rollback()
                     transactionScope = Nothing
                     objSQLiteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
                     'An error occured during the save process.  Rollback the transaction.
-                    transactionScope.Rollback()
+                    If transactionScope IsNot Nothing Then transactionScope.Rollback()
                     transactionScope = Nothing
                     objSQLiteConn.Close()
                     Throw ex
