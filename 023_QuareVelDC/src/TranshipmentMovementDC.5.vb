@@ -189,12 +189,12 @@ Partial Public Class TranshipmentMovementDC
                     ' This branch logs the MySQL error and rethrows it without showing a message
                     ' box, so the caller is responsible for telling the user.
                     ErrorDatabase.LogException(sqlEx)
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbTransaction = Nothing
                     sqlConnection1.Close()
                     Throw sqlEx
                 Catch ex As Exception
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbTransaction = Nothing
                     sqlConnection1.Close()
                     Throw ex
@@ -415,12 +415,12 @@ Partial Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx) 'log for administrator
                     End If
                     ErrorDatabase.LogException(sqlEx)
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbTransaction = Nothing
                     sqlConnection1.Close()
                     Throw sqlEx
                 Catch ex As Exception
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbTransaction = Nothing
                     sqlConnection1.Close()
                     Throw ex
@@ -612,12 +612,12 @@ Partial Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx) 'log for administrator
                     End If
                     ErrorDatabase.LogException(sqlEx)
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbTransaction = Nothing
                     sqlConnection1.Close()
                     Throw sqlEx
                 Catch ex As Exception
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbTransaction = Nothing
                     sqlConnection1.Close()
                     Throw ex
