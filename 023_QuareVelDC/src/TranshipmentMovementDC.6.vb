@@ -47,7 +47,7 @@ Partial Public Class TranshipmentMovementDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
 
                     mysqlAdapter.Fill(dsMovement)
@@ -66,6 +66,8 @@ Partial Public Class TranshipmentMovementDC
                     ' Only the engine's own exception type is handled and swallowed above; any
                     ' other exception leaves the method and reaches the caller.
                     Throw Ex
+                Finally
+                    mysqlConn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -107,6 +109,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqlConn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -122,7 +126,7 @@ Partial Public Class TranshipmentMovementDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     sqliteAdapter.Fill(dsMovement)
@@ -137,6 +141,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(sqliteEx)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqliteConn.Dispose()
                 End Try
             ' An engine name that matches none of the cases only prompts the user; no query runs
             ' and an empty DataSet is returned.
@@ -177,7 +183,7 @@ Partial Public Class TranshipmentMovementDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
 
@@ -192,6 +198,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(mysqlEX)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    mysqlConn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -229,6 +237,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqlConn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -244,8 +254,8 @@ Partial Public Class TranshipmentMovementDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
 
                     sqliteAdapter.Fill(dsMovement)
@@ -259,6 +269,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(sqliteEx)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqliteConn.Dispose()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -322,6 +334,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(mysqlEX)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    mysqlConn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -367,6 +381,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqlConn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -404,6 +420,8 @@ Partial Public Class TranshipmentMovementDC
                     ErrorDatabase.LogException(sqliteEx)
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqliteConn.Dispose()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
