@@ -233,7 +233,9 @@ Public Class TranshipmentMovementDC
                     ' returns a DataSet that is empty, so a caller cannot tell a failed read from
                     ' a declaration with no header rows.
                     ErrorDatabase.LogException(ex)
+                    objMySQLConn.Close()
                 Catch ex As Exception
+                    objMySQLConn.Close()
                     ' Only exceptions that are not from the provider propagate to the caller.
                     Throw ex
                 End Try
@@ -278,7 +280,9 @@ Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
+                    objSQLConn.Close()
                 Catch ex As Exception
+                    objSQLConn.Close()
                     Throw ex
                 End Try
             Case "SQLite"
@@ -309,7 +313,9 @@ Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
+                    objSQLiteConn.Close()
                 Catch ex As Exception
+                    objSQLiteConn.Close()
                     Throw ex
                 End Try
             ' For an unrecognised database type only a message box is shown, and an empty DataSet
@@ -374,7 +380,9 @@ Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
+                    objMySQLConn.Close()
                 Catch ex As Exception
+                    objMySQLConn.Close()
                     Throw ex
                 End Try
             Case "SQLEXPRESS"
@@ -411,7 +419,9 @@ Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
+                    objSQLConn.Close()
                 Catch ex As Exception
+                    objSQLConn.Close()
                     Throw ex
                 End Try
             Case "SQLite"
@@ -441,7 +451,9 @@ Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
+                    objSQLiteConn.Close()
                 Catch ex As Exception
+                    objSQLiteConn.Close()
                     Throw ex
                 End Try
             Case Else
@@ -560,19 +572,19 @@ Public Class TranshipmentMovementDC
                     objMySQLComm = Nothing
                     objMySQLConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
                     ' The database error is logged first, then the whole transaction is undone,
                     ' then the error is rethrown to the caller.
-                    objMySQLTran.Rollback()
+                    If objMySQLTran IsNot Nothing Then objMySQLTran.Rollback()
                     objMySQLTran = Nothing
                     objMySQLConn.Close()
                     Throw ex
                 Catch ex As Exception
-                    objMySQLTran.Rollback()
+                    If objMySQLTran IsNot Nothing Then objMySQLTran.Rollback()
                     objMySQLTran = Nothing
                     objMySQLConn.Close()
                     Throw ex
@@ -658,14 +670,14 @@ Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    objSQLTran.Rollback()
+                    If objSQLTran IsNot Nothing Then objSQLTran.Rollback()
                     objSQLTran = Nothing
                     objSQLConn.Close()
                     ' The user has already seen a message box, but the exception is still
                     ' rethrown, so the caller must handle it as well.
                     Throw ex
                 Catch ex As Exception
-                    objSQLTran.Rollback()
+                    If objSQLTran IsNot Nothing Then objSQLTran.Rollback()
                     objSQLTran = Nothing
                     objSQLConn.Close()
                     Throw ex
@@ -742,12 +754,12 @@ Public Class TranshipmentMovementDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    objSQLiteTran.Rollback()
+                    If objSQLiteTran IsNot Nothing Then objSQLiteTran.Rollback()
                     objSQLiteTran = Nothing
                     objSQLiteConn.Close()
                     Throw ex
                 Catch ex As Exception
-                    objSQLiteTran.Rollback()
+                    If objSQLiteTran IsNot Nothing Then objSQLiteTran.Rollback()
                     objSQLiteTran = Nothing
                     objSQLiteConn.Close()
                     Throw ex
