@@ -387,20 +387,20 @@ Public Class TranshipmentMovementUpdateDC
                     tran = Nothing
                     oCommand = Nothing
                     cn.Close()
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
                     ' Roll back before closing the connection, then rethrow so the caller learns
                     ' the delete failed.
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    ' MySQL errors arrive at this handler. It rolls back, closes the connection
-                    ' and passes the error up.
-                    tran.Rollback()
+                    ' Other errors roll back any transaction begun, close the connection and
+                    ' pass the error up.
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -464,12 +464,12 @@ Public Class TranshipmentMovementUpdateDC
                     ErrorDatabase.LogException(Ex)
                     ' Rollback comes after the message and logging, and the exception is still
                     ' rethrown, so the caller sees the failure as well as the user.
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -523,12 +523,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -593,16 +593,16 @@ Public Class TranshipmentMovementUpdateDC
                     tran = Nothing
                     oCommand = Nothing
                     cn.Close()
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -660,12 +660,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -717,12 +717,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -791,17 +791,17 @@ Public Class TranshipmentMovementUpdateDC
                     'Complete Transaction
                     tran.Commit()
                     cn.Close()
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 End Try
@@ -862,12 +862,12 @@ Public Class TranshipmentMovementUpdateDC
                     ds = Nothing
                     ' Rollback follows the user message and logging, and the exception is still
                     ' rethrown to the caller.
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 End Try
@@ -920,12 +920,12 @@ Public Class TranshipmentMovementUpdateDC
 
                     ErrorDatabase.LogException(Ex)
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 End Try
@@ -989,17 +989,17 @@ Public Class TranshipmentMovementUpdateDC
                     'Complete Transaction
                     tran.Commit()
                     cn.Close()
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 End Try
@@ -1058,12 +1058,12 @@ Public Class TranshipmentMovementUpdateDC
 
                     ErrorDatabase.LogException(Ex)
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 End Try
@@ -1116,12 +1116,12 @@ Public Class TranshipmentMovementUpdateDC
 
                     ErrorDatabase.LogException(Ex)
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
                     ds = Nothing
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     cn.Close()
                     Throw Ex
                 End Try
@@ -1191,16 +1191,16 @@ Public Class TranshipmentMovementUpdateDC
                     tran = Nothing
                     oCommand = Nothing
                     cn.Close()
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1258,12 +1258,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1315,12 +1315,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1413,16 +1413,16 @@ Public Class TranshipmentMovementUpdateDC
                     tran = Nothing
                     oCommand = Nothing
                     cn.Close()
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1503,12 +1503,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1583,12 +1583,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1681,16 +1681,16 @@ Public Class TranshipmentMovementUpdateDC
                     tran = Nothing
                     oCommand = Nothing
                     cn.Close()
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1770,12 +1770,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
@@ -1849,12 +1849,12 @@ Public Class TranshipmentMovementUpdateDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(Ex)
 
                     ErrorDatabase.LogException(Ex)
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
                 Catch Ex As Exception
-                    tran.Rollback()
+                    If tran IsNot Nothing Then tran.Rollback()
                     tran = Nothing
                     cn.Close()
                     Throw Ex
