@@ -153,7 +153,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objDataAdapter.Fill(LoadProxy)
                     objCommand = Nothing
                     objConnection.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     ' Only Windows administrators get the LogNoPrompt entry.
                     ' ErrorDatabase.LogException runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -299,7 +299,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objDataAdapter.Fill(LoadProxy)
                     objCommand = Nothing
                     objConnection.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
@@ -716,21 +716,21 @@ Public Class TranshipmentMovementUpdatePermitDC
                         End If
 
                         If Len(Trim$(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY px1 WITH(NOLOCK) WHERE px1.Job_Number = a.Job_Number AND px1.CR_Number = a.CR_Number AND px1.User_ID = a.User_ID AND px1.Party_Name_1 = @Exporter_Name AND px1.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         If Len(Trim$(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY px2 WITH(NOLOCK) WHERE px2.Job_Number = a.Job_Number AND px2.CR_Number = a.CR_Number AND px2.User_ID = a.User_ID AND px2.Party_Name_1 = @In_Carrier_Name AND px2.Type = @In_Carrier_Type)"
+                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
+                            .Parameters.AddWithValue("@In_Carrier_Type", "CG")
                         End If
 
                         If Len(Trim$(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY px3 WITH(NOLOCK) WHERE px3.Job_Number = a.Job_Number AND px3.CR_Number = a.CR_Number AND px3.User_ID = a.User_ID AND px3.Party_Name_1 = @Out_Carrier_Name AND px3.Type = @Out_Carrier_Type)"
+                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Out_Carrier_Type", "CA")
                         End If
 
                         If Len(Trim$(strInFlightNumber)) > 0 Then
@@ -868,21 +868,21 @@ Public Class TranshipmentMovementUpdatePermitDC
                         End If
 
                         If Len(Trim$(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strExporterName))
-                            .Parameters.Add(New SQLiteParameter("@Type", "EX"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY px1 WHERE px1.Job_Number = a.Job_Number AND px1.CR_Number = a.CR_Number AND px1.User_ID = a.User_ID AND px1.Party_Name_1 = @Exporter_Name AND px1.Type = @Exporter_Type)"
+                            .Parameters.Add(New SQLiteParameter("@Exporter_Name", strExporterName))
+                            .Parameters.Add(New SQLiteParameter("@Exporter_Type", "EX"))
                         End If
 
                         If Len(Trim$(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strInCarrierAgent))
-                            .Parameters.Add(New SQLiteParameter("@Type", "CG"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY px2 WHERE px2.Job_Number = a.Job_Number AND px2.CR_Number = a.CR_Number AND px2.User_ID = a.User_ID AND px2.Party_Name_1 = @In_Carrier_Name AND px2.Type = @In_Carrier_Type)"
+                            .Parameters.Add(New SQLiteParameter("@In_Carrier_Name", strInCarrierAgent))
+                            .Parameters.Add(New SQLiteParameter("@In_Carrier_Type", "CG"))
                         End If
 
                         If Len(Trim$(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strOutCarrierAgent))
-                            .Parameters.Add(New SQLiteParameter("@Type", "CA"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY px3 WHERE px3.Job_Number = a.Job_Number AND px3.CR_Number = a.CR_Number AND px3.User_ID = a.User_ID AND px3.Party_Name_1 = @Out_Carrier_Name AND px3.Type = @Out_Carrier_Type)"
+                            .Parameters.Add(New SQLiteParameter("@Out_Carrier_Name", strOutCarrierAgent))
+                            .Parameters.Add(New SQLiteParameter("@Out_Carrier_Type", "CA"))
                         End If
 
                         ' The direction code that goes with the inward flight and vessel fields is
@@ -1223,14 +1223,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objCommand = Nothing
                     objConnection.Close()
 
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
                     ErrorDatabase.LogException(SQLex)
                     ' Rollback comes before Close because a transaction cannot be rolled back once
                     ' its connection is closed.
-                    transRecord.Rollback()
+                    If transRecord IsNot Nothing Then transRecord.Rollback()
                     transRecord = Nothing
                     objConnection.Close()
 
@@ -1239,7 +1239,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     Throw
 
                 Catch ex As Exception
-                    transRecord.Rollback()
+                    If transRecord IsNot Nothing Then transRecord.Rollback()
                     transRecord = Nothing
                     objConnection.Close()
 
@@ -1304,14 +1304,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLex)
                     ' The error is logged first, then the transaction is rolled back and the
                     ' connection closed. The exception is then rethrown to the caller.
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -1364,14 +1364,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLliteex)
                     ' The transaction is rolled back while the connection is still open, then the
                     ' exception is rethrown unchanged.
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -1437,19 +1437,19 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objCommand = Nothing
                     objConnection.Close()
 
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
                     ErrorDatabase.LogException(SQLex)
-                    transRecord.Rollback()
+                    If transRecord IsNot Nothing Then transRecord.Rollback()
                     transRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    transRecord.Rollback()
+                    If transRecord IsNot Nothing Then transRecord.Rollback()
                     transRecord = Nothing
                     objConnection.Close()
 
@@ -1507,14 +1507,14 @@ Public Class TranshipmentMovementUpdatePermitDC
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     ErrorDatabase.LogException(SQLex)
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -1565,14 +1565,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     MessageBox.Show("TranshipmentMovementUpdatePermit - " & SQLliteex.Message, "Delete TranshipmentMovementUpdatePermit")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLliteex)
                     ErrorDatabase.LogException(SQLliteex)
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -1642,14 +1642,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     Trans.Commit()
                     objConnection.Close()
 
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
                     ErrorDatabase.LogException(SQLex)
 
                     objDataSet = Nothing
-                    Trans.Rollback()
+                    If Trans IsNot Nothing Then Trans.Rollback()
                     objConnection.Close()
 
                     ' The exception is rethrown after rollback, so on error the caller gets no
@@ -1660,7 +1660,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ' Any non-database exception also rolls back and is rethrown, so Load either
                     ' returns all four parts or throws.
                     objDataSet = Nothing
-                    Trans.Rollback()
+                    If Trans IsNot Nothing Then Trans.Rollback()
                     objConnection.Close()
 
 
@@ -1720,14 +1720,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objDataSet = Nothing
                     ' Rollback, close and rethrow: a failed load returns no structure to the
                     ' caller.
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
                     objDataSet = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
 
@@ -1776,14 +1776,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLliteex)
 
                     objDataSet = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
                     objDataSet = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
                     Throw
@@ -1852,21 +1852,21 @@ Public Class TranshipmentMovementUpdatePermitDC
                     Trans.Commit()
                     objConnection.Close()
 
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
                     ErrorDatabase.LogException(SQLex)
 
                     objDataSet = Nothing
-                    Trans.Rollback()
+                    If Trans IsNot Nothing Then Trans.Rollback()
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
                     objDataSet = Nothing
-                    Trans.Rollback()
+                    If Trans IsNot Nothing Then Trans.Rollback()
                     objConnection.Close()
 
 
@@ -1923,14 +1923,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLex)
 
                     objDataSet = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
                     objDataSet = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
 
@@ -1981,14 +1981,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLliteex)
 
                     objDataSet = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
                     objDataSet = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     objConnection.Close()
 
                     Throw
@@ -2061,7 +2061,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objCommand = Nothing
                     objConnection.Close()
 
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
@@ -2069,14 +2069,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLex)
                     ' On error the transaction is rolled back and the connection closed before the
                     ' exception is rethrown.
-                    transRecord.Rollback()
+                    If transRecord IsNot Nothing Then transRecord.Rollback()
                     transRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    transRecord.Rollback()
+                    If transRecord IsNot Nothing Then transRecord.Rollback()
                     transRecord = Nothing
                     objConnection.Close()
 
@@ -2135,14 +2135,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLex)
                     ' The error is logged and shown first. Then the transaction is rolled back and
                     ' the exception rethrown to the caller.
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2193,14 +2193,14 @@ Public Class TranshipmentMovementUpdatePermitDC
                     ErrorDatabase.LogException(SQLliteex)
                     ' The transaction is rolled back on the open connection, then the exception is
                     ' rethrown.
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2297,20 +2297,20 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objCommand = Nothing
                     objConnection.Close()
 
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
                     ErrorDatabase.LogException(SQLex)
                     ' Rollback, close, then rethrow, as in Delete and Save.
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2385,14 +2385,14 @@ Public Class TranshipmentMovementUpdatePermitDC
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     ErrorDatabase.LogException(SQLex)
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2458,7 +2458,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     MessageBox.Show("TranshipmentMovementUpdatePermit - " & SQLliteex.Message, "Update TranshipmentMovementUpdatePermit")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLliteex)
                     ErrorDatabase.LogException(SQLliteex)
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2466,7 +2466,7 @@ Public Class TranshipmentMovementUpdatePermitDC
 
                 Catch ex As Exception
 
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2555,12 +2555,12 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objCommand = Nothing
                     objConnection.Close()
 
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
                     ErrorDatabase.LogException(SQLex)
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2569,7 +2569,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                 Catch ex As Exception
                     ' Non-database exceptions roll back as well. The caller then sees the
                     ' exception, and none of the transaction's work is committed.
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2642,14 +2642,14 @@ Public Class TranshipmentMovementUpdatePermitDC
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     ErrorDatabase.LogException(SQLex)
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
                     Throw
 
                 Catch ex As Exception
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2715,7 +2715,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     MessageBox.Show("TranshipmentMovementUpdatePermit - " & SQLliteex.Message, "Update TranshipmentMovementUpdatePermit")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLliteex)
                     ErrorDatabase.LogException(SQLliteex)
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2723,7 +2723,7 @@ Public Class TranshipmentMovementUpdatePermitDC
 
                 Catch ex As Exception
 
-                    tranRecord.Rollback()
+                    If tranRecord IsNot Nothing Then tranRecord.Rollback()
                     tranRecord = Nothing
                     objConnection.Close()
 
@@ -2777,7 +2777,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objDataAdapter.Fill(LoadRecords)
                     objCommand = Nothing
                     objConnection.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
@@ -2914,7 +2914,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objDataAdapter.Fill(LoadRecords)
                     objCommand = Nothing
                     objConnection.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
@@ -3073,7 +3073,7 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objDataAdapter.Fill(LoadRecords)
                     objCommand = Nothing
                     objConnection.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
