@@ -770,13 +770,15 @@ Public Class TransportDC
                     objDataAdapter.Fill(objDataSet)
                     objCommand = Nothing
                     conn.Close()
-                Catch objException As SqlException
+                Catch objException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             ' SQL Server Express branch. The same query as above, with "@" parameter markers.
             Case "SQLEXPRESS"
@@ -826,6 +828,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             ' SQLite branch. It uses "@" markers like SQL Server but has no lock hint and no
             ' message lookup.
@@ -858,6 +862,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             ' Reached for any configured type other than the three literals. No SQL runs, and the
             ' DataSet returned has no tables.
@@ -900,7 +906,7 @@ Public Class TransportDC
                     End With
                     objCommand = Nothing
                     conn.Close()
-                Catch objException As SqlException
+                Catch objException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
@@ -909,6 +915,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -949,6 +957,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -980,6 +990,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case Else
                 ' No SQL runs for an unrecognised database type.
@@ -1015,7 +1027,7 @@ Public Class TransportDC
                 .ExecuteNonQuery()
             End With
             objCommand = Nothing
-        Catch objException As SqlException
+        Catch objException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
@@ -1128,7 +1140,7 @@ Public Class TransportDC
                     End With
                     objCommand = Nothing
                     conn.Close()
-                Catch objException As SqlException
+                Catch objException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
@@ -1136,6 +1148,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1172,6 +1186,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1202,6 +1218,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case Else
                 ' No rows are deleted when the database type is not recognised.
@@ -1234,7 +1252,7 @@ Public Class TransportDC
                 .ExecuteNonQuery()
             End With
             objCommand = Nothing
-        Catch objException As SqlException
+        Catch objException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
@@ -1352,13 +1370,15 @@ Public Class TransportDC
                     objDataAdapter.Fill(objDataSet)
                     objCommand = Nothing
                     conn.Close()
-                Catch objException As SqlException
+                Catch objException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1400,6 +1420,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1432,6 +1454,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case Else
                 ' No query runs for an unrecognised database type.
@@ -1439,7 +1463,7 @@ Public Class TransportDC
         End Select
 
         ' Only Rows(0) is used. If several rows ever matched the key, the rest would be ignored.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             objDataRow = objDataSet.Tables(0).Rows(0)
             ' Convert.ToString turns DBNull into an empty string, so every NULL text column comes
             ' back as "" rather than Nothing.
@@ -1534,7 +1558,7 @@ Public Class TransportDC
             ' caller's later commands.
             objDataAdapter.Fill(objDataSet)
             objCommand = Nothing
-        Catch objException As SqlException
+        Catch objException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
@@ -1544,7 +1568,7 @@ Public Class TransportDC
         End Try
         ' The mapping below is identical to the stand-alone Load. Keep the two in step when
         ' columns change.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             objDataRow = objDataSet.Tables(0).Rows(0)
             objStructure.JobNumber = Convert.ToString(objDataRow("Job_Number"))
             objStructure.CRNumber = Convert.ToString(objDataRow("CR_Number"))
@@ -1645,7 +1669,7 @@ Public Class TransportDC
             Throw ex
         End Try
         ' Same mapping as the other Load methods. Only the first row is used.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             objDataRow = objDataSet.Tables(0).Rows(0)
             objStructure.JobNumber = Convert.ToString(objDataRow("Job_Number"))
             objStructure.CRNumber = Convert.ToString(objDataRow("CR_Number"))
@@ -1737,7 +1761,7 @@ Public Class TransportDC
             Throw ex
         End Try
         ' Same mapping as the other Load methods. Only the first row is used.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             objDataRow = objDataSet.Tables(0).Rows(0)
             objStructure.JobNumber = Convert.ToString(objDataRow("Job_Number"))
             objStructure.CRNumber = Convert.ToString(objDataRow("CR_Number"))
@@ -1829,13 +1853,15 @@ Public Class TransportDC
                     objDataAdapter.Fill(objDataSet)
                     objCommand = Nothing
                     conn.Close()
-                Catch objException As SqlException
+                Catch objException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1873,6 +1899,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
 
@@ -1904,6 +1932,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
 
             ' No query runs for an unrecognised database type. The DataSet returned has no tables.
@@ -1957,6 +1987,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1988,6 +2020,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case Else
                 ' Also reached for "MySQL", since this overload has no branch for it.
@@ -2048,6 +2082,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -2086,6 +2122,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case Else
                 ' No query runs for "MySQL" or any other unrecognised type.
@@ -2119,7 +2157,7 @@ Public Class TransportDC
             End With
             objDataAdapter.Fill(objDataSet)
             objCommand = Nothing
-        Catch objException As SqlException
+        Catch objException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
@@ -2326,7 +2364,7 @@ Public Class TransportDC
                     End With
                     objCommand = Nothing
                     conn.Close()
-                Catch objException As SqlException
+                Catch objException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
@@ -2335,6 +2373,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -2414,6 +2454,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
 
@@ -2486,6 +2528,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case Else
                 ' Validation above has already run, but no insert happens for an unrecognised
@@ -2597,11 +2641,12 @@ Public Class TransportDC
                 .ExecuteNonQuery()
             End With
             objCommand = Nothing
-        Catch objException As SqlException
+        Catch objException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
             Call TradEConnectDC.ErrorDatabase.LogException(objException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2720,6 +2765,7 @@ Public Class TransportDC
             ' The caller's transaction is left open after logging. Rolling it back is the caller's
             ' decision.
             Call TradEConnectDC.ErrorDatabase.LogException(objException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2829,6 +2875,7 @@ Public Class TransportDC
                 Call CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
             Call TradEConnectDC.ErrorDatabase.LogException(objException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2955,7 +3002,7 @@ Public Class TransportDC
                     End With
                     objCommand = Nothing
                     conn.Close()
-                Catch objException As SqlException
+                Catch objException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
@@ -2963,6 +3010,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -3043,6 +3092,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -3115,6 +3166,8 @@ Public Class TransportDC
                     Call TradEConnectDC.ErrorDatabase.LogException(objException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Dispose()
                 End Try
             Case Else
                 ' Validation above has already run, but no update happens for an unrecognised
@@ -3230,7 +3283,7 @@ Public Class TransportDC
                 .ExecuteNonQuery()
             End With
             objCommand = Nothing
-        Catch objException As SqlException
+        Catch objException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
