@@ -369,7 +369,7 @@ Public Class UpdateDC
                     cm = Nothing
                     cn.Close()
 
-                Catch sqlError As SqlException
+                Catch sqlError As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                     End If
@@ -378,6 +378,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -434,6 +436,8 @@ Public Class UpdateDC
                     ' Exceptions other than the provider's SQL exception are passed on to the
                     ' caller.
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -473,6 +477,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case Else
@@ -527,7 +533,7 @@ Public Class UpdateDC
                     cm = Nothing
                     cn.Close()
 
-                Catch sqlError As SqlException
+                Catch sqlError As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                     End If
@@ -536,6 +542,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -581,6 +589,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -618,6 +628,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case Else
@@ -654,7 +666,7 @@ Public Class UpdateDC
             End With
             cm = Nothing
 
-        Catch sqlError As SqlException
+        Catch sqlError As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
             End If
@@ -805,7 +817,7 @@ Public Class UpdateDC
                     cm = Nothing
                     cn.Close()
 
-                Catch sqlError As SqlException
+                Catch sqlError As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                     End If
@@ -814,6 +826,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -861,6 +875,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -900,6 +916,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case Else
@@ -910,7 +928,7 @@ Public Class UpdateDC
         ' Only the first matching row is read. When no row matches, the method returns the
         ' structUpdate created at the start unchanged. An empty result is therefore recognised by
         ' its key fields still holding a new structure's initial values, not by an exception.
-        If omd.Tables(0).Rows.Count > 0 Then
+        If omd.Tables.Count > 0 AndAlso omd.Tables(0).Rows.Count > 0 Then
 
             With omd.Tables(0).Rows(0)
                 ' Convert.ToString turns a NULL column into an empty string, so a NULL text field
@@ -981,7 +999,7 @@ Public Class UpdateDC
 
             objCommand = Nothing
 
-        Catch sqlError As SqlException
+        Catch sqlError As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
             End If
@@ -993,7 +1011,7 @@ Public Class UpdateDC
 
         End Try
 
-        If omd.Tables(0).Rows.Count > 0 Then
+        If omd.Tables.Count > 0 AndAlso omd.Tables(0).Rows.Count > 0 Then
 
             With omd.Tables(0).Rows(0)
                 objStructUpdate.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1081,7 +1099,7 @@ Public Class UpdateDC
 
         End Try
 
-        If omd.Tables(0).Rows.Count > 0 Then
+        If omd.Tables.Count > 0 AndAlso omd.Tables(0).Rows.Count > 0 Then
 
             With omd.Tables(0).Rows(0)
                 objStructUpdate.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1156,7 +1174,7 @@ Public Class UpdateDC
 
         End Try
 
-        If omd.Tables(0).Rows.Count > 0 Then
+        If omd.Tables.Count > 0 AndAlso omd.Tables(0).Rows.Count > 0 Then
 
             With omd.Tables(0).Rows(0)
                 objStructUpdate.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1295,7 +1313,7 @@ Public Class UpdateDC
                     cm = Nothing
                     cn.Close()
 
-                Catch sqlError As SqlException
+                Catch sqlError As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                     End If
@@ -1304,6 +1322,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1389,6 +1409,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -1463,6 +1485,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case Else
@@ -1545,7 +1569,7 @@ Public Class UpdateDC
             End With
             cm = Nothing
 
-        Catch sqlError As SqlException
+        Catch sqlError As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
             End If
@@ -1839,7 +1863,7 @@ Public Class UpdateDC
                     cm = Nothing
                     cn.Close()
 
-                Catch sqlError As SqlException
+                Catch sqlError As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                     End If
@@ -1848,6 +1872,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1914,6 +1940,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -1972,6 +2000,8 @@ Public Class UpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
 
             Case Else
@@ -2045,7 +2075,7 @@ Public Class UpdateDC
             End With
             cm = Nothing
 
-        Catch sqlError As SqlException
+        Catch sqlError As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlError)
             End If
