@@ -365,6 +365,8 @@ Public Class UpdatePermitSCInformationDC
                 Catch ex As Exception
                     ' Any exception other than the provider's own is passed on to the caller.
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -408,6 +410,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -439,6 +443,8 @@ Public Class UpdatePermitSCInformationDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case Else
                 ' No query runs here, so LoadProxy returns a DataSet with no tables.
@@ -475,13 +481,15 @@ Public Class UpdatePermitSCInformationDC
                     End With
                     myCommand = Nothing
                     myConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -523,6 +531,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -553,6 +563,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case Else
                 ' Nothing is deleted when the database type is not one of the three names.
@@ -580,7 +592,7 @@ Public Class UpdatePermitSCInformationDC
                 .ExecuteNonQuery()
             End With
             myCommand = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -683,13 +695,15 @@ Public Class UpdatePermitSCInformationDC
                     End With
                     myCommand = Nothing
                     myConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -726,6 +740,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -754,6 +770,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -778,7 +796,7 @@ Public Class UpdatePermitSCInformationDC
                 .ExecuteNonQuery()
             End With
             myCommand = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -890,6 +908,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -929,6 +949,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -960,6 +982,8 @@ Public Class UpdatePermitSCInformationDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -968,7 +992,7 @@ Public Class UpdatePermitSCInformationDC
 
         ' Only the first row is read. The full four-part key in the WHERE clause is expected to
         ' match at most one row.
-        If dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
+        If dsUpdatePermitSCInformation.Tables.Count > 0 AndAlso dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
             With dsUpdatePermitSCInformation.Tables(0).Rows(0)
 
                 ' Convert.ToString turns a DBNull column into an empty string, so null text
@@ -1041,7 +1065,7 @@ Public Class UpdatePermitSCInformationDC
 
         ' Only the first row is mapped. Null text becomes "", a null flag becomes False, and a
         ' null time becomes CalnoRixConstant.MinDate.
-        If dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
+        If dsUpdatePermitSCInformation.Tables.Count > 0 AndAlso dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
             With dsUpdatePermitSCInformation.Tables(0).Rows(0)
 
                 sUpdatePermitSCInformation.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1116,7 +1140,7 @@ Public Class UpdatePermitSCInformationDC
         End Try
 
         ' The mapping is the same as in the other Load overloads.
-        If dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
+        If dsUpdatePermitSCInformation.Tables.Count > 0 AndAlso dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
             With dsUpdatePermitSCInformation.Tables(0).Rows(0)
 
                 sUpdatePermitSCInformation.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1180,7 +1204,7 @@ Public Class UpdatePermitSCInformationDC
         End Try
 
         ' The mapping is the same as in the other Load overloads.
-        If dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
+        If dsUpdatePermitSCInformation.Tables.Count > 0 AndAlso dsUpdatePermitSCInformation.Tables(0).Rows.Count > 0 Then
             With dsUpdatePermitSCInformation.Tables(0).Rows(0)
 
                 sUpdatePermitSCInformation.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1245,6 +1269,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -1282,6 +1308,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -1312,6 +1340,8 @@ Public Class UpdatePermitSCInformationDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1494,13 +1524,15 @@ Public Class UpdatePermitSCInformationDC
                     End With
                     myCommand = Nothing
                     myConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -1553,6 +1585,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -1598,6 +1632,8 @@ Public Class UpdatePermitSCInformationDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1653,7 +1689,7 @@ Public Class UpdatePermitSCInformationDC
                 .ExecuteNonQuery()
             End With
             myCommand = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -1856,7 +1892,7 @@ Public Class UpdatePermitSCInformationDC
                             myTransaction.Rollback()
                             intCounter = 0
                         End If
-                    Catch ex As SqlException
+                    Catch ex As MySqlException
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                             CalnoRixExceptionEvent.LogNoPrompt(ex)
                         End If
@@ -1865,13 +1901,13 @@ Public Class UpdatePermitSCInformationDC
                         ' The count is cleared before the rollback so the method reports False
                         ' even when some rows had been inserted before the failure.
                         intCounter = 0
-                        myTransaction.Rollback()
+                        If myTransaction IsNot Nothing Then myTransaction.Rollback()
                         ' The caller receives the raw exception text, not the mapped message shown
                         ' in the box.
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intCounter = 0
-                        myTransaction.Rollback()
+                        If myTransaction IsNot Nothing Then myTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         ' Finally closes the connection on every path, after a commit, a rollback
@@ -1938,13 +1974,13 @@ Public Class UpdatePermitSCInformationDC
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(ex)
                         intCounter = 0
-                        mySqlTransaction.Rollback()
+                        If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback()
                         ' strErrorMessage gets ex.Message. The message box above may show the
                         ' CalnoRixError text instead, so the two can differ.
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intCounter = 0
-                        mySqlTransaction.Rollback()
+                        If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         mySqlConnection.Close()
@@ -1999,11 +2035,11 @@ Public Class UpdatePermitSCInformationDC
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(ex)
                         intCounter = 0
-                        mySQLiteTransaction.Rollback()
+                        If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intCounter = 0
-                        mySQLiteTransaction.Rollback()
+                        If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         mySQLiteConnection.Close()
@@ -2059,7 +2095,7 @@ Public Class UpdatePermitSCInformationDC
                     tr.Rollback()
                     intReturnValue = 0
                 End If
-            Catch ex As SqlException
+            Catch ex As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                 End If
@@ -2257,13 +2293,15 @@ Public Class UpdatePermitSCInformationDC
                     End With
                     myCommand = Nothing
                     myConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -2318,6 +2356,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
@@ -2363,6 +2403,8 @@ Public Class UpdatePermitSCInformationDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2415,7 +2457,7 @@ Public Class UpdatePermitSCInformationDC
                 .ExecuteNonQuery()
             End With
             myCommand = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -2600,19 +2642,19 @@ Public Class UpdatePermitSCInformationDC
                             myTransaction.Rollback()
                             intCounter = 0
                         End If
-                    Catch ex As SqlException
+                    Catch ex As MySqlException
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                             CalnoRixExceptionEvent.LogNoPrompt(ex)
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(ex)
                         intCounter = 0
-                        myTransaction.Rollback()
+                        If myTransaction IsNot Nothing Then myTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intCounter = 0
                         ' Rolled back and reported through strErrorMessage. Only provider
                         ' exceptions also produce a message box.
-                        myTransaction.Rollback()
+                        If myTransaction IsNot Nothing Then myTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         ' The connection closes whether the batch committed or rolled back.
@@ -2670,11 +2712,11 @@ Public Class UpdatePermitSCInformationDC
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(ex)
                         intCounter = 0
-                        mySqlTransaction.Rollback()
+                        If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intCounter = 0
-                        mySqlTransaction.Rollback()
+                        If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         mySqlConnection.Close()
@@ -2724,11 +2766,11 @@ Public Class UpdatePermitSCInformationDC
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(ex)
                         intCounter = 0
-                        mySQLiteTransaction.Rollback()
+                        If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intCounter = 0
-                        mySQLiteTransaction.Rollback()
+                        If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         mySQLiteConnection.Close()
@@ -2778,7 +2820,7 @@ Public Class UpdatePermitSCInformationDC
                     tr.Rollback()
                     intReturnValue = 0
                 End If
-            Catch ex As SqlException
+            Catch ex As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                 End If
