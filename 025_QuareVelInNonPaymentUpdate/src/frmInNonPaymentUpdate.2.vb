@@ -46,6 +46,7 @@ Partial Public Class frmInNonPaymentUpdate
                 br = New SolidBrush(Color.Lavender)
 
                 g.FillRectangle(br, e.Bounds)
+                br.Dispose()
                 br = New SolidBrush(tp.ForeColor)
                 ' Draw string. Center the text.
                 g.DrawString(strTitle, tabInNonPaymentUpdate.Font, br, r, sf)
@@ -53,10 +54,12 @@ Partial Public Class frmInNonPaymentUpdate
             Else
                 br = New SolidBrush(tp.BackColor)
                 g.FillRectangle(br, e.Bounds)
+                br.Dispose()
                 br = New SolidBrush(Color.Black)
                 g.DrawString(strTitle, tabInNonPaymentUpdate.Font, br, r, sf)
 
             End If
+            br.Dispose()
 
             ' ImageIndex 0 is the error mark set by the tab change handler, and -1 clears it. The
             ' icon is drawn from the _Error resource, not from an ImageList.
@@ -73,6 +76,7 @@ Partial Public Class frmInNonPaymentUpdate
                 ' The icon is placed 15 pixels in from the tab's right edge, at a fixed Y of 3.
                 ' For example, a tab at X 100 that is 80 wide gets the icon at (165, 3).
                 e.Graphics.DrawImage(i, New Point(rect.X + (tabInNonPaymentUpdate.GetTabRect(e.Index).Width - point1.X), point1.Y))
+                i.Dispose()
             End If
         Catch ex As Exception
 
@@ -145,7 +149,7 @@ Partial Public Class frmInNonPaymentUpdate
                                     If mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                                         mbolRequiredMandatory = True
                                     Else
-                                        If mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or _
+                                        If mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse _
                                         mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                                             mbolRequiredMandatory = True
                                         End If
@@ -506,9 +510,9 @@ Partial Public Class frmInNonPaymentUpdate
                                             mbolRequiredMandatory = False
 
                                             ' The Items tab is clear only when all five item sub
-                                            ' tabs are clear. This is set inside the loop, so the
-                                            ' result of the last pass is what shows.
-                                            If tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And tabItem.TabPages(2).ImageIndex = -1 And tabItem.TabPages(3).ImageIndex = -1 And tabItem.TabPages(4).ImageIndex = -1 Then
+                                            ' tabs are clear. This is set inside the loop, and a
+                                            ' mark set by an earlier pass is kept.
+                                            If (i = 0 OrElse tabInNonPaymentUpdate.TabPages(intPreviousTabIndex).ImageIndex = -1) And tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And tabItem.TabPages(2).ImageIndex = -1 And tabItem.TabPages(3).ImageIndex = -1 And tabItem.TabPages(4).ImageIndex = -1 Then
                                                 tabInNonPaymentUpdate.TabPages(intPreviousTabIndex).ImageIndex = -1
                                             Else
                                                 tabInNonPaymentUpdate.TabPages(intPreviousTabIndex).ImageIndex = 0
@@ -565,7 +569,7 @@ Partial Public Class frmInNonPaymentUpdate
                             If mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                                 mbolRequiredMandatory = True
                             Else
-                                If mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or _
+                                If mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse _
                                 mobjInNonPaymentUpdate.InNonPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                                     mbolRequiredMandatory = True
                                 End If
