@@ -549,8 +549,8 @@ Partial Public Class frmInNonPaymentUpdate
 
                     ' The loop runs over mbsItems but indexes InNonPayment.Items by the same
                     ' counter, so mbsItems must never hold more entries than that Items
-                    ' collection. Tab 7 is written on every pass, so after the loop it reflects
-                    ' only the last pass.
+                    ' collection. Tab 7 can be cleared only on the first pass, so after the loop
+                    ' it is marked when any pass found missing data.
                     For intA = 0 To mbsItems.Count - 1
                         mbsItems.Position = intA
 
@@ -558,14 +558,10 @@ Partial Public Class frmInNonPaymentUpdate
                         '---------------------------------------------------------------------------------------------------
                         mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
 
-                        ' The flag for this sub-tab starts from the HS code check. The
+                        ' The flag for this sub-tab starts from the page check. The HS code,
                         ' country-of-origin and description checks below can only raise it, never
                         ' clear it.
-                        If ItemList1.CheckHSCode_ItemList = True Then
-                            mbolRequiredMandatory = True
-                        Else
-                            mbolRequiredMandatory = False
-                        End If
+                        If ItemList1.CheckHSCode_ItemList = True Then mbolRequiredMandatory = True
 
                         If ItemList1.Check_ItemCountryOrigin() = True Then mbolRequiredMandatory = True
 
@@ -627,13 +623,9 @@ Partial Public Class frmInNonPaymentUpdate
 
                         mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(3))
 
-                        ' The quantity check sets the starting value here. The brand-name and
+                        ' The page check sets the starting value here. The quantity, brand-name and
                         ' alcohol-percent checks can only raise the flag.
-                        If ItemList1.CheckItemQuantity_ItemList = True Then
-                            mbolRequiredMandatory = True
-                        Else
-                            mbolRequiredMandatory = False
-                        End If
+                        If ItemList1.CheckItemQuantity_ItemList = True Then mbolRequiredMandatory = True
                         If ItemList1.Check_ItemBrandName() = True Then mbolRequiredMandatory = True
                         If ItemList1.Check_ItemAlcoholPercent() = True Then mbolRequiredMandatory = True
 
@@ -677,8 +669,8 @@ Partial Public Class frmInNonPaymentUpdate
                             tabItem.TabPages(3).ImageIndex = -1 And _
                             tabItem.TabPages(4).ImageIndex = -1 Then
                             ' Main tab 7 is clear only when all five item sub-tabs are clear for
-                            ' this pass.
-                            tabInNonPaymentUpdate.TabPages(7).ImageIndex = -1
+                            ' every pass.
+                            If intA = 0 Then tabInNonPaymentUpdate.TabPages(7).ImageIndex = -1
                         Else
                             tabInNonPaymentUpdate.TabPages(7).ImageIndex = 0
                         End If
