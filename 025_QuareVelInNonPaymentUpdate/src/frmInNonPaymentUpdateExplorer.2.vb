@@ -463,12 +463,12 @@ Partial Public Class frmInNonPaymentUpdateExplorer
         Dim date_picker As CalnoRixNullableDateTimePicker = CType(sender, CalnoRixNullableDateTimePicker)
 
         Try
-            ' This stops Date To from being set earlier than Date From in the picker. If this line
-            ' throws, the rest of the handler is skipped silently.
-            dtpDateTo.MinDate = dtpDateFrom.Value
             If Not date_picker.Value Is Nothing Then
+                ' This stops Date To from being set earlier than Date From in the picker.
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = CDate(date_picker.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRixConstant.MinDate()
             End If
 
@@ -496,7 +496,13 @@ Partial Public Class frmInNonPaymentUpdateExplorer
                 End Select
             End If
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Default
+            ToolStripProgressBar1.Visible = False
+            MessageBox.Show("TradEConnect Error at dtpDateFrom_ValueChanged : " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
