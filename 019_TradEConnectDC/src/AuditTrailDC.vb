@@ -54,8 +54,9 @@ Public Class AuditTrailDC
 #End Region ' Private Shared Functions for Validation
 
     ''' <summary>
-    ''' On SQL Server and SQLite, database errors are shown and logged but not rethrown. The caller
-    ''' sees a normal return even when nothing was deleted. Other exceptions are rethrown.
+    ''' On SQL Server and SQLite, database errors are shown and logged but not rethrown; on MySQL
+    ''' they are only logged. The caller sees a normal return even when nothing was deleted. Other
+    ''' exceptions are rethrown.
     ''' </summary>
     Public Sub Delete(Optional ByVal strCRNumber As String = "", _
     Optional ByVal strUserID As String = "", _
@@ -95,7 +96,7 @@ Public Class AuditTrailDC
 
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
@@ -219,7 +220,7 @@ Public Class AuditTrailDC
 
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
@@ -346,7 +347,7 @@ Public Class AuditTrailDC
                     objDA.Fill(objDS)
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -445,7 +446,7 @@ Public Class AuditTrailDC
                     objCmd = Nothing
                     objConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -601,7 +602,7 @@ Public Class AuditTrailDC
                     objCmd = Nothing
                     objConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -770,7 +771,7 @@ Public Class AuditTrailDC
                     objCmd = Nothing
                     objConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -1084,7 +1085,7 @@ Public Class AuditTrailDC
 
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
@@ -1217,7 +1218,7 @@ Public Class AuditTrailDC
 
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -1327,7 +1328,7 @@ Public Class AuditTrailDC
 
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -1429,7 +1430,7 @@ Public Class AuditTrailDC
 
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception

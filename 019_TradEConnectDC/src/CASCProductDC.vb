@@ -79,7 +79,7 @@ Public Class CASCProductDC
                     End With
                     cm = Nothing
                     cn.Close()
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -180,7 +180,7 @@ Public Class CASCProductDC
                     ad.Fill(dcsCASCProductCode)
                     cm = Nothing
                     cn.Close()
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -271,7 +271,7 @@ Public Class CASCProductDC
                     ad.Fill(dcsCASCProductCode)
                     cm = Nothing
                     cn.Close()
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -364,7 +364,7 @@ Public Class CASCProductDC
                     ad.Fill(dcsCASCProductCode)
                     cm = Nothing
                     cn.Close()
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -492,7 +492,7 @@ Public Class CASCProductDC
                     End With
                     cm = Nothing
                     cn.Close()
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -607,7 +607,7 @@ Public Class CASCProductDC
                     End With
                     cm = Nothing
                     cn.Close()
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex

@@ -244,7 +244,7 @@ Partial Public Class CASCProductLinkHSDC
                     da.Fill(dsData)
                     cmd = Nothing
                     conn.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySql.Data.MySqlClient.MySqlException
                     Throw SQLex
                 Catch ex As Exception
                     Throw ex
@@ -355,7 +355,7 @@ Partial Public Class CASCProductLinkHSDC
                     da.Fill(dsData)
                     cmd = Nothing
                     conn.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySql.Data.MySqlClient.MySqlException
                     Throw SQLex
                 Catch ex As Exception
                     Throw ex
@@ -463,7 +463,7 @@ Partial Public Class CASCProductLinkHSDC
                     da.Fill(dsData)
                     cmd = Nothing
                     conn.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySql.Data.MySqlClient.MySqlException
                     Throw SQLex
                 Catch ex As Exception
                     Throw ex

@@ -56,7 +56,7 @@ Partial Public Class CASCProductLinkHSDC
                     MySqlDa.Fill(ds)
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlEx As SqlException
+                Catch SqlEx As MySqlException
                     Throw SqlEx
                 Catch ex As Exception
                     Throw ex
@@ -170,7 +170,7 @@ Partial Public Class CASCProductLinkHSDC
                     MySqlDa.Fill(ds)
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlEx As SqlException
+                Catch SqlEx As MySqlException
                     Throw SqlEx
                 Catch ex As Exception
                     Throw ex
@@ -270,7 +270,7 @@ Partial Public Class CASCProductLinkHSDC
                     MySqlDa.Fill(ds)
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlEx As SqlException
+                Catch SqlEx As MySqlException
                     Throw SqlEx
                 Catch ex As Exception
                     Throw ex

@@ -87,7 +87,7 @@ Partial Public Class CASCProductLinkHSDC
                     End With
                     objMySQL = Nothing
                     objMySQLConnection.Close()
-                Catch objException As SqlClient.SqlException
+                Catch objException As MySql.Data.MySqlClient.MySqlException
                     Throw objException
                 Catch objException As Exception
                     Throw objException

@@ -270,7 +270,7 @@ Partial Public Class CASCProductLinkHSDC
         .ExecuteNonQuery()
       End With
       cmd = Nothing
-    Catch ex As SqlException
+    Catch ex As MySqlException
       ' Administrators also get an event log entry, while ErrorDatabase logs the exception for
       ' every user. The exception is not rethrown.
       If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)

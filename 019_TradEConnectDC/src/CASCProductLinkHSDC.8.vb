@@ -254,7 +254,7 @@ Partial Public Class CASCProductLinkHSDC
                     End With
                     cmd = Nothing
                     dbConn.Close()
-                Catch sqlex As SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     Throw sqlex
                 Catch ex As Exception
                     Throw ex

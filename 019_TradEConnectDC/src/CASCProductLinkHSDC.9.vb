@@ -354,7 +354,7 @@ Partial Public Class CASCProductLinkHSDC
 
             cmd = Nothing
 
-        Catch SQLErr As SqlException
+        Catch SQLErr As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLErr)
             End If

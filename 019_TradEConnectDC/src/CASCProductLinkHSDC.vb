@@ -159,7 +159,7 @@ Partial Public Class CASCProductLinkHSDC
 
                     objConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -294,7 +294,7 @@ Partial Public Class CASCProductLinkHSDC
 
                     objConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -412,7 +412,7 @@ Partial Public Class CASCProductLinkHSDC
 
                     objConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -529,7 +529,7 @@ Partial Public Class CASCProductLinkHSDC
 
                     objConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -633,7 +633,7 @@ Partial Public Class CASCProductLinkHSDC
             End With
             objCmd = Nothing
 
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

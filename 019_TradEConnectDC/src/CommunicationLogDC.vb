@@ -119,8 +119,7 @@ Public Class CommunicationLogDC
     End Function
     ''' <summary>
     ''' Deletes the log entries keyed by CR number and user ID in the configured database. MySQL
-    ''' errors are rethrown; SQL Server and SQLite errors are shown to the user, logged and
-    ''' swallowed.
+    ''' errors are logged and swallowed; SQL Server and SQLite errors are also shown to the user.
     ''' </summary>
     Public Sub Delete(ByVal strCRNumber As String, ByVal strUserID As String) _
             Implements ICommunicationLog.Delete
@@ -164,7 +163,7 @@ Public Class CommunicationLogDC
 
                     MySqlConn.Close()
 
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
 
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
@@ -752,7 +751,7 @@ Public Class CommunicationLogDC
 
                     MySqlConn.Close()
 
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
 
                     Throw ex
 
@@ -1015,7 +1014,7 @@ Public Class CommunicationLogDC
 
                     MySqlConn.Close()
 
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
 
                     Throw ex
 

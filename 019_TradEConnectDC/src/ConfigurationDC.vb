@@ -382,7 +382,7 @@ Public Class ConfigurationDC
                     objCommand = Nothing
                     conn.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
@@ -499,7 +499,7 @@ Public Class ConfigurationDC
                     objCommand = Nothing
                     conn.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
@@ -1115,7 +1115,7 @@ Public Class ConfigurationDC
                     objCommand = Nothing
                     conn.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
@@ -1506,7 +1506,7 @@ Public Class ConfigurationDC
                     objCommand = Nothing
                     conn.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)

@@ -130,7 +130,7 @@ Public Class CountryDC
                     End With
                     a_MySQLCmd = Nothing
                     a_MySQLConn.Close()
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     Throw sqlex
                 Catch ex As Exception
                     Throw ex
@@ -243,7 +243,7 @@ Public Class CountryDC
                     a_MySQLDA.Fill(a_dsResults)
                     a_MySQLCmd = Nothing
                     a_MySQLConn.Close()
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     Throw sqlex
                 Catch ex As Exception
                     Throw ex
@@ -351,7 +351,7 @@ Public Class CountryDC
                     a_MySQLDA.Fill(a_dsResults)
                     a_MySQLCmd = Nothing
                     a_MySQLConn.Close()
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     Throw sqlex
                 Catch ex As Exception
                     Throw ex
@@ -458,7 +458,7 @@ Public Class CountryDC
                     a_MySQLDA.Fill(a_dsRecord)
                     a_MySQLCmd = Nothing
                     a_MySQLConn.Close()
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     Throw sqlex
                 Catch ex As Exception
                     Throw ex
@@ -855,7 +855,7 @@ Public Class CountryDC
                     End With
                     a_MySQLCmd = Nothing
                     a_MySQLConn.Close()
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     Throw sqlex
                 Catch ex As Exception
                     Throw ex
@@ -1417,7 +1417,7 @@ Public Class CountryDC
                     End With
                     a_MySQLCmd = Nothing
                     a_MySQLConn.Close()
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     Throw sqlex
                 Catch ex As Exception
                     Throw ex

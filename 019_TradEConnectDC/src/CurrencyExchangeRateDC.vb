@@ -133,7 +133,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -280,7 +280,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -413,7 +413,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch ex1 As SqlException
+                Catch ex1 As MySqlException
 
                 Catch ex As Exception
 
@@ -528,7 +528,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -657,7 +657,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -796,7 +796,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -938,7 +938,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -1076,7 +1076,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -1268,7 +1268,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -1503,7 +1503,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)
@@ -1743,7 +1743,7 @@ Public Class CurrencyExchangeRateDC
 
                     myCommand = Nothing
                     myConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     Throw (myException)
                 Catch ex As Exception
                     Throw (ex)

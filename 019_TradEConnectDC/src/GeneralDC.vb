@@ -81,7 +81,7 @@ Public Class GeneralDC
 
                     Return dsData
 
-                Catch sqlEx As SqlException
+                Catch sqlEx As MySqlException
                     ' Errors in the MySQL branch are never shown or logged here; every exception
                     ' is rethrown to the caller.
                     Throw sqlEx
@@ -237,7 +237,7 @@ Public Class GeneralDC
 
                     Return dsData
 
-                Catch sqlEx As SqlException
+                Catch sqlEx As MySqlException
                     Throw sqlEx
 
                 Catch ex As Exception

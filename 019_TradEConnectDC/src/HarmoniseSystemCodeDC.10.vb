@@ -227,7 +227,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     comTTECCMS = Nothing
                     adTTECCMS.Close()
 
-                Catch exc As SqlClient.SqlException
+                Catch exc As MySql.Data.MySqlClient.MySqlException
                     ' trnTTECCMS is still Nothing if Open or BeginTransaction failed, so Rollback
                     ' is only attempted once a transaction exists.
                     If trnTTECCMS IsNot Nothing Then trnTTECCMS.Rollback()

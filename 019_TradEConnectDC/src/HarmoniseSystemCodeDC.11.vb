@@ -269,7 +269,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mscmd = Nothing
                     mscnn.Close()
 
-                Catch mysqlex As SqlException
+                Catch mysqlex As MySqlException
                     msTrans.Rollback()
 
                     ' The event-log entry is written only when the Windows user is in the built-in

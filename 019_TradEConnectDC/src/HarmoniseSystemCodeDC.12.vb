@@ -42,7 +42,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     End With
                     cmd = Nothing
                     Conn.Close()
-                Catch sqlEX As System.Data.SqlClient.SqlException
+                Catch sqlEX As MySql.Data.MySqlClient.MySqlException
                     Throw sqlEX
                 Catch ex As Exception
                     Throw ex
@@ -172,7 +172,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     ' below reads as Tables(0).
                     da.Fill(ds)
                     cmd = Nothing
-                Catch sqlEX As System.Data.SqlClient.SqlException
+                Catch sqlEX As MySql.Data.MySqlClient.MySqlException
                     Throw sqlEX
                 Catch ex As Exception
                     Throw ex

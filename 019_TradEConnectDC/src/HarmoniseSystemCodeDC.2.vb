@@ -50,7 +50,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mySQLTransaction = Nothing
                     myCommand = Nothing
                     mySQLConnection.Close()
-                Catch exMySql As SqlException
+                Catch exMySql As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(exMySql)
                     End If
@@ -231,7 +231,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mySQLAdapter.Fill(ds)
                     myCommand = Nothing
                     mySQLConnection.Close()
-                Catch exMySql As SqlException
+                Catch exMySql As MySqlException
                     Throw exMySql
                 Catch exclass As Exception
                     Throw exclass
@@ -337,7 +337,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mySQLAdapter.Fill(ds)
                     myCommand = Nothing
                     mySQLConnection.Close()
-                Catch exMySql As SqlException
+                Catch exMySql As MySqlException
                     Throw exMySql
                 Catch exclass As Exception
                     Throw exclass
@@ -454,7 +454,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mySQLAdapter.Fill(ds)
                     myCommand = Nothing
                     mySQLConnection.Close()
-                Catch exMySql As SqlException
+                Catch exMySql As MySqlException
                     Throw exMySql
                 Catch exclass As Exception
                     Throw exclass

@@ -50,7 +50,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     oComm = Nothing
                     oConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -185,7 +185,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     oComm = Nothing
                     oConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -316,7 +316,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     oComm = Nothing
                     oConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -436,7 +436,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     oComm = Nothing
                     oConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex

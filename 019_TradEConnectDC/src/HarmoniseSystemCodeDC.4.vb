@@ -39,7 +39,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlAdapter1.Fill(RtnDataSet)
                     mySqlCommand = Nothing
                     mySqlConnection.Close()
-                Catch sqlexp As SqlException
+                Catch sqlexp As MySqlException
                     Throw sqlexp
                 Catch ex As Exception
                     Throw ex
@@ -154,7 +154,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlAdapter1.Fill(RtnDataSet)
                     mySqlCommand = Nothing
                     mySqlConnection.Close()
-                Catch sqlexp As SqlException
+                Catch sqlexp As MySqlException
                     Throw sqlexp
                 Catch ex As Exception
                     Throw ex

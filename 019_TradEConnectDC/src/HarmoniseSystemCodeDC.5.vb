@@ -61,7 +61,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     ' which is why the connection is closed explicitly afterwards.
                     sqlAdapter_.Fill(dataset_)
                     sqlCmd_ = Nothing
-                Catch MySqlExcept As SqlException
+                Catch MySqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw MySqlExcept
                 Catch ex As Exception
                     Throw ex

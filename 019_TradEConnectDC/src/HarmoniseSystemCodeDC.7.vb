@@ -238,7 +238,7 @@ Partial Public Class HarmoniseSystemCodeDC
                 conn.Close()
 
 
-            Catch ex As SqlException
+            Catch ex As MySqlException
                 ' Only users in the local Administrators role get the no-prompt log entry.
                 ' ErrorDatabase.LogException runs for every user.
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

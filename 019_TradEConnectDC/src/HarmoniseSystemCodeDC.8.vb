@@ -180,7 +180,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
-                Catch sqlError As SqlClient.SqlException
+                Catch sqlError As MySql.Data.MySqlClient.MySqlException
                     sqlTransaction.Rollback()
 
                     ' LogNoPrompt runs only for members of the local Windows Administrators role.

@@ -131,7 +131,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mysqlTransaction = Nothing
                     mysqlCommand = Nothing
                     mysqlConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     ' Only administrators get the extra event log entry; ErrorDatabase logging
                     ' happens for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -273,7 +273,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mysqlTransaction = Nothing
                     mysqlCommand = Nothing
                     mysqlConnection.Close()
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     mysqlTransaction.Rollback()

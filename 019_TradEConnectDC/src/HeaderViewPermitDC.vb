@@ -87,7 +87,7 @@ Public Class HeaderViewPermitDC
                     ' Fill leaves an already-open connection open. This explicit Close is what
                     ' releases it after a successful read.
                     mysqlConn.Close()
-                Catch mysqlExcept As SqlClient.SqlException
+                Catch mysqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
@@ -591,7 +591,7 @@ Public Class HeaderViewPermitDC
 
                     mysqlCmd = Nothing
                     mysqlConn.Close()
-                Catch mysqlExcept As SqlClient.SqlException
+                Catch mysqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
@@ -717,7 +717,7 @@ Public Class HeaderViewPermitDC
 
                     mysqlCmd = Nothing
                     mysqlConn.Close()
-                Catch mysqlExcept As SqlClient.SqlException
+                Catch mysqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
@@ -840,7 +840,7 @@ Public Class HeaderViewPermitDC
 
                     mysqlCmd = Nothing
                     mysqlConn.Close()
-                Catch mysqlExcept As SqlClient.SqlException
+                Catch mysqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
@@ -972,7 +972,7 @@ Public Class HeaderViewPermitDC
 
                     mysqlCmd = Nothing
                     mysqlConn.Close()
-                Catch mysqlExcept As SqlClient.SqlException
+                Catch mysqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
@@ -1123,7 +1123,7 @@ Public Class HeaderViewPermitDC
 
                     mysqlCmd = Nothing
                     mysqlConn.Close()
-                Catch mysqlExcept As SqlClient.SqlException
+                Catch mysqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
@@ -1261,7 +1261,7 @@ Public Class HeaderViewPermitDC
                     mysqlAdapter.Fill(objds)
                     mysqlCmd = Nothing
                     mysqlConn.Close()
-                Catch mysqlExcept As SqlClient.SqlException
+                Catch mysqlExcept As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex

@@ -144,7 +144,7 @@ Public Class InternationalPortDC
                     End With
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     'Unhandled Exceptions 
@@ -267,7 +267,7 @@ Public Class InternationalPortDC
                     da.Fill(dsInternationalPort)
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     'Unhandled Exceptions 
@@ -380,7 +380,7 @@ Public Class InternationalPortDC
                     da.Fill(dsInternationalPort)
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     'Unhandled Exceptions 
@@ -494,7 +494,7 @@ Public Class InternationalPortDC
                     da.Fill(dsInternationalPort)
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     'Unhandled Exceptions 
@@ -839,7 +839,7 @@ Public Class InternationalPortDC
                     da.Fill(dsInternationalPort)
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     'Unhandled Exceptions 
@@ -1079,7 +1079,7 @@ Public Class InternationalPortDC
                     End With
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     'Unhandled Exceptions 
@@ -1767,7 +1767,7 @@ Public Class InternationalPortDC
                     End With
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     'Unhandled Exceptions 

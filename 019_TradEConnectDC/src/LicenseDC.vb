@@ -78,7 +78,7 @@ Public Class LicenseDC
                     sqlcommand = Nothing
                     connSQLCompact.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -206,7 +206,7 @@ Public Class LicenseDC
                     sqlcommand = Nothing
 
                     connSQLExpress.Close()
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -332,7 +332,7 @@ Public Class LicenseDC
                     sqlcommand = Nothing
 
                     connSQLExpress.Close()
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -453,7 +453,7 @@ Public Class LicenseDC
                     sqlcommand = Nothing
 
                     connSQLExpress.Close()
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -607,7 +607,7 @@ Public Class LicenseDC
                     sqlcommand = Nothing
                     connSQLCompact.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -738,7 +738,7 @@ Public Class LicenseDC
                     sqlcommand = Nothing
                     connSQLCompact.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex

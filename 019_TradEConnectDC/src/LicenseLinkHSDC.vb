@@ -95,7 +95,7 @@ Public Class LicenseLinkHSDC
                     End With
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -205,7 +205,7 @@ Public Class LicenseLinkHSDC
                 .Parameters.Add("?Inhouse_Short_Code", strInhouseShortCode)
                 .ExecuteNonQuery()
             End With
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -306,7 +306,7 @@ Public Class LicenseLinkHSDC
                     objDa.Fill(data)
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -408,7 +408,7 @@ Public Class LicenseLinkHSDC
                     objDa.Fill(data)
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -513,7 +513,7 @@ Public Class LicenseLinkHSDC
                     objDa.Fill(data)
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -639,7 +639,7 @@ Public Class LicenseLinkHSDC
                     objDa.Fill(data)
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -766,7 +766,7 @@ Public Class LicenseLinkHSDC
                     objDa.Fill(data)
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -888,7 +888,7 @@ Public Class LicenseLinkHSDC
                     End With
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -990,7 +990,7 @@ Public Class LicenseLinkHSDC
                 .ExecuteNonQuery()
             End With
             cmdSQL = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -1122,7 +1122,7 @@ Public Class LicenseLinkHSDC
                     End With
                     objCmd = Nothing
                     objConn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     Throw ex
                 Catch ex As Exception
                     Throw ex
@@ -1226,7 +1226,7 @@ Public Class LicenseLinkHSDC
                 .ExecuteNonQuery()
             End With
             cmdSQL = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

@@ -64,7 +64,7 @@ Imports Business.Rules.Base
                     End With
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -162,7 +162,7 @@ Imports Business.Rules.Base
                     sqlDa.Fill(objDs)
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -251,7 +251,7 @@ Imports Business.Rules.Base
                     sqlDa.Fill(objDs)
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -341,7 +341,7 @@ Imports Business.Rules.Base
                     sqlDa.Fill(ds)
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -495,7 +495,7 @@ Imports Business.Rules.Base
                     End With
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -648,7 +648,7 @@ Imports Business.Rules.Base
                     End With
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -795,7 +795,7 @@ Imports Business.Rules.Base
                     sqlDa.Fill(ds)
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -897,7 +897,7 @@ Imports Business.Rules.Base
                     sqlDa.Fill(ds)
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -1018,7 +1018,7 @@ Imports Business.Rules.Base
                     sqlDa.Fill(ds)
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex
@@ -1133,7 +1133,7 @@ Imports Business.Rules.Base
                     sqlDa.Fill(ds)
                     sqlComm = Nothing
                     sqlConn.Close()
-                Catch Excep As SqlException
+                Catch Excep As MySqlException
                     Throw Excep
                 Catch ex As Exception
                     Throw ex

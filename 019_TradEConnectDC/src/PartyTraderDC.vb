@@ -205,7 +205,7 @@ Public Class PartyTraderDC
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -305,7 +305,7 @@ Public Class PartyTraderDC
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -397,7 +397,7 @@ Public Class PartyTraderDC
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -497,7 +497,7 @@ Implements IPartyTrader.LoadRecordByShCd
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -692,7 +692,7 @@ Implements IPartyTrader.LoadRecordByCRNo
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -881,7 +881,7 @@ Implements IPartyTrader.LoadRecordByNam1
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -1066,7 +1066,7 @@ Implements IPartyTrader.LoadRecordByNam1
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -1194,7 +1194,7 @@ Implements IPartyTrader.LoadRecordByCompanyName1
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -1417,7 +1417,7 @@ Implements IPartyTrader.LoadRecordBySupplierManufacturerCode
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -1750,7 +1750,7 @@ ByRef strInhouseShortCode As String) Implements IPartyTrader.Save
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex
@@ -2164,7 +2164,7 @@ ByRef strInhouseShortCode As String) Implements IPartyTrader.Update
                     End With
                     moSQLComm = Nothing
                     myoConn.Close()
-                Catch mdbex As SqlException
+                Catch mdbex As MySqlException
                     Throw mdbex
                 Catch ex As Exception
                     Throw ex

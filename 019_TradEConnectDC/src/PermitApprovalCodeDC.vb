@@ -80,7 +80,7 @@ Public Class PermitApprovalCodeDC
                     myCommand = Nothing
                     objConn.Close()
 
-                Catch sqlExc As SqlException
+                Catch sqlExc As MySqlException
                     Throw sqlExc
 
                 Catch excError As Exception
@@ -203,7 +203,7 @@ Public Class PermitApprovalCodeDC
                     objCmd = Nothing
                     objConn.Close()
 
-                Catch sqlExc As SqlException
+                Catch sqlExc As MySqlException
                     Throw sqlExc
 
                 Catch excError As Exception
@@ -326,7 +326,7 @@ Public Class PermitApprovalCodeDC
                     objCmd = Nothing
                     objConn.Close()
 
-                Catch sqlExc As SqlException
+                Catch sqlExc As MySqlException
                     Throw sqlExc
 
                 Catch excError As Exception
@@ -480,7 +480,7 @@ Public Class PermitApprovalCodeDC
                     myCommand = Nothing
                     objConn.Close()
 
-                Catch sqlExc As SqlException
+                Catch sqlExc As MySqlException
                     Throw sqlExc
 
                 Catch excError As Exception
@@ -605,7 +605,7 @@ Public Class PermitApprovalCodeDC
                     myCommand = Nothing
                     objConn.Close()
 
-                Catch sqlExc As SqlException
+                Catch sqlExc As MySqlException
                     Throw sqlExc
 
                 Catch excError As Exception

@@ -91,7 +91,7 @@ Public Class ProhibitionOrderTypeDC
 
                     objConn.Close()
 
-                Catch myException As SqlException
+                Catch myException As MySqlException
 
                     '--- General SQL exception ---
                     Throw myException
@@ -238,7 +238,7 @@ Public Class ProhibitionOrderTypeDC
 
                     objConn.Close()
 
-                Catch myException As SqlException
+                Catch myException As MySqlException
 
                     '--- General SQL exception ---
                     Throw myException
@@ -385,7 +385,7 @@ Public Class ProhibitionOrderTypeDC
 
                     objConn.Close()
 
-                Catch myException As SqlException
+                Catch myException As MySqlException
 
                     '--- General SQL exception ---
                     Throw myException
@@ -574,7 +574,7 @@ Public Class ProhibitionOrderTypeDC
 
                     objConn.Close()
 
-                Catch myException As SqlException
+                Catch myException As MySqlException
 
                     '--- General SQL exception ---
                     Throw myException
@@ -736,7 +736,7 @@ Public Class ProhibitionOrderTypeDC
 
                     objConn.Close()
 
-                Catch myException As SqlException
+                Catch myException As MySqlException
 
                     '--- General SQL exception ---
                     Throw myException

@@ -102,7 +102,7 @@ Public Class RecipientMailboxDC
                     MyCommand = Nothing
                     MyConnection.Close()
 
-                Catch err As SqlException
+                Catch err As MySqlException
 
                     ' On MySQL every failure reaches the caller. Nothing is shown or logged
                     ' here, unlike the other two database types.
@@ -248,7 +248,7 @@ Public Class RecipientMailboxDC
                     MyCommand = Nothing
                     MyConnection.Close()
 
-                Catch err As SqlException
+                Catch err As MySqlException
 
                     Throw err
 
@@ -381,7 +381,7 @@ Public Class RecipientMailboxDC
                     MyCommand = Nothing
                     MyConnection.Close()
 
-                Catch err As SqlException
+                Catch err As MySqlException
 
                     Throw err
 
@@ -535,7 +535,7 @@ Public Class RecipientMailboxDC
                     MyCommand = Nothing
                     MyConnection.Close()
 
-                Catch err As SqlException
+                Catch err As MySqlException
 
                     Throw err
 
@@ -674,7 +674,7 @@ Public Class RecipientMailboxDC
                     MyCommand = Nothing
                     MyConnection.Close()
 
-                Catch err As SqlException
+                Catch err As MySqlException
 
                     Throw err
 
@@ -822,7 +822,7 @@ Public Class RecipientMailboxDC
                     MyCommand = Nothing
                     MyConnection.Close()
 
-                Catch err As SqlException
+                Catch err As MySqlException
 
                     Throw err
 
@@ -989,7 +989,7 @@ Public Class RecipientMailboxDC
                             nRow = 0
                         End If
 
-                    Catch err As SqlException
+                    Catch err As MySqlException
                         ' On MySQL the error text goes back to the caller through
                         ' strErrorMessage and is neither shown nor logged.
                         nRow = 0

@@ -99,7 +99,7 @@ Public Class SequenceNumberDC
                     cmdSelect = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -209,7 +209,7 @@ Public Class SequenceNumberDC
                     cmdSelect = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -310,7 +310,7 @@ Public Class SequenceNumberDC
                     cmdDelete = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -408,7 +408,7 @@ Public Class SequenceNumberDC
                     cmdDelete = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -502,7 +502,7 @@ Public Class SequenceNumberDC
                     cmdDelete = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -600,7 +600,7 @@ Public Class SequenceNumberDC
                     cmdSelect = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -765,7 +765,7 @@ Public Class SequenceNumberDC
                     cmdSelect = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -990,7 +990,7 @@ Public Class SequenceNumberDC
                     cmdInsert = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -1375,7 +1375,7 @@ Public Class SequenceNumberDC
                     cmdUpdate = Nothing
                     cnnSequenceNumber.Close()
 
-                Catch SQLExcp As SqlClient.SqlException
+                Catch SQLExcp As MySqlException
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
@@ -1647,7 +1647,7 @@ Public Class SequenceNumberDC
                             tContact.Rollback()
                             intCounter = 0
                         End If
-                    Catch SQLExcp As SqlClient.SqlException
+                    Catch SQLExcp As MySqlException
                         intCounter = 0
                         ' The transaction is still Nothing when the failure happens before
                         ' BeginTransaction, for example when Open throws. Rollback is therefore

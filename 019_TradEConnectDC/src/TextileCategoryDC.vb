@@ -117,7 +117,7 @@ Public Class TextileCategoryDC
                     command = Nothing
                     objSQLConn.Close()
 
-                Catch errSQL As SqlException
+                Catch errSQL As MySql.Data.MySqlClient.MySqlException
                     ' In the MySQL branch, failures are passed on to the caller rather than
                     ' shown to the user here.
                     Throw errSQL
@@ -234,7 +234,7 @@ Public Class TextileCategoryDC
                     command = Nothing
                     objSQLConn.Close()
 
-                Catch errSQL As SqlException
+                Catch errSQL As MySql.Data.MySqlClient.MySqlException
                     Throw errSQL
 
                 Catch ex As Exception
@@ -345,7 +345,7 @@ Public Class TextileCategoryDC
                     command = Nothing
                     objSQLConn.Close()
 
-                Catch errSQL As SqlException
+                Catch errSQL As MySql.Data.MySqlClient.MySqlException
                     Throw errSQL
 
                 Catch ex As Exception
@@ -546,7 +546,7 @@ Public Class TextileCategoryDC
                     command = Nothing
                     objSQLConn.Close()
 
-                Catch errSQL As SqlException
+                Catch errSQL As MySql.Data.MySqlClient.MySqlException
                     Throw errSQL
 
                 Catch ex As Exception
@@ -757,7 +757,7 @@ Public Class TextileCategoryDC
                     command = Nothing
                     objSQLConn.Close()
 
-                Catch errSQL As SqlException
+                Catch errSQL As MySql.Data.MySqlClient.MySqlException
                     Throw errSQL
 
                 Catch ex As Exception
@@ -919,7 +919,7 @@ Public Class TextileCategoryDC
                     command = Nothing
                     objSQLConn.Close()
 
-                Catch errSQL As SqlException
+                Catch errSQL As MySql.Data.MySqlClient.MySqlException
                     Throw errSQL
 
                 Catch ex As Exception

@@ -147,7 +147,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -286,7 +286,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -401,7 +401,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -523,7 +523,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -758,7 +758,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -973,7 +973,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -1187,7 +1187,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -1333,7 +1333,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -1570,7 +1570,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -1988,7 +1988,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex
@@ -2612,7 +2612,7 @@ Public Class UENPartyTraderDC
                     MySqlcmd = Nothing
 
                     MySqlconn.Close()
-                Catch mysqlex As SqlClient.SqlException
+                Catch mysqlex As MySql.Data.MySqlClient.MySqlException
                     Throw mysqlex
                 Catch ex As Exception
                     Throw ex

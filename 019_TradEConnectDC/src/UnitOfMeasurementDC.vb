@@ -89,7 +89,7 @@ Public TimeStamp As DateTime
                     End With
                     objCmd = Nothing
                     objConn.Close()
-                Catch sqlExp As SqlException
+                Catch sqlExp As MySqlException
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
@@ -199,7 +199,7 @@ Public TimeStamp As DateTime
                     objDA.Fill(objDS)
                     objCmd = Nothing
                     objConn.Close()
-                Catch sqlExp As SqlException
+                Catch sqlExp As MySqlException
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
@@ -295,7 +295,7 @@ Public TimeStamp As DateTime
                     objDA.Fill(objDS)
                     objCmd = Nothing
                     objConn.Close()
-                Catch sqlExp As SqlException
+                Catch sqlExp As MySqlException
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
@@ -391,7 +391,7 @@ Public TimeStamp As DateTime
                     objDA.Fill(objDS)
                     objCmd = Nothing
                     objConn.Close()
-                Catch sqlExp As SqlException
+                Catch sqlExp As MySqlException
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
@@ -491,7 +491,7 @@ Public TimeStamp As DateTime
                     objDA.Fill(objDS)
                     objCmd = Nothing
                     objConn.Close()
-                Catch sqlExp As SqlException
+                Catch sqlExp As MySqlException
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
@@ -617,7 +617,7 @@ Public TimeStamp As DateTime
                     End With
                     objCmd = Nothing
                     objConn.Close()
-                Catch sqlExp As SqlException
+                Catch sqlExp As MySqlException
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
@@ -715,7 +715,7 @@ Public TimeStamp As DateTime
                     End With
                     objCmd = Nothing
                     objConn.Close()
-                Catch sqlExp As SqlException
+                Catch sqlExp As MySqlException
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp

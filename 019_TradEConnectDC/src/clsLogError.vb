@@ -66,7 +66,7 @@ Public Class LogErrorDC
                     cn = Nothing
                     cmd = Nothing
 
-                Catch sqlex As SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
 
                     cn.Close()
                     cn = Nothing

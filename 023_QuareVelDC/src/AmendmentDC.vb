@@ -260,7 +260,7 @@ Public Class AmendmentDC
                 _dAdapter.Fill(_DataSet)
                 _command = Nothing
                 _MySQLConnection.Close()
-            Catch SQLex As SqlException
+            Catch SQLex As MySqlException
                 ' The local prompt-free log entry is written only when the Windows user is in
                 ' the Administrators role. The database log entry below is always written.
                 If My.User.IsInRole(BuiltInRole.Administrator) Then
@@ -382,7 +382,7 @@ Public Class AmendmentDC
 
                 _command = Nothing
                 _MySQLConnection.Close()
-            Catch SQLex As SqlException
+            Catch SQLex As MySqlException
                 If My.User.IsInRole(BuiltInRole.Administrator) Then
                     Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                 End If
@@ -515,7 +515,7 @@ Public Class AmendmentDC
             _daoUpdatePermitSCInformation = Nothing
 
             _command = Nothing
-        Catch SQLex As SqlException
+        Catch SQLex As MySqlException
             If My.User.IsInRole(BuiltInRole.Administrator) Then
                 Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
             End If
@@ -651,7 +651,7 @@ Public Class AmendmentDC
                 _dAdapter.Fill(_DataSet)
                 _command = Nothing
                 _MySQLConnection.Close()
-            Catch SQLex As SqlException
+            Catch SQLex As MySqlException
                 If My.User.IsInRole(BuiltInRole.Administrator) Then
                     Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                 End If
@@ -910,7 +910,7 @@ Public Class AmendmentDC
             'fill dt with result from dAdapter
             _dAdapter.Fill(_DataSet)
             _command = Nothing
-        Catch SQLex As SqlException
+        Catch SQLex As MySqlException
             If My.User.IsInRole(BuiltInRole.Administrator) Then
                 Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
             End If
@@ -1516,7 +1516,7 @@ Public Class AmendmentDC
 
                 ' The connection is closed only on the success path.
                 _MySQLConnection.Close()
-            Catch SQLex As SqlException
+            Catch SQLex As MySqlException
                 If My.User.IsInRole(BuiltInRole.Administrator) Then
                     Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                 End If
@@ -1811,7 +1811,7 @@ Public Class AmendmentDC
                 Next
             End If
             _command = Nothing
-        Catch SQLex As SqlException
+        Catch SQLex As MySqlException
             If My.User.IsInRole(BuiltInRole.Administrator) Then
                 Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
             End If
@@ -2148,7 +2148,7 @@ Public Class AmendmentDC
                 _command = Nothing
 
                 _MySQLConnection.Close()
-            Catch SQLex As SqlException
+            Catch SQLex As MySqlException
                 If My.User.IsInRole(BuiltInRole.Administrator) Then
                     Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                 End If
@@ -2407,7 +2407,7 @@ Public Class AmendmentDC
                 _daoUpdatePermitSCInformation1 = Nothing
             Next
             _command = Nothing
-        Catch SQLex As SqlException
+        Catch SQLex As MySqlException
             If My.User.IsInRole(BuiltInRole.Administrator) Then
                 Call CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLex)
             End If

@@ -373,7 +373,7 @@ Public Class AmendmentReasonsDC
                     End With
                     Command = Nothing
                     cnt.Close()
-                Catch oExcept As SqlException
+                Catch oExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                     ErrorDatabase.LogException(oExcept)
                 Catch ex As Exception
@@ -462,7 +462,7 @@ Public Class AmendmentReasonsDC
                 .ExecuteNonQuery()
             End With
             Command = Nothing
-        Catch oExcept As SqlException
+        Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
         Catch ex As Exception
@@ -558,7 +558,7 @@ Public Class AmendmentReasonsDC
                     End With
                     Command = Nothing
                     cnt.Close()
-                Catch oExcept As SqlException
+                Catch oExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                     ErrorDatabase.LogException(oExcept)
                 Catch ex As Exception
@@ -641,7 +641,7 @@ Public Class AmendmentReasonsDC
                 .ExecuteNonQuery()
             End With
             Command = Nothing
-        Catch oExcept As SqlException
+        Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
         Catch ex As Exception
@@ -871,7 +871,7 @@ Public Class AmendmentReasonsDC
             End With
             adp.Fill(dsData)
             Command = Nothing
-        Catch oExcept As SqlException
+        Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
         Catch ex As Exception
@@ -1156,7 +1156,7 @@ Public Class AmendmentReasonsDC
             End With
             adp.Fill(dsData)
             Command = Nothing
-        Catch oExcept As SqlException
+        Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
         Catch ex As Exception
@@ -1300,7 +1300,7 @@ Public Class AmendmentReasonsDC
                     Command = Nothing
 
                     cnt.Close()
-                Catch oExcept As SqlException
+                Catch oExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                     ErrorDatabase.LogException(oExcept)
                 Catch ex As Exception
@@ -1462,7 +1462,7 @@ Public Class AmendmentReasonsDC
                 .ExecuteNonQuery()
             End With
             Command = Nothing
-        Catch oExcept As SqlException
+        Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
         Catch ex As Exception
@@ -1654,7 +1654,7 @@ Public Class AmendmentReasonsDC
                             tr.Rollback()
                             intNumRows = 0
                         End If
-                    Catch oExcept As SqlException
+                    Catch oExcept As MySqlException
                         intNumRows = 0
                         tr.Rollback()
                         strErrorMessage = oExcept.Message
@@ -1828,7 +1828,7 @@ Public Class AmendmentReasonsDC
                     tr.Rollback()
                     intNumRows = 0
                 End If
-            Catch oExcept As SqlException
+            Catch oExcept As MySqlException
                 ' Any exception ends the caller's transaction with a rollback, then the method
                 ' reports False with the exception text in strErrorMessage.
                 intNumRows = 0
@@ -2023,7 +2023,7 @@ Public Class AmendmentReasonsDC
                     Command = Nothing
 
                     cnt.Close()
-                Catch oExcept As SqlException
+                Catch oExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                     ErrorDatabase.LogException(oExcept)
                 Catch ex As Exception
@@ -2187,7 +2187,7 @@ Public Class AmendmentReasonsDC
                 .ExecuteNonQuery()
             End With
             Command = Nothing
-        Catch oExcept As SqlException
+        Catch oExcept As MySqlException
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", oExcept.Number.ToString)
             If Len(mstrErrorMessage.Trim) = 0 Then
@@ -2373,7 +2373,7 @@ Public Class AmendmentReasonsDC
                             tr.Rollback()
                             intNumRows = 0
                         End If
-                    Catch oExcept As SqlException
+                    Catch oExcept As MySqlException
                         intNumRows = 0
                         tr.Rollback()
                         strErrorMessage = oExcept.Message
@@ -2535,7 +2535,7 @@ Public Class AmendmentReasonsDC
                     tr.Rollback()
                     intNumRows = 0
                 End If
-            Catch oExcept As SqlException
+            Catch oExcept As MySqlException
                 ' Any exception rolls back the caller's transaction before returning False.
                 ' Work the caller did earlier in that transaction is undone as well.
                 intNumRows = 0

@@ -128,7 +128,7 @@ Public Class ApprovalMessageDC
                     objDA.Fill(LoadProxy)
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     ' Only users in the Windows built-in Administrators role get the LogNoPrompt
                     ' entry. ErrorDatabase.LogException below runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -248,7 +248,7 @@ Public Class ApprovalMessageDC
                     objDA.Fill(LoadProxy)
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -374,7 +374,7 @@ Public Class ApprovalMessageDC
                     objTran = Nothing
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -533,7 +533,7 @@ Public Class ApprovalMessageDC
                     objTran = Nothing
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -724,7 +724,7 @@ Public Class ApprovalMessageDC
                     ' Reached only when all four reads returned without throwing.
                     objTran.Commit()
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -973,7 +973,7 @@ Public Class ApprovalMessageDC
                     End With
                     objTran.Commit()
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1206,7 +1206,7 @@ Public Class ApprovalMessageDC
                     End With
                     objTran.Commit()
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1424,7 +1424,7 @@ Public Class ApprovalMessageDC
                     objTran = Nothing
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1616,7 +1616,7 @@ Public Class ApprovalMessageDC
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1734,7 +1734,7 @@ Public Class ApprovalMessageDC
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1854,7 +1854,7 @@ Public Class ApprovalMessageDC
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1989,7 +1989,7 @@ Public Class ApprovalMessageDC
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If

@@ -450,7 +450,7 @@ Public Class CargoDC
                     daDatabase.Fill(dsData)
                     cmdDatabase = Nothing
                     cnnDatabase.Close()
-                Catch err As SqlClient.SqlException
+                Catch err As MySql.Data.MySqlClient.MySqlException
                     ' The extra LogNoPrompt entry is written only when the current Windows
                     ' user is in the Administrators role. LogException below runs for every
                     ' user.
@@ -589,7 +589,7 @@ Public Class CargoDC
                     End With
                     cmdDatabase = Nothing
                     cnnDatabase.Close()
-                Catch err As SqlClient.SqlException
+                Catch err As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(err)
                     End If
@@ -703,7 +703,7 @@ Public Class CargoDC
             ' Releasing the reference here does not affect the caller's transaction or
             ' connection.
             cmdDatabase = Nothing
-        Catch err As SqlClient.SqlException
+        Catch err As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
@@ -834,7 +834,7 @@ Public Class CargoDC
                     daDatabase.Fill(dsData)
                     cmdDatabase = Nothing
                     cnnDatabase.Close()
-                Catch err As SqlClient.SqlException
+                Catch err As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(err)
                     End If
@@ -1034,7 +1034,7 @@ Public Class CargoDC
             ' transaction needs.
             daDatabase.Fill(dsData)
             cmdDatabase = Nothing
-        Catch err As SqlClient.SqlException
+        Catch err As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
@@ -1486,7 +1486,7 @@ Public Class CargoDC
                     End With
                     cmdDatabase = Nothing
                     cnnDatabase.Close()
-                Catch err As SqlClient.SqlException
+                Catch err As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(err)
                     End If
@@ -1900,7 +1900,7 @@ Public Class CargoDC
                 .ExecuteNonQuery()
             End With
             cmdDatabase = Nothing
-        Catch err As SqlClient.SqlException
+        Catch err As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
@@ -2356,7 +2356,7 @@ Public Class CargoDC
                     End With
                     cmdDatabase = Nothing
                     cnnDatabase.Close()
-                Catch err As SqlClient.SqlException
+                Catch err As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(err)
                     End If
@@ -2701,7 +2701,7 @@ Public Class CargoDC
                 .ExecuteNonQuery()
             End With
             cmdDatabase = Nothing
-        Catch err As SqlClient.SqlException
+        Catch err As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If

@@ -538,7 +538,7 @@ Public Class CargoTransportEquipmentDC
                     End With
                     cmdMySQL = Nothing
                     objMySQLConnection.Close()
-                Catch exSQLMySQL As SqlException
+                Catch exSQLMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(exSQLMySQL)
                     End If
@@ -643,7 +643,7 @@ Public Class CargoTransportEquipmentDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch exSQL As SqlException
+        Catch exSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
@@ -757,7 +757,7 @@ Public Class CargoTransportEquipmentDC
                     End With
                     cmdMySQL = Nothing
                     objMySQLConnection.Close()
-                Catch exSQLMySQL As SqlException
+                Catch exSQLMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(exSQLMySQL)
                     End If
@@ -852,7 +852,7 @@ Public Class CargoTransportEquipmentDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch exSQL As SqlException
+        Catch exSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
@@ -1421,7 +1421,7 @@ Public Class CargoTransportEquipmentDC
             End With
             daMySQL.Fill(dstCargoTransportEquipment)
             cmdMySQL = Nothing
-        Catch exSQL As SqlException
+        Catch exSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
@@ -1603,7 +1603,7 @@ Public Class CargoTransportEquipmentDC
                     End With
                     cmdMySQL = Nothing
                     objMySQLConnection.Close()
-                Catch exSQLMySQL As SqlException
+                Catch exSQLMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(exSQLMySQL)
                     End If
@@ -1837,7 +1837,7 @@ Public Class CargoTransportEquipmentDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch exSQL As SqlException
+        Catch exSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
@@ -2093,7 +2093,7 @@ Public Class CargoTransportEquipmentDC
                             trMySQLTransaction.Rollback()
                             intNumRows = 0
                         End If
-                    Catch exSQLMySQL As SqlException
+                    Catch exSQLMySQL As MySqlException
                         intNumRows = 0
                         trMySQLTransaction.Rollback()
                         strErrorMessage = exSQLMySQL.Message
@@ -2279,7 +2279,7 @@ Public Class CargoTransportEquipmentDC
                     tr.Rollback()
                     intNumRows = 0
                 End If
-            Catch exSQLMySQL As SqlException
+            Catch exSQLMySQL As MySqlException
                 intNumRows = 0
                 ' The caller's transaction is rolled back here as well, so any earlier work
                 ' the caller did under tr is undone with it.
@@ -2491,7 +2491,7 @@ Public Class CargoTransportEquipmentDC
                     End With
                     cmdMySQL = Nothing
                     objMySQLConnection.Close()
-                Catch exSQLMySQL As SqlException
+                Catch exSQLMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(exSQLMySQL)
                     End If
@@ -2677,7 +2677,7 @@ Public Class CargoTransportEquipmentDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch exSQL As SqlException
+        Catch exSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
@@ -2888,7 +2888,7 @@ Public Class CargoTransportEquipmentDC
                             trMySQLTransaction.Rollback()
                             intNumRows = 0
                         End If
-                    Catch exSQLMySQL As SqlException
+                    Catch exSQLMySQL As MySqlException
                         intNumRows = 0
                         trMySQLTransaction.Rollback()
                         strErrorMessage = exSQLMySQL.Message
@@ -3062,7 +3062,7 @@ Public Class CargoTransportEquipmentDC
                     tr.Rollback()
                     intNumRows = 0
                 End If
-            Catch exSQLMySQL As SqlException
+            Catch exSQLMySQL As MySqlException
                 intNumRows = 0
                 tr.Rollback()
                 strErrorMessage = exSQLMySQL.Message

@@ -346,7 +346,7 @@ Public Class CertificateDC
                 cmd = Nothing
                 conn.Close()
 
-            Catch ex As SqlClient.SqlException
+            Catch ex As MySqlException
                 ' LogNoPrompt runs only when the current Windows user is in the built-in
                 ' Administrators role. ErrorDatabase.LogException below runs for every user.
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -496,7 +496,7 @@ Public Class CertificateDC
                 cmd = Nothing
                 conn.Close()
 
-            Catch ex As SqlClient.SqlException
+            Catch ex As MySqlException
                 'log the exception
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -627,7 +627,7 @@ Public Class CertificateDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySqlException
             'log the exception
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -801,7 +801,7 @@ Public Class CertificateDC
                 adp.Fill(data)
                 cmd = Nothing
                 conn.Close()
-            Catch ex As SqlClient.SqlException
+            Catch ex As MySqlException
                 'log the exception
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -1684,7 +1684,7 @@ Public Class CertificateDC
                 cmd = Nothing
                 conn.Close()
 
-            Catch ex As SqlClient.SqlException
+            Catch ex As MySqlException
                 'log the exception
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -1928,7 +1928,7 @@ Public Class CertificateDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySqlException
             'log the exception
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -2251,7 +2251,7 @@ Public Class CertificateDC
                 cmd = Nothing
                 conn.Close()
 
-            Catch ex As SqlClient.SqlException
+            Catch ex As MySqlException
                 'log the exception
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -2466,7 +2466,7 @@ Public Class CertificateDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySqlException
             'log the exception
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)

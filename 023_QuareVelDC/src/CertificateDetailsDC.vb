@@ -251,7 +251,7 @@ Public Class CertificateDetailsDC
                     adpCertificateDetails.Fill(dsCertificateDetails)
                     cmCertificateDetails = Nothing
                     cnCertificateDetails.Close()
-                Catch excSQL As SqlClient.SqlException
+                Catch excSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(excSQL)
                     End If
@@ -369,7 +369,7 @@ Public Class CertificateDetailsDC
                     End With
                     cmCertificateDetails = Nothing
                     cnCertificateDetails.Close()
-                Catch excSQL As SqlClient.SqlException
+                Catch excSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(excSQL)
                     End If
@@ -467,7 +467,7 @@ Public Class CertificateDetailsDC
                 .ExecuteNonQuery()
             End With
             cmCertificateDetails = Nothing
-        Catch excSQL As System.Data.SqlClient.SqlException
+        Catch excSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
@@ -573,7 +573,7 @@ Public Class CertificateDetailsDC
                     End With
                     cmCertificateDetails = Nothing
                     cnCertificateDetails.Close()
-                Catch excSQL As SqlClient.SqlException
+                Catch excSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(excSQL)
                     End If
@@ -665,7 +665,7 @@ Public Class CertificateDetailsDC
                 .ExecuteNonQuery()
             End With
             cmCertificateDetails = Nothing
-        Catch excSQL As System.Data.SqlClient.SqlException
+        Catch excSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
@@ -779,7 +779,7 @@ Public Class CertificateDetailsDC
                     adpCertificateDetails.Fill(dsCertificateDetails)
                     cmCertificateDetails = Nothing
                     cnCertificateDetails.Close()
-                Catch excSQL As SqlClient.SqlException
+                Catch excSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(excSQL)
                     End If
@@ -935,7 +935,7 @@ Public Class CertificateDetailsDC
                 End With
             End If
             dsCertificateDetails = Nothing
-        Catch excSQL As System.Data.SqlClient.SqlException
+        Catch excSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
@@ -1101,7 +1101,7 @@ Public Class CertificateDetailsDC
                     adpCertificateDetails.Fill(dsCertificateDetails)
                     cmCertificateDetails = Nothing
                     cnCertificateDetails.Close()
-                Catch excSQL As SqlClient.SqlException
+                Catch excSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(excSQL)
                     End If
@@ -1199,7 +1199,7 @@ Public Class CertificateDetailsDC
             End With
             adpCertificateDetails.Fill(dsCertificateDetails)
             cmCertificateDetails = Nothing
-        Catch excSQL As System.Data.SqlClient.SqlException
+        Catch excSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
@@ -1343,7 +1343,7 @@ Public Class CertificateDetailsDC
                     End With
                     cmCertificateDetails = Nothing
                     cnCertificateDetails.Close()
-                Catch excSQL As SqlClient.SqlException
+                Catch excSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(excSQL)
                     End If
@@ -1488,7 +1488,7 @@ Public Class CertificateDetailsDC
                 .ExecuteNonQuery()
             End With
             cmCertificateDetails = Nothing
-        Catch excSQL As System.Data.SqlClient.SqlException
+        Catch excSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
@@ -1679,7 +1679,7 @@ Public Class CertificateDetailsDC
                             tr.Rollback()
                             iRows = 0
                         End If
-                    Catch excSQL As SqlClient.SqlException
+                    Catch excSQL As MySql.Data.MySqlClient.MySqlException
                         ' A failure here rolls back any inserts this call already ran. tr is still
                         ' Nothing when Open failed, so the rollback is guarded.
                         iRows = 0
@@ -1873,7 +1873,7 @@ Public Class CertificateDetailsDC
                     tr.Rollback()
                     iRows = 0
                 End If
-            Catch excSQL As System.Data.SqlClient.SqlException
+            Catch excSQL As MySql.Data.MySqlClient.MySqlException
                 iRows = 0
                 ' Rolls back everything in the caller's transaction, not only the rows of this
                 ' call. The caller must not commit or roll back tr again after this path.
@@ -2073,7 +2073,7 @@ Public Class CertificateDetailsDC
                     End With
                     cmCertificateDetails = Nothing
                     cnCertificateDetails.Close()
-                Catch excSQL As SqlClient.SqlException
+                Catch excSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(excSQL)
                     End If
@@ -2222,7 +2222,7 @@ Public Class CertificateDetailsDC
                 .ExecuteNonQuery()
             End With
             cmCertificateDetails = Nothing
-        Catch excSQL As System.Data.SqlClient.SqlException
+        Catch excSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
@@ -2399,7 +2399,7 @@ Public Class CertificateDetailsDC
                             tr.Rollback()
                             iRows = 0
                         End If
-                    Catch excSQL As SqlClient.SqlException
+                    Catch excSQL As MySql.Data.MySqlClient.MySqlException
                         iRows = 0
                         If Not tr Is Nothing Then tr.Rollback()
                         strErrorMessage = excSQL.Message
@@ -2569,7 +2569,7 @@ Public Class CertificateDetailsDC
                     tr.Rollback()
                     iRows = 0
                 End If
-            Catch excSQL As System.Data.SqlClient.SqlException
+            Catch excSQL As MySql.Data.MySqlClient.MySqlException
                 iRows = 0
                 tr.Rollback()
                 strErrorMessage = excSQL.Message

@@ -250,7 +250,7 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             sqlDA.Fill(dsCertificateDetailsOthers)
             sqlComm = Nothing
             sqlConn.Close()
-        Catch odbcExcept As SqlException
+        Catch odbcExcept As MySqlException
             ' The detailed log without a prompt is written only when the Windows user is in the
             ' built-in Administrators role. ErrorDatabase.LogException below runs for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -370,7 +370,7 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch odbcExcept As SqlException
+        Catch odbcExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(odbcExcept)
             End If
@@ -477,7 +477,7 @@ Sub Delete(tr As MySqlTransaction, _
             .ExecuteNonQuery()
         End With
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As MySqlException
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
@@ -556,7 +556,7 @@ Sub Delete(tr As SQLiteTransaction, _
             .ExecuteNonQuery()
         End With
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As SQLiteException
         MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details Others")
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -595,7 +595,7 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch odbcExcept As SqlException
+        Catch odbcExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(odbcExcept)
             End If
@@ -695,7 +695,7 @@ Sub DeleteRecords(tr As MySqlTransaction, _
             .ExecuteNonQuery()
         End With
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As MySqlException
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
@@ -767,7 +767,7 @@ Sub DeleteRecords(tr As SQLiteTransaction, _
             .ExecuteNonQuery()
         End With
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As SQLiteException
         MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details Others")
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -816,7 +816,7 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             sqlDA.Fill(dsCertificateDetailsOthers)
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
             End If
@@ -965,7 +965,7 @@ Function Load(ByVal tr As MySqlTransaction, _
         End With
         sqlDA.Fill(dsCertificateDetailsOthers)
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As MySqlException
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
@@ -1099,7 +1099,7 @@ Function Load(ByVal tr As SQLiteTransaction, _
         End With
         sqlDA.Fill(dsCertificateDetailsOthers)
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As SQLiteException
         MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Load Certificate Details Others")
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -1166,7 +1166,7 @@ Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, 
             sqlDA.Fill(dsCertificateDetailsOthers)
             sqlComm = Nothing
             sqlConn.Close()
-        Catch odbcExcept As SqlException
+        Catch odbcExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(odbcExcept)
             End If
@@ -1278,7 +1278,7 @@ Function LoadRecords(ByVal tr As MySqlTransaction, _
         End With
         sqlDA.Fill(dsCertificateDetailsOthers)
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As MySqlException
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
@@ -1435,7 +1435,7 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                     sqlTrans.Rollback()
                     intRecordsAffected = 0
                 End If
-            Catch excpSQL As SqlException
+            Catch excpSQL As MySqlException
                 intRecordsAffected = 0
                 sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
@@ -1618,7 +1618,7 @@ Function SaveRecords(ByVal tr As MySqlTransaction, ByVal dsCertificateDetailsOth
                 tr.Rollback()
                 intRecordsAffected = 0
             End If
-        Catch excpSQL As SqlException
+        Catch excpSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
             End If
@@ -1795,7 +1795,7 @@ Sub Save(ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsO
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch odbcExcept As SqlException
+        Catch odbcExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(odbcExcept)
             End If
@@ -1930,7 +1930,7 @@ Sub Save(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Struct
             .ExecuteNonQuery()
         End With
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As MySqlException
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
@@ -2091,7 +2091,7 @@ Sub Update(ByVal sCertificateDetailsOthers As Structures.structCertificateDetail
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch odbcExcept As SqlException
+        Catch odbcExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(odbcExcept)
             End If
@@ -2223,7 +2223,7 @@ Sub Update(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Stru
             .ExecuteNonQuery()
         End With
         sqlComm = Nothing
-    Catch excpSQL As SqlException
+    Catch excpSQL As MySqlException
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
@@ -2387,7 +2387,7 @@ Function UpdateRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJob
                     sqlTrans.Rollback()
                     intRecordsAffected = 0
                 End If
-            Catch excpSQL As SqlException
+            Catch excpSQL As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
                 End If
@@ -2557,7 +2557,7 @@ Function UpdateRecords(ByVal tr As MySqlTransaction, ByVal dsCertificateDetailsO
                 tr.Rollback()
                 intRecordsAffected = 0
             End If
-        Catch excpSQL As SqlException
+        Catch excpSQL As MySqlException
             ' The caller's transaction is rolled back before logging, so it is already finished by
             ' the time the message is returned.
             intRecordsAffected = 0

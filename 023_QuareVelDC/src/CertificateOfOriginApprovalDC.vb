@@ -125,7 +125,7 @@ Public Class CertificateOfOriginApprovalDC
                     dAdpt.Fill(LoadProxy)
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -274,7 +274,7 @@ Public Class CertificateOfOriginApprovalDC
                     dAdpt.Fill(LoadProxy)
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -981,7 +981,7 @@ Public Class CertificateOfOriginApprovalDC
                     trans = Nothing
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -1159,7 +1159,7 @@ Public Class CertificateOfOriginApprovalDC
                     trans = Nothing
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -1397,7 +1397,7 @@ Public Class CertificateOfOriginApprovalDC
 
                     trans.Commit()
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -1703,7 +1703,7 @@ Public Class CertificateOfOriginApprovalDC
 
                     trans.Commit()
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -1975,7 +1975,7 @@ Public Class CertificateOfOriginApprovalDC
                     trans = Nothing
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -2192,7 +2192,7 @@ Public Class CertificateOfOriginApprovalDC
                     trans = Nothing
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -2422,7 +2422,7 @@ Public Class CertificateOfOriginApprovalDC
                     trans = Nothing
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -2629,7 +2629,7 @@ Public Class CertificateOfOriginApprovalDC
                     dAdpt.Fill(LoadRecords)
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -2777,7 +2777,7 @@ Public Class CertificateOfOriginApprovalDC
                     dAdpt.Fill(LoadRecords)
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------
@@ -2933,7 +2933,7 @@ Public Class CertificateOfOriginApprovalDC
                     dAdpt.Fill(LoadRecords)
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     '----------------------------
                     'Log error
                     '----------------------------

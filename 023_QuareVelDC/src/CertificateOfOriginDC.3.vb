@@ -141,7 +141,7 @@ Partial Public Class CertificateOfOriginDC
                     cmdPCS = Nothing
                     conPCS.Close()
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     ' The extra log entry without a prompt is made only for users in the Windows
                     ' Administrators role. The next line logs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -556,7 +556,7 @@ Partial Public Class CertificateOfOriginDC
                     cmdPCS = Nothing
                     conPCS.Close()
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If

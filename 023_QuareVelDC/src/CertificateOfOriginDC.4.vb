@@ -164,7 +164,7 @@ Partial Public Class CertificateOfOriginDC
                     myCmd = Nothing
                     myConn.Close()
 
-                Catch mySQLEx As SqlClient.SqlException
+                Catch mySQLEx As MySqlException
                     'log error
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         ' LogNoPrompt runs only when the Windows user is an administrator.

@@ -135,7 +135,7 @@ Public Class ErrorMessageDC
                 cmdMessage = Nothing
                 cnMessage.Close()
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -295,7 +295,7 @@ Public Class ErrorMessageDC
                 cmdMessage = Nothing
                 cnMessage.Close()
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -432,7 +432,7 @@ Public Class ErrorMessageDC
                 tnMessage = Nothing
                 cmdMessage = Nothing
                 cnMessage.Close()
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
 
                 'Log only if error is not handled in Business Layer in Routine
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
@@ -628,7 +628,7 @@ Public Class ErrorMessageDC
                 tnMessage = Nothing
                 cmdMessage = Nothing
                 cnMessage.Close()
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -919,7 +919,7 @@ Public Class ErrorMessageDC
                 cnMessage.Close()
 
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -1338,7 +1338,7 @@ Public Class ErrorMessageDC
                 cnMessage.Close()
 
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -1683,7 +1683,7 @@ Public Class ErrorMessageDC
                 tnMessage = Nothing
                 cmdMessage = Nothing
                 cnMessage.Close()
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -1915,7 +1915,7 @@ Public Class ErrorMessageDC
                 tnMessage = Nothing
                 cmdMessage = Nothing
                 cnMessage.Close()
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -2200,7 +2200,7 @@ Public Class ErrorMessageDC
                 tnMessage = Nothing
                 cmdMessage = Nothing
                 cnMessage.Close()
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -2458,7 +2458,7 @@ Public Class ErrorMessageDC
                 cmdMessage = Nothing
                 cnMessage.Close()
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -2606,7 +2606,7 @@ Public Class ErrorMessageDC
                 cmdMessage = Nothing
                 cnMessage.Close()
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine
@@ -2761,7 +2761,7 @@ Public Class ErrorMessageDC
                 cmdMessage = Nothing
                 cnMessage.Close()
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySql.Data.MySqlClient.MySqlException
                 'Depending on your application you could perform some logic here.
                 'For example, if you wanted to continue some processing in case of deadlock.
                 'Log only if error is not handled in Business Layer in Routine

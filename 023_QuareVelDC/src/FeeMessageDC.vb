@@ -152,7 +152,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch y As SqlClient.SqlException
+            Catch y As MySqlException
 
                 ' The extra LogNoPrompt entry is written only for users in the Administrators
                 ' role. ErrorDatabase.LogException below runs for every user.
@@ -333,7 +333,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch x As System.Data.SqlClient.SqlException
+            Catch x As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(x)
@@ -565,7 +565,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch x As System.Data.SqlClient.SqlException
+            Catch x As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(x)
@@ -807,7 +807,7 @@ Public Class FeeMessageDC
                 mySqlTransaction.Commit() '******** Commit Transaction ********
                 mySqlConnection.Close()
 
-            Catch x As SqlClient.SqlException
+            Catch x As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(x)
@@ -1089,7 +1089,7 @@ Public Class FeeMessageDC
                 mySqlTransaction.Commit() '******** Commit Transaction ********
                 mySqlConnection.Close()
 
-            Catch x As SqlClient.SqlException
+            Catch x As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(x)
@@ -1362,7 +1362,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch x As System.Data.SqlClient.SqlException
+            Catch x As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(x)
@@ -1615,7 +1615,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch x As System.Data.SqlClient.SqlException
+            Catch x As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(x)
@@ -1845,7 +1845,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch y As SqlClient.SqlException
+            Catch y As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(y)
@@ -2014,7 +2014,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch y As SqlClient.SqlException
+            Catch y As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(y)
@@ -2196,7 +2196,7 @@ Public Class FeeMessageDC
                 myCommand = Nothing
                 mySqlConnection.Close()
 
-            Catch y As SqlClient.SqlException
+            Catch y As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(y)

@@ -331,7 +331,7 @@ Public Class FeeMessageDetailDC
                 dataAdapter.Fill(ds)
                 comm = Nothing
                 dbConn.Close()
-            Catch SQLexcept As SqlException
+            Catch SQLexcept As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
                 LogException(SQLexcept)
             Catch ex As Exception
@@ -444,7 +444,7 @@ Public Class FeeMessageDetailDC
                 End With
                 comm = Nothing
                 dbConn.Close()
-            Catch SQLexcept As SqlException
+            Catch SQLexcept As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
                 LogException(SQLexcept)
             Catch ex As Exception
@@ -543,7 +543,7 @@ Public Class FeeMessageDetailDC
                 .ExecuteNonQuery()
             End With
             comm = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
         Catch ex As Exception
@@ -648,7 +648,7 @@ Public Class FeeMessageDetailDC
                 dataAdapter.Fill(ds)
                 comm = Nothing
                 dbConn.Close()
-            Catch SQLexcept As SqlException
+            Catch SQLexcept As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
                 LogException(SQLexcept)
             Catch ex As Exception
@@ -774,7 +774,7 @@ Public Class FeeMessageDetailDC
             End With
             dataAdapter.Fill(ds)
             comm = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
         Catch ex As Exception
@@ -972,7 +972,7 @@ Public Class FeeMessageDetailDC
                 End With
                 comm = Nothing
                 dbConn.Close()
-            Catch SQLexcept As SqlException
+            Catch SQLexcept As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
                 LogException(SQLexcept)
             Catch ex As Exception
@@ -1132,7 +1132,7 @@ Public Class FeeMessageDetailDC
                 .ExecuteNonQuery()
             End With
             comm = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
         Catch ex As Exception
@@ -1332,7 +1332,7 @@ Public Class FeeMessageDetailDC
                 End With
                 comm = Nothing
                 dbConn.Close()
-            Catch SQLexcept As SqlException
+            Catch SQLexcept As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
                 LogException(SQLexcept)
             Catch ex As Exception
@@ -1493,7 +1493,7 @@ Public Class FeeMessageDetailDC
                 .ExecuteNonQuery()
             End With
             comm = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
         Catch ex As Exception

@@ -170,7 +170,7 @@ Partial Public Class HeaderDC
                 .ExecuteNonQuery()
             End With
             cmdSQL = Nothing
-        Catch eXp As SqlClient.SqlException
+        Catch eXp As MySqlException
             ' The extra LogNoPrompt entry is written only when the current Windows user is in the
             ' Administrators role. ErrorDatabase.LogException runs in every case.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -340,7 +340,7 @@ Partial Public Class HeaderDC
                 .ExecuteNonQuery()
             End With
             cmdSQL = Nothing
-        Catch eXp As SqlClient.SqlException
+        Catch eXp As MySqlException
             ' Role-based extra logging, the same as in the first overload. Errors are still always
             ' sent to ErrorDatabase.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -34,7 +34,7 @@ Partial Public Class HeaderDC
             End With
             objAdapter.Fill(dsTemp)
             objCmd = Nothing
-        Catch SQLExcept As System.Data.SqlClient.SqlException
+        Catch SQLExcept As MySql.Data.MySqlClient.MySqlException
             ' Only administrators get the prompt-free local log entry. LogException below records
             ' every caught SQL Server error regardless of role.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -165,7 +165,7 @@ Partial Public Class HeaderDC
             End With
             objAdapter.Fill(dsTemp)
             objCmd = Nothing
-        Catch SQLExcept As System.Data.SqlClient.SqlException
+        Catch SQLExcept As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If

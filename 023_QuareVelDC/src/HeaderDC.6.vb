@@ -207,7 +207,7 @@ Partial Public Class HeaderDC
 
                     mySQLConnection.Close()
 
-                Catch sqlEx As SqlException
+                Catch sqlEx As MySql.Data.MySqlClient.MySqlException
                     ' The extra log entry is only for administrators. ErrorDatabase gets the
                     ' exception either way.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

@@ -168,7 +168,7 @@ Partial Public Class HeaderDC
                 .ExecuteNonQuery()
             End With
             sqlComm = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             ' The extra event log entry is written only when the Windows user is in the local
             ' Administrators role. ErrorDatabase.LogException below runs for every user. This
             ' handler logs and does not rethrow, so the caller sees a normal return.

@@ -228,7 +228,7 @@ Partial Public Class HeaderDC
 
                     connMySQL.Close()
 
-                Catch SQLExcep As SqlClient.SqlException
+                Catch SQLExcep As MySql.Data.MySqlClient.MySqlException
                     ' In this branch the error is only logged, and no message box is shown to the
                     ' user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -181,7 +181,7 @@ Partial Public Class HeaderDC
                     End With
                     mcmd = Nothing
                     cnn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception

@@ -676,7 +676,7 @@ Partial Public Class HeaderDC
                     ' result into dd.
                     mySQLCmd = Nothing
                     mySQLConn.Close()
-                Catch exSQL As SqlException
+                Catch exSQL As MySqlException
 
                     ' Administrators get an extra log entry without a prompt. ErrorDatabase
                     ' logs the exception for every user.

@@ -310,7 +310,7 @@ Public Class HeaderRemarksDC
                     cmdToExecute = Nothing
                     cnToDatabase.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     ' Only users in the Windows Administrators role get the extra LogNoPrompt
                     ' record. ErrorDatabase.LogException runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
@@ -447,7 +447,7 @@ Public Class HeaderRemarksDC
                     cmdToExecute = Nothing
                     cnToDatabase.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
                 Catch ex As Exception
@@ -568,7 +568,7 @@ Public Class HeaderRemarksDC
 
             cmdToExecute = Nothing
 
-        Catch myException As SqlClient.SqlException
+        Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
         Catch ex As Exception
@@ -709,7 +709,7 @@ Public Class HeaderRemarksDC
                     cmdToExecute = Nothing
                     cnToDatabase.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
                 Catch ex As Exception
@@ -821,7 +821,7 @@ Public Class HeaderRemarksDC
 
             cmdToExecute = Nothing
 
-        Catch myException As SqlClient.SqlException
+        Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
         Catch ex As Exception
@@ -959,7 +959,7 @@ Public Class HeaderRemarksDC
                     cmdToExecute = Nothing
                     cnToDatabase.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
                 Catch ex As Exception
@@ -1117,7 +1117,7 @@ Public Class HeaderRemarksDC
             daToDataset.Fill(dsItem)
             cmdToExecute = Nothing
 
-        Catch myException As SqlClient.SqlException
+        Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
         Catch ex As Exception
@@ -1343,7 +1343,7 @@ Public Class HeaderRemarksDC
                     cmdToExecute = Nothing
                     cnToDatabase.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
                 Catch ex As Exception
@@ -1467,7 +1467,7 @@ Public Class HeaderRemarksDC
             daToDataset.Fill(dsItem)
             cmdToExecute = Nothing
 
-        Catch myException As SqlClient.SqlException
+        Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
         Catch ex As Exception
@@ -1640,7 +1640,7 @@ Public Class HeaderRemarksDC
                     cmdToExecute = Nothing
                     cnToDatabase.Close()
 
-                Catch mySQLEx As SqlClient.SqlException
+                Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                     ErrorDatabase.LogException(mySQLEx)
                 Catch ex As Exception
@@ -1796,7 +1796,7 @@ Public Class HeaderRemarksDC
 
             cmdToExecute = Nothing
 
-        Catch mySQLEx As SqlClient.SqlException
+        Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
         Catch ex As Exception
@@ -2013,7 +2013,7 @@ Public Class HeaderRemarksDC
                             trToSQL.Commit()
                         End If
 
-                    Catch mySQLEx As SqlClient.SqlException
+                    Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                         intInsItem = 0
                         trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
@@ -2242,7 +2242,7 @@ Public Class HeaderRemarksDC
                     intInsItem = 0
                 End If
 
-            Catch mySQLEx As SqlClient.SqlException
+            Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                 intInsItem = 0
                 tr.Rollback()
                 strErrorMessage = mySQLEx.Message
@@ -2471,7 +2471,7 @@ Public Class HeaderRemarksDC
                     cmdToExecute = Nothing
                     cnToDatabase.Close()
 
-                Catch mySQLEx As SqlClient.SqlException
+                Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                     ErrorDatabase.LogException(mySQLEx)
                 Catch ex As Exception
@@ -2627,7 +2627,7 @@ Public Class HeaderRemarksDC
 
             cmdToExecute = Nothing
 
-        Catch mySQLEx As SqlClient.SqlException
+        Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
         Catch ex As Exception
@@ -2837,7 +2837,7 @@ Public Class HeaderRemarksDC
                             trToSQL.Commit()
                         End If
 
-                    Catch mySQLEx As SqlClient.SqlException
+                    Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                         intInsItem = 0
                         trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
@@ -3059,7 +3059,7 @@ Public Class HeaderRemarksDC
                     intInsItem = 0
                 End If
 
-            Catch mySQLEx As SqlClient.SqlException
+            Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                 intInsItem = 0
                 tr.Rollback()
                 strErrorMessage = mySQLEx.Message

@@ -235,7 +235,7 @@ Partial Public Class InNonPaymentDC
                     ' after Rollback.
                     cnnConnection.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If

@@ -65,7 +65,7 @@ Partial Public Class InNonPaymentDC
                     da.Fill(dsData)
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -210,7 +210,7 @@ Partial Public Class InNonPaymentDC
                     da.Fill(dsData)
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -348,7 +348,7 @@ Partial Public Class InNonPaymentDC
                     da.Fill(dsData)
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If

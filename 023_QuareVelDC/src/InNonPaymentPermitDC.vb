@@ -918,7 +918,7 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans = Nothing
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlExcept As SqlException
+                Catch SqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
@@ -1076,7 +1076,7 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans = Nothing
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlExcept As SqlException
+                Catch SqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
@@ -1235,7 +1235,7 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans.Commit()
                     MySqlConn.Close()
 
-                Catch SqlExcept As SqlException
+                Catch SqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
@@ -1379,7 +1379,7 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans.Commit()
                     MySqlConn.Close()
 
-                Catch SqlExcept As SqlException
+                Catch SqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
@@ -1528,7 +1528,7 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans = Nothing
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlExcept As SqlException
+                Catch SqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
@@ -1698,7 +1698,7 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans = Nothing
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlExcept As SqlException
+                Catch SqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
@@ -1888,7 +1888,7 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans = Nothing
                     MySqlCmd = Nothing
                     MySqlConn.Close()
-                Catch SqlExcept As SqlException
+                Catch SqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
@@ -2062,7 +2062,7 @@ Public Class InNonPaymentPermitDC
                     MySqlDap.Fill(dsInNonPaymentPermit)
                     MySqlcmd = Nothing
                     MySqlConn.Close()
-                Catch MySqlExcept As SqlException
+                Catch MySqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(MySqlExcept)
                     End If
@@ -2171,7 +2171,7 @@ Public Class InNonPaymentPermitDC
                     MySqlDap.Fill(dsInNonPaymentPermit)
                     MySqlcmd = Nothing
                     MySqlConn.Close()
-                Catch MySqlExcept As SqlException
+                Catch MySqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(MySqlExcept)
                     End If
@@ -2301,7 +2301,7 @@ Public Class InNonPaymentPermitDC
                     MySqlDap.Fill(dsInNonPaymentPermit)
                     MySqlcmd = Nothing
                     MySqlConn.Close()
-                Catch MySqlExcept As SqlException
+                Catch MySqlExcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(MySqlExcept)
                     End If

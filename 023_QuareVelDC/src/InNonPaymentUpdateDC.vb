@@ -129,7 +129,7 @@ Public Class InNonPaymentUpdateDC
                     objDataAdapter.Fill(dsHeader)
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -246,7 +246,7 @@ Public Class InNonPaymentUpdateDC
                     objDataAdapter.Fill(dsHeader)
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -381,7 +381,7 @@ Public Class InNonPaymentUpdateDC
                     trans = Nothing
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -564,7 +564,7 @@ Public Class InNonPaymentUpdateDC
                     trans = Nothing
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -746,7 +746,7 @@ Public Class InNonPaymentUpdateDC
                     ' connection would close with the transaction still open.
                     objTrans.Commit()
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -931,7 +931,7 @@ Public Class InNonPaymentUpdateDC
                     IHeader = Nothing
                     objTrans.Commit()
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -1115,7 +1115,7 @@ Public Class InNonPaymentUpdateDC
                     objTrans = Nothing
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -1336,7 +1336,7 @@ Public Class InNonPaymentUpdateDC
                     trans = Nothing
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -1606,7 +1606,7 @@ Public Class InNonPaymentUpdateDC
                     trans = Nothing
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -1815,7 +1815,7 @@ Public Class InNonPaymentUpdateDC
                     objDataAdapter.Fill(dsHeader)
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -1922,7 +1922,7 @@ Public Class InNonPaymentUpdateDC
                     objDataAdapter.Fill(dsHeader)
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -2049,7 +2049,7 @@ Public Class InNonPaymentUpdateDC
                     objDataAdapter.Fill(dsHeader)
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
@@ -2198,7 +2198,7 @@ Public Class InNonPaymentUpdateDC
                     objDataAdapter.Fill(dsHeader)
                     objCmdMySQL = Nothing
                     objConMySQL.Close()
-                Catch MySQLExcep As System.Data.SqlClient.SqlException
+                Catch MySQLExcep As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If

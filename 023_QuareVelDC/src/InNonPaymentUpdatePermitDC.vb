@@ -137,7 +137,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     ' Only users in the Administrator role get the LogNoPrompt call.
                     ' ErrorDatabase.LogException runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -294,7 +294,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -1178,7 +1178,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -1380,7 +1380,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -1580,7 +1580,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -1774,7 +1774,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -1978,7 +1978,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -2203,7 +2203,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -2454,7 +2454,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -2666,7 +2666,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -2807,7 +2807,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
@@ -2962,7 +2962,7 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If

@@ -92,7 +92,7 @@ Partial Public Class InPaymentDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     ' Administrators also get the exception event logged; every user's error goes
                     ' to the error database.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -150,7 +150,7 @@ Partial Public Class InPaymentDC
                     MyOleDbCommand = Nothing
 
                     MyConnection.Close()
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
                     End If

@@ -228,7 +228,7 @@ Partial Public Class InPaymentDC
                     objCmd = Nothing
 
                     oConn.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     ' Only users in the Administrator role get the extra event log entry.
                     ' ErrorDatabase.LogException runs for every user.
                     If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) = True Then

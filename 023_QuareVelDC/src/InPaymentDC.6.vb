@@ -64,7 +64,7 @@ Partial Public Class InPaymentDC
                     cmdSQL = Nothing
 
                     cnSQL.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(ex)
                     End If
@@ -191,7 +191,7 @@ Partial Public Class InPaymentDC
                     cmdSQL = Nothing
 
                     cnSQL.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(ex)
                     End If
@@ -324,7 +324,7 @@ Partial Public Class InPaymentDC
                     cmdSQL = Nothing
 
                     cnSQL.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(ex)
                     End If

@@ -215,7 +215,7 @@ Partial Public Class InPaymentDC
                     myMySqlCommand = Nothing
                     ' Close db connection
                     myDataConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     ' The local log entry is written only when the Windows user is in the
                     ' Administrator role. The database log entry on the next line is written for
                     ' every user. The exception is not rethrown, so the caller gets a DataSet with
@@ -353,7 +353,7 @@ Partial Public Class InPaymentDC
                     myMySqlCommand = Nothing
                     ' Close db connection
                     myDataConnection.Close()
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(myException)
                     ' Log into the database
                     TradEConnectDC.ErrorDatabase.LogException(myException)
@@ -565,7 +565,7 @@ Partial Public Class InPaymentDC
                     cmd = Nothing
                     'Close db connection
                     myDataConnection.Close()
-                Catch myException As System.Data.SqlClient.SqlException
+                Catch myException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(myException)
                     ' Log into the database
                     TradEConnectDC.ErrorDatabase.LogException(myException)

@@ -127,7 +127,7 @@ Public Class InPaymentPermitDC
                     ' Case Else.
                     Return dsData
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     ' The no-prompt event log entry is written only when the Windows user is
                     ' in the built-in Administrators role. The ErrorDatabase entry on the next
                     ' line is written for every user.
@@ -221,7 +221,7 @@ Public Class InPaymentPermitDC
                     cnnSqLite.Close()
                     Return dsData
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As SQLiteException
                     MessageBox.Show("In Payment - " & ex.Message, "Load In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
@@ -279,7 +279,7 @@ Public Class InPaymentPermitDC
                     cnnMySql.Close()
                     Return dsData
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     Return Nothing
@@ -986,7 +986,7 @@ Public Class InPaymentPermitDC
 
                     cnnMySql.Close()
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     TraMySql.Rollback()
@@ -1151,7 +1151,7 @@ Public Class InPaymentPermitDC
 
                     cnnMySql.Close()
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     TraMySql.Rollback()
@@ -1300,7 +1300,7 @@ Public Class InPaymentPermitDC
                     ' only ends the transaction that was opened on this connection.
                     TraMySql.Commit()
                     cnnMySql.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
@@ -1437,7 +1437,7 @@ Public Class InPaymentPermitDC
 
                     TraMySql.Commit()
                     cnnMySql.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
@@ -1579,7 +1579,7 @@ Public Class InPaymentPermitDC
 
                     cnnMySql.Close()
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     TraMySql.Rollback()
@@ -1774,7 +1774,7 @@ Public Class InPaymentPermitDC
 
                     cnnMySql.Close()
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     TraMySql.Rollback()
@@ -1983,7 +1983,7 @@ Public Class InPaymentPermitDC
 
                     cnnMySql.Close()
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     TraMySql.Rollback()
@@ -2163,7 +2163,7 @@ Public Class InPaymentPermitDC
                     cnnMySql.Close()
                     Return dsData
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     Return Nothing
@@ -2287,7 +2287,7 @@ Public Class InPaymentPermitDC
                     cnnMySql.Close()
                     Return dsData
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     Return Nothing
@@ -2421,7 +2421,7 @@ Public Class InPaymentPermitDC
                     cnnMySql.Close()
                     Return dsData
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     Return Nothing
@@ -2596,7 +2596,7 @@ Public Class InPaymentPermitDC
                     cnnMySql.Close()
                     Return dsData
 
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     Return Nothing

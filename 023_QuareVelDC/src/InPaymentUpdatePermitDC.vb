@@ -156,7 +156,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -333,7 +333,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -1932,7 +1932,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
                     ' Log exception.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -2191,7 +2191,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
                     ' Log exception.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -2446,7 +2446,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
                     ' Log exception.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -2707,7 +2707,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
                     ' Log exception.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -2978,7 +2978,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
 
                     ' Log exception.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
@@ -3274,7 +3274,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
                     ' Log exception.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -3604,7 +3604,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
                     ' Log exception.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -3880,7 +3880,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -4038,7 +4038,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)
@@ -4228,7 +4228,7 @@ Public Class InPaymentUpdatePermitDC
                     'Close database connection.
                     conn.Close()
 
-                Catch mySqlExc As SqlException
+                Catch mySqlExc As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlExc)
                     ErrorDatabase.LogException(mySqlExc)

@@ -19,8 +19,8 @@ Partial Public Class InvoiceDC : Inherits MarshalByRefObject
     ''' <summary>
     ''' Writes the edited invoice in sInvoice over the one TTEC_TED_INVOICE row matched by job
     ''' number, CR number, user ID and sequence number, on whichever engine the registry names. SQL
-    ''' Server and SQLite provider errors are shown to the user and logged instead of being thrown;
-    ''' other exceptions reach the caller.
+    ''' Server and SQLite provider errors are shown to the user and logged instead of being thrown,
+    ''' MySQL ones only logged; other exceptions reach the caller.
     ''' </summary>
     Public Sub Update(ByVal sInvoice As QuareVel.Shared.Structures.structInvoice, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IInvoice.Update
 
@@ -271,7 +271,7 @@ Partial Public Class InvoiceDC : Inherits MarshalByRefObject
                     MyCommand = Nothing
                     MyConnection.Close()
 
-                Catch exSQL As SqlException
+                Catch exSQL As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(exSQL)

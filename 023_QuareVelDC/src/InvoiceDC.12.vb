@@ -223,7 +223,7 @@ Partial Public Class InvoiceDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 ' LogNoPrompt runs only for users in the local Administrators role.
                 ' LogException below runs for every user.

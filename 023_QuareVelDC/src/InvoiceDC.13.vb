@@ -380,7 +380,7 @@ Partial Public Class InvoiceDC
                             sqlTrans.Rollback()
                             intReturnCode = 0
                         End If
-                    Catch ex As SqlException
+                    Catch ex As MySqlException
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                             CalnoRixExceptionEvent.LogNoPrompt(ex)
                         End If
@@ -597,7 +597,7 @@ Partial Public Class InvoiceDC
                     intReturnCode = 0
                 End If
 
-            Catch ex As SqlException
+            Catch ex As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                 End If

@@ -357,7 +357,7 @@ Partial Public Class InvoiceDC
 
                     mycn.Close()
 
-                Catch sqlExcept As SqlClient.SqlException
+                Catch sqlExcept As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlExcept)
@@ -502,7 +502,7 @@ Partial Public Class InvoiceDC
 
             mycm = Nothing
 
-        Catch sqlExcept As SqlClient.SqlException
+        Catch sqlExcept As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlExcept)
@@ -657,7 +657,7 @@ Partial Public Class InvoiceDC
 
                     mycn.Close()
 
-                Catch sqlExcept As SqlClient.SqlException
+                Catch sqlExcept As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlExcept)

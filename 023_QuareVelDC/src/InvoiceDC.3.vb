@@ -44,7 +44,7 @@ Partial Public Class InvoiceDC
             End With
             Command = Nothing
 
-        Catch ex As System.Data.SqlClient.SqlException
+        Catch ex As MySql.Data.MySqlClient.MySqlException
             ' Only Windows administrators get the extra LogNoPrompt entry, while
             ' ErrorDatabase.LogException runs for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
@@ -165,7 +165,7 @@ Partial Public Class InvoiceDC
                     Command = Nothing
                     Connection.Close()
 
-                Catch ex As System.Data.SqlClient.SqlException
+                Catch ex As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If

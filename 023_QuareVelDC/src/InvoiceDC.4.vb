@@ -46,7 +46,7 @@ Partial Public Class InvoiceDC
             End With
             da.Fill(ds)
             cm = Nothing
-        Catch mySqlex As SqlClient.SqlException
+        Catch mySqlex As MySqlException
             ' Administrators additionally get LogNoPrompt. Every user's error still goes to
             ' ErrorDatabase.LogException on the next line.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -208,7 +208,7 @@ Partial Public Class InvoiceDC
                     da.Fill(ds)
                     cmd = Nothing
                     conn.Close()
-                Catch sqlExcept As SqlException
+                Catch sqlExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlExcept)
                     End If
@@ -318,7 +318,7 @@ Partial Public Class InvoiceDC
             End With
             da.Fill(ds)
             cmd = Nothing
-        Catch sqlExcept As SqlException
+        Catch sqlExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlExcept)
             End If

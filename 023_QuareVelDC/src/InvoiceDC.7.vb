@@ -301,7 +301,7 @@ Partial Public Class InvoiceDC
             End With
             ' This line runs only when the insert succeeded.
             m_Command = Nothing
-        Catch objException As System.Data.SqlClient.SqlException
+        Catch objException As MySql.Data.MySqlClient.MySqlException
 
             ' Only a user in the Windows Administrator role gets the extra LogNoPrompt entry.
             ' Other users are logged only to the error database.

@@ -411,7 +411,7 @@ Partial Public Class InvoiceDC
                             intResult = 0
                         End If
 
-                    Catch sqle As SqlClient.SqlException
+                    Catch sqle As MySqlException
 
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                             CalnoRixExceptionEvent.LogNoPrompt(sqle)
@@ -426,9 +426,8 @@ Partial Public Class InvoiceDC
 
                     Catch ex As Exception
 
-                        ' MySql.Data reports errors as MySqlException, not SqlClient.SqlException,
-                        ' so MySQL failures arrive here. They are rolled back and returned in
-                        ' strErrorMessage without a message box or logging.
+                        ' Other failures are rolled back and returned in strErrorMessage without a
+                        ' message box or logging.
                         intResult = 0
                         If MysqlTrans IsNot Nothing Then MysqlTrans.Rollback()
                         strErrorMessage = ex.Message
@@ -701,7 +700,7 @@ Partial Public Class InvoiceDC
                     intResult = 0
                 End If
 
-            Catch sqle As SqlClient.SqlException
+            Catch sqle As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(sqle)

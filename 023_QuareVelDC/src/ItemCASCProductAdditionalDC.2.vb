@@ -108,7 +108,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 ' Reached only when the delete succeeded.
                 conn.Close()
 
-            Catch SqlException As SqlException
+            Catch SqlException As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(SqlException)
                 End If
@@ -241,7 +241,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 cmdMySqlCommand = Nothing
                 conn.Close()
 
-            Catch SqlException As SqlException
+            Catch SqlException As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(SqlException)
                 End If

@@ -73,7 +73,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
                     cnItem.Close()
 
-                Catch myException As SqlException
+                Catch myException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myException)
                     End If
@@ -279,7 +279,7 @@ Partial Public Class ItemCASCProductAdditionalDC
             myAdapter.Fill(odsItem)
             myCommand = Nothing
 
-        Catch myException As SqlException
+        Catch myException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(myException)
             End If

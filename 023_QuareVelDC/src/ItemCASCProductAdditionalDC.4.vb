@@ -140,7 +140,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 					adpToFill.Fill(dstRecords)
 
 					connDb.Close()
-				Catch ex As SqlException
+				Catch ex As MySqlException
 					If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
 						CalnoRixExceptionEvent.LogNoPrompt(ex)
 					End If
@@ -257,7 +257,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 				.Parameters.Add("?User_ID", strUserID)
 			End With
 			adpToFill.Fill(dstRecords)
-		Catch ex As SqlException
+		Catch ex As MySqlException
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
 				CalnoRixExceptionEvent.LogNoPrompt(ex)
 			End If
@@ -375,7 +375,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 					adpToFill.Fill(dstRecords)
 
 					connDb.Close()
-				Catch ex As SqlException
+				Catch ex As MySqlException
 					If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
 						CalnoRixExceptionEvent.LogNoPrompt(ex)
 					End If
@@ -480,7 +480,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 				.Parameters.Add("?Item_Number", intItemNumber)
 			End With
 			adpToFill.Fill(dstRecords)
-		Catch ex As SqlException
+		Catch ex As MySqlException
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
 				CalnoRixExceptionEvent.LogNoPrompt(ex)
 			End If

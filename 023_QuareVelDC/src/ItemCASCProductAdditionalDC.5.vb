@@ -170,7 +170,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     mscmdGet = Nothing
                     ' Closing the connection happens only when Fill succeeds.
                     mscnGet.Close()
-                Catch SQLex As SqlException
+                Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(SQLex)
                     End If
@@ -306,7 +306,7 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             adapter.Fill(dstTemp)
             cmdToExecute = Nothing
-        Catch SQLex As SqlException
+        Catch SQLex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(SQLex)
             End If

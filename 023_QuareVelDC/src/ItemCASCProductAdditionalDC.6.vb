@@ -126,7 +126,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     cmdInsert = Nothing
                     cnn.Close()
 
-                Catch Ex As SqlException
+                Catch Ex As MySqlException
                     ' Detailed event logging runs only when the Windows user running the
                     ' program is in the Administrators role. ErrorDatabase.LogException below
                     ' runs for every user.
@@ -386,7 +386,7 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             cmdInsert = Nothing
 
-        Catch sqlex As SqlException
+        Catch sqlex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If

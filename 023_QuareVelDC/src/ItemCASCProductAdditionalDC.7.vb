@@ -95,7 +95,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                         intRows = 0
                     End If
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     ' Only Administrators get the extra event log entry. Every user's exception
                     ' still goes to the error database on the next line.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -297,7 +297,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 intRows = 0
             End If
 
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

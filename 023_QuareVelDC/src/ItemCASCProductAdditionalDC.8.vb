@@ -113,7 +113,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     End With
                     objMySQLCommand = Nothing
                     objMySQLConnection.Close()
-                Catch odbcException As SqlException
+                Catch odbcException As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(odbcException)
                     End If
@@ -366,7 +366,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch sqlException As System.Data.SqlClient.SqlException
+        Catch sqlException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlException)
             End If

@@ -106,7 +106,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                             intReturnValue = 0
                         End If
 
-                    Catch sqlEx As SqlClient.SqlException
+                    Catch sqlEx As MySqlException
                         ' The event log entry is written only for users in the Windows
                         ' Administrators role, while ErrorDatabase.LogException runs for every
                         ' user.
@@ -365,7 +365,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     intReturnValue = 0
                 End If
 
-            Catch sqlEx As SqlClient.SqlException
+            Catch sqlEx As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
                 End If

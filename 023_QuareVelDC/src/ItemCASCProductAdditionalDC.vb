@@ -427,7 +427,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     objCmd = Nothing
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
@@ -596,7 +596,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     objCmd = Nothing
                     objConn.Close()
 
-                Catch objSQLExcept As SqlException
+                Catch objSQLExcept As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
@@ -753,7 +753,7 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
 
             objCmd = Nothing
-        Catch objSQLExcept As SqlException
+        Catch objSQLExcept As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)

@@ -81,7 +81,7 @@ Partial Public Class ItemCASCProductDC
                     objCmd = Nothing
                     Conn.Close()
 
-                Catch exDB As SqlException
+                Catch exDB As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(exDB)
                     End If
@@ -258,7 +258,7 @@ Partial Public Class ItemCASCProductDC
 
             End With
 
-        Catch exDB As SqlException
+        Catch exDB As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
@@ -424,7 +424,7 @@ Partial Public Class ItemCASCProductDC
                     objCmd = Nothing
                     Conn.Close()
 
-                Catch exDB As SqlException
+                Catch exDB As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(exDB)
                     End If
@@ -595,7 +595,7 @@ Partial Public Class ItemCASCProductDC
 
             End With
 
-        Catch exDB As SqlException
+        Catch exDB As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If

@@ -71,7 +71,7 @@ Partial Public Class ItemCASCProductDC
 					'clean up
 					cn.Close()
 
-				Catch ex As SqlClient.SqlException
+				Catch ex As MySqlException
 
 					' The event-log entry is written only when the user is an administrator.
 					' ErrorDatabase.LogException runs for every user.
@@ -310,7 +310,7 @@ Partial Public Class ItemCASCProductDC
 			' <=== destroy command object
 			cmd = Nothing
 
-		Catch ex As SqlClient.SqlException
+		Catch ex As MySqlException
 
 			If My.User.IsInRole( ApplicationServices.BuiltInRole.Administrator ) Then
 				Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )

@@ -488,7 +488,7 @@ Partial Public Class ItemCASCProductDC
             daLoadRecords.Fill(dsLoadRecords)
             cmdLoadRecords = Nothing
 
-        Catch exSQL As SqlClient.SqlException
+        Catch exSQL As MySql.Data.MySqlClient.MySqlException
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", exSQL.Number.ToString)
             If Len(mstrErrorMessage.Trim) = 0 Then

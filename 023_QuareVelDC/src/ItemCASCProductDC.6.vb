@@ -131,7 +131,7 @@ Partial Public Class ItemCASCProductDC
                     myConnection.Close()
 
 
-                Catch x As SqlException
+                Catch x As MySqlException
                     ' The extra prompt-free log is written only for Windows administrators.
                     ' LogException runs for every user.
                     If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(x)
@@ -414,7 +414,7 @@ Partial Public Class ItemCASCProductDC
 
                 .ExecuteNonQuery()
             End With
-        Catch x As SqlException
+        Catch x As MySqlException
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(x)
             LogException(x)
         Catch ex As Exception

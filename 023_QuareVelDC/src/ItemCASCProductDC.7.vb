@@ -118,7 +118,7 @@ Partial Public Class ItemCASCProductDC
               intRecsAffected = 0
             End If
 
-          Catch myException As SqlException
+          Catch myException As MySqlException
 
             ' Only administrators get the extra event log entry; ErrorDatabase logging below runs
             ' for every user.
@@ -463,7 +463,7 @@ Partial Public Class ItemCASCProductDC
           intRecsAffected = 0
         End If
 
-      Catch myException As SqlException
+      Catch myException As MySqlException
 
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
           CalnoRixExceptionEvent.LogNoPrompt(myException)

@@ -115,7 +115,7 @@ Partial Public Class ItemCASCProductDC
 
                     mysqlConn.Close()
 
-                Catch oExSQL As SqlException
+                Catch oExSQL As MySqlException
                     ' The local log entry is written only for users in the Administrators role.
                     ' The database log entry below is written for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -413,7 +413,7 @@ Partial Public Class ItemCASCProductDC
 
             End With
 
-        Catch oExSQL As SqlException
+        Catch oExSQL As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oExSQL)

@@ -332,7 +332,7 @@ Partial Public Class ItemCASCProductDC
                        pMySqlDataAdapter.Fill(dsTed)
                        pSQLCommand = Nothing
                        mConnection.Close()
-                   Catch ex As SqlException
+                   Catch ex As MySqlException
                        ' Only users in the Administrator role get the no-prompt event entry.
                        ' ErrorDatabase logs the exception for every user.
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -462,7 +462,7 @@ Partial Public Class ItemCASCProductDC
                        pSQLCommand = Nothing
                        mConnection.Close()
 
-                   Catch ex As SqlException
+                   Catch ex As MySqlException
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                        ErrorDatabase.LogException(ex)
                        pTransaction.Rollback()
@@ -622,7 +622,7 @@ Partial Public Class ItemCASCProductDC
 
 				.ExecuteNonQuery()
 			End With
-		Catch ex As SqlException
+		Catch ex As MySqlException
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
 			ErrorDatabase.LogException(ex)
 		Catch ex As Exception

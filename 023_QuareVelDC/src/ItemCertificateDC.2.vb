@@ -161,7 +161,7 @@ Partial Public Class ItemCertificateDC
                 End With
                 cmdWrite = Nothing
                 myConnection.Close()
-            Catch SQLexc As System.Data.SqlClient.SqlException
+            Catch SQLexc As MySqlException
 
                 If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
@@ -273,7 +273,7 @@ Partial Public Class ItemCertificateDC
                 .ExecuteNonQuery()
             End With
             cmdWrite = Nothing
-        Catch SQLexc As System.Data.SqlClient.SqlException
+        Catch SQLexc As MySqlException
 
             If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
@@ -399,7 +399,7 @@ Partial Public Class ItemCertificateDC
                 myDataAdapter.Fill(returnValue)
                 cmdWrite = Nothing
                 myConnection.Close()
-            Catch SQLexc As System.Data.SqlClient.SqlException
+            Catch SQLexc As MySqlException
                 If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
                 ErrorDatabase.LogException(SQLexc)

@@ -201,7 +201,7 @@ Partial Public Class ItemCertificateDC
                     ' abandon the pending transaction.
                     conn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
 
                     ' The detailed event log entry is written only for users in the Administrators
                     ' role. ErrorDatabase.LogException below runs for every user.
@@ -695,7 +695,7 @@ Partial Public Class ItemCertificateDC
             i = Nothing
             cmd = Nothing
 
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

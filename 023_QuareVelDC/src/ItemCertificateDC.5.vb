@@ -199,7 +199,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     ' of the Select.
                     Return
 
-                Catch myEx As System.Data.SqlClient.SqlException
+                Catch myEx As MySql.Data.MySqlClient.MySqlException
                     'Log this exception to the database before rollback.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEx)

@@ -525,7 +525,7 @@ Partial Public Class ItemCertificateDC
                     mysqlCmd = Nothing
 
                     mysqlConn.Close()  ' Close connection.
-                Catch mysqlExcept As SqlException
+                Catch mysqlExcept As MySqlException
                     ' Only administrators get the event-log entry. ErrorDatabase.LogException runs
                     ' for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -653,7 +653,7 @@ Partial Public Class ItemCertificateDC
                     MySQLCmd = Nothing
 
                     MySQLConn.Close()  ' Close connection.
-                Catch MySQLExcept As SqlException
+                Catch MySQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(MySQLExcept)
                     End If
@@ -772,7 +772,7 @@ Partial Public Class ItemCertificateDC
             End With
             mysqlCmd = Nothing
 
-        Catch mysqlExcept As SqlException
+        Catch mysqlExcept As MySqlException
             ' This overload shows no message box, so reporting failures to the user is left to the
             ' caller.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -75,7 +75,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     cmdUpdateMySQL = Nothing
                     conMySQL.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(myException)
@@ -239,7 +239,7 @@ Partial Public Class ItemCertificateDescriptionDC
 
             cmdUpdateTrans = Nothing
 
-        Catch myException As SqlClient.SqlException
+        Catch myException As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(myException)
@@ -407,7 +407,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     cmdUpdateMySQL = Nothing
                     conMySQL.Close()
 
-                Catch myException As SqlClient.SqlException
+                Catch myException As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(myException)
@@ -566,7 +566,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 .ExecuteNonQuery()
             End With
 
-        Catch myException As SqlClient.SqlException
+        Catch myException As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(myException)

@@ -72,7 +72,7 @@ Partial Public Class ItemCertificateDescriptionDC
 
                     cmdMySQL = Nothing
                     conMySQL.Close()
-                Catch excSQL As SqlException
+                Catch excSQL As MySqlException
                     ' LogNoPrompt runs only for a user in the local Administrators role.
                     ' ErrorDatabase.LogException runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -281,7 +281,7 @@ Partial Public Class ItemCertificateDescriptionDC
             da.Fill(dt)
 
             cmd = Nothing
-        Catch excSQL As SqlException
+        Catch excSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If

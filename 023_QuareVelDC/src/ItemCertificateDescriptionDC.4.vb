@@ -58,7 +58,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     da.Fill(ds)
                     CMD = Nothing
                     cn.Close()
-                Catch sqlex As SqlException
+                Catch sqlex As MySqlException
                     ' Only users in the local Administrators role get the extra LogNoPrompt entry.
                     ' The ErrorDatabase log on the next line is written for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
@@ -195,7 +195,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
             da.Fill(ds)
             CMD = Nothing
 
-        Catch sqlex As SqlException
+        Catch sqlex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
         Catch ex As Exception
@@ -339,7 +339,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
                     da.Fill(ds)
                     CMD = Nothing
                     cn.Close()
-                Catch sqlex As SqlException
+                Catch sqlex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
@@ -467,7 +467,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
             da.Fill(ds)
             CMD = Nothing
 
-        Catch sqlex As SqlException
+        Catch sqlex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
         Catch ex As Exception

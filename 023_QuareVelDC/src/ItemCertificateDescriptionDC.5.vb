@@ -85,7 +85,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     End With
                     msc = Nothing
                     mcn.Close()
-                Catch sqlx As SqlClient.SqlException
+                Catch sqlx As MySqlException
                     ' The prompt-free exception log runs only when the Windows user is in the
                     ' built-in Administrators role.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -275,7 +275,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 .ExecuteNonQuery()
             End With
             comm = Nothing
-        Catch sqlx As SqlClient.SqlException
+        Catch sqlx As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If

@@ -87,7 +87,7 @@ Partial Public Class ItemCertificateDescriptionDC
                             ' is reset to report nothing saved.
                             intResults = 0
                         End If
-                    Catch ex As SqlClient.SqlException
+                    Catch ex As MySql.Data.MySqlClient.MySqlException
                         ' The exception is always written to the error database. The extra log
                         ' entry is made only when the current Windows user is in the
                         ' Administrators role.
@@ -296,7 +296,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     tr.Rollback()
                     intResults = 0
                 End If
-            Catch ex As System.Data.SqlClient.SqlException
+            Catch ex As MySql.Data.MySqlClient.MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                 ErrorDatabase.LogException(ex)
                 intResults = 0

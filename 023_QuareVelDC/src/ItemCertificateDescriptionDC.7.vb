@@ -90,7 +90,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     myCmd = Nothing
                     myConn.Close()
 
-                Catch sqlEx As SqlClient.SqlException
+                Catch sqlEx As MySql.Data.MySqlClient.MySqlException
                     ' The extra event log entry is written only when the Windows user is in
                     ' the Administrators role. ErrorDatabase.LogException always runs.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -275,7 +275,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 .ExecuteNonQuery()
             End With
             myCmd = Nothing
-        Catch sqlEx As SqlClient.SqlException
+        Catch sqlEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
             End If

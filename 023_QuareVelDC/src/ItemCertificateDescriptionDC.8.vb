@@ -107,7 +107,7 @@ Partial Public Class ItemCertificateDescriptionDC
                             intRowsUpdated = 0
                         End If
 
-                    Catch ex As SqlException
+                    Catch ex As MySqlException
                         ' LogNoPrompt runs only for Windows administrators, while
                         ' ErrorDatabase.LogException runs for every user.
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -338,7 +338,7 @@ Partial Public Class ItemCertificateDescriptionDC
                     tr.Rollback()
                     intRowsUpdated = 0
                 End If
-            Catch ex As SqlException
+            Catch ex As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     LogNoPrompt(ex)
                 End If

@@ -381,7 +381,7 @@ Partial Public Class ItemCertificateDescriptionDC
 
                     objMySQLConn.Close()
 
-                Catch exMySql As SqlClient.SqlException
+                Catch exMySql As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exMySql)
                     End If
@@ -549,7 +549,7 @@ Partial Public Class ItemCertificateDescriptionDC
 
                     objMySQLConn.Close()
 
-                Catch exMySql As SqlClient.SqlException
+                Catch exMySql As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exMySql)
                     End If
@@ -709,7 +709,7 @@ Partial Public Class ItemCertificateDescriptionDC
             myCommand = Nothing
 
 
-        Catch exMySql As SqlClient.SqlException
+        Catch exMySql As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exMySql)
             End If

@@ -403,7 +403,7 @@ Partial Public Class ItemDC
             itemCert = Nothing
             intCounter = Nothing
             cmdSQL = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

@@ -371,7 +371,7 @@ Partial Public Class ItemDC
             itmCertificate = Nothing
 
             cmdToExecute = Nothing
-        Catch sqlExc As SqlException
+        Catch sqlExc As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlExc)
             End If

@@ -48,7 +48,7 @@ Partial Public Class ItemDC
                 .ExecuteNonQuery()
             End With
 
-        Catch myException As SqlException
+        Catch myException As MySqlException
 
             ' Administrators get an extra log entry through LogNoPrompt; every user's exception
             ' goes to the error database either way.
@@ -323,7 +323,7 @@ Partial Public Class ItemDC
                     'Close the connection
                     mySQLConn.Close()
 
-                Catch myException As SqlException
+                Catch myException As MySqlException
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myException)
@@ -582,7 +582,7 @@ Partial Public Class ItemDC
                 .ExecuteNonQuery()
             End With
 
-        Catch myException As SqlException
+        Catch myException As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(myException)

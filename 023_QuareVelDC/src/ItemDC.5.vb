@@ -54,7 +54,7 @@ Partial Public Class ItemDC
             ' was started.
             da.Fill(ds)
             cmd = Nothing
-        Catch sqlex As SqlClient.SqlException
+        Catch sqlex As MySqlException
             ' When the process user is in the Administrator role, the error also goes to
             ' LogNoPrompt. LogException below runs for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

@@ -51,7 +51,7 @@ Partial Public Class ItemDC
                 myDataAdapter.Fill(ds)
                 myCommand = Nothing
                 myConnection.Close()
-            Catch objException As SqlClient.SqlException
+            Catch objException As MySql.Data.MySqlClient.MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(objException)
                 End If
@@ -165,7 +165,7 @@ Partial Public Class ItemDC
 
             myDataAdapter.Fill(ds)
             myCommand = Nothing
-        Catch objException As SqlClient.SqlException
+        Catch objException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If

@@ -316,7 +316,7 @@ Partial Public Class ItemDC
                     oCmd = Nothing
 
                     oConn.Close()
-                Catch SqlExcp As System.Data.SqlClient.SqlException
+                Catch SqlExcp As MySqlException
                     ' if we are administrator, log the exception
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         ' log exception 

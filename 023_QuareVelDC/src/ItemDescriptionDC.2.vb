@@ -147,7 +147,7 @@ Partial Public Class ItemDescriptionDC
                     End With
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -243,7 +243,7 @@ Partial Public Class ItemDescriptionDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -347,7 +347,7 @@ Partial Public Class ItemDescriptionDC
                     End With
                     cmd = Nothing
                     cn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -443,7 +443,7 @@ Partial Public Class ItemDescriptionDC
                 .Parameters.Add("?Description_Type", strDescriptionType)
                 .ExecuteNonQuery()
             End With
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

@@ -90,7 +90,7 @@ Partial Public Class ItemDescriptionDC
                     MySqla.Fill(datTable)
                     MySqlcmd = Nothing
                     MySqlConn.Close()
-                Catch sqlErr As SqlException
+                Catch sqlErr As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlErr)
                     End If
@@ -250,7 +250,7 @@ Partial Public Class ItemDescriptionDC
             End With
             daSelect.Fill(dsSelect)
             cmdSelect = Nothing
-        Catch sqlErr As SqlException
+        Catch sqlErr As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlErr)
             End If

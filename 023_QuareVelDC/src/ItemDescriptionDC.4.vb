@@ -138,7 +138,7 @@ Partial Public Class ItemDescriptionDC
                     oDataAdapter.Fill(LoadRecords)
                     oCmd = Nothing
                     oConn.Close()
-                Catch SQLexcept As System.Data.SqlClient.SqlException
+                Catch SQLexcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexcept)
                     End If
@@ -262,7 +262,7 @@ Partial Public Class ItemDescriptionDC
             ' load data.
             oDataAdapter.Fill(oDataSet)
             oCmd = Nothing
-        Catch SQLexcept As System.Data.SqlClient.SqlException
+        Catch SQLexcept As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SQLexcept)
             End If
@@ -404,7 +404,7 @@ Partial Public Class ItemDescriptionDC
                     oDataAdapter.Fill(LoadRecords)
                     oCmd = Nothing
                     oConn.Close()
-                Catch SQLexcept As System.Data.SqlClient.SqlException
+                Catch SQLexcept As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexcept)
                     End If
@@ -526,7 +526,7 @@ Partial Public Class ItemDescriptionDC
             ' load data.
             oDataAdapter.Fill(oDataSet)
             oCmd = Nothing
-        Catch SQLexcept As System.Data.SqlClient.SqlException
+        Catch SQLexcept As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SQLexcept)
             End If

@@ -202,7 +202,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                     End With
                     Command = Nothing
                     Connection.Close()
-                Catch sqle As SqlException
+                Catch sqle As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqle)
                     End If
@@ -427,7 +427,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
             ' The method returns normally here or after a handled error. Either way the caller's
             ' transaction is still open.
             Command = Nothing
-        Catch sqle As SqlException
+        Catch sqle As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqle)
             End If

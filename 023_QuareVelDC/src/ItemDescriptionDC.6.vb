@@ -195,7 +195,7 @@ Partial Public Class ItemDescriptionDC
                             intRowCount = 0
                         End If
 
-                    Catch exSQL As SqlException
+                    Catch exSQL As MySqlException
 
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                             CalnoRixExceptionEvent.LogNoPrompt(exSQL)
@@ -446,7 +446,7 @@ Partial Public Class ItemDescriptionDC
                     intRowCount = 0
                 End If
 
-            Catch exSQL As SqlClient.SqlException
+            Catch exSQL As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                 End If

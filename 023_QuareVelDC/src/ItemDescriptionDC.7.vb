@@ -108,7 +108,7 @@ Partial Public Class ItemDescriptionDC
                     End With
                     cmdMySQL = Nothing
                     connMySqlLocal.Close()
-                Catch engExcept As SqlException
+                Catch engExcept As MySqlException
                     ' The prompt-free log entry is written only when the Windows user is in the
                     ' Administrators role. ErrorDatabase.LogException runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)
@@ -311,7 +311,7 @@ Partial Public Class ItemDescriptionDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch engExcept As SqlException
+        Catch engExcept As MySqlException
             ' A handled error is not rethrown, so the caller's transaction is neither rolled back
             ' here nor told of the failure.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)

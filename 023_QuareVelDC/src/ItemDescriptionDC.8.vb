@@ -85,7 +85,7 @@ Partial Public Class ItemDescriptionDC
                             mysqltrans.Commit()
                         End If
 
-                    Catch sqlerror As SqlClient.SqlException
+                    Catch sqlerror As MySql.Data.MySqlClient.MySqlException
                         ' Only administrators get the event-log entry. ErrorDatabase.LogException
                         ' below runs for every user.
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -301,7 +301,7 @@ Partial Public Class ItemDescriptionDC
                     intUpdates = 0
                 End If
 
-            Catch sqlerror As SqlClient.SqlException
+            Catch sqlerror As MySql.Data.MySqlClient.MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     ' quash Vista warning for non-administrators
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlerror)

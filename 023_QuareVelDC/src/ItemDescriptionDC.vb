@@ -558,7 +558,7 @@ Partial Public Class ItemDescriptionDC
 
                     mobjCommand = Nothing
                     mobjSQLConnection.Close()
-                Catch mySQLException As SqlException
+                Catch mySQLException As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(mySQLException)
                     End If
@@ -666,7 +666,7 @@ Partial Public Class ItemDescriptionDC
                 .ExecuteNonQuery()
             End With
             mobjCommand = Nothing
-        Catch mySQLException As SqlException
+        Catch mySQLException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(mySQLException)
             End If

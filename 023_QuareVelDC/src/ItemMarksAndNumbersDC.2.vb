@@ -43,7 +43,7 @@ Partial Public Class ItemMarksAndNumbersDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     ' Only a Windows user in the built-in Administrators role also has the
                     ' exception passed to LogNoPrompt. The error database logging on the next line
                     ' happens for every user.
@@ -166,7 +166,7 @@ Partial Public Class ItemMarksAndNumbersDC
 
             cmd = Nothing
 
-        Catch sqlex As System.Data.SqlClient.SqlException
+        Catch sqlex As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
@@ -297,7 +297,7 @@ Partial Public Class ItemMarksAndNumbersDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch sqlex As System.Data.SqlClient.SqlException
+                Catch sqlex As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                     End If
@@ -408,7 +408,7 @@ Partial Public Class ItemMarksAndNumbersDC
 
             cmd = Nothing
 
-        Catch sqlex As System.Data.SqlClient.SqlException
+        Catch sqlex As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If

@@ -78,7 +78,7 @@ Partial Public Class ItemMarksAndNumbersDC
           ' row reads below need no open connection.
           cmdMySQL = Nothing
           cnnMySQL.Close()
-        Catch myException As SqlException
+        Catch myException As MySqlException
           If My.User.IsInRole(BuiltInRole.Administrator) Then
             CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
           End If
@@ -269,7 +269,7 @@ Partial Public Class ItemMarksAndNumbersDC
       ' Only the command reference is dropped. The shared connection stays open for the rest of
       ' the caller's transaction.
       cmdMySQL = Nothing
-    Catch myException As SqlException
+    Catch myException As MySqlException
       If My.User.IsInRole(BuiltInRole.Administrator) Then
         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
       End If

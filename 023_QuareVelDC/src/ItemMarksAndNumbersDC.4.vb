@@ -70,7 +70,7 @@ Partial Public Class ItemMarksAndNumbersDC
                     daMySql.Fill(dsAdd)
                     cmdMySql = Nothing
                     conMySql.Close()
-                Catch sqlEx As SqlClient.SqlException
+                Catch sqlEx As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
                     End If
@@ -218,7 +218,7 @@ Partial Public Class ItemMarksAndNumbersDC
             End With
             daMySql.Fill(dsAdd)
             cmdMySql = Nothing
-        Catch sqlEx As SqlClient.SqlException
+        Catch sqlEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
             End If
@@ -389,7 +389,7 @@ Partial Public Class ItemMarksAndNumbersDC
                     daMySql.Fill(dsAdd)
                     cmdMySql = Nothing
                     conMySql.Close()
-                Catch sqlEx As SqlClient.SqlException
+                Catch sqlEx As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
                     End If
@@ -521,7 +521,7 @@ Partial Public Class ItemMarksAndNumbersDC
             End With
             daMySql.Fill(dsAdd)
             cmdMySql = Nothing
-        Catch sqlEx As SqlClient.SqlException
+        Catch sqlEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
             End If

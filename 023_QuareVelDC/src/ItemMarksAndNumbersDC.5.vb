@@ -84,7 +84,7 @@ Partial Public Class ItemMarksAndNumbersDC
 
                     myConnection.Close()
 
-                Catch oExpection As SqlClient.SqlException
+                Catch oExpection As MySqlException
 
                     ' The exception event log is written only when the Windows user is in the
                     ' local Administrators role. ErrorDatabase.LogException on the next line runs
@@ -279,7 +279,7 @@ Partial Public Class ItemMarksAndNumbersDC
 
             oCommand = Nothing
 
-        Catch ex As SqlException
+        Catch ex As MySqlException
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)

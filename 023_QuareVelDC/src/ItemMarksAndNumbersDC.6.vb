@@ -124,7 +124,7 @@ Partial Public Class ItemMarksAndNumbersDC
                             stTrans.Rollback()
                             intCounter = 0
                         End If
-                    Catch ex As SqlException
+                    Catch ex As MySqlException
                         ' Only administrators get the LogNoPrompt entry.
                         ' ErrorDatabase.LogException runs for every user.
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -379,7 +379,7 @@ Partial Public Class ItemMarksAndNumbersDC
                     tr.Rollback()
                     intCounter = 0
                 End If
-            Catch ex As SqlException
+            Catch ex As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                 End If

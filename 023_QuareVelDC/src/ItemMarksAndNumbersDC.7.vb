@@ -80,7 +80,7 @@ Partial Public Class ItemMarksAndNumbersDC
             End With
             cmd = Nothing
 
-        Catch sqlExcep As SqlClient.SqlException
+        Catch sqlExcep As MySql.Data.MySqlClient.MySqlException
 
             ' The local exception log is written only for users in the Administrators role. The
             ' error database entry below is written for every user.
@@ -356,7 +356,7 @@ Partial Public Class ItemMarksAndNumbersDC
                             mytr.Commit()
                         End If
 
-                    Catch sqlExcep As SqlClient.SqlException
+                    Catch sqlExcep As MySql.Data.MySqlClient.MySqlException
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                             CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlExcep)
                         End If
@@ -649,7 +649,7 @@ Partial Public Class ItemMarksAndNumbersDC
 
                 'CommitTransaction has to be called by the calling procedure
 
-            Catch sqlExcep As SqlClient.SqlException
+            Catch sqlExcep As MySql.Data.MySqlClient.MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlExcep)
                 End If

@@ -298,7 +298,7 @@ Public Class LicenceDC
                     End With
                     cmd = Nothing
                     cnMySQL.Close()
-                Catch SQLexcept As SqlException
+                Catch SQLexcept As MySqlException
                     'Modified on 19 April 2007.
                     ' Error logging added.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -444,7 +444,7 @@ Public Class LicenceDC
                     cmd = Nothing
                     cnMySQL.Close()
 
-                Catch SQLexcept As SqlException
+                Catch SQLexcept As MySqlException
                     'Modified on 19 April 2007.
                     ' Error logging added.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -573,7 +573,7 @@ Public Class LicenceDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             'Modified on 19 April 2007.
             ' Error logging added.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -718,7 +718,7 @@ Public Class LicenceDC
                     cmd = Nothing
                     cnMySQL.Close()
 
-                Catch SQLexcept As SqlException
+                Catch SQLexcept As MySqlException
                     'Modified on 19 April 2007.
                     ' Error logging added.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -837,7 +837,7 @@ Public Class LicenceDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             'Modified on 19 April 2007.
             ' Error logging added.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -982,7 +982,7 @@ Public Class LicenceDC
                     End With
                     cmd = Nothing
                     cnMySQL.Close()
-                Catch SQLexcept As SqlException
+                Catch SQLexcept As MySqlException
                     'Modified on 19 April 2007.
                     ' Error logging added.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -1147,7 +1147,7 @@ Public Class LicenceDC
                 adapter.Fill(ds)
             End With
             cmd = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             'Modified on 19 April 2007.
             ' Error logging added.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -1359,7 +1359,7 @@ Public Class LicenceDC
                     End With
                     cmd = Nothing
                     cnMySQL.Close()
-                Catch SQLexcept As SqlException
+                Catch SQLexcept As MySqlException
                     'Modified on 19 April 2007.
                     ' Error logging added.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -1482,7 +1482,7 @@ Public Class LicenceDC
                 adapter.Fill(ds)
             End With
             cmd = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             'Modified on 19 April 2007.
             ' Error logging added.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -1646,7 +1646,7 @@ Public Class LicenceDC
                     End With
                     cmd = Nothing
                     cnMySQL.Close()
-                Catch SQLexcept As SqlException
+                Catch SQLexcept As MySqlException
                     'Modified on 19 April 2007.
                     ' Error logging added.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -1792,7 +1792,7 @@ Public Class LicenceDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             'Modified on 19 April 2007.
             ' Error logging added.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -1995,7 +1995,7 @@ Public Class LicenceDC
                             objTrans.Rollback()
                             intNumberOfRowsAffected = 0
                         End If
-                    Catch SQLexcept As SqlException
+                    Catch SQLexcept As MySqlException
                         'Modified on 19 April 2007.
                         ' Error logging added.
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -2206,7 +2206,7 @@ Public Class LicenceDC
                     tr.Rollback()
                     intNumberOfRowsAffected = 0
                 End If
-            Catch SQLexcept As SqlException
+            Catch SQLexcept As MySqlException
                 'Modified on 19 April 2007.
                 ' Error logging added.
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -2443,7 +2443,7 @@ Public Class LicenceDC
                     End With
                     cmd = Nothing
                     cnMySQL.Close()
-                Catch SQLexcept As SqlException
+                Catch SQLexcept As MySqlException
                     'Modified on 19 April 2007.
                     ' Error logging added.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -2618,7 +2618,7 @@ Public Class LicenceDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch SQLexcept As SqlException
+        Catch SQLexcept As MySqlException
             'Modified on 19 April 2007.
             ' Error logging added.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -2833,7 +2833,7 @@ Public Class LicenceDC
                             objTrans.Rollback()
                             intNumberOfRowsAffected = 0
                         End If
-                    Catch SQLexcept As SqlException
+                    Catch SQLexcept As MySqlException
                         'Modified on 19 April 2007.
                         ' Error logging added.
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -3036,7 +3036,7 @@ Public Class LicenceDC
                     tr.Rollback()
                     intNumberOfRowsAffected = 0
                 End If
-            Catch SQLexcept As SqlException
+            Catch SQLexcept As MySqlException
                 'Modified on 19 April 2007.
                 ' Error logging added.
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -112,7 +112,7 @@ Partial Public Class OutwardDC
                     ' The connection is closed here on success and in each catch on failure. There
                     ' is no Finally, so any new exit path from this Try has to close it too.
                     objMySQLConnection.Close()
-                Catch objException As SqlException
+                Catch objException As MySql.Data.MySqlClient.MySqlException
                     ' Only administrators get the detailed exception log.
                     ' ErrorDatabase.LogException below runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -465,7 +465,7 @@ Partial Public Class OutwardDC
                     objMySQLTransaction = Nothing
                     MySQLCommand = Nothing
                     objMySQLConnection.Close()
-                Catch objException As SqlException
+                Catch objException As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If

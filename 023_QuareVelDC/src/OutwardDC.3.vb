@@ -161,7 +161,7 @@ Partial Public Class OutwardDC
 
                     MySQLConnection.Close()
 
-                Catch MySQLException As SqlClient.SqlException
+                Catch MySQLException As MySqlException
                     ' LogNoPrompt runs only for a user in the Windows Administrator role.
                     ' ErrorDatabase logs in every case.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

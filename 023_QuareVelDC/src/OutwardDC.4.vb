@@ -189,7 +189,7 @@ Partial Public Class OutwardDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch objSqlExcept As SqlClient.SqlException
+                Catch objSqlExcept As MySqlException
                     ' The extra local log is written only for users in the Administrator role.
                     ' ErrorDatabase.LogException below runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

@@ -158,7 +158,7 @@ Partial Public Class OutwardDC
                     transaction = Nothing
                     command = Nothing
                     connection.Close()
-                Catch sqlEx As SqlException
+                Catch sqlEx As MySqlException
                     ' The local exception log is written only when the current Windows user is in
                     ' the Administrators role. The error database log below is written for every
                     ' user.

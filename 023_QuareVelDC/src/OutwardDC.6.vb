@@ -76,7 +76,7 @@ Partial Public Class OutwardDC
                 mySqlComm = Nothing
                 mySqlConn.Close()
 
-            Catch ex As SqlException
+            Catch ex As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -243,7 +243,7 @@ Partial Public Class OutwardDC
                 mySqlComm = Nothing
                 mySqlConn.Close()
 
-            Catch ex As SqlException
+            Catch ex As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
@@ -406,7 +406,7 @@ Partial Public Class OutwardDC
                 mySqlComm = Nothing
                 mySqlConn.Close()
 
-            Catch ex As SqlException
+            Catch ex As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)

@@ -62,8 +62,8 @@ Public Class OutwardPermitDC
     ''' <summary>
     ''' Returns header rows for one CR number and user across all message types. For SQL Server
     ''' and SQLite, a database error is shown to the user and logged, and an empty DataSet is
-    ''' returned instead of an exception. Any other exception propagates. An unrecognised
-    ''' database type also returns an empty DataSet.
+    ''' returned instead of an exception. MySQL errors are only logged. Any other exception
+    ''' propagates. An unrecognised database type also returns an empty DataSet.
     ''' </summary>
     Public Overloads Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As DataSet Implements IOutwardPermit.LoadProxy
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
@@ -101,7 +101,7 @@ Public Class OutwardPermitDC
                     objMyAdapter.Fill(dsReturn)
                     objMyCommand = Nothing
                     objMyConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -238,7 +238,7 @@ Public Class OutwardPermitDC
                     objMyAdapter.Fill(dsReturn)
                     objMyCommand = Nothing
                     objMyConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -929,7 +929,7 @@ Public Class OutwardPermitDC
                     objTransaction = Nothing
                     objCommand = Nothing
                     objConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1086,7 +1086,7 @@ Public Class OutwardPermitDC
                     objTransaction = Nothing
                     objCommand = Nothing
                     objConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1245,7 +1245,7 @@ Public Class OutwardPermitDC
                     ' Commit is reached only when both loads have returned.
                     objMyTransaction.Commit()
                     objMyConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1418,7 +1418,7 @@ Public Class OutwardPermitDC
 
                     objMyTransaction.Commit()
                     objMyConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1580,7 +1580,7 @@ Public Class OutwardPermitDC
                     objTransaction = Nothing
                     objCommand = Nothing
                     objConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1747,7 +1747,7 @@ Public Class OutwardPermitDC
                     objTransaction = Nothing
                     objCommand = Nothing
                     objConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1924,7 +1924,7 @@ Public Class OutwardPermitDC
                     objTransaction = Nothing
                     objCommand = Nothing
                     objConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -2084,7 +2084,7 @@ Public Class OutwardPermitDC
                     objMyAdapter.Fill(dsReturn)
                     objMyCommand = Nothing
                     objMyConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -2204,7 +2204,7 @@ Public Class OutwardPermitDC
                     objMyAdapter.Fill(dsReturn)
                     objMyCommand = Nothing
                     objMyConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -2341,7 +2341,7 @@ Public Class OutwardPermitDC
                     objMyAdapter.Fill(dsReturn)
                     objMyCommand = Nothing
                     objMyConnect.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If

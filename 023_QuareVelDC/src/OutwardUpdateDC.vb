@@ -127,7 +127,7 @@ Public Class OutwardUpdateDC
                     adpOutward.Fill(LoadProxy)
                     cmdOutward = Nothing
                     conOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     ' The extra event log entry is written only when the Windows user is in
                     ' the built-in Administrators role. ErrorDatabase.LogException runs for
                     ' every user.
@@ -247,7 +247,7 @@ Public Class OutwardUpdateDC
                     adpOutward.Fill(LoadProxy)
                     cmdOutward = Nothing
                     conOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -374,7 +374,7 @@ Public Class OutwardUpdateDC
                     myTrans = Nothing
                     myCommand = Nothing
                     myConOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -551,7 +551,7 @@ Public Class OutwardUpdateDC
                     myTrans = Nothing
                     myCommand = Nothing
                     myConOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -727,7 +727,7 @@ Public Class OutwardUpdateDC
                     ' connection is closed.
                     myTrans.Commit()
                     myConOutwardUpdate.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -912,7 +912,7 @@ Public Class OutwardUpdateDC
                     HeaderDC = Nothing
                     myTrans.Commit()
                     myConOutwardUpdate.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1106,7 +1106,7 @@ Public Class OutwardUpdateDC
                     myTrans = Nothing
                     myCommand = Nothing
                     myConOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1319,7 +1319,7 @@ Public Class OutwardUpdateDC
                     myTrans = Nothing
                     myCommand = Nothing
                     myConOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1562,7 +1562,7 @@ Public Class OutwardUpdateDC
                     myTrans = Nothing
                     myCommand = Nothing
                     myConOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1753,7 +1753,7 @@ Public Class OutwardUpdateDC
                     adpOutward.Fill(LoadRecords)
                     cmdOutward = Nothing
                     conOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -1871,7 +1871,7 @@ Public Class OutwardUpdateDC
                     adpOutward.Fill(LoadRecords)
                     cmdOutward = Nothing
                     conOutward.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -2015,7 +2015,7 @@ Public Class OutwardUpdateDC
                     cmdManifest = Nothing
 
                     conManifest.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
@@ -2177,7 +2177,7 @@ Public Class OutwardUpdateDC
                     cmdManifest = Nothing
 
                     conManifest.Close()
-                Catch SQLexc As SqlClient.SqlException
+                Catch SQLexc As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If

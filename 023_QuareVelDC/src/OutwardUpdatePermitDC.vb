@@ -148,7 +148,7 @@ Public Class OutwardUpdatePermitDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -290,7 +290,7 @@ Public Class OutwardUpdatePermitDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -1226,7 +1226,7 @@ Public Class OutwardUpdatePermitDC
 
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -1424,7 +1424,7 @@ Public Class OutwardUpdatePermitDC
 
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -1610,7 +1610,7 @@ Public Class OutwardUpdatePermitDC
 
                     trans.Commit()
                     conn.Close()
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -1802,7 +1802,7 @@ Public Class OutwardUpdatePermitDC
 
                     trans.Commit()
                     conn.Close()
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -1997,7 +1997,7 @@ Public Class OutwardUpdatePermitDC
 
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -2212,7 +2212,7 @@ Public Class OutwardUpdatePermitDC
 
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -2449,7 +2449,7 @@ Public Class OutwardUpdatePermitDC
 
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -2650,7 +2650,7 @@ Public Class OutwardUpdatePermitDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -2767,7 +2767,7 @@ Public Class OutwardUpdatePermitDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If
@@ -2899,7 +2899,7 @@ Public Class OutwardUpdatePermitDC
                     cmd = Nothing
                     conn.Close()
 
-                Catch myEX As SqlException
+                Catch myEX As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myEX)
                     End If

@@ -513,7 +513,7 @@ Public Class PartyDC
 
                     clsCmd = Nothing
                     clsConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                         'Admin can see the real error message.
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -651,7 +651,7 @@ Public Class PartyDC
 
                     clsCmd = Nothing
                     clsConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                         'Admin can see the real error message.
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -772,7 +772,7 @@ Public Class PartyDC
 
             clsCmd = Nothing
 
-        Catch SQLExcept As SqlException
+        Catch SQLExcept As MySqlException
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -916,7 +916,7 @@ Public Class PartyDC
 
                     clsCmd = Nothing
                     clsConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                         'Admin can see the real error message.
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -1031,7 +1031,7 @@ Public Class PartyDC
 
             clsCmd = Nothing
 
-        Catch SQLExcept As SqlException
+        Catch SQLExcept As MySqlException
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -1179,7 +1179,7 @@ Public Class PartyDC
 
                     clsCmd = Nothing
                     clsConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                         'Admin can see the real error message.
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -1367,7 +1367,7 @@ Public Class PartyDC
 
             clsCmd = Nothing
 
-        Catch SQLExcept As SqlException
+        Catch SQLExcept As MySqlException
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -1665,7 +1665,7 @@ Public Class PartyDC
 
                     clsCmd = Nothing
                     clsConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                         'Admin can see the real error message.
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -1796,7 +1796,7 @@ Public Class PartyDC
 
             clsCmd = Nothing
 
-        Catch SQLExcept As SqlException
+        Catch SQLExcept As MySqlException
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -2016,7 +2016,7 @@ Public Class PartyDC
 
                     clsCmd = Nothing
                     clsConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                         'Admin can see the real error message.
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -2269,7 +2269,7 @@ Public Class PartyDC
 
             clsCmd = Nothing
 
-        Catch SQLExcept As SqlException
+        Catch SQLExcept As MySqlException
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -2622,7 +2622,7 @@ Public Class PartyDC
 
                     clsCmd = Nothing
                     clsConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                         'Admin can see the real error message.
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -2880,7 +2880,7 @@ Public Class PartyDC
 
             clsCmd = Nothing
 
-        Catch SQLExcept As SqlException
+        Catch SQLExcept As MySqlException
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)

@@ -56,7 +56,7 @@ Implements IPermitApprovalCondition
                     End With
                     cmd = Nothing
                     conn.Close()
-                Catch sqlEx As SqlException
+                Catch sqlEx As MySqlException
                     mstrErrorMessage = ""
                     ' GetXMLMessage is asked for text keyed by the SQL Server error number. If it
                     ' returns blank text, the generic message is shown instead.
@@ -193,7 +193,7 @@ Implements IPermitApprovalCondition
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch sqlEx As SqlException
+        Catch sqlEx As MySqlException
             ' This overload shows nothing to the user. It only logs before returning.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(sqlEx)
@@ -337,7 +337,7 @@ Implements IPermitApprovalCondition
                     End With
                     cmd = Nothing
                     conn.Close()
-                Catch sqlEx As SqlException
+                Catch sqlEx As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(sqlEx)
                     End If

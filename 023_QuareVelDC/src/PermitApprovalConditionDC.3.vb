@@ -51,7 +51,7 @@ Partial Public Class PermitApprovalConditionDC
 			' caller.
 			dadapt.Fill(dst)
 			dcmd = Nothing
-		Catch myException As SqlException
+		Catch myException As MySqlException
 			' Administrators also get a local log entry. Every user's exception goes to the
 			' error database.
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -321,7 +321,7 @@ Partial Public Class PermitApprovalConditionDC
 					dadapt.Fill(dst)
 					dcmd = Nothing
 					conn.Close()
-				Catch myException As SqlException
+				Catch myException As MySqlException
 					If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
 						CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
 					End If
@@ -427,7 +427,7 @@ Partial Public Class PermitApprovalConditionDC
 			End With
 			dadapt.Fill(dst)
 			dcmd = Nothing
-		Catch myException As SqlException
+		Catch myException As MySqlException
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
 				CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
 			End If

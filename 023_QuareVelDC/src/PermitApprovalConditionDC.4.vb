@@ -121,7 +121,7 @@ Partial Public Class PermitApprovalConditionDC
                     End With
                     cmd = Nothing
                     conn.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -293,7 +293,7 @@ Partial Public Class PermitApprovalConditionDC
                 .ExecuteNonQuery()
             End With
             cmd = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

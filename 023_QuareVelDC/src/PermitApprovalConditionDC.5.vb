@@ -188,7 +188,7 @@ Partial Public Class PermitApprovalConditionDC
                             intRecordsAffected = 0
                         End If
 
-                    Catch exSQL As SqlException
+                    Catch exSQL As MySqlException
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                             CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                         End If
@@ -404,7 +404,7 @@ Partial Public Class PermitApprovalConditionDC
                     intRecordsAffected = 0
                 End If
 
-            Catch exSQL As SqlException
+            Catch exSQL As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                 End If

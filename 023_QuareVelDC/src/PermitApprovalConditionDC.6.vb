@@ -127,7 +127,7 @@ Partial Public Class PermitApprovalConditionDC
                     cmd = Nothing
                     cn.Close()
 
-                Catch eSQL As SqlException
+                Catch eSQL As MySqlException
                     ' The Windows built-in Administrators role gets an extra event log entry
                     ' with no prompt. The ErrorDatabase entry below is written for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -400,7 +400,7 @@ Partial Public Class PermitApprovalConditionDC
             End With
             cmd = Nothing
 
-        Catch eSQL As SqlException
+        Catch eSQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(eSQL)
             End If

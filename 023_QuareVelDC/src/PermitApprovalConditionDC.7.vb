@@ -122,7 +122,7 @@ Partial Public Class PermitApprovalConditionDC
 
                         End If
 
-                    Catch mySQLEx As SqlException
+                    Catch mySQLEx As MySqlException
 
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
 
@@ -455,7 +455,7 @@ Partial Public Class PermitApprovalConditionDC
                     intInsert = 0
                 End If 'If Not dsPermitApprovalCondition.HasErrors Then
 
-            Catch mySqlEx As SqlException
+            Catch mySqlEx As MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySqlEx)
                 ErrorDatabase.LogException(mySqlEx)

@@ -666,7 +666,7 @@ Partial Public Class PermitApprovalConditionDC
                     End With
                     cmdDelete = Nothing
                     cnnDelete.Close()
-                Catch MyExp As SqlException
+                Catch MyExp As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(MyExp)
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception

@@ -165,7 +165,7 @@ Partial Public Class PermitDC
             End With
             cm = Nothing
 
-        Catch ex As SqlException
+        Catch ex As MySqlException
             ' Only users in the Administrator role get the extra event log entry. The error
             ' database entry below is written for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

@@ -70,7 +70,7 @@ Partial Public Class PermitDC
                     mycmd = Nothing
                     Call mysqlConn.Close()
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     ' Only administrators get the extra LogNoPrompt entry.
                     ' ErrorDatabase.LogException below runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

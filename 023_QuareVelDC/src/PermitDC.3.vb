@@ -67,7 +67,7 @@ Partial Public Class PermitDC
             ' 4.0.0.0 (X2016.06.26)
             cmLookup = Nothing
 
-        Catch ex As SqlException
+        Catch ex As MySqlException
             ' 4.0.0.0 (X2016.06.26)
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 ' Only administrators get the no-prompt log entry; the ErrorDatabase log below

@@ -65,7 +65,7 @@ Partial Public Class PermitDC
                     MySqlCommand = Nothing
 
                     MySqlConn.Close()
-                Catch SQLExcept As SqlException
+                Catch SQLExcept As MySqlException
                     ' The prompt-less event log entry is written only for users in the
                     ' Administrators role. ErrorDatabase.LogException below runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -266,7 +266,7 @@ Partial Public Class PermitDC
 
             MySqlAdapter.Fill(oDS)
             MySqlCommand = Nothing
-        Catch SQLExcept As SqlException
+        Catch SQLExcept As MySqlException
             ' The prompt-less event log entry is written only for users in the Administrators
             ' role. Unlike the SQL Server overload, no message box is shown here.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

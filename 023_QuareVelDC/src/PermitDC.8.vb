@@ -130,7 +130,7 @@ Partial Public Class PermitDC
                 Next
 
             End With
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySql.Data.MySqlClient.MySqlException
             ' Only administrators get the LogNoPrompt entry. The error database log on the
             ' next line runs for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -455,7 +455,7 @@ Partial Public Class PermitDC
                     objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
                     objCommand = Nothing
                     objSQLDB.Close()
-                Catch exc As SqlClient.SqlException
+                Catch exc As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(exc)
                     End If
@@ -571,7 +571,7 @@ Partial Public Class PermitDC
                 objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
             End With
             objCommand = Nothing
-        Catch exc As SqlClient.SqlException
+        Catch exc As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exc)
             End If

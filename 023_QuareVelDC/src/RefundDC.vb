@@ -317,7 +317,7 @@ Public Class RefundDC
                     MySQLDa.Fill(ds)
                     MySQLCmd = Nothing
                     MySQLConn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     ' LogNoPrompt runs only for members of the Windows Administrators role.
                     ' ErrorDatabase.LogException below runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -438,7 +438,7 @@ Public Class RefundDC
                     End With
                     MySQLCmd = Nothing
                     MySQLConn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -542,7 +542,7 @@ Public Class RefundDC
                 .ExecuteNonQuery()
             End With
             MySQLCmd = Nothing
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -662,7 +662,7 @@ Public Class RefundDC
                     MySQLDa.Fill(ds)
                     MySQLCmd = Nothing
                     MySQLConn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -808,7 +808,7 @@ Public Class RefundDC
             End With
             MySQLDa.Fill(ds)
             MySQLCmd = Nothing
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -1052,7 +1052,7 @@ Public Class RefundDC
                     End With
                     MySQLCmd = Nothing
                     MySQLConn.Close()
-                Catch ex As SqlClient.SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -1212,7 +1212,7 @@ Public Class RefundDC
                 .ExecuteNonQuery()
             End With
             MySQLCmd = Nothing
-        Catch ex As SqlClient.SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

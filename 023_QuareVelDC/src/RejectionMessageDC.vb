@@ -84,7 +84,7 @@ Public Class RejectionMessageDC
                     mydta.Fill(objExecutive)
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                 Catch ex As Exception
@@ -181,7 +181,7 @@ Public Class RejectionMessageDC
                     mydta.Fill(objExecutive)
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                 Catch ex As Exception
@@ -288,7 +288,7 @@ Public Class RejectionMessageDC
                     mytrx = Nothing
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     mytrx.Rollback()
@@ -434,7 +434,7 @@ Public Class RejectionMessageDC
                     mytrx = Nothing
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     mytrx.Rollback()
@@ -608,7 +608,7 @@ Public Class RejectionMessageDC
 
                     mytrx.Commit()
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
@@ -841,7 +841,7 @@ Public Class RejectionMessageDC
 
                     mytrx.Commit()
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
@@ -1075,7 +1075,7 @@ Public Class RejectionMessageDC
 
                     mytrx.Commit()
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
@@ -1284,7 +1284,7 @@ Public Class RejectionMessageDC
                     mytrx = Nothing
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     mytrx.Rollback()
@@ -1465,7 +1465,7 @@ Public Class RejectionMessageDC
                     mytrx = Nothing
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     mytrx.Rollback()
@@ -1683,7 +1683,7 @@ Public Class RejectionMessageDC
                     mytrx = Nothing
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     mytrx.Rollback()
@@ -1862,7 +1862,7 @@ Public Class RejectionMessageDC
                     mydta.Fill(dset)
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                 Catch ex As Exception
@@ -1955,7 +1955,7 @@ Public Class RejectionMessageDC
                     mydta.Fill(dset)
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                 Catch ex As Exception
@@ -2052,7 +2052,7 @@ Public Class RejectionMessageDC
                     mydta.Fill(dset)
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                 Catch ex As Exception
@@ -2155,7 +2155,7 @@ Public Class RejectionMessageDC
                     mydta.Fill(dset)
                     mycmd = Nothing
                     mycnn.Close()
-                Catch myex As SqlException
+                Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                 Catch ex As Exception

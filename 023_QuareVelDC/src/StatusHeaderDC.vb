@@ -223,7 +223,7 @@ Public Class StatusHeaderDC
                     adpMySQL.Fill(dscaStatusHeader)
                     cmdMySQL = Nothing
                     connMySQL.Close()
-                Catch errMySQL As SqlException
+                Catch errMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
                     End If
@@ -346,7 +346,7 @@ Public Class StatusHeaderDC
                     End With
                     cmdMySQL = Nothing
                     connMySQL.Close()
-                Catch errMySQL As SqlException
+                Catch errMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
                     End If
@@ -451,7 +451,7 @@ Public Class StatusHeaderDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch errMySQL As SqlException
+        Catch errMySQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
             End If
@@ -572,7 +572,7 @@ Public Class StatusHeaderDC
                     adpMySQL.Fill(dscaStatusHeader)
                     cmdMySQL = Nothing
                     connMySQL.Close()
-                Catch errMySQL As SqlException
+                Catch errMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
                     End If
@@ -719,7 +719,7 @@ Public Class StatusHeaderDC
             End With
             adp.Fill(dscaStatusHeader)
             cmdMySQL = Nothing
-        Catch errMySQL As SqlException
+        Catch errMySQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
             End If
@@ -948,7 +948,7 @@ Public Class StatusHeaderDC
                     End With
                     cmdMySQL = Nothing
                     connMySQL.Close()
-                Catch errMySQL As SqlException
+                Catch errMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
                     End If
@@ -1096,7 +1096,7 @@ Public Class StatusHeaderDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch errMySQL As SqlException
+        Catch errMySQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
             End If
@@ -1290,7 +1290,7 @@ Public Class StatusHeaderDC
                     End With
                     cmdMySQL = Nothing
                     connMySQL.Close()
-                Catch errMySQL As SqlException
+                Catch errMySQL As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
                     End If
@@ -1449,7 +1449,7 @@ Public Class StatusHeaderDC
                 .ExecuteNonQuery()
             End With
             cmdMySQL = Nothing
-        Catch errMySQL As SqlException
+        Catch errMySQL As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
             End If

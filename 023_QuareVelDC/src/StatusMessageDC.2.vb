@@ -127,7 +127,7 @@ Partial Public Class StatusMessageDC
                     dcStatusMessageDetail.DeleteRecords(strJobNumber, strCRNumber, strUserID)
                     dcStatusMessageDetail = Nothing
 
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
@@ -248,7 +248,7 @@ Partial Public Class StatusMessageDC
             dcStatusMessageDetail.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
             dcStatusMessageDetail = Nothing
 
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
             ErrorDatabase.LogException(ex)
         Catch ex As Exception

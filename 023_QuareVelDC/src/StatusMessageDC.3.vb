@@ -69,7 +69,7 @@ Partial Public Class StatusMessageDC
                     'Close connection.
                     conStatusMessage.Close()
 
-                Catch objException As SqlException
+                Catch objException As MySql.Data.MySqlClient.MySqlException
                     ' In this branch the error is only logged and no message box is shown.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(objException)

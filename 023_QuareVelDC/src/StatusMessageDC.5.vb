@@ -41,7 +41,7 @@ Partial Public Class StatusMessageDC
                     da.Fill(ds)
                     cmd = Nothing
                     con.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -152,7 +152,7 @@ Partial Public Class StatusMessageDC
             End With
             da.Fill(ds)
             cmd = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
@@ -344,7 +344,7 @@ Partial Public Class StatusMessageDC
                     End With
                     sqlCommand = Nothing
                     connection.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If

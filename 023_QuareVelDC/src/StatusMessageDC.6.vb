@@ -479,7 +479,7 @@ Partial Public Class StatusMessageDC
                             mtrDBTransaction.Rollback()
                             mintRecordCount = 0
                         End If
-                    Catch exc As SqlClient.SqlException
+                    Catch exc As MySqlException
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(exc)
                         ErrorDatabase.LogException(exc)
                         mintRecordCount = 0
@@ -700,7 +700,7 @@ Partial Public Class StatusMessageDC
                     mintRecordCount = 0
                 End If
 
-            Catch exc As SqlClient.SqlException
+            Catch exc As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(exc)
                 ErrorDatabase.LogException(exc)
                 mintRecordCount = 0

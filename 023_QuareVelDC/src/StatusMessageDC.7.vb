@@ -289,7 +289,7 @@ Partial Public Class StatusMessageDC
                     End With
                     cmdMySql = Nothing
                     cmnMySql.Close()
-                Catch sqlError As SqlException
+                Catch sqlError As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                     End If
@@ -486,7 +486,7 @@ Partial Public Class StatusMessageDC
                 .Parameters.Add("?User_ID", strUserID)
                 .Parameters.Add("?Sequence_Number", intSequenceNumber)
                 .ExecuteNonQuery()
-            Catch sqlError As SqlException
+            Catch sqlError As MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                 End If

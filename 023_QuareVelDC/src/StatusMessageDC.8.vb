@@ -177,7 +177,7 @@ Partial Public Class StatusMessageDC
                             mySqlTrans.Rollback()
                             intReturnValue = 0
                         End If
-                    Catch ex As SqlException
+                    Catch ex As MySql.Data.MySqlClient.MySqlException
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                             CalnoRixExceptionEvent.LogNoPrompt(ex)
                         End If
@@ -390,7 +390,7 @@ Partial Public Class StatusMessageDC
                     tr.Rollback()
                     intReturnValue = 0
                 End If
-            Catch ex As SqlException
+            Catch ex As MySql.Data.MySqlClient.MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                 End If

@@ -281,7 +281,7 @@ Public Class StatusMessageDetailDC
                     objAdp.Fill(ds)
                     objCmd = Nothing
                     objCon.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     ' The detailed event log entry is written only when the current Windows user
                     ' is an administrator. The database log call below runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
@@ -417,7 +417,7 @@ Public Class StatusMessageDetailDC
 
                     objCmd = Nothing
                     objCon.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -543,7 +543,7 @@ Public Class StatusMessageDetailDC
 
                     objCmd = Nothing
                     objCon.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -646,7 +646,7 @@ Public Class StatusMessageDetailDC
 
             objCmd = Nothing
 
-        Catch objSQL As SqlClient.SqlException
+        Catch objSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
@@ -763,7 +763,7 @@ Public Class StatusMessageDetailDC
 
                     objCmd = Nothing
                     objCon.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -858,7 +858,7 @@ Public Class StatusMessageDetailDC
 
             objCmd = Nothing
 
-        Catch objSQL As SqlClient.SqlException
+        Catch objSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
@@ -978,7 +978,7 @@ Public Class StatusMessageDetailDC
                     objAdp.Fill(ds)
                     objCmd = Nothing
                     objCon.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1208,7 +1208,7 @@ Public Class StatusMessageDetailDC
                     objAdp.Fill(ds)
                     objCmd = Nothing
                     objCon.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1320,7 +1320,7 @@ Public Class StatusMessageDetailDC
             objAdp.Fill(ds)
             objCmd = Nothing
 
-        Catch objSQL As SqlClient.SqlException
+        Catch objSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
@@ -1481,7 +1481,7 @@ Public Class StatusMessageDetailDC
 
                     objCmd = Nothing
                     objCon.Close()
-                Catch objSQL As SqlClient.SqlException
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
                     End If
@@ -1629,7 +1629,7 @@ Public Class StatusMessageDetailDC
 
             objCmd = Nothing
 
-        Catch objSQL As SqlClient.SqlException
+        Catch objSQL As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If

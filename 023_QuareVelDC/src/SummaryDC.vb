@@ -704,7 +704,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     End With
                     objMySQLCmdDel = Nothing
                     objMySQLConn.Close()
-                Catch ogex As SqlException
+                Catch ogex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
                     End If
@@ -1494,7 +1494,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     End With
                     objMySQLCmdIns = Nothing
                     objMySQLConn.Close()
-                Catch ogex As SqlException
+                Catch ogex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
                     End If
@@ -1833,7 +1833,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 .ExecuteNonQuery()
             End With
             objCmdIns = Nothing
-        Catch ogex As SqlException
+        Catch ogex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If
@@ -2233,7 +2233,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     End With
                     objMySQLCmdUpd = Nothing
                     objMySQLConn.Close()
-                Catch ogex As SqlException
+                Catch ogex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
                     End If
@@ -2512,7 +2512,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 .ExecuteNonQuery()
             End With
             objCmdUpd = Nothing
-        Catch ogex As SqlException
+        Catch ogex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If

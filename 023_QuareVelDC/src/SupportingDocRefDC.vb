@@ -315,7 +315,7 @@ Public Class SupportingDocRefDC
                     '/* Close Database Connection */
                     cnMySQL.Close()
 
-                Catch objMySqlException As SqlException
+                Catch objMySqlException As MySqlException
                     '/* Log Exception Message if user has admin rights */
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -532,7 +532,7 @@ Public Class SupportingDocRefDC
                     '/* Close Database Connection */
                     cnMySQL.Close()
 
-                Catch objMySqlException As SqlException
+                Catch objMySqlException As MySqlException
                     '/* Log Exception Message if user has admin rights */
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -707,7 +707,7 @@ Public Class SupportingDocRefDC
             '/* Release objects */
             cmdMySQL = Nothing
 
-        Catch objMySqlException As SqlException
+        Catch objMySqlException As MySqlException
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -905,7 +905,7 @@ Public Class SupportingDocRefDC
                     '/* Close Database Connection */
                     cnMySQL.Close()
 
-                Catch objMySqlException As SqlException
+                Catch objMySqlException As MySqlException
                     '/* Log Exception Message if user has admin rights */
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -1070,7 +1070,7 @@ Public Class SupportingDocRefDC
             '/* Release objects */
             cmdMySQL = Nothing
 
-        Catch objMySqlException As SqlException
+        Catch objMySqlException As MySqlException
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -1269,7 +1269,7 @@ Public Class SupportingDocRefDC
                     '/* Close Database Connection */
                     cnMySQL.Close()
 
-                Catch objMySqlException As SqlException
+                Catch objMySqlException As MySqlException
                     '/* Log Exception Message if user has admin rights */
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -1487,7 +1487,7 @@ Public Class SupportingDocRefDC
             '/* Release objects */
             cmdMySQL = Nothing
 
-        Catch objMySqlException As SqlException
+        Catch objMySqlException As MySqlException
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -1796,7 +1796,7 @@ Public Class SupportingDocRefDC
                     '/* Close Database Connection */
                     cnMySQL.Close()
 
-                Catch objMySqlException As SqlException
+                Catch objMySqlException As MySqlException
                     '/* Log Exception Message if user has admin rights */
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -1965,7 +1965,7 @@ Public Class SupportingDocRefDC
             '/* Release objects */
             cmdMySQL = Nothing
 
-        Catch objMySqlException As SqlException
+        Catch objMySqlException As MySqlException
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -2218,7 +2218,7 @@ Public Class SupportingDocRefDC
                     '/* Close Database Connection */
                     cnMySQL.Close()
 
-                Catch objMySqlException As SqlException
+                Catch objMySqlException As MySqlException
                     '/* Log Exception Message if user has admin rights */
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -2481,7 +2481,7 @@ Public Class SupportingDocRefDC
             '/* Release objects */
             cmdMySQL = Nothing
 
-        Catch objMySqlException As SqlException
+        Catch objMySqlException As MySqlException
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -2800,7 +2800,7 @@ Public Class SupportingDocRefDC
                             intRowsAffected = 0
                         End If
 
-                    Catch objMySqlException As SqlException
+                    Catch objMySqlException As MySqlException
                         '/* Log Exception Message if user has admin rights */
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -3097,7 +3097,7 @@ Public Class SupportingDocRefDC
                     intRowsAffected = 0
                 End If
 
-            Catch objMySqlException As SqlException
+            Catch objMySqlException As MySqlException
                 '/* Log Exception Message if user has admin rights */
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -3438,7 +3438,7 @@ Public Class SupportingDocRefDC
                     '/* Close Database Connection */
                     cnMySQL.Close()
 
-                Catch objMySqlException As SqlException
+                Catch objMySqlException As MySqlException
                     '/* Log Exception Message if user has admin rights */
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -3677,7 +3677,7 @@ Public Class SupportingDocRefDC
             '/* Release objects */
             cmdMySQL = Nothing
 
-        Catch objMySqlException As SqlException
+        Catch objMySqlException As MySqlException
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
@@ -3971,7 +3971,7 @@ Public Class SupportingDocRefDC
                             intRowsAffected = 0
                         End If
 
-                    Catch objMySqlException As SqlException
+                    Catch objMySqlException As MySqlException
                         '/* Log Exception Message if user has admin rights */
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 

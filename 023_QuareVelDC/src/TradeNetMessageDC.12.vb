@@ -70,7 +70,7 @@ Partial Public Class TradeNetMessageDC
                     cmdMySQL = Nothing
 
                     conMySQL.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -280,7 +280,7 @@ Partial Public Class TradeNetMessageDC
                     cmdMySQL = Nothing
 
                     conMySQL.Close()
-                Catch ex As SqlException
+                Catch ex As MySqlException
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -364,7 +364,7 @@ Partial Public Class TradeNetMessageDC
                     cmdSQLite = Nothing
 
                     conSQLite.Close()
-                Catch ex As SqlException
+                Catch ex As SQLiteException
                     MessageBox.Show("TradeNet Message - " & ex.Message,
                                     "Load TradeNet Message")
                     If My.User.IsInRole(BuiltInRole.Administrator) Then
@@ -468,7 +468,7 @@ Partial Public Class TradeNetMessageDC
             ' MySQL.
             adpTradeNetMessage.Fill(dtsTradeNetMessage)
             cmdTradeNetMessage = Nothing
-        Catch ex As SqlException
+        Catch ex As MySqlException
             If My.User.IsInRole(BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If

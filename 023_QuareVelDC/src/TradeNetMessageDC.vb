@@ -328,7 +328,7 @@ Partial Public Class TradeNetMessageDC
                     objMySQLDataAdapter.Fill(objDS)
                     objMySQLCommand = Nothing
                     objMySQLConnection.Close()
-                Catch objSQLException As SqlException
+                Catch objSQLException As MySqlException
                     ' Only administrators get the extra LogNoPrompt entry.
                     ' ErrorDatabase.LogException runs for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

@@ -137,7 +137,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 ' Only users in the built-in Administrators role get the extra event-log entry.
                 ' The error-database log on the next step runs for everyone.
@@ -303,7 +303,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -1058,7 +1058,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -1277,7 +1277,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -1495,7 +1495,7 @@ Public Class TranshipmentMovementPermitDC
                 dbTransaction.Commit()
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                 End If
@@ -1688,7 +1688,7 @@ Public Class TranshipmentMovementPermitDC
                 dbTransaction.Commit()
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                 End If
@@ -1885,7 +1885,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -2100,7 +2100,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -2327,7 +2327,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -2541,7 +2541,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -2697,7 +2697,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
@@ -2866,7 +2866,7 @@ Public Class TranshipmentMovementPermitDC
                 dbCommand = Nothing
                 dbConnection.Close()
 
-            Catch oExcept As SqlClient.SqlException
+            Catch oExcept As MySql.Data.MySqlClient.MySqlException
 
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(oExcept)
