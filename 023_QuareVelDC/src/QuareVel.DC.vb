@@ -539,7 +539,7 @@ Partial Public Class TradeNetMessageDC
                                 .CommandText = .CommandText & "LEFT JOIN TTEC_TED_PERMIT G WITH(NOLOCK) ON A.JOB_NUMBER = G.JOB_NUMBER AND A.CR_NUMBER = G.CR_NUMBER AND A.USER_ID = G.USER_ID "
                                 .CommandText = .CommandText & "LEFT JOIN ttec_ted_update H WITH(NOLOCK) ON A.JOB_NUMBER = H.JOB_NUMBER AND A.CR_NUMBER = H.CR_NUMBER AND A.USER_ID = H.USER_ID "
                                 .CommandText = .CommandText & "LEFT JOIN ttec_ted_item I WITH(NOLOCK) ON A.JOB_NUMBER = I.JOB_NUMBER AND A.CR_NUMBER = I.CR_NUMBER AND A.USER_ID = I.USER_ID AND I.Sequence_Number = '1' "
-                                .CommandText = .CommandText & "LEFT JOIN ttec_ted_certificate_details J WITH(NOLOCK) ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND I.Sequence_Number = '1' "
+                                .CommandText = .CommandText & "LEFT JOIN ttec_ted_certificate_details J WITH(NOLOCK) ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND J.Sequence_Number = '1' "
                                 .CommandText = .CommandText & "LEFT JOIN ttec_ted_summary K WITH(NOLOCK) ON A.JOB_NUMBER = K.JOB_NUMBER AND A.CR_NUMBER = K.CR_NUMBER AND A.USER_ID = K.USER_ID "
                                 .CommandText = .CommandText & "WHERE (A.CR_Number = @CR_Number AND A.User_ID = @User_ID AND A.Message_Type = @Message_Type AND A.Message_Status = @Message_Status AND H.Update_Indicator_Code = @Update_Indicator_Code "
 
@@ -1246,7 +1246,7 @@ Partial Public Class TradeNetMessageDC
                                 .CommandText = .CommandText & "LEFT JOIN TTEC_TED_PERMIT G ON A.JOB_NUMBER = G.JOB_NUMBER AND A.CR_NUMBER = G.CR_NUMBER AND A.USER_ID = G.USER_ID "
                                 .CommandText = .CommandText & "LEFT JOIN ttec_ted_update H ON A.JOB_NUMBER = H.JOB_NUMBER AND A.CR_NUMBER = H.CR_NUMBER AND A.USER_ID = H.USER_ID "
                                 .CommandText = .CommandText & "LEFT JOIN ttec_ted_item I ON A.JOB_NUMBER = I.JOB_NUMBER AND A.CR_NUMBER = I.CR_NUMBER AND A.USER_ID = I.USER_ID AND I.Sequence_Number = '1' "
-                                .CommandText = .CommandText & "LEFT JOIN ttec_ted_certificate_details J ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND I.Sequence_Number = '1' "
+                                .CommandText = .CommandText & "LEFT JOIN ttec_ted_certificate_details J ON A.JOB_NUMBER = J.JOB_NUMBER AND A.CR_NUMBER = J.CR_NUMBER AND A.USER_ID = J.USER_ID AND J.Sequence_Number = '1' "
                                 .CommandText = .CommandText & "LEFT JOIN ttec_ted_summary K ON A.JOB_NUMBER = K.JOB_NUMBER AND A.CR_NUMBER = K.CR_NUMBER AND A.USER_ID = K.USER_ID "
                                 .CommandText = .CommandText & "WHERE (A.CR_Number = @CR_Number AND A.User_ID = @User_ID AND A.Message_Type = @Message_Type AND A.Message_Status = @Message_Status AND H.Update_Indicator_Code = @Update_Indicator_Code "
 
