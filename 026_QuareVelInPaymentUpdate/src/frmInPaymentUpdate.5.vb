@@ -154,7 +154,7 @@ Partial Public Class frmInPaymentUpdate
                mbolRequiredMandatory = True
             Else
                ' Amendment's AmendmentReasonsS(0).Reason is not-empty
-               If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
+               If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                   mbolRequiredMandatory = True
                End If
             End If
@@ -377,11 +377,7 @@ Partial Public Class frmInPaymentUpdate
                   mbsItems.Position = i
                   ' Check 01B Item
                   mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
-                  If ItemList1.CheckHSCode_ItemList = True Then
-                     mbolRequiredMandatory = True
-                  Else
-                     mbolRequiredMandatory = False
-                  End If
+                  If ItemList1.CheckHSCode_ItemList = True Then mbolRequiredMandatory = True
                   If ItemList1.Check_ItemCountryOrigin = True Then
                      mbolRequiredMandatory = True
                   End If
@@ -432,11 +428,7 @@ Partial Public Class frmInPaymentUpdate
                   mbolRequiredMandatory = False
                   ' Check 05 Item
                   mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(3))
-                  If ItemList1.CheckItemQuantity_ItemList = True Then
-                     mbolRequiredMandatory = True
-                  Else
-                     mbolRequiredMandatory = False
-                  End If
+                  If ItemList1.CheckItemQuantity_ItemList = True Then mbolRequiredMandatory = True
                   If ItemList1.Check_ItemBrandName = True Then
                      mbolRequiredMandatory = True
                   End If
@@ -455,11 +447,7 @@ Partial Public Class frmInPaymentUpdate
                   mbolRequiredMandatory = False
                   ' Check 06 Item
                   mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(4))
-                  If ItemList1.CheckCIFFOBAmount_ItemList = True Then
-                     mbolRequiredMandatory = True
-                  Else
-                     mbolRequiredMandatory = False
-                  End If
+                  If ItemList1.CheckCIFFOBAmount_ItemList = True Then mbolRequiredMandatory = True
                   If mbolRequiredMandatory Then
                      tabItem.TabPages(4).ImageIndex = 0
                      mobjCurrentItem = Item061.PermitCurrentItem
@@ -471,7 +459,7 @@ Partial Public Class frmInPaymentUpdate
                   mbolRequiredMandatory = False
                   ' Check All Item TabPage ImageIndex
                   If tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And tabItem.TabPages(2).ImageIndex = -1 And tabItem.TabPages(3).ImageIndex = -1 And tabItem.TabPages(4).ImageIndex = -1 Then
-                     tabInPaymentUpdate.TabPages(7).ImageIndex = -1
+                     If i = 0 Then tabInPaymentUpdate.TabPages(7).ImageIndex = -1
                   Else
                      tabInPaymentUpdate.TabPages(7).ImageIndex = 0
                   End If
