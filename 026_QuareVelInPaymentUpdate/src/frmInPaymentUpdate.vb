@@ -108,7 +108,7 @@ Partial Public Class frmInPaymentUpdate
                         ' reason or the first reason's text is empty.
                         If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                             mbolRequiredMandatory = True
-                        ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
+                        ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                             mbolRequiredMandatory = True
                         End If
                         If mbolRequiredMandatory Then
@@ -468,7 +468,7 @@ Partial Public Class frmInPaymentUpdate
                                 If tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And _
                                     tabItem.TabPages(2).ImageIndex = -1 And tabItem.TabPages(3).ImageIndex = -1 And _
                                     tabItem.TabPages(4).ImageIndex = -1 Then
-                                    tabInPaymentUpdate.TabPages(intCurrentMainTabIndex).ImageIndex = -1
+                                    If intLoop = 0 Then tabInPaymentUpdate.TabPages(intCurrentMainTabIndex).ImageIndex = -1
                                 Else
                                     tabInPaymentUpdate.TabPages(intCurrentMainTabIndex).ImageIndex = 0
                                 End If
@@ -500,7 +500,7 @@ Partial Public Class frmInPaymentUpdate
                 Else
                     If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                         mbolRequiredMandatory = True
-                    ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
+                    ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                         mbolRequiredMandatory = True
                     End If
                     If mbolRequiredMandatory Then
