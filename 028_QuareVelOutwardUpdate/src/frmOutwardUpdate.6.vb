@@ -36,7 +36,7 @@ Partial Public Class frmOutwardUpdate
                 ' even when its page fields pass.
                 If mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                     mbolRequiredMandatory = True
-                ElseIf mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS Is Nothing Or _
+                ElseIf mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse _
                 mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                     mbolRequiredMandatory = True
                 End If
@@ -185,11 +185,7 @@ Partial Public Class frmOutwardUpdate
                         mobjOutwardUpdate.Outward.Items(i).ItemCertificate.ItemDescriptions = New ItemCertificateDescriptions
                     End If
                     mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
-                    If ItemList1.CheckHSCode_ItemList = True Then
-                        mbolRequiredMandatory = True
-                    Else
-                        mbolRequiredMandatory = False
-                    End If
+                    If ItemList1.CheckHSCode_ItemList = True Then mbolRequiredMandatory = True
                     If ItemList1.Check_ItemCountryOrigin = True Then
                         mbolRequiredMandatory = True
                     End If
@@ -271,11 +267,7 @@ Partial Public Class frmOutwardUpdate
                     Check_Item_CompleteIndicator()
                     mbolRequiredMandatory = False
                     mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(3))
-                    If ItemList1.CheckItemQuantity_ItemList = True Then
-                        mbolRequiredMandatory = True
-                    Else
-                        mbolRequiredMandatory = False
-                    End If
+                    If ItemList1.CheckItemQuantity_ItemList = True Then mbolRequiredMandatory = True
                     If ItemList1.Check_ItemAlcoholPercent = True Then
                         mbolRequiredMandatory = True
                     End If
