@@ -353,8 +353,8 @@ Partial Public Class frmOutwardUpdate
                                             ' The five parts are joined only when there is exactly
                                             ' one description row. For example, "STEEL " and
                                             ' "BARS" with empty parts 3 to 5 give "STEEL BARS".
-                                            mobjCurrentItem.ItemGDSDescriptions = mobjCurrentItem.ItemDescriptions(0).Description1.ToString & mobjCurrentItem.ItemDescriptions(0).Description2.ToString & mobjCurrentItem.ItemDescriptions(0).Description3.ToString & mobjCurrentItem.ItemDescriptions(0).Description4.ToString & mobjCurrentItem.ItemDescriptions(0).Description5.ToString
-                                            If mobjCurrentItem.ItemDescriptions(0).Description1 Is Nothing Or mobjCurrentItem.ItemDescriptions(0).Description1.Length = 0 Then
+                                            mobjCurrentItem.ItemGDSDescriptions = mobjCurrentItem.ItemDescriptions(0).Description1 & mobjCurrentItem.ItemDescriptions(0).Description2 & mobjCurrentItem.ItemDescriptions(0).Description3 & mobjCurrentItem.ItemDescriptions(0).Description4 & mobjCurrentItem.ItemDescriptions(0).Description5
+                                            If mobjCurrentItem.ItemDescriptions(0).Description1 Is Nothing OrElse mobjCurrentItem.ItemDescriptions(0).Description1.Length = 0 Then
                                                 mbolRequiredMandatory = True
                                             End If
                                         End If
