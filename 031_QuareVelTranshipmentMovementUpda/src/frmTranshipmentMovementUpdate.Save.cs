@@ -49,7 +49,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                     {
                         mbolRequiredMandatory = true;
                     }
-                    else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
+                    else if (string.IsNullOrEmpty(mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason))
                     {
                         mbolRequiredMandatory = true;
                     }
@@ -294,13 +294,10 @@ namespace QuareVel.TranshipmentMovementUpdate
                         for (int _Index = 0, loopTo = mbsItems.Count - 1; _Index <= loopTo; _Index++)
                         {
                             mbsItems.Position = _Index;
-                            // This result is overwritten straight away by the HS code check below,
-                            // so that check alone decides the first sub-tab's starting state.
+                            // The HS code check below can only add to this result, never clear it.
                             mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages[0]);
                             if (ItemList1.CheckHSCode_ItemList())
                                 mbolRequiredMandatory = true;
-                            else
-                                mbolRequiredMandatory = false;
                             if (ItemList1.Check_ItemCountryOrigin())
                                 mbolRequiredMandatory = true;
                             // An item with no descriptions, or whose first Description1 is null or
@@ -409,12 +406,10 @@ namespace QuareVel.TranshipmentMovementUpdate
                             mbolRequiredMandatory = false;
 
                             mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages[3]);
-                            // The quantity check replaces this result completely, as with the HS
-                            // code check above.
+                            // The quantity check can only add to this result, as with the HS code
+                            // check above.
                             if (ItemList1.CheckItemQuantity_ItemList())
                                 mbolRequiredMandatory = true;
-                            else
-                                mbolRequiredMandatory = false;
                             if (mbolRequiredMandatory)
                             {
                                 tabItem.TabPages[3].ImageIndex = 0;
@@ -447,11 +442,11 @@ namespace QuareVel.TranshipmentMovementUpdate
                             mbolRequiredMandatory = false;
 
                             // After each item is fully checked, the items tab reflects all five
-                            // item sub-tabs. A later item that passes can therefore clear a flag
-                            // left by an earlier one.
+                            // item sub-tabs. Only the first item can clear it, so a flag left by an
+                            // earlier item stays.
                             if (tabItem.TabPages[0].ImageIndex == -1 & tabItem.TabPages[1].ImageIndex == -1 & tabItem.TabPages[2].ImageIndex == -1 & tabItem.TabPages[3].ImageIndex == -1 & tabItem.TabPages[4].ImageIndex == -1)
                             {
-                                tabTranshipmentUpdate.TabPages[6].ImageIndex = -1;
+                                if (_Index == 0) tabTranshipmentUpdate.TabPages[6].ImageIndex = -1;
                             }
                             else
                             {
