@@ -124,7 +124,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                             {
                                 mbolRequiredMandatory = true;
                             }
-                            else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
+                            else if (string.IsNullOrEmpty(mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason))
                             {
                                 mbolRequiredMandatory = true;
                             }
@@ -557,14 +557,14 @@ namespace QuareVel.TranshipmentMovementUpdate
                                     Check_Item_CompleteIndicator();
                                     mbolRequiredMandatory = false;
                                     // The main Items tab icon follows the five sub-tab icons of
-                                    // the last item that was checked.
+                                    // every item checked: only the first item can clear it.
                                     if ((((((tabItem.TabPages[0].ImageIndex == -1)
                                                 && (tabItem.TabPages[1].ImageIndex == -1))
                                                 && (tabItem.TabPages[2].ImageIndex == -1))
                                                 && (tabItem.TabPages[3].ImageIndex == -1))
                                                 && (tabItem.TabPages[4].ImageIndex == -1)))
                                     {
-                                        tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
+                                        if (i == 0) tabTranshipmentUpdate.TabPages[mintPreviousTab].ImageIndex = -1;
                                     }
                                     else
                                     {
@@ -612,7 +612,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                         {
                             mbolRequiredMandatory = true;
                         }
-                        else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
+                        else if (string.IsNullOrEmpty(mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason))
                         {
                             mbolRequiredMandatory = true;
                         }
