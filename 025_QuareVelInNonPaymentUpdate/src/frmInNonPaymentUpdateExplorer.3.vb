@@ -23,11 +23,12 @@ Partial Public Class frmInNonPaymentUpdateExplorer
         Dim dtpSender As CalnoRixNullableDateTimePicker = DirectCast(sender, CalnoRixNullableDateTimePicker)
 
         Try
-            ' Keeps the From date from going past the To date.
-            dtpDateFrom.MaxDate = dtpDateTo.Value
             If dtpSender.Value IsNot Nothing Then
+                ' Keeps the From date from going past the To date.
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = dtpSender.Value
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 ' A cleared To date is stored as CalnoRixConstant.MinDate.
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
@@ -55,6 +56,13 @@ Partial Public Class frmInNonPaymentUpdateExplorer
             End If
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            ToolStripProgressBar1.Visible = False
+            MessageBox.Show("TradEConnect Error at dtpDateTo_ValueChanged : " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
@@ -433,6 +441,7 @@ Partial Public Class frmInNonPaymentUpdateExplorer
             pnlColumns.Hide()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
