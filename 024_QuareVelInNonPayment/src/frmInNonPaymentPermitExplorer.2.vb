@@ -257,10 +257,11 @@ Partial Public Class frmInNonPaymentPermitExplorer
         Try
             ' This keeps the To date from falling before the From date. dtpDateTo_ValueChanged
             ' applies the matching limit to the From date.
-            Me.dtpDateTo.MinDate = dtpDateFrom.Value
             If dpk.Value IsNot Nothing Then
+                Me.dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = dpk.Value()
             Else
+                Me.dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = MinDate()
             End If
 
@@ -286,10 +287,11 @@ Partial Public Class frmInNonPaymentPermitExplorer
 
         Try
             ' This keeps the From date from passing the To date.
-            Me.dtpDateFrom.MaxDate = dtpDateTo.Value
             If dpk.Value IsNot Nothing Then
+                Me.dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = dpk.Value()
             Else
+                Me.dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = MinDate()
             End If
 
