@@ -390,10 +390,11 @@ Partial Public Class frmInPaymentExplorer
         Try
             ' Keeps the To picker from going below From. The To handler applies the matching limit
             ' to From.
-            dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
             If Not dtp.Value Is Nothing Then
+                dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
                 mdteDateFrom = CDate(dtp.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CType(CalnoRixConstant.MinDate, Date)
             End If
 
@@ -424,10 +425,11 @@ Partial Public Class frmInPaymentExplorer
         Dim dtp As CalnoRixNullableDateTimePicker
         dtp = CType(sender, CalnoRixNullableDateTimePicker)
         Try
-            dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
             If Not dtp.Value Is Nothing Then
+                dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
                 mdteDateTo = CDate(dtp.Value)
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CType(CalnoRixConstant.MinDate, Date)
             End If
             If mbolListLoaded Then
