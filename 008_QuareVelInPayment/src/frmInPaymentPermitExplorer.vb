@@ -291,14 +291,14 @@ Partial Public Class frmInPaymentPermitExplorer
         Dim ldtpDateFrom As CalnoRixNullableDateTimePicker = DirectCast(sender, CalnoRixNullableDateTimePicker)
         Try
 
-            'For setting to date
-            dtpDateTo.MinDate = dtpDateFrom.Value
-
             ' An empty picker is stored as CalnoRixConstant.MinDate, so the date fields are never
             ' Nothing.
             If ldtpDateFrom.Value IsNot Nothing Then
+                'For setting to date
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = ldtpDateFrom.Value
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRixConstant.MinDate
             End If
 
@@ -341,13 +341,12 @@ Partial Public Class frmInPaymentPermitExplorer
         Dim ldtpDateTo As CalnoRixNullableDateTimePicker = DirectCast(sender, CalnoRixNullableDateTimePicker)
         Try
 
-            'For setting from date
-            dtpDateFrom.MaxDate = dtpDateTo.Value
-
-
             If ldtpDateTo.Value IsNot Nothing Then
+                'For setting from date
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = ldtpDateTo.Value
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
 
