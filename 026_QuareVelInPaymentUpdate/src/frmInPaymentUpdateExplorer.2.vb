@@ -298,14 +298,12 @@ Partial Public Class frmInPaymentUpdateExplorer
         dtpFrom = DirectCast(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         Try
-            ' Each picker bounds the other, so Date To cannot be set before Date From. Any
-            ' exception here goes to the empty Catch, which also skips the member update and the
-            ' reload below.
-            dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
-
+            ' Each picker bounds the other, so Date To cannot be set before Date From.
             If Not dtpFrom.Value Is Nothing Then
+                dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
                 mdteDateFrom = CDate(dtpFrom.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRix.Utilities.CalnoRixConstant.MinDate
             End If
             ' Before mbolLoaded is set, a value change only moves the bound and the stored date,
@@ -367,13 +365,12 @@ Partial Public Class frmInPaymentUpdateExplorer
         dtpTo = DirectCast(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         Try
-            ' Mirrors dtpDateFrom_ValueChanged: Date From is capped by Date To, and the same empty
-            ' Catch applies.
-            dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
-
+            ' Mirrors dtpDateFrom_ValueChanged: Date From is capped by Date To.
             If Not dtpTo.Value Is Nothing Then
+                dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
                 mdteDateTo = CDate(dtpTo.Value)
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRix.Utilities.CalnoRixConstant.MinDate
             End If
             If mbolLoaded Then
