@@ -216,6 +216,7 @@ Partial Public Class frmInPaymentUpdateExplorer
             New_Load_List_Choices()
             pnlColumns.Hide()
         Catch ex As System.Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
