@@ -367,10 +367,11 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         Dim objTxt As CalnoRixNullableDateTimePicker = CType(sender, CalnoRixNullableDateTimePicker)
         Try
             ' Setting the other picker's limit keeps From no later than To.
-            dtpDateTo.MinDate = dtpDateFrom.Value
             If Not objTxt.Value Is Nothing Then
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = CDate(objTxt.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 ' An empty picker is stored as MinDate().
                 mdteDateFrom = MinDate()
             End If
@@ -407,10 +408,11 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         Dim objTxt As CalnoRixNullableDateTimePicker = CType(sender, CalnoRixNullableDateTimePicker)
         Try
             ' Setting the other picker's limit keeps To no earlier than From.
-            dtpDateFrom.MaxDate = dtpDateTo.Value
             If Not objTxt.Value Is Nothing Then
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = CDate(objTxt.Value)
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = MinDate()
             End If
             If mbolLoaded Then
