@@ -370,10 +370,11 @@ Partial Public Class frmTranshipmentMovementExplorer
         Try
             ' This keeps the range ordered: To cannot be set earlier than From, and the To handler
             ' stops From passing To.
-            dtpDateTo.MinDate = dtpDateFrom.Value
             If Not control.Value Is Nothing Then
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = CDate(control.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRixConstant.MinDate
             End If
             ' Nothing is reloaded until mbolLoaded is set, so setting the dates during start-up
@@ -401,10 +402,11 @@ Partial Public Class frmTranshipmentMovementExplorer
     Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateTo.ValueChanged
         Dim control As CalnoRixNullableDateTimePicker = DirectCast(sender, CalnoRixNullableDateTimePicker)
         Try
-            dtpDateFrom.MaxDate = dtpDateTo.Value
             If Not control.Value Is Nothing Then
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = CDate(control.Value)
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
             If mbolLoaded = True Then
