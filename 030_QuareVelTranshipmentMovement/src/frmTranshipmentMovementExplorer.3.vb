@@ -216,6 +216,7 @@ Partial Public Class frmTranshipmentMovementExplorer
             Call All_Load_List_Choices()
             pnlColumns.Hide()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
