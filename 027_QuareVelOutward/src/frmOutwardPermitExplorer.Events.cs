@@ -405,13 +405,14 @@ namespace QuareVel.Outward
 			CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker calnorixNullableDateTimePicker = (CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)sender;
 			try
 			{
-				this.dtpDateTo.MinDate = Conversions.ToDate(this.dtpDateFrom.Value);
 				if (calnorixNullableDateTimePicker.Value != null)
 				{
+					this.dtpDateTo.MinDate = Conversions.ToDate(this.dtpDateFrom.Value);
 					this.mdteDateFrom = Conversions.ToDate(calnorixNullableDateTimePicker.Value);
 				}
 				else
 				{
+					this.dtpDateTo.MinDate = DateTimePicker.MinimumDateTime;
 					this.mdteDateFrom = CalnoRixConstant.MinDate();
 				}
 				if (this.mbolListLoaded)
@@ -439,13 +440,14 @@ namespace QuareVel.Outward
 			CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker calnorixNullableDateTimePicker = (CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)sender;
 			try
 			{
-				this.dtpDateFrom.MaxDate = Conversions.ToDate(this.dtpDateTo.Value);
 				if (calnorixNullableDateTimePicker.Value != null)
 				{
+					this.dtpDateFrom.MaxDate = Conversions.ToDate(this.dtpDateTo.Value);
 					this.mdteDateTo = Conversions.ToDate(calnorixNullableDateTimePicker.Value);
 				}
 				else
 				{
+					this.dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime;
 					this.mdteDateTo = CalnoRixConstant.MinDate();
 				}
 				if (this.mbolListLoaded)
