@@ -216,12 +216,12 @@ Partial Public Class frmCertificateOfOriginExplorer
 
         Try
 
-            ' Keeps dtpDateTo from going earlier than the From date. Any exception here skips the
-            ' reload below, because the Catch is empty.
-            dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
+            ' Keeps dtpDateTo from going earlier than the From date.
             If dtp.Value IsNot Nothing Then
+                dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
                 mdteDateFrom = CDate(dtp.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRix.Utilities.CalnoRixConstant.MinDate
             End If
             ' No reload happens until the list has been loaded once, so setting dates during form
@@ -257,10 +257,11 @@ Partial Public Class frmCertificateOfOriginExplorer
         Try
 
             ' Mirrors the From picker: dtpDateFrom cannot be set past the To date.
-            dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
             If dtp.Value IsNot Nothing Then
+                dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
                 mdteDateTo = CDate(dtp.Value)
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRix.Utilities.CalnoRixConstant.MinDate
             End If
             If mbolListLoaded Then
