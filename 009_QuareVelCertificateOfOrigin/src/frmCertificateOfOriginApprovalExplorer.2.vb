@@ -263,10 +263,11 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
         Dim datePicker As CalnoRixNullableDateTimePicker = CType(sender, CalnoRixNullableDateTimePicker)
         Try
             ' Keeps the range ordered: the To picker cannot go earlier than the From date.
-            dtpDateTo.MinDate = dtpDateFrom.Value
             If Not datePicker.Value Is Nothing Then
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = datePicker.Value
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRixConstant.MinDate
             End If
             ' The list is reloaded only after it has first been loaded, and only under the
@@ -288,10 +289,11 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
         Dim datePicker As CalnoRixNullableDateTimePicker = CType(sender, CalnoRixNullableDateTimePicker)
         Try
             ' Keeps the range ordered: the From picker cannot go later than the To date.
-            dtpDateFrom.MaxDate = dtpDateTo.Value
             If Not datePicker.Value Is Nothing Then
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = datePicker.Value
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
             If mbolListLoaded = True Then
