@@ -23,10 +23,11 @@ Partial Public Class frmSTATUS_CCPExplorer
 
         Try
             ' Raising the other picker's MinDate keeps To from falling before From.
-            dtpDateTo.MinDate = dtpDateFrom.Value
             If pobjDateTimePicker.Value IsNot Nothing Then
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = pobjDateTimePicker.Value
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 ' A cleared picker stands for an open start, stored as CalnoRixConstant.MinDate.
                 mdteDateFrom = CalnoRix.Utilities.CalnoRixConstant.MinDate
             End If
@@ -92,10 +93,11 @@ Partial Public Class frmSTATUS_CCPExplorer
         pobjDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
         Try
             ' Lowering the other picker's MaxDate keeps From from passing To.
-            dtpDateFrom.MaxDate = dtpDateTo.Value
             If pobjDateTimePicker.Value IsNot Nothing Then
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = pobjDateTimePicker.Value
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 ' A cleared picker is stored as CalnoRixConstant.MinDate, the same value a cleared
                 ' From uses.
                 mdteDateTo = CalnoRix.Utilities.CalnoRixConstant.MinDate
