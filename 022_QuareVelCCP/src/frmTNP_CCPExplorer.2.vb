@@ -334,10 +334,11 @@ Partial Public Class frmTNP_CCPExplorer
         Try
             ' Keeps the To picker from going earlier than From. dtpDateTo_ValueChanged sets the
             ' matching MaxDate on From.
-            dtpDateTo.MinDate = dtpDateFrom.Value
             If dtpDateSelection.Value IsNot Nothing Then
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = dtpDateSelection.Value
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 ' An empty picker is stored as CalnoRixConstant.MinDate.
                 mdteDateFrom = CalnoRixConstant.MinDate
             End If
@@ -394,10 +395,11 @@ Partial Public Class frmTNP_CCPExplorer
         dtpDateSelection = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
         Try
             ' Keeps the From picker from going later than To.
-            dtpDateFrom.MaxDate = dtpDateTo.Value
             If dtpDateSelection.Value IsNot Nothing Then
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = dtpDateSelection.Value
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
             If mbolLoaded Then 'only when SelectAccount execute load this
