@@ -266,11 +266,11 @@ Partial Public Class frmCOO_CCPExplorer
 
         Try
             'add codes to enforce from <= to
-            dtpDateTo.MinDate = dtpDateFrom.Value
-
             If Not dtp.Value Is Nothing Then
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = CDate(dtp.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 ' A cleared picker is stored as CalnoRixConstant.MinDate rather than left empty.
                 mdteDateFrom = CalnoRixConstant.MinDate
             End If
@@ -335,11 +335,11 @@ Partial Public Class frmCOO_CCPExplorer
 
         Try
             'add codes to enforce from <= to
-            dtpDateFrom.MaxDate = dtpDateTo.Value
-
             If Not dtp.Value Is Nothing Then
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = CDate(dtp.Value)
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
 
