@@ -75,13 +75,12 @@ Partial Public Class frmIPT_CCPExplorer
         Try
 
             ' To's lower bound follows From, and From's upper bound follows To, so the range
-            ' cannot invert. This runs before the field update, so if it throws, mdteDateFrom
-            ' keeps its old value and the list is not reloaded.
-            dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
-
+            ' cannot invert.
             If (dtpControl.Value IsNot Nothing) Then
+                dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
                 mdteDateFrom = CDate(dtpControl.Value)
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRixConstant.MinDate
             End If
 
@@ -139,11 +138,11 @@ Partial Public Class frmIPT_CCPExplorer
 
         Try
 
-            dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
-
             If (dtpControl.Value IsNot Nothing) Then
+                dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
                 mdteDateTo = CDate(dtpControl.Value)
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
 
