@@ -339,13 +339,12 @@ Partial Public Class frmOUT_CCPExplorer
         dtpFrom = DirectCast(sender, CalnoRixNullableDateTimePicker)
 
         Try
-            ' Keeps the To picker from going earlier than the From date. Any failure here,
-            ' including a null value, is swallowed.
-            dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
-
+            ' Keeps the To picker from going earlier than the From date.
             If Not dtpFrom.Value Is Nothing Then
+                dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
                 mdteDateFrom = dtpFrom.Value
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRixConstant.MinDate()
             End If
             ' The list is reloaded only once mbolLoaded is set, so setting picker values earlier
@@ -392,11 +391,11 @@ Partial Public Class frmOUT_CCPExplorer
 
         Try
             ' Keeps the From picker from going past the To date, mirroring the From handler.
-            dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
-
             If Not dtpTo.Value Is Nothing Then
+                dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
                 mdteDateTo = dtpTo.Value
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate()
             End If
 
