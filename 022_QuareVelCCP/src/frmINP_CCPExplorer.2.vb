@@ -327,13 +327,12 @@ Partial Public Class frmINP_CCPExplorer
         Dim dtpDateFrom As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         Try
-            ' Bounds the other picker before anything else. With the empty catch, an exception
-            ' here also skips storing the date and the refresh.
-            Me.dtpDateTo.MinDate = CDate(Me.dtpDateFrom.Value)
-
+            ' Bounds the other picker when a date is set.
             If dtpDateFrom.Value IsNot Nothing Then
+                Me.dtpDateTo.MinDate = CDate(Me.dtpDateFrom.Value)
                 mdteDateFrom = CDate(dtpDateFrom.Value)
             Else
+                Me.dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = CalnoRixConstant.MinDate
             End If
 
@@ -378,13 +377,12 @@ Partial Public Class frmINP_CCPExplorer
         Dim dtpDateTo As CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker = CType(sender, CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)
 
         Try
-            ' Keeps From no later than To; the same order and empty-catch rule as the From handler
-            ' apply.
-            Me.dtpDateFrom.MaxDate = CDate(Me.dtpDateTo.Value)
-
+            ' Keeps From no later than To, as the From handler does.
             If dtpDateTo.Value IsNot Nothing Then
+                Me.dtpDateFrom.MaxDate = CDate(Me.dtpDateTo.Value)
                 mdteDateTo = CDate(dtpDateTo.Value)
             Else
+                Me.dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = CalnoRixConstant.MinDate
             End If
 
