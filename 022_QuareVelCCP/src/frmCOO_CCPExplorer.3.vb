@@ -394,12 +394,13 @@ Partial Public Class frmCOO_CCPExplorer
                 _tempInt = _tempInt + 1
             Next
             My.Settings.COODataGridViewFormColumnName = _tempStringCollection
-            ' Exceptions are swallowed. If saving or reloading fails, the Hide call is skipped
-            ' and the column panel stays open.
+            ' If saving or reloading fails, the error is shown, the Hide call is skipped and the
+            ' column panel stays open.
             My.Settings.Save()
             All_Load_List_Choices()
             Me.pnlColumns.Hide()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
