@@ -307,12 +307,12 @@ Partial Public Class frmINP_CCPExplorer
             Next
 
             My.Settings.INPDataGridViewFormColumnName = objcolSettings
-            ' An exception before this line leaves the saved layout unchanged and the panel open,
-            ' because the Catch is empty.
+            ' An exception before this line leaves the saved layout unchanged and the panel open.
             My.Settings.Save()
             All_Load_List_Choices()
             Me.pnlColumns.Hide()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
