@@ -295,6 +295,7 @@ Partial Public Class frmOUT_CCPExplorer
             Me.pnlColumns.Hide()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
