@@ -282,6 +282,7 @@ Partial Public Class frmTNP_CCPExplorer
             Call All_Load_List_Choices()
             pnlColumns.Hide()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
