@@ -33,10 +33,11 @@ Partial Public Class frmInTrayExplorer
         Try
             ' Raising To's minimum to From's value keeps the two pickers from forming a reversed
             ' range.
-            dtpDateTo.MinDate = dtpDateFrom.Value
             If _dtpLocal.Value IsNot Nothing Then
+                dtpDateTo.MinDate = dtpDateFrom.Value
                 mdteDateFrom = _dtpLocal.Value
             Else
+                dtpDateTo.MinDate = DateTimePicker.MinimumDateTime
                 mdteDateFrom = MinDate()
             End If
 
@@ -125,10 +126,11 @@ Partial Public Class frmInTrayExplorer
 
         Try
             ' Mirrors the From handler: From's maximum follows To, so From can't move past To.
-            dtpDateFrom.MaxDate = dtpDateTo.Value
             If _dtpLocal.Value IsNot Nothing Then
+                dtpDateFrom.MaxDate = dtpDateTo.Value
                 mdteDateTo = _dtpLocal.Value
             Else
+                dtpDateFrom.MaxDate = DateTimePicker.MaximumDateTime
                 mdteDateTo = MinDate()
             End If
 
