@@ -263,6 +263,7 @@ Partial Public Class frmInPaymentExplorer
             All_Load_List_Choices()
             pnlColumns.Hide()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
