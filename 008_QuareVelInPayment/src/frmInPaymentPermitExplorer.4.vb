@@ -111,6 +111,7 @@ Partial Public Class frmInPaymentPermitExplorer
             All_Load_List_Choices()
             pnlColumns.Hide()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
