@@ -133,6 +133,7 @@ Partial Public Class frmCertificateOfOriginExplorer
             Me.pnlColumns.Hide()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
