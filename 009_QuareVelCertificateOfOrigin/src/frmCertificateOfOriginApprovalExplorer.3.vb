@@ -110,6 +110,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
             Call All_Load_List_Choices()
             Me.pnlColumns.Hide()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
