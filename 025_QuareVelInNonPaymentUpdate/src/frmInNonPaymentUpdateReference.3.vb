@@ -95,6 +95,7 @@ Partial Public Class frmInNonPaymentUpdateReference
 
             pnlColumns.Hide()
         Catch exError As Exception
+            MessageBox.Show(exError.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
