@@ -441,7 +441,7 @@ Partial Public Class frmInPaymentDeclaration
                                 If tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And _
                                     tabItem.TabPages(2).ImageIndex = -1 And tabItem.TabPages(3).ImageIndex = -1 And _
                                     tabItem.TabPages(4).ImageIndex = -1 Then
-                                    tabInPayment.TabPages(intCurrentMainTabIndex).ImageIndex = -1
+                                    If intLoop = 0 Then tabInPayment.TabPages(intCurrentMainTabIndex).ImageIndex = -1
                                 Else
                                     tabInPayment.TabPages(intCurrentMainTabIndex).ImageIndex = 0
                                 End If
@@ -1787,12 +1787,12 @@ Partial Public Class frmInPaymentDeclaration
                                     mbolRequiredMandatory = True
                                 ElseIf CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription)).Count() = 1 Then
                                     mobjCurrentItem.ItemGDSDescriptions = _
-                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description1.ToString + _
-                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description2.ToString + _
-                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description3.ToString + _
-                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description4.ToString + _
-                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description5.ToString
-                                    If (CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription)).Item(0).Description1 Is Nothing) Or (CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription)).Item(0).Description1.Length = 0) Then
+                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description1 + _
+                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description2 + _
+                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description3 + _
+                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description4 + _
+                                        CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription))(0).Description5
+                                    If (CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription)).Item(0).Description1 Is Nothing) OrElse (CType(mobjCurrentItem.ItemDescriptions, List(Of QuareVel.UC.ItemDescription)).Item(0).Description1.Length = 0) Then
                                         mbolRequiredMandatory = True
                                     End If
                                 End If
