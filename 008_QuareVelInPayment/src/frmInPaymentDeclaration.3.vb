@@ -352,13 +352,10 @@ Partial Public Class frmInPaymentDeclaration
                         '------------------------------1.4 Item Changes---------------------------------------
                         mbolRequiredMandatory = Me.RequiredMandatory(Me.tabItem.TabPages(3))
 
-                        ' This check replaces the page result from the line above rather than
-                        ' adding to it. Only the brand name and alcohol percent checks below
-                        ' can mark the tab on top of it.
+                        ' The quantity, brand name and alcohol percent checks below can only
+                        ' mark the tab on top of the page result from the line above.
                         If ItemList1.CheckItemQuantity_ItemList = True Then ' set mandatory checking for QuantityList
                             mbolRequiredMandatory = True
-                        Else
-                            mbolRequiredMandatory = False
                         End If
 
                         If ItemList1.Check_ItemBrandName() = True Then
@@ -382,12 +379,10 @@ Partial Public Class frmInPaymentDeclaration
                         '------------------------------1.5 Item Changes---------------------------------------
                         mbolRequiredMandatory = Me.RequiredMandatory(Me.tabItem.TabPages(4))
 
-                        ' As on the quantity tab, the CheckCIFFOBAmount_ItemList result
-                        ' replaces the page result from the line above.
+                        ' As on the quantity tab, the CheckCIFFOBAmount_ItemList result can
+                        ' only mark the tab on top of the page result from the line above.
                         If ItemList1.CheckCIFFOBAmount_ItemList = True Then  'set mandatory checking for CIFFOB amount
                             mbolRequiredMandatory = True
-                        Else
-                            mbolRequiredMandatory = False
                         End If
 
                         If mbolRequiredMandatory = True Then
@@ -401,7 +396,7 @@ Partial Public Class frmInPaymentDeclaration
                         mbolRequiredMandatory = False
                         '------------------------------End---------------------------------------
                         If Me.tabItem.TabPages(0).ImageIndex = -1 And Me.tabItem.TabPages(1).ImageIndex = -1 And Me.tabItem.TabPages(2).ImageIndex = -1 And Me.tabItem.TabPages(3).ImageIndex = -1 And Me.tabItem.TabPages(4).ImageIndex = -1 Then
-                            Me.tabInPayment.TabPages(6).ImageIndex = -1
+                            If j = 0 Then Me.tabInPayment.TabPages(6).ImageIndex = -1
                         Else
                             Me.tabInPayment.TabPages(6).ImageIndex = 0
                         End If
