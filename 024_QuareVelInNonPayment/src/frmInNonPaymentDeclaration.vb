@@ -666,11 +666,15 @@ Partial Public Class frmInNonPaymentDeclaration
         Dim tpgTab As TabPage = tabInNonPayment.TabPages(e.Index)
         Dim sf As New StringFormat With {.Alignment = StringAlignment.Center}
         Dim rText As New RectangleF(e.Bounds.X, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height - 2)
-        e.Graphics.FillRectangle(New SolidBrush(If(tabInNonPayment.SelectedIndex = e.Index, Color.Lavender, tpgTab.BackColor)), e.Bounds)
+        Using brBack As New SolidBrush(If(tabInNonPayment.SelectedIndex = e.Index, Color.Lavender, tpgTab.BackColor))
+            e.Graphics.FillRectangle(brBack, e.Bounds)
+        End Using
         e.Graphics.DrawString(tpgTab.Text, tabInNonPayment.Font, Brushes.Black, rText, sf)
         If tpgTab.ImageIndex = 0 Then
             Dim rTab As Rectangle = tabInNonPayment.GetTabRect(e.Index)
-            e.Graphics.DrawImage(My.Resources._Error, New Point(rTab.X + rTab.Width - 15, 3))
+            Using imgError As Bitmap = My.Resources._Error
+                e.Graphics.DrawImage(imgError, New Point(rTab.X + rTab.Width - 15, 3))
+            End Using
         End If
     End Sub
 #End Region
