@@ -156,8 +156,6 @@ Partial Public Class frmCertificateOfOriginDeclaration
                         'item List
                         If ItemList1.CheckHSCode_ItemList = True Then
                             mbolRequiredMandatory = True
-                        Else
-                            mbolRequiredMandatory = False
                         End If
                         If ItemList1.Check_ItemCountryOrigin = True Then
                             mbolRequiredMandatory = True
@@ -225,10 +223,10 @@ Partial Public Class frmCertificateOfOriginDeclaration
                         Check_Item_CompleteIndicator()
                         mbolRequiredMandatory = False
 
-                        ' This is re-evaluated for every item, so the items tab ends up showing
-                        ' the sub-tab state left by the last item checked.
+                        ' This is re-evaluated for every item; only the first item can clear
+                        ' the items tab, so a flag left by an earlier item stays.
                         If tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And tabItem.TabPages(2).ImageIndex = -1 Then
-                            tabCertificateOfOrigin.TabPages(5).ImageIndex = -1
+                            If intCount = 0 Then tabCertificateOfOrigin.TabPages(5).ImageIndex = -1
                         Else
                             tabCertificateOfOrigin.TabPages(5).ImageIndex = 0
                         End If
