@@ -40,11 +40,11 @@ Partial Public Class frmCertificateOfOriginDeclaration
                                         ' separator, for example "ABC" & "DEF" & "" & "" & ""
                                         ' gives "ABCDEF". With two or more lines,
                                         ' ItemGDSDescriptions is left as it was.
-                                        mobjCurrentItem.ItemGDSDescriptions = mobjCurrentItem.ItemDescriptions.Item(0).Description1.ToString _
-                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description2.ToString _
-                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description3.ToString _
-                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description4.ToString _
-                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description5.ToString
+                                        mobjCurrentItem.ItemGDSDescriptions = mobjCurrentItem.ItemDescriptions.Item(0).Description1 _
+                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description2 _
+                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description3 _
+                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description4 _
+                                                    & mobjCurrentItem.ItemDescriptions.Item(0).Description5
                                         ' A single description line with a Nothing or empty
                                         ' Description1 still leaves the item incomplete.
                                         If (mobjCurrentItem.ItemDescriptions.Item(0).Description1 Is Nothing) = True OrElse CInt(mobjCurrentItem.ItemDescriptions.Item(0).Description1.Length()) = 0 Then
