@@ -154,8 +154,8 @@ Partial Public Class frmTranshipmentMovementDeclaration
                                         Case 0
                                             mbolRequiredMandatory = True
                                         Case 1
-                                            mobjCurrentItem.ItemGDSDescriptions = (mobjCurrentItem.ItemDescriptions(0).Description1.ToString & mobjCurrentItem.ItemDescriptions(0).Description2.ToString & mobjCurrentItem.ItemDescriptions(0).Description3.ToString & mobjCurrentItem.ItemDescriptions(0).Description4.ToString & mobjCurrentItem.ItemDescriptions(0).Description5.ToString)
-                                            If mobjCurrentItem.ItemDescriptions(0).Description1 Is Nothing Or mobjCurrentItem.ItemDescriptions(0).Description1.Length = 0 Then
+                                            mobjCurrentItem.ItemGDSDescriptions = (mobjCurrentItem.ItemDescriptions(0).Description1 & mobjCurrentItem.ItemDescriptions(0).Description2 & mobjCurrentItem.ItemDescriptions(0).Description3 & mobjCurrentItem.ItemDescriptions(0).Description4 & mobjCurrentItem.ItemDescriptions(0).Description5)
+                                            If mobjCurrentItem.ItemDescriptions(0).Description1 Is Nothing OrElse mobjCurrentItem.ItemDescriptions(0).Description1.Length = 0 Then
                                                 mbolRequiredMandatory = True
                                             End If
                                     End Select
