@@ -362,10 +362,9 @@ Partial Public Class frmTranshipmentMovementDeclaration
 
                                     'Check Item tab
                                     If tabItem.TabPages(0 + 0).ImageIndex = -1 And tabItem.TabPages(0 + 1).ImageIndex = -1 And tabItem.TabPages(0 + 2).ImageIndex = -1 And tabItem.TabPages(0 + 3).ImageIndex = -1 And tabItem.TabPages(0 + 4).ImageIndex = -1 Then
-                                        ' Each pass overwrites the main tab marker, so after the
-                                        ' loop it reflects the sub-tab markers of the last item
-                                        ' graded.
-                                        tabTranshipmentMovement.TabPages(intPreviousMainTabIndex).ImageIndex = -1
+                                        ' Only the first pass can clear the main tab marker, so a
+                                        ' mark left by an earlier item stays after the loop.
+                                        If j = 0 Then tabTranshipmentMovement.TabPages(intPreviousMainTabIndex).ImageIndex = -1
                                     Else
                                         tabTranshipmentMovement.TabPages(intPreviousMainTabIndex).ImageIndex = 0
                                     End If
