@@ -141,12 +141,10 @@ Partial Public Class frmTranshipmentMovementDeclaration
                     For intCntr = 0 To mbsItems.Count - 1
                         mbsItems.Position = intCntr
                         mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(0))
-                        ' The HS code result replaces the tab check from the line above. The later
-                        ' checks in this block can only add a flag.
+                        ' The HS code result and the later checks in this block can only add a
+                        ' flag to the tab check from the line above.
                         If ItemList1.CheckHSCode_ItemList() = True Then
                             mbolRequiredMandatory = True
-                        Else
-                            mbolRequiredMandatory = False
                         End If
                         If ItemList1.Check_ItemCountryOrigin() = True Then
                             mbolRequiredMandatory = True
@@ -231,12 +229,10 @@ Partial Public Class frmTranshipmentMovementDeclaration
                         Call Check_Item_CompleteIndicator()
                         mbolRequiredMandatory = False
                         mbolRequiredMandatory = RequiredMandatory(tabItem.TabPages(3))
-                        ' The quantity check result replaces the tab check from the line above,
-                        ' and the alcohol check can only add a flag.
+                        ' The quantity and alcohol checks can only add a flag to the tab check
+                        ' from the line above.
                         If ItemList1.CheckItemQuantity_ItemList() = True Then
                             mbolRequiredMandatory = True
-                        Else
-                            mbolRequiredMandatory = False
                         End If
                         If ItemList1.Check_ItemAlcoholPercent() = True Then
                             mbolRequiredMandatory = True
@@ -265,10 +261,10 @@ Partial Public Class frmTranshipmentMovementDeclaration
                         Call Check_Item_CompleteIndicator()
                         mbolRequiredMandatory = False
 
-                        ' Each pass overwrites this value, so after a full loop it reflects the
-                        ' sub-tabs of the last item checked.
+                        ' Only the first pass can clear this value, so a flag left by an earlier
+                        ' item stays after a full loop.
                         If tabItem.TabPages(0).ImageIndex = -1 And tabItem.TabPages(1).ImageIndex = -1 And tabItem.TabPages(2).ImageIndex = -1 And tabItem.TabPages(3).ImageIndex = -1 And tabItem.TabPages(4).ImageIndex = -1 Then
-                            Me.tabTranshipmentMovement.TabPages(5).ImageIndex = -1
+                            If intCntr = 0 Then Me.tabTranshipmentMovement.TabPages(5).ImageIndex = -1
                         Else
                             Me.tabTranshipmentMovement.TabPages(5).ImageIndex = 0
                         End If
