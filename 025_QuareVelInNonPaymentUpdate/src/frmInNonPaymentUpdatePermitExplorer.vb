@@ -116,13 +116,13 @@ Partial Public Class frmInNonPaymentUpdatePermitExplorer
     End Sub
 
     Private Sub dtpDateFrom_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateFrom.ValueChanged
-        If dtpDateFrom.Value IsNot Nothing Then dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
+        dtpDateTo.MinDate = If(dtpDateFrom.Value Is Nothing, DateTimePicker.MinimumDateTime, CDate(dtpDateFrom.Value))
         mdteDateFrom = If(dtpDateFrom.Value Is Nothing, CalnoRixConstant.MinDate, CDate(dtpDateFrom.Value))
         If mbolLoaded Then LoadInNonPaymentUpdatePermits()
     End Sub
 
     Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateTo.ValueChanged
-        If dtpDateTo.Value IsNot Nothing Then dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
+        dtpDateFrom.MaxDate = If(dtpDateTo.Value Is Nothing, DateTimePicker.MaximumDateTime, CDate(dtpDateTo.Value))
         mdteDateTo = If(dtpDateTo.Value Is Nothing, CalnoRixConstant.MinDate, CDate(dtpDateTo.Value))
         If mbolLoaded Then LoadInNonPaymentUpdatePermits()
     End Sub

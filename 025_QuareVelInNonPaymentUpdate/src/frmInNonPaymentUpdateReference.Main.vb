@@ -142,13 +142,13 @@ Partial Public Class frmInNonPaymentUpdateReference
     ''' of the current folder is read again for the new range.
     ''' </summary>
     Private Sub dtpDateFrom_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateFrom.ValueChanged
-        If dtpDateFrom.Value IsNot Nothing Then dtpDateTo.MinDate = CDate(dtpDateFrom.Value)
+        dtpDateTo.MinDate = If(dtpDateFrom.Value Is Nothing, DateTimePicker.MinimumDateTime, CDate(dtpDateFrom.Value))
         mdteDateFrom = PickerDate(dtpDateFrom)
         If mbolLoaded Then tviewInNonPaymentPermit_Select(mstrCurrentNode)
     End Sub
 
     Private Sub dtpDateTo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateTo.ValueChanged
-        If dtpDateTo.Value IsNot Nothing Then dtpDateFrom.MaxDate = CDate(dtpDateTo.Value)
+        dtpDateFrom.MaxDate = If(dtpDateTo.Value Is Nothing, DateTimePicker.MaximumDateTime, CDate(dtpDateTo.Value))
         mdteDateTo = PickerDate(dtpDateTo)
         If mbolLoaded Then tviewInNonPaymentPermit_Select(mstrCurrentNode)
     End Sub
