@@ -1,4 +1,5 @@
 Imports QuareVel.Shortcut
+Imports CalnoRix.Windows.Control.Base.Others
 
 ''' <summary>
 ''' The In-Tray explorer as the main window's LoadInTrayExplorer(view, type) opens it: the
@@ -80,6 +81,25 @@ Public Class InTrayExplorerTests
         Assert.Equal("frmInPaymentDeclaration", lstOpened(0).Name)
         Assert.Equal(1L, Scalar("SELECT Permit_Sequence FROM ttec_sequence_number WHERE Company_CR_Number = 'CR1' AND Sequence_Range_Type = 'DUP'"))
         Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM ttec_audit_trail WHERE User_ID = @p0 AND Action = @p1", strUser, "Duplicate IPTPMT Declaration : " & strNewJob))
+    End Sub
+
+    <Fact>
+    Public Sub AFromDatePastAClearedToDateIsTaken()
+        Dim strUser As String = NewJob(), strJob As String = NewJob()
+        Received(strJob, strUser, "IPTPMT", Now)
+
+        Using frm As frmInTrayExplorer = Open(strUser, 0)
+            Dim dtpFrom As CalnoRixNullableDateTimePicker = Find(Of CalnoRixNullableDateTimePicker)(frm, "dtpDateFrom")
+            Dim dtpTo As CalnoRixNullableDateTimePicker = Find(Of CalnoRixNullableDateTimePicker)(frm, "dtpDateTo")
+            WithDialogs(Sub()
+                        dtpFrom.Value = Today.AddDays(-5)
+                        dtpTo.Value = Today.AddDays(-2)
+                        dtpTo.Value = Nothing
+                        dtpFrom.Value = Today
+                        dtpTo.Value = Today
+                    End Sub, Sub(frmDialog) frmDialog.Close())
+            Assert.Equal({strJob}, Jobs(Find(Of DataGridView)(frm, "dgvInTrayList")))
+        End Using
     End Sub
 
 End Class
