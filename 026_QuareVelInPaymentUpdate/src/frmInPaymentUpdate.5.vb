@@ -154,7 +154,7 @@ Partial Public Class frmInPaymentUpdate
                mbolRequiredMandatory = True
             Else
                ' Amendment's AmendmentReasonsS(0).Reason is not-empty
-               If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
+               If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                   mbolRequiredMandatory = True
                End If
             End If

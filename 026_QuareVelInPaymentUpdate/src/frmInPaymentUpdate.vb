@@ -108,7 +108,7 @@ Partial Public Class frmInPaymentUpdate
                         ' reason or the first reason's text is empty.
                         If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                             mbolRequiredMandatory = True
-                        ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
+                        ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                             mbolRequiredMandatory = True
                         End If
                         If mbolRequiredMandatory Then
@@ -500,7 +500,7 @@ Partial Public Class frmInPaymentUpdate
                 Else
                     If mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                         mbolRequiredMandatory = True
-                    ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
+                    ElseIf mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS Is Nothing Or mobjInPaymentUpdate.InPaymentUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                         mbolRequiredMandatory = True
                     End If
                     If mbolRequiredMandatory Then

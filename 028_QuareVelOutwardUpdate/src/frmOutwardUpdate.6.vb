@@ -36,7 +36,7 @@ Partial Public Class frmOutwardUpdate
                 ' even when its page fields pass.
                 If mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS.Count = 0 Then
                     mbolRequiredMandatory = True
-                ElseIf mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS(0).Reason Is Nothing OrElse _
+                ElseIf mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS Is Nothing Or _
                 mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS(0).Reason.Length = 0 Then
                     mbolRequiredMandatory = True
                 End If

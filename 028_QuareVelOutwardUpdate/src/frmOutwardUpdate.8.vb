@@ -120,7 +120,7 @@ Partial Public Class frmOutwardUpdate
                 Select Case tpgOld.Name
                     Case "tpgAmendment"
                         With mobjOutwardUpdate.OutwardUpdate.Amendment.AmendmentReasonsS
-                            If .Count = 0 OrElse .Item(0).Reason Is Nothing OrElse .Item(0).Reason.Length = 0 Then mbolRequiredMandatory = True
+                            If .Count = 0 OrElse .Item(0).Reason.Length = 0 Then mbolRequiredMandatory = True
                         End With
                     Case "tpgCargo"
                         If RequiredMandatory(mobjOutwardUpdate.Outward.CargoTransportEquipments) Then mbolRequiredMandatory = True

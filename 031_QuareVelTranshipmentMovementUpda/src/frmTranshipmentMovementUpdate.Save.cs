@@ -49,7 +49,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                     {
                         mbolRequiredMandatory = true;
                     }
-                    else if (string.IsNullOrEmpty(mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason))
+                    else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
                     {
                         mbolRequiredMandatory = true;
                     }

@@ -124,7 +124,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                             {
                                 mbolRequiredMandatory = true;
                             }
-                            else if (string.IsNullOrEmpty(mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason))
+                            else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
                             {
                                 mbolRequiredMandatory = true;
                             }
@@ -612,7 +612,7 @@ namespace QuareVel.TranshipmentMovementUpdate
                         {
                             mbolRequiredMandatory = true;
                         }
-                        else if (string.IsNullOrEmpty(mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason))
+                        else if (mobjTranshipmentUpdate.TranshipmentMovementUpdate.Amendment.AmendmentReasonsS[0].Reason.Length == 0)
                         {
                             mbolRequiredMandatory = true;
                         }
