@@ -311,7 +311,7 @@ Partial Public Class frmInNonPaymentUpdateReference
         Dim intCtr As Integer
         Dim blnFound As Boolean = False
         mTotRowCount = 0
-        Dim previous As Integer = 0
+        Dim previous As Integer = -1
         Try
 
             ' Upper bound Rows.Count gives one more slot than rows, because slot 0 is skipped. For
@@ -386,19 +386,19 @@ Partial Public Class frmInNonPaymentUpdateReference
 
     ''' <summary>
     ''' Moves the binding position to the next stored row. When the remaining count reaches zero, it
-    ''' wraps to slot 0 and resets the count to rowIndex + 1. Any exception is ignored, so stepping
+    ''' wraps back to slot 1 and resets the count to rowIndex. Any exception is ignored, so stepping
     ''' past the array does nothing.
     ''' </summary>
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
             Dim intIndex As Integer
+            IntCounter += 1
             intIndex = FoundIndex(IntCounter)
             mbsInNonPaymentPermits.Position = intIndex
-            IntCounter += 1
             mTotRowCount -= 1
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
         Catch ex As Exception
         End Try
@@ -616,11 +616,11 @@ Partial Public Class frmInNonPaymentUpdateReference
         Else
             oldCol = Nothing
         End If
-        Dim previousCol As DataGridViewColumn = NewCol
+        Dim previousCol As DataGridViewColumn = dgvInNonPaymentPermitList.SortedColumn
         If Not previousCol Is Nothing Then
             ' Determine new sort order
             If previousCol Is oldCol AndAlso (dgvInNonPaymentPermitList.SortOrder = SortOrder.Ascending) Then
-                direction = System.ComponentModel.ListSortDirection.Descending
+                direction = System.ComponentModel.ListSortDirection.Ascending
             Else
                 direction = System.ComponentModel.ListSortDirection.Ascending
                 ' Un-set the glyph on previously sorted column
@@ -662,11 +662,11 @@ Partial Public Class frmInNonPaymentUpdateReference
         Else
             oldCol = Nothing
         End If
-        Dim previousCol As DataGridViewColumn = NewCol
+        Dim previousCol As DataGridViewColumn = dgvInNonPaymentPermitList.SortedColumn
         If Not previousCol Is Nothing Then
             ' Determine new sort order
             If previousCol Is oldCol AndAlso (dgvInNonPaymentPermitList.SortOrder = SortOrder.Descending) Then
-                direction = System.ComponentModel.ListSortDirection.Ascending
+                direction = System.ComponentModel.ListSortDirection.Descending
             Else
                 direction = System.ComponentModel.ListSortDirection.Descending
                 ' Un-set the glyph on previously sorted column
