@@ -264,9 +264,8 @@ Partial Public Class frmInPaymentUpdate
                For i As Integer = 0 To mbsInvoices.Count - 1
                   ' Check 03 Invoice
                   mbolRequiredMandatory = RequiredMandatory(tabInvoice.TabPages(0))
-                  If Invoice011.SupplierManufacterNameState Then
-                     ' Supplier/Manufacturer's TIN and Name has Value
-                     If InvoiceList1.Check_GSTInvoiceList = True Then
+                  If Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
+                     If InvoiceList1.Check_InvoiceList = True Then
                         mbolRequiredMandatory = True
                         Check_Invoice_CompleteIndicator()
                      End If
@@ -276,8 +275,9 @@ Partial Public Class frmInPaymentUpdate
                         mbolRequiredMandatory = True
                         Check_Invoice_CompleteIndicator()
                      End If
-                  ElseIf Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
-                     If InvoiceList1.Check_InvoiceList = True Then
+                  ElseIf Invoice011.SupplierManufacterNameState Then
+                     ' Supplier/Manufacturer's TIN and Name has Value
+                     If InvoiceList1.Check_GSTInvoiceList = True Then
                         mbolRequiredMandatory = True
                         Check_Invoice_CompleteIndicator()
                      End If
@@ -572,7 +572,7 @@ Partial Public Class frmInPaymentUpdate
    Private Sub frmInPaymentUpdate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
       Dim objResult As DialogResult
       ' The prompt appears only while nothing has been saved. Yes saves and lets the close go
-      ' ahead. No closes without saving and keeps the invalid-code file. Cancel deletes that
+      ' ahead. No closes without saving and deletes the invalid-code file. Cancel keeps that
       ' file and keeps the form open.
       If Me.mbolSaved = False Then
          objResult = MessageBox.Show("Do you want to SAVE your declaration before you exit?", "InPayment Update - Exit", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
@@ -583,10 +583,11 @@ Partial Public Class frmInPaymentUpdate
             ' "I". The completeness check then decides between "C" and "I".
             Me.mobjInPaymentUpdate.InPayment.Header.DeclarationIndicator = True
             Me.SaveToolStripMenuItem_Click(SaveToolStripMenuItem, EventArgs.Empty)
-         ElseIf objResult = DialogResult.Cancel Then
+         ElseIf objResult = DialogResult.No Then
             If System.IO.File.Exists(CalnoRixRegReader.getSystemDirectory & Me.mobjInPaymentUpdate.InPayment.Header.JobNumber & "-objInvalidHSCode.dat") Then
                System.IO.File.Delete(CalnoRixRegReader.getSystemDirectory & Me.mobjInPaymentUpdate.InPayment.Header.JobNumber & "-objInvalidHSCode.dat")
             End If
+         ElseIf objResult = DialogResult.Cancel Then
             ' Cancelling keeps the form open with the unsaved declaration still loaded.
             e.Cancel = True
          End If
@@ -618,6 +619,11 @@ Partial Public Class frmInPaymentUpdate
             AddHandler objBrowser.Disposed, AddressOf frmBWClose
          End If
       Catch ex As Exception
+         MessageBox.Show("TradEConnect Error at frmInPaymentUpdate-mnuHSCodeOnlineSearch_Click: " & ex.Message & ". Error has been logged")
+         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+            CalnoRixExceptionEvent.LogNoPrompt(ex)
+         End If
+         ErrorDatabase.LogException(ex)
       End Try
    End Sub
 End Class
