@@ -33,14 +33,19 @@ Partial Public Class frmInPaymentUpdate
             If tabInPaymentUpdate.SelectedIndex = e.Index Then
                 br = New SolidBrush(Color.Lavender)
                 gr.FillRectangle(br, e.Bounds)
+                br.Dispose()
                 br = New SolidBrush(srctab.ForeColor)
                 gr.DrawString(sText, tabInPaymentUpdate.Font, br, rectText, strf)
+                br.Dispose()
             Else
                 br = New SolidBrush(srctab.BackColor)
                 gr.FillRectangle(br, e.Bounds)
+                br.Dispose()
                 br = New SolidBrush(Color.Black)
                 gr.DrawString(sText, tabInPaymentUpdate.Font, br, rectText, strf)
+                br.Dispose()
             End If
+            strf.Dispose()
             ' ImageIndex 0 is the form's incomplete-tab marker, and -1 means complete. The handler
             ' below sets these values; this routine only paints them. The icon sits 15 px in from
             ' the tab's right edge at a fixed y of 3. For example, a tab at X=100, Width=80 gets
@@ -227,18 +232,18 @@ Partial Public Class frmInPaymentUpdate
                                 'Find Database Item's Mandatory
                                 mbolRequiredMandatory = RequiredMandatory(tabInvoice.TabPages(0))
                                 'Check Invoice List (Override Mandatory Flag If Grid Have Rows)
-                                If Invoice011.SupplierManufacterNameState Then
+                                If Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
+                                    If InvoiceList1.Check_InvoiceList Then
+                                        mbolRequiredMandatory = True
+                                        Check_Invoice_CompleteIndicator()
+                                    End If
+                                ElseIf Invoice011.SupplierManufacterNameState Then
                                     If InvoiceList1.Check_GSTInvoiceList Then
                                         mbolRequiredMandatory = True
                                         Check_Invoice_CompleteIndicator()
                                     End If
                                 ElseIf Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
                                     If InvoiceList1.Check_BKTInvoiceList Then
-                                        mbolRequiredMandatory = True
-                                        Check_Invoice_CompleteIndicator()
-                                    End If
-                                ElseIf Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
-                                    If InvoiceList1.Check_InvoiceList Then
                                         mbolRequiredMandatory = True
                                         Check_Invoice_CompleteIndicator()
                                     End If
@@ -256,18 +261,18 @@ Partial Public Class frmInPaymentUpdate
                                 'Second Invoice Use Invoice Indicator Flag
                                 If Invoice011.UseInvoiceIndicator Then
                                     mbolRequiredMandatory = RequiredMandatory(tabInvoice.TabPages(1))
-                                    If Invoice011.SupplierManufacterNameState Then
+                                    If Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
+                                        If InvoiceList1.Check_InvoiceList Then
+                                            mbolRequiredMandatory = True
+                                            Check_Invoice_CompleteIndicator()
+                                        End If
+                                    ElseIf Invoice011.SupplierManufacterNameState Then
                                         If InvoiceList1.Check_GSTInvoiceList Then
                                             mbolRequiredMandatory = True
                                             Check_Invoice_CompleteIndicator()
                                         End If
                                     ElseIf Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
                                         If InvoiceList1.Check_BKTInvoiceList Then
-                                            mbolRequiredMandatory = True
-                                            Check_Invoice_CompleteIndicator()
-                                        End If
-                                    ElseIf Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
-                                        If InvoiceList1.Check_InvoiceList Then
                                             mbolRequiredMandatory = True
                                             Check_Invoice_CompleteIndicator()
                                         End If
