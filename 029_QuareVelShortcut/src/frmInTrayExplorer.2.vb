@@ -398,7 +398,9 @@ Partial Public Class frmInTrayExplorer
                     Exit Sub
             End Select
 
-            If bolIsEnabledForDelete = True Then
+            If mbolViewAllClicked Then
+                ' Delete rights already applied by GetDeleteRights
+            ElseIf bolIsEnabledForDelete = True Then
 
                 tsmDeletePermit.Enabled = False
 
