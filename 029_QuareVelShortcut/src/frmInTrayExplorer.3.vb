@@ -23,6 +23,9 @@ Partial Public Class frmInTrayExplorer
 
 #Region "Declaration"
 
+    Private mfntPrintBold As System.Drawing.Font
+    Private mfntPrintRegular As System.Drawing.Font
+
 #End Region
 
 #Region " Event Handles "
@@ -271,9 +274,11 @@ Partial Public Class frmInTrayExplorer
                     Select Case dgvInTrayList.Columns("Permit_Print_Indicator").Name
                         Case "Permit_Print_Indicator"
                             If _objCellValue.ToString = "1" Then
-                                e.CellStyle.Font = New System.Drawing.Font(dgvInTrayList.Font.FontFamily, dgvInTrayList.Font.Size, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point, CType(0, Byte))
+                                If mfntPrintBold Is Nothing Then mfntPrintBold = New System.Drawing.Font(dgvInTrayList.Font.FontFamily, dgvInTrayList.Font.Size, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point, CType(0, Byte))
+                                e.CellStyle.Font = mfntPrintBold
                             ElseIf _objCellValue.ToString = "0" Then
-                                e.CellStyle.Font = New System.Drawing.Font(dgvInTrayList.Font.FontFamily, dgvInTrayList.Font.Size, Drawing.FontStyle.Regular, Drawing.GraphicsUnit.Point, CType(0, Byte))
+                                If mfntPrintRegular Is Nothing Then mfntPrintRegular = New System.Drawing.Font(dgvInTrayList.Font.FontFamily, dgvInTrayList.Font.Size, Drawing.FontStyle.Regular, Drawing.GraphicsUnit.Point, CType(0, Byte))
+                                e.CellStyle.Font = mfntPrintRegular
                             End If
 
                     End Select
@@ -283,6 +288,11 @@ Partial Public Class frmInTrayExplorer
 
         End Try
 
+    End Sub
+
+    Private Sub frmInTrayExplorer_DisposeFonts(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If mfntPrintBold IsNot Nothing Then mfntPrintBold.Dispose()
+        If mfntPrintRegular IsNot Nothing Then mfntPrintRegular.Dispose()
     End Sub
 
     ''' <summary>
