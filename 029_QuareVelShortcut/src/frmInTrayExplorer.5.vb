@@ -92,6 +92,7 @@ Partial Public Class frmInTrayExplorer
                 ' A fresh data set and report are created for every row. If no case below loads
                 ' the report, IsLoaded stays False.
                 lrpDoc = New ReportDocument
+                Try
 
                 ' The output name is the folder plus the job number plus ".xps". Two selected rows
                 ' with the same job number write to the same file, and the later row replaces the
@@ -147,7 +148,7 @@ Partial Public Class frmInTrayExplorer
                             ElseIf lstrUpdateIndicator = "Cancellation" Then
                                 lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                             ElseIf mstrItemMenuSelect = "IPTUPT" And lstrUpdateIndicator = "" Then
-                                mstrItemMenuSelect = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
+                                lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                             End If
                         Case "INPPMT"
                             lstrMessageType = "INPPMT - In Non Payment Permit"
@@ -561,6 +562,8 @@ Partial Public Class frmInTrayExplorer
                         End With
 
                         lrpDoc.Export()
+                        lrpDoc.Close()
+                        lrpDoc.Dispose()
                         lrpDoc = Nothing
                         ldsData = Nothing
 
@@ -568,9 +571,8 @@ Partial Public Class frmInTrayExplorer
                         ' Finally block is what keeps these instances from accumulating.
                         Dim lwdApp As New Word.Application
                         Dim lwdDocument As Microsoft.Office.Interop.Word.Document = Nothing
-                        ' Any error while opening or converting in Word is caught and dropped
-                        ' here. The row still advances the progress bar and the final success
-                        ' message still appears, even if no XPS file was written.
+                        ' Any error while opening or converting in Word is rethrown here, so the
+                        ' outer handler reports it and the final success message is not shown.
                         Try
                             If File.Exists(lstrReportFileNameExport) Then
                                 ' The arguments after the file name are ConfirmConversions,
@@ -583,6 +585,7 @@ Partial Public Class frmInTrayExplorer
                                 lwdDocument.ExportAsFixedFormat(lstrFileName, Microsoft.Office.Interop.Word.WdExportFormat.wdExportFormatXPS)
                             End If
                         Catch ex As Exception
+                            Throw
                         Finally
                             ' The document is closed before Word quits, and Word quits before the
                             ' RTF is deleted. The delete at the end needs Word to have released
@@ -606,6 +609,12 @@ Partial Public Class frmInTrayExplorer
                         Exit Sub
                     End If
                 End If
+                Finally
+                    If lrpDoc IsNot Nothing Then
+                        lrpDoc.Close()
+                        lrpDoc.Dispose()
+                    End If
+                End Try
                 ' The bar advances only for rows that reached this point. A load failure leaves
                 ' the method before stepping.
                 ToolStripProgressBar1.PerformStep()
