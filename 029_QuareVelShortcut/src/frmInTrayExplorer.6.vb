@@ -124,13 +124,17 @@ Partial Public Class frmInTrayExplorer
                 objPdfDoc.Info.Creator = "iTradeConnect"
 
                 ' Saving writes the file back to the same path with the protection applied. A
-                ' missing source file is skipped and errors are swallowed, so the caller gets no
-                ' sign of failure.
+                ' missing source file is skipped, and it or an error makes the function return
+                ' False.
                 objPdfDoc.Save(strSourceFile)
                 objPdfDoc.Dispose()
                 objPdfDoc = Nothing
+                Return True
             End If
+            Return False
         Catch ex As Exception
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+            Return False
         Finally
             ' This only runs when an exception left the document open, because the success path
             ' already disposed it and set it to Nothing.
