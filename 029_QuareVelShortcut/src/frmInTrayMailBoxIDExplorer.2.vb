@@ -196,7 +196,7 @@ Partial Class frmInTrayMailBoxIDExplorer
                             ElseIf lstrUpdateType = "Cancellation" Then
                                 lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)" 'In Payment Update Permit
                             ElseIf mstrItemMenuSelect = "IPTUPT" And lstrUpdateType = "" Then
-                                mstrItemMenuSelect = "IPTUPT - In Payment Update Permit (Amendment/CNL)" 'In Payment Update Permit
+                                lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)" 'In Payment Update Permit
                             End If
 
                         Case "INPPMT"
@@ -536,6 +536,8 @@ Partial Class frmInTrayMailBoxIDExplorer
 
                         ' The report and data set are dropped here. The next row creates new ones
                         ' at the top of the loop.
+                        lobjReportDocument.Close()
+                        lobjReportDocument.Dispose()
                         lobjReportDocument = Nothing
                         lobjDataSet = Nothing
 
@@ -586,6 +588,7 @@ Partial Class frmInTrayMailBoxIDExplorer
                         End Try
 
                     Else
+                        lobjReportDocument.Dispose()
                         MessageBox.Show("TradeConnect Export error on loading file.", "Export - Permits/Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End If
