@@ -417,7 +417,7 @@ Public Class pnlInTraySearch
             If linkedDataTable Is Nothing Then linkedDataTable = oData.Tables(0)
 
             'Array of the column from the datatable to display in the combo
-            If mastrSupplierManufacturerName Is Nothing Then mastrSupplierManufacturerName = New String() {"Company_Name_1", "Inhouse_Short_Code    ", "Supplier_Manufacturer_Code"}
+            If mastrSupplierManufacturerName Is Nothing Then mastrSupplierManufacturerName = New String() {"Company_Name_1", "Inhouse_Short_Code", "Supplier_Manufacturer_Code"}
 
             Me.cmbSupplierManufacturerName.Items.Clear()
 
