@@ -396,7 +396,7 @@ Public Class pnlInTraySearchMB
             If mastrSupplierManufacturerName Is Nothing Then
                 ' Unlike the importer and exporter lists, there is no Company_CR_Number column,
                 ' and Supplier_Manufacturer_Code comes last.
-                mastrSupplierManufacturerName = New String() {"Company_Name_1", "Inhouse_Short_Code    ", "Supplier_Manufacturer_Code"}
+                mastrSupplierManufacturerName = New String() {"Company_Name_1", "Inhouse_Short_Code", "Supplier_Manufacturer_Code"}
             End If
 
             cmbSupplierManufacturerName.Items.Clear()
