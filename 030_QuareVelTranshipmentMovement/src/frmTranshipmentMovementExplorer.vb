@@ -300,6 +300,8 @@ Partial Public Class frmTranshipmentMovementExplorer
             dgvTranshipmentMovementList.Refresh()
 
         Catch mobjException As Exception
+            MessageBox.Show("TradEConnect Error at All_Load_List_Choices: " & mobjException.Message & ". Error has been logged")
+            ErrorDatabase.LogException(mobjException)
         End Try
     End Sub
 
