@@ -89,7 +89,7 @@ Public Class AmendmentList
                     strQualifier = {Convert.ToString(itmExtensionReasons("Job_Number")).Trim(), _
                                    Convert.ToString(itmExtensionReasons("CR_Number")).Trim, _
                                    Convert.ToString(itmExtensionReasons("User_ID")).Trim, _
-                                   Convert.ToString(itmExtensionReasons("Qualifier")), _
+                                   Convert.ToString(itmExtensionReasons("Qualifier")).Trim, _
                                    Convert.ToInt32(itmExtensionReasons("Sequence_Number")).ToString()}
 
 
@@ -195,7 +195,6 @@ Public Class AmendmentList
                         .Key = String.Concat(Convert.ToString(itmUpdateSC("Job_Number")).Trim(), _
                                              Convert.ToString(itmUpdateSC("CR_Number")).Trim, _
                                              Convert.ToString(itmUpdateSC("User_ID")).Trim, _
-                                             Convert.ToString(itmUpdateSC("Sequence_Number")).Trim, _
                                              Convert.ToInt32(itmUpdateSC("Sequence_Number")).ToString())
                         .JobNumber = Convert.ToString(itmUpdateSC("Job_Number")).Trim()
                         .CRNumber = Convert.ToString(itmUpdateSC("CR_Number")).Trim
