@@ -216,7 +216,7 @@ Public Class AmendmentMgr
                     With obj3
                         .Loading = True
 
-                        .Key = CType(row2("Job_Number"), String).Trim & CType(row2("CR_Number"), String).Trim & CType(row2("User_ID"), String).Trim & CType(row2("Sequence_Number"), String).Trim & CType(row2("Sequence_Number"), Integer).ToString
+                        .Key = CType(row2("Job_Number"), String).Trim & CType(row2("CR_Number"), String).Trim & CType(row2("User_ID"), String).Trim & CType(row2("Sequence_Number"), Integer).ToString
                         .JobNumber = CType(row2("Job_Number"), String).Trim
                         .CRNumber = CType(row2("CR_Number"), String).Trim
                         .UserID = CType(row2("User_ID"), String).Trim
