@@ -181,15 +181,15 @@ Public Class AmendmentReasonsList
                     .Key = Convert.ToString(drAmendmentReasons("Job_Number")).Trim & _
                            Convert.ToString(drAmendmentReasons("CR_Number")).Trim & _
                            Convert.ToString(drAmendmentReasons("User_ID")).Trim & _
-                           Convert.ToString(drAmendmentReasons("Qualifier")) & _
+                           Convert.ToString(drAmendmentReasons("Qualifier")).Trim & _
                            Convert.ToInt32(drAmendmentReasons("Sequence_Number")).ToString
 
                     .JobNumber = Convert.ToString(drAmendmentReasons("Job_Number")).Trim
                     .CRNumber = Convert.ToString(drAmendmentReasons("CR_Number")).Trim
                     .UserID = Convert.ToString(drAmendmentReasons("User_ID")).Trim
                     .SequenceNumber = Convert.ToInt32(drAmendmentReasons("Sequence_Number"))
-                    ' Qualifier and Reason are trimmed here, but the Qualifier part of Key is
-                    ' not, so the two can differ on padded data.
+                    ' Qualifier and Reason are trimmed here, and so is the Qualifier part of
+                    ' Key, so the two agree on padded data.
                     .Qualifier = Convert.ToString(drAmendmentReasons("Qualifier")).Trim
                     .Reason = Convert.ToString(drAmendmentReasons("Reason")).Trim
                     If IsDBNull(drAmendmentReasons("New_Segment")) Then
