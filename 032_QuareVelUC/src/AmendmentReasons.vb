@@ -277,8 +277,8 @@ Public Class AmendmentReasons
     Public Sub Delete()
 
         Try
-            Dim item As IItem
-            item = New QuareVel.DC.ItemDC
+            Dim item As IAmendmentReasons
+            item = New QuareVel.DC.AmendmentReasonsDC
 
             item.Delete(mstrJobNumber, mstrCRNumber, mstrUserID, mintSequenceNumber)
 
