@@ -105,7 +105,7 @@ Public Class Cargo
             ' Only a changed value is stored and validated. The stored text is trimmed before
             ' comparing but the new value is not. So "ABC" over a stored "ABC  " is ignored, while
             ' "ABC " over "ABC" is kept. The same check guards every optional text property below.
-            If mstrCargoPackingType.Trim() <> Value Then
+            If Trim(mstrCargoPackingType) <> Value Then
                 mstrCargoPackingType = Value
                 If Not Loading Then Me.Validate("CargoPackingType")
             End If
@@ -118,7 +118,7 @@ Public Class Cargo
             Return mstrReleaseLocationShortCode
         End Get
         Set(ByVal Value As String)
-            If mstrReleaseLocationShortCode.Trim() <> Value Then
+            If Trim(mstrReleaseLocationShortCode) <> Value Then
                 mstrReleaseLocationShortCode = Value
                 If Not Loading Then Me.Validate("ReleaseLocationShortCode")
             End If
@@ -131,7 +131,7 @@ Public Class Cargo
             Return mstrReleaseLocationCode
         End Get
         Set(ByVal Value As String)
-            If mstrReleaseLocationCode.Trim() <> Value Then
+            If Trim(mstrReleaseLocationCode) <> Value Then
                 mstrReleaseLocationCode = Value
                 If Not Loading Then Me.Validate("ReleaseLocationCode")
             End If
@@ -144,7 +144,7 @@ Public Class Cargo
             Return mstrReleaseLocationNameAddress
         End Get
         Set(ByVal Value As String)
-            If mstrReleaseLocationNameAddress.Trim() <> Value Then
+            If Trim(mstrReleaseLocationNameAddress) <> Value Then
                 mstrReleaseLocationNameAddress = Value
                 If Not Loading Then Me.Validate("ReleaseLocationNameAddress")
             End If
@@ -157,7 +157,7 @@ Public Class Cargo
             Return mstrReleaseLocationCategory
         End Get
         Set(ByVal Value As String)
-            If mstrReleaseLocationCategory.Trim() <> Value Then
+            If Trim(mstrReleaseLocationCategory) <> Value Then
                 mstrReleaseLocationCategory = Value
                 If Not Loading Then Me.Validate("ReleaseLocationCategory")
             End If
@@ -170,7 +170,7 @@ Public Class Cargo
             Return mstrReceiptLocationShortCode
         End Get
         Set(ByVal Value As String)
-            If mstrReceiptLocationShortCode.Trim() <> Value Then
+            If Trim(mstrReceiptLocationShortCode) <> Value Then
                 mstrReceiptLocationShortCode = Value
                 If Not Loading Then Me.Validate("ReceiptLocationShortCode")
             End If
@@ -183,7 +183,7 @@ Public Class Cargo
             Return mstrReceiptLocationCode
         End Get
         Set(ByVal Value As String)
-            If mstrReceiptLocationCode.Trim() <> Value Then
+            If Trim(mstrReceiptLocationCode) <> Value Then
                 mstrReceiptLocationCode = Value
                 If Not Loading Then Me.Validate("ReceiptLocationCode")
             End If
@@ -196,7 +196,7 @@ Public Class Cargo
             Return mstrReceiptLocationNameAddress
         End Get
         Set(ByVal Value As String)
-            If mstrReceiptLocationNameAddress.Trim() <> Value Then
+            If Trim(mstrReceiptLocationNameAddress) <> Value Then
                 mstrReceiptLocationNameAddress = Value
                 If Not Loading Then Me.Validate("ReceiptLocationNameAddress")
             End If
@@ -209,7 +209,7 @@ Public Class Cargo
             Return mstrReceiptLocationCategory
         End Get
         Set(ByVal Value As String)
-            If mstrReceiptLocationCategory.Trim() <> Value Then
+            If Trim(mstrReceiptLocationCategory) <> Value Then
                 mstrReceiptLocationCategory = Value
                 If Not Loading Then Me.Validate("ReceiptLocationCategory")
             End If
@@ -223,7 +223,7 @@ Public Class Cargo
             Return mstrStorageLocationShortCode
         End Get
         Set(ByVal Value As String)
-            If mstrStorageLocationShortCode.Trim() <> Value Then
+            If Trim(mstrStorageLocationShortCode) <> Value Then
                 mstrStorageLocationShortCode = Value
                 If Not Loading Then Me.Validate("StorageLocationShortCode")
             End If
@@ -236,7 +236,7 @@ Public Class Cargo
             Return mstrStorageLocationCode
         End Get
         Set(ByVal Value As String)
-            If mstrStorageLocationCode.Trim() <> Value Then
+            If Trim(mstrStorageLocationCode) <> Value Then
                 mstrStorageLocationCode = Value
                 If Not Loading Then Me.Validate("StorageLocationCode")
             End If
@@ -249,7 +249,7 @@ Public Class Cargo
             Return mstrStorageLocationCategory
         End Get
         Set(ByVal Value As String)
-            If mstrStorageLocationCategory.Trim() <> Value Then
+            If Trim(mstrStorageLocationCategory) <> Value Then
                 mstrStorageLocationCategory = Value
                 If Not Loading Then Me.Validate("StorageLocationCategory")
             End If
@@ -315,7 +315,7 @@ Public Class Cargo
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If mstrTaskID.Trim() <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then Me.Validate("TaskID")
             End If
