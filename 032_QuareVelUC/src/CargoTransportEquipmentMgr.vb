@@ -101,9 +101,12 @@ Public Class CargoTransportEquipmentMgr
                         .CompleteIndicator = Convert.ToBoolean(dtrRow("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(dtrRow("Task_ID")).Trim
-                    ' A null Time_Stamp throws here, because no DBNull check is made on this
-                    ' column.
-                    .TimeStamp = Convert.ToDateTime(dtrRow("Time_Stamp"))
+                    ' A null Time_Stamp becomes CalnoRixConstant.MinDate instead of throwing.
+                    If IsDBNull(dtrRow("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(dtrRow("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Call Add(objCargoTransportEquipment)
