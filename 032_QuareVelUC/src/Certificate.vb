@@ -82,7 +82,7 @@ Public Class Certificate
             ' The stored value is trimmed before comparing and the new value is not. A loaded "AB
             ' " set to "AB" counts as unchanged, so the padded value stays and no validation runs.
             ' The same rule holds for GSPDonorCountry, CurrencyCode and TaskID.
-            If (mstrApplicationProductType.Trim <> Value) Then
+            If (Trim(mstrApplicationProductType) <> Value) Then
                 mstrApplicationProductType = Value
                 If Not Loading Then
                     Validate("ApplicationProductType")
@@ -111,7 +111,7 @@ Public Class Certificate
             Return mstrGSPDonorCountry
         End Get
         Set(ByVal Value As String)
-            If (mstrGSPDonorCountry.Trim <> Value) Then
+            If (Trim(mstrGSPDonorCountry) <> Value) Then
                 mstrGSPDonorCountry = Value
                 If Not Loading Then
                     Validate("GSPDonorCountry")
@@ -139,7 +139,7 @@ Public Class Certificate
             Return mstrCurrencyCode
         End Get
         Set(ByVal Value As String)
-            If (mstrCurrencyCode.Trim <> Value) Then
+            If (Trim(mstrCurrencyCode) <> Value) Then
                 mstrCurrencyCode = Value
                 If Not Loading Then
                     Validate("CurrencyCode")
@@ -167,7 +167,7 @@ Public Class Certificate
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If (mstrTaskID.Trim <> Value) Then
+            If (Trim(mstrTaskID) <> Value) Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Validate("TaskID")
