@@ -329,8 +329,8 @@ Public Property TaskID() As String
 
     ''' <summary>
     ''' Only the non-key fields are copied into the snapshot. The current key values are passed
-    ''' separately to identify the record, and the key fields inside the snapshot keep their earlier
-    ''' values.
+    ''' separately to identify the record, and the key fields inside the snapshot are set from them
+    ''' after the update.
     ''' </summary>
     Public Sub Update()
         Dim objDC As QuareVel.Shared.Interfaces.ICertificateDetails
@@ -354,6 +354,13 @@ Public Property TaskID() As String
                 objDC.Update(msCertificateDetails, mstrJobNumber, _
                              mstrCRNumber, mstrUserID, mintSequenceNumber)
                 objDC = Nothing
+
+                With msCertificateDetails
+                    .JobNumber = mstrJobNumber
+                    .CRNumber = mstrCRNumber
+                    .UserID = mstrUserID
+                    .SequenceNumber = mintSequenceNumber
+                End With
 
                 'Raise changed (updated) event
                 CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs( _
