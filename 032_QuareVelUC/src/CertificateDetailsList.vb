@@ -68,9 +68,12 @@ Public Class CertificateDetailsList
                         .CompleteIndicator = Convert.ToBoolean(objRow("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(objRow("Task_ID")).Trim
-                    ' Time_Stamp has no null check here, so a DBNull value makes
-                    ' Convert.ToDateTime throw and stops the load partway.
-                    .TimeStamp = Convert.ToDateTime(objRow("Time_Stamp"))
+                    ' A null Time_Stamp maps to MinDate, as in the manager.
+                    If IsDBNull(objRow("Time_Stamp")) Then
+                        .TimeStamp = MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(objRow("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Call Me.Add(objCertificateDetailsObject)
