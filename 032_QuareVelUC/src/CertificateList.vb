@@ -62,6 +62,7 @@ Public Class CertificateList
                     With oCert
                         .Loading = True
                         .Key = Convert.ToString(drCert("Job_Number")).Trim & Convert.ToString(drCert("CR_Number")).Trim & Convert.ToString(drCert("User_ID")).Trim & Convert.ToInt32(drCert("Sequence_Number")).ToString
+                        .JobNumber = Convert.ToString(drCert("Job_Number"))
                         .CRNumber = Convert.ToString(drCert("CR_Number"))
                         .UserID = Convert.ToString(drCert("User_ID"))
                         .SequenceNumber = Convert.ToInt32(drCert("Sequence_Number"))
