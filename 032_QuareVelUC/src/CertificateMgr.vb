@@ -92,6 +92,7 @@ Public Class CertificateMgr
                     With certificateDetailsItem
                         .Loading = True
                         .Key = Convert.ToString(drowDetails("Job_Number")).Trim() + Convert.ToString(drowDetails("CR_Number")).Trim() + Convert.ToString(drowDetails("User_ID")).Trim() + Convert.ToInt32(drowDetails("Sequence_Number")).ToString()
+                        .JobNumber = Convert.ToString(drowDetails("Job_Number"))
                         .CRNumber = Convert.ToString(drowDetails("CR_Number"))
                         .UserID = Convert.ToString(drowDetails("User_ID"))
                         .SequenceNumber = Convert.ToInt32(drowDetails("Sequence_Number"))
