@@ -362,7 +362,7 @@ Partial Public Class CertificateOfOrigin
                         ' even if later ones have text. For example, with Description1 values "A",
                         ' "" and "B", only the "A" entry is loaded.
                         If msCertificateOfOrigin.Items(intCtr).ItemDescriptions.Length = 0 OrElse _
-                           msCertificateOfOrigin.Items(intCtr).ItemDescriptions(intCtr1).Description1.Length = 0 Then Exit For
+                           String.IsNullOrEmpty(msCertificateOfOrigin.Items(intCtr).ItemDescriptions(intCtr1).Description1) Then Exit For
                         objItemDescription = New ItemDescription
                         objItemDescription.JobNumber = msCertificateOfOrigin.Items(intCtr).ItemDescriptions(intCtr1).JobNumber
                         objItemDescription.CRNumber = msCertificateOfOrigin.Items(intCtr).ItemDescriptions(intCtr1).CRNumber
