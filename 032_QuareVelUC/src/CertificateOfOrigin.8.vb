@@ -76,9 +76,10 @@ Public Class CertificateOfOriginMgr
             objCertificateOfOriginDC = New CertificateOfOriginDC
             dsetMain = CType(objCertificateOfOriginDC, IBaseInterface).LoadProxy(strCRNumber, strUserID)
             objCertificateOfOriginDC = Nothing
-            ' Only the first row is used. When the table has no rows, drowItemSelected stays
-            ' Nothing and the row reads below throw before anything is added.
-            If dsetMain.Tables(0).Rows.Count > 0 Then drowItemSelected = dsetMain.Tables(0).Rows(0)
+            ' Only the first row is used. When the table has no rows, nothing is added and the
+            ' cache stays empty.
+            If dsetMain.Tables(0).Rows.Count = 0 Then Exit Sub
+            drowItemSelected = dsetMain.Tables(0).Rows(0)
 
             objCertificateOfOrigin = New CertificateOfOrigin(CStr(drowItemSelected.Item("Job_Number")).Trim, CStr(drowItemSelected.Item("CR_Number")).Trim, CStr(drowItemSelected.Item("User_ID")).Trim)
             With objCertificateOfOrigin
@@ -145,7 +146,8 @@ Public Class CertificateOfOriginMgr
             objCertificateOfOriginDC = New CertificateOfOriginDC
             dsetMain = objCertificateOfOriginDC.LoadProxy(strCRNumber, strUserID, strMessageType)
             objCertificateOfOriginDC = Nothing
-            If dsetMain.Tables(0).Rows.Count > 0 Then drowItemSelected = dsetMain.Tables(0).Rows(0)
+            If dsetMain.Tables(0).Rows.Count = 0 Then Exit Sub
+            drowItemSelected = dsetMain.Tables(0).Rows(0)
 
             objCertificateOfOrigin = New CertificateOfOrigin(CStr(drowItemSelected.Item("Job_Number")).Trim, CStr(drowItemSelected.Item("CR_Number")).Trim, CStr(drowItemSelected.Item("User_ID")).Trim, CStr(drowItemSelected.Item("Message_Type")).Trim)
             With objCertificateOfOrigin
