@@ -110,7 +110,7 @@ Public Class CertificateOfOriginApproval
 
     Public ReadOnly Property HeaderPermitNumber() As String
         Get
-            If Not mobjCertificateOfOrigin Is Nothing Then
+            If Not mobjCertificateOfOrigin Is Nothing AndAlso Not mobjPermit Is Nothing Then
                 Return mobjPermit.PermitNumber
             Else
                 Return ""
