@@ -90,6 +90,7 @@ Public Class Certificates
                                         CStr(rowCertificateDetails.Item("CR_Number")).Trim & _
                                         CStr(rowCertificateDetails.Item("User_ID")).Trim & _
                                         CInt(rowCertificateDetails.Item("Sequence_Number")).ToString
+                        .JobNumber = CStr(rowCertificateDetails.Item("Job_Number"))
                         .CRNumber = CStr(rowCertificateDetails.Item("CR_Number"))
                         .UserID = CStr(rowCertificateDetails.Item("User_ID"))
                         .SequenceNumber = CInt(rowCertificateDetails.Item("Sequence_Number"))
