@@ -458,6 +458,7 @@ Public Class ErrorMessage
                     strstatusmessage.MessageDescription1 = msErrorMessage.StatusMessage(i).MessageDescription1
                     strstatusmessage.MessageDescription2 = msErrorMessage.StatusMessage(i).MessageDescription2
                     strstatusmessage.ConditionCode = msErrorMessage.StatusMessage(i).ConditionCode
+                    strstatusmessage.StatusType = msErrorMessage.StatusMessage(i).StatusType
 
                     'load status message details
                     If Not msErrorMessage.StatusMessage(i).StatusMessageDetail Is Nothing Then
@@ -501,8 +502,7 @@ Public Class ErrorMessage
         ' The header is filled only when job number, CR number and user ID are all present.
         ' Otherwise it stays a blank new Header, not Nothing.
         If Not msErrorMessage.Header.JobNumber Is Nothing And Not msErrorMessage.Header.CRNumber Is Nothing And Not msErrorMessage.Header.UserID Is Nothing Then
-            ' Only these eight header fields come from the cache. All other header fields keep the
-            ' defaults of a new Header.
+            ' All header fields come from the cache.
             mobjHeader.JobNumber = msErrorMessage.Header.JobNumber
             mobjHeader.CRNumber = msErrorMessage.Header.CRNumber
             mobjHeader.UserID = msErrorMessage.Header.UserID
@@ -511,6 +511,29 @@ Public Class ErrorMessage
             mobjHeader.UCRDate = msErrorMessage.Header.UCRDate
             mobjHeader.UCRSequence = msErrorMessage.Header.UCRSequence
             mobjHeader.MessageType = msErrorMessage.Header.MessageType
+            mobjHeader.DeclarantID = msErrorMessage.Header.DeclarantID
+            mobjHeader.IssuingAuthorityID = msErrorMessage.Header.IssuingAuthorityID
+            mobjHeader.DeclarationType = msErrorMessage.Header.DeclarationType
+            mobjHeader.ApplicationType = msErrorMessage.Header.ApplicationType
+            mobjHeader.DeclarationIndicator = msErrorMessage.Header.DeclarationIndicator
+            mobjHeader.PreviousPermitNumber = msErrorMessage.Header.PreviousPermitNumber
+            mobjHeader.CertificateAdditionalInformation1 = msErrorMessage.Header.CertificateAdditionalInformation1
+            mobjHeader.CertificateAdditionalInformation2 = msErrorMessage.Header.CertificateAdditionalInformation2
+            mobjHeader.CertificateAdditionalInformation3 = msErrorMessage.Header.CertificateAdditionalInformation3
+            mobjHeader.CertificateAdditionalInformation4 = msErrorMessage.Header.CertificateAdditionalInformation4
+            mobjHeader.CertificateAdditionalInformation5 = msErrorMessage.Header.CertificateAdditionalInformation5
+            mobjHeader.AdditionalRecipientID1 = msErrorMessage.Header.AdditionalRecipientID1
+            mobjHeader.AdditionalRecipientID2 = msErrorMessage.Header.AdditionalRecipientID2
+            mobjHeader.AdditionalRecipientID3 = msErrorMessage.Header.AdditionalRecipientID3
+            mobjHeader.BankerGuaranteeCode = msErrorMessage.Header.BankerGuaranteeCode
+            mobjHeader.CancellationReasonCode = msErrorMessage.Header.CancellationReasonCode
+            mobjHeader.StrategicGoodsIndicator = msErrorMessage.Header.StrategicGoodsIndicator
+            mobjHeader.SeastoreGoodsIndicator = msErrorMessage.Header.SeastoreGoodsIndicator
+            mobjHeader.WithCOIndicator = msErrorMessage.Header.WithCOIndicator
+            mobjHeader.SubmissionDatetime = msErrorMessage.Header.SubmissionDatetime
+            mobjHeader.CompleteIndicator = msErrorMessage.Header.CompleteIndicator
+            mobjHeader.TaskID = msErrorMessage.Header.TaskID
+            mobjHeader.TimeStamp = msErrorMessage.Header.TimeStamp
         End If
 
     End Sub
@@ -563,6 +586,7 @@ Public Class ErrorMessage
                     strstatusmessage.MessageDescription1 = msErrorMessage.StatusMessage(i).MessageDescription1
                     strstatusmessage.MessageDescription2 = msErrorMessage.StatusMessage(i).MessageDescription2
                     strstatusmessage.ConditionCode = msErrorMessage.StatusMessage(i).ConditionCode
+                    strstatusmessage.StatusType = msErrorMessage.StatusMessage(i).StatusType
 
                     'load status message details
                     If Not msErrorMessage.StatusMessage(i).StatusMessageDetail Is Nothing Then
@@ -604,6 +628,29 @@ Public Class ErrorMessage
             mobjHeader.UCRDate = msErrorMessage.Header.UCRDate
             mobjHeader.UCRSequence = msErrorMessage.Header.UCRSequence
             mobjHeader.MessageType = msErrorMessage.Header.MessageType
+            mobjHeader.DeclarantID = msErrorMessage.Header.DeclarantID
+            mobjHeader.IssuingAuthorityID = msErrorMessage.Header.IssuingAuthorityID
+            mobjHeader.DeclarationType = msErrorMessage.Header.DeclarationType
+            mobjHeader.ApplicationType = msErrorMessage.Header.ApplicationType
+            mobjHeader.DeclarationIndicator = msErrorMessage.Header.DeclarationIndicator
+            mobjHeader.PreviousPermitNumber = msErrorMessage.Header.PreviousPermitNumber
+            mobjHeader.CertificateAdditionalInformation1 = msErrorMessage.Header.CertificateAdditionalInformation1
+            mobjHeader.CertificateAdditionalInformation2 = msErrorMessage.Header.CertificateAdditionalInformation2
+            mobjHeader.CertificateAdditionalInformation3 = msErrorMessage.Header.CertificateAdditionalInformation3
+            mobjHeader.CertificateAdditionalInformation4 = msErrorMessage.Header.CertificateAdditionalInformation4
+            mobjHeader.CertificateAdditionalInformation5 = msErrorMessage.Header.CertificateAdditionalInformation5
+            mobjHeader.AdditionalRecipientID1 = msErrorMessage.Header.AdditionalRecipientID1
+            mobjHeader.AdditionalRecipientID2 = msErrorMessage.Header.AdditionalRecipientID2
+            mobjHeader.AdditionalRecipientID3 = msErrorMessage.Header.AdditionalRecipientID3
+            mobjHeader.BankerGuaranteeCode = msErrorMessage.Header.BankerGuaranteeCode
+            mobjHeader.CancellationReasonCode = msErrorMessage.Header.CancellationReasonCode
+            mobjHeader.StrategicGoodsIndicator = msErrorMessage.Header.StrategicGoodsIndicator
+            mobjHeader.SeastoreGoodsIndicator = msErrorMessage.Header.SeastoreGoodsIndicator
+            mobjHeader.WithCOIndicator = msErrorMessage.Header.WithCOIndicator
+            mobjHeader.SubmissionDatetime = msErrorMessage.Header.SubmissionDatetime
+            mobjHeader.CompleteIndicator = msErrorMessage.Header.CompleteIndicator
+            mobjHeader.TaskID = msErrorMessage.Header.TaskID
+            mobjHeader.TimeStamp = msErrorMessage.Header.TimeStamp
         End If
     End Sub
 
@@ -729,7 +776,7 @@ Public Class ErrorMessage
                 i += 1
             Next objtempstatusmessage
 
-            ' All header fields are written here, including ones that LoadObject never fills.
+            ' All header fields are written here.
             msErrorMessage.Header.JobNumber = mobjHeader.JobNumber
             msErrorMessage.Header.CRNumber = mobjHeader.CRNumber
             msErrorMessage.Header.UserID = mobjHeader.UserID
