@@ -208,9 +208,11 @@ Public Class ErrorMessages
             For index As Integer = 0 To Count - 1
                 ' The match ignores case. Both sides are lowered before comparing the joined job,
                 ' reference and user values.
-                If Item(index).StatusMessage(index).JobNumber.ToLower + Item(index).StatusMessage(index).CRNumber.ToLower + Item(index).StatusMessage(index).UserID.ToLower = CStr(key).ToLower Then
-                    Return index
-                End If
+                For statusIndex As Integer = 0 To Item(index).StatusMessage.Count - 1
+                    If Item(index).StatusMessage(statusIndex).JobNumber.ToLower + Item(index).StatusMessage(statusIndex).CRNumber.ToLower + Item(index).StatusMessage(statusIndex).UserID.ToLower = CStr(key).ToLower Then
+                        Return index
+                    End If
+                Next statusIndex
             Next index
 
             ' Returns -1 when nothing matches.
