@@ -62,6 +62,7 @@ Public Class FeeMessageDetail
 		mstrJobNumber = strJobNumber
 		mstrCRNumber = strCRNumber
 		mstrUserID = strUserID
+		If blnLoad Then LoadRecord()
 	End Sub
 
 	'Constructor - creates new instance, pass in strKey
@@ -341,9 +342,14 @@ Public Class FeeMessageDetail
 			If Not mblnDirty Then Exit Sub
 
 			' Load via structure
-			Dim strOriginalKey1 As String = mstrUserID
-			Dim strOriginalKey2 As String = mstrCRNumber
-			Dim strOriginalKey3 As String = mstrUserID
+			Dim strOriginalKey1 As String = msFeeMessageDetail.JobNumber
+			Dim strOriginalKey2 As String = msFeeMessageDetail.CRNumber
+			Dim strOriginalKey3 As String = msFeeMessageDetail.UserID
+			If strOriginalKey1 Is Nothing OrElse strOriginalKey1.Length = 0 Then
+				strOriginalKey1 = mstrJobNumber
+				strOriginalKey2 = mstrCRNumber
+				strOriginalKey3 = mstrUserID
+			End If
 			msFeeMessageDetail.ReferenceID = mstrReferenceID
             msFeeMessageDetail.FeeAmount = mdblFeeAmount
 			msFeeMessageDetail.FeeCurrencyCode = mstrFeeCurrencyCode
@@ -356,9 +362,9 @@ Public Class FeeMessageDetail
 
 			' Update via data component
 			Dim objFeeMessageDetailDC As IFeeMessageDetail = New FeeMessageDetailDC
-			' The current job, CR and user are passed separately to identify the row, and the key
+			' The job, CR and user last loaded or saved are passed separately to identify the row, and the key
 			' fields inside the structure are not refreshed here.
-			objFeeMessageDetailDC.Update(msFeeMessageDetail, mstrJobNumber, mstrCRNumber, mstrUserID)
+			objFeeMessageDetailDC.Update(msFeeMessageDetail, strOriginalKey1, strOriginalKey2, strOriginalKey3)
 			objFeeMessageDetailDC = Nothing
 			CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(ChangedEventArgs.eChange.Update))
 			mblnDirty = False
