@@ -112,8 +112,8 @@ Public Class Header
         Set(ByVal value As String)
             ' The old value is trimmed and the new one is not. A new value equal to the trimmed
             ' old value changes nothing and skips validation. The stored field must not be
-            ' Nothing, because Trim is called on it; LoadObject can put Nothing here if the loaded
-            ' structure holds it.
+            ' Nothing, because Trim is called on it; LoadObject stores an empty string in place of
+            ' Nothing from the loaded structure.
             If mstrMessageReference.Trim <> value Then
                 mstrMessageReference = value
                 If Loading = False Then
@@ -597,43 +597,40 @@ Public Class Header
 
     ''' <summary>
     ''' Copies every field from msHeader, including the key fields, so anything set on this object
-    ''' since the last load or save is overwritten. Most fields are assigned directly and skip
-    ''' validation; the five certificate lines go through their property setters instead.
+    ''' since the last load or save is overwritten. All fields are assigned directly and skip
+    ''' validation.
     ''' </summary>
     Private Sub LoadObject()
         mstrJobNumber = msHeader.JobNumber
         mstrCRNumber = msHeader.CRNumber
         mstrUserID = msHeader.UserID
 
-        mstrMessageReference = msHeader.MessageReference
-        mstrUCRID = msHeader.UCRID
-        mdteUCRDate = msHeader.UCRDate
+        mstrMessageReference = If(msHeader.MessageReference, "")
+        mstrUCRID = If(msHeader.UCRID, "")
+        mdteUCRDate = If(msHeader.UCRDate, "")
         mintUCRSequence = msHeader.UCRSequence
-        mstrDeclarantID = msHeader.DeclarantID
-        mstrIssuingAuthorityID = msHeader.IssuingAuthorityID
-        mstrMessageType = msHeader.MessageType
-        mstrDeclarationType = msHeader.DeclarationType
-        mstrApplicationType = msHeader.ApplicationType
+        mstrDeclarantID = If(msHeader.DeclarantID, "")
+        mstrIssuingAuthorityID = If(msHeader.IssuingAuthorityID, "")
+        mstrMessageType = If(msHeader.MessageType, "")
+        mstrDeclarationType = If(msHeader.DeclarationType, "")
+        mstrApplicationType = If(msHeader.ApplicationType, "")
         mbolDeclarationIndicator = msHeader.DeclarationIndicator
-        mstrPreviousPermitNumber = msHeader.PreviousPermitNumber
-        ' These use the setters, so they run Validate unless Loading is True. They also keep the
-        ' current text when its trimmed form already equals the loaded value. For example, a
-        ' current "ABC  " stays "ABC  " when the loaded value is "ABC".
-        CertificateAdditionalInformation1 = msHeader.CertificateAdditionalInformation1
-        CertificateAdditionalInformation2 = msHeader.CertificateAdditionalInformation2
-        CertificateAdditionalInformation3 = msHeader.CertificateAdditionalInformation3
-        CertificateAdditionalInformation4 = msHeader.CertificateAdditionalInformation4
-        CertificateAdditionalInformation5 = msHeader.CertificateAdditionalInformation5
-        mstrAdditionalRecipientID1 = msHeader.AdditionalRecipientID1
-        mstrAdditionalRecipientID2 = msHeader.AdditionalRecipientID2
-        mstrAdditionalRecipientID3 = msHeader.AdditionalRecipientID3
-        mstrBankerGuaranteeCode = msHeader.BankerGuaranteeCode
-        mstrCancellationReasonCode = msHeader.CancellationReasonCode
+        mstrPreviousPermitNumber = If(msHeader.PreviousPermitNumber, "")
+        mstrCertificateAdditionalInformation1 = If(msHeader.CertificateAdditionalInformation1, "")
+        mstrCertificateAdditionalInformation2 = If(msHeader.CertificateAdditionalInformation2, "")
+        mstrCertificateAdditionalInformation3 = If(msHeader.CertificateAdditionalInformation3, "")
+        mstrCertificateAdditionalInformation4 = If(msHeader.CertificateAdditionalInformation4, "")
+        mstrCertificateAdditionalInformation5 = If(msHeader.CertificateAdditionalInformation5, "")
+        mstrAdditionalRecipientID1 = If(msHeader.AdditionalRecipientID1, "")
+        mstrAdditionalRecipientID2 = If(msHeader.AdditionalRecipientID2, "")
+        mstrAdditionalRecipientID3 = If(msHeader.AdditionalRecipientID3, "")
+        mstrBankerGuaranteeCode = If(msHeader.BankerGuaranteeCode, "")
+        mstrCancellationReasonCode = If(msHeader.CancellationReasonCode, "")
         mbolStrategicGoodsIndicator = msHeader.StrategicGoodsIndicator
         mbolSeastoreGoodsIndicator = msHeader.SeastoreGoodsIndicator
         mbolWithCOIndicator = msHeader.WithCOIndicator
         mbolCompleteIndicator = msHeader.CompleteIndicator
-        mstrTaskID = msHeader.TaskID
+        mstrTaskID = If(msHeader.TaskID, "")
         mdteTimeStamp = msHeader.TimeStamp
         mdteSubmissionDatetime = msHeader.SubmissionDatetime
         mbolDutyExemptionIndicator = msHeader.DutyExemptionIndicator
