@@ -155,7 +155,7 @@ Public Class HeaderCustomsProcessingCode
 
             ' A value equal to the trimmed current TaskID is ignored, so setting the same ID again
             ' neither stores it nor runs validation.
-            If Not (mstrTaskID.Trim() = Value) Then
+            If mstrTaskID Is Nothing OrElse Not (mstrTaskID.Trim() = Value) Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Validate("TaskID")
