@@ -213,7 +213,7 @@ Public Class HeaderRemarks
 
     Public Sub Delete()
         Try
-            Dim objItem As IItem = New DC.ItemDC
+            Dim objItem As IHeaderRemarks = New DC.HeaderRemarksDC
             objItem.Delete(mstrJobNumber, mstrCRNumber, mstrUserID, mintSequenceNumber)
             objItem = Nothing
         Catch ex As Exception
