@@ -524,9 +524,7 @@ Public Class HeaderCustomsProcessingCodes
 
 
         Try
-            ' A Nothing input adds nothing. An input with no non-Nothing items still reaches the
-            ' final Add below while the record reference is Nothing, so a Nothing entry is
-            ' appended.
+            ' A Nothing input adds nothing, and neither does an input with no non-Nothing items.
             If Not objHeaderCustomsProcessingCodes Is Nothing Then
                 For Each objHeaderCustomsProcessingCodeTemp As HeaderCustomsProcessingCode In objHeaderCustomsProcessingCodes
                     ' Nothing items are skipped without advancing the group counter, so they do
@@ -541,12 +539,12 @@ Public Class HeaderCustomsProcessingCodes
                                 objHeaderCustomsProcessingCode = New HeaderCustomsProcessingCode
                                 ' Job, CR, user and sequence number come from the first item of
                                 ' each group only. The values on items two to five are never read.
-                                ' CustomsProcedureCode is not copied and keeps the new object's
-                                ' default.
+                                ' CustomsProcedureCode is also taken from the first item.
                                 objHeaderCustomsProcessingCode.JobNumber = objHeaderCustomsProcessingCodeTemp.JobNumber
                                 objHeaderCustomsProcessingCode.CRNumber = objHeaderCustomsProcessingCodeTemp.CRNumber
                                 objHeaderCustomsProcessingCode.UserID = objHeaderCustomsProcessingCodeTemp.UserID
                                 objHeaderCustomsProcessingCode.SequenceNumber = objHeaderCustomsProcessingCodeTemp.SequenceNumber
+                                objHeaderCustomsProcessingCode.CustomsProcedureCode = objHeaderCustomsProcessingCodeTemp.CustomsProcedureCode
                                 objHeaderCustomsProcessingCode.AdditionalSequenceNumber = intSequenceNumber
                                 ' A blank code leaves the new record's default in place. In cases
                                 ' 1 to 3, a ProcessingCode property that is Nothing throws
@@ -609,7 +607,7 @@ Public Class HeaderCustomsProcessingCodes
                 Next
                 ' Adds the trailing partial group. When the input count is a multiple of five, the
                 ' last group was already added in Case 5, and blnAdded prevents adding it twice.
-                If Not blnAdded Then
+                If Not blnAdded AndAlso objHeaderCustomsProcessingCode IsNot Nothing Then
                     Add(objHeaderCustomsProcessingCode)
                 End If
             End If
