@@ -160,7 +160,7 @@ Public Class InNonPaymentPermit
     End Property
     Public ReadOnly Property HeaderPermitNumber() As String
         Get
-            If Not mobjInNonPayment Is Nothing Then
+            If Not mobjInNonPayment Is Nothing AndAlso Not mobjPermit Is Nothing Then
                 Return mobjPermit.PermitNumber
             End If
             Return ""
@@ -1258,24 +1258,27 @@ Public Class InNonPaymentPermit
     ''' <summary>
     ''' Reloads a fresh copy of the stored record under the current job, CR number, user and message
     ''' type. It switches that copy's header message type to "INPPMT" and updates the copy. The
-    ''' in-memory record's fields are not written on this path.
+    ''' in-memory record's fields are not written on this path. An error of that update reaches the
+    ''' caller.
     ''' </summary>
     Public Sub Update()
+        Dim ObjInNonPayment As InNonPayment = New InNonPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim ObjInNonPayment As InNonPayment = New InNonPayment
             ObjInNonPayment.LoadRecord(mobjInNonPayment.HeaderJobNumber, _
                                   mobjInNonPayment.HeaderCRNumber, _
                                   mobjInNonPayment.HeaderUserID, _
                                   mobjInNonPayment.HeaderMessageType)
             ObjInNonPayment.Header.MessageType = "INPPMT"
-            ObjInNonPayment.Update()
+            blnLoaded = True
 
         Catch ex As Exception
-            ' If loading or updating the copy throws, the in-memory record is saved instead, still
-            ' with its own message type, and the exception is not rethrown. The permit update
-            ' below runs in both cases.
+            ' If loading the copy throws, the in-memory record is saved instead, with its header
+            ' message type set to "INPPMT". The permit update below runs in both cases.
+            mobjInNonPayment.Header.MessageType = "INPPMT"
             mobjInNonPayment.Save()
         End Try
+        If blnLoaded Then ObjInNonPayment.Update()
         mobjPermit.Update()
     End Sub
     ''' <summary>
