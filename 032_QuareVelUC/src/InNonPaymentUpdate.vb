@@ -707,6 +707,8 @@ Public Class InNonPaymentUpdateMgr
             dtaSet = CType(dcInNonPaymentUpdate, Interfaces.IBaseInterface).LoadProxy(strCRNumber, strUserID)
             dcInNonPaymentUpdate = Nothing
 
+            For Each dtaRow In dtaSet.Tables(0).Rows
+
             objInNonPaymentUpdate = New InNonPaymentUpdate(CType(dtaRow("Job_Number"), String).Trim(), _
                                                             CType(dtaRow("CR_Number"), String).Trim(), _
                                                             CType(dtaRow("User_ID"), String).Trim())
@@ -721,6 +723,7 @@ Public Class InNonPaymentUpdateMgr
                 ' same order ToString uses.
                 .Key = CType(dtaRow("Job_Number"), String).Trim() & CType(dtaRow("CR_Number"), String).Trim() & _
                 CType(dtaRow("User_ID"), String).Trim()
+                objInNonPaymentUpdate.Key = .Key
 
                 ' Casting DBNull to String throws InvalidCastException, so every string column
                 ' read this way must be non-null. Only the date columns are checked.
@@ -772,6 +775,7 @@ Public Class InNonPaymentUpdateMgr
             End With
 
             Add(objInNonPaymentUpdate)
+            Next
 
         Catch objException As Exception
             ' Exceptions go to the caller. During construction this means GetInstance fails and no
@@ -795,6 +799,8 @@ Public Class InNonPaymentUpdateMgr
             dtaSet = dcInNonPaymentUpdate.LoadProxy(strCRNumber, strUserID, strMessageType)
             dcInNonPaymentUpdate = Nothing
 
+            For Each dtaRow In dtaSet.Tables(0).Rows
+
             objInNonPaymentUpdate = New InNonPaymentUpdate(CType(dtaRow("Job_Number"), String).Trim(), _
                                                             CType(dtaRow("CR_Number"), String).Trim(), _
                                                             CType(dtaRow("User_ID"), String).Trim(), _
@@ -807,6 +813,7 @@ Public Class InNonPaymentUpdateMgr
                 ' differ for the same job.
                 .Key = CType(dtaRow("Job_Number"), String).Trim() & CType(dtaRow("CR_Number"), String).Trim() & _
                 CType(dtaRow("User_ID"), String).Trim() & CType(dtaRow("Message_Type"), String).Trim()
+                objInNonPaymentUpdate.Key = .Key
 
                 .TradeNetMessage.JobNumber = CType(dtaRow("Job_Number"), String).Trim()
                 .TradeNetMessage.CRNumber = CType(dtaRow("CR_Number"), String).Trim()
@@ -854,6 +861,7 @@ Public Class InNonPaymentUpdateMgr
             End With
 
             Add(objInNonPaymentUpdate)
+            Next
 
         Catch objException As Exception
             Throw objException
