@@ -112,6 +112,7 @@ Public Class InNonPaymentMgr
             objInterface = New QuareVel.DC.InNonPaymentDC
             dstTmp = objInterface.LoadProxy(strCRNumber, strUserID)
             objInterface = Nothing
+            For Each objRow In dstTmp.Tables(0).Rows
 
             objInNonPayment = New InNonPayment(Convert.ToString(objRow("Job_Number")).Trim, Convert.ToString(objRow("CR_Number")).Trim, Convert.ToString(objRow("User_ID")).Trim)
 
@@ -170,6 +171,7 @@ Public Class InNonPaymentMgr
             End With
 
             Add(objInNonPayment)
+            Next
 
         Catch objException As Exception
             Throw objException
@@ -192,6 +194,7 @@ Public Class InNonPaymentMgr
             objInterface = New QuareVel.DC.InNonPaymentDC
             dstTmp = objInterface.LoadProxy(strCRNumber, strUserID)
             objInterface = Nothing
+            For Each objRow In dstTmp.Tables(0).Rows
 
             objInNonPayment = New InNonPayment(Convert.ToString(objRow("Job_Number")).Trim, Convert.ToString(objRow("CR_Number")).Trim, Convert.ToString(objRow("User_ID")).Trim, Convert.ToString(objRow("Message_Type")).Trim)
 
@@ -245,6 +248,7 @@ Public Class InNonPaymentMgr
             End With
 
             Add(objInNonPayment)
+            Next
 
         Catch objException As Exception
             Throw objException
