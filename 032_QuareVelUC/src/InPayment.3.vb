@@ -340,23 +340,24 @@ Partial Public Class InPayment
                 ' Trim is called on the received value, so UnitPriceTermType must not be Nothing.
                 ' If it is, the load throws part-way. At that point mobjInvoices holds only the
                 ' invoices copied before this one, while items and summary still hold whatever
-                ' they held before the call. The same applies to every trimmed code below.
+                ' they held before the call. The same applies to TotalInvoiceCurrencyCode; the
+                ' charge currency codes below are trimmed only when present.
                 oInvoice.UnitPriceTermType = msInPayment.Invoices(i).UnitPriceTermType.Trim
                 oInvoice.TotalInvoiceAmount = msInPayment.Invoices(i).TotalInvoiceAmount
                 ' Trim strips padding from the code, so "USD " is stored as "USD".
                 oInvoice.TotalInvoiceCurrencyCode = msInPayment.Invoices(i).TotalInvoiceCurrencyCode.Trim
                 oInvoice.TotalInvoiceExchangeRate = msInPayment.Invoices(i).TotalInvoiceExchangeRate
                 oInvoice.FreightChargeAmount = msInPayment.Invoices(i).FreightChargeAmount
-                oInvoice.FreightChargeCurrencyCode = msInPayment.Invoices(i).FreightChargeCurrencyCode.Trim
+                oInvoice.FreightChargeCurrencyCode = If(msInPayment.Invoices(i).FreightChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(i).FreightChargeCurrencyCode.Trim)
                 oInvoice.FreightChargeExchangeRate = msInPayment.Invoices(i).FreightChargeExchangeRate
                 oInvoice.FreightChargePercent = msInPayment.Invoices(i).FreightChargePercent
                 oInvoice.InsuranceChargeAmount = msInPayment.Invoices(i).InsuranceChargeAmount
-                oInvoice.InsuranceChargeCurrencyCode = msInPayment.Invoices(i).InsuranceChargeCurrencyCode.Trim
+                oInvoice.InsuranceChargeCurrencyCode = If(msInPayment.Invoices(i).InsuranceChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(i).InsuranceChargeCurrencyCode.Trim)
                 oInvoice.InsuranceChargeExchangeRate = msInPayment.Invoices(i).InsuranceChargeExchangeRate
                 oInvoice.InsuranceChargePercent = msInPayment.Invoices(i).InsuranceChargePercent
 
                 oInvoice.OtherTaxableChargeAmount = msInPayment.Invoices(i).OtherTaxableChargeAmount
-                oInvoice.OtherTaxableChargeCurrencyCode = msInPayment.Invoices(i).OtherTaxableChargeCurrencyCode.Trim
+                oInvoice.OtherTaxableChargeCurrencyCode = If(msInPayment.Invoices(i).OtherTaxableChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(i).OtherTaxableChargeCurrencyCode.Trim)
                 oInvoice.OtherTaxableChargeExchangeRate = msInPayment.Invoices(i).OtherTaxableChargeExchangeRate
                 oInvoice.OtherTaxableChargePercent = msInPayment.Invoices(i).OtherTaxableChargePercent
 
