@@ -81,6 +81,7 @@ Public Class InPaymentMgr
             Dim dcInPayment As IInPayment = New DC.InPaymentDC
             Dim dsTradeNetHeader As DataSet = dcInPayment.LoadProxy(strCRNumber, strUserID)
             dcInPayment = Nothing
+            For Each dr In dsTradeNetHeader.Tables(0).Rows
 
             '-- load header info
             objTradeNetHeader = New InPayment(Convert.ToString(dr.Item("Job_Number")).Trim, Convert.ToString(dr.Item("CR_Number")).Trim, Convert.ToString(dr.Item("User_ID")).Trim)
@@ -134,6 +135,7 @@ Public Class InPaymentMgr
                 .Loading = False
             End With
             Add(objTradeNetHeader)
+            Next
         Catch oExcept As Exception
             Throw oExcept
         End Try
@@ -150,6 +152,7 @@ Public Class InPaymentMgr
             Dim dcInPayment As IInPayment = New DC.InPaymentDC
             Dim dsTradeNetHeader As DataSet = dcInPayment.LoadProxy(strCRNumber, strUserID, strMessageType)
             dcInPayment = Nothing
+            For Each dr In dsTradeNetHeader.Tables(0).Rows
 
             '-- load header info
             objTradeNetHeader = New InPayment(Convert.ToString(dr.Item("Job_Number")).Trim, Convert.ToString(dr.Item("CR_Number")).Trim, Convert.ToString(dr.Item("User_ID")).Trim, Convert.ToString(dr.Item("Message_Type")).Trim)
@@ -197,6 +200,7 @@ Public Class InPaymentMgr
                 .Loading = False
             End With
             Add(objTradeNetHeader)
+            Next
         Catch oExcept As Exception
             Throw oExcept
         End Try
