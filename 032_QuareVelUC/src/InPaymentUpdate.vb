@@ -683,7 +683,7 @@ Public Class InPaymentUpdate
                 End If
             End If
             ' Entries that are Nothing in the collection are skipped rather than saved.
-            If mobjSupportingDocs Is Nothing = False Then
+            If Me.Refund Is Nothing AndAlso mobjSupportingDocs Is Nothing = False Then
                 For Each dcSD As SupportingDocRef In mobjSupportingDocs
                     If Not dcSD Is Nothing Then
                         dcSD.Save()
@@ -716,7 +716,7 @@ Public Class InPaymentUpdate
             Me.Refund.Update()
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
