@@ -843,7 +843,7 @@ Public Class Invoice
     ''' <summary>
     ''' Copies msInvoice into the backing fields directly and skips the setters. No validation or
     ''' change compare runs, and mblnDirty and the broken rules are left as they were.
-    ''' InvoiceDateText and Key are not assigned here.
+    ''' Key is not assigned here.
     ''' </summary>
     Private Sub LoadObject()
         mstrJobNumber = msInvoice.JobNumber
@@ -852,6 +852,7 @@ Public Class Invoice
         mintSequenceNumber = msInvoice.SequenceNumber
         mstrInvoiceNumber = msInvoice.InvoiceNumber
         mdteInvoiceDate = msInvoice.InvoiceDate
+        mstrInvoiceDateText = msInvoice.InvoiceDateText
 
         ' These two go through their properties, which do no compare or validation, so this has
         ' the same effect as assigning the fields directly.
