@@ -334,7 +334,7 @@ Public Class Invoices
                 Dim item As Invoice
 
                 For Each item In Me
-                    If (Len(item.InvoiceNumber.Trim()) <> 0) Then
+                    If (Len(item.InvoiceNumber.Trim()) <> 0) AndAlso (item.InvoiceNumber.Trim() = strInvoiceNumber) Then
                         dblFOBAmount = item.FOBAmount
                         Exit For
                     End If
@@ -351,7 +351,7 @@ Public Class Invoices
 
     ''' <summary>
     ''' Invoices with a blank invoice number are never used as the source. The result is 0 when
-    ''' the list has none with a number.
+    ''' no invoice has that number.
     ''' </summary>
     Public Function GetCAndFAmount(strInvoiceNumber As String) As Double
         Dim dblCAndFAmount As Double = 0
@@ -360,7 +360,7 @@ Public Class Invoices
             Dim item As Invoice
 
             For Each item In Me
-                If (Len(item.InvoiceNumber.Trim()) <> 0) Then
+                If (Len(item.InvoiceNumber.Trim()) <> 0) AndAlso (item.InvoiceNumber.Trim() = strInvoiceNumber) Then
                     dblCAndFAmount = item.CAndFAmount
                     Exit For
                 End If
@@ -374,7 +374,7 @@ Public Class Invoices
 
     ''' <summary>
     ''' Invoices with a blank invoice number are never used as the source. The result is 0 when
-    ''' the list has none with a number.
+    ''' no invoice has that number.
     ''' </summary>
     Public Function GetCIFAmount(strInvoiceNumber As String) As Double
         Dim dblCIFAmount As Double = 0
@@ -383,7 +383,7 @@ Public Class Invoices
             Dim item As Invoice
 
             For Each item In Me
-                If (Len(item.InvoiceNumber.Trim()) <> 0) Then
+                If (Len(item.InvoiceNumber.Trim()) <> 0) AndAlso (item.InvoiceNumber.Trim() = strInvoiceNumber) Then
                     dblCIFAmount = item.CIFAmount
                     Exit For
                 End If
@@ -435,7 +435,7 @@ Public Class Invoices
                 Dim item As Invoice
 
                 For Each item In Me
-                    If (Len(item.InvoiceNumber.Trim()) <> 0) Then
+                    If (Len(item.InvoiceNumber.Trim()) <> 0) AndAlso (item.InvoiceNumber.Trim() = strInvoiceNumber) Then
                         dblOptionalItemCharge = item.OptionalItemChargeAmount
                         Exit For
                     End If
@@ -462,7 +462,7 @@ Public Class Invoices
                 Dim item As Invoice
 
                 For Each item In Me
-                    If (Len(item.InvoiceNumber.Trim()) <> 0) Then
+                    If (Len(item.InvoiceNumber.Trim()) <> 0) AndAlso (item.InvoiceNumber.Trim() = strInvoiceNumber) Then
                         strOptionalItemChargeCurrencyCode = item.OptionalItemChargeCurrencyCode
                         Exit For
                     End If
@@ -489,7 +489,7 @@ Public Class Invoices
                 Dim item As Invoice
 
                 For Each item In Me
-                    If (Len(item.InvoiceNumber.Trim()) <> 0) Then
+                    If (Len(item.InvoiceNumber.Trim()) <> 0) AndAlso (item.InvoiceNumber.Trim() = strInvoiceNumber) Then
                         dblOptionalItemChargeExchangeRate = item.OptionalItemChargeExchangeRate
                         Exit For
                     End If
