@@ -1313,13 +1313,11 @@ Public Class Item
         mintSequenceNumber = msItem.SequenceNumber
         mstrHSCode = msItem.HSCode
         mstrShortCode = msItem.ShortCode
-        ' HSType, DutyRateType and the two indicators are set through their property setters
-        ' rather than their fields. For the two strings, the trim-based change check applies: a
-        ' loaded "B" over a stored "B " leaves "B " in place. Validate also runs for them unless
-        ' Loading is set.
-        Me.HSType = msItem.HSType
+        ' HSType and DutyRateType are copied straight into their fields. The two indicators are
+        ' set through their property setters rather than their fields.
+        mstrHSTYpe = msItem.HSType
 
-        Me.DutyRateType = msItem.DutyRateType
+        mstrDutyRateType = msItem.DutyRateType
         Me.DutiableIndicator = msItem.DutiableIndicator
         Me.ControlledIndicator = msItem.ControlledIndicator
         mdblItemQuantity = msItem.ItemQuantity
@@ -1384,7 +1382,9 @@ Public Class Item
         ' therefore leaves the collection empty instead of keeping the previous load's entries.
         mobjItemDescriptions.Clear()
         Dim i As Integer
+        Dim j As Integer
         Dim objCASCProduct As ItemCASCProduct
+        Dim objCASCProductAdditional As ItemCASCProductAdditional
         Dim objItemDescription As ItemDescription
         Dim objItemMarksAndNumbers As ItemMarksAndNumbers
 
@@ -1461,6 +1461,29 @@ Public Class Item
                 objCASCProduct.CompleteIndicator = msItem.ItemCASCProducts(i).CompleteIndicator
                 objCASCProduct.TaskID = msItem.ItemCASCProducts(i).TaskID
                 objCASCProduct.TimeStamp = msItem.ItemCASCProducts(i).TimeStamp
+                If Not msItem.ItemCASCProducts(i).ItemCASCProductAdditionals Is Nothing Then
+                    For j = 0 To msItem.ItemCASCProducts(i).ItemCASCProductAdditionals.Length - 1
+                        objCASCProductAdditional = New ItemCASCProductAdditional
+                        objCASCProductAdditional.JobNumber = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).JobNumber
+                        objCASCProductAdditional.CRNumber = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).CRNumber
+                        objCASCProductAdditional.UserID = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).UserID
+                        objCASCProductAdditional.ItemNumber = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).ItemNumber
+                        objCASCProductAdditional.SequenceNumber = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).SequenceNumber
+                        objCASCProductAdditional.CASCProductCode = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).CASCProductCode
+                        objCASCProductAdditional.AdditionalSequenceNumber = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).AdditionalSequenceNumber
+                        objCASCProductAdditional.CASCCodeOne = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).CASCCodeOne
+                        objCASCProductAdditional.CASCCodeTwo = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).CASCCodeTwo
+                        objCASCProductAdditional.CASCCodeThree = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).CASCCodeThree
+                        objCASCProductAdditional.EndUseDescription1 = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).EndUseDescription1
+                        objCASCProductAdditional.EndUseDescription2 = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).EndUseDescription2
+                        objCASCProductAdditional.EndUseDescription3 = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).EndUseDescription3
+                        objCASCProductAdditional.CompleteIndicator = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).CompleteIndicator
+                        objCASCProductAdditional.TaskID = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).TaskID
+                        objCASCProductAdditional.TimeStamp = msItem.ItemCASCProducts(i).ItemCASCProductAdditionals(j).TimeStamp
+                        objCASCProduct.ItemCASCProductAdditionals.Add(objCASCProductAdditional)
+                        objCASCProductAdditional = Nothing
+                    Next
+                End If
                 mobjItemCASCProducts.Add(objCASCProduct)
                 objCASCProduct = Nothing
             Next
