@@ -45,13 +45,13 @@ Public Class ItemCASCProductAdditionalList
             objItemCASCProductAdditionalDC = Nothing
             'Re-load the collection for the given instance
             For Each objDataRow In objDR.Tables(0).Rows
-                ' Same key layout as the keyed collection, with the product code untrimmed.
+                ' Same key layout as the keyed collection.
                 objItemCASCProductAdditional = New ItemCASCProductAdditional(String.Concat(Convert.ToString(objDataRow("Job_Number")).Trim(), _
                                                                             Convert.ToString(objDataRow("CR_Number")).Trim(), _
                                                                             Convert.ToString(objDataRow("User_ID")).Trim(), _
                                                                             Convert.ToInt32(objDataRow("Item_Number")).ToString(), _
                                                                             Convert.ToInt32(objDataRow("Sequence_Number")).ToString(), _
-                                                                            Convert.ToString(objDataRow("CASC_Product_Code")), _
+                                                                            Convert.ToString(objDataRow("CASC_Product_Code")).Trim(), _
                                                                             Convert.ToInt32(objDataRow("Additional_Sequence_Number")).ToString()))
 
                 'Populate properties
@@ -64,7 +64,7 @@ Public Class ItemCASCProductAdditionalList
                                         Convert.ToString(objDataRow("User_ID")).Trim(), _
                                         Convert.ToInt32(objDataRow("Item_Number")).ToString(), _
                                         Convert.ToInt32(objDataRow("Sequence_Number")).ToString(), _
-                                        Convert.ToString(objDataRow("CASC_Product_Code")), _
+                                        Convert.ToString(objDataRow("CASC_Product_Code")).Trim(), _
                                         Convert.ToInt32(objDataRow("Additional_Sequence_Number")).ToString)
 
                     .JobNumber = Convert.ToString(objDataRow("Job_Number")).Trim()
