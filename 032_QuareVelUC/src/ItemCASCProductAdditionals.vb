@@ -34,7 +34,7 @@ Public Class ItemCASCProductAdditionals
                                                       & System.Convert.ToString(row.Item("User_ID")).Trim _
                                                   & Convert.ToInt32(row.Item("Item_Number")).ToString _
                                                          & Convert.ToInt32(row.Item("Sequence_Number")).ToString _
-                                                      & System.Convert.ToString(row.Item("CASC_Product_Code")) _
+                                                      & System.Convert.ToString(row.Item("CASC_Product_Code")).Trim _
                                                          & Convert.ToInt32(row.Item("Additional_Sequence_Number")).ToString _
                                            )
                 With object_
@@ -46,7 +46,7 @@ Public Class ItemCASCProductAdditionals
                          & System.Convert.ToString(row.Item("User_ID")).Trim _
                      & Convert.ToInt32(row.Item("Item_Number")).ToString _
                             & Convert.ToInt32(row.Item("Sequence_Number")).ToString _
-                         & System.Convert.ToString(row.Item("CASC_Product_Code")) _
+                         & System.Convert.ToString(row.Item("CASC_Product_Code")).Trim _
                             & Convert.ToInt32(row.Item("Additional_Sequence_Number")).ToString
                     .JobNumber = System.Convert.ToString(row.Item("Job_Number")).Trim
                     .CRNumber = System.Convert.ToString(row.Item("CR_Number")).Trim
