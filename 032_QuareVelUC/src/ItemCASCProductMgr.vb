@@ -67,8 +67,7 @@ Public Class ItemCASCProductMgr
 
   ''' <summary>
   ''' For each product row of the item, reads the additional rows by job, request, user and item
-  ''' only. Every product row of the item therefore receives the whole set of additional rows for
-  ''' that item.
+  ''' only, then keeps those whose sequence and product code match that product row.
   ''' </summary>
   Private Sub Load(ByVal strJobNumber As String, _
                     ByVal strCRNumber As String, _
@@ -113,12 +112,13 @@ Public Class ItemCASCProductMgr
           idcCASCProduct = Nothing
 
           For Each drSub In dsTableSub.Tables(0).Rows
+            If Convert.ToInt32(drSub("Sequence_Number")) <> Convert.ToInt32(dr("Sequence_Number")) OrElse Convert.ToString(drSub("CASC_Product_Code")).Trim <> Convert.ToString(dr("CASC_Product_Code")).Trim Then Continue For
             Dim objItemCASCProductAdditional As New ItemCASCProductAdditional(Convert.ToString(Convert.ToString(dr("Job_Number")).Trim & _
                                                                               Convert.ToString(dr("CR_Number")).Trim & _
                                                                               Convert.ToString(dr("User_ID")).Trim & _
                                                                               Convert.ToInt32(dr("Item_Number")).ToString & _
                                                                               Convert.ToString(dr("Sequence_Number")) & _
-                                                                              Convert.ToString(dr("Additional_Sequence_Number")).ToString))
+                                                                              Convert.ToString(drSub("Additional_Sequence_Number")).ToString))
 
             With objItemCASCProductAdditional
               .Loading = True
