@@ -554,10 +554,10 @@ Public Class ItemCertificateDescriptions
 					End If
 				Next
 				' With no non-Nothing grid line the loop never creates a record, so
-				' objItemCertificateDescription is still Nothing here and Nothing is added to
+				' objItemCertificateDescription is still Nothing here and nothing is added to
 				' the list. Otherwise this adds the last, partly filled record. After exactly
 				' 5, 10 or 15 lines the flag is True, so no extra record is added.
-				If Not blnDescriptionAdded Then
+				If Not blnDescriptionAdded AndAlso Not objItemCertificateDescription Is Nothing Then
 					Me.Add(objItemCertificateDescription)
 				End If
 			End If
