@@ -351,8 +351,9 @@ Public Class ItemCertificateDescription
       ' error.
       If mobjRules.Count = 0 AndAlso mblnDirty Then
 
-        ' The snapshot is updated before the data layer call. If that call throws, a later
-        ' Rollback brings back these unsaved values, not the previously stored ones.
+        ' The snapshot is updated before the data layer call. If that call throws, the previous
+        ' snapshot is put back, so a later Rollback brings back the previously stored values.
+        Dim sPrevious As QuareVel.Shared.Structures.structItemDescription = msItemCertificateDescription
         msItemCertificateDescription.JobNumber = mstrJobNumber
         msItemCertificateDescription.CRNumber = mstrCRNumber
         msItemCertificateDescription.UserID = mstrUserID
@@ -373,7 +374,12 @@ Public Class ItemCertificateDescription
 
         Dim objItemCertificateDescription As IItemDescription
         objItemCertificateDescription = New DC.ItemCertificateDescriptionDC
-        objItemCertificateDescription.Save(msItemCertificateDescription)
+        Try
+          objItemCertificateDescription.Save(msItemCertificateDescription)
+        Catch
+          msItemCertificateDescription = sPrevious
+          Throw
+        End Try
         objItemCertificateDescription = Nothing
 
         CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Added))
