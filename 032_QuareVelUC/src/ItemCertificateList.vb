@@ -188,6 +188,9 @@ Public Class ItemCertificateMgr
 
                         End With
                     Next
+
+                    .Loading = False
+
                 End With
                 Add(objItemCertificate)
             Next
@@ -339,6 +342,9 @@ Public Class ItemCertificateList
 
                         End With
                     Next
+
+                    .Loading = False
+
                 End With
                 ' Each Add raises a ListChanged ItemAdded event, so bound controls update once
                 ' per row while loading.
