@@ -359,7 +359,7 @@ Public Class ItemDescriptions
                 Next
                 ' Adds the last record when it has fewer than eleven lines. With exactly 22 lines
                 ' the flag is True here, so no extra record is added.
-                If Not FlagANewItemWasAdd Then
+                If Not FlagANewItemWasAdd AndAlso Not objANewItem Is Nothing Then
                     Me.Add(objANewItem)
                 End If
             End If
@@ -439,7 +439,7 @@ Public Class ItemDescriptions
                 Next
 
                 ' Adds the last record when it has fewer than five lines.
-                If Not FlagANewItemWasAdd Then
+                If Not FlagANewItemWasAdd AndAlso Not objANewItem Is Nothing Then
                     Me.Add(objANewItem)
                 End If
             End If
