@@ -237,22 +237,22 @@ Public Class ItemList
                         With objItemMarksAndNumbers
                             .Loading = True
                             .Key = Convert.ToString(drwItemMarksAndNumbers.Item("Job_Number")).Trim & Convert.ToString(drwItemMarksAndNumbers.Item("CR_Number")).Trim & Convert.ToString(drwItemMarksAndNumbers.Item("User_ID")).Trim & (Convert.ToInt32(drwItemMarksAndNumbers.Item("Item_Number"))).ToString & (Convert.ToInt32(drwItemMarksAndNumbers.Item("Sequence_Number"))).ToString
-                            .JobNumber = Convert.ToString(drwItem.Item("Job_Number")).Trim
-                            .CRNumber = Convert.ToString(drwItem.Item("CR_Number")).Trim
-                            .UserID = Convert.ToString(drwItem.Item("User_ID")).Trim
-                            .ItemNumber = Convert.ToInt32(drwItem.Item("Item_Number"))
-                            .SequenceNumber = Convert.ToInt32(drwItem.Item("Sequence_Number"))
-                            .MarksAndNumbers = Convert.ToString(drwItem.Item("Marks_And_Numbers")).Trim
-                            If IsDBNull(drwItem.Item("Complete_Indicator")) Then
+                            .JobNumber = Convert.ToString(drwItemMarksAndNumbers.Item("Job_Number")).Trim
+                            .CRNumber = Convert.ToString(drwItemMarksAndNumbers.Item("CR_Number")).Trim
+                            .UserID = Convert.ToString(drwItemMarksAndNumbers.Item("User_ID")).Trim
+                            .ItemNumber = Convert.ToInt32(drwItemMarksAndNumbers.Item("Item_Number"))
+                            .SequenceNumber = Convert.ToInt32(drwItemMarksAndNumbers.Item("Sequence_Number"))
+                            .MarksAndNumbers = Convert.ToString(drwItemMarksAndNumbers.Item("Marks_And_Numbers")).Trim
+                            If IsDBNull(drwItemMarksAndNumbers.Item("Complete_Indicator")) Then
                                 .CompleteIndicator = False
                             Else
-                                .CompleteIndicator = Convert.ToBoolean(drwItem.Item("Complete_Indicator"))
+                                .CompleteIndicator = Convert.ToBoolean(drwItemMarksAndNumbers.Item("Complete_Indicator"))
                             End If
-                            .TaskID = Convert.ToString(drwItem.Item("Task_ID")).Trim
-                            If IsDBNull(drwItem.Item("Time_Stamp")) Then
+                            .TaskID = Convert.ToString(drwItemMarksAndNumbers.Item("Task_ID")).Trim
+                            If IsDBNull(drwItemMarksAndNumbers.Item("Time_Stamp")) Then
                                 .TimeStamp = CalnoRixConstant.MinDate
                             Else
-                                .TimeStamp = Convert.ToDateTime(drwItem.Item("Time_Stamp"))
+                                .TimeStamp = Convert.ToDateTime(drwItemMarksAndNumbers.Item("Time_Stamp"))
                             End If
                             .Loading = False
                         End With
@@ -327,7 +327,7 @@ Public Class ItemList
                                 Dim objItemCASCProductAdditional As ItemCASCProductAdditional = New ItemCASCProductAdditional(strItemCASCProductAdditionalJobNumber & strItemCASCProductAdditionalCRNumber & strItemCASCProductAdditionalUserID & strItemCASCProductAdditionalItemNumber & strItemCASCProductAdditionalSequence & strItemCASCProductAdditionalCASCProductCode & strItemCASCProductAdditionalSequenceNumber)
                                 With objItemCASCProductAdditional
                                     .Loading = True
-                                    .Key = Convert.ToString(drwItemCASCProductAdditional.Item("Job_Number")).Trim & Convert.ToString(drwItemCASCProductAdditional.Item("CR_Number")).Trim & Convert.ToString(drwItemCASCProductAdditional.Item("User_ID")).Trim & (Convert.ToInt32(drwItemCASCProduct.Item("Item_Number"))).ToString & (Convert.ToInt32(drwItemCASCProduct.Item("Sequence_Number"))).ToString & Convert.ToString(drwItemCASCProduct.Item("CASC_Product_Code")) & Convert.ToString(drwItemCASCProduct.Item("Additional_Sequence_Number"))
+                                    .Key = Convert.ToString(drwItemCASCProductAdditional.Item("Job_Number")).Trim & Convert.ToString(drwItemCASCProductAdditional.Item("CR_Number")).Trim & Convert.ToString(drwItemCASCProductAdditional.Item("User_ID")).Trim & (Convert.ToInt32(drwItemCASCProductAdditional.Item("Item_Number"))).ToString & (Convert.ToInt32(drwItemCASCProductAdditional.Item("Sequence_Number"))).ToString & Convert.ToString(drwItemCASCProductAdditional.Item("CASC_Product_Code")) & Convert.ToString(drwItemCASCProductAdditional.Item("Additional_Sequence_Number"))
                                     .JobNumber = Convert.ToString(drwItemCASCProductAdditional.Item("Job_Number")).Trim
                                     .CRNumber = Convert.ToString(drwItemCASCProductAdditional.Item("CR_Number")).Trim
                                     .UserID = Convert.ToString(drwItemCASCProductAdditional.Item("User_ID")).Trim
@@ -341,7 +341,11 @@ Public Class ItemList
                                     .EndUseDescription1 = Convert.ToString(drwItemCASCProductAdditional.Item("End_Use_Description_1")).Trim
                                     .EndUseDescription2 = Convert.ToString(drwItemCASCProductAdditional.Item("End_Use_Description_2")).Trim
                                     .EndUseDescription3 = Convert.ToString(drwItemCASCProductAdditional.Item("End_Use_Description_3")).Trim
-                                    .CompleteIndicator = Convert.ToBoolean(drwItemCASCProductAdditional.Item("Complete_Indicator"))
+                                    If IsDBNull(drwItemCASCProductAdditional.Item("Complete_Indicator")) Then
+                                        .CompleteIndicator = False
+                                    Else
+                                        .CompleteIndicator = Convert.ToBoolean(drwItemCASCProductAdditional.Item("Complete_Indicator"))
+                                    End If
                                     .TaskID = Convert.ToString(drwItemCASCProductAdditional.Item("Task_ID")).Trim
                                     If IsDBNull(drwItemCASCProductAdditional.Item("Time_Stamp")) Then
                                         .TimeStamp = CalnoRixConstant.MinDate
@@ -403,7 +407,11 @@ Public Class ItemList
                     objItem.TaskID = Convert.ToString(drwItem.Item("Task_ID")).Trim
 
                     '-- Time Stamp --
-                    objItem.TimeStamp = Convert.ToDateTime(drwItem.Item("Time_Stamp"))
+                    If IsDBNull(drwItem.Item("Time_Stamp")) Then
+                        objItem.TimeStamp = CalnoRixConstant.MinDate
+                    Else
+                        objItem.TimeStamp = Convert.ToDateTime(drwItem.Item("Time_Stamp"))
+                    End If
 
                     '-- Item Certificate CDS Indicator --
                     If IsDBNull(drwItem.Item("Item_CertficateCDS_Indicator")) Then
