@@ -107,7 +107,7 @@ Public Class ItemMgr
                 strSeqNo = CType(intSeqNo.ToString, String).Trim
 
                 'Create new item
-                objItem = CType(Item(strJobNo & strCRNo & strItemUserID & strSeqNo), Item)
+                objItem = New Item(strJobNo & strCRNo & strItemUserID & strSeqNo)
 
                 ' Loading stays True until every field, child collection and the certificate are
                 ' filled, and it is cleared only as the last step, so validation never sees a
@@ -484,19 +484,11 @@ Public Class ItemMgr
                     objItem.ItemCertificate.CertificateHSCode = objICert.CertificateHSCode
                     objItem.ItemCertificate.ContentPercent = objICert.ContentPercent
 
-                    If IsDBNull(objDR("Complete_Indicator")) Then
-                        objItem.ItemCertificate.CompleteIndicator = False
-                    Else
-                        objItem.ItemCertificate.CompleteIndicator = objICert.CompleteIndicator
-                    End If
+                    objItem.ItemCertificate.CompleteIndicator = objICert.CompleteIndicator
 
                     objItem.ItemCertificate.TaskID = objICert.TaskID
 
-                    If IsDBNull(objDR("Time_Stamp")) Then
-                        objItem.ItemCertificate.TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
-                    Else
-                        objItem.ItemCertificate.TimeStamp = objICert.TimeStamp
-                    End If
+                    objItem.ItemCertificate.TimeStamp = objICert.TimeStamp
 
                     ' The item's own CompleteIndicator, TaskID and TimeStamp are set after all
                     ' children are attached, while Loading is still True.
