@@ -306,7 +306,11 @@ Public Class Items
                                     .EndUseDescription2 = Convert.ToString(ItemCASCProductAdditionalRow("End_Use_Description_2")).Trim
                                     .EndUseDescription3 = Convert.ToString(ItemCASCProductAdditionalRow("End_Use_Description_3")).Trim
 
-                                    .CompleteIndicator = Convert.ToBoolean(ItemCASCProductAdditionalRow("Complete_Indicator"))
+                                    If IsDBNull(ItemCASCProductAdditionalRow("Complete_Indicator")) Then
+                                        .CompleteIndicator = CalnoRixConstant.False
+                                    Else
+                                        .CompleteIndicator = Convert.ToBoolean(ItemCASCProductAdditionalRow("Complete_Indicator"))
+                                    End If
                                     .TaskID = Convert.ToString(ItemCASCProductAdditionalRow("Task_ID")).Trim
                                     If IsDBNull(ItemCASCProductAdditionalRow("Time_Stamp")) Then
                                         .TimeStamp = CalnoRixConstant.MinDate
