@@ -87,6 +87,7 @@ Public Class OutwardMgr
             Dim objDataSet As DataSet = objOutwardDC.LoadProxy(strCRNumber, strUserID)
             objOutwardDC = Nothing
 
+            For Each drwDataRow In objDataSet.Tables(0).Rows
             Dim objOutward As New Outward( _
                 Convert.ToString(drwDataRow.Item("Job_Number")).Trim, _
                 Convert.ToString(drwDataRow.Item("CR_Number")).Trim, _
@@ -146,6 +147,7 @@ Public Class OutwardMgr
             ' The record is added only after Loading is cleared, so the stored record is never
             ' left mid-load.
             Add(objOutward)
+            Next
         Catch ex As Exception
             Throw ex
         Finally
@@ -161,6 +163,7 @@ Public Class OutwardMgr
             Dim objDataSet As DataSet = objOutwardDC.LoadProxy(strCRNumber, strUserID)
             objOutwardDC = Nothing
 
+            For Each drwDataRow In objDataSet.Tables(0).Rows
             Dim objOutward As New Outward( _
                 Convert.ToString(drwDataRow.Item("Job_Number")).Trim, _
                 Convert.ToString(drwDataRow.Item("CR_Number")).Trim, _
@@ -217,6 +220,7 @@ Public Class OutwardMgr
             End With
 
             Add(objOutward)
+            Next
         Catch ex As Exception
             Throw ex
         Finally
