@@ -571,7 +571,7 @@ Partial Public Class Outward
 
     ''' <summary>
     ''' Every child is created from the same job number, CR number and user, so all parts share one
-    ''' key. Only Certificate takes a different argument form.
+    ''' key.
     ''' </summary>
     Public Sub New(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
         mobjRules = New BrokenRules
@@ -580,9 +580,9 @@ Partial Public Class Outward
         mobjHeader = New Header(strJobNumber, strCRNumber, strUserID, False)
         mobjHeaderRemarks = New HeaderRemarksS(strJobNumber, strCRNumber, strUserID, False)
         mobjHeaderCustomsProcedureCodes = New HeaderCustomsProcedureCodes(strJobNumber, strCRNumber, strUserID, False)
-        ' The certificate gets one argument where every other child gets four: the three keys and
-        ' the flag joined with no separator, so "J1", "C2", "U3" give "J1C2U3False".
-        mobjCertificate = New Certificate(strJobNumber & strCRNumber & strUserID & CStr(False))
+        ' The certificate gets the same four arguments as every other child: the three keys and
+        ' the flag.
+        mobjCertificate = New Certificate(strJobNumber, strCRNumber, strUserID, False)
         mobjCargo = New Cargo(strJobNumber, strCRNumber, strUserID, False)
         mobjCargoTransportEquipments = New CargoTransportEquipments(strJobNumber, strCRNumber, strUserID, False)
         mobjTransports = New Transports(strJobNumber, strCRNumber, strUserID, False)
@@ -612,7 +612,7 @@ Partial Public Class Outward
         mobjHeader = New Header(strJobNumber, strCRNumber, strUserID, strMessageType, False)
         mobjHeaderRemarks = New HeaderRemarksS(strJobNumber, strCRNumber, strUserID, False)
         mobjHeaderCustomsProcedureCodes = New HeaderCustomsProcedureCodes(strJobNumber, strCRNumber, strUserID, False)
-        mobjCertificate = New Certificate(strJobNumber & strCRNumber & strUserID & CStr(False))
+        mobjCertificate = New Certificate(strJobNumber, strCRNumber, strUserID, False)
         mobjCargo = New Cargo(strJobNumber, strCRNumber, strUserID, False)
         mobjCargoTransportEquipments = New CargoTransportEquipments(strJobNumber, strCRNumber, strUserID, False)
         mobjTransports = New Transports(strJobNumber, strCRNumber, strUserID, False)
