@@ -1170,21 +1170,23 @@ Public Class OutwardPermit
 
     ''' <summary>
     ''' The stored record is reloaded and only the current message type is copied onto it before
-    ''' Update. Any exception, including a failed load, falls back to saving the current object. The
+    ''' Update. A failed load falls back to saving the current object. The
     ''' permit is then keyed to the outward header before its own update.
     ''' </summary>
     Public Sub Update()
         ''Save job entry
+        Dim objOutwardOld As New Outward
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objOutwardOld As New Outward
             objOutwardOld.LoadRecord(mobjOutward.HeaderJobNumber, mobjOutward.HeaderCRNumber, mobjOutward.HeaderUserID, mobjOutward.HeaderMessageType)
             objOutwardOld.Header.MessageType = mobjOutward.HeaderMessageType
-            objOutwardOld.Update()
+            blnLoaded = True
         Catch ex As Exception
-            ' This runs for any exception raised while loading or updating the stored record, not
+            ' This runs for any exception raised while loading the stored record, not
             ' only when no record exists.
             mobjOutward.Save()
         End Try
+        If blnLoaded Then objOutwardOld.Update()
 
         ''Save other fields in CCD Page
         mobjPermit.JobNumber = mobjOutward.HeaderJobNumber
@@ -1198,15 +1200,17 @@ Public Class OutwardPermit
     ''' </summary>
     Public Sub Update_MessageType()
         ''Save job entry
+        Dim objOutwardOld As New Outward
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objOutwardOld As New Outward
             objOutwardOld.LoadRecord(mobjOutward.HeaderJobNumber, mobjOutward.HeaderCRNumber, mobjOutward.HeaderUserID)
             objOutwardOld.TradeNetMessage.MessageType = mobjOutward.HeaderMessageType
             objOutwardOld.Header.MessageType = mobjOutward.HeaderMessageType
-            objOutwardOld.Update_MessageType()
+            blnLoaded = True
         Catch ex As Exception
             mobjOutward.Save()
         End Try
+        If blnLoaded Then objOutwardOld.Update_MessageType()
 
         ''Save other fields in CCD Page
         mobjPermit.JobNumber = mobjOutward.HeaderJobNumber
