@@ -651,6 +651,7 @@ Public Class OutwardUpdateMgr
             objReader = Nothing
 
             ' Load Extended Item collection with database values
+            For Each dtrResult In dstResult.Tables(0).Rows
             objOutwardUpdate = New OutwardUpdate(Convert.ToString(dtrResult("Job_Number")).Trim, Convert.ToString(dtrResult("CR_Number")).Trim, Convert.ToString(dtrResult("User_ID")).Trim)
 
             With objOutwardUpdate.Outward
@@ -662,6 +663,7 @@ Public Class OutwardUpdateMgr
                 .Key = Convert.ToString(dtrResult("Job_Number")).Trim & _
                             Convert.ToString(dtrResult("CR_Number")).Trim & _
                             Convert.ToString(dtrResult("User_ID")).Trim
+                objOutwardUpdate.Key = .Key
 
                 .TradeNetMessage.JobNumber = Convert.ToString(dtrResult("Job_Number")).Trim
                 .TradeNetMessage.CRNumber = Convert.ToString(dtrResult("CR_Number")).Trim
@@ -710,6 +712,7 @@ Public Class OutwardUpdateMgr
 
             '  Add Extended Item To Collection
             Me.Add(objOutwardUpdate)
+            Next
         Catch ex As Exception
             Throw ex
         End Try
@@ -727,6 +730,7 @@ Public Class OutwardUpdateMgr
             objReader = Nothing
 
             ' Load Extended Item collection with database values
+            For Each dtrResult In dstResult.Tables(0).Rows
             objOutwardUpdate = New OutwardUpdate(Convert.ToString(dtrResult("Job_Number")).Trim, Convert.ToString(dtrResult("CR_Number")).Trim, Convert.ToString(dtrResult("User_ID")).Trim, Convert.ToString(dtrResult("Message_Type")).Trim)
 
             With objOutwardUpdate.Outward
@@ -737,6 +741,7 @@ Public Class OutwardUpdateMgr
                        Convert.ToString(dtrResult("CR_Number")).Trim & _
                        Convert.ToString(dtrResult("User_ID")).Trim & _
                        Convert.ToString(dtrResult("Message_Type")).Trim
+                objOutwardUpdate.Key = .Key
 
                 .TradeNetMessage.JobNumber = Convert.ToString(dtrResult("Job_Number")).Trim
                 .TradeNetMessage.CRNumber = Convert.ToString(dtrResult("CR_Number")).Trim
@@ -783,6 +788,7 @@ Public Class OutwardUpdateMgr
 
             '  Add Extended Item To Collection
             Me.Add(objOutwardUpdate)
+            Next
         Catch ex As Exception
             Throw ex
         End Try
