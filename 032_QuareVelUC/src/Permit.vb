@@ -522,7 +522,7 @@ Public Class Permit
                         objIPermitApprovalCondition.ConditionType = objCAApprovalCondition.ConditionType
                         objIPermitApprovalCondition.CRNumber = objCAApprovalCondition.CRNumber
                         objIPermitApprovalCondition.JobNumber = objCAApprovalCondition.JobNumber
-                        objIPermitApprovalCondition.SequenceNumber = objCAApprovalCondition.SequenceNumber + 1
+                        objIPermitApprovalCondition.SequenceNumber = objCAApprovalCondition.SequenceNumber - 1
                         objIPermitApprovalCondition.TaskID = objCAApprovalCondition.TaskID
                         objIPermitApprovalCondition.TimeStamp = objCAApprovalCondition.TimeStamp
                         objIPermitApprovalCondition.UserID = objCAApprovalCondition.UserID
@@ -553,7 +553,7 @@ Public Class Permit
                         objIPermitApprovalCondition.ConditionType = objREApprovalCondition.ConditionType
                         objIPermitApprovalCondition.CRNumber = objREApprovalCondition.CRNumber
                         objIPermitApprovalCondition.JobNumber = objREApprovalCondition.JobNumber
-                        objIPermitApprovalCondition.SequenceNumber = objREApprovalCondition.SequenceNumber + 1
+                        objIPermitApprovalCondition.SequenceNumber = objREApprovalCondition.SequenceNumber - 1
                         objIPermitApprovalCondition.TaskID = objREApprovalCondition.TaskID
                         objIPermitApprovalCondition.TimeStamp = objREApprovalCondition.TimeStamp
                         objIPermitApprovalCondition.UserID = objREApprovalCondition.UserID
@@ -582,7 +582,7 @@ Public Class Permit
                         objIPermitApprovalCondition.ConditionType = objSCApprovalCondition.ConditionType
                         objIPermitApprovalCondition.CRNumber = objSCApprovalCondition.CRNumber
                         objIPermitApprovalCondition.JobNumber = objSCApprovalCondition.JobNumber
-                        objIPermitApprovalCondition.SequenceNumber = objSCApprovalCondition.SequenceNumber + 1
+                        objIPermitApprovalCondition.SequenceNumber = objSCApprovalCondition.SequenceNumber - 1
                         objIPermitApprovalCondition.TaskID = objSCApprovalCondition.TaskID
                         objIPermitApprovalCondition.TimeStamp = objSCApprovalCondition.TimeStamp
                         objIPermitApprovalCondition.UserID = objSCApprovalCondition.UserID
