@@ -120,7 +120,7 @@ Public Class PermitApprovalCondition
             ' stored, setting "AB" changes nothing and keeps "AB  ", while setting "AB " stores it
             ' and validates. With "" stored, setting Nothing counts as no change. The other code,
             ' description and TaskID setters follow the same rule.
-            If mstrAgencyCode.Trim() <> Value Then
+            If Trim(mstrAgencyCode) <> Value Then
                 mstrAgencyCode = Value
                 If Not Loading Then
                     Validate("AgencyCode")
@@ -136,7 +136,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCode
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCode.Trim() <> Value Then
+            If Trim(mstrConditionCode) <> Value Then
                 mstrConditionCode = Value
                 If Not Loading Then
                     Validate("ConditionCode")
@@ -152,7 +152,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCodeDescription1
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCodeDescription1.Trim() <> Value Then
+            If Trim(mstrConditionCodeDescription1) <> Value Then
                 mstrConditionCodeDescription1 = Value
                 If Not Loading Then
                     Validate("ConditionCodeDescription1")
@@ -168,7 +168,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCodeDescription2
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCodeDescription2.Trim() <> Value Then
+            If Trim(mstrConditionCodeDescription2) <> Value Then
                 mstrConditionCodeDescription2 = Value
                 If Not Loading Then
                     Validate("ConditionCodeDescription2")
@@ -184,7 +184,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCodeDescription3
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCodeDescription3.Trim() <> Value Then
+            If Trim(mstrConditionCodeDescription3) <> Value Then
                 mstrConditionCodeDescription3 = Value
                 If Not Loading Then
                     Validate("ConditionCodeDescription3")
@@ -200,7 +200,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCodeDescription4
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCodeDescription4.Trim() <> Value Then
+            If Trim(mstrConditionCodeDescription4) <> Value Then
                 mstrConditionCodeDescription4 = Value
                 If Not Loading Then
                     Validate("ConditionCodeDescription4")
@@ -216,7 +216,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCodeDescription5
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCodeDescription5.Trim() <> Value Then
+            If Trim(mstrConditionCodeDescription5) <> Value Then
                 mstrConditionCodeDescription5 = Value
                 If Not Loading Then
                     Validate("ConditionCodeDescription5")
@@ -232,7 +232,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCodeDescription6
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCodeDescription6.Trim() <> Value Then
+            If Trim(mstrConditionCodeDescription6) <> Value Then
                 mstrConditionCodeDescription6 = Value
                 If Not Loading Then
                     Validate("ConditionCodeDescription6")
@@ -248,7 +248,7 @@ Public Class PermitApprovalCondition
             Return mstrConditionCodeDescription7
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCodeDescription7.Trim() <> Value Then
+            If Trim(mstrConditionCodeDescription7) <> Value Then
                 mstrConditionCodeDescription7 = Value
                 If Not Loading Then
                     Validate("ConditionCodeDescription7")
@@ -276,7 +276,7 @@ Public Class PermitApprovalCondition
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If mstrTaskID.Trim() <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Validate("TaskID")
