@@ -5,7 +5,7 @@ Imports QuareVel.DC
 
 ''' <summary>
 ''' Keyed store of approval conditions with one instance for the whole process. Each key is the job,
-''' change request and user strings joined with no separator.
+''' change request and user strings and the sequence number joined with no separator.
 ''' </summary>
 Public Class PermitApprovalConditionMgr
     Inherits System.Collections.DictionaryBase
@@ -72,16 +72,16 @@ Public Class PermitApprovalConditionMgr
             ' Only the first table of the returned set is read. A table with no rows leaves the
             ' store empty.
             For Each drPermitApprovalCondition As DataRow In dsPermitApprovalCondition.Tables(0).Rows
-                ' The constructor gets the key below with the sequence number appended. For
+                ' The constructor gets the key below, which has the sequence number appended. For
                 ' example, job "J1", change request "C2", user "U3" and sequence 4 give "J1C2U34"
-                ' here and "J1C2U3" as Key. A null Sequence_Number makes Convert.ToInt32 throw.
+                ' both here and as Key. A null Sequence_Number makes Convert.ToInt32 throw.
                 objPermitApprovalCondition = New PermitApprovalCondition(Convert.ToString(drPermitApprovalCondition.Item("Job_Number")).Trim & Convert.ToString(drPermitApprovalCondition.Item("CR_Number")).Trim & Convert.ToString(drPermitApprovalCondition.Item("User_ID")).Trim & Convert.ToInt32(drPermitApprovalCondition.Item("Sequence_Number")).ToString)
                 With objPermitApprovalCondition
                     .Loading = True
-                    ' Rows that differ only in sequence number share this key, so Add throws on
-                    ' the second such row. Because there is no separator, ("AB","C") and
-                    ' ("A","BC") also produce the same key.
-                    .Key = Convert.ToString(drPermitApprovalCondition.Item("Job_Number")).Trim & Convert.ToString(drPermitApprovalCondition.Item("CR_Number")).Trim & Convert.ToString(drPermitApprovalCondition.Item("User_ID")).Trim
+                    ' Rows that repeat the job, change request, user and sequence number share
+                    ' this key, so Add throws on the second such row. Because there is no
+                    ' separator, ("AB","C") and ("A","BC") also produce the same key.
+                    .Key = Convert.ToString(drPermitApprovalCondition.Item("Job_Number")).Trim & Convert.ToString(drPermitApprovalCondition.Item("CR_Number")).Trim & Convert.ToString(drPermitApprovalCondition.Item("User_ID")).Trim & Convert.ToInt32(drPermitApprovalCondition.Item("Sequence_Number")).ToString
                     ' Convert.ToString turns a DBNull column into an empty string, so these text
                     ' fields are never Nothing after a load.
                     .JobNumber = Convert.ToString(drPermitApprovalCondition.Item("Job_Number")).Trim
