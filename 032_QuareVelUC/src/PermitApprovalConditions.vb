@@ -84,6 +84,7 @@ Public Class PermitApprovalConditions
                     .ConditionCodeDescription5 = Convert.ToString(drPermitApprovalCondition.Item("Condition_Code_Description_5")).Trim
                     .ConditionCodeDescription6 = Convert.ToString(drPermitApprovalCondition.Item("Condition_Code_Description_6")).Trim
                     .ConditionCodeDescription7 = Convert.ToString(drPermitApprovalCondition.Item("Condition_Code_Description_7")).Trim
+                    .ConditionType = strConditionType
                     ' Null means not complete, because Convert.ToBoolean would throw on DBNull.
                     If (IsDBNull(drPermitApprovalCondition.Item("Complete_Indicator"))) Then
                         .CompleteIndicator = False
