@@ -585,6 +585,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -656,6 +657,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -735,6 +737,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -818,6 +821,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -889,6 +893,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -968,6 +973,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -1052,6 +1058,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -1123,6 +1130,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else
@@ -1202,6 +1210,7 @@ Public Class RejectionMessageDC
                         myRejectionMessage.StatusMessage(intRowCount).SequenceNumber = Convert.ToInt32(drow("Sequence_Number"))
                         myRejectionMessage.StatusMessage(intRowCount).TaskID = Convert.ToString(drow("Task_ID"))
                         myRejectionMessage.StatusMessage(intRowCount).UserID = Convert.ToString(drow("User_ID"))
+                        myRejectionMessage.StatusMessage(intRowCount).StatusType = Convert.ToString(drow("Status_Type"))
                         If IsDBNull(drow("Complete_Indicator")) Then
                             myRejectionMessage.StatusMessage(intRowCount).CompleteIndicator = False
                         Else

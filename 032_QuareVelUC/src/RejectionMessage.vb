@@ -337,6 +337,7 @@ Public Class RejectionMessage
         If Not (msRejectionMessage.StatusMessage Is Nothing) Then
             For intIndex = 0 To msRejectionMessage.StatusMessage.Length - 1
                 objStatusMessage = New StatusMessage()
+                objStatusMessage.StatusType = msRejectionMessage.StatusMessage(intIndex).StatusType
                 objStatusMessage.CompleteIndicator = msRejectionMessage.StatusMessage(intIndex).CompleteIndicator
                 objStatusMessage.CRNumber = msRejectionMessage.StatusMessage(intIndex).CRNumber
                 objStatusMessage.JobNumber = msRejectionMessage.StatusMessage(intIndex).JobNumber
@@ -392,6 +393,14 @@ Public Class RejectionMessage
             mobjHeader.CompleteIndicator = msRejectionMessage.Header.CompleteIndicator
             mobjHeader.TaskID = msRejectionMessage.Header.TaskID
             mobjHeader.TimeStamp = msRejectionMessage.Header.TimeStamp
+            mobjHeader.CertificateAdditionalInformation1 = msRejectionMessage.Header.CertificateAdditionalInformation1
+            mobjHeader.CertificateAdditionalInformation2 = msRejectionMessage.Header.CertificateAdditionalInformation2
+            mobjHeader.CertificateAdditionalInformation3 = msRejectionMessage.Header.CertificateAdditionalInformation3
+            mobjHeader.CertificateAdditionalInformation4 = msRejectionMessage.Header.CertificateAdditionalInformation4
+            mobjHeader.CertificateAdditionalInformation5 = msRejectionMessage.Header.CertificateAdditionalInformation5
+            mobjHeader.StrategicGoodsIndicator = msRejectionMessage.Header.StrategicGoodsIndicator
+            mobjHeader.SeastoreGoodsIndicator = msRejectionMessage.Header.SeastoreGoodsIndicator
+            mobjHeader.WithCOIndicator = msRejectionMessage.Header.WithCOIndicator
 
         End If
         mobjStatusHeader = New StatusHeader()
@@ -447,6 +456,7 @@ Public Class RejectionMessage
         If Not (msRejectionMessage.StatusMessage Is Nothing) Then
             For intIndex = 0 To msRejectionMessage.StatusMessage.Length - 1
                 objStatusMessage = New StatusMessage()
+                objStatusMessage.StatusType = msRejectionMessage.StatusMessage(intIndex).StatusType
                 objStatusMessage.CompleteIndicator = msRejectionMessage.StatusMessage(intIndex).CompleteIndicator
                 objStatusMessage.CRNumber = msRejectionMessage.StatusMessage(intIndex).CRNumber
                 objStatusMessage.JobNumber = msRejectionMessage.StatusMessage(intIndex).JobNumber
@@ -499,6 +509,14 @@ Public Class RejectionMessage
             mobjHeader.CompleteIndicator = msRejectionMessage.Header.CompleteIndicator
             mobjHeader.TaskID = msRejectionMessage.Header.TaskID
             mobjHeader.TimeStamp = msRejectionMessage.Header.TimeStamp
+            mobjHeader.CertificateAdditionalInformation1 = msRejectionMessage.Header.CertificateAdditionalInformation1
+            mobjHeader.CertificateAdditionalInformation2 = msRejectionMessage.Header.CertificateAdditionalInformation2
+            mobjHeader.CertificateAdditionalInformation3 = msRejectionMessage.Header.CertificateAdditionalInformation3
+            mobjHeader.CertificateAdditionalInformation4 = msRejectionMessage.Header.CertificateAdditionalInformation4
+            mobjHeader.CertificateAdditionalInformation5 = msRejectionMessage.Header.CertificateAdditionalInformation5
+            mobjHeader.StrategicGoodsIndicator = msRejectionMessage.Header.StrategicGoodsIndicator
+            mobjHeader.SeastoreGoodsIndicator = msRejectionMessage.Header.SeastoreGoodsIndicator
+            mobjHeader.WithCOIndicator = msRejectionMessage.Header.WithCOIndicator
 
         End If
         mobjStatusHeader = New StatusHeader()
@@ -553,6 +571,7 @@ Public Class RejectionMessage
         If Not (msRejectionMessage.StatusMessage Is Nothing) Then
             For intIndex = 0 To msRejectionMessage.StatusMessage.Length - 1
                 objStatusMessage = New StatusMessage()
+                objStatusMessage.StatusType = msRejectionMessage.StatusMessage(intIndex).StatusType
                 objStatusMessage.CompleteIndicator = msRejectionMessage.StatusMessage(intIndex).CompleteIndicator
                 objStatusMessage.CRNumber = msRejectionMessage.StatusMessage(intIndex).CRNumber
                 objStatusMessage.JobNumber = msRejectionMessage.StatusMessage(intIndex).JobNumber
@@ -605,6 +624,14 @@ Public Class RejectionMessage
             mobjHeader.CompleteIndicator = msRejectionMessage.Header.CompleteIndicator
             mobjHeader.TaskID = msRejectionMessage.Header.TaskID
             mobjHeader.TimeStamp = msRejectionMessage.Header.TimeStamp
+            mobjHeader.CertificateAdditionalInformation1 = msRejectionMessage.Header.CertificateAdditionalInformation1
+            mobjHeader.CertificateAdditionalInformation2 = msRejectionMessage.Header.CertificateAdditionalInformation2
+            mobjHeader.CertificateAdditionalInformation3 = msRejectionMessage.Header.CertificateAdditionalInformation3
+            mobjHeader.CertificateAdditionalInformation4 = msRejectionMessage.Header.CertificateAdditionalInformation4
+            mobjHeader.CertificateAdditionalInformation5 = msRejectionMessage.Header.CertificateAdditionalInformation5
+            mobjHeader.StrategicGoodsIndicator = msRejectionMessage.Header.StrategicGoodsIndicator
+            mobjHeader.SeastoreGoodsIndicator = msRejectionMessage.Header.SeastoreGoodsIndicator
+            mobjHeader.WithCOIndicator = msRejectionMessage.Header.WithCOIndicator
 
         End If
         mobjStatusHeader = New StatusHeader()
@@ -707,6 +734,7 @@ Public Class RejectionMessage
                 For Each StatusM As StatusMessage In mobjStatusMessage
                     objStatus = New QuareVel.Shared.Structures.structStatusMessage
 
+                    objStatus.CompleteIndicator = StatusM.CompleteIndicator
                     objStatus.CRNumber = StatusM.CRNumber
                     objStatus.JobNumber = StatusM.JobNumber
                     objStatus.SequenceNumber = StatusM.SequenceNumber
