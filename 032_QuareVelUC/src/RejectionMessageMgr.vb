@@ -60,6 +60,7 @@ Public Class RejectionMessageMgr
             Dim objRejectionMessageDC As IRejectionMessage = New RejectionMessageDC
             Dim objDataSet As DataSet = objRejectionMessageDC.LoadProxy(strCRNumber, strUserID)
             objRejectionMessageDC = Nothing
+            For Each objRow In objDataSet.Tables(0).Rows
             Dim objRejectionMessage As New RejectionMessage(Convert.ToString(objRow("Job_Number")).Trim, Convert.ToString(objRow("CR_Number")).Trim, Convert.ToString(objRow("User_ID")).Trim)
             With objRejectionMessage
                 ' Keep every field assignment between Loading = True and Loading = False, so the
@@ -68,13 +69,14 @@ Public Class RejectionMessageMgr
                 ' The key is the trimmed Job_Number, CR_Number and User_ID joined with no
                 ' separator, e.g. "J1", "CR2", "U3" gives "J1CR2U3".
                 .Key = Convert.ToString(objRow("Job_Number")).Trim & Convert.ToString(objRow("CR_Number")).Trim & Convert.ToString(objRow("User_ID")).Trim
-                .StatusMessage(0).JobNumber = Convert.ToString(objRow("Job_Number")).Trim
+                .Header.JobNumber = Convert.ToString(objRow("Job_Number")).Trim
                 .Header.CRNumber = Convert.ToString(objRow("CR_Number")).Trim
                 .Header.UserID = Convert.ToString(objRow("User_ID")).Trim
                 .Header.MessageType = Convert.ToString(objRow("Message_Type")).Trim
                 .Loading = False
             End With
             Add(objRejectionMessage)
+            Next
 
         Catch excpt As Exception
             Throw excpt
@@ -88,6 +90,7 @@ Public Class RejectionMessageMgr
             Dim objRejectionMessageDC As IRejectionMessage = New RejectionMessageDC
             Dim objDataSet As DataSet = objRejectionMessageDC.LoadProxy(strCRNumber, strUserID, strMessageType)
             objRejectionMessageDC = Nothing
+            For Each objRow In objDataSet.Tables(0).Rows
             Dim objRejectionMessage As New RejectionMessage(Convert.ToString(objRow("Job_Number")).Trim, _
                                                             Convert.ToString(objRow("CR_Number")).Trim, _
                                                             Convert.ToString(objRow("User_ID")).Trim, _
@@ -97,13 +100,14 @@ Public Class RejectionMessageMgr
                 ' Same key as the two-part load with the trimmed Message_Type appended, e.g.
                 ' "J1CR2U3" & "ABC" gives "J1CR2U3ABC".
                 .Key = Convert.ToString(objRow("Job_Number")).Trim & Convert.ToString(objRow("CR_Number")).Trim & Convert.ToString(objRow("User_ID")).Trim & Convert.ToString(objRow("Message_Type")).Trim
-                .StatusMessage(0).JobNumber = Convert.ToString(objRow("Job_Number")).Trim
+                .Header.JobNumber = Convert.ToString(objRow("Job_Number")).Trim
                 .Header.CRNumber = Convert.ToString(objRow("CR_Number")).Trim
                 .Header.UserID = Convert.ToString(objRow("User_ID")).Trim
                 .Header.MessageType = Convert.ToString(objRow("Message_Type")).Trim
                 .Loading = False
             End With
             Add(objRejectionMessage)
+            Next
 
         Catch excpt As Exception
             Throw excpt
