@@ -179,7 +179,7 @@ Public Class StatusMessage
             Return mstrErrorID
         End Get
         Set(ByVal Value As String)
-            If mstrErrorID.Trim <> Value Then
+            If mstrErrorID Is Nothing OrElse mstrErrorID.Trim <> Value Then
                 mstrErrorID = Value
                 If Not Me.Loading Then
                     Me.Validate("ErrorID")
