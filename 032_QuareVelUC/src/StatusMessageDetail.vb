@@ -168,6 +168,8 @@ Public Class StatusMessageDetail
         mstrJobNumber = strJobNumber
         mstrCRNumber = strCRNumber
         mstrUserID = strUserID
+        mintErrorID = intErrorID
+        If blnLoad Then LoadRecord()
     End Sub
 
     ''' <summary>
@@ -191,9 +193,8 @@ Public Class StatusMessageDetail
     Public Sub LoadRecord()
         Try
             Dim oDC As IStatusMessageDetail = New StatusMessageDetailDC
-            ' The record is looked up by job, CR, user and sequence as set before the call. Error
-            ' ID plays no part in the lookup.
-            msStatusMessageDetail = oDC.Load(mstrJobNumber, mstrCRNumber, mstrUserID, mintSequenceNumber)
+            ' The record is looked up by job, CR, user and error ID as set before the call.
+            msStatusMessageDetail = oDC.Load(mstrJobNumber, mstrCRNumber, mstrUserID, mintErrorID)
             oDC = Nothing
             LoadObject()
         Catch ex As Exception
@@ -278,11 +279,11 @@ Public Class StatusMessageDetail
 
                 If mblnDirty Then
 
-                    Dim strOldPrimaryKey As String = mstrUserID
-                    Dim strOldSecondaryKey As String = mstrCRNumber
-                    Dim strOldTertiaryKey As String = mstrUserID
-                    Dim intOldQuaternaryKey As Integer = mintErrorID
-                    Dim intOldQuinaryKey As Integer = mintSequenceNumber
+                    Dim strOldPrimaryKey As String = msStatusMessageDetail.JobNumber
+                    Dim strOldSecondaryKey As String = msStatusMessageDetail.CRNumber
+                    Dim strOldTertiaryKey As String = msStatusMessageDetail.UserID
+                    Dim intOldQuaternaryKey As Integer = msStatusMessageDetail.ErrorID
+                    Dim intOldQuinaryKey As Integer = msStatusMessageDetail.SequenceNumber
 
                     'update msStatusMessage with values from global variable
                     msStatusMessageDetail.JobNumber = mstrJobNumber
@@ -297,9 +298,9 @@ Public Class StatusMessageDetail
 
                     'Call InsertUpdate on DataAccess Object
                     Dim oDC As IStatusMessageDetail = New StatusMessageDetailDC
-                    ' The current job, CR, user, error and sequence values are passed as the
-                    ' identifying arguments alongside the structure.
-                    oDC.Update(msStatusMessageDetail, mstrJobNumber, mstrCRNumber, mstrUserID, mintErrorID, mintSequenceNumber)
+                    ' The previously stored job, CR, user, error and sequence values are passed as
+                    ' the identifying arguments alongside the structure.
+                    oDC.Update(msStatusMessageDetail, strOldPrimaryKey, strOldSecondaryKey, strOldTertiaryKey, intOldQuaternaryKey, intOldQuinaryKey)
                     oDC = Nothing
 
                     CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
@@ -310,7 +311,6 @@ Public Class StatusMessageDetail
         Catch ex As Exception
             Throw ex
         End Try
-        MsgBox("at StatusMessageDetail.Update : before update")
     End Sub
 
 #End Region
@@ -449,7 +449,7 @@ Public Class StatusMessageDetails
             Dim dRow As DataRow
             For Each dRow In oDS.Tables(0).Rows
 
-                StatusMessageDetail = New StatusMessageDetail(Convert.ToString(dRow("CR_Number")), Convert.ToString(dRow("CR_Number")), Convert.ToString(dRow("User_ID")), Convert.ToInt32(dRow("Error_ID")), True)
+                StatusMessageDetail = New StatusMessageDetail(Convert.ToString(dRow("Job_Number")), Convert.ToString(dRow("CR_Number")), Convert.ToString(dRow("User_ID")), Convert.ToInt32(dRow("Error_ID")), True)
                 With StatusMessageDetail
 
                     .Loading = True
@@ -471,7 +471,11 @@ Public Class StatusMessageDetails
                     .Key = Convert.ToString(dRow("Key")).Trim
                     .SequenceNumber = Convert.ToInt32(dRow("Sequence_Number"))
                     .TaskID = Convert.ToString(dRow("Task_ID")).Trim
-                    .TimeStamp = Convert.ToDateTime(dRow("Time_Stamp"))
+                    If IsDBNull(dRow("Time_Stamp")) Then
+                        .TimeStamp = CalnoRixConstant.MinDate()
+                    Else
+                        .TimeStamp = Convert.ToDateTime(dRow("Time_Stamp"))
+                    End If
                     .UserID = Convert.ToString(dRow("User_ID")).Trim
 
                     .Loading = False
