@@ -71,9 +71,11 @@ Public Class StatusMessageList
                         .CompleteIndicator = Convert.ToBoolean(dtr("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(dtr("Task_ID")).Trim
-                    ' Time_Stamp has no null check here. A null value makes Convert.ToDateTime
-                    ' throw, and the list keeps the rows already added.
-                    .TimeStamp = Convert.ToDateTime(dtr("Time_Stamp"))
+                    If IsDBNull(dtr("Time_Stamp")) = True Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(dtr("Time_Stamp"))
+                    End If
                     .Loading = False
 
                 End With
