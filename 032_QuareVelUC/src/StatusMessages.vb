@@ -66,6 +66,7 @@ Public Class StatusMessages
                     ' rows already added.
                     .TimeStamp = Convert.ToDateTime(dtr("Time_Stamp"))
                     .UserID = Convert.ToString(dtr("User_ID")).Trim
+                    .Loading = False
                 End With
 
                 'Add the object to the List
