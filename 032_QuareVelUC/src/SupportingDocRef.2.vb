@@ -176,6 +176,14 @@ Public Class SupportingDocRefs
                     System.Convert.ToInt32(rowSupportingDocRef("Sequence_Number")).ToString)
                 With objSupportingDocRef
                     .Loading = True
+                    .Key = System.Convert.ToString(rowSupportingDocRef("Job_Number")).Trim & _
+                           System.Convert.ToString(rowSupportingDocRef("CR_Number")).Trim & _
+                           System.Convert.ToString(rowSupportingDocRef("User_ID")).Trim & _
+                           System.Convert.ToInt32(rowSupportingDocRef("Sequence_Number")).ToString
+                    .JobNumber = System.Convert.ToString(rowSupportingDocRef("Job_Number")).Trim
+                    .CRNumber = System.Convert.ToString(rowSupportingDocRef("CR_Number")).Trim
+                    .UserID = System.Convert.ToString(rowSupportingDocRef("User_ID")).Trim
+                    .SequenceNumber = System.Convert.ToInt32(rowSupportingDocRef("Sequence_Number"))
                     .DocumentID = System.Convert.ToString(rowSupportingDocRef("Document_ID")).Trim
                     .FileName = System.Convert.ToString(rowSupportingDocRef("File_Name")).Trim
                     If IsDBNull(rowSupportingDocRef("Complete_Indicator")) Then
