@@ -86,7 +86,7 @@ Public Class TradeNetMessage
             ' counts as no change, so the trailing space stays and Validate does not run.
             ' Nothing compares equal to "", so setting Nothing over an empty value is also
             ' ignored. The status, interchange and task setters below behave the same way.
-            If Not mstrMessageType.Trim() = strMessageType Then
+            If Not (mstrMessageType & "").Trim() = strMessageType Then
                 mstrMessageType = strMessageType
                 If Not Loading Then
                     Validate("MessageType")
@@ -102,7 +102,7 @@ Public Class TradeNetMessage
             Return mstrMessageStatus
         End Get
         Set(ByVal strMessageStatus As String)
-            If Not mstrMessageStatus.Trim() = strMessageStatus Then
+            If Not (mstrMessageStatus & "").Trim() = strMessageStatus Then
                 mstrMessageStatus = strMessageStatus
                 If Not Loading Then
                     Validate("MessageStatus")
@@ -117,7 +117,7 @@ Public Class TradeNetMessage
             Return mstrDocumentStatus
         End Get
         Set(ByVal strDocumentStatus As String)
-            If Not mstrDocumentStatus.Trim() = strDocumentStatus Then
+            If Not (mstrDocumentStatus & "").Trim() = strDocumentStatus Then
                 mstrDocumentStatus = strDocumentStatus
                 If Not Loading Then
                     Validate("DocumentStatus")
@@ -132,7 +132,7 @@ Public Class TradeNetMessage
             Return mstrSentInterchangeNumber
         End Get
         Set(ByVal strSentInterchangeNumber As String)
-            If Not mstrSentInterchangeNumber.Trim() = strSentInterchangeNumber Then
+            If Not (mstrSentInterchangeNumber & "").Trim() = strSentInterchangeNumber Then
                 mstrSentInterchangeNumber = strSentInterchangeNumber
                 If Not Loading Then
                     Validate("SentInterchangeNumber")
@@ -147,7 +147,7 @@ Public Class TradeNetMessage
             Return mstrReceivedInterchangeNumber
         End Get
         Set(ByVal strReceivedInterchangeNumber As String)
-            If Not mstrReceivedInterchangeNumber.Trim() = strReceivedInterchangeNumber Then
+            If Not (mstrReceivedInterchangeNumber & "").Trim() = strReceivedInterchangeNumber Then
                 mstrReceivedInterchangeNumber = strReceivedInterchangeNumber
                 If Not Loading Then
                     Validate("ReceivedInterchangeNumber")
@@ -203,7 +203,7 @@ Public Class TradeNetMessage
             Return mstrTaskID
         End Get
         Set(ByVal strTaskID As String)
-            If Not mstrTaskID.Trim() = strTaskID Then
+            If Not (mstrTaskID & "").Trim() = strTaskID Then
                 mstrTaskID = strTaskID
                 If Not Loading Then
                     Validate("TaskID")
