@@ -82,7 +82,7 @@ Public Class TradeNetMessageMgr
                 .Key = strcuTradeNetMessage.JobNumber.Trim() & _
                        strcuTradeNetMessage.CRNumber.Trim() & _
                        strcuTradeNetMessage.UserID.Trim() & _
-                       strcuTradeNetMessage.MessageType
+                       strcuTradeNetMessage.MessageType.Trim()
                 .JobNumber = strcuTradeNetMessage.JobNumber.Trim()
                 .CRNumber = strcuTradeNetMessage.CRNumber.Trim()
                 .UserID = strcuTradeNetMessage.UserID.Trim()
