@@ -397,12 +397,13 @@ Partial Public Class TranshipmentMovement
                 objItem.ItemDescriptions.Clear()
                 If msTranshipmentMovement.Items(intItem).ItemDescriptions IsNot Nothing Then
                     For intIDe = 0 To msTranshipmentMovement.Items(intItem).ItemDescriptions.Length - 1
-                        ' Description entries stop at the first one whose Description1 is
-                        ' empty, and every later entry of that item is dropped even if it has
-                        ' text. So with entries A, "", C only A is loaded. The Length = 0 test
+                        ' Description entries whose Description1 is null or empty are
+                        ' skipped, and later entries of that item are still loaded. So with
+                        ' entries A, "", C both A and C are loaded. The Length = 0 test
                         ' never fires, because the loop does not run at all for an empty
                         ' array.
-                        If msTranshipmentMovement.Items(intItem).ItemDescriptions.Length = 0 OrElse msTranshipmentMovement.Items(intItem).ItemDescriptions(intIDe).Description1.Length = 0 Then Exit For
+                        If msTranshipmentMovement.Items(intItem).ItemDescriptions.Length = 0 Then Exit For
+                        If String.IsNullOrEmpty(msTranshipmentMovement.Items(intItem).ItemDescriptions(intIDe).Description1) Then Continue For
                         Dim objItemDescriptions As New ItemDescription
                         objItemDescriptions.JobNumber = msTranshipmentMovement.Items(intItem).ItemDescriptions(intIDe).JobNumber
                         objItemDescriptions.CRNumber = msTranshipmentMovement.Items(intItem).ItemDescriptions(intIDe).CRNumber
