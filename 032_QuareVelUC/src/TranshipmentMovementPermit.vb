@@ -1936,9 +1936,8 @@ Public Class TranshipmentMovementPermit
     End Sub
 
     ''' <summary>
-    ''' Loads the stored movement under the current four keys, copies only the message type onto it,
-    ''' and updates that record. On this path the other in-memory changes of
-    ''' mobjTranshipmentMovement are not written. Any exception in the load or the update, not only
+    ''' Loads the stored movement under the current four keys and, when it is found, updates that
+    ''' record from the in-memory mobjTranshipmentMovement. Any exception in the load or the update, not only
     ''' a missing record, sends control to the Catch, which saves the in-memory movement instead.
     ''' Shadows, as with Save, means only a call through this type reaches this version.
     ''' </summary>
@@ -1951,7 +1950,7 @@ Public Class TranshipmentMovementPermit
 
 
             objTransshipmentMovement.Header.MessageType = mobjTranshipmentMovement.HeaderMessageType
-            objTransshipmentMovement.Update()
+            mobjTranshipmentMovement.Update()
         Catch oEx As System.Exception
             ' Fallback that writes the whole in-memory movement. An exception raised here is not
             ' caught and skips the permit update below.
