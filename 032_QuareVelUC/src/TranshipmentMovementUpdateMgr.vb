@@ -97,6 +97,7 @@ Public Class TranshipmentMovementUpdateMgr
             Dim idc As ITranshipmentMovementUpdate = New TranshipmentMovementUpdateDC()
             Dim ds As DataSet = idc.LoadProxy(strCRNumber, strUserID)
             idc = Nothing
+            For Each dtr In ds.Tables(0).Rows
 
             ' The record is built from the row's job number, CR number and user ID, trimmed of
             ' padding.
@@ -148,7 +149,9 @@ Public Class TranshipmentMovementUpdateMgr
                 ' Cleared before Add, so the collected record behaves as unmodified.
                 .Loading = False
             End With
+            objTranshipmentMovementUpdate.Key = objTranshipmentMovementUpdate.TranshipmentMovement.Key
             Add(objTranshipmentMovementUpdate)
+            Next
 
 
         Catch ex As Exception
@@ -170,6 +173,7 @@ Public Class TranshipmentMovementUpdateMgr
             Dim idc As ITranshipmentMovementUpdate = New TranshipmentMovementUpdateDC()
             Dim ds As DataSet = idc.LoadProxy(strCRNumber, strUserID, strMessageType)
             idc = Nothing
+            For Each dtr In ds.Tables(0).Rows
 
             Dim objTranshipmentMovementUpdate As New TranshipmentMovementUpdate(Convert.ToString(dtr("Job_Number")).Trim(), Convert.ToString(dtr("CR_Number")).Trim(), Convert.ToString(dtr("User_ID")).Trim(), Convert.ToString(dtr("Message_Type")).Trim())
             With objTranshipmentMovementUpdate.TranshipmentMovement
@@ -214,7 +218,9 @@ Public Class TranshipmentMovementUpdateMgr
                 End If
                 .Loading = False
             End With
+            objTranshipmentMovementUpdate.Key = objTranshipmentMovementUpdate.TranshipmentMovement.Key
             Add(objTranshipmentMovementUpdate)
+            Next
 
 
         Catch ex As Exception
