@@ -185,7 +185,7 @@ Public Class Transport
             ' the same field does not match, so it is stored again and revalidated. With an empty
             ' field, assigning Nothing compares equal to "" and is ignored. The optional text
             ' properties below all use this same check.
-            If mstrTransportModeCode.Trim <> Value Then
+            If Trim(mstrTransportModeCode) <> Value Then
                 mstrTransportModeCode = Value
                 If Not Loading Then
                     Me.Validate("TransportModeCode")
@@ -206,7 +206,7 @@ Public Class Transport
             Return mstrTransportID
         End Get
         Set(ByVal Value As String)
-            If mstrTransportID.Trim <> Value Then
+            If Trim(mstrTransportID) <> Value Then
                 mstrTransportID = Value
                 If Not Loading Then
                     Me.Validate("TransportID")
@@ -227,7 +227,7 @@ Public Class Transport
             Return mstrVesselName
         End Get
         Set(ByVal Value As String)
-            If mstrVesselName.Trim <> Value Then
+            If Trim(mstrVesselName) <> Value Then
                 mstrVesselName = Value
                 If Not Loading Then
                     Me.Validate("VesselName")
@@ -248,7 +248,7 @@ Public Class Transport
             Return mstrMAWBOUCROBLNumber
         End Get
         Set(ByVal Value As String)
-            If mstrMAWBOUCROBLNumber.Trim <> Value Then
+            If Trim(mstrMAWBOUCROBLNumber) <> Value Then
                 mstrMAWBOUCROBLNumber = Value
                 If Not Loading Then
                     Me.Validate("MAWBOUCROBLNumber")
@@ -269,7 +269,7 @@ Public Class Transport
             Return mstrVesselLocationShortCode
         End Get
         Set(ByVal Value As String)
-            If mstrVesselLocationShortCode.Trim <> Value Then
+            If Trim(mstrVesselLocationShortCode) <> Value Then
                 mstrVesselLocationShortCode = Value
                 If Not Loading Then
                     Me.Validate("VesselLocationShortCode")
@@ -290,7 +290,7 @@ Public Class Transport
             Return mstrVesselLocationCode
         End Get
         Set(ByVal Value As String)
-            If mstrVesselLocationCode.Trim <> Value Then
+            If Trim(mstrVesselLocationCode) <> Value Then
                 mstrVesselLocationCode = Value
                 If Not Loading Then
                     Me.Validate("VesselLocationCode")
@@ -311,7 +311,7 @@ Public Class Transport
             Return mstrVesselLocationName
         End Get
         Set(ByVal Value As String)
-            If mstrVesselLocationName.Trim <> Value Then
+            If Trim(mstrVesselLocationName) <> Value Then
                 mstrVesselLocationName = Value
                 If Not Loading Then
                     Me.Validate("VesselLocationName")
@@ -350,7 +350,7 @@ Public Class Transport
             Return mstrLoadingPort
         End Get
         Set(ByVal Value As String)
-            If mstrLoadingPort.Trim <> Value Then
+            If Trim(mstrLoadingPort) <> Value Then
                 mstrLoadingPort = Value
                 If Not Loading Then
                     Me.Validate("LoadingPort")
@@ -371,7 +371,7 @@ Public Class Transport
             Return mstrVesselType
         End Get
         Set(ByVal Value As String)
-            If mstrVesselType.Trim <> Value Then
+            If Trim(mstrVesselType) <> Value Then
                 mstrVesselType = Value
                 If Not Loading Then
                     Me.Validate("VesselType")
@@ -415,7 +415,7 @@ Public Class Transport
             Return mstrVesselNationality
         End Get
         Set(ByVal Value As String)
-            If mstrVesselNationality.Trim <> Value Then
+            If Trim(mstrVesselNationality) <> Value Then
                 mstrVesselNationality = Value
                 If Not Loading Then
                     Me.Validate("VesselNationality")
@@ -436,7 +436,7 @@ Public Class Transport
             Return mstrTowingVesselID
         End Get
         Set(ByVal Value As String)
-            If mstrTowingVesselID.Trim <> Value Then
+            If Trim(mstrTowingVesselID) <> Value Then
                 mstrTowingVesselID = Value
                 If Not Loading Then
                     Me.Validate("TowingVesselID")
@@ -457,7 +457,7 @@ Public Class Transport
             Return mstrTowingVesselName
         End Get
         Set(ByVal Value As String)
-            If mstrTowingVesselName.Trim <> Value Then
+            If Trim(mstrTowingVesselName) <> Value Then
                 mstrTowingVesselName = Value
                 If Not Loading Then
                     Me.Validate("TowingVesselName")
@@ -478,7 +478,7 @@ Public Class Transport
             Return mstrLoadingNextPort
         End Get
         Set(ByVal Value As String)
-            If mstrLoadingNextPort.Trim <> Value Then
+            If Trim(mstrLoadingNextPort) <> Value Then
                 mstrLoadingNextPort = Value
                 If Not Loading Then
                     Me.Validate("LoadingNextPort")
@@ -499,7 +499,7 @@ Public Class Transport
             Return mstrLoadingFinalPort
         End Get
         Set(ByVal Value As String)
-            If mstrLoadingFinalPort.Trim <> Value Then
+            If Trim(mstrLoadingFinalPort) <> Value Then
                 mstrLoadingFinalPort = Value
                 If Not Loading Then
                     Me.Validate("LoadingFinalPort")
@@ -535,7 +535,7 @@ Public Class Transport
             Return mstrDischargePort
         End Get
         Set(ByVal Value As String)
-            If mstrDischargePort.Trim <> Value Then
+            If Trim(mstrDischargePort) <> Value Then
                 mstrDischargePort = Value
                 If Not Loading Then
                     Me.Validate("DischargePort")
@@ -556,7 +556,7 @@ Public Class Transport
             Return mstrFinalDestinationCountry
         End Get
         Set(ByVal Value As String)
-            If mstrFinalDestinationCountry.Trim <> Value Then
+            If Trim(mstrFinalDestinationCountry) <> Value Then
                 mstrFinalDestinationCountry = Value
                 If Not Loading Then
                     Me.Validate("FinalDestinationCountry")
@@ -592,7 +592,7 @@ Public Class Transport
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Me.Validate("TaskID")
