@@ -80,9 +80,9 @@ Public Class Update
             Return mstrCertificateNumber
         End Get
         Set(ByVal value As String)
-            If Not mstrCertificateNumber.Trim = value Then
+            If Not Trim(mstrCertificateNumber) = value Then
                 mstrCertificateNumber = value
-                If Not Loading Then Validate("mstrCertificateNumber")
+                If Not Loading Then Validate("CertificateNumber")
             End If
         End Set
     End Property
@@ -99,7 +99,7 @@ Public Class Update
             ' "AB " and a new "AB" count as equal, so nothing changes and the trailing space
             ' stays. VB compares Nothing as "", so setting Nothing over an empty value is also
             ' ignored.
-            If Not mstrUpdateIndicatorCode.Trim = value Then
+            If Not Trim(mstrUpdateIndicatorCode) = value Then
                 mstrUpdateIndicatorCode = value
                 If Not Loading Then Validate("UpdateIndicatorCode")
             End If
@@ -129,7 +129,7 @@ Public Class Update
             Return mstrUpdatePermitNumber
         End Get
         Set(ByVal value As String)
-            If Not mstrUpdatePermitNumber.Trim = value Then
+            If Not Trim(mstrUpdatePermitNumber) = value Then
                 mstrUpdatePermitNumber = value
                 If Not Loading Then Validate("UpdatePermitNumber")
             End If
@@ -144,7 +144,7 @@ Public Class Update
             Return mstrReplacementPermitNumber
         End Get
         Set(ByVal value As String)
-            If Not mstrReplacementPermitNumber.Trim = value Then
+            If Not Trim(mstrReplacementPermitNumber) = value Then
                 mstrReplacementPermitNumber = value
                 If Not Loading Then Validate("ReplacementPermitNumber")
             End If
@@ -171,7 +171,7 @@ Public Class Update
             Return mstrTaskID
         End Get
         Set(ByVal value As String)
-            If Not mstrTaskID.Trim = value Then
+            If Not Trim(mstrTaskID) = value Then
                 mstrTaskID = value
                 If Not Loading Then Validate("TaskID")
             End If
