@@ -231,10 +231,9 @@ Partial Public Class frmInPaymentUpdateExplorer
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
-        ' Reset also reverts the saved window location and size. SaveViewColumns then writes the
-        ' grid's current column layout back over the reset column list.
+        ' Reset also reverts the saved window location and size, and the column layout returns to
+        ' its default.
         My.MySettings.Default.Reset()
-        SaveViewColumns()
         New_Load_List_Choices()
     End Sub
 
