@@ -477,7 +477,7 @@ Partial Public Class frmInPaymentExplorer
 
         Dim intIndex As Integer = 0
         Dim blnFind As Boolean = False
-        Dim intPrevRowIndex As Integer = 0
+        Dim intPrevRowIndex As Integer = -1
         Try
 
             mSearchFoundRowCount = 0
@@ -559,17 +559,16 @@ Partial Public Class frmInPaymentExplorer
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
 
+            mIntCounter = mIntCounter + 1
             Dim intFoundRow As Integer = CInt(mSearchFoundIndex(mIntCounter))
 
             mbsInPayments.Position = intFoundRow
-
-            mIntCounter = mIntCounter + 1
             mSearchFoundRowCount = mSearchFoundRowCount - 1
             ' When the remaining count reaches zero, the counter goes back to the first stored
             ' index so Find Next starts over.
             If mSearchFoundRowCount = 0 Then
                 mIntCounter = 0
-                mSearchFoundRowCount = mSearchRowIndex + 1
+                mSearchFoundRowCount = mSearchRowIndex
             End If
         Catch ex As Exception
 

@@ -393,7 +393,7 @@ Partial Public Class frmInPaymentPermitExplorer
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim intCnt As Integer = 0
         Dim boolFound As Boolean = False
-        Dim intCurrentRow As Integer = 0
+        Dim intCurrentRow As Integer = -1
 
         Try
 
@@ -501,18 +501,18 @@ Partial Public Class frmInPaymentPermitExplorer
         Dim nRowNo As Integer
 
         Try
+            mIntCounter = mIntCounter + 1
             nRowNo = mSearchFoundIndex(mIntCounter)
             mbsInPayments.Position = nRowNo
 
-            mIntCounter = mIntCounter + 1
             mSearchFoundRowCount = mSearchFoundRowCount - 1
 
-            ' When the remaining count reaches zero, the walk wraps to slot 0 and the count
-            ' becomes mSearchRowIndex + 1, covering slots 0 through mSearchRowIndex. With 3
-            ' matches, the count resets to 4.
+            ' When the remaining count reaches zero, the walk wraps back to slot 1 and the count
+            ' becomes mSearchRowIndex, covering slots 1 through mSearchRowIndex. With 3
+            ' matches, the count resets to 3.
             If mSearchFoundRowCount = 0 Then
                 mIntCounter = 0
-                mSearchFoundRowCount = mSearchRowIndex + 1
+                mSearchFoundRowCount = mSearchRowIndex
             End If
 
         Catch ex As Exception

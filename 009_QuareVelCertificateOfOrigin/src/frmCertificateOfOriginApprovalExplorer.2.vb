@@ -337,7 +337,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim iRowCtr As Integer = 0
         Dim bFound As Boolean = False
-        Dim iCurrentRow As Integer = 0
+        Dim iCurrentRow As Integer = -1
         Try
             mSearchFoundRowCount = 0
             ' The upper bound is the row count. Matches are stored from slot 1 onwards, because
@@ -410,16 +410,16 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
 
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
+            mIntCounter += 1
             Dim rRowIndex As Integer = mSearchFoundIndex(mIntCounter)
             mbsCertificateOfOrigins.Position = rRowIndex
-            mIntCounter += 1
             ' mSearchFoundRowCount counts the matches left to visit. When it reaches zero the
             ' cycle starts again from the first slot, so Find Next keeps looping through the
             ' matches.
             mSearchFoundRowCount = mSearchFoundRowCount - 1
             If mSearchFoundRowCount = 0 Then
                 mIntCounter = 0
-                mSearchFoundRowCount = mSearchRowIndex + 1
+                mSearchFoundRowCount = mSearchRowIndex
             End If
         Catch ex As Exception
         End Try

@@ -315,7 +315,7 @@ Partial Public Class frmCertificateOfOriginExplorer
         Dim iColumn As Integer
         Dim blnFoundFlag As Boolean = False
 
-        Dim intRowLastFound As Integer = 0
+        Dim intRowLastFound As Integer = -1
 
         Try
             mSearchFoundRowCount = 0
@@ -419,17 +419,17 @@ Partial Public Class frmCertificateOfOriginExplorer
             Dim idx As Integer
             ' Steps through the stored row indices in order and moves the binding source to each
             ' one.
+            mIntCounter = mIntCounter + 1
             idx = mSearchFoundIndex(mIntCounter)
             mbsCertificateOfOrigins.Position = idx
 
-            mIntCounter = mIntCounter + 1
             mSearchFoundRowCount = mSearchFoundRowCount - 1
 
-            ' When the remaining count reaches zero, the walk restarts at slot 0 and the count is
+            ' When the remaining count reaches zero, the walk restarts at slot 1 and the count is
             ' rebuilt from mSearchRowIndex.
             If mSearchFoundRowCount = 0 Then
                 mIntCounter = 0
-                mSearchFoundRowCount = mSearchRowIndex + 1
+                mSearchFoundRowCount = mSearchRowIndex
             End If
 
         Catch ex As Exception

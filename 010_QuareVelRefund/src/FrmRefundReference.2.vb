@@ -15,7 +15,7 @@ Partial Public Class frmRefundReference
         Dim blnFound As Boolean
         Dim intRowIndex As Integer = 0
         blnFound = False
-        Dim intPreviousRowIndex As Integer = 0
+        Dim intPreviousRowIndex As Integer = -1
         Try
             mSearchFoundRowCount = 0
             ' A VB array declared with the row count has Rows.Count + 1 slots. Matches are stored
@@ -96,18 +96,18 @@ NextCell:
 
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
-            ' Moves the binding source to the stored row, then advances the counter and decreases
+            ' Advances the counter, moves the binding source to the stored row and decreases
             ' the remaining-match count.
+            mIntCounter = mIntCounter + 1
             Dim mIntRowIndex As Integer = mSearchFoundIndex(mIntCounter)
             Me.mbsInPaymentPermits.Position = mIntRowIndex
-            mIntCounter = mIntCounter + 1
             mSearchFoundRowCount = mSearchFoundRowCount - 1
             ' Wraps round when the remaining count reaches zero. With two matches, mSearchRowIndex
             ' is 2, so after the second click the counter goes back to 0 and the count is set to
-            ' 3.
+            ' 2.
             If mSearchFoundRowCount = 0 Then
                 mIntCounter = 0
-                mSearchFoundRowCount = mSearchRowIndex + 1
+                mSearchFoundRowCount = mSearchRowIndex
             End If
         Catch ex As Exception
         End Try

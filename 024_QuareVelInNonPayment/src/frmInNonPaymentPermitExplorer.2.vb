@@ -313,7 +313,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         Dim i As Integer = 0
         Dim blnResultsFound As Boolean = False
         mTotRowCount = 0
-        Dim intLastFoundRow As Integer = 0
+        Dim intLastFoundRow As Integer = -1
 
 
         Try
@@ -400,15 +400,15 @@ Partial Public Class frmInNonPaymentPermitExplorer
 
             ' FoundIndex, IntCounter, rowIndex and mTotRowCount are filled by btnSearch_Click. The
             ' position assumes grid rows line up with BindingSource positions.
+            IntCounter += 1
             Dim pos As Integer = FoundIndex(IntCounter)
             mbsInNonPayments.Position = pos
-            IntCounter += 1
             mTotRowCount -= 1
             ' After the last match the walk wraps to the start. The remaining count is refilled as
-            ' rowIndex + 1, because the array holds entries 0 to rowIndex.
+            ' rowIndex, because the matches sit in entries 1 to rowIndex.
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
 
         Catch ex As Exception

@@ -72,7 +72,7 @@ Partial Public Class frmInNonPaymentUpdateExplorer
         Dim j As Integer = 0
         Dim flg_found As Boolean = False
         mTotRowCount = 0
-        Dim intLastFoundRow As Integer = 0
+        Dim intLastFoundRow As Integer = -1
         Dim cell As DataGridViewCell
 
         Try
@@ -158,15 +158,15 @@ Partial Public Class frmInNonPaymentUpdateExplorer
 
         Try
             ' Moves the binding source to the stored row index. The counter walks the hits;
-            ' when mTotRowCount reaches zero it wraps to slot 0 and the count is set to
-            ' rowIndex + 1. Any error, such as an index beyond FoundIndex, is swallowed.
+            ' when mTotRowCount reaches zero it wraps back to slot 1 and the count is set to
+            ' rowIndex. Any error, such as an index beyond FoundIndex, is swallowed.
+            IntCounter = IntCounter + 1
             Dim i As Integer = FoundIndex(IntCounter)
             mbsInNonPaymentUpdates.Position = i
-            IntCounter = IntCounter + 1
             mTotRowCount = mTotRowCount - 1
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
 
         Catch ex As Exception

@@ -430,7 +430,7 @@ Partial Public Class frmInPaymentUpdateExplorer
 
         blnFound = False
         mTotRowCount = 0
-        intLastFoundRow = 0
+        intLastFoundRow = -1
 
         Try
             ' ReDim takes an upper bound, so FoundIndex holds Rows.Count + 1 slots. rowIndex is
@@ -508,18 +508,18 @@ Partial Public Class frmInPaymentUpdateExplorer
                                   ByVal e As System.EventArgs) Handles btnFindNext.Click
         Dim intIndex As Integer
         Try
-            ' Slot 0 of FoundIndex is never filled by the search and IntCounter is 0 afterwards,
-            ' so the first call moves to position 0. Positions are set on the binding source, so
-            ' they rely on grid rows matching binding source order.
+            ' Slot 0 of FoundIndex is never filled by the search, so the counter is raised before
+            ' each read. Positions are set on the binding source, so they rely on grid rows
+            ' matching binding source order.
+            IntCounter = IntCounter + 1
             intIndex = FoundIndex(IntCounter)
             mbsInPaymentUpdates.Position = intIndex
-            IntCounter = IntCounter + 1
             mTotRowCount = mTotRowCount - 1
             ' Wrap-around: after a search with two matches, rowIndex and mTotRowCount are 2; two
-            ' calls bring the count to 0, then IntCounter returns to 0 and the count becomes 3.
+            ' calls bring the count to 0, then IntCounter returns to 0 and the count to 2.
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
         Catch ex As Exception
         End Try

@@ -473,7 +473,7 @@ namespace QuareVel.Outward
 		private void btnSearch_Click(object sender, EventArgs e)
 		{
 			bool found = false;
-			int lastFoundRow = 0;
+			int lastFoundRow = -1;
 			try
 			{
 				this.mSearchFoundRowCount = 0;
@@ -546,14 +546,14 @@ namespace QuareVel.Outward
 		{
 			try
 			{
+				this.mIntCounter = checked(this.mIntCounter + 1);
 				int position = this.mSearchFoundIndex[this.mIntCounter];
 				this.mbsOutwards.Position = position;
-				this.mIntCounter = checked(this.mIntCounter + 1);
 				this.mSearchFoundRowCount = checked(this.mSearchFoundRowCount - 1);
 				if (this.mSearchFoundRowCount == 0)
 				{
 					this.mIntCounter = 0;
-					this.mSearchFoundRowCount = checked(this.mSearchRowIndex + 1);
+					this.mSearchFoundRowCount = this.mSearchRowIndex;
 				}
 			}
 			catch (Exception ex)
