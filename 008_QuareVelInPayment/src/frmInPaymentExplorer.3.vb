@@ -127,7 +127,7 @@ Partial Public Class frmInPaymentExplorer
 
 
             If myCol Is lastCol AndAlso dgvInPaymentList.SortOrder = SortOrder.Ascending Then
-                [dir] = ListSortDirection.Descending
+                [dir] = ListSortDirection.Ascending
             Else
                 [dir] = ListSortDirection.Ascending
                 myCol.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -184,7 +184,7 @@ Partial Public Class frmInPaymentExplorer
         If Not myCol Is Nothing Then
 
             If myCol Is lastCol AndAlso dgvInPaymentList.SortOrder = SortOrder.Descending Then
-                [dir] = ListSortDirection.Ascending
+                [dir] = ListSortDirection.Descending
             Else
                 [dir] = ListSortDirection.Descending
                 myCol.HeaderCell.SortGlyphDirection = SortOrder.None

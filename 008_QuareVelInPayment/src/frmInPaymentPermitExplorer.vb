@@ -730,10 +730,9 @@ Partial Public Class frmInPaymentPermitExplorer
 
         If Not oNewColumn Is Nothing Then
             ' oOldColumn was just set to oNewColumn, so this test depends only on the grid's
-            ' current SortOrder. A grid already sorted ascending is sorted descending here, and no
-            ' glyph is set.
+            ' current SortOrder. A grid already sorted ascending stays ascending.
             If oNewColumn Is oOldColumn AndAlso dgvInPaymentList.SortOrder = SortOrder.Ascending Then
-                direction = ListSortDirection.Descending
+                direction = ListSortDirection.Ascending
             Else
                 direction = ListSortDirection.Ascending
                 oNewColumn.HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
@@ -781,10 +780,9 @@ Partial Public Class frmInPaymentPermitExplorer
 
         If Not oNewColumn Is Nothing Then
             ' oOldColumn was just set to oNewColumn, so this test depends only on the grid's
-            ' current SortOrder. A grid already sorted descending is sorted ascending here, and no
-            ' glyph is set.
+            ' current SortOrder. A grid already sorted descending stays descending.
             If oNewColumn Is oOldColumn AndAlso dgvInPaymentList.SortOrder = SortOrder.Descending Then
-                direction = ListSortDirection.Ascending
+                direction = ListSortDirection.Descending
             Else
                 direction = ListSortDirection.Descending
                 oNewColumn.HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None

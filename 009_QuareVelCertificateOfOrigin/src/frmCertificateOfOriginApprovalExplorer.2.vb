@@ -628,12 +628,10 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
 
         Dim newOrder As System.ComponentModel.ListSortDirection
         If Not newAscColumn Is Nothing Then
-            ' If the same column is picked and its already sorted ascending, 
-            ' we need to reverse, otherwise, 
-            ' the sort order is always ascending  
+            ' The sort order is always ascending  
             If newAscColumn Is OldSelectedColumn AndAlso _
                dgvCertificateOfOriginList.SortOrder = SortOrder.Ascending Then
-                newOrder = System.ComponentModel.ListSortDirection.Descending
+                newOrder = System.ComponentModel.ListSortDirection.Ascending
             Else
                 newOrder = System.ComponentModel.ListSortDirection.Ascending
                 ' Remove the sort glyph of the old column  

@@ -30,9 +30,9 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
         End If
         If column IsNot Nothing Then
             ' Since currentlySortedColumn is the current column, a grid already sorted descending
-            ' flips to ascending here.
+            ' stays descending.
             If column Is currentlySortedColumn AndAlso ((dgvCertificateOfOriginList.SortOrder = SortOrder.Descending)) Then
-                sd = ListSortDirection.Ascending
+                sd = ListSortDirection.Descending
             Else
                 sd = ListSortDirection.Descending
                 column.HeaderCell.SortGlyphDirection = SortOrder.None

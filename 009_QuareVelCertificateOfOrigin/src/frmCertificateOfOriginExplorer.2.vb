@@ -33,9 +33,9 @@ Partial Public Class frmCertificateOfOriginExplorer
 
         Dim oldColumn As DataGridViewColumn = selectedColumn
         If Not oldColumn Is Nothing Then
-            ' Sort the same column again, reversing the SortOrder.
+            ' Sort the same column again, keeping the SortOrder.
             If oldColumn Is newColumn AndAlso Me.dgvCertificateOfOriginList.SortOrder = SortOrder.Descending Then
-                sm = System.ComponentModel.ListSortDirection.Ascending
+                sm = System.ComponentModel.ListSortDirection.Descending
             Else
                 sm = System.ComponentModel.ListSortDirection.Descending
                 ' Clears the old glyph before sorting. Only the descending glyph is set again

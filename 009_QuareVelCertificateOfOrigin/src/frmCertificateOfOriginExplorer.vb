@@ -703,10 +703,10 @@ Partial Public Class frmCertificateOfOriginExplorer
 
         If newColumn IsNot Nothing Then
 
-            ' oldColumn and newColumn are both the current column, so the order flips to
-            ' Descending only when the grid is already sorted ascending.
+            ' oldColumn and newColumn are both the current column, so a grid already sorted
+            ' ascending stays ascending.
             If newColumn Is oldColumn AndAlso dgvCertificateOfOriginList.SortOrder = SortOrder.Ascending Then
-                direction = System.ComponentModel.ListSortDirection.Descending
+                direction = System.ComponentModel.ListSortDirection.Ascending
 
             Else
                 direction = System.ComponentModel.ListSortDirection.Ascending

@@ -342,12 +342,12 @@ NextCell:
             If(Not (Column Is Nothing), Column, Nothing)
         Dim oldColumn As DataGridViewColumn = Column
         ' Both variables hold the same column, so the result depends only on the grid's current
-        ' sort. If the grid is already ascending, this sorts descending instead.
+        ' sort. If the grid is already ascending, it stays ascending.
         If (Not (oldColumn) Is Nothing) Then
 
             If oldColumn Is newColumn AndAlso _
                 Me.dgvRefundPermitList.SortOrder = SortOrder.Ascending Then
-                d = System.ComponentModel.ListSortDirection.Descending
+                d = System.ComponentModel.ListSortDirection.Ascending
             Else
                 d = System.ComponentModel.ListSortDirection.Ascending
                 oldColumn.HeaderCell.SortGlyphDirection = _
@@ -386,13 +386,12 @@ NextCell:
         Dim newColumn As DataGridViewColumn =
             If(Not (Column Is Nothing), Column, Nothing)
         Dim oldColumn As DataGridViewColumn = Column
-        ' Mirrors the ascending handler: if the grid is already descending, this sorts ascending
-        ' instead.
+        ' Mirrors the ascending handler: if the grid is already descending, it stays descending.
         If (Not (oldColumn) Is Nothing) Then
 
             If oldColumn Is newColumn AndAlso _
                 Me.dgvRefundPermitList.SortOrder = SortOrder.Descending Then
-                d = System.ComponentModel.ListSortDirection.Ascending
+                d = System.ComponentModel.ListSortDirection.Descending
             Else
                 d = System.ComponentModel.ListSortDirection.Descending
                 oldColumn.HeaderCell.SortGlyphDirection = _

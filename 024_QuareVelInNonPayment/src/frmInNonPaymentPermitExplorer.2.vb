@@ -637,7 +637,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         With newColumn
             If Not newColumn Is Nothing Then
                 If newColumn Is oldColumn AndAlso dgvInNonPaymentList.SortOrder = System.Windows.Forms.SortOrder.Ascending Then
-                    newListSortDirection = ListSortDirection.Descending
+                    newListSortDirection = ListSortDirection.Ascending
                 Else
                     newListSortDirection = ListSortDirection.Ascending
                     .HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
@@ -678,7 +678,7 @@ Partial Public Class frmInNonPaymentPermitExplorer
         With newColumn
             If Not newColumn Is Nothing Then
                 If newColumn Is oldColumn AndAlso dgvInNonPaymentList.SortOrder = System.Windows.Forms.SortOrder.Descending Then
-                    newListSortDirection = ListSortDirection.Ascending
+                    newListSortDirection = ListSortDirection.Descending
                 Else
                     newListSortDirection = ListSortDirection.Descending
                     .HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
