@@ -613,9 +613,8 @@ ShowImage_InPayment:    Me.tabInPayment.TabPages(6).ImageIndex = 0
             End If
 
         End If
-        ' Runs on every closing attempt, including when the user chose Cancel and the form
-        ' stays open.
-        Call DeleteTempFile()
+        ' Runs on every closing attempt but Cancel, which keeps the form open.
+        If Not e.Cancel Then Call DeleteTempFile()
     End Sub
 
     Private Sub frmBWClose(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -1345,9 +1345,9 @@ Public Class frmRefund
                 e.Cancel = True
             End If
         End If
-        ' Reached on Yes, No and Cancel, but not after the early Exit Sub returns that keep the
-        ' form open.
-        DeleteTempFile()
+        ' Reached on Yes and No, but not on Cancel or after the early Exit Sub returns that keep
+        ' the form open.
+        If Not e.Cancel Then DeleteTempFile()
     End Sub
 
     Private Sub RefundToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefundToolStripMenuItem.Click

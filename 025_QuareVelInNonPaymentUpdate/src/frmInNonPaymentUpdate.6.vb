@@ -117,14 +117,14 @@ Partial Public Class frmInNonPaymentUpdate
                 ' "I". The status from the completeness check is kept.
                 mobjInNonPaymentUpdate.InNonPayment.Header.DeclarationIndicator = True
                 tsbtnSave_Click(tsbtnSave, EventArgs.Empty)
-            ElseIf objYesNoCancel = Windows.Forms.DialogResult.Cancel Then
+            ElseIf objYesNoCancel = Windows.Forms.DialogResult.No Then
 
-                ' Cancel keeps the form open but still discards the HS-code check file for this
-                ' job.
+                ' No closes without saving and discards the HS-code check file for this job.
                 If System.IO.File.Exists(CalnoRix.Utilities.CalnoRixRegReader.getSystemDirectory() & mobjInNonPaymentUpdate.InNonPayment.Header.JobNumber & "-objInvalidHSCode.dat") Then
                     System.IO.File.Delete(CalnoRix.Utilities.CalnoRixRegReader.getSystemDirectory() & mobjInNonPaymentUpdate.InNonPayment.Header.JobNumber & "-objInvalidHSCode.dat")
                 End If
 
+            ElseIf objYesNoCancel = Windows.Forms.DialogResult.Cancel Then
                 e.Cancel = True
             End If
         End If

@@ -442,8 +442,8 @@ Partial Public Class frmOutwardUpdate
     ''' Answering Yes sets DeclarationIndicator first so the save takes its status from the
     ''' completeness check rather than being forced to partial. The save then calls Close again from
     ''' inside this handler, but mbolSaved is already True, so the prompt is not shown twice. No
-    ''' closes without saving and leaves the per-job HS code file in place. Cancel deletes that file
-    ''' and keeps the form open.
+    ''' closes without saving and deletes the per-job HS code file. Cancel keeps that file and
+    ''' keeps the form open.
     ''' </summary>
     Private Sub frmOutwardUpdate_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         If mbolSaved = False Then
@@ -452,10 +452,11 @@ Partial Public Class frmOutwardUpdate
                 e.Cancel = False
                 mobjOutwardUpdate.Outward.Header.DeclarationIndicator = True
                 tsbtnSave_Click(tsbtnSave, System.EventArgs.Empty)
-            ElseIf result = DialogResult.Cancel Then
+            ElseIf result = DialogResult.No Then
                 If IO.File.Exists(CalnoRixRegReader.getSystemDirectory & mobjOutwardUpdate.Outward.Header.JobNumber & "-objInvalidHSCode.dat") Then
                     IO.File.Delete(CalnoRixRegReader.getSystemDirectory & mobjOutwardUpdate.Outward.Header.JobNumber & "-objInvalidHSCode.dat")
                 End If
+            ElseIf result = DialogResult.Cancel Then
                 e.Cancel = True
             End If
         End If
