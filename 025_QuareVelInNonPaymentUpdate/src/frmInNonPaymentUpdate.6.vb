@@ -145,7 +145,11 @@ Partial Public Class frmInNonPaymentUpdate
                 End With
             End If
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at frmInNonPaymentUpdate-HSCodeOnlineSearchToolStripMenuItem_Click: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
     Private Sub CompanyUENOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CompanyUENOnlineSearchToolStripMenuItem.Click, tsbUEN.Click

@@ -469,7 +469,7 @@ Partial Public Class frmOutwardUpdate
     Private Sub HSCodeOnlineSearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             ' Opens at most one search browser at a time. The flag is set again when that browser
-            ' is disposed. Any error while opening it is ignored.
+            ' is disposed.
             If bolfrmBWClosed = True Then
                 Dim frmBCList As New frmWebBrowser("https://www.tradexchange.gov.sg/tradexchange/default.portal?_nfpb=true&_nfls=false&_pageLabel=main_tn&_action=searchHSCA")
                 frmBCList.Show()
@@ -477,7 +477,11 @@ Partial Public Class frmOutwardUpdate
                 AddHandler frmBCList.Disposed, AddressOf frmBWClose
             End If
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at frmOutwardUpdate-HSCodeOnlineSearchToolStripMenuItem_Click: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
