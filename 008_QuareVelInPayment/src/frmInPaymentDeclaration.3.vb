@@ -167,11 +167,15 @@ Partial Public Class frmInPaymentDeclaration
                         mbolRequiredMandatory = Me.RequiredMandatory(Me.tabInvoice.TabPages(0))
                         'If Invoice button is activated in GST Invoice Panel
 
-                        If Invoice011.SupplierManufacterNameState = True Then
+                        If Invoice011.SupplierManufacterNameState = True And Invoice021.InvoiceNumberState = True And Invoice021.InvoiceDateState = True Then
 
-                            ' The first matching branch wins, so when
-                            ' SupplierManufacterNameState is True only the GST invoice list
-                            ' check applies.
+                            If InvoiceList1.Check_InvoiceList = True Then
+                                mbolRequiredMandatory = True    'set mandatory checking on InvoiceList
+                                Check_Invoice_CompleteIndicator()
+                            End If
+
+                        ElseIf Invoice011.SupplierManufacterNameState = True Then
+
                             If InvoiceList1.Check_GSTInvoiceList = True Then
                                 mbolRequiredMandatory = True    'set mandatory checking on InvoiceList
                                 Check_Invoice_CompleteIndicator()
@@ -182,13 +186,6 @@ Partial Public Class frmInPaymentDeclaration
                         ElseIf Invoice021.InvoiceNumberState = True And Invoice021.InvoiceDateState = True Then
 
                             If InvoiceList1.Check_BKTInvoiceList = True Then
-                                mbolRequiredMandatory = True    'set mandatory checking on InvoiceList
-                                Check_Invoice_CompleteIndicator()
-                            End If
-
-                        ElseIf Invoice011.SupplierManufacterNameState = True And Invoice021.InvoiceNumberState = True And Invoice021.InvoiceDateState = True Then
-
-                            If InvoiceList1.Check_InvoiceList = True Then
                                 mbolRequiredMandatory = True    'set mandatory checking on InvoiceList
                                 Check_Invoice_CompleteIndicator()
                             End If

@@ -226,18 +226,18 @@ Partial Public Class frmInPaymentDeclaration
                         If bsBindingSource.Count <> 0 Then
                             For intLoop As Integer = 0 To mbsInvoices.Count - 1
                                 mbolRequiredMandatory = RequiredMandatory(tabInvoice.TabPages(0))
-                                If Invoice011.SupplierManufacterNameState Then
+                                If Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
+                                    If InvoiceList1.Check_InvoiceList Then
+                                        mbolRequiredMandatory = True
+                                        Check_Invoice_CompleteIndicator()
+                                    End If
+                                ElseIf Invoice011.SupplierManufacterNameState Then
                                     If InvoiceList1.Check_GSTInvoiceList Then
                                         mbolRequiredMandatory = True
                                         Check_Invoice_CompleteIndicator()
                                     End If
                                 ElseIf Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
                                     If InvoiceList1.Check_BKTInvoiceList Then
-                                        mbolRequiredMandatory = True
-                                        Check_Invoice_CompleteIndicator()
-                                    End If
-                                ElseIf Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
-                                    If InvoiceList1.Check_InvoiceList Then
                                         mbolRequiredMandatory = True
                                         Check_Invoice_CompleteIndicator()
                                     End If
@@ -254,18 +254,18 @@ Partial Public Class frmInPaymentDeclaration
 
                                 If Invoice011.UseInvoiceIndicator Then
                                     mbolRequiredMandatory = RequiredMandatory(tabInvoice.TabPages(1))
-                                    If Invoice011.SupplierManufacterNameState Then
+                                    If Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
+                                        If InvoiceList1.Check_InvoiceList Then
+                                            mbolRequiredMandatory = True
+                                            Check_Invoice_CompleteIndicator()
+                                        End If
+                                    ElseIf Invoice011.SupplierManufacterNameState Then
                                         If InvoiceList1.Check_GSTInvoiceList Then
                                             mbolRequiredMandatory = True
                                             Check_Invoice_CompleteIndicator()
                                         End If
                                     ElseIf Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
                                         If InvoiceList1.Check_BKTInvoiceList Then
-                                            mbolRequiredMandatory = True
-                                            Check_Invoice_CompleteIndicator()
-                                        End If
-                                    ElseIf Invoice011.SupplierManufacterNameState And Invoice021.InvoiceNumberState And Invoice021.InvoiceDateState Then
-                                        If InvoiceList1.Check_InvoiceList Then
                                             mbolRequiredMandatory = True
                                             Check_Invoice_CompleteIndicator()
                                         End If
