@@ -294,14 +294,17 @@ Public Class frmRefund
             If (tabRefund.SelectedIndex = e.Index) Then
                 br = New SolidBrush(Color.Lavender)
                 g.FillRectangle(br, e.Bounds)
+                br.Dispose()
                 br = New SolidBrush(t.ForeColor)
                 g.DrawString(CaptionString, tabRefund.Font, br, r, sf)
             Else
                 br = New SolidBrush(t.BackColor)
                 g.FillRectangle(br, e.Bounds)
+                br.Dispose()
                 br = New SolidBrush(Color.Black)
                 g.DrawString(CaptionString, tabRefund.Font, br, r, sf)
             End If
+            br.Dispose()
 
             ' ImageIndex 0 is the Error.bmp entry of iError. The handlers in this form set it to
             ' flag a page with missing data and set -1 to clear it.
