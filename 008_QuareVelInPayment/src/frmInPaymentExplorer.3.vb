@@ -278,7 +278,6 @@ Partial Public Class frmInPaymentExplorer
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Resets every user setting, not only the column list.
         My.Settings.Reset()
-        SaveViewColumns()
         All_Load_List_Choices()
     End Sub
 

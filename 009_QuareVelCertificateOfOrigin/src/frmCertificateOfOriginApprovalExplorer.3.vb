@@ -125,9 +125,8 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Resets the user settings, including column layout and window bounds, to their defaults
-        ' before the grid is saved and reloaded.
+        ' before the grid is reloaded.
         My.Settings.Reset()
-        Call SaveViewColumns()
         Call All_Load_List_Choices()
     End Sub
 

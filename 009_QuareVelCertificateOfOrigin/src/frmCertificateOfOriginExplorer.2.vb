@@ -150,9 +150,8 @@ Partial Public Class frmCertificateOfOriginExplorer
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Restores every user setting to its default, including window location and size, before
-        ' the columns are saved and reloaded.
+        ' the columns are reloaded.
         My.MySettings.Default.Reset()
-        Call SaveViewColumns()
         Call All_Load_List_Choices()
     End Sub
 

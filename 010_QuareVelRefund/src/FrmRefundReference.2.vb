@@ -490,10 +490,8 @@ NextCell:
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
-        ' Reset restores every setting to its default. SaveViewColumns then stores the grid's
-        ' current column layout again, so the saved layout is what the grid shows now.
+        ' Reset restores every setting to its default, so the column layout returns to its default.
         My.MySettings.Default.Reset()
-        Me.SaveViewColumns()
         ' Load Summary List
         Me.All_Load_List_Choices()
     End Sub

@@ -92,7 +92,6 @@ Partial Public Class frmInNonPaymentPermitExplorer
         ' Restores defaults for every user setting, including window location, size and both
         ' column lists, not just the column choices.
         My.Settings.Reset()
-        SaveViewColumns()
         All_Load_List_Choices()
 
     End Sub

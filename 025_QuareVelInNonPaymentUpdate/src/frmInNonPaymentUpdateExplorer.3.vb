@@ -457,10 +457,9 @@ Partial Public Class frmInNonPaymentUpdateExplorer
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnReset.Click
-        ' Reset clears the stored settings, then SaveViewColumns stores the grid's current
-        ' columns again before the list is reloaded.
+        ' Reset clears the stored settings, so the column layout returns to its default, and the
+        ' list is reloaded from them.
         My.MySettings.Default.Reset()
-        SaveViewColumns()
         Call New_Load_List_Choices()
 
     End Sub

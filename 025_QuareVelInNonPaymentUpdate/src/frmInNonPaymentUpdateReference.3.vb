@@ -124,7 +124,6 @@ Partial Public Class frmInNonPaymentUpdateReference
         ' This restores every user-scoped setting to its default, including the form location and
         ' size, not only the column choices.
         My.Settings.Reset()
-        Call SaveViewColumns()
         Call All_Load_List_Choices()
     End Sub
 
