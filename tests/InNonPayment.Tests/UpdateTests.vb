@@ -109,4 +109,61 @@ Public Class UpdateTests
                     End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A search of the reference list counts every matching row, the first one too, and Find Next
+    ''' walks the matches in order and starts over after the last.
+    ''' </summary>
+    <Fact>
+    Public Sub ReferenceSearchCountsTheFirstRowAndFindNextWalksEveryMatch()
+        EnsureAccount()
+        SavePermit(DeclarationTests.NewJobNumber(), "S" & Right(DeclarationTests.NewJobNumber(), 10))
+        SavePermit(DeclarationTests.NewJobNumber(), "S" & Right(DeclarationTests.NewJobNumber(), 10))
+        WithDialogs(Sub()
+                        Using frmReference As frmInNonPaymentUpdateReference = OpenReference()
+                            frmReference.tviewInNonPaymentPermit_Select("INPPMT")
+                            Dim dgvPermits As DataGridView = Find(Of DataGridView)(frmReference, "dgvInNonPaymentPermitList")
+                            Dim bnPermits As BindingNavigator = Find(Of BindingNavigator)(frmReference, "bnInNonPaymentPermitList")
+                            bnPermits.Items("tspFind").Text = "INPPMT"
+                            bnPermits.Items("btnSearch").PerformClick()
+                            Dim intRows As Integer = dgvPermits.Rows.Count
+                            Assert.True(intRows >= 2)
+                            Dim lblTotalMatch As Label = CType(frmReference.GetType().GetProperty("lblTotalMatch", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmReference), Label)
+                            Assert.Equal("There were " & intRows & " record(s) found.", lblTotalMatch.Text)
+
+                            Dim lstVisited As New List(Of Integer)
+                            For intClick As Integer = 0 To intRows
+                                bnPermits.Items("btnFindNext").PerformClick()
+                                lstVisited.Add(dgvPermits.CurrentCell.RowIndex)
+                            Next
+                            Assert.Equal(Enumerable.Range(0, intRows).Concat({0}), lstVisited)
+                        End Using
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Sort Ascending sorts the current column ascending, also when the list is already sorted
+    ''' ascending.
+    ''' </summary>
+    <Fact>
+    Public Sub ReferenceSortAscendingKeepsAnAscendingList()
+        EnsureAccount()
+        SavePermit(DeclarationTests.NewJobNumber(), "S" & Right(DeclarationTests.NewJobNumber(), 10))
+        SavePermit(DeclarationTests.NewJobNumber(), "S" & Right(DeclarationTests.NewJobNumber(), 10))
+        WithDialogs(Sub()
+                        Using frmReference As frmInNonPaymentUpdateReference = OpenReference()
+                            frmReference.tviewInNonPaymentPermit_Select("INPPMT")
+                            Dim dgvPermits As DataGridView = Find(Of DataGridView)(frmReference, "dgvInNonPaymentPermitList")
+                            Dim cmnColumns As ContextMenuStrip = CType(frmReference.GetType().GetProperty("CmnuColumns", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmReference), ContextMenuStrip)
+                            dgvPermits.CurrentCell = dgvPermits.Rows(0).Cells("Job_Number")
+                            ' Checked, unchecked (no sort), then checked again on the ascending list.
+                            For intClick As Integer = 1 To 3
+                                cmnColumns.Items("tsbSortAsc").PerformClick()
+                            Next
+                            Dim lstJobs As List(Of String) = dgvPermits.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Job_Number").Value)).ToList()
+                            Assert.Equal(lstJobs.OrderBy(Function(s) s, StringComparer.Ordinal).ToList(), lstJobs)
+                            Assert.Equal(SortOrder.Ascending, dgvPermits.Columns("Job_Number").HeaderCell.SortGlyphDirection)
+                        End Using
+                    End Sub)
+    End Sub
+
 End Class
