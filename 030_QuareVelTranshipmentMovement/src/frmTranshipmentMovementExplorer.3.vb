@@ -5,6 +5,8 @@ Imports System.Collections.Specialized
 Partial Public Class frmTranshipmentMovementExplorer
     Inherits System.Windows.Forms.Form
 
+    Private mintMenuColumnIndex As Integer = -1
+
     Public Sub SaveViewColumns()
         Try
             Dim strCol As StringCollection = New StringCollection()
@@ -65,6 +67,7 @@ Partial Public Class frmTranshipmentMovementExplorer
 
     Private Sub dgvTranshipmentMovementList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvTranshipmentMovementList.ColumnHeaderMouseClick
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             Dim pt As Point = New Point()
             ' For a header click RowIndex is -1, so this is the header cell's rectangle; adding
             ' the click offset inside that cell gives the menu position in grid coordinates.
@@ -74,6 +77,16 @@ Partial Public Class frmTranshipmentMovementExplorer
             CmnuColumns.Show(dgvTranshipmentMovementList, pt)
         End If
     End Sub
+
+    Private Function GetMenuSortColumn() As DataGridViewColumn
+        If mintMenuColumnIndex >= 0 AndAlso mintMenuColumnIndex < dgvTranshipmentMovementList.Columns.Count Then
+            Return dgvTranshipmentMovementList.Columns(mintMenuColumnIndex)
+        End If
+        If dgvTranshipmentMovementList.CurrentCell IsNot Nothing Then
+            Return dgvTranshipmentMovementList.Columns(dgvTranshipmentMovementList.CurrentCell.ColumnIndex)
+        End If
+        Return Nothing
+    End Function
 
     Private Sub tsbSortAsc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbSortAsc.Click
         ' If neither sort item is checked, the click does nothing.
@@ -86,17 +99,16 @@ Partial Public Class frmTranshipmentMovementExplorer
             Exit Sub
         End If
 
-        dgvTranshipmentMovementList.CurrentCell = dgvTranshipmentMovementList(dgvTranshipmentMovementList.CurrentCell.ColumnIndex, dgvTranshipmentMovementList.CurrentCell.RowIndex)
-        Dim column As DataGridViewColumn = dgvTranshipmentMovementList.Columns(dgvTranshipmentMovementList.CurrentCell.ColumnIndex)
-        ' newColumn always equals column, so the grid's current sort order alone decides the
-        ' direction below.
+        If dgvTranshipmentMovementList.CurrentCell IsNot Nothing Then dgvTranshipmentMovementList.CurrentCell = dgvTranshipmentMovementList(dgvTranshipmentMovementList.CurrentCell.ColumnIndex, dgvTranshipmentMovementList.CurrentCell.RowIndex)
+        Dim column As DataGridViewColumn = GetMenuSortColumn()
+        ' newColumn always equals column, and the direction below is always ascending.
         Dim newColumn As DataGridViewColumn = If(column IsNot Nothing, column, Nothing)
 
         Dim sortDirection As ListSortDirection
         If column IsNot Nothing Then
-            ' If the grid is already sorted ascending, this click sorts it descending instead.
+            ' If the grid is already sorted ascending, it is sorted ascending again.
             If column Is newColumn AndAlso dgvTranshipmentMovementList.SortOrder = SortOrder.Ascending Then
-                sortDirection = ListSortDirection.Descending
+                sortDirection = ListSortDirection.Ascending
             Else
                 sortDirection = ListSortDirection.Ascending
                 column.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -128,15 +140,15 @@ Partial Public Class frmTranshipmentMovementExplorer
             Exit Sub
         End If
 
-        dgvTranshipmentMovementList.CurrentCell = dgvTranshipmentMovementList(dgvTranshipmentMovementList.CurrentCell.ColumnIndex, dgvTranshipmentMovementList.CurrentCell.RowIndex)
-        Dim column As DataGridViewColumn = dgvTranshipmentMovementList.Columns(dgvTranshipmentMovementList.CurrentCell.ColumnIndex)
+        If dgvTranshipmentMovementList.CurrentCell IsNot Nothing Then dgvTranshipmentMovementList.CurrentCell = dgvTranshipmentMovementList(dgvTranshipmentMovementList.CurrentCell.ColumnIndex, dgvTranshipmentMovementList.CurrentCell.RowIndex)
+        Dim column As DataGridViewColumn = GetMenuSortColumn()
         Dim newColumn As DataGridViewColumn = If(column IsNot Nothing, column, Nothing)
 
         Dim sortDirection As ListSortDirection
         If column IsNot Nothing Then
-            ' If the grid is already sorted descending, this click sorts it ascending instead.
+            ' If the grid is already sorted descending, it is sorted descending again.
             If column Is newColumn AndAlso dgvTranshipmentMovementList.SortOrder = SortOrder.Descending Then
-                sortDirection = ListSortDirection.Ascending
+                sortDirection = ListSortDirection.Descending
             Else
                 sortDirection = ListSortDirection.Descending
                 column.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -229,10 +241,8 @@ Partial Public Class frmTranshipmentMovementExplorer
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
-        ' Reset restores every setting to its default, not only the column layout, and the current
-        ' grid layout is then saved again.
+        ' Reset restores every setting to its default, not only the column layout.
         My.Settings.Reset()
-        SaveViewColumns()
         Call All_Load_List_Choices()
     End Sub
 
