@@ -302,8 +302,8 @@ Public Class frmReportViewer
         End Try
     End Sub
     ''' <summary>
-    ''' Applies the same permissions and metadata as the export. Every error is swallowed, and a
-    ''' missing file is skipped.
+    ''' Applies the same permissions and metadata as the export. A missing file is skipped, and it
+    ''' or an error, which is logged, makes the function return False.
     ''' </summary>
     Private Shared Function PerformApplyPDFProtection(ByVal strSourceFile As String) As Boolean
         Dim objIDoc As PdfSharp.Pdf.PdfDocument = Nothing
@@ -335,8 +335,12 @@ Public Class frmReportViewer
                     .Dispose()
                     objIDoc = Nothing
                 End With
+                Return True
             End If
+            Return False
         Catch ex
+            TradEConnectDC.ErrorDatabase.LogException(ex)
+            Return False
         Finally
             If Not objIDoc Is Nothing Then
                 objIDoc.Dispose()
