@@ -416,11 +416,8 @@ Partial Public Class frmCOO_CCPExplorer
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
-        ' Reset restores the default settings. SaveViewColumns then writes the grid's current
-        ' layout back, so the column-layout setting ends up holding the current layout rather
-        ' than its default.
+        ' Reset restores the default settings, so the column layout returns to its default.
         My.Settings.Reset()
-        SaveViewColumns()
         All_Load_List_Choices()
     End Sub
 

@@ -328,7 +328,6 @@ Partial Public Class frmINP_CCPExplorer
         ' Reset restores every user setting of the application to its default, not only the column
         ' layout.
         My.Settings.Reset()
-        SaveViewColumns()
         All_Load_List_Choices()
     End Sub
 

@@ -586,11 +586,8 @@ Partial Public Class frmIPT_CCPExplorer
 
     Private Sub btnReset_Click(sender As System.Object, e As System.EventArgs) Handles btnReset.Click
 
-        ' SaveViewColumns runs right after the reset, so the column setting then holds the grid's
-        ' current layout.
+        ' Reset restores the default settings, so the column layout returns to its default.
         My.Settings.Reset()
-
-        SaveViewColumns()
 
         'Reload the List screen
         Call All_Load_List_Choices()

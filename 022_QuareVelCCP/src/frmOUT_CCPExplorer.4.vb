@@ -309,7 +309,6 @@ Partial Public Class frmOUT_CCPExplorer
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Reset restores every setting in My.Settings to its default, not only the column layout.
         My.Settings.Reset()
-        Call SaveViewColumns()
         Call All_Load_List_Choices()
     End Sub
     Private Sub cmdSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectAll.Click

@@ -511,7 +511,6 @@ Partial Public Class frmSTATUS_CCPExplorer
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Reset restores every application setting to its default, not only the column layout.
         My.Settings.Reset()
-        SaveViewColumns()
         All_Load_List_Choices()
     End Sub
 

@@ -299,7 +299,6 @@ Partial Public Class frmTNP_CCPExplorer
         ' Reset restores every user setting to its default, not only
         ' TNPDataGridViewFormColumnName.
         My.Settings.Reset()
-        Call SaveViewColumns()
         Call All_Load_List_Choices()
     End Sub
 

@@ -217,7 +217,6 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         My.Settings.Reset()
-        SaveViewColumns()
         All_Load_List_Choices()
     End Sub
 
