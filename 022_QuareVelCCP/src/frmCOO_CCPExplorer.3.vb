@@ -235,11 +235,14 @@ Partial Public Class frmCOO_CCPExplorer
         End Try
     End Sub
 
+    Private mintMenuColumnIndex As Integer = -1
+
     Private Sub dgvCCPList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
         ' This runs on every header click, whichever button was pressed, before the
         ' right-click check.
         MarkasUnPrintDocuments()
         If e.Button = MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             ' For the header, RowIndex is -1, so this is the header cell's rectangle. e.X and
             ' e.Y are relative to it, so the menu appears at the click point.
             Dim point As System.Drawing.Point = Me.dgvCCPList.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Location()
@@ -263,11 +266,9 @@ Partial Public Class frmCOO_CCPExplorer
         Else
             Exit Sub
         End If
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, Me.dgvCCPList.CurrentCell.RowIndex)
-        ' Column, previousCol and sortedCol all refer to the current cell's column. The branch
-        ' below therefore depends only on the grid's current SortOrder. A grid with no current
-        ' cell fails on the line above.
-        Dim Column = Me.dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        ' Column, previousCol and sortedCol all refer to the right-clicked header's column, and
+        ' the list is always sorted ascending.
+        Dim Column = Me.dgvCCPList.Columns(mintMenuColumnIndex)
         Dim nextSortOrder As System.ComponentModel.ListSortDirection
         Dim previousCol As DataGridViewColumn
         If Column IsNot Nothing Then
@@ -277,11 +278,9 @@ Partial Public Class frmCOO_CCPExplorer
         End If
         Dim sortedCol As DataGridViewColumn = Column
         If sortedCol IsNot Nothing Then
-            ' When the grid is already ascending, this Asc handler sorts descending. In that
-            ' case no glyph is set below, because the glyph is set only for an ascending
-            ' result.
+            ' When the grid is already ascending, it is sorted ascending again.
             If sortedCol Is previousCol AndAlso Me.dgvCCPList.SortOrder = System.Windows.Forms.SortOrder.Ascending Then
-                nextSortOrder = System.ComponentModel.ListSortDirection.Descending
+                nextSortOrder = System.ComponentModel.ListSortDirection.Ascending
             Else
                 ' Sort a new column or reverse the SortOrder for the current SortedColumn.
                 nextSortOrder = System.ComponentModel.ListSortDirection.Ascending
@@ -313,8 +312,7 @@ Partial Public Class frmCOO_CCPExplorer
         Else
             Exit Sub
         End If
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, Me.dgvCCPList.CurrentCell.RowIndex)
-        Dim Column = Me.dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        Dim Column = Me.dgvCCPList.Columns(mintMenuColumnIndex)
         Dim nextSortOrder As System.ComponentModel.ListSortDirection
         Dim previousCol As DataGridViewColumn
         If Column IsNot Nothing Then
@@ -324,10 +322,9 @@ Partial Public Class frmCOO_CCPExplorer
         End If
         Dim sortedCol As DataGridViewColumn = Column
         If sortedCol IsNot Nothing Then
-            ' When the grid is already ascending, this handler keeps the sort ascending. The
-            ' Descending glyph below is set only when a descending sort was applied.
+            ' When the grid is already ascending, this handler sorts it descending.
             If sortedCol Is previousCol AndAlso Me.dgvCCPList.SortOrder = System.Windows.Forms.SortOrder.Ascending Then
-                nextSortOrder = System.ComponentModel.ListSortDirection.Ascending
+                nextSortOrder = System.ComponentModel.ListSortDirection.Descending
             Else
                 ' Sort a new column or reverse the SortOrder for the current SortedColumn.
                 nextSortOrder = System.ComponentModel.ListSortDirection.Descending

@@ -118,6 +118,8 @@ Partial Public Class frmINP_CCPExplorer
         End Try
     End Sub
 
+    Private mintMenuColumnIndex As Integer = -1
+
     Private Sub dgvCCPList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
         ' The list is reloaded on every header click, before the menu is handled. The checks run
         ' in order, so a value containing both PMT and UPT takes the first branch.
@@ -131,6 +133,7 @@ Partial Public Class frmINP_CCPExplorer
         End If
 
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             ' For a header click RowIndex is -1, which gives the header cell's rectangle. e.X and
             ' e.Y are relative to that cell, so a header at X=120 clicked at e.X=15 opens the menu
             ' at X=135 in grid coordinates.
@@ -157,9 +160,8 @@ Partial Public Class frmINP_CCPExplorer
             Exit Sub
         End If
 
-        ' A current cell must exist, because its column is the one sorted.
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, Me.dgvCCPList.CurrentCell.RowIndex)
-        dgvc = dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        ' The column whose header was right-clicked is the one sorted.
+        dgvc = dgvCCPList.Columns(mintMenuColumnIndex)
 
         Dim tempSortedCol As DataGridViewColumn
         If Not dgvc Is Nothing Then
@@ -170,11 +172,10 @@ Partial Public Class frmINP_CCPExplorer
 
         Dim currentSortedCol As DataGridViewColumn = dgvc
         If Not currentSortedCol Is Nothing Then
-            ' dgvc and tempSortedCol are always the same object here, so the result depends only
-            ' on the grid's current order. A grid already sorted ascending is sorted descending
-            ' instead.
+            ' dgvc and tempSortedCol are always the same object here, so the list is always sorted
+            ' ascending.
             If currentSortedCol Is tempSortedCol AndAlso Me.dgvCCPList.SortOrder = SortOrder.Ascending Then
-                dirSort = System.ComponentModel.ListSortDirection.Descending
+                dirSort = System.ComponentModel.ListSortDirection.Ascending
             Else
                 dirSort = System.ComponentModel.ListSortDirection.Ascending
                 currentSortedCol.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -197,7 +198,7 @@ Partial Public Class frmINP_CCPExplorer
         Dim dgvc As DataGridViewColumn
         Dim dirSort As System.ComponentModel.ListSortDirection
 
-        ' Mirror of the ascending handler. A grid already sorted descending is sorted ascending.
+        ' Mirror of the ascending handler: the list is always sorted descending.
         If tsbSortDesc.Checked Then
             tsbSortAsc.Checked = False
         ElseIf tsbSortAsc.Checked Then
@@ -207,8 +208,7 @@ Partial Public Class frmINP_CCPExplorer
             Exit Sub
         End If
 
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, Me.dgvCCPList.CurrentCell.RowIndex)
-        dgvc = dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        dgvc = dgvCCPList.Columns(mintMenuColumnIndex)
 
         Dim tempSortedCol As DataGridViewColumn
         If Not dgvc Is Nothing Then
@@ -220,7 +220,7 @@ Partial Public Class frmINP_CCPExplorer
         Dim currentSortedCol As DataGridViewColumn = dgvc
         If Not currentSortedCol Is Nothing Then
             If currentSortedCol Is tempSortedCol AndAlso Me.dgvCCPList.SortOrder = SortOrder.Descending Then
-                dirSort = System.ComponentModel.ListSortDirection.Ascending
+                dirSort = System.ComponentModel.ListSortDirection.Descending
             Else
                 dirSort = System.ComponentModel.ListSortDirection.Descending
                 currentSortedCol.HeaderCell.SortGlyphDirection = SortOrder.None

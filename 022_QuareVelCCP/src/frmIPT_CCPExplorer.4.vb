@@ -341,6 +341,8 @@ Partial Public Class frmIPT_CCPExplorer
 
 #Region "Events"
 
+    Private mintMenuColumnIndex As Integer = -1
+
     Private Sub dgvCCPList_ColumnHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
 
         ' Every header click, with either mouse button, first runs a marking routine chosen by
@@ -356,6 +358,7 @@ Partial Public Class frmIPT_CCPExplorer
 
         'If the right mouse button was clicked display the Column Selector to handle adding and removing columns from the view
         If e.Button = MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             ' For a header click RowIndex is -1, so this is the header cell's rectangle. e.X and
             ' e.Y are relative to that cell, and adding them gives the menu position in grid
             ' coordinates.
@@ -386,19 +389,15 @@ Partial Public Class frmIPT_CCPExplorer
 
         End If
 
-        ' The sort column is always the column of the current cell.
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, Me.dgvCCPList.CurrentCell.RowIndex)
-
-        oCol = dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        ' The sort column is the column whose header was right-clicked.
+        oCol = dgvCCPList.Columns(mintMenuColumnIndex)
 
         'Define Variables for DataGridView Sorting
         Dim direction As ListSortDirection
 
         Dim previous As DataGridViewColumn
         If oCol IsNot Nothing Then
-            ' previous is always the same column as oCol, so the direction below depends only on
-            ' the grid's current order. A grid already sorted ascending is sorted descending, and
-            ' anything else is sorted ascending.
+            ' previous is always the same column as oCol, so the list is always sorted ascending.
             previous = oCol
         Else
             previous = Nothing
@@ -408,7 +407,7 @@ Partial Public Class frmIPT_CCPExplorer
         If newColumn IsNot Nothing Then
 
             If newColumn Is previous AndAlso Me.dgvCCPList.SortOrder = SortOrder.Ascending Then
-                direction = ListSortDirection.Descending
+                direction = ListSortDirection.Ascending
             Else
                 direction = ListSortDirection.Ascending
                 oCol.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -450,17 +449,14 @@ Partial Public Class frmIPT_CCPExplorer
 
         End If
 
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, Me.dgvCCPList.CurrentCell.RowIndex)
-
-        oCol = dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        oCol = dgvCCPList.Columns(mintMenuColumnIndex)
 
         'Define Variables for DataGridView Sorting
         Dim direction As ListSortDirection
 
         Dim previous As DataGridViewColumn
         If oCol IsNot Nothing Then
-            ' previous is always the same column as oCol, so a grid already sorted descending is
-            ' sorted ascending, and anything else descending.
+            ' previous is always the same column as oCol, so the list is always sorted descending.
             previous = oCol
         Else
             previous = Nothing
@@ -470,7 +466,7 @@ Partial Public Class frmIPT_CCPExplorer
         If newColumn IsNot Nothing Then
 
             If newColumn Is previous AndAlso Me.dgvCCPList.SortOrder = SortOrder.Descending Then
-                direction = ListSortDirection.Ascending
+                direction = ListSortDirection.Descending
             Else
                 direction = ListSortDirection.Descending
                 oCol.HeaderCell.SortGlyphDirection = SortOrder.None

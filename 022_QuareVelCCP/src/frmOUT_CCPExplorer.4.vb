@@ -111,6 +111,8 @@ Partial Public Class frmOUT_CCPExplorer
 
         End Try
     End Sub
+    Private mintMenuColumnIndex As Integer = -1
+
     Private Sub dgvCCPList_ColumnHeaderMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
         ' mstrItemMenuSelect must not be Nothing here. "PMT" is tested first, so a value that
         ' contains both "PMT" and "UPT" takes the first branch. This runs for every header click,
@@ -125,6 +127,7 @@ Partial Public Class frmOUT_CCPExplorer
 
         End If
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             ' For a header click e.RowIndex is -1, so this gets the header cell's rectangle. e.X
             ' and e.Y are relative to that cell, so adding them gives a point relative to the
             ' grid.
@@ -146,22 +149,18 @@ Partial Public Class frmOUT_CCPExplorer
         Else
             Exit Sub
         End If
-        ' CurrentCell must be set. With no current cell, for example on an empty grid, this throws
-        ' and is not caught.
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, _
-                                                             Me.dgvCCPList.CurrentCell.RowIndex)
-        Dim dataGridViewColumn As DataGridViewColumn = Me.dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        ' The column whose header was right-clicked is the one sorted.
+        Dim dataGridViewColumn As DataGridViewColumn = Me.dgvCCPList.Columns(mintMenuColumnIndex)
         Dim newListSortDirection As System.ComponentModel.ListSortDirection
         Dim newSortColumn As DataGridViewColumn = dataGridViewColumn
         Dim oldSortColumn As DataGridViewColumn = dataGridViewColumn
         If (Not (dataGridViewColumn) Is Nothing) Then
             newSortColumn = dataGridViewColumn
             oldSortColumn = dataGridViewColumn
-            ' Both variables hold the same column, so this only tests whether the grid is already
-            ' sorted ascending. If it is, this item sorts descending instead.
+            ' Both variables hold the same column, so the list is always sorted ascending.
             If ((newSortColumn Is oldSortColumn) _
                         AndAlso (Me.dgvCCPList.SortOrder = System.Windows.Forms.SortOrder.Ascending)) Then
-                newListSortDirection = System.ComponentModel.ListSortDirection.Descending
+                newListSortDirection = System.ComponentModel.ListSortDirection.Ascending
             Else
                 newListSortDirection = System.ComponentModel.ListSortDirection.Ascending
 
@@ -191,20 +190,17 @@ Partial Public Class frmOUT_CCPExplorer
         Else
             Exit Sub
         End If
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList(Me.dgvCCPList.CurrentCell.ColumnIndex, _
-                                                             Me.dgvCCPList.CurrentCell.RowIndex)
-        Dim dataGridViewColumn As DataGridViewColumn = Me.dgvCCPList.Columns(Me.dgvCCPList.CurrentCell.ColumnIndex)
+        Dim dataGridViewColumn As DataGridViewColumn = Me.dgvCCPList.Columns(mintMenuColumnIndex)
         Dim newListSortDirection As System.ComponentModel.ListSortDirection
         Dim newSortColumn As DataGridViewColumn = dataGridViewColumn
         Dim oldSortColumn As DataGridViewColumn = dataGridViewColumn
         If (Not (dataGridViewColumn) Is Nothing) Then
             newSortColumn = dataGridViewColumn
             oldSortColumn = dataGridViewColumn
-            ' Both variables hold the same column, so this only tests whether the grid is already
-            ' sorted descending. If it is, this item sorts ascending instead.
+            ' Both variables hold the same column, so the list is always sorted descending.
             If ((newSortColumn Is oldSortColumn) _
                         AndAlso (Me.dgvCCPList.SortOrder = System.Windows.Forms.SortOrder.Descending)) Then
-                newListSortDirection = System.ComponentModel.ListSortDirection.Ascending
+                newListSortDirection = System.ComponentModel.ListSortDirection.Descending
             Else
                 newListSortDirection = System.ComponentModel.ListSortDirection.Descending
 

@@ -324,6 +324,8 @@ Partial Public Class frmSTATUS_CCPExplorer
 
 #End Region
 
+    Private mintMenuColumnIndex As Integer = -1
+
     Private Sub dgvCCPList_ColumnHeaderMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
         ' Any header click first reapplies the print marking, chosen by the text of the selected
         ' menu item, before the menu check below.
@@ -334,6 +336,7 @@ Partial Public Class frmSTATUS_CCPExplorer
         End If
 
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             ' The event's X and Y are relative to the clicked header cell, so they are added to
             ' the cell's origin to place the menu in grid coordinates. Example: cell at (120, 0),
             ' click at (15, 8) shows the menu at (135, 8).
@@ -355,10 +358,8 @@ Partial Public Class frmSTATUS_CCPExplorer
         Else
             Exit Sub
         End If
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList.Item(dgvCCPList.CurrentCell.ColumnIndex, dgvCCPList.CurrentCell.RowIndex)
-
-        ' The sort column is the column of the current cell, not of the clicked header.
-        Dim NewSortedColumn As DataGridViewColumn = Me.dgvCCPList.Columns.Item(dgvCCPList.CurrentCell.ColumnIndex)
+        ' The sort column is the column of the right-clicked header.
+        Dim NewSortedColumn As DataGridViewColumn = Me.dgvCCPList.Columns.Item(mintMenuColumnIndex)
 
         Dim SortD As ComponentModel.ListSortDirection
 
@@ -372,10 +373,10 @@ Partial Public Class frmSTATUS_CCPExplorer
         If NewSortedColumn Is Nothing Then
             SortD = ComponentModel.ListSortDirection.Ascending
         Else
-            ' PreviousSortedColumn is always the same object as NewSortedColumn here. Choosing
-            ' ascending on a grid already sorted ascending therefore sorts it descending.
+            ' PreviousSortedColumn is always the same object as NewSortedColumn here, so the list
+            ' is always sorted ascending.
             If NewSortedColumn Is PreviousSortedColumn AndAlso dgvCCPList.SortOrder = SortOrder.Ascending Then
-                SortD = ComponentModel.ListSortDirection.Descending
+                SortD = ComponentModel.ListSortDirection.Ascending
             Else
                 SortD = ComponentModel.ListSortDirection.Ascending
                 NewSortedColumn.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -400,9 +401,7 @@ Partial Public Class frmSTATUS_CCPExplorer
             Exit Sub
         End If
 
-        Me.dgvCCPList.CurrentCell = Me.dgvCCPList.Item(dgvCCPList.CurrentCell.ColumnIndex, dgvCCPList.CurrentCell.RowIndex)
-
-        Dim NewSortedColumn As DataGridViewColumn = Me.dgvCCPList.Columns.Item(dgvCCPList.CurrentCell.ColumnIndex)
+        Dim NewSortedColumn As DataGridViewColumn = Me.dgvCCPList.Columns.Item(mintMenuColumnIndex)
 
         Dim SortD As ComponentModel.ListSortDirection
 
@@ -416,10 +415,10 @@ Partial Public Class frmSTATUS_CCPExplorer
         If NewSortedColumn Is Nothing Then
             SortD = ComponentModel.ListSortDirection.Descending
         Else
-            ' PreviousSortedColumn is always the same object as NewSortedColumn here. Choosing
-            ' descending on a grid already sorted descending therefore sorts it ascending.
+            ' PreviousSortedColumn is always the same object as NewSortedColumn here, so the list
+            ' is always sorted descending.
             If NewSortedColumn Is PreviousSortedColumn AndAlso dgvCCPList.SortOrder = SortOrder.Descending Then
-                SortD = ComponentModel.ListSortDirection.Ascending
+                SortD = ComponentModel.ListSortDirection.Descending
             Else
                 SortD = ComponentModel.ListSortDirection.Descending
                 NewSortedColumn.HeaderCell.SortGlyphDirection = SortOrder.None

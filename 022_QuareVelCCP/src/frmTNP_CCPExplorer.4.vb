@@ -105,6 +105,8 @@ Partial Public Class frmTNP_CCPExplorer
     ''' mstrItemMenuSelect must not be Nothing, or Contains throws. The tests run in order, so a
     ''' value containing both "PMT" and "UPT" takes the PMT branch.
     ''' </summary>
+    Private mintMenuColumnIndex As Integer = -1
+
     Private Sub dgvCCPList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvCCPList.ColumnHeaderMouseClick
         If mstrItemMenuSelect.Contains("PMT") Then
             Call MarkasUnPrintDocuments()
@@ -115,6 +117,7 @@ Partial Public Class frmTNP_CCPExplorer
         End If
 
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             ' A header cell has RowIndex -1. e.X and e.Y are relative to that cell, so they are
             ' added to its location. For example, a cell at (120,0) clicked at (15,8) opens the
             ' menu at (135,8).
@@ -139,17 +142,15 @@ Partial Public Class frmTNP_CCPExplorer
             Exit Sub
         End If
 
-        ' Needs a current cell; with none, this line throws.
-        dgvCCPList.CurrentCell = dgvCCPList(dgvCCPList.CurrentCell.ColumnIndex, dgvCCPList.CurrentCell.RowIndex)
-
-        Dim objColumn As DataGridViewColumn = dgvCCPList.Columns(dgvCCPList.CurrentCell.ColumnIndex)
+        ' The column whose header was right-clicked is the one sorted.
+        Dim objColumn As DataGridViewColumn = dgvCCPList.Columns(mintMenuColumnIndex)
         Dim objOldSortedColumn As DataGridViewColumn = If(objColumn IsNot Nothing, objColumn, Nothing)
 
         Dim objSortDirection As ListSortDirection
         If objColumn IsNot Nothing Then
             If objColumn Is objOldSortedColumn _
                    AndAlso dgvCCPList.SortOrder = SortOrder.Ascending Then
-                objSortDirection = ListSortDirection.Descending
+                objSortDirection = ListSortDirection.Ascending
             Else
                 objSortDirection = ListSortDirection.Ascending
                 objColumn.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -182,16 +183,14 @@ Partial Public Class frmTNP_CCPExplorer
             Exit Sub
         End If
 
-        dgvCCPList.CurrentCell = dgvCCPList(dgvCCPList.CurrentCell.ColumnIndex, dgvCCPList.CurrentCell.RowIndex)
-
-        Dim objColumn As DataGridViewColumn = dgvCCPList.Columns(dgvCCPList.CurrentCell.ColumnIndex)
+        Dim objColumn As DataGridViewColumn = dgvCCPList.Columns(mintMenuColumnIndex)
         Dim objOldSortedColumn As DataGridViewColumn = If(objColumn IsNot Nothing, objColumn, Nothing)
 
         Dim objSortDirection As ListSortDirection
         If objColumn IsNot Nothing Then
             If objColumn Is objOldSortedColumn _
                    AndAlso dgvCCPList.SortOrder = SortOrder.Descending Then
-                objSortDirection = ListSortDirection.Ascending
+                objSortDirection = ListSortDirection.Descending
             Else
                 objSortDirection = ListSortDirection.Descending
                 objColumn.HeaderCell.SortGlyphDirection = SortOrder.None

@@ -144,8 +144,11 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         End If
     End Sub
 
+    Private mintMenuColumnIndex As Integer = -1
+
     Private Sub dgvTranshipmentMovementList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvTranshipmentMovementList.ColumnHeaderMouseClick
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mintMenuColumnIndex = e.ColumnIndex
             Dim pt As Point = dgvTranshipmentMovementList.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Location
             pt.X += e.X
             pt.Y += e.Y
@@ -167,10 +170,10 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         End If
     End Sub
 
-    ''' <summary>Sorts the list by the column of the current cell.</summary>
+    ''' <summary>Sorts the list by the column whose header was right-clicked, else by the column of the current cell.</summary>
     Private Sub SortCurrentColumn(ByVal enmDirection As ListSortDirection)
-        If dgvTranshipmentMovementList.CurrentCell Is Nothing Then Exit Sub
-        Dim objColumn As DataGridViewColumn = dgvTranshipmentMovementList.Columns(dgvTranshipmentMovementList.CurrentCell.ColumnIndex)
+        If mintMenuColumnIndex < 0 AndAlso dgvTranshipmentMovementList.CurrentCell Is Nothing Then Exit Sub
+        Dim objColumn As DataGridViewColumn = dgvTranshipmentMovementList.Columns(If(mintMenuColumnIndex >= 0, mintMenuColumnIndex, dgvTranshipmentMovementList.CurrentCell.ColumnIndex))
         dgvTranshipmentMovementList.Sort(objColumn, enmDirection)
         objColumn.HeaderCell.SortGlyphDirection = If(enmDirection = ListSortDirection.Ascending, SortOrder.Ascending, SortOrder.Descending)
     End Sub
