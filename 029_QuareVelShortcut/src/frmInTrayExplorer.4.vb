@@ -129,7 +129,7 @@ Partial Public Class frmInTrayExplorer
                                 ElseIf strUpdateIndicator = "Cancellation" Then
                                     strMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                                 ElseIf mstrItemMenuSelect = "IPTUPT" And strUpdateIndicator = "" Then
-                                    mstrItemMenuSelect = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
+                                    strMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                                 End If
                             Case "INPPMT"
                                 strMessageType = "INPPMT - In Non Payment Permit"
