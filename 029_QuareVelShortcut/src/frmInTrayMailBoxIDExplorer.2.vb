@@ -547,8 +547,9 @@ Partial Class frmInTrayMailBoxIDExplorer
                         ' the one the Finally closes.
                         loExportToDocument = New Word.Document
 
-                        ' A conversion failure is caught here and not reported. The Finally still
-                        ' closes Word and deletes the RTF, and the loop goes on to the next row.
+                        ' A conversion failure is rethrown here, so the outer handler reports it
+                        ' and the success message is not shown. The Finally still closes Word and
+                        ' deletes the RTF.
                         Try
                             ' If the RTF is missing, no XPS is written and no message is shown,
                             ' yet the row still counts as done on the progress bar.
@@ -570,6 +571,7 @@ Partial Class frmInTrayMailBoxIDExplorer
                                                                        Word.WdExportCreateBookmarks.wdExportCreateNoBookmarks, True, True, False)
                             End If
                         Catch exConvert As Exception
+                            Throw
                         Finally
                             If loExportToDocument IsNot Nothing Then
                                 loExportToDocument.Close()
