@@ -102,4 +102,17 @@ Public Class InTrayExplorerTests
         End Using
     End Sub
 
+    ''' <summary>The search panel's supplier/manufacturer list shows each party's in-house short code.</summary>
+    <Fact>
+    Public Sub TheSupplierListShowsThePartiesShortCodes()
+        Dim strCode As String = NewJob()
+        Exec("INSERT INTO ttec_party (Inhouse_Short_Code, Company_Name_1, Supplier_Manufacturer_Code) VALUES (@p0, 'Supplier', 'SM1')", strCode)
+
+        Using frm As frmInTrayExplorer = Open(NewJob(), 0)
+            Dim cmbSupplier As CalnoRix.Windows.Control.Base.CalnoRixComboBox = Find(Of CalnoRix.Windows.Control.Base.CalnoRixComboBox)(frm, "cmbSupplierManufacturerName")
+            Assert.Empty(WithDialogs(Sub() GetType(ComboBox).GetMethod("OnDropDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cmbSupplier, {EventArgs.Empty}), Sub(frmDialog) frmDialog.Close()))
+            Assert.Contains(cmbSupplier.Items.Cast(Of CalnoRix.Windows.Control.Base.CalnoRixComboBoxItem), Function(objItem) objItem.Col2 = strCode)
+        End Using
+    End Sub
+
 End Class
