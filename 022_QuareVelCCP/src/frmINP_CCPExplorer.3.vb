@@ -118,6 +118,8 @@ Partial Public Class frmINP_CCPExplorer
                                 GoTo ExitExport
                             End Try
                         End If
+                        CryRpt.Close()
+                        CryRpt.Dispose()
 
                     Case "INPUPT"
 
@@ -168,6 +170,8 @@ Partial Public Class frmINP_CCPExplorer
                                 GoTo ExitExport
                             End Try
                         End If
+                        CryRpt.Close()
+                        CryRpt.Dispose()
 
                 End Select
 
@@ -291,6 +295,8 @@ ExitExport:
                                     Exit Sub
                                 End Try
                             End If
+                            CryRpt.Close()
+                            CryRpt.Dispose()
 
 
                         Next
@@ -374,6 +380,8 @@ ExitExport:
                                     Exit Sub
                                 End Try
                             End If
+                            CryRpt.Close()
+                            CryRpt.Dispose()
 
 
                         Next

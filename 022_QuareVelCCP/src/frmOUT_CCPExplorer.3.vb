@@ -108,6 +108,8 @@ Partial Public Class frmOUT_CCPExplorer
                                     Exit Sub
                                 End Try
                             End If
+                            report.Close()
+                            report.Dispose()
                         End With
                     Case "OUTUPT"
                         ' The amendment path uses OutwardUpdatePermit and the amendment template.
@@ -160,6 +162,8 @@ Partial Public Class frmOUT_CCPExplorer
                                     Exit Sub
                                 End Try
                             End If
+                            report.Close()
+                            report.Dispose()
                         End With
                 End Select
                 ToolStripProgressBar1.PerformStep()
@@ -264,6 +268,8 @@ Partial Public Class frmOUT_CCPExplorer
                                             Exit Sub
                                         End Try
                                     End If
+                                    report.Close()
+                                    report.Dispose()
                                 Next   'End of Permit
                             End With
 
@@ -349,6 +355,8 @@ Partial Public Class frmOUT_CCPExplorer
                                             Exit Sub
                                         End Try
                                     End If
+                                    report.Close()
+                                    report.Dispose()
                                 Next   'End of Update Outward
 
                             End With

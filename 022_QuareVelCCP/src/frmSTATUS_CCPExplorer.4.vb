@@ -119,6 +119,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 Return
                             End Try
                         End If
+                        report.Close()
+                        report.Dispose()
 
                     Case "STATUSR"
                         Dim frmMsg As New RejectionMessage()
@@ -165,6 +167,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 Return
                             End Try
                         End If
+                        report.Close()
+                        report.Dispose()
 
                     Case "ERRORM"
                         Dim frmMsg As New ErrorMessage()
@@ -211,6 +215,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 Return
                             End Try
                         End If
+                        report.Close()
+                        report.Dispose()
 
                     Case "FEEMSG"
                         Dim frmMsg As New FeeMessage()
@@ -256,6 +262,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 Return
                             End Try
                         End If
+                        report.Close()
+                        report.Dispose()
                 End Select
                 ' Steps once per selected row, whether or not a file was written, so the bar
                 ' always reaches its maximum on a full pass.
