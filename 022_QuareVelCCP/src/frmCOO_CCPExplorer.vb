@@ -306,6 +306,8 @@ Partial Public Class frmCOO_CCPExplorer
             dgvCCPList.Refresh()
 
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at All_Load_List_Choices: " & ex.Message & ". Error has been logged")
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 

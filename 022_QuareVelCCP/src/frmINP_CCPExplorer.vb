@@ -281,6 +281,8 @@ Partial Public Class frmINP_CCPExplorer
             End If
             dgvCCPList.Refresh()
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at All_Load_List_Choices: " & ex.Message & ". Error has been logged")
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
     ''' <summary>

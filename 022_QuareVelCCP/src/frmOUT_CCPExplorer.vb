@@ -256,7 +256,9 @@ Partial Public Class frmOUT_CCPExplorer
                 LoadLastSavedColumns()
             End If
             dgvCCPList.Refresh()
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at All_Load_List_Choices: " & ex.Message & ". Error has been logged")
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 #End Region

@@ -286,6 +286,8 @@ Partial Public Class frmSTATUS_CCPExplorer
             End If
             dgvCCPList.Refresh()
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at All_Load_List_Choices: " & ex.Message & ". Error has been logged")
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 #Region "Load Job Lists"
