@@ -135,7 +135,7 @@ Public Class Amendment
             ' The stored value is trimmed before comparing, but the new value is not. A stored "AB
             ' " and an incoming "AB" count as unchanged, so the trailing space is kept and no
             ' validation runs.
-            If Not mstrTaskID.Trim = value Then
+            If Not Trim(mstrTaskID) = value Then
                 mstrTaskID = value
                 If Not Loading Then Validate("TaskID")
             End If

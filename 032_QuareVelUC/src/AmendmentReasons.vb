@@ -92,7 +92,7 @@ Public Class AmendmentReasons
             ' The trimmed stored value is compared with the untrimmed new value. Assigning text
             ' equal to the trimmed stored value is ignored and the stored padding is kept: stored
             ' "EXT  " stays "EXT  " when "EXT" is assigned.
-            If Not mstrQualifier.Trim() = Value Then
+            If Not Trim(mstrQualifier) = Value Then
                 mstrQualifier = Value
                 If Not Loading Then Validate("Qualifier")
             End If
@@ -106,7 +106,7 @@ Public Class AmendmentReasons
             Return mstrReason
         End Get
         Set(ByVal Value As String)
-            If Not mstrReason.Trim() = Value Then
+            If Not Trim(mstrReason) = Value Then
                 mstrReason = Value
                 If Not Loading Then Validate("Reason")
             End If
@@ -160,7 +160,7 @@ Public Class AmendmentReasons
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If Not mstrTaskID.Trim() = Value Then
+            If Not Trim(mstrTaskID) = Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If

@@ -114,7 +114,7 @@ Public Property [EquipmentID]() As String
             ' The stored value is trimmed before comparing, but the new one is not. Assigning "AB"
             ' over a stored "AB " is ignored and the padding stays, while "AB " over "AB" is
             ' stored and validated.
-            If mstrEquipmentID.Trim <> Value Then
+            If Trim(mstrEquipmentID) <> Value Then
                 mstrEquipmentID = Value
                 If Not Loading Then
                     Validate("EquipmentID")
@@ -131,7 +131,7 @@ Public Property [TypeCode]() As String
         End Get
         Set(ByVal Value As String)
 
-            If mstrTypeCode.Trim <> Value Then
+            If Trim(mstrTypeCode) <> Value Then
                 mstrTypeCode = Value
                 If Not Loading Then
                     Validate("TypeCode")
@@ -148,7 +148,7 @@ Public Property [SizeCode]() As String
         End Get
         Set(ByVal Value As String)
 
-            If mstrSizeCode.Trim <> Value Then
+            If Trim(mstrSizeCode) <> Value Then
                 mstrSizeCode = Value
                 If Not Loading Then
                     Validate("SizeCode")
@@ -165,7 +165,7 @@ Public Property [SizeTypeCode]() As String
         End Get
         Set(ByVal Value As String)
 
-            If mstrSizeTypeCode.Trim <> Value Then
+            If Trim(mstrSizeTypeCode) <> Value Then
                 mstrSizeTypeCode = Value
                 If Not Loading Then
                     Validate("SizeTypeCode")
@@ -199,7 +199,7 @@ Public Property [TransportEquipmentSealID]() As String
         End Get
         Set(ByVal Value As String)
 
-            If mstrTransportEquipmentSealID.Trim <> Value Then
+            If Trim(mstrTransportEquipmentSealID) <> Value Then
                 mstrTransportEquipmentSealID = Value
                 If Not Loading Then
                     Validate("TransportEquipmentSealID")
@@ -231,7 +231,7 @@ Public Property [TaskID]() As String
         End Get
         Set(ByVal Value As String)
 
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Validate("TaskID")

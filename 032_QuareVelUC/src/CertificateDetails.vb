@@ -109,7 +109,7 @@ Public Class CertificateDetails
         Set(ByVal Value As String)
             ' The current value is trimmed before the comparison, but the new value is not. For
             ' example, a stored "AB " with a new "AB" counts as no change, and "AB " is kept.
-            If Not mstrCertificateType.Trim = Value Then
+            If Not Trim(mstrCertificateType) = Value Then
                 mstrCertificateType = Value
                 If Me.Loading = False Then Me.Validate("CertificateType")
             End If
@@ -156,7 +156,7 @@ Public Property TaskID() As String
         Set(ByVal Value As String)
             ' Same trimmed comparison as CertificateType. A stored "T1 " with a new "T1" is left
             ' as it is.
-            If Not mstrTaskID.Trim = Value Then
+            If Not Trim(mstrTaskID) = Value Then
                 mstrTaskID = Value
                 If Me.Loading = False Then Me.Validate("TaskID")
             End If

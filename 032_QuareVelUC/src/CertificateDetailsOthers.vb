@@ -125,7 +125,7 @@ Public Class CertificateDetailsOthers
         Set(ByVal Value As String)
             ' The stored value is trimmed but Value is not. Stored "AB " and Value "AB" count as
             ' unchanged, so neither the assignment nor validation happens.
-            If mstrDetailsItem.Trim <> Value Then
+            If Trim(mstrDetailsItem) <> Value Then
                 mstrDetailsItem = Value
                 If Not Loading Then Validate("DetailsItem")
             End If
@@ -150,7 +150,7 @@ Public Class CertificateDetailsOthers
         Set(ByVal Value As String)
             ' Same comparison as DetailsItem: only the stored side is trimmed, and an unchanged
             ' value skips assignment and validation.
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If
