@@ -82,9 +82,11 @@ Public Class CertificateDetailsOthersList
                         .CompleteIndicator = CBool(objRow.Item("Complete_Indicator"))
                     End If
                     .TaskID = CStr(CType(objRow.Item("Task_ID"), String).Trim)
-                    ' Time_Stamp must not be null here, because CDate of DBNull throws and
-                    ' stops the load.
-                    .TimeStamp = CDate(objRow.Item("Time_Stamp"))
+                    If IsDBNull(objRow.Item("Time_Stamp")) Then
+                        .TimeStamp = CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = CDate(objRow.Item("Time_Stamp"))
+                    End If
 
                     .Loading = False
                 End With

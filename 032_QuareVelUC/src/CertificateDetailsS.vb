@@ -80,9 +80,11 @@ Public Class CertificateDetailsS
                         .CompleteIndicator = Convert.ToBoolean(objRow("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(objRow("Task_ID")).Trim
-                    ' No null check here, so a DBNull Time_Stamp makes Convert.ToDateTime
-                    ' throw and stops the load partway.
-                    .TimeStamp = Convert.ToDateTime(objRow("Time_Stamp"))
+                    If IsDBNull(objRow("Time_Stamp")) Then
+                        .TimeStamp = MinDate()
+                    Else
+                        .TimeStamp = Convert.ToDateTime(objRow("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Me.Add(objCertificateDetailsObject)
