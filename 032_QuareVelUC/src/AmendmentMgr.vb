@@ -105,7 +105,7 @@ Public Class AmendmentMgr
                 For Each row In ds.Tables(0).Rows
 
                     'Create the object.
-                    Dim obj1 As New AmendmentReasons(row("Job_Number").ToString.Trim & row("CR_Number").ToString.Trim & row("User_ID").ToString.Trim & row("Qualifier").ToString & CType(row("Sequence_Number"), Integer).ToString)
+                    Dim obj1 As New AmendmentReasons(row("Job_Number").ToString.Trim & row("CR_Number").ToString.Trim & row("User_ID").ToString.Trim & row("Qualifier").ToString.Trim & CType(row("Sequence_Number"), Integer).ToString)
 
                     With obj1
                         .Loading = True

@@ -64,13 +64,11 @@ Public Class Amendments
             dsAmendmentReasons = iAmendmentReasons.LoadRecords(strJobNumber, strCRNumber, strUserID, "EXT")
             iAmendmentReasons = Nothing
             For Each dr As DataRow In dsAmendmentReasons.Tables(0).Rows
-                ' This key leaves Qualifier untrimmed. .Key is set again below from trimmed
-                ' values, and that is the key the object keeps, for example "J1CR9UEXT2" for
-                ' sequence 2.
+                ' The key is the trimmed parts joined, for example "J1CR9UEXT2" for sequence 2.
                 Dim strKey As String = Convert.ToString(dr("Job_Number")).Trim & _
                     Convert.ToString(dr("CR_Number")).Trim & _
                     Convert.ToString(dr("User_ID")).Trim & _
-                    Convert.ToString(dr("Qualifier")) & _
+                    Convert.ToString(dr("Qualifier")).Trim & _
                     Convert.ToInt32(dr("Sequence_Number")).ToString
 
                 ' This constructor seeds no broken rule, so loaded reasons can be updated without
