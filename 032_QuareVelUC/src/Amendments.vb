@@ -174,12 +174,9 @@ Public Class Amendments
                 Dim oUpdateingSummary As New UpdatePermitSCInformation(strKey)
                 With oUpdateingSummary
                     .Loading = True
-                    ' The sequence number is appended twice here: "J1CR9U" with sequence 3 gives
-                    ' "J1CR9U33". This differs from strKey above.
                     .Key = Convert.ToString(dr("Job_Number")).Trim & _
                         Convert.ToString(dr("CR_Number")).Trim & _
                         Convert.ToString(dr("User_ID")).Trim & _
-                        Convert.ToString(dr("Sequence_Number")).Trim & _
                         Convert.ToInt32(dr("Sequence_Number")).ToString
                     .JobNumber = Convert.ToString(dr("Job_Number")).Trim
                     .CRNumber = Convert.ToString(dr("CR_Number")).Trim
