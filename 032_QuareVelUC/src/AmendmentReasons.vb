@@ -330,8 +330,7 @@ Public Class AmendmentReasons
     End Sub
 
     ''' <summary>
-    ''' Only the non-key fields go into the snapshot. The row is found by the current key field
-    ''' values passed alongside it.
+    ''' The row is found by the current key field values passed alongside the snapshot.
     ''' </summary>
     Public Sub Update()
         Try
@@ -346,6 +345,10 @@ Public Class AmendmentReasons
                     oSequenceNumber = mintSequenceNumber
 
                     'structure
+                    msAmendmentReasons.JobNumber = mstrJobNumber
+                    msAmendmentReasons.CRNumber = mstrCRNumber
+                    msAmendmentReasons.UserID = mstrUserID
+                    msAmendmentReasons.SequenceNumber = mintSequenceNumber
                     msAmendmentReasons.Qualifier = mstrQualifier
                     msAmendmentReasons.Reason = mstrReason
                     msAmendmentReasons.NewSegment = mbolNewSegment

@@ -507,9 +507,9 @@ Public Class Cargo
                     Dim strUserID As String, strCRNumber As String, strNewUserID As String
                     strUserID = mstrUserID : strCRNumber = mstrCRNumber : strNewUserID = mstrUserID
 
-                    ' The identifying fields are not copied into msCargo. They go to the data
-                    ' component as separate arguments, so msCargo keeps the identifiers from the
-                    ' last load or save.
+                    msCargo.JobNumber = mstrJobNumber
+                    msCargo.CRNumber = mstrCRNumber
+                    msCargo.UserID = mstrUserID
                     msCargo.CargoPackingType = mstrCargoPackingType
                     msCargo.ReleaseLocationShortCode = mstrReleaseLocationShortCode
                     msCargo.ReleaseLocationCode = mstrReleaseLocationCode

@@ -356,8 +356,7 @@ Public Property [Key]() As String
     End Sub
 
     ''' <summary>
-    ''' Restores the snapshot: the values of the last load or Save, with non-key fields as sent by
-    ''' the last Update.
+    ''' Restores the snapshot: the values of the last load, Save or Update.
     ''' </summary>
     Public Sub Rollback()
 
@@ -453,6 +452,10 @@ Public Property [Key]() As String
                     Dim strUserID As String = mstrUserID
                     Dim intSequenceNumber As Int32 = mintSequenceNumber
 
+                    msCargoTransportEquipment.JobNumber = mstrJobNumber
+                    msCargoTransportEquipment.CRNumber = mstrCRNumber
+                    msCargoTransportEquipment.UserID = mstrUserID
+                    msCargoTransportEquipment.SequenceNumber = mintSequenceNumber
                     msCargoTransportEquipment.EquipmentID = mstrEquipmentID
                     msCargoTransportEquipment.TypeCode = mstrTypeCode
                     msCargoTransportEquipment.SizeCode = mstrSizeCode
@@ -465,8 +468,6 @@ Public Property [Key]() As String
 
                     objCargoTransportEquipmentDC = New DC.CargoTransportEquipmentDC
 
-                    ' The current key is passed separately; the key fields inside the snapshot
-                    ' keep their last loaded or saved values.
                     objCargoTransportEquipmentDC.Update(msCargoTransportEquipment, mstrJobNumber, mstrCRNumber, mstrUserID, mintSequenceNumber)
 
                     objCargoTransportEquipmentDC = Nothing

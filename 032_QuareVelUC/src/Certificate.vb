@@ -514,9 +514,10 @@ Public Class Certificate
 
                 Dim objCertificate As QuareVel.Shared.Interfaces.ICertificate
                 objCertificate = New QuareVel.DC.CertificateDC()
-                ' The key travels as separate arguments taken from the current fields. Update does
-                ' not copy JobNumber, CRNumber or UserID into msCertificate, so the structure's
-                ' key fields keep their values from the last load or save.
+                ' The key travels as separate arguments taken from the current fields.
+                msCertificate.JobNumber = mstrJobNumber
+                msCertificate.CRNumber = mstrCRNumber
+                msCertificate.UserID = mstrUserID
                 objCertificate.Update(msCertificate, mstrJobNumber, mstrCRNumber, mstrUserID)
                 objCertificate = Nothing
 

@@ -295,9 +295,13 @@ Public Class CertificateDetailsOthers
                     strUserID = mstrUserID
                     strDetailsType = mstrDetailsType
                     intSequenceNumber = mintSequenceNumber
-                    ' Only non-key fields go into the struct. The key fields are passed separately
-                    ' and pick the row to rewrite.
+                    ' The key fields are also passed separately and pick the row to rewrite.
                     With msCertificateDetailsOthers
+                        .JobNumber = mstrJobNumber
+                        .CRNumber = mstrCRNumber
+                        .UserID = mstrUserID
+                        .DetailsType = mstrDetailsType
+                        .SequenceNumber = mintSequenceNumber
                         .DetailsItem = mstrDetailsItem
                         .CompleteIndicator = mbolCompleteIndicator
                         .TaskID = mstrTaskID
