@@ -219,9 +219,7 @@ Public Class FeeMessage
         mobjFeeMessageDetail = New FeeMessageDetail(strJobNumber, strCRNumber, strUserID)
         mobjTradeNetMessage = New TradeNetMessage(strJobNumber, strCRNumber, strUserID)
         mobjHeader = New Header(strJobNumber, strCRNumber, strUserID)
-        ' Permit gets one string made by joining the three parts with no separator. For example,
-        ' "J1", "C2" and "U3" give "J1C2U3". The other children take the parts separately.
-        mobjPermit = New Permit(strJobNumber & strCRNumber & strUserID)
+        mobjPermit = New Permit(strJobNumber, strCRNumber, strUserID)
         mobjLicence = New Licences(strJobNumber, strCRNumber, strUserID)
         With mobjRules
             ' Save requires mobjRules.Count to be 0. This entry is therefore in place from
@@ -240,7 +238,7 @@ Public Class FeeMessage
         mobjFeeMessageDetail = New FeeMessageDetail(strJobNumber, strCRNumber, strUserID)
         mobjTradeNetMessage = New TradeNetMessage(strJobNumber, strCRNumber, strUserID, strMessageType)
         mobjHeader = New Header(strJobNumber, strCRNumber, strUserID, strMessageType)
-        mobjPermit = New Permit(strJobNumber & strCRNumber & strUserID)
+        mobjPermit = New Permit(strJobNumber, strCRNumber, strUserID)
         mobjLicence = New Licences(strJobNumber, strCRNumber, strUserID)
         With mobjRules
             .BrokenRule("JobNumber", True)
