@@ -122,7 +122,7 @@ Public Class FeeMessageDetail
 		Set(ByVal Value As String)
 			' The compare uses the trimmed stored value, so setting "AB" when "AB " is stored
 			' exits early and keeps the trailing space; an equal value is not revalidated.
-			If mstrReferenceID.Trim = Value Then Exit Property
+			If Trim(mstrReferenceID) = Value Then Exit Property
 			mstrReferenceID = Value
 			If Not Loading Then
 				Validate("ReferenceID")
@@ -149,7 +149,7 @@ Public Class FeeMessageDetail
 			Return mstrFeeCurrencyCode
 		End Get
 		Set(ByVal Value As String)
-			If mstrFeeCurrencyCode.Trim = Value Then Exit Property
+			If Trim(mstrFeeCurrencyCode) = Value Then Exit Property
 			mstrFeeCurrencyCode = Value
 			If Not Loading Then
 				Validate("FeeCurrencyCode")
@@ -172,7 +172,7 @@ Public Class FeeMessageDetail
 			Return mstrFeeRemarks1
 		End Get
 		Set(ByVal Value As String)
-			If mstrFeeRemarks1.Trim = Value Then Exit Property
+			If Trim(mstrFeeRemarks1) = Value Then Exit Property
 			mstrFeeRemarks1 = Value
 			If Not Loading Then
 				Validate("FeeRemarks1")
@@ -185,7 +185,7 @@ Public Class FeeMessageDetail
 			Return mstrFeeRemarks2
 		End Get
 		Set(ByVal Value As String)
-			If mstrFeeRemarks2.Trim = Value Then Exit Property
+			If Trim(mstrFeeRemarks2) = Value Then Exit Property
 			mstrFeeRemarks2 = Value
 			If Not Loading Then
 				Validate("FeeRemarks2")
@@ -207,7 +207,7 @@ Public Class FeeMessageDetail
 			Return mstrTaskID
 		End Get
 		Set(ByVal Value As String)
-			If mstrTaskID.Trim = Value Then Exit Property
+			If Trim(mstrTaskID) = Value Then Exit Property
 			mstrTaskID = Value
 			If Not Loading Then
 				Validate("TaskID")

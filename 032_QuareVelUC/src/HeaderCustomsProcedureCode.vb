@@ -180,7 +180,7 @@ Public Class HeaderCustomsProcedureCode
             ' The stored value is trimmed but the new value is not. With "AB " stored, setting
             ' "AB" counts as no change, so nothing is assigned or validated. In VB, Nothing
             ' compares equal to an empty string, so setting Nothing over "" is also a no-op.
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Validate("TaskID")

@@ -95,7 +95,7 @@ Public Class HeaderRemarks
             ' Only the stored value is trimmed before comparing. Assigning a value equal to
             ' the stored text without its surrounding spaces keeps the stored text and skips
             ' validation.
-            If mstrRemarks.Trim <> value Then
+            If Trim(mstrRemarks) <> value Then
                 mstrRemarks = value
                 If Not Loading Then Validate("Remarks")
             End If
@@ -120,7 +120,7 @@ Public Class HeaderRemarks
         End Get
         Set(ByVal value As String)
             ' Same trimmed comparison as Remarks.
-            If mstrTaskID.Trim <> value Then
+            If Trim(mstrTaskID) <> value Then
                 mstrTaskID = value
                 If Not Loading Then Validate("TaskID")
             End If
