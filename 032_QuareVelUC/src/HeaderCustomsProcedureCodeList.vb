@@ -62,7 +62,11 @@ Public Class HeaderCustomsProcedureCodeList
                     .CompleteIndicator = Convert.ToBoolean(dr("Complete_Indicator"))
                 End If
                 .TaskID = Convert.ToString(dr("Task_ID")).Trim
-                .TimeStamp = Convert.ToDateTime(dr("Time_Stamp"))
+                If IsDBNull(dr("Time_Stamp")) Then
+                    .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                Else
+                    .TimeStamp = Convert.ToDateTime(dr("Time_Stamp"))
+                End If
                 .Loading = False
             End With
             Me.Add(Item)

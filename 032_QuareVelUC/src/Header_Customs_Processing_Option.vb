@@ -77,10 +77,9 @@ Public Class HeaderCustomsProcessingCodeList
                     .JobNumber = Convert.ToString(objDataRow("Job_Number")).Trim
                     .CRNumber = Convert.ToString(objDataRow("CR_Number")).Trim
                     .UserID = Convert.ToString(objDataRow("User_ID")).Trim
-                    ' Convert.ToInt32 and Convert.ToDateTime throw InvalidCastException on DBNull,
-                    ' so Sequence_Number, Additional_Sequence_Number and Time_Stamp must be
-                    ' non-null. String columns that are DBNull become empty strings through
-                    ' Convert.ToString.
+                    ' Convert.ToInt32 throws InvalidCastException on DBNull, so Sequence_Number and
+                    ' Additional_Sequence_Number must be non-null; a null Time_Stamp becomes MinDate.
+                    ' String columns that are DBNull become empty strings through Convert.ToString.
                     .SequenceNumber = Convert.ToInt32(objDataRow("Sequence_Number"))
                     .CustomsProcedureCode = Convert.ToString(objDataRow("CustomsProcedureCode")).Trim
                     .AdditionalSequenceNumber = Convert.ToInt32(objDataRow("Additional_Sequence_Number"))
@@ -96,7 +95,11 @@ Public Class HeaderCustomsProcessingCodeList
                         .CompleteIndicator = Convert.ToBoolean(objDataRow("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(objDataRow("Task_ID")).Trim
-                    .TimeStamp = Convert.ToDateTime(objDataRow("Time_Stamp"))
+                    If IsDBNull(objDataRow("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(objDataRow("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 ' Each Add raises a BindingList ListChanged event for bound controls. If a later
@@ -317,8 +320,8 @@ Public Class HeaderCustomsProcessingCodes
                     .JobNumber = Convert.ToString(objDataRow("Job_Number")).Trim
                     .CRNumber = Convert.ToString(objDataRow("CR_Number")).Trim
                     .UserID = Convert.ToString(objDataRow("User_ID")).Trim
-                    ' Same DBNull rules as the list class: the sequence numbers and Time_Stamp
-                    ' must be non-null, and a null Complete_Indicator loads as False.
+                    ' Same DBNull rules as the list class: the sequence numbers must be non-null,
+                    ' and a null Time_Stamp or Complete_Indicator loads as MinDate or False.
                     .SequenceNumber = Convert.ToInt32(objDataRow("Sequence_Number"))
                     .CustomsProcedureCode = Convert.ToString(objDataRow("CustomsProcedureCode")).Trim
                     .AdditionalSequenceNumber = Convert.ToInt32(objDataRow("Additional_Sequence_Number"))
@@ -331,7 +334,11 @@ Public Class HeaderCustomsProcessingCodes
                         .CompleteIndicator = Convert.ToBoolean(objDataRow("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(objDataRow("Task_ID")).Trim
-                    .TimeStamp = Convert.ToDateTime(objDataRow("Time_Stamp"))
+                    If IsDBNull(objDataRow("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(objDataRow("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Me.Add(objHeaderCustomsProcessingCode)
@@ -375,8 +382,8 @@ Public Class HeaderCustomsProcessingCodes
                     .JobNumber = Convert.ToString(objDataRow("Job_Number")).Trim
                     .CRNumber = Convert.ToString(objDataRow("CR_Number")).Trim
                     .UserID = Convert.ToString(objDataRow("User_ID")).Trim
-                    ' Same DBNull rules as the list class: the sequence numbers and Time_Stamp
-                    ' must be non-null, and a null Complete_Indicator loads as False.
+                    ' Same DBNull rules as the list class: the sequence numbers must be non-null,
+                    ' and a null Time_Stamp or Complete_Indicator loads as MinDate or False.
                     .SequenceNumber = Convert.ToInt32(objDataRow("Sequence_Number"))
                     .CustomsProcedureCode = Convert.ToString(objDataRow("CustomsProcedureCode")).Trim
                     .AdditionalSequenceNumber = Convert.ToInt32(objDataRow("Additional_Sequence_Number"))
@@ -389,7 +396,11 @@ Public Class HeaderCustomsProcessingCodes
                         .CompleteIndicator = Convert.ToBoolean(objDataRow("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(objDataRow("Task_ID")).Trim
-                    .TimeStamp = Convert.ToDateTime(objDataRow("Time_Stamp"))
+                    If IsDBNull(objDataRow("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(objDataRow("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Me.Add(objHeaderCustomsProcessingCode)
