@@ -367,11 +367,9 @@ Partial Public Class CertificateOfOrigin
                     For j = 0 To msCertificateOfOrigin.Items(i).ItemDescriptions.Length - 1
                         ' Copying stops at the first description whose Description1 is empty, so
                         ' that entry and every entry after it are dropped even when later ones
-                        ' have text. A blank first line therefore ends the list. Description1 is
-                        ' read for its length, so each description reached must have a non-Nothing
-                        ' Description1.
+                        ' have text. A blank or Nothing first line therefore ends the list.
                         If msCertificateOfOrigin.Items(i).ItemDescriptions.Length = 0 OrElse
-                        msCertificateOfOrigin.Items(i).ItemDescriptions(j).Description1.Length = 0 Then Exit For
+                        String.IsNullOrEmpty(msCertificateOfOrigin.Items(i).ItemDescriptions(j).Description1) Then Exit For
 
                         objItemDescription = New ItemDescription
                         objItemDescription.JobNumber = msCertificateOfOrigin.Items(i).ItemDescriptions(j).JobNumber
