@@ -81,4 +81,26 @@ Public Class CCPExplorerTests
         Assert.Contains("Invalid HS code in item 1", strXml)
     End Sub
 
+    <Fact>
+    Public Sub StatusExplorerPreviewOfAnErrorMessageReportsItsStatusTypeAndDeclarant()
+        Dim strUser As String = NewJob(), strJob As String = NewJob()
+        Exec("INSERT INTO TTEC_TED_TRADENET_MESSAGE (Job_Number, CR_Number, User_ID, Message_Type, Message_Status, Document_Status, Date_Received, Permit_Print_Indicator) VALUES (@p0, 'CR1', @p1, 'ERRORM', 'E', 'E', @p2, 1)", strJob, strUser, Now)
+        Exec("INSERT INTO TTEC_TED_STATUS_MESSAGE (Job_Number, CR_Number, User_ID, Sequence_Number, Status_Type, Error_ID, Message_Description_1, Error_Sequence) VALUES (@p0, 'CR1', @p1, 1, 'E', 702, 'Message could not be read', 1)", strJob, strUser)
+        Exec("INSERT INTO TTEC_TED_HEADER (Job_Number, CR_Number, User_ID, Message_Type, Declarant_ID, Declaration_Indicator, Strategic_Goods_Indicator, Seastore_Goods_Indicator, With_CO_Indicator, Complete_Indicator, Duty_Exemption_Indicator) VALUES (@p0, 'CR1', @p1, 'ERRORM', 'S1234567D', 0, 0, 0, 0, 0, 0)", strJob, strUser)
+        Dim strReport As String = Path.Combine(DatabaseFolder, "ErrorMessageData.xml")
+        File.Delete(strReport)
+
+        Using frm As frmSTATUS_CCPExplorer = Open(Of frmSTATUS_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            ClickNode(Find(Of TreeView)(frm, "tviewCCP"), "ERRORM - SollaVio Error Status Message")
+            SelectJobs(dgv, strJob)
+            Raise(dgv, "DoubleClick")
+            CloseViewers()
+        End Using
+
+        Dim strXml As String = File.ReadAllText(strReport)
+        Assert.Contains("<StatusType>E</StatusType>", strXml)
+        Assert.Contains("<DeclarantID>S1234567D</DeclarantID>", strXml)
+    End Sub
+
 End Class
