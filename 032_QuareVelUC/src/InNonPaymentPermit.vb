@@ -1287,20 +1287,21 @@ Public Class InNonPaymentPermit
     ''' updating that copy.
     ''' </summary>
     Public Sub Update_MessageType()
+        Dim ObjInNonPayment As InNonPayment = New InNonPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim ObjInNonPayment As InNonPayment = New InNonPayment
             ObjInNonPayment.LoadRecord(mobjInNonPayment.HeaderJobNumber, _
                                   mobjInNonPayment.HeaderCRNumber, _
                                   mobjInNonPayment.HeaderUserID)
             ObjInNonPayment.TradeNetMessage.MessageType = mobjInNonPayment.HeaderMessageType
             ObjInNonPayment.Header.MessageType = mobjInNonPayment.HeaderMessageType
-            ObjInNonPayment.Update_MessageType()
+            blnLoaded = True
 
         Catch ex As Exception
-            ' Same fallback as Update: any failure saves the in-memory record, and the exception
-            ' is not rethrown.
+            ' Same fallback as Update: a failed load saves the in-memory record.
             mobjInNonPayment.Save()
         End Try
+        If blnLoaded Then ObjInNonPayment.Update_MessageType()
 
         ' The permit is rekeyed from the in-memory header before updating, so it targets whatever
         ' job, CR number and user that header holds now. Update sends the permit with the keys it

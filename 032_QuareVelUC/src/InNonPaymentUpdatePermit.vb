@@ -1296,18 +1296,21 @@ Public Class InNonPaymentUpdatePermit
     End Sub
     ''' <summary>
     ''' Loads a fresh copy of the stored record by the four current header keys and resends it with
-    ''' message type "INPUPT". Any exception in that step is caught and the in-memory record is
-    ''' saved instead. The permit and update records are updated afterwards in both cases.
+    ''' message type "INPUPT". If the load throws, the in-memory record is saved instead with that
+    ''' message type. The permit and update records are updated afterwards in both cases.
     ''' </summary>
     Public Sub Update()
+        Dim objDataIn As New InNonPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objDataIn As New InNonPayment
             objDataIn.LoadRecord(mobjInNonPayment.HeaderJobNumber, mobjInNonPayment.HeaderCRNumber, mobjInNonPayment.HeaderUserID, mobjInNonPayment.HeaderMessageType)
             objDataIn.Header.MessageType = "INPUPT"
-            objDataIn.Update()
+            blnLoaded = True
         Catch
+            mobjInNonPayment.Header.MessageType = "INPUPT"
             mobjInNonPayment.Save()
         End Try
+        If blnLoaded Then objDataIn.Update()
 
         mobjPermit.Update()
         mobjUpdate.Update()
@@ -1316,19 +1319,21 @@ Public Class InNonPaymentUpdatePermit
     ''' <summary>
     ''' Loads the stored record by job number, CR number and user ID only. It then copies the
     ''' current header message type onto both its TradeNetMessage and its Header before updating. A
-    ''' failure falls back to saving the in-memory record, and the permit and update records are
-    ''' still updated.
+    ''' failed load falls back to saving the in-memory record, and the permit and update records
+    ''' are still updated.
     ''' </summary>
     Public Sub Update_MessageType()
+        Dim objDataIn As New InNonPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objDataIn As New InNonPayment
             objDataIn.LoadRecord(mobjInNonPayment.HeaderJobNumber, mobjInNonPayment.HeaderCRNumber, mobjInNonPayment.HeaderUserID)
             objDataIn.TradeNetMessage.MessageType = mobjInNonPayment.HeaderMessageType
             objDataIn.Header.MessageType = mobjInNonPayment.HeaderMessageType
-            objDataIn.Update_MessageType()
+            blnLoaded = True
         Catch
             mobjInNonPayment.Save()
         End Try
+        If blnLoaded Then objDataIn.Update_MessageType()
 
         mobjPermit.Update()
         mobjUpdate.Update()

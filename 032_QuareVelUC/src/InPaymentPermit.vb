@@ -1363,18 +1363,21 @@ Public Class InPaymentPermit
     ''' <summary>
     ''' Loads a separate copy of the stored in-payment by job, CR number, user and current message
     ''' type. It then sets only that copy's Header message type to "IPTPMT" and updates it; the
-    ''' TradeNetMessage type is left alone. Any exception in that load or update is caught, and the
-    ''' whole in-memory in-payment is saved instead.
+    ''' TradeNetMessage type is left alone. If that load throws, the whole in-memory in-payment is
+    ''' saved instead, with the same Header message type.
     ''' </summary>
     Public Sub Update()
+        Dim ObjIP As New InPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim ObjIP As New InPayment
             ObjIP.LoadRecord(mobjInPayment.HeaderJobNumber, mobjInPayment.HeaderCRNumber, mobjInPayment.HeaderUserID, mobjInPayment.HeaderMessageType)
             ObjIP.Header.MessageType = "IPTPMT"
-            ObjIP.Update()
+            blnLoaded = True
         Catch ex As Exception
+            mobjInPayment.Header.MessageType = "IPTPMT"
             mobjInPayment.Save()
         End Try
+        If blnLoaded Then ObjIP.Update()
         ' Runs after either branch, so the permit is updated even when the in-payment went through
         ' the Save fallback. If that Save itself throws, this line is not reached.
         mobjPermit.Update()
@@ -1386,17 +1389,18 @@ Public Class InPaymentPermit
     ''' so the stored record is found without its message type.
     ''' </summary>
     Public Sub Update_MessageType()
+        Dim ObjIP As New InPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim ObjIP As New InPayment
             ObjIP.LoadRecord(mobjInPayment.HeaderJobNumber, mobjInPayment.HeaderCRNumber, mobjInPayment.HeaderUserID)
             ObjIP.TradeNetMessage.MessageType = mobjInPayment.HeaderMessageType
             ObjIP.Header.MessageType = mobjInPayment.HeaderMessageType
-            ObjIP.Update_MessageType()
+            blnLoaded = True
         Catch ex As Exception
-            ' On any failure of the load or the update, the whole in-memory in-payment is saved
-            ' instead.
+            ' If the load fails, the whole in-memory in-payment is saved instead.
             mobjInPayment.Save()
         End Try
+        If blnLoaded Then ObjIP.Update_MessageType()
         ' The permit keys are copied from the in-payment header before Update. This way the permit
         ' is written under the same job, CR number and user whichever path was taken above.
         mobjPermit.JobNumber = mobjInPayment.HeaderJobNumber

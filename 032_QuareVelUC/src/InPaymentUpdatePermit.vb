@@ -1207,20 +1207,23 @@ Public Class InPaymentUpdatePermit
     ''' that reloaded copy. The update is sent from the copy, not from mobjInPayment.
     ''' </summary>
     Public Sub Update()
+        Dim objInPayment As New InPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objInPayment As New InPayment
             objInPayment.LoadRecord(mobjInPayment.HeaderJobNumber, _
                                     mobjInPayment.HeaderCRNumber, _
                                     mobjInPayment.HeaderUserID, _
                                     mobjInPayment.HeaderMessageType)
             objInPayment.Header.MessageType = "IPTUPT"
-            objInPayment.Update()
+            blnLoaded = True
         Catch ex As Exception
-            ' If loading or updating throws, the in-memory declaration is saved instead and the
-            ' exception is not passed on. Permit and Update are updated afterwards in both cases.
-            ' Refund is not touched here.
+            ' If loading throws, the in-memory declaration is saved instead, with header message
+            ' type IPTUPT. Permit and Update are updated afterwards in both cases. Refund is not
+            ' touched here.
+            mobjInPayment.Header.MessageType = "IPTUPT"
             mobjInPayment.Save()
         End Try
+        If blnLoaded Then objInPayment.Update()
         mobjPermit.Update()
         mobjUpdate.Update()
     End Sub
@@ -1231,17 +1234,19 @@ Public Class InPaymentUpdatePermit
     ''' Update_MessageType runs.
     ''' </summary>
     Public Sub Update_MessageType()
+        Dim objInPayment As New InPayment
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objInPayment As New InPayment
             objInPayment.LoadRecord(mobjInPayment.HeaderJobNumber, _
                                     mobjInPayment.HeaderCRNumber, _
                                     mobjInPayment.HeaderUserID)
             objInPayment.TradeNetMessage.MessageType = mobjInPayment.HeaderMessageType
             objInPayment.Header.MessageType = mobjInPayment.HeaderMessageType
-            objInPayment.Update_MessageType()
+            blnLoaded = True
         Catch ex As Exception
             mobjInPayment.Save()
         End Try
+        If blnLoaded Then objInPayment.Update_MessageType()
         mobjPermit.Update()
         mobjUpdate.Update()
     End Sub
