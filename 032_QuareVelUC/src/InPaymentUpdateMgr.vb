@@ -87,6 +87,7 @@ Public Class InPaymentUpdateMgr
                 .Key = Convert.ToString(objDR.Item("Job_Number")).Trim() & _
                        Convert.ToString(objDR.Item("CR_Number")).Trim() & _
                        Convert.ToString(objDR.Item("User_ID")).Trim()
+                objInPaymentUpdate.Key = .Key
                 .TradeNetMessage.JobNumber = Convert.ToString(objDR.Item("Job_Number")).Trim()
                 .TradeNetMessage.CRNumber = Convert.ToString(objDR.Item("CR_Number")).Trim()
                 .TradeNetMessage.UserID = Convert.ToString(objDR.Item("User_ID")).Trim()
@@ -157,6 +158,7 @@ Public Class InPaymentUpdateMgr
                        Convert.ToString(objDR.Item("CR_Number")).Trim() & _
                        Convert.ToString(objDR.Item("User_ID")).Trim() & _
                        Convert.ToString(objDR.Item("Message_Type")).Trim()
+                objInPaymentUpdate.Key = .Key
                 .TradeNetMessage.JobNumber = Convert.ToString(objDR.Item("Job_Number")).Trim()
                 .TradeNetMessage.CRNumber = Convert.ToString(objDR.Item("CR_Number")).Trim()
                 .TradeNetMessage.UserID = Convert.ToString(objDR.Item("User_ID")).Trim()
