@@ -388,23 +388,23 @@ Partial Public Class InPayment
                 objInvoice.SupplierManufacturerName1 = msInPayment.Invoices(intCounter).SupplierManufacturerName1
                 objInvoice.SupplierManufacturerName2 = msInPayment.Invoices(intCounter).SupplierManufacturerName2
                 objInvoice.SupplierManufacturerName3 = msInPayment.Invoices(intCounter).SupplierManufacturerName3
-                ' Trim is called on this value and on the four currency codes below. Each of those
-                ' source strings must not be Nothing. An example of the trimming: "SGD  " becomes
-                ' "SGD".
+                ' Trim is called on this value and on the total invoice currency code below, so
+                ' neither source string may be Nothing; the three charge currency codes are trimmed
+                ' only when present. An example of the trimming: "SGD  " becomes "SGD".
                 objInvoice.UnitPriceTermType = msInPayment.Invoices(intCounter).UnitPriceTermType.Trim
                 objInvoice.TotalInvoiceAmount = msInPayment.Invoices(intCounter).TotalInvoiceAmount
                 objInvoice.TotalInvoiceCurrencyCode = msInPayment.Invoices(intCounter).TotalInvoiceCurrencyCode.Trim
                 objInvoice.TotalInvoiceExchangeRate = msInPayment.Invoices(intCounter).TotalInvoiceExchangeRate
                 objInvoice.FreightChargeAmount = msInPayment.Invoices(intCounter).FreightChargeAmount
-                objInvoice.FreightChargeCurrencyCode = msInPayment.Invoices(intCounter).FreightChargeCurrencyCode.Trim
+                objInvoice.FreightChargeCurrencyCode = If(msInPayment.Invoices(intCounter).FreightChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(intCounter).FreightChargeCurrencyCode.Trim)
                 objInvoice.FreightChargeExchangeRate = msInPayment.Invoices(intCounter).FreightChargeExchangeRate
                 objInvoice.FreightChargePercent = msInPayment.Invoices(intCounter).FreightChargePercent
                 objInvoice.InsuranceChargeAmount = msInPayment.Invoices(intCounter).InsuranceChargeAmount
-                objInvoice.InsuranceChargeCurrencyCode = msInPayment.Invoices(intCounter).InsuranceChargeCurrencyCode.Trim
+                objInvoice.InsuranceChargeCurrencyCode = If(msInPayment.Invoices(intCounter).InsuranceChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(intCounter).InsuranceChargeCurrencyCode.Trim)
                 objInvoice.InsuranceChargeExchangeRate = msInPayment.Invoices(intCounter).InsuranceChargeExchangeRate
                 objInvoice.InsuranceChargePercent = msInPayment.Invoices(intCounter).InsuranceChargePercent
                 objInvoice.OtherTaxableChargeAmount = msInPayment.Invoices(intCounter).OtherTaxableChargeAmount
-                objInvoice.OtherTaxableChargeCurrencyCode = msInPayment.Invoices(intCounter).OtherTaxableChargeCurrencyCode.Trim
+                objInvoice.OtherTaxableChargeCurrencyCode = If(msInPayment.Invoices(intCounter).OtherTaxableChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(intCounter).OtherTaxableChargeCurrencyCode.Trim)
                 objInvoice.OtherTaxableChargeExchangeRate = msInPayment.Invoices(intCounter).OtherTaxableChargeExchangeRate
                 objInvoice.OtherTaxableChargePercent = msInPayment.Invoices(intCounter).OtherTaxableChargePercent
                 objInvoice.OtherTaxableCommissionChargeAmount = msInPayment.Invoices(intCounter).OtherTaxableCommissionChargeAmount
