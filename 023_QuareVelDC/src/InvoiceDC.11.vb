@@ -40,6 +40,7 @@ Partial Public Class InvoiceDC : Inherits MarshalByRefObject
         Me.SequenceNumber = sInvoice.SequenceNumber
         Me.InvoiceNumber = sInvoice.InvoiceNumber
         Me.InvoiceDate = sInvoice.InvoiceDate
+        Me.InvoiceDateText = sInvoice.InvoiceDateText
         Me.AdValoremRateIndicator = sInvoice.AdValoremRateIndicator
         Me.SupplierImporterRelationshipOtherThanOrdinary = sInvoice.SupplierImporterRelationshipOtherThanOrdinary
         Me.SupplierManufacturerShortCode = sInvoice.SupplierManufacturerShortCode
@@ -184,8 +185,6 @@ Partial Public Class InvoiceDC : Inherits MarshalByRefObject
                         Else
                             .Parameters.Add("?Invoice_Date", Me.InvoiceDate)
                         End If
-                        ' InvoiceDateText is not among the values copied from sInvoice above, so
-                        ' the text written here is whatever this instance already holds.
                         .Parameters.Add("?Invoice_Date_Text", Me.InvoiceDateText)
                         ' Flags are sent as the integers 1 and 0 rather than as Boolean values, so
                         ' every engine receives the same numeric value whatever its provider does

@@ -38,6 +38,7 @@ Partial Public Class InvoiceDC
         Me.SequenceNumber = sInvoice.SequenceNumber
         Me.InvoiceNumber = sInvoice.InvoiceNumber
         Me.InvoiceDate = sInvoice.InvoiceDate
+        Me.InvoiceDateText = sInvoice.InvoiceDateText
         Me.AdValoremRateIndicator = sInvoice.AdValoremRateIndicator
         Me.SupplierImporterRelationshipOtherThanOrdinary = sInvoice.SupplierImporterRelationshipOtherThanOrdinary
         Me.SupplierManufacturerShortCode = sInvoice.SupplierManufacturerShortCode
