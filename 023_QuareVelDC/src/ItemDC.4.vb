@@ -383,6 +383,17 @@ Partial Public Class ItemDC
                     Else
                         structItem.ItemCASCProducts(intCounter).TimeStamp = Convert.ToDateTime(drDR.Item("Time_Stamp"))
                     End If
+                    ' Each product's additional codes are loaded with it, so an item written back
+                    ' after this load keeps them.
+                    Dim iAdditional As IItemCASCProductAdditional = New ItemCASCProductAdditionalDC
+                    Dim strProductCode As String = structItem.ItemCASCProducts(intCounter).CASCProductCode
+                    Dim intProductSequence As Integer = structItem.ItemCASCProducts(intCounter).SequenceNumber
+                    Dim dsAdditionals As DataSet = iAdditional.LoadRecords(strJobNumber, strCRNumber, strUserID, intSequenceNumber, intProductSequence, strProductCode)
+                    Dim sAdditionals(dsAdditionals.Tables(0).Rows.Count - 1) As structItemCASCProductAdditional
+                    For intAdditional As Integer = 0 To sAdditionals.Length - 1
+                        sAdditionals(intAdditional) = iAdditional.Load(strJobNumber, strCRNumber, strUserID, intSequenceNumber, intProductSequence, strProductCode, Convert.ToInt32(dsAdditionals.Tables(0).Rows(intAdditional).Item("Additional_Sequence_Number")))
+                    Next
+                    structItem.ItemCASCProducts(intCounter).ItemCASCProductAdditionals = sAdditionals
                     intCounter += 1
                 Next
                 dsItemCASCProducts = Nothing
