@@ -127,4 +127,33 @@ Public Class DeclarationDataTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub EditedDeclarationKeepsControlledProductAdditionalCodes()
+        Dim strJobNumber As String = NewJobNumber()
+        Dim objInPayment As InPayment = NewInPayment(strJobNumber, "I")
+        Dim objProduct As New ItemCASCProduct()
+        objProduct.JobNumber = strJobNumber : objProduct.CRNumber = CRNumber : objProduct.UserID = UserID
+        objProduct.ItemNumber = 1 : objProduct.SequenceNumber = 1
+        objProduct.CASCProductCode = "P1" : objProduct.CASCProductQuantity = 2 : objProduct.CASCProductUOM = "KGM"
+        Dim objAdditional As New ItemCASCProductAdditional()
+        objAdditional.JobNumber = strJobNumber : objAdditional.CRNumber = CRNumber : objAdditional.UserID = UserID
+        objAdditional.ItemNumber = 1 : objAdditional.SequenceNumber = 1 : objAdditional.CASCProductCode = "P1"
+        objAdditional.AdditionalSequenceNumber = 1 : objAdditional.EndUseDescription1 = "Research"
+        objProduct.ItemCASCProductAdditionals.Add(objAdditional)
+        objInPayment.Items(0).ItemCASCProducts.Add(objProduct)
+        objInPayment.Save()
+
+        Dim objEdited As New InPayment()
+        objEdited.LoadRecord(strJobNumber, CRNumber, UserID, "IPTDEC")
+        objEdited.Header.DeclarantID = "DECL02"
+        objEdited.Update()
+
+        Assert.Equal(1L, CountRows("TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL", strJobNumber))
+        Dim objLoaded As New InPayment()
+        objLoaded.LoadRecord(strJobNumber, CRNumber, UserID, "IPTDEC")
+        Assert.Equal("DECL02", objLoaded.Header.DeclarantID)
+        Dim objLoadedProduct As ItemCASCProduct = Assert.Single(Assert.Single(objLoaded.Items).ItemCASCProducts)
+        Assert.Equal("Research", Assert.Single(objLoadedProduct.ItemCASCProductAdditionals).EndUseDescription1)
+    End Sub
+
 End Class
