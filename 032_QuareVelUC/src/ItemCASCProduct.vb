@@ -376,6 +376,7 @@ Public Class ItemCASCProduct : Inherits TradEConnectUC.BusinessBase
             ' nothing has changed. Callers must check BrokenRules or IsDirty themselves.
             If mobjRules.Count = 0 AndAlso mblnDirty Then
 
+                Dim sPrevious As [Shared].Structures.structItemCASCProduct = msItemCASCProduct
                 msItemCASCProduct.JobNumber = mstrJobNumber
                 msItemCASCProduct.CRNumber = mstrCRNumber
                 msItemCASCProduct.UserID = mstrUserID
@@ -427,7 +428,12 @@ Public Class ItemCASCProduct : Inherits TradEConnectUC.BusinessBase
                 msItemCASCProduct.TimeStamp = mdteTimeStamp
 
                 fobjItemCASCProduct = New DC.ItemCASCProductDC
-                fobjItemCASCProduct.Save(msItemCASCProduct)
+                Try
+                    fobjItemCASCProduct.Save(msItemCASCProduct)
+                Catch
+                    msItemCASCProduct = sPrevious
+                    Throw
+                End Try
                 fobjItemCASCProduct = Nothing
 
                 ' The event is raised before the dirty flag is reset, so listeners still see the

@@ -343,6 +343,7 @@ Public Event Errs(obj As Business.Rules.Base.Errors.BusinessErrors)
             ' raising the changed event.
             If (Me.mobjRules.Count = 0 And mblnDirty) Then
 
+                Dim sPrevious As structItemCASCProductAdditional = msItemCASCProductAdditional
                 msItemCASCProductAdditional.JobNumber = mstrJobNumber
                 msItemCASCProductAdditional.CRNumber = mstrCRNumber
                 msItemCASCProductAdditional.UserID = mstrUserID
@@ -363,7 +364,12 @@ Public Event Errs(obj As Business.Rules.Base.Errors.BusinessErrors)
                 Dim dc As IItemCASCProductAdditional
                 dc = New QuareVel.DC.ItemCASCProductAdditionalDC
 
-                dc.Save(msItemCASCProductAdditional)
+                Try
+                    dc.Save(msItemCASCProductAdditional)
+                Catch
+                    msItemCASCProductAdditional = sPrevious
+                    Throw
+                End Try
 
                 dc = Nothing
 

@@ -465,7 +465,7 @@ Public Class ItemCertificate
    ''' <summary>
    ''' Rollback reloads fields from the last structure snapshot, not from the database. Save and
    ''' Update overwrite that snapshot before calling the data layer, so after a Save, Rollback
-   ''' restores the saved values. After a failed Save it restores the values that failed to save. It
+   ''' restores the saved values. A failed Save puts the previous snapshot back. It
    ''' does not reset mblnDirty or the broken rules.
    ''' </summary>
    Public Sub Rollback()
@@ -491,6 +491,7 @@ Public Class ItemCertificate
          ' a skipped save from a done one.
          If mobjRules.Count = 0 Then
             If mblnDirty Then
+                Dim sPrevious As Structures.structItemCertificate = msItemCertificate
                 msItemCertificate.JobNumber = mstrJobNumber
                 msItemCertificate.CRNumber = mstrCRNumber
                 msItemCertificate.UserID = mstrUserID
@@ -542,7 +543,12 @@ Public Class ItemCertificate
             Next
 
                Dim loDC As Interfaces.IItemCertificate = New DC.ItemCertificateDC
-               loDC.Save(msItemCertificate)
+               Try
+                  loDC.Save(msItemCertificate)
+               Catch
+                  msItemCertificate = sPrevious
+                  Throw
+               End Try
                loDC = Nothing
                ' The Changed event is raised only after the data layer returns, and before
                ' mblnDirty is cleared, so handlers still see the object as dirty. If the data

@@ -268,6 +268,7 @@ Public Class ItemMarksAndNumbers
             ' When rules are broken or nothing has changed, Save returns without saving and
             ' without raising any error.
             If mobjRules.Count = 0 AndAlso mblnDirty Then
+                Dim sPrevious As QuareVel.Shared.Structures.structItemMarksAndNumbers = msItemMarksAndNumbers
                 msItemMarksAndNumbers.JobNumber = mstrJobNumber
                 msItemMarksAndNumbers.CRNumber = mstrCRNumber
                 msItemMarksAndNumbers.UserID = mstrUserID
@@ -278,7 +279,12 @@ Public Class ItemMarksAndNumbers
                 msItemMarksAndNumbers.TaskID = mstrTaskID
                 msItemMarksAndNumbers.TimeStamp = mdteTimeStamp
                 Dim objItemMarksAndNumbers As QuareVel.Shared.Interfaces.IItemMarksAndNumbers = New QuareVel.DC.ItemMarksAndNumbersDC
-                objItemMarksAndNumbers.Save(msItemMarksAndNumbers)
+                Try
+                    objItemMarksAndNumbers.Save(msItemMarksAndNumbers)
+                Catch
+                    msItemMarksAndNumbers = sPrevious
+                    Throw
+                End Try
                 objItemMarksAndNumbers = Nothing
                 ' Listeners are told before the dirty flag is cleared, so during the event the
                 ' object still reports itself as dirty.

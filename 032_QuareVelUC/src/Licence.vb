@@ -263,6 +263,7 @@ Public Class Licence
             ' JobNumber broken, so it cannot save until that rule is cleared.
             If mobjRules.Count = 0 AndAlso mblnDirty Then
                 ' figure out <type>.structure from object values
+                Dim sPrevious As Structures.structLicence = msLicence
                 msLicence.JobNumber = mstrJobNumber
                 msLicence.CRNumber = mstrCRNumber
                 msLicence.UserID = mstrUserID
@@ -273,7 +274,12 @@ Public Class Licence
                 msLicence.TimeStamp = mdteTimeStamp
 
                 objData = New QuareVel.DC.LicenceDC
-                objData.Save(msLicence)
+                Try
+                    objData.Save(msLicence)
+                Catch
+                    msLicence = sPrevious
+                    Throw
+                End Try
                 objData = Nothing
                 ' The Saved event is raised before mblnDirty is cleared, so handlers still see the
                 ' object as dirty. If the store call throws, neither the event nor the reset
