@@ -155,6 +155,9 @@ Public Class ItemCertificates
 
             End With
           Next
+
+          .Loading = False
+
         End With
 
         ' A certificate is added only after all its description rows have been read, so an error
