@@ -367,17 +367,9 @@ Public Class Items
                         .ItemCertificate.OriginCriterion3 = oItemCertificate.OriginCriterion3
                         .ItemCertificate.CertificateHSCode = oItemCertificate.CertificateHSCode
                         .ItemCertificate.ContentPercent = oItemCertificate.ContentPercent
-                        If IsDBNull(ItemRow("Complete_Indicator")) Then
-                            .ItemCertificate.CompleteIndicator = CalnoRixConstant.False
-                        Else
-                            .ItemCertificate.CompleteIndicator = oItemCertificate.CompleteIndicator
-                        End If
+                        .ItemCertificate.CompleteIndicator = oItemCertificate.CompleteIndicator
                         .ItemCertificate.TaskID = oItemCertificate.TaskID
-                        If IsDBNull(ItemRow("Time_Stamp")) Then
-                            .ItemCertificate.TimeStamp = CalnoRixConstant.MinDate
-                        Else
-                            .ItemCertificate.TimeStamp = oItemCertificate.TimeStamp
-                        End If
+                        .ItemCertificate.TimeStamp = oItemCertificate.TimeStamp
                     End If
 
                     If IsDBNull(ItemRow("Complete_Indicator")) Then
