@@ -423,11 +423,11 @@ Public Class ItemMgr
                                     .EndUseDescription2 = CType(objDRAdditional("End_Use_Description_2"), String).Trim
                                     .EndUseDescription3 = CType(objDRAdditional("End_Use_Description_3"), String).Trim
 
-                                    ' This value is read without a DBNull check, unlike
-                                    ' CompleteIndicator at the other levels, so this column must
-                                    ' never be null in the additional rows. A null here raises
-                                    ' InvalidCastException and stops the load.
-                                    .CompleteIndicator = CType(objDRAdditional("Complete_Indicator"), Boolean)
+                                    If IsDBNull(objDRAdditional("Complete_Indicator")) = True Then
+                                        .CompleteIndicator = False
+                                    Else
+                                        .CompleteIndicator = CType(objDRAdditional("Complete_Indicator"), Boolean)
+                                    End If
                                     .TaskID = CType(objDRAdditional("Task_ID"), String).Trim
                                     If IsDBNull(objDRAdditional("Time_Stamp")) Then
                                         .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate 'Mindate
