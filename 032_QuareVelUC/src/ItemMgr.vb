@@ -404,7 +404,7 @@ Public Class ItemMgr
                                     'Key Attributes
                                     .Key = CType(objDRAdditional("Job_Number"), String).Trim & CType(objDRAdditional("CR_Number"), String).Trim & _
                                                 CType(objDRAdditional("User_ID"), String).Trim & CType(objDRAdditional("Item_Number"), Int32).ToString & _
-                                                CType(objDRAdditional("Sequence_Number"), Int32).ToString & CType(objDRAdditional("CASC_Product_Code"), String) & _
+                                                CType(objDRAdditional("Sequence_Number"), Int32).ToString & CType(objDRAdditional("CASC_Product_Code"), String).Trim & _
                                                CType(objDRAdditional("Additional_Sequence_Number"), String)
                                     'JobNumber, CRNumber, UserID = Base2
                                     'ItemNumber, SequenceNumber, CASCProductCode, AdditionalSequenceNumber = Parent1

@@ -290,7 +290,7 @@ Public Class Items
                                     ' This key takes Item_Number, Sequence_Number and
                                     ' CASC_Product_Code from the parent product row, and only
                                     ' Additional_Sequence_Number from the additional row.
-                                    .Key = Convert.ToString(ItemCASCProductAdditionalRow("Job_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("CR_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("User_ID")).Trim & Convert.ToInt32(ItemCASCProductRow("Item_Number")).ToString & Convert.ToInt32(ItemCASCProductRow("Sequence_Number")).ToString & Convert.ToString(ItemCASCProductRow("CASC_Product_Code")) & Convert.ToString(ItemCASCProductAdditionalRow("Additional_Sequence_Number"))
+                                    .Key = Convert.ToString(ItemCASCProductAdditionalRow("Job_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("CR_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("User_ID")).Trim & Convert.ToInt32(ItemCASCProductRow("Item_Number")).ToString & Convert.ToInt32(ItemCASCProductRow("Sequence_Number")).ToString & Convert.ToString(ItemCASCProductRow("CASC_Product_Code")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("Additional_Sequence_Number"))
 
                                     .JobNumber = Convert.ToString(ItemCASCProductAdditionalRow("Job_Number")).Trim
                                     .CRNumber = Convert.ToString(ItemCASCProductAdditionalRow("CR_Number")).Trim
