@@ -62,9 +62,11 @@ Public Class StatusMessages
                     .MessageDescription2 = Convert.ToString(dtr("Message_Description_2")).Trim
                     .SequenceNumber = Convert.ToInt32(dtr("Sequence_Number"))
                     .TaskID = Convert.ToString(dtr("Task_ID")).Trim
-                    ' A null Time_Stamp makes Convert.ToDateTime throw, and the list keeps the
-                    ' rows already added.
-                    .TimeStamp = Convert.ToDateTime(dtr("Time_Stamp"))
+                    If IsDBNull(dtr("Time_Stamp")) = True Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(dtr("Time_Stamp"))
+                    End If
                     .UserID = Convert.ToString(dtr("User_ID")).Trim
                     .Loading = False
                 End With

@@ -26,8 +26,8 @@ Public Class SupportingDocRefList
 
             Dim objSupportingDocRef As SupportingDocRef
             ' Only the first table of the returned DataSet is read. Null text columns come
-            ' through Convert.ToString as empty strings, but a null Sequence_Number or
-            ' Time_Stamp makes the conversion throw.
+            ' through Convert.ToString as empty strings, but a null Sequence_Number makes the
+            ' conversion throw.
             For Each rowSupportingDocRef As DataRow In dtsSupportingDocRef.Tables(0).Rows
                 ' The key is Job_Number, CR_Number and User_ID, each trimmed, then the
                 ' sequence number, with no separator. For example "J1", "C2", "U3" and 4 give
@@ -61,7 +61,11 @@ Public Class SupportingDocRefList
                                   (rowSupportingDocRef("Complete_Indicator"))
                     End If
                     .TaskID = System.Convert.ToString(rowSupportingDocRef("Task_ID")).Trim
-                    .TimeStamp = System.Convert.ToDateTime(rowSupportingDocRef("Time_Stamp"))
+                    If IsDBNull(rowSupportingDocRef("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate()
+                    Else
+                        .TimeStamp = System.Convert.ToDateTime(rowSupportingDocRef("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Me.Add(objSupportingDocRef)
@@ -193,7 +197,11 @@ Public Class SupportingDocRefs
                                (rowSupportingDocRef("Complete_Indicator"))
                     End If
                     .TaskID = System.Convert.ToString(rowSupportingDocRef("Task_ID")).Trim
-                    .TimeStamp = System.Convert.ToDateTime(rowSupportingDocRef("Time_Stamp"))
+                    If IsDBNull(rowSupportingDocRef("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate()
+                    Else
+                        .TimeStamp = System.Convert.ToDateTime(rowSupportingDocRef("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Me.Add(objSupportingDocRef)

@@ -61,7 +61,11 @@ Public Class UpdatePermitSCInformationList
                         .CompleteIndicator = Convert.ToBoolean(drwItem("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(drwItem("Task_ID")).Trim
-                    .TimeStamp = Convert.ToDateTime(drwItem("Time_Stamp"))
+                    If IsDBNull(drwItem("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(drwItem("Time_Stamp"))
+                    End If
 
                     .Loading = False
                 End With

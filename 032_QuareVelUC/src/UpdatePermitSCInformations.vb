@@ -39,7 +39,7 @@ Public Class UpdatePermitSCInformations
                 Dim strKey1 As String = Convert.ToString(objDR("Job_Number")).Trim
                 Dim strKey2 As String = Convert.ToString(objDR("CR_Number")).Trim
                 Dim strKey3 As String = Convert.ToString(objDR("User_ID")).Trim
-                ' A null Sequence_Number or Time_Stamp makes Convert throw; rows added before it
+                ' A null Sequence_Number makes Convert throw; rows added before it
                 ' stay in the list.
                 Dim intKey4 As Integer = Convert.ToInt32(objDR("Sequence_Number"))
                 objUPSCI = New UpdatePermitSCInformation(strKey1 & strKey2 & strKey3 & intKey4.ToString)
@@ -66,7 +66,11 @@ Public Class UpdatePermitSCInformations
                         .CompleteIndicator = Convert.ToBoolean(objDR("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(objDR("Task_ID")).Trim
-                    .TimeStamp = Convert.ToDateTime(objDR("Time_Stamp"))
+                    If IsDBNull(objDR("Time_Stamp")) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
+                    Else
+                        .TimeStamp = Convert.ToDateTime(objDR("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Me.Add(objUPSCI)
