@@ -84,7 +84,7 @@ Public Class StatusHeader
             ' The trimmed stored value is compared with Value, so stored "AB " and Value "AB"
             ' count as unchanged and the trailing space stays. VB treats Nothing as "" here, so
             ' setting Nothing on an empty field changes nothing.
-            If mstrStatusType.Trim <> Value Then
+            If Trim(mstrStatusType) <> Value Then
                 mstrStatusType = Value
                 If Not Loading Then
                     Validate("StatusType")
@@ -99,7 +99,7 @@ Public Class StatusHeader
             Return mstrPermitNumber
         End Get
         Set(ByVal Value As String)
-            If mstrPermitNumber.Trim <> Value Then
+            If Trim(mstrPermitNumber) <> Value Then
                 mstrPermitNumber = Value
                 If Not Loading Then
                     Validate("PermitNumber")
@@ -127,7 +127,7 @@ Public Class StatusHeader
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Validate("TaskID")

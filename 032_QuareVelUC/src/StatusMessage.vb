@@ -163,7 +163,7 @@ Public Class StatusMessage
             ' The stored value is trimmed before comparing, but the new one is not. With "AB "
             ' stored, setting "AB" is treated as unchanged and nothing is stored or validated.
             ' Setting "AB " is stored and validated.
-            If mstrStatusType.Trim <> Value Then
+            If mstrStatusType Is Nothing OrElse mstrStatusType.Trim <> Value Then
                 mstrStatusType = Value
                 If Not Me.Loading Then
                     Me.Validate("StatusType")
@@ -195,7 +195,7 @@ Public Class StatusMessage
             Return mstrConditionCode
         End Get
         Set(ByVal Value As String)
-            If mstrConditionCode.Trim <> Value Then
+            If mstrConditionCode Is Nothing OrElse mstrConditionCode.Trim <> Value Then
                 mstrConditionCode = Value
                 If Not Me.Loading Then
                     Me.Validate("ConditionCode")
@@ -211,7 +211,7 @@ Public Class StatusMessage
             Return mstrMessageDescription1
         End Get
         Set(ByVal Value As String)
-            If mstrMessageDescription1.Trim <> Value Then
+            If mstrMessageDescription1 Is Nothing OrElse mstrMessageDescription1.Trim <> Value Then
                 mstrMessageDescription1 = Value
                 If Not Me.Loading Then
                     Me.Validate("MessageDescription1")
@@ -228,7 +228,7 @@ Public Class StatusMessage
             Return mstrMessageDescription2
         End Get
         Set(ByVal Value As String)
-            If mstrMessageDescription2.Trim <> Value Then
+            If mstrMessageDescription2 Is Nothing OrElse mstrMessageDescription2.Trim <> Value Then
                 mstrMessageDescription2 = Value
                 If Not Me.Loading Then
                     Me.Validate("MessageDescription2")
@@ -262,7 +262,7 @@ Public Class StatusMessage
             Return mstrErrorTrace1
         End Get
         Set(ByVal Value As String)
-            If mstrErrorTrace1.Trim <> Value Then
+            If mstrErrorTrace1 Is Nothing OrElse mstrErrorTrace1.Trim <> Value Then
                 mstrErrorTrace1 = Value
                 If Not Me.Loading Then
                     Me.Validate("ErrorTrace1")
@@ -279,7 +279,7 @@ Public Class StatusMessage
             Return mstrErrorTrace2
         End Get
         Set(ByVal Value As String)
-            If mstrErrorTrace2.Trim <> Value Then
+            If mstrErrorTrace2 Is Nothing OrElse mstrErrorTrace2.Trim <> Value Then
                 mstrErrorTrace2 = Value
                 If Not Me.Loading Then
                     Me.Validate("ErrorTrace2")
@@ -295,7 +295,7 @@ Public Class StatusMessage
             Return mstrErrorTrace3
         End Get
         Set(ByVal Value As String)
-            If mstrErrorTrace3.Trim <> Value Then
+            If mstrErrorTrace3 Is Nothing OrElse mstrErrorTrace3.Trim <> Value Then
                 mstrErrorTrace3 = Value
                 If Not Me.Loading Then
                     Me.Validate("ErrorTrace3")
@@ -324,7 +324,7 @@ Public Class StatusMessage
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If mstrTaskID.Trim <> Value Then
+            If mstrTaskID Is Nothing OrElse mstrTaskID.Trim <> Value Then
                 mstrTaskID = Value
                 If Not Me.Loading Then
                     Me.Validate("TaskID")

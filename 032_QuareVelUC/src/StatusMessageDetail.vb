@@ -101,7 +101,7 @@ Public Class StatusMessageDetail
         Set(ByVal Value As String)
             ' The stored value is trimmed before comparing, so with "abc " stored, assigning "abc"
             ' is ignored. Validation runs only when the value changes.
-            If mstrErrorTrace.Trim <> Value Then
+            If Trim(mstrErrorTrace) <> Value Then
                 mstrErrorTrace = Value
                 If Not Loading Then Validate("ErrorTrace")
             End If
@@ -124,7 +124,7 @@ Public Class StatusMessageDetail
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If

@@ -168,7 +168,7 @@ Public Class Summary
             ' Only the stored value is trimmed for the comparison. Stored "KG " against incoming
             ' "KG" counts as unchanged, so nothing is assigned or validated and the trailing space
             ' stays.
-            If mstrTotalGrossWeightUOM.Trim <> Value Then
+            If Trim(mstrTotalGrossWeightUOM) <> Value Then
                 mstrTotalGrossWeightUOM = Value
                 If Not Loading Then Validate("TotalGrossWeightUOM")
             End If
@@ -322,7 +322,7 @@ Public Class Summary
         Set(ByVal Value As String)
             ' As with TotalGrossWeightUOM, a value equal to the stored one apart from its trailing
             ' spaces is not assigned or validated.
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If

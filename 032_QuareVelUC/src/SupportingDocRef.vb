@@ -119,7 +119,7 @@ Public Class SupportingDocRef : Inherits BusinessBase
             ' The stored value is trimmed but the new one is not. Stored "AB " and new "AB"
             ' therefore count as equal and nothing is assigned, while stored "AB" and new "AB " do
             ' assign.
-            If mstrDocumentID.Trim <> Value Then
+            If Trim(mstrDocumentID) <> Value Then
                 mstrDocumentID = Value
                 If Not Loading Then Validate("DocumentID")
             End If
@@ -134,7 +134,7 @@ Public Class SupportingDocRef : Inherits BusinessBase
         End Get
         Set(ByVal Value As String)
             ' Same trimmed comparison as DocumentID.
-            If mstrFileName.Trim <> Value Then
+            If Trim(mstrFileName) <> Value Then
                 mstrFileName = Value
                 If Not Loading Then Validate("FileName")
             End If
@@ -159,7 +159,7 @@ Public Class SupportingDocRef : Inherits BusinessBase
         End Get
         Set(ByVal Value As String)
             ' Same trimmed comparison as DocumentID.
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If
