@@ -309,7 +309,7 @@ Partial Public Class PermitDC
             ' OverflowException.
             recStructPermit.CAApprovalCondition(iCount).SequenceNumber = Convert.ToInt32(dr("Sequence_Number"))
             recStructPermit.CAApprovalCondition(iCount).TaskID = Convert.ToString(dr("Task_ID"))
-            recStructPermit.CAApprovalCondition(iCount).TimeStamp = Convert.ToDateTime(dr("Time_Stamp"))
+            recStructPermit.CAApprovalCondition(iCount).TimeStamp = If(IsDBNull(dr("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(dr("Time_Stamp")))
             recStructPermit.CAApprovalCondition(iCount).UserID = Convert.ToString(dr("User_ID"))
             iCount += 1
         Next
@@ -358,7 +358,7 @@ Partial Public Class PermitDC
 
             recStructPermit.REApprovalCondition(iCount).SequenceNumber = Convert.ToInt32(dr("Sequence_Number"))
             recStructPermit.REApprovalCondition(iCount).TaskID = Convert.ToString(dr("Task_ID"))
-            recStructPermit.REApprovalCondition(iCount).TimeStamp = Convert.ToDateTime(dr("Time_Stamp"))
+            recStructPermit.REApprovalCondition(iCount).TimeStamp = If(IsDBNull(dr("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(dr("Time_Stamp")))
             recStructPermit.REApprovalCondition(iCount).UserID = Convert.ToString(dr("User_ID"))
             iCount += 1
         Next
@@ -407,7 +407,7 @@ Partial Public Class PermitDC
 
             recStructPermit.SCApprovalCondition(iCount).SequenceNumber = Convert.ToInt32(dr("Sequence_Number"))
             recStructPermit.SCApprovalCondition(iCount).TaskID = Convert.ToString(dr("Task_ID"))
-            recStructPermit.SCApprovalCondition(iCount).TimeStamp = Convert.ToDateTime(dr("Time_Stamp"))
+            recStructPermit.SCApprovalCondition(iCount).TimeStamp = If(IsDBNull(dr("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(dr("Time_Stamp")))
             recStructPermit.SCApprovalCondition(iCount).UserID = Convert.ToString(dr("User_ID"))
             iCount += 1
         Next

@@ -191,9 +191,9 @@ Partial Public Class PermitDC
         For Each objRow As DataRow In objDataSet.Tables(0).Rows
             ' 4.0.0.0 (X2016.06.26)
             strctTransaction.CAApprovalCondition(intCount).AgencyCode = Convert.ToString(objRow.Item("Agency_Code"))
-            ' Complete_Indicator, Sequence_Number and Time_Stamp must be non-null in condition
-            ' rows, because Convert.ToBoolean, ToInt32 and ToDateTime throw on DBNull and nothing
-            ' here checks for it.
+            ' Complete_Indicator and Sequence_Number must be non-null in condition rows, because
+            ' Convert.ToBoolean and ToInt32 throw on DBNull and nothing here checks for it. A null
+            ' Time_Stamp becomes CalnoRixConstant.MinDate.
             strctTransaction.CAApprovalCondition(intCount).CompleteIndicator = Convert.ToBoolean(objRow.Item("Complete_Indicator"))
             strctTransaction.CAApprovalCondition(intCount).ConditionCodeDescription1 = Convert.ToString(objRow.Item("Condition_Code_Description_1"))
             strctTransaction.CAApprovalCondition(intCount).ConditionCodeDescription2 = Convert.ToString(objRow.Item("Condition_Code_Description_2"))
@@ -205,7 +205,7 @@ Partial Public Class PermitDC
             ' Sequence_Number must fit in an Int32.
             strctTransaction.CAApprovalCondition(intCount).SequenceNumber = Convert.ToInt32(objRow.Item("Sequence_Number"))
             strctTransaction.CAApprovalCondition(intCount).TaskID = Convert.ToString(objRow.Item("Task_ID"))
-            strctTransaction.CAApprovalCondition(intCount).TimeStamp = Convert.ToDateTime(objRow.Item("Time_Stamp"))
+            strctTransaction.CAApprovalCondition(intCount).TimeStamp = If(IsDBNull(objRow.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(objRow.Item("Time_Stamp")))
             strctTransaction.CAApprovalCondition(intCount).UserID = Convert.ToString(objRow.Item("User_ID"))
             ' intCount moves in step with the For Each, so the rows fill the array in the order
             ' LoadRecords returns them.
@@ -230,8 +230,8 @@ Partial Public Class PermitDC
         For Each objRow As DataRow In objDataSet.Tables(0).Rows
             ' 4.0.0.0 (X2016.06.26)
             strctTransaction.REApprovalCondition(intCount).AgencyCode = Convert.ToString(objRow.Item("Agency_Code"))
-            ' The same non-null rule applies to REF rows for Complete_Indicator, Sequence_Number
-            ' and Time_Stamp.
+            ' The same non-null rule applies to REF rows for Complete_Indicator and
+            ' Sequence_Number.
             strctTransaction.REApprovalCondition(intCount).CompleteIndicator = Convert.ToBoolean(objRow.Item("Complete_Indicator"))
             strctTransaction.REApprovalCondition(intCount).ConditionCodeDescription1 = Convert.ToString(objRow.Item("Condition_Code_Description_1"))
             strctTransaction.REApprovalCondition(intCount).ConditionCodeDescription2 = Convert.ToString(objRow.Item("Condition_Code_Description_2"))
@@ -242,7 +242,7 @@ Partial Public Class PermitDC
             strctTransaction.REApprovalCondition(intCount).JobNumber = Convert.ToString(objRow.Item("Job_Number"))
             strctTransaction.REApprovalCondition(intCount).SequenceNumber = Convert.ToInt32(objRow.Item("Sequence_Number"))
             strctTransaction.REApprovalCondition(intCount).TaskID = Convert.ToString(objRow.Item("Task_ID"))
-            strctTransaction.REApprovalCondition(intCount).TimeStamp = Convert.ToDateTime(objRow.Item("Time_Stamp"))
+            strctTransaction.REApprovalCondition(intCount).TimeStamp = If(IsDBNull(objRow.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(objRow.Item("Time_Stamp")))
             strctTransaction.REApprovalCondition(intCount).UserID = Convert.ToString(objRow.Item("User_ID"))
             intCount = intCount + 1
         Next
@@ -263,8 +263,8 @@ Partial Public Class PermitDC
         For Each objRow As DataRow In objDataSet.Tables(0).Rows
             ' 4.0.0.0 (X2016.06.26)
             strctTransaction.SCApprovalCondition(intCount).AgencyCode = Convert.ToString(objRow.Item("Agency_Code"))
-            ' The same non-null rule applies to SCA rows for Complete_Indicator, Sequence_Number
-            ' and Time_Stamp.
+            ' The same non-null rule applies to SCA rows for Complete_Indicator and
+            ' Sequence_Number.
             strctTransaction.SCApprovalCondition(intCount).CompleteIndicator = Convert.ToBoolean(objRow.Item("Complete_Indicator"))
             strctTransaction.SCApprovalCondition(intCount).ConditionCodeDescription1 = Convert.ToString(objRow.Item("Condition_Code_Description_1"))
             strctTransaction.SCApprovalCondition(intCount).ConditionCodeDescription2 = Convert.ToString(objRow.Item("Condition_Code_Description_2"))
@@ -275,7 +275,7 @@ Partial Public Class PermitDC
             strctTransaction.SCApprovalCondition(intCount).JobNumber = Convert.ToString(objRow.Item("Job_Number"))
             strctTransaction.SCApprovalCondition(intCount).SequenceNumber = Convert.ToInt32(objRow.Item("Sequence_Number"))
             strctTransaction.SCApprovalCondition(intCount).TaskID = Convert.ToString(objRow.Item("Task_ID"))
-            strctTransaction.SCApprovalCondition(intCount).TimeStamp = Convert.ToDateTime(objRow.Item("Time_Stamp"))
+            strctTransaction.SCApprovalCondition(intCount).TimeStamp = If(IsDBNull(objRow.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(objRow.Item("Time_Stamp")))
             strctTransaction.SCApprovalCondition(intCount).UserID = Convert.ToString(objRow.Item("User_ID"))
             intCount = intCount + 1
         Next

@@ -206,10 +206,10 @@ Partial Public Class PermitDC
             With dr
                 clsReturnStructure.CAApprovalCondition(iRecordCount).AgencyCode = Convert.ToString(.Item("Agency_Code"))
                 clsReturnStructure.CAApprovalCondition(iRecordCount).ConditionCode = Convert.ToString(.Item("Condition_Code"))
-                ' Convert.ToBoolean, ToInt32 and ToDateTime throw InvalidCastException on
-                ' DBNull. So Complete_Indicator, Sequence_Number and Time_Stamp must never be
-                ' null in condition rows, unlike the permit row above, where nulls are mapped
-                ' to defaults.
+                ' Convert.ToBoolean and ToInt32 throw InvalidCastException on DBNull. So
+                ' Complete_Indicator and Sequence_Number must never be null in condition rows,
+                ' unlike the permit row above, where nulls are mapped to defaults. A null
+                ' Time_Stamp becomes CalnoRixConstant.MinDate.
                 clsReturnStructure.CAApprovalCondition(iRecordCount).CompleteIndicator = Convert.ToBoolean(.Item("Complete_Indicator"))
                 clsReturnStructure.CAApprovalCondition(iRecordCount).ConditionCodeDescription1 = Convert.ToString(.Item("Condition_Code_Description_1"))
                 clsReturnStructure.CAApprovalCondition(iRecordCount).ConditionCodeDescription2 = Convert.ToString(.Item("Condition_Code_Description_2"))
@@ -223,7 +223,7 @@ Partial Public Class PermitDC
                 clsReturnStructure.CAApprovalCondition(iRecordCount).JobNumber = Convert.ToString(.Item("Job_Number"))
                 clsReturnStructure.CAApprovalCondition(iRecordCount).SequenceNumber = Convert.ToInt32(.Item("Sequence_Number"))
                 clsReturnStructure.CAApprovalCondition(iRecordCount).TaskID = Convert.ToString(.Item("Task_ID"))
-                clsReturnStructure.CAApprovalCondition(iRecordCount).TimeStamp = Convert.ToDateTime(.Item("Time_Stamp"))
+                clsReturnStructure.CAApprovalCondition(iRecordCount).TimeStamp = If(IsDBNull(.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(.Item("Time_Stamp")))
                 clsReturnStructure.CAApprovalCondition(iRecordCount).UserID = Convert.ToString(.Item("User_ID"))
             End With
 
@@ -257,7 +257,7 @@ Partial Public Class PermitDC
                 clsReturnStructure.REApprovalCondition(iRecordCount).JobNumber = Convert.ToString(.Item("Job_Number"))
                 clsReturnStructure.REApprovalCondition(iRecordCount).SequenceNumber = Convert.ToInt32(.Item("Sequence_Number"))
                 clsReturnStructure.REApprovalCondition(iRecordCount).TaskID = Convert.ToString(.Item("Task_ID"))
-                clsReturnStructure.REApprovalCondition(iRecordCount).TimeStamp = Convert.ToDateTime(.Item("Time_Stamp"))
+                clsReturnStructure.REApprovalCondition(iRecordCount).TimeStamp = If(IsDBNull(.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(.Item("Time_Stamp")))
                 clsReturnStructure.REApprovalCondition(iRecordCount).UserID = Convert.ToString(.Item("User_ID"))
             End With
 
@@ -291,7 +291,7 @@ Partial Public Class PermitDC
                 clsReturnStructure.SCApprovalCondition(iRecordCount).JobNumber = Convert.ToString(.Item("Job_Number"))
                 clsReturnStructure.SCApprovalCondition(iRecordCount).SequenceNumber = Convert.ToInt32(.Item("Sequence_Number"))
                 clsReturnStructure.SCApprovalCondition(iRecordCount).TaskID = Convert.ToString(.Item("Task_ID"))
-                clsReturnStructure.SCApprovalCondition(iRecordCount).TimeStamp = Convert.ToDateTime(.Item("Time_Stamp"))
+                clsReturnStructure.SCApprovalCondition(iRecordCount).TimeStamp = If(IsDBNull(.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(.Item("Time_Stamp")))
                 clsReturnStructure.SCApprovalCondition(iRecordCount).UserID = Convert.ToString(.Item("User_ID"))
             End With
 

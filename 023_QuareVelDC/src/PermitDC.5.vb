@@ -156,9 +156,9 @@ Partial Public Class PermitDC
         For Each dr As DataRow In ds.Tables(0).Rows
             newStruct.CAApprovalCondition(counter).AgencyCode = Convert.ToString(dr.Item("Agency_Code"))
             newStruct.CAApprovalCondition(counter).ConditionCode = Convert.ToString(dr.Item("Condition_Code"))
-            ' Complete_Indicator, Sequence_Number and Time_Stamp are converted without a null
-            ' check, so these columns must hold values; a DBNull there throws. The same holds in
-            ' all three loops.
+            ' Complete_Indicator and Sequence_Number are converted without a null check, so these
+            ' columns must hold values; a DBNull there throws. A null Time_Stamp becomes
+            ' CalnoRixConstant.MinDate. The same holds in all three loops.
             newStruct.CAApprovalCondition(counter).CompleteIndicator = Convert.ToBoolean(dr.Item("Complete_Indicator"))
             newStruct.CAApprovalCondition(counter).ConditionCodeDescription1 = Convert.ToString(dr.Item("Condition_Code_Description_1"))
             newStruct.CAApprovalCondition(counter).ConditionCodeDescription2 = Convert.ToString(dr.Item("Condition_Code_Description_2"))
@@ -172,7 +172,7 @@ Partial Public Class PermitDC
             newStruct.CAApprovalCondition(counter).JobNumber = Convert.ToString(dr.Item("Job_Number"))
             newStruct.CAApprovalCondition(counter).SequenceNumber = Convert.ToInt32(dr.Item("Sequence_Number"))
             newStruct.CAApprovalCondition(counter).TaskID = Convert.ToString(dr.Item("Task_ID"))
-            newStruct.CAApprovalCondition(counter).TimeStamp = Convert.ToDateTime(dr.Item("Time_Stamp"))
+            newStruct.CAApprovalCondition(counter).TimeStamp = If(IsDBNull(dr.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(dr.Item("Time_Stamp")))
             newStruct.CAApprovalCondition(counter).UserID = Convert.ToString(dr.Item("User_ID"))
             ' counter is the array index for the current row and must step once per row to stay in
             ' line with the ReDim size.
@@ -203,7 +203,7 @@ Partial Public Class PermitDC
             newStruct.REApprovalCondition(counter).JobNumber = Convert.ToString(dr.Item("Job_Number"))
             newStruct.REApprovalCondition(counter).SequenceNumber = Convert.ToInt32(dr.Item("Sequence_Number"))
             newStruct.REApprovalCondition(counter).TaskID = Convert.ToString(dr.Item("Task_ID"))
-            newStruct.REApprovalCondition(counter).TimeStamp = Convert.ToDateTime(dr.Item("Time_Stamp"))
+            newStruct.REApprovalCondition(counter).TimeStamp = If(IsDBNull(dr.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(dr.Item("Time_Stamp")))
             newStruct.REApprovalCondition(counter).UserID = Convert.ToString(dr.Item("User_ID"))
             counter += 1
         Next
@@ -232,7 +232,7 @@ Partial Public Class PermitDC
             newStruct.SCApprovalCondition(counter).JobNumber = Convert.ToString(dr.Item("Job_Number"))
             newStruct.SCApprovalCondition(counter).SequenceNumber = Convert.ToInt32(dr.Item("Sequence_Number"))
             newStruct.SCApprovalCondition(counter).TaskID = Convert.ToString(dr.Item("Task_ID"))
-            newStruct.SCApprovalCondition(counter).TimeStamp = Convert.ToDateTime(dr.Item("Time_Stamp"))
+            newStruct.SCApprovalCondition(counter).TimeStamp = If(IsDBNull(dr.Item("Time_Stamp")), CalnoRixConstant.MinDate, Convert.ToDateTime(dr.Item("Time_Stamp")))
             newStruct.SCApprovalCondition(counter).UserID = Convert.ToString(dr.Item("User_ID"))
             counter += 1
         Next

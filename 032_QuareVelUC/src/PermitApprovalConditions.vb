@@ -92,9 +92,13 @@ Public Class PermitApprovalConditions
                         .CompleteIndicator = Convert.ToBoolean(drPermitApprovalCondition.Item("Complete_Indicator"))
                     End If
                     .TaskID = Convert.ToString(drPermitApprovalCondition.Item("Task_ID")).Trim
-                    ' A null Time_Stamp makes Convert.ToDateTime throw and stops the load, and the
-                    ' rows already added stay in the list.
-                    .TimeStamp = Convert.ToDateTime(drPermitApprovalCondition.Item("Time_Stamp"))
+                    ' A null Time_Stamp becomes CalnoRixConstant.MinDate, as in the manager,
+                    ' because Convert.ToDateTime would throw on DBNull.
+                    If (IsDBNull(drPermitApprovalCondition.Item("Time_Stamp"))) Then
+                        .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate()
+                    Else
+                        .TimeStamp = Convert.ToDateTime(drPermitApprovalCondition.Item("Time_Stamp"))
+                    End If
                     .Loading = False
                 End With
                 Me.Add(objPermitApprovalCondition)
