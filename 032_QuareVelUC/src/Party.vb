@@ -311,7 +311,7 @@ Public Class Party
       ' that equals the trimmed stored text is ignored, and the untrimmed stored text is kept.
       ' CountrySubentityCode, CountrySubentity, PostalZone, CountryCode and TaskID follow the
       ' same rule.
-      If mstrCityName.Trim <> Value Then
+      If Trim(mstrCityName) <> Value Then
         mstrCityName = Value
         If Not Loading Then
           Validate("CityName")
@@ -326,7 +326,7 @@ Public Class Party
       CountrySubentityCode = mstrCountrySubentityCode
     End Get
     Set(ByVal Value As String)
-      If mstrCountrySubentityCode.Trim <> Value Then
+      If Trim(mstrCountrySubentityCode) <> Value Then
         mstrCountrySubentityCode = Value
         If Not Loading Then
           Validate("CountrySubentityCode")
@@ -341,7 +341,7 @@ Public Class Party
       CountrySubentity = mstrCountrySubentity
     End Get
     Set(ByVal Value As String)
-      If mstrCountrySubentity.Trim <> Value Then
+      If Trim(mstrCountrySubentity) <> Value Then
         mstrCountrySubentity = Value
         If Not Loading Then
           Validate("CountrySubentity")
@@ -356,7 +356,7 @@ Public Class Party
       PostalZone = mstrPostalZone
     End Get
     Set(ByVal Value As String)
-      If mstrPostalZone.Trim <> Value Then
+      If Trim(mstrPostalZone) <> Value Then
         mstrPostalZone = Value
         If Not Loading Then
           Validate("PostalZone")
@@ -371,7 +371,7 @@ Public Class Party
       CountryCode = mstrCountryCode
     End Get
     Set(ByVal Value As String)
-      If mstrCountryCode.Trim <> Value Then
+      If Trim(mstrCountryCode) <> Value Then
         mstrCountryCode = Value
         If Not Loading Then
           Validate("CountryCode")
@@ -399,7 +399,7 @@ Public Class Party
       TaskID = mstrTaskID
     End Get
     Set(ByVal Value As String)
-      If mstrTaskID.Trim <> Value Then
+      If Trim(mstrTaskID) <> Value Then
         mstrTaskID = Value
         If Not Loading Then
           Validate("TaskID")

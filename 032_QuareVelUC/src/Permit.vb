@@ -244,7 +244,7 @@ Public Class Permit
         Set(ByVal Value As String)
             ' The stored value is trimmed before the comparison but the incoming one is not. A
             ' stored "T1  " set to "T1" is left unchanged and is not revalidated.
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If

@@ -86,7 +86,7 @@ Public Class Refund
         Set(ByVal Value As String)
             ' The check compares the trimmed stored value with the new one. Stored "AB  " followed
             ' by setting "AB" changes nothing and skips validation, so the trailing spaces stay.
-            If Not mstrRefundReferenceNumber.Trim = Value Then
+            If Not Trim(mstrRefundReferenceNumber) = Value Then
                 mstrRefundReferenceNumber = Value
                 If Not Loading Then
                     Validate("RefundReferenceNumber")
@@ -102,7 +102,7 @@ Public Class Refund
             Return mstrReasonCode
         End Get
         Set(ByVal Value As String)
-            If Not mstrReasonCode.Trim = Value Then
+            If Not Trim(mstrReasonCode) = Value Then
                 mstrReasonCode = Value
                 If Not Loading Then
                     Validate("ReasonCode")
@@ -118,7 +118,7 @@ Public Class Refund
             Return mstrReason1
         End Get
         Set(ByVal Value As String)
-            If Not mstrReason1.Trim = Value Then
+            If Not Trim(mstrReason1) = Value Then
                 mstrReason1 = Value
                 If Not Loading Then
                     Validate("Reason1")
@@ -134,7 +134,7 @@ Public Class Refund
             Return mstrReason2
         End Get
         Set(ByVal Value As String)
-            If Not mstrReason2.Trim = Value Then
+            If Not Trim(mstrReason2) = Value Then
                 mstrReason2 = Value
                 If Not Loading Then
                     Validate("Reason2")
@@ -150,7 +150,7 @@ Public Class Refund
             Return mstrReason3
         End Get
         Set(ByVal Value As String)
-            If Not mstrReason3.Trim = Value Then
+            If Not Trim(mstrReason3) = Value Then
                 mstrReason3 = Value
                 If Not Loading Then
                     Validate("Reason3")
@@ -166,7 +166,7 @@ Public Class Refund
             Return mstrReason4
         End Get
         Set(ByVal Value As String)
-            If Not mstrReason4.Trim = Value Then
+            If Not Trim(mstrReason4) = Value Then
                 mstrReason4 = Value
                 If Not Loading Then
                     Validate("Reason4")
@@ -193,7 +193,7 @@ Public Class Refund
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If Not mstrTaskID.Trim = Value Then
+            If Not Trim(mstrTaskID) = Value Then
                 mstrTaskID = Value
                 If Not Loading Then
                     Validate("TaskID")
