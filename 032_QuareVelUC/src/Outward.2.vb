@@ -77,6 +77,11 @@ Partial Public Class Outward
             mobjHeader.ApplicationType = msOutward.Header.ApplicationType
             mobjHeader.DeclarationIndicator = msOutward.Header.DeclarationIndicator
             mobjHeader.PreviousPermitNumber = msOutward.Header.PreviousPermitNumber
+            mobjHeader.CertificateAdditionalInformation1 = msOutward.Header.CertificateAdditionalInformation1
+            mobjHeader.CertificateAdditionalInformation2 = msOutward.Header.CertificateAdditionalInformation2
+            mobjHeader.CertificateAdditionalInformation3 = msOutward.Header.CertificateAdditionalInformation3
+            mobjHeader.CertificateAdditionalInformation4 = msOutward.Header.CertificateAdditionalInformation4
+            mobjHeader.CertificateAdditionalInformation5 = msOutward.Header.CertificateAdditionalInformation5
             mobjHeader.AdditionalRecipientID1 = msOutward.Header.AdditionalRecipientID1
             mobjHeader.AdditionalRecipientID2 = msOutward.Header.AdditionalRecipientID2
             mobjHeader.AdditionalRecipientID3 = msOutward.Header.AdditionalRecipientID3
