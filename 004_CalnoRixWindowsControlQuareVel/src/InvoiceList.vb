@@ -94,7 +94,7 @@ Public Class InvoiceList
     ''' Every invoice needs its number and date when the form asks for them.
     ''' </summary>
     Public Function Check_BKTInvoiceList() As Boolean
-        Return Any_Invoice(Function(objInvoice) Len(Trim(objInvoice.InvoiceNumber)) = 0 OrElse Len(Trim(objInvoice.InvoiceDateText)) = 0)
+        Return Any_Invoice(Function(objInvoice) Len(Trim(objInvoice.InvoiceNumber)) = 0 OrElse objInvoice.InvoiceDate = CalnoRix.Utilities.CalnoRixConstant.MinDate)
     End Function
 
     Public Function Check_InvoiceList() As Boolean
