@@ -405,7 +405,7 @@ Partial Public Class frmCOO_CCPExplorer
         Dim rowIndex As Integer = 0
         Dim colIndex As Integer = 0
         Dim found As Boolean = False
-        Dim r1 As Integer = 0
+        Dim r1 As Integer = -1
 
 
         mTotRowCount = 0
@@ -507,18 +507,18 @@ Partial Public Class frmCOO_CCPExplorer
 
         Try
 
-            ' IntCounter walks FoundIndex from slot 0. Moving the binding source position moves
+            ' IntCounter walks FoundIndex from slot 1. Moving the binding source position moves
             ' the grid's current row.
+            IntCounter = IntCounter + 1
             Dim r As Integer = FoundIndex(Me.IntCounter)
 
             mbsCCP.Position = r
-            IntCounter = IntCounter + 1
             mTotRowCount = mTotRowCount - 1
 
             ' Once every counted match has been visited, the walk restarts from the first slot.
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
 
         Catch ex As Exception

@@ -443,7 +443,7 @@ Partial Public Class frmINP_CCPExplorer
     Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim row_cnt As Integer = 0
         Dim IsFound As Boolean = False
-        Dim prevRow As Integer = 0
+        Dim prevRow As Integer = -1
 
         '*** init 
         mTotRowCount = 0
@@ -537,17 +537,17 @@ Partial Public Class frmINP_CCPExplorer
 
             ' FoundIndex holds grid row indexes, and this uses one as a binding-source position,
             ' so the grid and mbsCCP must list rows in the same order.
+            IntCounter += 1
             RowLoc = FoundIndex(IntCounter)
             mbsCCP.Position = RowLoc
-            IntCounter += 1
 
-            ' Counts presses down from the match total; at zero the walk restarts at index 0 with
-            ' the count set to rowIndex + 1. With 3 matches, rowIndex is 3, so the next round
-            ' covers indices 0 to 3.
+            ' Counts presses down from the match total; at zero the walk restarts at index 1 with
+            ' the count set to rowIndex. With 3 matches, rowIndex is 3, so the next round
+            ' covers indices 1 to 3.
             mTotRowCount -= 1
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
         Catch ex As Exception
 

@@ -221,7 +221,7 @@ Partial Public Class frmIPT_CCPExplorer
         Dim i As Integer = 0
         Dim J As Integer = 0
         Dim bolFound As Boolean = False
-        Dim k As Integer = 0
+        Dim k As Integer = -1
         mTotRowCount = 0
 
         Try
@@ -322,14 +322,14 @@ Partial Public Class frmIPT_CCPExplorer
 
             ' FoundIndex is read from IntCounter while mTotRowCount counts the matches still to
             ' visit. With 3 matching rows rowIndex is 3, so after three clicks the count hits 0,
-            ' IntCounter returns to 0 and mTotRowCount becomes 4, covering slots 0 to 3.
+            ' IntCounter returns to 0 and mTotRowCount becomes 3, covering slots 1 to 3.
+            IntCounter += 1
             Dim z As Integer = FoundIndex(IntCounter)
 
             mbsCCP.Position = z
 
-            IntCounter += 1
             mTotRowCount = mTotRowCount - 1
-            If mTotRowCount = 0 Then IntCounter = 0 : mTotRowCount = rowIndex + 1
+            If mTotRowCount = 0 Then IntCounter = 0 : mTotRowCount = rowIndex
 
         Catch ex As Exception
 

@@ -466,7 +466,7 @@ Partial Public Class frmOUT_CCPExplorer
         Dim intRowCounter As Integer = 0
         Dim intColCounter As Integer = 0
         Dim IsFoundTextBox As Boolean = False
-        Dim intOldRowIndex As Integer = 0
+        Dim intOldRowIndex As Integer = -1
 
         ' The match count is rebuilt on every search.
         mTotRowCount = 0
@@ -573,19 +573,19 @@ Partial Public Class frmOUT_CCPExplorer
         Try
             ' Walks the stored match rows one per click by moving the binding source, which moves
             ' the bound grid's current row.
+            IntCounter += 1
             Dim rowIndexSelect As Integer = FoundIndex(IntCounter)
 
             mbsCCP.Position = rowIndexSelect
 
-            IntCounter += 1
             mTotRowCount = mTotRowCount - 1
 
             ' Wraps around once the remaining count reaches zero. With three matches, rowIndex is
-            ' 3 and slots 1 to 3 are filled. After three clicks the counter returns to slot 0 and
-            ' the count becomes 4, so the next cycle also visits slot 0.
+            ' 3 and slots 1 to 3 are filled. After three clicks the counter returns to 0 and the
+            ' count becomes 3, so the next cycle visits slots 1 to 3 again.
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
 
         Catch ex As Exception

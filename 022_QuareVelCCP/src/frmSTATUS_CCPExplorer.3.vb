@@ -243,7 +243,7 @@ Partial Public Class frmSTATUS_CCPExplorer
         Dim blnJustFound As Boolean = False
         mTotRowCount = 0
 
-        Dim intSelectedRow As Integer = 0
+        Dim intSelectedRow As Integer = -1
         Try
             ' Empty search text reports not found and reloads the list.
             If Len(Me.tspFind.Text.ToString()) > 0 Then
@@ -329,23 +329,21 @@ SkipNullValues:
     Private Sub btnFindNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
             Dim mintRowNumber As Integer = 0
-            ' Slot 0 is never written by the search, so the first click after a search goes to
-            ' position 0. Example: matches in rows 3 and 7 give FoundIndex 0, 3, 7 and a count of
-            ' 2; clicks go to 0, then 3, then wrap to 0, 3, 7, and repeat.
+            ' Slot 0 is never written by the search, so the walk reads slots 1 to rowIndex.
+            ' Example: matches in rows 3 and 7 give FoundIndex 0, 3, 7 and a count of 2; clicks
+            ' go to 3, then 7, then wrap to 3, 7, and repeat.
+            IntCounter += 1
             mintRowNumber = FoundIndex(IntCounter)
 
             ' Position indexes the binding source, and moving it also moves the grid's current
             ' row.
             mbsCCP.Position = mintRowNumber
-            IntCounter += 1
 
             'Lable counter to chech all records found already
             mTotRowCount -= 1
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                ' After the first lap the cycle also includes slot 0, so its length is rowIndex +
-                ' 1 (3 in the example above).
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
         Catch ex As Exception
             'No database error messages show

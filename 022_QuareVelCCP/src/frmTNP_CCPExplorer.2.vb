@@ -461,7 +461,7 @@ Partial Public Class frmTNP_CCPExplorer
         Dim j As Integer = 0
         Dim bolFound As Boolean = False
         mTotRowCount = 0
-        Dim lngPrevRow As Integer = 0
+        Dim lngPrevRow As Integer = -1
 
         Try
 
@@ -551,18 +551,18 @@ Partial Public Class frmTNP_CCPExplorer
     ''' </summary>
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
-            ' Slots are visited from IntCounter onward. An index past the array end raises an
+            ' Slots are visited from IntCounter + 1 onward. An index past the array end raises an
             ' exception that the empty Catch swallows.
+            IntCounter = IntCounter + 1
             Dim RowIndex1 As Integer = FoundIndex(IntCounter)
             mbsCCP.Position = RowIndex1
-            IntCounter = IntCounter + 1
             mTotRowCount = mTotRowCount - 1
 
-            ' When the remaining count reaches zero the walk wraps to slot 0 and the count becomes
-            ' rowIndex + 1. With 3 rows recorded that is 4 clicks per cycle.
+            ' When the remaining count reaches zero the walk wraps back to slot 1 and the count
+            ' becomes rowIndex. With 3 rows recorded that is 3 clicks per cycle.
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
         Catch excErr As Exception
         End Try

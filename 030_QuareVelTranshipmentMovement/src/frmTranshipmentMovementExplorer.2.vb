@@ -473,7 +473,7 @@ Partial Public Class frmTranshipmentMovementExplorer
         Dim intRowCtr As Integer = 0
         Dim intCtr As Integer = 0
         Dim bFound As Boolean = False
-        Dim intLastFoundRow As Integer = 0
+        Dim intLastFoundRow As Integer = -1
         mTotRowCount = 0
         Try
             ' The upper bound equals the row count, one slot more than the rows, because matches
@@ -555,15 +555,15 @@ Partial Public Class frmTranshipmentMovementExplorer
     Private Sub btnFindNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
 
+            IntCounter += 1
             Dim intIndex As Integer = FoundIndex(IntCounter)
             mbsTranshipmentMovements.Position = intIndex
-            IntCounter += 1
             mTotRowCount = mTotRowCount - 1
             ' After the last remaining match the counter wraps to the start and the remaining
             ' count is reset for another pass.
             If mTotRowCount = 0 Then
                 IntCounter = 0
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
 
         Catch ex As Exception

@@ -476,7 +476,7 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
         Dim bolIsFound As Boolean = False
 
         mTotRowCount = 0
-        Dim intLastFoundRow As Integer = 0
+        Dim intLastFoundRow As Integer = -1
 
         Try
             ' ReDim takes an upper bound, so this gives Rows.Count + 1 slots. Matches are stored
@@ -558,16 +558,16 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
     ''' </summary>
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
+            IntCounter = IntCounter + 1
             Dim index As Integer = FoundIndex(IntCounter)
             mbsTranshipmentMovements.Position = index
 
-            IntCounter = IntCounter + 1
             mTotRowCount = mTotRowCount - 1
 
             If mTotRowCount = 0 Then
                 IntCounter = 0
 
-                mTotRowCount = rowIndex + 1
+                mTotRowCount = rowIndex
             End If
         Catch ex As Exception
 
