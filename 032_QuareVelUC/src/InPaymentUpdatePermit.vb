@@ -965,15 +965,15 @@ Public Class InPaymentUpdatePermit
         mobjPermit = New Permit
     End Sub
     ''' <summary>
-    ''' Each child part is keyed by job number, CR number and user ID joined with no separator:
-    ''' "J1", "C2" and "U3" give "J1C2U3". The JobNumber rule starts marked broken.
+    ''' Each child part is keyed by job number, CR number and user ID. The JobNumber rule starts
+    ''' marked broken.
     ''' </summary>
     Public Sub New(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String)
         mobjRules = New TradEConnectUC.BrokenRules
         mobjInPayment = New InPayment(strJobNumber, strCRNumber, strUserID)
-        mobjUpdate = New Update(strJobNumber & strCRNumber & strUserID)
-        mobjRefund = New Refund(strJobNumber & strCRNumber & strUserID)
-        mobjPermit = New Permit(strJobNumber & strCRNumber & strUserID)
+        mobjUpdate = New Update(strJobNumber, strCRNumber, strUserID, True)
+        mobjRefund = New Refund(strJobNumber, strCRNumber, strUserID, True)
+        mobjPermit = New Permit(strJobNumber, strCRNumber, strUserID)
         mobjRules.BrokenRule("JobNumber", True)
     End Sub
     ''' <summary>
@@ -982,9 +982,9 @@ Public Class InPaymentUpdatePermit
     Public Sub New(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String)
         mobjRules = New TradEConnectUC.BrokenRules
         mobjInPayment = New InPayment(strJobNumber, strCRNumber, strUserID, strMessageType)
-        mobjUpdate = New Update(strJobNumber & strCRNumber & strUserID)
-        mobjRefund = New Refund(strJobNumber & strCRNumber & strUserID)
-        mobjPermit = New Permit(strJobNumber & strCRNumber & strUserID)
+        mobjUpdate = New Update(strJobNumber, strCRNumber, strUserID, True)
+        mobjRefund = New Refund(strJobNumber, strCRNumber, strUserID, True)
+        mobjPermit = New Permit(strJobNumber, strCRNumber, strUserID)
         mobjRules.BrokenRule("JobNumber", True)
     End Sub
 
