@@ -505,13 +505,12 @@ Partial Public Class InNonPayment
                 Dim objItemDescriptions As ItemDescription = Nothing
                 If msInNonPayment.Items(i).ItemDescriptions IsNot Nothing Then
                     For ii = 0 To msInNonPayment.Items(i).ItemDescriptions.Length - 1
-                        ' Copying stops at the first description whose Description1 is empty, so
-                        ' any later descriptions are dropped even if they hold text. Calling
-                        ' Length on a Description1 of Nothing throws, so stored descriptions must
-                        ' have Description1 set.
-                        If msInNonPayment.Items(i).ItemDescriptions.Length = 0 OrElse msInNonPayment.Items(i).ItemDescriptions(ii).Description1.Length = 0 Then
+                        ' A description whose Description1 is Nothing or empty is skipped, and
+                        ' any later descriptions are still loaded.
+                        If msInNonPayment.Items(i).ItemDescriptions.Length = 0 Then
                             Exit For
                         End If
+                        If String.IsNullOrEmpty(msInNonPayment.Items(i).ItemDescriptions(ii).Description1) Then Continue For
                         objItemDescriptions = New ItemDescription()
                         objItemDescriptions.JobNumber = msInNonPayment.Items(i).ItemDescriptions(ii).JobNumber
                         objItemDescriptions.CRNumber = msInNonPayment.Items(i).ItemDescriptions(ii).CRNumber

@@ -650,15 +650,12 @@ Partial Public Class InNonPayment
 
                     For j = 0 To msInNonPayment.Items(i).ItemDescriptions.Length - 1
 
-                        ' Copying stops at the first description whose Description1 is empty. Any
-                        ' descriptions after it are dropped, even if they hold text, so a
-                        ' non-empty Description1 is what marks a description as present.
-                        ' Description1 must not be Nothing here, because its Length is read.
-                        ' OrElse means that Length is read only when the array itself has entries.
-                        If msInNonPayment.Items(i).ItemDescriptions.Length = 0 OrElse _
-                            msInNonPayment.Items(i).ItemDescriptions(j).Description1.Length = 0 Then
+                        ' A description whose Description1 is Nothing or empty is skipped. The
+                        ' descriptions after it are still loaded.
+                        If msInNonPayment.Items(i).ItemDescriptions.Length = 0 Then
                             Exit For
                         End If
+                        If String.IsNullOrEmpty(msInNonPayment.Items(i).ItemDescriptions(j).Description1) Then Continue For
 
                         objItemDescription = New ItemDescription()
                         objItemDescription.JobNumber = msInNonPayment.Items(i).ItemDescriptions(j).JobNumber

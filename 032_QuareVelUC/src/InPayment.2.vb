@@ -524,10 +524,9 @@ Partial Public Class InPayment
                 If msInPayment.Items(intCounter).ItemDescriptions IsNot Nothing Then
                     For intCounterB = 0 To msInPayment.Items(intCounter).ItemDescriptions.Length - 1
                         If msInPayment.Items(intCounter).ItemDescriptions.Length = 0 Then Exit For
-                        ' Copying stops at the first description whose Description1 is empty. Any
-                        ' later descriptions of the same item are not loaded, even if they are
-                        ' filled. Description1 must not be Nothing, since its Length is read.
-                        If msInPayment.Items(intCounter).ItemDescriptions(intCounterB).Description1.Length = 0 Then Exit For
+                        ' A description whose Description1 is Nothing or empty is skipped. Any
+                        ' later descriptions of the same item are still loaded.
+                        If String.IsNullOrEmpty(msInPayment.Items(intCounter).ItemDescriptions(intCounterB).Description1) Then Continue For
                         objItemDescription = New ItemDescription
                         objItemDescription.JobNumber = _
                                 msInPayment.Items(intCounter).ItemDescriptions(intCounterB).JobNumber
@@ -580,7 +579,7 @@ Partial Public Class InPayment
                                 objItemDescription.Description3 & _
                                 objItemDescription.Description4 & _
                                 objItemDescription.Description5
-                        ' Descriptions are attached in array order, up to the first one with an
+                        ' Descriptions are attached in array order, skipping those with an
                         ' empty Description1.
                         objItem.ItemDescriptions.Add(objItemDescription)
                         objItemDescription = Nothing

@@ -477,12 +477,10 @@ Partial Public Class InPayment
                 oItem.ItemDescriptions.Clear()
                 If msInPayment.Items(i).ItemDescriptions IsNot Nothing Then
                     For j As Integer = 0 To msInPayment.Items(i).ItemDescriptions.Length - 1
-                        ' Copying stops at the first description whose Description1 is empty. That
-                        ' entry and every entry after it are dropped, even if later ones hold
-                        ' text. Description1 is read through .Length, so a Nothing there throws
-                        ' NullReferenceException instead of ending the loop.
-                        If (msInPayment.Items(i).ItemDescriptions.Length = 0) OrElse
-                           (msInPayment.Items(i).ItemDescriptions(j).Description1.Length = 0) Then Exit For
+                        ' A description whose Description1 is Nothing or empty is skipped. The
+                        ' entries after it are still loaded.
+                        If (msInPayment.Items(i).ItemDescriptions.Length = 0) Then Exit For
+                        If String.IsNullOrEmpty(msInPayment.Items(i).ItemDescriptions(j).Description1) Then Continue For
                         Dim oItemDescription As New ItemDescription
                         oItemDescription.JobNumber = msInPayment.Items(i).ItemDescriptions(j).JobNumber
                         oItemDescription.CRNumber = msInPayment.Items(i).ItemDescriptions(j).CRNumber

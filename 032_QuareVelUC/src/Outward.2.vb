@@ -534,16 +534,14 @@ Partial Public Class Outward
                 objItem.OtherTaxRefundAmount = msOutward.Items(f).OtherTaxRefundAmount
 
                 ' Clear runs on a fresh Item, so this list ends with only the descriptions this
-                ' message carries, up to the first empty Description1.
+                ' message carries, except those with an empty Description1.
                 objItem.ItemDescriptions.Clear()
                 If Not msOutward.Items(f).ItemDescriptions Is Nothing Then
                     For i = 0 To msOutward.Items(f).ItemDescriptions.Length - 1
-                        ' The first description whose Description1 is empty ends the loop. That
-                        ' entry and every description after it for this item are left out, not
-                        ' only the empty one. The check reads Description1.Length, so each entry
-                        ' reached must carry a Description1 string.
-                        If msOutward.Items(f).ItemDescriptions.Length = 0 OrElse _
-                           msOutward.Items(f).ItemDescriptions(i).Description1.Length = 0 Then Exit For
+                        ' A description whose Description1 is Nothing or empty is left out. The
+                        ' descriptions after it for this item are still loaded.
+                        If msOutward.Items(f).ItemDescriptions.Length = 0 Then Exit For
+                        If String.IsNullOrEmpty(msOutward.Items(f).ItemDescriptions(i).Description1) Then Continue For
 
                         objItemDescription = New ItemDescription
                         objItemDescription.JobNumber = msOutward.Items(f).ItemDescriptions(i).JobNumber

@@ -500,13 +500,12 @@ Partial Public Class Outward
 
                 If Not msOutward.Items(lngCtr).ItemDescriptions Is Nothing Then
                     For lngCtr2 = 0 To msOutward.Items(lngCtr).ItemDescriptions.Length - 1
-                        ' The loop stops at the first description whose Description1 is empty, so
-                        ' that description and every one after it are dropped, not just skipped.
-                        ' Description1 must not be Nothing for any description the loop reaches,
-                        ' because .Length is read on it directly.
-                        If msOutward.Items(lngCtr).ItemDescriptions.Length = 0 OrElse msOutward.Items(lngCtr).ItemDescriptions(lngCtr2).Description1.Length = 0 Then
+                        ' A description whose Description1 is Nothing or empty is skipped; the
+                        ' ones after it are still loaded.
+                        If msOutward.Items(lngCtr).ItemDescriptions.Length = 0 Then
                             Exit For
                         End If
+                        If String.IsNullOrEmpty(msOutward.Items(lngCtr).ItemDescriptions(lngCtr2).Description1) Then Continue For
                         objItemDesc = New ItemDescription
                         objItemDesc.JobNumber = msOutward.Items(lngCtr).ItemDescriptions(lngCtr2).JobNumber
                         objItemDesc.CRNumber = msOutward.Items(lngCtr).ItemDescriptions(lngCtr2).CRNumber

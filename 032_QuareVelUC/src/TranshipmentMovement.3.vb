@@ -512,11 +512,9 @@ Partial Public Class TranshipmentMovement
                     Dim liDescCount As Integer
                     For liDescCount = 0 To msTranshipmentMovement.Items(liCntr).ItemDescriptions.Length - 1
                         If msTranshipmentMovement.Items(liCntr).ItemDescriptions.Length = 0 Then Exit For
-                        ' An entry whose Description1 is empty ends the whole loop, so that entry
-                        ' and every later description of this item are not loaded, even when later
-                        ' ones have text. Description1 must not be Nothing here, or reading its
-                        ' Length throws a NullReferenceException before the check can act.
-                        If msTranshipmentMovement.Items(liCntr).ItemDescriptions(liDescCount).Description1.Length = 0 Then Exit For
+                        ' An entry whose Description1 is Nothing or empty is skipped, and the
+                        ' later descriptions of this item are still loaded.
+                        If String.IsNullOrEmpty(msTranshipmentMovement.Items(liCntr).ItemDescriptions(liDescCount).Description1) Then Continue For
 
                         Dim loDescObj As New ItemDescription
 
