@@ -137,11 +137,11 @@ Public Class ErrorMessageMgr
                     ' The key joins the three trimmed values with no separator. For example, job
                     ' "J1", reference "CR9" and user "U2" give "J1CR9U2".
                     .Key = Convert.ToString(dtrRow("Job_Number")).Trim + Convert.ToString(dtrRow("CR_Number")).Trim + Convert.ToString(dtrRow("User_ID")).Trim
-                    ' Only the first status entry is filled from the row.
-                    .StatusMessage(0).JobNumber = Convert.ToString(dtrRow("Job_Number")).Trim
-                    .StatusMessage(0).CRNumber = Convert.ToString(dtrRow("CR_Number")).Trim
-                    .StatusMessage(0).UserID = Convert.ToString(dtrRow("User_ID")).Trim
-                    .StatusMessage(0).StatusType = Convert.ToString(dtrRow("Status_Type")).Trim
+                    ' The row is a header row, so it fills the header's keys.
+                    .Header.JobNumber = Convert.ToString(dtrRow("Job_Number")).Trim
+                    .Header.CRNumber = Convert.ToString(dtrRow("CR_Number")).Trim
+                    .Header.UserID = Convert.ToString(dtrRow("User_ID")).Trim
+                    .Header.MessageType = Convert.ToString(dtrRow("Message_Type")).Trim
                     .Loading = False
                 End With
 
@@ -187,10 +187,10 @@ Public Class ErrorMessageMgr
                 With objErrorMessage
                     .Loading = True
                     .Key = Convert.ToString(dtrRow("Job_Number")).Trim + Convert.ToString(dtrRow("CR_Number")).Trim + Convert.ToString(dtrRow("User_ID")).Trim
-                    .StatusMessage(0).JobNumber = Convert.ToString(dtrRow("Job_Number")).Trim
-                    .StatusMessage(0).CRNumber = Convert.ToString(dtrRow("CR_Number")).Trim
-                    .StatusMessage(0).UserID = Convert.ToString(dtrRow("User_ID")).Trim
-                    .StatusMessage(0).StatusType = Convert.ToString(dtrRow("Status_Type")).Trim
+                    .Header.JobNumber = Convert.ToString(dtrRow("Job_Number")).Trim
+                    .Header.CRNumber = Convert.ToString(dtrRow("CR_Number")).Trim
+                    .Header.UserID = Convert.ToString(dtrRow("User_ID")).Trim
+                    .Header.MessageType = Convert.ToString(dtrRow("Message_Type")).Trim
                     .Loading = False
                 End With
 
