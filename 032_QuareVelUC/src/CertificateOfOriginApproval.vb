@@ -1264,25 +1264,27 @@ Public Class CertificateOfOriginApproval
 
     ''' <summary>
     ''' Writes the message type through a freshly loaded copy of the certificate, found by this
-    ''' certificate's job number, CR number, user ID and message type. Any exception in that path,
-    ''' including a failed load, is caught and replaced by a full Save of the in-memory certificate.
+    ''' certificate's job number, CR number, user ID and message type. A failed load is caught and
+    ''' replaced by a full Save of the in-memory certificate; a failed update reaches the caller.
     ''' The permit's Update runs afterwards in either case and sits outside the Try, so its
     ''' exceptions reach the caller.
     ''' </summary>
     Public Sub Update()
 
+        Dim lobjCtrl As New CertificateOfOrigin
+        Dim blnLoaded As Boolean = False
         Try
-            Dim lobjCtrl As New CertificateOfOrigin
 
             lobjCtrl.LoadRecord(mobjCertificateOfOrigin.HeaderJobNumber, mobjCertificateOfOrigin.HeaderCRNumber, mobjCertificateOfOrigin.HeaderUserID, mobjCertificateOfOrigin.HeaderMessageType)
             ' Both TradeNetMessage and Header hold a message type, and both are set from this
             ' certificate's header before the reloaded copy is written.
             lobjCtrl.TradeNetMessage.MessageType = mobjCertificateOfOrigin.HeaderMessageType
             lobjCtrl.Header.MessageType = mobjCertificateOfOrigin.HeaderMessageType
-            lobjCtrl.Update_MessageType()
+            blnLoaded = True
         Catch
             mobjCertificateOfOrigin.Save()
         End Try
+        If blnLoaded Then lobjCtrl.Update_MessageType()
         mobjPermit.Update()
     End Sub
 
@@ -1292,16 +1294,18 @@ Public Class CertificateOfOriginApproval
     ''' </summary>
     Public Sub Update_MessageType()
 
+        Dim lobjCtrl As New CertificateOfOrigin
+        Dim blnLoaded As Boolean = False
         Try
-            Dim lobjCtrl As New CertificateOfOrigin
 
             lobjCtrl.LoadRecord(mobjCertificateOfOrigin.HeaderJobNumber, mobjCertificateOfOrigin.HeaderCRNumber, mobjCertificateOfOrigin.HeaderUserID)
             lobjCtrl.TradeNetMessage.MessageType = mobjCertificateOfOrigin.HeaderMessageType
             lobjCtrl.Header.MessageType = mobjCertificateOfOrigin.HeaderMessageType
-            lobjCtrl.Update_MessageType()
+            blnLoaded = True
         Catch
             mobjCertificateOfOrigin.Save()
         End Try
+        If blnLoaded Then lobjCtrl.Update_MessageType()
         mobjPermit.Update()
     End Sub
 #End Region

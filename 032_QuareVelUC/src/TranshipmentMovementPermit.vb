@@ -1937,25 +1937,27 @@ Public Class TranshipmentMovementPermit
 
     ''' <summary>
     ''' Loads the stored movement under the current four keys and, when it is found, updates that
-    ''' record from the in-memory mobjTranshipmentMovement. Any exception in the load or the update, not only
-    ''' a missing record, sends control to the Catch, which saves the in-memory movement instead.
+    ''' record from the in-memory mobjTranshipmentMovement. A failed load sends control to the Catch,
+    ''' which saves the in-memory movement instead; a failed update reaches the caller.
     ''' Shadows, as with Save, means only a call through this type reaches this version.
     ''' </summary>
     Public Shadows Sub Update()
+        Dim objTransshipmentMovement As New TranshipmentMovement
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objTransshipmentMovement As New TranshipmentMovement
             ' The stored record is looked up by all four keys, including the current message type,
             ' so a record stored under another message type is not found here.
             objTransshipmentMovement.LoadRecord(mobjTranshipmentMovement.HeaderJobNumber, mobjTranshipmentMovement.HeaderCRNumber, mobjTranshipmentMovement.HeaderUserID, mobjTranshipmentMovement.HeaderMessageType)
 
 
             objTransshipmentMovement.Header.MessageType = mobjTranshipmentMovement.HeaderMessageType
-            mobjTranshipmentMovement.Update()
+            blnLoaded = True
         Catch oEx As System.Exception
             ' Fallback that writes the whole in-memory movement. An exception raised here is not
             ' caught and skips the permit update below.
             mobjTranshipmentMovement.Save()
         End Try
+        If blnLoaded Then mobjTranshipmentMovement.Update()
         ' This sits outside the Try, so the permit is updated after either branch. A failure here
         ' reaches the caller after the movement has already been written.
         mobjPermit.Update()
@@ -1963,19 +1965,21 @@ Public Class TranshipmentMovementPermit
     ''' <summary>
     ''' Follows the same pattern as Update, with two differences. The stored record is loaded by job
     ''' number, CR number and user ID only. The message type is then copied to both TradeNetMessage
-    ''' and Header before Update_MessageType writes it. Any exception again falls back to a full
+    ''' and Header before Update_MessageType writes it. A failed load again falls back to a full
     ''' Save, and the permit is updated afterwards.
     ''' </summary>
     Public Shadows Sub Update_MessageType()
+        Dim objTransshipmentMovement As New TranshipmentMovement
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objTransshipmentMovement As New TranshipmentMovement
             objTransshipmentMovement.LoadRecord(mobjTranshipmentMovement.HeaderJobNumber, mobjTranshipmentMovement.HeaderCRNumber, mobjTranshipmentMovement.HeaderUserID)
             objTransshipmentMovement.TradeNetMessage.MessageType = mobjTranshipmentMovement.HeaderMessageType
             objTransshipmentMovement.Header.MessageType = mobjTranshipmentMovement.HeaderMessageType
-            objTransshipmentMovement.Update_MessageType()
+            blnLoaded = True
         Catch oEx As System.Exception
             mobjTranshipmentMovement.Save()
         End Try
+        If blnLoaded Then objTransshipmentMovement.Update_MessageType()
         mobjPermit.Update()
     End Sub
 

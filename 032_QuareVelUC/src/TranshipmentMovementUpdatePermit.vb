@@ -1268,19 +1268,21 @@ Public Class TranshipmentMovementUpdatePermit
     End Sub
     ''' <summary>
     ''' Loads a fresh copy by the header's job, CR, user and message type, copies the message type
-    ''' onto its header and updates it. If anything in that block throws, the in-memory movement is
-    ''' saved instead. The exception is not passed on. Update, refund and permit are updated in both
-    ''' cases, unless the fallback Save throws.
+    ''' onto its header and updates it. If the load throws, the in-memory movement is saved instead
+    ''' and that exception is not passed on; a failed update reaches the caller. Update, refund and
+    ''' permit are updated in both cases, unless the fallback Save throws.
     ''' </summary>
     Public Sub Update()
+        Dim objTranshipmentMovement As UC.TranshipmentMovement = New UC.TranshipmentMovement
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objTranshipmentMovement As UC.TranshipmentMovement = New UC.TranshipmentMovement
             objTranshipmentMovement.LoadRecord(mobjTranshipmentMovement.HeaderJobNumber, mobjTranshipmentMovement.HeaderCRNumber, mobjTranshipmentMovement.HeaderUserID, mobjTranshipmentMovement.HeaderMessageType)
             objTranshipmentMovement.Header.MessageType = mobjTranshipmentMovement.HeaderMessageType
-            objTranshipmentMovement.Update()
+            blnLoaded = True
         Catch ex As Exception
             mobjTranshipmentMovement.Save()
         End Try
+        If blnLoaded Then objTranshipmentMovement.Update()
 
 
         mobjUpdate.Update()
@@ -1290,18 +1292,20 @@ Public Class TranshipmentMovementUpdatePermit
     ''' <summary>
     ''' Works like Update, but the fresh copy is loaded by job, CR and user only. The header's
     ''' message type is then written to both TradeNetMessage and Header before Update_MessageType
-    ''' runs. On any exception, the in-memory movement is saved instead.
+    ''' runs. If the load throws, the in-memory movement is saved instead.
     ''' </summary>
     Public Sub Update_MessageType()
+        Dim objTradeNetMovement As UC.TranshipmentMovement = New UC.TranshipmentMovement
+        Dim blnLoaded As Boolean = False
         Try
-            Dim objTradeNetMovement As UC.TranshipmentMovement = New UC.TranshipmentMovement
             objTradeNetMovement.LoadRecord(mobjTranshipmentMovement.HeaderJobNumber, mobjTranshipmentMovement.HeaderCRNumber, mobjTranshipmentMovement.HeaderUserID)
             objTradeNetMovement.TradeNetMessage.MessageType = mobjTranshipmentMovement.HeaderMessageType
             objTradeNetMovement.Header.MessageType = mobjTranshipmentMovement.HeaderMessageType
-            objTradeNetMovement.Update_MessageType()
+            blnLoaded = True
         Catch ex As Exception
             mobjTranshipmentMovement.Save()
         End Try
+        If blnLoaded Then objTradeNetMovement.Update_MessageType()
         mobjUpdate.Update()
         mobjRefund.Update()
         mobjPermit.Update()
