@@ -127,7 +127,7 @@ Partial Public Class frmInPaymentExplorer
 
 
             If myCol Is lastCol AndAlso dgvInPaymentList.SortOrder = SortOrder.Ascending Then
-                [dir] = ListSortDirection.Descending
+                [dir] = ListSortDirection.Ascending
             Else
                 [dir] = ListSortDirection.Ascending
                 myCol.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -184,7 +184,7 @@ Partial Public Class frmInPaymentExplorer
         If Not myCol Is Nothing Then
 
             If myCol Is lastCol AndAlso dgvInPaymentList.SortOrder = SortOrder.Descending Then
-                [dir] = ListSortDirection.Ascending
+                [dir] = ListSortDirection.Descending
             Else
                 [dir] = ListSortDirection.Descending
                 myCol.HeaderCell.SortGlyphDirection = SortOrder.None
@@ -278,7 +278,6 @@ Partial Public Class frmInPaymentExplorer
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Resets every user setting, not only the column list.
         My.Settings.Reset()
-        SaveViewColumns()
         All_Load_List_Choices()
     End Sub
 

@@ -337,7 +337,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim iRowCtr As Integer = 0
         Dim bFound As Boolean = False
-        Dim iCurrentRow As Integer = 0
+        Dim iCurrentRow As Integer = -1
         Try
             mSearchFoundRowCount = 0
             ' The upper bound is the row count. Matches are stored from slot 1 onwards, because
@@ -410,16 +410,16 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
 
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
+            mIntCounter += 1
             Dim rRowIndex As Integer = mSearchFoundIndex(mIntCounter)
             mbsCertificateOfOrigins.Position = rRowIndex
-            mIntCounter += 1
             ' mSearchFoundRowCount counts the matches left to visit. When it reaches zero the
             ' cycle starts again from the first slot, so Find Next keeps looping through the
             ' matches.
             mSearchFoundRowCount = mSearchFoundRowCount - 1
             If mSearchFoundRowCount = 0 Then
                 mIntCounter = 0
-                mSearchFoundRowCount = mSearchRowIndex + 1
+                mSearchFoundRowCount = mSearchRowIndex
             End If
         Catch ex As Exception
         End Try
@@ -628,12 +628,10 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
 
         Dim newOrder As System.ComponentModel.ListSortDirection
         If Not newAscColumn Is Nothing Then
-            ' If the same column is picked and its already sorted ascending, 
-            ' we need to reverse, otherwise, 
-            ' the sort order is always ascending  
+            ' The sort order is always ascending  
             If newAscColumn Is OldSelectedColumn AndAlso _
                dgvCertificateOfOriginList.SortOrder = SortOrder.Ascending Then
-                newOrder = System.ComponentModel.ListSortDirection.Descending
+                newOrder = System.ComponentModel.ListSortDirection.Ascending
             Else
                 newOrder = System.ComponentModel.ListSortDirection.Ascending
                 ' Remove the sort glyph of the old column  

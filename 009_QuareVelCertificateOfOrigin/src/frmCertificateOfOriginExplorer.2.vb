@@ -33,9 +33,9 @@ Partial Public Class frmCertificateOfOriginExplorer
 
         Dim oldColumn As DataGridViewColumn = selectedColumn
         If Not oldColumn Is Nothing Then
-            ' Sort the same column again, reversing the SortOrder.
+            ' Sort the same column again, keeping the SortOrder.
             If oldColumn Is newColumn AndAlso Me.dgvCertificateOfOriginList.SortOrder = SortOrder.Descending Then
-                sm = System.ComponentModel.ListSortDirection.Ascending
+                sm = System.ComponentModel.ListSortDirection.Descending
             Else
                 sm = System.ComponentModel.ListSortDirection.Descending
                 ' Clears the old glyph before sorting. Only the descending glyph is set again
@@ -150,9 +150,8 @@ Partial Public Class frmCertificateOfOriginExplorer
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         ' Restores every user setting to its default, including window location and size, before
-        ' the columns are saved and reloaded.
+        ' the columns are reloaded.
         My.MySettings.Default.Reset()
-        Call SaveViewColumns()
         Call All_Load_List_Choices()
     End Sub
 

@@ -15,7 +15,7 @@ Partial Public Class frmRefundReference
         Dim blnFound As Boolean
         Dim intRowIndex As Integer = 0
         blnFound = False
-        Dim intPreviousRowIndex As Integer = 0
+        Dim intPreviousRowIndex As Integer = -1
         Try
             mSearchFoundRowCount = 0
             ' A VB array declared with the row count has Rows.Count + 1 slots. Matches are stored
@@ -96,18 +96,18 @@ NextCell:
 
     Private Sub btnFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
         Try
-            ' Moves the binding source to the stored row, then advances the counter and decreases
+            ' Advances the counter, moves the binding source to the stored row and decreases
             ' the remaining-match count.
+            mIntCounter = mIntCounter + 1
             Dim mIntRowIndex As Integer = mSearchFoundIndex(mIntCounter)
             Me.mbsInPaymentPermits.Position = mIntRowIndex
-            mIntCounter = mIntCounter + 1
             mSearchFoundRowCount = mSearchFoundRowCount - 1
             ' Wraps round when the remaining count reaches zero. With two matches, mSearchRowIndex
             ' is 2, so after the second click the counter goes back to 0 and the count is set to
-            ' 3.
+            ' 2.
             If mSearchFoundRowCount = 0 Then
                 mIntCounter = 0
-                mSearchFoundRowCount = mSearchRowIndex + 1
+                mSearchFoundRowCount = mSearchRowIndex
             End If
         Catch ex As Exception
         End Try
@@ -342,12 +342,12 @@ NextCell:
             If(Not (Column Is Nothing), Column, Nothing)
         Dim oldColumn As DataGridViewColumn = Column
         ' Both variables hold the same column, so the result depends only on the grid's current
-        ' sort. If the grid is already ascending, this sorts descending instead.
+        ' sort. If the grid is already ascending, it stays ascending.
         If (Not (oldColumn) Is Nothing) Then
 
             If oldColumn Is newColumn AndAlso _
                 Me.dgvRefundPermitList.SortOrder = SortOrder.Ascending Then
-                d = System.ComponentModel.ListSortDirection.Descending
+                d = System.ComponentModel.ListSortDirection.Ascending
             Else
                 d = System.ComponentModel.ListSortDirection.Ascending
                 oldColumn.HeaderCell.SortGlyphDirection = _
@@ -386,13 +386,12 @@ NextCell:
         Dim newColumn As DataGridViewColumn =
             If(Not (Column Is Nothing), Column, Nothing)
         Dim oldColumn As DataGridViewColumn = Column
-        ' Mirrors the ascending handler: if the grid is already descending, this sorts ascending
-        ' instead.
+        ' Mirrors the ascending handler: if the grid is already descending, it stays descending.
         If (Not (oldColumn) Is Nothing) Then
 
             If oldColumn Is newColumn AndAlso _
                 Me.dgvRefundPermitList.SortOrder = SortOrder.Descending Then
-                d = System.ComponentModel.ListSortDirection.Ascending
+                d = System.ComponentModel.ListSortDirection.Descending
             Else
                 d = System.ComponentModel.ListSortDirection.Descending
                 oldColumn.HeaderCell.SortGlyphDirection = _
@@ -491,10 +490,8 @@ NextCell:
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
-        ' Reset restores every setting to its default. SaveViewColumns then stores the grid's
-        ' current column layout again, so the saved layout is what the grid shows now.
+        ' Reset restores every setting to its default, so the column layout returns to its default.
         My.MySettings.Default.Reset()
-        Me.SaveViewColumns()
         ' Load Summary List
         Me.All_Load_List_Choices()
     End Sub

@@ -117,14 +117,14 @@ Partial Public Class frmInNonPaymentUpdate
                 ' "I". The status from the completeness check is kept.
                 mobjInNonPaymentUpdate.InNonPayment.Header.DeclarationIndicator = True
                 tsbtnSave_Click(tsbtnSave, EventArgs.Empty)
-            ElseIf objYesNoCancel = Windows.Forms.DialogResult.Cancel Then
+            ElseIf objYesNoCancel = Windows.Forms.DialogResult.No Then
 
-                ' Cancel keeps the form open but still discards the HS-code check file for this
-                ' job.
+                ' No closes without saving and discards the HS-code check file for this job.
                 If System.IO.File.Exists(CalnoRix.Utilities.CalnoRixRegReader.getSystemDirectory() & mobjInNonPaymentUpdate.InNonPayment.Header.JobNumber & "-objInvalidHSCode.dat") Then
                     System.IO.File.Delete(CalnoRix.Utilities.CalnoRixRegReader.getSystemDirectory() & mobjInNonPaymentUpdate.InNonPayment.Header.JobNumber & "-objInvalidHSCode.dat")
                 End If
 
+            ElseIf objYesNoCancel = Windows.Forms.DialogResult.Cancel Then
                 e.Cancel = True
             End If
         End If
@@ -145,7 +145,11 @@ Partial Public Class frmInNonPaymentUpdate
                 End With
             End If
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at frmInNonPaymentUpdate-HSCodeOnlineSearchToolStripMenuItem_Click: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
     Private Sub CompanyUENOnlineSearchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CompanyUENOnlineSearchToolStripMenuItem.Click, tsbUEN.Click

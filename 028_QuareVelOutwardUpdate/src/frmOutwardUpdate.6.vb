@@ -442,8 +442,8 @@ Partial Public Class frmOutwardUpdate
     ''' Answering Yes sets DeclarationIndicator first so the save takes its status from the
     ''' completeness check rather than being forced to partial. The save then calls Close again from
     ''' inside this handler, but mbolSaved is already True, so the prompt is not shown twice. No
-    ''' closes without saving and leaves the per-job HS code file in place. Cancel deletes that file
-    ''' and keeps the form open.
+    ''' closes without saving and deletes the per-job HS code file. Cancel keeps that file and
+    ''' keeps the form open.
     ''' </summary>
     Private Sub frmOutwardUpdate_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         If mbolSaved = False Then
@@ -452,10 +452,11 @@ Partial Public Class frmOutwardUpdate
                 e.Cancel = False
                 mobjOutwardUpdate.Outward.Header.DeclarationIndicator = True
                 tsbtnSave_Click(tsbtnSave, System.EventArgs.Empty)
-            ElseIf result = DialogResult.Cancel Then
+            ElseIf result = DialogResult.No Then
                 If IO.File.Exists(CalnoRixRegReader.getSystemDirectory & mobjOutwardUpdate.Outward.Header.JobNumber & "-objInvalidHSCode.dat") Then
                     IO.File.Delete(CalnoRixRegReader.getSystemDirectory & mobjOutwardUpdate.Outward.Header.JobNumber & "-objInvalidHSCode.dat")
                 End If
+            ElseIf result = DialogResult.Cancel Then
                 e.Cancel = True
             End If
         End If
@@ -468,7 +469,7 @@ Partial Public Class frmOutwardUpdate
     Private Sub HSCodeOnlineSearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             ' Opens at most one search browser at a time. The flag is set again when that browser
-            ' is disposed. Any error while opening it is ignored.
+            ' is disposed.
             If bolfrmBWClosed = True Then
                 Dim frmBCList As New frmWebBrowser("https://www.tradexchange.gov.sg/tradexchange/default.portal?_nfpb=true&_nfls=false&_pageLabel=main_tn&_action=searchHSCA")
                 frmBCList.Show()
@@ -476,7 +477,11 @@ Partial Public Class frmOutwardUpdate
                 AddHandler frmBCList.Disposed, AddressOf frmBWClose
             End If
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at frmOutwardUpdate-HSCodeOnlineSearchToolStripMenuItem_Click: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 

@@ -196,7 +196,7 @@ Partial Class frmInTrayMailBoxIDExplorer
                             ElseIf lstrUpdateType = "Cancellation" Then
                                 lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)" 'In Payment Update Permit
                             ElseIf mstrItemMenuSelect = "IPTUPT" And lstrUpdateType = "" Then
-                                mstrItemMenuSelect = "IPTUPT - In Payment Update Permit (Amendment/CNL)" 'In Payment Update Permit
+                                lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)" 'In Payment Update Permit
                             End If
 
                         Case "INPPMT"
@@ -536,6 +536,8 @@ Partial Class frmInTrayMailBoxIDExplorer
 
                         ' The report and data set are dropped here. The next row creates new ones
                         ' at the top of the loop.
+                        lobjReportDocument.Close()
+                        lobjReportDocument.Dispose()
                         lobjReportDocument = Nothing
                         lobjDataSet = Nothing
 
@@ -545,8 +547,9 @@ Partial Class frmInTrayMailBoxIDExplorer
                         ' the one the Finally closes.
                         loExportToDocument = New Word.Document
 
-                        ' A conversion failure is caught here and not reported. The Finally still
-                        ' closes Word and deletes the RTF, and the loop goes on to the next row.
+                        ' A conversion failure is rethrown here, so the outer handler reports it
+                        ' and the success message is not shown. The Finally still closes Word and
+                        ' deletes the RTF.
                         Try
                             ' If the RTF is missing, no XPS is written and no message is shown,
                             ' yet the row still counts as done on the progress bar.
@@ -568,6 +571,7 @@ Partial Class frmInTrayMailBoxIDExplorer
                                                                        Word.WdExportCreateBookmarks.wdExportCreateNoBookmarks, True, True, False)
                             End If
                         Catch exConvert As Exception
+                            Throw
                         Finally
                             If loExportToDocument IsNot Nothing Then
                                 loExportToDocument.Close()
@@ -586,6 +590,7 @@ Partial Class frmInTrayMailBoxIDExplorer
                         End Try
 
                     Else
+                        lobjReportDocument.Dispose()
                         MessageBox.Show("TradeConnect Export error on loading file.", "Export - Permits/Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End If

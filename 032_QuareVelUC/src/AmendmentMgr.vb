@@ -105,7 +105,7 @@ Public Class AmendmentMgr
                 For Each row In ds.Tables(0).Rows
 
                     'Create the object.
-                    Dim obj1 As New AmendmentReasons(row("Job_Number").ToString.Trim & row("CR_Number").ToString.Trim & row("User_ID").ToString.Trim & row("Qualifier").ToString & CType(row("Sequence_Number"), Integer).ToString)
+                    Dim obj1 As New AmendmentReasons(row("Job_Number").ToString.Trim & row("CR_Number").ToString.Trim & row("User_ID").ToString.Trim & row("Qualifier").ToString.Trim & CType(row("Sequence_Number"), Integer).ToString)
 
                     With obj1
                         .Loading = True
@@ -216,7 +216,7 @@ Public Class AmendmentMgr
                     With obj3
                         .Loading = True
 
-                        .Key = CType(row2("Job_Number"), String).Trim & CType(row2("CR_Number"), String).Trim & CType(row2("User_ID"), String).Trim & CType(row2("Sequence_Number"), String).Trim & CType(row2("Sequence_Number"), Integer).ToString
+                        .Key = CType(row2("Job_Number"), String).Trim & CType(row2("CR_Number"), String).Trim & CType(row2("User_ID"), String).Trim & CType(row2("Sequence_Number"), Integer).ToString
                         .JobNumber = CType(row2("Job_Number"), String).Trim
                         .CRNumber = CType(row2("CR_Number"), String).Trim
                         .UserID = CType(row2("User_ID"), String).Trim

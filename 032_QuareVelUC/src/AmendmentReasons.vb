@@ -92,7 +92,7 @@ Public Class AmendmentReasons
             ' The trimmed stored value is compared with the untrimmed new value. Assigning text
             ' equal to the trimmed stored value is ignored and the stored padding is kept: stored
             ' "EXT  " stays "EXT  " when "EXT" is assigned.
-            If Not mstrQualifier.Trim() = Value Then
+            If Not Trim(mstrQualifier) = Value Then
                 mstrQualifier = Value
                 If Not Loading Then Validate("Qualifier")
             End If
@@ -106,7 +106,7 @@ Public Class AmendmentReasons
             Return mstrReason
         End Get
         Set(ByVal Value As String)
-            If Not mstrReason.Trim() = Value Then
+            If Not Trim(mstrReason) = Value Then
                 mstrReason = Value
                 If Not Loading Then Validate("Reason")
             End If
@@ -160,7 +160,7 @@ Public Class AmendmentReasons
             Return mstrTaskID
         End Get
         Set(ByVal Value As String)
-            If Not mstrTaskID.Trim() = Value Then
+            If Not Trim(mstrTaskID) = Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If
@@ -277,8 +277,8 @@ Public Class AmendmentReasons
     Public Sub Delete()
 
         Try
-            Dim item As IItem
-            item = New QuareVel.DC.ItemDC
+            Dim item As IAmendmentReasons
+            item = New QuareVel.DC.AmendmentReasonsDC
 
             item.Delete(mstrJobNumber, mstrCRNumber, mstrUserID, mintSequenceNumber)
 
@@ -330,8 +330,7 @@ Public Class AmendmentReasons
     End Sub
 
     ''' <summary>
-    ''' Only the non-key fields go into the snapshot. The row is found by the current key field
-    ''' values passed alongside it.
+    ''' The row is found by the current key field values passed alongside the snapshot.
     ''' </summary>
     Public Sub Update()
         Try
@@ -346,6 +345,10 @@ Public Class AmendmentReasons
                     oSequenceNumber = mintSequenceNumber
 
                     'structure
+                    msAmendmentReasons.JobNumber = mstrJobNumber
+                    msAmendmentReasons.CRNumber = mstrCRNumber
+                    msAmendmentReasons.UserID = mstrUserID
+                    msAmendmentReasons.SequenceNumber = mintSequenceNumber
                     msAmendmentReasons.Qualifier = mstrQualifier
                     msAmendmentReasons.Reason = mstrReason
                     msAmendmentReasons.NewSegment = mbolNewSegment

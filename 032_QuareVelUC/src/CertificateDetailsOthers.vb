@@ -125,7 +125,7 @@ Public Class CertificateDetailsOthers
         Set(ByVal Value As String)
             ' The stored value is trimmed but Value is not. Stored "AB " and Value "AB" count as
             ' unchanged, so neither the assignment nor validation happens.
-            If mstrDetailsItem.Trim <> Value Then
+            If Trim(mstrDetailsItem) <> Value Then
                 mstrDetailsItem = Value
                 If Not Loading Then Validate("DetailsItem")
             End If
@@ -150,7 +150,7 @@ Public Class CertificateDetailsOthers
         Set(ByVal Value As String)
             ' Same comparison as DetailsItem: only the stored side is trimmed, and an unchanged
             ' value skips assignment and validation.
-            If mstrTaskID.Trim <> Value Then
+            If Trim(mstrTaskID) <> Value Then
                 mstrTaskID = Value
                 If Not Loading Then Validate("TaskID")
             End If
@@ -295,9 +295,13 @@ Public Class CertificateDetailsOthers
                     strUserID = mstrUserID
                     strDetailsType = mstrDetailsType
                     intSequenceNumber = mintSequenceNumber
-                    ' Only non-key fields go into the struct. The key fields are passed separately
-                    ' and pick the row to rewrite.
+                    ' The key fields are also passed separately and pick the row to rewrite.
                     With msCertificateDetailsOthers
+                        .JobNumber = mstrJobNumber
+                        .CRNumber = mstrCRNumber
+                        .UserID = mstrUserID
+                        .DetailsType = mstrDetailsType
+                        .SequenceNumber = mintSequenceNumber
                         .DetailsItem = mstrDetailsItem
                         .CompleteIndicator = mbolCompleteIndicator
                         .TaskID = mstrTaskID

@@ -62,6 +62,7 @@ Public Class FeeMessageDetail
 		mstrJobNumber = strJobNumber
 		mstrCRNumber = strCRNumber
 		mstrUserID = strUserID
+		If blnLoad Then LoadRecord()
 	End Sub
 
 	'Constructor - creates new instance, pass in strKey
@@ -121,7 +122,7 @@ Public Class FeeMessageDetail
 		Set(ByVal Value As String)
 			' The compare uses the trimmed stored value, so setting "AB" when "AB " is stored
 			' exits early and keeps the trailing space; an equal value is not revalidated.
-			If mstrReferenceID.Trim = Value Then Exit Property
+			If Trim(mstrReferenceID) = Value Then Exit Property
 			mstrReferenceID = Value
 			If Not Loading Then
 				Validate("ReferenceID")
@@ -148,7 +149,7 @@ Public Class FeeMessageDetail
 			Return mstrFeeCurrencyCode
 		End Get
 		Set(ByVal Value As String)
-			If mstrFeeCurrencyCode.Trim = Value Then Exit Property
+			If Trim(mstrFeeCurrencyCode) = Value Then Exit Property
 			mstrFeeCurrencyCode = Value
 			If Not Loading Then
 				Validate("FeeCurrencyCode")
@@ -171,7 +172,7 @@ Public Class FeeMessageDetail
 			Return mstrFeeRemarks1
 		End Get
 		Set(ByVal Value As String)
-			If mstrFeeRemarks1.Trim = Value Then Exit Property
+			If Trim(mstrFeeRemarks1) = Value Then Exit Property
 			mstrFeeRemarks1 = Value
 			If Not Loading Then
 				Validate("FeeRemarks1")
@@ -184,7 +185,7 @@ Public Class FeeMessageDetail
 			Return mstrFeeRemarks2
 		End Get
 		Set(ByVal Value As String)
-			If mstrFeeRemarks2.Trim = Value Then Exit Property
+			If Trim(mstrFeeRemarks2) = Value Then Exit Property
 			mstrFeeRemarks2 = Value
 			If Not Loading Then
 				Validate("FeeRemarks2")
@@ -206,7 +207,7 @@ Public Class FeeMessageDetail
 			Return mstrTaskID
 		End Get
 		Set(ByVal Value As String)
-			If mstrTaskID.Trim = Value Then Exit Property
+			If Trim(mstrTaskID) = Value Then Exit Property
 			mstrTaskID = Value
 			If Not Loading Then
 				Validate("TaskID")
@@ -341,9 +342,14 @@ Public Class FeeMessageDetail
 			If Not mblnDirty Then Exit Sub
 
 			' Load via structure
-			Dim strOriginalKey1 As String = mstrUserID
-			Dim strOriginalKey2 As String = mstrCRNumber
-			Dim strOriginalKey3 As String = mstrUserID
+			Dim strOriginalKey1 As String = msFeeMessageDetail.JobNumber
+			Dim strOriginalKey2 As String = msFeeMessageDetail.CRNumber
+			Dim strOriginalKey3 As String = msFeeMessageDetail.UserID
+			If strOriginalKey1 Is Nothing OrElse strOriginalKey1.Length = 0 Then
+				strOriginalKey1 = mstrJobNumber
+				strOriginalKey2 = mstrCRNumber
+				strOriginalKey3 = mstrUserID
+			End If
 			msFeeMessageDetail.ReferenceID = mstrReferenceID
             msFeeMessageDetail.FeeAmount = mdblFeeAmount
 			msFeeMessageDetail.FeeCurrencyCode = mstrFeeCurrencyCode
@@ -356,9 +362,9 @@ Public Class FeeMessageDetail
 
 			' Update via data component
 			Dim objFeeMessageDetailDC As IFeeMessageDetail = New FeeMessageDetailDC
-			' The current job, CR and user are passed separately to identify the row, and the key
+			' The job, CR and user last loaded or saved are passed separately to identify the row, and the key
 			' fields inside the structure are not refreshed here.
-			objFeeMessageDetailDC.Update(msFeeMessageDetail, mstrJobNumber, mstrCRNumber, mstrUserID)
+			objFeeMessageDetailDC.Update(msFeeMessageDetail, strOriginalKey1, strOriginalKey2, strOriginalKey3)
 			objFeeMessageDetailDC = Nothing
 			CallChangedEvent(Me, New TradEConnectUC.ChangedEventArgs(ChangedEventArgs.eChange.Update))
 			mblnDirty = False

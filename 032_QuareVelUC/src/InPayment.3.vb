@@ -340,23 +340,24 @@ Partial Public Class InPayment
                 ' Trim is called on the received value, so UnitPriceTermType must not be Nothing.
                 ' If it is, the load throws part-way. At that point mobjInvoices holds only the
                 ' invoices copied before this one, while items and summary still hold whatever
-                ' they held before the call. The same applies to every trimmed code below.
+                ' they held before the call. The same applies to TotalInvoiceCurrencyCode; the
+                ' charge currency codes below are trimmed only when present.
                 oInvoice.UnitPriceTermType = msInPayment.Invoices(i).UnitPriceTermType.Trim
                 oInvoice.TotalInvoiceAmount = msInPayment.Invoices(i).TotalInvoiceAmount
                 ' Trim strips padding from the code, so "USD " is stored as "USD".
                 oInvoice.TotalInvoiceCurrencyCode = msInPayment.Invoices(i).TotalInvoiceCurrencyCode.Trim
                 oInvoice.TotalInvoiceExchangeRate = msInPayment.Invoices(i).TotalInvoiceExchangeRate
                 oInvoice.FreightChargeAmount = msInPayment.Invoices(i).FreightChargeAmount
-                oInvoice.FreightChargeCurrencyCode = msInPayment.Invoices(i).FreightChargeCurrencyCode.Trim
+                oInvoice.FreightChargeCurrencyCode = If(msInPayment.Invoices(i).FreightChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(i).FreightChargeCurrencyCode.Trim)
                 oInvoice.FreightChargeExchangeRate = msInPayment.Invoices(i).FreightChargeExchangeRate
                 oInvoice.FreightChargePercent = msInPayment.Invoices(i).FreightChargePercent
                 oInvoice.InsuranceChargeAmount = msInPayment.Invoices(i).InsuranceChargeAmount
-                oInvoice.InsuranceChargeCurrencyCode = msInPayment.Invoices(i).InsuranceChargeCurrencyCode.Trim
+                oInvoice.InsuranceChargeCurrencyCode = If(msInPayment.Invoices(i).InsuranceChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(i).InsuranceChargeCurrencyCode.Trim)
                 oInvoice.InsuranceChargeExchangeRate = msInPayment.Invoices(i).InsuranceChargeExchangeRate
                 oInvoice.InsuranceChargePercent = msInPayment.Invoices(i).InsuranceChargePercent
 
                 oInvoice.OtherTaxableChargeAmount = msInPayment.Invoices(i).OtherTaxableChargeAmount
-                oInvoice.OtherTaxableChargeCurrencyCode = msInPayment.Invoices(i).OtherTaxableChargeCurrencyCode.Trim
+                oInvoice.OtherTaxableChargeCurrencyCode = If(msInPayment.Invoices(i).OtherTaxableChargeCurrencyCode Is Nothing, Nothing, msInPayment.Invoices(i).OtherTaxableChargeCurrencyCode.Trim)
                 oInvoice.OtherTaxableChargeExchangeRate = msInPayment.Invoices(i).OtherTaxableChargeExchangeRate
                 oInvoice.OtherTaxableChargePercent = msInPayment.Invoices(i).OtherTaxableChargePercent
 
@@ -476,12 +477,10 @@ Partial Public Class InPayment
                 oItem.ItemDescriptions.Clear()
                 If msInPayment.Items(i).ItemDescriptions IsNot Nothing Then
                     For j As Integer = 0 To msInPayment.Items(i).ItemDescriptions.Length - 1
-                        ' Copying stops at the first description whose Description1 is empty. That
-                        ' entry and every entry after it are dropped, even if later ones hold
-                        ' text. Description1 is read through .Length, so a Nothing there throws
-                        ' NullReferenceException instead of ending the loop.
-                        If (msInPayment.Items(i).ItemDescriptions.Length = 0) OrElse
-                           (msInPayment.Items(i).ItemDescriptions(j).Description1.Length = 0) Then Exit For
+                        ' A description whose Description1 is Nothing or empty is skipped. The
+                        ' entries after it are still loaded.
+                        If (msInPayment.Items(i).ItemDescriptions.Length = 0) Then Exit For
+                        If String.IsNullOrEmpty(msInPayment.Items(i).ItemDescriptions(j).Description1) Then Continue For
                         Dim oItemDescription As New ItemDescription
                         oItemDescription.JobNumber = msInPayment.Items(i).ItemDescriptions(j).JobNumber
                         oItemDescription.CRNumber = msInPayment.Items(i).ItemDescriptions(j).CRNumber

@@ -107,7 +107,7 @@ Public Class ItemMgr
                 strSeqNo = CType(intSeqNo.ToString, String).Trim
 
                 'Create new item
-                objItem = CType(Item(strJobNo & strCRNo & strItemUserID & strSeqNo), Item)
+                objItem = New Item(strJobNo & strCRNo & strItemUserID & strSeqNo)
 
                 ' Loading stays True until every field, child collection and the certificate are
                 ' filled, and it is cleared only as the last step, so validation never sees a
@@ -404,7 +404,7 @@ Public Class ItemMgr
                                     'Key Attributes
                                     .Key = CType(objDRAdditional("Job_Number"), String).Trim & CType(objDRAdditional("CR_Number"), String).Trim & _
                                                 CType(objDRAdditional("User_ID"), String).Trim & CType(objDRAdditional("Item_Number"), Int32).ToString & _
-                                                CType(objDRAdditional("Sequence_Number"), Int32).ToString & CType(objDRAdditional("CASC_Product_Code"), String) & _
+                                                CType(objDRAdditional("Sequence_Number"), Int32).ToString & CType(objDRAdditional("CASC_Product_Code"), String).Trim & _
                                                CType(objDRAdditional("Additional_Sequence_Number"), String)
                                     'JobNumber, CRNumber, UserID = Base2
                                     'ItemNumber, SequenceNumber, CASCProductCode, AdditionalSequenceNumber = Parent1
@@ -423,11 +423,11 @@ Public Class ItemMgr
                                     .EndUseDescription2 = CType(objDRAdditional("End_Use_Description_2"), String).Trim
                                     .EndUseDescription3 = CType(objDRAdditional("End_Use_Description_3"), String).Trim
 
-                                    ' This value is read without a DBNull check, unlike
-                                    ' CompleteIndicator at the other levels, so this column must
-                                    ' never be null in the additional rows. A null here raises
-                                    ' InvalidCastException and stops the load.
-                                    .CompleteIndicator = CType(objDRAdditional("Complete_Indicator"), Boolean)
+                                    If IsDBNull(objDRAdditional("Complete_Indicator")) = True Then
+                                        .CompleteIndicator = False
+                                    Else
+                                        .CompleteIndicator = CType(objDRAdditional("Complete_Indicator"), Boolean)
+                                    End If
                                     .TaskID = CType(objDRAdditional("Task_ID"), String).Trim
                                     If IsDBNull(objDRAdditional("Time_Stamp")) Then
                                         .TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate 'Mindate
@@ -484,19 +484,11 @@ Public Class ItemMgr
                     objItem.ItemCertificate.CertificateHSCode = objICert.CertificateHSCode
                     objItem.ItemCertificate.ContentPercent = objICert.ContentPercent
 
-                    If IsDBNull(objDR("Complete_Indicator")) Then
-                        objItem.ItemCertificate.CompleteIndicator = False
-                    Else
-                        objItem.ItemCertificate.CompleteIndicator = objICert.CompleteIndicator
-                    End If
+                    objItem.ItemCertificate.CompleteIndicator = objICert.CompleteIndicator
 
                     objItem.ItemCertificate.TaskID = objICert.TaskID
 
-                    If IsDBNull(objDR("Time_Stamp")) Then
-                        objItem.ItemCertificate.TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
-                    Else
-                        objItem.ItemCertificate.TimeStamp = objICert.TimeStamp
-                    End If
+                    objItem.ItemCertificate.TimeStamp = objICert.TimeStamp
 
                     ' The item's own CompleteIndicator, TaskID and TimeStamp are set after all
                     ' children are attached, while Loading is still True.

@@ -290,7 +290,7 @@ Public Class Items
                                     ' This key takes Item_Number, Sequence_Number and
                                     ' CASC_Product_Code from the parent product row, and only
                                     ' Additional_Sequence_Number from the additional row.
-                                    .Key = Convert.ToString(ItemCASCProductAdditionalRow("Job_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("CR_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("User_ID")).Trim & Convert.ToInt32(ItemCASCProductRow("Item_Number")).ToString & Convert.ToInt32(ItemCASCProductRow("Sequence_Number")).ToString & Convert.ToString(ItemCASCProductRow("CASC_Product_Code")) & Convert.ToString(ItemCASCProductAdditionalRow("Additional_Sequence_Number"))
+                                    .Key = Convert.ToString(ItemCASCProductAdditionalRow("Job_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("CR_Number")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("User_ID")).Trim & Convert.ToInt32(ItemCASCProductRow("Item_Number")).ToString & Convert.ToInt32(ItemCASCProductRow("Sequence_Number")).ToString & Convert.ToString(ItemCASCProductRow("CASC_Product_Code")).Trim & Convert.ToString(ItemCASCProductAdditionalRow("Additional_Sequence_Number"))
 
                                     .JobNumber = Convert.ToString(ItemCASCProductAdditionalRow("Job_Number")).Trim
                                     .CRNumber = Convert.ToString(ItemCASCProductAdditionalRow("CR_Number")).Trim
@@ -306,7 +306,11 @@ Public Class Items
                                     .EndUseDescription2 = Convert.ToString(ItemCASCProductAdditionalRow("End_Use_Description_2")).Trim
                                     .EndUseDescription3 = Convert.ToString(ItemCASCProductAdditionalRow("End_Use_Description_3")).Trim
 
-                                    .CompleteIndicator = Convert.ToBoolean(ItemCASCProductAdditionalRow("Complete_Indicator"))
+                                    If IsDBNull(ItemCASCProductAdditionalRow("Complete_Indicator")) Then
+                                        .CompleteIndicator = CalnoRixConstant.False
+                                    Else
+                                        .CompleteIndicator = Convert.ToBoolean(ItemCASCProductAdditionalRow("Complete_Indicator"))
+                                    End If
                                     .TaskID = Convert.ToString(ItemCASCProductAdditionalRow("Task_ID")).Trim
                                     If IsDBNull(ItemCASCProductAdditionalRow("Time_Stamp")) Then
                                         .TimeStamp = CalnoRixConstant.MinDate
@@ -363,17 +367,9 @@ Public Class Items
                         .ItemCertificate.OriginCriterion3 = oItemCertificate.OriginCriterion3
                         .ItemCertificate.CertificateHSCode = oItemCertificate.CertificateHSCode
                         .ItemCertificate.ContentPercent = oItemCertificate.ContentPercent
-                        If IsDBNull(ItemRow("Complete_Indicator")) Then
-                            .ItemCertificate.CompleteIndicator = CalnoRixConstant.False
-                        Else
-                            .ItemCertificate.CompleteIndicator = oItemCertificate.CompleteIndicator
-                        End If
+                        .ItemCertificate.CompleteIndicator = oItemCertificate.CompleteIndicator
                         .ItemCertificate.TaskID = oItemCertificate.TaskID
-                        If IsDBNull(ItemRow("Time_Stamp")) Then
-                            .ItemCertificate.TimeStamp = CalnoRixConstant.MinDate
-                        Else
-                            .ItemCertificate.TimeStamp = oItemCertificate.TimeStamp
-                        End If
+                        .ItemCertificate.TimeStamp = oItemCertificate.TimeStamp
                     End If
 
                     If IsDBNull(ItemRow("Complete_Indicator")) Then
