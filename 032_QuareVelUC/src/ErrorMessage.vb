@@ -497,7 +497,14 @@ Public Class ErrorMessage
 
         strstatusmessage = Nothing
 
-        'load header
+        LoadHeader()
+
+    End Sub
+
+    ''' <summary>
+    ''' Fills mobjHeader from the cached header; both LoadObject overloads end with it.
+    ''' </summary>
+    Private Sub LoadHeader()
         mobjHeader = New Header
         ' The header is filled only when job number, CR number and user ID are all present.
         ' Otherwise it stays a blank new Header, not Nothing.
@@ -535,7 +542,6 @@ Public Class ErrorMessage
             mobjHeader.TaskID = msErrorMessage.Header.TaskID
             mobjHeader.TimeStamp = msErrorMessage.Header.TimeStamp
         End If
-
     End Sub
 
     ''' <summary>
@@ -617,41 +623,7 @@ Public Class ErrorMessage
 
         strstatusmessage = Nothing
 
-        'load header
-        mobjHeader = New Header
-        If Not msErrorMessage.Header.JobNumber Is Nothing And Not msErrorMessage.Header.CRNumber Is Nothing And Not msErrorMessage.Header.UserID Is Nothing Then
-            mobjHeader.JobNumber = msErrorMessage.Header.JobNumber
-            mobjHeader.CRNumber = msErrorMessage.Header.CRNumber
-            mobjHeader.UserID = msErrorMessage.Header.UserID
-            mobjHeader.MessageReference = msErrorMessage.Header.MessageReference
-            mobjHeader.UCRID = msErrorMessage.Header.UCRID
-            mobjHeader.UCRDate = msErrorMessage.Header.UCRDate
-            mobjHeader.UCRSequence = msErrorMessage.Header.UCRSequence
-            mobjHeader.MessageType = msErrorMessage.Header.MessageType
-            mobjHeader.DeclarantID = msErrorMessage.Header.DeclarantID
-            mobjHeader.IssuingAuthorityID = msErrorMessage.Header.IssuingAuthorityID
-            mobjHeader.DeclarationType = msErrorMessage.Header.DeclarationType
-            mobjHeader.ApplicationType = msErrorMessage.Header.ApplicationType
-            mobjHeader.DeclarationIndicator = msErrorMessage.Header.DeclarationIndicator
-            mobjHeader.PreviousPermitNumber = msErrorMessage.Header.PreviousPermitNumber
-            mobjHeader.CertificateAdditionalInformation1 = msErrorMessage.Header.CertificateAdditionalInformation1
-            mobjHeader.CertificateAdditionalInformation2 = msErrorMessage.Header.CertificateAdditionalInformation2
-            mobjHeader.CertificateAdditionalInformation3 = msErrorMessage.Header.CertificateAdditionalInformation3
-            mobjHeader.CertificateAdditionalInformation4 = msErrorMessage.Header.CertificateAdditionalInformation4
-            mobjHeader.CertificateAdditionalInformation5 = msErrorMessage.Header.CertificateAdditionalInformation5
-            mobjHeader.AdditionalRecipientID1 = msErrorMessage.Header.AdditionalRecipientID1
-            mobjHeader.AdditionalRecipientID2 = msErrorMessage.Header.AdditionalRecipientID2
-            mobjHeader.AdditionalRecipientID3 = msErrorMessage.Header.AdditionalRecipientID3
-            mobjHeader.BankerGuaranteeCode = msErrorMessage.Header.BankerGuaranteeCode
-            mobjHeader.CancellationReasonCode = msErrorMessage.Header.CancellationReasonCode
-            mobjHeader.StrategicGoodsIndicator = msErrorMessage.Header.StrategicGoodsIndicator
-            mobjHeader.SeastoreGoodsIndicator = msErrorMessage.Header.SeastoreGoodsIndicator
-            mobjHeader.WithCOIndicator = msErrorMessage.Header.WithCOIndicator
-            mobjHeader.SubmissionDatetime = msErrorMessage.Header.SubmissionDatetime
-            mobjHeader.CompleteIndicator = msErrorMessage.Header.CompleteIndicator
-            mobjHeader.TaskID = msErrorMessage.Header.TaskID
-            mobjHeader.TimeStamp = msErrorMessage.Header.TimeStamp
-        End If
+        LoadHeader()
     End Sub
 
     ''' <summary>

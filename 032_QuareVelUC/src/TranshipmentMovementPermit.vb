@@ -1950,7 +1950,6 @@ Public Class TranshipmentMovementPermit
             objTransshipmentMovement.LoadRecord(mobjTranshipmentMovement.HeaderJobNumber, mobjTranshipmentMovement.HeaderCRNumber, mobjTranshipmentMovement.HeaderUserID, mobjTranshipmentMovement.HeaderMessageType)
 
 
-            objTransshipmentMovement.Header.MessageType = mobjTranshipmentMovement.HeaderMessageType
             blnLoaded = True
         Catch oEx As System.Exception
             ' Fallback that writes the whole in-memory movement. An exception raised here is not
