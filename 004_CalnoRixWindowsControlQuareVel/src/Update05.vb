@@ -299,6 +299,11 @@ Public Class Update05
                 Me.cmbHSCode.Text = ""
             End If
         Catch ex As Exception
+            MessageBox.Show("HS Code: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         Finally
             hscodelist = Nothing
             hscode = Nothing
@@ -703,12 +708,12 @@ Public Class Update05
         Try
             mobjItemGridDescriptions = New ItemGridDescriptions(mobjCurrentItem.JobNumber, mobjCurrentItem.CRNumber, mobjCurrentItem.UserID, mobjCurrentItem.SequenceNumber, "GDS", True)
             If objItemDescriptions.Count > 0 Then
-                ' Each description line is numbered from the grid count before its record, plus
-                ' its slot number 1 to 5. Skipped blank slots keep their gap. For example, a first
-                ' record with only slots 1 and 3 gives 1 and 3. The next record then starts from
-                ' count 2, so its slot 1 becomes 3.
+                ' Each description line is numbered from five times the number of earlier records,
+                ' plus its slot number 1 to 5. Skipped blank slots keep their gap. For example, a
+                ' first record with only slots 1 and 3 gives 1 and 3. The next record then starts
+                ' from 5, so its slot 1 becomes 6.
                 For i = 1 To objItemDescriptions.Count
-                    maxSeqNo = mobjItemGridDescriptions.Count()
+                    maxSeqNo = (i - 1) * 5
                     ' A Nothing record is skipped. Description1 to Description5 of a present
                     ' record are trimmed without a null check.
                     If objItemDescriptions.Item(i - 1) IsNot Nothing Then
@@ -960,14 +965,20 @@ Public Class Update05
         End If
     End Sub
     ''' <summary>
-    ''' Shows mobjCurrentItem as last set by ListChanged or Bind_Controls. This handler does not
-    ''' reread mbsItems.Current itself.
+    ''' Makes mbsItems.Current the current item when the list is not empty, then shows it.
     ''' </summary>
     Private Sub mbsItems_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbsItems.PositionChanged
+        If mbsItems.Count <> 0 Then
+            mobjCurrentItem = CType(mbsItems.Current, Item)
+        End If
         If mobjCurrentItem IsNot Nothing Then
             Me.txtItemSequenceNumber.Text = mobjCurrentItem.SequenceNumber.ToString
             Me.cmbHSCode.Text = mobjCurrentItem.HSCode
             Me.cmbHSShortCode.Text = mobjCurrentItem.ShortCode
+            Me.txtGSTRefundAmount.Text = Format(mobjCurrentItem.GoodsServicesTaxRefundAmount, "#############.00")
+            Me.txtExciseDutyRefundAmount.Text = Format(mobjCurrentItem.ExciseDutyRefundAmount, "#############.00")
+            Me.txtCustomsDutyRefundAmount.Text = Format(mobjCurrentItem.CustomsDutyRefundAmount, "#############.00")
+            Me.txtOtherTaxRefundAmount.Text = Format(mobjCurrentItem.OtherTaxRefundAmount, "#############.00")
         End If
     End Sub
     Private Sub State_Change(ByVal sender As Object, ByVal e As System.EventArgs) Handles mobjDeclarationField.StateChange

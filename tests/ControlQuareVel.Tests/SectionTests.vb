@@ -139,6 +139,25 @@ Public Class SectionTests
     End Sub
 
     <Fact>
+    Public Sub RefundAmountTypedAfterMovingToTheSecondItemGoesToThatItem()
+        Dim objItems As New Items
+        objItems.Add(New Item With {.SequenceNumber = 1, .HSCode = "22030000", .ShortCode = "22030000", .GoodsServicesTaxRefundAmount = 7})
+        objItems.Add(New Item With {.SequenceNumber = 2, .HSCode = "22041000", .ShortCode = "22041000", .GoodsServicesTaxRefundAmount = 3})
+        Dim bsItems As New BindingSource With {.DataSource = objItems}
+        Using frmHost As New Form, pnlRefundItem As New Update05
+            frmHost.Controls.Add(pnlRefundItem)
+            frmHost.Show()
+            pnlRefundItem.PermitHeader = New Header With {.JobNumber = "J0004", .CRNumber = "C1", .UserID = "U1", .MessageType = "INPUPD"}
+            pnlRefundItem.Bind_Controls(bsItems)
+            bsItems.Position = 1
+
+            Enter(pnlRefundItem, "txtGSTRefundAmount", "9", "txtExciseDutyRefundAmount")
+            Assert.Equal(7.0, objItems(0).GoodsServicesTaxRefundAmount)
+            Assert.Equal(9.0, objItems(1).GoodsServicesTaxRefundAmount)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnUnknownConsigneeShortCodeIsClearedFromTheParty()
         Dim objHeader As New Header With {.JobNumber = "J0002", .CRNumber = "C1", .UserID = "U1", .MessageType = "INPDEC"}
         Dim objParties As New Parties
