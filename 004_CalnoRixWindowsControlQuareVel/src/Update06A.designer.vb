@@ -67,6 +67,7 @@ Partial Class Update06A
         'txtTotalExerciseDutyRefundAmount
         '
         Me.txtTotalExerciseDutyRefundAmount.DecimalPosition = 4
+        Me.txtTotalExerciseDutyRefundAmount.Enabled = False
         Me.txtTotalExerciseDutyRefundAmount.EnterFocusColor = System.Drawing.Color.Empty
         Me.txtTotalExerciseDutyRefundAmount.LeaveFocusColor = System.Drawing.Color.Empty
         Me.txtTotalExerciseDutyRefundAmount.Location = New System.Drawing.Point(617, 24)
