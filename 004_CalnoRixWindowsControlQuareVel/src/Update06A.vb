@@ -296,8 +296,8 @@ Public Class Update06A
             ' Names not listed here are ignored.
             Select Case strItemName
                 Case "TotalGoodsAndServicesRefundAmount"
-                    Field.ChangeState(txtTotalCustomDutyRefundAmount, strValue)
-                    txtTotalCustomDutyRefundAmount.Enabled = False
+                    Field.ChangeState(txtTotalGSTRefundAmount, strValue)
+                    txtTotalGSTRefundAmount.Enabled = False
                 Case "TotalExerciseDutyRefundAmount"
                     Field.ChangeState(txtTotalExerciseDutyRefundAmount, strValue)
                 Case "TotalCustomDutyRefundAmount"
