@@ -221,8 +221,9 @@ Public Class Update09
     Private Sub BindingNavigatorAddNewItem_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BindingNavigatorAddNewItem.MouseDown
 
         ' This runs on MouseDown, before the navigator's own add on Click.
-        If (dgvAmendmentReasons.Rows.Count >= 4) Then
+        If (mbsAmendmentReasons IsNot Nothing AndAlso mbsAmendmentReasons.Count >= 4) Then
             dgvAmendmentReasons.AllowUserToAddRows = False
+            BindingNavigatorAddNewItem.Enabled = False
             MessageBox.Show("Maximum records (4) reached.", "ExtensionReasons", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
@@ -244,7 +245,9 @@ Public Class Update09
     End Sub
 
     Private Sub dgvAmendmentReasons_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvAmendmentReasons.RowsRemoved
-
+        If mbsAmendmentReasons IsNot Nothing AndAlso mbsAmendmentReasons.Count < 4 Then
+            BindingNavigatorAddNewItem.Enabled = True
+        End If
     End Sub
 
     Private Sub dgvAmendmentReasons_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dgvAmendmentReasons.DataError
