@@ -147,8 +147,9 @@ Public Class Update10
     Private Sub BindingNavigatorAddNewItem_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BindingNavigatorAddNewItem.MouseDown
 
         ' Runs on MouseDown, ahead of the navigator's own Click that adds the item.
-        If dgvAmendmentReasons.Rows.Count >= 4 Then
+        If mbsAmendmentReasons IsNot Nothing AndAlso mbsAmendmentReasons.Count >= 4 Then
             dgvAmendmentReasons.AllowUserToAddRows = False
+            BindingNavigatorAddNewItem.Enabled = False
             MessageBox.Show( _
            "Maximum records (" & 4 & ") reached.", "AmendmentReasons", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
@@ -176,7 +177,9 @@ Public Class Update10
     End Sub
 
     Private Sub dgvAmendmentReasons_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvAmendmentReasons.RowsRemoved
-
+        If mbsAmendmentReasons IsNot Nothing AndAlso mbsAmendmentReasons.Count < 4 Then
+            BindingNavigatorAddNewItem.Enabled = True
+        End If
     End Sub
 
     Private Sub BindingNavigatorDeleteAllItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BindingNavigatorDeleteAllItem.Click
