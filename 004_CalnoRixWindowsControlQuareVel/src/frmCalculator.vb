@@ -180,6 +180,7 @@ Public Class frmCalculator
             Dim oCalnoRixMessages As New CalnoRixMessages
             If Len(Trim(txtNumberOfUnits.Text)) = 0 Or Len(Trim(txtUnitPrice.Text)) = 0 Then
                 oCalnoRixMessages.CriticalBox("'Number of Units' or 'Unit Price' field(s) cannot be left blank.", "Item")
+                Exit Sub
             End If
 
             ' Val reads only the leading number, with a period as the decimal point, and gives 0
