@@ -202,7 +202,6 @@ Public Class frmItemDuplicateConfirmation
                 objText.Text = ""
                 Me.txtItemDuplicateCount.Text = ""
 
-                objText.Focus()
                 Exit Sub
             Else
                 Me.btnOK.Enabled = True
