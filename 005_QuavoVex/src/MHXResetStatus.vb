@@ -20,7 +20,7 @@ Public Class MHXResetStatus
 
     ''' <summary>
     ''' Loads the "ALL" list while the form is being built, using the CR number and user passed in.
-    ''' Any exception during this first load is swallowed and leaves an empty grid.
+    ''' Any exception during this first load is shown in a message and leaves an empty grid.
     ''' </summary>
     Public Sub New(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageStatus As String)
         InitializeComponent()
@@ -32,6 +32,7 @@ Public Class MHXResetStatus
             msterMessageType = "ALL"
             LoadAllDeclarationData()
         Catch ex As Exception
+            MessageBox.Show("ResetSend - " & ex.Message, "Reset Send")
         End Try
     End Sub
     ''' <summary>
@@ -464,9 +465,11 @@ Public Class MHXResetStatus
         Select Case strDatabaseType
             Case "SQLEXPRESS"
                 mcmMHX = Nothing
+                mcnMHX.Dispose()
                 mcnMHX = Nothing
             Case "SQLite"
                 mcmMHXSQLite = Nothing
+                mcnMHXSQLite.Dispose()
                 mcnMHXSQLite = Nothing
         End Select
 
@@ -528,7 +531,6 @@ Public Class MHXResetStatus
                             ' ends the loop.
                             objReports.Write_Audit_Trail(mstrCRNumber, mstrUserID, "ResetSend", "Selected JobNumber for Reset: " & strJobNumber & " - " & strMessageType)
                         Next
-                        mcnMHX = Nothing
                         objReports = Nothing
                     Catch exSQL As SqlClient.SqlException
                         MessageBox.Show("ResetSend - " & exSQL.Message, "Reset Send")
@@ -536,6 +538,8 @@ Public Class MHXResetStatus
                         TradEConnectDC.ErrorDatabase.LogException(exSQL)
                     Catch ex As Exception
                         Throw ex
+                    Finally
+                        mcnMHX.Dispose()
                     End Try
                 Case "SQLite"
                     Dim strMHXConnection As String = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
