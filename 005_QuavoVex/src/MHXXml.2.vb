@@ -33,17 +33,17 @@ Public Class MHXXml
         objStringBuilder.Append("<TradeNetMessage>")
 
         objStringBuilder.Append("<Group1>")
-        objStringBuilder.Append("<UserID>" & strUserID & "</UserID>")
-        objStringBuilder.Append("<RecipientID>" & strRecipientMailbox & "</RecipientID>")
-        objStringBuilder.Append("<CommStatus>" & strCommStatus & "</CommStatus>")
-        objStringBuilder.Append("<Notification>" & strData & "</Notification>")
+        objStringBuilder.Append("<UserID>" & System.Security.SecurityElement.Escape(strUserID) & "</UserID>")
+        objStringBuilder.Append("<RecipientID>" & System.Security.SecurityElement.Escape(strRecipientMailbox) & "</RecipientID>")
+        objStringBuilder.Append("<CommStatus>" & System.Security.SecurityElement.Escape(strCommStatus) & "</CommStatus>")
+        objStringBuilder.Append("<Notification>" & System.Security.SecurityElement.Escape(strData) & "</Notification>")
         objStringBuilder.Append("</Group1>")
 
         For Each objTradeNetMessage In objTradeNetMessages
             objStringBuilder.Append("<TradeNetMessage>")
-            objStringBuilder.Append("<JobNumber>" & objTradeNetMessage.JobNumber & "</JobNumber>")
-            objStringBuilder.Append("<InterchangeNumber>" & objTradeNetMessage.SentInterchangeNumber & "</InterchangeNumber>")
-            objStringBuilder.Append("<MessageType>" & objTradeNetMessage.MessageType & "</MessageType>")
+            objStringBuilder.Append("<JobNumber>" & System.Security.SecurityElement.Escape(CStr(objTradeNetMessage.JobNumber)) & "</JobNumber>")
+            objStringBuilder.Append("<InterchangeNumber>" & System.Security.SecurityElement.Escape(CStr(objTradeNetMessage.SentInterchangeNumber)) & "</InterchangeNumber>")
+            objStringBuilder.Append("<MessageType>" & System.Security.SecurityElement.Escape(CStr(objTradeNetMessage.MessageType)) & "</MessageType>")
 
             ' SupportingDocRefs is built only to take its Count.
             objSupportingDocs = New SupportingDocRefs(objTradeNetMessage.JobNumber, objTradeNetMessage.CRNumber, objTradeNetMessage.UserID, True)
@@ -52,8 +52,8 @@ Public Class MHXXml
 
             ' Every message gets the same status and data, because phoenix.sta is read once per
             ' call.
-            objStringBuilder.Append("<CommStatus>" & strCommStatus & "</CommStatus>")
-            objStringBuilder.Append("<Notification>" & strData & "</Notification>")
+            objStringBuilder.Append("<CommStatus>" & System.Security.SecurityElement.Escape(strCommStatus) & "</CommStatus>")
+            objStringBuilder.Append("<Notification>" & System.Security.SecurityElement.Escape(strData) & "</Notification>")
             objStringBuilder.Append("</TradeNetMessage>")
         Next
 
