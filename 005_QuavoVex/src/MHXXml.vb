@@ -42,10 +42,10 @@ Public Class MHXXml
             strMHXPath = strCommunicationDirectory & "MHXCommStatus.db"
             cnSQLite.Open(strMHXPath)
 
+            strPmmoutMsg = Transfer_FileType(".msg", strCommunicationDirectory, CommunicationDirectory)
             If File.Exists(CommunicationDirectory + "pmmout.msg") Then
                 File.Delete(CommunicationDirectory + "pmmout.msg")
             End If
-            strPmmoutMsg = Transfer_FileType(".msg", strCommunicationDirectory, CommunicationDirectory)
             ' A String passed where Split expects Char uses only its first character, so this
             ' splits on CR alone. Every piece after the first starts with LF, and the Trim calls
             ' below remove it.
@@ -96,11 +96,10 @@ Public Class MHXXml
                 Next
             End If
 
-            cnSQLite.Close()
-
         Catch ex As Exception
-
-
+            Throw
+        Finally
+            cnSQLite.Close()
         End Try
 
     End Sub
@@ -146,11 +145,11 @@ Public Class MHXXml
             cnSQLite.Open(strMHXPath)
 
 
+            strPmmoutMsg = Transfer_FileType(".msg", strCommunicationDirectory, CommunicationDirectory)
+
             If File.Exists(CommunicationDirectory + "pmmout.msg") Then
                 File.Delete(CommunicationDirectory + "pmmout.msg")
             End If
-
-            strPmmoutMsg = Transfer_FileType(".msg", strCommunicationDirectory, CommunicationDirectory)
             strPmmoutMsgs = strPmmoutMsg.Split(vbNewLine)
 
             If (strPmmoutMsgs.Length > 0) Then
@@ -199,11 +198,11 @@ Public Class MHXXml
                     End If
                 End If
             End With
-            cnSQLite.Close()
 
         Catch ex As Exception
-
-
+            Throw
+        Finally
+            cnSQLite.Close()
         End Try
 
     End Sub
