@@ -9,16 +9,16 @@ Imports java.util.zip
 Public Class ZipUtility
     Public Shared Function CreateZip(ByVal colFileNames As System.Collections.Specialized.StringCollection, _
       ByVal ZipFileName As String) As Boolean
-        Dim Zip As ZipOutputStream
+        Dim Zip As ZipOutputStream = Nothing
         Dim ZipEntry As ZipEntry
         Dim bFile As Boolean
-        Dim oFileStream As FileInputStream
+        Dim oFileStream As FileInputStream = Nothing
         Dim Buffer As SByte()
         Dim sCurFile As String
         Dim Count As Integer
 
         Try
-            Zip = New ZipOutputStream(New FileOutputStream(ZipFileName, True))
+            Zip = New ZipOutputStream(New FileOutputStream(ZipFileName, False))
             ' Java streams read and write signed bytes, so the buffer is SByte. Files are copied
             ' 1024 bytes at a time.
             Buffer = New SByte(1023) {}
@@ -49,6 +49,14 @@ Public Class ZipUtility
             bFile = True
         Catch ex As Exception
             ' Every failure is rethrown, so the caller gets either True or an exception.
+            Try
+                If Not oFileStream Is Nothing Then oFileStream.close()
+            Catch
+            End Try
+            Try
+                If Not Zip Is Nothing Then Zip.close()
+            Catch
+            End Try
             Throw ex
         End Try
         Return bFile
