@@ -39,11 +39,13 @@ Public Class clsMHXDB
             cmdDB.CreateCommand(cnSQLite, strCommand)
             bolResult = cmdDB.Execute()
 
-            cnSQLite.Close()
-
         Catch ex As Exception
 
-
+        Finally
+            Try
+                cnSQLite.Close()
+            Catch
+            End Try
         End Try
 
     End Sub
