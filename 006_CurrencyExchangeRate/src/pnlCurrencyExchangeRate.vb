@@ -74,20 +74,22 @@ Public Class pnlCurrencyExchangeRate
                 Me.txtRemarks4.Text = .Remarks4
                 Me.txtRemarks5.Text = .Remarks5
 
-                ' CalnoRixConstant.MinDate marks an empty date. For such a date the picker is left
-                ' at the value it already holds, so it can still show a date from the designer or
-                ' an earlier record.
+                ' CalnoRixConstant.MinDate marks an empty date. For such a date the picker is set
+                ' to its own MinDate, so no date from the designer or an earlier record is kept.
                 If .IssueDate = CalnoRix.Utilities.CalnoRixConstant.MinDate() Then
+                    Me.dtpIssueDate.Value = Me.dtpIssueDate.MinDate
                 Else
                     Me.dtpIssueDate.Value = .IssueDate
                 End If
 
                 If .StartDate = CalnoRix.Utilities.CalnoRixConstant.MinDate() Then
+                    Me.dtpStartDate.Value = Me.dtpStartDate.MinDate
                 Else
                     Me.dtpStartDate.Value = .StartDate
                 End If
 
                 If .EndDate = CalnoRix.Utilities.CalnoRixConstant.MinDate() Then
+                    Me.dtpEndDate.Value = Me.dtpEndDate.MinDate
                 Else
                     Me.dtpEndDate.Value = .EndDate
                 End If
