@@ -331,6 +331,12 @@ Partial Public Class frmInPaymentExplorer
             End If
             dgvInPaymentList.Refresh()
         Catch ex As Exception
+            Cursor = Cursors.Default
+            MessageBox.Show("TradEConnect Error at All_Load_List_Choices: " & ex.Message & ". Error has been logged", "InPayment")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
 
     End Sub
