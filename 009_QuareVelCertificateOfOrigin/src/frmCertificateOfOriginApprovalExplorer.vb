@@ -304,6 +304,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
             'MESSAGE REFERENCE
             mcolMessageReference = New DataGridViewTextBoxColumn
             mcolMessageReference.AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
+            mcolMessageReference.DataPropertyName = "HeaderMessageReference"
             mcolMessageReference.HeaderText = "Message Reference"
             mcolMessageReference.Name = "MessageReference"
             mcolMessageReference.ReadOnly = True
