@@ -19,8 +19,10 @@ Partial Public Class frmCertificateOfOriginExplorer
             Exit Sub
         End If
 
-        ' Requires a current cell. With none, CurrentCell is Nothing and this line throws before
-        ' any sorting.
+        ' Requires a current cell. With none, CurrentCell is Nothing and nothing is sorted.
+        If Me.dgvCertificateOfOriginList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         Me.dgvCertificateOfOriginList.CurrentCell = Me.dgvCertificateOfOriginList(Me.dgvCertificateOfOriginList.CurrentCell.ColumnIndex, Me.dgvCertificateOfOriginList.CurrentCell.RowIndex)
         Dim selectedColumn As DataGridViewColumn = Me.dgvCertificateOfOriginList.Columns(Me.dgvCertificateOfOriginList.CurrentCell.ColumnIndex)
         Dim sm As System.ComponentModel.ListSortDirection
