@@ -81,6 +81,7 @@ Partial Public Class frmRefundReference
             objReports.Write_Audit_Trail(Me.tsStatusCRNumber.Text, Me.tsStatusUserID.Text, "IPTUPD", "Selected IPTUPD References - For OVR Refund")
             objReports = Nothing
             frm.ShowDialog()
+            frm.Dispose()
 
             mobjAccount = Nothing
             objInPaymentUpdate = Nothing
