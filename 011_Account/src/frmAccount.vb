@@ -217,8 +217,8 @@ Public Class frmAccount
                 If Me.PnlGeneralInfo1.txtUserID.Enabled = True Then
                     'add
                     If mobjAccount.IsDirty Then
-                        ' Only GEN and SPV roles are checked. For any other role mblnErrors keeps
-                        ' the value from the previous click. Mid returns the whole string when it
+                        ' Only GEN and SPV roles are checked. For any other role mblnErrors is
+                        ' cleared. Mid returns the whole string when it
                         ' is shorter than three characters, so "GE" fails the GEN check.
                         Select Case mobjAccount.Role
                             Case "GEN"
@@ -235,6 +235,8 @@ Public Class frmAccount
                                 Else
                                     mblnErrors = False
                                 End If
+                            Case Else
+                                mblnErrors = False
                         End Select
                         If Not mblnErrors Then
                             mblnErrors = False
@@ -266,6 +268,8 @@ Public Class frmAccount
                             Else
                                 mblnErrors = False
                             End If
+                        Case Else
+                            mblnErrors = False
                     End Select
                     If Not mblnErrors Then
                         ' UserID is copied back from the disabled text box before Update, so the
