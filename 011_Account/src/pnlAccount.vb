@@ -213,6 +213,9 @@ Public Class pnlAccount
         Dim objPassword As New CalnoRix.Utilities.CalnoRixPassword
         Dim strPassword As String = ""
         Try
+            If objTextBox.Text = mobjAccount.Password Then
+                Exit Sub
+            End If
             objPassword.PasswordToEncrypt = objTextBox.Text
             strPassword = objPassword.EncryptPassword
             mobjAccount.Password = strPassword
@@ -233,6 +236,10 @@ Public Class pnlAccount
         Dim objPassword As New CalnoRix.Utilities.CalnoRixPassword
         Dim strPassword As String = ""
         Try
+            If objTextBox.Text = mobjAccount.Password Then
+                mobjAccount.ConfirmPassword = objTextBox.Text
+                Exit Sub
+            End If
             objPassword.PasswordToEncrypt = objTextBox.Text
             strPassword = objPassword.EncryptPassword
             mobjAccount.ConfirmPassword = strPassword
@@ -352,9 +359,8 @@ Public Class pnlAccount
             isused = False
 
 
-            ' The type is stored on the account before the duplicate check, so a rejected type
-            ' stays on the account.
-            mobjAccount.MailboxTypeForSequence = cmbSequenceRangeType.Text
+            ' The type is stored on the account only after the duplicate check, so a rejected type
+            ' is not kept on the account.
             sequenceaccounts = New Accounts(True)
             isused = sequenceaccounts.SequenceIsPreviouslyUsed(mobjAccount.UserID, cmbSequenceRangeType.Text)
 
@@ -363,6 +369,7 @@ Public Class pnlAccount
                 ' Leaving here keeps the start and end boxes showing the previous type's range.
                 Exit Sub
             End If
+            mobjAccount.MailboxTypeForSequence = cmbSequenceRangeType.Text
 
             'call function in dataserver to get sequence
             sequence = New TradEConnectDC.SequenceNumberDC()
@@ -410,6 +417,7 @@ Public Class pnlAccount
             frm = New SequenceNumber.frmSequenceNumber(mobjAccount.CRNumber)
             frm.ShowDialog()
             frm.Close()
+            frm.Dispose()
         Catch ex As Exception
 
             frm = Nothing
