@@ -97,6 +97,8 @@ Public Class pnlGeneralInfo
                 Else
                     Me.dtpRegistrationDate.Format = DateTimePickerFormat.Custom
                     Me.dtpRegistrationDate.CustomFormat = "yyyyMMdd"
+                    ' A new account's date (Nothing) lies below the picker's range; the picker keeps today.
+                    If .RegistrationDate > Me.dtpRegistrationDate.MinDate Then Me.dtpRegistrationDate.Value = .RegistrationDate
                 End If
                 ' Re-applies the required flags on the two fields the designer marks as mandatory.
                 Me.txtUserID.Mandatory = True
@@ -312,6 +314,7 @@ Public Class pnlGeneralInfo
         Try
             ' A fresh ToolTip replaces the designer-built one on each hover. The title and
             ' settings set here are the ones the user sees.
+            If ToolTip1 IsNot Nothing Then ToolTip1.Dispose()
             ToolTip1 = New ToolTip
             ToolTip1.Active = True
             ToolTip1.AutomaticDelay = 0
