@@ -260,7 +260,7 @@ Public Class pnlPermissionList
             strAccountType = cmbAccountType.Text
             frmAccountType = New AccountType.frmAccountType(strAccountType)
             frmAccountType.ShowDialog()
-            frmAccountType.Close()
+            frmAccountType.Dispose()
 
         Catch ex As Exception
             frmAccountType = Nothing
