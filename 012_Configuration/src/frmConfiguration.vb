@@ -48,14 +48,15 @@ Public Class frmConfiguration
 
             Me.ListView1.Items.AddRange(New ListViewItem() {ItemCompanyProfile, ItemCustomsValue, ItemSystemDirectory, ItemOthers})
 
-            Dim imlListSmall As New ImageList
-            Dim imlListLarge As New ImageList
-            ' Image.FromFile throws if a bitmap is missing, which skips the data source setup and
-            ' all panel binding that follow.
-            imlListLarge.Images.Add(Image.FromFile("C:\Program Files\SelmeNex\TradEConnect\TradEConnectSystem\TradEConnect\Bitmap\config_company_prof.bmp"))
-            imlListLarge.Images.Add(Image.FromFile("C:\Program Files\SelmeNex\TradEConnect\TradEConnectSystem\TradEConnect\Bitmap\config_customs_codes.bmp"))
-            imlListLarge.Images.Add(Image.FromFile("C:\Program Files\SelmeNex\TradEConnect\TradEConnectSystem\TradEConnect\Bitmap\config_system_dir.bmp"))
-            imlListLarge.Images.Add(Image.FromFile("C:\Program Files\SelmeNex\TradEConnect\TradEConnectSystem\TradEConnect\Bitmap\config_others.bmp"))
+            ' The lists go into components, so the form's Dispose releases them. The bitmaps are
+            ' the project's resources, as in frmSystemConfiguration, so no install folder is assumed.
+            If components Is Nothing Then components = New System.ComponentModel.Container
+            Dim imlListSmall As New ImageList(components)
+            Dim imlListLarge As New ImageList(components)
+            imlListLarge.Images.Add(My.Resources.config_company_prof)
+            imlListLarge.Images.Add(My.Resources.config_customs_codes)
+            imlListLarge.Images.Add(My.Resources.config_system_dir)
+            imlListLarge.Images.Add(My.Resources.config_others)
             Me.ListView1.LargeImageList = imlListLarge
             Me.ListView1.SmallImageList = imlListSmall
 
