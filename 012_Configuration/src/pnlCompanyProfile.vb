@@ -102,9 +102,10 @@ Public Class pnlCompanyProfile
         Dim txtTemp As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
         Try
             ' There is no blank check here, so this optional line can be cleared. A failure is
-            ' logged but not shown to the user.
+            ' logged and shown to the user.
             mobjConfiguration.CompanyName2 = txtTemp.Text
         Catch ex As Exception
+            MessageBox.Show("Company Name 2: " & ex.Message & ". Error has been logged", "Configuration")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
