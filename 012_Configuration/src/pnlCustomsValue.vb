@@ -118,9 +118,9 @@ Public Class pnlCustomsValue
     End Sub
 
     ''' <summary>
-    ''' Runs after focus leaves the combo. A whole-number rate other than zero that differs from the
-    ''' stored rate is written to the configuration. It is then looked up in GSTRate.xml, and if it
-    ''' is absent the user is asked whether to append it to the file.
+    ''' Runs after focus leaves the combo. A whole-number rate other than zero is looked up in
+    ''' GSTRate.xml, and if it is absent the user is asked whether to append it to the file. The
+    ''' rate is written to the configuration when it is found or the user accepts it.
     ''' </summary>
     Private Sub cmbGSTRate_Validate(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbGSTRate.Validated
         Dim cmb As CalnoRix.Windows.Control.Base.CalnoRixComboBox = CType(sender, CalnoRix.Windows.Control.Base.CalnoRixComboBox)
@@ -135,34 +135,32 @@ Public Class pnlCustomsValue
             If Len(Trim(strNewItem)) <> 0 And Trim(strNewItem) <> "0" Then
                 ' Convert.ToInt32 throws on text such as "7.5" or "abc". The catch below shows the
                 ' message through erpMain and does not change the stored rate.
-                If mobjConfiguration.GSTRate <> Convert.ToInt32(strNewItem) Then
-                    mobjConfiguration.GSTRate = Convert.ToInt32(strNewItem)
-                    'check whether text exists
-                    objDataset = New DataSet
-                    objData_Access = New CalnoRixDataAccess
-                    objData_Access.XMLFileName = CalnoRixRegReader.getXMLDirectory() & "GSTRate.xml"
-                    objDataset = objData_Access.GetData
-                    ' The match is made on the raw trimmed text against column 0, so "07" and "7"
-                    ' are treated as different entries.
-                    blnFound = objData_Access.IsFound(objDataset, strNewItem, 0)
-                    If Not blnFound Then
-                        If MessageBox.Show("System detected that you have entered new GST Rate - " & strNewItem & ". " + vbNewLine + "Do you want to proceed?", "GST Rate", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.OK Then
-                            Dim objGSTRateRow As DataRow = objDataset.Tables(0).NewRow
-                            objGSTRateRow("GSTRate_Value") = Convert.ToInt32(strNewItem)
-                            objDataset.Tables(0).Rows.Add(objGSTRateRow)
-                            objDataset.AcceptChanges()
-                            objData_Access.SaveData(objDataset)
-                            'refresh combo list
-                            Me.cmbGSTRate.Items.Clear()
-                            Me.cmbGSTRate.SourceDataTable = objDataset.Tables(0)
-                            Me.cmbGSTRate.Invalidate()
-                        Else
-                            strNewItem = mobjConfiguration.GSTRate.ToString
-                        End If
+                Dim intNewRate As Integer = Convert.ToInt32(strNewItem)
+                'check whether text exists
+                objDataset = New DataSet
+                objData_Access = New CalnoRixDataAccess
+                objData_Access.XMLFileName = CalnoRixRegReader.getXMLDirectory() & "GSTRate.xml"
+                objDataset = objData_Access.GetData
+                ' The match is made on the raw trimmed text against column 0, so "07" and "7"
+                ' are treated as different entries.
+                blnFound = objData_Access.IsFound(objDataset, strNewItem, 0)
+                If Not blnFound Then
+                    If MessageBox.Show("System detected that you have entered new GST Rate - " & strNewItem & ". " + vbNewLine + "Do you want to proceed?", "GST Rate", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.OK Then
+                        mobjConfiguration.GSTRate = intNewRate
+                        Dim objGSTRateRow As DataRow = objDataset.Tables(0).NewRow
+                        objGSTRateRow("GSTRate_Value") = Convert.ToInt32(strNewItem)
+                        objDataset.Tables(0).Rows.Add(objGSTRateRow)
+                        objDataset.AcceptChanges()
+                        objData_Access.SaveData(objDataset)
+                        'refresh combo list
+                        Me.cmbGSTRate.Items.Clear()
+                        Me.cmbGSTRate.SourceDataTable = objDataset.Tables(0)
+                        Me.cmbGSTRate.Invalidate()
+                    Else
+                        strNewItem = mobjConfiguration.GSTRate.ToString
                     End If
-                Else
-                    MessageBox.Show("Value cannot be empty. Please enter value.", "GST Rate", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    strNewItem = mobjConfiguration.GSTRate.ToString
+                ElseIf mobjConfiguration.GSTRate <> intNewRate Then
+                    mobjConfiguration.GSTRate = intNewRate
                 End If
             Else
                 MessageBox.Show("Value cannot be empty/zero. Please enter value.", "GST Rate", MessageBoxButtons.OK, MessageBoxIcon.Warning)
