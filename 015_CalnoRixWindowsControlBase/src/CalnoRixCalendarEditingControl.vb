@@ -25,8 +25,13 @@ Public Class CalendarCell
         ' ctl is assigned before Value is set, so ctl_ValueChanged is already hooked and can
         ' switch between blank and visible format for the incoming value.
         Me.ctl = DirectCast(DataGridView.EditingControl, CalnoRixCalendarEditingControl)
-        ' A cell value that CDate cannot convert throws here, before editing starts.
-        Me.ctl.Value = CDate(Me.Value)
+        ' An empty or null cell value opens as the blank MinDate. Any other value that CDate
+        ' cannot convert throws here, before editing starts.
+        If Me.Value Is Nothing OrElse IsDBNull(Me.Value) OrElse String.IsNullOrEmpty(Me.Value.ToString()) Then
+            Me.ctl.Value = Me.ctl.MinDate
+        Else
+            Me.ctl.Value = CDate(Me.Value)
+        End If
     End Sub
 
 
@@ -86,12 +91,14 @@ Public Class CalendarCell
                                                   ByVal formattedValueTypeConverter As TypeConverter,
                                                   ByVal valueTypeConverter As TypeConverter) As Object
 
-        ' ctl is set only in InitializeEditingControl, so this parse expects an edit session
-        ' to have started. The display format is switched before the base converts the text.
-        If formattedValue > ctl.MinDate Then
-            ctl.CustomFormat = "yyyyMMdd"
-        Else
-            ctl.CustomFormat = " "
+        ' ctl is set only in InitializeEditingControl, so without an edit session the format
+        ' is left alone. The display format is switched before the base converts the text.
+        If ctl IsNot Nothing Then
+            If ctl.Value > ctl.MinDate Then
+                ctl.CustomFormat = "yyyyMMdd"
+            Else
+                ctl.CustomFormat = " "
+            End If
         End If
 
         Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
@@ -120,7 +127,7 @@ Public Class CalendarColumn
         End Get
         Set(ByVal value As DataGridViewCell)
             ' Nothing is passed to the base unchecked.
-            If value IsNot Nothing AndAlso Not value.[GetType]().IsAssignableFrom(GetType(CalendarCell)) Then
+            If value IsNot Nothing AndAlso Not GetType(CalendarCell).IsAssignableFrom(value.[GetType]()) Then
                 Throw New InvalidCastException("Must be a CalendarCell")
             End If
             MyBase.CellTemplate = value
@@ -153,7 +160,7 @@ Public Class CalnoRixCalendarEditingControl
     Public Property EditingControlFormattedValue() As Object Implements _
         System.Windows.Forms.IDataGridViewEditingControl.EditingControlFormattedValue
         Get
-            Return CustomFormat
+            Return Me.Value.ToShortDateString()
         End Get
 
         Set(ByVal value As Object)
@@ -168,9 +175,9 @@ Public Class CalnoRixCalendarEditingControl
     ''' Property which returns the formatted value of the cell
     ''' DateTimePicker control.
     ''' </summary>
-    ''' <returns>Formatted cell value which is CustomFormat.</returns>
+    ''' <returns>Formatted cell value which is the picker's date as a short date string.</returns>
     Public Function GetEditingControlFormattedValue(ByVal context As System.Windows.Forms.DataGridViewDataErrorContexts) As Object Implements System.Windows.Forms.IDataGridViewEditingControl.GetEditingControlFormattedValue
-        Return CustomFormat
+        Return Me.Value.ToShortDateString()
     End Function
 
     ''' <summary>
