@@ -160,6 +160,7 @@ Public Class CalnoRixDateTimePicker
                 CustomFormat = "yyyyMMdd"
             End If
         End If
+        MyBase.OnKeyDown(e)
     End Sub
 
     ''' <summary>
@@ -183,9 +184,9 @@ Public Class CalnoRixDateTimePicker
         Set(ByVal Value As Boolean)
             ' The back colour is saved when Mandatory is turned on. It is restored only if the
             ' back colour is still the mandatory colour, so a colour set in between is kept.
+            If Value AndAlso Not mbolMandatory Then mcolOriginalBackColor = Me.BackColor
             mbolMandatory = Value
             If mbolMandatory Then
-                mcolOriginalBackColor = Me.BackColor
                 Me.BackColor = CalnoRixConstant.MandatoryColor
             Else
                 If Me.BackColor = CalnoRixConstant.MandatoryColor Then Me.BackColor = mcolOriginalBackColor

@@ -81,6 +81,9 @@ Public Class ControlTests
         Public Sub DropCalendar()
             OnDropDown(EventArgs.Empty)
         End Sub
+        Public Sub PressKey(ByVal keyPressed As Keys)
+            OnKeyDown(New KeyEventArgs(keyPressed))
+        End Sub
     End Class
 
     <Fact>
@@ -89,6 +92,20 @@ Public Class ControlTests
             frmHost.Controls.Add(dtpDate)
             frmHost.Show()
             dtpDate.DropCalendar()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DatePickerStepsTheDateWithTheArrowKeys()
+        Using frmHost As New Form, dtpDate As New RegistrationDate
+            frmHost.Controls.Add(dtpDate)
+            frmHost.Show()
+            dtpDate.Format = DateTimePickerFormat.Custom
+            dtpDate.Value = New Date(2019, 7, 3)
+            dtpDate.Focus()
+            dtpDate.PressKey(Keys.Right)
+            dtpDate.PressKey(Keys.Up)
+            Assert.NotEqual(New Date(2019, 7, 3), dtpDate.Value)
         End Using
     End Sub
 
