@@ -122,6 +122,7 @@ Partial Public Class CalnoRixTab
         End Select
 
         g.DrawString(Me.TabPages(e.Index).Text, Me.Font, backBrush, rect, format)
+        backBrush.Dispose()
 
         If vertical Then
             ' The transform is reset first so the focus rectangle is drawn in plain coordinates on
