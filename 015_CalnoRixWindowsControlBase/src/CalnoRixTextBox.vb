@@ -10,11 +10,12 @@ Public Class CalnoRixTextBox
             Return mbolMandatory
         End Get
         Set(ByVal value As Boolean)
+            Dim bolWasMandatory As Boolean = mbolMandatory
             mbolMandatory = value
             ' The color in place before Mandatory is turned on is saved, so turning it off can
             ' restore it.
             If mbolMandatory Then
-                mcolOriginalBackColor = Me.BackColor
+                If Not bolWasMandatory Then mcolOriginalBackColor = Me.BackColor
                 Me.BackColor = CalnoRixConstant.MandatoryColor
             ElseIf Me.BackColor = CalnoRixConstant.MandatoryColor Then
                 Me.BackColor = mcolOriginalBackColor
