@@ -11,8 +11,8 @@ Public Class CalnoRixTreeView
     Private drag_node As TreeNode = Nothing
     Private last_drop_node As TreeNode = Nothing
     ''' <summary>
-    ''' Path of the source element, captured at MouseDown before any tree move changes the source
-    ''' node's position.
+    ''' Path of the source element, captured at MouseDown and again after each right-drag move, so
+    ''' it always names the element's current position.
     ''' </summary>
     Private xpath_remove_query As String = ""
     Private xml_document As XmlDocument = Nothing
@@ -297,16 +297,21 @@ Public Class CalnoRixTreeView
         xpath_insert_query = xpath_insert_query.Substring(0, _
             xpath_insert_query.LastIndexOf("/"))
         parent = Me.xml_document.DocumentElement.SelectSingleNode(xpath_insert_query)
-        ' A sole child is appended. Otherwise the element goes before the child at drag_node's
-        ' index, or at the end when that index is past the last child.
+        ' A sole child is appended. Otherwise the element goes before the filter-matched child at
+        ' drag_node's index, or at the end when that index is past the last such child.
         If Me.drag_node.Parent.Nodes.Count = 1 Then
             parent.AppendChild(node_to_remove)
         Else
-            Dim i As Integer
-            For i = 0 To parent.ChildNodes.Count - 1
-                If (i = Me.drag_node.Index) Then
-                    parent.InsertBefore(node_to_remove, parent.ChildNodes(i))
-                    Return
+            Dim i As Integer = 0
+            Dim child As XmlNode
+            For Each child In parent.ChildNodes
+                If child.NodeType = XmlNodeType.Element AndAlso _
+                    Not child.SelectSingleNode(xpath_filter) Is Nothing Then
+                    If (i = Me.drag_node.Index) Then
+                        parent.InsertBefore(node_to_remove, child)
+                        Return
+                    End If
+                    i += 1
                 End If
             Next
             parent.AppendChild(node_to_remove)
@@ -333,8 +338,9 @@ Public Class CalnoRixTreeView
         If Not e.Data.GetDataPresent("System.Windows.Forms.TreeNode", True) Then
             Exit Sub
         End If
-        ' A right-button drag has already reordered the siblings during DragOver, so the drop only
-        ' commits the XML. A left-button drag reparents the node under the target here.
+        ' A right-button drag has already reordered the siblings and the XML during DragOver, so the
+        ' drop only re-commits the XML in place. A left-button drag reparents the node under the
+        ' target here.
         If Me.right_mouse_drag Then
             Me.swapXmlDocumentNodes()
             Me.drag_node = Nothing
@@ -352,6 +358,13 @@ Public Class CalnoRixTreeView
             If target_node Is Nothing Then
                 Exit Sub
             End If
+            Dim ancestor As TreeNode = target_node.Parent
+            Do While Not ancestor Is Nothing
+                If ancestor Is Me.drag_node Then
+                    Exit Sub
+                End If
+                ancestor = ancestor.Parent
+            Loop
             ' The tree move must come before swapXmlDocumentNodes, which reads drag_node's new
             ' position.
             Me.drag_node.Remove()
@@ -367,7 +380,7 @@ Public Class CalnoRixTreeView
         If e.Data.GetDataPresent("System.Windows.Forms.TreeNode", True) = True Then
             Dim clientPoint As Point = Me.PointToClient(New Point(e.X, e.Y))
             Dim target_node As TreeNode = Me.GetNodeAt(clientPoint)
-            Dim parent As TreeNode
+            Dim parent As TreeNode = Nothing
             ' DragOver fires repeatedly, so work is done only when the pointer reaches a different
             ' node.
             If target_node Is Me.last_drop_node Then
@@ -380,13 +393,16 @@ Public Class CalnoRixTreeView
                 Exit Sub
             End If
             If Me.right_mouse_drag Then
-                parent = target_node.Parent
-                If Me.drag_node.Parent Is parent Then
+                If Not target_node Is Nothing Then
+                    parent = target_node.Parent
+                End If
+                If Not parent Is Nothing AndAlso Me.drag_node.Parent Is parent Then
                     ' An upper bound of Count gives Count + 1 slots, so node_array_length equals
-                    ' Count. All siblings are taken off, then re-added with the drag and target
-                    ' nodes swapped: with children A, B, C, dragging A onto C gives C, B, A.
+                    ' Count. All siblings are taken off, then re-added with the dragged node moved
+                    ' to the target's place: with children A, B, C, dragging A onto C gives B, C, A.
                     Dim node_array(parent.Nodes.Count) As TreeNode
                     Dim node_array_length As Integer = node_array.Length - 1
+                    Dim drag_first As Boolean = Me.drag_node.Index < target_node.Index
                     Dim i As Integer
                     For i = 0 To node_array_length - 1
                         node_array(i) = parent.Nodes(0)
@@ -394,18 +410,22 @@ Public Class CalnoRixTreeView
                     Next
                     For i = 0 To node_array_length - 1
                         If Not node_array(i) Is target_node Then
-                            If node_array(i) Is Me.drag_node Then
-                                parent.Nodes.Add(target_node)
-                            Else
+                            If Not node_array(i) Is Me.drag_node Then
                                 parent.Nodes.Add(node_array(i))
                             End If
+                        ElseIf drag_first Then
+                            parent.Nodes.Add(target_node)
+                            parent.Nodes.Add(Me.drag_node)
                         Else
                             parent.Nodes.Add(Me.drag_node)
+                            parent.Nodes.Add(target_node)
                         End If
                     Next
-                    ' After the swap the dragged node sits under the pointer. Marking it as the
-                    ' last drop node stops the next DragOver from swapping it back.
+                    ' After the move the dragged node sits under the pointer. Marking it as the
+                    ' last drop node stops the next DragOver from moving it back.
                     Me.last_drop_node = Me.drag_node
+                    Me.swapXmlDocumentNodes()
+                    Me.xpath_remove_query = Me.buildXPathQuery(Me.drag_node)
                     e.Effect = DragDropEffects.Move
                     Me.SelectedNode = drag_node
                 Else
