@@ -202,6 +202,7 @@ Public Class frmArchive
 
         dgvSelected.Columns.Clear()
         dgvSelected.Rows.Clear()
+        mobjSelectedTradeNetMessages.Clear()
 
         mcolJobNumber = New DataGridViewTextBoxColumn
         With mcolJobNumber
@@ -507,8 +508,8 @@ Public Class frmArchive
 
             If mobjSelCriteria.SearchDateFrom <> CalnoRixConstant.MinDate Then
                 ' Widen the range to whole days. A From day and a To day two days later become
-                ' From 00:00:01 through To 23:59:59.
-                mobjSelCriteria.SearchDateFrom = New Date(mobjSelCriteria.SearchDateFrom.Year, mobjSelCriteria.SearchDateFrom.Month, mobjSelCriteria.SearchDateFrom.Day, 0, 0, 1)
+                ' From 00:00:00 through To 23:59:59.
+                mobjSelCriteria.SearchDateFrom = New Date(mobjSelCriteria.SearchDateFrom.Year, mobjSelCriteria.SearchDateFrom.Month, mobjSelCriteria.SearchDateFrom.Day, 0, 0, 0)
             End If
 
             If mobjSelCriteria.SearchDateTo <> CalnoRixConstant.MinDate Then
@@ -783,8 +784,8 @@ Public Class frmArchive
                 mobjListTradeNetMessages.Remove(New TradeNetMessage(mstrJobNumber, mstrCRNumber, mstrUserID, False))
 
                 ' Collection keys are JobNumber + CRNumber + UserID + MessageType joined with no
-                ' separator. CRNumber and UserID come from the form's values, not from the row.
-                mobjSelectedTradeNetMessages.Add(mobjListTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID + mstrMessageType))
+                ' separator. CRNumber comes from the form's value and UserID from the row.
+                mobjSelectedTradeNetMessages.Add(mobjListTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + Convert.ToString(row.Cells(2).Value) + mstrMessageType))
 
             Catch ex1 As NullReferenceException
 
@@ -826,7 +827,7 @@ Public Class frmArchive
 
             Try
                 mobjListTradeNetMessages.Remove(New TradeNetMessage(mstrJobNumber, mstrCRNumber, mstrUserID, False))
-                mobjSelectedTradeNetMessages.Add(mobjListTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID + mstrMessageType))
+                mobjSelectedTradeNetMessages.Add(mobjListTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + Convert.ToString(row.Cells(2).Value) + mstrMessageType))
             Catch ex1 As NullReferenceException
                 MessageBox.Show("Error at : " & ex1.Message, "Archive", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Catch ex As Exception
@@ -866,13 +867,12 @@ Public Class frmArchive
                 'it mobjSelectedTradeNetMessages got 2 same Job Number but different Message Type
                 'It will removed both
                 'It will  effect the mobjListTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID + mstrMessageType)
+                mobjListTradeNetMessages.Add(mobjSelectedTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID + mstrMessageType))
                 mobjSelectedTradeNetMessages = mobjSelectedTradeNetMessages.RemoveItem(mstrJobNumber + mstrCRNumber + mstrUserID)
 
 
                 dgvSelected.Refresh()
 
-
-                mobjListTradeNetMessages.Add(mobjListTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID))
 
             Catch ex1 As NullReferenceException
 
@@ -1034,7 +1034,7 @@ Public Class frmArchive
             ' Using disposes the ZipFile once Save returns or throws.
             Using Zip1 As New Ionic.Zip.ZipFile()
                 Zip1.AddDirectory(options.Folder)
-                ' The entry count is read before Save so the bar can step once per file.
+                ' The entry count is read before Save for the file status text.
                 _entriesToZip = Zip1.EntryFileNames.Count
                 SetProgressBars()
                 ' The handler is attached after SetProgressBars and before Save, so every save
@@ -1045,7 +1045,7 @@ Public Class frmArchive
 
         Catch exc1 As Exception
             MessageBox.Show(System.String.Format("Exception while zipping: {0}", exc1.Message))
-            btnCancel_Click(Nothing, Nothing)
+            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
     '==== end of actual zipping routine ==============================================================
@@ -1089,7 +1089,7 @@ Public Class frmArchive
                 _totalBytesAfterCompress += e.CurrentEntry.CompressedSize
                 _totalBytesBeforeCompress += e.CurrentEntry.UncompressedSize
 
-                Me.ProgressBar1.Value = CType(Me.ProgressBar1.Maximum = 1, Integer)
+                Me.ProgressBar1.Maximum = 1
                 Me.Update()
             End If
         End If
@@ -1179,7 +1179,7 @@ Public Class frmArchive
         Else
 
             ProgressBar1.Value = 0
-            ProgressBar1.Maximum = _entriesToZip
+            ProgressBar1.Maximum = 1
             ProgressBar1.Minimum = 0
             ProgressBar1.Step = 1
 

@@ -20,8 +20,11 @@ Public Class ArchiveRestoreTests
         Directory.Delete(mstrDirectory, True)
     End Sub
 
-    ''' <summary>Filters today's received messages, selects them all and archives them into strZip.</summary>
-    Private Shared Function Archive(ByVal strZip As String, ByVal strNo As String) As List(Of String)
+    ''' <summary>
+    ''' Filters today's received messages, selects them all (or as objSelect does) and archives them
+    ''' into strZip.
+    ''' </summary>
+    Private Shared Function Archive(ByVal strZip As String, ByVal strNo As String, Optional ByVal objSelect As Action(Of frmArchive) = Nothing) As List(Of String)
         ' As frmMain.Archieve_Click opens it.
         Dim frm As New frmArchive
         frm.LabelCRNumber = CRNumber
@@ -32,9 +35,13 @@ Public Class ArchiveRestoreTests
         Try
             frm.Show()
             Return WithDialogs(strZip, Sub()
-                                           Click(frm, "btnFilter")
-                                           Assert.Equal(2, Grid(frm, "dgvList").RowCount)
-                                           Click(frm, "btnAAR")
+                                           If objSelect Is Nothing Then
+                                               Click(frm, "btnFilter")
+                                               Assert.Equal(2, Grid(frm, "dgvList").RowCount)
+                                               Click(frm, "btnAAR")
+                                           Else
+                                               objSelect(frm)
+                                           End If
                                            Click(frm, "btnBrowse")
                                            Click(frm, "btnArchive")
                                        End Sub, Function() frm.Controls.Find("lblStatus", True)(0).Text.StartsWith("Done"), strNo)
@@ -74,6 +81,33 @@ Public Class ArchiveRestoreTests
         End Using
         Assert.Equal(0, JobRows(strJobA))
         Assert.Equal(0, JobRows(strJobB))
+    End Sub
+
+    ''' <summary>Selects the row of job strJobNumber alone in the grid and presses strButton.</summary>
+    Private Shared Sub Move(ByVal frm As frmArchive, ByVal strGrid As String, ByVal strJobNumber As String, ByVal strButton As String)
+        Dim dgv As DataGridView = Grid(frm, strGrid)
+        dgv.ClearSelection()
+        dgv.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = strJobNumber).Selected = True
+        Click(frm, strButton)
+    End Sub
+
+    <Fact>
+    Public Sub ArchiveTakesOnlyThePermitsSelectedSinceTheLastFilter()
+        Dim strJobA As String = NewJobNumber(), strJobB As String = NewJobNumber()
+        StorePermits(strJobA, strJobB)
+        Dim strZip As String = Path.Combine(mstrDirectory, "archive.zip")
+        ' Both selected, then a new filter empties the selection, and job A alone is selected.
+        Archive(strZip, Nothing, Sub(frm)
+                                     Click(frm, "btnFilter")
+                                     Click(frm, "btnAAR")
+                                     Click(frm, "btnFilter")
+                                     Move(frm, "dgvList", strJobA, "btnAR")
+                                 End Sub)
+        Using objZip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(strZip)
+            Assert.Equal({strJobA & ".xml"}, objZip.EntryFileNames.ToArray)
+        End Using
+        Assert.Equal(0, JobRows(strJobA))
+        Assert.Equal(2, JobRows(strJobB))
     End Sub
 
     <Fact>
