@@ -154,6 +154,8 @@ Public Class frmPartyTrader : Inherits CalnoRix.Windows.Control.Base.frmEditBase
                 End If
             End If
         Catch eX As Exception
+            MessageBox.Show("TradEConnect Error: " & eX.Message & ". Error has been logged")
+            ErrorDatabase.LogException(eX)
         Finally
             ' This also runs on the Exit Sub path after the required-field warning, so the wait
             ' cursor never stays on.
