@@ -524,8 +524,10 @@ Public Class pnlCompanyInfo
             ' The length is taken after Trim, so leading and trailing spaces do not count. At
             ' exactly 34 characters neither branch runs, and any tip already showing stays.
             If Len(Trim(CType(txtCurrent, System.Windows.Forms.TextBox).Text)) > 34 Then
-                ' A new ToolTip is assigned to the field on each qualifying key. The Dispose calls
-                ' below and in LostFocus act on the latest instance only.
+                ' A new ToolTip is assigned to the field on each qualifying key. The previous
+                ' instance is disposed first, so the Dispose calls below and in LostFocus act on
+                ' the only live instance.
+                If tpFieldLength IsNot Nothing Then tpFieldLength.Dispose()
                 tpFieldLength = New ToolTip
                 tpFieldLength.Active = True
                 tpFieldLength.AutomaticDelay = 0
@@ -572,6 +574,7 @@ Public Class pnlCompanyInfo
             tip1 = "Up to 35 characters - Importer/Exporter, Consignee and Manufacturer."
             tip2 = "Up to 50 characters - In/Out Carrier Agent, Handling Agent, Freight Forwarder, Claiment, End User and Supplier/Manufacturer."
             If Len(Trim(CType(txtCurrent, System.Windows.Forms.TextBox).Text)) > 34 Then
+                If tpFieldLength IsNot Nothing Then tpFieldLength.Dispose()
                 tpFieldLength = New ToolTip
                 tpFieldLength.Active = True
                 tpFieldLength.AutomaticDelay = 0
