@@ -139,6 +139,7 @@ Public Class frmDBBackup
             ' checks.
             Me.Cursor = Cursors.Default
             bkpProgressbar.Visible = False
+            btnBackup.Enabled = Not cbxAutoBackup.Checked
             Call FlushMemory()
         End Try
     End Sub
@@ -358,7 +359,7 @@ Public Class frmDBBackup
                     ' The adapter wraps cmd, so each Fill runs whatever CommandText holds at that
                     ' moment.
                     da.Fill(chkDT)
-                    If chkDT.Rows.Count <> 0 Then
+                    If chkDT.Rows.Count <> 0 AndAlso chkDT.Rows(0).Item("RESULTS").ToString = "TABLE EXISTS" Then
                         With cmd
                             .Connection = Conn
                             .CommandTimeout = 120
@@ -431,7 +432,7 @@ Public Class frmDBBackup
                     ' ReadDefaultPath has to be set before binding, and CheckDefaultPath is
                     ' upper-cased for the comparison. When this changes cbxUseDefault, its handler
                     ' runs, reconnects and rewrites txtDBPath with the server's default path.
-                    If txtDBPath.Text.Contains(UCase(CheckDefaultPath)) Then
+                    If UCase(txtDBPath.Text).Contains(UCase(CheckDefaultPath)) Then
                         cbxUseDefault.Checked = True
                         btnBackup.Enabled = True
                     Else
@@ -579,6 +580,7 @@ Public Class frmDBBackup
                 strConnectionString = CalnoRixRegReader.getConnString(strDBType, "")
                 sqlsrver.ConnectionContext.ConnectionString = strConnectionString
                 sqlsrver.ConnectionContext.Connect()
+                Try
 
                 CanExecute = True
                 If sqlsrver.State = SqlSmoState.Existing Then
@@ -669,7 +671,9 @@ Public Class frmDBBackup
                     MessageBox.Show("TradeConnect Database Backup Terminated.", "Database BackUp", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
                 Me.Cursor = Cursors.Default
+                Finally
                 sqlsrver.ConnectionContext.Disconnect()
+                End Try
                 bkpProgressbar.Visible = False
         End Select
     End Sub
@@ -807,6 +811,7 @@ Public Class frmDBBackup
                     Call ErrorDatabase.LogException(ex)
                 Finally
                     Me.Cursor = Cursors.Default
+                    If Conn IsNot Nothing Then Conn.Close()
                 End Try
             Case Else
         End Select
