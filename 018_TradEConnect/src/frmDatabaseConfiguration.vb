@@ -42,7 +42,7 @@ Public Class frmDatabaseConfiguration
             'Write the Server Mode
             UpdateAppSettings("TradEConnect_DBServerMode", CStr(cbxDbServerMode.CheckState))
             'Write the Paths
-            System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini")
+            System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini").Dispose()
         End If
 
         Me.Close()
@@ -87,7 +87,6 @@ Public Class frmDatabaseConfiguration
                     Dim dap As New SqlDataAdapter(sqlcmd)
                     Try
                         SQLConnect.Open()
-                        MessageBox.Show("TradeConnect Server Connected Sucessfully", "App.Config File Settings")
                         If SQLConnect.State = ConnectionState.Open Then
                             MessageBox.Show("TradeConnect Server Connected Sucessfully", "App.Config File Settings")
                             MessageBox.Show("TradeConnect App.Config file Updated Sucessfully", "Change App.Config File Settings")
@@ -96,7 +95,7 @@ Public Class frmDatabaseConfiguration
                             ' The marker file is created only after the connection reaches the
                             ' Open state.
                             If Not System.IO.File.Exists(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini") Then
-                                System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini")
+                                System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini").Dispose()
                             End If
                         Else
                             MessageBox.Show("TradeConnect Server Connection Failed", "App.Config File Settings")
@@ -104,6 +103,8 @@ Public Class frmDatabaseConfiguration
 
                     Catch ex As Exception
                         MessageBox.Show(ex.Message)
+                    Finally
+                        SQLConnect.Dispose()
                     End Try
 
                 Case "SQLite"
@@ -128,6 +129,8 @@ Public Class frmDatabaseConfiguration
 
                     Catch ex As Exception
                         MessageBox.Show(ex.Message)
+                    Finally
+                        SQLConnect2.Dispose()
                     End Try
 
 
@@ -150,7 +153,7 @@ Public Class frmDatabaseConfiguration
             Dim xmlDoc As New XmlDocument
             ' With no resolver, external DTDs and entities in the config file are not fetched.
             xmlDoc.XmlResolver = Nothing
-            Dim xmlDoc_Child As XmlElement
+            Dim xmlDoc_Child As XmlNode
             Dim xmlDoc_Child2 As XmlNode
             Dim dbAppConfigPath As String
             dbAppConfigPath = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
@@ -160,7 +163,7 @@ Public Class frmDatabaseConfiguration
             For Each xmlDoc_Child In xmlDoc.DocumentElement
                 If xmlDoc_Child.Name = "appSettings" Then
                     For Each xmlDoc_Child2 In xmlDoc_Child.ChildNodes
-                        If xmlDoc_Child2.Attributes(0).Value = KeyName Then
+                        If xmlDoc_Child2.NodeType = XmlNodeType.Element AndAlso xmlDoc_Child2.Attributes(0).Value = KeyName Then
                             xmlDoc_Child2.Attributes(1).Value = KeyValue
                             Exit For
                         End If
