@@ -22,6 +22,7 @@ Public Class frmImportExportFunction
     Private mstrUserID As String
     Private mstrOpenFilePath As String
     Private mbolError As Boolean = False
+    Private mbolRestore As Boolean = False
     ''' <summary>
     ''' Staging folder shared by export and import. Export writes one .csv per table here before
     ''' zipping, and import unpacks the chosen archive here. Each export and each browse deletes and
@@ -305,6 +306,8 @@ Public Class frmImportExportFunction
                             Catch SQLexcept As Exception
                                 MessageBox.Show("Export: " & SQLexcept.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                 ToolStripProgressBar1.Visible = False
+                                plxConnection.Close()
+                                Exit Sub
                             End Try
 
                         Case "SQLite"
@@ -330,6 +333,8 @@ Public Class frmImportExportFunction
                             Catch SQLexcept As Exception
                                 MessageBox.Show("Export: " & SQLexcept.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                 ToolStripProgressBar1.Visible = False
+                                liteConnection.Close()
+                                Exit Sub
                             End Try
 
                     End Select
@@ -731,11 +736,11 @@ Public Class frmImportExportFunction
                 ChangeImToSQLTblName(Trim(strTableName))
                 Select Case True
                     Case rdRestore.Checked
-                        ' Restore empties the table in its own committed transaction before the
-                        ' file is read or its column count is checked. If the import that follows
-                        ' fails or is skipped, nothing brings those rows back. Errors in the
-                        ' delete are swallowed and the import still runs.
-                        DeleteTableData(mstrImportTable)
+                        ' Restore empties the table in its own committed transaction, inside
+                        ' CSV2DataTable, after the file is read and its column count is checked.
+                        ' If the import that follows fails, nothing brings those rows back. If the
+                        ' delete fails, nothing is imported.
+                        mbolRestore = True
                 End Select
                 ' The path is rebuilt from the SQL table name, matching how export named the file.
                 strPath = strBackupTempDir & mstrImportTable & ".csv"
@@ -768,6 +773,7 @@ Public Class frmImportExportFunction
     ''' </summary>
     Public Function CSV2DataTable(ByVal filename As String, ByVal sepChar As String) As DataTable
         Dim isColumnDefined As Boolean = False
+        Dim isReadComplete As Boolean = False
         Dim dataColumnCount As Int32
         Dim reader As System.IO.StreamReader = Nothing
         Dim table As DataTable = New DataTable()
@@ -804,17 +810,26 @@ Public Class frmImportExportFunction
             '
             ' Return the table.
             '
+            isReadComplete = True
             Return table
 
         Finally
             If reader IsNot Nothing Then reader.Close()
-            ' This runs in Finally, so the import is attempted even when reading the file threw,
+            Dim bolRestore As Boolean = mbolRestore
+            mbolRestore = False
+            ' This runs in Finally, so when reading the file threw nothing is deleted or imported,
             ' and the exception still propagates afterwards. Only the column count is compared
             ' here. ImportData then reads every database column by name from the file row, so the
             ' header names must match the table's column names as well.
-            If dataColumnCount = ImportTableColumnCount(dataColumnCount, table) Then
+            If isReadComplete AndAlso dataColumnCount = ImportTableColumnCount(dataColumnCount, table) Then
                 If Not table Is Nothing Then
-                    ImportData(table)
+                    mbolError = False
+                    If bolRestore Then DeleteTableData(mstrImportTable)
+                    If mbolError Then
+                        MessageBox.Show("Data(s) import failed.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Else
+                        ImportData(table)
+                    End If
                 End If
             Else
                 MessageBox.Show("Data(s) import failed.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -872,10 +887,12 @@ Public Class frmImportExportFunction
                             Dim olerows As DataRow = oleDs.Tables(0).NewRow()
                             For Each oleDc In oleDs.Tables(0).Columns
                                 ' On SQL Server a Time_Stamp column is filled with the current
-                                ' time instead of the exported value. The SQLite branch copies
-                                ' every column as it is.
+                                ' time instead of the exported value. The SQLite branch keeps
+                                ' the exported value.
                                 If oleDc.ColumnName = "Time_Stamp" Then
                                     olerows(oleDc.ColumnName) = Date.Now
+                                ElseIf oleDc.DataType IsNot GetType(String) AndAlso row(oleDc.ColumnName).ToString() = "" Then
+                                    olerows(oleDc.ColumnName) = DBNull.Value
                                 Else
                                     olerows(oleDc.ColumnName) = row(oleDc.ColumnName)
                                 End If
@@ -885,22 +902,33 @@ Public Class frmImportExportFunction
                                 ' Update is called once per row, so each row is inserted on its
                                 ' own rather than in one batch.
                                 oleAdapter.Update(oleDs)
+                                If olerows.HasErrors Then counter = counter + 1
                                 ToolStripProgressBar1.PerformStep()
                             Catch exf As Exception
-
+                                counter = counter + 1
                             End Try
 
                             If count = isize Then Exit For
                         Next row
                     End If
 
-                    MessageBox.Show("Data(s) are imported Successfully", "Import Function", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    ' Append skips the rows the table already holds (a duplicate key), as meant;
+                    ' after a Restore emptied the table, every rejected row is lost.
+                    If counter > 0 AndAlso rdRestore.Checked Then
+                        MessageBox.Show(counter & " row(s) could not be imported.", "Import Function", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Else
+                        MessageBox.Show("Data(s) are imported Successfully", "Import Function", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    End If
 
                     ToolStripProgressBar1.Visible = False
                     plxConnection.Close()
 
                 Catch SQLexcept As SqlClient.SqlException
                     MessageBox.Show("Import: " & SQLexcept.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ToolStripProgressBar1.Visible = False
+                    plxConnection.Close()
+                Catch ex As Exception
+                    MessageBox.Show("Import: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ToolStripProgressBar1.Visible = False
                     plxConnection.Close()
                 End Try
@@ -931,27 +959,40 @@ Public Class frmImportExportFunction
                             count = count + 1
                             Dim olerows As DataRow = oleDs.Tables(0).NewRow()
                             For Each oleDc In oleDs.Tables(0).Columns
-                                olerows(oleDc.ColumnName) = row(oleDc.ColumnName)
+                                If oleDc.DataType IsNot GetType(String) AndAlso row(oleDc.ColumnName).ToString() = "" Then
+                                    olerows(oleDc.ColumnName) = DBNull.Value
+                                Else
+                                    olerows(oleDc.ColumnName) = row(oleDc.ColumnName)
+                                End If
                             Next oleDc
 
                             Try
                                 oleDs.Tables(0).Rows.Add(olerows)
                                 oleAdapter.Update(oleDs)
+                                If olerows.HasErrors Then counter = counter + 1
                                 ToolStripProgressBar1.PerformStep()
                             Catch exf As Exception
-
+                                counter = counter + 1
                             End Try
 
                             If count = isize Then Exit For
                         Next row
                     End If
 
-                    MessageBox.Show("Data(s) are imported Successfully", "Import Function", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If counter > 0 AndAlso rdRestore.Checked Then
+                        MessageBox.Show(counter & " row(s) could not be imported.", "Import Function", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Else
+                        MessageBox.Show("Data(s) are imported Successfully", "Import Function", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    End If
 
                     ToolStripProgressBar1.Visible = False
                     liteConnection.Close()
                 Catch SQLexcept As SQLiteException
                     MessageBox.Show("Import: " & SQLexcept.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ToolStripProgressBar1.Visible = False
+                    liteConnection.Close()
+                Catch ex As Exception
+                    MessageBox.Show("Import: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ToolStripProgressBar1.Visible = False
                     liteConnection.Close()
                 End Try
@@ -1038,8 +1079,8 @@ Public Class frmImportExportFunction
     End Function
 
     ''' <summary>
-    ''' Deletes every row of strTable inside a transaction. On any error it rolls back and hides the
-    ''' progress bar without reporting the failure.
+    ''' Deletes every row of strTable inside a transaction. On any error it rolls back, hides the
+    ''' progress bar and sets mbolError.
     ''' </summary>
     Private Sub DeleteTableData(ByVal strTable As String)
 
@@ -1074,6 +1115,7 @@ Public Class frmImportExportFunction
                     SQLconnection.Close()
 
                 Catch SQLexcept As SqlException
+                    mbolError = True
                     If SQLtransaction IsNot Nothing Then SQLtransaction.Rollback()
                     SQLtransaction = Nothing
                     SQLconnection.Close()
@@ -1081,6 +1123,7 @@ Public Class frmImportExportFunction
                     ToolStripProgressBar1.Visible = False
 
                 Catch ex As Exception
+                    mbolError = True
                     If SQLtransaction IsNot Nothing Then SQLtransaction.Rollback()
                     SQLtransaction = Nothing
                     SQLconnection.Close()
@@ -1114,12 +1157,14 @@ Public Class frmImportExportFunction
                     liteConnection.Close()
 
                 Catch SQLExcept As SQLiteException
+                    mbolError = True
                     If liteTransaction IsNot Nothing Then liteTransaction.Rollback()
                     liteTransaction = Nothing
                     liteConnection.Close()
 
                     ToolStripProgressBar1.Visible = False
                 Catch ex As Exception
+                    mbolError = True
                     If liteTransaction IsNot Nothing Then liteTransaction.Rollback()
                     liteTransaction = Nothing
                     liteConnection.Close()
@@ -1165,6 +1210,8 @@ Public Class frmImportExportFunction
                 mstrImportTable = "ttec_account"
             Case "System Menu"
                 mstrImportTable = "ttec_menu"
+            Case "Sequence Number"
+                mstrImportTable = "ttec_sequence_number"
         End Select
 
         Return Trim(mstrImportTable)
@@ -1203,6 +1250,8 @@ Public Class frmImportExportFunction
                 mstrSQLtoCCVImportTable = "User Profile"
             Case "ttec_menu"
                 mstrSQLtoCCVImportTable = "System Menu"
+            Case "ttec_sequence_number"
+                mstrSQLtoCCVImportTable = "Sequence Number"
 
         End Select
 

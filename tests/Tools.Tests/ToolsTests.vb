@@ -54,6 +54,52 @@ Public Class ToolsTests
     End Sub
 
     ''' <summary>
+    ''' Restore brings back the exported sequence numbers (a null date among them), and leaves a
+    ''' table alone whose file no longer fits it (an export with a column fewer).
+    ''' </summary>
+    <Fact>
+    Public Sub RestoreBringsBackSequenceNumbersAndKeepsATableWhoseFileDoesNotFit()
+        Sql("DELETE FROM ttec_unit_of_measurement_code WHERE UOM_Code LIKE 'T20%'")
+        Sql("DELETE FROM ttec_sequence_number WHERE Company_CR_Number = 'T20CR'")
+        Sql("INSERT INTO ttec_unit_of_measurement_code (UOM_Code, UOM_Description, Time_Stamp) VALUES ('T20K', 'KILO', @p0), ('T20M', 'METRE', @p0)", Now)
+        Sql("INSERT INTO ttec_sequence_number (Company_CR_Number, Sequence_Range_Type, Permit_Start_Sequence, Permit_End_Sequence, Permit_Sequence) " &
+            "VALUES ('T20CR', 'A', 1, 499, 7), ('T20CR', 'B', 500, 999, 512)")
+        TradEConnectUC.AppPublicVariables.pstrAccountType = "GEN1"
+
+        Dim frm As New frmImportExportFunction
+        frm.Bind_Controls()
+        frm.Show()
+        Try
+            For Each drTable As DataRow In CType(Find(Of DataGridView)(frm, "DGVExportList").DataSource, DataTable).Rows
+                If {"Unit of Measurement Code", "Sequence Number"}.Contains(CStr(drTable("TableName"))) Then drTable("Select") = True
+            Next
+            WithDialogs(mstrZip, Sub() Find(Of Button)(frm, "btnExport").PerformClick())
+            Using objZip As ZipArchive = ZipFile.Open(mstrZip, ZipArchiveMode.Update)
+                objZip.GetEntry("ttec_unit_of_measurement_code.csv").Delete()
+                Using swFile As New StreamWriter(objZip.CreateEntry("ttec_unit_of_measurement_code.csv").Open())
+                    swFile.WriteLine("UOM_Code" & vbTab & "UOM_Description")
+                    swFile.WriteLine("T20X" & vbTab & "OTHER")
+                End Using
+            End Using
+
+            Sql("DELETE FROM ttec_sequence_number WHERE Company_CR_Number = 'T20CR' AND Sequence_Range_Type = 'B'")
+            Sql("UPDATE ttec_sequence_number SET Permit_Sequence = 9 WHERE Company_CR_Number = 'T20CR'")
+            Find(Of RadioButton)(frm, "rbImport").Checked = True
+            Find(Of RadioButton)(frm, "rdRestore").Checked = True
+            WithDialogs(mstrZip, Sub() Find(Of Button)(frm, "cmdImportBrowsefile").PerformClick())
+            Find(Of Button)(frm, "cmdImSelectAll").PerformClick()
+            Dim lstMessages As List(Of String) = WithDialogs(Nothing, Sub() Find(Of Button)(frm, "btnImport").PerformClick())
+
+            Assert.Contains("Data(s) import failed.", String.Join("|", lstMessages))
+            Assert.Equal({"A:7:", "B:512:"}, Column("SELECT Sequence_Range_Type || ':' || Permit_Sequence || ':' || IFNULL(Permit_Sequence_Date, '') FROM ttec_sequence_number " &
+                                                 "WHERE Company_CR_Number = 'T20CR' ORDER BY 1"))
+            Assert.Equal({"T20K", "T20M"}, Column("SELECT UOM_Code FROM ttec_unit_of_measurement_code WHERE UOM_Code LIKE 'T20%' ORDER BY 1"))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The staged tariff code changes that take effect by today (one ADD, one UPD, one DEL) are
     ''' applied to the code table and leave staging; a change staged for a later day stays staged.
     ''' </summary>
