@@ -18,6 +18,7 @@ Partial Public Class frmMain
         Dim objException As CalnoRixException
         Dim strJobNumber As String = ""
         Dim intTempID As Integer = 0
+        Dim objNew As QuareVel.Outward.frmOutwardDeclaration = Nothing
 
         Try
 
@@ -48,7 +49,7 @@ Partial Public Class frmMain
             Dim objControl As New QuareVel.UC.Outward(strJobNumber, sbarPanCRNumber.Text, sbarPanUserID.Text)
             objControl.TradeNetMessage.MessageType = "OUTDEC"
             objControl.Header.MessageType = "OUTDEC"
-            Dim objNew As New QuareVel.Outward.frmOutwardDeclaration(objControl)
+            objNew = New QuareVel.Outward.frmOutwardDeclaration(objControl)
             objNew.RecordType = "New"
             objNew.CRNumber = sbarPanCRNumber.Text
             objNew.UserID = sbarPanUserID.Text
@@ -65,10 +66,6 @@ Partial Public Class frmMain
             objNew.ShowDialog()
             Cursor = Cursors.Default
 
-            ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here
-            ' explicitly.
-            objNew.Dispose()
-
             objException = Nothing
             objControl = Nothing
 
@@ -84,9 +81,13 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(ex)
             End If
             ErrorDatabase.LogException(ex)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             ' Runs on success and on failure alike, after the dialog has closed.
+            ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here
+            ' explicitly.
+            If objNew IsNot Nothing Then objNew.Dispose()
             FlushMemory()
         End Try
     End Sub
