@@ -66,15 +66,15 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                     ' and so on. Table order therefore follows statement order, and reordering or
                     ' inserting a SELECT shifts every index that callers read.
                     adapter.Fill(dsFile)
-
-                    connection.Close()
-                    adapter.Dispose()
-                    command.Dispose()
                 Catch ex As Exception
                     ' The exception is swallowed in every case and logged only for administrators.
                     ' The caller then gets a DataSet with fewer than six tables, or none. Callers
                     ' must check Tables.Count before indexing.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then LogNoPrompt(ex)
+                Finally
+                    connection.Close()
+                    adapter.Dispose()
+                    command.Dispose()
                 End Try
             Case "SQLite"
                 strConn = getConnString(strDBType, "")
@@ -103,14 +103,14 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                     ' 32-bit one. Read RecCount with a conversion rather than a direct cast so it
                     ' works for both.
                     SQLiteAdapter.Fill(dsFile)
-
-                    SQLiteConnection.Close()
-                    SQLiteAdapter.Dispose()
-                    SQLiteCommand.Dispose()
                 Catch ex As Exception
                     ' As in the SQL Server branch, a failure here is silent for
                     ' non-administrators. The DataSet may come back empty or partly filled.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then LogNoPrompt(ex)
+                Finally
+                    SQLiteConnection.Close()
+                    SQLiteAdapter.Dispose()
+                    SQLiteCommand.Dispose()
                 End Try
         End Select
 
