@@ -102,8 +102,10 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         ' Both party columns are written together. If one was
                                         ' already 17 characters or fewer, it is written back
                                         ' unchanged.
-                                        .CommandText = "update ttec_ted_party set IC_Number = @Value1,Party_CR_Number = @Value2 where Job_Number = @JobNumber "
+                                        .CommandText = "update ttec_ted_party set IC_Number = @Value1,Party_CR_Number = @Value2 where Job_Number = @JobNumber and (IC_Number = @OldValue1 or (IC_Number is null and @OldValue1 is null)) and (Party_CR_Number = @OldValue2 or (Party_CR_Number is null and @OldValue2 is null)) "
                                         .Parameters.Clear()
+                                        .Parameters.AddWithValue("@OldValue1", dr(1))
+                                        .Parameters.AddWithValue("@OldValue2", dr(2))
                                         .Parameters.AddWithValue("@Value1", strValue1)
                                         .Parameters.AddWithValue("@Value2", strValue2)
                                         .Parameters.AddWithValue("@JobNumber", strJobNumber)
@@ -118,8 +120,9 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                     With SQLComm
                                         .Connection = SQLConn
                                         .Transaction = SQLTran
-                                        .CommandText = "update ttec_ted_invoice set Supplier_Manufacturer_Code = @Value1 where Job_Number = @JobNumber "
+                                        .CommandText = "update ttec_ted_invoice set Supplier_Manufacturer_Code = @Value1 where Job_Number = @JobNumber and Supplier_Manufacturer_Code = @OldValue1 "
                                         .Parameters.Clear()
+                                        .Parameters.AddWithValue("@OldValue1", dr(1).ToString)
                                         .Parameters.AddWithValue("@Value1", strValue1)
                                         .Parameters.AddWithValue("@JobNumber", strJobNumber)
                                         .ExecuteNonQuery()
@@ -133,8 +136,9 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                     With SQLComm
                                         .Connection = SQLConn
                                         .Transaction = SQLTran
-                                        .CommandText = "update ttec_ted_item_casc_product set CASC_Product_Code = @Value1 where Job_Number = @JobNumber "
+                                        .CommandText = "update ttec_ted_item_casc_product set CASC_Product_Code = @Value1 where Job_Number = @JobNumber and CASC_Product_Code = @OldValue1 "
                                         .Parameters.Clear()
+                                        .Parameters.AddWithValue("@OldValue1", dr(1).ToString)
                                         .Parameters.AddWithValue("@Value1", strValue1)
                                         .Parameters.AddWithValue("@JobNumber", strJobNumber)
                                         .ExecuteNonQuery()
@@ -187,7 +191,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 ' The marker is written after ImportExcelData1 returns. Sheet failures that
                 ' ImportExcelData1 catches therefore do not stop it from being created. If the
                 ' workbook is absent, no marker is written and the check repeats next time.
-                File.Create(getSystemDirectory() + "UpdateCodeMaintainencev4.1.txt")
+                File.Create(getSystemDirectory() + "UpdateCodeMaintainencev4.1.txt").Close()
             End If
         End If
     End Function
