@@ -89,12 +89,14 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         End If
                         Columnsq += 1
                     Loop
-                    ' A row whose insert throws is skipped and the exception is discarded, so the
-                    ' loop goes on with the next row.
+                    ' A row whose insert throws is skipped and its error is logged, so the loop
+                    ' goes on with the next row.
                     Try
                         cmdQuantity.ExecuteNonQuery()
                     Catch ex As Exception
-                        Exit Try
+                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                            CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
+                        End If
                     Finally
                     End Try
                     ' RecCount and the progress bar also advance for skipped rows, so both count
@@ -450,6 +452,8 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                 ' CDec likewise throws on DBNull or non-numeric text, so every
                                 ' imported row needs a number in the four rate columns.
                                 cmdHarmoniseSystemCode.Parameters(Columnso).Value = CDec(oRowO.Item(Columnso)) '"19" - Decimal(6,3) field
+                            Case "27"
+                                ' The import time set above is kept; source index 27 is never read.
                             Case Else
 
                                 ' Other nulls are sent as empty strings, not as SQL NULL. An empty
