@@ -182,6 +182,9 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                     objConn.Dispose()
                 Catch exc As Exception
                     objConn.Close()
+                    If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                        CalnoRixExceptionEvent.LogNoPrompt(exc)
+                    End If
                 End Try
         End Select
 
@@ -203,8 +206,8 @@ Partial Public NotInheritable Class frmTradeNetUpdates
         dtsTodayDate = Now
         ' Covers the whole current day. For example, on day D the range is D 00:00:00 to D
         ' 23:59:59.
-        datFrom = New Date(dtsTodayDate.Year, Now.Month, Now.Day, 0, 0, 0)
-        datTo = New Date(Now.Year, Now.Month, Now.Day, 23, 59, 59)
+        datFrom = New Date(dtsTodayDate.Year, dtsTodayDate.Month, dtsTodayDate.Day, 0, 0, 0)
+        datTo = New Date(dtsTodayDate.Year, dtsTodayDate.Month, dtsTodayDate.Day, 23, 59, 59)
 
         If mintCASCCode <> 0 Or
             mintCountryCode <> 0 Or
