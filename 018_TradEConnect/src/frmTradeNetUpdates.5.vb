@@ -155,24 +155,24 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         ' stored as CalnoRixConstant.MinDate, so only one "no
                                         ' date" value is saved. The same rule applies to the other
                                         ' three dates below.
-                                        If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.ReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                         End If
                                         structData.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                        If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.PreviousReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                         End If
                                         structData.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
-                                        If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("EffectiveDate")) OrElse .Item("EffectiveDate") = Date.MinValue OrElse .Item("EffectiveDate") = CalnoRixConstant.MinDate Then
                                             structData.EffectiveDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                         End If
-                                        If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                             structData.ExpiryDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -258,13 +258,13 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         ' overwritten, even when the staged value is blank or a
                                         ' minimum date.
                                         structData.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber")).Trim()
-                                        If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.ReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                         End If
                                         structData.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                        If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.PreviousReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -275,7 +275,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         Else
                                             structData.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                         End If
-                                        If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                             structData.ExpiryDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -312,13 +312,14 @@ NextDSIndex:
                             With lsqlCommand
                                 .Connection = lsqlConnection
                                 .CommandTimeout = 120
-                                ' The delete matches on the key pair only. It also removes any
-                                ' other staged rows with the same pair, including ones dated on or
-                                ' after mdteDateTo that were not read. Rows with that pair already
+                                ' The delete matches on the key pair and the same date cut-off as
+                                ' the read. It also removes any other staged rows with the same
+                                ' pair dated before mdteDateTo. Rows with that pair already
                                 ' in the DataSet are still applied later in this loop.
-                                .CommandText = "DELETE FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CASC_Product_Code = @CASC_Product_Code"
+                                .CommandText = "DELETE FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CASC_Product_Code = @CASC_Product_Code AND EffectiveDate < @EffectiveDate"
                                 .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(ds.Tables(0).Rows(lintIndex)("Inhouse_Short_Code")).Trim())
                                 .Parameters.AddWithValue("@CASC_Product_Code", Convert.ToString(ds.Tables(0).Rows(lintIndex)("CASC_Product_Code")).Trim())
+                                .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                 .ExecuteNonQuery()
                             End With
 
@@ -332,9 +333,13 @@ NextDSIndex:
                         Next
                     End If
 
+                    PerformUpdateCASCCode = True
+
                 Catch myException As Exception
 
-                    ' Exceptions are caught and the function carries on. They are logged only when
+                    lsqlConnection.Close()
+
+                    ' Exceptions are caught and the function returns False. They are logged only when
                     ' the user is in the Administrator role; for other users nothing is recorded.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myException)
@@ -441,13 +446,13 @@ NextDSIndex:
                                         structData.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber")).Trim()
                                         ' Both minimum-date forms are stored as
                                         ' CalnoRixConstant.MinDate.
-                                        If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.ReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                         End If
                                         structData.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                        If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.PreviousReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -458,7 +463,7 @@ NextDSIndex:
                                         Else
                                             structData.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                         End If
-                                        If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                             structData.ExpiryDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -534,13 +539,13 @@ NextDSIndex:
                                         End If
 
                                         structData.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber")).Trim()
-                                        If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.ReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                         End If
                                         structData.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                        If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                             structData.PreviousReleaseDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -551,7 +556,7 @@ NextDSIndex:
                                         Else
                                             structData.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                         End If
-                                        If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                        If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                             structData.ExpiryDate = CalnoRixConstant.MinDate
                                         Else
                                             structData.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -584,11 +589,12 @@ NextSQLiteIndex:
                             With lsqlCommand
                                 .Connection = lsqlConnection
                                 .CommandTimeout = 120
-                                ' Matches on the key pair only, so any other staged rows with the
-                                ' same pair are removed too.
-                                .CommandText = "DELETE FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CASC_Product_Code = @CASC_Product_Code"
+                                ' Matches on the key pair and the read's date cut-off, so any other
+                                ' staged rows with the same pair dated before mdteDateTo are removed too.
+                                .CommandText = "DELETE FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CASC_Product_Code = @CASC_Product_Code AND EffectiveDate < @EffectiveDate"
                                 .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(ds.Tables(0).Rows(lintIndex)("Inhouse_Short_Code")).Trim())
                                 .Parameters.AddWithValue("@CASC_Product_Code", Convert.ToString(ds.Tables(0).Rows(lintIndex)("CASC_Product_Code")).Trim())
+                                .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                 .ExecuteNonQuery()
                             End With
 
@@ -601,10 +607,14 @@ NextSQLiteIndex:
                         Next
                     End If
 
+                    PerformUpdateCASCCode = True
+
                 Catch myException As Exception
 
-                    ' Exceptions are logged only for administrators; for other users they are
-                    ' swallowed silently.
+                    lsqlConnection.Close()
+
+                    ' Exceptions are logged only for administrators; for every user the
+                    ' function returns False.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(myException)
                     End If
