@@ -247,16 +247,17 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                 End Select
 
 
-                                ' Every staging row with this code is deleted, not only the one
-                                ' just handled. Later-dated rows for the same code are removed
-                                ' too, even though the cutoff query left them out.
+                                ' Every staging row with this code dated before the cutoff is
+                                ' deleted, not only the one just handled. Later-dated rows for the
+                                ' same code stay staged for a later run.
                                 connDB.Open()
                                 comDB = New SqlClient.SqlCommand
                                 With comDB
                                     .Connection = connDB
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code"
+                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Country_Code", Convert.ToString(dsDB.Tables(0).Rows(intRow).Item("Country_Code")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 connDB.Close()
@@ -268,12 +269,16 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                             Next
                         End If
                     End If
+                    PerformUpdateCountryCode = True
                 Catch ex As Exception
-                    ' Non-administrators get no log entry and no prompt. A failed run looks the
-                    ' same to them as a run with nothing to do.
+                    ' Non-administrators get no log entry and no prompt. A failed run returns
+                    ' False, so the caller can tell it from a run with nothing to do.
+                    PerformUpdateCountryCode = False
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
+                Finally
+                    connDB.Dispose()
                 End Try
             ' The embedded branch repeats the server branch step for step: same filter, same field
             ' rules, same unconditional staging delete and the same error handling.
@@ -472,16 +477,17 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                 End Select
 
 
-                                ' Every staged row with this code is deleted, including
-                                ' later-dated ones the cutoff query left out, and whatever the
-                                ' outcome above.
+                                ' Every staged row with this code dated before the cutoff is
+                                ' deleted, whatever the outcome above. Later-dated ones the cutoff
+                                ' query left out stay staged.
                                 connDB.Open()
                                 comDB = New SQLiteCommand
                                 With comDB
                                     .Connection = connDB
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code"
+                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Country_Code", Convert.ToString(dsDB.Tables(0).Rows(intRow).Item("Country_Code")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 connDB.Close()
@@ -491,10 +497,14 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                             Next
                         End If
                     End If
+                    PerformUpdateCountryCode = True
                 Catch ex As Exception
+                    PerformUpdateCountryCode = False
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
+                Finally
+                    connDB.Dispose()
                 End Try
         End Select
     End Function
