@@ -140,10 +140,10 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         foCPCLinkHS.Delete(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                 End Select
 Skip:
-                                ' This delete matches on short code and procedure code only, so it
-                                ' removes every staged row with that pair. That includes rows
-                                ' dated on or after mdteDateTo that were not in this batch. Later
-                                ' rows in oDs are still processed, because the dataset is an
+                                ' This delete matches on short code, procedure code and the same
+                                ' date cut-off, so it removes every staged row with that pair
+                                ' dated before mdteDateTo. Later-dated rows wait for a later run.
+                                ' Later rows in oDs are still processed, because the dataset is an
                                 ' in-memory snapshot.
                                 cnn.Open()
                                 ' A new command is created per row because parameters are added
@@ -153,9 +153,10 @@ Skip:
                                 With cmd
                                     .Connection = cnn
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode"
+                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim())
                                     .Parameters.AddWithValue("@CustomsProcedureCode", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 cnn.Close()
@@ -168,6 +169,7 @@ Skip:
                         End If
                     End If
                 Catch oEx As System.Exception
+                    cnn.Close()
                     ' Any exception ends the whole loop. Rows before it are already applied and
                     ' removed, and the failing row and later rows stay staged for the next run.
                     ' The error is logged only when the user is in the Administrator role;
@@ -264,17 +266,18 @@ Skip:
                                     Case "DEL"
                                         foCPCLinkHS.Delete(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                 End Select
-' This delete removes every staged row for this short code and procedure code, including rows not
-' selected by the date filter.
+' This delete removes every staged row for this short code and procedure code dated before
+' mdteDateTo; later-dated rows wait for a later run.
 SkipLite:
                                 cnn.Open()
                                 cmd = New System.Data.SQLite.SQLiteCommand
                                 With cmd
                                     .Connection = cnn
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode"
+                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim())
                                     .Parameters.AddWithValue("@CustomsProcedureCode", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 cnn.Close()
@@ -285,6 +288,7 @@ SkipLite:
                         End If
                     End If
                 Catch oEx As System.Exception
+                    cnn.Close()
                     ' A failure stops the loop with earlier rows already applied. It is logged
                     ' only for users in the Administrator role.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
