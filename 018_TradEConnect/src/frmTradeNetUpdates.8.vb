@@ -45,7 +45,7 @@ Partial Public Class frmTradeNetUpdates
                         ' not selected and waits for a later run. NOLOCK reads without waiting on
                         ' other sessions' locks, so rows another session has not yet committed can
                         ' be selected.
-                        .CommandText = "SELECT * FROM ttec_international_port_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_international_port_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
@@ -134,7 +134,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
                                             '8. ReleaseDate 
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 ' Both Date.MinValue and CalnoRixConstant.MinDate
                                                 ' are stored as CalnoRixConstant.MinDate, so the
                                                 ' local list has one value meaning no date. Every
@@ -148,7 +148,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
 
                                             '10. PreviousReleaseDate 
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -165,7 +165,7 @@ Partial Public Class frmTradeNetUpdates
                                             End If
 
                                             '13. ExpiryDate 
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -240,7 +240,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
                                             '8. ReleaseDate 
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.ReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -250,7 +250,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
 
                                             '10. PreviousReleaseDate 
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -267,7 +267,7 @@ Partial Public Class frmTradeNetUpdates
                                             End If
 
                                             '13. ExpiryDate 
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -292,9 +292,9 @@ Partial Public Class frmTradeNetUpdates
 
                                 ' Runs after every row, whether its operation was applied, skipped
                                 ' or unrecognised, so each selected row is consumed once. The
-                                ' delete matches on Port_Code alone, so every staging row for this
-                                ' code is removed, including ones with a later EffectiveDate that
-                                ' were not selected. Other selected rows for the same code are
+                                ' delete matches on Port_Code and the select's cutoff, so every
+                                ' selected staging row for this code is removed and rows with a
+                                ' later EffectiveDate stay. Other selected rows for the same code are
                                 ' still applied from mds on later passes. If Save, Update or
                                 ' Delete throws, this line is not reached and the row stays in
                                 ' staging.
@@ -307,8 +307,9 @@ Partial Public Class frmTradeNetUpdates
                                 With mcmdSQL
                                     .Connection = mconSQL
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_international_port_code_temp WHERE Port_Code = @Port_Code"
+                                    .CommandText = "DELETE FROM ttec_international_port_code_temp WHERE Port_Code = @Port_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Port_Code", Convert.ToString(mds.Tables(0).Rows(mintloopCount).Item("Port_Code")).Trim)
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
 
                                     .ExecuteNonQuery()
                                 End With
@@ -324,7 +325,10 @@ Partial Public Class frmTradeNetUpdates
                         End If
                     End If
 
+                    PerformUpdateInternationalPort = True
+
                 Catch ex As Exception
+                    mconSQL.Close()
                     ' Any failure ends the whole loop. Rows before it are already applied and
                     ' cleared, and the failing row and those after it stay in staging for the next
                     ' run. If the failure comes from the staging delete, the local change is
@@ -355,7 +359,7 @@ Partial Public Class frmTradeNetUpdates
 
                         ' Same strict less-than cutoff as the SQL Server branch: a row effective
                         ' exactly at mdteDateTo is not selected.
-                        .CommandText = "SELECT * FROM ttec_international_port_code_temp WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_international_port_code_temp WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
@@ -422,7 +426,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
                                             '8. ReleaseDate 
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.ReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -432,7 +436,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
 
                                             '10. PreviousReleaseDate 
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -449,7 +453,7 @@ Partial Public Class frmTradeNetUpdates
                                             End If
 
                                             '13. ExpiryDate 
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -518,7 +522,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
                                             '8. ReleaseDate 
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.ReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -528,7 +532,7 @@ Partial Public Class frmTradeNetUpdates
                                             mstruInternationalPort.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
 
                                             '10. PreviousReleaseDate 
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -545,7 +549,7 @@ Partial Public Class frmTradeNetUpdates
                                             End If
 
                                             '13. ExpiryDate 
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 mstruInternationalPort.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 mstruInternationalPort.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -566,8 +570,8 @@ Partial Public Class frmTradeNetUpdates
                                         Call mdcInternationalPort.Delete(Convert.ToString(mds.Tables(0).Rows(mintloopCount).Item("Port_Code")).Trim)
                                 End Select
 
-                                ' Reached for every row, so the staging delete by Port_Code alone
-                                ' removes all staging rows for this code, selected or not.
+                                ' Reached for every row, so the staging delete by Port_Code and the
+                                ' select's cutoff removes all selected staging rows for this code.
                                 mconSQL.Open()
                                 ' A fresh command per row keeps a single @Port_Code parameter.
                                 mcmdSQL = New SQLiteCommand
@@ -575,8 +579,9 @@ Partial Public Class frmTradeNetUpdates
                                 With mcmdSQL
                                     .Connection = mconSQL
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_international_port_code_temp WHERE Port_Code = @Port_Code"
+                                    .CommandText = "DELETE FROM ttec_international_port_code_temp WHERE Port_Code = @Port_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Port_Code", Convert.ToString(mds.Tables(0).Rows(mintloopCount).Item("Port_Code")).Trim)
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
 
                                     .ExecuteNonQuery()
                                 End With
@@ -590,7 +595,10 @@ Partial Public Class frmTradeNetUpdates
                         End If
                     End If
 
+                    PerformUpdateInternationalPort = True
+
                 Catch ex As Exception
+                    mconSQL.Close()
                     ' Failures end the loop and are logged only for administrators, as in the SQL
                     ' Server branch.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
