@@ -248,11 +248,16 @@ Partial Public NotInheritable Class frmTradeNetUpdates
     ''' </summary>
     Private Sub frmTradeNetUpdates_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        ' set fade variables
-        bolIsShowing = False
+        If bolIsShowing Then
+            ' keep the form open until the fade-out has finished
+            e.Cancel = True
 
-        ' start timer
-        fadeTimer.Start()
+            ' set fade variables
+            bolIsShowing = False
+
+            ' start timer
+            fadeTimer.Start()
+        End If
 
     End Sub
 
@@ -291,6 +296,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
             If ((Me.Opacity - FadeInterval) <= 0) Then
                 Me.Opacity = 0
                 fadeTimer.Stop()
+                Me.Close()
             Else
                 Me.Opacity = (Me.Opacity - FadeInterval)
             End If
@@ -338,7 +344,11 @@ Partial Public NotInheritable Class frmTradeNetUpdates
         Threading.Thread.Sleep(3000)
 
         ' create file
-        File.Create(CalnoRixRegReader.getSystemDirectory & "UpdateTradeNetSystemv4.1.txt")
+        If File.Exists(CalnoRixRegReader.getSystemDirectory & "UpdateTradeConnectFieldsV4.1.txt") _
+            AndAlso File.Exists(CalnoRixRegReader.getSystemDirectory & "CreateV4.1Tables.txt") _
+            AndAlso File.Exists(CalnoRixRegReader.getSystemDirectory & "AlterTradeConnectAddNewFieldsV4.1.txt") Then
+            File.Create(CalnoRixRegReader.getSystemDirectory & "UpdateTradeNetSystemv4.1.txt").Close()
+        End If
 
     End Function
 
@@ -459,7 +469,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 Catch odbcEx As Data.SqlClient.SqlException
 
                     ' error on any step, do rollback
-                    dbtTransaction.Rollback()
+                    If dbtTransaction IsNot Nothing Then dbtTransaction.Rollback()
 
                     ' set the transaction to nothing
                     dbtTransaction = Nothing
@@ -472,7 +482,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 Catch exRecord As Exception
 
                     ' error on any step, do rollback
-                    dbtTransaction.Rollback()
+                    If dbtTransaction IsNot Nothing Then dbtTransaction.Rollback()
 
                     ' set the transaction to nothing
                     dbtTransaction = Nothing
@@ -493,7 +503,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
         ' An exception from the script skips this line, leaving the step to be retried on the next
         ' run.
-        File.Create(CalnoRixRegReader.getSystemDirectory & "UpdateTradeConnectFieldsV4.1.txt")
+        File.Create(CalnoRixRegReader.getSystemDirectory & "UpdateTradeConnectFieldsV4.1.txt").Close()
 
     End Sub
 
@@ -597,7 +607,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 Catch odbcEx As Data.SqlClient.SqlException
 
                     ' error on any step, do rollback
-                    dbtTransaction.Rollback()
+                    If dbtTransaction IsNot Nothing Then dbtTransaction.Rollback()
 
                     ' set the transaction to nothing
                     dbtTransaction = Nothing
@@ -610,7 +620,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 Catch exRecord As Exception
 
                     ' error on any step, do rollback
-                    dbtTransaction.Rollback()
+                    If dbtTransaction IsNot Nothing Then dbtTransaction.Rollback()
 
                     ' set the transaction to nothing
                     dbtTransaction = Nothing
@@ -628,7 +638,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
         End Select
 
         ' Reached only when the script committed or the database type was not matched.
-        File.Create(CalnoRixRegReader.getSystemDirectory & "CreateV4.1Tables.txt")
+        File.Create(CalnoRixRegReader.getSystemDirectory & "CreateV4.1Tables.txt").Close()
 
     End Sub
 
@@ -728,7 +738,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 Catch odbcEx As Data.SqlClient.SqlException
 
                     ' error on any step, do rollback
-                    dbtTransaction.Rollback()
+                    If dbtTransaction IsNot Nothing Then dbtTransaction.Rollback()
 
                     ' set the transaction to nothing
                     dbtTransaction = Nothing
@@ -741,7 +751,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                 Catch exRecord As Exception
 
                     ' error on any step, do rollback
-                    dbtTransaction.Rollback()
+                    If dbtTransaction IsNot Nothing Then dbtTransaction.Rollback()
 
                     ' set the transaction to nothing
                     dbtTransaction = Nothing
@@ -759,7 +769,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
         End Select
 
         ' Reached only when the script committed or the database type was not matched.
-        File.Create(CalnoRixRegReader.getSystemDirectory & "AlterTradeConnectAddNewFieldsV4.1.txt")
+        File.Create(CalnoRixRegReader.getSystemDirectory & "AlterTradeConnectAddNewFieldsV4.1.txt").Close()
 
     End Sub
 
