@@ -15,12 +15,12 @@ Public Class pnlAccount
     Dim mbolItemExisted As Boolean = False
     Public WriteOnly Property AccountMgr(ByVal mobjAccountMgr As AccountMgr) As AccountMgr
         Set(ByVal Value As AccountMgr)
-            mobjAccountMgr = Value
+            Me.mobjAccountMgr = Value
         End Set
     End Property
     Public WriteOnly Property Account(ByVal mobjAccount As TradEConnectUC.Account) As TradEConnectUC.Account
         Set(ByVal Value As TradEConnectUC.Account)
-            mobjAccount = Value
+            Me.mobjAccount = Value
         End Set
     End Property
     Public WriteOnly Property AccountCRNumber() As String
