@@ -69,6 +69,12 @@ Public Class pnlMain
                     NewSequence = objSequenceNumber.PermitStartSequence
                 End If
 
+                If NewSequence > objSequenceNumber.PermitEndSequence Then
+                    objException = New CalnoRix.Utilities.CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+
+                    Throw objException
+                End If
+
                 strDate = StringFormatDateNow()
 
                 ' This pads the sequence to four digits. For example, 7 becomes "0007" and 42
@@ -450,6 +456,7 @@ Public Class pnlMain
             objInPaymentDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -1028,6 +1035,7 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
@@ -1500,6 +1508,8 @@ Public Class pnlMain
 
         e.Graphics.FillPath(objLinearBrush, objPath)
         objLinearBrush.Dispose()
+        objPath.Dispose()
+        objStringFormat.Dispose()
 
         ' The highlight moves 0.1 per paint. The step reverses sign once the position goes past 1
         ' or below 0.

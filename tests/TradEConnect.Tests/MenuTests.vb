@@ -38,4 +38,40 @@ Partial Public Class StartTests
         Assert.Equal(1L, Field("SELECT COUNT(*) FROM ttec_audit_trail WHERE Action = @p0", "Created New IPTDEC Declaration : " & strJobNumber))
     End Sub
 
+    ''' <summary>
+    ''' An account's block (here 1 to 500) that has given out its last number today gives no more:
+    ''' the next would belong to the block after it.
+    ''' </summary>
+    <Fact>
+    Public Sub DashboardGivesNoJobNumberPastTheEndOfTheSequenceBlock()
+        Field("UPDATE ttec_account SET CR_Number = @p0, Mailbox_ID = 'MBX0012345', Mailbox_Type_For_Sequence = 'GEN' WHERE User_ID = 'SUPER'", "199912345A")
+        Field("DELETE FROM ttec_sequence_number")
+        Field("INSERT INTO ttec_sequence_number VALUES (@p0, 'A1', 'GEN', 1, 500, 500, @p1, 0, 0, 0, NULL, 0, 0, 0, NULL, 0, 0, 0, NULL, 0, 0, 0, NULL, NULL)", "199912345A", Date.Now.Date)
+
+        TradEConnectUC.AppPublicVariables.pstrCRNumber = "199912345A"
+        TradEConnectUC.AppPublicVariables.pstrUserID = "SUPER"
+
+        ' The dashboard's Declaration Entry menu: New Declaration > In Payment.
+        Dim strOpened As String = ""
+        Using pnl As New pnlMain
+            Dim mnuIPTDEC As ToolStripItem = CType(pnl.Controls.Find("lblDeclarationEntry", True)(0).ContextMenuStrip.Items("NewDeclarationToolStripMenuItem"), ToolStripMenuItem).DropDownItems("IPTDEC")
+            Dim tmrDialogs As Timer = StartDialogs(Function(frmOpen)
+                                                       If TypeOf frmOpen Is QuareVel.InPayment.frmInPaymentDeclaration AndAlso strOpened = "" Then
+                                                           strOpened = frmOpen.Text
+                                                           frmOpen.BeginInvoke(Sub() frmOpen.Close())
+                                                           Return True
+                                                       ElseIf frmOpen.GetType().Name = "MessageBoxForm" Then
+                                                           frmOpen.DialogResult = DialogResult.No
+                                                           Return True
+                                                       End If
+                                                       Return False
+                                                   End Function)
+            mnuIPTDEC.PerformClick()
+            tmrDialogs.Stop()
+        End Using
+
+        Assert.Equal("", strOpened)
+        Assert.Equal(500L, Field("SELECT Permit_Sequence FROM ttec_sequence_number WHERE Sequence_Range_Type = 'GEN'"))
+    End Sub
+
 End Class
