@@ -23,12 +23,12 @@ Public Class pnlSingaporePlace
 #Region "Property"
     Public WriteOnly Property SingaporePlace(ByVal mobjSingaporePlace As TradEConnectUC.SingaporePlace) As TradEConnectUC.SingaporePlace
         Set(ByVal Value As TradEConnectUC.SingaporePlace)
-            mobjSingaporePlace = Value
+            Me.mobjSingaporePlace = Value
         End Set
     End Property
     Public WriteOnly Property SingaporePlaceMgr(ByVal mobjSingaporePlaceMgr As SingaporePlaceMgr) As SingaporePlaceMgr
         Set(ByVal Value As SingaporePlaceMgr)
-            mobjSingaporePlaceMgr = Value
+            Me.mobjSingaporePlaceMgr = Value
         End Set
     End Property
     Public WriteOnly Property MainProgressBar() As ProgressBar
@@ -51,6 +51,11 @@ Public Class pnlSingaporePlace
             'Reset to null
             mobjSingaporePlace = Nothing
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error: " & ex.Message & ". Error has been logged", "Singapore Place Code Panel")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         Finally
             Me.Cursor = Cursors.Default
             ' If adding the new record raised an error in ObjectHasChange, the form is shown once
@@ -355,10 +360,17 @@ Public Class pnlSingaporePlace
 
             Me.PaneCaption2.Caption = "Singapore Place Code |                                                                                                   Total Record Found : " & mobjSingaporePlaceMgr.Count
         Catch ex As Exception
-            ' Any failure, such as the manager rejecting the Add, is not shown here. It only sets
-            ' the flag that makes btnAdd_Click reopen the form.
-            mbolItemExisted = True
-            Exit Sub
+            ' A failed Add, such as the manager rejecting it, is not shown here. It only sets
+            ' the flag that makes btnAdd_Click reopen the form. Other failures are reported.
+            If e.Change = ChangedEventArgs.eChange.Add Then
+                mbolItemExisted = True
+                Exit Sub
+            End If
+            MessageBox.Show("TradEConnect Error: " & ex.Message & ". Error has been logged", "Singapore Place Code Panel")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
