@@ -156,11 +156,12 @@ Partial Public Class CASCProductLinkHSDC
 
                 UpdateCmd.ExecuteNonQuery()
             End With
+            UpdateCmd.Dispose()
             UpdateCmd = Nothing
         Catch ex As SQLiteException
-            ' A database error is shown to the user and logged, and then the method returns
-            ' normally. The caller is not told that the row was not updated and still has to
-            ' decide what to do with the transaction.
+            ' A database error is shown to the user and logged, and then passed on to the
+            ' caller, which learns that the row was not updated and still has to decide
+            ' what to do with the transaction.
             MessageBox.Show("CASC Product Link HS - " & ex.Message, "Update CASC Product Link HS")
             ' The prompt-free log entry is written only when the current Windows user is in
             ' the Administrators role. The ErrorDatabase entry below is always written.
@@ -168,10 +169,13 @@ Partial Public Class CASCProductLinkHSDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             ' Errors that are not SQLite errors skip the message box and logging and go
             ' straight back to the caller.
             Throw ex
+        Finally
+            If UpdateCmd IsNot Nothing Then UpdateCmd.Dispose()
         End Try
     End Sub
 
