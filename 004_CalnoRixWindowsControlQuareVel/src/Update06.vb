@@ -336,9 +336,9 @@ Public Class Update06
                     ' disabled whatever state arrives.
                     txtTotalNumberOfItems.Enabled = False
                 Case "TotalGoodsAndServicesRefundAmount"
-                    Field.ChangeState(txtTotalCustomDutyRefundAmount, sState)
+                    Field.ChangeState(txtTotalGSTRefundAmount, sState)
                     ' Forced disabled after the state is applied, whatever state arrives.
-                    txtTotalCustomDutyRefundAmount.Enabled = False
+                    txtTotalGSTRefundAmount.Enabled = False
 
                 Case "TotalExerciseDutyRefundAmount"
                     Field.ChangeState(txtTotalExerciseDutyRefundAmount, sState)
