@@ -356,6 +356,11 @@ Public Class Update05
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show("HS Short Code: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
     Private Sub cmbHSShortCode_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles cmbHSShortCode.GotFocus
