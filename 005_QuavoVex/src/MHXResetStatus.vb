@@ -571,7 +571,6 @@ Public Class MHXResetStatus
                             mcmMHX = Nothing
                             objReports.Write_Audit_Trail(mstrCRNumber, mstrUserID, "ResetSend", "Selected JobNumber for Reset: " & strJobNumber & " - " & strMessageType)
                         Next
-                        mcnMHX = Nothing
                         objReports = Nothing
                     Catch exSQLite As SQLite.SQLiteException
                         MessageBox.Show("ResetSend - " & exSQLite.Message, "Reset Send")
@@ -579,6 +578,8 @@ Public Class MHXResetStatus
                         TradEConnectDC.ErrorDatabase.LogException(exSQLite)
                     Catch ex As Exception
                         Throw ex
+                    Finally
+                        mcnMHX.Dispose()
                     End Try
             End Select
         Catch ex As Exception
