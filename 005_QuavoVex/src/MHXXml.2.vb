@@ -101,8 +101,8 @@ Public Class MHXXml
         objStringBuilder.Append("<TradeNetMessage>")
 
         objStringBuilder.Append("<Group1>")
-        objStringBuilder.Append("<UserID>" & strUserID & "</UserID>")
-        objStringBuilder.Append("<RecipientID>" & strRecipientMailbox & "</RecipientID>")
+        objStringBuilder.Append("<UserID>" & System.Security.SecurityElement.Escape(strUserID) & "</UserID>")
+        objStringBuilder.Append("<RecipientID>" & System.Security.SecurityElement.Escape(strRecipientMailbox) & "</RecipientID>")
         objStringBuilder.Append("<CommStatus>" & strCommStatus & "</CommStatus>")
         objStringBuilder.Append("<Notification>" & strData & "</Notification>")
         objStringBuilder.Append("</Group1>")
@@ -111,14 +111,14 @@ Public Class MHXXml
             objStringBuilder.Append("<TradeNetMessage>")
             ' Only the first row of each table is read, matching the one-row tables GetCommStatus
             ' creates. A table with no rows throws.
-            objStringBuilder.Append("<JobNumber>" & objCurTable.Rows(0).Item("JobNumber").ToString & "</JobNumber>")
-            objStringBuilder.Append("<InterchangeNumber>" & objCurTable.Rows(0).Item("SentInterchangeNumber").ToString & "</InterchangeNumber>")
-            objStringBuilder.Append("<MessageType>" & objCurTable.Rows(0).Item("MessageType").ToString & "</MessageType>")
+            objStringBuilder.Append("<JobNumber>" & System.Security.SecurityElement.Escape(objCurTable.Rows(0).Item("JobNumber").ToString) & "</JobNumber>")
+            objStringBuilder.Append("<InterchangeNumber>" & System.Security.SecurityElement.Escape(objCurTable.Rows(0).Item("SentInterchangeNumber").ToString) & "</InterchangeNumber>")
+            objStringBuilder.Append("<MessageType>" & System.Security.SecurityElement.Escape(objCurTable.Rows(0).Item("MessageType").ToString) & "</MessageType>")
 
             objStringBuilder.Append("<TotalSupportingDoc>" & objCurTable.Rows(0).Item("TotalSupportingDoc").ToString & "</TotalSupportingDoc>")
 
-            objStringBuilder.Append("<CommStatus>" & objCurTable.Rows(0).Item("CommStatus").ToString & "</CommStatus>")
-            objStringBuilder.Append("<Notification>" & objCurTable.Rows(0).Item("Notification").ToString & "</Notification>")
+            objStringBuilder.Append("<CommStatus>" & System.Security.SecurityElement.Escape(objCurTable.Rows(0).Item("CommStatus").ToString) & "</CommStatus>")
+            objStringBuilder.Append("<Notification>" & System.Security.SecurityElement.Escape(objCurTable.Rows(0).Item("Notification").ToString) & "</Notification>")
             objStringBuilder.Append("</TradeNetMessage>")
         Next
 
