@@ -867,8 +867,8 @@ Public Class frmArchive
                 'it mobjSelectedTradeNetMessages got 2 same Job Number but different Message Type
                 'It will removed both
                 'It will  effect the mobjListTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID + mstrMessageType)
-                mobjListTradeNetMessages.Add(mobjSelectedTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID + mstrMessageType))
-                mobjSelectedTradeNetMessages = mobjSelectedTradeNetMessages.RemoveItem(mstrJobNumber + mstrCRNumber + mstrUserID)
+                mobjListTradeNetMessages.Add(mobjSelectedTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + Convert.ToString(row.Cells(2).Value) + mstrMessageType))
+                mobjSelectedTradeNetMessages = mobjSelectedTradeNetMessages.RemoveItem(mstrJobNumber + mstrCRNumber + Convert.ToString(row.Cells(2).Value))
 
 
                 dgvSelected.Refresh()
@@ -912,7 +912,7 @@ Public Class frmArchive
             Try
 
                 mobjSelectedTradeNetMessages.Remove(New TradeNetMessage(mstrJobNumber, mstrCRNumber, mstrUserID, False))
-                mobjListTradeNetMessages.Add(mobjSelectedTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + mstrUserID + mstrMessageType))
+                mobjListTradeNetMessages.Add(mobjSelectedTradeNetMessages.GetItem(mstrJobNumber + mstrCRNumber + Convert.ToString(row.Cells(2).Value) + mstrMessageType))
 
             Catch ex1 As NullReferenceException
                 MessageBox.Show("Error at : " & ex1.Message, "Archive", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -111,6 +111,30 @@ Public Class ArchiveRestoreTests
     End Sub
 
     <Fact>
+    Public Sub ArchiveOfAllUsersTakesTheSelectedPermitsOfOtherUsers()
+        Dim strJobA As String = NewJobNumber(), strJobB As String = NewJobNumber(), strJobC As String = NewJobNumber()
+        StorePermits(strJobA, strJobB, strJobC)
+        For Each strTable As String In {"TTEC_TED_TRADENET_MESSAGE", "TTEC_TED_HEADER"}
+            Sql("UPDATE " & strTable & " SET User_ID = 'ARCOTHER19' WHERE Job_Number IN (@p0, @p1)", strJobB, strJobC)
+        Next
+        Dim strZip As String = Path.Combine(mstrDirectory, "archive.zip")
+        ' All users' permits selected, then job C (another user's) moved back.
+        Archive(strZip, Nothing, Sub(frm)
+                                     Dim cmbUserID As Control = frm.Controls.Find("cmbUserID", True)(0)
+                                     cmbUserID.Text = "ALL"
+                                     GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cmbUserID, {EventArgs.Empty})
+                                     Click(frm, "btnFilter")
+                                     Click(frm, "btnAAR")
+                                     Move(frm, "dgvSelected", strJobC, "btnRL")
+                                 End Sub)
+        Using objZip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(strZip)
+            Assert.Equal({strJobA & ".xml", strJobB & ".xml"}, objZip.EntryFileNames.OrderBy(Function(s) s).ToArray)
+        End Using
+        Assert.Equal(0, JobRows(strJobB))
+        Assert.Equal(2, JobRows(strJobC))
+    End Sub
+
+    <Fact>
     Public Sub RestoreWritesBackTheFileOfEachSelectedRow()
         Dim strJobA As String = NewJobNumber(), strJobB As String = NewJobNumber()
         StorePermits(strJobA, strJobB)
