@@ -108,6 +108,9 @@ Partial Public Class frmInPaymentExplorer
         End If
 
         ' A current cell is required, and the sort applies to the column holding it.
+        If dgvInPaymentList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         dgvInPaymentList.CurrentCell = dgvInPaymentList(dgvInPaymentList.CurrentCell.ColumnIndex, dgvInPaymentList.CurrentCell.RowIndex)
 
         Dim myCol As DataGridViewColumn = dgvInPaymentList.Columns(dgvInPaymentList.CurrentCell.ColumnIndex)
@@ -169,6 +172,9 @@ Partial Public Class frmInPaymentExplorer
             Exit Sub
         End If
 
+        If dgvInPaymentList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         dgvInPaymentList.CurrentCell = dgvInPaymentList(dgvInPaymentList.CurrentCell.ColumnIndex, dgvInPaymentList.CurrentCell.RowIndex)
 
         Dim myCol As DataGridViewColumn = dgvInPaymentList.Columns(dgvInPaymentList.CurrentCell.ColumnIndex)

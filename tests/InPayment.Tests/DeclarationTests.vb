@@ -251,4 +251,20 @@ Public Class DeclarationTests
         frm.Close()
     End Sub
 
+    ''' <summary>Sort Ascending and Descending on a date range with nothing listed (no current cell) sort nothing.</summary>
+    <Fact>
+    Public Sub SortWithNothingListedLeavesTheEmptyList()
+        EnsureAccount()
+        Dim frm As frmInPaymentExplorer = OpenExplorer("Edit")
+        For Each strPicker As String In {"dtpDateFrom", "dtpDateTo"}
+            CType(frm.Controls.Find(strPicker, True)(0), CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker).Value = New Date(2001, 1, 1)
+        Next
+        Dim dgv As DataGridView = CType(frm.Controls.Find("dgvInPaymentList", True)(0), DataGridView)
+        Assert.Equal(0, dgv.Rows.Count)
+        Item(frm, "tsbSortAsc").PerformClick()
+        Item(frm, "tsbSortDesc").PerformClick()
+        Assert.Equal(0, dgv.Rows.Count)
+        frm.Close()
+    End Sub
+
 End Class
