@@ -489,7 +489,13 @@ Partial Public Class frmInPaymentPermitExplorer
             lblTotalMatch.Text = "There were " & mSearchFoundRowCount & " record(s) found."
 
         Catch ex As Exception
-
+            mSearchFoundRowCount = 0
+            mIntCounter = 0
+            MessageBox.Show("TradEConnect Error at btnSearch_Click : " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         Finally
         End Try
     End Sub
@@ -713,6 +719,7 @@ Partial Public Class frmInPaymentPermitExplorer
             Exit Sub
         End If
 
+        If dgvInPaymentList.CurrentCell Is Nothing Then Exit Sub
         dgvInPaymentList.CurrentCell = dgvInPaymentList.Item(dgvInPaymentList.CurrentCell.ColumnIndex, dgvInPaymentList.CurrentCell.RowIndex)
 
         Dim oNewColumn As DataGridViewColumn
@@ -763,6 +770,7 @@ Partial Public Class frmInPaymentPermitExplorer
             Exit Sub
         End If
 
+        If dgvInPaymentList.CurrentCell Is Nothing Then Exit Sub
         dgvInPaymentList.CurrentCell = dgvInPaymentList.Item(dgvInPaymentList.CurrentCell.ColumnIndex, dgvInPaymentList.CurrentCell.RowIndex)
 
         Dim oNewColumn As DataGridViewColumn
