@@ -206,6 +206,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
                 ' <type>-<job>". One entry is written per deleted record.
                 objRpt.Write_Audit_Trail(mstrCRNumber, mstrUserID, "COODCI", "Deleted COODCI References : " & strMessageType & "-" & strJobNumber)
                 objRpt = Nothing
+                ToolStripProgressBar1.PerformStep()
             Next
             'then refresh the binding navigator
             bnCertificateOfOriginList.Refresh()
@@ -405,6 +406,8 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
             End If
             lblTotalMatch.Text = "There were " & mSearchFoundRowCount & " record(s) found."
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at btnSearch_Click : " & ex.Message & ". Error has been logged")
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
