@@ -19,6 +19,9 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
         Else
             Exit Sub
         End If
+        If dgvCertificateOfOriginList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         dgvCertificateOfOriginList.CurrentCell = dgvCertificateOfOriginList(dgvCertificateOfOriginList.CurrentCell.ColumnIndex, dgvCertificateOfOriginList.CurrentCell.RowIndex)
         Dim column As DataGridViewColumn = dgvCertificateOfOriginList.Columns(dgvCertificateOfOriginList.CurrentCell.ColumnIndex)
         Dim sd As ListSortDirection
