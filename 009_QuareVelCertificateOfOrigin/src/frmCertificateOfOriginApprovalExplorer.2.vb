@@ -617,6 +617,9 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
             Exit Sub
         End If
 
+        If dgvCertificateOfOriginList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         dgvCertificateOfOriginList.CurrentCell = dgvCertificateOfOriginList.Item(dgvCertificateOfOriginList.CurrentCell.ColumnIndex, dgvCertificateOfOriginList.CurrentCell.RowIndex)
         Dim selectedAscColumn As DataGridViewColumn = dgvCertificateOfOriginList.Columns(dgvCertificateOfOriginList.CurrentCell.ColumnIndex)
 
