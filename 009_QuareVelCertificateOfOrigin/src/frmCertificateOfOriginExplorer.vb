@@ -686,6 +686,9 @@ Partial Public Class frmCertificateOfOriginExplorer
             End If
         End If
 
+        If dgvCertificateOfOriginList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         dgvCertificateOfOriginList.CurrentCell = dgvCertificateOfOriginList(dgvCertificateOfOriginList.CurrentCell.ColumnIndex, dgvCertificateOfOriginList.CurrentCell.RowIndex)
         Dim col As DataGridViewColumn = dgvCertificateOfOriginList.Columns(dgvCertificateOfOriginList.CurrentCell.ColumnIndex)
 
