@@ -435,7 +435,11 @@ Partial Public Class frmCertificateOfOriginDeclaration
                 AddHandler frmWeb.Disposed, AddressOf frmBWClose
             End If
         Catch excError As Exception
-
+            MessageBox.Show("TradEConnect Error at HSCodeOnlineSearch: " + excError.Message + ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                Call CalnoRixExceptionEvent.LogNoPrompt(excError)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(excError)
         End Try
     End Sub
 
@@ -454,7 +458,11 @@ Partial Public Class frmCertificateOfOriginDeclaration
                 AddHandler frmWeb.Disposed, AddressOf frmBWClose
             End If
         Catch excError As Exception
-
+            MessageBox.Show("TradEConnect Error at CompanyUENOnlineSearch: " + excError.Message + ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                Call CalnoRixExceptionEvent.LogNoPrompt(excError)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(excError)
         End Try
     End Sub
 
