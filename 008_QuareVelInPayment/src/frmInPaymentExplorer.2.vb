@@ -552,7 +552,8 @@ Partial Public Class frmInPaymentExplorer
             End If
             Me.lblTotalMatch.Text = "There were " & mSearchFoundRowCount & " record(s) found."
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at btnSearch_Click : " & ex.Message & ". Error has been logged")
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
