@@ -410,7 +410,8 @@ Partial Public Class frmCertificateOfOriginExplorer
             lblTotalMatch.Text = "There were " & mSearchFoundRowCount & " record(s) found."
 
         Catch ex As Exception
-            Exit Sub
+            MessageBox.Show("TradEConnect Error at btnSearch_Click : " & ex.Message & ". Error has been logged")
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
