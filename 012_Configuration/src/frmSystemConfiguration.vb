@@ -62,8 +62,10 @@ Public Class frmSystemConfiguration
             ' --
             ' --- Start populating XPander Ribbon
             ' --
-            Dim objSmallImagList As New ImageList
-            Dim objLargeImageList As New ImageList
+            ' The lists go into components, so the form's Dispose releases them.
+            If components Is Nothing Then components = New System.ComponentModel.Container
+            Dim objSmallImagList As New ImageList(components)
+            Dim objLargeImageList As New ImageList(components)
 
             ' The ListView items refer to these images by index 0 to 3, so adding or reordering
             ' images changes which icon each item shows.
