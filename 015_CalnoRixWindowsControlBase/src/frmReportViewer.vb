@@ -219,6 +219,9 @@ Public Class frmReportViewer
                         mcrReportDocument.PrintToPrinter(1, False, 0, 0)
                         Application.DoEvents()
 
+                        ' Delay for 1 Sec. for expoting PDF document to Permit Image folder.
+                        System.Threading.Thread.Sleep(1000)
+
                         appFileArray = Directory.GetFiles(strRecentDocumentsPath, "*.pdf.lnk")
 
                         For Each strLinkFile As String In appFileArray
@@ -240,9 +243,6 @@ Public Class frmReportViewer
                                 Exit For
                             End If
                         Next
-
-                        ' Delay for 1 Sec. for expoting PDF document to Permit Image folder.
-                        System.Threading.Thread.Sleep(1000)
 
                         Try
                             If File.Exists(strLastFileName) Then
@@ -281,6 +281,7 @@ Public Class frmReportViewer
                             End If
                         Catch ex As Exception
                             Me.Cursor = Cursors.Default
+                            MessageBox.Show("TradeConnect Export Error: " + ex.Message, "Export - Permits/Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     Else
                         Me.Cursor = Cursors.Default
