@@ -22,10 +22,10 @@ Public Class CalnoRixCheckBox
             Mandatory = mbolMandatory
         End Get
         Set(ByVal New_Mandatory As Boolean)
+            ' The current colour is saved so that clearing Mandatory can restore it.
+            If New_Mandatory AndAlso Not mbolMandatory Then mcolOriginalBackColor = MyBase.BackColor
             mbolMandatory = New_Mandatory
             If mbolMandatory = True Then
-                ' The current colour is saved so that clearing Mandatory can restore it.
-                mcolOriginalBackColor = MyBase.BackColor
                 MyBase.BackColor = CalnoRixConstant.MandatoryColor
             Else
                 ' The saved colour is put back only if the mandatory colour is still showing,

@@ -22,9 +22,9 @@ Public Class CalnoRixMaskedTextBox
         Set(ByVal Value As Boolean)
             ' The back colour is saved when Mandatory is turned on. Turning it off restores that
             ' colour only while the mandatory colour is still showing.
+            If Value AndAlso Not mbolMandatory Then mcolOriginalBackColor = Me.BackColor
             mbolMandatory = Value
             If mbolMandatory Then
-                mcolOriginalBackColor = Me.BackColor
                 Me.BackColor = CalnoRixConstant.MandatoryColor
             Else
                 If Me.BackColor = CalnoRixConstant.MandatoryColor Then Me.BackColor = mcolOriginalBackColor

@@ -25,9 +25,9 @@ Public Class CalnoRixNumericTextBox
       Return mbolMandatory
     End Get
     Set(ByVal Value As Boolean)
+      If Value AndAlso Not mbolMandatory Then mcolOriginalBackColor = Me.BackColor
       mbolMandatory = Value
       If mbolMandatory Then
-        mcolOriginalBackColor = Me.BackColor
         Me.BackColor = CalnoRixConstant.MandatoryColor
       Else
         If BackColor = CalnoRixConstant.MandatoryColor Then BackColor = mcolOriginalBackColor

@@ -82,9 +82,9 @@ Namespace Others
             Set(ByVal value As Boolean)
                 ' As in the other CalnoRix controls, the colour in place before is restored only
                 ' while the mandatory colour is still showing.
+                If value AndAlso Not mbolMandatory Then mcolOriginalBackColor = Me.BackColor
                 mbolMandatory = value
                 If mbolMandatory Then
-                    mcolOriginalBackColor = Me.BackColor
                     Me.BackColor = CalnoRixConstant.MandatoryColor
                 ElseIf Me.BackColor = CalnoRixConstant.MandatoryColor Then
                     Me.BackColor = mcolOriginalBackColor
