@@ -539,6 +539,7 @@ Public Class pnlMain
             objInNonPaymentDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -620,6 +621,7 @@ Public Class pnlMain
             objOutwardDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -698,6 +700,7 @@ Public Class pnlMain
             objTranshipmentMovementDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -776,6 +779,7 @@ Public Class pnlMain
             objCertificateOfOriginDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -1039,6 +1043,7 @@ Public Class pnlMain
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
@@ -1120,6 +1125,7 @@ Public Class pnlMain
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
@@ -1200,6 +1206,7 @@ Public Class pnlMain
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
@@ -1283,6 +1290,7 @@ Public Class pnlMain
             objTNPUPD = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
