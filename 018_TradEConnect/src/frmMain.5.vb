@@ -389,6 +389,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(exc)
             End If
             ErrorDatabase.LogException(exc)
+            MessageBox.Show(exc.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             FlushMemory()
         End Try
@@ -517,6 +518,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(exc)
             End If
             ErrorDatabase.LogException(exc)
+            MessageBox.Show(exc.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             FlushMemory()
         End Try
@@ -647,6 +649,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(exc)
             End If
             ErrorDatabase.LogException(exc)
+            MessageBox.Show(exc.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             FlushMemory()
         End Try

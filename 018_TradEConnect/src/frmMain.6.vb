@@ -233,6 +233,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(ex)
             End If
             ErrorDatabase.LogException(ex)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             FlushMemory()
@@ -560,6 +561,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(ex)
             End If
             ErrorDatabase.LogException(ex)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             FlushMemory()
@@ -634,6 +636,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(ex)
             End If
             ErrorDatabase.LogException(ex)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             FlushMemory()
@@ -705,6 +708,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(ex)
             End If
             ErrorDatabase.LogException(ex)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             FlushMemory()
@@ -776,6 +780,7 @@ Partial Public Class frmMain
                 CalnoRixExceptionEvent.Log(ex)
             End If
             ErrorDatabase.LogException(ex)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             FlushMemory()
