@@ -1122,6 +1122,7 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
@@ -1203,6 +1204,7 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
@@ -1285,6 +1287,7 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             Me.Cursor = Cursors.Default
             objfrmCancellation = Nothing
             objTNPUPD = Nothing
