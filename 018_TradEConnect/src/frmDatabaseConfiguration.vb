@@ -121,7 +121,7 @@ Public Class frmDatabaseConfiguration
                             btnSave.Enabled = False
                             btnProceed.Focus()
                             If Not System.IO.File.Exists(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini") Then
-                                System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini")
+                                System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "CalnorixConfig.ini").Dispose()
                             End If
                         Else
                             MessageBox.Show("TradeConnect Server Connection Failed", "App.Config File Settings")

@@ -60,7 +60,7 @@ Partial Public Class frmMain
                         cmdDatabase = Nothing
                         cnnDatabase.Close()
 
-                        System.IO.File.Create(strSystemDirectory & "CreatedPermitCode.txt")
+                        System.IO.File.Create(strSystemDirectory & "CreatedPermitCode.txt").Dispose()
                     Catch objSQLEx As SqlClient.SqlException
                         strErrorMessage = ""
                         strErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objSQLEx.Number.ToString)
@@ -152,7 +152,7 @@ Partial Public Class frmMain
                             End Select
 
                             MessageBox.Show("Permit Condition Code updated successfully!", "Permit Condition Code", MessageBoxButtons.OK)
-                            System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "UpdatePermitCode.txt")
+                            System.IO.File.Create(CalnoRixRegReader.getSystemDirectory & "UpdatePermitCode.txt").Dispose()
                         End If
                     End If
                 End If
