@@ -308,7 +308,8 @@ Partial Public NotInheritable Class frmTradeNetUpdates
     ''' <summary>
     ''' Applies the staged tariff codes of ttec_harmonise_system_code_temp whose EffectiveDate is
     ''' before mdteDateTo, as the other code sets are applied: ADD saves a code not held yet, UPD
-    ''' rewrites a held code, DEL deletes it. Every staged row of a handled code then leaves staging.
+    ''' rewrites a held code, DEL deletes it. Every staged row of a handled code dated before
+    ''' mdteDateTo then leaves staging; one dated later stays staged.
     ''' </summary>
     Private Function PerformUpdateHSCode(ByVal mdteDateFrom As Date, ByVal mdteDateTo As Date) As Boolean
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
@@ -326,7 +327,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
         Try
             Dim dtStaged As New DataTable
             objConn.Open()
-            Using objCmd As Common.DbCommand = NewCommand(objConn, "SELECT * FROM ttec_harmonise_system_code_temp WHERE EffectiveDate < @EffectiveDate", "@EffectiveDate", mdteDateTo)
+            Using objCmd As Common.DbCommand = NewCommand(objConn, "SELECT * FROM ttec_harmonise_system_code_temp WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp", "@EffectiveDate", mdteDateTo)
                 dtStaged.Load(objCmd.ExecuteReader())
             End Using
 
@@ -353,7 +354,11 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         objHSCode.Delete(strCode)
                 End Select
 
-                Using objCmd As Common.DbCommand = NewCommand(objConn, "DELETE FROM ttec_harmonise_system_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code", "@Inhouse_Short_Code", strCode)
+                Using objCmd As Common.DbCommand = NewCommand(objConn, "DELETE FROM ttec_harmonise_system_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND EffectiveDate < @EffectiveDate", "@Inhouse_Short_Code", strCode)
+                    Dim objParameter As Common.DbParameter = objCmd.CreateParameter()
+                    objParameter.ParameterName = "@EffectiveDate"
+                    objParameter.Value = mdteDateTo
+                    objCmd.Parameters.Add(objParameter)
                     objCmd.ExecuteNonQuery()
                 End Using
                 Me.TradeEProgressBar.PerformStep()
