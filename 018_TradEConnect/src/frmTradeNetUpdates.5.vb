@@ -73,7 +73,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' a row dated exactly at mdteDateTo stays staged for a later run. NOLOCK
                         ' lets this read go ahead without waiting on writers, so it may see
                         ' uncommitted staging rows.
-                        .CommandText = "SELECT * FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
@@ -92,8 +92,8 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                     lintIndex = 0
 
                     If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
-                        ' The query has no ORDER BY, so when several rows share a key pair, the
-                        ' order in which they are applied is whatever the database returns.
+                        ' When several rows share a key pair, they are applied in EffectiveDate
+                        ' and Time_Stamp order.
                         For lintIndex = 0 To ds.Tables(0).Rows.Count - 1
 
                             structData = New structCASCProductLinkHS
@@ -377,7 +377,7 @@ NextDSIndex:
                         .Connection = lsqlConnection
                         .CommandTimeout = 120
                         ' SQLite has no NOLOCK table hint, so the same filter is used without it.
-                        .CommandText = "SELECT * FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM TTEC_CASC_PRODUCT_CODE_LINK_HS_TEMP WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
