@@ -42,7 +42,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' The comparison is strict, so a row dated exactly at the cutoff stays
                         ' staged until a later run. The first date parameter plays no part in the
                         ' filter.
-                        .CommandText = "SELECT * FROM ttec_country_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_country_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
@@ -60,9 +60,8 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                     ' does not move.
                     If dsDB.Tables.Count > 0 Then
                         If dsDB.Tables(0).Rows.Count > 0 Then
-                            ' Rows are applied in the order the query returns them, and no ORDER
-                            ' BY is given. If one code has several staged operations, which one
-                            ' wins is not fixed by this code.
+                            ' Rows are applied in EffectiveDate and Time_Stamp order, so one
+                            ' code's staged operations are applied in the order they were dated.
                             For intRow = 0 To dsDB.Tables(0).Rows.Count - 1 Step 1
 
                                 ' A fresh data object and structure are made for each row. Nothing
@@ -120,7 +119,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                 ' application's own minimum are mapped to the
                                                 ' application's minimum. The record then carries one
                                                 ' "no date" value whichever of the two arrived.
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -128,7 +127,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -142,7 +141,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -204,7 +203,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -212,7 +211,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -226,7 +225,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -299,7 +298,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         .CommandTimeout = 120
                         ' SQLite has no table hints, so the query leaves out NOLOCK. The strict
                         ' cutoff comparison is the same as on the server.
-                        .CommandText = "SELECT * FROM ttec_country_code_temp WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_country_code_temp WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         ' The date is bound as a parameter. How it compares with the stored
                         ' EffectiveDate depends on the format the staging rows were written in,
                         ' since SQLite keeps dates as text or numbers.
@@ -360,7 +359,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -368,7 +367,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -382,7 +381,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -435,7 +434,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -443,7 +442,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -457,7 +456,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
