@@ -45,7 +45,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' Only rows whose EffectiveDate is strictly earlier than mdteDateTo are
                         ' applied. A row dated exactly mdteDateTo waits for a later run. NOLOCK
                         ' reads without shared locks and may see uncommitted staged rows.
-                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
                     ' Rows are buffered before the loop so the connection can close while the data
@@ -92,12 +92,12 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                             ' stored as CalnoRixConstant.MinDate, so the two "no
                                             ' date" forms end up identical. The same rule applies
                                             ' to the other three date columns.
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                             fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                             If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                         End With
 
                                         ' Save is given the short code, additional code and
@@ -124,12 +124,12 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     fstrCPCLinkHS.Description = Convert.ToString(.Item("Description")).Trim()
                                                 End If
                                                 fstrCPCLinkHS.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                                 fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                                 fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                                 If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                             End With
                                             foCPCLinkHS.Update(fstrCPCLinkHS, fstrCPCLinkHS.InhouseShortCode, fstrCPCLinkHS.AdditionalProcedureCode, fstrCPCLinkHS.CustomsProcedureCode)
                                         End If
@@ -168,6 +168,7 @@ Skip:
                             Next
                         End If
                     End If
+                    PerformUpdateCustomsProcedureCodeLinkHS = True
                 Catch oEx As System.Exception
                     cnn.Close()
                     ' Any exception ends the whole loop. Rows before it are already applied and
@@ -201,7 +202,7 @@ Skip:
                     With cmd
                         .Connection = cnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
                     oDA.Fill(oDs)
@@ -233,12 +234,12 @@ Skip:
                                             fstrCPCLinkHS.CustomsProcedureCode = Convert.ToString(.Item("CustomsProcedureCode")).Trim()
                                             fstrCPCLinkHS.Description = Convert.ToString(.Item("Description")).Trim()
                                             fstrCPCLinkHS.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                             fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                             If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                         End With
 
                                         foCPCLinkHS.Save(fstrCPCLinkHS, fstrCPCLinkHS.InhouseShortCode, fstrCPCLinkHS.AdditionalProcedureCode, fstrCPCLinkHS.CustomsProcedureCode)
@@ -254,12 +255,12 @@ Skip:
                                                     fstrCPCLinkHS.Description = Convert.ToString(.Item("Description")).Trim()
                                                 End If
                                                 fstrCPCLinkHS.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                                 fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                                 fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                                 If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                             End With
                                             foCPCLinkHS.Update(fstrCPCLinkHS, fstrCPCLinkHS.InhouseShortCode, fstrCPCLinkHS.AdditionalProcedureCode, fstrCPCLinkHS.CustomsProcedureCode)
                                         End If
@@ -287,6 +288,7 @@ SkipLite:
                             Next
                         End If
                     End If
+                    PerformUpdateCustomsProcedureCodeLinkHS = True
                 Catch oEx As System.Exception
                     cnn.Close()
                     ' A failure stops the loop with earlier rows already applied. It is logged
