@@ -29,7 +29,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' The comparison is strict: a row whose EffectiveDate equals mdteDateTo
                         ' stays staged for a later run. NOLOCK reads without shared locks, so rows
                         ' that other sessions have not yet committed can be picked up.
-                        .CommandText = "SELECT * FROM ttec_singapore_place_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_singapore_place_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
@@ -90,13 +90,13 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                             ' "no date" and are stored as
                                             ' CalnoRixConstant.MinDate. The same rule is used for
                                             ' every date column below.
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             End If
                                             structIn.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -107,7 +107,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                             Else
                                                 structIn.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                             End If
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -161,13 +161,13 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                             ' Release data, reference and dates are always
                                             ' replaced on UPD, whether or not they are empty.
                                             structIn.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             End If
                                             structIn.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -178,7 +178,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                             Else
                                                 structIn.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                             End If
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -205,14 +205,14 @@ continueSingaporePlace:
                                 With cmdIn
                                     .Connection = cnIn
                                     .CommandTimeout = 120
-                                    ' The delete matches on short code only. It removes every
-                                    ' staged row with that code, including rows not yet due, so
-                                    ' they are not applied in a later run. Rows with the same code
-                                    ' that are already in dsIn are still processed, in the order
-                                    ' the query returned them. The query has no ORDER BY, so that
-                                    ' order is not guaranteed.
-                                    .CommandText = "DELETE FROM ttec_singapore_place_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code"
+                                    ' The delete matches on short code and the select's cut-off.
+                                    ' It removes every staged row with that code dated before
+                                    ' mdteDateTo; rows not yet due wait for a later run. Rows with
+                                    ' the same code that are already in dsIn are still processed,
+                                    ' in EffectiveDate and Time_Stamp order.
+                                    .CommandText = "DELETE FROM ttec_singapore_place_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 cnIn.Close()
@@ -225,7 +225,10 @@ continueSingaporePlace:
                         End If
                     End If
 
+                    PerformUpdateSingaporePlace = True
+
                 Catch ex As Exception
+                    cnIn.Close()
                     ' The first exception stops the rest of the rows. Rows handled before it are
                     ' already gone from staging, so a rerun continues with the remaining ones. The
                     ' error is logged only when the user is in the Administrator role; otherwise
@@ -249,7 +252,7 @@ continueSingaporePlace:
                     With cmdIn
                         .Connection = cnIn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ttec_singapore_place_code_temp WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_singapore_place_code_temp WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
@@ -294,13 +297,13 @@ continueSingaporePlace:
                                                 structIn.PlaceCategory = Convert.ToString(.Item("Place_Category")).Trim
                                             End If
                                             structIn.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             End If
                                             structIn.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -311,7 +314,7 @@ continueSingaporePlace:
                                             Else
                                                 structIn.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                             End If
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -357,13 +360,13 @@ continueSingaporePlace:
                                                 structIn.PlaceCategory = Convert.ToString(.Item("Place_Category")).Trim
                                             End If
                                             structIn.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             End If
                                             structIn.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                 structIn.PreviousReleaseDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -374,7 +377,7 @@ continueSingaporePlace:
                                             Else
                                                 structIn.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                             End If
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                 structIn.ExpiryDate = CalnoRixConstant.MinDate
                                             Else
                                                 structIn.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -397,10 +400,11 @@ continueSingaporePlaceSQL:
                                 With cmdIn
                                     .Connection = cnIn
                                     .CommandTimeout = 120
-                                    ' Removes every staged row with this short code, including
-                                    ' rows not yet due.
-                                    .CommandText = "DELETE FROM ttec_singapore_place_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code"
+                                    ' Removes every staged row with this short code dated before
+                                    ' mdteDateTo; rows not yet due stay staged.
+                                    .CommandText = "DELETE FROM ttec_singapore_place_code_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(dsIn.Tables(0).Rows(intIn).Item("Inhouse_Short_Code")).Trim)
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 cnIn.Close()
@@ -411,7 +415,10 @@ continueSingaporePlaceSQL:
                         End If
                     End If
 
+                    PerformUpdateSingaporePlace = True
+
                 Catch ex As Exception
+                    cnIn.Close()
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
