@@ -1130,7 +1130,7 @@ Public Class frmRefund
                     mobjCurrentItem.CompleteIndicator = True
                 End If
 
-                Check_Item_CompleteIndicator()
+                Update041.Refresh_CompleteIndicator()
 
                 mbolRequiredMandatory = False
             End If
@@ -1142,7 +1142,7 @@ Public Class frmRefund
                 ' This flag is what makes the save paths show the refund amount message.
                 mbolSummaryIndicator = True
             Else
-                mbolRequiredMandatory = False
+                mbolSummaryIndicator = False
             End If
             If mbolRequiredMandatory Then
                 tabRefund.TabPages.Item(2).ImageIndex = 0

@@ -140,6 +140,45 @@ Public Class RefundTests
         Return lstShown.Single(Function(m) m.Contains("Saved Successful")).Split(" "c).Last.TrimEnd("."c)
     End Function
 
+    ''' <summary>
+    ''' An Add New Refund saved with its refund indicator, its item's HS code (mandatory) and any
+    ''' refund amount left empty is refused and warns of the amount; its item list shows that item
+    ''' incomplete. With the amount and indicator filled, the next save is not warned again.
+    ''' </summary>
+    <Fact>
+    Public Sub RefundItemLeftEmptyIsShownIncompleteAndAFilledAmountIsNotWarnedAgain()
+        EnsureAccount()
+        EnsureSequence()
+        Dim frm As frmRefundReference = OpenReference()
+        Dim objComplete As Object = Nothing
+        Dim lstShown As List(Of String) = WithDialogs(
+            Sub()
+                frm.Show()
+                Application.DoEvents()
+                Find(Of BindingNavigator)(frm, "bnRefundPermitList").Items("BindingNavigatorAddNewRefund").PerformClick()
+            End Sub,
+            Sub(frmRefund As Form)
+                Fill(frmRefund, "txtPermitNumber", "AB12345678C")
+                Fill(frmRefund, "cmbReason", "RF04")
+                Dim tabRefund As TabControl = Find(Of TabControl)(frmRefund, "tabRefund")
+                tabRefund.SelectedIndex = 1
+                Find(Of BindingNavigator)(frmRefund, "bnItemList").AddNewItem.PerformClick()
+                tabRefund.SelectedIndex = 2
+                Click(frmRefund, "cbxConfirmDeclaration")
+                Find(Of ToolStrip)(frmRefund, "tsRefund").Items("tsbtnSave").PerformClick()
+                objComplete = Find(Of DataGridView)(frmRefund, "dgvItemList").Rows(0).Cells("CompleteIndicator").Value
+                tabRefund.SelectedIndex = 1
+                Fill(frmRefund, "txtGSTRefundAmount", "70.00")
+                Fill(frmRefund, "cmbRefundIndicator", "PRS")
+                tabRefund.SelectedIndex = 2
+                Find(Of ToolStrip)(frmRefund, "tsRefund").Items("tsbtnSave").PerformClick()
+            End Sub)
+        WithDialogs(Sub() frm.Close())
+        Assert.True(1 = lstShown.Where(Function(m) m.Contains("Refund Amount(If Any) has to be specified")).Count(), String.Join(" | ", lstShown))
+        Assert.Contains(lstShown, Function(m) m.Contains("Saved Successful"))
+        Assert.False(CBool(objComplete))
+    End Sub
+
     <Fact>
     Public Sub RefundReferenceRefusesAFromDateAfterTheToDate()
         EnsureAccount()
