@@ -122,6 +122,8 @@ Public Class CASCProductDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConnectionstring As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -398,6 +400,7 @@ Public Class CASCProductDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
+                    Throw ex
                 End Try
             Case "SQLite"
                 Dim strConnectionstring As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -422,6 +425,7 @@ Public Class CASCProductDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
+                    Throw ex
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -496,6 +500,8 @@ Public Class CASCProductDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnectionstring As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -554,10 +560,18 @@ Public Class CASCProductDC
                     cm = Nothing
                     cn.Close()
                 Catch ex As System.Data.SQLite.SQLiteException
-                    ' Any SQLiteException from the insert is reported to the user as a
-                    ' duplicate code. It is not rethrown or logged, so the caller cannot tell
-                    ' it from success.
-                    MessageBox.Show(CASCProductCode & "  has already been added. Please use different CASC Product Code.", "Save CASC Product Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ' A constraint failure (the code is already there) is reported as a
+                    ' duplicate code, any other error with the provider's own message; both
+                    ' are logged, then handled. It is not rethrown.
+                    If ex.ResultCode = System.Data.SQLite.SQLiteErrorCode.Constraint Then
+                        MessageBox.Show(CASCProductCode & "  has already been added. Please use different CASC Product Code.", "Save CASC Product Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Else
+                        MessageBox.Show("CASC Product Code - " & ex.Message, "Save CASC Product Code")
+                    End If
+                    If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                        CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
+                    End If
+                    TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
                 End Try
