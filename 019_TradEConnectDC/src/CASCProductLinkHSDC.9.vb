@@ -360,6 +360,7 @@ Partial Public Class CASCProductLinkHSDC
             End If
 
             ErrorDatabase.LogException(SQLErr)
+            Throw
 
         Catch Exp As Exception
             Throw Exp
@@ -492,8 +493,8 @@ Partial Public Class CASCProductLinkHSDC
             cmd = Nothing
 
         Catch SQLErr As SqlException
-            ' SQL errors are shown and logged here and are not rethrown. Any other exception is
-            ' passed back to the caller.
+            ' SQL errors are shown and logged here and then passed back to the caller, as any
+            ' other exception is.
             mstrErrorMessage = ""
 
             ' The user-facing text is looked up by the SQL Server error number. For example, a
@@ -515,6 +516,7 @@ Partial Public Class CASCProductLinkHSDC
             End If
 
             ErrorDatabase.LogException(SQLErr)
+            Throw
 
         Catch Exp As Exception
             Throw Exp
