@@ -611,6 +611,11 @@ Partial Public Class frmMain
                 objfrmWebBrowser.Show()
             End If
         Catch ex As Exception
+            MessageBox.Show("TradeConnect Error: " + ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
