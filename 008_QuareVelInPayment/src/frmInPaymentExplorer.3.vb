@@ -224,7 +224,7 @@ Partial Public Class frmInPaymentExplorer
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' Any failure is swallowed, and the panel then stays open.
+        ' Any failure is shown, and the panel then stays open.
         Try
             Dim objCol As System.Collections.Specialized.StringCollection
             Dim objColumn As DataGridViewColumn

@@ -74,7 +74,7 @@ Partial Public Class frmCertificateOfOriginExplorer
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
-        ' Any exception is swallowed. A failure part way leaves column visibility changed,
+        ' Any exception is shown. A failure part way leaves column visibility changed,
         ' settings possibly unsaved and the panel still shown.
         Try
             Dim objSCOL As New System.Collections.Specialized.StringCollection
