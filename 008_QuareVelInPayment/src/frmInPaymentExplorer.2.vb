@@ -137,6 +137,11 @@ Partial Public Class frmInPaymentExplorer
                 i = objSeqNumber.PermitStartSequence
             End If
 
+            If i > objSeqNumber.PermitEndSequence Then
+                clExc = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw clExc
+            End If
+
             strDate = StringFormatDateNow()
             ' Only sequences of one to four digits are padded here. From 10000 up, strSequence
             ' stays empty, the number is only 8 characters long, and the length check below

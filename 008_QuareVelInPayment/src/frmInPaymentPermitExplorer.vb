@@ -64,6 +64,11 @@ Partial Public Class frmInPaymentPermitExplorer
                 _intSeqNumber = _objSeqNumber.PermitStartSequence
             End If
 
+            If _intSeqNumber > _objSeqNumber.PermitEndSequence Then
+                _objMyException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw _objMyException
+            End If
+
             _strPermitDate = StringFormatDateNow()
 
             '                1     :   0001

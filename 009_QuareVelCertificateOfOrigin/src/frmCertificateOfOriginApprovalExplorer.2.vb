@@ -44,6 +44,10 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
                 cls.PermitSequenceDate = Date.Now.Date
                 mintSequence = cls.PermitStartSequence
             End If
+            If mintSequence > cls.PermitEndSequence Then
+                objException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw objException
+            End If
             mstrAutoDateFormat = StringFormatDateNow()
             ' Left-pads the sequence to 4 digits, e.g. 7 becomes "0007" and 42 becomes "0042". The
             ' job number is then the 8 date digits followed by "0007".

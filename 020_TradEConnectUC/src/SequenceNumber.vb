@@ -791,6 +791,7 @@ Public Class SequenceNumber
          PermitSequenceDate = Date.Now.Date
          intSequence = PermitStartSequence
       End If
+      If intSequence > PermitEndSequence Then Throw New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
       Dim strJobNumber As String = Date.Now.ToString("yyyyMMdd") & intSequence.ToString("0000")
       If Len(strJobNumber) <> 12 Then Throw New CalnoRixException("Invalid Job Number. Please check User Profile.")
       PermitSequence = intSequence

@@ -100,6 +100,11 @@ Partial Public Class frmCOO_CCPExplorer
                 intSequenceNumber = objSequenceNumber.PermitStartSequence
             End If
 
+            If intSequenceNumber > objSequenceNumber.PermitEndSequence Then
+                oException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw oException
+            End If
+
             strDateNow = StringFormatDateNow()
             ' This pads the sequence to 4 digits. For example, 7 becomes "0007" and 42 becomes
             ' "0042".

@@ -62,6 +62,11 @@ Partial Public Class frmINP_CCPExplorer
                 lngCCPSequence = objSequenceNumber.PermitStartSequence
             End If
 
+            If lngCCPSequence > objSequenceNumber.PermitEndSequence Then
+                objCalnoRixException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw objCalnoRixException
+            End If
+
             strFinalSequence = StringFormatDateNow()
 
             ' Zero-pads the sequence to four digits, e.g. 7 becomes "0007" and 42 becomes "0042".

@@ -58,6 +58,11 @@ Partial Public Class frmOUT_CCPExplorer
                 intSeq = objSequenceNumber.PermitStartSequence
             End If
 
+            If intSeq > objSequenceNumber.PermitEndSequence Then
+                objException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw objException
+            End If
+
             strYearMonthDay = StringFormatDateNow()
             Select Case Len(intSeq.ToString)
                 Case 1

@@ -248,6 +248,11 @@ Partial Public Class frmSTATUS_CCPExplorer
                 pintSequence = pobjSequenceNumber.PermitStartSequence
             End If
 
+            If pintSequence > pobjSequenceNumber.PermitEndSequence Then
+                pobjException = New CalnoRix.Utilities.CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw pobjException
+            End If
+
             pstrDateTime = StringFormatDateNow()
 
 

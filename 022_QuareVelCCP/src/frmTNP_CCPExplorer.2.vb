@@ -51,6 +51,10 @@ Partial Public Class frmTNP_CCPExplorer
                 objSeqNumber.PermitSequenceDate = System.DateTime.Now.Date
                 intRunningNumber = objSeqNumber.PermitStartSequence 'reset to the start number
             End If
+            If intRunningNumber > objSeqNumber.PermitEndSequence Then
+                objException = New CalnoRix.Utilities.CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw objException
+            End If
             strYYYYMMDD = StringFormatDateNow()
 
             ' Left-pads the running number to four digits, e.g. 7 becomes 0007 and 42 becomes

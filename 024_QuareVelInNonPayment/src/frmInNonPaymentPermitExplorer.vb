@@ -704,6 +704,10 @@ Partial Public Class frmInNonPaymentPermitExplorer
                 objSeqNo.PermitSequenceDate = Date.Now.Date
                 intNewSequence = objSeqNo.PermitStartSequence
             End If
+            If intNewSequence > objSeqNo.PermitEndSequence Then
+                clExc = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw clExc
+            End If
             strCurrentDate = StringFormatDateNow()
 
             ' Pads the sequence to four digits, e.g. 7 becomes "0007" and 123 becomes "0123". A

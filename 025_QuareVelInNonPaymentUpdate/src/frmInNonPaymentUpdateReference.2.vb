@@ -224,6 +224,10 @@ Partial Public Class frmInNonPaymentUpdateReference
                 mobjSequenceNumber.PermitSequenceDate = Date.Now.Date
                 intResult = mobjSequenceNumber.PermitStartSequence
             End If
+            If intResult > mobjSequenceNumber.PermitEndSequence Then
+                clException = New CalnoRix.Utilities.CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw clException
+            End If
             strDateNow = Me.StringFormatDateNow
 
             ' Pads to 4 digits, so 7 becomes "0007" and 0 becomes "0000". A sequence of 10000 or

@@ -154,6 +154,11 @@ namespace QuareVel.Outward
 					sequenceNumber.PermitSequenceDate = DateTime.Now.Date;
 					sequence = sequenceNumber.PermitStartSequence;
 				}
+				if (sequence > sequenceNumber.PermitEndSequence)
+				{
+					this.clExc = new CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.");
+					throw this.clExc;
+				}
 				datePart = this.StringFormatDateNow();
 				switch (Strings.Len(sequence.ToString()))
 				{

@@ -509,6 +509,11 @@ Partial Public Class frmInTrayExplorer
                 intSeq = objSequenceNumber.PermitStartSequence
             End If
 
+            If intSeq > objSequenceNumber.PermitEndSequence Then
+                objCalnoRixException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw objCalnoRixException
+            End If
+
             strStringFormatDateNow = StringFormatDateNow()
 
             ' Left-pads to four digits: 7 becomes "0007" and 123 becomes "0123". A sequence of

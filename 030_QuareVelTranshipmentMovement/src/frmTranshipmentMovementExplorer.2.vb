@@ -143,6 +143,10 @@ Partial Public Class frmTranshipmentMovementExplorer
                 mobjSequenceNumber.PermitSequenceDate = Date.Now.Date
                 intCurrSequence = mobjSequenceNumber.PermitStartSequence
             End If
+            If intCurrSequence > mobjSequenceNumber.PermitEndSequence Then
+                clExc = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw clExc
+            End If
             strCurrDate = StringFormatDateNow()
             '//Create string to append.
             Select Case Len(intCurrSequence.ToString)

@@ -192,6 +192,11 @@ Partial Public Class frmTranshipmentMovementPermitExplorer
                 sequence = objSeqNum.PermitStartSequence
             End If
 
+            If sequence > objSeqNum.PermitEndSequence Then
+                clExc = New CalnoRix.Utilities.CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw clExc
+            End If
+
             sequenceDate = StringFormatDateNow()
             Select Case Len(sequence.ToString)
                 Case 1
