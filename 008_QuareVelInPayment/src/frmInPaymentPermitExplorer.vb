@@ -64,6 +64,11 @@ Partial Public Class frmInPaymentPermitExplorer
                 _intSeqNumber = _objSeqNumber.PermitStartSequence
             End If
 
+            If _intSeqNumber > _objSeqNumber.PermitEndSequence Then
+                _objMyException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw _objMyException
+            End If
+
             _strPermitDate = StringFormatDateNow()
 
             '                1     :   0001
@@ -489,7 +494,13 @@ Partial Public Class frmInPaymentPermitExplorer
             lblTotalMatch.Text = "There were " & mSearchFoundRowCount & " record(s) found."
 
         Catch ex As Exception
-
+            mSearchFoundRowCount = 0
+            mIntCounter = 0
+            MessageBox.Show("TradEConnect Error at btnSearch_Click : " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         Finally
         End Try
     End Sub
@@ -713,6 +724,7 @@ Partial Public Class frmInPaymentPermitExplorer
             Exit Sub
         End If
 
+        If dgvInPaymentList.CurrentCell Is Nothing Then Exit Sub
         dgvInPaymentList.CurrentCell = dgvInPaymentList.Item(dgvInPaymentList.CurrentCell.ColumnIndex, dgvInPaymentList.CurrentCell.RowIndex)
 
         Dim oNewColumn As DataGridViewColumn
@@ -763,6 +775,7 @@ Partial Public Class frmInPaymentPermitExplorer
             Exit Sub
         End If
 
+        If dgvInPaymentList.CurrentCell Is Nothing Then Exit Sub
         dgvInPaymentList.CurrentCell = dgvInPaymentList.Item(dgvInPaymentList.CurrentCell.ColumnIndex, dgvInPaymentList.CurrentCell.RowIndex)
 
         Dim oNewColumn As DataGridViewColumn

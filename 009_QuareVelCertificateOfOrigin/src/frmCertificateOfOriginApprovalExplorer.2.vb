@@ -44,6 +44,10 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
                 cls.PermitSequenceDate = Date.Now.Date
                 mintSequence = cls.PermitStartSequence
             End If
+            If mintSequence > cls.PermitEndSequence Then
+                objException = New CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+                Throw objException
+            End If
             mstrAutoDateFormat = StringFormatDateNow()
             ' Left-pads the sequence to 4 digits, e.g. 7 becomes "0007" and 42 becomes "0042". The
             ' job number is then the 8 date digits followed by "0007".
@@ -206,6 +210,7 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
                 ' <type>-<job>". One entry is written per deleted record.
                 objRpt.Write_Audit_Trail(mstrCRNumber, mstrUserID, "COODCI", "Deleted COODCI References : " & strMessageType & "-" & strJobNumber)
                 objRpt = Nothing
+                ToolStripProgressBar1.PerformStep()
             Next
             'then refresh the binding navigator
             bnCertificateOfOriginList.Refresh()
@@ -405,6 +410,8 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
             End If
             lblTotalMatch.Text = "There were " & mSearchFoundRowCount & " record(s) found."
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at btnSearch_Click : " & ex.Message & ". Error has been logged")
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
@@ -614,6 +621,9 @@ Partial Public Class frmCertificateOfOriginApprovalExplorer
             Exit Sub
         End If
 
+        If dgvCertificateOfOriginList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         dgvCertificateOfOriginList.CurrentCell = dgvCertificateOfOriginList.Item(dgvCertificateOfOriginList.CurrentCell.ColumnIndex, dgvCertificateOfOriginList.CurrentCell.RowIndex)
         Dim selectedAscColumn As DataGridViewColumn = dgvCertificateOfOriginList.Columns(dgvCertificateOfOriginList.CurrentCell.ColumnIndex)
 

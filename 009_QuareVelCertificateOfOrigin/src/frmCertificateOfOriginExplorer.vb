@@ -410,7 +410,8 @@ Partial Public Class frmCertificateOfOriginExplorer
             lblTotalMatch.Text = "There were " & mSearchFoundRowCount & " record(s) found."
 
         Catch ex As Exception
-            Exit Sub
+            MessageBox.Show("TradEConnect Error at btnSearch_Click : " & ex.Message & ". Error has been logged")
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
@@ -686,6 +687,9 @@ Partial Public Class frmCertificateOfOriginExplorer
             End If
         End If
 
+        If dgvCertificateOfOriginList.CurrentCell Is Nothing Then
+            Exit Sub
+        End If
         dgvCertificateOfOriginList.CurrentCell = dgvCertificateOfOriginList(dgvCertificateOfOriginList.CurrentCell.ColumnIndex, dgvCertificateOfOriginList.CurrentCell.RowIndex)
         Dim col As DataGridViewColumn = dgvCertificateOfOriginList.Columns(dgvCertificateOfOriginList.CurrentCell.ColumnIndex)
 

@@ -42,7 +42,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' The comparison is strict, so a row dated exactly at the cutoff stays
                         ' staged until a later run. The first date parameter plays no part in the
                         ' filter.
-                        .CommandText = "SELECT * FROM ttec_country_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_country_code_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
 
@@ -60,9 +60,8 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                     ' does not move.
                     If dsDB.Tables.Count > 0 Then
                         If dsDB.Tables(0).Rows.Count > 0 Then
-                            ' Rows are applied in the order the query returns them, and no ORDER
-                            ' BY is given. If one code has several staged operations, which one
-                            ' wins is not fixed by this code.
+                            ' Rows are applied in EffectiveDate and Time_Stamp order, so one
+                            ' code's staged operations are applied in the order they were dated.
                             For intRow = 0 To dsDB.Tables(0).Rows.Count - 1 Step 1
 
                                 ' A fresh data object and structure are made for each row. Nothing
@@ -120,7 +119,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                 ' application's own minimum are mapped to the
                                                 ' application's minimum. The record then carries one
                                                 ' "no date" value whichever of the two arrived.
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -128,7 +127,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -142,7 +141,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -204,7 +203,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -212,7 +211,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -226,7 +225,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -247,16 +246,17 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                 End Select
 
 
-                                ' Every staging row with this code is deleted, not only the one
-                                ' just handled. Later-dated rows for the same code are removed
-                                ' too, even though the cutoff query left them out.
+                                ' Every staging row with this code dated before the cutoff is
+                                ' deleted, not only the one just handled. Later-dated rows for the
+                                ' same code stay staged for a later run.
                                 connDB.Open()
                                 comDB = New SqlClient.SqlCommand
                                 With comDB
                                     .Connection = connDB
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code"
+                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Country_Code", Convert.ToString(dsDB.Tables(0).Rows(intRow).Item("Country_Code")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 connDB.Close()
@@ -268,12 +268,16 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                             Next
                         End If
                     End If
+                    PerformUpdateCountryCode = True
                 Catch ex As Exception
-                    ' Non-administrators get no log entry and no prompt. A failed run looks the
-                    ' same to them as a run with nothing to do.
+                    ' Non-administrators get no log entry and no prompt. A failed run returns
+                    ' False, so the caller can tell it from a run with nothing to do.
+                    PerformUpdateCountryCode = False
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
+                Finally
+                    connDB.Dispose()
                 End Try
             ' The embedded branch repeats the server branch step for step: same filter, same field
             ' rules, same unconditional staging delete and the same error handling.
@@ -294,7 +298,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         .CommandTimeout = 120
                         ' SQLite has no table hints, so the query leaves out NOLOCK. The strict
                         ' cutoff comparison is the same as on the server.
-                        .CommandText = "SELECT * FROM ttec_country_code_temp WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_country_code_temp WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         ' The date is bound as a parameter. How it compares with the stored
                         ' EffectiveDate depends on the format the staging rows were written in,
                         ' since SQLite keeps dates as text or numbers.
@@ -355,7 +359,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -363,7 +367,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -377,7 +381,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -430,7 +434,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
 
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
@@ -438,7 +442,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
 
                                                 COValue.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
 
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then
                                                     COValue.PreviousReleaseDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
@@ -452,7 +456,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     COValue.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
                                                 End If
 
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then
                                                     COValue.ExpiryDate = CalnoRixConstant.MinDate
                                                 Else
                                                     COValue.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
@@ -472,16 +476,17 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                 End Select
 
 
-                                ' Every staged row with this code is deleted, including
-                                ' later-dated ones the cutoff query left out, and whatever the
-                                ' outcome above.
+                                ' Every staged row with this code dated before the cutoff is
+                                ' deleted, whatever the outcome above. Later-dated ones the cutoff
+                                ' query left out stay staged.
                                 connDB.Open()
                                 comDB = New SQLiteCommand
                                 With comDB
                                     .Connection = connDB
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code"
+                                    .CommandText = "DELETE FROM ttec_country_code_temp WHERE Country_Code = @Country_Code AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Country_Code", Convert.ToString(dsDB.Tables(0).Rows(intRow).Item("Country_Code")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 connDB.Close()
@@ -491,10 +496,14 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                             Next
                         End If
                     End If
+                    PerformUpdateCountryCode = True
                 Catch ex As Exception
+                    PerformUpdateCountryCode = False
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
+                Finally
+                    connDB.Dispose()
                 End Try
         End Select
     End Function

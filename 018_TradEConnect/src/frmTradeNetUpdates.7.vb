@@ -45,7 +45,7 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                         ' Only rows whose EffectiveDate is strictly earlier than mdteDateTo are
                         ' applied. A row dated exactly mdteDateTo waits for a later run. NOLOCK
                         ' reads without shared locks and may see uncommitted staged rows.
-                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WITH(NOLOCK) WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
                     ' Rows are buffered before the loop so the connection can close while the data
@@ -92,12 +92,12 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                             ' stored as CalnoRixConstant.MinDate, so the two "no
                                             ' date" forms end up identical. The same rule applies
                                             ' to the other three date columns.
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                             fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                             If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                         End With
 
                                         ' Save is given the short code, additional code and
@@ -124,12 +124,12 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                                     fstrCPCLinkHS.Description = Convert.ToString(.Item("Description")).Trim()
                                                 End If
                                                 fstrCPCLinkHS.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                                 fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                                 fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                                 If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                             End With
                                             foCPCLinkHS.Update(fstrCPCLinkHS, fstrCPCLinkHS.InhouseShortCode, fstrCPCLinkHS.AdditionalProcedureCode, fstrCPCLinkHS.CustomsProcedureCode)
                                         End If
@@ -140,10 +140,10 @@ Partial Public NotInheritable Class frmTradeNetUpdates
                                         foCPCLinkHS.Delete(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                 End Select
 Skip:
-                                ' This delete matches on short code and procedure code only, so it
-                                ' removes every staged row with that pair. That includes rows
-                                ' dated on or after mdteDateTo that were not in this batch. Later
-                                ' rows in oDs are still processed, because the dataset is an
+                                ' This delete matches on short code, procedure code and the same
+                                ' date cut-off, so it removes every staged row with that pair
+                                ' dated before mdteDateTo. Later-dated rows wait for a later run.
+                                ' Later rows in oDs are still processed, because the dataset is an
                                 ' in-memory snapshot.
                                 cnn.Open()
                                 ' A new command is created per row because parameters are added
@@ -153,9 +153,10 @@ Skip:
                                 With cmd
                                     .Connection = cnn
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode"
+                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim())
                                     .Parameters.AddWithValue("@CustomsProcedureCode", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 cnn.Close()
@@ -167,7 +168,9 @@ Skip:
                             Next
                         End If
                     End If
+                    PerformUpdateCustomsProcedureCodeLinkHS = True
                 Catch oEx As System.Exception
+                    cnn.Close()
                     ' Any exception ends the whole loop. Rows before it are already applied and
                     ' removed, and the failing row and later rows stay staged for the next run.
                     ' The error is logged only when the user is in the Administrator role;
@@ -199,7 +202,7 @@ Skip:
                     With cmd
                         .Connection = cnn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WHERE EffectiveDate < @EffectiveDate"
+                        .CommandText = "SELECT * FROM ttec_customs_procedure_code_link_hs_temp WHERE EffectiveDate < @EffectiveDate ORDER BY EffectiveDate, Time_Stamp"
                         .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                     End With
                     oDA.Fill(oDs)
@@ -231,12 +234,12 @@ Skip:
                                             fstrCPCLinkHS.CustomsProcedureCode = Convert.ToString(.Item("CustomsProcedureCode")).Trim()
                                             fstrCPCLinkHS.Description = Convert.ToString(.Item("Description")).Trim()
                                             fstrCPCLinkHS.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                            If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                            If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                             fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                            If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                            If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                             fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                             If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                            If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                            If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                         End With
 
                                         foCPCLinkHS.Save(fstrCPCLinkHS, fstrCPCLinkHS.InhouseShortCode, fstrCPCLinkHS.AdditionalProcedureCode, fstrCPCLinkHS.CustomsProcedureCode)
@@ -252,29 +255,30 @@ Skip:
                                                     fstrCPCLinkHS.Description = Convert.ToString(.Item("Description")).Trim()
                                                 End If
                                                 fstrCPCLinkHS.ReleaseNumber = Convert.ToString(.Item("ReleaseNumber"))
-                                                If .Item("ReleaseDate") = Date.MinValue Or .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
+                                                If IsDBNull(.Item("ReleaseDate")) OrElse .Item("ReleaseDate") = Date.MinValue OrElse .Item("ReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ReleaseDate = Convert.ToDateTime(.Item("ReleaseDate"))
                                                 fstrCPCLinkHS.PreviousReleaseNumber = Convert.ToString(.Item("PreviousReleaseNumber")).Trim()
-                                                If .Item("PreviousReleaseDate") = Date.MinValue Or .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
+                                                If IsDBNull(.Item("PreviousReleaseDate")) OrElse .Item("PreviousReleaseDate") = Date.MinValue OrElse .Item("PreviousReleaseDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.PreviousReleaseDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.PreviousReleaseDate = Convert.ToDateTime(.Item("PreviousReleaseDate"))
                                                 fstrCPCLinkHS.ReferenceID = Convert.ToString(.Item("ReferenceID")).Trim()
                                                 If .Item("EffectiveDate") = Date.MinValue Or .Item("EffectiveDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.EffectiveDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.EffectiveDate = Convert.ToDateTime(.Item("EffectiveDate"))
-                                                If .Item("ExpiryDate") = Date.MinValue Or .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
+                                                If IsDBNull(.Item("ExpiryDate")) OrElse .Item("ExpiryDate") = Date.MinValue OrElse .Item("ExpiryDate") = CalnoRixConstant.MinDate Then fstrCPCLinkHS.ExpiryDate = CalnoRixConstant.MinDate Else fstrCPCLinkHS.ExpiryDate = Convert.ToDateTime(.Item("ExpiryDate"))
                                             End With
                                             foCPCLinkHS.Update(fstrCPCLinkHS, fstrCPCLinkHS.InhouseShortCode, fstrCPCLinkHS.AdditionalProcedureCode, fstrCPCLinkHS.CustomsProcedureCode)
                                         End If
                                     Case "DEL"
                                         foCPCLinkHS.Delete(Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim(), Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
                                 End Select
-' This delete removes every staged row for this short code and procedure code, including rows not
-' selected by the date filter.
+' This delete removes every staged row for this short code and procedure code dated before
+' mdteDateTo; later-dated rows wait for a later run.
 SkipLite:
                                 cnn.Open()
                                 cmd = New System.Data.SQLite.SQLiteCommand
                                 With cmd
                                     .Connection = cnn
                                     .CommandTimeout = 120
-                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode"
+                                    .CommandText = "DELETE FROM ttec_customs_procedure_code_link_hs_temp WHERE Inhouse_Short_Code = @Inhouse_Short_Code AND CustomsProcedureCode = @CustomsProcedureCode AND EffectiveDate < @EffectiveDate"
                                     .Parameters.AddWithValue("@Inhouse_Short_Code", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("Inhouse_Short_Code")).Trim())
                                     .Parameters.AddWithValue("@CustomsProcedureCode", Convert.ToString(oDs.Tables(0).Rows(intLoop).Item("CustomsProcedureCode")).Trim())
+                                    .Parameters.AddWithValue("@EffectiveDate", mdteDateTo)
                                     .ExecuteNonQuery()
                                 End With
                                 cnn.Close()
@@ -284,7 +288,9 @@ SkipLite:
                             Next
                         End If
                     End If
+                    PerformUpdateCustomsProcedureCodeLinkHS = True
                 Catch oEx As System.Exception
+                    cnn.Close()
                     ' A failure stops the loop with earlier rows already applied. It is logged
                     ' only for users in the Administrator role.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then

@@ -69,6 +69,12 @@ Public Class pnlMain
                     NewSequence = objSequenceNumber.PermitStartSequence
                 End If
 
+                If NewSequence > objSequenceNumber.PermitEndSequence Then
+                    objException = New CalnoRix.Utilities.CalnoRixException("Sequence number range used up for today.  Please check Account Configuration.")
+
+                    Throw objException
+                End If
+
                 strDate = StringFormatDateNow()
 
                 ' This pads the sequence to four digits. For example, 7 becomes "0007" and 42
@@ -450,6 +456,7 @@ Public Class pnlMain
             objInPaymentDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -532,6 +539,7 @@ Public Class pnlMain
             objInNonPaymentDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -613,6 +621,7 @@ Public Class pnlMain
             objOutwardDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -691,6 +700,7 @@ Public Class pnlMain
             objTranshipmentMovementDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -769,6 +779,7 @@ Public Class pnlMain
             objCertificateOfOriginDeclaration.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
 
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
@@ -1028,9 +1039,11 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
@@ -1109,9 +1122,11 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
@@ -1189,9 +1204,11 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             objfrmCancellation = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
@@ -1270,11 +1287,13 @@ Public Class pnlMain
             objReports = Nothing
 
             objfrmCancellation.ShowDialog()
+            objfrmCancellation.Dispose()
             Me.Cursor = Cursors.Default
             objfrmCancellation = Nothing
             objTNPUPD = Nothing
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message)
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.Log(ex)
             End If
@@ -1500,6 +1519,8 @@ Public Class pnlMain
 
         e.Graphics.FillPath(objLinearBrush, objPath)
         objLinearBrush.Dispose()
+        objPath.Dispose()
+        objStringFormat.Dispose()
 
         ' The highlight moves 0.1 per paint. The step reverses sign once the position goes past 1
         ' or below 0.
