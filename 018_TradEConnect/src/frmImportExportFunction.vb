@@ -22,7 +22,6 @@ Public Class frmImportExportFunction
     Private mstrUserID As String
     Private mstrOpenFilePath As String
     Private mbolError As Boolean = False
-    Private mbolRestore As Boolean = False
     ''' <summary>
     ''' Staging folder shared by export and import. Export writes one .csv per table here before
     ''' zipping, and import unpacks the chosen archive here. Each export and each browse deletes and
@@ -734,14 +733,10 @@ Public Class frmImportExportFunction
             Else
                 strTableName = strControlCharsTableName
                 ChangeImToSQLTblName(Trim(strTableName))
-                Select Case True
-                    Case rdRestore.Checked
-                        ' Restore empties the table in its own committed transaction, inside
-                        ' CSV2DataTable, after the file is read and its column count is checked.
-                        ' If the import that follows fails, nothing brings those rows back. If the
-                        ' delete fails, nothing is imported.
-                        mbolRestore = True
-                End Select
+                ' Restore empties the table in its own committed transaction, inside
+                ' CSV2DataTable, after the file is read and its column count is checked. If the
+                ' import that follows fails, nothing brings those rows back. If the delete fails,
+                ' nothing is imported.
                 ' The path is rebuilt from the SQL table name, matching how export named the file.
                 strPath = strBackupTempDir & mstrImportTable & ".csv"
                 CSV2DataTable(strPath)
@@ -815,8 +810,6 @@ Public Class frmImportExportFunction
 
         Finally
             If reader IsNot Nothing Then reader.Close()
-            Dim bolRestore As Boolean = mbolRestore
-            mbolRestore = False
             ' This runs in Finally, so when reading the file threw nothing is deleted or imported,
             ' and the exception still propagates afterwards. Only the column count is compared
             ' here. ImportData then reads every database column by name from the file row, so the
@@ -824,7 +817,7 @@ Public Class frmImportExportFunction
             If isReadComplete AndAlso dataColumnCount = ImportTableColumnCount(dataColumnCount, table) Then
                 If Not table Is Nothing Then
                     mbolError = False
-                    If bolRestore Then DeleteTableData(mstrImportTable)
+                    If rdRestore.Checked Then DeleteTableData(mstrImportTable)
                     If mbolError Then
                         MessageBox.Show("Data(s) import failed.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Else
