@@ -51,6 +51,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw sqlExcept
                 Catch excDefault As Exception
                     Throw excDefault
+                Finally
+                    MySQLConnTemp.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim SqlConnTemp As System.Data.SqlClient.SqlConnection
@@ -108,6 +110,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch excDefault As Exception
                     Throw excDefault
+                Finally
+                    SqlConnTemp.Close()
                 End Try
             Case "SQLite"
                 Dim SQLiteConnTemp As System.Data.SQLite.SQLiteConnection
@@ -148,6 +152,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch excDefault As Exception
                     Throw excDefault
+                Finally
+                    SQLiteConnTemp.Close()
                 End Try
             Case Else
                 ' No query runs for an unrecognised type; the method still goes on to the row
@@ -157,7 +163,7 @@ Partial Public Class CASCProductLinkHSDC
 
         ' Same tail as in LoadRecordCusCom: it runs after caught errors and Case Else too, and a
         ' miss leaves the structure at its defaults.
-        If dstTemp.Tables(0).Rows.Count > 0 Then
+        If dstTemp.Tables.Count > 0 AndAlso dstTemp.Tables(0).Rows.Count > 0 Then
             With structCASCProductLinkHSTemp
                 Dim dtrTemp As DataRow
 
@@ -300,6 +306,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch excDefault As Exception
                     Throw excDefault
+                Finally
+                    SqlConnTemp.Close()
                 End Try
             Case "SQLite"
                 Dim SQLiteConnTemp As System.Data.SQLite.SQLiteConnection
@@ -338,6 +346,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch excDefault As Exception
                     Throw excDefault
+                Finally
+                    SQLiteConnTemp.Close()
                 End Try
             Case Else
                 System.Windows.Forms.MessageBox.Show("Please check configuration.")
@@ -346,7 +356,7 @@ Partial Public Class CASCProductLinkHSDC
         ' This shared tail runs after every branch, including after a caught database error and
         ' after Case Else. When no row matches, the structure is returned with its default field
         ' values: Nothing for text, False for flags, zero quantity.
-        If dstTemp.Tables(0).Rows.Count > 0 Then
+        If dstTemp.Tables.Count > 0 AndAlso dstTemp.Tables(0).Rows.Count > 0 Then
             With structCASCProductLinkHSTemp
                 Dim dtrTemp As DataRow
 
