@@ -58,6 +58,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnMySQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -106,6 +108,8 @@ Partial Public Class CASCProductLinkHSDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
             Case "SQLite"
@@ -139,6 +143,8 @@ Partial Public Class CASCProductLinkHSDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQLite.Close()
                 End Try
 
             ' An unrecognised database type only shows a prompt, and the method goes on to return
@@ -156,7 +162,11 @@ Partial Public Class CASCProductLinkHSDC
                 ' on text columns do not fail on NULL.
                 structDefaultOnly.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code")).Trim
                 structDefaultOnly.CASCProductCode = Convert.ToString(.Item("CASC_Product_Code")).Trim
-                structDefaultOnly.CASCProductQuantity = Convert.ToDouble(.Item("CASC_Product_Quantity"))
+                If IsDBNull(.Item("CASC_Product_Quantity")) Then
+                    structDefaultOnly.CASCProductQuantity = 0
+                Else
+                    structDefaultOnly.CASCProductQuantity = Convert.ToDouble(.Item("CASC_Product_Quantity"))
+                End If
                 structDefaultOnly.CASCProductUOM = Convert.ToString(.Item("CASC_Product_UOM")).Trim
                 structDefaultOnly.Description1 = Convert.ToString(.Item("Description_1")).Trim
                 ' A NULL indicator is read as False, so a missing flag is treated as not applying.
