@@ -75,13 +75,37 @@ Partial Public Class CASCProductLinkHSDC
                         ' "?name" is the MySql.Data parameter marker. The names added below must
                         ' use the same prefix and spelling, or the values will not bind.
                         .CommandText = "INSERT INTO TTEC_CASC_PRODUCT_CODE_LINK_HS ( Inhouse_Short_Code, CASC_Product_Code, " & _
-                                       "CASC_Product_Quantity, CASC_Product_UOM, Description_1, Time_Stamp) VALUES ( ?Inhouse_Short_Code, " & _
-                                       "?CASC_Product_Code, ?CASC_Product_Quantity, ?CASC_Product_UOM, ?Description_1, ?Time_Stamp)"
+                                       "CASC_Product_Quantity, CASC_Product_UOM, Description_1, Time_Stamp,Import_Indicator," & _
+                                        "IM_Control_Departement,IM_CD_Description," & _
+                                        "Export_Indicator,EX_Control_Departement,EX_CD_Description," & _
+                                        "Transhipment_Indicator,TP_Control_Departement,TP_CD_Description, ReleaseNumber, ReleaseDate, " & _
+ "PreviousReleaseNumber, PreviousReleaseDate, ReferenceID, EffectiveDate, ExpiryDate) VALUES ( ?Inhouse_Short_Code, " & _
+                                       "?CASC_Product_Code, ?CASC_Product_Quantity, ?CASC_Product_UOM, ?Description_1, ?Time_Stamp," & _
+                                        "?Import_Indicator,?IM_Control_Departement,?IM_CD_Description," & _
+                                        "?Export_Indicator,?EX_Control_Departement,?EX_CD_Description," & _
+                                        "?Transhipment_Indicator,?TP_Control_Departement,?TP_CD_Description, ?ReleaseNumber, ?ReleaseDate," & _
+ "?PreviousReleaseNumber,?PreviousReleaseDate,?ReferenceID,?EffectiveDate,?ExpiryDate)"
                         .Parameters.Add("?Inhouse_Short_Code", strInhouseShortCode)
                         .Parameters.Add("?CASC_Product_Code", strCASCProductCode)
                         .Parameters.Add("?CASC_Product_Quantity", CASCProductQuantity)
                         .Parameters.Add("?CASC_Product_UOM", CASCProductUOM)
                         .Parameters.Add("?Description_1", Description1)
+                        .Parameters.Add("?Import_Indicator", IIf(ImportIndicator = True, 1, 0))
+                        .Parameters.Add("?IM_Control_Departement", ImportControlDepartement)
+                        .Parameters.Add("?IM_CD_Description", ImportCDDescription)
+                        .Parameters.Add("?Export_Indicator", IIf(ExportIndicator = True, 1, 0))
+                        .Parameters.Add("?EX_Control_Departement", ExportControlDepartement)
+                        .Parameters.Add("?EX_CD_Description", ExportCDDescription)
+                        .Parameters.Add("?Transhipment_Indicator", IIf(TranshipmentIndicator = True, 1, 0))
+                        .Parameters.Add("?TP_Control_Departement", TranshipmentControlDepartement)
+                        .Parameters.Add("?TP_CD_Description", TranshipmentCDDescription)
+                        .Parameters.Add("?ReleaseNumber", ReleaseNumber)
+                        .Parameters.Add("?ReleaseDate", IIf(ReleaseDate = Nothing Or ReleaseDate = CalnoRix.Utilities.CalnoRixConstant.MinDate(), CalnoRix.Utilities.CalnoRixConstant.MinDate(), Convert.ToDateTime(ReleaseDate)))
+                        .Parameters.Add("?PreviousReleaseNumber", PreviousReleaseNumber)
+                        .Parameters.Add("?PreviousReleaseDate", IIf(PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRix.Utilities.CalnoRixConstant.MinDate(), CalnoRix.Utilities.CalnoRixConstant.MinDate(), Convert.ToDateTime(PreviousReleaseDate)))
+                        .Parameters.Add("?ReferenceID", ReferenceID)
+                        .Parameters.Add("?EffectiveDate", IIf(EffectiveDate = Nothing Or EffectiveDate = CalnoRix.Utilities.CalnoRixConstant.MinDate(), CalnoRix.Utilities.CalnoRixConstant.MinDate(), Convert.ToDateTime(EffectiveDate)))
+                        .Parameters.Add("?ExpiryDate", IIf(ExpiryDate = Nothing Or ExpiryDate = CalnoRix.Utilities.CalnoRixConstant.MinDate(), CalnoRix.Utilities.CalnoRixConstant.MinDate(), Convert.ToDateTime(ExpiryDate)))
                         .Parameters.Add("?Time_Stamp", Date.Now)
                         .ExecuteNonQuery()
                     End With
@@ -91,6 +115,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw objException
                 Catch objException As Exception
                     Throw objException
+                Finally
+                    objMySQLConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -196,6 +222,8 @@ Partial Public Class CASCProductLinkHSDC
                     End If
                 Catch objException As Exception
                     Throw objException
+                Finally
+                    objSQLConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -283,11 +311,21 @@ Partial Public Class CASCProductLinkHSDC
                     objSQLite = Nothing
                     objSQLiteConnection.Close()
                 Catch objException As SQLite.SQLiteException
-                    ' Every SQLiteException, whatever its cause, is reported as a duplicate code
-                    ' and swallowed. Save then returns normally without the row.
-                    MessageBox.Show(strCASCProductCode & "  has already been added. Please use different CASC Product Code.", "Save CASC Product Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ' A constraint failure is reported as a duplicate code, any other error with
+                    ' the provider's own message; both are logged and not rethrown.
+                    If objException.ResultCode = SQLite.SQLiteErrorCode.Constraint Then
+                        MessageBox.Show(strCASCProductCode & "  has already been added. Please use different CASC Product Code.", "Save CASC Product Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Else
+                        MessageBox.Show("CASC Product Code - " & objException.Message, "Save CASC Product Code")
+                    End If
+                    If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                        CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(objException)
+                    End If
+                    ErrorDatabase.LogException(objException)
                 Catch objException As Exception
                     Throw objException
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
 
             Case Else
