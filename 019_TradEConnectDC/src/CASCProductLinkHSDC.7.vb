@@ -69,8 +69,8 @@ Partial Public Class CASCProductLinkHSDC
         Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
         Dim sqlConn As New SqlConnection(strConnString)
         Dim sqlCmd As New SqlCommand
-        ' Exceptions from opening the connection or running the insert are caught below and
-        ' dropped. The method returns normally whether or not the row was written.
+        ' Exceptions from opening the connection or running the insert are caught below,
+        ' logged and passed on to the caller.
         Try
           sqlConn.Open()
           With sqlCmd
@@ -84,7 +84,7 @@ Partial Public Class CASCProductLinkHSDC
             .Parameters.AddWithValue("@CASC_Product_Code", strCASCProductCode)
             .Parameters.AddWithValue("@CASC_Product_Quantity", CASCProductQuantity)
             .Parameters.AddWithValue("@CASC_Product_UOM", CASCProductUOM)
-            .Parameters.AddWithValue("@Description_1", Description1)
+            .Parameters.AddWithValue("@Description_1", If(Description1, ""))
             ' Indicators are sent as the integers 1 or 0 rather than as Boolean, so the column
             ' gets the same value on every provider.
             If ImportIndicator Then
@@ -92,21 +92,21 @@ Partial Public Class CASCProductLinkHSDC
             Else
               .Parameters.AddWithValue("@Import_Indicator", 0)
             End If
-            .Parameters.AddWithValue("@IM_Control_Departement", ImportControlDepartement)
+            .Parameters.AddWithValue("@IM_Control_Departement", If(ImportControlDepartement, ""))
             .Parameters.AddWithValue("@IM_CD_Description", ImportCDDescription)
             If ExportIndicator Then
               .Parameters.AddWithValue("@Export_Indicator", 1)
             Else
               .Parameters.AddWithValue("@Export_Indicator", 0)
             End If
-            .Parameters.AddWithValue("@EX_Control_Departement", ExportControlDepartement)
+            .Parameters.AddWithValue("@EX_Control_Departement", If(ExportControlDepartement, ""))
             .Parameters.AddWithValue("@EX_CD_Description", ExportCDDescription)
             If TranshipmentIndicator Then
               .Parameters.AddWithValue("@Transhipment_Indicator", 1)
             Else
               .Parameters.AddWithValue("@Transhipment_Indicator", 0)
             End If
-            .Parameters.AddWithValue("@TP_Control_Departement", TranshipmentControlDepartement)
+            .Parameters.AddWithValue("@TP_Control_Departement", If(TranshipmentControlDepartement, ""))
             .Parameters.AddWithValue("@TP_CD_Description", TranshipmentCDDescription)
             .Parameters.AddWithValue("@ReleaseNumber", ReleaseNumber)
             ' An unset Date field holds DateTime.MinValue and is written as
@@ -143,14 +143,19 @@ Partial Public Class CASCProductLinkHSDC
           sqlCmd = Nothing
           sqlConn.Close()
         Catch ex As SqlException
+          ErrorDatabase.LogException(ex)
+          Throw
         Catch ex As Exception
+          ErrorDatabase.LogException(ex)
+          Throw
+        Finally
+          sqlConn.Dispose()
         End Try
       Case "SQLite"
         Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
         Dim liteConn As New SQLiteConnection(strConnString)
         Dim liteCmd As New SQLiteCommand
-        ' This branch drops errors in the same way as the SQL Server branch, and the method
-        ' returns normally whether or not the row was written.
+        ' This branch logs errors and passes them on in the same way as the SQL Server branch.
         Try
           liteConn.Open()
           With liteCmd
@@ -215,7 +220,13 @@ Partial Public Class CASCProductLinkHSDC
           liteCmd = Nothing
           liteConn.Close()
         Catch ex As SQLiteException
+          ErrorDatabase.LogException(ex)
+          Throw
         Catch ex As Exception
+          ErrorDatabase.LogException(ex)
+          Throw
+        Finally
+          liteConn.Dispose()
         End Try
       ' Any other database type, MySQL included, inserts nothing. The user sees this message and
       ' the method returns normally.
