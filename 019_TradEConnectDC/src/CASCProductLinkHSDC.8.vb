@@ -15,9 +15,9 @@ Partial Public Class CASCProductLinkHSDC
 
     ''' <summary>
     ''' Inserts one link row inside the caller's transaction and never commits or rolls back. The
-    ''' command reuses tr.Connection, so tr must be open. A SQLiteException is shown, logged and not
-    ''' rethrown, so the caller's transaction stays usable and the caller gets no exception. Any
-    ''' other exception is rethrown.
+    ''' command reuses tr.Connection, so tr must be open. A SQLiteException is logged and then
+    ''' rethrown, so the caller can show it and roll back its transaction. Any other exception is
+    ''' rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Save(ByVal tr As SQLite.SQLiteTransaction, ByVal sCASCProductLinkHS As Structures.structCASCProductLinkHS, ByVal strInhouseShortCode As String) Implements TradEConnectShared.Interfaces.ICASCProductLinkHS.Save
@@ -169,14 +169,13 @@ Partial Public Class CASCProductLinkHSDC
             End With
             objCmd = Nothing
         Catch sqlex As SQLite.SQLiteException
-            ' The message is shown first. The Windows event log entry is made only for
-            ' administrators, and ErrorDatabase logs for every user. Control then returns normally
-            ' to the caller.
-            MessageBox.Show("CASC Product Link HS - " & sqlex.Message, "Save CASC Product Link HS")
+            ' The Windows event log entry is made only for administrators, and ErrorDatabase
+            ' logs for every user. The exception is then rethrown to the caller, which shows it.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             Call ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
