@@ -171,9 +171,12 @@ Partial Public Class CASCProductLinkHSDC
                     cnn1.Close()
 
                 Catch SQLErr As SqlException
-
+                    ErrorDatabase.LogException(SQLErr)
+                    Throw
                 Catch Exp As Exception
-
+                    Throw
+                Finally
+                    cnn1.Close()
                 End Try
             ' This branch runs the same UPDATE as the SQL Server branch against the same _TEMP
             ' table. It uses the same date and flag rules, with SQLite types.
@@ -279,9 +282,12 @@ Partial Public Class CASCProductLinkHSDC
                     cnn.Close()
 
                 Catch SQLErr As SQLiteException
-
+                    ErrorDatabase.LogException(SQLErr)
+                    Throw
                 Catch Exp As Exception
-
+                    Throw
+                Finally
+                    cnn.Close()
                 End Try
             ' Case Else covers any database type other than the two exact strings above. It shows
             ' a message and writes nothing.
