@@ -256,6 +256,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -301,6 +303,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -334,6 +338,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' No query runs here. The empty DataSet is returned, and nothing apart from the
@@ -630,6 +636,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -670,6 +678,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -700,6 +710,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -1119,6 +1131,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1203,6 +1217,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1271,6 +1287,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' Nothing is inserted for an unrecognised database type.
@@ -1510,6 +1528,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1589,6 +1609,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1657,6 +1679,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' Nothing is updated for an unrecognised database type.
