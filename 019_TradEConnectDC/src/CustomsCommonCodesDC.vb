@@ -202,6 +202,9 @@ Public Class CustomsCommonCodesDC
                     objConn.Close()
                     objConn = Nothing
                 Catch oExcept As SQLiteException
+                    objCmd = Nothing
+                    objConn.Close()
+                    objConn = Nothing
                     MessageBox.Show("Log Error - " & oExcept.Message, "Save Customs Common Codes")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(oExcept)
