@@ -63,6 +63,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             Case "SQLite"
@@ -91,6 +92,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             ' An unrecognised database type from the registry returns Nothing instead of a
@@ -149,6 +151,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             Case "SQLite"
@@ -177,6 +180,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             Case Else
@@ -234,6 +238,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             Case "SQLite"
@@ -264,6 +269,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             Case Else
@@ -323,6 +329,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             Case "SQLite"
@@ -352,6 +359,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    mySqlConnection.Close()
 
                 End Try
             ' Unlike the other loaders, myDataSet is left as an empty DataSet here rather than set
@@ -362,7 +370,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 
         ' Fill creates the table even when no row matches, so a miss leaves the struct with its
         ' default values. When several rows match both keys, only the first is read.
-        If myDataSet.Tables(0).Rows.Count > 0 Then
+        If myDataSet.Tables.Count > 0 AndAlso myDataSet.Tables(0).Rows.Count > 0 Then
             With myDataSet.Tables(0).Rows(0)
                 ' The key fields are trimmed so that trailing spaces stored in the columns do not
                 ' reach callers.
