@@ -88,6 +88,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(SqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -117,6 +119,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Dispose()
                 End Try
 
             ' No query runs here, so the DataSet below is left without a table.
@@ -124,7 +128,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        If dsCustomsProcedureCodeLinkHS.Tables(0).Rows.Count > 0 Then
+        If dsCustomsProcedureCodeLinkHS.Tables.Count > 0 AndAlso dsCustomsProcedureCodeLinkHS.Tables(0).Rows.Count > 0 Then
             ' Only the first matching row is used, and any further rows with the same key are
             ' ignored.
             drRowCustomsProcedureCodeLinkHS = dsCustomsProcedureCodeLinkHS.Tables(0).Rows(0)
@@ -170,7 +174,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
             ' The child rows come from the processing-code class through its interface and are
             ' copied into plain structs, so the returned record does not depend on that object.
             objstructCustomsProcessingCodeLinkHSChild = New CustomsProcessingCodeLinkHSDC
-            dsChild = objstructCustomsProcessingCodeLinkHSChild.LoadProxyByInhouseShortCode(strCustomsProcedureCode)
+            dsChild = objstructCustomsProcessingCodeLinkHSChild.LoadProxyByInhouseShortCode(objstructCustomsProcedureCodeLinkHS.InhouseShortCode)
             objstructCustomsProcessingCodeLinkHSChild = Nothing
             If dsChild.Tables(0).Rows.Count <> 0 Then
                 ' The array is sized only when child rows exist. With none it stays Nothing rather
@@ -262,6 +266,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(SqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -291,13 +297,15 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Dispose()
                 End Try
 
             Case Else
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        If dsCustomsProcedureCodeLinkHS.Tables(0).Rows.Count > 0 Then
+        If dsCustomsProcedureCodeLinkHS.Tables.Count > 0 AndAlso dsCustomsProcedureCodeLinkHS.Tables(0).Rows.Count > 0 Then
             drRowCustomsProcedureCodeLinkHS = dsCustomsProcedureCodeLinkHS.Tables(0).Rows(0)
             objstructCustomsProcedureCodeLinkHS.InhouseShortCode = Convert.ToString(drRowCustomsProcedureCodeLinkHS.Item("Inhouse_Short_Code")).Trim
             objstructCustomsProcedureCodeLinkHS.AdditionalProcedureCode = Convert.ToString(drRowCustomsProcedureCodeLinkHS.Item("AdditionalProcedureCode")).Trim
@@ -421,6 +429,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(SqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -452,6 +462,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Dispose()
                 End Try
 
             Case Else
