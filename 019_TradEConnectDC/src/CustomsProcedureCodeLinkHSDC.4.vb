@@ -93,6 +93,8 @@ Implements ICustomsProcedureCodeLinkHS
                     ' Errors other than database errors are not shown to the user and are passed
                     ' on to the caller.
                     Throw ex
+                Finally
+                    sqlConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -142,6 +144,8 @@ Implements ICustomsProcedureCodeLinkHS
                     ErrorDatabase.LogException(sqlLiteEx)
                 Catch ex
                     Throw ex
+                Finally
+                    sqlLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -208,6 +212,8 @@ Implements ICustomsProcedureCodeLinkHS
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex
                     Throw ex
+                Finally
+                    sqlConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -252,14 +258,16 @@ Implements ICustomsProcedureCodeLinkHS
                     ErrorDatabase.LogException(sqlLiteEx)
                 Catch ex
                     Throw ex
+                Finally
+                    sqlLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
         End Select
 
         ' Tables(0) is present only after Fill has run. After a caught database error, or with an
-        ' unknown database type, the DataSet has no table, and indexing it throws.
-        If dstData.Tables(0).Rows.Count > 0 Then
+        ' unknown database type, the DataSet has no table, and the initial Nothing value is returned.
+        If dstData.Tables.Count > 0 AndAlso dstData.Tables(0).Rows.Count > 0 Then
             ' Only the first matching row is read. With no row, the initial Nothing value is
             ' returned unchanged.
             With dstData.Tables(0).Rows(0)
@@ -466,12 +474,12 @@ Implements ICustomsProcedureCodeLinkHS
                     ' The error is handled here and not rethrown, so the caller cannot tell from
                     ' this method that the save failed. Unlike the load methods, nothing is
                     ' logged.
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
                     sqlTransaction = Nothing
 
                     sqlConnection.Close()
                 Catch ex
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
                     sqlTransaction = Nothing
                     sqlConnection.Close()
 
@@ -576,14 +584,19 @@ Implements ICustomsProcedureCodeLinkHS
                     sqlLiteConnection.Close()
 
                 Catch sqlLiteEx
-                    ' Every SQLite error is reported as a duplicate short code, whatever its
-                    ' cause. It is neither logged nor rethrown.
-                    MessageBox.Show(strInhouseShortCode & "  has already been added. Please use different CustomsProcedureCode.", "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    sqlLiteTransaction.Rollback()
+                    ' A constraint failure is reported as a duplicate short code, any other
+                    ' error with its own message. Both are logged, not rethrown.
+                    If sqlLiteEx.ResultCode = SQLiteErrorCode.Constraint Then
+                        MessageBox.Show(strInhouseShortCode & "  has already been added. Please use different CustomsProcedureCode.", "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Else
+                        MessageBox.Show("CustomsProcedureCode - " & sqlLiteEx.Message, "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
+                    ErrorDatabase.LogException(sqlLiteEx)
+                    If sqlLiteTransaction IsNot Nothing Then sqlLiteTransaction.Rollback()
                     sqlLiteTransaction = Nothing
                     sqlLiteConnection.Close()
                 Catch ex
-                    sqlLiteTransaction.Rollback()
+                    If sqlLiteTransaction IsNot Nothing Then sqlLiteTransaction.Rollback()
                     sqlLiteTransaction = Nothing
                     sqlLiteConnection.Close()
 
