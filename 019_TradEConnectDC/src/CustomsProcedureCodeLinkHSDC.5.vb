@@ -104,10 +104,12 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     scnDatabase.Close()
+                    Throw
                 Catch ex As Exception
                     If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     scnDatabase.Close()
+                    Throw
                 End Try
             ' This branch mirrors the SQL Server one column for column. Any change to the
             ' staging insert has to be made in both branches.
@@ -166,10 +168,12 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     scnDatabase.Close()
+                    Throw
                 Catch ex As Exception
                     If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     scnDatabase.Close()
+                    Throw
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -252,7 +256,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 
             ins_cmd = Nothing
         Catch SqlExcp As SqlException
-            ' A SqlException ends here with a message box and is not rethrown. Any other
+            ' A SqlException shows a message box and is then rethrown. Any other
             ' exception goes on to the caller, who still holds the transaction.
             mstrErrorMessage = ""
             ' The XML lookup turns the SQL Server error number into a message. Any number with
@@ -264,6 +268,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
             Else
                 MessageBox.Show(strInhouseShortCode + "  has already been added. Please use different Customs Procedure Code", "Save Customs Procedure Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -335,9 +340,15 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 
             ins_cmd = Nothing
         Catch SQLEx As SQLiteException
-            ' Every SQLiteException is reported as a duplicate code, whatever its cause. It is
-            ' not rethrown, so the caller gets no exception from it.
-            MessageBox.Show(strInhouseShortCode + "  has already been added. Please use different CustomsProcedureCode.", "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ' A constraint failure is reported as a duplicate code, any other error with its own
+            ' message. Both are logged and rethrown, so the caller gets the exception.
+            If SQLEx.ResultCode = SQLiteErrorCode.Constraint Then
+                MessageBox.Show(strInhouseShortCode + "  has already been added. Please use different CustomsProcedureCode.", "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Else
+                MessageBox.Show("CustomsProcedureCode - " & SQLEx.Message, "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+            ErrorDatabase.LogException(SQLEx)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
