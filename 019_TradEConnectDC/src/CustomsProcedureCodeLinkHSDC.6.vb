@@ -142,6 +142,9 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 					oSQLCommand = Nothing
 					oSQLConnection.Close()
 				Catch oSQLExcept As SqlClient.SqlException
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
+					oSQLTrans = Nothing
+					oSQLConnection.Close()
 					mstrErrorMessage = ""
 					mstrErrorMessage = Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", oSQLExcept.Number.ToString)
 					If Len(mstrErrorMessage.Trim) = 0 Then
@@ -156,6 +159,9 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 					End If
 					ErrorDatabase.LogException(oSQLExcept)
 				Catch oExcept As Exception
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
+					oSQLTrans = Nothing
+					oSQLConnection.Close()
 					Throw oExcept
 				End Try
 
@@ -242,6 +248,9 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 					oSQLCommand = Nothing
 					oSQLConnection.Close()
 				Catch oSQLExcept As SQLite.SQLiteException
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
+					oSQLTrans = Nothing
+					oSQLConnection.Close()
 					mstrErrorMessage = ""
 					If Len(mstrErrorMessage.Trim) = 0 Then
 						MessageBox.Show("CustomsProcedureCode Link HS - Database SQL General Error.  Error has been logged.", "Update CustomsProcedureCode Link HS")
@@ -255,7 +264,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 				Catch oExcept As Exception
 					' Any other exception rolls back the transaction and closes the connection
 					' before being rethrown to the caller.
-					oSQLTrans.Rollback()
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
 					oSQLTrans = Nothing
 					oSQLConnection.Close()
 					Throw oExcept
@@ -358,10 +367,28 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 					oSQLTrans.Commit()
 					oSQLTrans = Nothing
 					oSQLCommand = Nothing
-					' The connection is closed only after a successful commit.
+					' The connection is closed here after a successful commit, or in the handlers below on failure.
 					oSQLConnection.Close()
 				Catch oSQLExcept As SqlClient.SqlException
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
+					oSQLTrans = Nothing
+					oSQLConnection.Close()
+					mstrErrorMessage = ""
+					mstrErrorMessage = Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", oSQLExcept.Number.ToString)
+					If Len(mstrErrorMessage.Trim) = 0 Then
+						MessageBox.Show("CustomsProcedureCode Link HS - Database SQL General Error.  Error has been logged.", "Update CustomsProcedureCode Link HS")
+					Else
+						MessageBox.Show("CustomsProcedureCode Link HS - " & mstrErrorMessage, "Update CustomsProcedureCode Link HS")
+					End If
+					If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+						Utilities.CalnoRixExceptionEvent.LogNoPrompt(oSQLExcept)
+					End If
+					ErrorDatabase.LogException(oSQLExcept)
 				Catch oExcept As Exception
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
+					oSQLTrans = Nothing
+					oSQLConnection.Close()
+					Throw oExcept
 				End Try
 
 			Case "SQLite"
@@ -427,11 +454,20 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 					oSQLCommand = Nothing
 					oSQLConnection.Close()
 				Catch oSQLExcept As SQLite.SQLiteException
-					mstrErrorMessage = ""
-				Catch oExcept As Exception
-					oSQLTrans.Rollback()
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
 					oSQLTrans = Nothing
 					oSQLConnection.Close()
+					mstrErrorMessage = ""
+					MessageBox.Show("CustomsProcedureCode Link HS - Database SQL General Error.  Error has been logged.", "Update CustomsProcedureCode Link HS")
+					If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+						Utilities.CalnoRixExceptionEvent.LogNoPrompt(oSQLExcept)
+					End If
+					ErrorDatabase.LogException(oSQLExcept)
+				Catch oExcept As Exception
+					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
+					oSQLTrans = Nothing
+					oSQLConnection.Close()
+					Throw oExcept
 				End Try
 
 			Case Else
