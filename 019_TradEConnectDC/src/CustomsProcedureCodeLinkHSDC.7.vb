@@ -122,6 +122,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
             ErrorDatabase.LogException(err)
+            Throw
         Catch err As Exception
             Throw err
         End Try
@@ -212,6 +213,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
             ErrorDatabase.LogException(err)
+            Throw
         Catch err As Exception
             Throw err
         End Try
@@ -265,6 +267,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(err)
                 Catch err As Exception
                     Throw err
+                Finally
+                    sqlConn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -295,6 +299,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     ErrorDatabase.LogException(err)
                 Catch err As Exception
                     Throw err
+                Finally
+                    sqlConn.Dispose()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
