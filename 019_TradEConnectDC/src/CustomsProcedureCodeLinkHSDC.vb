@@ -181,6 +181,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -232,6 +234,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
 
