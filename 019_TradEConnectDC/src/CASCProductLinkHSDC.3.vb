@@ -60,6 +60,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw SqlEx
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String
@@ -100,6 +102,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Sqlconn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String
@@ -128,6 +132,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Else
                 ' The message box appears before returning, so callers must handle a Nothing
@@ -174,6 +180,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw SqlEx
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String
@@ -206,6 +214,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Sqlconn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String
@@ -232,6 +242,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -274,6 +286,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw SqlEx
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String
@@ -308,6 +322,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Sqlconn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String
@@ -334,6 +350,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
