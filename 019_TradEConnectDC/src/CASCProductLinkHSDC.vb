@@ -163,6 +163,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String
@@ -217,6 +219,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String
@@ -254,6 +258,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             ' An unrecognised database type deletes nothing and throws nothing. The only
             ' signal is this prompt.
@@ -298,6 +304,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String
@@ -338,6 +346,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String
@@ -373,6 +383,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -416,6 +428,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String
@@ -457,6 +471,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String
@@ -491,6 +507,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -533,6 +551,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String
@@ -573,6 +593,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String
@@ -606,6 +628,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
