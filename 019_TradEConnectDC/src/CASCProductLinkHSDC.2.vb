@@ -41,25 +41,14 @@ Partial Public Class CASCProductLinkHSDC
                 .ExecuteNonQuery()
             End With
         Catch SQLex As SqlException
-            ' A SqlException stops here and is not rethrown, so the caller goes on to commit or
-            ' roll back without being told the delete failed.
-            mstrErrorMessage = ""
-
-            ' Friendly text is looked up by SQL Server error number under the "SQLEXPRESS" key;
-            ' blank text falls back to the generic message below.
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLex.Number.ToString)
-
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("CASC Product Link HS - Database SQL General Error.  Error has been logged.", "Delete CASC Product Link HS")
-            Else
-                MessageBox.Show("CASC Product Link HS - " & mstrErrorMessage, "Delete Item CASC Product")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back its transaction.
             ' Only administrators get the extra prompt-less log; ErrorDatabase records the error
             ' for every user.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SQLex)
             End If
             ErrorDatabase.LogException(SQLex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -68,8 +57,7 @@ Partial Public Class CASCProductLinkHSDC
     End Sub
 
     ''' <summary>
-    ''' SQLite version of the same delete; the provider's own message is shown, with no lookup by
-    ''' error number.
+    ''' SQLite version of the same delete.
     ''' </summary>
     <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As SQLiteTransaction, _
                                                       ByVal strInhouseShortCode As String) Implements Interfaces.ICASCProductLinkHS.DeleteRecords
@@ -88,11 +76,11 @@ Partial Public Class CASCProductLinkHSDC
                 .ExecuteNonQuery()
             End With
         Catch ex As SQLiteException
-            MessageBox.Show("CASC Product Link HS - " & ex.Message, "Delete Item CASC Product")
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -154,19 +142,11 @@ Partial Public Class CASCProductLinkHSDC
                 .ExecuteNonQuery()
             End With
         Catch SQLex As SqlException
-            mstrErrorMessage = ""
-
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLex.Number.ToString)
-
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("CASC Product Link HS - Database SQL General Error.  Error has been logged.", "Delete CASC Product Link HS")
-            Else
-                MessageBox.Show("CASC Product Link HS - " & mstrErrorMessage, "Delete Item CASC Product")
-            End If
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SQLex)
             End If
             ErrorDatabase.LogException(SQLex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -194,11 +174,11 @@ Partial Public Class CASCProductLinkHSDC
                 .ExecuteNonQuery()
             End With
         Catch ex As SQLiteException
-            MessageBox.Show("CASC Product Link HS - " & ex.Message, "Delete Item CASC Product")
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -248,6 +228,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw SQLex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 info = CalnoRixRegReader.getConnString(strDBType)
@@ -287,6 +269,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(SQLex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 info = CalnoRixRegReader.getConnString(strDBType)
@@ -314,6 +298,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -359,6 +345,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw SQLex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 info = CalnoRixRegReader.getConnString(strDBType)
@@ -395,6 +383,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(SQLex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 info = CalnoRixRegReader.getConnString(strDBType)
@@ -422,6 +412,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -467,6 +459,8 @@ Partial Public Class CASCProductLinkHSDC
                     Throw SQLex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 info = CalnoRixRegReader.getConnString(strDBType)
@@ -505,6 +499,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(SQLex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 info = CalnoRixRegReader.getConnString(strDBType)
@@ -533,6 +529,8 @@ Partial Public Class CASCProductLinkHSDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
