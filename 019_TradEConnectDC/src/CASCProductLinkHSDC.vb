@@ -661,9 +661,9 @@ Partial Public Class CASCProductLinkHSDC
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
-            ' Only logged here. Execution then continues past the Try, and the transaction
-            ' stays open for the caller to decide on.
+            ' Logged and rethrown: the caller rolls back its transaction.
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             ' Every other failure propagates to the caller, which holds the transaction.
             Throw ex
