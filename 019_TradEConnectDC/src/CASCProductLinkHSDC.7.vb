@@ -283,9 +283,10 @@ Partial Public Class CASCProductLinkHSDC
       cmd = Nothing
     Catch ex As MySqlException
       ' Administrators also get an event log entry, while ErrorDatabase logs the exception for
-      ' every user. The exception is not rethrown.
+      ' every user. The exception is then rethrown, so the caller rolls back tr.
       If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
       ErrorDatabase.LogException(ex)
+      Throw
     Catch ex As Exception
       ' Any other exception propagates, and tr is left for the caller to commit or roll back.
       Throw ex
@@ -390,19 +391,10 @@ Partial Public Class CASCProductLinkHSDC
       End With
       cmd = Nothing
     Catch ex As SqlException
-      mstrErrorMessage = ""
-      ' The SQL error number, as text, is looked up in the SQLEXPRESS message set. A blank result
-      ' falls back to the general message below.
-      mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-      If Len(mstrErrorMessage.Trim()) = 0 Then
-        MessageBox.Show("CASC Product Link HS - Database SQL General Error.  Error has been logged.", "Save CASC Product Link HS")
-      Else
-        MessageBox.Show("CASC Product Link HS - " & mstrErrorMessage, "Save CASC Product Link HS")
-      End If
-      ' The error is shown, then logged, and not rethrown. Control returns to the caller as if the
-      ' save had completed, and tr is neither committed nor rolled back here.
+      ' The error is logged and rethrown. The caller shows it and rolls back tr.
       If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
       ErrorDatabase.LogException(ex)
+      Throw
     Catch ex As Exception
       ' Non-SQL exceptions propagate, and rolling back tr is left to the caller.
       Throw ex
