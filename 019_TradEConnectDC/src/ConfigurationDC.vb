@@ -392,6 +392,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -429,6 +431,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -456,6 +460,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' Nothing is deleted for an unrecognised database type. Only the message box reports
@@ -509,6 +515,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -549,6 +557,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -577,6 +587,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
