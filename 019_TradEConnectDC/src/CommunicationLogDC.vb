@@ -172,6 +172,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    MySqlConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -229,6 +233,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    SqlConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -271,6 +279,10 @@ Public Class CommunicationLogDC
                 Catch ex As Exception
 
                     Throw ex
+
+                Finally
+
+                    SQLiteConn.Close()
 
                 End Try
 
@@ -549,10 +561,7 @@ Public Class CommunicationLogDC
 
                 Catch ex As Exception
 
-                    ' A non-SQL exception in this branch makes LoadRecord return Nothing
-                    ' instead of a structure, while the MySQL branch rethrows. Callers have to
-                    ' test for both outcomes.
-                    Return Nothing
+                    Throw ex
 
                 End Try
 
@@ -596,9 +605,7 @@ Public Class CommunicationLogDC
 
                 Catch ex As Exception
 
-                    ' As in the SQL Server branch, a non-SQLite exception returns Nothing to
-                    ' the caller.
-                    Return Nothing
+                    Throw ex
 
                 End Try
 
@@ -610,7 +617,7 @@ Public Class CommunicationLogDC
 
         ' Only the first matching row is copied. When nothing matches, the structure goes back
         ' exactly as it was created and no error is raised.
-        If dtsLoadRecord.Tables(0).Rows.Count > 0 Then
+        If dtsLoadRecord.Tables.Count > 0 AndAlso dtsLoadRecord.Tables(0).Rows.Count > 0 Then
             With dtsLoadRecord.Tables(0).Rows(0)
                 ' Convert.ToString turns a NULL text column into an empty string, so after a
                 ' row is read no text field of the structure is Nothing.
@@ -759,6 +766,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    MySqlConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -782,15 +793,14 @@ Public Class CommunicationLogDC
                                         ", @Start_Date_Time, @Sequence_Number, @Delivery_Date_Time, @Error_Code" & _
                                         ", @Communication_Status, @Message_Size, @Notification_Type, @Notification_Date_Time)"
                         ' AddWithValue takes the database type from the .NET type of each
-                        ' value. A text field left as Nothing gives its parameter no value,
-                        ' which SqlClient reports as a missing parameter, so these fields must
-                        ' hold strings, even empty ones.
+                        ' value. A text field left as Nothing is passed as DBNull.Value, so
+                        ' its column is stored as NULL.
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Transaction_Type", Me.TransactionType)
-                        .Parameters.AddWithValue("@Message_Type", Me.MessageType)
-                        .Parameters.AddWithValue("@Sender_ID", Me.SenderID)
-                        .Parameters.AddWithValue("@Recipient_ID", Me.RecipientID)
+                        .Parameters.AddWithValue("@Transaction_Type", IIf(Me.TransactionType Is Nothing, DBNull.Value, Me.TransactionType))
+                        .Parameters.AddWithValue("@Message_Type", IIf(Me.MessageType Is Nothing, DBNull.Value, Me.MessageType))
+                        .Parameters.AddWithValue("@Sender_ID", IIf(Me.SenderID Is Nothing, DBNull.Value, Me.SenderID))
+                        .Parameters.AddWithValue("@Recipient_ID", IIf(Me.RecipientID Is Nothing, DBNull.Value, Me.RecipientID))
                         If Me.StartDateTime = CalnoRixConstant.MinDate() Then
                             .Parameters.AddWithValue("@Start_Date_Time", DBNull.Value)
                         Else
@@ -802,12 +812,12 @@ Public Class CommunicationLogDC
                         Else
                             .Parameters.AddWithValue("@Delivery_Date_Time", Me.DeliveryDateTime)
                         End If
-                        .Parameters.AddWithValue("@Error_Code", Me.ErrorCode)
-                        .Parameters.AddWithValue("@Communication_Status", Me.CommunicationStatus)
+                        .Parameters.AddWithValue("@Error_Code", IIf(Me.ErrorCode Is Nothing, DBNull.Value, Me.ErrorCode))
+                        .Parameters.AddWithValue("@Communication_Status", IIf(Me.CommunicationStatus Is Nothing, DBNull.Value, Me.CommunicationStatus))
                         ' A Long value binds as a 64-bit integer and a Short value as a 16-bit
                         ' integer, following the field types.
                         .Parameters.AddWithValue("@Message_Size", Me.MessageSize)
-                        .Parameters.AddWithValue("@Notification_Type", Me.NotificationType)
+                        .Parameters.AddWithValue("@Notification_Type", IIf(Me.NotificationType Is Nothing, DBNull.Value, Me.NotificationType))
                         If Me.NotificationDateTime = CalnoRixConstant.MinDate() Then
                             .Parameters.AddWithValue("@Notification_Date_Time", DBNull.Value)
                         Else
@@ -848,6 +858,10 @@ Public Class CommunicationLogDC
                 Catch ex As Exception
 
                     Throw ex
+
+                Finally
+
+                    SqlConn.Close()
 
                 End Try
 
@@ -917,6 +931,10 @@ Public Class CommunicationLogDC
                 Catch ex As Exception
 
                     Throw ex
+
+                Finally
+
+                    SQLiteConn.Close()
 
                 End Try
 
