@@ -341,6 +341,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    MySqlConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -400,6 +404,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    SqlConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -440,6 +448,10 @@ Public Class CommunicationLogDC
                 Catch ex As Exception
 
                     Throw ex
+
+                Finally
+
+                    SQLiteConn.Close()
 
                 End Try
 
@@ -505,6 +517,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    MySqlConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -563,6 +579,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    SqlConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -606,6 +626,10 @@ Public Class CommunicationLogDC
                 Catch ex As Exception
 
                     Throw ex
+
+                Finally
+
+                    SQLiteConn.Close()
 
                 End Try
 
@@ -1040,6 +1064,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    MySqlConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -1064,10 +1092,10 @@ Public Class CommunicationLogDC
                                         ", @Communication_Status, @Message_Size, @Notification_Type, @Notification_Date_Time)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Transaction_Type", Me.TransactionType)
-                        .Parameters.AddWithValue("@Message_Type", Me.MessageType)
-                        .Parameters.AddWithValue("@Sender_ID", Me.SenderID)
-                        .Parameters.AddWithValue("@Recipient_ID", Me.RecipientID)
+                        .Parameters.AddWithValue("@Transaction_Type", IIf(Me.TransactionType Is Nothing, DBNull.Value, Me.TransactionType))
+                        .Parameters.AddWithValue("@Message_Type", IIf(Me.MessageType Is Nothing, DBNull.Value, Me.MessageType))
+                        .Parameters.AddWithValue("@Sender_ID", IIf(Me.SenderID Is Nothing, DBNull.Value, Me.SenderID))
+                        .Parameters.AddWithValue("@Recipient_ID", IIf(Me.RecipientID Is Nothing, DBNull.Value, Me.RecipientID))
                         If Me.StartDateTime = CalnoRixConstant.MinDate() Then
                             .Parameters.AddWithValue("@Start_Date_Time", DBNull.Value)
                         Else
@@ -1079,10 +1107,10 @@ Public Class CommunicationLogDC
                         Else
                             .Parameters.AddWithValue("@Delivery_Date_Time", Me.DeliveryDateTime)
                         End If
-                        .Parameters.AddWithValue("@Error_Code", Me.ErrorCode)
-                        .Parameters.AddWithValue("@Communication_Status", Me.CommunicationStatus)
+                        .Parameters.AddWithValue("@Error_Code", IIf(Me.ErrorCode Is Nothing, DBNull.Value, Me.ErrorCode))
+                        .Parameters.AddWithValue("@Communication_Status", IIf(Me.CommunicationStatus Is Nothing, DBNull.Value, Me.CommunicationStatus))
                         .Parameters.AddWithValue("@Message_Size", Me.MessageSize)
-                        .Parameters.AddWithValue("@Notification_Type", Me.NotificationType)
+                        .Parameters.AddWithValue("@Notification_Type", IIf(Me.NotificationType Is Nothing, DBNull.Value, Me.NotificationType))
                         If Me.NotificationDateTime = CalnoRixConstant.MinDate() Then
                             .Parameters.AddWithValue("@Notification_Date_Time", DBNull.Value)
                         Else
@@ -1122,6 +1150,10 @@ Public Class CommunicationLogDC
                 Catch ex As Exception
 
                     Throw ex
+
+                Finally
+
+                    SqlConn.Close()
 
                 End Try
 
@@ -1192,6 +1224,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    SQLiteConn.Close()
+
                 End Try
 
             Case Else
@@ -1252,6 +1288,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    MySqlConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -1311,6 +1351,10 @@ Public Class CommunicationLogDC
 
                     Throw ex
 
+                Finally
+
+                    SqlConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -1355,6 +1399,10 @@ Public Class CommunicationLogDC
                 Catch ex As Exception
 
                     Throw ex
+
+                Finally
+
+                    SQLiteConn.Close()
 
                 End Try
 
