@@ -306,6 +306,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -355,6 +357,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
 
@@ -419,6 +423,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -463,6 +469,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
 
