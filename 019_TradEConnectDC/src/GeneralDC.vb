@@ -65,7 +65,7 @@ Public Class GeneralDC
                         .Connection = objCnMySQL
                         ' DISTINCT applies to the number and the name together, so a waybill
                         ' number shared by agents with different names gives one row per name.
-                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,B.Party_Name_1+Party_Name_2+Party_Name_3 AS CarriageAgentName "
+                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,CONCAT(B.Party_Name_1,Party_Name_2,Party_Name_3) AS CarriageAgentName "
                         .CommandText += "FROM ttec_ted_transport A INNER JOIN ttec_ted_party B "
                         .CommandText += "ON (A.Job_Number = B.Job_Number AND A.CR_Number = B.CR_Number AND A.User_ID = B.User_ID) "
                         ' Only inbound transport rows with a non-null, non-blank number and
@@ -89,6 +89,8 @@ Public Class GeneralDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objCnMySQL.Close()
                 End Try
 
                 Return dsData
@@ -143,6 +145,8 @@ Public Class GeneralDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCn.Close()
                 End Try
 
                 Return dsData
@@ -158,7 +162,7 @@ Public Class GeneralDC
                     With objCmd
                         .Connection = objCn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,B.Party_Name_1+Party_Name_2+Party_Name_3 AS CarriageAgentName "
+                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,B.Party_Name_1||Party_Name_2||Party_Name_3 AS CarriageAgentName "
                         .CommandText += "FROM ttec_ted_transport A INNER JOIN ttec_ted_party B "
                         .CommandText += "ON (A.Job_Number = B.Job_Number AND A.CR_Number = B.CR_Number AND A.User_ID = B.User_ID) "
                         .CommandText += "WHERE (A.MAWBOUCROBL_Number IS NOT NULL AND A.MAWBOUCROBL_Number <> '') AND A.Direction = 'IN' AND B.TYPE = 'CG' ORDER BY A.MAWBOUCROBL_Number ASC"
@@ -183,6 +187,8 @@ Public Class GeneralDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCn.Close()
                 End Try
 
                 Return dsData
@@ -216,7 +222,7 @@ Public Class GeneralDC
 
                     With objCmd
                         .Connection = objCnMySQL
-                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,B.Party_Name_1+Party_Name_2+Party_Name_3 AS CarriageAgentName "
+                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,CONCAT(B.Party_Name_1,Party_Name_2,Party_Name_3) AS CarriageAgentName "
                         .CommandText += "FROM ttec_ted_transport A INNER JOIN ttec_ted_party B "
                         .CommandText += "ON (A.Job_Number = B.Job_Number AND A.CR_Number = B.CR_Number AND A.User_ID = B.User_ID) "
                         .CommandText += "WHERE (A.MAWBOUCROBL_Number IS NOT NULL AND A.MAWBOUCROBL_Number <> '') "
@@ -243,6 +249,8 @@ Public Class GeneralDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objCnMySQL.Close()
                 End Try
 
                 Return dsData
@@ -294,6 +302,8 @@ Public Class GeneralDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCn.Close()
                 End Try
 
                 Return dsData
@@ -309,7 +319,7 @@ Public Class GeneralDC
                     With objCmd
                         .Connection = objCn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,B.Party_Name_1+Party_Name_2+Party_Name_3 AS CarriageAgentName "
+                        .CommandText = "SELECT DISTINCT A.MAWBOUCROBL_Number,B.Party_Name_1||Party_Name_2||Party_Name_3 AS CarriageAgentName "
                         .CommandText += "FROM ttec_ted_transport A INNER JOIN ttec_ted_party B "
                         .CommandText += "ON (A.Job_Number = B.Job_Number AND A.CR_Number = B.CR_Number AND A.User_ID = B.User_ID) "
                         .CommandText += "WHERE (A.MAWBOUCROBL_Number IS NOT NULL AND A.MAWBOUCROBL_Number <> '') "
@@ -335,6 +345,8 @@ Public Class GeneralDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCn.Close()
                 End Try
 
                 Return dsData
