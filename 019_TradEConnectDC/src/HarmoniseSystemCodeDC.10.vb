@@ -453,8 +453,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     adTTECCMS.Close()
 
                 Catch exc As SqlClient.SqlException
-                    ' A SqlException is shown, logged and rolled back but not rethrown. The caller
-                    ' returns normally and cannot tell the save failed from an exception.
+                    ' A SqlException is shown, logged and rolled back, then rethrown so the caller
+                    ' can tell the save failed.
                     mstrErrorMessage = ""
                     ' Looks up a message for the server error number. An empty or blank result
                     ' falls back to the general text below.
@@ -475,6 +475,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     If trnTTECCMS IsNot Nothing Then trnTTECCMS.Rollback()
                     comTTECCMS = Nothing
                     adTTECCMS.Close()
+                    Throw exc
                 Catch ex As Exception
                     ' Rolls back and closes before rethrowing, so no partial update or
                     ' half-replaced link set is left.
@@ -678,7 +679,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch exc As SQLite.SQLiteException
                     ' A SQLiteException is shown with its own message, logged and rolled back,
-                    ' then swallowed like the SQL Server case. Any other exception is rethrown by
+                    ' then rethrown like the SQL Server case. Any other exception is rethrown by
                     ' the next handler.
                     MessageBox.Show("Harmonise System Code" & " - " & exc.Message, "Update Harmonise System Code")
                     ' Administrator users get an extra event log entry. The error database log
@@ -691,6 +692,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     If trnTTECCMS IsNot Nothing Then trnTTECCMS.Rollback()
                     comTTECCMS = Nothing
                     adTTECCMS.Close()
+                    Throw exc
                 Catch ex As Exception
                     ' Rolls back and closes before rethrowing, so no partial update or
                     ' half-replaced link set is left.
