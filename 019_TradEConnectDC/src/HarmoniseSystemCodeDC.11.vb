@@ -270,7 +270,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     mscnn.Close()
 
                 Catch mysqlex As MySqlException
-                    msTrans.Rollback()
+                    If msTrans IsNot Nothing Then msTrans.Rollback()
 
                     ' The event-log entry is written only when the Windows user is in the built-in
                     ' Administrators role. ErrorDatabase.LogException below runs for every user.
@@ -284,13 +284,13 @@ Partial Public Class HarmoniseSystemCodeDC
                     mscnn.Close()
 
                     ' This handler rethrows after the rollback. The SQL Server and SQLite handlers
-                    ' instead show a dialog and return without an exception.
+                    ' show a dialog first and then rethrow too.
                     Throw mysqlex
 
                 Catch ex As Exception
                     ' Any other failure, including a Nothing link array, is rolled back and passed
                     ' on to the caller.
-                    msTrans.Rollback()
+                    If msTrans IsNot Nothing Then msTrans.Rollback()
 
                     mscmd = Nothing
                     mscnn.Close()
@@ -512,9 +512,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
 
                 Catch sqlex As SqlException
-                    ' This handler does not rethrow, so after a SQL Server error the method
-                    ' returns normally. The caller learns of the failure only through the dialog
-                    ' and whatever text is left in mstrErrorMessage.
+                    ' The error is shown, logged and rolled back, then rethrown to the caller.
                     mstrErrorMessage = ""
                     ' The message text is looked up by the SQL Server error number. A blank result
                     ' falls back to the generic message below.
@@ -533,15 +531,16 @@ Partial Public Class HarmoniseSystemCodeDC
                     ' Rollback runs only after the message box is closed and both log calls have
                     ' finished, so the transaction and any locks it holds stay open while the
                     ' dialog waits for the user.
-                    mssqlTrans.Rollback()
+                    If mssqlTrans IsNot Nothing Then mssqlTrans.Rollback()
 
                     mssqlCmd = Nothing
                     mssqlConn.Close()
+                    Throw sqlex
 
                 Catch ex As Exception
                     ' Any other exception, including a Nothing link array, is rolled back and
                     ' passed on to the caller, not shown.
-                    mssqlTrans.Rollback()
+                    If mssqlTrans IsNot Nothing Then mssqlTrans.Rollback()
 
                     mssqlCmd = Nothing
                     mssqlConn.Close()
@@ -750,8 +749,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
 
                 Catch SQLiteEx As SQLite.SQLiteException
-                    ' As in the SQL Server branch, an SQLite error is shown and logged but not
-                    ' rethrown, so the method returns normally with nothing saved.
+                    ' As in the SQL Server branch, an SQLite error is shown, logged, rolled back
+                    ' and rethrown.
                     MessageBox.Show("Harmonise System Code - " & SQLiteEx.Message, "Update Harmonise System Code")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteEx)
@@ -761,15 +760,16 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     ' As in the SQL Server branch, the rollback waits until the dialog has been
                     ' dismissed.
-                    SQLiteTrans.Rollback()
+                    If SQLiteTrans IsNot Nothing Then SQLiteTrans.Rollback()
 
                     SQLiteCmd = Nothing
                     SQLiteConn.Close()
+                    Throw SQLiteEx
 
                 Catch ex As Exception
                     ' Any other exception, including a Nothing link array, is rolled back and
                     ' rethrown rather than shown to the user.
-                    SQLiteTrans.Rollback()
+                    If SQLiteTrans IsNot Nothing Then SQLiteTrans.Rollback()
 
                     SQLiteCmd = Nothing
                     SQLiteConn.Close()
