@@ -138,12 +138,12 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(ex)
                     ' The exception is rethrown after the rollback, so callers still see the
                     ' failure.
-                    mysqlTransaction.Rollback()
+                    If mysqlTransaction IsNot Nothing Then mysqlTransaction.Rollback()
                     mysqlTransaction = Nothing
                     mysqlConnection.Close()
                     Throw ex
                 Catch ex As Exception
-                    mysqlTransaction.Rollback()
+                    If mysqlTransaction IsNot Nothing Then mysqlTransaction.Rollback()
                     mysqlTransaction = Nothing
                     mysqlConnection.Close()
                     Throw ex
@@ -187,12 +187,12 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    objTransaction.Rollback()
+                    If objTransaction IsNot Nothing Then objTransaction.Rollback()
                     objTransaction = Nothing
                     objConnection.Close()
                     Throw ex
                 Catch ex As Exception
-                    objTransaction.Rollback()
+                    If objTransaction IsNot Nothing Then objTransaction.Rollback()
                     objTransaction = Nothing
                     objConnection.Close()
                     Throw ex
@@ -225,12 +225,12 @@ Partial Public Class HarmoniseSystemCodeDC
                     MessageBox.Show("Harmonise System Code - " & ex.Message(), "Delete Harmonise System Code")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    sQLiteTransaction.Rollback()
+                    If sQLiteTransaction IsNot Nothing Then sQLiteTransaction.Rollback()
                     sQLiteTransaction = Nothing
                     sQLiteConnection.Close()
                     Throw ex
                 Catch ex As Exception
-                    sQLiteTransaction.Rollback()
+                    If sQLiteTransaction IsNot Nothing Then sQLiteTransaction.Rollback()
                     sQLiteTransaction = Nothing
                     sQLiteConnection.Close()
                     Throw ex
@@ -276,12 +276,12 @@ Partial Public Class HarmoniseSystemCodeDC
                 Catch ex As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    mysqlTransaction.Rollback()
+                    If mysqlTransaction IsNot Nothing Then mysqlTransaction.Rollback()
                     mysqlTransaction = Nothing
                     mysqlConnection.Close()
                     Throw ex
                 Catch ex As Exception
-                    mysqlTransaction.Rollback()
+                    If mysqlTransaction IsNot Nothing Then mysqlTransaction.Rollback()
                     mysqlTransaction = Nothing
                     mysqlConnection.Close()
                     Throw ex
@@ -322,12 +322,12 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    objTransaction.Rollback()
+                    If objTransaction IsNot Nothing Then objTransaction.Rollback()
                     objTransaction = Nothing
                     objConnection.Close()
                     Throw ex
                 Catch ex As Exception
-                    objTransaction.Rollback()
+                    If objTransaction IsNot Nothing Then objTransaction.Rollback()
                     objTransaction = Nothing
                     objConnection.Close()
                     Throw ex
@@ -359,12 +359,12 @@ Partial Public Class HarmoniseSystemCodeDC
                     MessageBox.Show("Harmonise System Code - " & ex.Message(), "Delete Harmonise System Code")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    sQLiteTransaction.Rollback()
+                    If sQLiteTransaction IsNot Nothing Then sQLiteTransaction.Rollback()
                     sQLiteTransaction = Nothing
                     sQLiteConnection.Close()
                     Throw ex
                 Catch ex As Exception
-                    sQLiteTransaction.Rollback()
+                    If sQLiteTransaction IsNot Nothing Then sQLiteTransaction.Rollback()
                     sQLiteTransaction = Nothing
                     sQLiteConnection.Close()
                     Throw ex
