@@ -65,9 +65,9 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw MySqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn_.Close()
                 End Try
-                ' Reached only when the Try block completes, because both catches rethrow.
-                sqlConn_.Close()
 
             Case "SQLEXPRESS"
                 Dim sqlConn As SqlConnection
@@ -120,6 +120,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -158,6 +160,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
