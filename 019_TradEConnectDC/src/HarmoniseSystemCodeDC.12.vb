@@ -46,6 +46,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw sqlEX
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strProvider, "")
@@ -90,6 +92,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlEX)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strProvider, "")
@@ -123,6 +127,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(liteEX)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             ' Any provider value other than these three exact strings lands here. The method
             ' then returns 0 without touching a database.
@@ -176,10 +182,11 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw sqlEX
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    ' Fill leaves a connection open if it was already open when Fill was called,
+                    ' so it has to be closed here.
+                    Conn.Close()
                 End Try
-                ' Fill leaves a connection open if it was already open when Fill was called,
-                ' so it has to be closed here.
-                Conn.Close()
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strProvider, "")
                 Dim Conn As New SqlClient.SqlConnection(strConnString)
@@ -217,6 +224,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlEX)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strProvider, "")
@@ -245,6 +254,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(liteEX)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             ' As in CountHSCode, an unrecognised provider shows the message and then returns
             ' an empty struct.
