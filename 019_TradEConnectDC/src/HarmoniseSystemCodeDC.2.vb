@@ -55,12 +55,12 @@ Partial Public Class HarmoniseSystemCodeDC
                         CalnoRixExceptionEvent.LogNoPrompt(exMySql)
                     End If
                     ErrorDatabase.LogException(exMySql)
-                    mySQLTransaction.Rollback()
+                    If mySQLTransaction IsNot Nothing Then mySQLTransaction.Rollback()
                     mySQLTransaction = Nothing
                     mySQLConnection.Close()
                     Throw exMySql
                 Catch exclass As Exception
-                    mySQLTransaction.Rollback()
+                    If mySQLTransaction IsNot Nothing Then mySQLTransaction.Rollback()
                     mySQLTransaction = Nothing
                     mySQLConnection.Close()
                     Throw exclass
@@ -127,14 +127,14 @@ Partial Public Class HarmoniseSystemCodeDC
                         CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
                     ErrorDatabase.LogException(exSQL)
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
                     sqlTransaction = Nothing
                     sqlConnection.Close()
                     ' Rethrown after rollback so the caller still sees the failure. The user has
                     ' already been shown a message box by this point.
                     Throw exSQL
                 Catch exclass As Exception
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
                     sqlTransaction = Nothing
                     sqlConnection.Close()
                     Throw exclass
@@ -183,12 +183,12 @@ Partial Public Class HarmoniseSystemCodeDC
                         CalnoRixExceptionEvent.LogNoPrompt(exSQLite)
                     End If
                     ErrorDatabase.LogException(exSQLite)
-                    sqliteTransaction.Rollback()
+                    If sqliteTransaction IsNot Nothing Then sqliteTransaction.Rollback()
                     sqliteTransaction = Nothing
                     sqliteConnection.Close()
                     Throw exSQLite
                 Catch exclass As Exception
-                    sqliteTransaction.Rollback()
+                    If sqliteTransaction IsNot Nothing Then sqliteTransaction.Rollback()
                     sqliteTransaction = Nothing
                     sqliteConnection.Close()
                     Throw exclass
@@ -235,6 +235,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw exMySql
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    mySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
 
@@ -269,6 +271,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(exSQL)
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    sqlConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -299,6 +303,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(exSQLite)
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    sqliteConnection.Close()
                 End Try
             ' An unrecognised database type returns an empty DataSet after the message box.
             Case Else
@@ -341,6 +347,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw exMySql
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    mySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
 
@@ -384,6 +392,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(exSQL)
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    sqlConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -418,6 +428,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(exSQLite)
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    sqliteConnection.Close()
                 End Try
             ' An unrecognised database type returns an empty DataSet, just as when no other code
             ' exists.
@@ -458,6 +470,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw exMySql
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    mySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
 
@@ -495,6 +509,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(exSQL)
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    sqlConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -526,6 +542,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(exSQLite)
                 Catch exclass As Exception
                     Throw exclass
+                Finally
+                    sqliteConnection.Close()
                 End Try
             ' An unrecognised database type returns an empty DataSet, which looks the same as no
             ' code matching.
