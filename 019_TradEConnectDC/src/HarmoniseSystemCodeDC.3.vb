@@ -54,6 +54,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -99,6 +101,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -135,6 +139,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             ' Only "MySQL", "SQLEXPRESS" and "SQLite" are handled. Any other configured value
@@ -189,6 +195,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -233,6 +241,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -270,6 +280,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case Else
@@ -320,6 +332,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -360,6 +374,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -393,6 +409,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case Else
@@ -440,6 +458,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw ex
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -477,6 +497,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -509,6 +531,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    oConnection.Close()
                 End Try
 
             Case Else
