@@ -43,6 +43,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw sqlexp
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -86,6 +88,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlexp)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -117,6 +121,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlexp)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' The registry value must match one of the three strings above. Otherwise nothing is
             ' queried and an empty DataSet is returned.
@@ -158,6 +164,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw sqlexp
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySqlConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -192,6 +200,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlexp)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -219,6 +229,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlexp)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
