@@ -85,6 +85,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connection.Close()
                 End Try
 
             Case "SQLite" 'SQLite
@@ -113,6 +115,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connection.Close()
                 End Try
 
             Case Else
