@@ -245,14 +245,14 @@ Partial Public Class HarmoniseSystemCodeDC
                     CalnoRixExceptionEvent.LogNoPrompt(ex)
                 End If
                 ErrorDatabase.LogException(ex)
-                tran.Rollback()
+                If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
                 conn.Close()
                 ' After rollback and close, the exception goes back to the caller, so a failed
                 ' MySQL save is never silent.
                 Throw ex
             Catch ex As Exception
-                tran.Rollback()
+                If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
                 conn.Close()
                 Throw ex
@@ -489,14 +489,14 @@ Partial Public Class HarmoniseSystemCodeDC
 
                 ' This handler does not rethrow. After rollback the caller sees a normal return,
                 ' and the user has been told through the message box.
-                tran.Rollback()
+                If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
 
                 conn.Close()
             Catch ex As Exception
                 ' Non-SQL failures, such as a bad date conversion or a failing link save, are
                 ' rolled back and rethrown to the caller.
-                tran.Rollback()
+                If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
                 conn.Close()
                 Throw ex
@@ -707,13 +707,13 @@ Partial Public Class HarmoniseSystemCodeDC
                                     "Save Harmonise System Code", MessageBoxButtons.OK, _
                                     MessageBoxIcon.Error)
 
-                tran.Rollback()
+                If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
 
                 conn.Close()
             Catch ex As Exception
                 ' Any other failure is rolled back and passed on to the caller.
-                tran.Rollback()
+                If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
                 conn.Close()
                 Throw ex
