@@ -181,7 +181,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlCommand = Nothing
                     cnDatabase.Close()
                 Catch sqlError As MySql.Data.MySqlClient.MySqlException
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     ' LogNoPrompt runs only for members of the local Windows Administrators role.
                     ' ErrorDatabase.LogException below runs for every user.
@@ -194,7 +194,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     cnDatabase.Close()
                     Throw sqlError
                 Catch ex As Exception
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
@@ -371,14 +371,14 @@ Partial Public Class HarmoniseSystemCodeDC
                     ' Rollback runs only after the user closes the message box, so the transaction
                     ' stays open and the updated row stays locked until then. The exception is not
                     ' rethrown, so the caller returns normally, just as after a successful save.
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
                 Catch ex As Exception
                     ' Any failure other than a driver error is rolled back and rethrown with no
                     ' message box, so the caller must handle it.
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
@@ -531,14 +531,14 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sqlError)
                     ' As in the SQL Server branch, rollback waits until the message box is
                     ' dismissed.
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
                 Catch ex As Exception
                     ' Non-SQLite failures are rolled back and passed up to the caller, unlike
                     ' SQLiteException, which is handled here.
-                    sqlTransaction.Rollback()
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
