@@ -369,12 +369,13 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     ErrorDatabase.LogException(sqlError)
                     ' Rollback runs only after the user closes the message box, so the transaction
-                    ' stays open and the updated row stays locked until then. The exception is not
-                    ' rethrown, so the caller returns normally, just as after a successful save.
+                    ' stays open and the updated row stays locked until then. The exception is then
+                    ' rethrown, so the caller knows nothing was saved.
                     If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
+                    Throw sqlError
                 Catch ex As Exception
                     ' Any failure other than a driver error is rolled back and rethrown with no
                     ' message box, so the caller must handle it.
@@ -522,8 +523,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlCommand = Nothing
                     cnDatabase.Close()
                 Catch sqlError As SQLite.SQLiteException
-                    ' The driver's own message text is shown as is. The exception is not rethrown,
-                    ' so the caller carries on as if the save had succeeded.
+                    ' The driver's own message text is shown as is, and the exception is rethrown
+                    ' after the rollback.
                     MessageBox.Show("Harmonise System Code - " & sqlError.Message, "Update Harmonise System Code Only")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(sqlError)
@@ -535,9 +536,10 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
+                    Throw sqlError
                 Catch ex As Exception
-                    ' Non-SQLite failures are rolled back and passed up to the caller, unlike
-                    ' SQLiteException, which is handled here.
+                    ' Non-SQLite failures are rolled back and passed up to the caller with no
+                    ' message box.
                     If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing

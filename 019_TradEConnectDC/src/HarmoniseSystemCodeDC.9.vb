@@ -475,6 +475,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     MyCommand = Nothing
                     sqlConn.Close()
+                    Throw sqlError
 
                 Catch ex As Exception
                     If trnSql IsNot Nothing Then
@@ -690,6 +691,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     MyCommand = Nothing
                     sqlLiteConnection.Close()
+                    Throw sqlLiteError
 
                 Catch ex As Exception
                     If trnSqlLite IsNot Nothing Then
