@@ -701,11 +701,20 @@ Partial Public Class HarmoniseSystemCodeDC
 
             Catch ex As SQLiteException
 
-                ' Every SQLiteException is reported with the duplicate-code text and is not
-                ' rethrown, so the caller sees a normal return after rollback.
-                MessageBox.Show(strInhouseShortCode + "  has already been added. Please use different Harmonise System Code.", _
-                                    "Save Harmonise System Code", MessageBoxButtons.OK, _
-                                    MessageBoxIcon.Error)
+                ' A constraint failure (the code is already there) is reported as a duplicate
+                ' code, any other error with the provider's own message; both are logged. It is
+                ' not rethrown, so the caller sees a normal return after rollback.
+                If ex.ResultCode = SQLiteErrorCode.Constraint Then
+                    MessageBox.Show(strInhouseShortCode + "  has already been added. Please use different Harmonise System Code.", _
+                                        "Save Harmonise System Code", MessageBoxButtons.OK, _
+                                        MessageBoxIcon.Error)
+                Else
+                    MessageBox.Show("Harmonise System Code - " & ex.Message, "Save Harmonise System Code")
+                End If
+                If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                    CalnoRixExceptionEvent.LogNoPrompt(ex)
+                End If
+                ErrorDatabase.LogException(ex)
 
                 If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
