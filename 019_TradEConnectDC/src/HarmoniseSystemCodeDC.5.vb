@@ -175,7 +175,7 @@ Partial Public Class HarmoniseSystemCodeDC
             ' Only the first row is read; any further rows for the same short code are ignored.
             ' Fill creates the result table even when the query returns no rows, so a miss gives a
             ' count of zero here.
-            If dataset_.Tables(0).Rows.Count > 0 Then
+            If dataset_.Tables.Count > 0 AndAlso dataset_.Tables(0).Rows.Count > 0 Then
                 With dataset_.Tables(0).Rows(0)
                     ' Convert.ToString turns DBNull into an empty string, so text fields never
                     ' come back as Nothing from a null column.

@@ -131,7 +131,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
             ' Only the first matching row is used; any further rows with the same short code
             ' are ignored.
-            If objDs.Tables(0).Rows.Count > 0 Then
+            If objDs.Tables.Count > 0 AndAlso objDs.Tables(0).Rows.Count > 0 Then
                 dr = objDs.Tables(0).Rows(0)
                 ' Convert.ToString turns DBNull into an empty string, so NULL text columns
                 ' arrive as "" rather than Nothing.
