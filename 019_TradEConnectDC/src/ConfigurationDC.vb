@@ -256,6 +256,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -301,6 +303,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -334,6 +338,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' No query runs here. The empty DataSet is returned, and nothing apart from the
@@ -386,6 +392,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -423,6 +431,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -450,6 +460,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' Nothing is deleted for an unrecognised database type. Only the message box reports
@@ -503,6 +515,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -543,6 +557,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -571,6 +587,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -630,6 +648,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -670,6 +690,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -700,6 +722,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -1119,6 +1143,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1203,6 +1229,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1271,6 +1299,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' Nothing is inserted for an unrecognised database type.
@@ -1510,6 +1540,8 @@ Public Class ConfigurationDC
                     Throw (myException)
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1589,6 +1621,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -1657,6 +1691,8 @@ Public Class ConfigurationDC
 
                 Catch myException As Exception
                     Throw (myException)
+                Finally
+                    conn.Close()
                 End Try
 
             ' Nothing is updated for an unrecognised database type.

@@ -181,6 +181,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -232,6 +234,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
 
@@ -302,6 +306,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -351,6 +357,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
 
@@ -415,6 +423,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -459,6 +469,8 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
                     tr = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
 

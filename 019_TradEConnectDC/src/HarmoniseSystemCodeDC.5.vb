@@ -65,9 +65,9 @@ Partial Public Class HarmoniseSystemCodeDC
                     Throw MySqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn_.Close()
                 End Try
-                ' Reached only when the Try block completes, because both catches rethrow.
-                sqlConn_.Close()
 
             Case "SQLEXPRESS"
                 Dim sqlConn As SqlConnection
@@ -120,6 +120,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -158,6 +160,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     ErrorDatabase.LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -171,7 +175,7 @@ Partial Public Class HarmoniseSystemCodeDC
             ' Only the first row is read; any further rows for the same short code are ignored.
             ' Fill creates the result table even when the query returns no rows, so a miss gives a
             ' count of zero here.
-            If dataset_.Tables(0).Rows.Count > 0 Then
+            If dataset_.Tables.Count > 0 AndAlso dataset_.Tables(0).Rows.Count > 0 Then
                 With dataset_.Tables(0).Rows(0)
                     ' Convert.ToString turns DBNull into an empty string, so text fields never
                     ' come back as Nothing from a null column.
