@@ -560,18 +560,9 @@ Public Class CASCProductDC
                     cm = Nothing
                     cn.Close()
                 Catch ex As System.Data.SQLite.SQLiteException
-                    ' A constraint failure (the code is already there) is reported as a
-                    ' duplicate code, any other error with the provider's own message; both
-                    ' are logged, then handled. It is not rethrown.
-                    If ex.ResultCode = System.Data.SQLite.SQLiteErrorCode.Constraint Then
-                        MessageBox.Show(CASCProductCode & "  has already been added. Please use different CASC Product Code.", "Save CASC Product Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    Else
-                        MessageBox.Show("CASC Product Code - " & ex.Message, "Save CASC Product Code")
-                    End If
-                    If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                        CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
-                    End If
-                    TradEConnectDC.ErrorDatabase.LogException(ex)
+                    ' Shown as a duplicate code or with its own message, and logged. It is not
+                    ' rethrown.
+                    DCDatabase.ShowSQLiteSaveError(ex, CASCProductCode & "  has already been added. Please use different CASC Product Code.", "CASC Product Code", "Save CASC Product Code")
                 Catch ex As Exception
                     Throw ex
                 End Try

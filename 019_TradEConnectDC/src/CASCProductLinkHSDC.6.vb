@@ -311,17 +311,8 @@ Partial Public Class CASCProductLinkHSDC
                     objSQLite = Nothing
                     objSQLiteConnection.Close()
                 Catch objException As SQLite.SQLiteException
-                    ' A constraint failure is reported as a duplicate code, any other error with
-                    ' the provider's own message; both are logged and not rethrown.
-                    If objException.ResultCode = SQLite.SQLiteErrorCode.Constraint Then
-                        MessageBox.Show(strCASCProductCode & "  has already been added. Please use different CASC Product Code.", "Save CASC Product Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    Else
-                        MessageBox.Show("CASC Product Code - " & objException.Message, "Save CASC Product Code")
-                    End If
-                    If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                        CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(objException)
-                    End If
-                    ErrorDatabase.LogException(objException)
+                    ' Shown as a duplicate code or with its own message, logged, not rethrown.
+                    DCDatabase.ShowSQLiteSaveError(objException, strCASCProductCode & "  has already been added. Please use different CASC Product Code.", "CASC Product Code", "Save CASC Product Code")
                 Catch objException As Exception
                     Throw objException
                 Finally

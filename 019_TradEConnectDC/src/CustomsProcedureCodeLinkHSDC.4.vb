@@ -584,14 +584,9 @@ Implements ICustomsProcedureCodeLinkHS
                     sqlLiteConnection.Close()
 
                 Catch sqlLiteEx
-                    ' A constraint failure is reported as a duplicate short code, any other
-                    ' error with its own message. Both are logged, not rethrown.
-                    If sqlLiteEx.ResultCode = SQLiteErrorCode.Constraint Then
-                        MessageBox.Show(strInhouseShortCode & "  has already been added. Please use different CustomsProcedureCode.", "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    Else
-                        MessageBox.Show("CustomsProcedureCode - " & sqlLiteEx.Message, "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End If
-                    ErrorDatabase.LogException(sqlLiteEx)
+                    ' Shown as a duplicate short code or with its own message, logged, not
+                    ' rethrown.
+                    DCDatabase.ShowSQLiteSaveError(sqlLiteEx, strInhouseShortCode & "  has already been added. Please use different CustomsProcedureCode.", "CustomsProcedureCode", "Save CustomsProcedureCode")
                     If sqlLiteTransaction IsNot Nothing Then sqlLiteTransaction.Rollback()
                     sqlLiteTransaction = Nothing
                     sqlLiteConnection.Close()

@@ -340,14 +340,9 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 
             ins_cmd = Nothing
         Catch SQLEx As SQLiteException
-            ' A constraint failure is reported as a duplicate code, any other error with its own
-            ' message. Both are logged and rethrown, so the caller gets the exception.
-            If SQLEx.ResultCode = SQLiteErrorCode.Constraint Then
-                MessageBox.Show(strInhouseShortCode + "  has already been added. Please use different CustomsProcedureCode.", "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Else
-                MessageBox.Show("CustomsProcedureCode - " & SQLEx.Message, "Save CustomsProcedureCode", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            End If
-            ErrorDatabase.LogException(SQLEx)
+            ' Shown as a duplicate code or with its own message, logged and rethrown, so the
+            ' caller gets the exception.
+            DCDatabase.ShowSQLiteSaveError(SQLEx, strInhouseShortCode + "  has already been added. Please use different CustomsProcedureCode.", "CustomsProcedureCode", "Save CustomsProcedureCode")
             Throw
         Catch ex As Exception
             Throw (ex)

@@ -373,17 +373,7 @@ Partial Public Class CustomsProcedureCodeLinkHSDC
 					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
 					oSQLTrans = Nothing
 					oSQLConnection.Close()
-					mstrErrorMessage = ""
-					mstrErrorMessage = Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", oSQLExcept.Number.ToString)
-					If Len(mstrErrorMessage.Trim) = 0 Then
-						MessageBox.Show("CustomsProcedureCode Link HS - Database SQL General Error.  Error has been logged.", "Update CustomsProcedureCode Link HS")
-					Else
-						MessageBox.Show("CustomsProcedureCode Link HS - " & mstrErrorMessage, "Update CustomsProcedureCode Link HS")
-					End If
-					If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-						Utilities.CalnoRixExceptionEvent.LogNoPrompt(oSQLExcept)
-					End If
-					ErrorDatabase.LogException(oSQLExcept)
+					DCDatabase.ShowSqlError(oSQLExcept, "CustomsProcedureCode Link HS", "Update CustomsProcedureCode Link HS")
 				Catch oExcept As Exception
 					If Not oSQLTrans Is Nothing Then oSQLTrans.Rollback()
 					oSQLTrans = Nothing

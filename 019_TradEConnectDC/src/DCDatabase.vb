@@ -88,7 +88,7 @@ Friend Class DCDatabase
     ''' As in the sibling data classes: the message found for the SQL Server error number, or
     ''' the general one, is shown, and the exception is logged, not rethrown.
     ''' </summary>
-    Private Shared Sub ShowSqlError(ByVal ex As SqlException, ByVal strSubject As String, ByVal strCaption As String)
+    Friend Shared Sub ShowSqlError(ByVal ex As SqlException, ByVal strSubject As String, ByVal strCaption As String)
         Dim mstrErrorMessage As String = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString)
         If Len(mstrErrorMessage.Trim) = 0 Then
             MessageBox.Show(strSubject & " - Database SQL General Error.  Error has been logged.", strCaption)
@@ -102,7 +102,24 @@ Friend Class DCDatabase
     End Sub
 
     Private Shared Sub ShowSQLiteError(ByVal ex As SQLiteException, ByVal strSubject As String, ByVal strCaption As String)
-        MessageBox.Show(strSubject & " - " & ex.Message, strCaption)
+        ShowSQLiteError(ex, strSubject & " - " & ex.Message, strCaption, MessageBoxIcon.None)
+    End Sub
+
+    ''' <summary>
+    ''' A save's SQLite error: a constraint failure (the code is already there) is shown as the
+    ''' given duplicate-code message, any other error with the provider's own message; both are
+    ''' logged.
+    ''' </summary>
+    Friend Shared Sub ShowSQLiteSaveError(ByVal ex As SQLiteException, ByVal strDuplicate As String, ByVal strSubject As String, ByVal strCaption As String)
+        If ex.ResultCode = SQLiteErrorCode.Constraint Then
+            ShowSQLiteError(ex, strDuplicate, strCaption, MessageBoxIcon.Error)
+        Else
+            ShowSQLiteError(ex, strSubject, strCaption)
+        End If
+    End Sub
+
+    Private Shared Sub ShowSQLiteError(ByVal ex As SQLiteException, ByVal strMessage As String, ByVal strCaption As String, ByVal enmIcon As MessageBoxIcon)
+        MessageBox.Show(strMessage, strCaption, MessageBoxButtons.OK, enmIcon)
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(ex)
         End If

@@ -701,20 +701,10 @@ Partial Public Class HarmoniseSystemCodeDC
 
             Catch ex As SQLiteException
 
-                ' A constraint failure (the code is already there) is reported as a duplicate
-                ' code, any other error with the provider's own message; both are logged. It is
-                ' not rethrown, so the caller sees a normal return after rollback.
-                If ex.ResultCode = SQLiteErrorCode.Constraint Then
-                    MessageBox.Show(strInhouseShortCode + "  has already been added. Please use different Harmonise System Code.", _
-                                        "Save Harmonise System Code", MessageBoxButtons.OK, _
-                                        MessageBoxIcon.Error)
-                Else
-                    MessageBox.Show("Harmonise System Code - " & ex.Message, "Save Harmonise System Code")
-                End If
-                If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                    CalnoRixExceptionEvent.LogNoPrompt(ex)
-                End If
-                ErrorDatabase.LogException(ex)
+                ' Shown as a duplicate code or with its own message, and logged. It is not
+                ' rethrown, so the caller sees a normal return after rollback.
+                DCDatabase.ShowSQLiteSaveError(ex, strInhouseShortCode + "  has already been added. Please use different Harmonise System Code.", _
+                                               "Harmonise System Code", "Save Harmonise System Code")
 
                 If tran IsNot Nothing Then tran.Rollback()
                 tran = Nothing
