@@ -112,6 +112,32 @@ Public Module Db
     End Sub
 
     ''' <summary>
+    ''' A declarant of CR1 whose strRangeType block runs from intStart to intEnd and stands at
+    ''' intSequence today presses Create on the first declaration type of the "Create New" explorer;
+    ''' each form it opens is closed into lstOpened, and the message boxes' texts are returned.
+    ''' </summary>
+    Public Function CreateDeclaration(ByVal strUser As String, ByVal strRangeType As String, ByVal intStart As Integer, ByVal intEnd As Integer, ByVal intSequence As Integer, ByVal lstOpened As List(Of Form)) As List(Of String)
+        Exec("INSERT INTO ttec_account (User_ID, Name_1, CR_Number, Mailbox_ID, Mailbox_Type_For_Sequence, Account_Type_For_Menu) VALUES (@p0, 'Declarant', 'CR1', 'MBX1', @p1, 'SPV1')", strUser, strRangeType)
+        Exec("DELETE FROM ttec_sequence_number WHERE Company_CR_Number = 'CR1' AND Sequence_Range_Type = @p0", strRangeType)
+        Exec("INSERT INTO ttec_sequence_number VALUES ('CR1', @p1, @p1, @p2, @p3, @p4, @p0, 0, 0, 0, @p0, 0, 0, 0, @p0, 0, 0, 0, @p0, 0, 0, 0, @p0, @p0)", Date.Now.Date, strRangeType, intStart, intEnd, intSequence)
+        Using frm As New QuareVel.Shortcut.frmDeclarationEntryExplorer
+            frm.DisplayCRNumber = "CR1"
+            frm.DisplayUserID = strUser
+            frm.DisplayMailboxID = "MBX1"
+            frm.DisplayAccountType = "SPV1"
+            frm.Bind_Controls()
+            frm.Show()
+            Dim tv As TreeView = Find(Of TreeView)(frm, "tviewDeclaration")
+            tv.SelectedNode = tv.Nodes(0).Nodes(0)
+            Return WithDialogs(Sub() Find(Of Button)(frm, "btnCreate").PerformClick(),
+                               Sub(frmDialog)
+                                   lstOpened.Add(frmDialog)
+                                   frmDialog.Close()
+                               End Sub)
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Runs objAction while a timer hands each modal window it opens to objHandler, and answers
     ''' each message box No; returns the message boxes' texts.
     ''' </summary>
