@@ -148,6 +148,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -179,6 +181,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 ' Any database type other than the three matched strings shows this prompt.
@@ -1236,7 +1240,7 @@ Public Class HeaderViewPermitDC
 
 
     ''' <summary>
-    ''' Runs the query over all permits and maps only the first returned row into the struct.
+    ''' Runs the query for the given permit number and maps only the first returned row into the struct.
     ''' When no row comes back, the struct keeps its default field values.
     ''' </summary>
     Public Function LoadRecord(ByVal strPermitNumber As String) As structHeaderViewPermit Implements IHeaderViewPermit.LoadRecord
@@ -1255,7 +1259,8 @@ Public Class HeaderViewPermitDC
                     mysqlConn.Open()
                     With mysqlCmd
                         .Connection = mysqlConn
-                        .CommandText = "SELECT Permit_Number + ' | ' + Job_Number FROM TTEC_TED_PERMIT ORDER BY Permit_Number ASC"
+                        .CommandText = "SELECT Permit_Number,Job_Number FROM TTEC_TED_PERMIT WHERE Permit_Number = @Permit_Number ORDER BY Permit_Number ASC"
+                        .Parameters.AddWithValue("@Permit_Number", strPermitNumber)
                     End With
 
                     mysqlAdapter.Fill(objds)
@@ -1281,7 +1286,8 @@ Public Class HeaderViewPermitDC
                         ' 120 seconds, as in the other list queries. A timeout surfaces as a
                         ' SqlException, which is shown and logged below.
                         .CommandTimeout = 120
-                        .CommandText = "SELECT Permit_Number + ' | ' + Job_Number FROM TTEC_TED_PERMIT WITH(NOLOCK) ORDER BY Permit_Number ASC"
+                        .CommandText = "SELECT Permit_Number,Job_Number FROM TTEC_TED_PERMIT WITH(NOLOCK) WHERE Permit_Number = @Permit_Number ORDER BY Permit_Number ASC"
+                        .Parameters.AddWithValue("@Permit_Number", strPermitNumber)
                     End With
 
                     sqlAdapter.Fill(objds)
@@ -1314,7 +1320,8 @@ Public Class HeaderViewPermitDC
                     With sqlliteCmd
                         .Connection = sqlliteConn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT Permit_Number + ' | ' + Job_Number FROM TTEC_TED_PERMIT ORDER BY Permit_Number ASC"
+                        .CommandText = "SELECT Permit_Number,Job_Number FROM TTEC_TED_PERMIT WHERE Permit_Number = @Permit_Number ORDER BY Permit_Number ASC"
+                        .Parameters.AddWithValue("@Permit_Number", strPermitNumber)
                     End With
 
                     sqlliteAdapter.Fill(objds)
@@ -1336,9 +1343,8 @@ Public Class HeaderViewPermitDC
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        ' Only row 0 is read, and with this ordering it is the row with the lowest
-        ' Permit_Number. Any further rows are discarded.
-        If objds.Tables(0).Rows.Count > 0 Then
+        ' Only row 0 is read. Any further rows of the same Permit_Number are discarded.
+        If objds.Tables.Count > 0 AndAlso objds.Tables(0).Rows.Count > 0 Then
             With objds.Tables(0).Rows(0)
                 objResult.PermitNumber = Convert.ToString(.Item("Permit_Number"))
                 objResult.JobNumber = Convert.ToString(.Item("Job_Number"))
