@@ -312,6 +312,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -922,7 +924,7 @@ Public Class InternationalPortDC
         End Select
         ' If several rows share the name, the first row returned is used. The query has no
         ' ORDER BY, so the database decides which row that is.
-        If dsInternationalPort.Tables(0).Rows.Count > 0 Then
+        If dsInternationalPort.Tables.Count > 0 AndAlso dsInternationalPort.Tables(0).Rows.Count > 0 Then
             rowInternationalPort = dsInternationalPort.Tables(0).Rows(0)
             sInternationalPort.PortCode = Convert.ToString(rowInternationalPort.Item("Port_Code")).Trim
             sInternationalPort.PortName = Convert.ToString(rowInternationalPort.Item("Port_Name")).Trim
