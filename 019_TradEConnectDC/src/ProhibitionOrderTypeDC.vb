@@ -132,8 +132,7 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General SQL exception ---
                     mstrErrorMessage = ""
-                    ' SQL Server errors are shown and logged here, not rethrown. The method then
-                    ' returns normally, so the caller cannot tell that the delete failed.
+                    ' SQL Server errors are shown and logged here, then passed on to the caller.
                     mstrErrorMessage = getXMLMessage("SQLEXPRESS", myException.Number.ToString)
                     If Len(mstrErrorMessage.Trim()) = 0 Then
                         MessageBox.Show("Prohibition Order Type Code - Database SQL General Error.  Error has been logged.", "Delete Prohibition Order Type Code")
@@ -146,11 +145,16 @@ Public Class ProhibitionOrderTypeDC
                     ' logNoPrompt runs in addition only when the Windows user is a local
                     ' administrator.
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -442,6 +446,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -584,6 +592,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -629,11 +641,16 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -672,6 +689,7 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
@@ -790,11 +808,16 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -834,6 +857,7 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
