@@ -163,6 +163,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -299,6 +301,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -432,6 +436,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -469,6 +475,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -478,7 +486,7 @@ Public Class RecipientMailboxDC
 
         ' Only the first matching row is read; any further rows with the same module name are
         ' ignored.
-        If dsRecipientMailbox.Tables(0).Rows.Count > 0 Then
+        If dsRecipientMailbox.Tables.Count > 0 AndAlso dsRecipientMailbox.Tables(0).Rows.Count > 0 Then
             With dsRecipientMailbox.Tables(0).Rows(0)
 
                 ' Convert.ToString turns a database null into an empty string, so null mailbox
@@ -728,6 +736,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -993,12 +1003,12 @@ Public Class RecipientMailboxDC
                         ' On MySQL the error text goes back to the caller through
                         ' strErrorMessage and is neither shown nor logged.
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = err.Message
 
                     Catch ex As Exception
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -1048,7 +1058,7 @@ Public Class RecipientMailboxDC
 
                     Catch err As SqlException
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         mstrErrorMessage = ""
                         mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", err.Number.ToString)
                         ' If no stored text exists for the error number, the user sees the
@@ -1066,7 +1076,7 @@ Public Class RecipientMailboxDC
 
                     Catch ex As Exception
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -1114,7 +1124,7 @@ Public Class RecipientMailboxDC
 
                     Catch err As SQLiteException
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         ' For SQLite the provider's message goes back to the caller and is
                         ' also logged, with no message box.
                         mstrErrorMessage = err.Message
@@ -1126,7 +1136,7 @@ Public Class RecipientMailboxDC
 
                     Catch ex As Exception
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
