@@ -22,8 +22,8 @@ Public Class SequenceNumberDC
     Implements ISequenceNumber
 
     ''' <summary>
-    ''' Holds the mapped text of the last SQL Server Express error. Each handler resets and refills
-    ''' it before use.
+    ''' Holds the mapped text of the last SQL Server Express error, or the provider text of a SQLite
+    ''' error in UpdateDataset. Each handler resets and refills it before use.
     ''' </summary>
     Private mstrErrorMessage As String = ""
 
@@ -145,6 +145,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -675,7 +677,7 @@ Public Class SequenceNumberDC
 
         ' Only the first row is read. If more than one row shares the company and range type, the
         ' rest are ignored.
-        If dsSequenceNumber.Tables(0).Rows.Count > 0 Then
+        If dsSequenceNumber.Tables.Count > 0 AndAlso dsSequenceNumber.Tables(0).Rows.Count > 0 Then
             With dsSequenceNumber.Tables(0).Rows(0)
                 ' Text columns are trimmed, so trailing spaces stored in the database never reach
                 ' the struct.
@@ -1120,6 +1122,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1773,7 +1777,7 @@ Public Class SequenceNumberDC
                     Catch SQLiteExcp As SQLiteException
                         intCounter = 0
                         If tContact IsNot Nothing Then tContact.Rollback()
-
+                        mstrErrorMessage = SQLiteExcp.Message
                         If Len(mstrErrorMessage.Trim) = 0 Then
                             MessageBox.Show("Sequence Number - Database SQL General Error.  Error has been logged.", "Update Sequence Number")
                         Else
