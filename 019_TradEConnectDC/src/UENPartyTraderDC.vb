@@ -838,7 +838,7 @@ Public Class UENPartyTraderDC
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        If oDs.Tables(0).Rows.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             Dim oRow As DataRow = oDs.Tables(0).Rows(0)
 
             oStruct.InhouseShortCode = Convert.ToString(oRow.Item("Inhouse_Short_Code"))
@@ -1266,7 +1266,7 @@ Public Class UENPartyTraderDC
         ' Names longer than 35 characters are cut to their first 35. A 50-character name comes
         ' back as 35 characters, and a name of 35 or fewer is left alone. Only the returned
         ' DataSet changes; the stored rows keep their full names.
-        If oDs.Tables(0).Rows.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             ' After the loop, AcceptChanges marks every edited row as Unchanged. A data adapter
             ' later handed this DataSet therefore does not see the truncated names as edits to
             ' write back.
@@ -1320,7 +1320,7 @@ Public Class UENPartyTraderDC
 
                     With MySqlcmd
                         .Connection = MySqlconn
-                        .CommandText = "SELECT * FROM TTEC_PARTY" & _
+                        .CommandText = "SELECT * FROM TTEC_PARTY_UEN" & _
                         " WHERE Company_Name_1 LIKE ?Company_Name_1"
                         ' The search text becomes a prefix pattern. "ABC" is sent as "ABC%" and
                         ' matches "ABC Trading" but not "The ABC Co". Any % or _ in the input also
@@ -1351,7 +1351,7 @@ Public Class UENPartyTraderDC
                     With SqlCmd
                         .Connection = SqlConn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM TTEC_PARTY WITH(NOLOCK)" & _
+                        .CommandText = "SELECT * FROM TTEC_PARTY_UEN WITH(NOLOCK)" & _
                         " WHERE Company_Name_1 LIKE @Company_Name_1"
                         ' T-SQL LIKE also treats square brackets as pattern characters, so input
                         ' containing [ or ] can match differently from a literal search.
@@ -1390,7 +1390,7 @@ Public Class UENPartyTraderDC
                     With SqliteCmd
                         .Connection = SqliteConn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT * FROM TTEC_PARTY WHERE Company_Name_1 LIKE @Company_Name_1"
+                        .CommandText = "SELECT * FROM TTEC_PARTY_UEN WHERE Company_Name_1 LIKE @Company_Name_1"
                         ' SQLite's LIKE is case-insensitive for ASCII letters by default, so "abc"
                         ' finds "ABC Trading" here.
                         .Parameters.AddWithValue("@Company_Name_1", String.Concat(strCompanyName1, "%"))
@@ -1414,7 +1414,7 @@ Public Class UENPartyTraderDC
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        If oDs.Tables(0).Rows.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             Dim oRow As DataRow = oDs.Tables(0).Rows(0)
 
             oStruct.InhouseShortCode = Convert.ToString(oRow.Item("Inhouse_Short_Code"))
