@@ -136,6 +136,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             ' SQLite errors show the raw exception message instead of looking up a text from
             ' the XML message store.
@@ -558,7 +560,7 @@ Public TimeStamp As DateTime
         End Select
         ' Fill creates Tables(0) even when nothing matches, and an empty table skips the copy
         ' below.
-        If objDS.Tables(0).Rows.Count > 0 Then
+        If objDS.Tables.Count > 0 AndAlso objDS.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read; any further rows with the same code are ignored.
             objRow = objDS.Tables(0).Rows(0)
             ' Convert.ToString turns DBNull into an empty string, so a NULL description reads
@@ -652,6 +654,8 @@ Public TimeStamp As DateTime
                     End If
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -671,9 +675,9 @@ Public TimeStamp As DateTime
                     objCmd = Nothing
                     objConn.Close()
                 Catch sqlExp As SQLiteException
-                    ' Every SQLiteException from the insert is reported as a duplicate code.
-                    ' The exception's own message is not shown.
-                    MessageBox.Show(strUOMCode & "  has already been added. Please use different Unit of Measurement Code.", "Save Unit of Measurement Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ' Shown as a duplicate code or with its own message, and logged. It is not
+                    ' rethrown.
+                    DCDatabase.ShowSQLiteSaveError(sqlExp, strUOMCode & "  has already been added. Please use different Unit of Measurement Code.", "Unit of Measurement Code", "Save Unit of Measurement Code")
                 Catch exp As Exception
                     Throw exp
                 End Try
