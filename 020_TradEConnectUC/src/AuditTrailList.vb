@@ -29,9 +29,9 @@ Public Class AuditTrailList
             With objAuditTrail
                 .CRNumber = Convert.ToString(odrAuditTrail("CR_Number")).Trim
                 .UserID = Convert.ToString(odrAuditTrail("User_ID")).Trim
-                ' There is no null check here, unlike AuditTrails. A null Execution_Date_Time
-                ' makes Convert.ToDateTime throw and stops the load.
-                .ExecutionDateTime = Convert.ToDateTime(odrAuditTrail("Execution_Date_Time"))
+                ' A null Execution_Date_Time is skipped and leaves the property at its
+                ' default value.
+                If Not IsDBNull(odrAuditTrail("Execution_Date_Time")) Then .ExecutionDateTime = Convert.ToDateTime(odrAuditTrail("Execution_Date_Time"))
                 .FunctionName = Convert.ToString(odrAuditTrail("Function_Name")).Trim
                 .Action = Convert.ToString(odrAuditTrail("Action")).Trim
             End With
