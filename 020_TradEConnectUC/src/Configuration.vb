@@ -123,7 +123,7 @@ Public Class Configuration
             ' Example: stored "ABC  ", new "ABC", so nothing is assigned and nothing is validated.
             ' In Visual Basic, Nothing compares equal to "", so assigning Nothing over an empty
             ' field also does nothing.
-            If mstrCompanyName2.Trim <> Value Then
+            If Trim(mstrCompanyName2) <> Value Then
                 mstrCompanyName2 = Value
                 If Not Loading Then
                     Validate("CompanyName2")
