@@ -87,6 +87,7 @@ Public Class CurrencyExchangeRate
         mdteIssueDate = dteIssueDate
         mdteStartDate = dteStartDate
         mdteEndDate = dteEndDate
+        mstrCurrencyCode = strCurrencyCode
     End Sub
 
     ''' <summary>
