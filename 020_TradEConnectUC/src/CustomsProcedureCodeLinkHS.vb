@@ -437,11 +437,12 @@ Public Class CustomsProcedureCodeLinkHS
         End If
 
         If oCustomsProcedureCode.CustomsProcessingCodeLinkHSs IsNot Nothing Then
-            ' Only the children's short code is changed. Their customs procedure code keeps its
-            ' old value.
+            ' The children's short code and customs procedure code are changed to match the
+            ' parent.
             For Each oCustomsProcessingCodeLinkHS As CustomsProcessingCodeLinkHS In oCustomsProcedureCode.CustomsProcessingCodeLinkHSs
                 With oCustomsProcessingCodeLinkHS
                     .InhouseShortCode = strCustomsProcedureCode
+                    .CustomsProcedureCode = strCustomsProcedureCode
                 End With
             Next
         End If
