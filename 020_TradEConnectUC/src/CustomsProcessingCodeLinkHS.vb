@@ -11,8 +11,8 @@ Public Class CustomsProcessingCodeLinkHS
 
 #Region " Declare Structures "
     ''' <summary>
-    ''' This is the snapshot last fetched by LoadRecord. Save and Update never write to it, so
-    ''' Rollback after a commit restores the values from before that commit.
+    ''' This is the snapshot last fetched by LoadRecord or last committed by Save or Update, and
+    ''' Rollback restores it.
     ''' </summary>
     Private msCustomsProcessingCodeLinkHS As structCustomsProcessingCodeLinkHS
 #End Region
@@ -166,8 +166,8 @@ Public Class CustomsProcessingCodeLinkHS
     End Sub
 
     ''' <summary>
-    ''' This only copies back from the LoadRecord snapshot. On an object never passed through
-    ''' LoadRecord it copies the structure's default values.
+    ''' This only copies back from the snapshot taken by LoadRecord, Save or Update. On an object
+    ''' never loaded or committed it copies the structure's default values.
     ''' </summary>
     Public Sub Rollback()
         LoadObject()
@@ -205,6 +205,7 @@ Public Class CustomsProcessingCodeLinkHS
             Dim oICustomsProcessingCodeLinkHS As ICustomsProcessingCodeLinkHS
             oICustomsProcessingCodeLinkHS = New CustomsProcessingCodeLinkHSDC
             oICustomsProcessingCodeLinkHS.Save(sCustomsProcessingCodeLinkHS, mstrInhouseShortCode, mstrCustomsProcedureCode, mintSequenceNumber)
+            msCustomsProcessingCodeLinkHS = sCustomsProcessingCodeLinkHS
             oICustomsProcessingCodeLinkHS = Nothing
 
             ' Save raises Added and Update raises Updated. The dirty flag is cleared only after
@@ -235,6 +236,7 @@ Public Class CustomsProcessingCodeLinkHS
             Dim oICustomsProcessingCodeLinkHS As ICustomsProcessingCodeLinkHS
             oICustomsProcessingCodeLinkHS = New CustomsProcessingCodeLinkHSDC
             oICustomsProcessingCodeLinkHS.Update(sCustomsProcessingCodeLinkHS, mstrInhouseShortCode, mstrCustomsProcedureCode, mintSequenceNumber)
+            msCustomsProcessingCodeLinkHS = sCustomsProcessingCodeLinkHS
             oICustomsProcessingCodeLinkHS = Nothing
 
             CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
@@ -273,7 +275,7 @@ Public Class CustomsProcessingCodeLinkHSMgr
 
     Public Sub Add(ByVal obj As CustomsProcessingCodeLinkHS)
         ' The key omits the sequence number. A second row with the same short code and procedure
-        ' code makes Dictionary.Add throw ArgumentException, and that aborts Load.
+        ' code makes Dictionary.Add throw ArgumentException, so Load keeps only the first such row.
         Dictionary.Add(obj.InhouseShortCode & obj.CustomsProcedureCode, obj)
     End Sub
 
@@ -315,7 +317,7 @@ Public Class CustomsProcessingCodeLinkHSMgr
                 .ProcessingCodeThree = Convert.ToString(oRow("Processing_Code_Three")).Trim
                 .Loading = False
             End With
-            Add(obj)
+            If Not Dictionary.Contains(obj.InhouseShortCode & obj.CustomsProcedureCode) Then Add(obj)
         Next
         oData = Nothing
     End Sub
@@ -399,8 +401,9 @@ Public Class CustomsProcessingCodeLinkHSList
         GetItem = New CustomsProcessingCodeLinkHS
         For Each obj As CustomsProcessingCodeLinkHS In Me
             If obj.InhouseShortCode.ToLower & obj.CustomsProcedureCode.ToLower = CStr(key).ToLower Then
-                ' This returns a copy, so edits to it do not reach the list item. SequenceNumber
-                ' is not copied and stays 0.
+                ' This returns a copy, so edits to it do not reach the list item. The copy carries
+                ' the item's full key, SequenceNumber included.
+                GetItem = New CustomsProcessingCodeLinkHS(obj.InhouseShortCode.Trim, obj.CustomsProcedureCode.Trim, obj.SequenceNumber)
                 GetItem.InhouseShortCode = obj.InhouseShortCode.Trim
                 GetItem.CustomsProcedureCode = obj.CustomsProcedureCode.Trim
                 GetItem.ProcessingCodeOne = obj.ProcessingCodeOne.Trim
@@ -419,6 +422,10 @@ End Class
 Public Class CustomsProcessingCodeLinkHSs
     Inherits List(Of CustomsProcessingCodeLinkHS)
 
+    Private mstrInhouseShortCode As String
+    Private mstrCustomsProcedureCode As String
+    Private mblnFiltered As Boolean
+
     ''' <summary>
     ''' blnLoad is ignored here, and the list always starts empty.
     ''' </summary>
@@ -431,12 +438,15 @@ Public Class CustomsProcessingCodeLinkHSs
                     Optional ByVal blnLoad As Boolean = True)
 
         MyBase.New()
+        mstrInhouseShortCode = strInhouseShortCode
+        mstrCustomsProcedureCode = strCustomsProcedureCode
+        mblnFiltered = True
         If blnLoad Then Load(strInhouseShortCode, strCustomsProcedureCode)
     End Sub
 
     ''' <summary>
-    ''' This loads every row. Refresh calls it even on a list built for one short code and procedure
-    ''' code, so the list then holds all records.
+    ''' This loads every row. Refresh calls it only on a list not built for one short code and
+    ''' procedure code.
     ''' </summary>
     Private Sub Load()
 
@@ -502,7 +512,11 @@ Public Class CustomsProcessingCodeLinkHSs
 
     Public Sub Refresh()
         Me.Clear()
-        Load()
+        If mblnFiltered Then
+            Load(mstrInhouseShortCode, mstrCustomsProcedureCode)
+        Else
+            Load()
+        End If
     End Sub
 
     Protected ReadOnly Property SupportsSearchingCore() As Boolean
@@ -533,6 +547,7 @@ Public Class CustomsProcessingCodeLinkHSs
 
             For Each obj In Me
                 If obj.InhouseShortCode.ToLower & obj.CustomsProcedureCode.ToLower = CStr(key).ToLower Then
+                    GetItem = New CustomsProcessingCodeLinkHS(obj.InhouseShortCode.Trim, obj.CustomsProcedureCode.Trim, obj.SequenceNumber)
                     GetItem.InhouseShortCode = obj.InhouseShortCode.Trim
                     GetItem.CustomsProcedureCode = obj.CustomsProcedureCode.Trim
                     GetItem.ProcessingCodeOne = obj.ProcessingCodeOne.Trim
