@@ -137,9 +137,9 @@ Public Class InternationalPort
         End Get
         Set(ByVal Value As String)
 
-            ' Compares the trimmed stored text with the raw value. With "abc " stored, assigning
-            ' "abc" changes nothing and the trailing space stays.
-            If Not mstrPODescription.Trim = Value Then
+            ' Compares the stored text with the raw value, so a change in trailing spaces counts
+            ' as a change.
+            If mstrPODescription <> Value Then
                 mstrPODescription = Value
                 If Not Loading Then Validate("PODescription")
             End If
