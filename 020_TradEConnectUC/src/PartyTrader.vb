@@ -634,16 +634,55 @@ Public Class PartyTrader : Inherits BusinessBase
             msPartyTrader = oPartyTrader.LoadRecordByShCd(mstrInhouseShortCode)
             oPartyTrader = Nothing
             ' LoadObject runs only after msPartyTrader has been replaced, so it copies the newly
-            ' loaded key.
+            ' loaded record.
             Me.LoadObject()
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
     Private Sub LoadObject()
-        ' Only the short code is taken from msPartyTrader here, and it is assigned to the field
-        ' directly. No validation runs and no other field changes.
+        ' Every value is taken from msPartyTrader here and assigned to its field directly. No
+        ' validation runs.
         mstrInhouseShortCode = msPartyTrader.InhouseShortCode
+        mstrCompanyCRNumber = msPartyTrader.CompanyCRNumber
+        mstrCompanyName1 = msPartyTrader.CompanyName1
+        mstrCompanyName2 = msPartyTrader.CompanyName2
+        mstrCompanyName3 = msPartyTrader.CompanyName3
+        mstrCompanyAddress1 = msPartyTrader.CompanyAddress1
+        mstrCompanyAddress2 = msPartyTrader.CompanyAddress2
+        mstrCompanyAddress3 = msPartyTrader.CompanyAddress3
+        mstrCityName = msPartyTrader.CityName
+        mstrCountrySubentityCode = msPartyTrader.CountrySubentityCode
+        mstrCountrySubentity = msPartyTrader.CountrySubentity
+        mstrPostalZone = msPartyTrader.PostalZone
+        mstrCountryCode = msPartyTrader.CountryCode
+        mbolMeIndicator = msPartyTrader.MeIndicator
+        mstrBGIndicator = msPartyTrader.BGIndicator
+        mbolInterBankGiroIndicator = msPartyTrader.InterBankGiroIndicator
+        mbolSeaCarrierIndicator = msPartyTrader.SeaCarrierIndicator
+        mbolAirCarrierIndicator = msPartyTrader.AirCarrierIndicator
+        mbolConsigneeIndicator = msPartyTrader.ConsigneeIndicator
+        mbolImporterIndicator = msPartyTrader.ImporterIndicator
+        mbolExporterIndicator = msPartyTrader.ExporterIndicator
+        mbolSupplierManufacturerIndicator = msPartyTrader.SupplierManufacturerIndicator
+        mbolClaimantIndicator = msPartyTrader.ClaimantIndicator
+        mbolEndUserIndicator = msPartyTrader.EndUserIndicator
+        mbolFreightForwarderIndicator = msPartyTrader.FreightForwarderIndicator
+        mstrSupplierImporterRelationship = msPartyTrader.SupplierImporterRelationship
+        mstrSupplierManufacturerCode = msPartyTrader.SupplierManufacturerCode
+        mstrContactPersonTitle = msPartyTrader.ContactPersonTitle
+        mstrContactPersonName1 = msPartyTrader.ContactPersonName1
+        mstrContactPersonName2 = msPartyTrader.ContactPersonName2
+        mstrContactPersonName3 = msPartyTrader.ContactPersonName3
+        mstrContactPersonTelephoneNumber = msPartyTrader.ContactPersonTelephoneNumber
+        mstrContactPersonHandphoneNumber = msPartyTrader.ContactPersonHandphoneNumber
+        mstrContactPersonNationality = msPartyTrader.ContactPersonNationality
+        mstrContactPersonICNumber = msPartyTrader.ContactPersonICNumber
+        mstrContactPersonFaxNumber = msPartyTrader.ContactPersonFaxNumber
+        mstrContactPersonMailbox = msPartyTrader.ContactPersonMailbox
+        mstrContactPersonEmail = msPartyTrader.ContactPersonEmail
+        mstrRemarks = msPartyTrader.Remarks
+        mdteTimeStamp = msPartyTrader.TimeStamp
     End Sub
     ''' <summary>
     ''' Rollback restores from msPartyTrader, the struct from the last LoadRecord. Before any load,
