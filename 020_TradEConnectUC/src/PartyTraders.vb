@@ -29,9 +29,9 @@ Public Class PartyTraders
             dsPartyTrader = oPartyTrader.LoadProxy
             oPartyTrader = Nothing
             For Each drRow As DataRow In dsPartyTrader.Tables(0).Rows
-                ' The constructor receives the Port_Code column; every other column is assigned
-                ' below.
-                Dim oPartyTraderUC As New PartyTrader(Convert.ToString(drRow.Item("Port_Code")))
+                ' The constructor receives the Inhouse_Short_Code column; every other column is
+                ' assigned below.
+                Dim oPartyTraderUC As New PartyTrader(Convert.ToString(drRow.Item("Inhouse_Short_Code")))
                 With oPartyTraderUC
                     .InhouseShortCode = Convert.ToString(drRow.Item("Inhouse_Short_Code"))
                     .CompanyCRNumber = Convert.ToString(drRow.Item("Company_CR_Number"))
