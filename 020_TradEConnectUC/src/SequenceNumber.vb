@@ -559,8 +559,15 @@ Public Class SequenceNumber
          fobjSequenceNumber = New SequenceNumberDC
          fblnSuccess = fobjSequenceNumber.UpdateDataset(dsSequenceNumber, strCompanyCRNumber, strErrMsg)
          fobjSequenceNumber = Nothing
-         ' The Updated event is raised and mblnDirty is cleared once UpdateDataset returns,
-         ' whatever fblnSuccess or strErrMsg hold.
+         ' UpdateDataset hands back Nothing for a DataSet with no changes, which is no failure. A
+         ' failure's text is passed on for the caller to show; a failure the data layer has shown
+         ' itself comes back without text and is not shown again.
+         If Not fblnSuccess AndAlso dsSequenceNumber IsNot Nothing Then
+            If Len(strErrMsg) > 0 Then Throw New System.Exception(strErrMsg)
+            Exit Sub
+         End If
+         ' The Updated event is raised and mblnDirty is cleared only once UpdateDataset
+         ' reports success or finds nothing to write.
          CallChangedEvent(Me, New ChangedEventArgs(ChangedEventArgs.eChange.Updated))
          mblnDirty = False
       Catch excp As System.Exception
