@@ -12,8 +12,13 @@ Imports CalnoRix.Utilities
 Public Class SequenceNumbers
     Inherits List(Of SequenceNumber)
 
+    ' Company number the list was constructed for; empty means every company
+    Private mstrCompanyCRNumber As String = ""
+
     ' Load = true when the sequence number list is to be loaded in the initial instantiation
     Public Sub New(Optional ByVal blnLoad As Boolean = True, Optional ByVal strCompanyCRNumber As String = "")
+
+        mstrCompanyCRNumber = strCompanyCRNumber
 
         ' Load the list when called for
         If blnLoad Then
@@ -124,14 +129,14 @@ Public Class SequenceNumbers
     End Sub
 
     ''' <summary>
-    ''' Load is called without a company number, so a list built for one company holds every
-    ''' company's ranges after Refresh.
+    ''' Load is called with the company number given at construction, so a list built for one
+    ''' company holds only that company's ranges after Refresh.
     ''' </summary>
     Public Sub Refresh()
 
         Clear()
 
-        Load()
+        Load(mstrCompanyCRNumber)
     End Sub
 
     Protected ReadOnly Property SupportsSearchingCore() As Boolean
