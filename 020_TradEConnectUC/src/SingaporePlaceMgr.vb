@@ -71,10 +71,10 @@ Public Class SingaporePlaceMgr
 
         For Each objDataRow In ds.Tables(0).Rows
 
-            ' The constructor keeps the column's raw value, so a padded "AB   " stays stored. The
-            ' trimmed "AB" set below compares equal after trimming and is not assigned, and the
-            ' dictionary key keeps the padding.
-            obj = New SingaporePlace(Convert.ToString(objDataRow("Inhouse_Short_Code")))
+            ' The constructor keeps the value it is given, so the column is trimmed before it is
+            ' passed. The trimmed value set below compares equal and is not assigned, and the
+            ' dictionary key carries no padding.
+            obj = New SingaporePlace(Convert.ToString(objDataRow("Inhouse_Short_Code")).Trim)
 
             With obj
                 ' Suppresses Validate in every setter while the row is copied.
