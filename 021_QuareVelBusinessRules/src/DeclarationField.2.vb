@@ -541,7 +541,7 @@ Partial Public Class DeclarationField
             Else
                 mstrState = "Disable"
             End If
-            RaiseEvent StateChange("DutyRate2=" & mstrState, System.EventArgs.Empty)
+            RaiseEvent StateChange("DutyRate2UOM=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
             Throw New Exception("Unable to validate rule : ChangeStateDutyRate2Rule01", vException)
@@ -574,10 +574,10 @@ Partial Public Class DeclarationField
                         mstrState = "Disable"
                     End If
                 End If
-                RaiseEvent StateChange("DutyRate3UOM=" & mstrState, System.EventArgs.Empty)
             Else
                 mstrState = "Disable"
             End If
+            RaiseEvent StateChange("DutyRate3UOM=" & mstrState, System.EventArgs.Empty)
         Catch vException As Exception
             mstrState = ""
             Throw New Exception("Unable to validate rule : ChangeStateDutyRate3UOMRule01", vException)
