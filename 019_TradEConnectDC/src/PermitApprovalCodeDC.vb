@@ -86,6 +86,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -131,6 +134,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -161,6 +167,9 @@ Public Class PermitApprovalCodeDC
 
                 Catch excError As Exception
                     Throw excError
+
+                Finally
+                    objConn.Close()
 
                 End Try
 
@@ -209,6 +218,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -251,6 +263,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -282,6 +297,9 @@ Public Class PermitApprovalCodeDC
 
                 Catch excError As Exception
                     Throw excError
+
+                Finally
+                    objConn.Close()
 
                 End Try
 
@@ -332,6 +350,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -376,6 +397,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -409,6 +433,9 @@ Public Class PermitApprovalCodeDC
 
                 Catch excError As Exception
                     Throw excError
+
+                Finally
+                    objConn.Close()
 
                 End Try
 
@@ -486,6 +513,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -525,6 +555,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -551,10 +584,15 @@ Public Class PermitApprovalCodeDC
                     objConn.Close()
 
                 Catch sqlException As SQLiteException
-                    MessageBox.Show(strCASCPermitCode & "  has already been added. Please use different Permit Approval Code.", "Save Permit Approval Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ' Shown as a duplicate code or with its own message, and logged. It is not
+                    ' rethrown.
+                    DCDatabase.ShowSQLiteSaveError(sqlException, strCASCPermitCode & "  has already been added. Please use different Permit Approval Code.", "Permit Approval Code", "Save Permit Approval Code")
 
                 Catch excError As Exception
                     Throw excError
+
+                Finally
+                    objConn.Close()
 
                 End Try
 
@@ -611,6 +649,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -656,6 +697,9 @@ Public Class PermitApprovalCodeDC
                 Catch excError As Exception
                     Throw excError
 
+                Finally
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -690,6 +734,9 @@ Public Class PermitApprovalCodeDC
 
                 Catch excError As Exception
                     Throw excError
+
+                Finally
+                    objConn.Close()
 
                 End Try
 
