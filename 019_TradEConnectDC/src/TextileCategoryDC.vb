@@ -125,6 +125,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -167,6 +169,8 @@ Public Class TextileCategoryDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -197,6 +201,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             ' Any database type other than the three exact names lands here. No statement runs
             ' and nothing is thrown.
@@ -240,6 +246,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -278,6 +286,8 @@ Public Class TextileCategoryDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -306,6 +316,8 @@ Public Class TextileCategoryDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case Else
                 MessageBox.Show(String.Format("Please check configuration."))
@@ -351,6 +363,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -389,6 +403,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -420,6 +436,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case Else
                 MessageBox.Show(String.Format("Please check configuration."))
@@ -552,6 +570,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -601,22 +621,14 @@ Public Class TextileCategoryDC
 
 
                 Catch errSQL As SqlException
-                    mstrErrorMessage = ""
-                    ' The looked-up text only decides which message is shown. This catch
-                    ' neither rethrows nor logs.
-                    mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", errSQL.Number.ToString)
-
-                    If Len(mstrErrorMessage.Trim) = 0 Then
-                        MessageBox.Show(String.Format("Textile Category Code - Database SQL General Error.  Error has been logged."), "Save Textile Category Code")
-                    Else
-                        ' When the error number has mapped text, the user sees it reported as
-                        ' a duplicate Category Code, and the mapped text itself is not
-                        ' displayed.
-                        MessageBox.Show(String.Format("{0}  has already been added. Please use different Textile Category Code.", strCategoryCode), "Save Textile Category Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End If
+                    ' Shown with the text found for its error number, or the general message,
+                    ' and logged. It is not rethrown.
+                    DCDatabase.ShowSqlError(errSQL, "Textile Category Code", "Save Textile Category Code")
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -667,12 +679,14 @@ Public Class TextileCategoryDC
 
 
                 Catch errSQL As System.Data.SQLite.SQLiteException
-                    ' Every SQLiteException here is reported as a duplicate Category Code,
-                    ' whatever its cause. It is neither rethrown nor logged.
-                    MessageBox.Show(String.Format("{0}  has already been added. Please use different Textile Category Code.", strCategoryCode), "Save Textile Category Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ' Shown as a duplicate code or with its own message, and logged. It is not
+                    ' rethrown.
+                    DCDatabase.ShowSQLiteSaveError(errSQL, String.Format("{0}  has already been added. Please use different Textile Category Code.", strCategoryCode), "Textile Category Code", "Save Textile Category Code")
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case Else
                 MessageBox.Show(String.Format("Please check configuration."))
@@ -763,6 +777,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -827,6 +843,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -884,6 +902,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case Else
                 MessageBox.Show(String.Format("Please check configuration."))
@@ -925,6 +945,8 @@ Public Class TextileCategoryDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    objSQLConn.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -963,6 +985,8 @@ Public Class TextileCategoryDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Dispose()
                 End Try
 
             Case "SQLite"
@@ -993,6 +1017,8 @@ Public Class TextileCategoryDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Dispose()
                 End Try
 
             Case Else
