@@ -542,15 +542,7 @@ Public Class PermitApprovalCodeDC
                     objConn.Close()
 
                 Catch sqlExc As SqlException
-                    mstrErrorMessage = ""
-                    mstrErrorMessage = GetXMLMessage("SQLEXPRESS", sqlExc.Number.ToString())
-
-                    If Len(mstrErrorMessage.Trim) = 0 Then
-                        MessageBox.Show("Permit Approval Code - Database SQL General Error.  Error has been logged.", "Save Permit Approval Code")
-                    Else
-                        MessageBox.Show(strCASCPermitCode & "  has already been added. Please use different Permit Approval Code.", "Save Permit Approval Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End If
-
+                    DCDatabase.ShowSqlError(sqlExc, "Permit Approval Code", "Save Permit Approval Code")
 
                 Catch excError As Exception
                     Throw excError
