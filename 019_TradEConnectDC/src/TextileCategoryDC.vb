@@ -444,8 +444,8 @@ Public Class TextileCategoryDC
         End Select
 
         ' Tables(0) exists only after Fill ran. After a handled database error or an unknown
-        ' database type the DataSet has no table, and this indexing throws.
-        If objDs.Tables(0).Rows.Count > 0 Then
+        ' database type the DataSet has no table, and the structure keeps its default values.
+        If objDs.Tables.Count > 0 AndAlso objDs.Tables(0).Rows.Count > 0 Then
             ' If more than one row matched, only the first is read.
             With objDs.Tables(0).Rows(0)
                 ' ToString on a DBNull value gives an empty string, so NULL text columns come
