@@ -69,6 +69,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -106,6 +107,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -130,6 +132,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             ' The configured type must equal one of the three Case values. Anything else only
@@ -167,6 +171,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -199,6 +204,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -222,6 +228,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -256,6 +264,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -286,6 +295,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -309,6 +319,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -346,6 +358,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim sqlConn As New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -376,6 +389,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sqlConn As New SQLiteConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -399,6 +413,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -408,7 +424,7 @@ Imports Business.Rules.Base
         ' its default values. Convert.ToString turns a null text column into an empty string.
         ' Convert.ToInt32 throws InvalidCastException on a null Menu_ID or Menu_Under_ID, so
         ' those two columns must be filled.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 sMenu.AccountType = Convert.ToString(.Item("Account_Type"))
                 sMenu.MenuID = Convert.ToInt32(.Item("Menu_ID"))
@@ -500,6 +516,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -552,6 +569,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -597,6 +615,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -653,6 +673,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -695,6 +716,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -728,6 +750,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -738,7 +762,7 @@ Imports Business.Rules.Base
     ''' <summary>
     ''' Always opens a SqlConnection, the SQL Server client, whatever type is configured; the
     ''' configured type only chooses the connection string. No exception is caught here, so
-    ''' failures reach the caller with the connection left to the garbage collector.
+    ''' failures reach the caller; the connection is closed either way.
     ''' </summary>
     Public Function GetMenuStructureFromMySQL() As DataSet
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
@@ -747,14 +771,17 @@ Imports Business.Rules.Base
         Dim sqlComm As New SqlCommand
         Dim sqlDA As New SqlDataAdapter(sqlComm)
         Dim ds As New DataSet
-        sqlConn.Open()
-        With sqlComm
-            .Connection = sqlConn
-            .CommandTimeout = 120
-        End With
-        sqlDA.Fill(ds)
-        sqlComm = Nothing
-        sqlConn.Close()
+        Try
+            sqlConn.Open()
+            With sqlComm
+                .Connection = sqlConn
+                .CommandTimeout = 120
+            End With
+            sqlDA.Fill(ds)
+            sqlComm = Nothing
+        Finally
+            sqlConn.Close()
+        End Try
         Return ds
     End Function
 
@@ -800,6 +827,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim sqlConn As New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -831,6 +859,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -854,13 +883,15 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             dr = ds.Tables(0).Rows(0)
             ' The mailbox counts as set up only when Mailbox_ID is longer than five
             ' characters. "ABCDE" gives False and "ABCDEF" gives True. Only the first row is
@@ -902,6 +933,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim sqlConn As New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -934,6 +966,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sqlConn As New SQLiteConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -957,6 +990,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -965,7 +1000,9 @@ Imports Business.Rules.Base
 
         ' The caption read here goes into a ByVal argument, so the caller's string is not
         ' changed.
-        If ds.Tables(0).Rows.Count > 0 Then
+        Dim Enabled As Boolean = False
+        Dim GotAccess As Boolean = False
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 If IsDBNull(.Item("Enabled")) Then
                     Enabled = False
@@ -981,10 +1018,8 @@ Imports Business.Rules.Base
             End With
         End If
 
-        ' Enabled and GotAccess are fields of this instance, not locals. When no row matches,
-        ' they keep the values left by an earlier lookup, Save or Update on the same object,
-        ' and the answer repeats that earlier state. On a fresh instance both start False, so
-        ' the answer is False.
+        ' Enabled and GotAccess are locals here that hide the instance fields. When no row
+        ' matches, both stay False, so the answer is False.
         If Not (Enabled And GotAccess) Then
             Return False
         Else                'Got access
@@ -1023,6 +1058,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim sqlConn As New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -1052,6 +1088,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sqlConn As New SQLiteConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -1074,6 +1111,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -1081,7 +1120,7 @@ Imports Business.Rules.Base
         End Select
 
         ' Same null handling as GetAccessRight: a null Enabled or Got_Access counts as False.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 If IsDBNull(.Item("Enabled")) Then
                     Enabled = False
@@ -1138,6 +1177,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim sqlConn As New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -1168,6 +1208,7 @@ Imports Business.Rules.Base
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sqlConn As New SQLiteConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
@@ -1191,6 +1232,8 @@ Imports Business.Rules.Base
                     ErrorDatabase.LogException(Excep)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Else
@@ -1199,7 +1242,8 @@ Imports Business.Rules.Base
 
         ' Only the first row for this account type and Description is read. A null Got_Access
         ' counts as no access.
-        If ds.Tables(0).Rows.Count > 0 Then
+        Dim GotAccess As Boolean = False
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 If IsDBNull(.Item("Got_Access")) Then
                     GotAccess = False
@@ -1210,8 +1254,8 @@ Imports Business.Rules.Base
             End With
         End If
 
-        ' GotAccess is the instance field, so with no matching row this returns whatever the
-        ' previous lookup on this object left in it.
+        ' GotAccess is a local here that hides the instance field, so with no matching row it
+        ' stays False and this returns False.
         If GotAccess = False Then
             Return False
         Else                'Got access
