@@ -24,8 +24,8 @@ Imports Business.Rules.Base
 
     Protected daMenu As CalnoRixDataAccess
     ''' <summary>
-    ''' These fields hold the last record passed to Save or Update and the Enabled and GotAccess
-    ''' results of the last access lookup. Nothing clears them between calls.
+    ''' These fields hold the last record passed to Save or Update. Nothing clears them between
+    ''' calls.
     ''' </summary>
     Public AccountType As String
     Public MenuID As Int32
@@ -1120,6 +1120,8 @@ Imports Business.Rules.Base
         End Select
 
         ' Same null handling as GetAccessRight: a null Enabled or Got_Access counts as False.
+        Dim Enabled As Boolean = False
+        Dim GotAccess As Boolean = False
         If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 If IsDBNull(.Item("Enabled")) Then
