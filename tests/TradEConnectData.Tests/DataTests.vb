@@ -169,6 +169,28 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub DeleteRightWithNoRowIsRefusedAfterAGrantedOne()
+        ' The in-tray explorer checks each declaration's delete right on one MenuDC in turn.
+        Dim dc As IMenu = New MenuDC
+        Dim sMenu As New structMenu
+        sMenu.AccountType = "TESTTYPE"
+        sMenu.MenuID = 9002
+        sMenu.MenuCaption = "Delete"
+        sMenu.MenuName = "mnuDelete"
+        sMenu.Description = "Delete - In Payment Permit/Update Permit"
+        sMenu.Enabled = True
+        sMenu.GotAccess = True
+        dc.Save(sMenu)
+        Try
+            Dim objMenuDC As New MenuDC
+            Assert.True(objMenuDC.GetRightForDelete("TESTTYPE", "Delete - In Payment Permit/Update Permit"))
+            Assert.False(objMenuDC.GetRightForDelete("TESTTYPE", "Delete - FEEMSG"))
+        Finally
+            UIMenu.getInstance.DeleteAll("TESTTYPE")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ErrorDatabaseWritesARow()
         Dim strMessage As String = "test failure " & Guid.NewGuid().ToString("N")
         ErrorDatabase.LogException(New InvalidOperationException(strMessage))
