@@ -89,29 +89,39 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlTransaction = cnDatabase.BeginTransaction
                     With sqlCommand
                         .Connection = cnDatabase
-                        ' This statement writes fewer columns than the other two engines. It sets
-                        ' only Description_1 to _4 and skips the CA descriptions, Other_Tax_Rate,
-                        ' release numbers and dates, ReferenceID, EffectiveDate and ExpiryDate, so
-                        ' on MySQL those keep their stored values. Placeholders use the ? prefix,
-                        ' and each needs a parameter of the same name below.
+                        ' This statement writes the same columns as the other two engines.
+                        ' Placeholders use the ? prefix, and each needs a parameter of the same
+                        ' name below.
                         .CommandText = "UPDATE TTEC_HARMONISE_SYSTEM_CODE SET HS_Code = ?HS_Code, SITC_Code = ?SITC_Code, Description_1 = ?Description_1, " & _
                             "Description_2 = ?Description_2, Description_3 = ?Description_3, Description_4 = ?Description_4, " & _
+                            "Description_5 = ?Description_5, Description_6 = ?Description_6, Description_7 = ?Description_7, " & _
+                            "Description_8 = ?Description_8, Description_9 = ?Description_9, Description_10 = ?Description_10, " & _
+                            "Description_11 = ?Description_11, " & _
                             "HS_UOM = ?HS_UOM, HS_Type = ?HS_Type, Six_Digit_AHTN_Indicator = ?Six_Digit_AHTN_Indicator, " & _
                             "Brand = ?Brand, Model = ?Model, Controlled_Indicator = ?Controlled_Indicator, " & _
-                            "Import_Indicator = ?Import_Indicator, " & _
-                            "Export_Indicator = ?Export_Indicator, " & _
-                            "Transhipment_Indicator = ?Transhipment_Indicator, Duty_Rate_Description = ?Duty_Rate_Description, " & _
+                            "Import_Indicator = ?Import_Indicator, IM_CA_Description = ?IM_CA_Description, " & _
+                            "Export_Indicator = ?Export_Indicator, EX_CA_Description = ?EX_CA_Description, " & _
+                            "Transhipment_Indicator = ?Transhipment_Indicator, TP_CA_Description = ?TP_CA_Description, Duty_Rate_Description = ?Duty_Rate_Description, " & _
                             "Duty_Rate_UOM = ?Duty_Rate_UOM, Duty_Rate_Type = ?Duty_Rate_Type, " & _
                             "Duty_Rate_1_Full = ?Duty_Rate_1_Full, Duty_Rate_2_Excise = ?Duty_Rate_2_Excise, Duty_Rate_3 = ?Duty_Rate_3, " & _
-                            "Preferential_Rate = ?Preferential_Rate, PO_Import_Indicator = ?PO_Import_Indicator, " & _
+                            "Other_Tax_Rate = ?Other_Tax_Rate, Preferential_Rate = ?Preferential_Rate, PO_Import_Indicator = ?PO_Import_Indicator, " & _
                             "PO_Export_Indicator = ?PO_Export_Indicator, PO_Both_Indicator = ?PO_Both_Indicator, " & _
-                            "PO_Description = ?PO_Description, Time_Stamp = ?Time_Stamp WHERE (Inhouse_Short_Code = ?Inhouse_Short_Code)"
+                            "PO_Description = ?PO_Description, ReleaseNumber = ?ReleaseNumber, ReleaseDate = ?ReleaseDate, PreviousReleaseNumber = ?PreviousReleaseNumber, " & _
+                            "PreviousReleaseDate = ?PreviousReleaseDate, ReferenceID = ?ReferenceID, EffectiveDate = ?EffectiveDate, ExpiryDate = ?ExpiryDate, " & _
+                            "Time_Stamp = ?Time_Stamp WHERE (Inhouse_Short_Code = ?Inhouse_Short_Code)"
                         .Parameters.Add("?HS_Code", Me.HSCode)
                         .Parameters.Add("?SITC_Code", Me.SITCCode)
                         .Parameters.Add("?Description_1", Me.Description1)
                         .Parameters.Add("?Description_2", Me.Description2)
                         .Parameters.Add("?Description_3", Me.Description3)
                         .Parameters.Add("?Description_4", Me.Description4)
+                        .Parameters.Add("?Description_5", Me.Description5)
+                        .Parameters.Add("?Description_6", Me.Description6)
+                        .Parameters.Add("?Description_7", Me.Description7)
+                        .Parameters.Add("?Description_8", Me.Description8)
+                        .Parameters.Add("?Description_9", Me.Description9)
+                        .Parameters.Add("?Description_10", Me.Description10)
+                        .Parameters.Add("?Description_11", Me.Description11)
                         .Parameters.Add("?HS_UOM", Me.HSUOM)
                         .Parameters.Add("?HS_Type", Me.HSType)
                         ' Flags are sent as the integers 1 and 0 rather than as Boolean values.
@@ -134,22 +144,26 @@ Partial Public Class HarmoniseSystemCodeDC
                         Else
                             .Parameters.Add("?Import_Indicator", 0)
                         End If
+                        .Parameters.Add("?IM_CA_Description", Me.ImportCADescription)
                         If Me.ExportIndicator = True Then
                             .Parameters.Add("?Export_Indicator", 1)
                         Else
                             .Parameters.Add("?Export_Indicator", 0)
                         End If
+                        .Parameters.Add("?EX_CA_Description", Me.ExportCADescription)
                         If Me.TranshipmentIndicator = True Then
                             .Parameters.Add("?Transhipment_Indicator", 1)
                         Else
                             .Parameters.Add("?Transhipment_Indicator", 0)
                         End If
+                        .Parameters.Add("?TP_CA_Description", Me.TranshipmentCADescription)
                         .Parameters.Add("?Duty_Rate_Description", Me.DutyRateDescription)
                         .Parameters.Add("?Duty_Rate_UOM", Me.DutyRateUOM)
                         .Parameters.Add("?Duty_Rate_Type", Me.DutyRateType)
                         .Parameters.Add("?Duty_Rate_1_Full", Me.DutyRate1Full)
                         .Parameters.Add("?Duty_Rate_2_Excise", Me.DutyRate2Excise)
                         .Parameters.Add("?Duty_Rate_3", Me.DutyRate3)
+                        .Parameters.Add("?Other_Tax_Rate", Me.OtherTaxRate)
                         .Parameters.Add("?Preferential_Rate", Me.PreferentialRate)
                         If Me.POImportIndicator = True Then
                             .Parameters.Add("?PO_Import_Indicator", 1)
@@ -167,6 +181,29 @@ Partial Public Class HarmoniseSystemCodeDC
                             .Parameters.Add("?PO_Both_Indicator", 0)
                         End If
                         .Parameters.Add("?PO_Description", Me.PODescription)
+                        .Parameters.Add("?ReleaseNumber", Me.ReleaseNumber)
+                        If Me.ReleaseDate = Date.MinValue Or Me.ReleaseDate = MinDate() Then
+                            .Parameters.Add("?ReleaseDate", MinDate)
+                        Else
+                            .Parameters.Add("?ReleaseDate", Convert.ToDateTime(Me.ReleaseDate))
+                        End If
+                        .Parameters.Add("?PreviousReleaseNumber", Me.PreviousReleaseNumber)
+                        If Me.PreviousReleaseDate = Date.MinValue Or Me.PreviousReleaseDate = MinDate() Then
+                            .Parameters.Add("?PreviousReleaseDate", MinDate)
+                        Else
+                            .Parameters.Add("?PreviousReleaseDate", Convert.ToDateTime(Me.PreviousReleaseDate))
+                        End If
+                        .Parameters.Add("?ReferenceID", Me.ReferenceID)
+                        If Me.EffectiveDate = Date.MinValue Or Me.EffectiveDate = MinDate() Then
+                            .Parameters.Add("?EffectiveDate", MinDate)
+                        Else
+                            .Parameters.Add("?EffectiveDate", Convert.ToDateTime(Me.EffectiveDate))
+                        End If
+                        If Me.ExpiryDate = Date.MinValue Or Me.ExpiryDate = MinDate() Then
+                            .Parameters.Add("?ExpiryDate", MinDate)
+                        Else
+                            .Parameters.Add("?ExpiryDate", Convert.ToDateTime(Me.ExpiryDate))
+                        End If
                         ' Date.Now is the clock of the machine running this code, not the database
                         ' server's clock.
                         .Parameters.Add("?Time_Stamp", Date.Now)
@@ -352,6 +389,9 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlCommand = Nothing
                     cnDatabase.Close()
                 Catch sqlError As SqlClient.SqlException
+                    ' The transaction is rolled back before any message is shown, so the row is
+                    ' not left locked while the dialog is open.
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
                     ' Cleared first so a message left over from an earlier call is never shown for
                     ' this error.
                     mstrErrorMessage = ""
@@ -368,10 +408,7 @@ Partial Public Class HarmoniseSystemCodeDC
                         LogNoPrompt(sqlError)
                     End If
                     ErrorDatabase.LogException(sqlError)
-                    ' Rollback runs only after the user closes the message box, so the transaction
-                    ' stays open and the updated row stays locked until then. The exception is then
-                    ' rethrown, so the caller knows nothing was saved.
-                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
+                    ' The exception is then rethrown, so the caller knows nothing was saved.
 
                     sqlCommand = Nothing
                     cnDatabase.Close()
