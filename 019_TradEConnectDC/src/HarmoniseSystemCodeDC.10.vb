@@ -453,8 +453,9 @@ Partial Public Class HarmoniseSystemCodeDC
                     adTTECCMS.Close()
 
                 Catch exc As SqlClient.SqlException
-                    ' A SqlException is shown, logged and rolled back, then rethrown so the caller
+                    ' A SqlException is rolled back, shown and logged, then rethrown so the caller
                     ' can tell the save failed.
+                    If trnTTECCMS IsNot Nothing Then trnTTECCMS.Rollback()
                     mstrErrorMessage = ""
                     ' Looks up a message for the server error number. An empty or blank result
                     ' falls back to the general text below.
@@ -472,7 +473,6 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     Call ErrorDatabase.LogException(exc)
 
-                    If trnTTECCMS IsNot Nothing Then trnTTECCMS.Rollback()
                     comTTECCMS = Nothing
                     adTTECCMS.Close()
                     Throw exc
@@ -678,9 +678,10 @@ Partial Public Class HarmoniseSystemCodeDC
                     adTTECCMS.Close()
 
                 Catch exc As SQLite.SQLiteException
-                    ' A SQLiteException is shown with its own message, logged and rolled back,
+                    ' A SQLiteException is rolled back, shown with its own message and logged,
                     ' then rethrown like the SQL Server case. Any other exception is rethrown by
                     ' the next handler.
+                    If trnTTECCMS IsNot Nothing Then trnTTECCMS.Rollback()
                     MessageBox.Show("Harmonise System Code" & " - " & exc.Message, "Update Harmonise System Code")
                     ' Administrator users get an extra event log entry. The error database log
                     ' below is written for everyone.
@@ -689,7 +690,6 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     Call ErrorDatabase.LogException(exc)
 
-                    If trnTTECCMS IsNot Nothing Then trnTTECCMS.Rollback()
                     comTTECCMS = Nothing
                     adTTECCMS.Close()
                     Throw exc

@@ -512,7 +512,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
 
                 Catch sqlex As SqlException
-                    ' The error is shown, logged and rolled back, then rethrown to the caller.
+                    ' The error is rolled back, shown and logged, then rethrown to the caller.
+                    If mssqlTrans IsNot Nothing Then mssqlTrans.Rollback()
                     mstrErrorMessage = ""
                     ' The message text is looked up by the SQL Server error number. A blank result
                     ' falls back to the generic message below.
@@ -527,11 +528,6 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
 
                     ErrorDatabase.LogException(sqlex)
-
-                    ' Rollback runs only after the message box is closed and both log calls have
-                    ' finished, so the transaction and any locks it holds stay open while the
-                    ' dialog waits for the user.
-                    If mssqlTrans IsNot Nothing Then mssqlTrans.Rollback()
 
                     mssqlCmd = Nothing
                     mssqlConn.Close()
@@ -749,18 +745,15 @@ Partial Public Class HarmoniseSystemCodeDC
 
 
                 Catch SQLiteEx As SQLite.SQLiteException
-                    ' As in the SQL Server branch, an SQLite error is shown, logged, rolled back
+                    ' As in the SQL Server branch, an SQLite error is rolled back, shown, logged
                     ' and rethrown.
+                    If SQLiteTrans IsNot Nothing Then SQLiteTrans.Rollback()
                     MessageBox.Show("Harmonise System Code - " & SQLiteEx.Message, "Update Harmonise System Code")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteEx)
                     End If
 
                     ErrorDatabase.LogException(SQLiteEx)
-
-                    ' As in the SQL Server branch, the rollback waits until the dialog has been
-                    ' dismissed.
-                    If SQLiteTrans IsNot Nothing Then SQLiteTrans.Rollback()
 
                     SQLiteCmd = Nothing
                     SQLiteConn.Close()

@@ -560,16 +560,14 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlCommand = Nothing
                     cnDatabase.Close()
                 Catch sqlError As SQLite.SQLiteException
-                    ' The driver's own message text is shown as is, and the exception is rethrown
-                    ' after the rollback.
+                    ' As in the SQL Server branch, the rollback comes before the message. The
+                    ' driver's own message text is shown as is, and the exception is rethrown.
+                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
                     MessageBox.Show("Harmonise System Code - " & sqlError.Message, "Update Harmonise System Code Only")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         LogNoPrompt(sqlError)
                     End If
                     ErrorDatabase.LogException(sqlError)
-                    ' As in the SQL Server branch, rollback waits until the message box is
-                    ' dismissed.
-                    If sqlTransaction IsNot Nothing Then sqlTransaction.Rollback()
 
                     sqlCommand = Nothing
                     cnDatabase.Close()

@@ -452,6 +452,11 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlConn.Close()
 
                 Catch sqlError As SqlException
+                    ' The rollback comes before the message, so the transaction is not left open
+                    ' while the user reads it.
+                    If trnSql IsNot Nothing Then
+                        trnSql.Rollback()
+                    End If
                     mstrErrorMessage = ""
                     ' The message is looked up by engine name and by the error number as text. For
                     ' example, Number 2627 is looked up as "2627". A blank result falls back to
@@ -468,11 +473,6 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
                     ErrorDatabase.LogException(sqlError)
 
-                    ' Rollback runs only after the message box is closed, so the transaction stays
-                    ' open while the user reads the message.
-                    If trnSql IsNot Nothing Then
-                        trnSql.Rollback()
-                    End If
                     MyCommand = Nothing
                     sqlConn.Close()
                     Throw sqlError
@@ -680,15 +680,15 @@ Partial Public Class HarmoniseSystemCodeDC
                     sqlLiteConnection.Close()
 
                 Catch sqlLiteError As SQLite.SQLiteException
+                    If trnSqlLite IsNot Nothing Then
+                        trnSqlLite.Rollback()
+                    End If
                     MessageBox.Show("Harmonise System Code - " & sqlLiteError.Message, "Update Harmonise System Code With CASC Products")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlLiteError)
                     End If
                     ErrorDatabase.LogException(sqlLiteError)
 
-                    If trnSqlLite IsNot Nothing Then
-                        trnSqlLite.Rollback()
-                    End If
                     MyCommand = Nothing
                     sqlLiteConnection.Close()
                     Throw sqlLiteError
