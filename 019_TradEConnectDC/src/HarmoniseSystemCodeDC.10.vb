@@ -90,10 +90,8 @@ Partial Public Class HarmoniseSystemCodeDC
 
                     With comTTECCMS
                         .Connection = adTTECCMS
-                        ' This statement sets fewer columns than the SQL Server and SQLite
-                        ' versions. Description_5 to Description_11, the three CA descriptions,
-                        ' Other_Tax_Rate and the release, reference, effective and expiry fields
-                        ' keep their stored values on MySQL.
+                        ' This statement sets the same columns as the SQL Server and SQLite
+                        ' versions.
                         .CommandText = "UPDATE TTEC_HARMONISE_SYSTEM_CODE " _
                             & "SET " _
                             & "HS_Code = ?HS_Code, " _
@@ -122,6 +120,12 @@ Partial Public Class HarmoniseSystemCodeDC
                             & "PO_Export_Indicator = ?PO_Export_Indicator, " _
                             & "PO_Both_Indicator = ?PO_Both_Indicator, " _
                             & "PO_Description = ?PO_Description, " _
+                            & "Description_5 = ?Description_5, Description_6 = ?Description_6, Description_7 = ?Description_7, " _
+                            & "Description_8 = ?Description_8, Description_9 = ?Description_9, Description_10 = ?Description_10, " _
+                            & "Description_11 = ?Description_11, IM_CA_Description = ?IM_CA_Description, EX_CA_Description = ?EX_CA_Description, " _
+                            & "TP_CA_Description = ?TP_CA_Description, Other_Tax_Rate = ?Other_Tax_Rate, ReleaseNumber = ?ReleaseNumber, " _
+                            & "ReleaseDate = ?ReleaseDate, PreviousReleaseNumber = ?PreviousReleaseNumber, PreviousReleaseDate = ?PreviousReleaseDate, " _
+                            & "ReferenceID = ?ReferenceID, EffectiveDate = ?EffectiveDate, ExpiryDate = ?ExpiryDate, " _
                             & "Time_Stamp = ?Time_Stamp " _
                             & "WHERE (Inhouse_Short_Code = ?Inhouse_Short_Code)"
 
@@ -191,6 +195,24 @@ Partial Public Class HarmoniseSystemCodeDC
                             .Parameters.Add("?PO_Both_Indicator", 0)
                         End If
                         .Parameters.Add("?PO_Description", PODescription)
+                        .Parameters.Add("?Description_5", Description5)
+                        .Parameters.Add("?Description_6", Description6)
+                        .Parameters.Add("?Description_7", Description7)
+                        .Parameters.Add("?Description_8", Description8)
+                        .Parameters.Add("?Description_9", Description9)
+                        .Parameters.Add("?Description_10", Description10)
+                        .Parameters.Add("?Description_11", Description11)
+                        .Parameters.Add("?IM_CA_Description", ImportCADescription)
+                        .Parameters.Add("?EX_CA_Description", ExportCADescription)
+                        .Parameters.Add("?TP_CA_Description", TranshipmentCADescription)
+                        .Parameters.Add("?Other_Tax_Rate", OtherTaxRate)
+                        .Parameters.Add("?ReleaseNumber", ReleaseNumber)
+                        .Parameters.Add("?PreviousReleaseNumber", PreviousReleaseNumber)
+                        .Parameters.Add("?ReferenceID", ReferenceID)
+                        If ReleaseDate = Nothing Or ReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add("?ReleaseDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?ReleaseDate", ReleaseDate)
+                        If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add("?PreviousReleaseDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?PreviousReleaseDate", PreviousReleaseDate)
+                        If EffectiveDate = Nothing Or EffectiveDate = CalnoRixConstant.MinDate Then .Parameters.Add("?EffectiveDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?EffectiveDate", EffectiveDate)
+                        If ExpiryDate = Nothing Or ExpiryDate = CalnoRixConstant.MinDate Then .Parameters.Add("?ExpiryDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?ExpiryDate", ExpiryDate)
                         ' Time_Stamp always gets the local clock time of this call. The TimeStamp
                         ' field copied from the structure is not written.
                         .Parameters.Add("?Time_Stamp", Date.Now)

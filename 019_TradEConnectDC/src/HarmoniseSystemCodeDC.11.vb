@@ -107,10 +107,8 @@ Partial Public Class HarmoniseSystemCodeDC
                     With mscmd
                         .Connection = mscnn
 
-                        ' This statement sets only Description_1 to Description_4. It leaves out
-                        ' the CA descriptions, Other_Tax_Rate and the release, reference,
-                        ' effective and expiry columns, so on MySQL those columns keep their
-                        ' stored values even though the properties are assigned above.
+                        ' This statement sets the same columns as the SQL Server and SQLite
+                        ' branches.
                         .CommandText = "UPDATE TTEC_HARMONISE_SYSTEM_CODE" & _
                                         " SET" & _
                                         " HS_Code = ?HS_Code," & _
@@ -139,6 +137,12 @@ Partial Public Class HarmoniseSystemCodeDC
                                         " PO_Export_Indicator = ?PO_Export_Indicator," & _
                                         " PO_Both_Indicator = ?PO_Both_Indicator," & _
                                         " PO_Description = ?PO_Description," & _
+                                        " Description_5 = ?Description_5, Description_6 = ?Description_6, Description_7 = ?Description_7," & _
+                                        " Description_8 = ?Description_8, Description_9 = ?Description_9, Description_10 = ?Description_10," & _
+                                        " Description_11 = ?Description_11, IM_CA_Description = ?IM_CA_Description, EX_CA_Description = ?EX_CA_Description," & _
+                                        " TP_CA_Description = ?TP_CA_Description, Other_Tax_Rate = ?Other_Tax_Rate, ReleaseNumber = ?ReleaseNumber," & _
+                                        " ReleaseDate = ?ReleaseDate, PreviousReleaseNumber = ?PreviousReleaseNumber, PreviousReleaseDate = ?PreviousReleaseDate," & _
+                                        " ReferenceID = ?ReferenceID, EffectiveDate = ?EffectiveDate, ExpiryDate = ?ExpiryDate," & _
                                         " Time_Stamp = ?Time_Stamp" & _
                                         " WHERE (Inhouse_Short_Code = ?Inhouse_Short_Code)"
 
@@ -214,6 +218,24 @@ Partial Public Class HarmoniseSystemCodeDC
                         End If
 
                         .Parameters.Add("?PO_Description", PODescription)
+                        .Parameters.Add("?Description_5", Description5)
+                        .Parameters.Add("?Description_6", Description6)
+                        .Parameters.Add("?Description_7", Description7)
+                        .Parameters.Add("?Description_8", Description8)
+                        .Parameters.Add("?Description_9", Description9)
+                        .Parameters.Add("?Description_10", Description10)
+                        .Parameters.Add("?Description_11", Description11)
+                        .Parameters.Add("?IM_CA_Description", ImportCADescription)
+                        .Parameters.Add("?EX_CA_Description", ExportCADescription)
+                        .Parameters.Add("?TP_CA_Description", TranshipmentCADescription)
+                        .Parameters.Add("?Other_Tax_Rate", OtherTaxRate)
+                        .Parameters.Add("?ReleaseNumber", ReleaseNumber)
+                        .Parameters.Add("?PreviousReleaseNumber", PreviousReleaseNumber)
+                        .Parameters.Add("?ReferenceID", ReferenceID)
+                        If ReleaseDate = Nothing Or ReleaseDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?ReleaseDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?ReleaseDate", ReleaseDate)
+                        If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?PreviousReleaseDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?PreviousReleaseDate", PreviousReleaseDate)
+                        If EffectiveDate = Nothing Or EffectiveDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?EffectiveDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?EffectiveDate", EffectiveDate)
+                        If ExpiryDate = Nothing Or ExpiryDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?ExpiryDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?ExpiryDate", ExpiryDate)
                         .Parameters.Add("?Time_Stamp", Date.Now)
                         ' The row is matched by the strInhouseShortCode argument, not by
                         ' sHarmoniseSystemCode.InhouseShortCode. If the two differ, the argument

@@ -88,9 +88,7 @@ Partial Public Class HarmoniseSystemCodeDC
 
         LicenseLinkHS = sHarmoniseSystemCode.LicenseLinkHS
 
-        ' The MySQL insert has a shorter column list than the other two branches. Description_5 to
-        ' Description_11, the three CA descriptions, Other_Tax_Rate and the release, reference,
-        ' effective and expiry fields are not written here.
+        ' The MySQL insert writes the same columns as the other two branches.
         If strDatabaseType = "MySQL" Then
             'Mysql Connection
             Dim strConnString As String
@@ -120,7 +118,10 @@ Partial Public Class HarmoniseSystemCodeDC
                                 "Duty_Rate_Description, Duty_Rate_UOM, Duty_Rate_Type, " & _
                                 "Duty_Rate_1_Full, Duty_Rate_2_Excise, Duty_Rate_3, Preferential_Rate, " & _
                                 "PO_Import_Indicator, PO_Export_Indicator, PO_Both_Indicator, " & _
-                                "PO_Description, Time_Stamp)" & _
+                                "PO_Description, Time_Stamp, Description_5, Description_6, Description_7, Description_8, " & _
+                                "Description_9, Description_10, Description_11, IM_CA_Description, EX_CA_Description, TP_CA_Description, " & _
+                                "Other_Tax_Rate, ReleaseNumber, ReleaseDate, PreviousReleaseNumber, PreviousReleaseDate, ReferenceID, " & _
+                                "EffectiveDate, ExpiryDate)" & _
                                 " VALUES " & _
                                 "( ?Inhouse_Short_Code, ?HS_Code, ?SITC_Code, ?Description_1, ?Description_2, " & _
                                 "?Description_3, ?Description_4, " & _
@@ -129,7 +130,10 @@ Partial Public Class HarmoniseSystemCodeDC
                                 "?Duty_Rate_Description, ?Duty_Rate_UOM, ?Duty_Rate_Type, ?Duty_Rate_1_Full, " & _
                                 "?Duty_Rate_2_Excise, ?Duty_Rate_3, ?Preferential_Rate,  " & _
                                 "?PO_Import_Indicator, ?PO_Export_Indicator, ?PO_Both_Indicator, " & _
-                                " ?PO_Description, ?Time_Stamp)"
+                                " ?PO_Description, ?Time_Stamp, ?Description_5, ?Description_6, ?Description_7, ?Description_8, " & _
+                                "?Description_9, ?Description_10, ?Description_11, ?IM_CA_Description, ?EX_CA_Description, ?TP_CA_Description, " & _
+                                "?Other_Tax_Rate, ?ReleaseNumber, ?ReleaseDate, ?PreviousReleaseNumber, ?PreviousReleaseDate, ?ReferenceID, " & _
+                                "?EffectiveDate, ?ExpiryDate)"
 
                     ' The ByRef copy is bound here. It holds the same value as InhouseShortCode,
                     ' so the header row and the link rows carry one key.
@@ -203,6 +207,24 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
 
                     .Parameters.Add("?PO_Description", PODescription)
+                    .Parameters.Add("?Description_5", Description5)
+                    .Parameters.Add("?Description_6", Description6)
+                    .Parameters.Add("?Description_7", Description7)
+                    .Parameters.Add("?Description_8", Description8)
+                    .Parameters.Add("?Description_9", Description9)
+                    .Parameters.Add("?Description_10", Description10)
+                    .Parameters.Add("?Description_11", Description11)
+                    .Parameters.Add("?IM_CA_Description", ImportCADescription)
+                    .Parameters.Add("?EX_CA_Description", ExportCADescription)
+                    .Parameters.Add("?TP_CA_Description", TranshipmentCADescription)
+                    .Parameters.Add("?Other_Tax_Rate", OtherTaxRate)
+                    .Parameters.Add("?ReleaseNumber", ReleaseNumber)
+                    .Parameters.Add("?PreviousReleaseNumber", PreviousReleaseNumber)
+                    .Parameters.Add("?ReferenceID", ReferenceID)
+                    If ReleaseDate = Nothing Or ReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add("?ReleaseDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?ReleaseDate", ReleaseDate)
+                    If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add("?PreviousReleaseDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?PreviousReleaseDate", PreviousReleaseDate)
+                    If EffectiveDate = Nothing Or EffectiveDate = CalnoRixConstant.MinDate Then .Parameters.Add("?EffectiveDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?EffectiveDate", EffectiveDate)
+                    If ExpiryDate = Nothing Or ExpiryDate = CalnoRixConstant.MinDate Then .Parameters.Add("?ExpiryDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?ExpiryDate", ExpiryDate)
                     ' The stored time is taken at save time on the client machine, not from the
                     ' record.
                     .Parameters.Add("?Time_Stamp", DateTime.Now)

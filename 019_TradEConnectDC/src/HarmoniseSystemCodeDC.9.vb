@@ -90,10 +90,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     trnMySql = mySqlConn.BeginTransaction
                     With MyCommand
                         .Connection = mySqlConn
-                        ' This statement writes fewer columns than the other two engines.
-                        ' Description_5 to Description_11, the three CA descriptions,
-                        ' Other_Tax_Rate and the release, reference, effective and expiry columns
-                        ' are not in it, so on MySQL they keep their stored values.
+                        ' This statement writes the same columns as the other two engines.
                         .CommandText = "UPDATE TTEC_HARMONISE_SYSTEM_CODE " & _
                                     "SET HS_Code = ?HS_Code, " & _
                                     "SITC_Code = ?SITC_Code, " & _
@@ -121,6 +118,12 @@ Partial Public Class HarmoniseSystemCodeDC
                                     "PO_Export_Indicator = ?PO_Export_Indicator, " & _
                                     "PO_Both_Indicator = ?PO_Both_Indicator, " & _
                                     "PO_Description = ?PO_Description, " & _
+                                    "Description_5 = ?Description_5, Description_6 = ?Description_6, Description_7 = ?Description_7, " & _
+                                    "Description_8 = ?Description_8, Description_9 = ?Description_9, Description_10 = ?Description_10, " & _
+                                    "Description_11 = ?Description_11, IM_CA_Description = ?IM_CA_Description, EX_CA_Description = ?EX_CA_Description, " & _
+                                    "TP_CA_Description = ?TP_CA_Description, Other_Tax_Rate = ?Other_Tax_Rate, ReleaseNumber = ?ReleaseNumber, " & _
+                                    "ReleaseDate = ?ReleaseDate, PreviousReleaseNumber = ?PreviousReleaseNumber, PreviousReleaseDate = ?PreviousReleaseDate, " & _
+                                    "ReferenceID = ?ReferenceID, EffectiveDate = ?EffectiveDate, ExpiryDate = ?ExpiryDate, " & _
                                     "Time_Stamp = ?Time_Stamp " & _
                                     "WHERE (Inhouse_Short_Code = ?Inhouse_Short_Code)"
 
@@ -187,6 +190,24 @@ Partial Public Class HarmoniseSystemCodeDC
                             .Parameters.Add(New MySqlParameter("?PO_Both_Indicator", 0))
                         End If
                         .Parameters.Add(New MySqlParameter("?PO_Description", PODescription))
+                        .Parameters.Add(New MySqlParameter("?Description_5", Description5))
+                        .Parameters.Add(New MySqlParameter("?Description_6", Description6))
+                        .Parameters.Add(New MySqlParameter("?Description_7", Description7))
+                        .Parameters.Add(New MySqlParameter("?Description_8", Description8))
+                        .Parameters.Add(New MySqlParameter("?Description_9", Description9))
+                        .Parameters.Add(New MySqlParameter("?Description_10", Description10))
+                        .Parameters.Add(New MySqlParameter("?Description_11", Description11))
+                        .Parameters.Add(New MySqlParameter("?IM_CA_Description", ImportCADescription))
+                        .Parameters.Add(New MySqlParameter("?EX_CA_Description", ExportCADescription))
+                        .Parameters.Add(New MySqlParameter("?TP_CA_Description", TranshipmentCADescription))
+                        .Parameters.Add(New MySqlParameter("?Other_Tax_Rate", OtherTaxRate))
+                        .Parameters.Add(New MySqlParameter("?ReleaseNumber", ReleaseNumber))
+                        .Parameters.Add(New MySqlParameter("?PreviousReleaseNumber", PreviousReleaseNumber))
+                        .Parameters.Add(New MySqlParameter("?ReferenceID", ReferenceID))
+                        If ReleaseDate = Nothing Or ReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add(New MySqlParameter("?ReleaseDate", CalnoRixConstant.MinDate)) Else .Parameters.Add(New MySqlParameter("?ReleaseDate", ReleaseDate))
+                        If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add(New MySqlParameter("?PreviousReleaseDate", CalnoRixConstant.MinDate)) Else .Parameters.Add(New MySqlParameter("?PreviousReleaseDate", PreviousReleaseDate))
+                        If EffectiveDate = Nothing Or EffectiveDate = CalnoRixConstant.MinDate Then .Parameters.Add(New MySqlParameter("?EffectiveDate", CalnoRixConstant.MinDate)) Else .Parameters.Add(New MySqlParameter("?EffectiveDate", EffectiveDate))
+                        If ExpiryDate = Nothing Or ExpiryDate = CalnoRixConstant.MinDate Then .Parameters.Add(New MySqlParameter("?ExpiryDate", CalnoRixConstant.MinDate)) Else .Parameters.Add(New MySqlParameter("?ExpiryDate", ExpiryDate))
                         ' The stored Time_Stamp is the clock of the process at save time, not the
                         ' TimeStamp passed in.
                         .Parameters.Add(New MySqlParameter("?Time_Stamp", Date.Now))
