@@ -721,10 +721,11 @@ Partial Public Class HarmoniseSystemCodeDC
                 cmd = Nothing
                 conn.Close()
 
-            Catch ex As SQLiteException
+            Catch ex As SQLiteException When ex.ResultCode = SQLiteErrorCode.Constraint
 
-                ' Shown as a duplicate code or with its own message, and logged. It is not
-                ' rethrown, so the caller sees a normal return after rollback.
+                ' A constraint failure (the code is already there) is shown as a duplicate code
+                ' and logged. It is not rethrown, so the caller sees a normal return after
+                ' rollback. Any other SQLite error goes to the next handler and is passed on.
                 DCDatabase.ShowSQLiteSaveError(ex, strInhouseShortCode + "  has already been added. Please use different Harmonise System Code.", _
                                                "Harmonise System Code", "Save Harmonise System Code")
 
