@@ -66,6 +66,37 @@ Public Class SetupTests
         Assert.Equal(0L, Field("SELECT COUNT(*) FROM ttec_recipient_mailbox WHERE Module_Name IS NULL"))
     End Sub
 
+    ''' <summary>
+    ''' A range type the company holds already: the database refuses the line, and the screen says so,
+    ''' once, instead of closing as if the line were stored.
+    ''' </summary>
+    <Fact>
+    Public Sub ShowsASequenceRangeTheDatabaseRefuses()
+        Field("DELETE FROM ttec_sequence_number WHERE Company_CR_Number = 'CR-SEQ2'")
+        Using frm As New SequenceNumber.frmSequenceNumber("CR-SEQ2")
+            WithDialogs(Sub() frm.ShowDialog(), Sub(f) AddLine(f, "dgvSequenceNumber", "bnSequenceNumber", "Sequence_Range_Type", "GEN", "Permit_Start_Sequence", 1, "Permit_End_Sequence", 99))
+        End Using
+        Dim lstMessages As List(Of String) = Nothing
+        Using frm As New SequenceNumber.frmSequenceNumber("CR-SEQ2")
+            lstMessages = WithDialogs(Sub() frm.ShowDialog(),
+                                      Sub(f)
+                                          Dim bn As BindingNavigator = CType(f.Controls.Find("bnSequenceNumber", True)(0), BindingNavigator)
+                                          bn.AddNewItem.PerformClick()
+                                          bn.MoveLastItem.PerformClick()
+                                          With CType(bn.BindingSource.Current, DataRowView)
+                                              .Item("Sequence_Range_Type") = "GEN"
+                                              .Item("Permit_Start_Sequence") = 500
+                                              .Item("Permit_End_Sequence") = 599
+                                          End With
+                                          Press(f, "btnOK")
+                                          f.Close()
+                                      End Sub)
+        End Using
+        ' Only the screen's own box (no caption), not a general error box of the data layer first.
+        Assert.Equal({""}, lstMessages)
+        Assert.Equal(99L, Field("SELECT Permit_End_Sequence FROM ttec_sequence_number WHERE Company_CR_Number = 'CR-SEQ2'"))
+    End Sub
+
     Private Shared Sub AddLine(ByVal frm As Form, ByVal strGrid As String, ByVal strNavigator As String, ByVal ParamArray aobjNamesAndValues() As Object)
         Dim dgv As DataGridView = CType(frm.Controls.Find(strGrid, True)(0), DataGridView)
         Dim bn As BindingNavigator = CType(frm.Controls.Find(strNavigator, True)(0), BindingNavigator)
