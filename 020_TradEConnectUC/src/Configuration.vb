@@ -24,8 +24,8 @@ Public Class Configuration
     ''' </summary>
     Private msConfiguration As structConfiguration
     ''' <summary>
-    ''' String fields start as "" rather than Nothing, so the .Trim calls in the setters have a
-    ''' string to work on in a fresh object.
+    ''' String fields start as "" rather than Nothing. The setters compare through Trim(), which
+    ''' reads Nothing as "", so a field that a load left as Nothing can still be set.
     ''' </summary>
     Private mstrCompanyCRNumber As String = ""
     Private mstrCompanyName1 As String = ""
@@ -155,7 +155,7 @@ Public Class Configuration
             Return mstrCompanyAddress2
         End Get
         Set(ByVal Value As String)
-            If mstrCompanyAddress2.Trim <> Value Then
+            If Trim(mstrCompanyAddress2) <> Value Then
                 mstrCompanyAddress2 = Value
                 If Not Loading Then
                     Validate("CompanyAddress2")
@@ -171,7 +171,7 @@ Public Class Configuration
             Return mstrCompanyAddress3
         End Get
         Set(ByVal Value As String)
-            If mstrCompanyAddress3.Trim <> Value Then
+            If Trim(mstrCompanyAddress3) <> Value Then
                 mstrCompanyAddress3 = Value
                 If Not Loading Then
                     Validate("CompanyAddress3")
@@ -187,7 +187,7 @@ Public Class Configuration
             Return mstrCompanyTelephoneNumber
         End Get
         Set(ByVal Value As String)
-            If mstrCompanyTelephoneNumber.Trim <> Value Then
+            If Trim(mstrCompanyTelephoneNumber) <> Value Then
                 mstrCompanyTelephoneNumber = Value
                 If Not Loading Then
                     Validate("CompanyTelephoneNumber")
@@ -203,7 +203,7 @@ Public Class Configuration
             Return mstrCompanyFaxNumber
         End Get
         Set(ByVal Value As String)
-            If mstrCompanyFaxNumber.Trim <> Value Then
+            If Trim(mstrCompanyFaxNumber) <> Value Then
                 mstrCompanyFaxNumber = Value
                 If Not Loading Then
                     Validate("CompanyFaxNumber")
@@ -218,7 +218,7 @@ Public Class Configuration
             Return mstrCompanyGSTRegistrationNumber
         End Get
         Set(ByVal Value As String)
-            If mstrCompanyGSTRegistrationNumber.Trim <> Value Then
+            If Trim(mstrCompanyGSTRegistrationNumber) <> Value Then
                 mstrCompanyGSTRegistrationNumber = Value
                 If Not Loading Then
                     Validate("CompanyGSTRegistrationNumber")
@@ -329,7 +329,7 @@ Public Class Configuration
             Return mstrSystemDirectory
         End Get
         Set(ByVal Value As String)
-            If mstrSystemDirectory.Trim <> Value Then
+            If Trim(mstrSystemDirectory) <> Value Then
                 mstrSystemDirectory = Value
                 If Not Loading Then
                     Validate("SystemDirectory")
@@ -345,7 +345,7 @@ Public Class Configuration
             Return mstrDatabaseDirectory
         End Get
         Set(ByVal Value As String)
-            If mstrDatabaseDirectory.Trim <> Value Then
+            If Trim(mstrDatabaseDirectory) <> Value Then
                 mstrDatabaseDirectory = Value
                 If Not Loading Then
                     Validate("DatabaseDirectory")
@@ -361,7 +361,7 @@ Public Class Configuration
             Return mstrCommunicationDirectory
         End Get
         Set(ByVal Value As String)
-            If mstrCommunicationDirectory.Trim <> Value Then
+            If Trim(mstrCommunicationDirectory) <> Value Then
                 mstrCommunicationDirectory = Value
                 If Not Loading Then
                     Validate("CommunicationDirectory")
@@ -377,7 +377,7 @@ Public Class Configuration
             Return mstrThirdPartySoftware1
         End Get
         Set(ByVal Value As String)
-            If mstrThirdPartySoftware1.Trim <> Value Then
+            If Trim(mstrThirdPartySoftware1) <> Value Then
                 mstrThirdPartySoftware1 = Value
                 If Not Loading Then
                     Validate("ThirdPartySoftware1")
@@ -393,7 +393,7 @@ Public Class Configuration
             Return mstrThirdPartySoftware1Directory
         End Get
         Set(ByVal Value As String)
-            If mstrThirdPartySoftware1Directory.Trim <> Value Then
+            If Trim(mstrThirdPartySoftware1Directory) <> Value Then
                 mstrThirdPartySoftware1Directory = Value
                 If Not Loading Then
                     Validate("ThirdPartySoftware1Directory")
@@ -409,7 +409,7 @@ Public Class Configuration
             Return mstrThirdPartySoftware2
         End Get
         Set(ByVal Value As String)
-            If mstrThirdPartySoftware2.Trim <> Value Then
+            If Trim(mstrThirdPartySoftware2) <> Value Then
                 mstrThirdPartySoftware2 = Value
                 If Not Loading Then
                     Validate("ThirdPartySoftware2")
@@ -425,7 +425,7 @@ Public Class Configuration
             Return mstrThirdPartySoftware2Directory
         End Get
         Set(ByVal Value As String)
-            If mstrThirdPartySoftware2Directory.Trim <> Value Then
+            If Trim(mstrThirdPartySoftware2Directory) <> Value Then
                 mstrThirdPartySoftware2Directory = Value
                 If Not Loading Then
                     Validate("ThirdPartySoftware2Directory")
@@ -441,7 +441,7 @@ Public Class Configuration
             Return mstrThirdPartySoftware3
         End Get
         Set(ByVal Value As String)
-            If mstrThirdPartySoftware3.Trim <> Value Then
+            If Trim(mstrThirdPartySoftware3) <> Value Then
                 mstrThirdPartySoftware3 = Value
                 If Not Loading Then
                     Validate("ThirdPartySoftware3")
@@ -457,7 +457,7 @@ Public Class Configuration
             Return mstrThirdPartySoftware3Directory
         End Get
         Set(ByVal Value As String)
-            If mstrThirdPartySoftware3Directory.Trim <> Value Then
+            If Trim(mstrThirdPartySoftware3Directory) <> Value Then
                 mstrThirdPartySoftware3Directory = Value
                 If Not Loading Then
                     Validate("ThirdPartySoftware3Directory")
@@ -473,7 +473,7 @@ Public Class Configuration
             Return mstrContactPersonTitle
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonTitle.Trim <> Value Then
+            If Trim(mstrContactPersonTitle) <> Value Then
                 mstrContactPersonTitle = Value
                 If Not Loading Then
                     Validate("ContactPersonTitle")
@@ -489,7 +489,7 @@ Public Class Configuration
             Return mstrContactPersonName
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonName.Trim <> Value Then
+            If Trim(mstrContactPersonName) <> Value Then
                 mstrContactPersonName = Value
                 If Not Loading Then
                     Validate("ContactPersonName")
@@ -505,7 +505,7 @@ Public Class Configuration
             Return mstrContactPersonNationality
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonNationality.Trim <> Value Then
+            If Trim(mstrContactPersonNationality) <> Value Then
                 mstrContactPersonNationality = Value
                 If Not Loading Then
                     Validate("ContactPersonNationality")
@@ -522,7 +522,7 @@ Public Class Configuration
             Return mstrContactPersonICNumber
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonICNumber.Trim <> Value Then
+            If Trim(mstrContactPersonICNumber) <> Value Then
                 mstrContactPersonICNumber = Value
                 If Not Loading Then
                     Validate("ContactPersonICNumber")
@@ -538,7 +538,7 @@ Public Class Configuration
             Return mstrContactPersonTelephoneNumber
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonTelephoneNumber.Trim <> Value Then
+            If Trim(mstrContactPersonTelephoneNumber) <> Value Then
                 mstrContactPersonTelephoneNumber = Value
                 If Not Loading Then
                     Validate("ContactPersonTelephoneNumber")
@@ -554,7 +554,7 @@ Public Class Configuration
             Return mstrContactPersonHandphoneNumber
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonHandphoneNumber.Trim <> Value Then
+            If Trim(mstrContactPersonHandphoneNumber) <> Value Then
                 mstrContactPersonHandphoneNumber = Value
                 If Not Loading Then
                     Validate("ContactPersonHandphoneNumber")
@@ -570,7 +570,7 @@ Public Class Configuration
             Return mstrContactPersonFaxNumber
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonFaxNumber.Trim <> Value Then
+            If Trim(mstrContactPersonFaxNumber) <> Value Then
                 mstrContactPersonFaxNumber = Value
                 If Not Loading Then
                     Validate("ContactPersonFaxNumber")
@@ -586,7 +586,7 @@ Public Class Configuration
             Return mstrContactPersonMailbox
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonMailbox.Trim <> Value Then
+            If Trim(mstrContactPersonMailbox) <> Value Then
                 mstrContactPersonMailbox = Value
                 If Not Loading Then
                     Validate("ContactPersonMailbox")
@@ -602,7 +602,7 @@ Public Class Configuration
             Return mstrContactPersonEmail
         End Get
         Set(ByVal Value As String)
-            If mstrContactPersonEmail.Trim <> Value Then
+            If Trim(mstrContactPersonEmail) <> Value Then
                 mstrContactPersonEmail = Value
                 If Not Loading Then
                     Validate("ContactPersonEmail")
