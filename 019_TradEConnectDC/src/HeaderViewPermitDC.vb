@@ -91,6 +91,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -302,6 +304,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -379,6 +383,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -478,6 +484,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -547,6 +555,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -599,6 +609,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -642,6 +654,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -676,6 +690,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -725,6 +741,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -769,6 +787,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -803,6 +823,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -848,6 +870,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
 
@@ -888,6 +912,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -920,6 +946,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -980,6 +1008,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -1032,6 +1062,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -1075,6 +1107,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1131,6 +1165,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
 
@@ -1183,6 +1219,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -1228,6 +1266,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1270,6 +1310,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -1308,6 +1350,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -1338,6 +1382,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
