@@ -272,6 +272,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -343,6 +345,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -387,6 +391,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -424,6 +430,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -454,6 +462,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -501,6 +511,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -543,6 +555,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -576,6 +590,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -706,6 +722,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -738,6 +756,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -846,6 +866,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -884,6 +906,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -917,6 +941,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
