@@ -600,7 +600,7 @@ Public Class InternationalPortDC
         End Select
         ' Only the first returned row is used. With no matching row, the record is returned as
         ' created by New, with none of the fields below assigned.
-        If dsInternationalPort.Tables(0).Rows.Count > 0 Then
+        If dsInternationalPort.Tables.Count > 0 AndAlso dsInternationalPort.Tables(0).Rows.Count > 0 Then
             rowInternationalPort = dsInternationalPort.Tables(0).Rows(0)
             ' Convert.ToString turns DBNull into an empty string, so a NULL text column comes
             ' back as "" rather than Nothing. Port code, name and description are trimmed. The
@@ -765,7 +765,7 @@ Public Class InternationalPortDC
         End Select
         ' Same column mapping as LoadRecord, with OperationCode added. An empty staging lookup
         ' returns the record as created by New.
-        If dsInternationalPort.Tables(0).Rows.Count > 0 Then
+        If dsInternationalPort.Tables.Count > 0 AndAlso dsInternationalPort.Tables(0).Rows.Count > 0 Then
             rowInternationalPort = dsInternationalPort.Tables(0).Rows(0)
             sInternationalPort.PortCode = Convert.ToString(rowInternationalPort.Item("Port_Code")).Trim
             sInternationalPort.PortName = Convert.ToString(rowInternationalPort.Item("Port_Name")).Trim
