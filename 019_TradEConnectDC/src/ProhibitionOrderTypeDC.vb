@@ -101,6 +101,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -194,6 +198,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             ' An unrecognised database type runs no command and only shows a message. Delete, Save
@@ -252,6 +260,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -301,6 +313,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -337,6 +353,10 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -398,6 +418,10 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -488,6 +512,10 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -696,6 +724,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case Else
@@ -763,6 +795,10 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -863,6 +899,10 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
