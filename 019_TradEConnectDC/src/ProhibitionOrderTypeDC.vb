@@ -192,6 +192,7 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
