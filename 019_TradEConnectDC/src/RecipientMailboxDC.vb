@@ -112,6 +112,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -201,6 +203,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             ' An unrecognised database type performs no database work. The method carries on
@@ -258,6 +262,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -340,6 +346,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -393,6 +401,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -551,6 +561,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -591,6 +603,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -625,6 +639,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -690,6 +706,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -778,6 +796,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -840,6 +860,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -886,6 +908,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -926,6 +950,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
