@@ -103,6 +103,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -175,6 +177,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 ' An unrecognised database type shows this message and returns the empty DataSet
@@ -215,6 +219,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -251,6 +257,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -280,6 +288,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -606,6 +616,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -644,6 +656,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -672,6 +686,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
         End Select
 
@@ -771,6 +787,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -807,6 +825,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -834,6 +854,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 ' An unknown database type returns an empty DataSet after the message.
@@ -996,6 +1018,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1246,6 +1270,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1383,6 +1409,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1486,6 +1514,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1583,6 +1613,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
