@@ -611,7 +611,7 @@ Public Class UENPartyTraderDC
 
         ' Only the first returned row is mapped. With no match, the caller receives the struct as
         ' it was created, with none of its members set here.
-        If oDs.Tables(0).Rows.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             Dim oRow As DataRow = oDs.Tables(0).Rows(0)
 
             ' Convert.ToString turns a DBNull column into an empty string. Null text columns
@@ -1055,7 +1055,7 @@ Public Class UENPartyTraderDC
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        If oDs.Tables(0).Rows.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             Dim oRow As DataRow = oDs.Tables(0).Rows(0)
 
             oStruct.InhouseShortCode = Convert.ToString(oRow.Item("Inhouse_Short_Code"))
@@ -1650,7 +1650,7 @@ Public Class UENPartyTraderDC
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        If oDs.Tables(0).Rows.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             Dim oRow As DataRow = oDs.Tables(0).Rows(0)
 
             oStruct.InhouseShortCode = Convert.ToString(oRow.Item("Inhouse_Short_Code"))
