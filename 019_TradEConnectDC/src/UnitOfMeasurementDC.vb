@@ -94,6 +94,8 @@ Public TimeStamp As DateTime
                 Catch exp As Exception
                     Throw exp
 
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -164,6 +166,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             ' For an unknown database type nothing is deleted and no exception is thrown; only
             ' the message box appears.
@@ -205,6 +209,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -238,6 +244,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -262,6 +270,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -301,6 +311,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -333,6 +345,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -359,6 +373,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -397,6 +413,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -430,6 +448,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -457,6 +477,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -497,6 +519,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -528,6 +552,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -553,6 +579,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -623,6 +651,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -680,6 +710,8 @@ Public TimeStamp As DateTime
                     DCDatabase.ShowSQLiteSaveError(sqlExp, strUOMCode & "  has already been added. Please use different Unit of Measurement Code.", "Unit of Measurement Code", "Save Unit of Measurement Code")
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -723,6 +755,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -757,6 +791,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -783,6 +819,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
