@@ -91,6 +91,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -148,6 +150,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -179,6 +183,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 ' Any database type other than the three matched strings shows this prompt.
@@ -298,6 +304,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -375,6 +383,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -474,6 +484,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -543,6 +555,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -595,6 +609,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -638,6 +654,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -672,6 +690,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -721,6 +741,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -765,6 +787,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -799,6 +823,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -844,6 +870,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
 
@@ -884,6 +912,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -916,6 +946,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -976,6 +1008,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -1028,6 +1062,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -1071,6 +1107,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1127,6 +1165,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
 
@@ -1179,6 +1219,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -1224,6 +1266,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1236,7 +1280,7 @@ Public Class HeaderViewPermitDC
 
 
     ''' <summary>
-    ''' Runs the query over all permits and maps only the first returned row into the struct.
+    ''' Runs the query for the given permit number and maps only the first returned row into the struct.
     ''' When no row comes back, the struct keeps its default field values.
     ''' </summary>
     Public Function LoadRecord(ByVal strPermitNumber As String) As structHeaderViewPermit Implements IHeaderViewPermit.LoadRecord
@@ -1255,7 +1299,8 @@ Public Class HeaderViewPermitDC
                     mysqlConn.Open()
                     With mysqlCmd
                         .Connection = mysqlConn
-                        .CommandText = "SELECT Permit_Number + ' | ' + Job_Number FROM TTEC_TED_PERMIT ORDER BY Permit_Number ASC"
+                        .CommandText = "SELECT Permit_Number,Job_Number FROM TTEC_TED_PERMIT WHERE Permit_Number = @Permit_Number ORDER BY Permit_Number ASC"
+                        .Parameters.AddWithValue("@Permit_Number", strPermitNumber)
                     End With
 
                     mysqlAdapter.Fill(objds)
@@ -1265,6 +1310,8 @@ Public Class HeaderViewPermitDC
                     Throw mysqlExcept
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mysqlConn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -1281,7 +1328,8 @@ Public Class HeaderViewPermitDC
                         ' 120 seconds, as in the other list queries. A timeout surfaces as a
                         ' SqlException, which is shown and logged below.
                         .CommandTimeout = 120
-                        .CommandText = "SELECT Permit_Number + ' | ' + Job_Number FROM TTEC_TED_PERMIT WITH(NOLOCK) ORDER BY Permit_Number ASC"
+                        .CommandText = "SELECT Permit_Number,Job_Number FROM TTEC_TED_PERMIT WITH(NOLOCK) WHERE Permit_Number = @Permit_Number ORDER BY Permit_Number ASC"
+                        .Parameters.AddWithValue("@Permit_Number", strPermitNumber)
                     End With
 
                     sqlAdapter.Fill(objds)
@@ -1302,6 +1350,8 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConnectionString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType)
@@ -1314,7 +1364,8 @@ Public Class HeaderViewPermitDC
                     With sqlliteCmd
                         .Connection = sqlliteConn
                         .CommandTimeout = 120
-                        .CommandText = "SELECT Permit_Number + ' | ' + Job_Number FROM TTEC_TED_PERMIT ORDER BY Permit_Number ASC"
+                        .CommandText = "SELECT Permit_Number,Job_Number FROM TTEC_TED_PERMIT WHERE Permit_Number = @Permit_Number ORDER BY Permit_Number ASC"
+                        .Parameters.AddWithValue("@Permit_Number", strPermitNumber)
                     End With
 
                     sqlliteAdapter.Fill(objds)
@@ -1331,14 +1382,15 @@ Public Class HeaderViewPermitDC
                     Call ErrorDatabase.LogException(sqlLiteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
         End Select
 
-        ' Only row 0 is read, and with this ordering it is the row with the lowest
-        ' Permit_Number. Any further rows are discarded.
-        If objds.Tables(0).Rows.Count > 0 Then
+        ' Only row 0 is read. Any further rows of the same Permit_Number are discarded.
+        If objds.Tables.Count > 0 AndAlso objds.Tables(0).Rows.Count > 0 Then
             With objds.Tables(0).Rows(0)
                 objResult.PermitNumber = Convert.ToString(.Item("Permit_Number"))
                 objResult.JobNumber = Convert.ToString(.Item("Job_Number"))

@@ -272,6 +272,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -312,6 +314,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -341,6 +345,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -385,6 +391,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -422,6 +430,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -452,6 +462,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -499,6 +511,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -541,6 +555,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -574,6 +590,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -582,7 +600,7 @@ Public Class InternationalPortDC
         End Select
         ' Only the first returned row is used. With no matching row, the record is returned as
         ' created by New, with none of the fields below assigned.
-        If dsInternationalPort.Tables(0).Rows.Count > 0 Then
+        If dsInternationalPort.Tables.Count > 0 AndAlso dsInternationalPort.Tables(0).Rows.Count > 0 Then
             rowInternationalPort = dsInternationalPort.Tables(0).Rows(0)
             ' Convert.ToString turns DBNull into an empty string, so a NULL text column comes
             ' back as "" rather than Nothing. Port code, name and description are trimmed. The
@@ -704,6 +722,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -736,6 +756,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -743,7 +765,7 @@ Public Class InternationalPortDC
         End Select
         ' Same column mapping as LoadRecord, with OperationCode added. An empty staging lookup
         ' returns the record as created by New.
-        If dsInternationalPort.Tables(0).Rows.Count > 0 Then
+        If dsInternationalPort.Tables.Count > 0 AndAlso dsInternationalPort.Tables(0).Rows.Count > 0 Then
             rowInternationalPort = dsInternationalPort.Tables(0).Rows(0)
             sInternationalPort.PortCode = Convert.ToString(rowInternationalPort.Item("Port_Code")).Trim
             sInternationalPort.PortName = Convert.ToString(rowInternationalPort.Item("Port_Name")).Trim
@@ -844,6 +866,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBaseType, "")
@@ -882,6 +906,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -915,6 +941,8 @@ Public Class InternationalPortDC
                 Catch ex As Exception
                     'Unhandled Exceptions 
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -922,7 +950,7 @@ Public Class InternationalPortDC
         End Select
         ' If several rows share the name, the first row returned is used. The query has no
         ' ORDER BY, so the database decides which row that is.
-        If dsInternationalPort.Tables(0).Rows.Count > 0 Then
+        If dsInternationalPort.Tables.Count > 0 AndAlso dsInternationalPort.Tables(0).Rows.Count > 0 Then
             rowInternationalPort = dsInternationalPort.Tables(0).Rows(0)
             sInternationalPort.PortCode = Convert.ToString(rowInternationalPort.Item("Port_Code")).Trim
             sInternationalPort.PortName = Convert.ToString(rowInternationalPort.Item("Port_Name")).Trim

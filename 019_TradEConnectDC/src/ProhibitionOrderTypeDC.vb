@@ -101,6 +101,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -132,8 +136,7 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General SQL exception ---
                     mstrErrorMessage = ""
-                    ' SQL Server errors are shown and logged here, not rethrown. The method then
-                    ' returns normally, so the caller cannot tell that the delete failed.
+                    ' SQL Server errors are shown and logged here, then passed on to the caller.
                     mstrErrorMessage = getXMLMessage("SQLEXPRESS", myException.Number.ToString)
                     If Len(mstrErrorMessage.Trim()) = 0 Then
                         MessageBox.Show("Prohibition Order Type Code - Database SQL General Error.  Error has been logged.", "Delete Prohibition Order Type Code")
@@ -146,11 +149,16 @@ Public Class ProhibitionOrderTypeDC
                     ' logNoPrompt runs in addition only when the Windows user is a local
                     ' administrator.
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -184,11 +192,16 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -248,6 +261,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -297,6 +314,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -333,6 +354,10 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -395,6 +420,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -442,6 +471,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -480,6 +513,10 @@ Public Class ProhibitionOrderTypeDC
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -584,6 +621,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -629,11 +670,16 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -672,11 +718,16 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -746,6 +797,10 @@ Public Class ProhibitionOrderTypeDC
                     '--- General exception ---
                     Throw myException
 
+                Finally
+
+                    objConn.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -790,11 +845,16 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 
@@ -834,11 +894,16 @@ Public Class ProhibitionOrderTypeDC
                     '--- Log exception using Error Handling Component --- 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then logNoPrompt(myException)
                     ErrorDatabase.LogException(myException)
+                    Throw
 
                 Catch myException As Exception
 
                     '--- General exception ---
                     Throw myException
+
+                Finally
+
+                    objConn.Close()
 
                 End Try
 

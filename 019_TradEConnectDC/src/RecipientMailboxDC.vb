@@ -112,6 +112,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -163,6 +165,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -199,6 +203,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             ' An unrecognised database type performs no database work. The method carries on
@@ -256,6 +262,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -299,6 +307,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -336,6 +346,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -389,6 +401,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -432,6 +446,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -469,6 +485,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -478,7 +496,7 @@ Public Class RecipientMailboxDC
 
         ' Only the first matching row is read; any further rows with the same module name are
         ' ignored.
-        If dsRecipientMailbox.Tables(0).Rows.Count > 0 Then
+        If dsRecipientMailbox.Tables.Count > 0 AndAlso dsRecipientMailbox.Tables(0).Rows.Count > 0 Then
             With dsRecipientMailbox.Tables(0).Rows(0)
 
                 ' Convert.ToString turns a database null into an empty string, so null mailbox
@@ -543,6 +561,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -583,6 +603,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -617,6 +639,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -682,6 +706,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -728,6 +754,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -768,6 +796,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -830,6 +860,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -876,6 +908,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -916,6 +950,8 @@ Public Class RecipientMailboxDC
 
                     Throw ex
 
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else
@@ -993,12 +1029,12 @@ Public Class RecipientMailboxDC
                         ' On MySQL the error text goes back to the caller through
                         ' strErrorMessage and is neither shown nor logged.
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = err.Message
 
                     Catch ex As Exception
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -1048,7 +1084,7 @@ Public Class RecipientMailboxDC
 
                     Catch err As SqlException
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         mstrErrorMessage = ""
                         mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", err.Number.ToString)
                         ' If no stored text exists for the error number, the user sees the
@@ -1066,7 +1102,7 @@ Public Class RecipientMailboxDC
 
                     Catch ex As Exception
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -1114,7 +1150,7 @@ Public Class RecipientMailboxDC
 
                     Catch err As SQLiteException
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         ' For SQLite the provider's message goes back to the caller and is
                         ' also logged, with no message box.
                         mstrErrorMessage = err.Message
@@ -1126,7 +1162,7 @@ Public Class RecipientMailboxDC
 
                     Catch ex As Exception
                         nRow = 0
-                        tx.Rollback()
+                        If tx IsNot Nothing Then tx.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally

@@ -22,8 +22,8 @@ Public Class SequenceNumberDC
     Implements ISequenceNumber
 
     ''' <summary>
-    ''' Holds the mapped text of the last SQL Server Express error. Each handler resets and refills
-    ''' it before use.
+    ''' Holds the mapped text of the last SQL Server Express error, or the provider text of a SQLite
+    ''' error in UpdateDataset. Each handler resets and refills it before use.
     ''' </summary>
     Private mstrErrorMessage As String = ""
 
@@ -103,6 +103,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -145,6 +147,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -173,6 +177,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 ' An unrecognised database type shows this message and returns the empty DataSet
@@ -213,6 +219,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -249,6 +257,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -278,6 +288,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -604,6 +616,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -642,6 +656,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -670,12 +686,14 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
         End Select
 
         ' Only the first row is read. If more than one row shares the company and range type, the
         ' rest are ignored.
-        If dsSequenceNumber.Tables(0).Rows.Count > 0 Then
+        If dsSequenceNumber.Tables.Count > 0 AndAlso dsSequenceNumber.Tables(0).Rows.Count > 0 Then
             With dsSequenceNumber.Tables(0).Rows(0)
                 ' Text columns are trimmed, so trailing spaces stored in the database never reach
                 ' the struct.
@@ -769,6 +787,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -805,6 +825,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -832,6 +854,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 ' An unknown database type returns an empty DataSet after the message.
@@ -994,6 +1018,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1120,6 +1146,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1242,6 +1270,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1379,6 +1409,8 @@ Public Class SequenceNumberDC
                     Throw SQLExcp
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1482,6 +1514,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1579,6 +1613,8 @@ Public Class SequenceNumberDC
                     ErrorDatabase.LogException(SQLiteExcp)
                 Catch excp As Exception
                     Throw excp
+                Finally
+                    cnnSequenceNumber.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1773,7 +1809,7 @@ Public Class SequenceNumberDC
                     Catch SQLiteExcp As SQLiteException
                         intCounter = 0
                         If tContact IsNot Nothing Then tContact.Rollback()
-
+                        mstrErrorMessage = SQLiteExcp.Message
                         If Len(mstrErrorMessage.Trim) = 0 Then
                             MessageBox.Show("Sequence Number - Database SQL General Error.  Error has been logged.", "Update Sequence Number")
                         Else

@@ -94,6 +94,8 @@ Public TimeStamp As DateTime
                 Catch exp As Exception
                     Throw exp
 
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -136,6 +138,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             ' SQLite errors show the raw exception message instead of looking up a text from
             ' the XML message store.
@@ -162,6 +166,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             ' For an unknown database type nothing is deleted and no exception is thrown; only
             ' the message box appears.
@@ -203,6 +209,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -236,6 +244,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -260,6 +270,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -299,6 +311,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -331,6 +345,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -357,6 +373,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -395,6 +413,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -428,6 +448,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -455,6 +477,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -495,6 +519,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -526,6 +552,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -551,6 +579,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -558,7 +588,7 @@ Public TimeStamp As DateTime
         End Select
         ' Fill creates Tables(0) even when nothing matches, and an empty table skips the copy
         ' below.
-        If objDS.Tables(0).Rows.Count > 0 Then
+        If objDS.Tables.Count > 0 AndAlso objDS.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read; any further rows with the same code are ignored.
             objRow = objDS.Tables(0).Rows(0)
             ' Convert.ToString turns DBNull into an empty string, so a NULL description reads
@@ -621,6 +651,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -652,6 +684,8 @@ Public TimeStamp As DateTime
                     End If
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -671,11 +705,13 @@ Public TimeStamp As DateTime
                     objCmd = Nothing
                     objConn.Close()
                 Catch sqlExp As SQLiteException
-                    ' Every SQLiteException from the insert is reported as a duplicate code.
-                    ' The exception's own message is not shown.
-                    MessageBox.Show(strUOMCode & "  has already been added. Please use different Unit of Measurement Code.", "Save Unit of Measurement Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ' Shown as a duplicate code or with its own message, and logged. It is not
+                    ' rethrown.
+                    DCDatabase.ShowSQLiteSaveError(sqlExp, strUOMCode & "  has already been added. Please use different Unit of Measurement Code.", "Unit of Measurement Code", "Save Unit of Measurement Code")
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -719,6 +755,8 @@ Public TimeStamp As DateTime
                     Throw sqlExp
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -753,6 +791,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -779,6 +819,8 @@ Public TimeStamp As DateTime
                     ErrorDatabase.LogException(sqlExp)
                 Catch exp As Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
