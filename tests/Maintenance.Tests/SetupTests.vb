@@ -80,15 +80,7 @@ Public Class SetupTests
         Using frm As New SequenceNumber.frmSequenceNumber("CR-SEQ2")
             lstMessages = WithDialogs(Sub() frm.ShowDialog(),
                                       Sub(f)
-                                          Dim bn As BindingNavigator = CType(f.Controls.Find("bnSequenceNumber", True)(0), BindingNavigator)
-                                          bn.AddNewItem.PerformClick()
-                                          bn.MoveLastItem.PerformClick()
-                                          With CType(bn.BindingSource.Current, DataRowView)
-                                              .Item("Sequence_Range_Type") = "GEN"
-                                              .Item("Permit_Start_Sequence") = 500
-                                              .Item("Permit_End_Sequence") = 599
-                                          End With
-                                          Press(f, "btnOK")
+                                          AddLine(f, "dgvSequenceNumber", "bnSequenceNumber", "Sequence_Range_Type", "GEN", "Permit_Start_Sequence", 500, "Permit_End_Sequence", 599)
                                           f.Close()
                                       End Sub)
         End Using
@@ -101,6 +93,8 @@ Public Class SetupTests
         Dim dgv As DataGridView = CType(frm.Controls.Find(strGrid, True)(0), DataGridView)
         Dim bn As BindingNavigator = CType(frm.Controls.Find(strNavigator, True)(0), BindingNavigator)
         bn.AddNewItem.PerformClick()
+        ' Under Mono the navigator's Add leaves the first line current when the grid holds rows.
+        bn.MoveLastItem.PerformClick()
         For i As Integer = 0 To aobjNamesAndValues.Length - 2 Step 2
             CType(bn.BindingSource.Current, DataRowView)(CStr(aobjNamesAndValues(i))) = aobjNamesAndValues(i + 1)
         Next
