@@ -9,7 +9,7 @@ Partial Public Class DeclarationField
             ' Else. Only the first three characters count, so "IPTXX" matches "IPT".
             Select Case Left(strMessageType, 3)
                 Case "IPT" 'Header Start
-                    If strReceiptCategory = "SPSTK" And strReceiptCategory = "SPNOSTK" And strReceiptCategory = "RCNOSTK" And strReceiptCategory = "SPGST" Then
+                    If strReceiptCategory = "SPSTK" Or strReceiptCategory = "SPNOSTK" Or strReceiptCategory = "RCNOSTK" Or strReceiptCategory = "SPGST" Then
                         mstrState = "Enable"
                     Else
                         mstrState = "Disable"
@@ -212,6 +212,8 @@ Partial Public Class DeclarationField
                     If bolWithCOIndicator Then mstrState = "Enable" Else mstrState = "Disable"
                 Case "COO"
                     mstrState = "Enable"
+                Case Else
+                    mstrState = "Disable"
             End Select
             RaiseEvent StateChange("ItemCertificateDescription=" & mstrState, EventArgs.Empty)
         Catch ex As Exception
@@ -231,6 +233,8 @@ Partial Public Class DeclarationField
                     If bolWithCOIndicator Then mstrState = "Optional" Else mstrState = "Disable"
                 Case "COO"
                     mstrState = "Optional"
+                Case Else
+                    mstrState = "Disable"
             End Select
             RaiseEvent StateChange("ItemCertificateHSCode=" & mstrState, EventArgs.Empty)
         Catch ex As Exception
@@ -288,6 +292,8 @@ Partial Public Class DeclarationField
                     If bolWithCOIndicator Then mstrState = "Optional" Else mstrState = "Disable"
                 Case "COO"
                     mstrState = "Optional"
+                Case Else
+                    mstrState = "Disable"
             End Select
             RaiseEvent StateChange("ItemCertificatePercentContent=" & mstrState, EventArgs.Empty)
         Catch ex As Exception
@@ -300,7 +306,7 @@ Partial Public Class DeclarationField
 #Region "Item Certificate Quantity Rules"
     Public Sub ChangeStateItemCertificateQuantityRule01(ByVal strMessageType As String, ByVal bolWithCOIndicator As Boolean)
         Try
-            ' Unlike the description, HS code and percent content rules, this rule has a Case
+            ' Like the description, HS code and percent content rules, this rule has a Case
             ' Else, so unknown message types get Disable.
             Select Case Mid(strMessageType, 1, 3)
                 Case "OUT"
