@@ -114,11 +114,10 @@ Partial Public Class DeclarationField
         Try
 
 
-            ' Unlike the other four pack rules, the categories are compared untrimmed here. "BW "
-            ' yields Disable here but Optional in those rules. Without Trim, a Nothing category
-            ' compares as "" and does not throw.
+            ' As in the other four pack rules, the categories are trimmed before comparison, so
+            ' "BW " yields Optional and a Nothing category throws.
             If bolIsDutiable Or strDutyRateType = "S" Or strDutyRateType = "P" Or _
-                strReleaseCategory = "BW" Or strReceiptCategory = "BW" Then _
+                strReleaseCategory.Trim = "BW" Or strReceiptCategory.Trim = "BW" Then _
                 mstrState = "Optional" _
             Else mstrState = "Disable"
 
@@ -225,13 +224,14 @@ Partial Public Class DeclarationField
                     If strDeclarationType = "DRT" Then
                         ' With DRT, Optional is set when the places differ, or when they are equal
                         ' and both non-blank. When both are equal and blank, for example "" and
-                        ' "", nothing is assigned. The notification then repeats whatever state
-                        ' the previous rule left in mstrState. " " against "" counts as different
-                        ' and gives Optional.
+                        ' "", the state is empty, so the screen leaves the field as it is. " "
+                        ' against "" counts as different and gives Optional.
                         If strPlaceOfRelease <> strPlaceOfReceipt Then
                             mstrState = "Optional"
                         ElseIf Len(Trim(strPlaceOfRelease)) <> 0 And Len(Trim(strPlaceOfReceipt)) <> 0 Then
                             mstrState = "Optional"
+                        Else
+                            mstrState = ""
                         End If
                     Else
                         mstrState = "Disable"
