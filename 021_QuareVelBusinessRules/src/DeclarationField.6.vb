@@ -151,6 +151,8 @@ Partial Public Class DeclarationField
                 End If
             ElseIf strMsgType = "COO" Then
                 mstrState = "Optional"
+            Else
+                mstrState = "Disable"
             End If
             RaiseEvent StateChange("ManufacturingCostDate=" & mstrState, EventArgs.Empty)
 
@@ -536,6 +538,7 @@ Partial Public Class DeclarationField
 
                             Else
                                 If Len(strPlaceOfRelease.Trim()) = 0 And Len(strPlaceOfReceipt.Trim()) = 0 Then
+                                    mstrState = "Disable"
                                 Else
                                     ' When release and receipt are the same and non-blank, a
                                     ' receipt starting with "EXT" depends only on whether a
