@@ -115,8 +115,7 @@ Partial Public Class DeclarationField
             Select Case Mid(strMessageType, 1, 3)
                 Case "OUT"
                     ' When the CO indicator is false, or the message type is neither OUT nor COO,
-                    ' mstrState is not assigned. The event then repeats whatever state the
-                    ' previous rule on this instance left behind.
+                    ' the field is disabled.
                     If bolWithCOIndicator = True Then
                         ' The certificate list needs leading and trailing commas. ",3,5," matches,
                         ' but "5" or "5,3" does not.
@@ -125,6 +124,8 @@ Partial Public Class DeclarationField
                         Else
                             mstrState = "Disable"
                         End If
+                    Else
+                        mstrState = "Disable"
                     End If
 
                 Case "COO"
@@ -133,6 +134,9 @@ Partial Public Class DeclarationField
                     Else
                         mstrState = "Disable"
                     End If
+
+                Case Else
+                    mstrState = "Disable"
 
             End Select
 
@@ -155,14 +159,14 @@ Partial Public Class DeclarationField
         Dim objStringFunction As New QuareVel.Business.Rules.Utilities.StringFunction
 
         Try
-            ' The Optional test runs first. A BW or LW category in either slot, or an item type of
-            ' L, T, C or V, gives Optional whatever the declaration type is. BW is compared
+            ' The Mandatory test runs first. Otherwise a BW or LW category in either slot, or an
+            ' item type of L, T, C or V, gives Optional. BW is compared
             ' untrimmed and LW trimmed, so "LW " matches here but "BW " does not.
-            If objStringFunction.Inside(strItemType, "L,T,C,V") Or strReleaseCategory = "BW" Or strReceiptCategory = "BW" Or strReleaseCategory.Trim = "LW" Or strReceiptCategory.Trim = "LW" Then
-                mstrState = "Optional"
-            ElseIf strDeclarationType = "RM" And strItemType <> "P" And _
+            If strDeclarationType = "RM" And strItemType <> "P" And _
                    (strReleaseCategory = "LW" And strReceiptCategory = "LW") Then
                 mstrState = "Mandatory"
+            ElseIf objStringFunction.Inside(strItemType, "L,T,C,V") Or strReleaseCategory = "BW" Or strReceiptCategory = "BW" Or strReleaseCategory.Trim = "LW" Or strReceiptCategory.Trim = "LW" Then
+                mstrState = "Optional"
             Else
                 mstrState = "Disable"
             End If
