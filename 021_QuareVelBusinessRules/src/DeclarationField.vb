@@ -421,6 +421,10 @@ Partial Public Class DeclarationField
                     Else
                         mstrState = "Disable"
                     End If
+                Case "COO"
+                    mstrState = "Enable"
+                Case Else
+                    mstrState = "Disable"
             End Select
             ''Always at the end of your ChangeState
             ''Fire the State Changed
@@ -449,6 +453,8 @@ Partial Public Class DeclarationField
                     End If
                 Case "COO"
                     mstrState = "Optional"
+                Case Else
+                    mstrState = "Disable"
             End Select
 
             ''Always at the end of your ChangeState
@@ -567,6 +573,10 @@ Partial Public Class DeclarationField
                     Else
                         mstrState = "Disable"
                     End If
+                Case "COO"
+                    mstrState = "Enable"
+                Case Else
+                    mstrState = "Disable"
             End Select
             ''Always at the end of your ChangeState
             ''Fire the State Changed
@@ -592,6 +602,8 @@ Partial Public Class DeclarationField
                     Else
                         mstrState = "Optional"
                     End If
+                Case Else
+                    mstrState = "Disable"
             End Select
             ''Always at the end of your ChangeState
             ''Fire the State Changed
@@ -738,6 +750,8 @@ Partial Public Class DeclarationField
                         Else
                             mstrState = "Mandatory"
                         End If
+                    Case Else
+                        mstrState = "Mandatory"
                 End Select
             Else
                 mstrState = "Optional"
