@@ -15,9 +15,9 @@ Public Class ValidateBrandRule01
 
     Public Sub New(ByVal bolBrandIsFound As Boolean, ByVal strBrand As String)
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute, so that class's
+            ' The flag is read from this class's own attribute, so its
             ' setting decides whether this check runs.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBrandRule01), GetType(BusinessRulesAttribute))
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' The rule fails only when a brand was found and no brand text was entered. Visual
