@@ -16,9 +16,9 @@ Public Class ValidateCIFLSPFOBRule02
 
     Public Sub New(ByVal strMessageType As String, ByVal strFOBValue As String)
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute, so that class's
+            ' The flag is read from this class's own attribute, so its
             ' setting decides whether this check runs.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateCIFLSPFOBRule02), GetType(BusinessRulesAttribute))
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' Only a message type equal to "OUT" is checked. The limit is strict: "500000"
