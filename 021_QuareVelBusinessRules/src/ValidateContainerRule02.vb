@@ -43,7 +43,7 @@ Public Class ValidateContainerRule02
         Try
             ' A missing attribute makes this return Nothing, so reading ForImplementation
             ' throws into the Catch.
-            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateContainerRule02), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then 'business rule has been implemented for release 1
