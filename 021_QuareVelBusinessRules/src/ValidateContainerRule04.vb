@@ -42,14 +42,14 @@ Public Class ValidateContainerRule04
         Try
             ' A missing attribute gives Nothing here, and reading ForImplementation then
             ' throws into the Catch.
-            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateContainerRule04), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then 'business rule has been implemented for release 1
-                ' This trips only at exactly 99, since 99 + 1 = 100. Both 98 and 100 pass, so
-                ' a count already past 99 is not caught. With VB's default overflow checking,
+                ' This trips at 99 or more, since 99 + 1 = 100. 98 passes, and a count
+                ' already past 99 is caught as well. With VB's default overflow checking,
                 ' Integer.MaxValue overflows the addition and ends in the Catch.
-                If intNewContainer + 1 = 100 Then
+                If intNewContainer + 1 >= 100 Then
                     mbolIsValid = False
                     mstrValidationError = "Maximum number of Containers reached."
                 Else 'boolean variable and the error message if appropriate
