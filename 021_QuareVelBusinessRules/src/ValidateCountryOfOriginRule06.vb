@@ -42,7 +42,7 @@ Public Class ValidateCountryOfOriginRule06
         Try
             ' A missing attribute gives Nothing here, and reading ForImplementation throws
             ' into the Catch.
-            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateCountryOfOriginRule06), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then 'business rule has been implemented for release 1
