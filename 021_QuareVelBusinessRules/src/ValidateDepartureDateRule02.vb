@@ -23,9 +23,9 @@ Public Class ValidateDepartureDateRule02
 			If (bolForImplementation = True) Then
 				' DateDiff counts month boundaries crossed, not elapsed days. For example, 31
 				' Jan to 1 Mar gives 2 and fails, while 1 Jan to 28 Feb gives 1 and passes. An
-				' end before the start gives a negative count and passes. There is no blank
-				' check, so an empty date makes CDate throw.
-				If DateDiff(DateInterval.Month, CDate(strDepartureStartDate), CDate(strDepartureEndDate)) >= 2 Then
+				' end before the start gives a negative count and passes. No month check is made
+				' when either date is blank, so it passes.
+				If Trim(strDepartureStartDate) <> "" AndAlso Trim(strDepartureEndDate) <> "" AndAlso DateDiff(DateInterval.Month, CDate(strDepartureStartDate), CDate(strDepartureEndDate)) >= 2 Then
 					mbolIsValid = False
 					mstrValidationError = "The month of the Departure End Date should be same or a subsequent one, as that of the Start Date."
 				Else
