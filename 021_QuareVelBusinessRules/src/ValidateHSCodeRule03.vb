@@ -16,7 +16,7 @@ Imports Business.Rules.Base.Attributes
     Public Sub New(ByVal strDeclarationType As String, ByVal strPurposeType As String, ByVal bolIsDutiable As Boolean)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateHSCodeRule03), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             ' With the flag False, the defaults stand: valid, empty message.
