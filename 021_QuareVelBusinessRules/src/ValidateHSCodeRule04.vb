@@ -16,7 +16,7 @@ Imports Business.Rules.Base.Attributes
     Public Sub New(ByVal strPurposeType As String, ByVal strPlaceOfRelease As String, ByVal bolIsDutiable As Boolean)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateHSCodeRule04), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then
