@@ -50,9 +50,9 @@ Public Sub New(ByVal strImporterCRNumberCode As String, ByVal strDeclarationType
                     mstrValidationError = ""
                 End If
 
-                ' Both branches of this block assign both fields, so its outcome replaces the
-                ' one set by the block above. Reordering or merging the two blocks changes
-                ' what IsValid reports.
+                ' This block assigns both fields only for GST and for types outside the list
+                ' above, so a DNG or BKT outcome from the block above stands. Reordering or
+                ' merging the two blocks changes what IsValid reports.
                 If strDeclarationType = "GST" Then
                     ' Exact, case-sensitive comparisons with no trimming, so a number with
                     ' surrounding spaces is not matched.
@@ -64,7 +64,7 @@ Public Sub New(ByVal strImporterCRNumberCode As String, ByVal strDeclarationType
                         mbolIsValid = True
                         mstrValidationError = ""
                     End If
-                Else
+                ElseIf val.Inside(strDeclarationType, "GST,DNG,BKT") = False Then
                     mbolIsValid = True
                     mstrValidationError = ""
                 End If
