@@ -19,7 +19,8 @@ Private bussRulesAttr As BusinessRulesAttribute
 Private bolForImplementation As Boolean = False
 
 ''' <summary>
-''' Declaration types "O" and "White Transhipment" always fail with the port message. They are
+''' Declaration types "O" and "White Transhipment" fail with the port message when no last/next
+''' port code is given. They are
 ''' compared exactly and case-sensitively, so "o" or "white transhipment" pass. All other types
 ''' pass.
 ''' </summary>
@@ -32,11 +33,12 @@ Public Sub New(ByVal strDeclarationType As String, ByVal strLastNextPort As Stri
             'Start of Customized Code Inclusion
             ' CODE START HERE
 
-            If strDeclarationType = "O" Or _
-                strDeclarationType = "White Transhipment" Then
+            If (strDeclarationType = "O" Or _
+                strDeclarationType = "White Transhipment") And _
+                String.IsNullOrEmpty(strLastNextPort) Then
                 mbolIsValid = False
-                ' The failure depends on the declaration type alone, so the message is given
-                ' whenever one of those types is chosen.
+                ' The failure depends on the declaration type and a missing port code, so the
+                ' message is given when one of those types is chosen without a port code.
                 mstrValidationError = "Please declare Port Code."
             Else
                 mbolIsValid = True
