@@ -32,9 +32,10 @@ Public Class ValidateRemovalDatesRule02
                 ' DateDiff by month counts calendar-month boundaries and ignores the day. The last
                 ' day of one month to the first of the month after next gives 2 and fails, while
                 ' the first of one month to the last day of the next gives 1 and passes. An end
-                ' before the start gives a negative count and passes here. There is no blank
-                ' check, so an empty date makes CDate throw.
-                If DateDiff(DateInterval.Month, CDate(strCargoRemovalStartDate), CDate(strCargoRemovalEndDate)) >= 2 Then
+                ' before the start gives a negative count and passes here. A blank date skips
+                ' the month check and passes.
+                If Not String.IsNullOrEmpty(Trim(strCargoRemovalStartDate)) AndAlso Not String.IsNullOrEmpty(Trim(strCargoRemovalEndDate)) _
+                   AndAlso DateDiff(DateInterval.Month, CDate(strCargoRemovalStartDate), CDate(strCargoRemovalEndDate)) >= 2 Then
                     mbolIsValid = False
                     mstrValidationError = "The month of the Removal End Date should be same or a subsequent one, as that of the Start Date."
                 Else
