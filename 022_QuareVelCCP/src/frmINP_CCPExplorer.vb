@@ -592,8 +592,8 @@ Partial Public Class frmINP_CCPExplorer
             If Not IsNothing(mfrmCCP) AndAlso Not mfrmCCP.IsDisposed Then
                 mfrmCCP.Dispose()
             End If
-            ' Selecting several rows is refused here, because only row 0 is read below.
-            If Me.dgvCCPList.SelectedRows.Count > 1 Then
+            ' Anything but one selected row is refused here, because row 0 is read below.
+            If Me.dgvCCPList.SelectedRows.Count <> 1 Then
                 MessageBox.Show("Please select only 1 record.", "Print INPPMT/INPUPT", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             Else
