@@ -137,9 +137,13 @@ Partial Public Class frmIPT_CCPExplorer
                                     Catch exTradeConnect As Exception
                                         Me.Cursor = Cursors.Default
                                         MessageBox.Show("TradeConnect Export Error: " & exTradeConnect.Message, "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK)
+                                        Report.Close()
+                                        Report.Dispose()
                                         Exit Sub
                                     End Try
                                 End If
+                                Report.Close()
+                                Report.Dispose()
                             Next
                             Try
                                 ' With strChk = "ABC123" and permit "P0001", the subject is
@@ -158,11 +162,11 @@ Partial Public Class frmIPT_CCPExplorer
                                 Me.BringToFront()
                                 ' In SendKeys, % means Alt, so this sends Alt+I, then A, then
                                 ' types the file name, two Tabs and Enter into whichever window
-                                ' has focus at that moment. The typed name has neither the C:\CCP\
-                                ' folder nor the .rtf extension. Characters such as + ^ % ~ ( ) {
+                                ' has focus at that moment. The typed name is the full export path
+                                ' in filename. Characters such as + ^ % ~ ( ) {
                                 ' } [ ] in the name are read as SendKeys codes, not as literal
                                 ' text.
-                                SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                SendKeys.Send("%ia" & filename & "{TAB}{TAB}{ENTER}")
                             Catch exInternet As Exception
                                 Me.Cursor = Cursors.Default
                                 ' The same message is shown for any failure in opening the mail or
@@ -250,16 +254,20 @@ Partial Public Class frmIPT_CCPExplorer
                                             ' refund path strApplicant is not cleared and no mail
                                             ' is opened.
                                             MessageBox.Show("TradeConnect Export Error: " & exTradeConnect.Message, "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK)
+                                            Report.Close()
+                                            Report.Dispose()
                                             Exit Sub
                                         End Try
                                     End If
+                                    Report.Close()
+                                    Report.Dispose()
                                 Next
                                 Try
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
                                     Me.BringToFront()
-                                    SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                    SendKeys.Send("%ia" & filename & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
                                     MessageBox.Show("Please check Outlook email configuration.", "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -317,9 +325,13 @@ Partial Public Class frmIPT_CCPExplorer
                                         Catch exTradeConnect As Exception
                                             Me.Cursor = Cursors.Default
                                             MessageBox.Show("TradeConnect Export Error: " & exTradeConnect.Message, "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK)
+                                            Report.Close()
+                                            Report.Dispose()
                                             Exit Sub
                                         End Try
                                     End If
+                                    Report.Close()
+                                    Report.Dispose()
                                 Next
 
                                 Try
@@ -327,7 +339,7 @@ Partial Public Class frmIPT_CCPExplorer
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
                                     Me.BringToFront()
-                                    SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                    SendKeys.Send("%ia" & filename & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
                                     MessageBox.Show("Please check Outlook email configuration.", "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -413,16 +425,20 @@ Partial Public Class frmIPT_CCPExplorer
                                         Catch exTradeConnect As Exception
                                             Me.Cursor = Cursors.Default
                                             MessageBox.Show("TradeConnect Export Error: " & exTradeConnect.Message, "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK)
+                                            Report.Close()
+                                            Report.Dispose()
                                             Exit Sub
                                         End Try
                                     End If
+                                    Report.Close()
+                                    Report.Dispose()
                                 Next
                                 Try
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
                                     Me.BringToFront()
-                                    SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                    SendKeys.Send("%ia" & strRefFullRefund & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
                                     MessageBox.Show("Please check Outlook email configuration.", "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -499,16 +515,20 @@ Partial Public Class frmIPT_CCPExplorer
                                         Catch exTradeConnect As Exception
                                             Me.Cursor = Cursors.Default
                                             MessageBox.Show("TradeConnect Export Error: " & exTradeConnect.Message, "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK)
+                                            Report.Close()
+                                            Report.Dispose()
                                             Exit Sub
                                         End Try
                                     End If
+                                    Report.Close()
+                                    Report.Dispose()
                                 Next
                                 Try
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
                                     Me.BringToFront()
-                                    SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                    SendKeys.Send("%ia" & strRefFullRefund & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
                                     MessageBox.Show("Please check Outlook email configuration.", "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -582,16 +602,20 @@ Partial Public Class frmIPT_CCPExplorer
                                         Catch exTradeConnect As Exception
                                             Me.Cursor = Cursors.Default
                                             MessageBox.Show("TradeConnect Export Error: " & exTradeConnect.Message, "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK)
+                                            Report.Close()
+                                            Report.Dispose()
                                             Exit Sub
                                         End Try
                                     End If
+                                    Report.Close()
+                                    Report.Dispose()
                                 Next
                                 Try
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
                                     Me.BringToFront()
-                                    SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                    SendKeys.Send("%ia" & strRefFullRefund & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
                                     MessageBox.Show("Please check Outlook email configuration.", "E-mail IPTPMT/IPTUPT", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -607,8 +631,11 @@ Partial Public Class frmIPT_CCPExplorer
 
         Catch ex
             ' Catches anything not handled by an inner Try, including SelectedRows(0) failing when
-            ' no row is selected. It only resets the cursor, so the user gets no message.
+            ' no row is selected. It resets the cursor, shows the error and logs it, as Print does.
             Me.Cursor = Cursors.Default
+            MessageBox.Show("TradEConnect Error at IPT_CCP E-mail: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
         ' Reached on every path that does not leave through Exit Sub, including after the outer
         ' Catch.
