@@ -22,6 +22,7 @@ Partial Public Class frmIPT_CCPExplorer
     ''' </summary>
     Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
 
+        Dim strMenuSelect As String = mstrItemMenuSelect
         Try
             ' Any selection not listed below falls through to Case Else, which shows no dialog and
             ' prints nothing.
@@ -38,7 +39,7 @@ Partial Public Class frmIPT_CCPExplorer
                         ' Cancel skips all rows and the "Printing done." message.
                         If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                             For Each row As DataGridViewRow In dgvCCPList.SelectedRows
-                                Dim cryRpt As New ReportDocument
+                                Using cryRpt As New ReportDocument
                                 ' Column 0 holds the record key. A cell whose Value is Nothing
                                 ' throws here, which ends the loop through the Catch.
                                 uc.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTPMT")
@@ -60,6 +61,7 @@ Partial Public Class frmIPT_CCPExplorer
                                 ' Runs only after PrintToPrinter returns for this row, so a row
                                 ' whose print throws is never marked.
                                 Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                End Using
                             Next
                             System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTPMT/IPTUPT CCP ", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                         End If
@@ -71,7 +73,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                         If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                             For Each row As DataGridViewRow In dgvCCPList.SelectedRows
-                                Dim cryRpt As New ReportDocument
+                                Using cryRpt As New ReportDocument
                                 uc.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTUPT")
                                 ' Same call shape as the permit branch, plus the amendment data
                                 ' from UpdateInPayment.
@@ -86,6 +88,7 @@ Partial Public Class frmIPT_CCPExplorer
                                 cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
 
                                 Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                End Using
                             Next
                             System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTPMT/IPTUPT CCP ", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                         End If
@@ -98,7 +101,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                         If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                             For Each row As DataGridViewRow In dgvCCPList.SelectedRows
-                                Dim cryRpt As New ReportDocument
+                                Using cryRpt As New ReportDocument
                                 ' The refund is loaded only to check its reference number. It is
                                 ' not passed to the writer below.
                                 Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
@@ -134,6 +137,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                                     Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                 End If
+                                End Using
                             Next
                             ' Shown after the loop even if some or all rows were skipped for
                             ' having no refund reference.
@@ -146,7 +150,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                         If PrintDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                             For Each row As DataGridViewRow In dgvCCPList.SelectedRows
-                                Dim cryRpt As New ReportDocument
+                                Using cryRpt As New ReportDocument
                                 Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
                                 Refund.LoadRecord()
 
@@ -174,6 +178,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                                     Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                 End If
+                                End Using
                             Next
                             System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTUPT-PRG Partial Refund General CCP", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                         End If
@@ -184,7 +189,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                         If PrintDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                             For Each row As DataGridViewRow In dgvCCPList.SelectedRows
-                                Dim cryRpt As New ReportDocument
+                                Using cryRpt As New ReportDocument
                                 Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
                                 Refund.LoadRecord()
 
@@ -212,6 +217,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                                     Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                 End If
+                                End Using
                             Next
                             System.Windows.Forms.MessageBox.Show("Printing done.", "Print IPTUPT-PRS Partial Refund Specific CCP", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                         End If
@@ -242,9 +248,8 @@ Partial Public Class frmIPT_CCPExplorer
                                 ' empty, so those tests are False rather than an error.
                                 If messagetype = "IPTPMT" Then
                                     ' The shared selection field is overwritten for each row so
-                                    ' that the inner Select picks that row's report. It is not
-                                    ' restored after the loop, so it keeps the value chosen for
-                                    ' the last row that matched.
+                                    ' that the inner Select picks that row's report. It is
+                                    ' restored when the routine ends.
                                     mstrItemMenuSelect = "IPTPMT"
                                 ElseIf messagetype = "IPTUPT" And updateindicator = "Amendment" Then
                                     mstrItemMenuSelect = "IPTUPT"
@@ -254,6 +259,8 @@ Partial Public Class frmIPT_CCPExplorer
                                     mstrItemMenuSelect = "IPTUPT - PRG Partial Refund General"
                                 ElseIf messagetype = "IPTUPT" And updateindicator = "PRS Partial Refund Specific" Then
                                     mstrItemMenuSelect = "IPTUPT - PRS Partial Refund Specific"
+                                Else
+                                    mstrItemMenuSelect = String.Empty
                                 End If
 
                                 ' These cases repeat the menu-driven branches above, with the same
@@ -261,7 +268,7 @@ Partial Public Class frmIPT_CCPExplorer
                                 ' one print dialog for all rows.
                                 Select Case mstrItemMenuSelect
                                     Case "IPTPMT"
-                                        Dim cryRpt As New ReportDocument
+                                        Using cryRpt As New ReportDocument
                                         ' Passes "IPTPMT" directly, as the menu branch does,
                                         ' instead of the selection field.
                                         ucIP.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTPMT")
@@ -274,8 +281,9 @@ Partial Public Class frmIPT_CCPExplorer
                                         cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
 
                                         Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        End Using
                                     Case "IPTUPT"
-                                        Dim cryRpt As New ReportDocument
+                                        Using cryRpt As New ReportDocument
                                         ' Only rows whose indicator is exactly "Amendment" reach
                                         ' here and print the amendment template.
                                         ucUPT.LoadRecord(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, "IPTUPT")
@@ -288,8 +296,9 @@ Partial Public Class frmIPT_CCPExplorer
                                         cryRpt.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
 
                                         Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        End Using
                                     Case "IPTUPT - FRF Full Refund"
-                                        Dim cryRpt As New ReportDocument
+                                        Using cryRpt As New ReportDocument
                                         Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
                                         Refund.LoadRecord()
 
@@ -320,8 +329,9 @@ Partial Public Class frmIPT_CCPExplorer
 
                                             Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                         End If
+                                        End Using
                                     Case "IPTUPT - PRG Partial Refund General"
-                                        Dim cryRpt As New ReportDocument
+                                        Using cryRpt As New ReportDocument
                                         Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
                                         Refund.LoadRecord()
 
@@ -349,8 +359,9 @@ Partial Public Class frmIPT_CCPExplorer
 
                                             Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                         End If
+                                        End Using
                                     Case "IPTUPT - PRS Partial Refund Specific"
-                                        Dim cryRpt As New ReportDocument
+                                        Using cryRpt As New ReportDocument
                                         Dim Refund As New QuareVel.UC.Refund(row.Cells.Item(0).Value.ToString, mstrCRNumber, mstrUserID, True)
                                         Refund.LoadRecord()
 
@@ -378,6 +389,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                                             Call MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                         End If
+                                        End Using
                                 End Select
                             Next
                             ' One message covers the whole mixed selection, including any refund
@@ -400,6 +412,7 @@ Partial Public Class frmIPT_CCPExplorer
         Finally
             ' Runs on success, on cancel and after an error.
             FlushMemory()
+            mstrItemMenuSelect = strMenuSelect
         End Try
 
     End Sub
