@@ -149,7 +149,7 @@ Partial Public Class frmSTATUS_CCPExplorer
             pstrDocumentStatus = dgvCCPList.SelectedRows(0).Cells("Document_Status").Value.ToString
 
             ' Maps the row's message type and status to a report key. If nothing matches,
-            ' mstrItemMenuSelect keeps its previous value and that report type is used.
+            ' no report is opened.
             If pstrMessageType = "STATUS" And pstrDocumentStatus = "Approved" Then
                 mstrItemMenuSelect = "STATUSA"
             ElseIf pstrMessageType = "STATUS" And pstrDocumentStatus = "Rejected" Then
@@ -158,6 +158,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                 mstrItemMenuSelect = "ERRORM"
             ElseIf pstrMessageType = "FEEMSG" Then
                 mstrItemMenuSelect = "FEEMSG"
+            Else
+                Exit Sub
             End If
 
             If mbsCCP IsNot Nothing AndAlso mbsCCP.Current IsNot Nothing Then
