@@ -103,7 +103,7 @@ Partial Public Class frmTNP_CCPExplorer
                         End With
 
                         'Create Report Instance
-                        Dim CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+                        Using CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
                         'Load the record from Objects
                         cCCP.LoadRecord(lstrCCPNumber, mstrCRNumber, mstrUserID, "TNPPMT")
@@ -153,6 +153,8 @@ Partial Public Class frmTNP_CCPExplorer
 
                         End If
 
+                        End Using
+
                     Case "TNPUPT"
 
                         Dim cCCP As New QuareVel.UC.TranshipmentMovementUpdatePermit
@@ -182,7 +184,7 @@ Partial Public Class frmTNP_CCPExplorer
                         End With
 
                         'Create Report Instance
-                        Dim CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+                        Using CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
                         'Load the record from Objects
                         cCCP.LoadRecord(lstrCCPNumber, mstrCRNumber, mstrUserID, "TNPUPT")
@@ -224,6 +226,8 @@ Partial Public Class frmTNP_CCPExplorer
                             End Try
 
                         End If
+
+                        End Using
 
                 End Select
 
@@ -293,7 +297,7 @@ Partial Public Class frmTNP_CCPExplorer
                     lintTotalRecords = Me.dgvCCPList.Rows.GetRowCount(DataGridViewElementStates.Selected)
 
                     ' Exactly one selected row is expected. With none, SelectedRows(0) below
-                    ' throws, and the outer handler only resets the cursor without a message.
+                    ' throws, and the outer handler resets the cursor and shows the error.
                     If lintTotalRecords > 1 Then
 
                         MessageBox.Show("Please select only 1 record.", "E-mail - TNPPMT/TNPUPT", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -353,7 +357,7 @@ Partial Public Class frmTNP_CCPExplorer
                                 lintCounter += 1
 
                                 'Create Report Instance
-                                Dim CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+                                Using CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
                                 'Load the record from Objects
                                 cCCP.LoadRecord(lstrCCPNumber, mstrCRNumber, mstrUserID, "TNPPMT")
@@ -394,6 +398,8 @@ Partial Public Class frmTNP_CCPExplorer
 
                                 End If
 
+                                End Using
+
                             Next
 
                             ' Uri.EscapeDataString keeps the permit number from breaking the
@@ -412,10 +418,9 @@ Partial Public Class frmTNP_CCPExplorer
                                 ' one-second pause on the UI thread is the only wait. SendKeys
                                 ' types into whichever window has focus when it runs.
                                 Thread.Sleep(1000)
-                                Me.BringToFront()
 
                                 'Send keys to the active window to insert the exported file as an attachment
-                                SendKeys.Send("%ia" + SaveFileDialog1.FileName + "{TAB}{TAB}{ENTER}")
+                                SendKeys.Send("%ia" + lstrExportFileName + "{TAB}{TAB}{ENTER}")
 
                             Catch ex As Exception
 
@@ -463,7 +468,7 @@ Partial Public Class frmTNP_CCPExplorer
                                 lintCounter += 1
 
                                 'Create Report Instance
-                                Dim CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+                                Using CCPReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
                                 'Load the record from Objects
                                 cCCP.LoadRecord(lstrCCPNumber, mstrCRNumber, mstrUserID, "TNPUPT")
@@ -504,6 +509,8 @@ Partial Public Class frmTNP_CCPExplorer
 
                                 End If
 
+                                End Using
+
                             Next
 
                             Try
@@ -517,10 +524,9 @@ Partial Public Class frmTNP_CCPExplorer
 
 
                                 Thread.Sleep(1000)
-                                Me.BringToFront()
 
                                 'Send keys to the active window to insert the exported file as an attachment
-                                SendKeys.Send("%ia" + SaveFileDialog1.FileName + "{TAB}{TAB}{ENTER}")
+                                SendKeys.Send("%ia" + lstrExportFileName + "{TAB}{TAB}{ENTER}")
 
                             Catch ex As Exception
 
@@ -537,8 +543,13 @@ Partial Public Class frmTNP_CCPExplorer
             End If
 
         Catch ex As Exception
-            ' Errors reaching this point are not shown or logged; only the cursor is restored.
+            ' Errors reaching this point are shown and logged, and the cursor is restored.
             Cursor = Cursors.Default
+            MessageBox.Show("TradEConnect Error at TNP_CCP E-mail: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
 
         End Try
         Cursor = Cursors.Default
