@@ -729,13 +729,14 @@ Public Class AmendmentDC
                 Throw ex
             End Try
         Else
-            ' With an unrecognised type no query runs, so the DataSet has no table at index 0
-            ' when the loop below reads it.
+            ' With an unrecognised type no query runs, so the DataSet has no table until an
+            ' empty one is added before the loop below.
             System.Windows.Forms.MessageBox.Show("Please check configuration.")
         End If
         ' Every matching row is visited and the struct is overwritten each time, so with more
         ' than one match the last row's values are returned. The children are reloaded on each
         ' pass. Zero rows returns a default structAmendment with its child arrays unassigned.
+        If _DataSet.Tables.Count = 0 Then _DataSet.Tables.Add()
         For Each _DataRow As DataRow In _DataSet.Tables(0).Rows
             ' Convert.ToString returns an empty string for DBNull, so null text columns come
             ' back as "".
@@ -1108,7 +1109,7 @@ Public Class AmendmentDC
 
         ' Reads the first row only. When nothing matches, the returned struct keeps default
         ' values and unassigned arrays.
-        If _DataSet.Tables(0).Rows.Count > 0 Then
+        If _DataSet.Tables.Count > 0 AndAlso _DataSet.Tables(0).Rows.Count > 0 Then
             Dim _DataRow As DataRow = _DataSet.Tables(0).Rows(0)
             _structAmendment.JobNumber = Convert.ToString(_DataRow.Item("Job_Number"))
             _structAmendment.CRNumber = Convert.ToString(_DataRow.Item("CR_Number"))
