@@ -1485,7 +1485,7 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLexc)
