@@ -508,6 +508,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   Create Connection                
@@ -921,7 +923,7 @@ Public Class CargoDC
         End Select
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' Only the first row is copied. The three-part key is expected to select a single
             ' row, and any further rows are ignored.
             With dsData.Tables(0).Rows(0)
@@ -1631,6 +1633,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   If the dates are Min Date, then make them null.
@@ -2050,20 +2054,13 @@ Public Class CargoDC
             End With
             cmdDatabase = Nothing
         Catch err As SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' The message lookup is keyed by the SQL Server error number.
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", err.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Cargo - Database SQL General Error.  Error has been logged.", "Save Cargo")
-            Else
-                MessageBox.Show("Cargo - " & mstrErrorMessage, "Save Cargo")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
-            ' The transaction is left as it is. The caller still decides whether to commit or
-            ' roll back after this returns.
+            ' The transaction is left as it is. The error is then passed on, so the caller
+            ' shows it once and rolls back instead of committing.
             TradEConnectDC.ErrorDatabase.LogException(err)
+            Throw
         Catch e As Exception
             Throw e
         End Try
