@@ -1048,7 +1048,7 @@ Public Class CargoTransportEquipmentDC
         ' When no row matches, the returned structure keeps its default members: Nothing
         ' strings, 0 numbers and False. Callers cannot tell "not found" from a row whose
         ' values are all defaults except by the key members being Nothing.
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read. The four-part key is expected to match at most one
             ' row, and any extra rows are dropped without notice.
             With dstCargoTransportEquipment.Tables(0).Rows(0)
@@ -1124,7 +1124,7 @@ Public Class CargoTransportEquipmentDC
         End Try
         ' This mapping is the same in all four Load overloads, so a column change has to be
         ' made in each copy.
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             With dstCargoTransportEquipment.Tables(0).Rows(0)
                 sCargoTransportEquipment.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sCargoTransportEquipment.CRNumber = Convert.ToString(.Item("CR_Number"))
