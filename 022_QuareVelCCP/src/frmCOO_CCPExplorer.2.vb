@@ -79,13 +79,16 @@ Partial Public Class frmCOO_CCPExplorer
         Dim strDateNow As String = ""
 
         Try
-            ' The range check runs only when an account is loaded. An empty mailbox type means no
-            ' range is assigned, and it fails before the sequence record is read.
+            ' With no account loaded, or an empty mailbox type, no range is assigned, and it fails
+            ' before the sequence record is read.
             If Not mobjAccount Is Nothing Then
                 If Len(mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
                     oException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                     Throw oException
                 End If
+            Else
+                oException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+                Throw oException
             End If
 
             objSequenceNumber = New SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
@@ -244,6 +247,8 @@ Partial Public Class frmCOO_CCPExplorer
                         ' printing throws, the loop stops, and later rows are neither printed nor
                         ' marked.
                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, EventArgs.Empty)
+                        objReportDocument.Close()
+                        objReportDocument.Dispose()
 
                     End With
                 Next
@@ -638,6 +643,9 @@ Partial Public Class frmCOO_CCPExplorer
                                     ' An export failure skips the remaining rows and the success
                                     ' message. Files already exported stay in the folder.
                                     GoTo ExitNow
+                                Finally
+                                    objReportDocument.Close()
+                                    objReportDocument.Dispose()
                                 End Try
                             End If
                         End With
@@ -766,6 +774,9 @@ ExitNow:
                                             Me.Cursor = Cursors.Default
                                             MessageBox.Show("TradeConnect Export Error: " & ex.Message, "E-mail COODCI Permit", MessageBoxButtons.OK)
                                             GoTo ExitNow
+                                        Finally
+                                            objReportDocument.Close()
+                                            objReportDocument.Dispose()
                                         End Try
                                     End If
                                 Next
@@ -781,7 +792,7 @@ ExitNow:
                                     Me.BringToFront()
 
                                     'Send Keys to Outlook
-                                    SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                    SendKeys.Send("%ia" & strFileName & "{TAB}{TAB}{ENTER}")
                                 Catch ex As Exception
                                     Me.Cursor = Cursors.Default
 
@@ -803,7 +814,11 @@ ExitNow:
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default '2011 10 24
-
+            MessageBox.Show("TradEConnect Error at COODCI_CCP E-mail: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
 
 
