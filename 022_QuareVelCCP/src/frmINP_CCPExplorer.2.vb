@@ -198,6 +198,8 @@ Partial Public Class frmINP_CCPExplorer
                                 ' Called once per printed row, after that row prints, with the
                                 ' menu item as sender.
                                 MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                rptCCPView.Close()
+                                rptCCPView.Dispose()
                             Next
                             ' Shown whenever the dialog returns OK, even if no rows were selected.
                             MessageBox.Show("Printing done.", "Print INPPMT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -227,6 +229,8 @@ Partial Public Class frmINP_CCPExplorer
 
                                 rptCCPView.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
                                 MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                rptCCPView.Close()
+                                rptCCPView.Dispose()
                             Next
                             MessageBox.Show("Printing done.", "Print INPUPT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
@@ -264,6 +268,8 @@ Partial Public Class frmINP_CCPExplorer
 
                                         rptCCPView.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
                                         MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        rptCCPView.Close()
+                                        rptCCPView.Dispose()
 
                                     Case "INPUPT"
                                         rptCCPView = New CrystalDecisions.CrystalReports.Engine.ReportDocument
@@ -278,6 +284,8 @@ Partial Public Class frmINP_CCPExplorer
 
                                         rptCCPView.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
                                         MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        rptCCPView.Close()
+                                        rptCCPView.Dispose()
                                 End Select
                             Next
                             MessageBox.Show("Printing done.", "Print INPPMT/INPUPT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
