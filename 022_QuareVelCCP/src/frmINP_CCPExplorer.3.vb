@@ -115,6 +115,8 @@ Partial Public Class frmINP_CCPExplorer
                                 MessageBox.Show("TradeConnect Export Error: " & ex.Message, "Export Permit - INPPMT/INPUPT", MessageBoxButtons.OK)
                                 ' This jumps past the success message. Files already written for
                                 ' earlier rows remain, and later rows are not exported.
+                                CryRpt.Close()
+                                CryRpt.Dispose()
                                 GoTo ExitExport
                             End Try
                         End If
@@ -167,6 +169,8 @@ Partial Public Class frmINP_CCPExplorer
                                 CryRpt.Export()
                             Catch ex As Exception
                                 MessageBox.Show("TradeConnect Export Error: " & ex.Message, "Export Permit - INPPMT/INPUPT", MessageBoxButtons.OK)
+                                CryRpt.Close()
+                                CryRpt.Dispose()
                                 GoTo ExitExport
                             End Try
                         End If
@@ -292,6 +296,8 @@ ExitExport:
                                 Catch ex As Exception
                                     Me.Cursor = Cursors.Default
                                     MessageBox.Show("TradeConnect Export Error: " & ex.Message, "E-mail INPPMT/INPUPT", MessageBoxButtons.OK)
+                                    CryRpt.Close()
+                                    CryRpt.Dispose()
                                     Exit Sub
                                 End Try
                             End If
@@ -311,7 +317,6 @@ ExitExport:
                             ' one-second wait is the only delay before the keystrokes. SendKeys
                             ' goes to whichever window is active when it runs.
                             Thread.Sleep(1000)
-                            Me.BringToFront()
                             SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
 
                         Catch ex As Exception
@@ -377,6 +382,8 @@ ExitExport:
                                 Catch ex As Exception
                                     Me.Cursor = Cursors.Default
                                     MessageBox.Show("TradeConnect Export Error: " & ex.Message, "E-mail INPPMT/INPUPT", MessageBoxButtons.OK)
+                                    CryRpt.Close()
+                                    CryRpt.Dispose()
                                     Exit Sub
                                 End Try
                             End If
@@ -390,7 +397,6 @@ ExitExport:
 
                             Process.Start(mailToLink)
                             Thread.Sleep(1000)
-                            Me.BringToFront()
                             SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
 
                         Catch ex As Exception
@@ -406,9 +412,14 @@ ExitExport:
 
 
         Catch ex As Exception
-            ' Any other failure, including having no selected row, only resets the cursor; nothing
-            ' is shown or logged.
+            ' Any other failure, including having no selected row, resets the cursor and is shown
+            ' and logged.
             Me.Cursor = Cursors.Default
+            MessageBox.Show("TradEConnect Error at INP_CCP E-mail: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
         Me.Cursor = Cursors.Default
     End Sub
@@ -474,8 +485,8 @@ ExitExport:
                 idx += 1
             Next
 
-            ' This replaces the whole saved layout on every close, so defaults restored by
-            ' RetoreDefaultsToolStripMenuItem_Click last only until the form closes.
+            ' This replaces the whole saved layout on close; after Restore Defaults the grid
+            ' shows the defaults, so they are what is saved.
             My.Settings.INPDataGridViewFormColumnName = scColumns
             My.Settings.Save()
         Catch ex As ConfigurationException
@@ -503,9 +514,10 @@ ExitExport:
 
     Private Sub RetoreDefaultsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetoreDefaultsToolStripMenuItem.Click
         Try
-            ' This restores every user setting, not only the column layout. The grid on screen
-            ' keeps its current layout until LoadLastSavedColumns runs again.
+            ' This restores every user setting, not only the column layout. The grid is rebound
+            ' to show the defaults, so closing saves them.
             My.Settings.Reset()
+            All_Load_List_Choices()
         Catch ex As ConfigurationException
             Dim sFile As String = ex.Filename.ToString
             Select Case MessageBox.Show _
