@@ -22,8 +22,8 @@ Partial Public Class frmCOO_CCPExplorer
                 End If
             End If
 
-            ' With no row selected, SelectedRows.Item(0) throws and the Catch reports it.
-            If dgvCCPList.SelectedRows.Count > 1 Then
+            ' Anything but one selected row is refused, because row 0 is read below.
+            If dgvCCPList.SelectedRows.Count <> 1 Then
                 MessageBox.Show("Please select only 1 record.", "Print COODCI", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
