@@ -789,7 +789,6 @@ ExitNow:
                                     ' keystrokes reach the mail client only if its compose window
                                     ' is active after this one-second wait.
                                     Thread.Sleep(1000)
-                                    Me.BringToFront()
 
                                     'Send Keys to Outlook
                                     SendKeys.Send("%ia" & strFileName & "{TAB}{TAB}{ENTER}")

@@ -86,6 +86,8 @@ Partial Public Class frmCOO_CCPExplorer
             ' Reset has to read the user settings file, so a corrupted file surfaces here as a
             ' ConfigurationException.
             My.Settings.Reset()
+            ' The grid is rebound to show the defaults, so closing saves them.
+            All_Load_List_Choices()
         Catch ex As System.Configuration.ConfigurationException
             Dim filename As String = ex.Filename.ToString
 
