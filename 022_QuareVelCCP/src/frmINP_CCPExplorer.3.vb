@@ -317,7 +317,7 @@ ExitExport:
                             ' one-second wait is the only delay before the keystrokes. SendKeys
                             ' goes to whichever window is active when it runs.
                             Thread.Sleep(1000)
-                            SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                            SendKeys.Send("%ia" & DestinationPath & "{TAB}{TAB}{ENTER}")
 
                         Catch ex As Exception
                             Me.Cursor = Cursors.Default
@@ -397,7 +397,7 @@ ExitExport:
 
                             Process.Start(mailToLink)
                             Thread.Sleep(1000)
-                            SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                            SendKeys.Send("%ia" & DestinationPath & "{TAB}{TAB}{ENTER}")
 
                         Catch ex As Exception
                             Me.Cursor = Cursors.Default
