@@ -46,6 +46,9 @@ Partial Public Class frmINP_CCPExplorer
                     objCalnoRixException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                     Throw objCalnoRixException
                 End If
+            Else
+                objCalnoRixException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+                Throw objCalnoRixException
             End If
 
             objSequenceNumber = New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
