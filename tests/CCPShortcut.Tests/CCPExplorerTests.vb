@@ -103,4 +103,36 @@ Public Class CCPExplorerTests
         Assert.Contains("<DeclarantID>S1234567D</DeclarantID>", strXml)
     End Sub
 
+    ''' <summary>The INP explorer's saved column layout, in the CCP part's user settings.</summary>
+    Private Shared Function InNonPaymentColumnLayout() As Specialized.StringCollection
+        Dim objSettings As Object = GetType(frmINP_CCPExplorer).Assembly.GetType("QuareVel.CCP.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Return CType(objSettings.GetType.GetProperty("INPDataGridViewFormColumnName").GetValue(objSettings), Specialized.StringCollection)
+    End Function
+
+    <Fact>
+    Public Sub InNonPaymentExplorerRefusesAPreviewWithNoRowSelected()
+        Dim strUser As String = NewJob()
+        Received(NewJob(), strUser, "INPPMT", Now)
+
+        Using frm As frmINP_CCPExplorer = Open(Of frmINP_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            dgv.ClearSelection()
+            Assert.Equal({"Please select only 1 record."}, WithDialogs(Sub() Raise(dgv, "DoubleClick"), Sub(frmDialog) frmDialog.Close()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InNonPaymentExplorerKeepsRestoredDefaultsWhenClosed()
+        Dim strUser As String = NewJob()
+        Received(NewJob(), strUser, "INPPMT", Now)
+        Open(Of frmINP_CCPExplorer)(strUser).Close()
+        Assert.NotNull(InNonPaymentColumnLayout())
+
+        Using frm As frmINP_CCPExplorer = Open(Of frmINP_CCPExplorer)(strUser)
+            Item(frm, "RetoreDefaultsToolStripMenuItem").PerformClick()
+            frm.Close()
+        End Using
+        Assert.Null(InNonPaymentColumnLayout())
+    End Sub
+
 End Class
