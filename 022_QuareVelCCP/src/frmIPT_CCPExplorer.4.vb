@@ -316,7 +316,9 @@ Partial Public Class frmIPT_CCPExplorer
                 ' Passing -1 for both sizes asks Windows to trim the working set as far as it can.
                 ' Collecting and waiting for finalizers first means released objects are freed
                 ' before the trim.
-                SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, -1, -1)
+                Using current As Process = Process.GetCurrentProcess()
+                    SetProcessWorkingSetSize(current.Handle, -1, -1)
+                End Using
 
                 ' Other running processes named TradeConnect are trimmed as well. Any error here
                 ' is ignored.
@@ -324,6 +326,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                 For Each pr In prs
                     SetProcessWorkingSetSize(pr.Handle, -1, -1)
+                    pr.Dispose()
                 Next
 
             End If
@@ -560,6 +563,7 @@ Partial Public Class frmIPT_CCPExplorer
             pnlColumns.Hide()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             'We will just leave the current view up wheather it changed or not 
             Exit Sub
