@@ -60,6 +60,27 @@ Public Class CCPExplorerTests
     End Sub
 
     <Fact>
+    Public Sub InPaymentReceivedPrintPicksEachRowsReportAgainOnTheNextPrint()
+        Dim strUser As String = NewJob(), strPermit As String = NewJob(), strAmendment As String = NewJob()
+        Received(strPermit, strUser, "IPTPMT", Now)
+        Received(strAmendment, strUser, "IPTUPT", Now)
+        Exec("INSERT INTO TTEC_TED_UPDATE (Job_Number, CR_Number, User_ID, Update_Indicator_Code, Update_Request_Number) VALUES (@p0, 'CR1', @p1, 'AME', 1)", strAmendment, strUser)
+        Dim strReport As String = Path.Combine(DatabaseFolder, "AmendmentData.xml")
+
+        Using frm As frmIPT_CCPExplorer = Open(Of frmIPT_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            ' Each print dialog is answered OK; with no printer here the print itself fails.
+            For Each strJob As String In {strPermit, strAmendment}
+                SelectJobs(dgv, strJob)
+                File.Delete(strReport)
+                WithDialogs(Sub() Item(frm, "PrintToolStripMenuItem").PerformClick(), Sub(frmDialog) frmDialog.AcceptButton.PerformClick())
+            Next
+        End Using
+
+        Assert.Contains(strAmendment, File.ReadAllText(strReport))
+    End Sub
+
+    <Fact>
     Public Sub StatusExplorerPreviewWritesTheRejectionReport()
         Dim strUser As String = NewJob(), strJob As String = NewJob()
         Exec("INSERT INTO TTEC_TED_TRADENET_MESSAGE (Job_Number, CR_Number, User_ID, Message_Type, Message_Status, Document_Status, Date_Received, Permit_Print_Indicator) VALUES (@p0, 'CR1', @p1, 'STATUS', 'R', 'R', @p2, 1)", strJob, strUser, Now)
