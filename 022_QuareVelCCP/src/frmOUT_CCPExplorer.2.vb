@@ -196,6 +196,8 @@ Partial Public Class frmOUT_CCPExplorer
                                 ' AllowSomePages lets the user pick a page range, and FromPage and
                                 ' ToPage pass that range to every report in the batch.
                                 objCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                objCrystalReport.Close()
+                                objCrystalReport.Dispose()
                                 ' The row is marked as printed right after its own report is sent.
                                 ' If a later row fails, the earlier rows stay printed and marked.
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
@@ -231,6 +233,8 @@ Partial Public Class frmOUT_CCPExplorer
                                 objUpdateCrystalReport.PrintOptions.PaperSource = CType(.PrinterSettings.DefaultPageSettings.PaperSource.RawKind, PaperSource)
                                 objUpdateCrystalReport.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                 objUpdateCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                objUpdateCrystalReport.Close()
+                                objUpdateCrystalReport.Dispose()
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                             Next
                             MessageBox.Show("Printing done.", "Print OUTUPT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -273,6 +277,8 @@ Partial Public Class frmOUT_CCPExplorer
                                         objHistoryCrystalReport.PrintOptions.PaperSource = CType(.PrinterSettings.DefaultPageSettings.PaperSource.RawKind, PaperSource)
                                         objHistoryCrystalReport.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         objHistoryCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        objHistoryCrystalReport.Close()
+                                        objHistoryCrystalReport.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                     Case "OUTUPT"
                                         'Cargo Amendment Permit
@@ -295,6 +301,8 @@ Partial Public Class frmOUT_CCPExplorer
                                         objHistoryCrystalReport.PrintOptions.PaperSource = CType(.PrinterSettings.DefaultPageSettings.PaperSource.RawKind, PaperSource)
                                         objHistoryCrystalReport.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         objHistoryCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        objHistoryCrystalReport.Close()
+                                        objHistoryCrystalReport.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                 End Select
                             Next
