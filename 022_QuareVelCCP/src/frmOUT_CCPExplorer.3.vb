@@ -284,12 +284,11 @@ Partial Public Class frmOUT_CCPExplorer
                                 ' before keystrokes are sent.
                                 Diagnostics.Process.Start(mailLink)
                                 Threading.Thread.Sleep(1000)
-                                Me.BringToFront()
                                 ' SendKeys types into whichever window has focus: Alt+I, A, the
-                                ' file name, two Tabs and Enter. What this does depends on timing
+                                ' full file path, two Tabs and Enter. What this does depends on timing
                                 ' and on the mail client's shortcuts. An error here shows the mail
                                 ' configuration message instead.
-                                SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                SendKeys.Send("%ia" & fileNamePermit & "{TAB}{TAB}{ENTER}")
                             Catch ex As Exception
                                 Me.Cursor = Cursors.Default
                                 MessageBox.Show("Please check Outlook email configuration.", "E-mail OUTPMT/OUTUPT", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -364,8 +363,7 @@ Partial Public Class frmOUT_CCPExplorer
                                 Dim mailLink As String = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strHeaderPermitNumber & "&Body="
                                 Diagnostics.Process.Start(mailLink)
                                 Threading.Thread.Sleep(1000)
-                                Me.BringToFront()
-                                SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                SendKeys.Send("%ia" & fileNameUpdatePermit & "{TAB}{TAB}{ENTER}")
                             Catch ex As Exception
                                 Me.Cursor = Cursors.Default
                                 MessageBox.Show("Please check Outlook email configuration.", "E-mail OUTPMT/OUTUPT", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -378,8 +376,13 @@ Partial Public Class frmOUT_CCPExplorer
                 End If
             End If
         Catch ex As Exception
-            ' Any other error only restores the cursor. No message is shown and nothing is logged.
+            ' Any other error restores the cursor, shows a message and is logged.
             Me.Cursor = Cursors.Default
+            MessageBox.Show("TradEConnect Error at OUT_CCP E-mail: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
         Me.Cursor = Cursors.Default
 
