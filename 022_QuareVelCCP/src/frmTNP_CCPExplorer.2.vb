@@ -178,6 +178,8 @@ Partial Public Class frmTNP_CCPExplorer
 
                                 reportDoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                 reportDoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                reportDoc.Close()
+                                reportDoc.Dispose()
 
                                 ' Marking runs only after PrintToPrinter returns for this row. An
                                 ' exception on any row jumps to the Catch, so later selected rows
@@ -226,6 +228,8 @@ Partial Public Class frmTNP_CCPExplorer
 
                                 reportDoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                 reportDoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                reportDoc.Close()
+                                reportDoc.Dispose()
 
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
 
@@ -276,6 +280,8 @@ Partial Public Class frmTNP_CCPExplorer
                                         reportDoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                         reportDoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         reportDoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        reportDoc.Close()
+                                        reportDoc.Dispose()
 
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                     Case "IPTUPT"
@@ -305,6 +311,8 @@ Partial Public Class frmTNP_CCPExplorer
                                         reportDoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                         reportDoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         reportDoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        reportDoc.Close()
+                                        reportDoc.Dispose()
 
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
 
@@ -474,7 +482,7 @@ Partial Public Class frmTNP_CCPExplorer
                 If strOldValue Is Nothing Or Len(strOldValue) = 0 Then
                     strOldValue = tspFind.Text
                     ' Clears 2000 slots, so FoundIndex must already hold at least 2000 elements,
-                    ' or this throws and the empty Catch ends the search silently.
+                    ' or this throws and the search ends with the error shown and logged.
                     System.Array.Clear(FoundIndex, 0, 2000)
                 End If
                 ' The three tests cover negative, zero and positive results of CompareTo, so every
@@ -546,6 +554,11 @@ Partial Public Class frmTNP_CCPExplorer
             ' The count shown is of rows with a match, each row counted once.
             lblTotalCount.Text = "There were " & mTotRowCount & " record(s) found."
         Catch excErr As Exception
+            MessageBox.Show("TradEConnect Error at TNP_CCP Search: " & excErr.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(excErr)
+            End If
+            ErrorDatabase.LogException(excErr)
         End Try
 
     End Sub
