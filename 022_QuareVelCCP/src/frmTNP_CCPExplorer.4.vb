@@ -95,6 +95,7 @@ Partial Public Class frmTNP_CCPExplorer
                 procs = Process.GetProcessesByName("TradeConnect")
                 For Each proc In procs
                     Call SetProcessWorkingSetSize(proc.Handle, -1, -1)
+                    proc.Dispose()
                 Next
             End If
         Catch ex As Exception
