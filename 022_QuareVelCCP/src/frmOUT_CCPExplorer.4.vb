@@ -105,6 +105,7 @@ Partial Public Class frmOUT_CCPExplorer
                 objProcesses = System.Diagnostics.Process.GetProcessesByName("TradeConnect")
                 For Each objProcess In objProcesses
                     SetProcessWorkingSetSize(objProcess.Handle, New IntPtr(-1), New IntPtr(-1))
+                    objProcess.Dispose()
                 Next
             End If
         Catch ex As Exception
