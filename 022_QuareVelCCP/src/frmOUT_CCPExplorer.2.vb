@@ -490,7 +490,7 @@ Partial Public Class frmOUT_CCPExplorer
                 If strOldValue Is Nothing Or Len(strOldValue) = 0 Then
                     strOldValue = tspFind.Text
                     ' Clears 2000 slots, so FoundIndex must hold at least that many entries or
-                    ' this call throws and the empty catch hides it.
+                    ' this call throws and the error is shown and logged.
                     Array.Clear(FoundIndex, 0, 2000)
                 End If
 
@@ -572,7 +572,11 @@ Partial Public Class frmOUT_CCPExplorer
 
             lblTotalCount.Text = "There were " + CStr(mTotRowCount) + " record(s) found."
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at OUT_CCP Search: " + ex.Message + ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 
