@@ -81,6 +81,21 @@ Public Class CCPExplorerTests
     End Sub
 
     <Fact>
+    Public Sub EmailingWithNoPermitSelectedShowsTheError()
+        Dim strUser As String = NewJob()
+        Received(NewJob(), strUser, "OUTPMT", Now)
+        Received(NewJob(), strUser, "TNPPMT", Now)
+
+        Using frmOUT As frmOUT_CCPExplorer = Open(Of frmOUT_CCPExplorer)(strUser), frmTNP As frmTNP_CCPExplorer = Open(Of frmTNP_CCPExplorer)(strUser)
+            For Each frm As Form In {frmOUT, frmTNP}
+                Find(Of DataGridView)(frm, "dgvCCPList").ClearSelection()
+                Dim lstMessages As List(Of String) = WithDialogs(Sub() Item(frm, "EmailToolStripMenuItem").PerformClick(), Nothing)
+                Assert.Contains(lstMessages, Function(strText) strText.Contains("E-mail"))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StatusExplorerPreviewWritesTheRejectionReport()
         Dim strUser As String = NewJob(), strJob As String = NewJob()
         Exec("INSERT INTO TTEC_TED_TRADENET_MESSAGE (Job_Number, CR_Number, User_ID, Message_Type, Message_Status, Document_Status, Date_Received, Permit_Print_Indicator) VALUES (@p0, 'CR1', @p1, 'STATUS', 'R', 'R', @p2, 1)", strJob, strUser, Now)
