@@ -8,7 +8,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     Friend WithEvents PrintToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PrintPreviewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
-    Private FoundIndex() As Integer
+    Private FoundIndex(2000) As Integer
     Private rowIndex, IntCounter As Integer
     Private mTotRowCount As Integer
 
@@ -39,6 +39,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 ' With AllowSomePages, the same From/To page range is applied to
                                 ' every row's report.
                                 rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                rptdoc.Close()
+                                rptdoc.Dispose()
                                 ' The mark step runs once per row, after that row's print call. If
                                 ' printing throws, control leaves for Catch, so earlier rows stay
                                 ' printed and marked and later rows are neither.
@@ -63,6 +65,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 rptdoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                 rptdoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                 rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                rptdoc.Close()
+                                rptdoc.Dispose()
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                             Next
                             MessageBox.Show("Printing done.", "Print Response CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -84,6 +88,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 rptdoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                 rptdoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                 rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                rptdoc.Close()
+                                rptdoc.Dispose()
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                             Next
                             MessageBox.Show("Printing done.", "Print Response CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -105,6 +111,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 rptdoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                 rptdoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                 rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                rptdoc.Close()
+                                rptdoc.Dispose()
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                             Next
                             MessageBox.Show("Printing done.", "Print Response CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -117,7 +125,7 @@ Partial Public Class frmSTATUS_CCPExplorer
                     Dim fraRejMsg As New UC.RejectionMessage
                     Dim rptdoc As ReportDocument
 
-                    Dim strDocumentStatus, strMessageType As String
+                    Dim strDocumentStatus, strMessageType, strRowType As String
 
                     With PrintDialog1
                         .AllowSomePages = True
@@ -127,20 +135,20 @@ Partial Public Class frmSTATUS_CCPExplorer
                                 ' Catch.
                                 strMessageType = row.Cells("Message_Type").Value.ToString
                                 strDocumentStatus = row.Cells("Document_Status").Value.ToString
+                                ' The row's report type is kept apart from the form-level
+                                ' selection, and a row matching no case is not printed.
+                                strRowType = ""
                                 If strMessageType = "STATUS" And strDocumentStatus = "Approved" Then
-                                    ' This overwrites the form-level selection, so after the loop
-                                    ' it holds the last row's type, and the next Print takes that
-                                    ' single-type branch rather than "Received CCPs".
-                                    mstrItemMenuSelect = "STATUSA"
+                                    strRowType = "STATUSA"
                                 ElseIf strMessageType = "STATUS" And strDocumentStatus = "Rejected" Then
-                                    mstrItemMenuSelect = "STATUSR"
+                                    strRowType = "STATUSR"
                                 ElseIf strMessageType = "ERRORM" And strDocumentStatus = "ERRORM" Then
-                                    mstrItemMenuSelect = "ERRORM"
+                                    strRowType = "ERRORM"
                                 ElseIf strMessageType = "FEEMSG" Then
-                                    mstrItemMenuSelect = "FEEMSG"
+                                    strRowType = "FEEMSG"
                                 End If
 
-                                Select Case mstrItemMenuSelect
+                                Select Case strRowType
                                     Case "STATUSA"
                                         rptdoc = New ReportDocument()
                                         fraApp.LoadRecord(row.Cells(0).Value.ToString, mstrCRNumber, mstrUserID)
@@ -150,6 +158,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                         rptdoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                         rptdoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        rptdoc.Close()
+                                        rptdoc.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                     Case "STATUSR"
                                         rptdoc = New ReportDocument()
@@ -160,6 +170,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                         rptdoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                         rptdoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        rptdoc.Close()
+                                        rptdoc.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                     Case "ERRORM"
                                         rptdoc = New ReportDocument()
@@ -170,6 +182,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                         rptdoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                         rptdoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        rptdoc.Close()
+                                        rptdoc.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                     Case "FEEMSG"
                                         rptdoc = New ReportDocument()
@@ -180,6 +194,8 @@ Partial Public Class frmSTATUS_CCPExplorer
                                         rptdoc.PrintOptions.PaperSource = .PrinterSettings.DefaultPageSettings.PaperSource.RawKind
                                         rptdoc.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         rptdoc.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        rptdoc.Close()
+                                        rptdoc.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                 End Select
                             Next
