@@ -75,7 +75,7 @@ Partial Public Class frmSTATUS_CCPExplorer
         Get
             ' The result is cached only once it is non-empty, and it is never cleared. Later
             ' reloads of the collection keep the columns taken from the first item ever read.
-            If _propertyCollection Is Nothing Then
+            If _propertyCollection Is Nothing OrElse _propertyCollection.Length = 0 Then
                 _propertyCollection = GetPropertyCollection()
             End If
             Return _propertyCollection
@@ -85,14 +85,15 @@ Partial Public Class frmSTATUS_CCPExplorer
     'returns all the properties associated with the object
     Private Function GetPropertyCollection() As System.Reflection.PropertyInfo()
         ' The properties come from the runtime type of the first item, so every item in the
-        ' collection is read through that one type's properties. An empty collection returns no
-        ' value.
+        ' collection is read through that one type's properties. An empty collection returns an
+        ' empty array, so the table gets no columns and no rows.
         If mobjApprovalMessages.Count > 0 Then
             Dim objProperties As Collections.IEnumerator
             objProperties = mobjApprovalMessages.GetEnumerator
             objProperties.MoveNext()
             Return objProperties.Current.GetType.GetProperties
         End If
+        Return New PropertyInfo() {}
     End Function
 
     Public Function CreateDataSet() As DataSet
@@ -144,7 +145,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     'Property returns only required properties
     Private ReadOnly Property RejectionPropertyCollection() As System.Reflection.PropertyInfo()
         Get
-            If _RejectionpropertyCollection Is Nothing Then
+            If _RejectionpropertyCollection Is Nothing OrElse _RejectionpropertyCollection.Length = 0 Then
                 _RejectionpropertyCollection = _RejectionGetPropertyCollection()
             End If
             Return _RejectionpropertyCollection
@@ -159,6 +160,7 @@ Partial Public Class frmSTATUS_CCPExplorer
             objProperties.MoveNext()
             Return objProperties.Current.GetType.GetProperties
         End If
+        Return New PropertyInfo() {}
     End Function
 
     Public Function RejectionCreateDataSet() As DataSet
@@ -206,7 +208,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     'Property returns only required properties
     Private ReadOnly Property ErrorMPropertyCollection() As System.Reflection.PropertyInfo()
         Get
-            If _ErrorMpropertyCollection Is Nothing Then
+            If _ErrorMpropertyCollection Is Nothing OrElse _ErrorMpropertyCollection.Length = 0 Then
                 _ErrorMpropertyCollection = ErrorMGetPropertyCollection()
             End If
             Return _ErrorMpropertyCollection
@@ -221,6 +223,7 @@ Partial Public Class frmSTATUS_CCPExplorer
             objProperties.MoveNext()
             Return objProperties.Current.GetType.GetProperties
         End If
+        Return New PropertyInfo() {}
     End Function
 
     Public Function ErrorMCreateDataSet() As DataSet
@@ -268,7 +271,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     'Property returns only required properties
     Private ReadOnly Property FEEMSGPropertyCollection() As System.Reflection.PropertyInfo()
         Get
-            If _FEEMSGpropertyCollection Is Nothing Then
+            If _FEEMSGpropertyCollection Is Nothing OrElse _FEEMSGpropertyCollection.Length = 0 Then
                 _FEEMSGpropertyCollection = FEEMSGGetPropertyCollection()
             End If
             Return _FEEMSGpropertyCollection
@@ -283,6 +286,7 @@ Partial Public Class frmSTATUS_CCPExplorer
             objProperties.MoveNext()
             Return objProperties.Current.GetType.GetProperties
         End If
+        Return New PropertyInfo() {}
     End Function
 
     Public Function FEEMSGCreateDataSet() As DataSet
