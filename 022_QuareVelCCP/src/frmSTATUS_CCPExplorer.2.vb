@@ -34,8 +34,8 @@ Partial Public Class frmSTATUS_CCPExplorer
             ' The list is reloaded only once mbolLoaded is set, so value changes made while the
             ' form is set up do not run queries.
             If mbolLoaded Then
-                ' Both the short code (set by a double-click) and the full node label map to the
-                ' full label, so either way the same list reloads.
+                ' Both the short code (set when a folder loads) and the full node label map to
+                ' the full label, so either way the same list reloads.
                 Select Case mstrItemMenuSelect
                     Case "Received CCPs"
                         tviewCCP_Select("Received CCPs")
@@ -128,6 +128,7 @@ Partial Public Class frmSTATUS_CCPExplorer
         Dim pobjFee           As QuareVel.UC.FeeMessage
         Dim pstrMessageType      As String = ""
         Dim pstrDocumentStatus   As String = ""
+        Dim pstrReport           As String = ""
 
         Try
             ' Only one report viewer is kept open. The previous one is disposed before a new row
@@ -148,22 +149,22 @@ Partial Public Class frmSTATUS_CCPExplorer
             pstrMessageType = dgvCCPList.SelectedRows(0).Cells("Message_Type").Value.ToString
             pstrDocumentStatus = dgvCCPList.SelectedRows(0).Cells("Document_Status").Value.ToString
 
-            ' Maps the row's message type and status to a report key. If nothing matches,
-            ' no report is opened.
+            ' Maps the row's message type and status to a report key, kept apart from the
+            ' folder's mstrItemMenuSelect. If nothing matches, no report is opened.
             If pstrMessageType = "STATUS" And pstrDocumentStatus = "Approved" Then
-                mstrItemMenuSelect = "STATUSA"
+                pstrReport = "STATUSA"
             ElseIf pstrMessageType = "STATUS" And pstrDocumentStatus = "Rejected" Then
-                mstrItemMenuSelect = "STATUSR"
+                pstrReport = "STATUSR"
             ElseIf pstrMessageType = "ERRORM" And pstrDocumentStatus = "ERRORM" Then
-                mstrItemMenuSelect = "ERRORM"
+                pstrReport = "ERRORM"
             ElseIf pstrMessageType = "FEEMSG" Then
-                mstrItemMenuSelect = "FEEMSG"
+                pstrReport = "FEEMSG"
             Else
                 Exit Sub
             End If
 
             If mbsCCP IsNot Nothing AndAlso mbsCCP.Current IsNot Nothing Then
-                Select Case mstrItemMenuSelect
+                Select Case pstrReport
                     Case "STATUSA" '- Cancellation Approval Message"
                         pobjApproval = New QuareVel.UC.ApprovalMessage
                         ' Column 0 holds the record key passed to LoadRecord.
@@ -350,8 +351,8 @@ Partial Public Class frmSTATUS_CCPExplorer
             pintMsgResult = MessageBox.Show("Are you sure you want to delete this Job Number?", "Delete CCP-Status ", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             ' 6 is DialogResult.Yes. Any other answer deletes nothing.
             If pintMsgResult = 6 Then
-                ' The record type comes from the tree selection or the last double-click. With
-                ' "Received CCPs" selected, no case matches and nothing is deleted.
+                ' The record type comes from the tree selection. With "Received CCPs"
+                ' selected, no case matches and nothing is deleted.
                 Select Case mstrItemMenuSelect
                     Case "STATUSA" '- Cancellation Approval Message"
                         pobjApproval = New QuareVel.UC.ApprovalMessage
