@@ -268,7 +268,7 @@ Partial Public Class frmSTATUS_CCPExplorer
     ''' to the current mbsCCP.
     ''' </summary>
     Private Sub All_Load_List_Choices()
-        ' Exceptions are discarded here, so Bind_Controls continues even if binding failed.
+        ' Errors are shown and logged here, and Bind_Controls then goes on.
         Try
             dgvCCPList.Columns.Clear()
             dgvCCPList.DataSource = Nothing
