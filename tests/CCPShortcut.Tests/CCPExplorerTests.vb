@@ -171,4 +171,38 @@ Public Class CCPExplorerTests
         Assert.Null(InNonPaymentColumnLayout())
     End Sub
 
+    <Fact>
+    Public Sub StatusExplorerFindNextGoesToEachFoundRow()
+        Dim strUser As String = NewJob(), strKey As String = NewJob().Substring(0, 8)
+        Received("Z" & NewJob().Substring(1), strUser, "STATUS", Now)
+        Received(strKey & "0002", strUser, "STATUS", Now)
+        Received(strKey & "0001", strUser, "STATUS", Now)
+
+        Using frm As frmSTATUS_CCPExplorer = Open(Of frmSTATUS_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            Item(frm, "tspFind").Text = strKey
+            Item(frm, "btnSearch").PerformClick()
+            Item(frm, "btnFindNext").PerformClick()
+            Assert.Equal(strKey & "0002", CStr(dgv.CurrentRow.Cells("Job_Number").Value))
+            Item(frm, "btnFindNext").PerformClick()
+            Assert.Equal(strKey & "0001", CStr(dgv.CurrentRow.Cells("Job_Number").Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusExplorerPreviewInReceivedCCPsKeepsEveryFolderListedOnADateChange()
+        Dim strUser As String = NewJob(), strApproval As String = NewJob(), strFee As String = NewJob()
+        Received(strApproval, strUser, "STATUS", Now)
+        Received(strFee, strUser, "FEEMSG", Now)
+
+        Using frm As frmSTATUS_CCPExplorer = Open(Of frmSTATUS_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            SelectJobs(dgv, strApproval)
+            Raise(dgv, "DoubleClick")
+            CloseViewers()
+            Find(Of CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)(frm, "dtpDateFrom").Value = Today.AddDays(-5)
+            Assert.Equal({strApproval, strFee}.OrderBy(Function(s) s), Jobs(dgv).OrderBy(Function(s) s))
+        End Using
+    End Sub
+
 End Class
