@@ -159,7 +159,6 @@ Partial Public Class frmIPT_CCPExplorer
                                 ' Process.Start can appear before the keystrokes are sent. If it
                                 ' takes longer, the keys land in another window.
                                 System.Threading.Thread.Sleep(1000)
-                                Me.BringToFront()
                                 ' In SendKeys, % means Alt, so this sends Alt+I, then A, then
                                 ' types the file name, two Tabs and Enter into whichever window
                                 ' has focus at that moment. The typed name is the full export path
@@ -266,7 +265,6 @@ Partial Public Class frmIPT_CCPExplorer
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
-                                    Me.BringToFront()
                                     SendKeys.Send("%ia" & filename & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
@@ -338,7 +336,6 @@ Partial Public Class frmIPT_CCPExplorer
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
-                                    Me.BringToFront()
                                     SendKeys.Send("%ia" & filename & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
@@ -437,7 +434,6 @@ Partial Public Class frmIPT_CCPExplorer
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
-                                    Me.BringToFront()
                                     SendKeys.Send("%ia" & strRefFullRefund & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
@@ -527,7 +523,6 @@ Partial Public Class frmIPT_CCPExplorer
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
-                                    Me.BringToFront()
                                     SendKeys.Send("%ia" & strRefFullRefund & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
@@ -614,7 +609,6 @@ Partial Public Class frmIPT_CCPExplorer
                                     strRef = "mailto:?subject=Emailing Permit : " & SaveFileDialog1.FileName & "/" & strPermitNo & "&Body="
                                     System.Diagnostics.Process.Start(strRef)
                                     System.Threading.Thread.Sleep(1000)
-                                    Me.BringToFront()
                                     SendKeys.Send("%ia" & strRefFullRefund & "{TAB}{TAB}{ENTER}")
                                 Catch exResponding As Exception
                                     Me.Cursor = Cursors.Default
