@@ -118,8 +118,9 @@ Partial Public Class frmIPT_CCPExplorer
 
         Try
             ' Reset can fail on an unreadable settings file. The same delete-and-reload choice is
-            ' then offered.
+            ' then offered. The grid is rebound to show the defaults, so closing saves them.
             My.Settings.Reset()
+            Call All_Load_List_Choices()
         Catch ex As System.Configuration.ConfigurationException
             Dim filename As String = ex.Filename.ToString()
             If (MessageBox.Show("IPTPMT/IPTUPT CCP Explorer has detected that your user settings file has become corrupted." & _

@@ -478,14 +478,15 @@ Partial Public Class frmOUT_CCPExplorer
     End Sub
 
     ''' <summary>
-    ''' Reset puts every user setting back to its default, including the saved layout. The grid on
-    ''' screen is not rearranged here.
+    ''' Reset puts every user setting back to its default, including the saved layout. The grid is
+    ''' rebound to show it, so closing saves it.
     ''' </summary>
     Private Sub RetoreDefaultsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RetoreDefaultsToolStripMenuItem.Click
         Dim ConfigFileName As String
 
         Try
             My.MySettings.Default.Reset()
+            Call All_Load_List_Choices()
 
         Catch ex As ConfigurationException
             ConfigFileName = ex.Filename.ToString

@@ -655,9 +655,10 @@ Partial Public Class frmTNP_CCPExplorer
 
         Try
 
-            ' Reset returns all user settings to their defaults. The grid on screen keeps its
-            ' current layout until the columns are loaded again.
+            ' Reset returns all user settings to their defaults. The grid is rebound to show
+            ' them, so closing saves them.
             My.Settings.Reset()
+            Call All_Load_List_Choices()
 
         Catch ex As System.Configuration.ConfigurationException
 
