@@ -562,7 +562,7 @@ Partial Public Class frmIPT_CCPExplorer
             If mfrmCCP IsNot Nothing AndAlso Not mfrmCCP.IsDisposed Then
                 mfrmCCP.Dispose()
             End If
-            If Me.dgvCCPList.SelectedRows.Count > 1 Then
+            If Me.dgvCCPList.SelectedRows.Count <> 1 Then
                 MessageBox.Show("Please select only 1 record.", "Print IPTPMT/IPTUPT", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If

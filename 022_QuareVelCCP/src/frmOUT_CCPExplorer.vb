@@ -538,9 +538,7 @@ Partial Public Class frmOUT_CCPExplorer
             If Not IsNothing(mfrmCCP) AndAlso Not mfrmCCP.IsDisposed Then
                 mfrmCCP.Dispose()
             End If
-            ' With no row selected, SelectedRows(0) below throws and the Catch shows the error
-            ' message.
-            If dgvCCPList.SelectedRows.Count > 1 Then
+            If dgvCCPList.SelectedRows.Count <> 1 Then
                 MessageBox.Show("Please select only 1 record.", "Print OUTPMT/OUTUPT", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If

@@ -139,9 +139,9 @@ Partial Public Class frmSTATUS_CCPExplorer
                 End If
             End If
 
-            ' Only a single row can be printed. With more than one selected, the user is warned
-            ' and nothing opens.
-            If dgvCCPList.SelectedRows.Count > 1 Then
+            ' Only a single row can be printed. With none or more than one selected, the user is
+            ' warned and nothing opens.
+            If dgvCCPList.SelectedRows.Count <> 1 Then
                 MessageBox.Show("Please select only 1 record.", "Print Response Message", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If

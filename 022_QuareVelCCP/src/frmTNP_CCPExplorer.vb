@@ -573,7 +573,7 @@ Partial Public Class frmTNP_CCPExplorer
             End If
 
             ' Only a single selected row is accepted. Row 0 below is that row.
-            If dgvCCPList.SelectedRows.Count > 1 Then
+            If dgvCCPList.SelectedRows.Count <> 1 Then
                 MessageBox.Show("Please select only 1 record.", "Print TNPPMT/TNPUPT", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
