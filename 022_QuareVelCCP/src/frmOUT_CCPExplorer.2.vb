@@ -40,9 +40,9 @@ Partial Public Class frmOUT_CCPExplorer
         Dim strYearMonthDay As String = ""
 
         Try
-            ' An account with a blank sequence mailbox type has no range to draw from, so the call
-            ' stops before any sequence row is loaded.
-            If Not mobjAccount Is Nothing AndAlso Len(mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
+            ' No account, or one with a blank sequence mailbox type, has no range to draw from, so
+            ' the call stops before any sequence row is loaded.
+            If mobjAccount Is Nothing OrElse Len(mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
                 objException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                 Throw objException
             End If

@@ -234,6 +234,9 @@ Partial Public Class frmSTATUS_CCPExplorer
                     pobjException = New CalnoRix.Utilities.CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                     Throw pobjException
                 End If
+            Else
+                pobjException = New CalnoRix.Utilities.CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+                Throw pobjException
             End If
 
             pobjSequenceNumber = New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)

@@ -37,6 +37,9 @@ Partial Public Class frmTNP_CCPExplorer
                     objException = New CalnoRix.Utilities.CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                     Throw objException
                 End If
+            Else
+                objException = New CalnoRix.Utilities.CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+                Throw objException
             End If
 
             ' The CR number comes from the status bar label text, not from mstrCRNumber.
