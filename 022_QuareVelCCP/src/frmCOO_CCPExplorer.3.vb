@@ -230,6 +230,7 @@ Partial Public Class frmCOO_CCPExplorer
 
                 For Each p As Process In procs
                     SetProcessWorkingSetSize(p.Handle, -1, -1)
+                    p.Dispose()
                 Next p
             End If
         Catch ex As Exception

@@ -112,6 +112,7 @@ Partial Public Class frmINP_CCPExplorer
                 Dim others() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessesByName("TradeConnect")
                 For Each p In others
                     SetProcessWorkingSetSize(p.Handle, -1, -1)
+                    p.Dispose()
                 Next p
             End If
         Catch ex As Exception

@@ -62,6 +62,7 @@ Partial Public Class frmSTATUS_CCPExplorer
                 Dim item As Process
                 For Each item In pro
                     SetProcessWorkingSetSize(item.Handle, -1, -1)
+                    item.Dispose()
                 Next
             End If
         Catch ex As Exception
