@@ -507,7 +507,11 @@ Partial Public Class frmCOO_CCPExplorer
             lblTotalCount.Text = "There were " & mTotRowCount & " record(s) found."
 
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at COO_CCP Search: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
 
     End Sub

@@ -544,6 +544,11 @@ Partial Public Class frmINP_CCPExplorer
             lblTotalCount.Text = "There were " & mTotRowCount & " record(s) found."
 
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at INP_CCP Search: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 

@@ -232,8 +232,8 @@ Partial Public Class frmIPT_CCPExplorer
                 If strOldValue Is Nothing Or Len(strOldValue) = 0 Then
                     strOldValue = tspFind.Text
                     ' Clearing 2000 slots assumes FoundIndex already holds at least 2000 elements;
-                    ' a shorter or unallocated array throws, and the empty Catch below ends the
-                    ' search silently.
+                    ' a shorter or unallocated array throws, and the Catch below shows and logs
+                    ' the error.
                     System.Array.Clear(FoundIndex, 0, 2000)
                 End If
 
@@ -311,7 +311,11 @@ Partial Public Class frmIPT_CCPExplorer
             lblTotalCount.Text = "There were " & mTotRowCount & " record(s) found."
 
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at IPT_CCP Search: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
 
     End Sub

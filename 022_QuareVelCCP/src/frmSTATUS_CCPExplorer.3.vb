@@ -267,7 +267,7 @@ Partial Public Class frmSTATUS_CCPExplorer
                 If strOldValue Is Nothing Or Len(strOldValue) = 0 Then
                     strOldValue = tspFind.Text
                     ' Array.Clear needs FoundIndex to hold at least 2000 elements. Otherwise it
-                    ' throws, and the empty Catch below hides it.
+                    ' throws, and the Catch below shows and logs it.
                     Array.Clear(FoundIndex, 0, 2000)
                 End If
 
@@ -337,7 +337,11 @@ SkipNullValues:
             End If
             lblTotalCount.Text = "There were " & mTotRowCount & " record(s) found."
         Catch ex As Exception
-            'No database error messages show
+            MessageBox.Show("TradEConnect Error at STATUS_CCP Search: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
 
     End Sub
