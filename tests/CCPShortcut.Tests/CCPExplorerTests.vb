@@ -161,14 +161,13 @@ Public Class CCPExplorerTests
     Public Sub InNonPaymentExplorerKeepsRestoredDefaultsWhenClosed()
         Dim strUser As String = NewJob()
         Received(NewJob(), strUser, "INPPMT", Now)
-        Open(Of frmINP_CCPExplorer)(strUser).Close()
-        Assert.NotNull(InNonPaymentColumnLayout())
 
         Using frm As frmINP_CCPExplorer = Open(Of frmINP_CCPExplorer)(strUser)
+            Find(Of DataGridView)(frm, "dgvCCPList").Columns(0).Visible = False
             Item(frm, "RetoreDefaultsToolStripMenuItem").PerformClick()
             frm.Close()
         End Using
-        Assert.Null(InNonPaymentColumnLayout())
+        Assert.Equal("00,Job_Number,100,True,0", InNonPaymentColumnLayout()(0))
     End Sub
 
     <Fact>
