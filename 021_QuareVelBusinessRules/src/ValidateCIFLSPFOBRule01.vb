@@ -17,9 +17,9 @@ Public Class ValidateCIFLSPFOBRule01
 
     Public Sub New(ByVal strMessageType As String, ByVal strCIFLSPValue As String)
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute, so that class's
+            ' The flag is read from this class's own attribute, so its
             ' setting decides whether this check runs.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateCIFLSPFOBRule01), GetType(BusinessRulesAttribute))
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' The whole message type must equal "IPT" or "INP". The limit is strict: "500000"

@@ -17,9 +17,9 @@ Public Class ValidateCertificateTypeRule01
 
     Public Sub New(ByVal strCertificateType As String, ByVal strAddtlCopies As String, ByVal strPercentContent As String)
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute, so that class's
+            ' The flag is read from this class's own attribute, so its
             ' setting decides whether this check runs.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateCertificateTypeRule01), GetType(BusinessRulesAttribute))
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' Certificate type is required only once additional copies or percent content is

@@ -17,9 +17,9 @@ Public Class ValidateConsoleConsignmentRule01
 
     Public Sub New(ByVal strHouseBL As String, ByVal strMessageType As String)
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute, so that class's
+            ' The flag is read from this class's own attribute, so its
             ' setting decides whether this check runs.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateConsoleConsignmentRule01), GetType(BusinessRulesAttribute))
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' Any House BL/AWB that is not blank after trimming fails the rule, e.g. " HB1 ".

@@ -42,7 +42,7 @@ Public Class ValidateConsoleConsignmentRule02
         Try
             ' If the type has no BusinessRulesAttribute, the lookup returns Nothing. Reading
             ' ForImplementation then throws and ends in the Catch below.
-            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateConsoleConsignmentRule02), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then 'business rule has been implemented for release 1

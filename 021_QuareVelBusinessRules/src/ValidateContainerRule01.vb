@@ -42,7 +42,7 @@ Public Class ValidateContainerRule01
         Try
             ' If no BusinessRulesAttribute is found, the lookup gives Nothing and the next
             ' line throws into the Catch.
-            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(System.Attribute.GetCustomAttribute(GetType(ValidateContainerRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then 'business rule has been implemented for release 1

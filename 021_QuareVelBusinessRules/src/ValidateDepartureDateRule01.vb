@@ -19,9 +19,9 @@ Public Class ValidateDepartureDateRule01
 	Public Sub New(ByVal strDepartureEndDate As String, ByVal strDepartureStartDate As String)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch is read from the attribute on ValidateBillOfLadingRule01, not on this
-			' class. If that attribute is absent, this line throws and the catch wraps the
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateDepartureDateRule01), GetType(BusinessRulesAttribute))
+			' The switch is read from this class's own attribute.
+			' If that attribute is absent, this line throws and the catch wraps the
 			' error.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

@@ -16,8 +16,8 @@ Public Class ValidateDepartureDateRule02
 	Public Sub New(ByVal strDepartureEndDate As String, ByVal strDepartureStartDate As String)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' As elsewhere, the switch comes from ValidateBillOfLadingRule01's attribute, and
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateDepartureDateRule02), GetType(BusinessRulesAttribute))
+			' The switch comes from this class's own attribute, and
 			' a missing attribute throws here.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

@@ -16,9 +16,9 @@ Public Class ValidateDepartureDateRule03
 	Public Sub New(ByVal strDepartureEndDate As String, ByVal strCargoRemovalEndDate As String, ByVal mstrDeclarationType As String)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch is read from ValidateBillOfLadingRule01's attribute, not from this
-			' class. A missing attribute throws here.
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateDepartureDateRule03), GetType(BusinessRulesAttribute))
+			' The switch is read from this class's own attribute.
+			' A missing attribute throws here.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then
 				Dim stringFunc As New Utilities.StringFunction

@@ -16,8 +16,8 @@ Public Class ValidateDepartureDateRule04
 	Public Sub New(ByVal strArrivalDate As String, ByVal strDepartureStartDate As String)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch comes from ValidateBillOfLadingRule01's attribute. If that attribute
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateDepartureDateRule04), GetType(BusinessRulesAttribute))
+			' The switch comes from this class's own attribute. If that attribute
 			' is absent, this line throws into the catch below.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

@@ -17,8 +17,8 @@ Public Class ValidateDepartureDateRule05
 	Public Sub New(ByVal strMessageType As String, ByVal strDeclarationType As String, ByVal strDutyPaymentType As String, ByVal strPlaceOfReceipt As String)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch is read from ValidateBillOfLadingRule01's attribute. A missing
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateDepartureDateRule05), GetType(BusinessRulesAttribute))
+			' The switch is read from this class's own attribute. A missing
 			' attribute throws here and is wrapped below.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

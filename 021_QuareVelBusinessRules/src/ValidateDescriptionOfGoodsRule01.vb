@@ -16,8 +16,8 @@ Public Class ValidateDescriptionOfGoodsRule01
 	Public Sub New(ByVal bolInDescriptionField As Boolean)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch comes from ValidateBillOfLadingRule01's attribute; a missing
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateDescriptionOfGoodsRule01), GetType(BusinessRulesAttribute))
+			' The switch comes from this class's own attribute; a missing
 			' attribute throws here.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

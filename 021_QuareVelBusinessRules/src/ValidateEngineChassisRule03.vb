@@ -16,8 +16,8 @@ Public Class ValidateEngineChassisRule03
 	Public Sub New(ByVal strEngineCode As String, ByVal strChassisCode As String)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch is read from ValidateBillOfLadingRule01's attribute. If that
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateEngineChassisRule03), GetType(BusinessRulesAttribute))
+			' The switch is read from this class's own attribute. If that
 			' attribute is absent, this line throws into the catch.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

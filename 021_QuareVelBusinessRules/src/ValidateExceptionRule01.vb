@@ -16,8 +16,8 @@ Public Class ValidateExceptionRule01
 	Public Sub New(ByVal intNewExceptionType As Integer, ByVal intNewCertificationType As Integer)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch comes from ValidateBillOfLadingRule01's attribute; a missing
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateExceptionRule01), GetType(BusinessRulesAttribute))
+			' The switch comes from this class's own attribute; a missing
 			' attribute throws here.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

@@ -14,8 +14,8 @@ Public Class ValidateFeeAmountRule01
 	Public Sub New(ByVal bolInFeeAmountField As Boolean)
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch is read from ValidateBillOfLadingRule01's attribute. A missing
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateFeeAmountRule01), GetType(BusinessRulesAttribute))
+			' The switch is read from this class's own attribute. A missing
 			' attribute throws here.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

@@ -17,8 +17,8 @@ Public Class ValidateFinalDestinationRule01
 		Dim ex As Exception
 		Try
 			'To check the switch value ForImplementation is set to True or False
-			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
-			' The switch comes from ValidateBillOfLadingRule01's attribute; a missing
+			bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateFinalDestinationRule01), GetType(BusinessRulesAttribute))
+			' The switch comes from this class's own attribute; a missing
 			' attribute throws here and is wrapped below.
 			bolForImplementation = bussRulesAttr.ForImplementation
 			If (bolForImplementation = True) Then

@@ -18,7 +18,7 @@ Imports Business.Rules.Base.Attributes
         Try
             ' GetCustomAttribute returns Nothing when the attribute is absent; reading
             ' ForImplementation would then throw, and the Catch rewraps it.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateFinalDestinationRule02), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             ' When the flag is False, both fields keep their defaults: valid, empty message.

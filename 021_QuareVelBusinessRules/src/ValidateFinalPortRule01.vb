@@ -17,7 +17,7 @@ Imports QuareVel.Business.Rules.Utilities
     Public Sub New(ByVal strPurposeType As String, ByVal strItemType As String, ByVal strFinalPort As String)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateFinalPortRule01), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             ' With the flag False, the defaults stand: valid, empty message.

@@ -17,7 +17,7 @@ Imports QuareVel.Business.Rules.Utilities
     Public Sub New(ByVal strMessageType As String, ByVal strOutTransportMode As String, ByVal strPurposeType As String, ByVal strFinaPortCode As String, ByVal strItemType As String)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateFinalPortRule02), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then

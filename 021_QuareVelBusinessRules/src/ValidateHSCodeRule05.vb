@@ -17,7 +17,7 @@ Imports QuareVel.Business.Rules.Utilities
     Public Sub New(ByVal strDeclarationType As String, ByVal str6DigitHSCode As String, ByVal bolHSCode6DigitIsFound As Boolean)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateHSCodeRule05), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then

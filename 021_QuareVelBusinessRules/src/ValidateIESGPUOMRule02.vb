@@ -17,7 +17,7 @@ Imports QuareVel.Business.Rules.Utilities
     Public Sub New(ByVal strMessageType As String, ByVal strIESGPUOM As String)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateIESGPUOMRule02), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             ' With the flag False, the defaults stand: valid, empty message.

@@ -16,7 +16,7 @@ Imports Business.Rules.Base.Attributes
     Public Sub New(ByVal strMessageType As String, ByVal strDeclarationType As String, ByVal bolICFound As Boolean, ByVal strIESGPUOM As String)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateIESGPUOMRule03), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             ' With the flag False, the defaults stand: valid, empty message.

@@ -24,7 +24,7 @@ Private bolForImplementation As Boolean = False
 ''' </summary>
 Public Sub New(ByVal strMessageType As String, ByVal strIESGPUOM As String, ByVal strIESGPQuantity As String, ByVal mbolIESGPUOMIsEnabled As Boolean)
     Try
-        bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)) ' Should instead use this definition and embed the actual rule class
+        bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateIESGPUOMRule06), GetType(BusinessRulesAttribute))
         bolForImplementation = bussRulesAttr.ForImplementation
         'implement only when flag is true
         If bolForImplementation = True Then

@@ -25,7 +25,7 @@ Private bolForImplementation As Boolean = False
 ''' </summary>
 Public Sub New(ByVal strInCarrier As String)
     Try
-        bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)) ' Should instead use this definition and embed the actual rule class
+        bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateInCarrierAgentRule01), GetType(BusinessRulesAttribute))
         bolForImplementation = bussRulesAttr.ForImplementation
         'implement only when flag is true
         If bolForImplementation = True Then

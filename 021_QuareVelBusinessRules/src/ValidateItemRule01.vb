@@ -24,7 +24,7 @@ Private bolForImplementation As Boolean = False
 ''' </summary>
 Public Sub New(ByVal intTotalItems As Integer)
     Try
-        bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)) ' Should instead use this definition and embed the actual rule class
+        bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateItemRule01), GetType(BusinessRulesAttribute))
         bolForImplementation = bussRulesAttr.ForImplementation
         'implement only when flag is true
         If bolForImplementation = True Then

@@ -16,9 +16,9 @@ Public Class ValidateItemRule03
 
     Public Sub New(ByVal strModel As String, ByVal strBrand As String, ByVal bolBrandIsMandatory As Boolean)
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute, so that class's
+            ' The flag is read from this class's own attribute, so its
             ' setting decides whether this check runs.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateItemRule03), GetType(BusinessRulesAttribute))
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' The check applies only when a model is entered and the brand is mandatory. For

@@ -16,7 +16,7 @@ Imports Business.Rules.Base.Attributes
     Public Sub New(ByVal strIESGPUOM As String, ByVal strIESGPValue As String)
         Try
             ' A missing attribute makes ForImplementation throw; the Catch rewraps the error.
-            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRules))
+            bussRulesAttr = Attribute.GetCustomAttribute(GetType(ValidateItemRule09), GetType(BusinessRules))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then

@@ -19,7 +19,7 @@ Public Class ValidateManufactureCostStatementRule01
     ''' </summary>
     Public Sub New(ByVal bolTrigger As Boolean)
         Try
-            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
+            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidateManufactureCostStatementRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
             ' GetCustomAttribute returns Nothing when the attribute is absent, so this line then
             ' throws and the catch wraps it.
             bolForImplementation = bussRulesAttr.ForImplementation

@@ -17,7 +17,7 @@ Public Class ValidateMarksAndNumbersRule01
     ''' </summary>
     Public Sub New(ByVal strMessageType As String, ByVal intNewMarksAndNos As Integer)
         Try
-            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
+            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidateMarksAndNumbersRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
             bolForImplementation = bussRulesAttr.ForImplementation
 
             ' When the flag is False the fields keep their initial values: valid, with an empty

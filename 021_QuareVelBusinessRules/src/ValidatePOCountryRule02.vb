@@ -22,10 +22,10 @@ Public Class ValidatePOCountryRule02
     Public Sub New(ByVal strPODescription As String)
 
         Try
-            ' The ForImplementation flag comes from ValidateBillOfLadingRule01's attribute. If
+            ' The ForImplementation flag comes from this class's own attribute. If
             ' that flag is False, nothing below runs and the defaults hold: valid, with no
             ' message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidatePOCountryRule02), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
 

@@ -22,10 +22,10 @@ Public Class ValidatePOHSCodeRule01
 
     Public Sub New(ByVal strPODescription As String)
         Try
-            ' The enable flag is read from the attribute on ValidateBillOfLadingRule01, not from
-            ' this class. When that flag is False, the initial values stay: the rule is valid and
+            ' The enable flag is read from this class's own attribute.
+            ' When that flag is False, the initial values stay: the rule is valid and
             ' the message is empty.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidatePOHSCodeRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' Any non-blank description fails, and the description text itself becomes the

@@ -14,7 +14,7 @@ Public Class ValidatePackingDescriptionRule01
     Dim bolForImplementation As Boolean = False
     Public Sub New(ByVal strOutPack As String, ByVal strPlaceOfRelease As String, ByVal strPlaceOfReceipt As String)
         Try
-            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
+            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidatePackingDescriptionRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
             ' GetCustomAttribute returns Nothing when the attribute is absent, so this line then
             ' throws and the catch wraps it.
             bolForImplementation = bussRulesAttr.ForImplementation

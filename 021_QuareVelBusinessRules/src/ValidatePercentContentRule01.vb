@@ -13,7 +13,7 @@ Public Class ValidatePercentContentRule01
     Dim bolForImplementation As Boolean = False
     Public Sub New(ByVal strCertificateType As String, ByVal strPercentContent As String)
         Try
-            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
+            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidatePercentContentRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
             ' GetCustomAttribute returns Nothing when the attribute is absent, so this line then
             ' throws and the catch wraps it.
             bolForImplementation = bussRulesAttr.ForImplementation

@@ -13,7 +13,7 @@ Public Class ValidatePortOfLoadingDischargeRule01
     Dim bolForImplementation As Boolean = False
     Public Sub New(ByVal strPortOfDischargeOrPortOfLoading As String)
         Try
-            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
+            bussRulesAttr = System.Attribute.GetCustomAttribute(GetType(ValidatePortOfLoadingDischargeRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute))
             ' GetCustomAttribute returns Nothing when the attribute is absent, so this line then
             ' throws and the catch wraps it.
             bolForImplementation = bussRulesAttr.ForImplementation

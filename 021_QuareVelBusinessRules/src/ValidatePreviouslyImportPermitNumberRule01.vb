@@ -24,9 +24,9 @@ Public Class ValidatePreviouslyImportPermitNumberRule01
                    ByVal strMessageType As String)
 
         Try
-            ' The enable flag is taken from ValidateBillOfLadingRule01's attribute. When it is
+            ' The enable flag is taken from this class's own attribute. When it is
             ' False, the instance stays valid with an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidatePreviouslyImportPermitNumberRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
 

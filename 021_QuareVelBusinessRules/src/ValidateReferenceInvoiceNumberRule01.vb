@@ -24,9 +24,9 @@ Public Class ValidateReferenceInvoiceNumberRule01
                     ByVal bolInvoiceIsFound As Boolean)
 
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute. With the flag False,
+            ' The flag is read from this class's own attribute. With the flag False,
             ' the rule reports valid with an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateReferenceInvoiceNumberRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' The found flag matters only when a number was entered. Example: "INV1" with

@@ -22,9 +22,9 @@ Public Class ValidateRemarksRule01
 
     Public Sub New(ByVal strPurposeType As String)
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute. When it is False, the
+            ' The flag is read from this class's own attribute. When it is False, the
             ' rule stays valid with an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateRemarksRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' Every purpose type of "TO" fails. Any other value, including Nothing, passes.

@@ -20,9 +20,9 @@ Public Class ValidateRemarksRule02
 
     Public Sub New(ByVal intTotalReason As Integer)
         Try
-            ' The enable flag comes from ValidateBillOfLadingRule01's attribute. With it False,
+            ' The enable flag comes from this class's own attribute. With it False,
             ' the rule reports valid and an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateRemarksRule02), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' The test is equality, so only a count of exactly 24 fails (24 + 1 = 25). A count

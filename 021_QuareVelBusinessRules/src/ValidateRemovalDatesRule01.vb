@@ -24,9 +24,9 @@ Public Class ValidateRemovalDatesRule01
                    ByVal strCargoRemovalStartDate As String)
 
         Try
-            ' The enable flag comes from ValidateBillOfLadingRule01's attribute. When it is False,
+            ' The enable flag comes from this class's own attribute. When it is False,
             ' the rule stays valid with no message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateRemovalDatesRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' If either date is blank, the check is skipped and the rule passes. A Nothing

@@ -24,9 +24,9 @@ Public Class ValidateRemovalDatesRule02
                    ByVal strCargoRemovalStartDate As String)
 
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute. If it is False, the
+            ' The flag is read from this class's own attribute. If it is False, the
             ' instance reports valid with an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateRemovalDatesRule02), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' DateDiff by month counts calendar-month boundaries and ignores the day. The last

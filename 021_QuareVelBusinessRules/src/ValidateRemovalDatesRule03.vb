@@ -23,9 +23,9 @@ Public Class ValidateRemovalDatesRule03
                    ByVal strCargoRemovalDate As String)
 
         Try
-            ' The enable flag is taken from ValidateBillOfLadingRule01's attribute. When it is
+            ' The enable flag is taken from this class's own attribute. When it is
             ' False, the defaults stand: valid, with no message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateRemovalDatesRule03), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' The comparison runs only when both dates are present. A blank value or Nothing

@@ -20,9 +20,9 @@ Public Class ValidateTotalCIFFOBRule01
 
     Public Sub New(ByVal strTotalCIFFOBAmt As String)
         Try
-            ' The enable flag comes from ValidateBillOfLadingRule01's attribute. When it is False,
+            ' The enable flag comes from this class's own attribute. When it is False,
             ' the rule reports valid with an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateTotalCIFFOBRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' Val reads leading digits, always with "." as the decimal point, and stops at the

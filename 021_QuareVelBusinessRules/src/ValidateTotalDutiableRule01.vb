@@ -24,9 +24,9 @@ Public Class ValidateTotalDutiableRule01
                    ByVal strMaximumValue As Integer)
 
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute. When it is False, the
+            ' The flag is read from this class's own attribute. When it is False, the
             ' rule stays valid with no message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateTotalDutiableRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
 

@@ -21,9 +21,9 @@ Public Class ValidateTotalGrossWeightRule01
 
     Public Sub New(ByVal strGrossWeightUOM As String)
         Try
-            ' The enable flag comes from ValidateBillOfLadingRule01's attribute. When it is False,
+            ' The enable flag comes from this class's own attribute. When it is False,
             ' the defaults hold: valid, with an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateTotalGrossWeightRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 Dim o As New Global.QuareVel.Business.Rules.Utilities.StringFunction

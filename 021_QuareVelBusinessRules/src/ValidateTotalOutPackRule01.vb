@@ -18,7 +18,7 @@ Public Class ValidateTotalOutPackRule01
 
     Public Sub New(ByVal strOutPack As String)
         Try
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateTotalOutPackRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then

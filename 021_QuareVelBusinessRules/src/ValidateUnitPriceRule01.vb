@@ -21,7 +21,7 @@ Public Class ValidateUnitPriceRule01
 
     Public Sub New(ByVal strDeclarationType As String, ByVal strDutyType As String)
         Try
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateUnitPriceRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then

@@ -20,7 +20,7 @@ Public Class ValidateVesselLocationRule01
 
     Public Sub New(ByVal strLocationOfVessel As String)
         Try
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateVesselLocationRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
 
             bolForImplementation = bussRulesAttr.ForImplementation
 

@@ -20,7 +20,7 @@ Public Class ValidateVesselLocationRule02
 
     Public Sub New(ByVal strVesselLocation As String)
         Try
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateVesselLocationRule02), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then

@@ -24,7 +24,7 @@ Public Class ValidateVesselTypeRule01
                    ByVal strOutTransportMode As String, ByVal strPurposeType As String, _
                    ByVal strVesselType As String, ByVal strItemType As String)
         Try
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateVesselTypeRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
 
             bolForImplementation = bussRulesAttr.ForImplementation
 

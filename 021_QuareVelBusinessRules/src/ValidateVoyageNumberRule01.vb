@@ -18,7 +18,7 @@ Public Class ValidateVoyageNumberRule01
 
     Public Sub New(ByVal strVesselNumber As String, ByVal bolVesselNumberIsMandatory As Boolean)
         Try
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateVoyageNumberRule01), GetType(BusinessRulesAttribute)), BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
 
             If bolForImplementation = True Then
