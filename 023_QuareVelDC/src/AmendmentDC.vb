@@ -922,7 +922,7 @@ Public Class AmendmentDC
 
         ' Only the first matching row is read. Zero rows returns a default structAmendment
         ' with no child arrays assigned.
-        If _DataSet.Tables(0).Rows.Count > 0 Then
+        If _DataSet.Tables.Count > 0 AndAlso _DataSet.Tables(0).Rows.Count > 0 Then
             Dim _DataRow As DataRow = _DataSet.Tables(0).Rows(0)
             _structAmendment.JobNumber = Convert.ToString(_DataRow.Item("Job_Number"))
             _structAmendment.CRNumber = Convert.ToString(_DataRow.Item("CR_Number"))
@@ -1280,7 +1280,7 @@ Public Class AmendmentDC
         End Try
 
         ' First row only. A missing amendment yields a default struct rather than an error.
-        If _DataSet.Tables(0).Rows.Count > 0 Then
+        If _DataSet.Tables.Count > 0 AndAlso _DataSet.Tables(0).Rows.Count > 0 Then
             Dim _DataRow As DataRow = _DataSet.Tables(0).Rows(0)
             _structAmendment.JobNumber = Convert.ToString(_DataRow.Item("Job_Number"))
             _structAmendment.CRNumber = Convert.ToString(_DataRow.Item("CR_Number"))
