@@ -381,13 +381,13 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                     ' Rollback undoes the work done through objTran before the exception is passed
                     ' on.
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' The exception is rethrown, so Update stops before its Save.
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -431,13 +431,13 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' The caller receives the exception after the prompt has already been shown.
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -476,13 +476,13 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteExc)
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' Rethrown after rollback, as in the other branches.
                     Throw (SQLiteExc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -538,12 +538,12 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -588,13 +588,13 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' Rethrown after the prompt, the log entries and the rollback.
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -632,12 +632,12 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteExc)
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -732,12 +732,12 @@ Public Class ApprovalMessageDC
                     ' The partly filled DataSet is dropped before the rollback. The exception is
                     ' then rethrown unchanged to the caller.
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -816,12 +816,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -889,12 +889,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -979,12 +979,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1055,12 +1055,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1125,12 +1125,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1212,12 +1212,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1288,12 +1288,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1358,12 +1358,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1431,12 +1431,12 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                     ' Rollback and close happen before the rethrow, so no partial message stays in
                     ' the database.
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -1490,7 +1490,7 @@ Public Class ApprovalMessageDC
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -1535,12 +1535,12 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteExc)
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
