@@ -1909,6 +1909,7 @@ Public Class CargoDC
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
             TradEConnectDC.ErrorDatabase.LogException(err)
+            Throw
         Catch e As Exception
             Throw e
         End Try
@@ -2204,13 +2205,13 @@ Public Class CargoDC
             End With
             cmdDatabase = Nothing
         Catch err As SQLite.SQLiteException
-            MessageBox.Show("Cargo - " & err.Message, "Save Cargo")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
-            ' The SQLite error is logged, the method returns, and the caller's transaction
-            ' stays open.
+            ' The SQLite error is logged and passed on, so the caller shows it once and rolls
+            ' back instead of committing.
             TradEConnectDC.ErrorDatabase.LogException(err)
+            Throw
         Catch e As Exception
             Throw e
         End Try
