@@ -462,6 +462,8 @@ Public Class CargoDC
                     ' Exceptions other than the type caught above are passed on to the caller.
                     ' The caught type is handled here and the method returns normally.
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -543,6 +545,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 ' An unrecognised database type only shows this message. No query runs, and
@@ -600,6 +604,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -639,6 +645,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   Create Connection                
@@ -671,6 +679,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -843,6 +853,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -883,6 +895,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   Create Connection                
@@ -916,6 +930,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             ' With an unrecognised type, dsData has no tables when the copy below runs.
             Case Else
@@ -1497,6 +1513,8 @@ Public Class CargoDC
                     ' Other exceptions, such as a failure to open the connection that is not
                     ' of the caught type, reach the caller.
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1760,6 +1778,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2361,6 +2381,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2476,6 +2498,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   If the dates are Min Date, then make them null.
@@ -2581,6 +2605,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
