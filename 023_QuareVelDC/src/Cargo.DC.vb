@@ -1062,7 +1062,7 @@ Public Class CargoDC
         End Try
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' The same column-to-field mapping as the non-transaction Load. A column renamed
             ' in one place must be renamed in all four.
             With dsData.Tables(0).Rows(0)
@@ -1170,7 +1170,7 @@ Public Class CargoDC
         End Try
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' The same mapping as the other Load overloads. The first row only is used.
             With dsData.Tables(0).Rows(0)
                 sCargo.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1269,7 +1269,7 @@ Public Class CargoDC
         End Try
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' The same mapping as the other Load overloads.
             With dsData.Tables(0).Rows(0)
                 sCargo.JobNumber = Convert.ToString(.Item("Job_Number"))
