@@ -1195,7 +1195,7 @@ Public Class CargoTransportEquipmentDC
         Catch exError As Exception
             Throw exError
         End Try
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             With dstCargoTransportEquipment.Tables(0).Rows(0)
                 sCargoTransportEquipment.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sCargoTransportEquipment.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1257,7 +1257,7 @@ Public Class CargoTransportEquipmentDC
         Catch exError As Exception
             Throw exError
         End Try
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             With dstCargoTransportEquipment.Tables(0).Rows(0)
                 sCargoTransportEquipment.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sCargoTransportEquipment.CRNumber = Convert.ToString(.Item("CR_Number"))
