@@ -1842,14 +1842,15 @@ Public Class CargoTransportEquipmentDC
                 LogNoPrompt(exSQL)
             End If
             LogException(exSQL)
+            Throw
         Catch exError As Exception
             Throw exError
         End Try
     End Sub
 
     ''' <summary>
-    ''' Inserts on the caller's SQL Server transaction. A failure shows a dialog and is logged,
-    ''' but the caller's transaction is not rolled back here.
+    ''' Inserts on the caller's SQL Server transaction. A failure is logged and passed on, so
+    ''' the caller shows it and rolls its transaction back.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SqlTransaction, _
     ByVal sCargoTransportEquipment As structCargoTransportEquipment) Implements ICargoTransportEquipment.Save
@@ -1920,25 +1921,19 @@ Public Class CargoTransportEquipmentDC
             End With
             cmdSQLExpress = Nothing
         Catch exSQL As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", exSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Cargo Transport Equipment - Database SQL General Error.  Error has been logged.", "Save Cargo Transport Equipment")
-            Else
-                MessageBox.Show("Cargo Transport Equipment - " & mstrErrorMessage, "Save Cargo Transport Equipment")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
             LogException(exSQL)
+            Throw
         Catch exError As Exception
             Throw exError
         End Try
     End Sub
 
     ''' <summary>
-    ''' Inserts on the caller's SQLite transaction. Errors are shown and logged, not raised, so
-    ''' the caller decides whether to commit without knowing the insert failed.
+    ''' Inserts on the caller's SQLite transaction. Errors are logged and passed on, so the
+    ''' caller shows them and rolls back instead of committing without the row.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SQLiteTransaction, _
     ByVal sCargoTransportEquipment As structCargoTransportEquipment) Implements ICargoTransportEquipment.Save
@@ -2009,11 +2004,11 @@ Public Class CargoTransportEquipmentDC
             End With
             cmdSQLite = Nothing
         Catch exSQL As SQLiteException
-            MessageBox.Show("Cargo Transport Equipment - " & exSQL.Message, "Save Cargo Transport Equipment")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
             LogException(exSQL)
+            Throw
         Catch exError As Exception
             Throw exError
         End Try
