@@ -13,6 +13,32 @@ Public Class DeclarationRulesTests
     End Sub
 
     <Fact>
+    Public Sub ImporterCRRuleRejectsTheListedNumbersForDNGAndBKT()
+        Assert.False(New ValidateImporterExporterRule02("99999990000C", "DNG", "").IsValid())
+        Assert.False(New ValidateImporterExporterRule02("99991000000G", "BKT", "").IsValid())
+        Assert.True(New ValidateImporterExporterRule02("99999990000C", "APS", "").IsValid())
+    End Sub
+
+    <Fact>
+    Public Sub LastNextPortRuleAsksOnlyForAMissingPort()
+        Assert.True(New ValidateLastNextPortRule01("O", "SGSIN").IsValid())
+        Assert.Equal("Please declare Port Code.", New ValidateLastNextPortRule01("O", "").ValidationError())
+    End Sub
+
+    <Fact>
+    Public Sub ContainerRuleStopsAtTheLimitAndPastIt()
+        Assert.True(New ValidateContainerRule04(98).IsValid())
+        Assert.False(New ValidateContainerRule04(99).IsValid())
+        Assert.False(New ValidateContainerRule04(100).IsValid())
+    End Sub
+
+    <Fact>
+    Public Sub MonthSpanRulesPassABlankDate()
+        Assert.True(New ValidateDepartureDateRule02("", "1/1/2024").IsValid())
+        Assert.True(New ValidateRemovalDatesRule02("1/1/2024", "").IsValid())
+    End Sub
+
+    <Fact>
     Public Sub HSCodeRuleWarnsOnDirectImportOfListedItemTypes()
         Assert.False(New ValidateHSCodeRule01("DI", "t").IsValid())
         Assert.True(New ValidateHSCodeRule01("DI", "X").IsValid())
