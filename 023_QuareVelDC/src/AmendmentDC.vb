@@ -269,6 +269,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -306,6 +308,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -335,6 +339,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         Else
             ' With an unrecognised database type nothing is queried and an empty DataSet with
@@ -389,6 +395,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -435,6 +443,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -475,6 +485,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         Else
             ' An unknown database type deletes nothing.
@@ -658,6 +670,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -697,6 +711,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -727,6 +743,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         Else
             ' With an unrecognised type no query runs, so the DataSet has no table until an
@@ -1524,6 +1542,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -1628,6 +1648,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -1720,6 +1742,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _SQLiteConnection.Close()
             End Try
         Else
             ' Nothing is saved when the configured type is not one of the three names above.
@@ -2156,6 +2180,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
