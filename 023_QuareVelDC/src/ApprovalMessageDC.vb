@@ -139,6 +139,8 @@ Public Class ApprovalMessageDC
                     ' Any other exception goes to the caller. Only the provider-specific handler
                     ' shows a message and carries on.
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -180,6 +182,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -209,6 +213,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 ' No connection is opened. The caller receives the empty DataSet created above.
@@ -255,6 +261,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -296,6 +304,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -329,6 +339,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 ' Returns the empty DataSet created above.
@@ -1623,6 +1635,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -1663,6 +1677,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -1694,6 +1710,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 ' No query runs, and the empty DataSet is returned.
@@ -1741,6 +1759,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -1781,6 +1801,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -1813,6 +1835,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1861,6 +1885,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -1902,6 +1928,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -1936,6 +1964,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1996,6 +2026,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -2042,6 +2074,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -2082,6 +2116,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
