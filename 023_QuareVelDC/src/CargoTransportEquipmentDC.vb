@@ -416,6 +416,8 @@ Public Class CargoTransportEquipmentDC
                     ' Anything other than a database exception is passed on to the caller
                     ' rather than shown or logged here.
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -462,6 +464,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -491,6 +495,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             ' An unknown database type only shows a message box and returns the empty DataSet.
             ' No exception reaches the caller.
@@ -545,6 +551,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -584,6 +592,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -614,6 +624,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -764,6 +776,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -799,6 +813,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -827,6 +843,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -974,6 +992,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1011,6 +1031,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1040,6 +1062,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             ' The unknown-type path shows a message and leaves the DataSet with no tables.
             Case Else
@@ -1328,6 +1352,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1364,6 +1390,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1392,6 +1420,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 ' Callers get a DataSet with no tables here, not an empty table.
@@ -1610,6 +1640,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1689,6 +1721,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1757,6 +1791,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2493,6 +2529,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -2556,6 +2594,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -2609,6 +2649,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
