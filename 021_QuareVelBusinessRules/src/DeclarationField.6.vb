@@ -572,7 +572,8 @@ Partial Public Class DeclarationField
                 Case "OUT"
                     If strDeclarationType = "DRT" Then
                         ' For DRT, a differing pair of places and an equal, non-blank pair reach
-                        ' the same result: Enable only when no storage place is given.
+                        ' the same result: Enable only when no storage place is given. With both
+                        ' places blank the state is empty, as in the in-transport rule.
                         If strPlaceOfRelease <> strPlaceOfReceipt Then
                             If Len(strPlaceOfStorage.Trim()) = 0 Then
                                 mstrState = "Enable"
@@ -581,6 +582,7 @@ Partial Public Class DeclarationField
                             End If
                         Else
                             If Len(strPlaceOfRelease.Trim()) = 0 And Len(strPlaceOfReceipt.Trim()) = 0 Then
+                                mstrState = ""
                             Else
                                 If Len(strPlaceOfStorage.Trim()) = 0 Then
                                     mstrState = "Enable"
