@@ -60,6 +60,27 @@ Public Class DeclarationRulesTests
                       "TotalCIFFOBValue=Optional", "TotalCIFFOBValue=Mandatory"}, lstStates)
     End Sub
 
+    ''' <summary>
+    ''' The screens share one DeclarationField, so no rule may raise the state another rule left:
+    ''' a COO keeps its certificate sections, and an OUT DRT with no places yet leaves the
+    ''' in-transport section as it is (an empty state).
+    ''' </summary>
+    <Fact>
+    Public Sub DeclarationFieldRulesRaiseTheirOwnStateWhateverRanBefore()
+        Dim objField As New DeclarationField
+        Dim lstStates As New List(Of String)
+        AddHandler objField.StateChange, Sub(sender, e) lstStates.Add(CStr(sender))
+
+        objField.ChangeStateEndUserPartyRule01("OUTUPD")
+        objField.ChangeStatePercentOfPreferenceContentRule01("OUTUPD", False, ",")
+        objField.ChangeStateCertificateRule01("COODEC", False)
+        objField.ChangeStateOutTransportRule("INPDEC", "SFZ", "", "", "", "")
+        objField.ChangeStateInTransportRule("OUTUPD", "DRT", "", "", "", "")
+
+        Assert.Equal({"EndUserParty=Optional", "PercentOfPreferenceContent=Disable", "Certificate=Enable",
+                      "OutTransport=Disable", "InTransport="}, lstStates)
+    End Sub
+
     <Fact>
     Public Sub TotalAmountPayableAddsTheTaxesExceptForImports()
         Assert.Equal(12.5, CDbl(CalnoRixComputation.Compute_TotalAmountPayable("IPT01", "GTR", False, "5", "2.5", "3", "2")))
