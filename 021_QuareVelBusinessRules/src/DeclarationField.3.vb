@@ -118,8 +118,7 @@ Partial Public Class DeclarationField
             Select Case Mid(strMessageType, 1, 3)
                 Case "OUT"
 
-                    ' With the CO indicator False, no state is set in this branch, so the
-                    ' notice repeats the previous rule's state.
+                    ' With the CO indicator False the field is disabled.
                     If bolWithCOIndicator Then
 
                         ' Certificate types are matched as comma-wrapped codes, so the list
@@ -133,6 +132,8 @@ Partial Public Class DeclarationField
                             mstrState = "Disable"
                         End If
 
+                    Else
+                        mstrState = "Disable"
                     End If
 
                 Case "COO"
