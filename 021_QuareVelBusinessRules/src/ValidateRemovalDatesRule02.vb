@@ -24,17 +24,18 @@ Public Class ValidateRemovalDatesRule02
                    ByVal strCargoRemovalStartDate As String)
 
         Try
-            ' The flag is read from ValidateBillOfLadingRule01's attribute. If it is False, the
+            ' The flag is read from this class's own attribute. If it is False, the
             ' instance reports valid with an empty message.
-            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateBillOfLadingRule01), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
+            bussRulesAttr = CType(Attribute.GetCustomAttribute(GetType(ValidateRemovalDatesRule02), GetType(Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)), Global.Business.Rules.Base.Attributes.BusinessRulesAttribute)
             bolForImplementation = bussRulesAttr.ForImplementation
             If bolForImplementation Then
                 ' DateDiff by month counts calendar-month boundaries and ignores the day. The last
                 ' day of one month to the first of the month after next gives 2 and fails, while
                 ' the first of one month to the last day of the next gives 1 and passes. An end
-                ' before the start gives a negative count and passes here. There is no blank
-                ' check, so an empty date makes CDate throw.
-                If DateDiff(DateInterval.Month, CDate(strCargoRemovalStartDate), CDate(strCargoRemovalEndDate)) >= 2 Then
+                ' before the start gives a negative count and passes here. A blank date skips
+                ' the month check and passes.
+                If Not String.IsNullOrEmpty(Trim(strCargoRemovalStartDate)) AndAlso Not String.IsNullOrEmpty(Trim(strCargoRemovalEndDate)) _
+                   AndAlso DateDiff(DateInterval.Month, CDate(strCargoRemovalStartDate), CDate(strCargoRemovalEndDate)) >= 2 Then
                     mbolIsValid = False
                     mstrValidationError = "The month of the Removal End Date should be same or a subsequent one, as that of the Start Date."
                 Else

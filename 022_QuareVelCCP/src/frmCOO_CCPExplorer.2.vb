@@ -22,8 +22,8 @@ Partial Public Class frmCOO_CCPExplorer
                 End If
             End If
 
-            ' With no row selected, SelectedRows.Item(0) throws and the Catch reports it.
-            If dgvCCPList.SelectedRows.Count > 1 Then
+            ' Anything but one selected row is refused, because row 0 is read below.
+            If dgvCCPList.SelectedRows.Count <> 1 Then
                 MessageBox.Show("Please select only 1 record.", "Print COODCI", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
@@ -79,13 +79,16 @@ Partial Public Class frmCOO_CCPExplorer
         Dim strDateNow As String = ""
 
         Try
-            ' The range check runs only when an account is loaded. An empty mailbox type means no
-            ' range is assigned, and it fails before the sequence record is read.
+            ' With no account loaded, or an empty mailbox type, no range is assigned, and it fails
+            ' before the sequence record is read.
             If Not mobjAccount Is Nothing Then
                 If Len(mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
                     oException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                     Throw oException
                 End If
+            Else
+                oException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+                Throw oException
             End If
 
             objSequenceNumber = New SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
@@ -244,6 +247,8 @@ Partial Public Class frmCOO_CCPExplorer
                         ' printing throws, the loop stops, and later rows are neither printed nor
                         ' marked.
                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, EventArgs.Empty)
+                        objReportDocument.Close()
+                        objReportDocument.Dispose()
 
                     End With
                 Next
@@ -502,7 +507,11 @@ Partial Public Class frmCOO_CCPExplorer
             lblTotalCount.Text = "There were " & mTotRowCount & " record(s) found."
 
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at COO_CCP Search: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
 
     End Sub
@@ -638,6 +647,9 @@ Partial Public Class frmCOO_CCPExplorer
                                     ' An export failure skips the remaining rows and the success
                                     ' message. Files already exported stay in the folder.
                                     GoTo ExitNow
+                                Finally
+                                    objReportDocument.Close()
+                                    objReportDocument.Dispose()
                                 End Try
                             End If
                         End With
@@ -766,6 +778,9 @@ ExitNow:
                                             Me.Cursor = Cursors.Default
                                             MessageBox.Show("TradeConnect Export Error: " & ex.Message, "E-mail COODCI Permit", MessageBoxButtons.OK)
                                             GoTo ExitNow
+                                        Finally
+                                            objReportDocument.Close()
+                                            objReportDocument.Dispose()
                                         End Try
                                     End If
                                 Next
@@ -778,10 +793,9 @@ ExitNow:
                                     ' keystrokes reach the mail client only if its compose window
                                     ' is active after this one-second wait.
                                     Thread.Sleep(1000)
-                                    Me.BringToFront()
 
                                     'Send Keys to Outlook
-                                    SendKeys.Send("%ia" & SaveFileDialog1.FileName & "{TAB}{TAB}{ENTER}")
+                                    SendKeys.Send("%ia" & strFileName & "{TAB}{TAB}{ENTER}")
                                 Catch ex As Exception
                                     Me.Cursor = Cursors.Default
 
@@ -803,7 +817,11 @@ ExitNow:
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default '2011 10 24
-
+            MessageBox.Show("TradEConnect Error at COODCI_CCP E-mail: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
 
 

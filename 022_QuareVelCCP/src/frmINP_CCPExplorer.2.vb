@@ -46,6 +46,9 @@ Partial Public Class frmINP_CCPExplorer
                     objCalnoRixException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                     Throw objCalnoRixException
                 End If
+            Else
+                objCalnoRixException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
+                Throw objCalnoRixException
             End If
 
             objSequenceNumber = New TradEConnectUC.SequenceNumber(tsStatusCRNumber.Text, mobjAccount.MailboxTypeForSequence)
@@ -198,6 +201,8 @@ Partial Public Class frmINP_CCPExplorer
                                 ' Called once per printed row, after that row prints, with the
                                 ' menu item as sender.
                                 MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                rptCCPView.Close()
+                                rptCCPView.Dispose()
                             Next
                             ' Shown whenever the dialog returns OK, even if no rows were selected.
                             MessageBox.Show("Printing done.", "Print INPPMT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -227,6 +232,8 @@ Partial Public Class frmINP_CCPExplorer
 
                                 rptCCPView.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
                                 MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                rptCCPView.Close()
+                                rptCCPView.Dispose()
                             Next
                             MessageBox.Show("Printing done.", "Print INPUPT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
@@ -264,6 +271,8 @@ Partial Public Class frmINP_CCPExplorer
 
                                         rptCCPView.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
                                         MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        rptCCPView.Close()
+                                        rptCCPView.Dispose()
 
                                     Case "INPUPT"
                                         rptCCPView = New CrystalDecisions.CrystalReports.Engine.ReportDocument
@@ -278,6 +287,8 @@ Partial Public Class frmINP_CCPExplorer
 
                                         rptCCPView.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
                                         MarkAsPrintToolStripMenuItem_Click(Me.MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
+                                        rptCCPView.Close()
+                                        rptCCPView.Dispose()
                                 End Select
                             Next
                             MessageBox.Show("Printing done.", "Print INPPMT/INPUPT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -533,6 +544,11 @@ Partial Public Class frmINP_CCPExplorer
             lblTotalCount.Text = "There were " & mTotRowCount & " record(s) found."
 
         Catch ex As Exception
+            MessageBox.Show("TradEConnect Error at INP_CCP Search: " & ex.Message & ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            ErrorDatabase.LogException(ex)
         End Try
     End Sub
 

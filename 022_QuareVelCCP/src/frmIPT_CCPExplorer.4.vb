@@ -118,8 +118,9 @@ Partial Public Class frmIPT_CCPExplorer
 
         Try
             ' Reset can fail on an unreadable settings file. The same delete-and-reload choice is
-            ' then offered.
+            ' then offered. The grid is rebound to show the defaults, so closing saves them.
             My.Settings.Reset()
+            Call All_Load_List_Choices()
         Catch ex As System.Configuration.ConfigurationException
             Dim filename As String = ex.Filename.ToString()
             If (MessageBox.Show("IPTPMT/IPTUPT CCP Explorer has detected that your user settings file has become corrupted." & _
@@ -316,7 +317,9 @@ Partial Public Class frmIPT_CCPExplorer
                 ' Passing -1 for both sizes asks Windows to trim the working set as far as it can.
                 ' Collecting and waiting for finalizers first means released objects are freed
                 ' before the trim.
-                SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, -1, -1)
+                Using current As Process = Process.GetCurrentProcess()
+                    SetProcessWorkingSetSize(current.Handle, -1, -1)
+                End Using
 
                 ' Other running processes named TradeConnect are trimmed as well. Any error here
                 ' is ignored.
@@ -324,6 +327,7 @@ Partial Public Class frmIPT_CCPExplorer
 
                 For Each pr In prs
                     SetProcessWorkingSetSize(pr.Handle, -1, -1)
+                    pr.Dispose()
                 Next
 
             End If
@@ -560,6 +564,7 @@ Partial Public Class frmIPT_CCPExplorer
             pnlColumns.Hide()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             'We will just leave the current view up wheather it changed or not 
             Exit Sub

@@ -40,9 +40,9 @@ Partial Public Class frmOUT_CCPExplorer
         Dim strYearMonthDay As String = ""
 
         Try
-            ' An account with a blank sequence mailbox type has no range to draw from, so the call
-            ' stops before any sequence row is loaded.
-            If Not mobjAccount Is Nothing AndAlso Len(mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
+            ' No account, or one with a blank sequence mailbox type, has no range to draw from, so
+            ' the call stops before any sequence row is loaded.
+            If mobjAccount Is Nothing OrElse Len(mobjAccount.MailboxTypeForSequence.Trim) = 0 Then
                 objException = New CalnoRixException("No sequence number range assigned to this account.  Please check Account Configuration.")
                 Throw objException
             End If
@@ -196,6 +196,8 @@ Partial Public Class frmOUT_CCPExplorer
                                 ' AllowSomePages lets the user pick a page range, and FromPage and
                                 ' ToPage pass that range to every report in the batch.
                                 objCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                objCrystalReport.Close()
+                                objCrystalReport.Dispose()
                                 ' The row is marked as printed right after its own report is sent.
                                 ' If a later row fails, the earlier rows stay printed and marked.
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
@@ -231,6 +233,8 @@ Partial Public Class frmOUT_CCPExplorer
                                 objUpdateCrystalReport.PrintOptions.PaperSource = CType(.PrinterSettings.DefaultPageSettings.PaperSource.RawKind, PaperSource)
                                 objUpdateCrystalReport.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                 objUpdateCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                objUpdateCrystalReport.Close()
+                                objUpdateCrystalReport.Dispose()
                                 MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                             Next
                             MessageBox.Show("Printing done.", "Print OUTUPT CCP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -273,6 +277,8 @@ Partial Public Class frmOUT_CCPExplorer
                                         objHistoryCrystalReport.PrintOptions.PaperSource = CType(.PrinterSettings.DefaultPageSettings.PaperSource.RawKind, PaperSource)
                                         objHistoryCrystalReport.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         objHistoryCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        objHistoryCrystalReport.Close()
+                                        objHistoryCrystalReport.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                     Case "OUTUPT"
                                         'Cargo Amendment Permit
@@ -295,6 +301,8 @@ Partial Public Class frmOUT_CCPExplorer
                                         objHistoryCrystalReport.PrintOptions.PaperSource = CType(.PrinterSettings.DefaultPageSettings.PaperSource.RawKind, PaperSource)
                                         objHistoryCrystalReport.PrintOptions.PrinterName = .PrinterSettings.PrinterName
                                         objHistoryCrystalReport.PrintToPrinter(.PrinterSettings.Copies, .PrinterSettings.Collate, .PrinterSettings.FromPage, .PrinterSettings.ToPage)
+                                        objHistoryCrystalReport.Close()
+                                        objHistoryCrystalReport.Dispose()
                                         MarkAsPrintToolStripMenuItem_Click(MarkAsPrintToolStripMenuItem, System.EventArgs.Empty)
                                 End Select
                             Next
@@ -482,7 +490,7 @@ Partial Public Class frmOUT_CCPExplorer
                 If strOldValue Is Nothing Or Len(strOldValue) = 0 Then
                     strOldValue = tspFind.Text
                     ' Clears 2000 slots, so FoundIndex must hold at least that many entries or
-                    ' this call throws and the empty catch hides it.
+                    ' this call throws and the error is shown and logged.
                     Array.Clear(FoundIndex, 0, 2000)
                 End If
 
@@ -564,7 +572,11 @@ Partial Public Class frmOUT_CCPExplorer
 
             lblTotalCount.Text = "There were " + CStr(mTotRowCount) + " record(s) found."
         Catch ex As Exception
-
+            MessageBox.Show("TradEConnect Error at OUT_CCP Search: " + ex.Message + ". Error has been logged")
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         End Try
     End Sub
 

@@ -269,6 +269,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -306,6 +308,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -335,6 +339,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         Else
             ' With an unrecognised database type nothing is queried and an empty DataSet with
@@ -389,6 +395,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -435,6 +443,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -475,6 +485,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         Else
             ' An unknown database type deletes nothing.
@@ -658,6 +670,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -697,6 +711,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -727,15 +743,18 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         Else
-            ' With an unrecognised type no query runs, so the DataSet has no table at index 0
-            ' when the loop below reads it.
+            ' With an unrecognised type no query runs, so the DataSet has no table until an
+            ' empty one is added before the loop below.
             System.Windows.Forms.MessageBox.Show("Please check configuration.")
         End If
         ' Every matching row is visited and the struct is overwritten each time, so with more
         ' than one match the last row's values are returned. The children are reloaded on each
         ' pass. Zero rows returns a default structAmendment with its child arrays unassigned.
+        If _DataSet.Tables.Count = 0 Then _DataSet.Tables.Add()
         For Each _DataRow As DataRow In _DataSet.Tables(0).Rows
             ' Convert.ToString returns an empty string for DBNull, so null text columns come
             ' back as "".
@@ -921,7 +940,7 @@ Public Class AmendmentDC
 
         ' Only the first matching row is read. Zero rows returns a default structAmendment
         ' with no child arrays assigned.
-        If _DataSet.Tables(0).Rows.Count > 0 Then
+        If _DataSet.Tables.Count > 0 AndAlso _DataSet.Tables(0).Rows.Count > 0 Then
             Dim _DataRow As DataRow = _DataSet.Tables(0).Rows(0)
             _structAmendment.JobNumber = Convert.ToString(_DataRow.Item("Job_Number"))
             _structAmendment.CRNumber = Convert.ToString(_DataRow.Item("CR_Number"))
@@ -1108,7 +1127,7 @@ Public Class AmendmentDC
 
         ' Reads the first row only. When nothing matches, the returned struct keeps default
         ' values and unassigned arrays.
-        If _DataSet.Tables(0).Rows.Count > 0 Then
+        If _DataSet.Tables.Count > 0 AndAlso _DataSet.Tables(0).Rows.Count > 0 Then
             Dim _DataRow As DataRow = _DataSet.Tables(0).Rows(0)
             _structAmendment.JobNumber = Convert.ToString(_DataRow.Item("Job_Number"))
             _structAmendment.CRNumber = Convert.ToString(_DataRow.Item("CR_Number"))
@@ -1279,7 +1298,7 @@ Public Class AmendmentDC
         End Try
 
         ' First row only. A missing amendment yields a default struct rather than an error.
-        If _DataSet.Tables(0).Rows.Count > 0 Then
+        If _DataSet.Tables.Count > 0 AndAlso _DataSet.Tables(0).Rows.Count > 0 Then
             Dim _DataRow As DataRow = _DataSet.Tables(0).Rows(0)
             _structAmendment.JobNumber = Convert.ToString(_DataRow.Item("Job_Number"))
             _structAmendment.CRNumber = Convert.ToString(_DataRow.Item("CR_Number"))
@@ -1523,6 +1542,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -1627,6 +1648,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _sqlConn.Close()
             End Try
         ElseIf (_Database = "SQLite") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")
@@ -1719,6 +1742,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _SQLiteConnection.Close()
             End Try
         Else
             ' Nothing is saved when the configured type is not one of the three names above.
@@ -2155,6 +2180,8 @@ Public Class AmendmentDC
                 Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                _MySQLConnection.Close()
             End Try
         ElseIf (_Database = "SQLEXPRESS") Then
             Dim _ConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(_Database, "")

@@ -139,6 +139,8 @@ Public Class ApprovalMessageDC
                     ' Any other exception goes to the caller. Only the provider-specific handler
                     ' shows a message and carries on.
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -180,6 +182,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -209,6 +213,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 ' No connection is opened. The caller receives the empty DataSet created above.
@@ -255,6 +261,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -296,6 +304,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -329,6 +339,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 ' Returns the empty DataSet created above.
@@ -381,13 +393,13 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                     ' Rollback undoes the work done through objTran before the exception is passed
                     ' on.
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' The exception is rethrown, so Update stops before its Save.
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -431,13 +443,13 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' The caller receives the exception after the prompt has already been shown.
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -476,13 +488,13 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteExc)
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' Rethrown after rollback, as in the other branches.
                     Throw (SQLiteExc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -538,12 +550,12 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -588,13 +600,13 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     ' Rethrown after the prompt, the log entries and the rollback.
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -632,12 +644,12 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteExc)
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -732,12 +744,12 @@ Public Class ApprovalMessageDC
                     ' The partly filled DataSet is dropped before the rollback. The exception is
                     ' then rethrown unchanged to the caller.
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -816,12 +828,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -889,12 +901,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -979,12 +991,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1055,12 +1067,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1125,12 +1137,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1212,12 +1224,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1288,12 +1300,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1358,12 +1370,12 @@ Public Class ApprovalMessageDC
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
                     objDS = Nothing
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objConn.Close()
                     Throw (exc)
                 End Try
@@ -1431,12 +1443,12 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                     ' Rollback and close happen before the rethrow, so no partial message stays in
                     ' the database.
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -1485,12 +1497,12 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     Call ErrorDatabase.LogException(SQLexc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLexc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -1535,12 +1547,12 @@ Public Class ApprovalMessageDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteExc)
                     End If
                     Call ErrorDatabase.LogException(SQLiteExc)
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (SQLiteExc)
                 Catch exc As Exception
-                    objTran.Rollback()
+                    If objTran IsNot Nothing Then objTran.Rollback()
                     objTran = Nothing
                     objConn.Close()
                     Throw (exc)
@@ -1623,6 +1635,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -1663,6 +1677,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -1694,6 +1710,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 ' No query runs, and the empty DataSet is returned.
@@ -1741,6 +1759,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -1781,6 +1801,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -1813,6 +1835,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1861,6 +1885,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -1902,6 +1928,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -1936,6 +1964,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1996,6 +2026,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String
@@ -2042,6 +2074,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String
@@ -2082,6 +2116,8 @@ Public Class ApprovalMessageDC
                     Call ErrorDatabase.LogException(SQLiteExc)
                 Catch exc As Exception
                     Throw (exc)
+                Finally
+                    objConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")

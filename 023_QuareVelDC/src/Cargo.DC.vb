@@ -462,6 +462,8 @@ Public Class CargoDC
                     ' Exceptions other than the type caught above are passed on to the caller.
                     ' The caught type is handled here and the method returns normally.
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -508,6 +510,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   Create Connection                
@@ -541,6 +545,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 ' An unrecognised database type only shows this message. No query runs, and
@@ -598,6 +604,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -637,6 +645,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   Create Connection                
@@ -669,6 +679,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -841,6 +853,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -881,6 +895,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   Create Connection                
@@ -914,6 +930,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             ' With an unrecognised type, dsData has no tables when the copy below runs.
             Case Else
@@ -921,7 +939,7 @@ Public Class CargoDC
         End Select
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' Only the first row is copied. The three-part key is expected to select a single
             ' row, and any further rows are ignored.
             With dsData.Tables(0).Rows(0)
@@ -1044,7 +1062,7 @@ Public Class CargoDC
         End Try
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' The same column-to-field mapping as the non-transaction Load. A column renamed
             ' in one place must be renamed in all four.
             With dsData.Tables(0).Rows(0)
@@ -1152,7 +1170,7 @@ Public Class CargoDC
         End Try
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' The same mapping as the other Load overloads. The first row only is used.
             With dsData.Tables(0).Rows(0)
                 sCargo.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1251,7 +1269,7 @@ Public Class CargoDC
         End Try
 
         '   Copy from the Data Table to the BusinessDC Object
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' The same mapping as the other Load overloads.
             With dsData.Tables(0).Rows(0)
                 sCargo.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1495,6 +1513,8 @@ Public Class CargoDC
                     ' Other exceptions, such as a failure to open the connection that is not
                     ' of the caught type, reach the caller.
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1631,6 +1651,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   If the dates are Min Date, then make them null.
@@ -1756,6 +1778,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1905,6 +1929,7 @@ Public Class CargoDC
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
             TradEConnectDC.ErrorDatabase.LogException(err)
+            Throw
         Catch e As Exception
             Throw e
         End Try
@@ -2050,20 +2075,13 @@ Public Class CargoDC
             End With
             cmdDatabase = Nothing
         Catch err As SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' The message lookup is keyed by the SQL Server error number.
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", err.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Cargo - Database SQL General Error.  Error has been logged.", "Save Cargo")
-            Else
-                MessageBox.Show("Cargo - " & mstrErrorMessage, "Save Cargo")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
-            ' The transaction is left as it is. The caller still decides whether to commit or
-            ' roll back after this returns.
+            ' The transaction is left as it is. The error is then passed on, so the caller
+            ' shows it once and rolls back instead of committing.
             TradEConnectDC.ErrorDatabase.LogException(err)
+            Throw
         Catch e As Exception
             Throw e
         End Try
@@ -2207,13 +2225,13 @@ Public Class CargoDC
             End With
             cmdDatabase = Nothing
         Catch err As SQLite.SQLiteException
-            MessageBox.Show("Cargo - " & err.Message, "Save Cargo")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(err)
             End If
-            ' The SQLite error is logged, the method returns, and the caller's transaction
-            ' stays open.
+            ' The SQLite error is logged and passed on, so the caller shows it once and rolls
+            ' back instead of committing.
             TradEConnectDC.ErrorDatabase.LogException(err)
+            Throw
         Catch e As Exception
             Throw e
         End Try
@@ -2363,6 +2381,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2478,6 +2498,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case "SQLite"
                 '   If the dates are Min Date, then make them null.
@@ -2583,6 +2605,8 @@ Public Class CargoDC
                     TradEConnectDC.ErrorDatabase.LogException(err)
                 Catch e As Exception
                     Throw e
+                Finally
+                    cnnDatabase.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")

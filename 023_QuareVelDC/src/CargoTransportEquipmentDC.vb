@@ -416,6 +416,8 @@ Public Class CargoTransportEquipmentDC
                     ' Anything other than a database exception is passed on to the caller
                     ' rather than shown or logged here.
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -462,6 +464,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -491,6 +495,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             ' An unknown database type only shows a message box and returns the empty DataSet.
             ' No exception reaches the caller.
@@ -545,6 +551,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -584,6 +592,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -614,6 +624,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -764,6 +776,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -799,6 +813,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -827,6 +843,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -974,6 +992,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1011,6 +1031,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1040,6 +1062,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             ' The unknown-type path shows a message and leaves the DataSet with no tables.
             Case Else
@@ -1048,7 +1072,7 @@ Public Class CargoTransportEquipmentDC
         ' When no row matches, the returned structure keeps its default members: Nothing
         ' strings, 0 numbers and False. Callers cannot tell "not found" from a row whose
         ' values are all defaults except by the key members being Nothing.
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read. The four-part key is expected to match at most one
             ' row, and any extra rows are dropped without notice.
             With dstCargoTransportEquipment.Tables(0).Rows(0)
@@ -1124,7 +1148,7 @@ Public Class CargoTransportEquipmentDC
         End Try
         ' This mapping is the same in all four Load overloads, so a column change has to be
         ' made in each copy.
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             With dstCargoTransportEquipment.Tables(0).Rows(0)
                 sCargoTransportEquipment.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sCargoTransportEquipment.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1195,7 +1219,7 @@ Public Class CargoTransportEquipmentDC
         Catch exError As Exception
             Throw exError
         End Try
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             With dstCargoTransportEquipment.Tables(0).Rows(0)
                 sCargoTransportEquipment.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sCargoTransportEquipment.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1257,7 +1281,7 @@ Public Class CargoTransportEquipmentDC
         Catch exError As Exception
             Throw exError
         End Try
-        If dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
+        If dstCargoTransportEquipment.Tables.Count > 0 AndAlso dstCargoTransportEquipment.Tables(0).Rows.Count > 0 Then
             With dstCargoTransportEquipment.Tables(0).Rows(0)
                 sCargoTransportEquipment.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sCargoTransportEquipment.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1328,6 +1352,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1364,6 +1390,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1392,6 +1420,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 ' Callers get a DataSet with no tables here, not an empty table.
@@ -1610,6 +1640,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1689,6 +1721,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -1757,6 +1791,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1842,14 +1878,15 @@ Public Class CargoTransportEquipmentDC
                 LogNoPrompt(exSQL)
             End If
             LogException(exSQL)
+            Throw
         Catch exError As Exception
             Throw exError
         End Try
     End Sub
 
     ''' <summary>
-    ''' Inserts on the caller's SQL Server transaction. A failure shows a dialog and is logged,
-    ''' but the caller's transaction is not rolled back here.
+    ''' Inserts on the caller's SQL Server transaction. A failure is logged and passed on, so
+    ''' the caller shows it and rolls its transaction back.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SqlTransaction, _
     ByVal sCargoTransportEquipment As structCargoTransportEquipment) Implements ICargoTransportEquipment.Save
@@ -1920,25 +1957,19 @@ Public Class CargoTransportEquipmentDC
             End With
             cmdSQLExpress = Nothing
         Catch exSQL As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", exSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Cargo Transport Equipment - Database SQL General Error.  Error has been logged.", "Save Cargo Transport Equipment")
-            Else
-                MessageBox.Show("Cargo Transport Equipment - " & mstrErrorMessage, "Save Cargo Transport Equipment")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
             LogException(exSQL)
+            Throw
         Catch exError As Exception
             Throw exError
         End Try
     End Sub
 
     ''' <summary>
-    ''' Inserts on the caller's SQLite transaction. Errors are shown and logged, not raised, so
-    ''' the caller decides whether to commit without knowing the insert failed.
+    ''' Inserts on the caller's SQLite transaction. Errors are logged and passed on, so the
+    ''' caller shows them and rolls back instead of committing without the row.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SQLiteTransaction, _
     ByVal sCargoTransportEquipment As structCargoTransportEquipment) Implements ICargoTransportEquipment.Save
@@ -2009,11 +2040,11 @@ Public Class CargoTransportEquipmentDC
             End With
             cmdSQLite = Nothing
         Catch exSQL As SQLiteException
-            MessageBox.Show("Cargo Transport Equipment - " & exSQL.Message, "Save Cargo Transport Equipment")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(exSQL)
             End If
             LogException(exSQL)
+            Throw
         Catch exError As Exception
             Throw exError
         End Try
@@ -2498,6 +2529,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQLMySQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpressConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -2561,6 +2594,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLExpressConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLiteConnectionString As String = getConnString(strDatabaseTypeName, "")
@@ -2614,6 +2649,8 @@ Public Class CargoTransportEquipmentDC
                     LogException(exSQL)
                 Catch exError As Exception
                     Throw exError
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")

@@ -60,6 +60,42 @@ Public Class CCPExplorerTests
     End Sub
 
     <Fact>
+    Public Sub InPaymentReceivedPrintPicksEachRowsReportAgainOnTheNextPrint()
+        Dim strUser As String = NewJob(), strPermit As String = NewJob(), strAmendment As String = NewJob()
+        Received(strPermit, strUser, "IPTPMT", Now)
+        Received(strAmendment, strUser, "IPTUPT", Now)
+        Exec("INSERT INTO TTEC_TED_UPDATE (Job_Number, CR_Number, User_ID, Update_Indicator_Code, Update_Request_Number) VALUES (@p0, 'CR1', @p1, 'AME', 1)", strAmendment, strUser)
+        Dim strReport As String = Path.Combine(DatabaseFolder, "AmendmentData.xml")
+
+        Using frm As frmIPT_CCPExplorer = Open(Of frmIPT_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            ' Each print dialog is answered OK; with no printer here the print itself fails.
+            For Each strJob As String In {strPermit, strAmendment}
+                SelectJobs(dgv, strJob)
+                File.Delete(strReport)
+                WithDialogs(Sub() Item(frm, "PrintToolStripMenuItem").PerformClick(), Sub(frmDialog) frmDialog.AcceptButton.PerformClick())
+            Next
+        End Using
+
+        Assert.Contains(strAmendment, File.ReadAllText(strReport))
+    End Sub
+
+    <Fact>
+    Public Sub EmailingWithNoPermitSelectedShowsTheError()
+        Dim strUser As String = NewJob()
+        Received(NewJob(), strUser, "OUTPMT", Now)
+        Received(NewJob(), strUser, "TNPPMT", Now)
+
+        Using frmOUT As frmOUT_CCPExplorer = Open(Of frmOUT_CCPExplorer)(strUser), frmTNP As frmTNP_CCPExplorer = Open(Of frmTNP_CCPExplorer)(strUser)
+            For Each frm As Form In {frmOUT, frmTNP}
+                Find(Of DataGridView)(frm, "dgvCCPList").ClearSelection()
+                Dim lstMessages As List(Of String) = WithDialogs(Sub() Item(frm, "EmailToolStripMenuItem").PerformClick(), Nothing)
+                Assert.Contains(lstMessages, Function(strText) strText.Contains("E-mail"))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StatusExplorerPreviewWritesTheRejectionReport()
         Dim strUser As String = NewJob(), strJob As String = NewJob()
         Exec("INSERT INTO TTEC_TED_TRADENET_MESSAGE (Job_Number, CR_Number, User_ID, Message_Type, Message_Status, Document_Status, Date_Received, Permit_Print_Indicator) VALUES (@p0, 'CR1', @p1, 'STATUS', 'R', 'R', @p2, 1)", strJob, strUser, Now)
@@ -101,6 +137,71 @@ Public Class CCPExplorerTests
         Dim strXml As String = File.ReadAllText(strReport)
         Assert.Contains("<StatusType>E</StatusType>", strXml)
         Assert.Contains("<DeclarantID>S1234567D</DeclarantID>", strXml)
+    End Sub
+
+    ''' <summary>The INP explorer's saved column layout, in the CCP part's user settings.</summary>
+    Private Shared Function InNonPaymentColumnLayout() As Specialized.StringCollection
+        Dim objSettings As Object = GetType(frmINP_CCPExplorer).Assembly.GetType("QuareVel.CCP.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Return CType(objSettings.GetType.GetProperty("INPDataGridViewFormColumnName").GetValue(objSettings), Specialized.StringCollection)
+    End Function
+
+    <Fact>
+    Public Sub InNonPaymentExplorerRefusesAPreviewWithNoRowSelected()
+        Dim strUser As String = NewJob()
+        Received(NewJob(), strUser, "INPPMT", Now)
+
+        Using frm As frmINP_CCPExplorer = Open(Of frmINP_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            dgv.ClearSelection()
+            Assert.Equal({"Please select only 1 record."}, WithDialogs(Sub() Raise(dgv, "DoubleClick"), Sub(frmDialog) frmDialog.Close()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InNonPaymentExplorerKeepsRestoredDefaultsWhenClosed()
+        Dim strUser As String = NewJob()
+        Received(NewJob(), strUser, "INPPMT", Now)
+
+        Using frm As frmINP_CCPExplorer = Open(Of frmINP_CCPExplorer)(strUser)
+            Find(Of DataGridView)(frm, "dgvCCPList").Columns(0).Visible = False
+            Item(frm, "RetoreDefaultsToolStripMenuItem").PerformClick()
+            frm.Close()
+        End Using
+        Assert.Equal("00,Job_Number,100,True,0", InNonPaymentColumnLayout()(0))
+    End Sub
+
+    <Fact>
+    Public Sub StatusExplorerFindNextGoesToEachFoundRow()
+        Dim strUser As String = NewJob(), strKey As String = NewJob().Substring(0, 8)
+        Received("Z" & NewJob().Substring(1), strUser, "STATUS", Now)
+        Received(strKey & "0002", strUser, "STATUS", Now)
+        Received(strKey & "0001", strUser, "STATUS", Now)
+
+        Using frm As frmSTATUS_CCPExplorer = Open(Of frmSTATUS_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            Item(frm, "tspFind").Text = strKey
+            Item(frm, "btnSearch").PerformClick()
+            Item(frm, "btnFindNext").PerformClick()
+            Assert.Equal(strKey & "0002", CStr(dgv.CurrentRow.Cells("Job_Number").Value))
+            Item(frm, "btnFindNext").PerformClick()
+            Assert.Equal(strKey & "0001", CStr(dgv.CurrentRow.Cells("Job_Number").Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusExplorerPreviewInReceivedCCPsKeepsEveryFolderListedOnADateChange()
+        Dim strUser As String = NewJob(), strApproval As String = NewJob(), strFee As String = NewJob()
+        Received(strApproval, strUser, "STATUS", Now)
+        Received(strFee, strUser, "FEEMSG", Now)
+
+        Using frm As frmSTATUS_CCPExplorer = Open(Of frmSTATUS_CCPExplorer)(strUser)
+            Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+            SelectJobs(dgv, strApproval)
+            Raise(dgv, "DoubleClick")
+            CloseViewers()
+            Find(Of CalnoRix.Windows.Control.Base.Others.CalnoRixNullableDateTimePicker)(frm, "dtpDateFrom").Value = Today.AddDays(-5)
+            Assert.Equal({strApproval, strFee}.OrderBy(Function(s) s), Jobs(dgv).OrderBy(Function(s) s))
+        End Using
     End Sub
 
 End Class
