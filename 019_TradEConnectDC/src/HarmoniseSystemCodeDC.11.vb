@@ -218,24 +218,7 @@ Partial Public Class HarmoniseSystemCodeDC
                         End If
 
                         .Parameters.Add("?PO_Description", PODescription)
-                        .Parameters.Add("?Description_5", Description5)
-                        .Parameters.Add("?Description_6", Description6)
-                        .Parameters.Add("?Description_7", Description7)
-                        .Parameters.Add("?Description_8", Description8)
-                        .Parameters.Add("?Description_9", Description9)
-                        .Parameters.Add("?Description_10", Description10)
-                        .Parameters.Add("?Description_11", Description11)
-                        .Parameters.Add("?IM_CA_Description", ImportCADescription)
-                        .Parameters.Add("?EX_CA_Description", ExportCADescription)
-                        .Parameters.Add("?TP_CA_Description", TranshipmentCADescription)
-                        .Parameters.Add("?Other_Tax_Rate", OtherTaxRate)
-                        .Parameters.Add("?ReleaseNumber", ReleaseNumber)
-                        .Parameters.Add("?PreviousReleaseNumber", PreviousReleaseNumber)
-                        .Parameters.Add("?ReferenceID", ReferenceID)
-                        If ReleaseDate = Nothing Or ReleaseDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?ReleaseDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?ReleaseDate", ReleaseDate)
-                        If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?PreviousReleaseDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?PreviousReleaseDate", PreviousReleaseDate)
-                        If EffectiveDate = Nothing Or EffectiveDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?EffectiveDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?EffectiveDate", EffectiveDate)
-                        If ExpiryDate = Nothing Or ExpiryDate = CalnoRix.Utilities.CalnoRixConstant.MinDate Then .Parameters.Add("?ExpiryDate", CalnoRix.Utilities.CalnoRixConstant.MinDate) Else .Parameters.Add("?ExpiryDate", ExpiryDate)
+                        AddMySqlReleaseParameters(mscmd)
                         .Parameters.Add("?Time_Stamp", Date.Now)
                         ' The row is matched by the strInhouseShortCode argument, not by
                         ' sHarmoniseSystemCode.InhouseShortCode. If the two differ, the argument

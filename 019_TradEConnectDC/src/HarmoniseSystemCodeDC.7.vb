@@ -207,24 +207,7 @@ Partial Public Class HarmoniseSystemCodeDC
                     End If
 
                     .Parameters.Add("?PO_Description", PODescription)
-                    .Parameters.Add("?Description_5", Description5)
-                    .Parameters.Add("?Description_6", Description6)
-                    .Parameters.Add("?Description_7", Description7)
-                    .Parameters.Add("?Description_8", Description8)
-                    .Parameters.Add("?Description_9", Description9)
-                    .Parameters.Add("?Description_10", Description10)
-                    .Parameters.Add("?Description_11", Description11)
-                    .Parameters.Add("?IM_CA_Description", ImportCADescription)
-                    .Parameters.Add("?EX_CA_Description", ExportCADescription)
-                    .Parameters.Add("?TP_CA_Description", TranshipmentCADescription)
-                    .Parameters.Add("?Other_Tax_Rate", OtherTaxRate)
-                    .Parameters.Add("?ReleaseNumber", ReleaseNumber)
-                    .Parameters.Add("?PreviousReleaseNumber", PreviousReleaseNumber)
-                    .Parameters.Add("?ReferenceID", ReferenceID)
-                    If ReleaseDate = Nothing Or ReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add("?ReleaseDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?ReleaseDate", ReleaseDate)
-                    If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRixConstant.MinDate Then .Parameters.Add("?PreviousReleaseDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?PreviousReleaseDate", PreviousReleaseDate)
-                    If EffectiveDate = Nothing Or EffectiveDate = CalnoRixConstant.MinDate Then .Parameters.Add("?EffectiveDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?EffectiveDate", EffectiveDate)
-                    If ExpiryDate = Nothing Or ExpiryDate = CalnoRixConstant.MinDate Then .Parameters.Add("?ExpiryDate", CalnoRixConstant.MinDate) Else .Parameters.Add("?ExpiryDate", ExpiryDate)
+                    AddMySqlReleaseParameters(cmd)
                     ' The stored time is taken at save time on the client machine, not from the
                     ' record.
                     .Parameters.Add("?Time_Stamp", DateTime.Now)
@@ -746,6 +729,34 @@ Partial Public Class HarmoniseSystemCodeDC
             MessageBox.Show("Please check configuration.")
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' The MySQL parameters of the columns that Save and the three Updates write beside their own:
+    ''' descriptions 5 to 11, the CA descriptions, the other tax rate, the release numbers, the
+    ''' reference and the four dates (an unset date is stored as CalnoRixConstant.MinDate).
+    ''' </summary>
+    Private Sub AddMySqlReleaseParameters(ByVal cmd As MySqlCommand)
+        With cmd.Parameters
+            .Add("?Description_5", Description5)
+            .Add("?Description_6", Description6)
+            .Add("?Description_7", Description7)
+            .Add("?Description_8", Description8)
+            .Add("?Description_9", Description9)
+            .Add("?Description_10", Description10)
+            .Add("?Description_11", Description11)
+            .Add("?IM_CA_Description", ImportCADescription)
+            .Add("?EX_CA_Description", ExportCADescription)
+            .Add("?TP_CA_Description", TranshipmentCADescription)
+            .Add("?Other_Tax_Rate", OtherTaxRate)
+            .Add("?ReleaseNumber", ReleaseNumber)
+            .Add("?PreviousReleaseNumber", PreviousReleaseNumber)
+            .Add("?ReferenceID", ReferenceID)
+            If ReleaseDate = Nothing Or ReleaseDate = CalnoRixConstant.MinDate Then .Add("?ReleaseDate", CalnoRixConstant.MinDate) Else .Add("?ReleaseDate", ReleaseDate)
+            If PreviousReleaseDate = Nothing Or PreviousReleaseDate = CalnoRixConstant.MinDate Then .Add("?PreviousReleaseDate", CalnoRixConstant.MinDate) Else .Add("?PreviousReleaseDate", PreviousReleaseDate)
+            If EffectiveDate = Nothing Or EffectiveDate = CalnoRixConstant.MinDate Then .Add("?EffectiveDate", CalnoRixConstant.MinDate) Else .Add("?EffectiveDate", EffectiveDate)
+            If ExpiryDate = Nothing Or ExpiryDate = CalnoRixConstant.MinDate Then .Add("?ExpiryDate", CalnoRixConstant.MinDate) Else .Add("?ExpiryDate", ExpiryDate)
+        End With
     End Sub
 
 End Class
