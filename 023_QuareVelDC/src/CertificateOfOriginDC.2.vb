@@ -115,7 +115,7 @@ Partial Public Class CertificateOfOriginDC
 
                     ' Roll back before closing the connection, so the partial deletes are
                     ' undone rather than left to the provider's close behaviour.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
                     mySqlConn.Close()
 
@@ -123,7 +123,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch excpGeneral As Exception
 
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     mySqlConn.Close()
@@ -242,7 +242,7 @@ Partial Public Class CertificateOfOriginDC
 
                     ' The user sees the message box before the rollback runs. The exception
                     ' still reaches the caller after the rollback.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConn.Close()
 
@@ -250,7 +250,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch exGeneral As Exception
 
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     sqlConn.Close()
@@ -348,7 +348,7 @@ Partial Public Class CertificateOfOriginDC
 
                     TradEConnectDC.ErrorDatabase.LogException(sqliteEx)
 
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
 
@@ -358,7 +358,7 @@ Partial Public Class CertificateOfOriginDC
 
                     ' As in the other branches, general failures are rolled back and rethrown
                     ' without a message or a log entry.
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
 
                     sqliteConn.Close()
