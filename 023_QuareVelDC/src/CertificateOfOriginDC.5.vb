@@ -72,7 +72,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adpMySQL.Dispose()
+                    Call cmdMySQL.Dispose()
+                    Call conMySQL.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -227,7 +229,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adpMySQL.Dispose()
+                    Call cmdMySQL.Dispose()
+                    Call conMySQL.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
