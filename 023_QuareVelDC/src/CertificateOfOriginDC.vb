@@ -192,8 +192,10 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch SQLExcept As MySqlException
 
-                    ' MySQL errors show no message box on this path. The user sees nothing and
-                    ' only gets back an empty DataSet.
+                    ' MySQL errors have no lookup, so the provider's own message text is shown as
+                    ' it is, and the caller gets back an empty DataSet.
+                    MessageBox.Show("Certificate Of Origin - " + SQLExcept.Message, "Load Certificate Of Origin")
+
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         ' The detailed event entry is written only when the Windows user belongs
                         ' to the local Administrators role.
@@ -208,6 +210,8 @@ Partial Public Class CertificateOfOriginDC
                     ' Exceptions that are not from the database provider are not handled here and
                     ' go to the caller.
                     Throw sysExcept
+                Finally
+                    _objMySQLConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -260,6 +264,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch sysExcept As Exception
                     Throw sysExcept
+                Finally
+                    _objConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -300,6 +306,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch sysExcept As Exception
                     Throw sysExcept
+                Finally
+                    _objSQLiteConnection.Close()
                 End Try
 
             Case Else
@@ -368,6 +376,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch SQLExcept As MySqlException
 
+                    MessageBox.Show("Certificate Of Origin - " + SQLExcept.Message, "Load Certificate Of Origin")
+
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
                     End If
@@ -376,6 +386,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch sysExcept As Exception
                     Throw sysExcept
+                Finally
+                    _objMySQLConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -546,6 +558,10 @@ Partial Public Class CertificateOfOriginDC
                     Dim _sdr As ISupportingDocRef = New SupportingDocRefDC
                     _sdr.DeleteRecords(_objMySQLTransaction, strJobNumber, strCRNumber, strUserID)
                     _sdr = Nothing
+
+                    Dim _invoice As IInvoice = New InvoiceDC
+                    _invoice.DeleteRecords(_objMySQLTransaction, strJobNumber, strCRNumber, strUserID)
+                    _invoice = Nothing
 
                     Dim _item As IItem = New ItemDC
                     _item.DeleteRecords(_objMySQLTransaction, strJobNumber, strCRNumber, strUserID)
