@@ -203,6 +203,8 @@ Public Class ErrorMessageDC
             Catch ex As Exception
                 ' Anything other than a SqlException is rethrown without a message box or logging.
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
 
@@ -443,7 +445,7 @@ Public Class ErrorMessageDC
                 ' Rollback has to come before Close. Once the connection is closed the transaction
                 ' can no longer be rolled back, and Rollback would throw a new exception that
                 ' replaces this one.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 ' Rethrown after logging so the caller learns the delete failed.
@@ -451,7 +453,7 @@ Public Class ErrorMessageDC
             Catch ex As Exception
                 ' Any exception other than SqlException rolls back and closes in the same order
                 ' without logging.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
