@@ -226,6 +226,8 @@ Public Class FeeMessageDC
 
                 Throw y
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -312,6 +314,10 @@ Public Class FeeMessageDC
                 ' or not at all.
                 mySqlTransaction = mySqlConnection.BeginTransaction() '******** Begin Transaction ********
 
+                Dim objTradeNetMessage As Interfaces.ITradeNetMessage = New TradeNetMessageDC
+                objTradeNetMessage.Delete(mySqlTransaction, strJobNumber, strCRNumber, strUserID)
+                objTradeNetMessage = Nothing
+
                 Dim objHeader As Interfaces.IHeader = New HeaderDC
                 objHeader.Delete(mySqlTransaction, strJobNumber, strCRNumber, strUserID)
                 objHeader = Nothing
@@ -343,7 +349,7 @@ Public Class FeeMessageDC
 
                 ' Rolling back before closing ensures that no part of the delete is kept. The
                 ' exception is rethrown so the caller learns the delete failed.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -352,7 +358,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 ' Any other failure also undoes every part already deleted, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
