@@ -358,6 +358,8 @@ Public Class HeaderCustomsProcessingCodeDC
                 Catch ex As Exception
                     ' Errors other than SqlException reach the caller.
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
                 'End of SQL Express codes
@@ -404,6 +406,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
                 'End of SQLite codes
@@ -493,6 +497,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
                 'End of SQL Express codes
@@ -541,6 +547,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
                 'End of SQLite codes
@@ -819,6 +827,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBMSType, "")
@@ -856,6 +866,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
             Case Else
@@ -891,7 +903,8 @@ Public Class HeaderCustomsProcessingCodeDC
                         .CommandText = "DELETE FROM ttec_ted_header_customs_processing_code" & _
                                             " WHERE (Job_Number =  @Job_Number" & _
                                             " AND CR_Number = @CR_Number" & _
-                                            " AND User_ID = @User_ID )"
+                                            " AND User_ID = @User_ID " & _
+                                            " AND Sequence_Number = @Sequence_Number)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -920,6 +933,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -936,7 +951,8 @@ Public Class HeaderCustomsProcessingCodeDC
                         .CommandText = "DELETE FROM ttec_ted_header_customs_processing_code" & _
                                             " WHERE (Job_Number =  @Job_Number" & _
                                             " AND CR_Number = @CR_Number" & _
-                                            " AND User_ID = @User_ID )"
+                                            " AND User_ID = @User_ID " & _
+                                            " AND Sequence_Number = @Sequence_Number)"
                         .Parameters.AddWithValue("@Job_Number", strJobNumber)
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
@@ -959,6 +975,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
             Case Else
@@ -1032,7 +1050,8 @@ Public Class HeaderCustomsProcessingCodeDC
                 .CommandText = "DELETE FROM ttec_ted_header_customs_processing_code" & _
                                 " WHERE (Job_Number =  @Job_Number" & _
                                 " AND CR_Number = @CR_Number" & _
-                                " AND User_ID = @User_ID )"
+                                " AND User_ID = @User_ID " & _
+                                " AND Sequence_Number = @Sequence_Number)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1122,7 +1141,8 @@ Public Class HeaderCustomsProcessingCodeDC
                 .CommandText = "DELETE FROM ttec_ted_header_customs_processing_code" & _
                                 " WHERE (Job_Number =  @Job_Number" & _
                                 " AND CR_Number = @CR_Number" & _
-                                " AND User_ID = @User_ID )"
+                                " AND User_ID = @User_ID " & _
+                                " AND Sequence_Number = @Sequence_Number)"
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1223,6 +1243,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
                 'End of SQL Express codes
@@ -1274,12 +1296,15 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
                 'End of SQLite codes
 
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Return sHeaderCustomsProcessingCode
         End Select
 
         ' Only row 0 is read. Further rows matching the six-column filter are ignored.
@@ -1723,6 +1748,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDBMSType, "")
@@ -1763,6 +1790,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
                 'End of SQLite codes
@@ -1940,6 +1969,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1986,6 +2017,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
                 'End of SQLite codes
@@ -2177,6 +2210,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -2222,6 +2257,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Function
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
             Case Else
@@ -2460,6 +2497,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -2536,6 +2575,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
             Case Else
@@ -3243,6 +3284,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
                 'End of SQL Express codes
@@ -3308,6 +3351,8 @@ Public Class HeaderCustomsProcessingCodeDC
                     Exit Sub
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
                 'End of SQLite codes
