@@ -247,9 +247,8 @@ Partial Public Class HeaderDC
             sqlCmd = Nothing
 
         Catch ex As SqlException
-            ' A SqlException is handled here and not rethrown, so the caller gets a normal return
-            ' after the dialog. It cannot rely on an exception to learn that the update failed,
-            ' and it still decides alone whether to commit or roll back tr.
+            ' A SqlException is shown and logged here and then rethrown, so the caller learns that
+            ' the update failed. It still decides alone whether to commit or roll back tr.
             mstrErrorMessage = ""
             ' The SQL error number is looked up in the "SQLEXPRESS" message set. A blank result
             ' falls back to the generic text below.
@@ -268,6 +267,7 @@ Partial Public Class HeaderDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             LogException(ex)
+            Throw
 
         Catch ex As Exception
             ' Exceptions other than SqlException reach the caller with no dialog and no logging
@@ -452,8 +452,7 @@ Partial Public Class HeaderDC
 
         Catch ex As SQLiteException
             ' SQLite errors show the provider's own message text, with no lookup by error number
-            ' as in the SQL Server overload. The exception is not rethrown, so the caller gets a
-            ' normal return once the dialog is closed.
+            ' as in the SQL Server overload. The exception is rethrown once the dialog is closed.
             MessageBox.Show("Header - " & ex.Message, "Update Header")
             ' Only administrators also get the LogNoPrompt entry, while LogException runs for
             ' every user.
@@ -461,6 +460,7 @@ Partial Public Class HeaderDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             LogException(ex)
+            Throw
 
         Catch ex As Exception
             Throw ex
@@ -469,7 +469,7 @@ Partial Public Class HeaderDC
 
     ''' <summary>
     ''' SQLite overload that also takes strMessageType. Like the others, it shows and logs a
-    ''' SQLiteException itself and lets any other exception reach the caller.
+    ''' SQLiteException itself before rethrowing it, and lets any other exception reach the caller.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As SQLiteTransaction, _
@@ -554,7 +554,7 @@ Partial Public Class HeaderDC
                                  "Time_Stamp = @Time_Stamp, " & _
                                  "Submission_Date_time = @Submission_Date_time, " & _
                                  "Duty_Exemption_Indicator = @Duty_Exemption_Indicator  " & _
-                                 "WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type)"
+                                 "WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Where_Message_Type)"
 
                 .Parameters.AddWithValue("@Message_Reference", MessageReference)
                 .Parameters.AddWithValue("@UCR_ID", UCRID)
@@ -627,7 +627,7 @@ Partial Public Class HeaderDC
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)
-                .Parameters.AddWithValue("@Message_Type", strMessageType)
+                .Parameters.AddWithValue("@Where_Message_Type", strMessageType)
 
                 ' The returned row count is ignored, so a key that matches nothing changes nothing
                 ' and raises no error.
@@ -638,13 +638,14 @@ Partial Public Class HeaderDC
 
 
         Catch ex As SQLiteException
-            ' Handled here and not rethrown. The modal dialog holds the caller's transaction open
+            ' Shown and logged here, then rethrown. The modal dialog holds the caller's transaction open
             ' until the user closes it.
             MessageBox.Show("Header - " & ex.Message, "Update Header")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             LogException(ex)
+            Throw
 
         Catch ex As Exception
             Throw ex
