@@ -203,6 +203,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -243,6 +245,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -277,6 +281,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case Else
