@@ -77,6 +77,10 @@ Partial Public Class HeaderDC
                     ' or logging here.
                     Throw ex
 
+                Finally
+
+                    CType(conMySQL, System.Data.Common.DbConnection).Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -139,6 +143,10 @@ Partial Public Class HeaderDC
                     ' logging here.
                     Throw ex
 
+                Finally
+
+                    conSQLExpress.Close()
+
                 End Try
 
             Case "SQLite"
@@ -188,6 +196,10 @@ Partial Public Class HeaderDC
                     ' Any exception other than SQLiteException reaches the caller, with no message
                     ' or logging here.
                     Throw ex
+
+                Finally
+
+                    conSQLite.Close()
 
                 End Try
 
@@ -357,6 +369,10 @@ Partial Public Class HeaderDC
                     ' Any exception other than MySqlException reaches the caller unlogged.
                     Throw ex
 
+                Finally
+
+                    CType(conMySQL, System.Data.Common.DbConnection).Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -417,6 +433,10 @@ Partial Public Class HeaderDC
                     ' Any exception other than SqlException reaches the caller unlogged.
                     Throw ex
 
+                Finally
+
+                    conSQLExpress.Close()
+
                 End Try
 
             Case "SQLite"
@@ -466,6 +486,10 @@ Partial Public Class HeaderDC
 
                     ' Any exception other than SQLiteException reaches the caller unlogged.
                     Throw ex
+
+                Finally
+
+                    conSQLite.Close()
 
                 End Try
 
