@@ -218,6 +218,8 @@ Partial Public Class HeaderDC
                     ' Only the exception type named above is handled here, by logging it, after
                     ' which Save returns normally. Any other exception goes back to the caller.
                     Throw ex
+                Finally
+                    mySQLConnection.Close()
                 End Try
 
 
@@ -362,6 +364,8 @@ Partial Public Class HeaderDC
                     ' A caught SqlException is reported and logged, and Save then returns
                     ' normally. Every other exception is passed to the caller.
                     Throw ex
+                Finally
+                    sqlConnection.Close()
                 End Try
 
 
@@ -497,6 +501,8 @@ Partial Public Class HeaderDC
                     ' A caught SQLiteException is reported and logged without reaching the caller.
                     ' Every other exception is passed on.
                     Throw ex
+                Finally
+                    sqlConnectionSQLite.Close()
                 End Try
 
 
