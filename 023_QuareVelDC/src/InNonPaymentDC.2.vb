@@ -92,12 +92,12 @@ Partial Public Class InNonPaymentDC
                     LogException(myex)
                     ' Logging happens before the rollback, so the error is recorded even if the
                     ' rollback itself throws.
-                    transMySQL.Rollback()
+                    If transMySQL IsNot Nothing Then transMySQL.Rollback()
                     transMySQL = Nothing
                     conMySQL.Close()
                     Throw myex
                 Catch ex As Exception
-                    transMySQL.Rollback()
+                    If transMySQL IsNot Nothing Then transMySQL.Rollback()
                     transMySQL = Nothing
                     conMySQL.Close()
                     Throw ex
@@ -182,12 +182,12 @@ Partial Public Class InNonPaymentDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                     End If
                     LogException(sqlex)
-                    transSQL.Rollback()
+                    If transSQL IsNot Nothing Then transSQL.Rollback()
                     transSQL = Nothing
                     conSQL.Close()
                     Throw sqlex
                 Catch ex As Exception
-                    transSQL.Rollback()
+                    If transSQL IsNot Nothing Then transSQL.Rollback()
                     transSQL = Nothing
                     conSQL.Close()
                     Throw ex
@@ -256,12 +256,12 @@ Partial Public Class InNonPaymentDC
                         CalnoRixExceptionEvent.LogNoPrompt(myex)
                     End If
                     LogException(myex)
-                    transSqlite.Rollback()
+                    If transSqlite IsNot Nothing Then transSqlite.Rollback()
                     transSqlite = Nothing
                     consqlite.Close()
                     Throw myex
                 Catch ex As Exception
-                    transSqlite.Rollback()
+                    If transSqlite IsNot Nothing Then transSqlite.Rollback()
                     transSqlite = Nothing
                     consqlite.Close()
                     Throw ex
