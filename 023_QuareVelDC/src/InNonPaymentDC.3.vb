@@ -564,11 +564,10 @@ Partial Public Class InNonPaymentDC
 
                     Throw exp
                 End Try
-            ' An unrecognised database type only shows a message and returns normally. Nothing is
-            ' saved and no exception reaches the caller, so a failed save cannot be told apart
-            ' from a successful one here.
+            ' An unrecognised database type saves nothing and throws, so the caller (whose handler
+            ' shows the message) does not report the declaration as saved.
             Case Else
-                MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
     End Sub
 End Class
