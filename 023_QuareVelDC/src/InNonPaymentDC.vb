@@ -216,6 +216,8 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
             Catch objExcept As Exception
                 ' Exceptions other than database errors are not handled here and reach the caller.
                 Throw objExcept
+            Finally
+                connX.Close()
             End Try
 #End Region
 
@@ -359,6 +361,8 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
                 TradEConnectDC.ErrorDatabase.LogException(objExcept)
             Catch objExcept As Exception
                 Throw objExcept
+            Finally
+                connX.Close()
             End Try
 #End Region
 
@@ -556,13 +560,13 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
                 ' Rolling back undoes every section already deleted in this call, because all
                 ' components shared objTrans. The exception is then rethrown, so the caller knows
                 ' nothing was removed.
-                objTrans.Rollback()
+                If objTrans IsNot Nothing Then objTrans.Rollback()
                 objTrans = Nothing
 
                 connX.Close()
                 Throw objExcept
             Catch objExcept As Exception
-                objTrans.Rollback()
+                If objTrans IsNot Nothing Then objTrans.Rollback()
                 objTrans = Nothing
                 connX.Close()
                 Throw objExcept
