@@ -186,6 +186,8 @@ Partial Public Class HeaderDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String
@@ -309,6 +311,8 @@ Partial Public Class HeaderDC
                     ' Any exception other than SqlException is passed to the caller and shows no
                     ' message here.
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String
@@ -415,6 +419,8 @@ Partial Public Class HeaderDC
                     ' Any exception other than SQLiteException goes to the caller and shows no
                     ' message here.
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case Else
                 ' With an unknown database type, the user gets only this message box. No exception
