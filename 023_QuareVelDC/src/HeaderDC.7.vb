@@ -171,21 +171,21 @@ Partial Public Class HeaderDC
         Catch ex As MySqlException
             ' The extra event log entry is written only when the Windows user is in the local
             ' Administrators role. ErrorDatabase.LogException below runs for every user. This
-            ' handler logs and does not rethrow, so the caller sees a normal return.
+            ' handler logs and then rethrows, so the caller rolls back instead of committing.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
-            Throw ex
+            Throw
         End Try
 
     End Sub
 
     ''' <summary>
     ''' SQL Server version of Save. The statement and the rules match the MySQL version, but
-    ''' placeholders use the @ prefix and the error number is mapped to a user message before
-    ''' logging.
+    ''' placeholders use the @ prefix.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sHeader As structHeader) Implements IHeader.Save
@@ -324,29 +324,15 @@ Partial Public Class HeaderDC
             End With
             sqlComm = Nothing
         Catch ex As SqlException
-            ' This handler shows, logs and returns without rethrowing. The caller gets a normal
-            ' return, its transaction stays open, and it cannot tell from this call that no row
-            ' was inserted.
-            Me.mstrErrorMessage = ""
-            ' The message text is looked up by the SQL Server error number, passed as text under
-            ' the "SQLEXPRESS" key. For example, error 2627 is looked up as "2627".
-            Me.mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString)
-            ' An empty or whitespace-only lookup result falls back to the generic text. The user
-            ' always sees one box either way.
-            If Len(Me.mstrErrorMessage.Trim) = 0 Then
-                ' The message box blocks the calling thread until the user closes it, so the
-                ' transaction stays open while it is shown.
-                MessageBox.Show("Header - " & "Database SQL General Error.  Error has been logged.", "Save Header")
-            Else
-                MessageBox.Show("Header - " & Me.mstrErrorMessage, "Save Header")
-            End If
-
+            ' This handler logs the error and rethrows it, so the caller shows it once and rolls
+            ' back instead of committing without the header row.
             ' The administrator check only controls the extra event log entry; the error database
             ' entry is written for everyone.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -487,14 +473,13 @@ Partial Public Class HeaderDC
             End With
             sqlComm = Nothing
         Catch ex As SQLiteException
-            ' SQLite errors get no lookup table; the driver's own message is shown as is. Like the
-            ' SQL Server path, the error is logged and not rethrown, so the caller cannot tell
-            ' from the return that the insert failed.
-            MessageBox.Show("Header - " & ex.Message, "Save Header")
+            ' Like the SQL Server path, the error is logged and rethrown, so the caller shows it
+            ' once and rolls back instead of committing without the header row.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
