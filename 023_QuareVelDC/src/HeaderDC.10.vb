@@ -176,9 +176,9 @@ Partial Public Class HeaderDC
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(eXp)
             End If
-            ' The exception is logged but not rethrown, so the caller gets a normal return. The
-            ' caller must decide whether the transaction can still be committed.
+            ' The exception is logged and rethrown, so the caller rolls back instead of committing.
             ErrorDatabase.LogException(eXp)
+            Throw
         Catch ex As Exception
             ' Any exception other than the one caught above goes straight back to the caller.
             Throw ex
@@ -346,9 +346,9 @@ Partial Public Class HeaderDC
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(eXp)
             End If
-            ' As in the first overload, the exception stops here and the caller is not told the
-            ' update failed.
+            ' As in the first overload, the exception is logged and rethrown.
             ErrorDatabase.LogException(eXp)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -520,9 +520,10 @@ Partial Public Class HeaderDC
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(eXp)
             End If
-            ' After the user has been shown the message and the error is logged, the method
-            ' returns normally without rethrowing. Handling the transaction is left to the caller.
+            ' After the user has been shown the message and the error is logged, it is rethrown,
+            ' so the caller rolls back instead of committing.
             ErrorDatabase.LogException(eXp)
+            Throw
         Catch ex As Exception
             ' Exceptions that are not SqlException reach the caller without a message box or
             ' logging.
