@@ -150,6 +150,8 @@ Public Class ErrorMessageDC
                 ' Exceptions not matched by the catch above skip the message box and logging and
                 ' go straight back to the caller.
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             'SQL Express Database
@@ -250,6 +252,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         Else
@@ -307,6 +311,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             'SQL Express Database
@@ -349,6 +355,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
 
@@ -385,6 +393,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         Else
@@ -2477,6 +2487,8 @@ Public Class ErrorMessageDC
             Catch ex As Exception
                 ' Exceptions not matched by the catch above are rethrown without a message box.
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             ''SQL Express
@@ -2525,6 +2537,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         ElseIf strConnType = "SQLite" Then
@@ -2561,6 +2575,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
         Else
             ' Any other database type returns a DataSet with no tables.
@@ -2624,6 +2640,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             ''SQL Express
@@ -2672,6 +2690,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         ElseIf strConnType = "SQLite" Then
@@ -2710,6 +2730,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
@@ -2779,6 +2801,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             ''SQLExpress
@@ -2832,6 +2856,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         ElseIf strConnType = "SQLite" Then
@@ -2889,6 +2915,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
