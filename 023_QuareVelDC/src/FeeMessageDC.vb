@@ -168,6 +168,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
 
         ElseIf strDatabase = "SQLEXPRESS" Then
@@ -277,6 +279,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 
@@ -1867,6 +1871,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
         ElseIf strDatabase = "SQLEXPRESS" Then
 
@@ -1924,6 +1930,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -1971,6 +1979,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 
@@ -2034,6 +2044,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
         ElseIf strDatabase = "SQLEXPRESS" Then
 
@@ -2092,6 +2104,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -2140,6 +2154,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 
@@ -2216,6 +2232,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
         ElseIf strDatabase = "SQLEXPRESS" Then
 
@@ -2281,6 +2299,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -2336,6 +2356,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 
