@@ -522,14 +522,14 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Rollback before Close, for the same reason as in the MySQL branch.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 ' The caller receives the SqlException after the user has already seen a message
                 ' box for it.
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -580,12 +580,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Rollback before Close, then rethrow, as in the other branches.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -649,12 +649,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -710,12 +710,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -764,12 +764,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -816,8 +816,7 @@ Public Class ErrorMessageDC
 
             Try
                 cnMessage.Open()
-                ' The transaction is begun before any read, and Rollback in the catch depends on
-                ' it being set.
+                ' The transaction is begun before any read, so a failed read rolls it back.
                 tnMessageMessage = cnMessage.BeginTransaction()
 
                 'Load Trade_Net_Message
@@ -944,13 +943,13 @@ Public Class ErrorMessageDC
                 dsStatusMessage = Nothing
                 ' dsStatusMessage = Nothing drops only the local DataSet. The half-built structure
                 ' is discarded because the exception is rethrown.
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 ' Rethrown, so Load never returns a structure built from a failed read.
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 ' Exceptions raised while converting column values also end up here, for example a
                 ' null Sequence_Number or a non-numeric detail Error_ID.
@@ -1085,12 +1084,12 @@ Public Class ErrorMessageDC
 
                 dsStatusMessage = Nothing
                 ' Rollback before Close, then rethrow after the message box and logging.
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1217,12 +1216,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1364,12 +1363,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1496,12 +1495,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1624,12 +1623,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1711,12 +1710,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Rollback before Close, then rethrow, so the caller learns the save failed.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -1778,13 +1777,13 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 ' The caller gets the exception after the user has seen the message box.
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -1838,12 +1837,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -1942,12 +1941,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2025,12 +2024,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2134,12 +2133,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Only the step in progress is rolled back here; steps committed earlier remain.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2227,12 +2226,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2309,12 +2308,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2413,12 +2412,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
