@@ -433,7 +433,7 @@ Public Class FeeMessageDC
 
                 ' Every part deleted so far is undone before the exception goes back to the
                 ' caller.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -442,7 +442,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 ' Any other failure also undoes every part already deleted, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -502,7 +502,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -510,7 +510,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -583,7 +583,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -591,7 +591,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -658,7 +658,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -666,7 +666,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -722,7 +722,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -730,7 +730,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -827,7 +827,7 @@ Public Class FeeMessageDC
                 objDataSet = Nothing
                 ' The read transaction is ended with a rollback, and the partly filled structure
                 ' is not returned.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -835,7 +835,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -923,7 +923,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -931,7 +931,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -1008,7 +1008,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw x
@@ -1016,7 +1016,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw y
@@ -1107,7 +1107,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -1115,7 +1115,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -1199,7 +1199,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -1207,7 +1207,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -1283,7 +1283,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw x
@@ -1291,7 +1291,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw y
@@ -1382,7 +1382,7 @@ Public Class FeeMessageDC
 
                 ' Every part written so far is undone before the exception goes back to the
                 ' caller.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1392,7 +1392,7 @@ Public Class FeeMessageDC
 
                 ' Any other failure, including a Nothing Licence array, also undoes every part
                 ' written, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1465,7 +1465,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1473,7 +1473,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1537,7 +1537,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -1545,7 +1545,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -1634,7 +1634,7 @@ Public Class FeeMessageDC
                 ErrorDatabase.LogException(x)
 
                 ' Both the deletes and the saves made so far are undone, so the old rows remain.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1643,7 +1643,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 ' Any other failure also undoes both the deletes and the saves, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1718,7 +1718,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1726,7 +1726,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1792,7 +1792,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -1800,7 +1800,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
