@@ -422,11 +422,16 @@ Public Class ErrorMessageDC
             Dim cmdMessage As New MySql.Data.MySqlClient.MySqlCommand
             Dim msMessage As IStatusMessage
             Dim hdMessage As IHeader
+            Dim tnMessageMessage As ITradeNetMessage
             Try
                 cnMessage.Open()
                 ' The transaction has to exist before the delete calls below, since the commit and
                 ' rollback paths both act on tnMessage.
                 tnMessage = cnMessage.BeginTransaction()
+
+                tnMessageMessage = New TradeNetMessageDC
+                tnMessageMessage.Delete(tnMessage, strJobNumber, strCRNumber, strUserID)
+                tnMessageMessage = Nothing
 
                 msMessage = New StatusMessageDC
                 ' Status messages are removed before the header, and the header goes last in every
