@@ -443,6 +443,8 @@ Public Class HeaderCustomsProcedureCodeDC
                     ' starts from this line.
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -497,6 +499,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else
@@ -1797,6 +1801,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -1850,6 +1856,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else
@@ -2826,6 +2834,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -2879,6 +2889,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else
@@ -3095,6 +3107,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -3148,6 +3162,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else
