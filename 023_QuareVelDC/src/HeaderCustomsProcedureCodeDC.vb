@@ -1867,7 +1867,7 @@ Public Class HeaderCustomsProcedureCodeDC
         End Select
 
         ' Only the first returned row is mapped. Any further rows are ignored.
-        If dsHeaderCustomsProcedureCode.Tables(0).Rows.Count > 0 Then
+        If dsHeaderCustomsProcedureCode.Tables.Count > 0 AndAlso dsHeaderCustomsProcedureCode.Tables(0).Rows.Count > 0 Then
 
             Dim objDataRow As DataRow = dsHeaderCustomsProcedureCode.Tables(0).Rows(0)
 
