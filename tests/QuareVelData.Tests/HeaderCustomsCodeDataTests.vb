@@ -1,0 +1,52 @@
+Imports System.Data.SQLite
+Imports QuareVel.UC
+
+''' <summary>
+''' Customs procedure codes and their processing codes deleted through the QuareVel business
+''' objects and data classes on the SQLite database that the build makes beside the tests.
+''' </summary>
+Public Class HeaderCustomsCodeDataTests
+
+    Private Shared ReadOnly JobNumber As String = "H" & DateTime.Now.ToString("HHmmssfff")
+    Private Const CRNumber As String = "CRHCPC"
+    Private Const UserID As String = "TESTER"
+
+    Private Shared Function Run(ByVal strSQL As String, ByVal intSequenceNumber As Integer) As Object
+        Using cnn As New SQLiteConnection(CalnoRix.Utilities.CalnoRixRegReader.getConnString("SQLite"))
+            cnn.Open()
+            Using cmd As New SQLiteCommand(strSQL, cnn)
+                cmd.Parameters.AddWithValue("@Job_Number", JobNumber)
+                cmd.Parameters.AddWithValue("@CR_Number", CRNumber)
+                cmd.Parameters.AddWithValue("@User_ID", UserID)
+                cmd.Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Shared Function ProcessingSequences() As String
+        Return Convert.ToString(Run("SELECT group_concat(Sequence_Number) FROM (SELECT Sequence_Number FROM ttec_ted_header_customs_processing_code" & _
+                                    " WHERE Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID ORDER BY Sequence_Number)", 0))
+    End Function
+
+    <Fact>
+    Public Sub DeletingOneCustomsProcedureCodeKeepsTheOtherCodesProcessingCodes()
+        For intSequence As Integer = 1 To 3
+            Run("INSERT INTO ttec_ted_header_customs_procedure_code (Job_Number, CR_Number, User_ID, Sequence_Number, CustomsProcedureCode)" & _
+                " VALUES (@Job_Number, @CR_Number, @User_ID, @Sequence_Number, '4000')", intSequence)
+            Run("INSERT INTO ttec_ted_header_customs_processing_code (Job_Number, CR_Number, User_ID, Sequence_Number, CustomsProcedureCode, Additional_Sequence_Number, Processing_Code_One)" & _
+                " VALUES (@Job_Number, @CR_Number, @User_ID, @Sequence_Number, '4000', 1, 'P1')", intSequence)
+        Next
+
+        Dim objCode As New HeaderCustomsProcedureCode()
+        objCode.JobNumber = JobNumber : objCode.CRNumber = CRNumber : objCode.UserID = UserID
+        objCode.SequenceNumber = 1
+        objCode.Delete()
+        Assert.Equal("2,3", ProcessingSequences())
+
+        ' The data class's own-connection delete of one sequence number.
+        Call New QuareVel.DC.HeaderCustomsProcessingCodeDC().DeleteRecords(JobNumber, CRNumber, UserID, 2)
+        Assert.Equal("3", ProcessingSequences())
+    End Sub
+
+End Class
