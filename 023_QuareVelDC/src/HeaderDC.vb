@@ -688,6 +688,8 @@ Partial Public Class HeaderDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -743,6 +745,8 @@ Partial Public Class HeaderDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -786,6 +790,8 @@ Partial Public Class HeaderDC
                     ' Errors that are not SQLite exceptions go back to the caller; only
                     ' SQLiteException is shown and logged here.
                     Throw ex
+                Finally
+                    sqLiteConn.Close()
                 End Try
         End Select
 
