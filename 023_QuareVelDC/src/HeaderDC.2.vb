@@ -66,6 +66,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -111,6 +113,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -150,6 +154,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case Else
