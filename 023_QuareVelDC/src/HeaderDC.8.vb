@@ -240,6 +240,8 @@ Partial Public Class HeaderDC
                     ' Errors other than the database exception above are passed back to the
                     ' caller, so the header is not saved and the caller must handle the failure.
                     Throw excep
+                Finally
+                    connMySQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -388,6 +390,8 @@ Partial Public Class HeaderDC
                     ' Errors that are not SqlException reach the caller instead of being shown or
                     ' logged here.
                     Throw excep
+                Finally
+                    connSQLServer.Close()
                 End Try
 
             Case "SQLite"
@@ -522,6 +526,8 @@ Partial Public Class HeaderDC
                     ' Errors that are not SQLiteException reach the caller instead of being shown
                     ' or logged here.
                     Throw excep
+                Finally
+                    connSQLite.Close()
                 End Try
 
             Case Else
