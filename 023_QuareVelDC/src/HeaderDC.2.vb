@@ -58,7 +58,7 @@ Partial Public Class HeaderDC
                     End With
                     cmd = Nothing
                     oConn.Close()
-                Catch oSQLEx As Data.SqlClient.SqlException
+                Catch oSQLEx As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
                     End If
@@ -201,7 +201,7 @@ Partial Public Class HeaderDC
                     End With
                     cmd = Nothing
                     oConn.Close()
-                Catch oSQLEx As Data.SqlClient.SqlException
+                Catch oSQLEx As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
                     End If
