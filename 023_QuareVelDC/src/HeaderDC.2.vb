@@ -394,17 +394,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SqlClient.SqlException
-            mstrErrorMessage = String.Empty
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", oSQLEx.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Header - Database SQL General Error.  Error has been logged.", "Delete Header")
-            Else
-                MessageBox.Show("Header - " & mstrErrorMessage, "Delete Header")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -414,7 +408,7 @@ Partial Public Class HeaderDC
 
     ''' <summary>
     ''' SQL Server transaction variant with the message type filter. The same error handling
-    ''' applies: the message is shown and logged, and nothing is rethrown.
+    ''' applies: an error is logged and reaches the caller, which shows it and rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements IHeader.Delete
@@ -436,17 +430,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SqlClient.SqlException
-            mstrErrorMessage = String.Empty
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", oSQLEx.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Header - Database SQL General Error.  Error has been logged.", "Delete Header")
-            Else
-                MessageBox.Show("Header - " & mstrErrorMessage, "Delete Header")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -477,11 +465,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SQLite.SQLiteException
-            MessageBox.Show("Header - " & oSQLEx.Message, "Delete Header")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -513,11 +501,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SQLite.SQLiteException
-            MessageBox.Show("Header - " & oSQLEx.Message, "Delete Header")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
