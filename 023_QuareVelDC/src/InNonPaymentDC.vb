@@ -267,6 +267,8 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
                 TradEConnectDC.ErrorDatabase.LogException(objExcept)
             Catch objExcept As Exception
                 Throw objExcept
+            Finally
+                connX.Close()
             End Try
 #End Region
 
@@ -306,6 +308,8 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
                 TradEConnectDC.ErrorDatabase.LogException(objExcept)
             Catch objExcept As Exception
                 Throw objExcept
+            Finally
+                connX.Close()
             End Try
 #End Region
 
@@ -408,6 +412,8 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
                 TradEConnectDC.ErrorDatabase.LogException(objExcept)
             Catch objExcept As Exception
                 Throw objExcept
+            Finally
+                connX.Close()
             End Try
 #End Region
 
@@ -447,6 +453,8 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
                 TradEConnectDC.ErrorDatabase.LogException(objExcept)
             Catch objExcept As Exception
                 Throw objExcept
+            Finally
+                connX.Close()
             End Try
 #End Region
 
