@@ -685,13 +685,13 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
 
                 ' Same as the MySQL branch: this undoes every section deleted so far, then the
                 ' original exception is rethrown.
-                objTrans.Rollback()
+                If objTrans IsNot Nothing Then objTrans.Rollback()
                 objTrans = Nothing
 
                 connX.Close()
                 Throw objExcept
             Catch objExcept As Exception
-                objTrans.Rollback()
+                If objTrans IsNot Nothing Then objTrans.Rollback()
                 objTrans = Nothing
                 connX.Close()
 
@@ -792,13 +792,13 @@ Partial Public Class InNonPaymentDC : Inherits MarshalByRefObject
 
                 ' Same as the MySQL branch: this undoes every section deleted so far, then the
                 ' original exception is rethrown.
-                objTrans.Rollback()
+                If objTrans IsNot Nothing Then objTrans.Rollback()
                 objTrans = Nothing
 
                 connX.Close()
                 Throw objExcept
             Catch objExcept As Exception
-                objTrans.Rollback()
+                If objTrans IsNot Nothing Then objTrans.Rollback()
                 objTrans = Nothing
                 connX.Close()
 
