@@ -242,13 +242,13 @@ Partial Public Class InNonPaymentDC
                     'Error Database
                     TradEConnectDC.ErrorDatabase.LogException(ex)
 
-                    trnTransaction.Rollback()
+                    If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     cnnConnection.Close()
                     Throw ex
 
                 Catch ex As Exception
-                    trnTransaction.Rollback()
+                    If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     cnnConnection.Close()
                     Throw ex
@@ -580,7 +580,7 @@ Partial Public Class InNonPaymentDC
 
                     ' Rollback undoes every delete and save already made in this call before the
                     ' exception goes back to the caller.
-                    trnTransaction.Rollback()
+                    If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     cnnConnection.Close()
                     Throw ex
@@ -588,7 +588,7 @@ Partial Public Class InNonPaymentDC
                 Catch ex As Exception
                     ' Failures other than SqlException, such as a section array that is Nothing,
                     ' get no message and no logging here; they are only rolled back and rethrown.
-                    trnTransaction.Rollback()
+                    If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     cnnConnection.Close()
                     Throw ex
@@ -885,13 +885,13 @@ Partial Public Class InNonPaymentDC
                     'Error Database
                     TradEConnectDC.ErrorDatabase.LogException(ex)
 
-                    trnTransaction.Rollback()
+                    If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     cnnConnection.Close()
                     Throw ex
 
                 Catch ex As Exception
-                    trnTransaction.Rollback()
+                    If trnTransaction IsNot Nothing Then trnTransaction.Rollback()
                     trnTransaction = Nothing
                     cnnConnection.Close()
                     Throw ex
