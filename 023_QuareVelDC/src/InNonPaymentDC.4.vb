@@ -218,7 +218,7 @@ Partial Public Class InNonPaymentDC
 
                     ' Rolling back undoes the deletes as well, so after a database failure the
                     ' job's previously stored records remain as they were.
-                    Transaction.Rollback()
+                    If Transaction IsNot Nothing Then Transaction.Rollback()
                     Transaction = Nothing
 
                     Connection.Close()
@@ -229,7 +229,7 @@ Partial Public Class InNonPaymentDC
                     ' Any other exception ends here, for example reading Length on a null
                     ' collection. The transaction is rolled back and the exception rethrown, with
                     ' no message shown and nothing logged.
-                    Transaction.Rollback()
+                    If Transaction IsNot Nothing Then Transaction.Rollback()
                     Transaction = Nothing
 
                     Connection.Close()
@@ -520,14 +520,14 @@ Partial Public Class InNonPaymentDC
 
                     ' As in the MySQL branch, this rollback also undoes the deletes, leaving the
                     ' previous records in place.
-                    Transaction.Rollback()
+                    If Transaction IsNot Nothing Then Transaction.Rollback()
                     Transaction = Nothing
 
                     Connection.Close()
                     Throw ex
 
                 Catch ex As Exception
-                    Transaction.Rollback()
+                    If Transaction IsNot Nothing Then Transaction.Rollback()
                     Transaction = Nothing
 
                     Connection.Close()
@@ -785,14 +785,14 @@ Partial Public Class InNonPaymentDC
                     ' written only for administrators.
                     TradeConnectDC.ErrorDatabase.LogException(ex)
 
-                    Transaction.Rollback()
+                    If Transaction IsNot Nothing Then Transaction.Rollback()
                     Transaction = Nothing
 
                     Connection.Close()
                     Throw ex
 
                 Catch ex As Exception
-                    Transaction.Rollback()
+                    If Transaction IsNot Nothing Then Transaction.Rollback()
                     Transaction = Nothing
 
                     Connection.Close()
