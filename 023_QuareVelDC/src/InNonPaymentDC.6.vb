@@ -58,7 +58,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
                     ' Fill adds one table named "Table" to dsData, and callers read it as
                     ' Tables(0).
@@ -74,6 +74,8 @@ Partial Public Class InNonPaymentDC
                     ' Exceptions not caught above are passed back to the caller, with no message
                     ' box and no logging here.
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Is = "SQLEXPRESS"
@@ -148,7 +150,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
 
 
                     End With
@@ -202,7 +204,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
 
 
@@ -217,6 +219,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConn As String
@@ -281,8 +285,8 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                     End With
                     da.Fill(dsData)
@@ -355,6 +359,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConn As String
