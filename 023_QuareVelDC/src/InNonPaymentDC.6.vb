@@ -102,7 +102,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     da.Fill(dsData)
                     cmd = Nothing
@@ -128,6 +128,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -167,6 +169,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -241,8 +245,8 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                     End With
                     da.Fill(dsData)
@@ -265,6 +269,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConn As String
@@ -300,6 +306,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -412,6 +420,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConn As String
@@ -464,6 +474,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
