@@ -357,6 +357,8 @@ Public Class CertificateDC
                 ' Any exception that is not the caught database type is rethrown to the
                 ' caller, so only the listed provider exception is handled in place.
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
 
         ElseIf dbType = "SQLEXPRESS" Then
@@ -413,6 +415,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -450,6 +454,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' An unrecognized database type only shows a message. No query runs, and an empty
@@ -504,6 +510,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
 
         ElseIf dbType = "SQLEXPRESS" Then
@@ -553,6 +561,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -589,6 +599,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' Unknown database type: nothing is deleted and no exception is raised.
@@ -670,23 +682,12 @@ Public Class CertificateDC
             End With
             cmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-
-            'define custom message based on Certificateor
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-
-            'if mstrErrorMessage is empty Then use default
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate - Database SQL General Error.  Error has been logged.", "Delete Certificate")
-            Else
-                MessageBox.Show("Certificate - " & mstrErrorMessage, "Delete Certificate")
-            End If
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -809,6 +810,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLEXPRESS" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -858,6 +861,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -893,6 +898,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
@@ -901,6 +908,7 @@ Public Class CertificateDC
         ' If several header rows match, each pass overwrites the same struct and the last row
         ' wins. With no matching row the loop does not run: the struct is returned with
         ' default values and both detail arrays stay Nothing.
+        If data.Tables.Count > 0 Then
         For Each dt As System.Data.DataRow In data.Tables(0).Rows
             structCertificateReturn.JobNumber = Convert.ToString(dt.Item("Job_Number"))
             structCertificateReturn.CRNumber = Convert.ToString(dt.Item("CR_Number"))
@@ -947,7 +955,7 @@ Public Class CertificateDC
                 structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                 structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                If IsDBNull(dt.Item("Complete_Indicator")) Then
+                If IsDBNull(dt1.Item("Complete_Indicator")) Then
                     structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                 Else
                     structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -955,7 +963,7 @@ Public Class CertificateDC
 
                 structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                If IsDBNull(dt.Item("Time_Stamp")) Then
+                If IsDBNull(dt1.Item("Time_Stamp")) Then
                     structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                 Else
                     structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1004,7 +1012,7 @@ Public Class CertificateDC
                 structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                 structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                If IsDBNull(dt.Item("Complete_Indicator")) Then
+                If IsDBNull(dt1.Item("Complete_Indicator")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1012,7 +1020,7 @@ Public Class CertificateDC
 
                 structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                If IsDBNull(dt.Item("Time_Stamp")) Then
+                If IsDBNull(dt1.Item("Time_Stamp")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1030,7 +1038,7 @@ Public Class CertificateDC
                 structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                 structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                If IsDBNull(dt.Item("Complete_Indicator")) Then
+                If IsDBNull(dt1.Item("Complete_Indicator")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1038,7 +1046,7 @@ Public Class CertificateDC
 
                 structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                If IsDBNull(dt.Item("Time_Stamp")) Then
+                If IsDBNull(dt1.Item("Time_Stamp")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1047,6 +1055,7 @@ Public Class CertificateDC
             Next
             data3 = Nothing
         Next
+        End If
         data = Nothing
 
         Return structCertificateReturn
@@ -1136,7 +1145,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                     structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1144,7 +1153,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1186,7 +1195,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1194,7 +1203,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1210,7 +1219,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1218,7 +1227,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1321,7 +1330,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                     structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1329,7 +1338,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1372,7 +1381,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1380,7 +1389,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1396,7 +1405,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1404,7 +1413,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1493,7 +1502,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                     structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1501,7 +1510,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1543,7 +1552,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1551,7 +1560,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1567,7 +1576,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1575,7 +1584,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1692,6 +1701,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLEXPRESS" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -1774,6 +1785,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -1844,6 +1857,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' Unknown database type: the insert is skipped after the message.
@@ -2036,23 +2051,12 @@ Public Class CertificateDC
             Next
             cmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-
-            'define custom message based on Certificateor
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-
-            'if mstrErrorMessage is empty Then use default
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate - Database SQL General Error.  Error has been logged.", "Save Certificate")
-            Else
-                MessageBox.Show("Certificate - " & mstrErrorMessage, "Save Certificate")
-            End If
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -2259,6 +2263,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLEXPRESS" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -2331,6 +2337,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -2391,6 +2399,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' Unknown database type: the update is skipped after the message.
