@@ -645,6 +645,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -738,13 +739,12 @@ Public Class CertificateDC
             End With
             cmd = Nothing
         Catch ex As System.Data.SQLite.SQLiteException
-            MessageBox.Show("Certificate - " & ex.Message, "Delete Certificate")
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -1949,6 +1949,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -2157,13 +2158,12 @@ Public Class CertificateDC
             Next
             cmd = Nothing
         Catch ex As System.Data.SQLite.SQLiteException
-            MessageBox.Show("Certificate - " & ex.Message, "Save Certificate")
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -2482,6 +2482,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -2489,8 +2490,8 @@ Public Class CertificateDC
 
 
     ''' <summary>
-    ''' Header-only update on the caller's SQL Server transaction. A SqlException is shown and
-    ''' logged but not rethrown.
+    ''' Header-only update on the caller's SQL Server transaction. A SqlException is shown,
+    ''' logged and rethrown.
     ''' </summary>
     Public Sub Update(ByVal tr As SqlClient.SqlTransaction, ByVal sCertificate As structCertificate, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements ICertificate.Update
 
@@ -2567,6 +2568,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -2640,6 +2642,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
