@@ -941,6 +941,7 @@ Public Class CertificateDC
             Dim objCertificateDetails As ICertificateDetails
             objCertificateDetails = New CertificateDetailsDC
             data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+            If data1.Tables.Count = 0 Then data1.Tables.Add()
             objCertificateDetails = Nothing
 
             ' Rows.Count - 1 is the upper bound. Three detail rows give bounds 0 to 2, and no
@@ -977,10 +978,12 @@ Public Class CertificateDC
             Dim objCertificateDetailsOthers As ICertificateDetailsOthers
             objCertificateDetailsOthers = New CertificateDetailsOthersDC
             data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+            If data2.Tables.Count = 0 Then data2.Tables.Add()
             objCertificateDetails = Nothing
 
             objCertificateDetailsOthers = New CertificateDetailsOthersDC
             data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+            If data3.Tables.Count = 0 Then data3.Tables.Add()
             objCertificateDetails = Nothing
 
             Dim icountData2 As Integer = 0
@@ -1131,6 +1134,7 @@ Public Class CertificateDC
                 ' Detail lines are fetched through the LoadRecords overload that takes no
                 ' transaction, unlike the header read above, which runs on tr.
                 data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+                If data1.Tables.Count = 0 Then data1.Tables.Add()
                 objCertificateDetails = Nothing
 
                 ' An empty detail table yields a zero-length CertificateDetails array, not
@@ -1166,10 +1170,12 @@ Public Class CertificateDC
                 Dim objCertificateDetailsOthers As ICertificateDetailsOthers
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+                If data2.Tables.Count = 0 Then data2.Tables.Add()
                 objCertificateDetails = Nothing
 
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+                If data3.Tables.Count = 0 Then data3.Tables.Add()
                 objCertificateDetails = Nothing
 
                 Dim icountData2 As Integer = 0
@@ -1315,6 +1321,7 @@ Public Class CertificateDC
                 ' Details are read with the non-transactional LoadRecords overload, not
                 ' through tr.
                 data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+                If data1.Tables.Count = 0 Then data1.Tables.Add()
                 objCertificateDetails = Nothing
 
 
@@ -1351,10 +1358,12 @@ Public Class CertificateDC
                 Dim objCertificateDetailsOthers As ICertificateDetailsOthers
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+                If data2.Tables.Count = 0 Then data2.Tables.Add()
                 objCertificateDetails = Nothing
 
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+                If data3.Tables.Count = 0 Then data3.Tables.Add()
                 objCertificateDetails = Nothing
 
                 Dim icountData2 As Integer = 0
@@ -1489,6 +1498,7 @@ Public Class CertificateDC
                 ' The details go through LoadRecords without tr, while the header query above
                 ' uses the transaction.
                 data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+                If data1.Tables.Count = 0 Then data1.Tables.Add()
                 objCertificateDetails = Nothing
 
                 ' Sized from the detail row count; zero rows leave an empty array.
@@ -1523,10 +1533,12 @@ Public Class CertificateDC
                 Dim objCertificateDetailsOthers As ICertificateDetailsOthers
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+                If data2.Tables.Count = 0 Then data2.Tables.Add()
                 objCertificateDetails = Nothing
 
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+                If data3.Tables.Count = 0 Then data3.Tables.Add()
                 objCertificateDetails = Nothing
 
                 Dim icountData2 As Integer = 0
