@@ -258,6 +258,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -300,6 +302,8 @@ Public Class CertificateDetailsDC
                 Catch excEx As Exception
                     ' Exceptions of other types are passed on to the caller.
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -330,6 +334,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' Nothing is read. The caller gets an empty DataSet with no table.
@@ -376,6 +382,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -411,6 +419,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -439,6 +449,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' Nothing is deleted for an unknown database type.
@@ -580,6 +592,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -614,6 +628,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -640,6 +656,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -786,6 +804,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -820,6 +840,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -848,6 +870,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1108,6 +1132,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1143,6 +1169,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1170,6 +1198,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' The caller gets an empty DataSet with no table.
@@ -1350,6 +1380,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1399,6 +1431,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1440,6 +1474,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' Nothing is inserted for an unknown database type.
@@ -2080,6 +2116,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2129,6 +2167,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2172,6 +2212,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
