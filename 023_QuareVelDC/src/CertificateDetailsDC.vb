@@ -484,6 +484,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -519,6 +520,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -545,13 +547,13 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SQLite.SQLiteException
-            ' The exception is not rethrown, so the caller's transaction stays open and the caller
-            ' still decides whether to commit.
+            ' Shown, logged and rethrown, so the caller rolls back its transaction.
             MessageBox.Show("Certificate Details - " & excSQL.Message, "Delete Certificate Details")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -688,6 +690,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -709,19 +712,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' This overload does not read the configured type, so the message lookup is told
-            ' "SQLEXPRESS" directly.
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", excSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate Details - Database SQL General Error.  Error has been logged.", "Delete Certificate Details")
-            Else
-                MessageBox.Show("Certificate Details - " & mstrErrorMessage, "Delete Certificate Details")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -747,13 +743,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SQLite.SQLiteException
-            ' Shown and logged without rethrowing, so the caller's transaction remains for the
-            ' caller to end.
-            MessageBox.Show("Certificate Details - " & excSQL.Message, "Delete Certificate Details")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -1529,14 +1524,15 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
     End Sub
 
     ''' <summary>
-    ''' Inserts one record in the caller's SQL Server transaction. A SqlException is shown and
-    ''' logged below and not rethrown, so the caller's transaction stays open.
+    ''' Inserts one record in the caller's SQL Server transaction. A SqlException is logged and
+    ''' rethrown, so the caller rolls back its transaction.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Save(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sCertificateDetails As structCertificateDetails) Implements Interfaces.ICertificateDetails.Save
@@ -1576,19 +1572,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As System.Data.SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' The type is given as "SQLEXPRESS" directly, because transaction overloads do not
-            ' read the configured database type.
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", excSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate Details - Database SQL General Error.  Error has been logged.", "Save Certificate Details")
-            Else
-                MessageBox.Show("Certificate Details - " & mstrErrorMessage, "Save Certificate Details")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -1636,13 +1625,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SQLite.SQLiteException
-            ' Shown and logged without rethrowing, so the caller decides what happens to its
-            ' transaction.
-            MessageBox.Show("Certificate Details - " & excSQL.Message, "Save Certificate Details")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -2269,6 +2257,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -2276,7 +2265,7 @@ Public Class CertificateDetailsDC
 
     ''' <summary>
     ''' Updates one record by its original key inside the caller's SQL Server transaction. Errors
-    ''' are shown and logged, not rethrown.
+    ''' are shown, logged and rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sCertificateDetails As structCertificateDetails, ByRef strJobNumber As String, _
@@ -2329,6 +2318,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -2383,6 +2373,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
