@@ -434,6 +434,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch sysExcept As Exception
                     Throw sysExcept
+                Finally
+                    _objConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -473,6 +475,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch sysExcept As Exception
                     Throw sysExcept
+                Finally
+                    _objSQLiteConnection.Close()
                 End Try
 
             Case Else
