@@ -85,6 +85,11 @@ Partial Public Class CertificateOfOriginDC
                     objSupportingDocRef.DeleteRecords(mySqlTrans, strJobNumber, strCRNumber, strUserID)
                     objSupportingDocRef = Nothing
 
+                    Dim objInvoice As IInvoice = New InvoiceDC
+
+                    objInvoice.DeleteRecords(mySqlTrans, strJobNumber, strCRNumber, strUserID)
+                    objInvoice = Nothing
+
                     Dim objItem As IItem = New ItemDC
 
                     objItem.DeleteRecords(mySqlTrans, strJobNumber, strCRNumber, strUserID)
