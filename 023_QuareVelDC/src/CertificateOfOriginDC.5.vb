@@ -120,7 +120,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -158,7 +160,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             ' An empty or unrecognised database type only prompts the user. The empty DataSet
             ' is still returned.
@@ -279,7 +283,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -321,7 +327,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             Case Else
                 Call MessageBox.Show("Please check configuration.")
