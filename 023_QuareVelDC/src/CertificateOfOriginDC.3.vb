@@ -152,7 +152,7 @@ Partial Public Class CertificateOfOriginDC
 
                     ' Rollback discards everything this call wrote, including the message and
                     ' header saved before the failing part.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
 
                     conPCS.Close()
@@ -162,7 +162,7 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     ' Any other failure is also rolled back and rethrown, but it is not shown to
                     ' the user or logged here.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
@@ -279,12 +279,12 @@ Partial Public Class CertificateOfOriginDC
 
                     ' Rollback removes every row written in this call before the error is
                     ' rethrown.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
                 Catch ex As Exception
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
@@ -393,12 +393,12 @@ Partial Public Class CertificateOfOriginDC
 
                     ' Rollback undoes all writes from this call. The exception then goes back to
                     ' the caller.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
                 Catch ex As Exception
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
@@ -564,7 +564,7 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
 
                     ' Rollback restores the deleted rows along with discarding any new ones.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
 
                     conPCS.Close()
@@ -572,7 +572,7 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     ' Other failures are rolled back and rethrown without being shown or logged
                     ' here.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
@@ -711,12 +711,12 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
 
                     ' Rollback brings back the rows deleted earlier in this transaction.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
                 Catch ex As Exception
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
@@ -849,12 +849,12 @@ Partial Public Class CertificateOfOriginDC
 
                     ' Rollback restores the old rows and drops any new ones before the error is
                     ' rethrown.
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
                 Catch ex As Exception
-                    tnsPCS.Rollback()
+                    If tnsPCS IsNot Nothing Then tnsPCS.Rollback()
                     tnsPCS = Nothing
                     conPCS.Close()
                     Throw ex
