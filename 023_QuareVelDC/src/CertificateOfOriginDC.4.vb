@@ -174,7 +174,7 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(mySQLEx)
 
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -183,7 +183,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -318,7 +318,7 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(mySQLEx)
 
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -327,7 +327,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -449,7 +449,7 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(mySQLEx)
 
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -458,7 +458,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -540,6 +540,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -592,6 +594,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
 
             Case "SQLite"
@@ -636,6 +640,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
 
             Case Else
