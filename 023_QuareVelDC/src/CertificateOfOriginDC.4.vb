@@ -532,6 +532,8 @@ Partial Public Class CertificateOfOriginDC
                     myConn.Close()
 
                 Catch mySQLEx As MySqlException
+                    MessageBox.Show("Certificate Of Origin - " & mySQLEx.Message, "Load Records Certificate Of Origin")
+
                     ' LogNoPrompt runs only for administrators. LogException runs for everyone.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)

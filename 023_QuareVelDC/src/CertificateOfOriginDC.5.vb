@@ -63,6 +63,7 @@ Partial Public Class CertificateOfOriginDC
                     End With
                     Call conMySQL.Close()
                 Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Call MessageBox.Show("Certificate Of Origin - " & ex.Message, "Load Records Certificate Of Origin")
                     ' The event log entry is written only when the user is an administrator.
                     ' ErrorDatabase receives the exception for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -226,6 +227,7 @@ Partial Public Class CertificateOfOriginDC
                     End With
                     Call conMySQL.Close()
                 Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Call MessageBox.Show("Certificate Of Origin - " & ex.Message, "Load Records Certificate Of Origin")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
