@@ -1621,7 +1621,7 @@ Public Class ApprovalMessageDC
                                                                            "AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
                     ' The DataAdapter names the result table "Table" by default, and callers can
                     ' reach it as Tables(0).
@@ -1655,7 +1655,7 @@ Public Class ApprovalMessageDC
                                        "(CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
@@ -1695,7 +1695,7 @@ Public Class ApprovalMessageDC
                                        "AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
@@ -1746,7 +1746,7 @@ Public Class ApprovalMessageDC
                                                                            " AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
                     objDA.Fill(LoadRecords)
@@ -1779,8 +1779,8 @@ Public Class ApprovalMessageDC
                                        " AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
@@ -1821,8 +1821,8 @@ Public Class ApprovalMessageDC
                                        " AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
@@ -2051,10 +2051,10 @@ Public Class ApprovalMessageDC
                                        " AND Document_Status = @Document_Status AND Date_Received >= @Date_From AND Date_Received <= @Date_To)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Document_Status ", strDocumentStatus)
-                        .Parameters.AddWithValue("@Date_From ", dteDateFrom)
-                        .Parameters.AddWithValue("@Date_To ", dteDateTo)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Document_Status", strDocumentStatus)
+                        .Parameters.AddWithValue("@Date_From", dteDateFrom)
+                        .Parameters.AddWithValue("@Date_To", dteDateTo)
                     End With
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing
@@ -2099,10 +2099,10 @@ Public Class ApprovalMessageDC
                                        " AND Document_Status = @Document_Status AND Date_Received >= @Date_From AND Date_Received <= @Date_To)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Document_Status ", strDocumentStatus)
-                        .Parameters.AddWithValue("@Date_From ", dteDateFrom)
-                        .Parameters.AddWithValue("@Date_To ", dteDateTo)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Document_Status", strDocumentStatus)
+                        .Parameters.AddWithValue("@Date_From", dteDateFrom)
+                        .Parameters.AddWithValue("@Date_To", dteDateTo)
                     End With
                     objDA.Fill(LoadRecords)
                     objCmd = Nothing

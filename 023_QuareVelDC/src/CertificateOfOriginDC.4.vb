@@ -517,7 +517,7 @@ Partial Public Class CertificateOfOriginDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
 
                     End With
 
@@ -569,7 +569,7 @@ Partial Public Class CertificateOfOriginDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     myAdapter.Fill(dsCertificateOriginDetails)

@@ -2473,7 +2473,7 @@ Public Class ErrorMessageDC
 
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                 End With
                 ' A query that matches nothing still fills one empty table.
                 daMessage.Fill(dsReturn)
@@ -2515,7 +2515,7 @@ Public Class ErrorMessageDC
 
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
                 daMessage.Fill(dsReturn)
                 cmdMessage = Nothing
@@ -2626,7 +2626,7 @@ Public Class ErrorMessageDC
 
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                     .Parameters.Add("?Message_Status", strMessageStatus)
 
                 End With
@@ -2667,8 +2667,8 @@ Public Class ErrorMessageDC
 
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                 End With
                 daMessage.Fill(dsReturn)
@@ -2715,8 +2715,8 @@ Public Class ErrorMessageDC
 
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                 End With
                 daMessage.Fill(dsReturn)

@@ -1848,7 +1848,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                 End With
 
                 myDataAdapter.Fill(ds)
@@ -1897,7 +1897,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
 
                 myDataAdapter1.Fill(ds)
@@ -1955,7 +1955,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
 
                 myDataAdapter1.Fill(ds)
@@ -2022,7 +2022,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                     .Parameters.Add("?Message_Status", strMessageStatus)
                 End With
 
@@ -2070,8 +2070,8 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                 End With
 
                 myDataAdapter1.Fill(ds)
@@ -2129,8 +2129,8 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                 End With
 
                 myDataAdapter1.Fill(ds)

@@ -957,17 +957,17 @@ Public Class FeeMessageDetailDC
                     .Parameters.Add("?Job_Number", Me.JobNumber)
                     .Parameters.Add("?CR_Number", Me.CRNumber)
                     .Parameters.Add("?User_ID", Me.UserID)
-                    .Parameters.Add("?Reference_ID ", Me.ReferenceID)
-                    .Parameters.Add("?Fee_Amount ", Me.FeeAmount)
-                    .Parameters.Add("?Fee_Currency_Code ", Me.FeeCurrencyCode)
+                    .Parameters.Add("?Reference_ID", Me.ReferenceID)
+                    .Parameters.Add("?Fee_Amount", Me.FeeAmount)
+                    .Parameters.Add("?Fee_Currency_Code", Me.FeeCurrencyCode)
                     'For Date/Times not set in CalnoRix sandbox
                     If Me.FeeDate = MinDate() Then
-                        .Parameters.Add("?Fee_Date ", DBNull.Value)
+                        .Parameters.Add("?Fee_Date", DBNull.Value)
                     Else
-                        .Parameters.Add("?Fee_Date ", Me.FeeDate)
+                        .Parameters.Add("?Fee_Date", Me.FeeDate)
                     End If
-                    .Parameters.Add("?Fee_Remarks_1 ", Me.FeeRemarks1)
-                    .Parameters.Add("?Fee_Remarks_2 ", Me.FeeRemarks2)
+                    .Parameters.Add("?Fee_Remarks_1", Me.FeeRemarks1)
+                    .Parameters.Add("?Fee_Remarks_2", Me.FeeRemarks2)
                     .ExecuteNonQuery()
                 End With
                 comm = Nothing
@@ -1002,17 +1002,17 @@ Public Class FeeMessageDetailDC
                     .Parameters.AddWithValue("@Job_Number", Me.JobNumber)
                     .Parameters.AddWithValue("@CR_Number", Me.CRNumber)
                     .Parameters.AddWithValue("@User_ID", Me.UserID)
-                    .Parameters.AddWithValue("@Reference_ID ", Me.ReferenceID)
-                    .Parameters.AddWithValue("@Fee_Amount ", Me.FeeAmount)
-                    .Parameters.AddWithValue("@Fee_Currency_Code ", Me.FeeCurrencyCode)
+                    .Parameters.AddWithValue("@Reference_ID", Me.ReferenceID)
+                    .Parameters.AddWithValue("@Fee_Amount", Me.FeeAmount)
+                    .Parameters.AddWithValue("@Fee_Currency_Code", Me.FeeCurrencyCode)
                     'For Date/Times not set in CalnoRix sandbox
                     If Me.FeeDate = MinDate() Then
-                        .Parameters.AddWithValue("@Fee_Date ", DBNull.Value)
+                        .Parameters.AddWithValue("@Fee_Date", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@Fee_Date ", Me.FeeDate)
+                        .Parameters.AddWithValue("@Fee_Date", Me.FeeDate)
                     End If
-                    .Parameters.AddWithValue("@Fee_Remarks_1 ", Me.FeeRemarks1)
-                    .Parameters.AddWithValue("@Fee_Remarks_2 ", Me.FeeRemarks2)
+                    .Parameters.AddWithValue("@Fee_Remarks_1", Me.FeeRemarks1)
+                    .Parameters.AddWithValue("@Fee_Remarks_2", Me.FeeRemarks2)
                     .ExecuteNonQuery()
                 End With
                 comm = Nothing
@@ -1118,17 +1118,17 @@ Public Class FeeMessageDetailDC
                 .Parameters.Add("?Job_Number", Me.JobNumber)
                 .Parameters.Add("?CR_Number", Me.CRNumber)
                 .Parameters.Add("?User_ID", Me.UserID)
-                .Parameters.Add("?Reference_ID ", Me.ReferenceID)
-                .Parameters.Add("?Fee_Amount ", Me.FeeAmount)
-                .Parameters.Add("?Fee_Currency_Code ", Me.FeeCurrencyCode)
+                .Parameters.Add("?Reference_ID", Me.ReferenceID)
+                .Parameters.Add("?Fee_Amount", Me.FeeAmount)
+                .Parameters.Add("?Fee_Currency_Code", Me.FeeCurrencyCode)
                 'For Date/Times not set in CalnoRix sandbox
                 If Me.FeeDate = MinDate() Then
-                    .Parameters.Add("?Fee_Date ", DBNull.Value)
+                    .Parameters.Add("?Fee_Date", DBNull.Value)
                 Else
-                    .Parameters.Add("?Fee_Date ", Me.FeeDate)
+                    .Parameters.Add("?Fee_Date", Me.FeeDate)
                 End If
-                .Parameters.Add("?Fee_Remarks_1 ", Me.FeeRemarks1)
-                .Parameters.Add("?Fee_Remarks_2 ", Me.FeeRemarks2)
+                .Parameters.Add("?Fee_Remarks_1", Me.FeeRemarks1)
+                .Parameters.Add("?Fee_Remarks_2", Me.FeeRemarks2)
                 .ExecuteNonQuery()
             End With
             comm = Nothing
@@ -1314,17 +1314,17 @@ Public Class FeeMessageDetailDC
                                     "Fee_Currency_Code = ?Fee_Currency_Code, Fee_Date = ?Fee_Date, " & _
                                     "Fee_Remarks_1 = ?Fee_Remarks_1, Fee_Remarks_2 = ?Fee_Remarks_2 " & _
                                     "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
-                    .Parameters.Add("?Reference_ID ", Me.ReferenceID)
-                    .Parameters.Add("?Fee_Amount ", Me.FeeAmount)
-                    .Parameters.Add("?Fee_Currency_Code ", Me.FeeCurrencyCode)
+                    .Parameters.Add("?Reference_ID", Me.ReferenceID)
+                    .Parameters.Add("?Fee_Amount", Me.FeeAmount)
+                    .Parameters.Add("?Fee_Currency_Code", Me.FeeCurrencyCode)
                     'For Date/Times not set in CalnoRix sandbox
                     If Me.FeeDate = MinDate() Then
-                        .Parameters.Add("?Fee_Date ", DBNull.Value)
+                        .Parameters.Add("?Fee_Date", DBNull.Value)
                     Else
-                        .Parameters.Add("?Fee_Date ", Me.FeeDate)
+                        .Parameters.Add("?Fee_Date", Me.FeeDate)
                     End If
-                    .Parameters.Add("?Fee_Remarks_1 ", Me.FeeRemarks1)
-                    .Parameters.Add("?Fee_Remarks_2 ", Me.FeeRemarks2)
+                    .Parameters.Add("?Fee_Remarks_1", Me.FeeRemarks1)
+                    .Parameters.Add("?Fee_Remarks_2", Me.FeeRemarks2)
                     .Parameters.Add("?Job_Number", strJobNumber)
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
@@ -1354,17 +1354,17 @@ Public Class FeeMessageDetailDC
                                     "Fee_Currency_Code = @Fee_Currency_Code, Fee_Date = @Fee_Date, " & _
                                     "Fee_Remarks_1 = @Fee_Remarks_1, Fee_Remarks_2 = @Fee_Remarks_2 " & _
                                     "WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
-                    .Parameters.AddWithValue("@Reference_ID ", Me.ReferenceID)
-                    .Parameters.AddWithValue("@Fee_Amount ", Me.FeeAmount)
-                    .Parameters.AddWithValue("@Fee_Currency_Code ", Me.FeeCurrencyCode)
+                    .Parameters.AddWithValue("@Reference_ID", Me.ReferenceID)
+                    .Parameters.AddWithValue("@Fee_Amount", Me.FeeAmount)
+                    .Parameters.AddWithValue("@Fee_Currency_Code", Me.FeeCurrencyCode)
                     'For Date/Times not set in CalnoRix sandbox
                     If Me.FeeDate = MinDate() Then
-                        .Parameters.AddWithValue("@Fee_Date ", DBNull.Value)
+                        .Parameters.AddWithValue("@Fee_Date", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@Fee_Date ", Me.FeeDate)
+                        .Parameters.AddWithValue("@Fee_Date", Me.FeeDate)
                     End If
-                    .Parameters.AddWithValue("@Fee_Remarks_1 ", Me.FeeRemarks1)
-                    .Parameters.AddWithValue("@Fee_Remarks_2 ", Me.FeeRemarks2)
+                    .Parameters.AddWithValue("@Fee_Remarks_1", Me.FeeRemarks1)
+                    .Parameters.AddWithValue("@Fee_Remarks_2", Me.FeeRemarks2)
                     .Parameters.AddWithValue("@Job_Number", strJobNumber)
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
@@ -1469,17 +1469,17 @@ Public Class FeeMessageDetailDC
                                 "Fee_Currency_Code = ?Fee_Currency_Code, Fee_Date = ?Fee_Date, " & _
                                 "Fee_Remarks_1 = ?Fee_Remarks_1, Fee_Remarks_2 = ?Fee_Remarks_2 " & _
                                 "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID)"
-                .Parameters.Add("?Reference_ID ", Me.ReferenceID)
-                .Parameters.Add("?Fee_Amount ", Me.FeeAmount)
-                .Parameters.Add("?Fee_Currency_Code ", Me.FeeCurrencyCode)
+                .Parameters.Add("?Reference_ID", Me.ReferenceID)
+                .Parameters.Add("?Fee_Amount", Me.FeeAmount)
+                .Parameters.Add("?Fee_Currency_Code", Me.FeeCurrencyCode)
                 'For Date/Times not set in CalnoRix sandbox
                 If Me.FeeDate = MinDate() Then
-                    .Parameters.Add("?Fee_Date ", DBNull.Value)
+                    .Parameters.Add("?Fee_Date", DBNull.Value)
                 Else
-                    .Parameters.Add("?Fee_Date ", Me.FeeDate)
+                    .Parameters.Add("?Fee_Date", Me.FeeDate)
                 End If
-                .Parameters.Add("?Fee_Remarks_1 ", Me.FeeRemarks1)
-                .Parameters.Add("?Fee_Remarks_2 ", Me.FeeRemarks2)
+                .Parameters.Add("?Fee_Remarks_1", Me.FeeRemarks1)
+                .Parameters.Add("?Fee_Remarks_2", Me.FeeRemarks2)
                 If Me.CompleteIndicator = True Then
                     .Parameters.Add("?Complete_Indicator", 1)
                 Else
@@ -1536,17 +1536,17 @@ Public Class FeeMessageDetailDC
                                 "Fee_Currency_Code = @Fee_Currency_Code, Fee_Date = @Fee_Date, " & _
                                 "Fee_Remarks_1 = @Fee_Remarks_1, Fee_Remarks_2 = @Fee_Remarks_2 " & _
                                 "WHERE (Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID)"
-                .Parameters.AddWithValue("@Reference_ID ", Me.ReferenceID)
-                .Parameters.AddWithValue("@Fee_Amount ", Me.FeeAmount)
-                .Parameters.AddWithValue("@Fee_Currency_Code ", Me.FeeCurrencyCode)
+                .Parameters.AddWithValue("@Reference_ID", Me.ReferenceID)
+                .Parameters.AddWithValue("@Fee_Amount", Me.FeeAmount)
+                .Parameters.AddWithValue("@Fee_Currency_Code", Me.FeeCurrencyCode)
                 'For Date/Times not set in CalnoRix sandbox
                 If Me.FeeDate = MinDate() Then
-                    .Parameters.AddWithValue("@Fee_Date ", DBNull.Value)
+                    .Parameters.AddWithValue("@Fee_Date", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@Fee_Date ", Me.FeeDate)
+                    .Parameters.AddWithValue("@Fee_Date", Me.FeeDate)
                 End If
-                .Parameters.AddWithValue("@Fee_Remarks_1 ", Me.FeeRemarks1)
-                .Parameters.AddWithValue("@Fee_Remarks_2 ", Me.FeeRemarks2)
+                .Parameters.AddWithValue("@Fee_Remarks_1", Me.FeeRemarks1)
+                .Parameters.AddWithValue("@Fee_Remarks_2", Me.FeeRemarks2)
                 .Parameters.AddWithValue("@Job_Number", strJobNumber)
                 .Parameters.AddWithValue("@CR_Number", strCRNumber)
                 .Parameters.AddWithValue("@User_ID", strUserID)

@@ -1810,7 +1810,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
                     objDataAdapter.Fill(dsHeader)
                     objCmdMySQL = Nothing
@@ -1837,7 +1837,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     objDataAdapter.Fill(dsHeader)
                     objCmdSQL = Nothing
@@ -1874,7 +1874,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     sqliteAdapter.Fill(dsHeader)
                     sqliteDb = Nothing
@@ -1916,7 +1916,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
                     objDataAdapter.Fill(dsHeader)
@@ -1944,8 +1944,8 @@ Public Class InNonPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
                     objDataAdapter.Fill(dsHeader)
                     objCmdSQL = Nothing
@@ -1980,8 +1980,8 @@ Public Class InNonPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
                     sqliteAdapter.Fill(dsHeader)
                     sqliteDb = Nothing
@@ -2040,7 +2040,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText &= "and b.Update_Indicator_Code=?Update_Indicator AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                         .Parameters.Add("?Update_Indicator", strUpdateIndicator)
                         .Parameters.Add("?Date_From", dteDateFrom)
@@ -2079,7 +2079,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText &= "and b.Update_Indicator_Code = @Update_Indicator AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                         .Parameters.AddWithValue("@Update_Indicator", strUpdateIndicator)
                         .Parameters.AddWithValue("@Date_From", dteDateFrom)
@@ -2191,7 +2191,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText &= "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Date_From", dteDateFrom)
                         .Parameters.Add("?Date_To", dteDateTo)
                     End With
@@ -2227,7 +2227,7 @@ Public Class InNonPaymentUpdateDC
                         .CommandText &= "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Date_From", dteDateFrom)
                         .Parameters.AddWithValue("@Date_To", dteDateTo)
                     End With

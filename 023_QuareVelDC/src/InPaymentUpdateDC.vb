@@ -2210,7 +2210,7 @@ Public Class InPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
 
                     End With
 
@@ -2249,7 +2249,7 @@ Public Class InPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
 
                     End With
 
@@ -2350,7 +2350,7 @@ Public Class InPaymentUpdateDC
                                         "Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
 
                     End With
@@ -2392,8 +2392,8 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
 
                     adSQL.Fill(dsResults)
@@ -2511,7 +2511,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                         .Parameters.Add("?Update_Indicator", strUpdateIndicator)
                         .Parameters.Add("?Date_From", dteDateFrom)
@@ -2564,7 +2564,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                         .Parameters.AddWithValue("@Update_Indicator", strUpdateIndicator)
                         ' AddWithValue sends these as date-time parameters built from the
@@ -2706,7 +2706,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Date_From", dteDateFrom)
                         .Parameters.Add("?Date_To", dteDateTo)
                     End With
@@ -2754,7 +2754,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Date_From", dteDateFrom)
                         .Parameters.AddWithValue("@Date_To", dteDateTo)
                     End With

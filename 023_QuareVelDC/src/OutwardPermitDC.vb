@@ -2079,7 +2079,7 @@ Public Class OutwardPermitDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
                     objMyAdapter.Fill(dsReturn)
                     objMyCommand = Nothing
@@ -2111,7 +2111,7 @@ Public Class OutwardPermitDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     objSQLAdapter.Fill(dsReturn)
                     objSQLCommand = Nothing
@@ -2149,7 +2149,7 @@ Public Class OutwardPermitDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     objSQLAdapter.Fill(dsReturn)
                     objSQLCommand = Nothing
@@ -2198,7 +2198,7 @@ Public Class OutwardPermitDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
                     objMyAdapter.Fill(dsReturn)

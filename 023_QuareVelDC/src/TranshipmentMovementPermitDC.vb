@@ -2534,7 +2534,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                 End With
 
                 dbAdapter.Fill(LoadRecords)
@@ -2577,7 +2577,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
 
                 dbAdapter.Fill(LoadRecords)
@@ -2629,7 +2629,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
 
                 dbAdapter.Fill(LoadRecords)
@@ -2689,7 +2689,7 @@ Public Class TranshipmentMovementPermitDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                     .Parameters.Add("?Message_Status", strMessageStatus)
                 End With
 
@@ -2733,8 +2733,8 @@ Public Class TranshipmentMovementPermitDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                 End With
 
                 dbAdapter.Fill(LoadRecords)
@@ -2783,8 +2783,8 @@ Public Class TranshipmentMovementPermitDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                 End With
 
                 dbAdapter.Fill(LoadRecords)

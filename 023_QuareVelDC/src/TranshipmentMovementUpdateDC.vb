@@ -1889,7 +1889,7 @@ Public Class TranshipmentMovementUpdateDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
                     da.Fill(LoadRecords)
                     cmd = Nothing
@@ -1918,7 +1918,7 @@ Public Class TranshipmentMovementUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     da.Fill(LoadRecords)
                     cmd = Nothing
@@ -1953,7 +1953,7 @@ Public Class TranshipmentMovementUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     da.Fill(LoadRecords)
                     cmd = Nothing
@@ -1995,7 +1995,7 @@ Public Class TranshipmentMovementUpdateDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
                     da.Fill(LoadRecords)
@@ -2025,8 +2025,8 @@ Public Class TranshipmentMovementUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
                     da.Fill(LoadRecords)
                     cmd = Nothing
@@ -2061,8 +2061,8 @@ Public Class TranshipmentMovementUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
                     da.Fill(LoadRecords)
                     cmd = Nothing
@@ -2123,7 +2123,7 @@ Public Class TranshipmentMovementUpdateDC
                         .CommandText &= "and b.Update_Indicator_Code=?Update_Indicator AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                         .Parameters.Add("?Update_Indicator", strUpdateIndicator)
                         .Parameters.Add("?Date_From", dteDateFrom)
@@ -2168,7 +2168,7 @@ Public Class TranshipmentMovementUpdateDC
                         .CommandText &= "and b.Update_Indicator_Code = @Update_Indicator AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                         .Parameters.AddWithValue("@Update_Indicator", strUpdateIndicator)
                         .Parameters.AddWithValue("@Date_From", dteDateFrom)
@@ -2280,7 +2280,7 @@ Public Class TranshipmentMovementUpdateDC
                         .CommandText &= "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Date_From", dteDateFrom)
                         .Parameters.Add("?Date_To", dteDateTo)
 
@@ -2320,7 +2320,7 @@ Public Class TranshipmentMovementUpdateDC
                         .CommandText &= "AND a.Date_Created >= @Date_From AND a.Date_Created <= @Date_To )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Date_From", dteDateFrom)
                         .Parameters.AddWithValue("@Date_To", dteDateTo)
 
