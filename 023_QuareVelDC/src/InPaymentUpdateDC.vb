@@ -149,7 +149,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -303,7 +303,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -472,7 +472,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -705,7 +705,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -942,7 +942,7 @@ Public Class InPaymentUpdateDC
                     myTransaction.Commit()
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1176,7 +1176,7 @@ Public Class InPaymentUpdateDC
                     myTransaction.Commit()
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1416,7 +1416,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1678,7 +1678,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1972,7 +1972,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2218,7 +2218,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2359,7 +2359,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2523,7 +2523,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2715,7 +2715,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
