@@ -301,6 +301,8 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -322,7 +324,7 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             sqlDA.Fill(dsCertificateDetailsOthers)
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             ' For SQLite the provider's own error text is shown; no lookup by error number is
             ' made.
             MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Load Certificate Details Others")
@@ -488,7 +490,7 @@ Sub Delete(tr As MySqlTransaction, _
 End Sub
 ''' <summary>
 ''' The same single-line delete, inside a caller's SQL Server transaction. After a failure here the
-''' transaction is still open and owned by the caller, because this method only reports and logs.
+''' transaction is still open and owned by the caller; this method reports, logs and rethrows.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub Delete(tr As SqlTransaction, _
@@ -526,6 +528,7 @@ Sub Delete(tr As SqlTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -885,7 +888,7 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             sqlDA.Fill(dsCertificateDetailsOthers)
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             MessageBox.Show("Certificate Details Ohterts - " & excpSQL.Message, "Load Certificate Details Others")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -900,7 +903,7 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
     End If
     ' Only the first row is mapped; the full five-part key is expected to identify at most one
     ' line.
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             ' Convert.ToString turns a DBNull column into an empty string, so nullable text
             ' columns come back empty, never Nothing.
@@ -1437,7 +1440,7 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 End If
             Catch excpSQL As MySqlException
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -1447,7 +1450,7 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 ' Any other failure, such as a builder or constraint error, rolls the transaction
                 ' back and hands the message out through strErrorMessage instead of throwing.
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 ' The connection is closed on every path, after success as well as failure.
@@ -1940,8 +1943,8 @@ Sub Save(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Struct
     End Try
 End Sub
 ''' <summary>
-''' The same insert inside the caller's SQL Server transaction. A failure is shown and logged, and
-''' the transaction stays open for the caller.
+''' The same insert inside the caller's SQL Server transaction. A failure is logged and passed on,
+''' so the caller (through CertificateDC.Save) shows it and rolls its transaction back.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub Save(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsOthers) Implements QuareVel.Shared.Interfaces.ICertificateDetailsOthers.Save
@@ -1978,17 +1981,11 @@ Sub Save(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Structur
         End With
         sqlComm = Nothing
     Catch excpSQL As SqlException
-        mstrErrorMessage = ""
-        mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", excpSQL.Number.ToString)
-        If Len(mstrErrorMessage.Trim) = 0 Then
-            MessageBox.Show("Certificate Details Others - " & "Database SQL General Error.  Error has been logged.", "Save Certificate Details Others")
-        Else
-            MessageBox.Show("Certificate Details Others - " & mstrErrorMessage, "Save Certificate Details Others")
-        End If
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2233,8 +2230,8 @@ Sub Update(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Stru
     End Try
 End Sub
 ''' <summary>
-''' The same update inside the caller's SQL Server transaction; a failure is reported and logged
-''' without ending the transaction.
+''' The same update inside the caller's SQL Server transaction; a failure is reported, logged and
+''' rethrown without ending the transaction.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub Update(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsOthers, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strDetailsType As String, ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.ICertificateDetailsOthers.Update
@@ -2282,6 +2279,7 @@ Sub Update(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Struct
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
