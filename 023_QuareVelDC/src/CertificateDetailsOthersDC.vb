@@ -437,7 +437,7 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details Others")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -661,7 +661,7 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
