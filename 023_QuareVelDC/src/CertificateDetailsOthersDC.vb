@@ -260,6 +260,8 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
         Catch excpError As Exception
             ' Any exception other than the caught type goes back to the caller.
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -334,6 +336,8 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' Reached for any value other than the three engines above. Nothing is read, and the
@@ -379,6 +383,8 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -415,6 +421,8 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -445,6 +453,8 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type only produces this prompt; nothing is deleted and nothing
@@ -605,6 +615,8 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -640,6 +652,8 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -669,6 +683,8 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         MessageBox.Show("Please check configuration.")
@@ -826,6 +842,8 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -864,6 +882,8 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -896,6 +916,8 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' Reached only for an unrecognised database type; nothing has been filled at that point.
@@ -1176,6 +1198,8 @@ Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, 
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -1213,6 +1237,8 @@ Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, 
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -1245,6 +1271,8 @@ Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, 
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type returns the empty DataSet created above, which has no
@@ -1805,6 +1833,8 @@ Sub Save(ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsO
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -1851,6 +1881,8 @@ Sub Save(ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsO
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -1889,6 +1921,8 @@ Sub Save(ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsO
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type only produces this prompt; nothing is inserted.
@@ -2095,6 +2129,8 @@ Sub Update(ByVal sCertificateDetailsOthers As Structures.structCertificateDetail
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -2139,6 +2175,8 @@ Sub Update(ByVal sCertificateDetailsOthers As Structures.structCertificateDetail
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -2177,6 +2215,8 @@ Sub Update(ByVal sCertificateDetailsOthers As Structures.structCertificateDetail
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type only produces this prompt; nothing is updated.
