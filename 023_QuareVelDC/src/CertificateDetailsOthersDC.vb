@@ -998,7 +998,7 @@ Function Load(ByVal tr As MySqlTransaction, _
     Catch excpError As Exception
         Throw excpError
     End Try
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             sCertificateDetailsOthers.JobNumber = Convert.ToString(.Item("Job_Number"))
             sCertificateDetailsOthers.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1069,7 +1069,7 @@ Function Load(ByVal tr As SqlTransaction, _
     Catch excpError As Exception
         Throw excpError
     End Try
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             sCertificateDetailsOthers.JobNumber = Convert.ToString(.Item("Job_Number"))
             sCertificateDetailsOthers.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1133,7 +1133,7 @@ Function Load(ByVal tr As SQLiteTransaction, _
     Catch excpError As Exception
         Throw excpError
     End Try
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             sCertificateDetailsOthers.JobNumber = Convert.ToString(.Item("Job_Number"))
             sCertificateDetailsOthers.CRNumber = Convert.ToString(.Item("CR_Number"))
