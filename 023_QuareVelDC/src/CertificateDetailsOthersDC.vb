@@ -1539,11 +1539,11 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()
@@ -1593,11 +1593,11 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()
@@ -2431,13 +2431,13 @@ Function UpdateRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJob
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 ' Concurrency and builder failures land here: the batch is rolled back and the
                 ' message is returned through strErrorMessage.
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 ' The connection is closed whether the batch committed or not.
@@ -2494,11 +2494,11 @@ Function UpdateRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJob
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()
@@ -2546,11 +2546,11 @@ Function UpdateRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJob
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()
