@@ -494,6 +494,7 @@ Sub Delete(tr As MySqlTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -575,6 +576,7 @@ Sub Delete(tr As SQLiteTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -719,13 +721,14 @@ Sub DeleteRecords(tr As MySqlTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
 End Sub
 ''' <summary>
-''' The group delete inside a caller's SQL Server transaction; a failure is reported and logged, and
-''' the transaction stays with the caller.
+''' The group delete inside a caller's SQL Server transaction; a failure is logged and passed on,
+''' so the caller (through CertificateDC.Delete) shows it and rolls the transaction back.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub DeleteRecords(tr As SqlTransaction, _
@@ -748,17 +751,11 @@ Sub DeleteRecords(tr As SqlTransaction, _
         End With
         sqlComm = Nothing
     Catch excpSQL As SqlException
-        mstrErrorMessage = ""
-        mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", excpSQL.Number.ToString)
-        If Len(mstrErrorMessage.Trim) = 0 Then
-            MessageBox.Show("Certificate Details Others - " & "Database SQL General Error.  Error has been logged.", "Delete Certificate Details Others")
-        Else
-            MessageBox.Show("Certificate Details Others - " & mstrErrorMessage, "Delete Certificate Details Others")
-        End If
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -787,11 +784,11 @@ Sub DeleteRecords(tr As SQLiteTransaction, _
         End With
         sqlComm = Nothing
     Catch excpSQL As SQLiteException
-        MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details Others")
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -1972,6 +1969,7 @@ Sub Save(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Struct
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2062,11 +2060,11 @@ Sub Save(ByVal tr As SQLiteTransaction, ByVal sCertificateDetailsOthers As Struc
         End With
         sqlComm = Nothing
     Catch excpSQL As SQLiteException
-        MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Save Certificate Details Others")
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2265,6 +2263,7 @@ Sub Update(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Stru
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2367,6 +2366,7 @@ Sub Update(ByVal tr As SQLiteTransaction, ByVal sCertificateDetailsOthers As Str
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
