@@ -854,51 +854,51 @@ Public Class CertificateOfOriginApprovalDC
 
                         ' The party type is bound as a parameter together with the name.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
+                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
+                            .Parameters.AddWithValue("@Importer_Type", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
+                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
+                            .Parameters.AddWithValue("@In_Carrier_Type", "CA")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
+                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Out_Carrier_Type", "CG")
                         End If
 
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
+                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
+                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
+                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
+                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
+                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
+                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
                         End If
 
                         ' Both dates must be set for any date limit.
