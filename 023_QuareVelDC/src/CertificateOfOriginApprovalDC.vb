@@ -2625,7 +2625,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2667,7 +2667,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2718,7 +2718,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2772,7 +2772,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
 
@@ -2861,8 +2861,8 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
 
                     dAdpt.Fill(LoadRecords)
