@@ -135,6 +135,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -230,6 +232,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -286,6 +290,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -338,6 +344,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -377,6 +385,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -517,6 +527,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -611,6 +623,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -794,6 +808,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -932,6 +948,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -2641,6 +2659,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2695,6 +2715,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -2734,6 +2756,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -2789,6 +2813,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2838,6 +2864,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -2876,6 +2904,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -2945,6 +2975,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -3013,6 +3045,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -3066,6 +3100,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
