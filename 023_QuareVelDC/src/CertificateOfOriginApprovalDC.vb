@@ -1070,12 +1070,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1123,12 +1123,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                     ' Roll back and close before rethrowing, so the connection is not left
                     ' open on failure.
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1187,12 +1187,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1248,12 +1248,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1301,12 +1301,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1426,12 +1426,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1532,12 +1532,12 @@ Public Class CertificateOfOriginApprovalDC
                     ' The SQL Server error is shown to the user and logged, and is then still
                     ' rethrown after the rollback.
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1622,12 +1622,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1732,12 +1732,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1833,12 +1833,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1923,12 +1923,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
 
@@ -2003,12 +2003,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2069,12 +2069,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2129,12 +2129,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2220,12 +2220,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2298,12 +2298,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2370,12 +2370,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2450,12 +2450,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2526,12 +2526,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2596,12 +2596,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
