@@ -2,7 +2,7 @@ Imports System.Data.SQLite
 Imports CalnoRix.Utilities
 
 ''' <summary>
-''' Certificate of origin approvals searched through QuareVel.DC's
+''' Certificate of origin approvals searched and listed through QuareVel.DC's
 ''' CertificateOfOriginApprovalDC (the UC lists load a whole approval per row it returns) on the
 ''' SQLite database that the build makes beside the tests.
 ''' </summary>
@@ -31,6 +31,22 @@ Public Class CertificateOthersDataTests
         End Using
     End Sub
 
+    ' Runs objAction, closing each message box it shows (one would wait for a click); returns their titles.
+    Private Shared Function MessagesShown(ByVal objAction As Action) As List(Of String)
+        Dim lstTitles As New List(Of String)
+        Using tmrClose As New Timer With {.Interval = 100}
+            AddHandler tmrClose.Tick, Sub()
+                                          For Each frmModal As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
+                                              lstTitles.Add(frmModal.Text)
+                                              frmModal.Close()
+                                          Next
+                                      End Sub
+            tmrClose.Start()
+            objAction()
+        End Using
+        Return lstTitles
+    End Function
+
     ' A message of the approval search, with one importer, one exporter, and in and out flights.
     Private Shared Sub InsertApproval(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strImporter As String, ByVal strInFlight As String)
         Insert("TTEC_TED_TRADENET_MESSAGE", strJobNumber, strCRNumber, "Message_Type", "COODCI")
@@ -55,6 +71,25 @@ Public Class CertificateOthersDataTests
                                                                                         "SQ100", "SQ200", "", "", CalnoRixConstant.MinDate, CalnoRixConstant.MinDate)
 
         Assert.Equal("JA" & strStamp, CStr(Assert.Single(objData.Tables(0).Rows.Cast(Of DataRow)).Item("Job_Number")))
+    End Sub
+
+    <Fact>
+    Public Sub ListsByMessageTypeAndByStatusApplyTheirFilters()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strCRNumber As String = "CRS" & strStamp
+        Insert("TTEC_TED_TRADENET_MESSAGE", "JC" & strStamp, strCRNumber, "Message_Type", "COODCI", "Message_Status", "C")
+        Insert("TTEC_TED_TRADENET_MESSAGE", "JI" & strStamp, strCRNumber, "Message_Type", "COODCI", "Message_Status", "I")
+        Insert("TTEC_TED_TRADENET_MESSAGE", "JO" & strStamp, strCRNumber, "Message_Type", "OUTDEC", "Message_Status", "C")
+
+        Dim objByType As DataSet = Nothing
+        Dim objByStatus As DataSet = Nothing
+        Assert.Empty(MessagesShown(Sub()
+                                       Dim objDC As New QuareVel.DC.CertificateOfOriginApprovalDC
+                                       objByType = objDC.LoadRecords(strCRNumber, UserID, "COODCI")
+                                       objByStatus = objDC.LoadRecords(strCRNumber, UserID, "COODCI", "C")
+                                   End Sub))
+        Assert.Equal(2, objByType.Tables(0).Rows.Count)
+        Assert.Equal("JC" & strStamp, CStr(Assert.Single(objByStatus.Tables(0).Rows.Cast(Of DataRow)).Item("Job_Number")))
     End Sub
 
 End Class
