@@ -357,6 +357,8 @@ Public Class CertificateDC
                 ' Any exception that is not the caught database type is rethrown to the
                 ' caller, so only the listed provider exception is handled in place.
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
 
         ElseIf dbType = "SQLEXPRESS" Then
@@ -413,6 +415,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -450,6 +454,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' An unrecognized database type only shows a message. No query runs, and an empty
@@ -504,6 +510,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
 
         ElseIf dbType = "SQLEXPRESS" Then
@@ -553,6 +561,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -589,6 +599,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' Unknown database type: nothing is deleted and no exception is raised.
@@ -633,6 +645,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -670,23 +683,12 @@ Public Class CertificateDC
             End With
             cmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-
-            'define custom message based on Certificateor
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-
-            'if mstrErrorMessage is empty Then use default
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate - Database SQL General Error.  Error has been logged.", "Delete Certificate")
-            Else
-                MessageBox.Show("Certificate - " & mstrErrorMessage, "Delete Certificate")
-            End If
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -737,13 +739,12 @@ Public Class CertificateDC
             End With
             cmd = Nothing
         Catch ex As System.Data.SQLite.SQLiteException
-            MessageBox.Show("Certificate - " & ex.Message, "Delete Certificate")
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -809,6 +810,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLEXPRESS" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -858,6 +861,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -893,6 +898,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
@@ -901,6 +908,7 @@ Public Class CertificateDC
         ' If several header rows match, each pass overwrites the same struct and the last row
         ' wins. With no matching row the loop does not run: the struct is returned with
         ' default values and both detail arrays stay Nothing.
+        If data.Tables.Count > 0 Then
         For Each dt As System.Data.DataRow In data.Tables(0).Rows
             structCertificateReturn.JobNumber = Convert.ToString(dt.Item("Job_Number"))
             structCertificateReturn.CRNumber = Convert.ToString(dt.Item("CR_Number"))
@@ -933,6 +941,7 @@ Public Class CertificateDC
             Dim objCertificateDetails As ICertificateDetails
             objCertificateDetails = New CertificateDetailsDC
             data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+            If data1.Tables.Count = 0 Then data1.Tables.Add()
             objCertificateDetails = Nothing
 
             ' Rows.Count - 1 is the upper bound. Three detail rows give bounds 0 to 2, and no
@@ -947,7 +956,7 @@ Public Class CertificateDC
                 structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                 structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                If IsDBNull(dt.Item("Complete_Indicator")) Then
+                If IsDBNull(dt1.Item("Complete_Indicator")) Then
                     structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                 Else
                     structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -955,7 +964,7 @@ Public Class CertificateDC
 
                 structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                If IsDBNull(dt.Item("Time_Stamp")) Then
+                If IsDBNull(dt1.Item("Time_Stamp")) Then
                     structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                 Else
                     structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -969,10 +978,12 @@ Public Class CertificateDC
             Dim objCertificateDetailsOthers As ICertificateDetailsOthers
             objCertificateDetailsOthers = New CertificateDetailsOthersDC
             data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+            If data2.Tables.Count = 0 Then data2.Tables.Add()
             objCertificateDetails = Nothing
 
             objCertificateDetailsOthers = New CertificateDetailsOthersDC
             data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+            If data3.Tables.Count = 0 Then data3.Tables.Add()
             objCertificateDetails = Nothing
 
             Dim icountData2 As Integer = 0
@@ -1004,7 +1015,7 @@ Public Class CertificateDC
                 structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                 structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                If IsDBNull(dt.Item("Complete_Indicator")) Then
+                If IsDBNull(dt1.Item("Complete_Indicator")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1012,7 +1023,7 @@ Public Class CertificateDC
 
                 structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                If IsDBNull(dt.Item("Time_Stamp")) Then
+                If IsDBNull(dt1.Item("Time_Stamp")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1030,7 +1041,7 @@ Public Class CertificateDC
                 structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                 structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                If IsDBNull(dt.Item("Complete_Indicator")) Then
+                If IsDBNull(dt1.Item("Complete_Indicator")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1038,7 +1049,7 @@ Public Class CertificateDC
 
                 structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                If IsDBNull(dt.Item("Time_Stamp")) Then
+                If IsDBNull(dt1.Item("Time_Stamp")) Then
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                 Else
                     structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1047,6 +1058,7 @@ Public Class CertificateDC
             Next
             data3 = Nothing
         Next
+        End If
         data = Nothing
 
         Return structCertificateReturn
@@ -1122,6 +1134,7 @@ Public Class CertificateDC
                 ' Detail lines are fetched through the LoadRecords overload that takes no
                 ' transaction, unlike the header read above, which runs on tr.
                 data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+                If data1.Tables.Count = 0 Then data1.Tables.Add()
                 objCertificateDetails = Nothing
 
                 ' An empty detail table yields a zero-length CertificateDetails array, not
@@ -1136,7 +1149,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                     structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1144,7 +1157,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1157,10 +1170,12 @@ Public Class CertificateDC
                 Dim objCertificateDetailsOthers As ICertificateDetailsOthers
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+                If data2.Tables.Count = 0 Then data2.Tables.Add()
                 objCertificateDetails = Nothing
 
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+                If data3.Tables.Count = 0 Then data3.Tables.Add()
                 objCertificateDetails = Nothing
 
                 Dim icountData2 As Integer = 0
@@ -1186,7 +1201,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1194,7 +1209,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1210,7 +1225,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1218,7 +1233,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1306,6 +1321,7 @@ Public Class CertificateDC
                 ' Details are read with the non-transactional LoadRecords overload, not
                 ' through tr.
                 data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+                If data1.Tables.Count = 0 Then data1.Tables.Add()
                 objCertificateDetails = Nothing
 
 
@@ -1321,7 +1337,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                     structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1329,7 +1345,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1342,10 +1358,12 @@ Public Class CertificateDC
                 Dim objCertificateDetailsOthers As ICertificateDetailsOthers
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+                If data2.Tables.Count = 0 Then data2.Tables.Add()
                 objCertificateDetails = Nothing
 
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+                If data3.Tables.Count = 0 Then data3.Tables.Add()
                 objCertificateDetails = Nothing
 
                 Dim icountData2 As Integer = 0
@@ -1372,7 +1390,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1380,7 +1398,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1396,7 +1414,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1404,7 +1422,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1480,6 +1498,7 @@ Public Class CertificateDC
                 ' The details go through LoadRecords without tr, while the header query above
                 ' uses the transaction.
                 data1 = objCertificateDetails.LoadRecords(strJobNumber, strCRNumber, strUserID)
+                If data1.Tables.Count = 0 Then data1.Tables.Add()
                 objCertificateDetails = Nothing
 
                 ' Sized from the detail row count; zero rows leave an empty array.
@@ -1493,7 +1512,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetails(i).CertificateType = Convert.ToString(dt1.Item("Certificate_Type"))
                     structCertificateReturn.CertificateDetails(i).CopiesNumeric = Convert.ToInt32(dt1.Item("Copies_Numeric"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetails(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1501,7 +1520,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetails(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetails(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetails(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1514,10 +1533,12 @@ Public Class CertificateDC
                 Dim objCertificateDetailsOthers As ICertificateDetailsOthers
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data2 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "ADD")
+                If data2.Tables.Count = 0 Then data2.Tables.Add()
                 objCertificateDetails = Nothing
 
                 objCertificateDetailsOthers = New CertificateDetailsOthersDC
                 data3 = objCertificateDetailsOthers.LoadRecords(strJobNumber, strCRNumber, strUserID, "TRA")
+                If data3.Tables.Count = 0 Then data3.Tables.Add()
                 objCertificateDetails = Nothing
 
                 Dim icountData2 As Integer = 0
@@ -1543,7 +1564,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1551,7 +1572,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1567,7 +1588,7 @@ Public Class CertificateDC
                     structCertificateReturn.CertificateDetailsOthers(i).SequenceNumber = Convert.ToInt32(dt1.Item("Sequence_Number"))
                     structCertificateReturn.CertificateDetailsOthers(i).DetailsItem = Convert.ToString(dt1.Item("Details_Item"))
 
-                    If IsDBNull(dt.Item("Complete_Indicator")) Then
+                    If IsDBNull(dt1.Item("Complete_Indicator")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = False
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).CompleteIndicator = Convert.ToBoolean(dt1.Item("Complete_Indicator"))
@@ -1575,7 +1596,7 @@ Public Class CertificateDC
 
                     structCertificateReturn.CertificateDetailsOthers(i).TaskID = Convert.ToString(dt1.Item("Task_ID"))
 
-                    If IsDBNull(dt.Item("Time_Stamp")) Then
+                    If IsDBNull(dt1.Item("Time_Stamp")) Then
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = CalnoRixConstant.MinDate()
                     Else
                         structCertificateReturn.CertificateDetailsOthers(i).TimeStamp = Convert.ToDateTime(dt1.Item("Time_Stamp"))
@@ -1692,6 +1713,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLEXPRESS" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -1774,6 +1797,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -1844,6 +1869,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' Unknown database type: the insert is skipped after the message.
@@ -1934,6 +1961,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -2036,23 +2064,12 @@ Public Class CertificateDC
             Next
             cmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-
-            'define custom message based on Certificateor
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-
-            'if mstrErrorMessage is empty Then use default
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate - Database SQL General Error.  Error has been logged.", "Save Certificate")
-            Else
-                MessageBox.Show("Certificate - " & mstrErrorMessage, "Save Certificate")
-            End If
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -2153,13 +2170,12 @@ Public Class CertificateDC
             Next
             cmd = Nothing
         Catch ex As System.Data.SQLite.SQLiteException
-            MessageBox.Show("Certificate - " & ex.Message, "Save Certificate")
-
-            'log the exception
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -2259,6 +2275,8 @@ Public Class CertificateDC
                 ErrorDatabase.LogException(ex)
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLEXPRESS" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -2331,6 +2349,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         ElseIf dbType = "SQLite" Then
             Dim connString As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -2391,6 +2411,8 @@ Public Class CertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                conn.Dispose()
             End Try
         Else
             ' Unknown database type: the update is skipped after the message.
@@ -2472,6 +2494,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As System.Exception
             Throw ex
         End Try
@@ -2479,8 +2502,8 @@ Public Class CertificateDC
 
 
     ''' <summary>
-    ''' Header-only update on the caller's SQL Server transaction. A SqlException is shown and
-    ''' logged but not rethrown.
+    ''' Header-only update on the caller's SQL Server transaction. A SqlException is shown,
+    ''' logged and rethrown.
     ''' </summary>
     Public Sub Update(ByVal tr As SqlClient.SqlTransaction, ByVal sCertificate As structCertificate, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements ICertificate.Update
 
@@ -2557,6 +2580,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -2630,6 +2654,7 @@ Public Class CertificateDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As System.Exception
             Throw ex

@@ -258,6 +258,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -300,6 +302,8 @@ Public Class CertificateDetailsDC
                 Catch excEx As Exception
                     ' Exceptions of other types are passed on to the caller.
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -330,6 +334,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' Nothing is read. The caller gets an empty DataSet with no table.
@@ -376,6 +382,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -411,6 +419,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -439,6 +449,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' Nothing is deleted for an unknown database type.
@@ -472,6 +484,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -507,6 +520,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -533,13 +547,13 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SQLite.SQLiteException
-            ' The exception is not rethrown, so the caller's transaction stays open and the caller
-            ' still decides whether to commit.
+            ' Shown, logged and rethrown, so the caller rolls back its transaction.
             MessageBox.Show("Certificate Details - " & excSQL.Message, "Delete Certificate Details")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -580,6 +594,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -614,6 +630,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -640,6 +658,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -670,6 +690,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -691,19 +712,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' This overload does not read the configured type, so the message lookup is told
-            ' "SQLEXPRESS" directly.
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", excSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate Details - Database SQL General Error.  Error has been logged.", "Delete Certificate Details")
-            Else
-                MessageBox.Show("Certificate Details - " & mstrErrorMessage, "Delete Certificate Details")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -729,13 +743,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SQLite.SQLiteException
-            ' Shown and logged without rethrowing, so the caller's transaction remains for the
-            ' caller to end.
-            MessageBox.Show("Certificate Details - " & excSQL.Message, "Delete Certificate Details")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -786,6 +799,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -820,6 +835,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -848,6 +865,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1108,6 +1127,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1143,6 +1164,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1170,6 +1193,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' The caller gets an empty DataSet with no table.
@@ -1350,6 +1375,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1399,6 +1426,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1440,6 +1469,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 ' Nothing is inserted for an unknown database type.
@@ -1493,14 +1524,15 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
     End Sub
 
     ''' <summary>
-    ''' Inserts one record in the caller's SQL Server transaction. A SqlException is shown and
-    ''' logged below and not rethrown, so the caller's transaction stays open.
+    ''' Inserts one record in the caller's SQL Server transaction. A SqlException is logged and
+    ''' rethrown, so the caller rolls back its transaction.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Save(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sCertificateDetails As structCertificateDetails) Implements Interfaces.ICertificateDetails.Save
@@ -1540,19 +1572,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As System.Data.SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' The type is given as "SQLEXPRESS" directly, because transaction overloads do not
-            ' read the configured database type.
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", excSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Certificate Details - Database SQL General Error.  Error has been logged.", "Save Certificate Details")
-            Else
-                MessageBox.Show("Certificate Details - " & mstrErrorMessage, "Save Certificate Details")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -1600,13 +1625,12 @@ Public Class CertificateDetailsDC
             End With
             cmCertificateDetails = Nothing
         Catch excSQL As SQLite.SQLiteException
-            ' Shown and logged without rethrowing, so the caller decides what happens to its
-            ' transaction.
-            MessageBox.Show("Certificate Details - " & excSQL.Message, "Save Certificate Details")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -2080,6 +2104,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2129,6 +2155,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2172,6 +2200,8 @@ Public Class CertificateDetailsDC
                     ErrorDatabase.LogException(excSQL)
                 Catch excEx As Exception
                     Throw excEx
+                Finally
+                    cnCertificateDetails.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2227,6 +2257,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -2234,7 +2265,7 @@ Public Class CertificateDetailsDC
 
     ''' <summary>
     ''' Updates one record by its original key inside the caller's SQL Server transaction. Errors
-    ''' are shown and logged, not rethrown.
+    ''' are shown, logged and rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal sCertificateDetails As structCertificateDetails, ByRef strJobNumber As String, _
@@ -2287,6 +2318,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try
@@ -2341,6 +2373,7 @@ Public Class CertificateDetailsDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch excEx As Exception
             Throw excEx
         End Try

@@ -260,6 +260,8 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
         Catch excpError As Exception
             ' Any exception other than the caught type goes back to the caller.
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -301,6 +303,8 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -322,7 +326,7 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             sqlDA.Fill(dsCertificateDetailsOthers)
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             ' For SQLite the provider's own error text is shown; no lookup by error number is
             ' made.
             MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Load Certificate Details Others")
@@ -332,6 +336,8 @@ Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String) As Da
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' Reached for any value other than the three engines above. Nothing is read, and the
@@ -377,6 +383,8 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -413,6 +421,8 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -435,7 +445,7 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details Others")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -443,6 +453,8 @@ Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strU
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type only produces this prompt; nothing is deleted and nothing
@@ -482,13 +494,14 @@ Sub Delete(tr As MySqlTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
 End Sub
 ''' <summary>
 ''' The same single-line delete, inside a caller's SQL Server transaction. After a failure here the
-''' transaction is still open and owned by the caller, because this method only reports and logs.
+''' transaction is still open and owned by the caller; this method reports, logs and rethrows.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub Delete(tr As SqlTransaction, _
@@ -526,6 +539,7 @@ Sub Delete(tr As SqlTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -562,6 +576,7 @@ Sub Delete(tr As SQLiteTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -602,6 +617,8 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -637,6 +654,8 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -658,7 +677,7 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             End With
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -666,6 +685,8 @@ Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByV
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         MessageBox.Show("Please check configuration.")
@@ -700,13 +721,14 @@ Sub DeleteRecords(tr As MySqlTransaction, _
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
 End Sub
 ''' <summary>
-''' The group delete inside a caller's SQL Server transaction; a failure is reported and logged, and
-''' the transaction stays with the caller.
+''' The group delete inside a caller's SQL Server transaction; a failure is logged and passed on,
+''' so the caller (through CertificateDC.Delete) shows it and rolls the transaction back.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub DeleteRecords(tr As SqlTransaction, _
@@ -729,17 +751,11 @@ Sub DeleteRecords(tr As SqlTransaction, _
         End With
         sqlComm = Nothing
     Catch excpSQL As SqlException
-        mstrErrorMessage = ""
-        mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", excpSQL.Number.ToString)
-        If Len(mstrErrorMessage.Trim) = 0 Then
-            MessageBox.Show("Certificate Details Others - " & "Database SQL General Error.  Error has been logged.", "Delete Certificate Details Others")
-        Else
-            MessageBox.Show("Certificate Details Others - " & mstrErrorMessage, "Delete Certificate Details Others")
-        End If
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -768,11 +784,11 @@ Sub DeleteRecords(tr As SQLiteTransaction, _
         End With
         sqlComm = Nothing
     Catch excpSQL As SQLiteException
-        MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Delete Certificate Details Others")
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -823,6 +839,8 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -861,6 +879,8 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -885,7 +905,7 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             sqlDA.Fill(dsCertificateDetailsOthers)
             sqlComm = Nothing
             sqlConn.Close()
-        Catch excpSQL As SqlClient.SqlException
+        Catch excpSQL As SQLiteException
             MessageBox.Show("Certificate Details Ohterts - " & excpSQL.Message, "Load Certificate Details Others")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -893,6 +913,8 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' Reached only for an unrecognised database type; nothing has been filled at that point.
@@ -900,7 +922,7 @@ Function Load(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal s
     End If
     ' Only the first row is mapped; the full five-part key is expected to identify at most one
     ' line.
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             ' Convert.ToString turns a DBNull column into an empty string, so nullable text
             ' columns come back empty, never Nothing.
@@ -973,7 +995,7 @@ Function Load(ByVal tr As MySqlTransaction, _
     Catch excpError As Exception
         Throw excpError
     End Try
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             sCertificateDetailsOthers.JobNumber = Convert.ToString(.Item("Job_Number"))
             sCertificateDetailsOthers.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1044,7 +1066,7 @@ Function Load(ByVal tr As SqlTransaction, _
     Catch excpError As Exception
         Throw excpError
     End Try
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             sCertificateDetailsOthers.JobNumber = Convert.ToString(.Item("Job_Number"))
             sCertificateDetailsOthers.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1108,7 +1130,7 @@ Function Load(ByVal tr As SQLiteTransaction, _
     Catch excpError As Exception
         Throw excpError
     End Try
-    If dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
+    If dsCertificateDetailsOthers.Tables.Count > 0 AndAlso dsCertificateDetailsOthers.Tables(0).Rows.Count > 0 Then
         With dsCertificateDetailsOthers.Tables(0).Rows(0)
             sCertificateDetailsOthers.JobNumber = Convert.ToString(.Item("Job_Number"))
             sCertificateDetailsOthers.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1173,6 +1195,8 @@ Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, 
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -1210,6 +1234,8 @@ Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, 
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -1242,6 +1268,8 @@ Function LoadRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, 
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type returns the empty DataSet created above, which has no
@@ -1437,7 +1465,7 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 End If
             Catch excpSQL As MySqlException
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
@@ -1447,7 +1475,7 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 ' Any other failure, such as a builder or constraint error, rolls the transaction
                 ' back and hands the message out through strErrorMessage instead of throwing.
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 ' The connection is closed on every path, after success as well as failure.
@@ -1508,11 +1536,11 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()
@@ -1562,11 +1590,11 @@ Function SaveRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJobNu
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()
@@ -1802,6 +1830,8 @@ Sub Save(ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsO
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -1848,6 +1878,8 @@ Sub Save(ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsO
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -1886,6 +1918,8 @@ Sub Save(ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsO
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type only produces this prompt; nothing is inserted.
@@ -1935,13 +1969,14 @@ Sub Save(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Struct
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
 End Sub
 ''' <summary>
-''' The same insert inside the caller's SQL Server transaction. A failure is shown and logged, and
-''' the transaction stays open for the caller.
+''' The same insert inside the caller's SQL Server transaction. A failure is logged and passed on,
+''' so the caller (through CertificateDC.Save) shows it and rolls its transaction back.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub Save(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsOthers) Implements QuareVel.Shared.Interfaces.ICertificateDetailsOthers.Save
@@ -1978,17 +2013,11 @@ Sub Save(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Structur
         End With
         sqlComm = Nothing
     Catch excpSQL As SqlException
-        mstrErrorMessage = ""
-        mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", excpSQL.Number.ToString)
-        If Len(mstrErrorMessage.Trim) = 0 Then
-            MessageBox.Show("Certificate Details Others - " & "Database SQL General Error.  Error has been logged.", "Save Certificate Details Others")
-        Else
-            MessageBox.Show("Certificate Details Others - " & mstrErrorMessage, "Save Certificate Details Others")
-        End If
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2031,11 +2060,11 @@ Sub Save(ByVal tr As SQLiteTransaction, ByVal sCertificateDetailsOthers As Struc
         End With
         sqlComm = Nothing
     Catch excpSQL As SQLiteException
-        MessageBox.Show("Certificate Details Others - " & excpSQL.Message, "Save Certificate Details Others")
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2098,6 +2127,8 @@ Sub Update(ByVal sCertificateDetailsOthers As Structures.structCertificateDetail
             ErrorDatabase.LogException(odbcExcept)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLEXPRESS" Then
         Dim sqlConn As SqlConnection
@@ -2142,6 +2173,8 @@ Sub Update(ByVal sCertificateDetailsOthers As Structures.structCertificateDetail
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     ElseIf strDatabaseType = "SQLite" Then
         Dim sqlConn As SQLiteConnection
@@ -2180,6 +2213,8 @@ Sub Update(ByVal sCertificateDetailsOthers As Structures.structCertificateDetail
             ErrorDatabase.LogException(excpSQL)
         Catch excpError As Exception
             Throw excpError
+        Finally
+            sqlConn.Close()
         End Try
     Else
         ' An unrecognised database type only produces this prompt; nothing is updated.
@@ -2228,13 +2263,14 @@ Sub Update(ByVal tr As MySqlTransaction, ByVal sCertificateDetailsOthers As Stru
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
 End Sub
 ''' <summary>
-''' The same update inside the caller's SQL Server transaction; a failure is reported and logged
-''' without ending the transaction.
+''' The same update inside the caller's SQL Server transaction; a failure is reported, logged and
+''' rethrown without ending the transaction.
 ''' </summary>
 <CLSCompliant(False)> _
 Sub Update(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Structures.structCertificateDetailsOthers, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef strDetailsType As String, ByRef intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.ICertificateDetailsOthers.Update
@@ -2282,6 +2318,7 @@ Sub Update(ByVal tr As SqlTransaction, ByVal sCertificateDetailsOthers As Struct
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2329,6 +2366,7 @@ Sub Update(ByVal tr As SQLiteTransaction, ByVal sCertificateDetailsOthers As Str
             CalnoRixExceptionEvent.LogNoPrompt(excpSQL)
         End If
         ErrorDatabase.LogException(excpSQL)
+        Throw
     Catch excpError As Exception
         Throw excpError
     End Try
@@ -2393,13 +2431,13 @@ Function UpdateRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJob
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 ' Concurrency and builder failures land here: the batch is rolled back and the
                 ' message is returned through strErrorMessage.
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 ' The connection is closed whether the batch committed or not.
@@ -2456,11 +2494,11 @@ Function UpdateRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJob
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()
@@ -2508,11 +2546,11 @@ Function UpdateRecords(ByVal dsCertificateDetailsOthers As DataSet, ByRef strJob
                 End If
                 ErrorDatabase.LogException(excpSQL)
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpSQL.Message
             Catch excpError As Exception
                 intRecordsAffected = 0
-                sqlTrans.Rollback()
+                If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                 strErrorMessage = excpError.Message
             Finally
                 sqlConn.Close()

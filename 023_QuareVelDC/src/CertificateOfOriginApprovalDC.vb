@@ -135,6 +135,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -191,6 +193,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -228,6 +232,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -284,6 +290,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -336,6 +344,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -375,6 +385,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -515,6 +527,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -609,6 +623,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -699,51 +715,51 @@ Public Class CertificateOfOriginApprovalDC
                         ' The party type is bound as a parameter here, whereas the shorter
                         ' search writes IM into the SQL as a literal.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
+                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
+                            .Parameters.AddWithValue("@Importer_Type", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
+                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
+                            .Parameters.AddWithValue("@In_Carrier_Type", "CA")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
+                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Out_Carrier_Type", "CG")
                         End If
 
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
+                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
+                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
+                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
+                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
+                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
+                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
                         End If
 
                         ' A date limit applies only when neither date equals
@@ -792,6 +808,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -852,51 +870,51 @@ Public Class CertificateOfOriginApprovalDC
 
                         ' The party type is bound as a parameter together with the name.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
+                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
+                            .Parameters.AddWithValue("@Importer_Type", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
+                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
+                            .Parameters.AddWithValue("@In_Carrier_Type", "CA")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
+                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Out_Carrier_Type", "CG")
                         End If
 
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
+                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
+                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
+                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
+                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
+                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
+                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
                         End If
 
                         ' Both dates must be set for any date limit.
@@ -930,6 +948,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -989,12 +1009,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1050,12 +1070,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1103,12 +1123,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                     ' Roll back and close before rethrowing, so the connection is not left
                     ' open on failure.
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1167,12 +1187,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1228,12 +1248,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1281,12 +1301,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -1406,12 +1426,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1512,12 +1532,12 @@ Public Class CertificateOfOriginApprovalDC
                     ' The SQL Server error is shown to the user and logged, and is then still
                     ' rethrown after the rollback.
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1602,12 +1622,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1712,12 +1732,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1813,12 +1833,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 End Try
@@ -1903,12 +1923,12 @@ Public Class CertificateOfOriginApprovalDC
                     End If
                     Call ErrorDatabase.LogException(ex)
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
                     dset = Nothing
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     conn.Close()
                     Throw ex
 
@@ -1983,12 +2003,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2049,12 +2069,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2109,12 +2129,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2200,12 +2220,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2278,12 +2298,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2350,12 +2370,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2430,12 +2450,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2506,12 +2526,12 @@ Public Class CertificateOfOriginApprovalDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     Call ErrorDatabase.LogException(ex)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2576,12 +2596,12 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
 
 
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     conn.Close()
                     Throw ex
@@ -2623,7 +2643,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2639,6 +2659,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2665,7 +2687,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2693,6 +2715,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -2716,7 +2740,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = @Message_Type)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2732,6 +2756,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -2770,7 +2796,7 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                     End With
 
@@ -2787,6 +2813,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2809,8 +2837,8 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2836,6 +2864,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -2859,8 +2889,8 @@ Public Class CertificateOfOriginApprovalDC
                                                     "AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
 
                     dAdpt.Fill(LoadRecords)
@@ -2874,6 +2904,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -2943,6 +2975,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -3011,6 +3045,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -3064,6 +3100,8 @@ Public Class CertificateOfOriginApprovalDC
                     Call ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")

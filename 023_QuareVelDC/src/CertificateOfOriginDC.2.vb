@@ -85,6 +85,11 @@ Partial Public Class CertificateOfOriginDC
                     objSupportingDocRef.DeleteRecords(mySqlTrans, strJobNumber, strCRNumber, strUserID)
                     objSupportingDocRef = Nothing
 
+                    Dim objInvoice As IInvoice = New InvoiceDC
+
+                    objInvoice.DeleteRecords(mySqlTrans, strJobNumber, strCRNumber, strUserID)
+                    objInvoice = Nothing
+
                     Dim objItem As IItem = New ItemDC
 
                     objItem.DeleteRecords(mySqlTrans, strJobNumber, strCRNumber, strUserID)
@@ -115,7 +120,7 @@ Partial Public Class CertificateOfOriginDC
 
                     ' Roll back before closing the connection, so the partial deletes are
                     ' undone rather than left to the provider's close behaviour.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
                     mySqlConn.Close()
 
@@ -123,7 +128,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch excpGeneral As Exception
 
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     mySqlConn.Close()
@@ -242,7 +247,7 @@ Partial Public Class CertificateOfOriginDC
 
                     ' The user sees the message box before the rollback runs. The exception
                     ' still reaches the caller after the rollback.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConn.Close()
 
@@ -250,7 +255,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch exGeneral As Exception
 
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     sqlConn.Close()
@@ -348,7 +353,7 @@ Partial Public Class CertificateOfOriginDC
 
                     TradEConnectDC.ErrorDatabase.LogException(sqliteEx)
 
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
 
@@ -358,7 +363,7 @@ Partial Public Class CertificateOfOriginDC
 
                     ' As in the other branches, general failures are rolled back and rethrown
                     ' without a message or a log entry.
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
 
                     sqliteConn.Close()

@@ -174,7 +174,7 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(mySQLEx)
 
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -183,7 +183,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -318,7 +318,7 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(mySQLEx)
 
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -327,7 +327,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -449,7 +449,7 @@ Partial Public Class CertificateOfOriginDC
                     TradEConnectDC.ErrorDatabase.LogException(mySQLEx)
 
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -458,7 +458,7 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     'rollback
-                    myTran.Rollback()
+                    If myTran IsNot Nothing Then myTran.Rollback()
                     myTran = Nothing
                     myConn.Close()
 
@@ -517,7 +517,7 @@ Partial Public Class CertificateOfOriginDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
 
                     End With
 
@@ -532,6 +532,8 @@ Partial Public Class CertificateOfOriginDC
                     myConn.Close()
 
                 Catch mySQLEx As MySqlException
+                    MessageBox.Show("Certificate Of Origin - " & mySQLEx.Message, "Load Records Certificate Of Origin")
+
                     ' LogNoPrompt runs only for administrators. LogException runs for everyone.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
@@ -540,6 +542,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -565,7 +569,7 @@ Partial Public Class CertificateOfOriginDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
 
                     myAdapter.Fill(dsCertificateOriginDetails)
@@ -592,6 +596,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
 
             Case "SQLite"
@@ -636,6 +642,8 @@ Partial Public Class CertificateOfOriginDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
 
             Case Else

@@ -53,7 +53,7 @@ Partial Public Class CertificateOfOriginDC
                         ' branches use @name.
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
 
                         ' Fill adds its result as a table named "Table". The connection is
@@ -63,6 +63,7 @@ Partial Public Class CertificateOfOriginDC
                     End With
                     Call conMySQL.Close()
                 Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Call MessageBox.Show("Certificate Of Origin - " & ex.Message, "Load Records Certificate Of Origin")
                     ' The event log entry is written only when the user is an administrator.
                     ' ErrorDatabase receives the exception for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -72,7 +73,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adpMySQL.Dispose()
+                    Call cmdMySQL.Dispose()
+                    Call conMySQL.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -96,8 +99,8 @@ Partial Public Class CertificateOfOriginDC
                                        "Message_Status = @Message_Status)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                         Call adp.Fill(dstPermits)
                     End With
                     Call con.Close()
@@ -118,7 +121,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -156,7 +161,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             ' An empty or unrecognised database type only prompts the user. The empty DataSet
             ' is still returned.
@@ -220,6 +227,7 @@ Partial Public Class CertificateOfOriginDC
                     End With
                     Call conMySQL.Close()
                 Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Call MessageBox.Show("Certificate Of Origin - " & ex.Message, "Load Records Certificate Of Origin")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
@@ -227,7 +235,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adpMySQL.Dispose()
+                    Call cmdMySQL.Dispose()
+                    Call conMySQL.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -253,8 +263,8 @@ Partial Public Class CertificateOfOriginDC
                                        "Date_Created <= @Date_To )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                         .Parameters.AddWithValue("@Date_From", dteDateFrom)
                         .Parameters.AddWithValue("@Date_To", dteDateTo)
                         Call adp.Fill(dstPermits)
@@ -275,7 +285,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConn = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -317,7 +329,9 @@ Partial Public Class CertificateOfOriginDC
                 Catch ex As Exception
                     Throw ex
                 Finally
-
+                    Call adp.Dispose()
+                    Call cmd.Dispose()
+                    Call con.Dispose()
                 End Try
             Case Else
                 Call MessageBox.Show("Please check configuration.")

@@ -150,6 +150,8 @@ Public Class ErrorMessageDC
                 ' Exceptions not matched by the catch above skip the message box and logging and
                 ' go straight back to the caller.
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             'SQL Express Database
@@ -203,6 +205,8 @@ Public Class ErrorMessageDC
             Catch ex As Exception
                 ' Anything other than a SqlException is rethrown without a message box or logging.
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
 
@@ -248,6 +252,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         Else
@@ -305,6 +311,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             'SQL Express Database
@@ -347,6 +355,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
 
@@ -383,6 +393,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         Else
@@ -410,11 +422,16 @@ Public Class ErrorMessageDC
             Dim cmdMessage As New MySql.Data.MySqlClient.MySqlCommand
             Dim msMessage As IStatusMessage
             Dim hdMessage As IHeader
+            Dim tnMessageMessage As ITradeNetMessage
             Try
                 cnMessage.Open()
                 ' The transaction has to exist before the delete calls below, since the commit and
                 ' rollback paths both act on tnMessage.
                 tnMessage = cnMessage.BeginTransaction()
+
+                tnMessageMessage = New TradeNetMessageDC
+                tnMessageMessage.Delete(tnMessage, strJobNumber, strCRNumber, strUserID)
+                tnMessageMessage = Nothing
 
                 msMessage = New StatusMessageDC
                 ' Status messages are removed before the header, and the header goes last in every
@@ -443,7 +460,7 @@ Public Class ErrorMessageDC
                 ' Rollback has to come before Close. Once the connection is closed the transaction
                 ' can no longer be rolled back, and Rollback would throw a new exception that
                 ' replaces this one.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 ' Rethrown after logging so the caller learns the delete failed.
@@ -451,7 +468,7 @@ Public Class ErrorMessageDC
             Catch ex As Exception
                 ' Any exception other than SqlException rolls back and closes in the same order
                 ' without logging.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -510,14 +527,14 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Rollback before Close, for the same reason as in the MySQL branch.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 ' The caller receives the SqlException after the user has already seen a message
                 ' box for it.
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -568,12 +585,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Rollback before Close, then rethrow, as in the other branches.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -637,12 +654,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -698,12 +715,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -752,12 +769,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -804,8 +821,7 @@ Public Class ErrorMessageDC
 
             Try
                 cnMessage.Open()
-                ' The transaction is begun before any read, and Rollback in the catch depends on
-                ' it being set.
+                ' The transaction is begun before any read, so a failed read rolls it back.
                 tnMessageMessage = cnMessage.BeginTransaction()
 
                 'Load Trade_Net_Message
@@ -932,13 +948,13 @@ Public Class ErrorMessageDC
                 dsStatusMessage = Nothing
                 ' dsStatusMessage = Nothing drops only the local DataSet. The half-built structure
                 ' is discarded because the exception is rethrown.
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 ' Rethrown, so Load never returns a structure built from a failed read.
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 ' Exceptions raised while converting column values also end up here, for example a
                 ' null Sequence_Number or a non-numeric detail Error_ID.
@@ -1073,12 +1089,12 @@ Public Class ErrorMessageDC
 
                 dsStatusMessage = Nothing
                 ' Rollback before Close, then rethrow after the message box and logging.
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1205,12 +1221,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1352,12 +1368,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1484,12 +1500,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1612,12 +1628,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
                 dsStatusMessage = Nothing
-                tnMessageMessage.Rollback()
+                If tnMessageMessage IsNot Nothing Then tnMessageMessage.Rollback()
                 cnMessage.Close()
                 Throw ex
             End Try
@@ -1699,12 +1715,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Rollback before Close, then rethrow, so the caller learns the save failed.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -1766,13 +1782,13 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 ' The caller gets the exception after the user has seen the message box.
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -1826,12 +1842,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -1930,12 +1946,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2013,12 +2029,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2122,12 +2138,12 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                 ' Only the step in progress is rolled back here; steps committed earlier remain.
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2215,12 +2231,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2297,12 +2313,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2401,12 +2417,12 @@ Public Class ErrorMessageDC
                 End If
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw exSQL
             Catch ex As Exception
-                tnMessage.Rollback()
+                If tnMessage IsNot Nothing Then tnMessage.Rollback()
                 tnMessage = Nothing
                 cnMessage.Close()
                 Throw ex
@@ -2457,7 +2473,7 @@ Public Class ErrorMessageDC
 
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                 End With
                 ' A query that matches nothing still fills one empty table.
                 daMessage.Fill(dsReturn)
@@ -2475,6 +2491,8 @@ Public Class ErrorMessageDC
             Catch ex As Exception
                 ' Exceptions not matched by the catch above are rethrown without a message box.
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             ''SQL Express
@@ -2497,7 +2515,7 @@ Public Class ErrorMessageDC
 
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
                 daMessage.Fill(dsReturn)
                 cmdMessage = Nothing
@@ -2523,6 +2541,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         ElseIf strConnType = "SQLite" Then
@@ -2559,6 +2579,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
         Else
             ' Any other database type returns a DataSet with no tables.
@@ -2604,7 +2626,7 @@ Public Class ErrorMessageDC
 
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                     .Parameters.Add("?Message_Status", strMessageStatus)
 
                 End With
@@ -2622,6 +2644,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             ''SQL Express
@@ -2643,8 +2667,8 @@ Public Class ErrorMessageDC
 
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                 End With
                 daMessage.Fill(dsReturn)
@@ -2670,6 +2694,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         ElseIf strConnType = "SQLite" Then
@@ -2689,8 +2715,8 @@ Public Class ErrorMessageDC
 
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                 End With
                 daMessage.Fill(dsReturn)
@@ -2708,6 +2734,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
@@ -2777,6 +2805,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
             ''SQLExpress
@@ -2830,6 +2860,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
 
         ElseIf strConnType = "SQLite" Then
@@ -2887,6 +2919,8 @@ Public Class ErrorMessageDC
                 TradEConnectDC.ErrorDatabase.LogException(exSQL)
             Catch ex As Exception
                 Throw ex
+            Finally
+                cnMessage.Close()
             End Try
         Else
             MessageBox.Show("Please check configuration.")

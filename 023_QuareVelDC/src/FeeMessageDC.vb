@@ -168,6 +168,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
 
         ElseIf strDatabase = "SQLEXPRESS" Then
@@ -226,6 +228,8 @@ Public Class FeeMessageDC
 
                 Throw y
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -275,6 +279,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 
@@ -312,6 +318,10 @@ Public Class FeeMessageDC
                 ' or not at all.
                 mySqlTransaction = mySqlConnection.BeginTransaction() '******** Begin Transaction ********
 
+                Dim objTradeNetMessage As Interfaces.ITradeNetMessage = New TradeNetMessageDC
+                objTradeNetMessage.Delete(mySqlTransaction, strJobNumber, strCRNumber, strUserID)
+                objTradeNetMessage = Nothing
+
                 Dim objHeader As Interfaces.IHeader = New HeaderDC
                 objHeader.Delete(mySqlTransaction, strJobNumber, strCRNumber, strUserID)
                 objHeader = Nothing
@@ -343,7 +353,7 @@ Public Class FeeMessageDC
 
                 ' Rolling back before closing ensures that no part of the delete is kept. The
                 ' exception is rethrown so the caller learns the delete failed.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -352,7 +362,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 ' Any other failure also undoes every part already deleted, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -423,7 +433,7 @@ Public Class FeeMessageDC
 
                 ' Every part deleted so far is undone before the exception goes back to the
                 ' caller.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -432,7 +442,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 ' Any other failure also undoes every part already deleted, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -492,7 +502,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -500,7 +510,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -573,7 +583,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -581,7 +591,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -648,7 +658,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -656,7 +666,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -712,7 +722,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -720,7 +730,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -817,7 +827,7 @@ Public Class FeeMessageDC
                 objDataSet = Nothing
                 ' The read transaction is ended with a rollback, and the partly filled structure
                 ' is not returned.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -825,7 +835,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -913,7 +923,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -921,7 +931,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -998,7 +1008,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw x
@@ -1006,7 +1016,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw y
@@ -1097,7 +1107,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -1105,7 +1115,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -1189,7 +1199,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw x
@@ -1197,7 +1207,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlConnection.Close()
 
                 Throw y
@@ -1273,7 +1283,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw x
@@ -1281,7 +1291,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 objDataSet = Nothing
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteConnection.Close()
 
                 Throw y
@@ -1372,7 +1382,7 @@ Public Class FeeMessageDC
 
                 ' Every part written so far is undone before the exception goes back to the
                 ' caller.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1382,7 +1392,7 @@ Public Class FeeMessageDC
 
                 ' Any other failure, including a Nothing Licence array, also undoes every part
                 ' written, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1455,7 +1465,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1463,7 +1473,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1527,7 +1537,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -1535,7 +1545,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -1624,7 +1634,7 @@ Public Class FeeMessageDC
                 ErrorDatabase.LogException(x)
 
                 ' Both the deletes and the saves made so far are undone, so the old rows remain.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1633,7 +1643,7 @@ Public Class FeeMessageDC
             Catch y As Exception
 
                 ' Any other failure also undoes both the deletes and the saves, then rethrows.
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1708,7 +1718,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1716,7 +1726,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySqlTransaction.Rollback() '******** Rollback Transaction ********
+                If mySqlTransaction IsNot Nothing Then mySqlTransaction.Rollback() '******** Rollback Transaction ********
                 mySqlTransaction = Nothing
                 mySqlConnection.Close()
 
@@ -1782,7 +1792,7 @@ Public Class FeeMessageDC
 
                 ErrorDatabase.LogException(x)
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -1790,7 +1800,7 @@ Public Class FeeMessageDC
 
             Catch y As Exception
 
-                mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
+                If mySQLiteTransaction IsNot Nothing Then mySQLiteTransaction.Rollback() '******** Rollback Transaction ********
                 mySQLiteTransaction = Nothing
                 mySQLiteConnection.Close()
 
@@ -1838,7 +1848,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                 End With
 
                 myDataAdapter.Fill(ds)
@@ -1861,6 +1871,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
         ElseIf strDatabase = "SQLEXPRESS" Then
 
@@ -1885,7 +1897,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
 
                 myDataAdapter1.Fill(ds)
@@ -1918,6 +1930,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -1941,7 +1955,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
                 End With
 
                 myDataAdapter1.Fill(ds)
@@ -1965,6 +1979,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 
@@ -2006,7 +2022,7 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                     .Parameters.Add("?CR_Number", strCRNumber)
                     .Parameters.Add("?User_ID", strUserID)
-                    .Parameters.Add("?Message_Type ", strMessageType)
+                    .Parameters.Add("?Message_Type", strMessageType)
                     .Parameters.Add("?Message_Status", strMessageStatus)
                 End With
 
@@ -2028,6 +2044,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
         ElseIf strDatabase = "SQLEXPRESS" Then
 
@@ -2052,8 +2070,8 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                 End With
 
                 myDataAdapter1.Fill(ds)
@@ -2086,6 +2104,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -2109,8 +2129,8 @@ Public Class FeeMessageDC
                     .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type AND Message_Status = @Message_Status)"
                     .Parameters.AddWithValue("@CR_Number", strCRNumber)
                     .Parameters.AddWithValue("@User_ID", strUserID)
-                    .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                    .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                    .Parameters.AddWithValue("@Message_Type", strMessageType)
+                    .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                 End With
 
                 myDataAdapter1.Fill(ds)
@@ -2134,6 +2154,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 
@@ -2210,6 +2232,8 @@ Public Class FeeMessageDC
 
                 Throw r
 
+            Finally
+                mySqlConnection.Close()
             End Try
         ElseIf strDatabase = "SQLEXPRESS" Then
 
@@ -2275,6 +2299,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySqlConnection1.Close()
             End Try
 
         ElseIf strDatabase = "SQLite" Then
@@ -2330,6 +2356,8 @@ Public Class FeeMessageDC
 
                 Throw z
 
+            Finally
+                mySQLiteConnection.Close()
             End Try
         Else
 

@@ -443,6 +443,8 @@ Public Class HeaderCustomsProcedureCodeDC
                     ' starts from this line.
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -497,6 +499,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else
@@ -1797,6 +1801,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -1850,6 +1856,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else
@@ -1859,7 +1867,7 @@ Public Class HeaderCustomsProcedureCodeDC
         End Select
 
         ' Only the first returned row is mapped. Any further rows are ignored.
-        If dsHeaderCustomsProcedureCode.Tables(0).Rows.Count > 0 Then
+        If dsHeaderCustomsProcedureCode.Tables.Count > 0 AndAlso dsHeaderCustomsProcedureCode.Tables(0).Rows.Count > 0 Then
 
             Dim objDataRow As DataRow = dsHeaderCustomsProcedureCode.Tables(0).Rows(0)
 
@@ -2826,6 +2834,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -2879,6 +2889,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else
@@ -3095,6 +3107,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case "SQLite"
@@ -3148,6 +3162,8 @@ Public Class HeaderCustomsProcedureCodeDC
 
                     Throw Excp
 
+                Finally
+                    cnnDatabase.Close()
                 End Try
 
             Case Else

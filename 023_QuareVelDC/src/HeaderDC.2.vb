@@ -58,7 +58,7 @@ Partial Public Class HeaderDC
                     End With
                     cmd = Nothing
                     oConn.Close()
-                Catch oSQLEx As Data.SqlClient.SqlException
+                Catch oSQLEx As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
                     End If
@@ -66,6 +66,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -111,6 +113,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -150,6 +154,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case Else
@@ -195,7 +201,7 @@ Partial Public Class HeaderDC
                     End With
                     cmd = Nothing
                     oConn.Close()
-                Catch oSQLEx As Data.SqlClient.SqlException
+                Catch oSQLEx As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
                     End If
@@ -203,6 +209,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -243,6 +251,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -277,6 +287,8 @@ Partial Public Class HeaderDC
 
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    oConn.Close()
                 End Try
 
             Case Else
@@ -382,17 +394,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SqlClient.SqlException
-            mstrErrorMessage = String.Empty
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", oSQLEx.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Header - Database SQL General Error.  Error has been logged.", "Delete Header")
-            Else
-                MessageBox.Show("Header - " & mstrErrorMessage, "Delete Header")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -402,7 +408,7 @@ Partial Public Class HeaderDC
 
     ''' <summary>
     ''' SQL Server transaction variant with the message type filter. The same error handling
-    ''' applies: the message is shown and logged, and nothing is rethrown.
+    ''' applies: an error is logged and reaches the caller, which shows it and rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements IHeader.Delete
@@ -424,17 +430,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SqlClient.SqlException
-            mstrErrorMessage = String.Empty
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", oSQLEx.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Header - Database SQL General Error.  Error has been logged.", "Delete Header")
-            Else
-                MessageBox.Show("Header - " & mstrErrorMessage, "Delete Header")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -465,11 +465,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SQLite.SQLiteException
-            MessageBox.Show("Header - " & oSQLEx.Message, "Delete Header")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -501,11 +501,11 @@ Partial Public Class HeaderDC
             cmd = Nothing
 
         Catch oSQLEx As Data.SQLite.SQLiteException
-            MessageBox.Show("Header - " & oSQLEx.Message, "Delete Header")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx

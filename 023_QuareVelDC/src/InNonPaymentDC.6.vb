@@ -58,7 +58,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                     End With
                     ' Fill adds one table named "Table" to dsData, and callers read it as
                     ' Tables(0).
@@ -74,6 +74,8 @@ Partial Public Class InNonPaymentDC
                     ' Exceptions not caught above are passed back to the caller, with no message
                     ' box and no logging here.
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Is = "SQLEXPRESS"
@@ -100,7 +102,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                     End With
                     da.Fill(dsData)
                     cmd = Nothing
@@ -126,6 +128,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -148,7 +152,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
 
 
                     End With
@@ -165,6 +169,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -202,7 +208,7 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
 
 
@@ -217,6 +223,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConn As String
@@ -237,8 +245,8 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                     End With
                     da.Fill(dsData)
@@ -261,6 +269,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConn As String
@@ -281,8 +291,8 @@ Partial Public Class InNonPaymentDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
 
                     End With
                     da.Fill(dsData)
@@ -296,6 +306,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -355,6 +367,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLEXPRESS"
                 Dim strConn As String
@@ -406,6 +420,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Is = "SQLite"
                 Dim strConn As String
@@ -458,6 +474,8 @@ Partial Public Class InNonPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")

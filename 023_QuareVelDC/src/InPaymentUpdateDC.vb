@@ -149,7 +149,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -303,7 +303,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -472,7 +472,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -705,7 +705,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -942,7 +942,7 @@ Public Class InPaymentUpdateDC
                     myTransaction.Commit()
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1176,7 +1176,7 @@ Public Class InPaymentUpdateDC
                     myTransaction.Commit()
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1416,7 +1416,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1678,7 +1678,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -1972,7 +1972,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
                     myConnection.Close()
 
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2210,7 +2210,7 @@ Public Class InPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID AND Message_Type = ?Message_Type)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
 
                     End With
 
@@ -2218,7 +2218,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2249,7 +2249,7 @@ Public Class InPaymentUpdateDC
                         .CommandText = "SELECT * FROM TTEC_TED_TRADENET_MESSAGE WITH(NOLOCK) WHERE (CR_Number = @CR_Number AND User_ID = @User_ID AND Message_Type = @Message_Type )"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
 
                     End With
 
@@ -2350,7 +2350,7 @@ Public Class InPaymentUpdateDC
                                         "Message_Type = ?Message_Type AND Message_Status =?Message_Status)"
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
 
                     End With
@@ -2359,7 +2359,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2392,8 +2392,8 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
-                        .Parameters.AddWithValue("@Message_Status ", strMessageStatus)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
+                        .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                     End With
 
                     adSQL.Fill(dsResults)
@@ -2511,7 +2511,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Message_Status", strMessageStatus)
                         .Parameters.Add("?Update_Indicator", strUpdateIndicator)
                         .Parameters.Add("?Date_From", dteDateFrom)
@@ -2523,7 +2523,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2564,7 +2564,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Message_Status", strMessageStatus)
                         .Parameters.AddWithValue("@Update_Indicator", strUpdateIndicator)
                         ' AddWithValue sends these as date-time parameters built from the
@@ -2706,7 +2706,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.Add("?CR_Number", strCRNumber)
                         .Parameters.Add("?User_ID", strUserID)
-                        .Parameters.Add("?Message_Type ", strMessageType)
+                        .Parameters.Add("?Message_Type", strMessageType)
                         .Parameters.Add("?Date_From", dteDateFrom)
                         .Parameters.Add("?Date_To", dteDateTo)
                     End With
@@ -2715,7 +2715,7 @@ Public Class InPaymentUpdateDC
                     myCommand = Nothing
 
                     myConnection.Close()
-                Catch exSQL As Data.SqlClient.SqlException
+                Catch exSQL As MySql.Data.MySqlClient.MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQL)
                     End If
@@ -2754,7 +2754,7 @@ Public Class InPaymentUpdateDC
 
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
-                        .Parameters.AddWithValue("@Message_Type ", strMessageType)
+                        .Parameters.AddWithValue("@Message_Type", strMessageType)
                         .Parameters.AddWithValue("@Date_From", dteDateFrom)
                         .Parameters.AddWithValue("@Date_To", dteDateTo)
                     End With

@@ -1,0 +1,95 @@
+Imports System.Data.SQLite
+Imports CalnoRix.Utilities
+
+''' <summary>
+''' Certificate of origin approvals searched and listed through QuareVel.DC's
+''' CertificateOfOriginApprovalDC (the UC lists load a whole approval per row it returns) on the
+''' SQLite database that the build makes beside the tests.
+''' </summary>
+Public Class CertificateOthersDataTests
+
+    Private Const UserID As String = "TESTER"
+
+    ' One row of strTable under the keys, with the named columns set.
+    Private Shared Sub Insert(ByVal strTable As String, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal ParamArray aobjNamesAndValues() As Object)
+        Using cn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
+            cn.Open()
+            Using cmd As New SQLiteCommand(cn)
+                Dim strColumns As String = "Job_Number, CR_Number, User_ID"
+                Dim strValues As String = "@Job_Number, @CR_Number, @User_ID"
+                cmd.Parameters.AddWithValue("@Job_Number", strJobNumber)
+                cmd.Parameters.AddWithValue("@CR_Number", strCRNumber)
+                cmd.Parameters.AddWithValue("@User_ID", UserID)
+                For i As Integer = 0 To aobjNamesAndValues.Length - 2 Step 2
+                    strColumns &= ", " & CStr(aobjNamesAndValues(i))
+                    strValues &= ", @p" & i
+                    cmd.Parameters.AddWithValue("@p" & i, aobjNamesAndValues(i + 1))
+                Next
+                cmd.CommandText = "INSERT INTO " & strTable & " (" & strColumns & ") VALUES (" & strValues & ")"
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ' Runs objAction, closing each message box it shows (one would wait for a click); returns their titles.
+    Private Shared Function MessagesShown(ByVal objAction As Action) As List(Of String)
+        Dim lstTitles As New List(Of String)
+        Using tmrClose As New Timer With {.Interval = 100}
+            AddHandler tmrClose.Tick, Sub()
+                                          For Each frmModal As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
+                                              lstTitles.Add(frmModal.Text)
+                                              frmModal.Close()
+                                          Next
+                                      End Sub
+            tmrClose.Start()
+            objAction()
+        End Using
+        Return lstTitles
+    End Function
+
+    ' A message of the approval search, with one importer, one exporter, and in and out flights.
+    Private Shared Sub InsertApproval(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strImporter As String, ByVal strInFlight As String)
+        Insert("TTEC_TED_TRADENET_MESSAGE", strJobNumber, strCRNumber, "Message_Type", "COODCI")
+        Insert("TTEC_TED_HEADER", strJobNumber, strCRNumber)
+        Insert("TTEC_TED_PERMIT", strJobNumber, strCRNumber)
+        Insert("TTEC_TED_PERMIT_APPROVAL_CONDITION", strJobNumber, strCRNumber)
+        Insert("TTEC_TED_PARTY", strJobNumber, strCRNumber, "Type", "IM", "Party_Name_1", strImporter)
+        Insert("TTEC_TED_PARTY", strJobNumber, strCRNumber, "Type", "EX", "Party_Name_1", "Exporter Pte Ltd")
+        Insert("TTEC_TED_TRANSPORT", strJobNumber, strCRNumber, "Direction", "IN", "Transport_ID", strInFlight)
+        Insert("TTEC_TED_TRANSPORT", strJobNumber, strCRNumber, "Direction", "OU", "Transport_ID", "SQ200")
+    End Sub
+
+    <Fact>
+    Public Sub WideSearchAppliesEveryPartyAndFlightFilter()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strCRNumber As String = "CRW" & strStamp
+        InsertApproval("JA" & strStamp, strCRNumber, "Importer A", "SQ100")
+        InsertApproval("JB" & strStamp, strCRNumber, "Importer B", "SQ101")
+
+        ' The approval search (UC CertificateOfOriginApprovals) lists what this returns.
+        Dim objData As DataSet = New QuareVel.DC.CertificateOfOriginApprovalDC().LoadProxy(strCRNumber, "", UserID, "COODCI", "", "Importer A", "", "Exporter Pte Ltd", "", _
+                                                                                        "SQ100", "SQ200", "", "", CalnoRixConstant.MinDate, CalnoRixConstant.MinDate)
+
+        Assert.Equal("JA" & strStamp, CStr(Assert.Single(objData.Tables(0).Rows.Cast(Of DataRow)).Item("Job_Number")))
+    End Sub
+
+    <Fact>
+    Public Sub ListsByMessageTypeAndByStatusApplyTheirFilters()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strCRNumber As String = "CRS" & strStamp
+        Insert("TTEC_TED_TRADENET_MESSAGE", "JC" & strStamp, strCRNumber, "Message_Type", "COODCI", "Message_Status", "C")
+        Insert("TTEC_TED_TRADENET_MESSAGE", "JI" & strStamp, strCRNumber, "Message_Type", "COODCI", "Message_Status", "I")
+        Insert("TTEC_TED_TRADENET_MESSAGE", "JO" & strStamp, strCRNumber, "Message_Type", "OUTDEC", "Message_Status", "C")
+
+        Dim objByType As DataSet = Nothing
+        Dim objByStatus As DataSet = Nothing
+        Assert.Empty(MessagesShown(Sub()
+                                       Dim objDC As New QuareVel.DC.CertificateOfOriginApprovalDC
+                                       objByType = objDC.LoadRecords(strCRNumber, UserID, "COODCI")
+                                       objByStatus = objDC.LoadRecords(strCRNumber, UserID, "COODCI", "C")
+                                   End Sub))
+        Assert.Equal(2, objByType.Tables(0).Rows.Count)
+        Assert.Equal("JC" & strStamp, CStr(Assert.Single(objByStatus.Tables(0).Rows.Cast(Of DataRow)).Item("Job_Number")))
+    End Sub
+
+End Class
