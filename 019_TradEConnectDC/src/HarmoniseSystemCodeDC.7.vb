@@ -732,7 +732,7 @@ Partial Public Class HarmoniseSystemCodeDC
     End Sub
 
     ''' <summary>
-    ''' The MySQL parameters of the columns that Save and the three Updates write beside their own:
+    ''' The MySQL parameters of the columns that Save and the four Updates write beside their own:
     ''' descriptions 5 to 11, the CA descriptions, the other tax rate, the release numbers, the
     ''' reference and the four dates (an unset date is stored as CalnoRixConstant.MinDate).
     ''' </summary>

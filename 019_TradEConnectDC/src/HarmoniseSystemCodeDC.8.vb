@@ -115,13 +115,6 @@ Partial Public Class HarmoniseSystemCodeDC
                         .Parameters.Add("?Description_2", Me.Description2)
                         .Parameters.Add("?Description_3", Me.Description3)
                         .Parameters.Add("?Description_4", Me.Description4)
-                        .Parameters.Add("?Description_5", Me.Description5)
-                        .Parameters.Add("?Description_6", Me.Description6)
-                        .Parameters.Add("?Description_7", Me.Description7)
-                        .Parameters.Add("?Description_8", Me.Description8)
-                        .Parameters.Add("?Description_9", Me.Description9)
-                        .Parameters.Add("?Description_10", Me.Description10)
-                        .Parameters.Add("?Description_11", Me.Description11)
                         .Parameters.Add("?HS_UOM", Me.HSUOM)
                         .Parameters.Add("?HS_Type", Me.HSType)
                         ' Flags are sent as the integers 1 and 0 rather than as Boolean values.
@@ -144,26 +137,22 @@ Partial Public Class HarmoniseSystemCodeDC
                         Else
                             .Parameters.Add("?Import_Indicator", 0)
                         End If
-                        .Parameters.Add("?IM_CA_Description", Me.ImportCADescription)
                         If Me.ExportIndicator = True Then
                             .Parameters.Add("?Export_Indicator", 1)
                         Else
                             .Parameters.Add("?Export_Indicator", 0)
                         End If
-                        .Parameters.Add("?EX_CA_Description", Me.ExportCADescription)
                         If Me.TranshipmentIndicator = True Then
                             .Parameters.Add("?Transhipment_Indicator", 1)
                         Else
                             .Parameters.Add("?Transhipment_Indicator", 0)
                         End If
-                        .Parameters.Add("?TP_CA_Description", Me.TranshipmentCADescription)
                         .Parameters.Add("?Duty_Rate_Description", Me.DutyRateDescription)
                         .Parameters.Add("?Duty_Rate_UOM", Me.DutyRateUOM)
                         .Parameters.Add("?Duty_Rate_Type", Me.DutyRateType)
                         .Parameters.Add("?Duty_Rate_1_Full", Me.DutyRate1Full)
                         .Parameters.Add("?Duty_Rate_2_Excise", Me.DutyRate2Excise)
                         .Parameters.Add("?Duty_Rate_3", Me.DutyRate3)
-                        .Parameters.Add("?Other_Tax_Rate", Me.OtherTaxRate)
                         .Parameters.Add("?Preferential_Rate", Me.PreferentialRate)
                         If Me.POImportIndicator = True Then
                             .Parameters.Add("?PO_Import_Indicator", 1)
@@ -181,29 +170,7 @@ Partial Public Class HarmoniseSystemCodeDC
                             .Parameters.Add("?PO_Both_Indicator", 0)
                         End If
                         .Parameters.Add("?PO_Description", Me.PODescription)
-                        .Parameters.Add("?ReleaseNumber", Me.ReleaseNumber)
-                        If Me.ReleaseDate = Date.MinValue Or Me.ReleaseDate = MinDate() Then
-                            .Parameters.Add("?ReleaseDate", MinDate)
-                        Else
-                            .Parameters.Add("?ReleaseDate", Convert.ToDateTime(Me.ReleaseDate))
-                        End If
-                        .Parameters.Add("?PreviousReleaseNumber", Me.PreviousReleaseNumber)
-                        If Me.PreviousReleaseDate = Date.MinValue Or Me.PreviousReleaseDate = MinDate() Then
-                            .Parameters.Add("?PreviousReleaseDate", MinDate)
-                        Else
-                            .Parameters.Add("?PreviousReleaseDate", Convert.ToDateTime(Me.PreviousReleaseDate))
-                        End If
-                        .Parameters.Add("?ReferenceID", Me.ReferenceID)
-                        If Me.EffectiveDate = Date.MinValue Or Me.EffectiveDate = MinDate() Then
-                            .Parameters.Add("?EffectiveDate", MinDate)
-                        Else
-                            .Parameters.Add("?EffectiveDate", Convert.ToDateTime(Me.EffectiveDate))
-                        End If
-                        If Me.ExpiryDate = Date.MinValue Or Me.ExpiryDate = MinDate() Then
-                            .Parameters.Add("?ExpiryDate", MinDate)
-                        Else
-                            .Parameters.Add("?ExpiryDate", Convert.ToDateTime(Me.ExpiryDate))
-                        End If
+                        AddMySqlReleaseParameters(sqlCommand)
                         ' Date.Now is the clock of the machine running this code, not the database
                         ' server's clock.
                         .Parameters.Add("?Time_Stamp", Date.Now)
