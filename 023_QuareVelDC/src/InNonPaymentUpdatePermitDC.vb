@@ -200,6 +200,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -701,11 +703,11 @@ Public Class InNonPaymentUpdatePermitDC
                             .Parameters.AddWithValue("@Type", "IM")
                         End If
 
-                        ' The exporter name pairs with party type EX on the party row c.
+                        ' The exporter name pairs with party type EX on a party row of the message.
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Exporter_Name AND x.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         ' The in-carrier agent name pairs with party type CG.
@@ -740,9 +742,9 @@ Public Class InNonPaymentUpdatePermitDC
 
                         ' The inbound vessel name is matched on Vessel_Name with Direction IN.
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
+                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Vessel_Direction"
                             .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .Parameters.AddWithValue("@Vessel_Direction", "IN")
                         End If
 
                         ' The outbound vessel name is matched on Vessel_Name with Direction OU.
@@ -1186,14 +1188,14 @@ Public Class InNonPaymentUpdatePermitDC
                     ' The rollback runs before the connection closes, so the writes made under the
                     ' transaction are undone. The original exception is then thrown again to the
                     ' caller.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     ' Any other failure also rolls back and closes before rethrowing, so the
                     ' caller always sees the exception.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
