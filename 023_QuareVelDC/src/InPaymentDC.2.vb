@@ -106,7 +106,7 @@ Partial Public Class InPaymentDC
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
@@ -207,6 +207,8 @@ Partial Public Class InPaymentDC
                     trn = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strData, "")
