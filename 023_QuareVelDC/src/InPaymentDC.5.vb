@@ -208,7 +208,7 @@ Partial Public Class InPaymentDC
 
                     ' Logging is done before the rollback, so the exception details are recorded
                     ' even if closing the connection fails.
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
 
@@ -509,13 +509,13 @@ Partial Public Class InPaymentDC
 
                     ErrorDatabase.LogException(ex)
 
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
                 Catch ex As Exception
                     ' Non-SQL errors roll back silently, with no message box and no logging.
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
@@ -773,7 +773,7 @@ Partial Public Class InPaymentDC
                     End If
                     ErrorDatabase.LogException(ex)
 
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
