@@ -218,6 +218,8 @@ Public Class InPaymentUpdateDC
                     ' Any other exception type goes back to the caller without being shown or
                     ' logged here.
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -481,7 +483,7 @@ Public Class InPaymentUpdateDC
                     ' Rollback comes after logging, so the failure is recorded first. The same
                     ' exception is then thrown on, and the caller sees that the delete did not
                     ' complete.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
@@ -489,7 +491,7 @@ Public Class InPaymentUpdateDC
                 Catch ex As Exception
                     ' Any other exception takes the same cleanup path: roll back, close, and
                     ' rethrow to the caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
