@@ -281,6 +281,8 @@ Partial Public Class InvoiceDC : Inherits MarshalByRefObject
                     ' Exceptions not matched by the clause above go back to the caller with no
                     ' dialog and no log entry.
                     Throw ex
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -479,6 +481,8 @@ Partial Public Class InvoiceDC : Inherits MarshalByRefObject
                     ' Only SqlException is handled in this branch. Every other exception goes back
                     ' to the caller with no dialog and no log entry.
                     Throw ex
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -665,6 +669,8 @@ Partial Public Class InvoiceDC : Inherits MarshalByRefObject
                     ' Only SQLiteException is handled in this branch. Every other exception goes
                     ' back to the caller with no dialog and no log entry.
                     Throw ex
+                Finally
+                    MyConnection.Close()
                 End Try
 
             ' strDatabaseType matched none of "MySQL", "SQLEXPRESS" or "SQLite". Nothing is
