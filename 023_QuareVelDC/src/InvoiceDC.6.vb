@@ -265,6 +265,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(SqlExcept)
                 Catch Exist As Exception
                     Throw Exist
+                Finally
+                    dbConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection = CalnoRixRegReader.getConnString(strDBType, "")
@@ -434,6 +436,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(SqlExcept)
                 Catch Exist As Exception
                     Throw Exist
+                Finally
+                    dbConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection = CalnoRixRegReader.getConnString(strDBType, "")
@@ -593,6 +597,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(SqlExcept)
                 Catch Exist As Exception
                     Throw Exist
+                Finally
+                    dbConn.Close()
                 End Try
             Case Else
                 ' For an unrecognised database type nothing is inserted and no exception is
