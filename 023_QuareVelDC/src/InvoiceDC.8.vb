@@ -14,7 +14,8 @@ Partial Public Class InvoiceDC
 
     ''' <summary>
     ''' Saves one invoice as a new row in TTEC_TED_INVOICE within the caller's transaction. Database
-    ''' errors are shown to the user and logged; any other error is passed back to the caller.
+    ''' errors are logged and passed back to the caller, which shows them and rolls back; any other
+    ''' error is passed back to the caller.
     ''' </summary>
     <CLSCompliant(False)>
     Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sInvoice As structInvoice) Implements IInvoice.Save
@@ -244,30 +245,25 @@ Partial Public Class InvoiceDC
                 ' The row becomes permanent only if the caller commits tr.
                 .ExecuteNonQuery()
             End With
+            cmdSave.Dispose()
             cmdSave = Nothing
         Catch sqlEx As SqlClient.SqlException
-            ' The user message is looked up by the SQL Server error number.
-            mstrErrorMessage = "" : mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlEx.Number.ToString)
-            ' No text found for this error number falls back to a general message.
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Invoice - Database SQL General Error.  Error has been logged.", "Save Invoice")
-            Else
-                MessageBox.Show("Invoice - " & mstrErrorMessage, "Save Invoice")
-            End If
             'Logs error to file log.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 ' The file log is written only when the current Windows user is in the
                 ' Administrator role.
                 Call CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
             End If
-            ' The SqlException is not rethrown. Save returns normally after a database error, so
-            ' the caller gets no exception and must not assume the row was inserted before
-            ' committing tr.
+            ' The SqlException is rethrown after logging, so the caller shows it once and does
+            ' not commit tr as if the row was inserted.
             Call ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch exp As Exception
             ' Errors other than SqlException get no message box or logging here and go straight
             ' back to the caller.
             Throw exp
+        Finally
+            If cmdSave IsNot Nothing Then cmdSave.Dispose()
         End Try
     End Sub
 
