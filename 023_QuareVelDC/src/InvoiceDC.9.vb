@@ -304,9 +304,8 @@ Partial Public Class InvoiceDC
 
         Catch ex As System.Data.SQLite.SQLiteException
 
-            ' A SQLiteException is shown, logged and then ends here. It is not rethrown, so the
-            ' caller's transaction stays open for the caller to commit or roll back.
-            System.Windows.Forms.MessageBox.Show("Invoice - " & ex.Message, "Save Invoice")
+            ' A SQLiteException is logged and then rethrown, so the caller shows it once and
+            ' rolls its transaction back.
 
             ' The extra event-log entry is written only for users in the Windows Administrators
             ' role. The error database entry below is written for every user.
@@ -315,6 +314,8 @@ Partial Public Class InvoiceDC
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(ex)
+
+            Throw
 
         Catch ex As Exception
 
