@@ -236,7 +236,7 @@ Partial Public Class InvoiceDC
         Set(ByVal Value As String)
             Try
                 If Value.Length > 10 Then
-                    Throw New MaximumLengthException(8)
+                    Throw New MaximumLengthException(10)
                 End If
                 mstrInvoiceDateText = Value
             Catch ex As Exception
