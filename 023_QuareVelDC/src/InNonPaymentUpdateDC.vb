@@ -386,12 +386,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
                     ErrorDatabase.LogException(MySQLExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (MySQLExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (objExcep)
@@ -447,12 +447,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSqlExcep)
                     End If
                     ErrorDatabase.LogException(objSqlExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objSqlExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objExcep)
@@ -500,12 +500,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(sqlExcep)
                     End If
                     ErrorDatabase.LogException(sqlExcep)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqliteConn.Close()
                     Throw (sqlExcep)
                 Catch objExcep As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqliteConn.Close()
                     Throw (objExcep)
@@ -569,12 +569,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
                     ErrorDatabase.LogException(MySQLExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (MySQLExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (objExcep)
@@ -627,12 +627,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSqlExcep)
                     End If
                     ErrorDatabase.LogException(objSqlExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objSqlExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objExcep)
@@ -677,12 +677,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(sqlExcep)
                     End If
                     ErrorDatabase.LogException(sqlExcep)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqliteConn.Close()
                     Throw (sqlExcep)
                 Catch objExcep As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqliteConn.Close()
                     Throw (objExcep)
@@ -752,12 +752,12 @@ Public Class InNonPaymentUpdateDC
                     End If
                     ErrorDatabase.LogException(MySQLExcep)
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConMySQL.Close()
                     Throw (MySQLExcep)
                 Catch objExcep As Exception
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConMySQL.Close()
                     Throw (objExcep)
                 End Try
@@ -815,12 +815,12 @@ Public Class InNonPaymentUpdateDC
                     End If
                     ErrorDatabase.LogException(objSqlExcep)
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQL.Close()
                     Throw (objSqlExcep)
                 Catch objExcep As Exception
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQL.Close()
                     Throw (objExcep)
                 End Try
@@ -867,12 +867,12 @@ Public Class InNonPaymentUpdateDC
                     End If
                     ErrorDatabase.LogException(objSqliteExcep)
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQLite.Close()
                     Throw (objSqliteExcep)
                 Catch objExcep As Exception
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQLite.Close()
                     Throw (objExcep)
                 End Try
@@ -937,12 +937,12 @@ Public Class InNonPaymentUpdateDC
                     End If
                     ErrorDatabase.LogException(MySQLExcep)
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConMySQL.Close()
                     Throw (MySQLExcep)
                 Catch objExcep As Exception
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConMySQL.Close()
                     Throw (objExcep)
                 End Try
@@ -996,12 +996,12 @@ Public Class InNonPaymentUpdateDC
                     End If
                     ErrorDatabase.LogException(objSqlExcep)
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQL.Close()
                     Throw (objSqlExcep)
                 Catch objExcep As Exception
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQL.Close()
                     Throw (objExcep)
                 End Try
@@ -1045,12 +1045,12 @@ Public Class InNonPaymentUpdateDC
                     End If
                     ErrorDatabase.LogException(objSqliteExcep)
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQLite.Close()
                     Throw (objSqliteExcep)
                 Catch objExcep As Exception
                     objDs = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConSQLite.Close()
                     Throw (objExcep)
                 End Try
@@ -1120,12 +1120,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
                     ErrorDatabase.LogException(MySQLExcep)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConMySQL.Close()
                     Throw (MySQLExcep)
                 Catch objExcep As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConMySQL.Close()
                     Throw (objExcep)
@@ -1181,12 +1181,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSqlExcep)
                     End If
                     ErrorDatabase.LogException(objSqlExcep)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConSQL.Close()
                     Throw (objSqlExcep)
                 Catch objExcep As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConSQL.Close()
                     Throw (objExcep)
@@ -1232,12 +1232,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(SQLiteExcep)
                     End If
                     ErrorDatabase.LogException(SQLiteExcep)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConSQLite.Close()
                     Throw (SQLiteExcep)
                 Catch objExcep As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConSQLite.Close()
                     Throw (objExcep)
@@ -1341,12 +1341,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
                     ErrorDatabase.LogException(MySQLExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (MySQLExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (objExcep)
@@ -1428,12 +1428,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSqlExcep)
                     End If
                     ErrorDatabase.LogException(objSqlExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objSqlExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objExcep)
@@ -1504,12 +1504,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(SQLiteExcep)
                     End If
                     ErrorDatabase.LogException(SQLiteExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQLite.Close()
                     Throw (SQLiteExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQLite.Close()
                     Throw (objExcep)
@@ -1611,12 +1611,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(MySQLExcep)
                     End If
                     ErrorDatabase.LogException(MySQLExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (MySQLExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConMySQL.Close()
                     Throw (objExcep)
@@ -1695,12 +1695,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSqlExcep)
                     End If
                     ErrorDatabase.LogException(objSqlExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objSqlExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQL.Close()
                     Throw (objExcep)
@@ -1769,12 +1769,12 @@ Public Class InNonPaymentUpdateDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(SQLiteExcep)
                     End If
                     ErrorDatabase.LogException(SQLiteExcep)
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQLite.Close()
                     Throw (SQLiteExcep)
                 Catch objExcep As Exception
-                    trans.Rollback()
+                    If trans IsNot Nothing Then trans.Rollback()
                     trans = Nothing
                     objConSQLite.Close()
                     Throw (objExcep)
