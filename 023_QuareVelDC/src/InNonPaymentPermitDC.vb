@@ -122,7 +122,9 @@ Public Class InNonPaymentPermitDC
                     MySqlcmd = Nothing
                     MySqlConn.Close()
                 Catch MySqlExcept As MySql.Data.MySqlClient.MySqlException
-
+                    MessageBox.Show("In Payment - " & MySqlExcept.Message, "Load In Payment")
+                    CalnoRixExceptionEvent.LogNoPrompt(MySqlExcept)
+                    TradEConnectDC.ErrorDatabase.LogException(MySqlExcept)
                 Catch ex As Exception
                     Throw ex
                 End Try
@@ -171,6 +173,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -242,7 +246,9 @@ Public Class InNonPaymentPermitDC
                     MySqlcmd = Nothing
                     MySqlConn.Close()
                 Catch MySqlExcept As MySql.Data.MySqlClient.MySqlException
-
+                    MessageBox.Show("In Payment - " & MySqlExcept.Message, "Load In Payment")
+                    CalnoRixExceptionEvent.LogNoPrompt(MySqlExcept)
+                    TradEConnectDC.ErrorDatabase.LogException(MySqlExcept)
                 Catch ex As Exception
                     Throw ex
                 End Try
@@ -279,6 +285,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -438,6 +446,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -631,54 +641,54 @@ Public Class InNonPaymentPermitDC
                             ' code fixes which party role the name is compared against: IM for the
                             ' importer name, EX for the exporter name, CG for strInCarrierAgent
                             ' and CA for strOutCarrierAgent.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CG")
+                            .Parameters.AddWithValue("@Party_Name_1_CG", strInCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CG", "CG")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CA")
+                            .Parameters.AddWithValue("@Party_Name_1_CA", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CA", "CA")
                         End If
 
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Transport filters pair the flight number or vessel name with a
                             ' direction code: IN for the inward arguments and OU for the outward
                             ' ones. A flight number alone, with no direction, never matches here.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FIN")
+                            .Parameters.AddWithValue("@Transport_ID_FIN", strInFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FIN", "IN")
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FOU")
+                            .Parameters.AddWithValue("@Transport_ID_FOU", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FOU", "OU")
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.AddWithValue("@Vessel_Name_VIN", strInVesselName)
+                            .Parameters.AddWithValue("@Direction_VIN", "IN")
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.AddWithValue("@Vessel_Name_VOU", strOutVesselName)
+                            .Parameters.AddWithValue("@Direction_VOU", "OU")
                         End If
 
                         ' Same rule as the narrower search: the range applies only when both ends
@@ -709,6 +719,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -773,65 +785,65 @@ Public Class InNonPaymentPermitDC
                         End If
 
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1", strImporterName)
-                            Dim pType As New SQLite.SQLiteParameter("@Type", "IM")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "IM")
+                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1_IM", strImporterName)
+                            Dim pType As New SQLite.SQLiteParameter("@Type_IM", "IM")
                             .Parameters.Add(pParty_Name_1)
                             .Parameters.Add(pType)
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1", strExporterName)
-                            Dim pType As New SQLite.SQLiteParameter("@Type", "EX")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "EX")
+                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1_EX", strExporterName)
+                            Dim pType As New SQLite.SQLiteParameter("@Type_EX", "EX")
                             .Parameters.Add(pParty_Name_1)
                             .Parameters.Add(pType)
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1", strInCarrierAgent)
-                            Dim pType As New SQLite.SQLiteParameter("@Type", "CG")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CG")
+                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1_CG", strInCarrierAgent)
+                            Dim pType As New SQLite.SQLiteParameter("@Type_CG", "CG")
                             .Parameters.Add(pParty_Name_1)
                             .Parameters.Add(pType)
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1", strOutCarrierAgent)
-                            Dim pType As New SQLite.SQLiteParameter("@Type", "CA")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CA")
+                            Dim pParty_Name_1 As New SQLite.SQLiteParameter("@Party_Name_1_CA", strOutCarrierAgent)
+                            Dim pType As New SQLite.SQLiteParameter("@Type_CA", "CA")
                             .Parameters.Add(pParty_Name_1)
                             .Parameters.Add(pType)
                         End If
 
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            Dim pTransport_ID As New SQLite.SQLiteParameter("@Transport_ID", strInFlightNumber)
-                            Dim pDirection As New SQLite.SQLiteParameter("@Direction", "IN")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FIN")
+                            Dim pTransport_ID As New SQLite.SQLiteParameter("@Transport_ID_FIN", strInFlightNumber)
+                            Dim pDirection As New SQLite.SQLiteParameter("@Direction_FIN", "IN")
                             .Parameters.Add(pTransport_ID)
                             .Parameters.Add(pDirection)
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            Dim pTransport_ID As New SQLite.SQLiteParameter("@Transport_ID", strOutFlightNumber)
-                            Dim pDirection As New SQLite.SQLiteParameter("@Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FOU")
+                            Dim pTransport_ID As New SQLite.SQLiteParameter("@Transport_ID_FOU", strOutFlightNumber)
+                            Dim pDirection As New SQLite.SQLiteParameter("@Direction_FOU", "OU")
                             .Parameters.Add(pTransport_ID)
                             .Parameters.Add(pDirection)
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            Dim pVessel_Name As New SQLite.SQLiteParameter("@Vessel_Name", strInVesselName)
-                            Dim pDirection As New SQLite.SQLiteParameter("@Direction", "IN")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VIN")
+                            Dim pVessel_Name As New SQLite.SQLiteParameter("@Vessel_Name_VIN", strInVesselName)
+                            Dim pDirection As New SQLite.SQLiteParameter("@Direction_VIN", "IN")
                             .Parameters.Add(pVessel_Name)
                             .Parameters.Add(pDirection)
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            Dim pVessel_Name As New SQLite.SQLiteParameter("@Vessel_Name", strOutVesselName)
-                            Dim pDirection As New SQLite.SQLiteParameter("@Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VOU")
+                            Dim pVessel_Name As New SQLite.SQLiteParameter("@Vessel_Name_VOU", strOutVesselName)
+                            Dim pDirection As New SQLite.SQLiteParameter("@Direction_VOU", "OU")
                             .Parameters.Add(pVessel_Name)
                             .Parameters.Add(pDirection)
                         End If
@@ -923,12 +935,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw ex
@@ -974,14 +986,14 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     ' The caller receives the exception after the transaction is rolled back and
                     ' after the user has already seen the message above.
                     Throw SqlExcept
                 Catch ex As Exception
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw ex
@@ -1017,12 +1029,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw ex
@@ -1081,12 +1093,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw ex
@@ -1131,12 +1143,12 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                     ' Rolls back what went through this transaction before the exception is passed
                     ' on.
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw ex
@@ -1172,12 +1184,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw ex
@@ -1241,12 +1253,12 @@ Public Class InNonPaymentPermitDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                     dsInNonPaymentPermit = Nothing
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
                     dsInNonPaymentPermit = Nothing
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlConn.Close()
                     Throw ex
                 End Try
@@ -1287,12 +1299,12 @@ Public Class InNonPaymentPermitDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                     dsInNonPaymentPermit = Nothing
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
                     dsInNonPaymentPermit = Nothing
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlConn.Close()
                     Throw ex
                 End Try
@@ -1325,12 +1337,12 @@ Public Class InNonPaymentPermitDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                     dsInNonPaymentPermit = Nothing
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
                     dsInNonPaymentPermit = Nothing
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteConn.Close()
                     Throw ex
                 End Try
@@ -1385,12 +1397,12 @@ Public Class InNonPaymentPermitDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                     dsInNonPaymentPermit = Nothing
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
                     dsInNonPaymentPermit = Nothing
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlConn.Close()
                     Throw ex
                 End Try
@@ -1431,12 +1443,12 @@ Public Class InNonPaymentPermitDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                     dsInNonPaymentPermit = Nothing
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
                     dsInNonPaymentPermit = Nothing
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlConn.Close()
                     Throw ex
                 End Try
@@ -1469,12 +1481,12 @@ Public Class InNonPaymentPermitDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                     dsInNonPaymentPermit = Nothing
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
                     dsInNonPaymentPermit = Nothing
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteConn.Close()
                     Throw ex
                 End Try
@@ -1533,12 +1545,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw ex
@@ -1578,12 +1590,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw ex
@@ -1616,12 +1628,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw ex
@@ -1703,12 +1715,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw ex
@@ -1764,12 +1776,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw ex
@@ -1819,12 +1831,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw ex
@@ -1893,12 +1905,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    MySqlTrans.Rollback()
+                    If MySqlTrans IsNot Nothing Then MySqlTrans.Rollback()
                     MySqlTrans = Nothing
                     MySqlConn.Close()
                     Throw ex
@@ -1954,12 +1966,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(SqlExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw SqlExcept
                 Catch ex As Exception
-                    SqlTrans.Rollback()
+                    If SqlTrans IsNot Nothing Then SqlTrans.Rollback()
                     SqlTrans = Nothing
                     SqlConn.Close()
                     Throw ex
@@ -2011,12 +2023,12 @@ Public Class InNonPaymentPermitDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw sqliteExcept
                 Catch ex As Exception
-                    sqliteTrans.Rollback()
+                    If sqliteTrans IsNot Nothing Then sqliteTrans.Rollback()
                     sqliteTrans = Nothing
                     sqliteConn.Close()
                     Throw ex
@@ -2104,6 +2116,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2214,6 +2228,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2284,18 +2300,19 @@ Public Class InNonPaymentPermitDC
                     With MySqlcmd
                         .Connection = MySqlConn
                         .CommandTimeout = 120
-                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
-                        .CommandText = "(a.CR_number = ?a.CR_number"
-                        .CommandText = "and a.Job_Number=?a.Job_Number "
-                        .CommandText = "and a.User_ID=?a.User_ID) "
-                        .CommandText = "where b.Permit_Approval_Date  >= ? "
-                        .CommandText = "and b.Permit_Approval_Date <=  ? "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
+                        .CommandText = .CommandText & "(a.CR_Number = b.CR_number "
+                        .CommandText = .CommandText & "and a.Job_Number = b.Job_Number "
+                        .CommandText = .CommandText & "and a.User_ID = b.User_ID) "
+                        .CommandText = .CommandText & "where (a.CR_Number = ?CR_Number and a.User_ID = ?User_ID and a.Message_Type = ?Message_Type "
+                        .CommandText = .CommandText & "and b.Permit_Approval_Date >= ?DateFrom "
+                        .CommandText = .CommandText & "and b.Permit_Approval_Date <= ?DateTo)"
 
-                        .Parameters.Add("?a.User_ID", strUserID)
-                        .Parameters.Add("?a.CR_Number", strCRNumber)
-                        .Parameters.Add("?a.Message_Type ", strMessageType)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateFrom)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
+                        .Parameters.Add("?User_ID", strUserID)
+                        .Parameters.Add("?CR_Number", strCRNumber)
+                        .Parameters.Add("?Message_Type", strMessageType)
+                        .Parameters.Add("?DateFrom", dteDateFrom)
+                        .Parameters.Add("?DateTo", dteDateTo)
 
                     End With
                     MySqlDap.Fill(dsInNonPaymentPermit)
@@ -2364,6 +2381,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(SqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim sConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2417,6 +2436,17 @@ Public Class InNonPaymentPermitDC
                 MessageBox.Show("Please check configuration.")
         End Select
         Return dsInNonPaymentPermit
+    End Function
+
+    ''' <summary>
+    ''' Builds an EXISTS condition on a child table keyed like the message row a, comparing one
+    ''' value column and one kind column with parameters named after them plus strSuffix.
+    ''' </summary>
+    Private Shared Function ExistsFilter(ByVal strTable As String, ByVal strHint As String, ByVal strColumn As String, ByVal strKindColumn As String, ByVal strSuffix As String) As String
+        Return " AND EXISTS (SELECT 1 FROM " & strTable & " x" & strHint & _
+               " WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID" & _
+               " AND x." & strColumn & " = @" & strColumn & "_" & strSuffix & _
+               " AND x." & strKindColumn & " = @" & strKindColumn & "_" & strSuffix & ")"
     End Function
 
 #End Region
