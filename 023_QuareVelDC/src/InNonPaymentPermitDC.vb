@@ -127,6 +127,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(MySqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -204,6 +206,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
             Case Else
                 ' An unknown or unset database type only shows this message; the method then
@@ -251,6 +255,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(MySqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -315,6 +321,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -533,6 +541,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -870,6 +880,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2081,6 +2093,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(MySqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2147,6 +2161,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2192,6 +2208,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(MySqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2260,6 +2278,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2325,6 +2345,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(MySqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2430,6 +2452,8 @@ Public Class InNonPaymentPermitDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqliteConn.Close()
                 End Try
 
             Case Else
