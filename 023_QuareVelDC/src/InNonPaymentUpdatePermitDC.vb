@@ -148,6 +148,8 @@ Public Class InNonPaymentUpdatePermitDC
                     ' Exceptions not handled by the type-specific block above go to the caller
                     ' without any message shown to the user.
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -241,6 +243,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -303,6 +307,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -349,6 +355,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -390,6 +398,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -530,6 +540,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -616,6 +628,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -790,6 +804,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -922,6 +938,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -1038,6 +1056,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -1117,6 +1137,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2675,6 +2697,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2720,6 +2744,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2759,6 +2785,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2816,6 +2844,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2863,6 +2893,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2903,6 +2935,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2971,6 +3005,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -3039,6 +3075,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -3094,6 +3132,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
