@@ -1278,12 +1278,12 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                     ' The rollback runs after logging, and the exception is rethrown so the caller
                     ' knows nothing was committed.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1334,12 +1334,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1409,12 +1409,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1472,12 +1472,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1529,12 +1529,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1612,12 +1612,12 @@ Public Class InNonPaymentUpdatePermitDC
                     objDataSet = Nothing
                     ' On a read failure the rollback only ends the transaction. The exception is
                     ' rethrown, so no partly filled structure reaches the caller.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1674,12 +1674,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1729,12 +1729,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1804,12 +1804,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1865,12 +1865,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1920,12 +1920,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -2009,12 +2009,12 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                     ' Rolls back, closes and rethrows, so the caller learns the save did not
                     ' complete.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2074,12 +2074,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2130,12 +2130,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2234,12 +2234,12 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                     ' The rollback reverts the transaction-bound deletes and the permit save
                     ' together, then the exception goes to the caller.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2315,12 +2315,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2387,12 +2387,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2483,12 +2483,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2562,12 +2562,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2634,12 +2634,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
