@@ -712,9 +712,9 @@ Public Class InNonPaymentUpdatePermitDC
                         ' In this overload the party type is bound as a parameter rather than
                         ' written into the SQL text. The importer name pairs with type IM.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Importer_Name AND x.Type = @Importer_Type)"
+                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
+                            .Parameters.AddWithValue("@Importer_Type", "IM")
                         End If
 
                         ' The exporter name pairs with party type EX on a party row of the message.
@@ -726,46 +726,46 @@ Public Class InNonPaymentUpdatePermitDC
 
                         ' The in-carrier agent name pairs with party type CG.
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @In_Carrier_Name AND x.Type = @In_Carrier_Type)"
+                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
+                            .Parameters.AddWithValue("@In_Carrier_Type", "CG")
                         End If
 
                         ' The out-carrier agent name pairs with party type CA.
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Out_Carrier_Name AND x.Type = @Out_Carrier_Type)"
+                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Out_Carrier_Type", "CA")
                         End If
 
                         ' The inbound flight number is compared with Transport_ID on a transport
                         ' row whose Direction is IN.
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @In_Transport_ID AND x.Direction = @In_Flight_Direction)"
+                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
+                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
                         End If
 
                         ' The outbound flight number is compared with Transport_ID on a transport
                         ' row whose Direction is OU.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @Out_Transport_ID AND x.Direction = @Out_Flight_Direction)"
+                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
                         End If
 
                         ' The inbound vessel name is matched on Vessel_Name with Direction IN.
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Vessel_Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Vessel_Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @In_Vessel_Name AND x.Direction = @In_Vessel_Direction)"
+                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
                         End If
 
                         ' The outbound vessel name is matched on Vessel_Name with Direction OU.
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @Out_Vessel_Name AND x.Direction = @Out_Vessel_Direction)"
+                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
+                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
                         End If
 
                         ' The same both-or-neither rule for dates applies here. The bounds are
@@ -861,53 +861,53 @@ Public Class InNonPaymentUpdatePermitDC
                         ' The importer filter binds type IM as a parameter, as in the SQL Server
                         ' branch.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strImporterName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "IM"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Importer_Name AND x.Type = @Importer_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Importer_Name", strImporterName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Importer_Type", "IM"))
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strExporterName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "EX"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Exporter_Name AND x.Type = @Exporter_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Exporter_Name", strExporterName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Exporter_Type", "EX"))
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strInCarrierAgent))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "CG"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @In_Carrier_Name AND x.Type = @In_Carrier_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Carrier_Name", strInCarrierAgent))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Carrier_Type", "CG"))
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strOutCarrierAgent))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "CA"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Out_Carrier_Name AND x.Type = @Out_Carrier_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Carrier_Name", strOutCarrierAgent))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Carrier_Type", "CA"))
                         End If
 
                         ' The transport filters pair an ID or vessel name with Direction IN or OU
-                        ' on the transport row e.
+                        ' on a transport row of the message.
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Transport_ID", strInFlightNumber))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "IN"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @In_Transport_ID AND x.Direction = @In_Flight_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Transport_ID", strInFlightNumber))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Flight_Direction", "IN"))
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Transport_ID", strOutFlightNumber))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "OU"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @Out_Transport_ID AND x.Direction = @Out_Flight_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Transport_ID", strOutFlightNumber))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Flight_Direction", "OU"))
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Vessel_Name", strInVesselName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "IN"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @In_Vessel_Name AND x.Direction = @In_Vessel_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Vessel_Name", strInVesselName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Vessel_Direction", "IN"))
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Vessel_Name", strOutVesselName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "OU"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @Out_Vessel_Name AND x.Direction = @Out_Vessel_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Vessel_Name", strOutVesselName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Vessel_Direction", "OU"))
                         End If
 
                         ' The date range is applied only when neither bound is MinDate, and is
