@@ -226,6 +226,8 @@ Partial Public Class InPaymentDC
                 Catch myException As Exception
                     ' Exceptions other than the provider type caught above go back to the caller.
                     Throw myException
+                Finally
+                    myDataConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpress As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(DatabaseType, "")
@@ -270,6 +272,8 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                 Catch myException As Exception
                     Throw myException
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLite As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(DatabaseType, "")
@@ -307,6 +311,8 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                 Catch myException As Exception
                     Throw myException
+                Finally
+                    myConnection.Close()
                 End Try
             Case Else
                 ' No query runs here. The caller receives the empty DataSet and sees only this
@@ -359,6 +365,8 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                 Catch myException As Exception
                     Throw myException
+                Finally
+                    myDataConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpress As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(DatabaseType, "")
@@ -401,6 +409,8 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                 Catch myException As Exception
                     Throw myException
+                Finally
+                    myConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLite As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(DatabaseType, "")
@@ -435,6 +445,8 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                 Catch myException As Exception
                     Throw myException
+                Finally
+                    myConnection.Close()
                 End Try
             Case Else
                 System.Windows.Forms.MessageBox.Show("Please check configuration.")
