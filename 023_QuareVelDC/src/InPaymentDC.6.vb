@@ -71,6 +71,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -116,6 +118,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -149,6 +153,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -198,6 +204,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -235,6 +243,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
             Case "SQLite"
@@ -266,6 +276,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQLite.Close()
                 End Try
 
 
@@ -331,6 +343,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -375,6 +389,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
             Case "SQLite"
@@ -423,6 +439,8 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQLite.Close()
                 End Try
 
             Case Else
