@@ -158,7 +158,7 @@ Partial Public Class InPaymentDC
 
                     ' The transaction is rolled back after the error has been logged, and the
                     ' exception is then rethrown so the caller still sees the failure.
-                    MyTransaction.Rollback()
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback()
                     MyTransaction = Nothing
                     MyConnection.Close()
 
@@ -166,7 +166,7 @@ Partial Public Class InPaymentDC
                 Catch myException As Exception
                     ' Any other failure is rolled back and rethrown with no message box and no
                     ' logging.
-                    MyTransaction.Rollback()
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback()
                     MyTransaction = Nothing
                     MyConnection.Close()
 
