@@ -238,14 +238,14 @@ Partial Public Class InPaymentDC
                     ' Rollback or Close still leaves a record of the original error.
                     ErrorDatabase.LogException(myException)
 
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' The exception is rethrown after the rollback, so the caller sees the
                     ' save fail rather than a silent no-op.
                     Throw myException
                 Catch exp As System.Exception
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Errors of other types are rolled back and rethrown without a message or
@@ -512,7 +512,7 @@ Partial Public Class InPaymentDC
                     End If
                     ErrorDatabase.LogException(myException)
 
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Rethrown after the message, logging and rollback, so the caller still
@@ -760,7 +760,7 @@ Partial Public Class InPaymentDC
 
                     ErrorDatabase.LogException(myException)
 
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Rethrown after rollback so the caller sees the failure.
