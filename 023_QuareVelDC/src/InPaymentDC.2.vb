@@ -101,7 +101,7 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                     ' Undoes every delete already made in this call before the error is passed on
                     ' to the caller.
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
@@ -198,12 +198,12 @@ Partial Public Class InPaymentDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
@@ -283,12 +283,12 @@ Partial Public Class InPaymentDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex

@@ -355,14 +355,14 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                     ' Rollback follows the logging, so the logged details describe the failed
                     ' attempt before it is undone.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
                 Catch myException As Exception
                     ' Failures that are not SqlException, such as a Nothing array, are rolled back
                     ' and rethrown silently, with no dialog and no log.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
@@ -523,14 +523,14 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                     ' Rollback, close and rethrow happen in that order, the same as on the other
                     ' paths.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
                 Catch myException As Exception
                     ' Exceptions that are not SQLite exceptions are rolled back and rethrown with
                     ' no dialog or logging.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException

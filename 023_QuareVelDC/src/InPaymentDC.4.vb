@@ -519,7 +519,7 @@ Partial Public Class InPaymentDC
                     ' learns the update failed.
                     Throw myException
                 Catch exp As System.Exception
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Errors that are not SqlException skip the message box and logging. They
@@ -766,7 +766,7 @@ Partial Public Class InPaymentDC
                     ' Rethrown after rollback so the caller sees the failure.
                     Throw myException
                 Catch exp As System.Exception
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Errors that are not SQLiteException skip the message box and logging.

@@ -216,7 +216,7 @@ Partial Public Class InPaymentDC
                     ' failure.
                     Throw ex
                 Catch ex As Exception
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
@@ -779,7 +779,7 @@ Partial Public Class InPaymentDC
                     Throw ex
                 Catch ex As Exception
                     ' Non-SQLite errors roll back and are re-thrown without a message or logging.
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
