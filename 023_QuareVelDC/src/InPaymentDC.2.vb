@@ -110,6 +110,8 @@ Partial Public Class InPaymentDC
                     trn = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -292,6 +294,8 @@ Partial Public Class InPaymentDC
                     trn = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else

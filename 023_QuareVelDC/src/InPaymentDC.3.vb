@@ -171,6 +171,8 @@ Partial Public Class InPaymentDC
                     MyConnection.Close()
 
                     Throw myException
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -366,6 +368,8 @@ Partial Public Class InPaymentDC
                     MyConnection.Close()
 
                     Throw myException
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -534,6 +538,8 @@ Partial Public Class InPaymentDC
                     MyConnection.Close()
 
                     Throw myException
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else

@@ -251,6 +251,8 @@ Partial Public Class InPaymentDC
                     ' Errors of other types are rolled back and rethrown without a message or
                     ' log entry.
                     Throw exp
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -525,6 +527,8 @@ Partial Public Class InPaymentDC
                     ' Errors that are not SqlException skip the message box and logging. They
                     ' are only rolled back and rethrown.
                     Throw exp
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -772,6 +776,8 @@ Partial Public Class InPaymentDC
                     ' Errors that are not SQLiteException skip the message box and logging.
                     ' They are only rolled back and rethrown.
                     Throw exp
+                Finally
+                    oConn.Close()
                 End Try
             Case Else
                 ' For an unrecognised database type nothing is deleted or saved and no

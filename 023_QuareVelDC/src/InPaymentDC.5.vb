@@ -220,6 +220,8 @@ Partial Public Class InPaymentDC
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -519,6 +521,8 @@ Partial Public Class InPaymentDC
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -783,6 +787,8 @@ Partial Public Class InPaymentDC
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             ' An unrecognised database type writes nothing and returns normally without an
             ' exception. The caller cannot tell that no save happened.

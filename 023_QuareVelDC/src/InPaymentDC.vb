@@ -595,6 +595,8 @@ Partial Public Class InPaymentDC
                     ' one of its Delete calls, takes this path. It is rolled back and rethrown the
                     ' same way, but it is not logged here.
                     Throw myException
+                Finally
+                    myDataConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLExpress As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(DatabaseType, "")
@@ -736,6 +738,8 @@ Partial Public Class InPaymentDC
                     dbTrans = Nothing
                     dbConnection.Close()
                     Throw myException
+                Finally
+                    dbConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLite As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(DatabaseType, "")
@@ -869,6 +873,8 @@ Partial Public Class InPaymentDC
                     dbTrans = Nothing
                     dbConnection.Close()
                     Throw myException
+                Finally
+                    dbConnection.Close()
                 End Try
             Case Else
                 ' No rows are deleted and no exception is raised. The caller cannot tell this case
