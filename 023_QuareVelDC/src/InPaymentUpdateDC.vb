@@ -157,6 +157,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' SQL Server Express branch. Unlike the MySQL branch, its SqlException handler
@@ -259,6 +261,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case Else
@@ -313,6 +317,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -361,6 +367,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -397,6 +405,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: nothing is read, and an empty DataSet is returned.
@@ -2228,6 +2238,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2275,6 +2287,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2313,6 +2327,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: an empty DataSet is returned.
@@ -2369,6 +2385,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2418,6 +2436,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2459,6 +2479,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: the empty DataSet is returned.
@@ -2533,6 +2555,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2596,6 +2620,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2658,6 +2684,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: an empty DataSet is returned.
@@ -2725,6 +2753,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2781,6 +2811,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2829,6 +2861,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: an empty DataSet is returned.
