@@ -573,13 +573,13 @@ Public Class InPaymentUpdateDC
 
                     ' Rolled back after the dialog and the logging, then rethrown to the
                     ' caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -641,13 +641,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -725,13 +725,13 @@ Public Class InPaymentUpdateDC
 
                     ' Logged first, then rolled back and rethrown, so the caller knows the
                     ' record was not removed.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -800,13 +800,13 @@ Public Class InPaymentUpdateDC
 
                     ' The rollback follows the message and the logging, and the exception then
                     ' goes on to the caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -866,13 +866,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -963,13 +963,13 @@ Public Class InPaymentUpdateDC
                     ' On failure the exception is logged, rolled back and rethrown. The
                     ' structure filled so far is never returned.
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1041,13 +1041,13 @@ Public Class InPaymentUpdateDC
 
                     dsResults = Nothing
                     ' Rolled back and rethrown after the message and logging.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1106,13 +1106,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw ex
 
@@ -1197,13 +1197,13 @@ Public Class InPaymentUpdateDC
                     ' Logged, rolled back and rethrown, so no partial structure reaches the
                     ' caller.
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1273,13 +1273,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1337,13 +1337,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw ex
 
@@ -1436,13 +1436,13 @@ Public Class InPaymentUpdateDC
 
                     ' Logged first, then rolled back, then the same exception is thrown to the
                     ' caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1511,13 +1511,13 @@ Public Class InPaymentUpdateDC
 
                     ' The rollback follows the dialog and the log entries, and the exception
                     ' is then passed on.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1576,13 +1576,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -1698,13 +1698,13 @@ Public Class InPaymentUpdateDC
 
                     ' Logged, rolled back and rethrown, so the caller sees that the
                     ' replacement did not complete.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1794,13 +1794,13 @@ Public Class InPaymentUpdateDC
 
                     ' After the dialog and the logging, the work is rolled back and the
                     ' exception rethrown.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1880,13 +1880,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -1991,13 +1991,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                     ' Logged, rolled back, and rethrown to the caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -2085,13 +2085,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -2172,13 +2172,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
