@@ -165,6 +165,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -234,6 +236,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -258,7 +262,7 @@ Public Class InPaymentUpdatePermitDC
                     End With
 
                     ' Fill keeps the already-open connection open. It is closed on the next
-                    ' lines only when no exception occurs.
+                    ' lines, and by the Finally when an exception occurs.
                     sqlAdapter.Fill(mydataset)
                     sqlcomm = Nothing
 
@@ -280,6 +284,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -342,6 +348,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -398,6 +406,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -443,6 +453,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -609,6 +621,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
 
@@ -726,6 +740,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -850,74 +866,74 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
+                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
                             ' The party type code is bound as a parameter here. The shorter
-                            ' search writes its code into the text instead; both reach the
-                            ' same comparison on c.Type.
-                            .Parameters.AddWithValue("@Type", "IM")
+                            ' search writes its code into the text instead; both compare it
+                            ' with the party row's Type.
+                            .Parameters.AddWithValue("@Importer_Type", "IM")
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         ' Process entry only if strInCarrierAgent is filled.
                         If Len(Trim(strInCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
+                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
+                            .Parameters.AddWithValue("@In_Carrier_Type", "CG")
                         End If
 
                         ' Process entry only if strOutCarrierAgent is filled.
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
+                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Out_Carrier_Type", "CA")
                         End If
 
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
+                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
                             ' The Direction code IN or OU restricts which transport row the
                             ' flight number is matched against. The Transport_ID must be on a
                             ' row with that direction.
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
+                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            ' Vessel filters test e.Vessel_Name together with the Direction
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
+                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            ' Vessel filters test the Vessel_Name together with the Direction
                             ' code, so an inbound vessel name does not match an outbound
                             ' transport row.
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
+                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
+                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
@@ -967,6 +983,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
 
@@ -1150,6 +1168,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -1304,6 +1324,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -1411,6 +1433,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -1560,17 +1584,17 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
+                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
+                            .Parameters.AddWithValue("@Importer_Type", "IM")
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         ' Process entry only if strSupplierManufacturerName is filled.
@@ -1660,6 +1684,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
 
@@ -1861,6 +1887,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -2027,7 +2055,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(sqlExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -2038,7 +2066,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3889,6 +3917,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -3945,6 +3975,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -3987,6 +4019,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -4047,6 +4081,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -4102,6 +4138,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -4145,6 +4183,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -4237,6 +4277,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -4326,6 +4368,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -4395,6 +4439,8 @@ Public Class InPaymentUpdatePermitDC
 
                     Throw exc
 
+                Finally
+                    conn.Close()
                 End Try
 
             ' An unknown database type returns an empty DataSet after the message.
