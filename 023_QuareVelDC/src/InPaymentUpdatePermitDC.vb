@@ -1070,67 +1070,67 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strImporterName))
-                            .Parameters.Add(New SQLiteParameter("@Type", "IM"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
+                            .Parameters.Add(New SQLiteParameter("@Importer_Name", strImporterName))
+                            .Parameters.Add(New SQLiteParameter("@Importer_Type", "IM"))
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strExporterName))
-                            .Parameters.Add(New SQLiteParameter("@Type", "EX"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
+                            .Parameters.Add(New SQLiteParameter("@Exporter_Name", strExporterName))
+                            .Parameters.Add(New SQLiteParameter("@Exporter_Type", "EX"))
                         End If
 
                         ' Process entry only if strInCarrierAgent is filled.
                         If Len(Trim(strInCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strInCarrierAgent))
-                            .Parameters.Add(New SQLiteParameter("@Type", "CG"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
+                            .Parameters.Add(New SQLiteParameter("@In_Carrier_Name", strInCarrierAgent))
+                            .Parameters.Add(New SQLiteParameter("@In_Carrier_Type", "CG"))
                         End If
 
                         ' Process entry only if strOutCarrierAgent is filled.
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strOutCarrierAgent))
-                            .Parameters.Add(New SQLiteParameter("@Type", "CA"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
+                            .Parameters.Add(New SQLiteParameter("@Out_Carrier_Name", strOutCarrierAgent))
+                            .Parameters.Add(New SQLiteParameter("@Out_Carrier_Type", "CA"))
                         End If
 
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
                             ' The flight number must sit on a transport row whose Direction is
                             ' IN.
-                            .Parameters.Add(New SQLiteParameter("@Transport_ID", strInFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "IN"))
+                            .Parameters.Add(New SQLiteParameter("@In_Transport_ID", strInFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@In_Flight_Direction", "IN"))
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.Add(New SQLiteParameter("@Transport_ID", strOutFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "OU"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
+                            .Parameters.Add(New SQLiteParameter("@Out_Transport_ID", strOutFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@Out_Flight_Direction", "OU"))
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New SQLiteParameter("@Vessel_Name", strInVesselName))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "IN"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
+                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Name", strInVesselName))
+                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Direction", "IN"))
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New SQLiteParameter("@Vessel_Name", strOutVesselName))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "OU"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
+                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Name", strOutVesselName))
+                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Direction", "OU"))
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
@@ -1610,33 +1610,33 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
+                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
+                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
+                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
+                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
+                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
+                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
@@ -1797,17 +1797,17 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strImporterName))
-                            .Parameters.Add(New SQLiteParameter("@Type", "IM"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
+                            .Parameters.Add(New SQLiteParameter("@Importer_Name", strImporterName))
+                            .Parameters.Add(New SQLiteParameter("@Importer_Type", "IM"))
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND c.Party_Name_1 = @Party_Name_1" & " AND c.Type = @Type"
-                            .Parameters.Add(New SQLiteParameter("@Party_Name_1", strExporterName))
-                            .Parameters.Add(New SQLiteParameter("@Type", "EX"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
+                            .Parameters.Add(New SQLiteParameter("@Exporter_Name", strExporterName))
+                            .Parameters.Add(New SQLiteParameter("@Exporter_Type", "EX"))
                         End If
 
                         ' Process entry only if strSupplierManufacturerName is filled.
@@ -1822,33 +1822,33 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.Add(New SQLiteParameter("@Transport_ID", strInFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "IN"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
+                            .Parameters.Add(New SQLiteParameter("@In_Transport_ID", strInFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@In_Flight_Direction", "IN"))
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.Add(New SQLiteParameter("@Transport_ID", strOutFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "OU"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
+                            .Parameters.Add(New SQLiteParameter("@Out_Transport_ID", strOutFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@Out_Flight_Direction", "OU"))
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New SQLiteParameter("@Vessel_Name", strInVesselName))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "IN"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
+                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Name", strInVesselName))
+                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Direction", "IN"))
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New SQLiteParameter("@Vessel_Name", strOutVesselName))
-                            .Parameters.Add(New SQLiteParameter("@Direction", "OU"))
+                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
+                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Name", strOutVesselName))
+                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Direction", "OU"))
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
