@@ -1966,7 +1966,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(mySqlExc)
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -1977,7 +1977,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -2132,7 +2132,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(SQLiteExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -2143,7 +2143,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -2225,7 +2225,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(mySqlExc)
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -2236,7 +2236,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -2311,7 +2311,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(sqlExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -2322,7 +2322,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -2386,7 +2386,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(SQLiteExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -2397,7 +2397,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -2482,7 +2482,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2495,7 +2495,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2572,7 +2572,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2585,7 +2585,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2650,7 +2650,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2663,7 +2663,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2743,7 +2743,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2756,7 +2756,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2830,7 +2830,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2843,7 +2843,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2906,7 +2906,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -2919,7 +2919,7 @@ Public Class InPaymentUpdatePermitDC
                     mydataset = Nothing
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
 
                     ' Close connection.
                     conn.Close()
@@ -3013,7 +3013,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(mySqlExc)
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -3024,7 +3024,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -3101,7 +3101,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(sqlExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3112,7 +3112,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3176,7 +3176,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(SQLiteExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3187,7 +3187,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3308,7 +3308,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(mySqlExc)
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -3319,7 +3319,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -3419,7 +3419,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(sqlExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3430,7 +3430,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3514,7 +3514,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(SQLiteExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3525,7 +3525,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3638,7 +3638,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(mySqlExc)
 
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -3649,7 +3649,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    mySqlTrans.Rollback()
+                    If mySqlTrans IsNot Nothing Then mySqlTrans.Rollback()
                     mySqlTrans = Nothing
 
                     ' Close connection.
@@ -3743,7 +3743,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(sqlExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3754,7 +3754,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3836,7 +3836,7 @@ Public Class InPaymentUpdatePermitDC
                     ErrorDatabase.LogException(SQLiteExc)
 
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
@@ -3847,7 +3847,7 @@ Public Class InPaymentUpdatePermitDC
 
                 Catch exc As Exception
                     ' Rollback transaction.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
 
                     ' Close connection.
