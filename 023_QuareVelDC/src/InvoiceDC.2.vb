@@ -207,6 +207,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    mycn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -262,6 +264,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqlCn.Close()
                 End Try
 
             Case "SQLite"
@@ -304,6 +308,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    lcnnTemp.Close()
                 End Try
 
             ' An unrecognised database type only shows a prompt. LoadProxy then returns an
@@ -367,6 +373,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    mycn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -418,6 +426,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqlCn.Close()
                 End Try
 
             Case "SQLite"
@@ -463,6 +473,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    lcnnTemp.Close()
                 End Try
 
             Case Else
@@ -667,6 +679,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    mycn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -716,6 +730,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    sqlCn.Close()
                 End Try
 
             Case "SQLite"
@@ -759,6 +775,8 @@ Partial Public Class InvoiceDC
 
                 Catch Ex As Exception
                     Throw Ex
+                Finally
+                    lcnnTemp.Close()
                 End Try
 
             Case Else
