@@ -51,6 +51,7 @@ Partial Public Class InvoiceDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -77,21 +78,12 @@ Partial Public Class InvoiceDC
 
 
         Catch ex As System.Data.SqlClient.SqlException
-            mstrErrorMessage = ""
-
-            ' The SQL Server error number is looked up as message text, and a blank result falls
-            ' back to the general message. The exception is handled here and not rethrown, so the
-            ' caller's transaction stays open and the caller decides whether to commit.
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Invoice - Database SQL General Error.  Error has been logged.", "Delete Invoice")
-            Else
-                MessageBox.Show("Invoice - " & mstrErrorMessage, "Delete Invoice")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -118,13 +110,12 @@ Partial Public Class InvoiceDC
 
 
         Catch ex As System.Data.SQLite.SQLiteException
-            ' SQLite errors show the provider's own message text and are not rethrown either, so
-            ' the caller's transaction is left for the caller to finish.
-            MessageBox.Show("Invoice - " & ex.Message, "Delete Invoice")
+            ' Logged and rethrown as well: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -172,6 +163,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Close()
                 End Try
 
 
@@ -222,6 +215,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Close()
                 End Try
 
             Case "SQLite"
@@ -256,13 +251,15 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Close()
                 End Try
         End Select
 
         ' Only the first row is read, and any further rows for the same key are ignored. When no
         ' row matches, the structure is returned as created by New, with none of its fields filled
         ' in from the database.
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             With dsData.Tables(0).Rows(0)
                 ' Text columns go through Convert.ToString, which turns a database NULL into an
                 ' empty string. Decimal, Double and Int32 columns are converted without a NULL
