@@ -62,7 +62,7 @@ Partial Public Class InvoiceDC
         End Try
         ' Only the first matching row is read. When nothing matches, the structure comes back with
         ' its default field values rather than Nothing.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 strInvoice.JobNumber = CStr(.Item("Job_Number"))
                 strInvoice.CRNumber = CStr(.Item("CR_Number"))
@@ -215,6 +215,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -256,6 +258,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -286,6 +290,8 @@ Partial Public Class InvoiceDC
                     ErrorDatabase.LogException(sqlExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
         End Select
         ' After a caught database error, ds is still returned and may hold no tables, so callers
