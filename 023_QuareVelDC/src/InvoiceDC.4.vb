@@ -57,7 +57,7 @@ Partial Public Class InvoiceDC
             Throw ex
         End Try
 
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read. When no row matched, every field keeps the default of a
             ' new structInvoice.
             dr = ds.Tables(0).Rows(0)
