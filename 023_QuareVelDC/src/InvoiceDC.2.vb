@@ -521,6 +521,7 @@ Partial Public Class InvoiceDC
             End If
 
             ErrorDatabase.LogException(sqlExcept)
+            Throw
 
         Catch Ex As Exception
             Throw Ex
@@ -530,8 +531,8 @@ Partial Public Class InvoiceDC
 
     ''' <summary>
     ''' Runs inside the caller's SQL Server transaction, on that transaction's connection, and
-    ''' leaves commit and rollback to the caller. SQL Server errors are shown and logged here
-    ''' and are not rethrown, so the caller does not see them. tr must not be Nothing.
+    ''' leaves commit and rollback to the caller. SQL Server errors are shown, logged and
+    ''' rethrown, so the caller can roll back. tr must not be Nothing.
     ''' </summary>
     <System.CLSCompliant(False)> _
     Public Overloads Sub Delete(ByVal tr As SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IInvoice.Delete
@@ -573,6 +574,7 @@ Partial Public Class InvoiceDC
             End If
 
             ErrorDatabase.LogException(sqlExcept)
+            Throw
 
         Catch Ex As Exception
             Throw Ex
@@ -582,8 +584,8 @@ Partial Public Class InvoiceDC
 
     ''' <summary>
     ''' Runs inside the caller's SQLite transaction, on that transaction's connection, and
-    ''' leaves commit, rollback and closing to the caller. SQLite errors are shown and logged
-    ''' here and are not rethrown. tr must not be Nothing.
+    ''' leaves commit, rollback and closing to the caller. SQLite errors are shown, logged and
+    ''' rethrown, so the caller can roll back. tr must not be Nothing.
     ''' </summary>
     <System.CLSCompliant(False)> _
     Public Overloads Sub Delete(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IInvoice.Delete
@@ -620,6 +622,7 @@ Partial Public Class InvoiceDC
             End If
 
             ErrorDatabase.LogException(sqlExcept)
+            Throw
 
         Catch Ex As Exception
             Throw Ex
