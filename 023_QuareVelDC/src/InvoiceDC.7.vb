@@ -309,9 +309,10 @@ Partial Public Class InvoiceDC
                 CalnoRixExceptionEvent.LogNoPrompt(objException)
             End If
 
-            ' A SqlException is logged here and not rethrown. Save then returns normally and the
-            ' caller's transaction stays open for it to commit or roll back.
+            ' A MySqlException is logged here and rethrown, so the caller rolls back its
+            ' transaction instead of committing without the invoice row.
             ErrorDatabase.LogException(objException)
+            Throw
         Catch objException As Exception
 
             'Throw the exception
