@@ -230,6 +230,7 @@ Partial Public Class InvoiceDC
                 LogNoPrompt(ex)
             End If
             LogException(ex)
+            Throw
         Catch ex As Exception
             ' Any other exception goes back to the caller, which can then roll back tr.
             Throw ex
@@ -457,6 +458,7 @@ Partial Public Class InvoiceDC
                 LogNoPrompt(ex)
             End If
             LogException(ex)
+            Throw
         Catch ex As Exception
             ' Non-SQL exceptions propagate to the caller, which remains responsible for
             ' rolling back tr.
