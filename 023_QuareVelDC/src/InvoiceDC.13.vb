@@ -102,6 +102,7 @@ Partial Public Class InvoiceDC
         Me.SequenceNumber = sInvoice.SequenceNumber
         Me.InvoiceNumber = sInvoice.InvoiceNumber
         Me.InvoiceDate = sInvoice.InvoiceDate
+        Me.InvoiceDateText = sInvoice.InvoiceDateText
         Me.AdValoremRateIndicator = sInvoice.AdValoremRateIndicator
         Me.SupplierImporterRelationshipOtherThanOrdinary = sInvoice.SupplierImporterRelationshipOtherThanOrdinary
         Me.SupplierManufacturerShortCode = sInvoice.SupplierManufacturerShortCode
@@ -132,6 +133,14 @@ Partial Public Class InvoiceDC
         Me.OtherTaxableCommissionChargeCurrencyCode = sInvoice.OtherTaxableCommissionChargeCurrencyCode
         Me.OtherTaxableCommissionChargeExchangeRate = sInvoice.OtherTaxableCommissionChargeExchangeRate
         Me.OtherTaxableCommissionChargePercent = sInvoice.OtherTaxableCommissionChargePercent
+        Me.OtherTaxableDiscountChargeAmount = sInvoice.OtherTaxableDiscountChargeAmount
+        Me.OtherTaxableDiscountChargeCurrencyCode = sInvoice.OtherTaxableDiscountChargeCurrencyCode
+        Me.OtherTaxableDiscountChargeExchangeRate = sInvoice.OtherTaxableDiscountChargeExchangeRate
+        Me.OtherTaxableDiscountChargePercent = sInvoice.OtherTaxableDiscountChargePercent
+        Me.OtherTaxableOthersChargeAmount = sInvoice.OtherTaxableOthersChargeAmount
+        Me.OtherTaxableOthersChargeCurrencyCode = sInvoice.OtherTaxableOthersChargeCurrencyCode
+        Me.OtherTaxableOthersChargeExchangeRate = sInvoice.OtherTaxableOthersChargeExchangeRate
+        Me.OtherTaxableOthersChargePercent = sInvoice.OtherTaxableOthersChargePercent
         Me.FOBAmount = sInvoice.FOBAmount
         Me.CAndFAmount = sInvoice.CAndFAmount
         Me.CIFAmount = sInvoice.CIFAmount
@@ -185,6 +194,14 @@ Partial Public Class InvoiceDC
                                 "Other_Taxable_Commission_Charge_Currency_Code = @Other_Taxable_Commission_Charge_Currency_Code, " &
                                 "Other_Taxable_Commission_Charge_Exchange_Rate = @Other_Taxable_Commission_Charge_Exchange_Rate, " &
                                 "Other_Taxable_Commission_Charge_Percent = @Other_Taxable_Commission_Charge_Percent, " &
+                                "Other_Taxable_Discount_Charge_Amount = @Other_Taxable_Discount_Charge_Amount, " &
+                                "Other_Taxable_Discount_Charge_Currency_Code = @Other_Taxable_Discount_Charge_Currency_Code, " &
+                                "Other_Taxable_Discount_Charge_Exchange_Rate = @Other_Taxable_Discount_Charge_Exchange_Rate, " &
+                                "Other_Taxable_Discount_Charge_Percent = @Other_Taxable_Discount_Charge_Percent, " &
+                                "Other_Taxable_Others_Charge_Amount = @Other_Taxable_Others_Charge_Amount, " &
+                                "Other_Taxable_Others_Charge_Currency_Code = @Other_Taxable_Others_Charge_Currency_Code, " &
+                                "Other_Taxable_Others_Charge_Exchange_Rate = @Other_Taxable_Others_Charge_Exchange_Rate, " &
+                                "Other_Taxable_Others_Charge_Percent = @Other_Taxable_Others_Charge_Percent, " &
                                 "FOB_Amount = @FOB_Amount, " &
                                 "CAndF_Amount = @CAndF_Amount, " &
                                 "CIF_Amount = @CIF_Amount, " &
@@ -388,11 +405,11 @@ Partial Public Class InvoiceDC
                         ' The count is cleared before rollback so the method reports failure
                         ' whatever happens next.
                         intReturnCode = 0
-                        sqlTrans.Rollback()
+                        If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intReturnCode = 0
-                        sqlTrans.Rollback()
+                        If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         ' The connection is closed on every path, including after commit,
@@ -460,11 +477,11 @@ Partial Public Class InvoiceDC
                         End If
                         ErrorDatabase.LogException(ex)
                         intReturnCode = 0
-                        sqlTrans.Rollback()
+                        If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intReturnCode = 0
-                        sqlTrans.Rollback()
+                        If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         sqlConn.Close()
@@ -525,11 +542,11 @@ Partial Public Class InvoiceDC
                         End If
                         ErrorDatabase.LogException(ex)
                         intReturnCode = 0
-                        sqlTrans.Rollback()
+                        If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                         strErrorMessage = ex.Message
                     Catch ex As Exception
                         intReturnCode = 0
-                        sqlTrans.Rollback()
+                        If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         sqlConn.Close()
