@@ -82,9 +82,8 @@ Partial Public Class InvoiceDC
     ''' <summary>
     ''' Writes one invoice row inside the caller's SQLite transaction and never commits or rolls
     ''' it back. The row is chosen by the four ByRef key arguments, not by the key fields of
-    ''' sInvoice. An SQLiteException is shown, logged and swallowed, so the caller's transaction
-    ''' stays open and the caller cannot tell the update failed. Any other exception goes back
-    ''' to the caller.
+    ''' sInvoice. An SQLiteException is shown, logged and passed back, so the caller can roll its
+    ''' transaction back. Any other exception goes back to the caller.
     ''' </summary>
     <CLSCompliant(False)>
     Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sInvoice As structInvoice,
@@ -321,6 +320,7 @@ Partial Public Class InvoiceDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
