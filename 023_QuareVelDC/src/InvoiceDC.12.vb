@@ -471,6 +471,7 @@ Partial Public Class InvoiceDC
                 ' table unchanged without any error.
                 .ExecuteNonQuery()
             End With
+            cmd.Dispose()
             cmd = Nothing
         Catch ex As SqlException
             ' The field is shared by the whole instance. Clearing it first means a failed or
@@ -497,6 +498,8 @@ Partial Public Class InvoiceDC
             ' Non-SQL exceptions propagate to the caller, which remains responsible for
             ' rolling back tr.
             Throw ex
+        Finally
+            If cmd IsNot Nothing Then cmd.Dispose()
         End Try
 
     End Sub
