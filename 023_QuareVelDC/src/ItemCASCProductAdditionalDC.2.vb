@@ -115,6 +115,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 ErrorDatabase.LogException(SqlException)
             Catch ex As Exception
                 Throw (ex)
+            Finally
+                conn.Close()
             End Try
 
         ElseIf strDatabaseType = "SQLEXPRESS" Then
@@ -161,6 +163,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 ErrorDatabase.LogException(SqlException)
             Catch ex As Exception
                 Throw (ex)
+            Finally
+                conn.Close()
             End Try
 
         ElseIf strDatabaseType = "SQLite" Then
@@ -197,6 +201,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 ErrorDatabase.LogException(SQLiteException)
             Catch ex As Exception
                 Throw (ex)
+            Finally
+                conn.Close()
             End Try
 
         Else
@@ -248,6 +254,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 ErrorDatabase.LogException(SqlException)
             Catch ex As Exception
                 Throw (ex)
+            Finally
+                conn.Close()
             End Try
 
         ElseIf strDatabaseType = "SQLEXPRESS" Then
@@ -292,6 +300,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 ErrorDatabase.LogException(SqlException)
             Catch ex As Exception
                 Throw (ex)
+            Finally
+                conn.Close()
             End Try
 
         ElseIf strDatabaseType = "SQLite" Then
@@ -327,6 +337,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 ErrorDatabase.LogException(SQLiteException)
             Catch ex As Exception
                 Throw (ex)
+            Finally
+                conn.Close()
             End Try
 
         Else
@@ -360,11 +372,12 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             cmdMySqlCommand = Nothing
 
-        Catch SqlException As SqlException
+        Catch SqlException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SqlException)
             End If
             ErrorDatabase.LogException(SqlException)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -394,11 +407,12 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             cmdMySqlCommand = Nothing
 
-        Catch SqlException As SqlException
+        Catch SqlException As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SqlException)
             End If
             ErrorDatabase.LogException(SqlException)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -428,20 +442,12 @@ Partial Public Class ItemCASCProductAdditionalDC
             cmdSqlCommand = Nothing
 
         Catch SqlException As SqlException
-            ' Errors are shown and logged here, not rethrown, so the caller's transaction
-            ' stays open and is not rolled back by this method.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SqlException.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item CASC Product Additional - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product Additional")
-            Else
-                MessageBox.Show("Item CASC Product Additional - " & mstrErrorMessage, "Delete Item CASC Product Additional")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SqlException)
             End If
             ErrorDatabase.LogException(SqlException)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -472,20 +478,12 @@ Partial Public Class ItemCASCProductAdditionalDC
             cmdSqlCommand = Nothing
 
         Catch SqlException As SqlException
-            ' As in the three-key overload, the failure is reported and logged but not
-            ' rethrown. The open transaction is left to the caller.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SqlException.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item CASC Product Additional - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product Additional")
-            Else
-                MessageBox.Show("Item CASC Product Additional - " & mstrErrorMessage, "Delete Item CASC Product Additional")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SqlException)
             End If
             ErrorDatabase.LogException(SqlException)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -514,15 +512,12 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             cmdSQLiteCommand = Nothing
         Catch SQLiteException As SQLiteException
-
-            ' The SQLite message text is shown as is, with no lookup by error number as on SQL
-            ' Server.
-            MessageBox.Show("Item CASC Product Additional - " & SQLiteException.Message, "Delete Item CASC Product Additional")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SQLiteException)
             End If
             ErrorDatabase.LogException(SQLiteException)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -552,15 +547,12 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             cmdSQLiteCommand = Nothing
         Catch SQLiteException As SQLiteException
-
-            ' Reported and logged, not rethrown, so the caller continues with the transaction
-            ' still open.
-            MessageBox.Show("Item CASC Product Additional - " & SQLiteException.Message, "Delete Item CASC Product Additional")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(SQLiteException)
             End If
             ErrorDatabase.LogException(SQLiteException)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
