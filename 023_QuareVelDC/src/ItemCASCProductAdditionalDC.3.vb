@@ -81,6 +81,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnItem.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -138,6 +140,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     LogException(myException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnItem.Close()
                 End Try
 
             Case "SQLite"
@@ -183,6 +187,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     LogException(myException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnItem.Close()
                 End Try
 
             Case Else
