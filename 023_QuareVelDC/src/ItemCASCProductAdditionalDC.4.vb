@@ -61,7 +61,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
         ' Only the first row is read. The key covers every key column, so at most one row is
         ' expected.
-        If dstToFill.Tables(0).Rows.Count > 0 Then
+        If dstToFill.Tables.Count > 0 AndAlso dstToFill.Tables(0).Rows.Count > 0 Then
             With dstToFill.Tables(0).Rows(0)
                 ' Convert.ToString turns a DBNull column into an empty string, so null text
                 ' columns come back as "".
@@ -147,6 +147,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 					ErrorDatabase.LogException(ex)
 				Catch ex As Exception
 					Throw ex
+				Finally
+					connDb.Close()
 				End Try
 			Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -192,6 +194,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 					ErrorDatabase.LogException(ex)
 				Catch ex As Exception
 					Throw ex
+				Finally
+					connDb.Close()
 				End Try
 			Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -224,6 +228,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 					ErrorDatabase.LogException(ex)
 				Catch ex As Exception
 					Throw ex
+				Finally
+					connDb.Close()
 				End Try
 			' An unknown database type runs no query, so the returned DataSet has no tables at
 			' all, not even an empty one.
@@ -382,6 +388,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 					ErrorDatabase.LogException(ex)
 				Catch ex As Exception
 					Throw ex
+				Finally
+					connDb.Close()
 				End Try
 			Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -421,6 +429,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 					ErrorDatabase.LogException(ex)
 				Catch ex As Exception
 					Throw ex
+				Finally
+					connDb.Close()
 				End Try
 			Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -454,6 +464,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 					ErrorDatabase.LogException(ex)
 				Catch ex As Exception
 					Throw ex
+				Finally
+					connDb.Close()
 				End Try
 			Case Else
 				MessageBox.Show("Please check configuration.")
