@@ -168,7 +168,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                     End With
                     mysqlAdapter.Fill(dstTemp)
                     mscmdGet = Nothing
-                    ' Closing the connection happens only when Fill succeeds.
+                    ' The connection is closed here after Fill, and again in Finally on any error.
                     mscnGet.Close()
                 Catch SQLex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -177,6 +177,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mscnGet.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -224,6 +226,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlconn.Close()
                 End Try
 
             Case "SQLite"
@@ -260,6 +264,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLitex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlitecnGet.Close()
                 End Try
 
             ' An unknown database type runs no query, and the caller gets an empty DataSet with no
