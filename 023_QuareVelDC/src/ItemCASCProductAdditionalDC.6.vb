@@ -137,6 +137,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
                     ' Exceptions not caught above propagate to the caller.
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -222,6 +224,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnectionstring As String
@@ -294,6 +298,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case Else
                 ' Shown for any unrecognised database type. No exception is raised and no row
@@ -479,20 +485,12 @@ Partial Public Class ItemCASCProductAdditionalDC
                 cmdInsert = Nothing
 
             Catch sqlex As SqlException
-                mstrErrorMessage = ""
-                ' The SQL Server error is shown and logged but not rethrown. The caller gets a
-                ' normal return and cannot tell from it that this row is missing from the
-                ' transaction.
-                mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString())
-                If Len(mstrErrorMessage.Trim) = 0 Then
-                    MessageBox.Show("Item CASC Product Additional - Database SQL General Error.  Error has been logged.", "Save Item CASC Product Additional")
-                Else
-                    MessageBox.Show("Item CASC Product Additional - " & mstrErrorMessage, "Save Item CASC Product Additional")
-                End If
+                ' Logged and rethrown: the caller shows the error and rolls back tr.
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                 End If
                 ErrorDatabase.LogException(sqlex)
+                Throw
 
             Catch ex As Exception
                 Throw ex
@@ -580,13 +578,12 @@ Partial Public Class ItemCASCProductAdditionalDC
                 cmdInsert = Nothing
 
             Catch slex As SQLiteException
-                ' The SQLite error is shown and logged but not rethrown. The caller returns
-                ' normally and cannot tell from it that this row was not inserted.
-                MessageBox.Show("Item CASC Product Additional - " & slex.Message, "Save Item CASC Product Additional")
+                ' Logged and rethrown: the caller shows the error and rolls back tr.
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                     CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(slex)
                 End If
                 ErrorDatabase.LogException(slex)
+                Throw
 
             Catch ex As Exception
                 Throw ex
