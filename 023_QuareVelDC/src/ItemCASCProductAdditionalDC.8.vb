@@ -120,6 +120,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     TradEConnectDC.ErrorDatabase.LogException(odbcException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             ' SQL Server branch using SqlClient with @-named parameters.
             Case "SQLEXPRESS"
@@ -208,6 +210,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     ' Exceptions other than the caught type leave this method with no message
                     ' box and no logging.
                     Throw ex
+                Finally
+                    objSqlConnection.Close()
                 End Try
             ' SQLite branch. This branch also opens and closes its own connection per call.
             Case "SQLite"
@@ -277,6 +281,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConnection.Close()
                 End Try
             ' There is no exception here, so the caller cannot tell that nothing was written.
             Case Else

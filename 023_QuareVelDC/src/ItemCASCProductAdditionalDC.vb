@@ -440,6 +440,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 
                     ' Errors other than the database exception caught above go back to the caller.
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -495,6 +497,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLite"
@@ -539,6 +543,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
@@ -608,6 +614,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -663,6 +671,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLite"
@@ -709,6 +719,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
