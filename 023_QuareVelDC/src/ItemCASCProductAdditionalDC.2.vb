@@ -50,9 +50,7 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             sqlcmdSQLiteCommand = Nothing
         Catch SQLiteException As SQLiteException
-            ' The SQLite error is shown and logged here but not rethrown. The caller's
-            ' transaction stays open, and the caller alone decides whether to commit or roll
-            ' back. This Sub returns nothing, so it gives no signal that the delete failed.
+            ' The SQLite error is shown, logged and rethrown, so that the caller can roll back.
             MessageBox.Show("Item CASC Product Additional - " & SQLiteException.Message, "Delete Item CASC Product Additional")
 
             ' Only users in the built-in Administrators role also get the exception event log.
@@ -61,6 +59,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 CalnoRixExceptionEvent.LogNoPrompt(SQLiteException)
             End If
             ErrorDatabase.LogException(SQLiteException)
+            Throw
         Catch ex As Exception
             ' Exceptions of any other type are passed on to the caller.
             Throw (ex)

@@ -397,6 +397,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             ErrorDatabase.LogException(sqlex)
+            Throw
 
         Catch ex As Exception
             Throw ex

@@ -377,6 +377,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 CalnoRixExceptionEvent.LogNoPrompt(sqlException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -462,9 +463,7 @@ Partial Public Class ItemCASCProductAdditionalDC
             ' remaining work in the transaction.
             cmd = Nothing
         Catch sqlException As System.Data.SqlClient.SqlException
-            ' A SqlException is reported and logged here and then swallowed. The caller gets a
-            ' normal return and must decide on commit or rollback without a signal from this
-            ' call.
+            ' A SqlException is reported, logged and rethrown, so that the caller can roll back.
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlException.Number.ToString)
             If (Len(mstrErrorMessage.Trim)) = 0 Then
@@ -476,6 +475,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 CalnoRixExceptionEvent.LogNoPrompt(sqlException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -559,13 +559,13 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             cmd = Nothing
         Catch sqliteException As SQLiteException
-            ' A SQLite error is shown and logged but not rethrown. The transaction stays open,
-            ' and the caller chooses whether to commit or roll back.
+            ' A SQLite error is shown, logged and rethrown, so that the caller can roll back.
             MessageBox.Show("Item CASC Product Additional - " & sqliteException.Message, "Update Item CASC Product Additional")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqliteException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqliteException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

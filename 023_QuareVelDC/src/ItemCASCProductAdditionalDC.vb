@@ -773,6 +773,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
             'Log SQL exception
             LogException(objSQLExcept)
+            Throw
 
         Catch ex As Exception
 
@@ -817,8 +818,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
             'Log SQL exception, create a custom log entry
             mstrErrorMessage = ""
-            ' SQL Server errors end here after being shown and logged. Other exceptions go back to
-            ' the caller.
+            ' SQL Server errors are shown, logged and rethrown, so that the caller can roll back.
             mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objSQLExcept.Number.ToString)
             If (Len(mstrErrorMessage.Trim) = 0) Then
                 MessageBox.Show("Item CASC Product Additional - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product Additional")
@@ -832,6 +832,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
             'Log SQL exception
             LogException(objSQLExcept)
+            Throw
 
         Catch ex As Exception
 
