@@ -148,6 +148,8 @@ Public Class InNonPaymentUpdatePermitDC
                     ' Exceptions not handled by the type-specific block above go to the caller
                     ' without any message shown to the user.
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -200,6 +202,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -239,6 +243,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -301,6 +307,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -347,6 +355,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -388,6 +398,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -528,6 +540,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -614,6 +628,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -696,60 +712,60 @@ Public Class InNonPaymentUpdatePermitDC
                         ' In this overload the party type is bound as a parameter rather than
                         ' written into the SQL text. The importer name pairs with type IM.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Importer_Name AND x.Type = @Importer_Type)"
+                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
+                            .Parameters.AddWithValue("@Importer_Type", "IM")
                         End If
 
-                        ' The exporter name pairs with party type EX on the party row c.
+                        ' The exporter name pairs with party type EX on a party row of the message.
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Exporter_Name AND x.Type = @Exporter_Type)"
+                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
+                            .Parameters.AddWithValue("@Exporter_Type", "EX")
                         End If
 
                         ' The in-carrier agent name pairs with party type CG.
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @In_Carrier_Name AND x.Type = @In_Carrier_Type)"
+                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
+                            .Parameters.AddWithValue("@In_Carrier_Type", "CG")
                         End If
 
                         ' The out-carrier agent name pairs with party type CA.
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Out_Carrier_Name AND x.Type = @Out_Carrier_Type)"
+                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Out_Carrier_Type", "CA")
                         End If
 
                         ' The inbound flight number is compared with Transport_ID on a transport
                         ' row whose Direction is IN.
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @In_Transport_ID AND x.Direction = @In_Flight_Direction)"
+                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
+                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
                         End If
 
                         ' The outbound flight number is compared with Transport_ID on a transport
                         ' row whose Direction is OU.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @Out_Transport_ID AND x.Direction = @Out_Flight_Direction)"
+                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
                         End If
 
                         ' The inbound vessel name is matched on Vessel_Name with Direction IN.
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@Direction", "IN")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @In_Vessel_Name AND x.Direction = @In_Vessel_Direction)"
+                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
                         End If
 
                         ' The outbound vessel name is matched on Vessel_Name with Direction OU.
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.AddWithValue("@Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Direction", "OU")
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @Out_Vessel_Name AND x.Direction = @Out_Vessel_Direction)"
+                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
+                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
                         End If
 
                         ' The same both-or-neither rule for dates applies here. The bounds are
@@ -788,6 +804,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -843,53 +861,53 @@ Public Class InNonPaymentUpdatePermitDC
                         ' The importer filter binds type IM as a parameter, as in the SQL Server
                         ' branch.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strImporterName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "IM"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Importer_Name AND x.Type = @Importer_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Importer_Name", strImporterName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Importer_Type", "IM"))
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strExporterName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "EX"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Exporter_Name AND x.Type = @Exporter_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Exporter_Name", strExporterName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Exporter_Type", "EX"))
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strInCarrierAgent))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "CG"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @In_Carrier_Name AND x.Type = @In_Carrier_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Carrier_Name", strInCarrierAgent))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Carrier_Type", "CG"))
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1", strOutCarrierAgent))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type", "CA"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Out_Carrier_Name AND x.Type = @Out_Carrier_Type)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Carrier_Name", strOutCarrierAgent))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Carrier_Type", "CA"))
                         End If
 
                         ' The transport filters pair an ID or vessel name with Direction IN or OU
-                        ' on the transport row e.
+                        ' on a transport row of the message.
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Transport_ID", strInFlightNumber))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "IN"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @In_Transport_ID AND x.Direction = @In_Flight_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Transport_ID", strInFlightNumber))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Flight_Direction", "IN"))
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND e.Transport_ID = @Transport_ID AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Transport_ID", strOutFlightNumber))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "OU"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @Out_Transport_ID AND x.Direction = @Out_Flight_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Transport_ID", strOutFlightNumber))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Flight_Direction", "OU"))
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Vessel_Name", strInVesselName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "IN"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @In_Vessel_Name AND x.Direction = @In_Vessel_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Vessel_Name", strInVesselName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Vessel_Direction", "IN"))
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND e.Vessel_Name = @Vessel_Name AND e.Direction = @Direction"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Vessel_Name", strOutVesselName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction", "OU"))
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @Out_Vessel_Name AND x.Direction = @Out_Vessel_Direction)"
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Vessel_Name", strOutVesselName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Vessel_Direction", "OU"))
                         End If
 
                         ' The date range is applied only when neither bound is MinDate, and is
@@ -920,6 +938,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -1036,6 +1056,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -1115,6 +1137,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -1186,14 +1210,14 @@ Public Class InNonPaymentUpdatePermitDC
                     ' The rollback runs before the connection closes, so the writes made under the
                     ' transaction are undone. The original exception is then thrown again to the
                     ' caller.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     ' Any other failure also rolls back and closes before rethrowing, so the
                     ' caller always sees the exception.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1254,12 +1278,12 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                     ' The rollback runs after logging, and the exception is rethrown so the caller
                     ' knows nothing was committed.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1310,12 +1334,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1385,12 +1409,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1448,12 +1472,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1505,12 +1529,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -1588,12 +1612,12 @@ Public Class InNonPaymentUpdatePermitDC
                     objDataSet = Nothing
                     ' On a read failure the rollback only ends the transaction. The exception is
                     ' rethrown, so no partly filled structure reaches the caller.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1650,12 +1674,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1705,12 +1729,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1780,12 +1804,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1841,12 +1865,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1896,12 +1920,12 @@ Public Class InNonPaymentUpdatePermitDC
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
                     objDataSet = Nothing
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
                 End Try
@@ -1985,12 +2009,12 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                     ' Rolls back, closes and rethrows, so the caller learns the save did not
                     ' complete.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2050,12 +2074,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2106,12 +2130,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2210,12 +2234,12 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                     ' The rollback reverts the transaction-bound deletes and the permit save
                     ' together, then the exception goes to the caller.
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2291,12 +2315,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2363,12 +2387,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2459,12 +2483,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2538,12 +2562,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2610,12 +2634,12 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw objSQLExcept 'Throw exception to outer layer
                 Catch ex As Exception
-                    objTrans.Rollback()
+                    If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
                     Throw ex 'Throw exception to outer layer
@@ -2673,6 +2697,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2718,6 +2744,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2757,6 +2785,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2814,6 +2844,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2861,6 +2893,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2901,6 +2935,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -2943,17 +2979,18 @@ Public Class InNonPaymentUpdatePermitDC
                     With objCmd
                         .Connection = objConn
                         .CommandTimeout = 120
-                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
-                        .CommandText = "(a.CR_number = ?a.CR_number"
-                        .CommandText = "and a.Job_Number=?a.Job_Number "
-                        .CommandText = "and a.User_ID=?a.User_ID) "
-                        .CommandText = "where b.Permit_Approval_Date  >= ?Permit_Approval_Date "
-                        .CommandText = "and b.Permit_Approval_Date <=  ?Permit_Approval_Date "
-                        .Parameters.Add("?a.User_ID", strUserID)
-                        .Parameters.Add("?a.CR_Number", strCRNumber)
-                        .Parameters.Add("?a.Message_Type ", strMessageType)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateFrom)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
+                        .CommandText &= "(a.CR_Number = b.CR_number "
+                        .CommandText &= "and a.Job_Number = b.Job_Number "
+                        .CommandText &= "and a.User_ID = b.User_ID) "
+                        .CommandText &= "where (a.CR_Number = ?CR_Number and a.User_ID = ?User_ID and a.Message_Type = ?Message_Type "
+                        .CommandText &= "and b.Permit_Approval_Date >= ?DateFrom "
+                        .CommandText &= "and b.Permit_Approval_Date <= ?DateTo)"
+                        .Parameters.Add("?User_ID", strUserID)
+                        .Parameters.Add("?CR_Number", strCRNumber)
+                        .Parameters.Add("?Message_Type", strMessageType)
+                        .Parameters.Add("?DateFrom", dteDateFrom)
+                        .Parameters.Add("?DateTo", dteDateTo)
                     End With
 
                     objAdapter.Fill(objDataSet)
@@ -2969,6 +3006,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -3037,6 +3076,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 
@@ -3092,6 +3133,8 @@ Public Class InNonPaymentUpdatePermitDC
                     Call ErrorDatabase.LogException(objSQLExcept)
                 Catch ex As Exception
                     Throw ex 'Throw exception to outer layer
+                Finally
+                    objConn.Close()
                 End Try
                 '----------------------------------------------------------------------------------------------------------------------
 

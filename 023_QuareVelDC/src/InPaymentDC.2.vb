@@ -101,15 +101,17 @@ Partial Public Class InPaymentDC
                     ErrorDatabase.LogException(ex)
                     ' Undoes every delete already made in this call before the error is passed on
                     ' to the caller.
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -198,15 +200,17 @@ Partial Public Class InPaymentDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strData, "")
@@ -281,15 +285,17 @@ Partial Public Class InPaymentDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
                 Catch ex As Exception
-                    trn.Rollback()
+                    If trn IsNot Nothing Then trn.Rollback()
                     trn = Nothing
                     conn.Close()
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else

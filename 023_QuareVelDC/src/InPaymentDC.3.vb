@@ -158,7 +158,7 @@ Partial Public Class InPaymentDC
 
                     ' The transaction is rolled back after the error has been logged, and the
                     ' exception is then rethrown so the caller still sees the failure.
-                    MyTransaction.Rollback()
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback()
                     MyTransaction = Nothing
                     MyConnection.Close()
 
@@ -166,11 +166,13 @@ Partial Public Class InPaymentDC
                 Catch myException As Exception
                     ' Any other failure is rolled back and rethrown with no message box and no
                     ' logging.
-                    MyTransaction.Rollback()
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback()
                     MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -355,17 +357,19 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                     ' Rollback follows the logging, so the logged details describe the failed
                     ' attempt before it is undone.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
                 Catch myException As Exception
                     ' Failures that are not SqlException, such as a Nothing array, are rolled back
                     ' and rethrown silently, with no dialog and no log.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -523,17 +527,19 @@ Partial Public Class InPaymentDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                     ' Rollback, close and rethrow happen in that order, the same as on the other
                     ' paths.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
                 Catch myException As Exception
                     ' Exceptions that are not SQLite exceptions are rolled back and rethrown with
                     ' no dialog or logging.
-                    MyTransaction.Rollback() : MyTransaction = Nothing
+                    If MyTransaction IsNot Nothing Then MyTransaction.Rollback() : MyTransaction = Nothing
                     MyConnection.Close()
 
                     Throw myException
+                Finally
+                    MyConnection.Close()
                 End Try
 
             Case Else

@@ -238,19 +238,21 @@ Partial Public Class InPaymentDC
                     ' Rollback or Close still leaves a record of the original error.
                     ErrorDatabase.LogException(myException)
 
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' The exception is rethrown after the rollback, so the caller sees the
                     ' save fail rather than a silent no-op.
                     Throw myException
                 Catch exp As System.Exception
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Errors of other types are rolled back and rethrown without a message or
                     ' log entry.
                     Throw exp
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -512,19 +514,21 @@ Partial Public Class InPaymentDC
                     End If
                     ErrorDatabase.LogException(myException)
 
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Rethrown after the message, logging and rollback, so the caller still
                     ' learns the update failed.
                     Throw myException
                 Catch exp As System.Exception
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Errors that are not SqlException skip the message box and logging. They
                     ' are only rolled back and rethrown.
                     Throw exp
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -760,18 +764,20 @@ Partial Public Class InPaymentDC
 
                     ErrorDatabase.LogException(myException)
 
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Rethrown after rollback so the caller sees the failure.
                     Throw myException
                 Catch exp As System.Exception
-                    oTran.Rollback()
+                    If oTran IsNot Nothing Then oTran.Rollback()
                     oTran = Nothing
                     oConn.Close()
                     ' Errors that are not SQLiteException skip the message box and logging.
                     ' They are only rolled back and rethrown.
                     Throw exp
+                Finally
+                    oConn.Close()
                 End Try
             Case Else
                 ' For an unrecognised database type nothing is deleted or saved and no

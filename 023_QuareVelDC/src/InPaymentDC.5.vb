@@ -208,7 +208,7 @@ Partial Public Class InPaymentDC
 
                     ' Logging is done before the rollback, so the exception details are recorded
                     ' even if closing the connection fails.
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
 
@@ -216,10 +216,12 @@ Partial Public Class InPaymentDC
                     ' failure.
                     Throw ex
                 Catch ex As Exception
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -509,16 +511,18 @@ Partial Public Class InPaymentDC
 
                     ErrorDatabase.LogException(ex)
 
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
                 Catch ex As Exception
                     ' Non-SQL errors roll back silently, with no message box and no logging.
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -773,16 +777,18 @@ Partial Public Class InPaymentDC
                     End If
                     ErrorDatabase.LogException(ex)
 
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
                 Catch ex As Exception
                     ' Non-SQLite errors roll back and are re-thrown without a message or logging.
-                    MyTrans.Rollback()
+                    If MyTrans IsNot Nothing Then MyTrans.Rollback()
                     MyTrans = Nothing
                     cn.Close()
                     Throw ex
+                Finally
+                    cn.Close()
                 End Try
             ' An unrecognised database type writes nothing and returns normally without an
             ' exception. The caller cannot tell that no save happened.

@@ -157,6 +157,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' SQL Server Express branch. Unlike the MySQL branch, its SqlException handler
@@ -218,6 +220,8 @@ Public Class InPaymentUpdateDC
                     ' Any other exception type goes back to the caller without being shown or
                     ' logged here.
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -257,6 +261,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case Else
@@ -311,6 +317,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -359,6 +367,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -395,6 +405,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: nothing is read, and an empty DataSet is returned.
@@ -481,7 +493,7 @@ Public Class InPaymentUpdateDC
                     ' Rollback comes after logging, so the failure is recorded first. The same
                     ' exception is then thrown on, and the caller sees that the delete did not
                     ' complete.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
@@ -489,7 +501,7 @@ Public Class InPaymentUpdateDC
                 Catch ex As Exception
                     ' Any other exception takes the same cleanup path: roll back, close, and
                     ' rethrow to the caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -561,13 +573,13 @@ Public Class InPaymentUpdateDC
 
                     ' Rolled back after the dialog and the logging, then rethrown to the
                     ' caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -629,13 +641,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -713,13 +725,13 @@ Public Class InPaymentUpdateDC
 
                     ' Logged first, then rolled back and rethrown, so the caller knows the
                     ' record was not removed.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -788,13 +800,13 @@ Public Class InPaymentUpdateDC
 
                     ' The rollback follows the message and the logging, and the exception then
                     ' goes on to the caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -854,13 +866,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -951,13 +963,13 @@ Public Class InPaymentUpdateDC
                     ' On failure the exception is logged, rolled back and rethrown. The
                     ' structure filled so far is never returned.
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1029,13 +1041,13 @@ Public Class InPaymentUpdateDC
 
                     dsResults = Nothing
                     ' Rolled back and rethrown after the message and logging.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1094,13 +1106,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw ex
 
@@ -1185,13 +1197,13 @@ Public Class InPaymentUpdateDC
                     ' Logged, rolled back and rethrown, so no partial structure reaches the
                     ' caller.
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1261,13 +1273,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
                     dsResults = Nothing
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myConnection.Close()
                     Throw ex
 
@@ -1325,13 +1337,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
                     strResults = Nothing
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strConnection.Close()
                     Throw ex
 
@@ -1424,13 +1436,13 @@ Public Class InPaymentUpdateDC
 
                     ' Logged first, then rolled back, then the same exception is thrown to the
                     ' caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1499,13 +1511,13 @@ Public Class InPaymentUpdateDC
 
                     ' The rollback follows the dialog and the log entries, and the exception
                     ' is then passed on.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1564,13 +1576,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -1686,13 +1698,13 @@ Public Class InPaymentUpdateDC
 
                     ' Logged, rolled back and rethrown, so the caller sees that the
                     ' replacement did not complete.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1782,13 +1794,13 @@ Public Class InPaymentUpdateDC
 
                     ' After the dialog and the logging, the work is rolled back and the
                     ' exception rethrown.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -1868,13 +1880,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -1979,13 +1991,13 @@ Public Class InPaymentUpdateDC
                     TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
                     ' Logged, rolled back, and rethrown to the caller.
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -2073,13 +2085,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQL)
 
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw exSQL
 
                 Catch ex As Exception
-                    myTransaction.Rollback()
+                    If myTransaction IsNot Nothing Then myTransaction.Rollback()
                     myTransaction = Nothing
                     myConnection.Close()
                     Throw ex
@@ -2160,13 +2172,13 @@ Public Class InPaymentUpdateDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(exSQLite)
 
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw exSQLite
 
                 Catch ex As Exception
-                    strTransaction.Rollback()
+                    If strTransaction IsNot Nothing Then strTransaction.Rollback()
                     strTransaction = Nothing
                     strConnection.Close()
                     Throw ex
@@ -2226,6 +2238,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2273,6 +2287,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2311,6 +2327,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: an empty DataSet is returned.
@@ -2367,6 +2385,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2416,6 +2436,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2457,6 +2479,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: the empty DataSet is returned.
@@ -2531,6 +2555,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2594,6 +2620,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2656,6 +2684,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: an empty DataSet is returned.
@@ -2723,6 +2753,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2779,6 +2811,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnSQL.Close()
                 End Try
 
 
@@ -2827,6 +2861,8 @@ Public Class InPaymentUpdateDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConnection.Close()
                 End Try
 
             ' Unknown database type: an empty DataSet is returned.

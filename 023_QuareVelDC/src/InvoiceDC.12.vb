@@ -38,6 +38,7 @@ Partial Public Class InvoiceDC
         SequenceNumber = sInvoice.SequenceNumber
         InvoiceNumber = sInvoice.InvoiceNumber
         InvoiceDate = sInvoice.InvoiceDate
+        InvoiceDateText = sInvoice.InvoiceDateText
         AdValoremRateIndicator = sInvoice.AdValoremRateIndicator
         SupplierImporterRelationshipOtherThanOrdinary = sInvoice.SupplierImporterRelationshipOtherThanOrdinary
         SupplierManufacturerShortCode = sInvoice.SupplierManufacturerShortCode
@@ -68,6 +69,14 @@ Partial Public Class InvoiceDC
         OtherTaxableCommissionChargeCurrencyCode = sInvoice.OtherTaxableCommissionChargeCurrencyCode
         OtherTaxableCommissionChargeExchangeRate = sInvoice.OtherTaxableCommissionChargeExchangeRate
         OtherTaxableCommissionChargePercent = sInvoice.OtherTaxableCommissionChargePercent
+        OtherTaxableDiscountChargeAmount = sInvoice.OtherTaxableDiscountChargeAmount
+        OtherTaxableDiscountChargeCurrencyCode = sInvoice.OtherTaxableDiscountChargeCurrencyCode
+        OtherTaxableDiscountChargeExchangeRate = sInvoice.OtherTaxableDiscountChargeExchangeRate
+        OtherTaxableDiscountChargePercent = sInvoice.OtherTaxableDiscountChargePercent
+        OtherTaxableOthersChargeAmount = sInvoice.OtherTaxableOthersChargeAmount
+        OtherTaxableOthersChargeCurrencyCode = sInvoice.OtherTaxableOthersChargeCurrencyCode
+        OtherTaxableOthersChargeExchangeRate = sInvoice.OtherTaxableOthersChargeExchangeRate
+        OtherTaxableOthersChargePercent = sInvoice.OtherTaxableOthersChargePercent
         FOBAmount = sInvoice.FOBAmount
         CAndFAmount = sInvoice.CAndFAmount
         CIFAmount = sInvoice.CIFAmount
@@ -122,6 +131,14 @@ Partial Public Class InvoiceDC
                 "Other_Taxable_Commission_Charge_Currency_Code = ?Other_Taxable_Commission_Charge_Currency_Code, " & _
                 "Other_Taxable_Commission_Charge_Exchange_Rate = ?Other_Taxable_Commission_Charge_Exchange_Rate, " & _
                 "Other_Taxable_Commission_Charge_Percent = ?Other_Taxable_Commission_Charge_Percent, " & _
+                "Other_Taxable_Discount_Charge_Amount = ?Other_Taxable_Discount_Charge_Amount, " & _
+                "Other_Taxable_Discount_Charge_Currency_Code = ?Other_Taxable_Discount_Charge_Currency_Code, " & _
+                "Other_Taxable_Discount_Charge_Exchange_Rate = ?Other_Taxable_Discount_Charge_Exchange_Rate, " & _
+                "Other_Taxable_Discount_Charge_Percent = ?Other_Taxable_Discount_Charge_Percent, " & _
+                "Other_Taxable_Others_Charge_Amount = ?Other_Taxable_Others_Charge_Amount, " & _
+                "Other_Taxable_Others_Charge_Currency_Code = ?Other_Taxable_Others_Charge_Currency_Code, " & _
+                "Other_Taxable_Others_Charge_Exchange_Rate = ?Other_Taxable_Others_Charge_Exchange_Rate, " & _
+                "Other_Taxable_Others_Charge_Percent = ?Other_Taxable_Others_Charge_Percent, " & _
                 "FOB_Amount = ?FOB_Amount, " & _
                 "CAndF_Amount = ?CAndF_Amount, " & _
                 "CIF_Amount = ?CIF_Amount, " & _
@@ -230,6 +247,7 @@ Partial Public Class InvoiceDC
                 LogNoPrompt(ex)
             End If
             LogException(ex)
+            Throw
         Catch ex As Exception
             ' Any other exception goes back to the caller, which can then roll back tr.
             Throw ex
@@ -255,6 +273,7 @@ Partial Public Class InvoiceDC
         SequenceNumber = sInvoice.SequenceNumber
         InvoiceNumber = sInvoice.InvoiceNumber
         InvoiceDate = sInvoice.InvoiceDate
+        InvoiceDateText = sInvoice.InvoiceDateText
         AdValoremRateIndicator = sInvoice.AdValoremRateIndicator
         SupplierImporterRelationshipOtherThanOrdinary = sInvoice.SupplierImporterRelationshipOtherThanOrdinary
         SupplierManufacturerShortCode = sInvoice.SupplierManufacturerShortCode
@@ -285,6 +304,14 @@ Partial Public Class InvoiceDC
         OtherTaxableCommissionChargeCurrencyCode = sInvoice.OtherTaxableCommissionChargeCurrencyCode
         OtherTaxableCommissionChargeExchangeRate = sInvoice.OtherTaxableCommissionChargeExchangeRate
         OtherTaxableCommissionChargePercent = sInvoice.OtherTaxableCommissionChargePercent
+        OtherTaxableDiscountChargeAmount = sInvoice.OtherTaxableDiscountChargeAmount
+        OtherTaxableDiscountChargeCurrencyCode = sInvoice.OtherTaxableDiscountChargeCurrencyCode
+        OtherTaxableDiscountChargeExchangeRate = sInvoice.OtherTaxableDiscountChargeExchangeRate
+        OtherTaxableDiscountChargePercent = sInvoice.OtherTaxableDiscountChargePercent
+        OtherTaxableOthersChargeAmount = sInvoice.OtherTaxableOthersChargeAmount
+        OtherTaxableOthersChargeCurrencyCode = sInvoice.OtherTaxableOthersChargeCurrencyCode
+        OtherTaxableOthersChargeExchangeRate = sInvoice.OtherTaxableOthersChargeExchangeRate
+        OtherTaxableOthersChargePercent = sInvoice.OtherTaxableOthersChargePercent
         FOBAmount = sInvoice.FOBAmount
         CAndFAmount = sInvoice.CAndFAmount
         CIFAmount = sInvoice.CIFAmount
@@ -339,6 +366,14 @@ Partial Public Class InvoiceDC
                 "Other_Taxable_Commission_Charge_Currency_Code = @Other_Taxable_Commission_Charge_Currency_Code, " & _
                 "Other_Taxable_Commission_Charge_Exchange_Rate = @Other_Taxable_Commission_Charge_Exchange_Rate, " & _
                 "Other_Taxable_Commission_Charge_Percent = @Other_Taxable_Commission_Charge_Percent, " & _
+                "Other_Taxable_Discount_Charge_Amount = @Other_Taxable_Discount_Charge_Amount, " & _
+                "Other_Taxable_Discount_Charge_Currency_Code = @Other_Taxable_Discount_Charge_Currency_Code, " & _
+                "Other_Taxable_Discount_Charge_Exchange_Rate = @Other_Taxable_Discount_Charge_Exchange_Rate, " & _
+                "Other_Taxable_Discount_Charge_Percent = @Other_Taxable_Discount_Charge_Percent, " & _
+                "Other_Taxable_Others_Charge_Amount = @Other_Taxable_Others_Charge_Amount, " & _
+                "Other_Taxable_Others_Charge_Currency_Code = @Other_Taxable_Others_Charge_Currency_Code, " & _
+                "Other_Taxable_Others_Charge_Exchange_Rate = @Other_Taxable_Others_Charge_Exchange_Rate, " & _
+                "Other_Taxable_Others_Charge_Percent = @Other_Taxable_Others_Charge_Percent, " & _
                 "FOB_Amount = @FOB_Amount, " & _
                 "CAndF_Amount = @CAndF_Amount, " & _
                 "CIF_Amount = @CIF_Amount, " & _
@@ -436,6 +471,7 @@ Partial Public Class InvoiceDC
                 ' table unchanged without any error.
                 .ExecuteNonQuery()
             End With
+            cmd.Dispose()
             cmd = Nothing
         Catch ex As SqlException
             ' The field is shared by the whole instance. Clearing it first means a failed or
@@ -457,10 +493,13 @@ Partial Public Class InvoiceDC
                 LogNoPrompt(ex)
             End If
             LogException(ex)
+            Throw
         Catch ex As Exception
             ' Non-SQL exceptions propagate to the caller, which remains responsible for
             ' rolling back tr.
             Throw ex
+        Finally
+            If cmd IsNot Nothing Then cmd.Dispose()
         End Try
 
     End Sub

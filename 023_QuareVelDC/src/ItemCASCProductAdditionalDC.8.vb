@@ -120,6 +120,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     TradEConnectDC.ErrorDatabase.LogException(odbcException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             ' SQL Server branch using SqlClient with @-named parameters.
             Case "SQLEXPRESS"
@@ -208,6 +210,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     ' Exceptions other than the caught type leave this method with no message
                     ' box and no logging.
                     Throw ex
+                Finally
+                    objSqlConnection.Close()
                 End Try
             ' SQLite branch. This branch also opens and closes its own connection per call.
             Case "SQLite"
@@ -277,6 +281,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                     TradEConnectDC.ErrorDatabase.LogException(sqliteException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConnection.Close()
                 End Try
             ' There is no exception here, so the caller cannot tell that nothing was written.
             Case Else
@@ -371,6 +377,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 CalnoRixExceptionEvent.LogNoPrompt(sqlException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -456,9 +463,7 @@ Partial Public Class ItemCASCProductAdditionalDC
             ' remaining work in the transaction.
             cmd = Nothing
         Catch sqlException As System.Data.SqlClient.SqlException
-            ' A SqlException is reported and logged here and then swallowed. The caller gets a
-            ' normal return and must decide on commit or rollback without a signal from this
-            ' call.
+            ' A SqlException is reported, logged and rethrown, so that the caller can roll back.
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlException.Number.ToString)
             If (Len(mstrErrorMessage.Trim)) = 0 Then
@@ -470,6 +475,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 CalnoRixExceptionEvent.LogNoPrompt(sqlException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -553,13 +559,13 @@ Partial Public Class ItemCASCProductAdditionalDC
             End With
             cmd = Nothing
         Catch sqliteException As SQLiteException
-            ' A SQLite error is shown and logged but not rethrown. The transaction stays open,
-            ' and the caller chooses whether to commit or roll back.
+            ' A SQLite error is shown, logged and rethrown, so that the caller can roll back.
             MessageBox.Show("Item CASC Product Additional - " & sqliteException.Message, "Update Item CASC Product Additional")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqliteException)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqliteException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -440,6 +440,8 @@ Partial Public Class ItemCASCProductAdditionalDC
 
                     ' Errors other than the database exception caught above go back to the caller.
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -495,6 +497,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLite"
@@ -539,6 +543,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
@@ -608,6 +614,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -663,6 +671,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLite"
@@ -709,6 +719,8 @@ Partial Public Class ItemCASCProductAdditionalDC
                 Catch ex As Exception
 
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
@@ -761,6 +773,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
             'Log SQL exception
             LogException(objSQLExcept)
+            Throw
 
         Catch ex As Exception
 
@@ -805,8 +818,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
             'Log SQL exception, create a custom log entry
             mstrErrorMessage = ""
-            ' SQL Server errors end here after being shown and logged. Other exceptions go back to
-            ' the caller.
+            ' SQL Server errors are shown, logged and rethrown, so that the caller can roll back.
             mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objSQLExcept.Number.ToString)
             If (Len(mstrErrorMessage.Trim) = 0) Then
                 MessageBox.Show("Item CASC Product Additional - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product Additional")
@@ -820,6 +832,7 @@ Partial Public Class ItemCASCProductAdditionalDC
 
             'Log SQL exception
             LogException(objSQLExcept)
+            Throw
 
         Catch ex As Exception
 
