@@ -715,51 +715,51 @@ Public Class CertificateOfOriginApprovalDC
                         ' The party type is bound as a parameter here, whereas the shorter
                         ' search writes IM into the SQL as a literal.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
-                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
-                            .Parameters.AddWithValue("@Importer_Type", "IM")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
-                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
-                            .Parameters.AddWithValue("@Exporter_Type", "EX")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
-                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
-                            .Parameters.AddWithValue("@In_Carrier_Type", "CA")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CG")
+                            .Parameters.AddWithValue("@Party_Name_1_CG", strInCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CG", "CA")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
-                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Out_Carrier_Type", "CG")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CA")
+                            .Parameters.AddWithValue("@Party_Name_1_CA", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CA", "CG")
                         End If
 
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
-                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FIN")
+                            .Parameters.AddWithValue("@Transport_ID_FIN", strInFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FIN", "IN")
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
-                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FOU")
+                            .Parameters.AddWithValue("@Transport_ID_FOU", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FOU", "OU")
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
-                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.AddWithValue("@Vessel_Name_VIN", strInVesselName)
+                            .Parameters.AddWithValue("@Direction_VIN", "IN")
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
-                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.AddWithValue("@Vessel_Name_VOU", strOutVesselName)
+                            .Parameters.AddWithValue("@Direction_VOU", "OU")
                         End If
 
                         ' A date limit applies only when neither date equals
@@ -870,51 +870,51 @@ Public Class CertificateOfOriginApprovalDC
 
                         ' The party type is bound as a parameter together with the name.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
-                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
-                            .Parameters.AddWithValue("@Importer_Type", "IM")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
-                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
-                            .Parameters.AddWithValue("@Exporter_Type", "EX")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
-                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
-                            .Parameters.AddWithValue("@In_Carrier_Type", "CA")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CG")
+                            .Parameters.AddWithValue("@Party_Name_1_CG", strInCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CG", "CA")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
-                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Out_Carrier_Type", "CG")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CA")
+                            .Parameters.AddWithValue("@Party_Name_1_CA", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CA", "CG")
                         End If
 
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
-                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FIN")
+                            .Parameters.AddWithValue("@Transport_ID_FIN", strInFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FIN", "IN")
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
-                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FOU")
+                            .Parameters.AddWithValue("@Transport_ID_FOU", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FOU", "OU")
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
-                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.AddWithValue("@Vessel_Name_VIN", strInVesselName)
+                            .Parameters.AddWithValue("@Direction_VIN", "IN")
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
-                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.AddWithValue("@Vessel_Name_VOU", strOutVesselName)
+                            .Parameters.AddWithValue("@Direction_VOU", "OU")
                         End If
 
                         ' Both dates must be set for any date limit.

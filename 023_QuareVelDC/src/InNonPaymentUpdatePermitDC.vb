@@ -712,60 +712,60 @@ Public Class InNonPaymentUpdatePermitDC
                         ' In this overload the party type is bound as a parameter rather than
                         ' written into the SQL text. The importer name pairs with type IM.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Importer_Name AND x.Type = @Importer_Type)"
-                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
-                            .Parameters.AddWithValue("@Importer_Type", "IM")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         ' The exporter name pairs with party type EX on a party row of the message.
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Exporter_Name AND x.Type = @Exporter_Type)"
-                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
-                            .Parameters.AddWithValue("@Exporter_Type", "EX")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         ' The in-carrier agent name pairs with party type CG.
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @In_Carrier_Name AND x.Type = @In_Carrier_Type)"
-                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
-                            .Parameters.AddWithValue("@In_Carrier_Type", "CG")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CG")
+                            .Parameters.AddWithValue("@Party_Name_1_CG", strInCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CG", "CG")
                         End If
 
                         ' The out-carrier agent name pairs with party type CA.
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Out_Carrier_Name AND x.Type = @Out_Carrier_Type)"
-                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Out_Carrier_Type", "CA")
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CA")
+                            .Parameters.AddWithValue("@Party_Name_1_CA", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CA", "CA")
                         End If
 
                         ' The inbound flight number is compared with Transport_ID on a transport
                         ' row whose Direction is IN.
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @In_Transport_ID AND x.Direction = @In_Flight_Direction)"
-                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FIN")
+                            .Parameters.AddWithValue("@Transport_ID_FIN", strInFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FIN", "IN")
                         End If
 
                         ' The outbound flight number is compared with Transport_ID on a transport
                         ' row whose Direction is OU.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @Out_Transport_ID AND x.Direction = @Out_Flight_Direction)"
-                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FOU")
+                            .Parameters.AddWithValue("@Transport_ID_FOU", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FOU", "OU")
                         End If
 
                         ' The inbound vessel name is matched on Vessel_Name with Direction IN.
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @In_Vessel_Name AND x.Direction = @In_Vessel_Direction)"
-                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.AddWithValue("@Vessel_Name_VIN", strInVesselName)
+                            .Parameters.AddWithValue("@Direction_VIN", "IN")
                         End If
 
                         ' The outbound vessel name is matched on Vessel_Name with Direction OU.
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WITH(NOLOCK) WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @Out_Vessel_Name AND x.Direction = @Out_Vessel_Direction)"
-                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.AddWithValue("@Vessel_Name_VOU", strOutVesselName)
+                            .Parameters.AddWithValue("@Direction_VOU", "OU")
                         End If
 
                         ' The same both-or-neither rule for dates applies here. The bounds are
@@ -861,53 +861,53 @@ Public Class InNonPaymentUpdatePermitDC
                         ' The importer filter binds type IM as a parameter, as in the SQL Server
                         ' branch.
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Importer_Name AND x.Type = @Importer_Type)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Importer_Name", strImporterName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Importer_Type", "IM"))
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "IM")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1_IM", strImporterName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type_IM", "IM"))
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Exporter_Name AND x.Type = @Exporter_Type)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Exporter_Name", strExporterName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Exporter_Type", "EX"))
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "EX")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1_EX", strExporterName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type_EX", "EX"))
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @In_Carrier_Name AND x.Type = @In_Carrier_Type)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Carrier_Name", strInCarrierAgent))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Carrier_Type", "CG"))
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CG")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1_CG", strInCarrierAgent))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type_CG", "CG"))
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Party_Name_1 = @Out_Carrier_Name AND x.Type = @Out_Carrier_Type)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Carrier_Name", strOutCarrierAgent))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Carrier_Type", "CA"))
+                            .CommandText &= ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CA")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Party_Name_1_CA", strOutCarrierAgent))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Type_CA", "CA"))
                         End If
 
                         ' The transport filters pair an ID or vessel name with Direction IN or OU
                         ' on a transport row of the message.
                         If Len(Trim(strInFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @In_Transport_ID AND x.Direction = @In_Flight_Direction)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Transport_ID", strInFlightNumber))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Flight_Direction", "IN"))
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FIN")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Transport_ID_FIN", strInFlightNumber))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction_FIN", "IN"))
                         End If
 
                         If Len(Trim(strOutFlightNumber)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Transport_ID = @Out_Transport_ID AND x.Direction = @Out_Flight_Direction)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Transport_ID", strOutFlightNumber))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Flight_Direction", "OU"))
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FOU")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Transport_ID_FOU", strOutFlightNumber))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction_FOU", "OU"))
                         End If
 
                         If Len(Trim(strInVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @In_Vessel_Name AND x.Direction = @In_Vessel_Direction)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Vessel_Name", strInVesselName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@In_Vessel_Direction", "IN"))
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Vessel_Name_VIN", strInVesselName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction_VIN", "IN"))
                         End If
 
                         If Len(Trim(strOutVesselName)) > 0 Then
-                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT x WHERE x.Job_Number = a.Job_Number AND x.CR_Number = a.CR_Number AND x.User_ID = a.User_ID AND x.Vessel_Name = @Out_Vessel_Name AND x.Direction = @Out_Vessel_Direction)"
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Vessel_Name", strOutVesselName))
-                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Out_Vessel_Direction", "OU"))
+                            .CommandText &= ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Vessel_Name_VOU", strOutVesselName))
+                            .Parameters.Add(New System.Data.SQLite.SQLiteParameter("@Direction_VOU", "OU"))
                         End If
 
                         ' The date range is applied only when neither bound is MinDate, and is

@@ -866,74 +866,74 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
-                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
                             ' The party type code is bound as a parameter here. The shorter
                             ' search writes its code into the text instead; both compare it
                             ' with the party row's Type.
-                            .Parameters.AddWithValue("@Importer_Type", "IM")
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
-                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
-                            .Parameters.AddWithValue("@Exporter_Type", "EX")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         ' Process entry only if strInCarrierAgent is filled.
                         If Len(Trim(strInCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
-                            .Parameters.AddWithValue("@In_Carrier_Name", strInCarrierAgent)
-                            .Parameters.AddWithValue("@In_Carrier_Type", "CG")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CG")
+                            .Parameters.AddWithValue("@Party_Name_1_CG", strInCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CG", "CG")
                         End If
 
                         ' Process entry only if strOutCarrierAgent is filled.
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
-                            .Parameters.AddWithValue("@Out_Carrier_Name", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Out_Carrier_Type", "CA")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CA")
+                            .Parameters.AddWithValue("@Party_Name_1_CA", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CA", "CA")
                         End If
 
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
-                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FIN")
+                            .Parameters.AddWithValue("@Transport_ID_FIN", strInFlightNumber)
                             ' The Direction code IN or OU restricts which transport row the
                             ' flight number is matched against. The Transport_ID must be on a
                             ' row with that direction.
-                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
+                            .Parameters.AddWithValue("@Direction_FIN", "IN")
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
-                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FOU")
+                            .Parameters.AddWithValue("@Transport_ID_FOU", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FOU", "OU")
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
-                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.AddWithValue("@Vessel_Name_VIN", strInVesselName)
                             ' Vessel filters test the Vessel_Name together with the Direction
                             ' code, so an inbound vessel name does not match an outbound
                             ' transport row.
-                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
+                            .Parameters.AddWithValue("@Direction_VIN", "IN")
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
-                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.AddWithValue("@Vessel_Name_VOU", strOutVesselName)
+                            .Parameters.AddWithValue("@Direction_VOU", "OU")
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
@@ -1070,67 +1070,67 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
-                            .Parameters.Add(New SQLiteParameter("@Importer_Name", strImporterName))
-                            .Parameters.Add(New SQLiteParameter("@Importer_Type", "IM"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "IM")
+                            .Parameters.Add(New SQLiteParameter("@Party_Name_1_IM", strImporterName))
+                            .Parameters.Add(New SQLiteParameter("@Type_IM", "IM"))
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
-                            .Parameters.Add(New SQLiteParameter("@Exporter_Name", strExporterName))
-                            .Parameters.Add(New SQLiteParameter("@Exporter_Type", "EX"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "EX")
+                            .Parameters.Add(New SQLiteParameter("@Party_Name_1_EX", strExporterName))
+                            .Parameters.Add(New SQLiteParameter("@Type_EX", "EX"))
                         End If
 
                         ' Process entry only if strInCarrierAgent is filled.
                         If Len(Trim(strInCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @In_Carrier_Name AND p.Type = @In_Carrier_Type)"
-                            .Parameters.Add(New SQLiteParameter("@In_Carrier_Name", strInCarrierAgent))
-                            .Parameters.Add(New SQLiteParameter("@In_Carrier_Type", "CG"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CG")
+                            .Parameters.Add(New SQLiteParameter("@Party_Name_1_CG", strInCarrierAgent))
+                            .Parameters.Add(New SQLiteParameter("@Type_CG", "CG"))
                         End If
 
                         ' Process entry only if strOutCarrierAgent is filled.
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Out_Carrier_Name AND p.Type = @Out_Carrier_Type)"
-                            .Parameters.Add(New SQLiteParameter("@Out_Carrier_Name", strOutCarrierAgent))
-                            .Parameters.Add(New SQLiteParameter("@Out_Carrier_Type", "CA"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CA")
+                            .Parameters.Add(New SQLiteParameter("@Party_Name_1_CA", strOutCarrierAgent))
+                            .Parameters.Add(New SQLiteParameter("@Type_CA", "CA"))
                         End If
 
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FIN")
                             ' The flight number must sit on a transport row whose Direction is
                             ' IN.
-                            .Parameters.Add(New SQLiteParameter("@In_Transport_ID", strInFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@In_Flight_Direction", "IN"))
+                            .Parameters.Add(New SQLiteParameter("@Transport_ID_FIN", strInFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@Direction_FIN", "IN"))
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
-                            .Parameters.Add(New SQLiteParameter("@Out_Transport_ID", strOutFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@Out_Flight_Direction", "OU"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FOU")
+                            .Parameters.Add(New SQLiteParameter("@Transport_ID_FOU", strOutFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@Direction_FOU", "OU"))
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
-                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Name", strInVesselName))
-                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Direction", "IN"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.Add(New SQLiteParameter("@Vessel_Name_VIN", strInVesselName))
+                            .Parameters.Add(New SQLiteParameter("@Direction_VIN", "IN"))
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
-                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Name", strOutVesselName))
-                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Direction", "OU"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.Add(New SQLiteParameter("@Vessel_Name_VOU", strOutVesselName))
+                            .Parameters.Add(New SQLiteParameter("@Direction_VOU", "OU"))
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
@@ -1584,17 +1584,17 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
-                            .Parameters.AddWithValue("@Importer_Name", strImporterName)
-                            .Parameters.AddWithValue("@Importer_Type", "IM")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WITH(NOLOCK) WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
-                            .Parameters.AddWithValue("@Exporter_Name", strExporterName)
-                            .Parameters.AddWithValue("@Exporter_Type", "EX")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         ' Process entry only if strSupplierManufacturerName is filled.
@@ -1610,33 +1610,33 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
-                            .Parameters.AddWithValue("@In_Transport_ID", strInFlightNumber)
-                            .Parameters.AddWithValue("@In_Flight_Direction", "IN")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FIN")
+                            .Parameters.AddWithValue("@Transport_ID_FIN", strInFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FIN", "IN")
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
-                            .Parameters.AddWithValue("@Out_Transport_ID", strOutFlightNumber)
-                            .Parameters.AddWithValue("@Out_Flight_Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Transport_ID", "Direction", "FOU")
+                            .Parameters.AddWithValue("@Transport_ID_FOU", strOutFlightNumber)
+                            .Parameters.AddWithValue("@Direction_FOU", "OU")
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
-                            .Parameters.AddWithValue("@In_Vessel_Name", strInVesselName)
-                            .Parameters.AddWithValue("@In_Vessel_Direction", "IN")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.AddWithValue("@Vessel_Name_VIN", strInVesselName)
+                            .Parameters.AddWithValue("@Direction_VIN", "IN")
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WITH(NOLOCK) WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
-                            .Parameters.AddWithValue("@Out_Vessel_Name", strOutVesselName)
-                            .Parameters.AddWithValue("@Out_Vessel_Direction", "OU")
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", " WITH(NOLOCK)", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.AddWithValue("@Vessel_Name_VOU", strOutVesselName)
+                            .Parameters.AddWithValue("@Direction_VOU", "OU")
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
@@ -1797,17 +1797,17 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strImporterName is filled.
                         If Len(Trim(strImporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Importer_Name AND p.Type = @Importer_Type)"
-                            .Parameters.Add(New SQLiteParameter("@Importer_Name", strImporterName))
-                            .Parameters.Add(New SQLiteParameter("@Importer_Type", "IM"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "IM")
+                            .Parameters.Add(New SQLiteParameter("@Party_Name_1_IM", strImporterName))
+                            .Parameters.Add(New SQLiteParameter("@Type_IM", "IM"))
                         End If
 
                         ' Process entry only if strExporterName is filled.
                         If Len(Trim(strExporterName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_PARTY p WHERE p.Job_Number = a.Job_Number AND p.CR_Number = a.CR_Number AND p.User_ID = a.User_ID AND p.Party_Name_1 = @Exporter_Name AND p.Type = @Exporter_Type)"
-                            .Parameters.Add(New SQLiteParameter("@Exporter_Name", strExporterName))
-                            .Parameters.Add(New SQLiteParameter("@Exporter_Type", "EX"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "EX")
+                            .Parameters.Add(New SQLiteParameter("@Party_Name_1_EX", strExporterName))
+                            .Parameters.Add(New SQLiteParameter("@Type_EX", "EX"))
                         End If
 
                         ' Process entry only if strSupplierManufacturerName is filled.
@@ -1822,33 +1822,33 @@ Public Class InPaymentUpdatePermitDC
                         ' Process entry only if strInFlightNumber is filled.
                         If Len(Trim(strInFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @In_Transport_ID AND t.Direction = @In_Flight_Direction)"
-                            .Parameters.Add(New SQLiteParameter("@In_Transport_ID", strInFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@In_Flight_Direction", "IN"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FIN")
+                            .Parameters.Add(New SQLiteParameter("@Transport_ID_FIN", strInFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@Direction_FIN", "IN"))
                         End If
 
                         ' Process entry only if strOutFlightNumber is filled.
                         If Len(Trim(strOutFlightNumber)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Transport_ID = @Out_Transport_ID AND t.Direction = @Out_Flight_Direction)"
-                            .Parameters.Add(New SQLiteParameter("@Out_Transport_ID", strOutFlightNumber))
-                            .Parameters.Add(New SQLiteParameter("@Out_Flight_Direction", "OU"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Transport_ID", "Direction", "FOU")
+                            .Parameters.Add(New SQLiteParameter("@Transport_ID_FOU", strOutFlightNumber))
+                            .Parameters.Add(New SQLiteParameter("@Direction_FOU", "OU"))
                         End If
 
                         ' Process entry only if strInVesselName is filled.
                         If Len(Trim(strInVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @In_Vessel_Name AND t.Direction = @In_Vessel_Direction)"
-                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Name", strInVesselName))
-                            .Parameters.Add(New SQLiteParameter("@In_Vessel_Direction", "IN"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VIN")
+                            .Parameters.Add(New SQLiteParameter("@Vessel_Name_VIN", strInVesselName))
+                            .Parameters.Add(New SQLiteParameter("@Direction_VIN", "IN"))
                         End If
 
                         ' Process entry only if strOutVesselName is filled.
                         If Len(Trim(strOutVesselName)) > 0 Then
                             ' Append search to command text.
-                            .CommandText = .CommandText & " AND EXISTS (SELECT 1 FROM TTEC_TED_TRANSPORT t WHERE t.Job_Number = a.Job_Number AND t.CR_Number = a.CR_Number AND t.User_ID = a.User_ID AND t.Vessel_Name = @Out_Vessel_Name AND t.Direction = @Out_Vessel_Direction)"
-                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Name", strOutVesselName))
-                            .Parameters.Add(New SQLiteParameter("@Out_Vessel_Direction", "OU"))
+                            .CommandText = .CommandText & ExistsFilter("TTEC_TED_TRANSPORT", "", "Vessel_Name", "Direction", "VOU")
+                            .Parameters.Add(New SQLiteParameter("@Vessel_Name_VOU", strOutVesselName))
+                            .Parameters.Add(New SQLiteParameter("@Direction_VOU", "OU"))
                         End If
 
                         ' Process entry only if dtePermitApprovalDate is filled.
