@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports CalnoRix.Utilities
 
 ''' <summary>
@@ -10,25 +9,9 @@ Public Class CertificateOthersDataTests
 
     Private Const UserID As String = "TESTER"
 
-    ' One row of strTable under the keys, with the named columns set.
+    ' One row of strTable under the keys, with the named columns set (TestData fills the rest).
     Private Shared Sub Insert(ByVal strTable As String, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal ParamArray aobjNamesAndValues() As Object)
-        Using cn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cn.Open()
-            Using cmd As New SQLiteCommand(cn)
-                Dim strColumns As String = "Job_Number, CR_Number, User_ID"
-                Dim strValues As String = "@Job_Number, @CR_Number, @User_ID"
-                cmd.Parameters.AddWithValue("@Job_Number", strJobNumber)
-                cmd.Parameters.AddWithValue("@CR_Number", strCRNumber)
-                cmd.Parameters.AddWithValue("@User_ID", UserID)
-                For i As Integer = 0 To aobjNamesAndValues.Length - 2 Step 2
-                    strColumns &= ", " & CStr(aobjNamesAndValues(i))
-                    strValues &= ", @p" & i
-                    cmd.Parameters.AddWithValue("@p" & i, aobjNamesAndValues(i + 1))
-                Next
-                cmd.CommandText = "INSERT INTO " & strTable & " (" & strColumns & ") VALUES (" & strValues & ")"
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        InsertRow(strTable, New Object() {"Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID}.Concat(aobjNamesAndValues).ToArray)
     End Sub
 
     ' Runs objAction, closing each message box it shows (one would wait for a click); returns their titles.
