@@ -72,6 +72,7 @@ Partial Public Class ItemCASCProductDC
             End If
             'Log Error
             ErrorDatabase.LogException(exSQL)
+            Return struct
 
         Catch exc As Exception
             Throw exc
@@ -212,6 +213,7 @@ Partial Public Class ItemCASCProductDC
             End If
             'Log Error
             ErrorDatabase.LogException(exSQLite)
+            Return struct
 
         Catch exc As Exception
             Throw exc
@@ -365,6 +367,8 @@ Partial Public Class ItemCASCProductDC
 
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    cnMyConnection.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -409,6 +413,8 @@ Partial Public Class ItemCASCProductDC
 
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    cnSqlConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -446,6 +452,8 @@ Partial Public Class ItemCASCProductDC
 
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    cnSQLiteConnection.Close()
                 End Try
 
             ' An unrecognised type only shows this prompt. No query runs, and the empty DataSet
