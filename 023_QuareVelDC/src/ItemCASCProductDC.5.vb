@@ -185,6 +185,9 @@ Partial Public Class ItemCASCProductDC
 
                     Throw ex
 
+                Finally
+                    conn.Close()
+
                 End Try
 
             ' In this branch a SqlException is only logged, with no message box. The caller gets
@@ -227,6 +230,9 @@ Partial Public Class ItemCASCProductDC
 
                     Throw ex
 
+                Finally
+                    conn.Close()
+
                 End Try
 
             Case "SQLite"
@@ -267,6 +273,9 @@ Partial Public Class ItemCASCProductDC
 
                     Throw ex
 
+                Finally
+                    conn.Close()
+
                 End Try
 
             ' Reached for any database type other than the three exact strings above. No query is
@@ -292,7 +301,7 @@ Partial Public Class ItemCASCProductDC
         Dim cmd As New MySql.Data.MySqlClient.MySqlCommand
         Dim da As New MySql.Data.MySqlClient.MySqlDataAdapter(cmd)
         Dim ds As New DataSet
-        Dim sqlEx As SqlClient.SqlException
+        Dim sqlEx As MySql.Data.MySqlClient.MySqlException
         Dim ex As Exception
 
         Try
