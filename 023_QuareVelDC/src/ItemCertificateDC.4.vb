@@ -286,6 +286,7 @@ Partial Public Class ItemCertificateDC
             Next x
             x = Nothing
 
+            cmd.Dispose()
             cmd = Nothing
 
         Catch ex As SQLite.SQLiteException
@@ -305,6 +306,8 @@ Partial Public Class ItemCertificateDC
             tr.Rollback()
             tr = Nothing
             Throw ex
+        Finally
+            If cmd IsNot Nothing Then cmd.Dispose()
         End Try
 
     End Sub
