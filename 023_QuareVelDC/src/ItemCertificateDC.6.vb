@@ -120,9 +120,11 @@ Partial Public Class ItemCertificateDC
                 objCertificateDescription = Nothing
             Next X
 
+            cmdUpdate.Dispose()
             cmdUpdate = Nothing
 
         Catch ex As SqlException
+            cmdUpdate.Dispose()
             mstrErrorMessage = ""
             ' Looks up a readable message by the SQL Server error number. If none is found, a
             ' general message is shown instead.
@@ -150,6 +152,7 @@ Partial Public Class ItemCertificateDC
 
             Throw ex
         Catch ex As Exception
+            cmdUpdate.Dispose()
             tr.Rollback()
 
             cmdUpdate = Nothing
@@ -260,9 +263,11 @@ Partial Public Class ItemCertificateDC
                 objCertificateDescription = Nothing
             Next X
 
+            cmdUpdate.Dispose()
             cmdUpdate = Nothing
 
         Catch ex As SQLite.SQLiteException
+            cmdUpdate.Dispose()
             ' SQLite errors have no message lookup, so the exception text is shown as is.
             System.Windows.Forms.MessageBox.Show("Item - " & ex.Message, "Update Item")
 
@@ -280,6 +285,7 @@ Partial Public Class ItemCertificateDC
 
             Throw ex
         Catch ex As Exception
+            cmdUpdate.Dispose()
             tr.Rollback()
 
             cmdUpdate = Nothing
