@@ -576,6 +576,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(objException)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    MSSQLConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -701,6 +703,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(objException)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    MSSQLConnection.Close()
                 End Try
 
             Case "SQLite"
