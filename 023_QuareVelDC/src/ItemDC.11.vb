@@ -418,6 +418,7 @@ Partial Public Class ItemDC
       End If
       'Reset Sub Counter.
       i = 0
+      cmd.Dispose()
       cmd = Nothing
       'End Using transaction.
     Catch ex As System.Data.SqlClient.SqlException
@@ -453,6 +454,8 @@ Partial Public Class ItemDC
       tr.Rollback()
       tr = Nothing
       Throw ex
+    Finally
+      If cmd IsNot Nothing Then cmd.Dispose()
     End Try
 
   End Sub
