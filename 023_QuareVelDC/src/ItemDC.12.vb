@@ -375,16 +375,15 @@ Partial Public Class ItemDC
                                         Dim p As IItemDescription = New ItemDescriptionDC
                                         ' A sequence number of 0 means the row has none yet. It is
                                         ' given its 1-based position in the array, so the element
-                                        ' at index 2 becomes 3. It is also tied to this item
+                                        ' at index 2 becomes 3, or the next higher number that no
+                                        ' other row holds. It is also tied to this item
                                         ' through ItemNumber = SequenceNumber. Rows that already
                                         ' carry a sequence number keep both their own sequence and
                                         ' their own ItemNumber.
                                         If ItemDescriptions(lngCount).SequenceNumber = 0 Then
-                                            ' The position-based number is unique only among rows
-                                            ' that arrive unnumbered. If a row earlier in the
-                                            ' array already holds, say, 2, an unnumbered row at
-                                            ' index 1 also gets 2.
-                                            ItemDescriptions(lngCount).SequenceNumber = lngCount + 1
+                                            ' The position-based number is raised until no other
+                                            ' row in the array holds it.
+                                            ItemDescriptions(lngCount).SequenceNumber = FreeSequenceNumber(ItemDescriptions, lngCount + 1, Function(d) d.SequenceNumber)
                                             ItemDescriptions(lngCount).ItemNumber = SequenceNumber
                                         End If
                                         p.Save(tr, ItemDescriptions(lngCount))
@@ -409,7 +408,7 @@ Partial Public Class ItemDC
                                 If Len(ItemMarksAndNumbers(lngCount).CRNumber) <> 0 Then
                                     If Len(ItemMarksAndNumbers(lngCount).UserID) <> 0 Then
                                         If ItemMarksAndNumbers(lngCount).SequenceNumber = 0 Then
-                                            ItemMarksAndNumbers(lngCount).SequenceNumber = lngCount + 1
+                                            ItemMarksAndNumbers(lngCount).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, lngCount + 1, Function(m) m.SequenceNumber)
                                             ItemMarksAndNumbers(lngCount).ItemNumber = SequenceNumber
                                         End If
                                         p.Save(tr, ItemMarksAndNumbers(lngCount))
@@ -434,7 +433,7 @@ Partial Public Class ItemDC
                                 If Len(ItemCASCProducts(lngCount).CRNumber) <> 0 Then
                                     If Len(ItemCASCProducts(lngCount).UserID) <> 0 Then
                                         If ItemCASCProducts(lngCount).SequenceNumber = 0 Then
-                                            ItemCASCProducts(lngCount).SequenceNumber = lngCount + 1
+                                            ItemCASCProducts(lngCount).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, lngCount + 1, Function(c) c.SequenceNumber)
                                             ItemCASCProducts(lngCount).ItemNumber = SequenceNumber
                                         End If
                                         p.Save(tr, ItemCASCProducts(lngCount))
@@ -475,6 +474,7 @@ Partial Public Class ItemDC
             End With
 
             lngCount = 0
+            Command.Dispose()
             Command = Nothing
 
 
@@ -504,8 +504,23 @@ Partial Public Class ItemDC
             tr.Rollback()
             tr = Nothing
             Throw ex1
+        Finally
+            If Command IsNot Nothing Then
+                Command.Dispose()
+            End If
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Returns intNumber, or the next higher number that no row of arrRows holds as its
+    ''' sequence number, so that a row numbered here never takes another row's number.
+    ''' </summary>
+    Private Shared Function FreeSequenceNumber(Of T)(ByVal arrRows As T(), ByVal intNumber As Integer, ByVal GetSequenceNumber As Func(Of T, Integer)) As Integer
+        Do While Array.Exists(arrRows, Function(r) GetSequenceNumber(r) = intNumber)
+            intNumber += 1
+        Loop
+        Return intNumber
+    End Function
 
 End Class
