@@ -469,7 +469,7 @@ Partial Public Class ItemDC
                     ' Rollback undoes the item update together with every child delete and save
                     ' done so far. The exception is then rethrown, so the caller sees the failure.
                     ' This branch shows no dialog of its own.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLEx
@@ -477,7 +477,7 @@ Partial Public Class ItemDC
                 Catch ex As Exception
                     ' Failures that are not database exceptions, including ones raised inside the
                     ' child DCs, are rolled back and rethrown with no logging and no message.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw ex
@@ -501,6 +501,7 @@ Partial Public Class ItemDC
                     With dbCommand
                         '// set command object properties
                         .Connection = dbConnection
+                        .Transaction = dbTransaction
                         ' Seconds, and it applies to this UPDATE only, as in the MySQL branch.
                         .CommandTimeout = 120
                         '// set sql command
