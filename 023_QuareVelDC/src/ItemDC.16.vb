@@ -495,13 +495,14 @@ Partial Public Class ItemDC
             SQLCmd = Nothing
 
         Catch sqlError As SqlClient.SqlException
+            tr.Rollback()
             ' The error text is looked up by the SQL Server error number as a string. A blank or
             ' whitespace-only result falls back to the general message below.
             Me.mstrErrorMessage = ""
             Me.mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlError.Number.ToString)
             If Len(Me.mstrErrorMessage.Trim) = 0 Then
-                ' The message box is shown from this data layer while the transaction is still
-                ' open. Rollback only happens after the user dismisses it.
+                ' The message box is shown from this data layer after the transaction has been
+                ' rolled back.
                 MessageBox.Show("Item - Database SQL General Error.  Error has been logged.", "Update Item")
             Else
                 MessageBox.Show("Item - " & Me.mstrErrorMessage, "Update Item")
@@ -514,9 +515,7 @@ Partial Public Class ItemDC
 
             TradEConnectDC.ErrorDatabase.LogException(sqlError)
 
-            ' Rollback comes after both logs, so the error is recorded before the transaction
-            ' ends. The exception is then rethrown, so the caller still sees the failure.
-            tr.Rollback()
+            ' The exception is then rethrown, so the caller still sees the failure.
 
             SQLCmd = Nothing
             Throw sqlError
