@@ -395,6 +395,7 @@ Partial Public Class ItemDC
             itmCertDC = New ItemCertificateDC()
             itmCertDC.Save(tr, ItemCertificate)
             itmCertDC = Nothing
+            cmd.Dispose()
             cmd = Nothing
         Catch sEx As SQLiteException
             ' SQLite errors are shown to the user before logging and rollback, so the message
@@ -409,10 +410,12 @@ Partial Public Class ItemDC
             ' Rollback ends tr here, so callers must not commit or roll it back again after
             ' catching this exception.
             tr.Rollback()
+            cmd.Dispose()
             cmd = Nothing
             Throw sEx
         Catch ex As Exception
             tr.Rollback()
+            cmd.Dispose()
             cmd = Nothing
             Throw ex
         End Try
