@@ -525,6 +525,8 @@ Partial Public Class ItemDC
 
                     Throw ex
 
+                Finally
+                    mysqlconGet.Close()
                 End Try
                 '-----------------------------------------------------
             Case Is = "SQLEXPRESS"
@@ -584,6 +586,8 @@ Partial Public Class ItemDC
 
                     Throw ex
 
+                Finally
+                    conGet.Close()
                 End Try
                 '-----------------------------------------------------
             Case Is = "SQLite"
@@ -632,6 +636,8 @@ Partial Public Class ItemDC
 
                     Throw ex
 
+                Finally
+                    sqliteconGet.Close()
                 End Try
                 '-----------------------------------------------------
             Case Else
@@ -743,12 +749,12 @@ Partial Public Class ItemDC
                     TradEConnectDC.ErrorDatabase.LogException(myException)
                     ' Rolls back the whole delete, including any child rows already removed,
                     ' and then rethrows to the caller.
-                    dbTrans.Rollback()
+                    If dbTrans IsNot Nothing Then dbTrans.Rollback()
                     dbTrans = Nothing
                     conDelete.Close()
                     Throw myException
                 Catch myException As Exception
-                    dbTrans.Rollback()
+                    If dbTrans IsNot Nothing Then dbTrans.Rollback()
                     dbTrans = Nothing
                     conDelete.Close()
                     Throw myException
@@ -812,9 +818,9 @@ Partial Public Class ItemDC
 
                     Dim dcItemCertificate As QuareVel.Shared.Interfaces.IItemCertificate
                     dcItemCertificate = New QuareVel.DC.ItemCertificateDC
-                    ' Only the key values are passed to the certificate delete here, not
-                    ' dbTrans as with the three child deletes above.
-                    dcItemCertificate.Delete(strJobNumber, strCRNumber, strUserID, intSequenceNumber)
+                    ' The certificate delete is also handed dbTrans, as with the three child
+                    ' deletes above.
+                    dcItemCertificate.Delete(dbTrans, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     dcItemCertificate = Nothing
                     dbTrans.Commit()
                     'End of Record
@@ -835,14 +841,14 @@ Partial Public Class ItemDC
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQLEx)
                     TradEConnectDC.ErrorDatabase.LogException(objSQLEx)
-                    dbTrans.Rollback()
+                    If dbTrans IsNot Nothing Then dbTrans.Rollback()
                     dbTrans = Nothing
                     conDelete.Close()
                     ' After showing and logging, the original SqlException is rethrown, so the
                     ' caller still sees the failure.
                     Throw objSQLEx
                 Catch myException As Exception
-                    dbTrans.Rollback()
+                    If dbTrans IsNot Nothing Then dbTrans.Rollback()
                     dbTrans = Nothing
                     conDelete.Close()
                     Throw myException
@@ -924,12 +930,12 @@ Partial Public Class ItemDC
 
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(lite)
                     TradEConnectDC.ErrorDatabase.LogException(lite)
-                    dbTrans.Rollback()
+                    If dbTrans IsNot Nothing Then dbTrans.Rollback()
                     dbTrans = Nothing
                     conDelete.Close()
                     Throw lite
                 Catch myException As Exception
-                    dbTrans.Rollback()
+                    If dbTrans IsNot Nothing Then dbTrans.Rollback()
                     dbTrans = Nothing
                     conDelete.Close()
                     Throw myException
