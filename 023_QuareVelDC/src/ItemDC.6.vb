@@ -66,6 +66,7 @@ Partial Public Class ItemDC
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(objEx)
+            Throw
         Catch objBaseEx
             Throw objBaseEx
         End Try
@@ -226,12 +227,12 @@ Partial Public Class ItemDC
                         structItem.ItemMarksAndNumbers(intCount).ItemNumber = Convert.ToInt32(objDataRow.Item("Item_Number"))
                         structItem.ItemMarksAndNumbers(intCount).SequenceNumber = Convert.ToInt32(objDataRow.Item("Sequence_Number"))
                         structItem.ItemMarksAndNumbers(intCount).MarksAndNumbers = Convert.ToString(objDataRow.Item("Marks_And_Numbers"))
-                        If IsDBNull(.Item("Complete_Indicator")) Then
+                        If IsDBNull(objDataRow.Item("Complete_Indicator")) Then
                             structItem.ItemMarksAndNumbers(intCount).CompleteIndicator = False
                         Else
-                            structItem.ItemMarksAndNumbers(intCount).CompleteIndicator = Convert.ToBoolean(.Item("Complete_Indicator"))
+                            structItem.ItemMarksAndNumbers(intCount).CompleteIndicator = Convert.ToBoolean(objDataRow.Item("Complete_Indicator"))
                         End If
-                        structItem.ItemMarksAndNumbers(intCount).TaskID = Convert.ToString(.Item("Task_ID"))
+                        structItem.ItemMarksAndNumbers(intCount).TaskID = Convert.ToString(objDataRow.Item("Task_ID"))
                         If IsDBNull(objDataRow.Item("Time_Stamp")) Then
                             structItem.ItemMarksAndNumbers(intCount).TimeStamp = CalnoRix.Utilities.CalnoRixConstant.MinDate
                         Else
