@@ -48,8 +48,12 @@ Partial Public Class ItemDC
                 CalnoRixExceptionEvent.LogNoPrompt(dbEX)
             End If
             ErrorDatabase.LogException(dbEX)
+            Throw
         Catch ex As Exception
             Throw ex
+        Finally
+            daSelect.SelectCommand.Dispose()
+            daSelect.Dispose()
         End Try
 
         ' When no row matches, the structure is returned with its defaults. The ItemDescriptions,
