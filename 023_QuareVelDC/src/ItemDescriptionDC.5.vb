@@ -285,6 +285,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                     ErrorDatabase.LogException(sqle)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Dispose()
                 End Try
 
             Case "SQLEite"
@@ -517,18 +519,13 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
             End With
             Command = Nothing
         Catch sqle As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqle.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item Description - Database SQL General Error.  Error has been logged.", "Save Item Description")
-            Else
-                MessageBox.Show("Item Description - " & mstrErrorMessage, "Save Item Description")
-            End If
+            ' Every caller shows the error and rolls back, so no message box here.
             ' The extra log entry is written only for Administrators.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqle)
             End If
             ErrorDatabase.LogException(sqle)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
