@@ -188,7 +188,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ' Fill adds a table even when the query matches nothing, so zero rows is the normal "not
     ' found" case. The method then returns the default structure built above, not Nothing. If
     ' several rows match, only the first is used.
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       ' The key fields are copied back from the row rather than from the arguments.
