@@ -158,8 +158,8 @@ Partial Public Class ItemMarksAndNumbersDC
             cmd = Nothing
 
         Catch sqlExcep As SqlClient.SqlException
-            ' The exception is handled here and not rethrown. The caller gets no sign of failure,
-            ' and its transaction stays open for it to commit or roll back.
+            ' The exception is shown and logged here, then rethrown so the caller can roll back
+            ' its transaction.
             mstrErrorMessage = ""
             ''Catches sql exceptions thrown by forieng key integrity and sends the user friendly message to the message box 
             mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlExcep.Number.ToString)
@@ -175,6 +175,7 @@ Partial Public Class ItemMarksAndNumbersDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlExcep)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlExcep)
+            Throw
 
         Catch excep As Exception
             Throw excep
@@ -243,14 +244,15 @@ Partial Public Class ItemMarksAndNumbersDC
 
         Catch sqlExcep As SQLite.SQLiteException
 
-            ' This exception is handled here and not rethrown, so the caller's transaction stays
-            ' open.
+            ' This exception is shown and logged here, then rethrown so the caller can roll back
+            ' its transaction.
             MessageBox.Show("Item Marks And Numbers - " & sqlExcep.Message, "Update Item Marks And Numbers")
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlExcep)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlExcep)
+            Throw
 
         Catch excep As Exception
             Throw excep
@@ -362,12 +364,12 @@ Partial Public Class ItemMarksAndNumbersDC
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(sqlExcep)
                         intReturn = 0
-                        mytr.Rollback()
+                        If mytr IsNot Nothing Then mytr.Rollback()
                         strErrorMessage = sqlExcep.Message
 
                     Catch excep As Exception
                         intReturn = 0
-                        mytr.Rollback()
+                        If mytr IsNot Nothing Then mytr.Rollback()
                         strErrorMessage = excep.Message
 
                     Finally
@@ -464,14 +466,14 @@ Partial Public Class ItemMarksAndNumbersDC
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(sqlExcep)
                         intReturn = 0
-                        mytr.Rollback()
+                        If mytr IsNot Nothing Then mytr.Rollback()
                         ' The caller gets the raw server text even when a friendly message was
                         ' shown.
                         strErrorMessage = sqlExcep.Message
 
                     Catch excep As Exception
                         intReturn = 0
-                        mytr.Rollback()
+                        If mytr IsNot Nothing Then mytr.Rollback()
                         strErrorMessage = excep.Message
 
                     Finally
@@ -554,12 +556,12 @@ Partial Public Class ItemMarksAndNumbersDC
                         End If
                         TradEConnectDC.ErrorDatabase.LogException(sqlExcep)
                         intReturn = 0
-                        mytr.Rollback()
+                        If mytr IsNot Nothing Then mytr.Rollback()
                         strErrorMessage = sqlExcep.Message
 
                     Catch excep As Exception
                         intReturn = 0
-                        mytr.Rollback()
+                        If mytr IsNot Nothing Then mytr.Rollback()
                         strErrorMessage = excep.Message
 
                     Finally
