@@ -75,10 +75,15 @@ Partial Public Class ItemMarksAndNumbersDC
                 tr.Rollback()
                 strErrorMessage = ex.Message
 
+            Finally
+                If sysCB IsNot Nothing Then sysCB.Dispose()
+                If sysDA IsNot Nothing Then sysDA.Dispose()
             End Try
         Else
             strErrorMessage = "No changes were contained in the DataSet."
         End If
+
+        sysCmd.Dispose()
 
         ' This is False when nothing was written, including when there were no changes.
         Return intRowsAffected > 0
