@@ -286,6 +286,8 @@ Partial Public Class ItemMarksAndNumbersDC
 
             Catch ex As Exception
                 Throw ex
+            Finally
+                connObject.Close()
             End Try
 
             '-----------------------------------------------------------------------------
@@ -346,7 +348,8 @@ Partial Public Class ItemMarksAndNumbersDC
 
             Catch ex As Exception
                 Throw ex
-
+            Finally
+                connObject.Close()
             End Try
 
             '-----------------------------------------------------------------------------
@@ -456,10 +459,12 @@ Partial Public Class ItemMarksAndNumbersDC
                 ' Unlike Load, the database log is written for every user, and administrators
                 ' also get LogNoPrompt.
                 TradEConnectDC.ErrorDatabase.LogException(ex)
+                Throw
 
             Catch ex As Exception
                 Throw ex
-
+            Finally
+                connObject.Close()
             End Try
 
 
@@ -620,9 +625,10 @@ Partial Public Class ItemMarksAndNumbersDC
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
-            ' A MySQL failure is logged and not rethrown, so the caller's transaction carries
-            ' on and cannot tell from this call that the row was not deleted.
+            ' A MySQL failure is logged and rethrown, so the caller can tell that the row was
+            ' not deleted and roll back its transaction.
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -670,9 +676,10 @@ Partial Public Class ItemMarksAndNumbersDC
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
-            ' A SQL Server failure is shown, logged and swallowed here, so the caller's
-            ' transaction continues and cannot tell from this call that the delete failed.
+            ' A SQL Server failure is shown, logged and rethrown here, so the caller can tell
+            ' that the delete failed and roll back its transaction.
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -708,14 +715,15 @@ Partial Public Class ItemMarksAndNumbersDC
             End With
             cmdObject = Nothing
         Catch ex As SQLiteException
-            ' A SQLite failure is shown, logged and swallowed, so the caller's transaction
-            ' continues without knowing the delete failed.
+            ' A SQLite failure is shown, logged and rethrown, so the caller knows the delete
+            ' failed and can roll back its transaction.
             MessageBox.Show("Item Marks And Numbers - " & ex.Message, "Delete Item Marks And Numbers")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             'insert record into DB and add record nbr to message
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
