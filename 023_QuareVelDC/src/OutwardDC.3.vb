@@ -255,7 +255,7 @@ Partial Public Class OutwardDC
                     ' ApplicationProductType are non-empty after trimming. Here a value made only
                     ' of spaces counts as missing, unlike in the loops.
                     If Not IsNothing(Me.Certificate.JobNumber) And Not IsNothing(Me.Certificate.CRNumber) And Not IsNothing(Me.Certificate.UserID) Then
-                        If Len(Me.Certificate.CRNumber.Trim) <> 0 And Len(Me.Certificate.JobNumber.Trim) <> 0 And Len(Me.Certificate.UserID.Trim) <> 0 And Len(Me.Certificate.ApplicationProductType.Trim) <> 0 Then
+                        If Len(Me.Certificate.CRNumber.Trim) <> 0 And Len(Me.Certificate.JobNumber.Trim) <> 0 And Len(Me.Certificate.UserID.Trim) <> 0 And Len(Trim(Me.Certificate.ApplicationProductType)) <> 0 Then
                             Dim CertificateObj As ICertificate
                             CertificateObj = New CertificateDC
                             CertificateObj.Save(SQLEXPRESSTransaction, Me.Certificate)
@@ -566,9 +566,10 @@ Partial Public Class OutwardDC
                 End Try
 
             Case Else
-                ' An unknown database type saves nothing and returns without raising an error, so
-                ' the caller cannot tell this from a successful save.
+                ' An unknown database type saves nothing and raises an error after the message, so
+                ' the caller cannot take this for a successful save.
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
 
         End Select
 
