@@ -58,6 +58,8 @@ Partial Public Class ItemDC
                 ErrorDatabase.LogException(objException)
             Catch objException As Exception
                 Throw objException
+            Finally
+                If myConnection IsNot Nothing Then myConnection.Close()
             End Try
         ElseIf DatabaseType = "SQLEXPRESS" Then
             Dim strConnection = getConnString(DatabaseType)
@@ -102,6 +104,8 @@ Partial Public Class ItemDC
                 ErrorDatabase.LogException(objException)
             Catch objException As Exception
                 Throw objException
+            Finally
+                If myConnection IsNot Nothing Then myConnection.Close()
             End Try
         ElseIf DatabaseType = "SQLite" Then
             Dim strConnection = getConnString(DatabaseType)
@@ -134,6 +138,8 @@ Partial Public Class ItemDC
                 ErrorDatabase.LogException(objException)
             Catch objException As Exception
                 Throw objException
+            Finally
+                If myConnection IsNot Nothing Then myConnection.Close()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
