@@ -912,9 +912,9 @@ Partial Public Class ItemDC
 
                     Dim dcItemCertificate As QuareVel.Shared.Interfaces.IItemCertificate
                     dcItemCertificate = New QuareVel.DC.ItemCertificateDC
-                    ' Only the key values are passed to the certificate delete here, not
-                    ' dbTrans as with the three child deletes above.
-                    dcItemCertificate.Delete(strJobNumber, strCRNumber, strUserID, intSequenceNumber)
+                    ' The certificate delete is also handed dbTrans, as with the three child
+                    ' deletes above.
+                    dcItemCertificate.Delete(dbTrans, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     dcItemCertificate = Nothing
                     dbTrans.Commit()
                     'End of Record

@@ -87,8 +87,7 @@ Partial Public Class ItemDC
 
         'Always delete the certificate record(s)
         Dim objCert As IItemCertificate = New ItemCertificateDC
-        ' This call is given only the key, not tr, unlike the three child deletes above it.
-        objCert.Delete(strJobNumber, strCRNumber, strUserID, intSequenceNumber)
+        objCert.Delete(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
         objCert = Nothing
 
         cmd = Nothing
@@ -172,7 +171,7 @@ Partial Public Class ItemDC
 
         'Always delete the certificate record(s)
         Dim objCert As IItemCertificate = New ItemCertificateDC
-        objCert.Delete(strJobNumber, strCRNumber, strUserID, intSequenceNumber)
+        objCert.Delete(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
         objCert = Nothing
 
         cmd = Nothing
@@ -243,7 +242,7 @@ Partial Public Class ItemDC
 
         'Always delete the certificate record(s)
         Dim objCert As IItemCertificate = New ItemCertificateDC
-        objCert.Delete(strJobNumber, strCRNumber, strUserID, intSequenceNumber)
+        objCert.Delete(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
         objCert = Nothing
 
         cmd = Nothing
@@ -614,7 +613,6 @@ Partial Public Class ItemDC
 
         'delete the certificate records for the cascproduct items within this CR
         Dim objCert As IItemCertificate = New ItemCertificateDC
-        ' Unlike the single-item delete, the certificate delete here receives tr.
         objCert.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
         objCert = Nothing
 
