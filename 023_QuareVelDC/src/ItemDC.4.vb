@@ -82,6 +82,8 @@ Partial Public Class ItemDC
                     ' Errors that are not provider exceptions propagate to the caller and are not
                     ' logged here.
                     Throw ex
+                Finally
+                    cnnX.Close()
                 End Try
             Case "SQLEXPRESS"
                 'Set the connection object.
@@ -138,6 +140,8 @@ Partial Public Class ItemDC
                     TradEConnectDC.ErrorDatabase.LogException(x)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnX.Close()
                 End Try
             Case "SQLite"
                 'Set the connection object.
@@ -181,6 +185,8 @@ Partial Public Class ItemDC
                     TradEConnectDC.ErrorDatabase.LogException(x)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnnX.Close()
                 End Try
             ' No query runs in this branch, so dsItems holds no table.
             Case Else
