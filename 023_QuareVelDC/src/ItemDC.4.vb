@@ -75,8 +75,7 @@ Partial Public Class ItemDC
                         CalnoRixExceptionEvent.LogNoPrompt(x)
                     End If
 
-                    ' A provider error is logged but not rethrown, so execution continues to the
-                    ' mapping step after the Select.
+                    ' A provider error is logged but not rethrown, so the item comes back empty.
                     TradEConnectDC.ErrorDatabase.LogException(x)
                 Catch ex As Exception
                     ' Errors that are not provider exceptions propagate to the caller and are not
@@ -196,7 +195,7 @@ Partial Public Class ItemDC
         ' Only the first row returned is mapped and any further rows are ignored. When no row
         ' matches, the default structItem is returned with its child arrays and certificate left
         ' unassigned.
-        If dsItems.Tables(0).Rows.Count > 0 Then
+        If dsItems.Tables.Count > 0 AndAlso dsItems.Tables(0).Rows.Count > 0 Then
             With dsItems.Tables(0).Rows(0)
                 ' Key fields are taken from the stored row, not from the arguments, so they carry
                 ' the database's own casing and padding.

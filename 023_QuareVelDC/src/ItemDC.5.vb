@@ -61,6 +61,7 @@ Partial Public Class ItemDC
                 LogNoPrompt(sqlex)
             End If
             LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
