@@ -325,7 +325,7 @@ Partial Public Class ItemDC
                     ' log exception
                     ErrorDatabase.LogException(SqlExcp)
                     ' Rollback 
-                    oTrans.Rollback()
+                    If oTrans IsNot Nothing Then oTrans.Rollback()
                     oTrans = Nothing
                     oConn.Close()
 
@@ -333,7 +333,7 @@ Partial Public Class ItemDC
                     Throw SqlExcp
                 Catch excp As Exception
                     ' Rollback 
-                    oTrans.Rollback()
+                    If oTrans IsNot Nothing Then oTrans.Rollback()
                     oTrans = Nothing
                     oConn.Close()
 
@@ -549,7 +549,7 @@ Partial Public Class ItemDC
                     ' log exception
                     ErrorDatabase.LogException(SqlExcp)
                     ' Rollback 
-                    oTrans.Rollback()
+                    If oTrans IsNot Nothing Then oTrans.Rollback()
                     oTrans = Nothing
                     oConn.Close()
 
@@ -557,7 +557,7 @@ Partial Public Class ItemDC
                     Throw SqlExcp
                 Catch excp As Exception
                     ' Rollback 
-                    oTrans.Rollback()
+                    If oTrans IsNot Nothing Then oTrans.Rollback()
                     oTrans = Nothing
                     oConn.Close()
 
@@ -763,7 +763,7 @@ Partial Public Class ItemDC
                     ' log exception
                     ErrorDatabase.LogException(SQLiteExcp)
                     ' Rollback 
-                    oTrans.Rollback()
+                    If oTrans IsNot Nothing Then oTrans.Rollback()
                     oTrans = Nothing
                     oConn.Close()
 
@@ -771,7 +771,7 @@ Partial Public Class ItemDC
                     Throw SQLiteExcp
                 Catch excp As Exception
                     ' Rollback 
-                    oTrans.Rollback()
+                    If oTrans IsNot Nothing Then oTrans.Rollback()
                     oTrans = Nothing
                     oConn.Close()
 
