@@ -326,12 +326,12 @@ Partial Public Class ItemDC
                 itmDescription = New ItemDescriptionDC
                 ' ItemDescriptions must not be Nothing, because .Length is read before the
                 ' loop, while an empty array saves no rows. An entry numbered 0 is new: it
-                ' takes its 1-based position (the third entry, i = 2, gets 3) and is tied to
-                ' this item's sequence number. Entries that are already numbered keep their
-                ' number and item link, so a list numbered [0, 1] gives both entries the
-                ' number 1.
+                ' takes its 1-based position (the third entry, i = 2, gets 3), or the next higher
+                ' number that no other entry holds, and is tied to this item's sequence number.
+                ' Entries that are already numbered keep their number and item link, so a list
+                ' numbered [0, 1] is saved as [2, 1].
                 If Me.ItemDescriptions(i).SequenceNumber = 0 Then
-                    Me.ItemDescriptions(i).SequenceNumber = i + 1
+                    Me.ItemDescriptions(i).SequenceNumber = FreeSequenceNumber(Me.ItemDescriptions, i + 1, Function(d) d.SequenceNumber)
                     Me.ItemDescriptions(i).ItemNumber = Me.SequenceNumber
                 End If
                 itmDescription.Save(tr, Me.ItemDescriptions(i))
@@ -344,7 +344,7 @@ Partial Public Class ItemDC
                 ' Same numbering rule as for descriptions, and ItemMarksAndNumbers must
                 ' likewise be an array, possibly empty, never Nothing.
                 If Me.ItemMarksAndNumbers(i).SequenceNumber = 0 Then
-                    Me.ItemMarksAndNumbers(i).SequenceNumber = i + 1
+                    Me.ItemMarksAndNumbers(i).SequenceNumber = FreeSequenceNumber(Me.ItemMarksAndNumbers, i + 1, Function(m) m.SequenceNumber)
                     Me.ItemMarksAndNumbers(i).ItemNumber = Me.SequenceNumber
                 End If
                 itmMarksAndNumbers.Save(tr, Me.ItemMarksAndNumbers(i))
@@ -357,7 +357,7 @@ Partial Public Class ItemDC
                 ' Same numbering rule as for descriptions, and ItemCASCProducts must likewise
                 ' be an array, possibly empty, never Nothing.
                 If Me.ItemCASCProducts(i).SequenceNumber = 0 Then
-                    Me.ItemCASCProducts(i).SequenceNumber = i + 1
+                    Me.ItemCASCProducts(i).SequenceNumber = FreeSequenceNumber(Me.ItemCASCProducts, i + 1, Function(c) c.SequenceNumber)
                     Me.ItemCASCProducts(i).ItemNumber = Me.SequenceNumber
                 End If
                 itmCASCProduct.Save(tr, Me.ItemCASCProducts(i))
