@@ -351,12 +351,12 @@ Partial Public Class ItemDC
 
             ' A SequenceNumber of 0 means the description has no number yet. It gets its 1-based
             ' position and this item's SequenceNumber as ItemNumber, so the third entry becomes 3.
-            ' Entries that already have a number keep both values, so a list {0, 1} is saved as
-            ' {1, 1}.
+            ' A number another entry already holds is passed over. Entries that already have a
+            ' number keep both values, so a list {0, 1} is saved as {2, 1}.
             For intCounter = 0 To ItemDescriptions.Length - 1
                 Dim itemDesc As IItemDescription = New ItemDescriptionDC()
                 If ItemDescriptions(intCounter).SequenceNumber = 0 Then
-                    ItemDescriptions(intCounter).SequenceNumber = intCounter + 1
+                    ItemDescriptions(intCounter).SequenceNumber = FreeSequenceNumber(ItemDescriptions, intCounter + 1, Function(d) d.SequenceNumber)
                     ItemDescriptions(intCounter).ItemNumber = Me.SequenceNumber
                 End If
 
@@ -372,7 +372,7 @@ Partial Public Class ItemDC
             For intCounter = 0 To ItemMarksAndNumbers.Length - 1
                 Dim itemMarAndNum As IItemMarksAndNumbers = New ItemMarksAndNumbersDC()
                 If ItemMarksAndNumbers(intCounter).SequenceNumber = 0 Then
-                    ItemMarksAndNumbers(intCounter).SequenceNumber = intCounter + 1
+                    ItemMarksAndNumbers(intCounter).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, intCounter + 1, Function(m) m.SequenceNumber)
                     ItemMarksAndNumbers(intCounter).ItemNumber = Me.SequenceNumber
                 End If
 
@@ -386,7 +386,7 @@ Partial Public Class ItemDC
             For intCounter = 0 To ItemCASCProducts.Length - 1
                 Dim itemCASC As IItemCASCProduct = New ItemCASCProductDC()
                 If ItemCASCProducts(intCounter).SequenceNumber = 0 Then
-                    ItemCASCProducts(intCounter).SequenceNumber = intCounter + 1
+                    ItemCASCProducts(intCounter).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, intCounter + 1, Function(c) c.SequenceNumber)
                     ItemCASCProducts(intCounter).ItemNumber = Me.SequenceNumber
                 End If
 

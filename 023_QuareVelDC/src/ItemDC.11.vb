@@ -320,12 +320,13 @@ Partial Public Class ItemDC
             (Len(ItemDescriptions(i).DescriptionType) > 0) And
             (Len(ItemDescriptions(i).Description1) > 0) Then
             cItemDescriptions = New ItemDescriptionDC
-            ' A child sequence number of 0 means unnumbered. It gets its 1-based array position
-            ' and is linked to this item's SequenceNumber. Skipped entries still use up a
+            ' A child sequence number of 0 means unnumbered. It gets its 1-based array position,
+            ' or the next higher number that no other child holds, and is linked to this item's
+            ' SequenceNumber. Skipped entries still use up a
             ' position: if element 0 is skipped, element 1 gets 2, not 1. Children that already
             ' have a number keep both their SequenceNumber and their ItemNumber.
             If ItemDescriptions(i).SequenceNumber = 0 Then
-              ItemDescriptions(i).SequenceNumber = i + 1
+              ItemDescriptions(i).SequenceNumber = FreeSequenceNumber(ItemDescriptions, i + 1, Function(d) d.SequenceNumber)
               ItemDescriptions(i).ItemNumber = SequenceNumber
             Else
               'Description sequence number has already been set.
@@ -351,7 +352,7 @@ Partial Public Class ItemDC
             (Len(ItemMarksAndNumbers(i).CRNumber) > 0) And
             (Len(ItemMarksAndNumbers(i).UserID) > 0) Then
             If ItemMarksAndNumbers(i).SequenceNumber = 0 Then
-              ItemMarksAndNumbers(i).SequenceNumber = i + 1
+              ItemMarksAndNumbers(i).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, i + 1, Function(m) m.SequenceNumber)
               ItemMarksAndNumbers(i).ItemNumber = SequenceNumber
             Else
               'Marks and Numbers sequence number has already been set.
@@ -377,7 +378,7 @@ Partial Public Class ItemDC
             (Len(ItemCASCProducts(i).CRNumber) > 0) And
             (Len(ItemCASCProducts(i).UserID) > 0) Then
             If ItemCASCProducts(i).SequenceNumber = 0 Then
-              ItemCASCProducts(i).SequenceNumber = i + 1
+              ItemCASCProducts(i).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, i + 1, Function(c) c.SequenceNumber)
               ItemCASCProducts(i).ItemNumber = SequenceNumber
             Else
               'CASCProduct sequence number has already been set.

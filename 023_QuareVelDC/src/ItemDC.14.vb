@@ -362,10 +362,9 @@ Partial Public Class ItemDC
                             ' Skipped entries therefore leave gaps. For example, with three
                             ' entries where the first has an empty UserID, the second and third
                             ' get 2 and 3, and no 1 is written. Entries that already carry a
-                            ' number keep it and are not checked against the generated ones. If an
-                            ' entry stored as 2 is followed at index 1 by an unnumbered entry, two
-                            ' entries numbered 2 are passed to Save.
-                            ItemDescriptions(intCount).SequenceNumber = intCount + 1
+                            ' number keep it, and a generated number passes over any number that
+                            ' another entry holds.
+                            ItemDescriptions(intCount).SequenceNumber = FreeSequenceNumber(ItemDescriptions, intCount + 1, Function(d) d.SequenceNumber)
                             ' ItemNumber ties the child to this item through Me.SequenceNumber,
                             ' which was copied from sItem, not through the intSequenceNumber
                             ' argument used in the WHERE clause. It is set only together with a
@@ -400,7 +399,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemMarksAndNumbers(intCount).SequenceNumber = 0 Then
-                            ItemMarksAndNumbers(intCount).SequenceNumber = intCount + 1
+                            ItemMarksAndNumbers(intCount).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, intCount + 1, Function(m) m.SequenceNumber)
                             ItemMarksAndNumbers(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -430,7 +429,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemCASCProducts(intCount).SequenceNumber = 0 Then
-                            ItemCASCProducts(intCount).SequenceNumber = intCount + 1
+                            ItemCASCProducts(intCount).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, intCount + 1, Function(c) c.SequenceNumber)
                             ItemCASCProducts(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -731,7 +730,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemDescriptions(intCount).SequenceNumber = 0 Then
-                            ItemDescriptions(intCount).SequenceNumber = intCount + 1
+                            ItemDescriptions(intCount).SequenceNumber = FreeSequenceNumber(ItemDescriptions, intCount + 1, Function(d) d.SequenceNumber)
                             ItemDescriptions(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -759,7 +758,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemMarksAndNumbers(intCount).SequenceNumber = 0 Then
-                            ItemMarksAndNumbers(intCount).SequenceNumber = intCount + 1
+                            ItemMarksAndNumbers(intCount).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, intCount + 1, Function(m) m.SequenceNumber)
                             ItemMarksAndNumbers(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -788,7 +787,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemCASCProducts(intCount).SequenceNumber = 0 Then
-                            ItemCASCProducts(intCount).SequenceNumber = intCount + 1
+                            ItemCASCProducts(intCount).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, intCount + 1, Function(c) c.SequenceNumber)
                             ItemCASCProducts(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -1086,7 +1085,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemDescriptions(intCount).SequenceNumber = 0 Then
-                            ItemDescriptions(intCount).SequenceNumber = intCount + 1
+                            ItemDescriptions(intCount).SequenceNumber = FreeSequenceNumber(ItemDescriptions, intCount + 1, Function(d) d.SequenceNumber)
                             ItemDescriptions(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -1113,7 +1112,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemMarksAndNumbers(intCount).SequenceNumber = 0 Then
-                            ItemMarksAndNumbers(intCount).SequenceNumber = intCount + 1
+                            ItemMarksAndNumbers(intCount).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, intCount + 1, Function(m) m.SequenceNumber)
                             ItemMarksAndNumbers(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -1141,7 +1140,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemCASCProducts(intCount).SequenceNumber = 0 Then
-                            ItemCASCProducts(intCount).SequenceNumber = intCount + 1
+                            ItemCASCProducts(intCount).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, intCount + 1, Function(c) c.SequenceNumber)
                             ItemCASCProducts(intCount).ItemNumber = Me.SequenceNumber
                         End If
 

@@ -418,7 +418,7 @@ Partial Public Class ItemDC
                         ' count. For example, if element 0 is skipped and element 1 has sequence
                         ' 0, element 1 is saved with sequence 2.
                         If Me.ItemDescriptions(i).SequenceNumber = Nothing Or Me.ItemDescriptions(i).SequenceNumber = 0 Then
-                            Me.ItemDescriptions(i).SequenceNumber = i + 1
+                            Me.ItemDescriptions(i).SequenceNumber = FreeSequenceNumber(Me.ItemDescriptions, i + 1, Function(d) d.SequenceNumber)
                             ' ItemNumber is set from this item's sequence only when the sequence
                             ' was defaulted. Elements that arrive with a sequence keep whatever
                             ' ItemNumber they carry.
@@ -447,7 +447,7 @@ Partial Public Class ItemDC
                         ' Defaulting follows the description rule. A third element with sequence 0
                         ' is saved as 3, with ItemNumber taken from this item's sequence.
                         If Me.ItemMarksAndNumbers(i).SequenceNumber = Nothing Or Me.ItemMarksAndNumbers(i).SequenceNumber = 0 Then
-                            Me.ItemMarksAndNumbers(i).SequenceNumber = i + 1
+                            Me.ItemMarksAndNumbers(i).SequenceNumber = FreeSequenceNumber(Me.ItemMarksAndNumbers, i + 1, Function(m) m.SequenceNumber)
                             Me.ItemMarksAndNumbers(i).ItemNumber = Me.SequenceNumber
                         End If
                         objItemMarksAndNumbers.Save(tr, Me.ItemMarksAndNumbers(i))
@@ -470,11 +470,10 @@ Partial Public Class ItemDC
                             Me.ItemCASCProducts(i).UserID = "") Then
                         Continue For
                     Else
-                        ' A zero sequence becomes position plus one, as for the other child sets.
-                        ' Nothing here checks a defaulted number against one already set on
-                        ' another element.
+                        ' A zero sequence becomes position plus one, as for the other child sets,
+                        ' or the next higher number that no other element holds.
                         If Me.ItemCASCProducts(i).SequenceNumber = Nothing Or Me.ItemCASCProducts(i).SequenceNumber = 0 Then
-                            Me.ItemCASCProducts(i).SequenceNumber = i + 1
+                            Me.ItemCASCProducts(i).SequenceNumber = FreeSequenceNumber(Me.ItemCASCProducts, i + 1, Function(c) c.SequenceNumber)
                             Me.ItemCASCProducts(i).ItemNumber = Me.SequenceNumber
                         End If
                         objItemCASCProduct.Save(tr, Me.ItemCASCProducts(i))

@@ -337,11 +337,12 @@ Partial Public Class ItemDC
                     Continue For
                 End If
                 ' A zero sequence number marks a new entry. It gets its array position plus
-                ' one, so index 2 becomes 3, and skipped entries still use up a number. It is
+                ' one, so index 2 becomes 3, or the next higher number that no other entry
+                ' holds, and skipped entries still use up a number. It is
                 ' also tied to this item's sequence number. Entries that already have a number
                 ' keep both their number and their ItemNumber.
                 If ItemDescriptions(i).SequenceNumber = 0 Then
-                    ItemDescriptions(i).SequenceNumber = i + 1
+                    ItemDescriptions(i).SequenceNumber = FreeSequenceNumber(ItemDescriptions, i + 1, Function(d) d.SequenceNumber)
                     ItemDescriptions(i).ItemNumber = Me.SequenceNumber
                 End If
                 itmDescDC.Save(tr, ItemDescriptions(i))
@@ -362,7 +363,7 @@ Partial Public Class ItemDC
                     Continue For
                 End If
                 If ItemMarksAndNumbers(i).SequenceNumber = 0 Then
-                    ItemMarksAndNumbers(i).SequenceNumber = i + 1
+                    ItemMarksAndNumbers(i).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, i + 1, Function(m) m.SequenceNumber)
                     ItemMarksAndNumbers(i).ItemNumber = Me.SequenceNumber
                 End If
                 itmMarksAndNumbersDC.Save(tr, ItemMarksAndNumbers(i))
@@ -383,7 +384,7 @@ Partial Public Class ItemDC
                     Continue For
                 End If
                 If ItemCASCProducts(i).SequenceNumber = 0 Then
-                    ItemCASCProducts(i).SequenceNumber = i + 1
+                    ItemCASCProducts(i).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, i + 1, Function(c) c.SequenceNumber)
                     ItemCASCProducts(i).ItemNumber = Me.SequenceNumber
                 End If
                 itmCASCProdDC.Save(tr, ItemCASCProducts(i))
