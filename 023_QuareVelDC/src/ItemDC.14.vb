@@ -835,7 +835,7 @@ Partial Public Class ItemDC
 
                     ' Rolls back the item update and every child change made so far, then rethrows
                     ' to the caller.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLEx
@@ -843,7 +843,7 @@ Partial Public Class ItemDC
                 Catch ex As Exception
                     ' Non-database failures are rolled back and rethrown without a message or
                     ' logging.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw ex
@@ -1180,13 +1180,13 @@ Partial Public Class ItemDC
 
                     ' Undoes the item update and all child changes, then rethrows so the caller
                     ' sees the failure.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLiteEx
 
                 Catch ex As Exception
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw ex
