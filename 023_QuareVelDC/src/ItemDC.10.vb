@@ -402,6 +402,7 @@ Partial Public Class ItemDC
 
             itemCert = Nothing
             intCounter = Nothing
+            cmdSQL.Dispose()
             cmdSQL = Nothing
         Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -419,6 +420,8 @@ Partial Public Class ItemDC
             tr.Rollback()
             tr = Nothing
             Throw ex
+        Finally
+            If cmdSQL IsNot Nothing Then cmdSQL.Dispose()
         End Try
     End Sub
 

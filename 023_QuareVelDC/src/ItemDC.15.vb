@@ -370,6 +370,7 @@ Partial Public Class ItemDC
             itmCertificate.Save(tr, Me.ItemCertificate)
             itmCertificate = Nothing
 
+            cmdToExecute.Dispose()
             cmdToExecute = Nothing
         Catch sqlExc As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -377,6 +378,7 @@ Partial Public Class ItemDC
             End If
             ErrorDatabase.LogException(sqlExc)
             tr.Rollback()
+            cmdToExecute.Dispose()
             cmdToExecute = Nothing
             Throw sqlExc
 
@@ -384,6 +386,7 @@ Partial Public Class ItemDC
             ' Rolls back the caller's whole transaction, including any work it did before this
             ' call, then rethrows the same exception object.
             tr.Rollback()
+            cmdToExecute.Dispose()
             cmdToExecute = Nothing
             Throw excError
         End Try

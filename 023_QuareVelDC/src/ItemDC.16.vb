@@ -491,6 +491,7 @@ Partial Public Class ItemDC
             objItemCertificate = Nothing
             '----------------------------------------------------------------------------------------
 
+            SQLCmd.Dispose()
             SQLCmd = Nothing
 
         Catch sqlError As SqlClient.SqlException
@@ -516,12 +517,14 @@ Partial Public Class ItemDC
 
             ' The exception is then rethrown, so the caller still sees the failure.
 
+            SQLCmd.Dispose()
             SQLCmd = Nothing
             Throw sqlError
         Catch ex As Exception
             ' Errors other than SqlException get no message and no logging here, only the rollback
             ' and rethrow. A failure in the child saves or a Nothing array ends up on this path.
             tr.Rollback()
+            SQLCmd.Dispose()
             SQLCmd = Nothing
             Throw ex
         End Try
