@@ -810,6 +810,9 @@ Partial Public Class ItemDC
                     dbConnection.Close()
 
                 Catch SQLEx As SqlException
+                    ' Rolls back the item update and every child change made so far, before the
+                    ' dialog below, so no lock is held while it waits.
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     ' Cleared first, so that text from an earlier failure on this instance can
                     ' never be shown for this one.
                     Me.mstrErrorMessage = ""
@@ -817,8 +820,7 @@ Partial Public Class ItemDC
                     ' messages.
                     Me.mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLEx.Number.ToString)
                     ' An empty or blank lookup falls back to the general text. Both dialogs are
-                    ' modal and are shown before Rollback, so the transaction stays open until the
-                    ' user dismisses the dialog.
+                    ' modal and come after Rollback.
                     If Len(Me.mstrErrorMessage.Trim()) = 0 Then
                         MessageBox.Show("Item - Database SQL General Error.  Error has been logged.", "Update Item")
                     Else
@@ -833,9 +835,6 @@ Partial Public Class ItemDC
                     End If
                     ErrorDatabase.LogException(SQLEx)
 
-                    ' Rolls back the item update and every child change made so far, then rethrows
-                    ' to the caller.
-                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLEx
@@ -1164,8 +1163,11 @@ Partial Public Class ItemDC
                     dbConnection.Close()
 
                 Catch SQLiteEx As System.Data.SQLite.SQLiteException
+                    ' Undoes the item update and all child changes before the dialog, so the
+                    ' database is not left locked while it waits.
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     ' The raw SQLite message is shown, with no number lookup as in the SQL Server
-                    ' branch. This dialog is also modal and comes before Rollback.
+                    ' branch. This dialog is also modal and comes after Rollback.
                     MessageBox.Show("Item - " & SQLiteEx.Message, "Update Item")
 
                     '// log exception
@@ -1178,9 +1180,6 @@ Partial Public Class ItemDC
                     ' above runs only for administrators.
                     ErrorDatabase.LogException(SQLiteEx)
 
-                    ' Undoes the item update and all child changes, then rethrows so the caller
-                    ' sees the failure.
-                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLiteEx

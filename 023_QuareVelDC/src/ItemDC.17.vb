@@ -399,8 +399,9 @@ Partial Public Class ItemDC
             cmd.Dispose()
             cmd = Nothing
         Catch sEx As SQLiteException
-            ' SQLite errors are shown to the user before logging and rollback, so the message
-            ' box blocks while tr is still open.
+            ' Rollback ends tr here, before the message box, so callers must not commit or roll
+            ' it back again after catching this exception.
+            tr.Rollback()
             MessageBox.Show("Item - " + sEx.Message, "Update Item")
             ' The extra event log entry is written only when the Windows user is in the
             ' Administrators role. ErrorDatabase logging happens for every user.
@@ -408,9 +409,6 @@ Partial Public Class ItemDC
                 CalnoRixExceptionEvent.LogNoPrompt(sEx)
             End If
             ErrorDatabase.LogException(sEx)
-            ' Rollback ends tr here, so callers must not commit or roll it back again after
-            ' catching this exception.
-            tr.Rollback()
             cmd.Dispose()
             cmd = Nothing
             Throw sEx

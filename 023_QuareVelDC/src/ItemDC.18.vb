@@ -158,13 +158,14 @@ Partial Public Class ItemDC
                         End If
 
                     Catch SQLexc As System.Data.SqlClient.SqlException
+                        If Not objSQLTrans Is Nothing Then objSQLTrans.Rollback()
                         mstrErrorMessage = ""
                         ' The SQL Server error number selects a user-facing text; an empty
                         ' result falls back to the general message below.
                         mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
                         If Len(mstrErrorMessage.Trim) = 0 Then
                             ' The message box blocks the calling thread until the user
-                            ' dismisses it, before logging and rollback run.
+                            ' dismisses it, before logging runs.
                             MessageBox.Show("Item - Database SQL General Error.  Error has been logged.", "Update Item")
                         Else
                             MessageBox.Show("Item - " & mstrErrorMessage, "Update Item")
@@ -175,7 +176,6 @@ Partial Public Class ItemDC
                         ErrorDatabase.LogException(SQLexc)
 
                         intRowCount = 0
-                        If Not objSQLTrans Is Nothing Then objSQLTrans.Rollback()
                         strErrorMessage = SQLexc.Message
                     Catch exc As Exception
                         intRowCount = 0
@@ -236,8 +236,8 @@ Partial Public Class ItemDC
                         End If
 
                     Catch SQLexc As System.Data.SQLite.SQLiteException
-                        ' The message box blocks until dismissed, and the rollback waits for
-                        ' it.
+                        If Not objSLTrans Is Nothing Then objSLTrans.Rollback()
+                        ' The message box blocks until dismissed, after the rollback.
                         MessageBox.Show("Item - " & SQLexc.Message.ToString, "Update Item")
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
@@ -245,7 +245,6 @@ Partial Public Class ItemDC
                         ErrorDatabase.LogException(SQLexc)
 
                         intRowCount = 0
-                        If Not objSLTrans Is Nothing Then objSLTrans.Rollback()
                         strErrorMessage = SQLexc.Message
                     Catch exc As Exception
                         intRowCount = 0
@@ -386,6 +385,7 @@ Partial Public Class ItemDC
                 End If
 
             Catch SQLexc As System.Data.SqlClient.SqlException
+                tr.Rollback()
                 mstrErrorMessage = ""
                 ' The SQL Server error number selects a user-facing text; an empty result
                 ' falls back to the general message below.
@@ -401,7 +401,6 @@ Partial Public Class ItemDC
                 ErrorDatabase.LogException(SQLexc)
 
                 intRowCount = 0
-                tr.Rollback()
                 strErrorMessage = SQLexc.Message
 
             Catch exc As Exception
@@ -460,7 +459,8 @@ Partial Public Class ItemDC
                 End If
 
             Catch SQLexc As System.Data.SQLite.SQLiteException
-                ' The message box blocks until dismissed, and the rollback waits for it.
+                tr.Rollback()
+                ' The message box blocks until dismissed, after the rollback.
                 MessageBox.Show("Item - " & SQLexc.Message.ToString, "Update Item")
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
@@ -468,7 +468,6 @@ Partial Public Class ItemDC
                 ErrorDatabase.LogException(SQLexc)
 
                 intRowCount = 0
-                tr.Rollback()
                 strErrorMessage = SQLexc.Message
 
             Catch exc As Exception
