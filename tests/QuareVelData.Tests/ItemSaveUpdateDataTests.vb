@@ -1,0 +1,62 @@
+Imports System.Data.SQLite
+Imports CalnoRix.Utilities
+Imports QuareVel.Shared.Structures
+
+''' <summary>
+''' Items saved and updated through QuareVel.DC's ItemDC with their descriptions, marks and
+''' numbers and CASC products, on the SQLite database that the build makes beside the tests.
+''' </summary>
+Public Class ItemSaveUpdateDataTests
+
+    Private Const UserID As String = "TESTER"
+
+    ' One item whose three lists each hold a new entry (sequence 0) ahead of an entry that is
+    ' already numbered 1, as a screen sends them after an entry was added at the top.
+    Private Shared Function NewItem(ByVal strJobNumber As String, ByVal strCRNumber As String) As structItem
+        Dim sItem As New structItem
+        sItem.JobNumber = strJobNumber : sItem.CRNumber = strCRNumber : sItem.UserID = UserID
+        sItem.SequenceNumber = 1
+        sItem.HSCode = "84713010"
+        sItem.ItemQuantity = 3
+        sItem.OriginalRegistrationDate = CalnoRixConstant.MinDate
+        sItem.ItemDescriptions = {New structItemDescription With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .DescriptionType = "G", .Description1 = "NEW"}, _
+                                  New structItemDescription With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .DescriptionType = "G", .Description1 = "OLD", .ItemNumber = 1, .SequenceNumber = 1}}
+        sItem.ItemMarksAndNumbers = {New structItemMarksAndNumbers With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .MarksAndNumbers = "NEW"}, _
+                                     New structItemMarksAndNumbers With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .MarksAndNumbers = "OLD", .ItemNumber = 1, .SequenceNumber = 1}}
+        sItem.ItemCASCProducts = {New structItemCASCProduct With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .CASCProductCode = "NEW", .ItemCASCProductAdditionals = {}}, _
+                                  New structItemCASCProduct With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .CASCProductCode = "OLD", .ItemNumber = 1, .SequenceNumber = 1, .ItemCASCProductAdditionals = {}}}
+        sItem.ItemCertificate = New structItemCertificate With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .ItemNumber = 1, .ItemDescriptions = {}}
+        Return sItem
+    End Function
+
+    ' "sequence:text" of each stored row of the item's three lists, by sequence.
+    Private Shared Function StoredLists(ByVal strJobNumber As String, ByVal strCRNumber As String) As String()
+        Return {"TTEC_TED_ITEM_DESCRIPTION|Description_1", "TTEC_TED_ITEM_MARKS_AND_NUMBERS|Marks_And_Numbers", "TTEC_TED_ITEM_CASC_PRODUCT|CASC_Product_Code"}.Select( _
+            Function(s) String.Join(",", Sql("SELECT Sequence_Number, " & s.Split("|"c)(1) & " FROM " & s.Split("|"c)(0) & " WHERE Job_Number = @p0 AND CR_Number = @p1 ORDER BY Sequence_Number", _
+                                             strJobNumber, strCRNumber).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & ":" & r(1).ToString))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub NewEntryAheadOfANumberedOneTakesAFreeNumberOnSaveAndOnUpdate()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strCRNumber As String = "CRI" & strStamp
+        Dim astrExpected() As String = {"1:OLD,2:NEW", "1:OLD,2:NEW", "1:OLD,2:NEW"}
+
+        ' Save, in the transaction of the declaration that holds the item.
+        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
+            cnn.Open()
+            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
+            Dim objItem As QuareVel.Shared.Interfaces.IItem = New QuareVel.DC.ItemDC
+            objItem.Save(tr, NewItem("JS" & strStamp, strCRNumber))
+            tr.Commit()
+        End Using
+        Assert.Equal(astrExpected, StoredLists("JS" & strStamp, strCRNumber))
+
+        ' Update, as the item screen does it (its own connection and transaction).
+        InsertRow("TTEC_TED_ITEM", "Job_Number", "JU" & strStamp, "CR_Number", strCRNumber, "User_ID", UserID, "Sequence_Number", 1)
+        Dim objUpdate As QuareVel.Shared.Interfaces.IItem = New QuareVel.DC.ItemDC
+        objUpdate.Update(NewItem("JU" & strStamp, strCRNumber), "JU" & strStamp, strCRNumber, UserID, 1)
+        Assert.Equal(astrExpected, StoredLists("JU" & strStamp, strCRNumber))
+    End Sub
+
+End Class
