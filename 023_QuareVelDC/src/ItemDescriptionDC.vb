@@ -445,6 +445,8 @@ Partial Public Class ItemDescriptionDC
                 Catch es As Exception
                     ' Any exception that is not a MySqlException goes back to the caller.
                     Throw es
+                Finally
+                    mobjSQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 strCon = CalnoRixRegReader.getConnString(strDatabaseConnection, "")
@@ -484,6 +486,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(mSQLEXPRESSException)
                 Catch es As Exception
                     Throw es
+                Finally
+                    mobjSQLConnection.Close()
                 End Try
             Case "SQLite"
                 strCon = CalnoRixRegReader.getConnString(strDatabaseConnection, "")
@@ -513,6 +517,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(mSQLiteException)
                 Catch es As Exception
                     Throw es
+                Finally
+                    mobjSQLConnection.Close()
                 End Try
             ' An unrecognised database type only shows a message. No query runs, and an empty
             ' DataSet is returned.
@@ -565,6 +571,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(mySQLException)
                 Catch es As Exception
                     Throw es
+                Finally
+                    mobjSQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 strCon = CalnoRixRegReader.getConnString(strDatabaseConnection, "")
@@ -603,6 +611,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(mSQLEXPRESSException)
                 Catch es As Exception
                     Throw es
+                Finally
+                    mobjSQLConnection.Close()
                 End Try
             Case "SQLite"
                 strCon = CalnoRixRegReader.getConnString(strDatabaseConnection, "")
@@ -632,6 +642,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(mSQLiteException)
                 Catch es As Exception
                     Throw es
+                Finally
+                    mobjSQLConnection.Close()
                 End Try
             Case Else
                 ' With an unrecognised database type, nothing is deleted and only this message
