@@ -51,9 +51,8 @@ Partial Public Class ItemDescriptionDC
             End With
             cmd = Nothing
         Catch ex As SqlException
-            ' The SqlException is reported here and not rethrown. The method returns normally
-            ' and the caller's transaction stays open, so the caller cannot tell from this
-            ' call that the delete failed.
+            ' The SqlException is reported here and then rethrown, so the caller can tell
+            ' that the delete failed and roll back its transaction.
             mstrErrorMessage = ""
             ' The text is looked up by the SQL Server error number under the "SQLEXPRESS" key,
             ' the same name the configuration uses for SQL Server. A blank result means the
@@ -73,6 +72,7 @@ Partial Public Class ItemDescriptionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             ' Any other exception goes back to the caller, for example a
             ' NullReferenceException when tr is Nothing.
@@ -104,13 +104,14 @@ Partial Public Class ItemDescriptionDC
             cmd = Nothing
         Catch ex As SQLiteException
             ' SQLite errors show the provider's own message, with no lookup by error number.
-            ' The exception is not rethrown, so the caller carries on as if the delete had
-            ' run.
+            ' The exception is then rethrown, so the caller can roll back its
+            ' transaction.
             MessageBox.Show("Item Description - " & ex.Message, "Delete Item Description")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -154,6 +155,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw (ex)
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -188,6 +191,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw (ex)
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -217,6 +222,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw (ex)
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 ' Reached when the configured type is none of the three names above. Nothing
@@ -254,8 +261,8 @@ Partial Public Class ItemDescriptionDC
     End Sub
 
     ''' <summary>
-    ''' Three-key delete inside the caller's SQL Server transaction. Errors are shown and
-    ''' logged, not rethrown.
+    ''' Three-key delete inside the caller's SQL Server transaction. Errors are logged and
+    ''' rethrown; the caller shows them.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IItemDescription.DeleteRecords
@@ -274,25 +281,20 @@ Partial Public Class ItemDescriptionDC
             End With
             cmd = Nothing
         Catch ex As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim()) = 0 Then
-                MessageBox.Show("Item Description - Database SQL General Error.  Error has been logged.", "Delete Item Description")
-            Else
-                MessageBox.Show("Item Description - " & mstrErrorMessage, "Delete Item Description")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
     End Sub
 
     ''' <summary>
-    ''' Three-key delete inside the caller's SQLite transaction. Errors are shown and logged,
-    ''' not rethrown.
+    ''' Three-key delete inside the caller's SQLite transaction. Errors are logged and
+    ''' rethrown; the caller shows them.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IItemDescription.DeleteRecords
@@ -309,11 +311,12 @@ Partial Public Class ItemDescriptionDC
             End With
             cmd = Nothing
         Catch ex As SQLiteException
-            MessageBox.Show("Item Description - " & ex.Message, "Delete Item Description")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -390,6 +393,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw (ex)
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(dbType, "")
@@ -418,6 +423,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw (ex)
+                Finally
+                    cn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -458,8 +465,8 @@ Partial Public Class ItemDescriptionDC
 
     End Sub
     ''' <summary>
-    ''' Five-key delete inside the caller's SQL Server transaction. Errors are shown and logged,
-    ''' not rethrown, so a commit that follows still runs.
+    ''' Five-key delete inside the caller's SQL Server transaction. Errors are logged and
+    ''' rethrown, so the caller can show them and roll back instead of committing.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer, ByVal strDescriptionType As String) Implements IItemDescription.DeleteRecords
@@ -478,17 +485,12 @@ Partial Public Class ItemDescriptionDC
             End With
             cmd = Nothing
         Catch ex As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim()) = 0 Then
-                MessageBox.Show("Item Description - Database SQL General Error.  Error has been logged.", "Delete Item Description")
-            Else
-                MessageBox.Show("Item Description - " & mstrErrorMessage, "Delete Item Description")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
