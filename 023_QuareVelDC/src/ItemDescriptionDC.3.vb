@@ -51,7 +51,7 @@ Partial Public Class ItemDescriptionDC
     ''' <summary>
     ''' Reads one item description record by its full key: job, change request, user, item,
     ''' description type and sequence number. It opens its own connection for the database type in
-    ''' the registry and closes it after a successful fill.
+    ''' the registry and closes it when the read ends, also after an error.
     ''' </summary>
     Public Function Load(strJobNumber As String, strCRNumber As String, strUserID As String, intItemNumber As Integer, strDescriptionType As String, intSequenceNumber As Integer) As structItemDescription Implements IItemDescription.Load
         Dim strDBType As String
@@ -97,6 +97,8 @@ Partial Public Class ItemDescriptionDC
                     Call TradEConnectDC.ErrorDatabase.LogException(sqlErr)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = CalnoRixRegReader.getConnString(strDBType, "")
@@ -139,6 +141,8 @@ Partial Public Class ItemDescriptionDC
                     Call TradEConnectDC.ErrorDatabase.LogException(sqlErr)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqlConn.Close()
                 End Try
             Case "SQLite"
                 strConn = CalnoRixRegReader.getConnString(strDBType, "")
@@ -171,6 +175,8 @@ Partial Public Class ItemDescriptionDC
                     Call TradEConnectDC.ErrorDatabase.LogException(sqlErr)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    lite.Close()
                 End Try
             Case Else
                 System.Windows.Forms.MessageBox.Show("Please check configuration.")
@@ -179,7 +185,7 @@ Partial Public Class ItemDescriptionDC
         ' Only the first matching row is read. With no match the returned structure keeps its
         ' default field values, so callers cannot tell a missing record from an empty one except
         ' by its key fields.
-        If datTable.Tables(0).Rows.Count > 0 Then
+        If datTable.Tables.Count > 0 AndAlso datTable.Tables(0).Rows.Count > 0 Then
             With datTable.Tables(0).Rows(0)
                 structRecord.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structRecord.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -261,7 +267,7 @@ Partial Public Class ItemDescriptionDC
 
         ' Same field mapping as the connection-opening Load; a change to the columns must be made
         ' in all three copies.
-        If dsSelect.Tables(0).Rows.Count > 0 Then
+        If dsSelect.Tables.Count > 0 AndAlso dsSelect.Tables(0).Rows.Count > 0 Then
             With dsSelect.Tables(0).Rows(0)
                 structRecord.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structRecord.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -343,7 +349,7 @@ Partial Public Class ItemDescriptionDC
             Throw ex
         End Try
 
-        If dsSelect.Tables(0).Rows.Count > 0 Then
+        If dsSelect.Tables.Count > 0 AndAlso dsSelect.Tables(0).Rows.Count > 0 Then
             With dsSelect.Tables(0).Rows(0)
                 structRecord.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structRecord.CRNumber = Convert.ToString(.Item("CR_Number"))
