@@ -52,7 +52,7 @@ Partial Public Class ItemDescriptionDC
         End Try
 
         ' put data into structure
-        If oDataSet.Tables(0).Rows.Count > 0 Then
+        If oDataSet.Tables.Count > 0 AndAlso oDataSet.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read. The six key values are expected to name a single record.
             With oDataSet.Tables(0).Rows(0)
                 structItemDescription.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -145,6 +145,8 @@ Partial Public Class ItemDescriptionDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLexcept)
                 Catch except As Exception
                     Throw except
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -190,6 +192,8 @@ Partial Public Class ItemDescriptionDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLexcept)
                 Catch except As Exception
                     Throw except
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -225,6 +229,8 @@ Partial Public Class ItemDescriptionDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLexcept)
                 Catch except As Exception
                     Throw except
+                Finally
+                    oConn.Close()
                 End Try
 
             ' No query runs for an unrecognised type, so the returned DataSet has no tables. Check
@@ -411,6 +417,8 @@ Partial Public Class ItemDescriptionDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLexcept)
                 Catch except As Exception
                     Throw except
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -452,6 +460,8 @@ Partial Public Class ItemDescriptionDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLexcept)
                 Catch except As Exception
                     Throw except
+                Finally
+                    oConn.Close()
                 End Try
 
             Case "SQLite"
@@ -487,6 +497,8 @@ Partial Public Class ItemDescriptionDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLexcept)
                 Catch except As Exception
                     Throw except
+                Finally
+                    oConn.Close()
                 End Try
 
             Case Else
