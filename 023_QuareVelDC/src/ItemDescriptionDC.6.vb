@@ -91,11 +91,12 @@ Partial Public Class ItemDescriptionDC
             cmd = Nothing
 
         Catch ex As SQLiteException
-            MessageBox.Show("Item Description - " + ex.Message, "Save Item Description")
+            ' Every caller shows the error and rolls back, so no message box here.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
 
             Throw ex
