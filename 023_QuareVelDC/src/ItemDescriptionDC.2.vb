@@ -255,6 +255,7 @@ Partial Public Class ItemDescriptionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
@@ -455,12 +456,12 @@ Partial Public Class ItemDescriptionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw (ex)
         End Try
 
-        ' Runs after a normal delete or a caught SqlException. An exception rethrown above
-        ' skips it.
+        ' Runs after a normal delete. An exception rethrown above skips it.
         cmd = Nothing
 
     End Sub

@@ -13,8 +13,8 @@ Partial Public Class ItemDescriptionDC
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(tr As SQLiteTransaction, strJobNumber As String, strCRNumber As String, strUserID As String, intItemNumber As Integer, strDescriptionType As String) Implements IItemDescription.DeleteRecords
         ' Runs on the caller's SQLite transaction and connection; commit, rollback and closing
-        ' stay with the caller. A SQLiteException is shown and logged but not rethrown, so the
-        ' caller's transaction carries on after a failed delete.
+        ' stay with the caller. A SQLiteException is logged and rethrown so the caller can
+        ' show it and roll its transaction back.
         Dim cmdDelete As New SQLiteCommand
 
         Try
@@ -36,13 +36,13 @@ Partial Public Class ItemDescriptionDC
             cmdDelete = Nothing
 
         Catch sqlErr As SQLiteException
-            System.Windows.Forms.MessageBox.Show("Item Description - " & sqlErr.Message, "Delete Item Description")
             ' The local exception event is written only for users in the Administrator role; the
             ' error database entry below is written for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlErr)
             End If
             Call TradEConnectDC.ErrorDatabase.LogException(sqlErr)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -426,14 +426,15 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                 .Parameters.Add("?Time_Stamp", Date.Now())
                 .ExecuteNonQuery()
             End With
-            ' The method returns normally here or after a handled error. Either way the caller's
-            ' transaction is still open.
+            ' A handled error is rethrown below, so the caller can roll its transaction
+            ' back.
             Command = Nothing
         Catch sqle As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqle)
             End If
             ErrorDatabase.LogException(sqle)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -312,10 +312,10 @@ Partial Public Class ItemDescriptionDC
             End With
             cmdMySQL = Nothing
         Catch engExcept As MySqlException
-            ' A handled error is not rethrown, so the caller's transaction is neither rolled back
-            ' here nor told of the failure.
+            ' A handled error is rethrown, so the caller can roll its transaction back.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)
             ErrorDatabase.LogException(engExcept)
+            Throw
         Catch excError As Exception
             Throw excError
         End Try
@@ -398,10 +398,10 @@ Partial Public Class ItemDescriptionDC
                 MessageBox.Show("Item Description - " & mstrErrorMessage, "Update Item Description")
             End If
 
-            ' The method returns normally after this. The surrounding transaction stays open, and
-            ' the caller decides whether to commit it.
+            ' The error is then rethrown, so the caller can roll back instead of committing.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)
             ErrorDatabase.LogException(engExcept)
+            Throw
         Catch excError As Exception
             Throw excError
         End Try
@@ -479,9 +479,9 @@ Partial Public Class ItemDescriptionDC
             MessageBox.Show("Item Description - " & engExcept.Message, "Update Item Description")
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)
-            ' The error is not rethrown, so the caller's transaction is left open and is not
-            ' rolled back here.
+            ' The error is then rethrown, so the caller can roll its transaction back.
             ErrorDatabase.LogException(engExcept)
+            Throw
         Catch excError As Exception
             Throw excError
         End Try

@@ -683,6 +683,7 @@ Partial Public Class ItemDescriptionDC
                 CalnoRixExceptionEvent.LogNoPrompt(mySQLException)
             End If
             ErrorDatabase.LogException(mySQLException)
+            Throw
         Catch es As Exception
             Throw es
         End Try
