@@ -358,6 +358,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw (ex)
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(dbType, "")

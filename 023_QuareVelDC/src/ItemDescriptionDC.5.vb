@@ -209,6 +209,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                     ErrorDatabase.LogException(sqle)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Close()
                 End Try
 
             ' This branch uses SQL Server. It writes all eleven description columns.
@@ -352,6 +354,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Close()
                 End Try
             ' No provider matched the configured type. Nothing is written and the caller is not
             ' told.

@@ -115,6 +115,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(engExcept)
                 Catch excError As Exception
                     Throw excError
+                Finally
+                    connMySqlLocal.Close()
                 End Try
 
             ' SQL Server writes all eleven description columns, unlike the MySQL branch.
@@ -182,6 +184,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(engExcept)
                 Catch excError As Exception
                     Throw excError
+                Finally
+                    connSqlLocal.Close()
                 End Try
 
             ' SQLite runs the same eleven-column statement and @ names as SQL Server.
@@ -238,6 +242,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(engExcept)
                 Catch excError As Exception
                     Throw excError
+                Finally
+                    connSqlLocal.Close()
                 End Try
 
             ' Nothing is written and no exception is raised, so the caller goes on as if the save
