@@ -98,6 +98,10 @@ Partial Public Class ItemMarksAndNumbersDC
 
                     Throw oException
 
+                Finally
+
+                    myConnection.Close()
+
                 End Try
 
             Case "SQLEXPRESS"
@@ -163,6 +167,10 @@ Partial Public Class ItemMarksAndNumbersDC
 
                     Throw oException
 
+                Finally
+
+                    myConnection.Close()
+
                 End Try
 
             Case "SQLite"
@@ -217,6 +225,10 @@ Partial Public Class ItemMarksAndNumbersDC
                 Catch oException As Exception
 
                     Throw oException
+
+                Finally
+
+                    myConnection.Close()
 
                 End Try
 
@@ -285,6 +297,7 @@ Partial Public Class ItemMarksAndNumbersDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As Exception
 
@@ -344,22 +357,12 @@ Partial Public Class ItemMarksAndNumbersDC
 
         Catch oSqlException As SqlException
 
-            ' A SqlException is shown and logged here but not rethrown, so the call returns
-            ' normally. The caller cannot tell from this method alone that the insert failed
-            ' before it commits.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", oSqlException.Number.ToString())
-
-            If (Len(mstrErrorMessage.Trim()) = 0) Then
-                System.Windows.Forms.MessageBox.Show("Item Marks And Numbers - Database SQL General Error.  Error has been logged.", "Save Item Marks And Numbers")
-            Else
-                System.Windows.Forms.MessageBox.Show("Item Marks And Numbers - " + mstrErrorMessage, "Save Item Marks And Numbers")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(oSqlException)
             End If
             ErrorDatabase.LogException(oSqlException)
+            Throw
 
         Catch ex As Exception
 
@@ -419,14 +422,12 @@ Partial Public Class ItemMarksAndNumbersDC
 
         Catch oSQLiteException As SQLiteException
 
-            ' A SQLiteException is shown, logged and not rethrown. Any other exception reaches the
-            ' caller through the general Catch below.
-            System.Windows.Forms.MessageBox.Show("Item Marks And Numbers - " + oSQLiteException.Message, "Save Item Marks And Numbers")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(oSQLiteException)
             End If
             ErrorDatabase.LogException(oSQLiteException)
+            Throw
 
         Catch ex As Exception
 
