@@ -604,6 +604,7 @@ Partial Public Class ItemMarksAndNumbersDC
         Dim cmdSQLCommand As MySqlCommand
         Dim DBConnectionSQLExpress As String
         Dim exSql As SqlException
+        Dim exMySql As MySqlException
         Dim ex As Exception
         Dim cnConnection As SqlConnection
         Dim cmdCommand As SqlCommand
@@ -685,15 +686,17 @@ Partial Public Class ItemMarksAndNumbersDC
 
                     cmdSQLCommand = Nothing
                     cnSQLConnection.Close()
-                Catch exSql
+                Catch exMySql
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
-                        CalnoRixExceptionEvent.LogNoPrompt(exSql)
+                        CalnoRixExceptionEvent.LogNoPrompt(exMySql)
                     End If
-                    ErrorDatabase.LogException(exSql)
+                    ErrorDatabase.LogException(exMySql)
                 Catch ex
                     ' Any exception that is not a database exception of this branch goes on to the
                     ' caller.
                     Throw ex
+                Finally
+                    cnSQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 DBConnectionSQLExpress = CalnoRixRegReader.getConnString(sCheckDB, "")
@@ -757,6 +760,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     ErrorDatabase.LogException(exSql)
                 Catch ex
                     Throw ex
+                Finally
+                    cnConnection.Close()
                 End Try
             Case "SQLite"
                 DBConnectionSQLite = CalnoRixRegReader.getConnString(sCheckDB, "")
@@ -813,6 +818,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     ErrorDatabase.LogException(exSQLite)
                 Catch ex
                     Throw ex
+                Finally
+                    cnSQLiteConnection.Close()
                 End Try
             ' Only Update warns about an unknown database type. SaveRecords just returns False
             ' without a message.
