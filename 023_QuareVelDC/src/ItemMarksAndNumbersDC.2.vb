@@ -54,6 +54,8 @@ Partial Public Class ItemMarksAndNumbersDC
                 Catch ex As Exception
                     ' Exceptions of any other type go back to the caller.
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -100,6 +102,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -134,6 +138,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -304,6 +310,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -345,6 +353,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -378,6 +388,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else

@@ -86,6 +86,8 @@ Partial Public Class ItemMarksAndNumbersDC
           TradEConnectDC.ErrorDatabase.LogException(myException)
         Catch myException As Exception
           Throw (myException)
+        Finally
+          cnnMySQL.Close()
         End Try
       Case "SQLEXPRESS"
         strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -137,6 +139,8 @@ Partial Public Class ItemMarksAndNumbersDC
           TradEConnectDC.ErrorDatabase.LogException(myException)
         Catch myException As Exception
           Throw (myException)
+        Finally
+          cnnConnection.Close()
         End Try
       Case "SQLite"
         strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -179,6 +183,8 @@ Partial Public Class ItemMarksAndNumbersDC
           TradEConnectDC.ErrorDatabase.LogException(myException)
         Catch myException As Exception
           Throw (myException)
+        Finally
+          cnnConnection.Close()
         End Try
       Case Else
         ' No query is run for an unrecognised database type.

@@ -77,6 +77,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     Call ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conMySql.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -132,6 +134,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     ' Any exception other than the provider's own type propagates to the caller
                     ' unchanged in type.
                     Throw ex
+                Finally
+                    conSQLExpress.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -167,6 +171,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     Call ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conSQLite.Close()
                 End Try
             Case Else
                 ' An unrecognised database type shows this box and still returns the empty
@@ -396,6 +402,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     Call ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conMySql.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -437,6 +445,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     Call ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conSQLExpress.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -472,6 +482,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     Call ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conSQLite.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")

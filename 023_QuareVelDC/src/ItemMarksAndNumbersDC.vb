@@ -395,6 +395,8 @@ Partial Public Class ItemMarksAndNumbersDC
                 End If
             Catch ex As Exception
                 Throw ex
+            Finally
+                connObject.Close()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
@@ -528,7 +530,8 @@ Partial Public Class ItemMarksAndNumbersDC
 
             Catch ex As Exception
                 Throw ex
-
+            Finally
+                connObject.Close()
             End Try
 
             '-----------------------------------------------------------------------------
@@ -581,6 +584,8 @@ Partial Public Class ItemMarksAndNumbersDC
                 TradEConnectDC.ErrorDatabase.LogException(ex)
             Catch ex As Exception
                 Throw ex
+            Finally
+                connObject.Close()
             End Try
         Else
             MessageBox.Show("Please check configuration.")
