@@ -177,6 +177,7 @@ Partial Public Class ItemMarksAndNumbersDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -210,22 +211,12 @@ Partial Public Class ItemMarksAndNumbersDC
             cmd = Nothing
 
         Catch sqlex As System.Data.SqlClient.SqlException
-            ' A SqlException is handled here and not rethrown, so the caller's transaction stays
-            ' open and the caller alone decides whether to commit or roll back.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                ' The message box is modal, so the caller's transaction remains open until the
-                ' user dismisses it.
-                MessageBox.Show("Item Marks And Numbers - Database SQL General Error.  Error has been logged.", "Delete Item Marks And Numbers")
-            Else
-                MessageBox.Show("Item Marks And Numbers - " & mstrErrorMessage, "Delete Item Marks And Numbers")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -255,14 +246,12 @@ Partial Public Class ItemMarksAndNumbersDC
 
             cmd = Nothing
         Catch sqlex As System.Data.SQLite.SQLiteException
-            ' The message box is modal, so the caller's SQLite transaction remains open until the
-            ' user dismisses it.
-            MessageBox.Show("Item Marks And Numbers - " & sqlex.Message, "Delete Item Marks And Numbers")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -425,6 +414,7 @@ Partial Public Class ItemMarksAndNumbersDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -432,8 +422,8 @@ Partial Public Class ItemMarksAndNumbersDC
 #End Region
 #Region "MS Databases"
     ''' <summary>
-    ''' Item-level delete inside the caller's SQL Server transaction. A SqlException is reported and
-    ''' logged here and not rethrown, so the transaction stays in the caller's hands.
+    ''' Item-level delete inside the caller's SQL Server transaction. A SqlException is logged and
+    ''' rethrown, so the caller can show it and roll back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
@@ -458,18 +448,12 @@ Partial Public Class ItemMarksAndNumbersDC
             cmd = Nothing
 
         Catch sqlex As System.Data.SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item Marks And Numbers - Database SQL General Error.  Error has been logged.", "Delete Item Marks And Numbers")
-            Else
-                MessageBox.Show("Item Marks And Numbers - " & mstrErrorMessage, "Delete Item Marks And Numbers")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -477,8 +461,8 @@ Partial Public Class ItemMarksAndNumbersDC
 #End Region
 #Region "SQLite Databases"
     ''' <summary>
-    ''' Item-level delete inside the caller's SQLite transaction. A SQLiteException is shown and
-    ''' logged here and not rethrown, and the provider's default timeout applies.
+    ''' Item-level delete inside the caller's SQLite transaction. A SQLiteException is logged and
+    ''' rethrown, and the provider's default timeout applies.
     ''' </summary>
     <CLSCompliant(False)> _
    Public Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
@@ -500,14 +484,12 @@ Partial Public Class ItemMarksAndNumbersDC
 
             cmd = Nothing
         Catch sqlex As System.Data.SQLite.SQLiteException
-            ' The modal message box keeps the caller's transaction open until the user dismisses
-            ' it.
-            MessageBox.Show("Item Marks And Numbers - " & sqlex.Message, "Delete Item Marks And Numbers")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

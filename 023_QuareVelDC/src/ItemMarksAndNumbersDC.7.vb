@@ -88,6 +88,7 @@ Partial Public Class ItemMarksAndNumbersDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlExcep)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlExcep)
+            Throw
 
         Catch excep As Exception
             Throw excep
