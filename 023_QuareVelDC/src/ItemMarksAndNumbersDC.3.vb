@@ -286,7 +286,7 @@ Partial Public Class ItemMarksAndNumbersDC
 
     ' The mapping is the same as in the standalone overload: null flag and time stamp get
     ' defaults, and an empty result returns the default structure.
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       itemItemMarksAndNumbers.JobNumber = Convert.ToString(drwItem("Job_Number"))
@@ -378,7 +378,7 @@ Partial Public Class ItemMarksAndNumbersDC
       Throw (myException)
     End Try
 
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       itemItemMarksAndNumbers.JobNumber = Convert.ToString(drwItem("Job_Number"))
@@ -461,7 +461,7 @@ Partial Public Class ItemMarksAndNumbersDC
       Throw (myException)
     End Try
 
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       itemItemMarksAndNumbers.JobNumber = Convert.ToString(drwItem("Job_Number"))
