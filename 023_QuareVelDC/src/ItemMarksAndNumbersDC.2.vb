@@ -51,6 +51,7 @@ Partial Public Class ItemMarksAndNumbersDC
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
+                    Throw
                 Catch ex As Exception
                     ' Exceptions of any other type go back to the caller.
                     Throw ex
@@ -297,6 +298,7 @@ Partial Public Class ItemMarksAndNumbersDC
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
+                    Throw
                 Catch ex As Exception
                     Throw ex
                 Finally
