@@ -213,7 +213,7 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(ex)
                     ' The rollback comes before the rethrow so the open transaction does not hold
                     ' the inserted row when the caller sees the error.
-                    tr.Rollback()
+                    If tr IsNot Nothing Then tr.Rollback()
                     tr = Nothing
                     conn.Close()
                     ' The exception is rethrown after cleanup, so callers always see the failure
@@ -223,13 +223,15 @@ Partial Public Class ItemCertificateDC
                 Catch ex As Exception
                     ' Errors other than the typed database exception, such as one raised while
                     ' saving a description, still roll back and close before being rethrown.
-                    tr.Rollback()
+                    If tr IsNot Nothing Then tr.Rollback()
                     tr = Nothing
                     ' The connection is closed on the failure path as well, so each call leaves no
                     ' connection open.
                     conn.Close()
                     Throw ex
 
+                Finally
+                    conn.Close()
                 End Try
 
             ' The SQL Server branch also shows a message box to the user before rethrowing, so it
@@ -245,6 +247,7 @@ Partial Public Class ItemCertificateDC
                     tr = conn.BeginTransaction()
                     With cmd
                         .Connection = conn
+                        .Transaction = tr
                         .CommandTimeout = 120
                         ' SqlClient uses @name placeholders. Every name here must match a name
                         ' passed to AddWithValue below.
@@ -375,17 +378,19 @@ Partial Public Class ItemCertificateDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    tr.Rollback()
+                    If tr IsNot Nothing Then tr.Rollback()
                     tr = Nothing
                     conn.Close()
                     Throw ex
 
                 Catch ex As Exception
-                    tr.Rollback()
+                    If tr IsNot Nothing Then tr.Rollback()
                     tr = Nothing
                     conn.Close()
                     Throw ex
 
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -518,17 +523,19 @@ Partial Public Class ItemCertificateDC
                         CalnoRixExceptionEvent.LogNoPrompt(ex)
                     End If
                     ErrorDatabase.LogException(ex)
-                    tr.Rollback()
+                    If tr IsNot Nothing Then tr.Rollback()
                     tr = Nothing
                     conn.Close()
                     Throw ex
 
                 Catch ex As Exception
-                    tr.Rollback()
+                    If tr IsNot Nothing Then tr.Rollback()
                     tr = Nothing
                     conn.Close()
                     Throw ex
 
+                Finally
+                    conn.Close()
                 End Try
 
             ' An unrecognised database type shows this message and returns. Nothing is written and
