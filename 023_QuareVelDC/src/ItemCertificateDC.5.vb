@@ -207,7 +207,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     TradEConnectDC.ErrorDatabase.LogException(myEx)
 
                     'Rollback the transaction
-                    mtTrans.Rollback()
+                    If mtTrans IsNot Nothing Then mtTrans.Rollback()
                     mcComm = Nothing
                     mcConn.Close()
 
@@ -216,12 +216,14 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
 
                 Catch ex As Exception
                     'Rollback the transaction
-                    mtTrans.Rollback()
+                    If mtTrans IsNot Nothing Then mtTrans.Rollback()
                     mcComm = Nothing
                     mcConn.Close()
                     ' Other failures skip the message box and logging, roll back, and pass the
                     ' exception to the caller unchanged in type.
                     Throw ex
+                Finally
+                    mcConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -354,7 +356,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     TradEConnectDC.ErrorDatabase.LogException(myEx)
 
                     'Rollback the transaction
-                    setTrans.Rollback()
+                    If setTrans IsNot Nothing Then setTrans.Rollback()
                     seComm = Nothing
                     seConn.Close()
 
@@ -363,7 +365,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
 
                 Catch ex As Exception
                     'Rollback the transaction if needed
-                    setTrans.Rollback()
+                    If setTrans IsNot Nothing Then setTrans.Rollback()
                     ' Other failures skip the message box and logging, roll back, close the
                     ' connection and pass the exception on.
                     seComm = Nothing
@@ -371,6 +373,8 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
 
                     'Throw the exception back up to the client
                     Throw ex
+                Finally
+                    seConn.Close()
                 End Try
 
             Case "SQLite"
@@ -490,7 +494,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     TradEConnectDC.ErrorDatabase.LogException(myEx)
 
                     'Rollback the transaction
-                    m_tTrans.Rollback()
+                    If m_tTrans IsNot Nothing Then m_tTrans.Rollback()
                     m_cComm = Nothing
                     m_cConn.Close()
 
@@ -499,13 +503,15 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
 
                 Catch ex As Exception
                     'Rollback the transaction
-                    m_tTrans.Rollback()
+                    If m_tTrans IsNot Nothing Then m_tTrans.Rollback()
                     m_cComm = Nothing
                     m_cConn.Close()
                     ' Other failures skip the message box and logging, roll back, close the
                     ' connection and pass the exception on.
                     Throw ex
 
+                Finally
+                    m_cConn.Close()
                 End Try
         End Select
     End Sub
@@ -634,7 +640,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
             ' No commit here. The changes stay pending until the caller commits tr.
             m_cComm = Nothing
 
-        Catch myEx As System.Data.SqlClient.SqlException
+        Catch myEx As MySql.Data.MySqlClient.MySqlException
             'Log this exception to the database before rollback.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(myEx)
