@@ -85,6 +85,8 @@ Partial Public Class ItemCertificateDescriptionDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conMySQL.Close()
                 End Try
 
             Case Is = "SQLEXPRESS"
@@ -150,6 +152,8 @@ Partial Public Class ItemCertificateDescriptionDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conTrans.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -196,6 +200,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     Call ErrorDatabase.LogException(myException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conTrans.Close()
                 End Try
 
             Case Else
@@ -254,8 +260,8 @@ Partial Public Class ItemCertificateDescriptionDC
     End Sub
 
     ''' <summary>
-    ''' Three-key delete inside a SQL Server transaction the caller has already begun. Error
-    ''' handling matches the standalone SQL Server branch.
+    ''' Three-key delete inside a SQL Server transaction the caller has already begun. An error is
+    ''' logged and passed back; the caller shows it and rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As SqlClient.SqlTransaction, _
@@ -288,22 +294,13 @@ Partial Public Class ItemCertificateDescriptionDC
 
         Catch myException As SqlClient.SqlException
 
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", myException.Number.ToString)
-
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item Description - Database SQL General Error.  Error has been logged.", "Delete Item Description")
-            Else
-                MessageBox.Show("Item Description - " & mstrErrorMessage, "Delete Item Description")
-            End If
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(myException)
             End If
 
-            ' The exception ends here, so this method neither rolls back nor marks the
-            ' caller's transaction as failed. Whether to commit is left to the caller.
+            ' The exception is passed back, so that the caller does not commit.
             Call ErrorDatabase.LogException(myException)
+            Throw
 
         Catch ex As Exception
             Throw ex
@@ -312,8 +309,8 @@ Partial Public Class ItemCertificateDescriptionDC
     End Sub
 
     ''' <summary>
-    ''' Three-key delete inside a SQLite transaction the caller has already begun. Error
-    ''' handling matches the standalone SQLite branch.
+    ''' Three-key delete inside a SQLite transaction the caller has already begun. An error is
+    ''' logged and passed back; the caller shows it and rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As SQLite.SQLiteTransaction, _
@@ -342,15 +339,13 @@ Partial Public Class ItemCertificateDescriptionDC
             cmdUpdateTrans = Nothing
 
         Catch myException As SQLite.SQLiteException
-            MessageBox.Show("Item Description - " & myException.Message, "Delete Item Description")
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(myException)
             End If
 
-            ' The SQLite transaction stays open after the error is shown and logged.
-            ' Committing or rolling it back is left to the caller.
+            ' The exception is passed back, so that the caller does not commit.
             Call ErrorDatabase.LogException(myException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -417,6 +412,8 @@ Partial Public Class ItemCertificateDescriptionDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conMySQL.Close()
                 End Try
 
             Case Is = "SQLEXPRESS"
@@ -476,6 +473,8 @@ Partial Public Class ItemCertificateDescriptionDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conTrans.Close()
                 End Try
 
             Case Is = "SQLite"
@@ -524,6 +523,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     Call ErrorDatabase.LogException(myException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conTrans.Close()
                 End Try
 
             Case Else
@@ -584,7 +585,7 @@ Partial Public Class ItemCertificateDescriptionDC
 
     ''' <summary>
     ''' Five-key delete inside a SQL Server transaction the caller has already begun. Errors are
-    ''' shown and logged but not passed back.
+    ''' shown, logged and passed back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As SqlClient.SqlTransaction, _
@@ -633,6 +634,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             Call ErrorDatabase.LogException(myException)
+            Throw
 
         Catch ex As Exception
             Throw ex
@@ -641,8 +643,8 @@ Partial Public Class ItemCertificateDescriptionDC
     End Sub
 
     ''' <summary>
-    ''' Five-key delete inside a SQLite transaction the caller has already begun. The
-    ''' transaction is left open for the caller whether or not the delete succeeds.
+    ''' Five-key delete inside a SQLite transaction the caller has already begun. An error is
+    ''' shown, logged and passed back, so that the caller can roll back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As SQLite.SQLiteTransaction, _
@@ -676,7 +678,7 @@ Partial Public Class ItemCertificateDescriptionDC
 
         Catch myException As SQLite.SQLiteException
             ' The message comes straight from the provider and is not looked up. The handler
-            ' then logs and returns normally.
+            ' then logs and passes the error back.
             MessageBox.Show("Item Description - " & myException.Message, "Delete Item Description")
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -684,6 +686,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             Call ErrorDatabase.LogException(myException)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
