@@ -81,6 +81,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(excSQL)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conMySQL.Close()
                 End Try
                 'MySQL
 
@@ -142,6 +144,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(excSQL)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conSQL.Close()
                 End Try
                 'SQLEXPRESS
 
@@ -189,6 +193,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(excSQLite)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conSQLite.Close()
                 End Try
                 'SQLite
 
@@ -198,7 +204,7 @@ Partial Public Class ItemCertificateDescriptionDC
         End Select
         'CheckDataBaseType
 
-        If dtResults.Tables(0).Rows.Count > 0 Then
+        If dtResults.Tables.Count > 0 AndAlso dtResults.Tables(0).Rows.Count > 0 Then
             With dtResults.Tables(0).Rows(0)
                 ' The six key columns cannot be DBNull in a matched row, because an equality test
                 ' against NULL never passes in the WHERE clause. That lets Convert.ToInt32 run
@@ -286,6 +292,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
@@ -381,6 +388,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQL)
             End If
             ErrorDatabase.LogException(excSQL)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
@@ -466,6 +474,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 CalnoRixExceptionEvent.LogNoPrompt(excSQLite)
             End If
             ErrorDatabase.LogException(excSQLite)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
