@@ -66,6 +66,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -115,6 +116,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -150,6 +152,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             ' No query runs here. The empty DataSet created above is returned with no tables.
@@ -345,6 +348,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -387,6 +391,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -423,6 +428,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case Else
