@@ -169,6 +169,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                myConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLEXPRESS" Then
             Dim strConn As String
@@ -210,6 +212,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLite" Then
             Dim strConn As String
@@ -245,6 +249,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         Else
             ' Nothing is deleted and no exception is raised, so the caller cannot tell this case
@@ -406,6 +412,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                myConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLEXPRESS" Then
             Dim strConn As String
@@ -451,6 +459,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLite" Then
             Dim strConn As String
@@ -487,6 +497,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         Else
             ' Nothing is loaded in this case, and an empty DataSet with no tables is returned.

@@ -534,6 +534,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(mysqlExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    mysqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -611,6 +613,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(SQLiteExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' No database call is made. The empty DataSet from above is returned.
@@ -662,6 +666,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(MySQLExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -739,6 +745,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(SQLiteExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' Nothing is deleted and no exception is raised. The caller sees only the message box.

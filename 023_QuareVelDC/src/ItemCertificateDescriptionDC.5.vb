@@ -98,6 +98,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ' Any exception that is not caught above goes to the caller. Only the caught
                     ' database errors are absorbed here.
                     Throw ex
+                Finally
+                    mcn.Close()
                 End Try
 
             ' SQL Server parameters use the @ prefix, while MySQL uses ?. A name in the command
@@ -160,6 +162,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(sqlx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEite"
 
@@ -211,6 +215,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(sqlx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             ' An unrecognised database type only prompts the user. Nothing is inserted and no
             ' exception is raised.

@@ -100,6 +100,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDB, "")
@@ -165,6 +167,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDB, "")
@@ -215,6 +219,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myConn.Close()
                 End Try
             Case Else
                 ' With an unrecognised database type, the user is prompted, no update runs and

@@ -388,6 +388,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(exMySql)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
 
@@ -440,6 +442,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(exSql)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Close()
                 End Try
 
             Case "SQLite"
@@ -482,6 +486,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(exSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLiteConn.Close()
                 End Try
 
             ' Any other configured value, including Nothing, runs no query. The caller
@@ -556,6 +562,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(exMySql)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -605,6 +613,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(exSql)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConn.Close()
                 End Try
 
             Case "SQLite"
@@ -649,6 +659,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(exSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLiteConn.Close()
                 End Try
 
             ' An unrecognised database type deletes nothing and gives the caller no error,
