@@ -252,6 +252,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             Call ErrorDatabase.LogException(myException)
+            Throw
 
         Catch ex As Exception
             Throw ex
@@ -574,6 +575,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             Call ErrorDatabase.LogException(myException)
+            Throw
 
         Catch ex As Exception
             Throw ex

@@ -201,6 +201,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
         Catch sqlex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -251,6 +252,7 @@ Public Function LoadRecords(ByVal tr As SqlTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -292,6 +294,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(liteex)
             TradEConnectDC.ErrorDatabase.LogException(liteex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -476,6 +479,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
         Catch sqlex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         Finally
@@ -486,7 +490,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
 
     ''' <summary>
     ''' This overload adds the item and description-type filter, inside the caller's SQL Server
-    ''' transaction. SQL Server errors are shown and logged here rather than thrown.
+    ''' transaction. SQL Server errors are shown, logged and rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
 Public Function LoadRecords(ByVal tr As SqlTransaction, _
@@ -529,6 +533,7 @@ Public Function LoadRecords(ByVal tr As SqlTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         Finally
@@ -574,6 +579,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(liteex)
             TradEConnectDC.ErrorDatabase.LogException(liteex)
+            Throw
         Catch ex As Exception
             Throw ex
         Finally

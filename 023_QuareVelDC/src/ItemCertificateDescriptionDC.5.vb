@@ -286,6 +286,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
             ErrorDatabase.LogException(sqlx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -345,21 +346,12 @@ Partial Public Class ItemCertificateDescriptionDC
             comm = Nothing
         Catch sqlx As SqlClient.SqlException
 
-            ' The message text is resolved the same way as in the standalone SQL Server branch.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlx.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item Description - Database SQL General Error.  Error has been logged.", "Save Item Description")
-            Else
-                MessageBox.Show("Item Description - " & mstrErrorMessage, "Save Item Description")
-            End If
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
-            ' The exception is not rethrown, so the caller's transaction stays open and Save
-            ' returns normally.
+            ' The exception is passed back; the caller (ItemCertificateDC) shows it and rolls back.
             ErrorDatabase.LogException(sqlx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -419,16 +411,12 @@ Partial Public Class ItemCertificateDescriptionDC
             End With
             comm = Nothing
         Catch sqlx As SQLite.SQLiteException
-            ' The provider's message is shown directly, because SQLite errors have no lookup table
-            ' here.
-            MessageBox.Show("Item Description - " & sqlx.Message, "Save Item Description")
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
-            ' The error is logged and not rethrown, so the caller decides on its own whether to
-            ' roll back.
+            ' The exception is passed back; the caller (ItemCertificateDC) shows it and rolls back.
             ErrorDatabase.LogException(sqlx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -287,6 +287,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -358,6 +359,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -421,6 +423,7 @@ Partial Public Class ItemCertificateDescriptionDC
             End If
 
             ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

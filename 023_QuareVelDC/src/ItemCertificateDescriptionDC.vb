@@ -726,6 +726,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exMySql)
             End If
             ErrorDatabase.LogException(exMySql)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -753,9 +754,8 @@ Partial Public Class ItemCertificateDescriptionDC
 
         ' Same contract as the MySQL overload, for SQL Server. SqlCommand refuses to run on a
         ' connection with a pending local transaction unless Transaction is set, so both
-        ' assignments below are needed. A SqlException is shown and logged but not rethrown,
-        ' so the caller's transaction stays open and the caller cannot tell that this delete
-        ' failed.
+        ' assignments below are needed. A SqlException is shown, logged and rethrown, so that
+        ' the caller can roll back.
         Dim sqlDelCommand As New SqlClient.SqlCommand
 
         Try
@@ -792,6 +792,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSql)
             End If
             ErrorDatabase.LogException(exSql)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -818,8 +819,7 @@ Partial Public Class ItemCertificateDescriptionDC
         Implements QuareVel.Shared.Interfaces.IItemDescription.Delete
 
         ' Same contract for SQLite. The caller owns tr and its connection. A SQLiteException
-        ' is shown and logged, not rethrown, so the caller decides on commit or rollback
-        ' without learning of the failure.
+        ' is shown, logged and rethrown, so that the caller can roll back.
         Dim sqlLiteCommand As New SQLiteCommand
 
         Try
@@ -849,6 +849,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(exSQLite)
             End If
             ErrorDatabase.LogException(exSQLite)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
