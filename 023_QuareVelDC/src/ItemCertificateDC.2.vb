@@ -352,6 +352,7 @@ Partial Public Class ItemCertificateDC
 
                 .ExecuteNonQuery()
             End With
+            cmdWrite.Dispose()
             cmdWrite = Nothing
         Catch SQLliteexc As System.Data.SQLite.SQLiteException
             Dim msg As String = ""
@@ -364,6 +365,8 @@ Partial Public Class ItemCertificateDC
 
         Catch ex As System.Exception
             Throw ex
+        Finally
+            If cmdWrite IsNot Nothing Then cmdWrite.Dispose()
         End Try
 
     End Sub

@@ -337,6 +337,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 .ExecuteNonQuery()
             End With
 
+            cmdUpdateTrans.Dispose()
             cmdUpdateTrans = Nothing
 
         Catch myException As SQLite.SQLiteException
@@ -349,6 +350,8 @@ Partial Public Class ItemCertificateDescriptionDC
             Throw
         Catch ex As Exception
             Throw ex
+        Finally
+            If cmdUpdateTrans IsNot Nothing Then cmdUpdateTrans.Dispose()
         End Try
 
     End Sub

@@ -409,6 +409,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 .Parameters.AddWithValue("@Time_Stamp", Date.Now())
                 .ExecuteNonQuery()
             End With
+            comm.Dispose()
             comm = Nothing
         Catch sqlx As SQLite.SQLiteException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
@@ -419,6 +420,8 @@ Partial Public Class ItemCertificateDescriptionDC
             Throw
         Catch ex As Exception
             Throw ex
+        Finally
+            If comm IsNot Nothing Then comm.Dispose()
         End Try
 
     End Sub
