@@ -551,9 +551,12 @@ Partial Public Class ItemCertificateDC
             End With
             Dim objDescription As IItemDescription = New ItemCertificateDescriptionDC
             Dim lstDescriptions As New List(Of QuareVel.Shared.Structures.structItemDescription)
-            For Each drDescription As DataRow In objDescription.LoadRecords(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS").Tables(0).Rows
-                lstDescriptions.Add(objDescription.Load(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS", Convert.ToInt32(drDescription("Sequence_Number"))))
-            Next
+            Dim dsDescriptions As DataSet = objDescription.LoadRecords(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
+            If dsDescriptions.Tables.Count > 0 Then
+                For Each drDescription As DataRow In dsDescriptions.Tables(0).Rows
+                    lstDescriptions.Add(objDescription.Load(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS", Convert.ToInt32(drDescription("Sequence_Number"))))
+                Next
+            End If
             sItemCertificate.ItemDescriptions = lstDescriptions.ToArray
             Exit For
         Next
