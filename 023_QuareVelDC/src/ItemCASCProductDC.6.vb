@@ -174,6 +174,7 @@ Partial Public Class ItemCASCProductDC
                     With myCommand
                         'ASSIGN CONNECTION
                         .Connection = myConnection
+                        .Transaction = myTransaction
                         ' Every command that runs on a connection with a pending
                         ' SqlTransaction must carry that transaction.
                         ' ItemCASCProductAdditionalDC receives it through its Save call.
@@ -511,21 +512,10 @@ Partial Public Class ItemCASCProductDC
             myCommand = Nothing
 
         Catch x As SqlException
-            mstrErrorMessage = ""
-
-            'LOAD THE XML FILE TO GET THE ERROR MESSAGE
-            'MUST FORMAT MESSAGE BEFOREHAND TO REFLECT WHICH DATA OBJECT HAS THE ERROR
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", x.Number.ToString)
-
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item CASC Product Additional - Database SQL General Error.  Error has been logged.", "Save Item CASC Product Additional")
-            Else
-                MessageBox.Show("Item CASC Product Additional - " & mstrErrorMessage, "Save Item CASC Product Additional")
-            End If
-
-            ' No rollback here. The transaction belongs to the caller.
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(x)
             LogException(x)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -600,13 +590,10 @@ Partial Public Class ItemCASCProductDC
             'CLEAR COMMAND VARIABLES
             myCommand = Nothing
         Catch x As SQLiteException
-            ' As in the standalone SQLite branch, the library message is shown as is, with no
-            ' XML lookup.
-            MessageBox.Show("Item CASC Product Additional - " & x.Message, "Save Item CASC Product Additional")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(x)
-            ' Cleanup of the transaction is left to the caller, who owns it.
             LogException(x)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
