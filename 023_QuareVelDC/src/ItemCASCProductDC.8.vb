@@ -126,7 +126,7 @@ Partial Public Class ItemCASCProductDC
 
                     ' Rolls back both the update and any delete already done, then closes the
                     ' connection before rethrowing so it is not left open.
-                    trMySqlTransaction.Rollback()
+                    If trMySqlTransaction IsNot Nothing Then trMySqlTransaction.Rollback()
                     mysqlComm = Nothing
                     mysqlConn.Close()
 
@@ -135,11 +135,14 @@ Partial Public Class ItemCASCProductDC
                 Catch oEx As Exception
                     ' Any failure rolls back the update and the delete together and closes the
                     ' connection before the exception goes to the caller.
-                    trMySqlTransaction.Rollback()
+                    If trMySqlTransaction IsNot Nothing Then trMySqlTransaction.Rollback()
                     mysqlComm = Nothing
                     mysqlConn.Close()
 
                     Throw oEx
+
+                Finally
+                    mysqlConn.Close()
 
                 End Try
             Case "SQLEXPRESS"
@@ -228,7 +231,7 @@ Partial Public Class ItemCASCProductDC
 
                     Call TradEConnectDC.ErrorDatabase.LogException(ex)
 
-                    trSQLTransaction.Rollback()
+                    If trSQLTransaction IsNot Nothing Then trSQLTransaction.Rollback()
                     SQLComm = Nothing
                     sqlConn.Close()
 
@@ -236,11 +239,14 @@ Partial Public Class ItemCASCProductDC
 
                 Catch oEx As Exception
                     'Failed Sql Transaction
-                    trSQLTransaction.Rollback()
+                    If trSQLTransaction IsNot Nothing Then trSQLTransaction.Rollback()
                     SQLComm = Nothing
                     sqlConn.Close()
 
                     Throw oEx
+
+                Finally
+                    sqlConn.Close()
 
                 End Try
             Case "SQLite"
@@ -323,7 +329,7 @@ Partial Public Class ItemCASCProductDC
 
                     ' Undoes the update and the delete together, then closes the connection before
                     ' rethrowing.
-                    trSQLiteTransaction.Rollback()
+                    If trSQLiteTransaction IsNot Nothing Then trSQLiteTransaction.Rollback()
                     SQLiteComm = Nothing
                     sqlConn.Close()
 
@@ -331,11 +337,14 @@ Partial Public Class ItemCASCProductDC
 
                 Catch oEx As Exception
                     'Failed SQLite Transaction
-                    trSQLiteTransaction.Rollback()
+                    If trSQLiteTransaction IsNot Nothing Then trSQLiteTransaction.Rollback()
                     SQLiteComm = Nothing
                     sqlConn.Close()
 
                     Throw oEx
+
+                Finally
+                    sqlConn.Close()
 
                 End Try
             ' An unknown database type writes nothing and throws nothing, so the caller gets no
@@ -532,6 +541,7 @@ Partial Public Class ItemCASCProductDC
             End If
 
             Call TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -630,6 +640,7 @@ Partial Public Class ItemCASCProductDC
             End If
 
             Call TradEConnectDC.ErrorDatabase.LogException(oEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
