@@ -346,7 +346,6 @@ Partial Public Class ItemCASCProductAdditionalDC
                                "AND Additional_Sequence_Number = ?Additional_Sequence_Number)"
 
                 'For ADD
-                .Parameters.Add("?CASC_Product_Code", CASCProductCode)
                 .Parameters.Add("?CASC_Code_One", CASCCodeOne)
                 .Parameters.Add("?CASC_Code_Two", CASCCodeTwo)
                 .Parameters.Add("?CASC_Code_Three", CASCCodeThree)
@@ -367,7 +366,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 .Parameters.Add("?User_ID", strUserID)
                 .Parameters.Add("?Item_Number", intItemNumber)
                 .Parameters.Add("?Sequence_Number", intSequenceNumber)
-                .Parameters.Add("?CASC_Product_Additional", strCASCProductCode)
+                .Parameters.Add("?CASC_Product_Code", strCASCProductCode)
                 .Parameters.Add("?Additional_Sequence_Number", intAdditionalSequenceNumber)
                 .ExecuteNonQuery()
             End With
@@ -434,7 +433,6 @@ Partial Public Class ItemCASCProductAdditionalDC
                                    "AND Additional_Sequence_Number = @Additional_Sequence_Number)"
 
                 'For ADD
-                .Parameters.AddWithValue("@CASC_Product_Code", CASCProductCode)
                 .Parameters.AddWithValue("@CASC_Code_One", CASCCodeOne)
                 .Parameters.AddWithValue("@CASC_Code_Two", CASCCodeTwo)
                 .Parameters.AddWithValue("@CASC_Code_Three", CASCCodeThree)
@@ -455,7 +453,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 .Parameters.AddWithValue("@User_ID", strUserID)
                 .Parameters.AddWithValue("@Item_Number", intItemNumber)
                 .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
-                .Parameters.AddWithValue("@CASC_Product_Additional", strCASCProductCode)
+                .Parameters.AddWithValue("@CASC_Product_Code", strCASCProductCode)
                 .Parameters.AddWithValue("@Additional_Sequence_Number", intAdditionalSequenceNumber)
                 .ExecuteNonQuery()
             End With
@@ -532,7 +530,6 @@ Partial Public Class ItemCASCProductAdditionalDC
                                    "AND Additional_Sequence_Number = @Additional_Sequence_Number)"
 
                 'For ADD
-                .Parameters.AddWithValue("@CASC_Product_Code", CASCProductCode)
                 .Parameters.AddWithValue("@CASC_Code_One", CASCCodeOne)
                 .Parameters.AddWithValue("@CASC_Code_Two", CASCCodeTwo)
                 .Parameters.AddWithValue("@CASC_Code_Three", CASCCodeThree)
@@ -553,7 +550,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 .Parameters.AddWithValue("@User_ID", strUserID)
                 .Parameters.AddWithValue("@Item_Number", intItemNumber)
                 .Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
-                .Parameters.AddWithValue("@CASC_Product_Additional", strCASCProductCode)
+                .Parameters.AddWithValue("@CASC_Product_Code", strCASCProductCode)
                 .Parameters.AddWithValue("@Additional_Sequence_Number", intAdditionalSequenceNumber)
                 .ExecuteNonQuery()
             End With
