@@ -101,6 +101,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 ' create connection and transaction here
@@ -175,6 +177,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLite"
                 ' create connection and transaction here
@@ -224,6 +228,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case Else
                 ' An unrecognised database type only shows this message. Nothing is deleted,
@@ -442,6 +448,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 ' create connection and transaction here
@@ -512,6 +520,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLite"
                 ' create connection and transaction here
@@ -563,6 +573,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case Else
                 ' An unknown database type deletes nothing and raises no exception.

@@ -82,6 +82,8 @@ Partial Public Class ItemCASCProductDC
 
 				Catch exp As Exception
 					Throw exp
+				Finally
+					cn.Close()
 				End Try
 
 			Case "SQLEXPRESS"
@@ -136,6 +138,8 @@ Partial Public Class ItemCASCProductDC
 					Call ErrorDatabase.LogException( ex )
 				Catch exp As Exception
 					Throw exp
+				Finally
+					cn.Close()
 				End Try
 
 			Case "SQLite"
@@ -180,6 +184,8 @@ Partial Public Class ItemCASCProductDC
 					Call ErrorDatabase.LogException( ex )
 				Catch exp As Exception
 					Throw exp
+				Finally
+					cn.Close()
 				End Try
 
 			Case Else

@@ -339,6 +339,8 @@ Partial Public Class ItemCASCProductDC
                        ErrorDatabase.LogException(ex)
                    Catch ex As Exception
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLEXPRESS"
@@ -374,6 +376,8 @@ Partial Public Class ItemCASCProductDC
                        ErrorDatabase.LogException(ex)
                    Catch ex As Exception
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLite"
@@ -399,6 +403,8 @@ Partial Public Class ItemCASCProductDC
                        ErrorDatabase.LogException(ex)
                    Catch ex As Exception
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case Else
@@ -476,6 +482,8 @@ Partial Public Class ItemCASCProductDC
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLEXPRESS"
@@ -538,6 +546,8 @@ Partial Public Class ItemCASCProductDC
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLite"
@@ -592,6 +602,8 @@ Partial Public Class ItemCASCProductDC
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case Else
