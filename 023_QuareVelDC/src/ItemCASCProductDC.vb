@@ -471,14 +471,14 @@ Partial Public Class ItemCASCProductDC
                    Catch ex As MySqlException
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                        ErrorDatabase.LogException(ex)
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        ' The exception is rethrown after rollback, so the caller sees the failure
                        ' even though it has already been logged.
                        Throw ex
                    Catch ex As Exception
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
@@ -537,12 +537,12 @@ Partial Public Class ItemCASCProductDC
                        End If
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                        ErrorDatabase.LogException(ex)
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
                    Catch ex As Exception
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
@@ -593,12 +593,12 @@ Partial Public Class ItemCASCProductDC
                        MessageBox.Show("Item CASC Product - " & ex.Message, "Delete Item CASC Product")
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                        ErrorDatabase.LogException(ex)
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
                    Catch ex As Exception
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
