@@ -79,6 +79,7 @@ Partial Public Class ItemCASCProductDC
 						Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 					End If
 					Call ErrorDatabase.LogException( ex )
+					Return structItemCASCProduct
 
 				Catch exp As Exception
 					Throw exp
@@ -136,6 +137,7 @@ Partial Public Class ItemCASCProductDC
 						Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 					End If
 					Call ErrorDatabase.LogException( ex )
+					Return structItemCASCProduct
 				Catch exp As Exception
 					Throw exp
 				Finally
@@ -182,6 +184,7 @@ Partial Public Class ItemCASCProductDC
 						Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 					End If
 					Call ErrorDatabase.LogException( ex )
+					Return structItemCASCProduct
 				Catch exp As Exception
 					Throw exp
 				Finally
@@ -322,6 +325,7 @@ Partial Public Class ItemCASCProductDC
 				Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 			End If
 			Call ErrorDatabase.LogException( ex )
+			Return structItemCASCProduct
 
 		Catch exp As Exception
 			Throw exp
