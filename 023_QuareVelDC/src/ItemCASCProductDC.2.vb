@@ -270,6 +270,7 @@ Partial Public Class ItemCASCProductDC
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             ' Rethrown without a rollback, because the caller owns the transaction and must
             ' roll it back.
@@ -308,22 +309,13 @@ Partial Public Class ItemCASCProductDC
             End With
 
         Catch exDB As SqlException
-            mstrErrorMessage = ""
-
-            ' Uses the same error-number lookup as the standalone SQL Server path, with the
-            ' same fallback when the result is blank.
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", exDB.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Call MessageBox.Show("Item CASC Product - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product")
-            Else
-                Call MessageBox.Show("Item CASC Product - " & mstrErrorMessage, "Delete Item CASC Product")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             ' Rethrown without a rollback; the caller must roll back its own transaction.
             Throw ex
@@ -355,11 +347,12 @@ Partial Public Class ItemCASCProductDC
 
             End With
         Catch exDB As SQLiteException
-            Call MessageBox.Show("Item CASC Product - " & exDB.Message, "Delete Item CASC Product")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             ' Rethrown without a rollback; the caller must roll back its own transaction.
             Throw ex
@@ -613,6 +606,7 @@ Partial Public Class ItemCASCProductDC
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -649,20 +643,13 @@ Partial Public Class ItemCASCProductDC
             End With
 
         Catch exDB As SqlException
-            mstrErrorMessage = ""
-
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", exDB.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Call MessageBox.Show("Item CASC Product - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product")
-            Else
-                Call MessageBox.Show("Item CASC Product - " & mstrErrorMessage, "Delete Item CASC Product")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -695,11 +682,12 @@ Partial Public Class ItemCASCProductDC
 
             End With
         Catch exDB As SQLiteException
-            Call MessageBox.Show("Item CASC Product - " & exDB.Message, "Delete Item CASC Product")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

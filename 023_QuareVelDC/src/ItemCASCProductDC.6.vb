@@ -418,6 +418,7 @@ Partial Public Class ItemCASCProductDC
         Catch x As MySqlException
             If My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(x)
             LogException(x)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

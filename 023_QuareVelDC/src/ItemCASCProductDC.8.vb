@@ -429,6 +429,7 @@ Partial Public Class ItemCASCProductDC
             End If
 
             Call TradEConnectDC.ErrorDatabase.LogException(oExSQL)
+            Throw
 
         Catch oEx As Exception
             Throw oEx

@@ -637,6 +637,7 @@ Partial Public Class ItemCASCProductDC
 		Catch ex As MySqlException
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
 			ErrorDatabase.LogException(ex)
+			Throw
 		Catch ex As Exception
 			Throw ex
 		End Try
@@ -686,13 +687,12 @@ Partial Public Class ItemCASCProductDC
 			End If
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
 			ErrorDatabase.LogException(ex)
+			Throw
 		Catch ex As Exception
 			Throw ex
 		End Try
 
-		' A SqlException above is shown and logged but not rethrown, so execution still
-		' reaches this child delete on tr, and the caller gets no exception from the product
-		' delete.
+		' A SqlException above is shown, logged and rethrown, so that the caller can roll back.
 		Dim objChild As IItemCASCProductAdditional = New ItemCASCProductAdditionalDC
 		objChild.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber)
 		objChild = Nothing
@@ -728,13 +728,12 @@ Partial Public Class ItemCASCProductDC
 			MessageBox.Show("Item CASC Product - " & ex.Message, "Delete Item CASC Product")
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
 			ErrorDatabase.LogException(ex)
+			Throw
 		Catch ex As Exception
 			Throw ex
 		End Try
 
-		' A SQLiteException above is shown and logged but not rethrown, so execution still
-		' reaches this child delete on tr, and the caller gets no exception from the product
-		' delete.
+		' A SQLiteException above is shown, logged and rethrown, so that the caller can roll back.
 		Dim objChild As IItemCASCProductAdditional = New ItemCASCProductAdditionalDC
 		objChild.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber)
 		objChild = Nothing
