@@ -228,13 +228,15 @@ Partial Public Class OutwardDC
                     SQLExpressCommand = Nothing
                     objSQLExpressConnection.Close()
                 Catch objException As SqlException
+                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
+                    objSQLExpressTransaction = Nothing
                     mstrErrorMessage = ""
                     ' The server error number is looked up, as a string, in the XML message table.
                     ' A blank or whitespace-only result falls back to the generic text below.
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objException.Number.ToString)
                     If Len(mstrErrorMessage.Trim) = 0 Then
-                        ' The dialog is modal and comes before the rollback, so the open
-                        ' transaction and its locks are held until the user dismisses it.
+                        ' The dialog is modal and comes after the rollback, so no transaction
+                        ' or locks are held while it is open.
                         MessageBox.Show("Outward - Database SQL General Error.  Error has been logged.", "Delete Outward")
                     Else
                         MessageBox.Show("Outward - " + mstrErrorMessage, "Delete Outward") 'job specs 2534.
@@ -244,8 +246,6 @@ Partial Public Class OutwardDC
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
-                    objSQLExpressTransaction = Nothing
                     objSQLExpressConnection.Close()
                     ' The user has already seen a message for this failure. The caller receives
                     ' the exception only after the dialog has closed.
