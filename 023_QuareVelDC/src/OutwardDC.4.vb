@@ -199,12 +199,12 @@ Partial Public Class OutwardDC
                     TradEConnectDC.ErrorDatabase.LogException(objSqlExcept)
                     ' Rolling back undoes the deletes as well as any saves, so the job keeps its
                     ' previous records.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConnection.Close()
                     Throw objSqlExcept
                 Catch ex As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConnection.Close()
                     Throw ex
@@ -344,7 +344,7 @@ Partial Public Class OutwardDC
                     ' field is enough to save it.
                     If Me.Certificate.CRNumber Is Nothing Or Me.Certificate.JobNumber Is Nothing Or Me.Certificate.UserID Is Nothing Then
                     Else
-                        If Len(Me.Certificate.CRNumber.Trim) = 0 And Len(Me.Certificate.JobNumber.Trim) = 0 And Len(Me.Certificate.UserID.Trim) = 0 And Len(Me.Certificate.ApplicationProductType.Trim) = 0 Then
+                        If Len(Me.Certificate.CRNumber.Trim) = 0 And Len(Me.Certificate.JobNumber.Trim) = 0 And Len(Me.Certificate.UserID.Trim) = 0 And Len(Trim(Me.Certificate.ApplicationProductType)) = 0 Then
                         Else
                             objCertificate = New CertificateDC
                             objCertificate.Save(myTrans, Me.Certificate)
@@ -446,12 +446,12 @@ Partial Public Class OutwardDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SQLExp)
                     ' The rollback restores the deleted records as in the other branches.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConnection.Close()
                     Throw SQLExp
                 Catch ex As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConnection.Close()
                     Throw ex
@@ -581,7 +581,7 @@ Partial Public Class OutwardDC
                     Else
                         ' Here the certificate is saved only when none of the four trimmed fields
                         ' is blank. One blank field, such as ApplicationProductType, skips it.
-                        If Len(Me.Certificate.CRNumber.Trim) = 0 Or Len(Me.Certificate.JobNumber.Trim) = 0 Or Len(Me.Certificate.UserID.Trim) = 0 Or Len(Me.Certificate.ApplicationProductType.Trim) = 0 Then
+                        If Len(Me.Certificate.CRNumber.Trim) = 0 Or Len(Me.Certificate.JobNumber.Trim) = 0 Or Len(Me.Certificate.UserID.Trim) = 0 Or Len(Trim(Me.Certificate.ApplicationProductType)) = 0 Then
                         Else
                             objCertificate = New CertificateDC
                             objCertificate.Save(myTrans, Me.Certificate)
@@ -666,12 +666,12 @@ Partial Public Class OutwardDC
 
                     ' The rollback undoes the deletes as well, leaving the job's previous records
                     ' in place.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConnection.Close()
                     Throw SQLitExp
                 Catch ex As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConnection.Close()
                     Throw ex
