@@ -313,7 +313,7 @@ Partial Public Class OutwardDC
                         If Len(Certificate.CRNumber.Trim()) = 0 Or _
                         Len(Certificate.JobNumber.Trim()) = 0 Or _
                         Len(Certificate.UserID.Trim()) = 0 Or _
-                        Len(Certificate.ApplicationProductType.Trim()) = 0 Then
+                        Len(Trim(Certificate.ApplicationProductType)) = 0 Then
                         Else
                             oCertificateDC = New CertificateDC
                             oCertificateDC.Save(transaction, Certificate)
@@ -555,7 +555,7 @@ Partial Public Class OutwardDC
                         If Len(Certificate.CRNumber.Trim()) = 0 Or _
                         Len(Certificate.JobNumber.Trim()) = 0 Or _
                         Len(Certificate.UserID.Trim()) = 0 Or _
-                        Len(Certificate.ApplicationProductType.Trim()) = 0 Then
+                        Len(Trim(Certificate.ApplicationProductType)) = 0 Then
                         Else
                             oCertificateDC = New CertificateDC
                             oCertificateDC.Save(transaction, Certificate)
