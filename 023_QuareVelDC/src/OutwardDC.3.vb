@@ -168,13 +168,13 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(MySQLException)
                     End If
                     ErrorDatabase.LogException(MySQLException)
-                    MySqlTransaction.Rollback()
+                    If MySqlTransaction IsNot Nothing Then MySqlTransaction.Rollback()
                     MySqlTransaction = Nothing
                     MySQLConnection.Close()
                     ' Rethrowing after the rollback tells the caller the save failed.
                     Throw MySQLException
                 Catch Ex As Exception
-                    MySqlTransaction.Rollback()
+                    If MySqlTransaction IsNot Nothing Then MySqlTransaction.Rollback()
                     MySqlTransaction = Nothing
                     MySQLConnection.Close()
                     Throw Ex
@@ -371,13 +371,13 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLEXPRESSException)
                     End If
                     ErrorDatabase.LogException(SQLEXPRESSException)
-                    SQLEXPRESSTransaction.Rollback()
+                    If SQLEXPRESSTransaction IsNot Nothing Then SQLEXPRESSTransaction.Rollback()
                     SQLEXPRESSTransaction = Nothing
                     SQLEXPRESSConnection.Close()
                     Throw (SQLEXPRESSException)
 
                 Catch Ex As Exception
-                    SQLEXPRESSTransaction.Rollback()
+                    If SQLEXPRESSTransaction IsNot Nothing Then SQLEXPRESSTransaction.Rollback()
                     SQLEXPRESSTransaction = Nothing
                     SQLEXPRESSConnection.Close()
                     Throw Ex
@@ -552,13 +552,13 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteException)
                     End If
                     ErrorDatabase.LogException(SQLiteException)
-                    SQLiteTransaction.Rollback()
+                    If SQLiteTransaction IsNot Nothing Then SQLiteTransaction.Rollback()
                     SQLiteTransaction = Nothing
                     SQLiteConnection.Close()
                     Throw SQLiteException
 
                 Catch Ex As Exception
-                    SQLiteTransaction.Rollback()
+                    If SQLiteTransaction IsNot Nothing Then SQLiteTransaction.Rollback()
                     SQLiteTransaction = Nothing
                     SQLiteConnection.Close()
                     Throw Ex
