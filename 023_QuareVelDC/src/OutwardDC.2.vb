@@ -348,17 +348,17 @@ Partial Public Class OutwardDC
                     SQLiteCommand = Nothing
                     objSQLiteConnection.Close()
                 Catch objException As SQLite.SQLiteException
+                    ' Nothing if the failure came from Open or BeginTransaction.
+                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
+                    objSQLiteTransaction = Nothing
                     ' SQLite errors show the library's own message text, and the dialog comes
-                    ' before the rollback.
+                    ' after the rollback.
                     MessageBox.Show("Outward - " + objException.Message, "Delete Outward") 'job specs 2534.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    ' Nothing if the failure came from Open or BeginTransaction.
-                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
-                    objSQLiteTransaction = Nothing
                     objSQLiteConnection.Close()
                     Throw objException
                 Catch objException As Exception
@@ -573,13 +573,15 @@ Partial Public Class OutwardDC
                     SQLExpressCommand = Nothing
                     objSQLExpressConnection.Close()
                 Catch objException As SqlException
+                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
+                    objSQLExpressTransaction = Nothing
                     mstrErrorMessage = ""
                     ' Same XML lookup as the three-argument overload, and a blank result falls
                     ' back to the generic text.
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objException.Number.ToString)
                     If Len(mstrErrorMessage.Trim) = 0 Then
-                        ' The modal dialog keeps the transaction open until the user closes it,
-                        ' because the rollback comes afterwards.
+                        ' The modal dialog comes after the rollback, so no transaction or locks
+                        ' are held while it is open.
                         MessageBox.Show("Outward - Database SQL General Error.  Error has been logged.", "Delete Outward")
                     Else
                         MessageBox.Show("Outward - " + mstrErrorMessage, "Delete Outward") 'job specs 2534.
@@ -589,8 +591,6 @@ Partial Public Class OutwardDC
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
-                    objSQLExpressTransaction = Nothing
                     objSQLExpressConnection.Close()
                     ' The user has already been shown a message before the caller receives this
                     ' exception.
@@ -691,15 +691,15 @@ Partial Public Class OutwardDC
                     SQLiteCommand = Nothing
                     objSQLiteConnection.Close()
                 Catch objException As SQLite.SQLiteException
-                    ' Shows the library's own error text, before the rollback runs.
+                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
+                    objSQLiteTransaction = Nothing
+                    ' Shows the library's own error text, after the rollback has run.
                     MessageBox.Show("Outward - " + objException.Message, "Delete Outward") 'job specs 2534.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
-                    objSQLiteTransaction = Nothing
                     objSQLiteConnection.Close()
                     Throw objException
                 Catch objException As Exception

@@ -14,7 +14,7 @@ Partial Public Class OutwardDC
 #Region "Custom Methods"
     ''' <summary>
     ''' Saves every part of one outward declaration in a single transaction on the configured
-    ''' database. On a database error it shows a message, logs, rolls back and rethrows. Other
+    ''' database. On a database error it rolls back, shows a message, logs and rethrows. Other
     ''' exceptions are rolled back and rethrown without a message. The class inherits
     ''' MarshalByRefObject, so a caller in another application domain reaches it through a proxy.
     ''' This code, including the message boxes, then runs in the domain that created the object.
@@ -353,6 +353,8 @@ Partial Public Class OutwardDC
                     SQLEXPRESSConnection.Close()
 
                 Catch SQLEXPRESSException As SqlClient.SqlException
+                    If SQLEXPRESSTransaction IsNot Nothing Then SQLEXPRESSTransaction.Rollback()
+                    SQLEXPRESSTransaction = Nothing
 
                     mstrErrorMessage = ""
                     ' The text is looked up by the server error number. An empty result falls back
@@ -360,8 +362,8 @@ Partial Public Class OutwardDC
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLEXPRESSException.Number.ToString)
 
                     If Len(mstrErrorMessage.Trim) = 0 Then
-                        ' The message box is modal. The rollback below runs only after the user
-                        ' closes it, and the transaction stays open until then.
+                        ' The message box is modal. The rollback above has already run, so no
+                        ' transaction stays open while it is shown.
                         MessageBox.Show("Outward - " & "Database SQL General Error." & "  " & "Error has been logged.", "Save Outward")
                     Else
                         MessageBox.Show("Outward - " & mstrErrorMessage, "Save Outward")
@@ -371,8 +373,6 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLEXPRESSException)
                     End If
                     ErrorDatabase.LogException(SQLEXPRESSException)
-                    If SQLEXPRESSTransaction IsNot Nothing Then SQLEXPRESSTransaction.Rollback()
-                    SQLEXPRESSTransaction = Nothing
                     SQLEXPRESSConnection.Close()
                     Throw (SQLEXPRESSException)
 
@@ -543,6 +543,8 @@ Partial Public Class OutwardDC
                     SQLiteConnection.Close()
 
                 Catch SQLiteException As SQLite.SQLiteException
+                    If SQLiteTransaction IsNot Nothing Then SQLiteTransaction.Rollback()
+                    SQLiteTransaction = Nothing
 
                     ' The provider's own message is shown, since no lookup is made for SQLite
                     ' errors.
@@ -552,8 +554,6 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteException)
                     End If
                     ErrorDatabase.LogException(SQLiteException)
-                    If SQLiteTransaction IsNot Nothing Then SQLiteTransaction.Rollback()
-                    SQLiteTransaction = Nothing
                     SQLiteConnection.Close()
                     Throw SQLiteException
 

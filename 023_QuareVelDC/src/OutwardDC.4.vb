@@ -429,6 +429,9 @@ Partial Public Class OutwardDC
 
                     myConnection.Close()
                 Catch SQLExp As SqlClient.SqlException
+                    ' The rollback restores the deleted records as in the other branches.
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
+                    myTrans = Nothing
                     mstrErrorMessage = ""
                     ' The message is looked up by engine name and SQL Server error number. An
                     ' empty result means no text is known for that number.
@@ -445,9 +448,6 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLExp)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SQLExp)
-                    ' The rollback restores the deleted records as in the other branches.
-                    If myTrans IsNot Nothing Then myTrans.Rollback()
-                    myTrans = Nothing
                     myConnection.Close()
                     Throw SQLExp
                 Catch ex As Exception
@@ -656,6 +656,10 @@ Partial Public Class OutwardDC
 
                     myConnection.Close()
                 Catch SQLitExp As SQLite.SQLiteException
+                    ' The rollback undoes the deletes as well, leaving the job's previous records
+                    ' in place.
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
+                    myTrans = Nothing
                     ' The SQLite driver's own message text is shown directly, with no lookup by
                     ' error number.
                     MessageBox.Show("Outward - " & SQLitExp.Message, "Update Outward")
@@ -664,10 +668,6 @@ Partial Public Class OutwardDC
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(SQLitExp)
 
-                    ' The rollback undoes the deletes as well, leaving the job's previous records
-                    ' in place.
-                    If myTrans IsNot Nothing Then myTrans.Rollback()
-                    myTrans = Nothing
                     myConnection.Close()
                     Throw SQLitExp
                 Catch ex As Exception

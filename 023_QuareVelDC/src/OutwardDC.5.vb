@@ -407,13 +407,17 @@ Partial Public Class OutwardDC
                     connection.Close()
 
                 Catch sqlEx As SqlException
+                    If transaction IsNot Nothing Then
+                        transaction.Rollback()
+                    End If
+                    transaction = Nothing
                     ' The dialog text is looked up by SQL Server error number. When no text is
                     ' found, a general message is shown instead.
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlEx.Number.ToString)
                     If Len(mstrErrorMessage.Trim()) = 0 Then
-                        ' MessageBox is modal. The logging, rollback and close below wait until
-                        ' the user dismisses it, and the transaction stays open until then.
+                        ' MessageBox is modal. The logging and close below wait until the user
+                        ' dismisses it; the transaction is already rolled back above.
                         MessageBox.Show("Outward - Database SQL General Error.  Error has been logged.", "Update Outward")
                     Else
                         MessageBox.Show("Outward - " & mstrErrorMessage, "Update Outward")
@@ -422,10 +426,6 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
-                    If transaction IsNot Nothing Then
-                        transaction.Rollback()
-                    End If
-                    transaction = Nothing
                     connection.Close()
                     Throw sqlEx
                 Catch ex As Exception
@@ -637,17 +637,17 @@ Partial Public Class OutwardDC
                     connection.Close()
 
                 Catch sqlEx As SQLiteException
+                    If transaction IsNot Nothing Then
+                        transaction.Rollback()
+                    End If
+                    transaction = Nothing
                     ' SQLite shows the driver's own message text rather than a looked-up one. The
-                    ' dialog is modal here too, so the rollback waits for it to be dismissed.
+                    ' dialog is modal here too, and comes after the rollback.
                     MessageBox.Show("Outward - " & sqlEx.Message, "Update Outward")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
-                    If transaction IsNot Nothing Then
-                        transaction.Rollback()
-                    End If
-                    transaction = Nothing
                     connection.Close()
                     Throw sqlEx
                 Catch ex As Exception
