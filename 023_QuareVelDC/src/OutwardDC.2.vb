@@ -367,10 +367,11 @@ Partial Public Class OutwardDC
                     objSQLiteConnection.Close()
                     Throw objException
                 End Try
-            ' With an unrecognised database type nothing is deleted and no exception is thrown.
-            ' The caller gets a normal return and cannot tell that the delete did not happen.
+            ' With an unrecognised database type nothing is deleted, and an error is raised after
+            ' the message so that the caller cannot take this for a delete.
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
     End Sub
 
@@ -709,9 +710,10 @@ Partial Public Class OutwardDC
                     objSQLiteConnection.Close()
                     Throw objException
                 End Try
-            ' No delete runs and no exception is raised for an unrecognised database type.
+            ' No delete runs for an unrecognised database type, and an error is raised after the message.
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
     End Sub
 

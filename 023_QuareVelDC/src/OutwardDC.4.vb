@@ -678,9 +678,10 @@ Partial Public Class OutwardDC
                 End Try
 
             Case Else
-                ' An unrecognised engine shows only this message. No data is deleted or saved, and
-                ' no exception reaches the caller.
+                ' An unrecognised engine shows this message. No data is deleted or saved, and an
+                ' error is raised so that the caller cannot take this for an update.
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
 
     End Sub

@@ -658,10 +658,11 @@ Partial Public Class OutwardDC
                     connection.Close()
                     Throw ex
                 End Try
-            ' For any other type nothing is deleted or written and no exception is raised, so the
-            ' caller sees the call return normally after the dialog.
+            ' For any other type nothing is deleted or written, and an error is raised after the
+            ' dialog so that the caller cannot take this for an update.
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
 
     End Sub
