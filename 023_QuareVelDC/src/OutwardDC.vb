@@ -221,7 +221,7 @@ Partial Public Class OutwardDC
                     ' Fill leaves an already open connection open, so it is closed here. This line
                     ' is reached only when the query succeeds.
                     objConn.Close()
-                Catch SQLExcept As Global.System.Data.SqlClient.SqlException
+                Catch SQLExcept As MySqlException
                     ' The event log entry is written only for users in the Administrators role.
                     ' The database log on the next line is written for every user.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
@@ -348,7 +348,7 @@ Partial Public Class OutwardDC
                     myDataAdapter.Fill(ds)
                     objCmd = Nothing
                     objConn.Close()
-                Catch SQLExcept As Global.System.Data.SqlClient.SqlException
+                Catch SQLExcept As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
                     TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch exp As Global.System.Exception
