@@ -246,7 +246,8 @@ Partial Public Class ItemDC
                                 'do nothing
                             Else
                                 ' Only elements still at SequenceNumber 0 are numbered. They take
-                                ' their 1-based position in the array, and the parent's
+                                ' their 1-based position in the array (or the next higher number that no
+                                ' other element holds), and the parent's
                                 ' SequenceNumber becomes their ItemNumber. Example: with the
                                 ' parent at SequenceNumber 4, a zero element at index 2 becomes
                                 ' SequenceNumber 3, ItemNumber 4. A skipped element still uses up
@@ -254,7 +255,7 @@ Partial Public Class ItemDC
                                 ' already carries a SequenceNumber keeps its own ItemNumber
                                 ' untouched.
                                 If ItemDescriptions(iCounter).SequenceNumber = 0 Then
-                                    ItemDescriptions(iCounter).SequenceNumber = iCounter + 1
+                                    ItemDescriptions(iCounter).SequenceNumber = FreeSequenceNumber(ItemDescriptions, iCounter + 1, Function(d) d.SequenceNumber)
                                     ItemDescriptions(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 ' The child save receives oTrans, so its insert joins this
@@ -274,7 +275,7 @@ Partial Public Class ItemDC
                                 'do nothing
                             Else
                                 If ItemMarksAndNumbers(iCounter).SequenceNumber = 0 Then
-                                    ItemMarksAndNumbers(iCounter).SequenceNumber = iCounter + 1
+                                    ItemMarksAndNumbers(iCounter).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, iCounter + 1, Function(m) m.SequenceNumber)
                                     ItemMarksAndNumbers(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oMark.Save(oTrans, ItemMarksAndNumbers(iCounter))
@@ -291,7 +292,7 @@ Partial Public Class ItemDC
                                 'do nothing
                             Else
                                 If ItemCASCProducts(iCounter).SequenceNumber = 0 Then
-                                    ItemCASCProducts(iCounter).SequenceNumber = iCounter + 1
+                                    ItemCASCProducts(iCounter).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, iCounter + 1, Function(c) c.SequenceNumber)
                                     ItemCASCProducts(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oProd.Save(oTrans, ItemCASCProducts(iCounter))
@@ -474,7 +475,7 @@ Partial Public Class ItemDC
                             If ItemDescriptions(iCounter).JobNumber = "" And ItemDescriptions(iCounter).CRNumber = "" And ItemDescriptions(iCounter).UserID = "" Then
                             Else
                                 If ItemDescriptions(iCounter).SequenceNumber = 0 Then
-                                    ItemDescriptions(iCounter).SequenceNumber = iCounter + 1
+                                    ItemDescriptions(iCounter).SequenceNumber = FreeSequenceNumber(ItemDescriptions, iCounter + 1, Function(d) d.SequenceNumber)
                                     ItemDescriptions(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oDesc.Save(oTrans, ItemDescriptions(iCounter))
@@ -488,7 +489,7 @@ Partial Public Class ItemDC
                             If ItemMarksAndNumbers(iCounter).JobNumber = "" And ItemMarksAndNumbers(iCounter).CRNumber = "" And ItemMarksAndNumbers(iCounter).UserID = "" Then
                             Else
                                 If ItemMarksAndNumbers(iCounter).SequenceNumber = 0 Then
-                                    ItemMarksAndNumbers(iCounter).SequenceNumber = iCounter + 1
+                                    ItemMarksAndNumbers(iCounter).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, iCounter + 1, Function(m) m.SequenceNumber)
                                     ItemMarksAndNumbers(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oMark.Save(oTrans, ItemMarksAndNumbers(iCounter))
@@ -505,7 +506,7 @@ Partial Public Class ItemDC
                                 'do nothing
                             Else
                                 If ItemCASCProducts(iCounter).SequenceNumber = 0 Then
-                                    ItemCASCProducts(iCounter).SequenceNumber = iCounter + 1
+                                    ItemCASCProducts(iCounter).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, iCounter + 1, Function(c) c.SequenceNumber)
                                     ItemCASCProducts(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oProd.Save(oTrans, ItemCASCProducts(iCounter))
@@ -697,7 +698,7 @@ Partial Public Class ItemDC
                             If ItemDescriptions(iCounter).JobNumber = "" Or ItemDescriptions(iCounter).CRNumber = "" Or ItemDescriptions(iCounter).UserID = "" Then
                             Else
                                 If ItemDescriptions(iCounter).SequenceNumber = 0 Then
-                                    ItemDescriptions(iCounter).SequenceNumber = iCounter + 1
+                                    ItemDescriptions(iCounter).SequenceNumber = FreeSequenceNumber(ItemDescriptions, iCounter + 1, Function(d) d.SequenceNumber)
                                     ItemDescriptions(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oDesc.Save(oTrans, ItemDescriptions(iCounter))
@@ -712,7 +713,7 @@ Partial Public Class ItemDC
                             If ItemMarksAndNumbers(iCounter).JobNumber = "" Or ItemMarksAndNumbers(iCounter).CRNumber = "" Or ItemMarksAndNumbers(iCounter).UserID = "" Then
                             Else
                                 If ItemMarksAndNumbers(iCounter).SequenceNumber = 0 Then
-                                    ItemMarksAndNumbers(iCounter).SequenceNumber = iCounter + 1
+                                    ItemMarksAndNumbers(iCounter).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, iCounter + 1, Function(m) m.SequenceNumber)
                                     ItemMarksAndNumbers(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oMark.Save(oTrans, ItemMarksAndNumbers(iCounter))
@@ -727,7 +728,7 @@ Partial Public Class ItemDC
                             If ItemCASCProducts(iCounter).JobNumber = "" Or ItemCASCProducts(iCounter).CRNumber = "" Or ItemCASCProducts(iCounter).UserID = "" Then
                             Else
                                 If ItemCASCProducts(iCounter).SequenceNumber = 0 Then
-                                    ItemCASCProducts(iCounter).SequenceNumber = iCounter + 1
+                                    ItemCASCProducts(iCounter).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, iCounter + 1, Function(c) c.SequenceNumber)
                                     ItemCASCProducts(iCounter).ItemNumber = SequenceNumber
                                 End If
                                 oProd.Save(oTrans, ItemCASCProducts(iCounter))
