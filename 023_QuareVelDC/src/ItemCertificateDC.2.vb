@@ -54,30 +54,15 @@ Partial Public Class ItemCertificateDC
                 End With
                 cmdWrite = Nothing
             Catch SQLexc As System.Data.SqlClient.SqlException
-                Dim msg As String = ""
-                mstrErrorMessage = ""
-                ' The lookup is keyed by the SQL Server error number passed as text, under the
-                ' "SQLEXPRESS" section used for all SQL Server paths.
-                mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
-                ' A blank lookup result falls back to the generic message. The raw server text is
-                ' never shown on this path.
-                If Len(mstrErrorMessage.Trim) = 0 Then
-                    msg = "Item Certificate - Database SQL General Error.  Error has been logged."
-                Else
-                    msg = "Item Certificate - " & mstrErrorMessage
-                End If
-                MessageBox.Show(msg, "Delete Item Certificate")
-
+                ' Logged and rethrown: the caller shows the error and rolls back tr.
                 ' The extra prompt-free log is written only for administrators.
                 ' ErrorDatabase.LogException runs for every user.
                 If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
                 ErrorDatabase.LogException(SQLexc)
+                Throw
 
             Catch ex As System.Exception
-                ' A SqlException is shown and logged here and not passed on, so the caller's
-                ' transaction goes on as if the delete ran. Any other exception goes back to the
-                ' caller, which can then roll back.
                 Throw ex
             End Try
 
@@ -106,15 +91,11 @@ Partial Public Class ItemCertificateDC
             End With
             cmdWrite = Nothing
         Catch SQLliteexc As System.Data.SQLite.SQLiteException
-            Dim msg As String = ""
-            ' SQLite errors have no lookup table, so the provider's own message text is shown to
-            ' the user.
-            msg = "Item Certificate - " & SQLliteexc.Message
-            MessageBox.Show(msg, "Delete Item Certificate")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLliteexc)
 
             ErrorDatabase.LogException(SQLliteexc)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -284,6 +265,7 @@ Partial Public Class ItemCertificateDC
             If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
             ErrorDatabase.LogException(SQLexc)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -292,8 +274,7 @@ Partial Public Class ItemCertificateDC
     End Sub
     ''' <summary>
     ''' All-items delete inside the caller's SQL Server transaction. Error handling is the same as
-    ''' for the single-item delete: SqlException is shown and logged, and anything else is passed
-    ''' back.
+    ''' for the single-item delete: SqlException is logged and passed back with anything else.
     ''' </summary>
     <CLSCompliant(False)>
     Overloads Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IItemCertificate.DeleteRecords
@@ -314,19 +295,11 @@ Partial Public Class ItemCertificateDC
                 End With
                 cmdWrite = Nothing
             Catch SQLexc As System.Data.SqlClient.SqlException
-                Dim msg As String = ""
-                mstrErrorMessage = ""
-                mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
-                If Len(mstrErrorMessage.Trim) = 0 Then
-                    msg = "Item Certificate - Database SQL General Error.  Error has been logged."
-                Else
-                    msg = "Item Certificate - " & mstrErrorMessage
-                End If
-                MessageBox.Show(msg, "Delete Item Certificate")
-
+                ' Logged and rethrown: the caller shows the error and rolls back tr.
                 If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
                 ErrorDatabase.LogException(SQLexc)
+                Throw
 
             Catch ex As System.Exception
                 Throw ex
@@ -355,13 +328,11 @@ Partial Public Class ItemCertificateDC
             cmdWrite.Dispose()
             cmdWrite = Nothing
         Catch SQLliteexc As System.Data.SQLite.SQLiteException
-            Dim msg As String = ""
-            msg = "Item Certificate - " & SQLliteexc.Message
-            MessageBox.Show(msg, "Delete Item Certificate")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLliteexc)
 
             ErrorDatabase.LogException(SQLliteexc)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
