@@ -56,9 +56,10 @@ Partial Public Class ItemDC
                 CalnoRixExceptionEvent.LogNoPrompt(myException)
             End If
 
-            ' An exception caught here is logged but not rethrown, so control falls through to the
-            ' child deletes and the caller sees no failure.
+            ' An exception caught here is logged and rethrown, before any child records are
+            ' touched, so the caller can roll back.
             TradEConnectDC.ErrorDatabase.LogException(myException)
+            Throw
 
         Catch generalException As Exception
 
@@ -145,9 +146,9 @@ Partial Public Class ItemDC
                 CalnoRixExceptionEvent.LogNoPrompt(myException)
             End If
 
-            ' As in the MySQL form, the exception is not rethrown and the child deletes below
-            ' still run.
+            ' As in the MySQL form, the exception is rethrown before the child deletes below.
             TradEConnectDC.ErrorDatabase.LogException(myException)
+            Throw
 
         Catch generalException As Exception
 
@@ -218,6 +219,7 @@ Partial Public Class ItemDC
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(myException)
+            Throw
 
         Catch generalException As Exception
 
@@ -340,8 +342,7 @@ Partial Public Class ItemDC
                     'close the connection
                     mySQLConn.Close()
 
-                    ' Unlike the overloads that take a transaction, this method rethrows after
-                    ' cleanup, so the caller sees the failure.
+                    ' This method rethrows after cleanup, so the caller sees the failure.
                     Throw myException
 
                 Catch generalException As Exception
@@ -553,8 +554,7 @@ Partial Public Class ItemDC
 
     ''' <summary>
     ''' Deletes every item of a declaration on the caller's MySQL transaction. It never commits or
-    ''' rolls back, and a SqlException is logged without being rethrown, so the child deletes still
-    ''' run.
+    ''' rolls back; a MySqlException is logged and rethrown before the child deletes.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub DeleteRecords(ByVal tr As MySqlTransaction, _
@@ -588,6 +588,7 @@ Partial Public Class ItemDC
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(myException)
+            Throw
 
         Catch generalException As Exception
 
@@ -621,8 +622,8 @@ Partial Public Class ItemDC
     End Sub
 
     ''' <summary>
-    ''' SQL Server form of the all-items delete on a caller-owned transaction. An error is shown to
-    ''' the user and logged, but not rethrown.
+    ''' SQL Server form of the all-items delete on a caller-owned transaction. An error is logged
+    ''' and rethrown; the caller shows it.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub DeleteRecords(ByVal tr As SqlTransaction, _
@@ -650,22 +651,13 @@ Partial Public Class ItemDC
 
         Catch myException As SqlException
 
-            mstrErrorMessage = ""
-
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", myException.Number.ToString)
-
-            ' An empty or blank lookup result falls back to the generic text.
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item - Database SQL General Error.  Error has been logged.", "Delete Item")
-            Else
-                MessageBox.Show("Item - " & mstrErrorMessage, "Delete Item")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(myException)
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(myException)
+            Throw
 
         Catch generalException As Exception
 
@@ -698,8 +690,8 @@ Partial Public Class ItemDC
     End Sub
 
     ''' <summary>
-    ''' SQLite form of the all-items delete on a caller-owned transaction. The raw exception message
-    ''' is shown and logged, but not rethrown.
+    ''' SQLite form of the all-items delete on a caller-owned transaction. An error is logged and
+    ''' rethrown; the caller shows it.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub DeleteRecords(ByVal tr As SQLiteTransaction, _
@@ -727,13 +719,14 @@ Partial Public Class ItemDC
 
         Catch myException As SQLiteException
 
-            MessageBox.Show("Item - " & myException.Message, "Delete Item")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(myException)
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(myException)
+            Throw
 
         Catch generalException As Exception
 
