@@ -14,22 +14,6 @@ Public Class CertificateOthersDataTests
         InsertRow(strTable, New Object() {"Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID}.Concat(aobjNamesAndValues).ToArray)
     End Sub
 
-    ' Runs objAction, closing each message box it shows (one would wait for a click); returns their titles.
-    Private Shared Function MessagesShown(ByVal objAction As Action) As List(Of String)
-        Dim lstTitles As New List(Of String)
-        Using tmrClose As New Timer With {.Interval = 100}
-            AddHandler tmrClose.Tick, Sub()
-                                          For Each frmModal As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-                                              lstTitles.Add(frmModal.Text)
-                                              frmModal.Close()
-                                          Next
-                                      End Sub
-            tmrClose.Start()
-            objAction()
-        End Using
-        Return lstTitles
-    End Function
-
     ' A message of the approval search, with one importer, one exporter, and in and out flights.
     Private Shared Sub InsertApproval(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strImporter As String, ByVal strInFlight As String)
         Insert("TTEC_TED_TRADENET_MESSAGE", strJobNumber, strCRNumber, "Message_Type", "COODCI")

@@ -6,22 +6,6 @@ Public Class ItemLoadDeleteDataTests
 
     Private Const UserID As String = "TESTER"
 
-    ' Runs objAction, closing each message box it shows (one would wait for a click); returns their titles.
-    Private Shared Function MessagesShown(ByVal objAction As Action) As List(Of String)
-        Dim lstTitles As New List(Of String)
-        Using tmrClose As New Timer With {.Interval = 100}
-            AddHandler tmrClose.Tick, Sub()
-                                          For Each frmModal As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-                                              lstTitles.Add(frmModal.Text)
-                                              frmModal.Close()
-                                          Next
-                                      End Sub
-            tmrClose.Start()
-            objAction()
-        End Using
-        Return lstTitles
-    End Function
-
     <Fact>
     Public Sub DeleteRemovesTheItemWithItsCertificate()
         Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")

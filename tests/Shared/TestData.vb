@@ -42,4 +42,20 @@ Friend Module TestData
             String.Join(", ", Enumerable.Range(0, colValues.Count).Select(Function(i) "@p" & i)) & ")", colValues.Values.ToArray)
     End Sub
 
+    ''' <summary>Runs objAction, closing each message box it shows (one would wait for a click); returns their titles.</summary>
+    Friend Function MessagesShown(ByVal objAction As Action) As List(Of String)
+        Dim lstTitles As New List(Of String)
+        Using tmrClose As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler tmrClose.Tick, Sub()
+                                          For Each frmModal As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).Where(Function(f) f.Modal).ToArray()
+                                              lstTitles.Add(frmModal.Text)
+                                              frmModal.Close()
+                                          Next
+                                      End Sub
+            tmrClose.Start()
+            objAction()
+        End Using
+        Return lstTitles
+    End Function
+
 End Module
