@@ -101,6 +101,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 ' create connection and transaction here
@@ -175,6 +177,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLite"
                 ' create connection and transaction here
@@ -224,6 +228,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case Else
                 ' An unrecognised database type only shows this message. Nothing is deleted,
@@ -264,6 +270,7 @@ Partial Public Class ItemCASCProductDC
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             ' Rethrown without a rollback, because the caller owns the transaction and must
             ' roll it back.
@@ -302,22 +309,13 @@ Partial Public Class ItemCASCProductDC
             End With
 
         Catch exDB As SqlException
-            mstrErrorMessage = ""
-
-            ' Uses the same error-number lookup as the standalone SQL Server path, with the
-            ' same fallback when the result is blank.
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", exDB.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Call MessageBox.Show("Item CASC Product - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product")
-            Else
-                Call MessageBox.Show("Item CASC Product - " & mstrErrorMessage, "Delete Item CASC Product")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             ' Rethrown without a rollback; the caller must roll back its own transaction.
             Throw ex
@@ -349,11 +347,12 @@ Partial Public Class ItemCASCProductDC
 
             End With
         Catch exDB As SQLiteException
-            Call MessageBox.Show("Item CASC Product - " & exDB.Message, "Delete Item CASC Product")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             ' Rethrown without a rollback; the caller must roll back its own transaction.
             Throw ex
@@ -442,6 +441,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 ' create connection and transaction here
@@ -512,6 +513,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case "SQLite"
                 ' create connection and transaction here
@@ -563,6 +566,8 @@ Partial Public Class ItemCASCProductDC
                     objTransaction = Nothing
                     Conn.Close()
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case Else
                 ' An unknown database type deletes nothing and raises no exception.
@@ -601,6 +606,7 @@ Partial Public Class ItemCASCProductDC
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -637,20 +643,13 @@ Partial Public Class ItemCASCProductDC
             End With
 
         Catch exDB As SqlException
-            mstrErrorMessage = ""
-
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", exDB.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Call MessageBox.Show("Item CASC Product - Database SQL General Error.  Error has been logged.", "Delete Item CASC Product")
-            Else
-                Call MessageBox.Show("Item CASC Product - " & mstrErrorMessage, "Delete Item CASC Product")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
 
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -683,11 +682,12 @@ Partial Public Class ItemCASCProductDC
 
             End With
         Catch exDB As SQLiteException
-            Call MessageBox.Show("Item CASC Product - " & exDB.Message, "Delete Item CASC Product")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exDB)
             End If
             Call ErrorDatabase.LogException(exDB)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

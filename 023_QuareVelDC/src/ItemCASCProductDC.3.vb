@@ -79,9 +79,12 @@ Partial Public Class ItemCASCProductDC
 						Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 					End If
 					Call ErrorDatabase.LogException( ex )
+					Return structItemCASCProduct
 
 				Catch exp As Exception
 					Throw exp
+				Finally
+					cn.Close()
 				End Try
 
 			Case "SQLEXPRESS"
@@ -134,8 +137,11 @@ Partial Public Class ItemCASCProductDC
 						Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 					End If
 					Call ErrorDatabase.LogException( ex )
+					Return structItemCASCProduct
 				Catch exp As Exception
 					Throw exp
+				Finally
+					cn.Close()
 				End Try
 
 			Case "SQLite"
@@ -178,8 +184,11 @@ Partial Public Class ItemCASCProductDC
 						Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 					End If
 					Call ErrorDatabase.LogException( ex )
+					Return structItemCASCProduct
 				Catch exp As Exception
 					Throw exp
+				Finally
+					cn.Close()
 				End Try
 
 			Case Else
@@ -316,6 +325,7 @@ Partial Public Class ItemCASCProductDC
 				Utilities.CalnoRixExceptionEvent.LogNoPrompt( ex )
 			End If
 			Call ErrorDatabase.LogException( ex )
+			Return structItemCASCProduct
 
 		Catch exp As Exception
 			Throw exp

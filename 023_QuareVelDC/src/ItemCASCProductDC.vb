@@ -339,6 +339,8 @@ Partial Public Class ItemCASCProductDC
                        ErrorDatabase.LogException(ex)
                    Catch ex As Exception
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLEXPRESS"
@@ -374,6 +376,8 @@ Partial Public Class ItemCASCProductDC
                        ErrorDatabase.LogException(ex)
                    Catch ex As Exception
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLite"
@@ -399,6 +403,8 @@ Partial Public Class ItemCASCProductDC
                        ErrorDatabase.LogException(ex)
                    Catch ex As Exception
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case Else
@@ -465,17 +471,19 @@ Partial Public Class ItemCASCProductDC
                    Catch ex As MySqlException
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                        ErrorDatabase.LogException(ex)
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        ' The exception is rethrown after rollback, so the caller sees the failure
                        ' even though it has already been logged.
                        Throw ex
                    Catch ex As Exception
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLEXPRESS"
@@ -529,15 +537,17 @@ Partial Public Class ItemCASCProductDC
                        End If
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                        ErrorDatabase.LogException(ex)
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
                    Catch ex As Exception
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case "SQLite"
@@ -583,15 +593,17 @@ Partial Public Class ItemCASCProductDC
                        MessageBox.Show("Item CASC Product - " & ex.Message, "Delete Item CASC Product")
                        If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                        ErrorDatabase.LogException(ex)
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
                    Catch ex As Exception
-                       pTransaction.Rollback()
+                       If pTransaction IsNot Nothing Then pTransaction.Rollback()
                        pTransaction = Nothing
                        mConnection.Close()
                        Throw ex
+                   Finally
+                       mConnection.Close()
                    End Try
 
                Case Else
@@ -625,6 +637,7 @@ Partial Public Class ItemCASCProductDC
 		Catch ex As MySqlException
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
 			ErrorDatabase.LogException(ex)
+			Throw
 		Catch ex As Exception
 			Throw ex
 		End Try
@@ -674,13 +687,12 @@ Partial Public Class ItemCASCProductDC
 			End If
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
 			ErrorDatabase.LogException(ex)
+			Throw
 		Catch ex As Exception
 			Throw ex
 		End Try
 
-		' A SqlException above is shown and logged but not rethrown, so execution still
-		' reaches this child delete on tr, and the caller gets no exception from the product
-		' delete.
+		' A SqlException above is shown, logged and rethrown, so that the caller can roll back.
 		Dim objChild As IItemCASCProductAdditional = New ItemCASCProductAdditionalDC
 		objChild.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber)
 		objChild = Nothing
@@ -716,13 +728,12 @@ Partial Public Class ItemCASCProductDC
 			MessageBox.Show("Item CASC Product - " & ex.Message, "Delete Item CASC Product")
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
 			ErrorDatabase.LogException(ex)
+			Throw
 		Catch ex As Exception
 			Throw ex
 		End Try
 
-		' A SQLiteException above is shown and logged but not rethrown, so execution still
-		' reaches this child delete on tr, and the caller gets no exception from the product
-		' delete.
+		' A SQLiteException above is shown, logged and rethrown, so that the caller can roll back.
 		Dim objChild As IItemCASCProductAdditional = New ItemCASCProductAdditionalDC
 		objChild.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber)
 		objChild = Nothing

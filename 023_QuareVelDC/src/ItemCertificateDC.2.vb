@@ -54,30 +54,15 @@ Partial Public Class ItemCertificateDC
                 End With
                 cmdWrite = Nothing
             Catch SQLexc As System.Data.SqlClient.SqlException
-                Dim msg As String = ""
-                mstrErrorMessage = ""
-                ' The lookup is keyed by the SQL Server error number passed as text, under the
-                ' "SQLEXPRESS" section used for all SQL Server paths.
-                mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
-                ' A blank lookup result falls back to the generic message. The raw server text is
-                ' never shown on this path.
-                If Len(mstrErrorMessage.Trim) = 0 Then
-                    msg = "Item Certificate - Database SQL General Error.  Error has been logged."
-                Else
-                    msg = "Item Certificate - " & mstrErrorMessage
-                End If
-                MessageBox.Show(msg, "Delete Item Certificate")
-
+                ' Logged and rethrown: the caller shows the error and rolls back tr.
                 ' The extra prompt-free log is written only for administrators.
                 ' ErrorDatabase.LogException runs for every user.
                 If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
                 ErrorDatabase.LogException(SQLexc)
+                Throw
 
             Catch ex As System.Exception
-                ' A SqlException is shown and logged here and not passed on, so the caller's
-                ' transaction goes on as if the delete ran. Any other exception goes back to the
-                ' caller, which can then roll back.
                 Throw ex
             End Try
 
@@ -106,15 +91,11 @@ Partial Public Class ItemCertificateDC
             End With
             cmdWrite = Nothing
         Catch SQLliteexc As System.Data.SQLite.SQLiteException
-            Dim msg As String = ""
-            ' SQLite errors have no lookup table, so the provider's own message text is shown to
-            ' the user.
-            msg = "Item Certificate - " & SQLliteexc.Message
-            MessageBox.Show(msg, "Delete Item Certificate")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLliteexc)
 
             ErrorDatabase.LogException(SQLliteexc)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -169,6 +150,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                myConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLEXPRESS" Then
             Dim strConn As String
@@ -210,6 +193,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLite" Then
             Dim strConn As String
@@ -245,6 +230,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         Else
             ' Nothing is deleted and no exception is raised, so the caller cannot tell this case
@@ -278,6 +265,7 @@ Partial Public Class ItemCertificateDC
             If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
             ErrorDatabase.LogException(SQLexc)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
@@ -286,8 +274,7 @@ Partial Public Class ItemCertificateDC
     End Sub
     ''' <summary>
     ''' All-items delete inside the caller's SQL Server transaction. Error handling is the same as
-    ''' for the single-item delete: SqlException is shown and logged, and anything else is passed
-    ''' back.
+    ''' for the single-item delete: SqlException is logged and passed back with anything else.
     ''' </summary>
     <CLSCompliant(False)>
     Overloads Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IItemCertificate.DeleteRecords
@@ -308,19 +295,11 @@ Partial Public Class ItemCertificateDC
                 End With
                 cmdWrite = Nothing
             Catch SQLexc As System.Data.SqlClient.SqlException
-                Dim msg As String = ""
-                mstrErrorMessage = ""
-                mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLexc.Number.ToString)
-                If Len(mstrErrorMessage.Trim) = 0 Then
-                    msg = "Item Certificate - Database SQL General Error.  Error has been logged."
-                Else
-                    msg = "Item Certificate - " & mstrErrorMessage
-                End If
-                MessageBox.Show(msg, "Delete Item Certificate")
-
+                ' Logged and rethrown: the caller shows the error and rolls back tr.
                 If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
 
                 ErrorDatabase.LogException(SQLexc)
+                Throw
 
             Catch ex As System.Exception
                 Throw ex
@@ -346,18 +325,19 @@ Partial Public Class ItemCertificateDC
 
                 .ExecuteNonQuery()
             End With
+            cmdWrite.Dispose()
             cmdWrite = Nothing
         Catch SQLliteexc As System.Data.SQLite.SQLiteException
-            Dim msg As String = ""
-            msg = "Item Certificate - " & SQLliteexc.Message
-            MessageBox.Show(msg, "Delete Item Certificate")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(SQLliteexc)
 
             ErrorDatabase.LogException(SQLliteexc)
+            Throw
 
         Catch ex As System.Exception
             Throw ex
+        Finally
+            If cmdWrite IsNot Nothing Then cmdWrite.Dispose()
         End Try
 
     End Sub
@@ -406,6 +386,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                myConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLEXPRESS" Then
             Dim strConn As String
@@ -451,6 +433,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         ElseIf strDataBaseType = "SQLite" Then
             Dim strConn As String
@@ -487,6 +471,8 @@ Partial Public Class ItemCertificateDC
 
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                sqlConnection.Close()
             End Try
         Else
             ' Nothing is loaded in this case, and an empty DataSet with no tables is returned.
@@ -536,9 +522,12 @@ Partial Public Class ItemCertificateDC
             End With
             Dim objDescription As IItemDescription = New ItemCertificateDescriptionDC
             Dim lstDescriptions As New List(Of QuareVel.Shared.Structures.structItemDescription)
-            For Each drDescription As DataRow In objDescription.LoadRecords(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS").Tables(0).Rows
-                lstDescriptions.Add(objDescription.Load(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS", Convert.ToInt32(drDescription("Sequence_Number"))))
-            Next
+            Dim dsDescriptions As DataSet = objDescription.LoadRecords(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
+            If dsDescriptions.Tables.Count > 0 Then
+                For Each drDescription As DataRow In dsDescriptions.Tables(0).Rows
+                    lstDescriptions.Add(objDescription.Load(strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS", Convert.ToInt32(drDescription("Sequence_Number"))))
+                Next
+            End If
             sItemCertificate.ItemDescriptions = lstDescriptions.ToArray
             Exit For
         Next

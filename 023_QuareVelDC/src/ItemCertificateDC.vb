@@ -534,6 +534,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(mysqlExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    mysqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -576,6 +578,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(objException)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    MSSQLConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -609,6 +613,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(SQLiteExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' No database call is made. The empty DataSet from above is returned.
@@ -660,6 +666,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(MySQLExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -701,6 +709,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(objException)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    MSSQLConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -735,6 +745,8 @@ Partial Public Class ItemCertificateDC
                     ErrorDatabase.LogException(SQLiteExcept)
                 Catch excpOther As Exception
                     Throw excpOther
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' Nothing is deleted and no exception is raised. The caller sees only the message box.

@@ -66,6 +66,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -115,6 +116,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -150,6 +152,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             ' No query runs here. The empty DataSet created above is returned with no tables.
@@ -198,6 +201,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
         Catch sqlex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -248,6 +252,7 @@ Public Function LoadRecords(ByVal tr As SqlTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -289,6 +294,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(liteex)
             TradEConnectDC.ErrorDatabase.LogException(liteex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -345,6 +351,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -387,6 +394,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -423,6 +431,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
                 Catch ex As Exception
                     Throw ex
                 Finally
+                    cn.Close()
                 End Try
 
             Case Else
@@ -470,6 +479,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
         Catch sqlex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         Finally
@@ -480,7 +490,7 @@ Public Function LoadRecords(ByVal tr As MySqlTransaction, _
 
     ''' <summary>
     ''' This overload adds the item and description-type filter, inside the caller's SQL Server
-    ''' transaction. SQL Server errors are shown and logged here rather than thrown.
+    ''' transaction. SQL Server errors are shown, logged and rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
 Public Function LoadRecords(ByVal tr As SqlTransaction, _
@@ -523,6 +533,7 @@ Public Function LoadRecords(ByVal tr As SqlTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         Finally
@@ -568,6 +579,7 @@ Public Function LoadRecords(ByVal tr As SQLiteTransaction, _
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(liteex)
             TradEConnectDC.ErrorDatabase.LogException(liteex)
+            Throw
         Catch ex As Exception
             Throw ex
         Finally

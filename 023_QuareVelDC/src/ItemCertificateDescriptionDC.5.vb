@@ -98,6 +98,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ' Any exception that is not caught above goes to the caller. Only the caught
                     ' database errors are absorbed here.
                     Throw ex
+                Finally
+                    mcn.Close()
                 End Try
 
             ' SQL Server parameters use the @ prefix, while MySQL uses ?. A name in the command
@@ -160,6 +162,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(sqlx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEite"
 
@@ -211,6 +215,8 @@ Partial Public Class ItemCertificateDescriptionDC
                     ErrorDatabase.LogException(sqlx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
             ' An unrecognised database type only prompts the user. Nothing is inserted and no
             ' exception is raised.
@@ -280,6 +286,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
             ErrorDatabase.LogException(sqlx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -339,21 +346,12 @@ Partial Public Class ItemCertificateDescriptionDC
             comm = Nothing
         Catch sqlx As SqlClient.SqlException
 
-            ' The message text is resolved the same way as in the standalone SQL Server branch.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlx.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item Description - Database SQL General Error.  Error has been logged.", "Save Item Description")
-            Else
-                MessageBox.Show("Item Description - " & mstrErrorMessage, "Save Item Description")
-            End If
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
-            ' The exception is not rethrown, so the caller's transaction stays open and Save
-            ' returns normally.
+            ' The exception is passed back; the caller (ItemCertificateDC) shows it and rolls back.
             ErrorDatabase.LogException(sqlx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -411,20 +409,19 @@ Partial Public Class ItemCertificateDescriptionDC
                 .Parameters.AddWithValue("@Time_Stamp", Date.Now())
                 .ExecuteNonQuery()
             End With
+            comm.Dispose()
             comm = Nothing
         Catch sqlx As SQLite.SQLiteException
-            ' The provider's message is shown directly, because SQLite errors have no lookup table
-            ' here.
-            MessageBox.Show("Item Description - " & sqlx.Message, "Save Item Description")
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 calnorix.utilities.CalnoRixExceptionEvent.logNoPrompt(sqlx)
             End If
-            ' The error is logged and not rethrown, so the caller decides on its own whether to
-            ' roll back.
+            ' The exception is passed back; the caller (ItemCertificateDC) shows it and rolls back.
             ErrorDatabase.LogException(sqlx)
+            Throw
         Catch ex As Exception
             Throw ex
+        Finally
+            If comm IsNot Nothing Then comm.Dispose()
         End Try
 
     End Sub

@@ -362,10 +362,9 @@ Partial Public Class ItemDC
                             ' Skipped entries therefore leave gaps. For example, with three
                             ' entries where the first has an empty UserID, the second and third
                             ' get 2 and 3, and no 1 is written. Entries that already carry a
-                            ' number keep it and are not checked against the generated ones. If an
-                            ' entry stored as 2 is followed at index 1 by an unnumbered entry, two
-                            ' entries numbered 2 are passed to Save.
-                            ItemDescriptions(intCount).SequenceNumber = intCount + 1
+                            ' number keep it, and a generated number passes over any number that
+                            ' another entry holds.
+                            ItemDescriptions(intCount).SequenceNumber = FreeSequenceNumber(ItemDescriptions, intCount + 1, Function(d) d.SequenceNumber)
                             ' ItemNumber ties the child to this item through Me.SequenceNumber,
                             ' which was copied from sItem, not through the intSequenceNumber
                             ' argument used in the WHERE clause. It is set only together with a
@@ -400,7 +399,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemMarksAndNumbers(intCount).SequenceNumber = 0 Then
-                            ItemMarksAndNumbers(intCount).SequenceNumber = intCount + 1
+                            ItemMarksAndNumbers(intCount).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, intCount + 1, Function(m) m.SequenceNumber)
                             ItemMarksAndNumbers(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -430,7 +429,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemCASCProducts(intCount).SequenceNumber = 0 Then
-                            ItemCASCProducts(intCount).SequenceNumber = intCount + 1
+                            ItemCASCProducts(intCount).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, intCount + 1, Function(c) c.SequenceNumber)
                             ItemCASCProducts(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -469,7 +468,7 @@ Partial Public Class ItemDC
                     ' Rollback undoes the item update together with every child delete and save
                     ' done so far. The exception is then rethrown, so the caller sees the failure.
                     ' This branch shows no dialog of its own.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLEx
@@ -477,7 +476,7 @@ Partial Public Class ItemDC
                 Catch ex As Exception
                     ' Failures that are not database exceptions, including ones raised inside the
                     ' child DCs, are rolled back and rethrown with no logging and no message.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw ex
@@ -501,6 +500,7 @@ Partial Public Class ItemDC
                     With dbCommand
                         '// set command object properties
                         .Connection = dbConnection
+                        .Transaction = dbTransaction
                         ' Seconds, and it applies to this UPDATE only, as in the MySQL branch.
                         .CommandTimeout = 120
                         '// set sql command
@@ -730,7 +730,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemDescriptions(intCount).SequenceNumber = 0 Then
-                            ItemDescriptions(intCount).SequenceNumber = intCount + 1
+                            ItemDescriptions(intCount).SequenceNumber = FreeSequenceNumber(ItemDescriptions, intCount + 1, Function(d) d.SequenceNumber)
                             ItemDescriptions(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -758,7 +758,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemMarksAndNumbers(intCount).SequenceNumber = 0 Then
-                            ItemMarksAndNumbers(intCount).SequenceNumber = intCount + 1
+                            ItemMarksAndNumbers(intCount).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, intCount + 1, Function(m) m.SequenceNumber)
                             ItemMarksAndNumbers(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -787,7 +787,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemCASCProducts(intCount).SequenceNumber = 0 Then
-                            ItemCASCProducts(intCount).SequenceNumber = intCount + 1
+                            ItemCASCProducts(intCount).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, intCount + 1, Function(c) c.SequenceNumber)
                             ItemCASCProducts(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -810,6 +810,9 @@ Partial Public Class ItemDC
                     dbConnection.Close()
 
                 Catch SQLEx As SqlException
+                    ' Rolls back the item update and every child change made so far, before the
+                    ' dialog below, so no lock is held while it waits.
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     ' Cleared first, so that text from an earlier failure on this instance can
                     ' never be shown for this one.
                     Me.mstrErrorMessage = ""
@@ -817,8 +820,7 @@ Partial Public Class ItemDC
                     ' messages.
                     Me.mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLEx.Number.ToString)
                     ' An empty or blank lookup falls back to the general text. Both dialogs are
-                    ' modal and are shown before Rollback, so the transaction stays open until the
-                    ' user dismisses the dialog.
+                    ' modal and come after Rollback.
                     If Len(Me.mstrErrorMessage.Trim()) = 0 Then
                         MessageBox.Show("Item - Database SQL General Error.  Error has been logged.", "Update Item")
                     Else
@@ -833,9 +835,6 @@ Partial Public Class ItemDC
                     End If
                     ErrorDatabase.LogException(SQLEx)
 
-                    ' Rolls back the item update and every child change made so far, then rethrows
-                    ' to the caller.
-                    dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLEx
@@ -843,7 +842,7 @@ Partial Public Class ItemDC
                 Catch ex As Exception
                     ' Non-database failures are rolled back and rethrown without a message or
                     ' logging.
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw ex
@@ -1085,7 +1084,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemDescriptions(intCount).SequenceNumber = 0 Then
-                            ItemDescriptions(intCount).SequenceNumber = intCount + 1
+                            ItemDescriptions(intCount).SequenceNumber = FreeSequenceNumber(ItemDescriptions, intCount + 1, Function(d) d.SequenceNumber)
                             ItemDescriptions(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -1112,7 +1111,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemMarksAndNumbers(intCount).SequenceNumber = 0 Then
-                            ItemMarksAndNumbers(intCount).SequenceNumber = intCount + 1
+                            ItemMarksAndNumbers(intCount).SequenceNumber = FreeSequenceNumber(ItemMarksAndNumbers, intCount + 1, Function(m) m.SequenceNumber)
                             ItemMarksAndNumbers(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -1140,7 +1139,7 @@ Partial Public Class ItemDC
 
                             '// get item sequence number
                         ElseIf ItemCASCProducts(intCount).SequenceNumber = 0 Then
-                            ItemCASCProducts(intCount).SequenceNumber = intCount + 1
+                            ItemCASCProducts(intCount).SequenceNumber = FreeSequenceNumber(ItemCASCProducts, intCount + 1, Function(c) c.SequenceNumber)
                             ItemCASCProducts(intCount).ItemNumber = Me.SequenceNumber
                         End If
 
@@ -1164,8 +1163,11 @@ Partial Public Class ItemDC
                     dbConnection.Close()
 
                 Catch SQLiteEx As System.Data.SQLite.SQLiteException
+                    ' Undoes the item update and all child changes before the dialog, so the
+                    ' database is not left locked while it waits.
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     ' The raw SQLite message is shown, with no number lookup as in the SQL Server
-                    ' branch. This dialog is also modal and comes before Rollback.
+                    ' branch. This dialog is also modal and comes after Rollback.
                     MessageBox.Show("Item - " & SQLiteEx.Message, "Update Item")
 
                     '// log exception
@@ -1178,15 +1180,12 @@ Partial Public Class ItemDC
                     ' above runs only for administrators.
                     ErrorDatabase.LogException(SQLiteEx)
 
-                    ' Undoes the item update and all child changes, then rethrows so the caller
-                    ' sees the failure.
-                    dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw SQLiteEx
 
                 Catch ex As Exception
-                    dbTransaction.Rollback()
+                    If dbTransaction IsNot Nothing Then dbTransaction.Rollback()
                     dbCommand = Nothing
                     dbConnection.Close()
                     Throw ex

@@ -209,6 +209,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                     ErrorDatabase.LogException(sqle)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Close()
                 End Try
 
             ' This branch uses SQL Server. It writes all eleven description columns.
@@ -285,6 +287,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                     ErrorDatabase.LogException(sqle)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Dispose()
                 End Try
 
             Case "SQLEite"
@@ -350,6 +354,8 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Connection.Close()
                 End Try
             ' No provider matched the configured type. Nothing is written and the caller is not
             ' told.
@@ -424,14 +430,15 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                 .Parameters.Add("?Time_Stamp", Date.Now())
                 .ExecuteNonQuery()
             End With
-            ' The method returns normally here or after a handled error. Either way the caller's
-            ' transaction is still open.
+            ' A handled error is rethrown below, so the caller can roll its transaction
+            ' back.
             Command = Nothing
         Catch sqle As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqle)
             End If
             ErrorDatabase.LogException(sqle)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -517,18 +524,13 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
             End With
             Command = Nothing
         Catch sqle As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqle.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item Description - Database SQL General Error.  Error has been logged.", "Save Item Description")
-            Else
-                MessageBox.Show("Item Description - " & mstrErrorMessage, "Save Item Description")
-            End If
+            ' Every caller shows the error and rolls back, so no message box here.
             ' The extra log entry is written only for Administrators.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqle)
             End If
             ErrorDatabase.LogException(sqle)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -115,6 +115,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(engExcept)
                 Catch excError As Exception
                     Throw excError
+                Finally
+                    connMySqlLocal.Close()
                 End Try
 
             ' SQL Server writes all eleven description columns, unlike the MySQL branch.
@@ -182,6 +184,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(engExcept)
                 Catch excError As Exception
                     Throw excError
+                Finally
+                    connSqlLocal.Close()
                 End Try
 
             ' SQLite runs the same eleven-column statement and @ names as SQL Server.
@@ -238,6 +242,8 @@ Partial Public Class ItemDescriptionDC
                     ErrorDatabase.LogException(engExcept)
                 Catch excError As Exception
                     Throw excError
+                Finally
+                    connSqlLocal.Close()
                 End Try
 
             ' Nothing is written and no exception is raised, so the caller goes on as if the save
@@ -312,10 +318,10 @@ Partial Public Class ItemDescriptionDC
             End With
             cmdMySQL = Nothing
         Catch engExcept As MySqlException
-            ' A handled error is not rethrown, so the caller's transaction is neither rolled back
-            ' here nor told of the failure.
+            ' A handled error is rethrown, so the caller can roll its transaction back.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)
             ErrorDatabase.LogException(engExcept)
+            Throw
         Catch excError As Exception
             Throw excError
         End Try
@@ -398,10 +404,10 @@ Partial Public Class ItemDescriptionDC
                 MessageBox.Show("Item Description - " & mstrErrorMessage, "Update Item Description")
             End If
 
-            ' The method returns normally after this. The surrounding transaction stays open, and
-            ' the caller decides whether to commit it.
+            ' The error is then rethrown, so the caller can roll back instead of committing.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)
             ErrorDatabase.LogException(engExcept)
+            Throw
         Catch excError As Exception
             Throw excError
         End Try
@@ -479,9 +485,9 @@ Partial Public Class ItemDescriptionDC
             MessageBox.Show("Item Description - " & engExcept.Message, "Update Item Description")
 
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then CalnoRixExceptionEvent.LogNoPrompt(engExcept)
-            ' The error is not rethrown, so the caller's transaction is left open and is not
-            ' rolled back here.
+            ' The error is then rethrown, so the caller can roll its transaction back.
             ErrorDatabase.LogException(engExcept)
+            Throw
         Catch excError As Exception
             Throw excError
         End Try

@@ -51,9 +51,12 @@ Partial Public Class ItemMarksAndNumbersDC
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
+                    Throw
                 Catch ex As Exception
                     ' Exceptions of any other type go back to the caller.
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -100,6 +103,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -134,6 +139,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -171,6 +178,7 @@ Partial Public Class ItemMarksAndNumbersDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -204,22 +212,12 @@ Partial Public Class ItemMarksAndNumbersDC
             cmd = Nothing
 
         Catch sqlex As System.Data.SqlClient.SqlException
-            ' A SqlException is handled here and not rethrown, so the caller's transaction stays
-            ' open and the caller alone decides whether to commit or roll back.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                ' The message box is modal, so the caller's transaction remains open until the
-                ' user dismisses it.
-                MessageBox.Show("Item Marks And Numbers - Database SQL General Error.  Error has been logged.", "Delete Item Marks And Numbers")
-            Else
-                MessageBox.Show("Item Marks And Numbers - " & mstrErrorMessage, "Delete Item Marks And Numbers")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -249,14 +247,12 @@ Partial Public Class ItemMarksAndNumbersDC
 
             cmd = Nothing
         Catch sqlex As System.Data.SQLite.SQLiteException
-            ' The message box is modal, so the caller's SQLite transaction remains open until the
-            ' user dismisses it.
-            MessageBox.Show("Item Marks And Numbers - " & sqlex.Message, "Delete Item Marks And Numbers")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -302,8 +298,11 @@ Partial Public Class ItemMarksAndNumbersDC
                         CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
+                    Throw
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -345,6 +344,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -378,6 +379,8 @@ Partial Public Class ItemMarksAndNumbersDC
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case Else
@@ -413,6 +416,7 @@ Partial Public Class ItemMarksAndNumbersDC
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -420,8 +424,8 @@ Partial Public Class ItemMarksAndNumbersDC
 #End Region
 #Region "MS Databases"
     ''' <summary>
-    ''' Item-level delete inside the caller's SQL Server transaction. A SqlException is reported and
-    ''' logged here and not rethrown, so the transaction stays in the caller's hands.
+    ''' Item-level delete inside the caller's SQL Server transaction. A SqlException is logged and
+    ''' rethrown, so the caller can show it and roll back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As System.Data.SqlClient.SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
@@ -446,18 +450,12 @@ Partial Public Class ItemMarksAndNumbersDC
             cmd = Nothing
 
         Catch sqlex As System.Data.SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Item Marks And Numbers - Database SQL General Error.  Error has been logged.", "Delete Item Marks And Numbers")
-            Else
-                MessageBox.Show("Item Marks And Numbers - " & mstrErrorMessage, "Delete Item Marks And Numbers")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -465,8 +463,8 @@ Partial Public Class ItemMarksAndNumbersDC
 #End Region
 #Region "SQLite Databases"
     ''' <summary>
-    ''' Item-level delete inside the caller's SQLite transaction. A SQLiteException is shown and
-    ''' logged here and not rethrown, and the provider's default timeout applies.
+    ''' Item-level delete inside the caller's SQLite transaction. A SQLiteException is logged and
+    ''' rethrown, and the provider's default timeout applies.
     ''' </summary>
     <CLSCompliant(False)> _
    Public Sub DeleteRecords(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intItemNumber As Integer) Implements QuareVel.Shared.Interfaces.IItemMarksAndNumbers.DeleteRecords
@@ -488,14 +486,12 @@ Partial Public Class ItemMarksAndNumbersDC
 
             cmd = Nothing
         Catch sqlex As System.Data.SQLite.SQLiteException
-            ' The modal message box keeps the caller's transaction open until the user dismisses
-            ' it.
-            MessageBox.Show("Item Marks And Numbers - " & sqlex.Message, "Delete Item Marks And Numbers")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -86,6 +86,8 @@ Partial Public Class ItemMarksAndNumbersDC
           TradEConnectDC.ErrorDatabase.LogException(myException)
         Catch myException As Exception
           Throw (myException)
+        Finally
+          cnnMySQL.Close()
         End Try
       Case "SQLEXPRESS"
         strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -137,6 +139,8 @@ Partial Public Class ItemMarksAndNumbersDC
           TradEConnectDC.ErrorDatabase.LogException(myException)
         Catch myException As Exception
           Throw (myException)
+        Finally
+          cnnConnection.Close()
         End Try
       Case "SQLite"
         strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -179,6 +183,8 @@ Partial Public Class ItemMarksAndNumbersDC
           TradEConnectDC.ErrorDatabase.LogException(myException)
         Catch myException As Exception
           Throw (myException)
+        Finally
+          cnnConnection.Close()
         End Try
       Case Else
         ' No query is run for an unrecognised database type.
@@ -188,7 +194,7 @@ Partial Public Class ItemMarksAndNumbersDC
     ' Fill adds a table even when the query matches nothing, so zero rows is the normal "not
     ' found" case. The method then returns the default structure built above, not Nothing. If
     ' several rows match, only the first is used.
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       ' The key fields are copied back from the row rather than from the arguments.
@@ -280,7 +286,7 @@ Partial Public Class ItemMarksAndNumbersDC
 
     ' The mapping is the same as in the standalone overload: null flag and time stamp get
     ' defaults, and an empty result returns the default structure.
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       itemItemMarksAndNumbers.JobNumber = Convert.ToString(drwItem("Job_Number"))
@@ -372,7 +378,7 @@ Partial Public Class ItemMarksAndNumbersDC
       Throw (myException)
     End Try
 
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       itemItemMarksAndNumbers.JobNumber = Convert.ToString(drwItem("Job_Number"))
@@ -455,7 +461,7 @@ Partial Public Class ItemMarksAndNumbersDC
       Throw (myException)
     End Try
 
-    If dtsItem.Tables(0).Rows.Count > 0 Then
+    If dtsItem.Tables.Count > 0 AndAlso dtsItem.Tables(0).Rows.Count > 0 Then
       drwItem = dtsItem.Tables(0).Rows(0)
 
       itemItemMarksAndNumbers.JobNumber = Convert.ToString(drwItem("Job_Number"))

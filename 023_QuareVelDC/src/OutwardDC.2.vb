@@ -228,13 +228,15 @@ Partial Public Class OutwardDC
                     SQLExpressCommand = Nothing
                     objSQLExpressConnection.Close()
                 Catch objException As SqlException
+                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
+                    objSQLExpressTransaction = Nothing
                     mstrErrorMessage = ""
                     ' The server error number is looked up, as a string, in the XML message table.
                     ' A blank or whitespace-only result falls back to the generic text below.
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objException.Number.ToString)
                     If Len(mstrErrorMessage.Trim) = 0 Then
-                        ' The dialog is modal and comes before the rollback, so the open
-                        ' transaction and its locks are held until the user dismisses it.
+                        ' The dialog is modal and comes after the rollback, so no transaction
+                        ' or locks are held while it is open.
                         MessageBox.Show("Outward - Database SQL General Error.  Error has been logged.", "Delete Outward")
                     Else
                         MessageBox.Show("Outward - " + mstrErrorMessage, "Delete Outward") 'job specs 2534.
@@ -244,8 +246,6 @@ Partial Public Class OutwardDC
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
-                    objSQLExpressTransaction = Nothing
                     objSQLExpressConnection.Close()
                     ' The user has already seen a message for this failure. The caller receives
                     ' the exception only after the dialog has closed.
@@ -348,17 +348,17 @@ Partial Public Class OutwardDC
                     SQLiteCommand = Nothing
                     objSQLiteConnection.Close()
                 Catch objException As SQLite.SQLiteException
+                    ' Nothing if the failure came from Open or BeginTransaction.
+                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
+                    objSQLiteTransaction = Nothing
                     ' SQLite errors show the library's own message text, and the dialog comes
-                    ' before the rollback.
+                    ' after the rollback.
                     MessageBox.Show("Outward - " + objException.Message, "Delete Outward") 'job specs 2534.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    ' Nothing if the failure came from Open or BeginTransaction.
-                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
-                    objSQLiteTransaction = Nothing
                     objSQLiteConnection.Close()
                     Throw objException
                 Catch objException As Exception
@@ -367,10 +367,11 @@ Partial Public Class OutwardDC
                     objSQLiteConnection.Close()
                     Throw objException
                 End Try
-            ' With an unrecognised database type nothing is deleted and no exception is thrown.
-            ' The caller gets a normal return and cannot tell that the delete did not happen.
+            ' With an unrecognised database type nothing is deleted, and an error is raised after
+            ' the message so that the caller cannot take this for a delete.
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
     End Sub
 
@@ -573,13 +574,15 @@ Partial Public Class OutwardDC
                     SQLExpressCommand = Nothing
                     objSQLExpressConnection.Close()
                 Catch objException As SqlException
+                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
+                    objSQLExpressTransaction = Nothing
                     mstrErrorMessage = ""
                     ' Same XML lookup as the three-argument overload, and a blank result falls
                     ' back to the generic text.
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objException.Number.ToString)
                     If Len(mstrErrorMessage.Trim) = 0 Then
-                        ' The modal dialog keeps the transaction open until the user closes it,
-                        ' because the rollback comes afterwards.
+                        ' The modal dialog comes after the rollback, so no transaction or locks
+                        ' are held while it is open.
                         MessageBox.Show("Outward - Database SQL General Error.  Error has been logged.", "Delete Outward")
                     Else
                         MessageBox.Show("Outward - " + mstrErrorMessage, "Delete Outward") 'job specs 2534.
@@ -589,8 +592,6 @@ Partial Public Class OutwardDC
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    If objSQLExpressTransaction IsNot Nothing Then objSQLExpressTransaction.Rollback()
-                    objSQLExpressTransaction = Nothing
                     objSQLExpressConnection.Close()
                     ' The user has already been shown a message before the caller receives this
                     ' exception.
@@ -691,15 +692,15 @@ Partial Public Class OutwardDC
                     SQLiteCommand = Nothing
                     objSQLiteConnection.Close()
                 Catch objException As SQLite.SQLiteException
-                    ' Shows the library's own error text, before the rollback runs.
+                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
+                    objSQLiteTransaction = Nothing
+                    ' Shows the library's own error text, after the rollback has run.
                     MessageBox.Show("Outward - " + objException.Message, "Delete Outward") 'job specs 2534.
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                         Call CalnoRixExceptionEvent.LogNoPrompt(objException)
                     End If
                     ' Spawn the error through the isolation layer.
                     Call ErrorDatabase.LogException(objException)
-                    If objSQLiteTransaction IsNot Nothing Then objSQLiteTransaction.Rollback()
-                    objSQLiteTransaction = Nothing
                     objSQLiteConnection.Close()
                     Throw objException
                 Catch objException As Exception
@@ -709,9 +710,10 @@ Partial Public Class OutwardDC
                     objSQLiteConnection.Close()
                     Throw objException
                 End Try
-            ' No delete runs and no exception is raised for an unrecognised database type.
+            ' No delete runs for an unrecognised database type, and an error is raised after the message.
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
     End Sub
 

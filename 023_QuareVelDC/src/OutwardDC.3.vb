@@ -14,7 +14,7 @@ Partial Public Class OutwardDC
 #Region "Custom Methods"
     ''' <summary>
     ''' Saves every part of one outward declaration in a single transaction on the configured
-    ''' database. On a database error it shows a message, logs, rolls back and rethrows. Other
+    ''' database. On a database error it rolls back, shows a message, logs and rethrows. Other
     ''' exceptions are rolled back and rethrown without a message. The class inherits
     ''' MarshalByRefObject, so a caller in another application domain reaches it through a proxy.
     ''' This code, including the message boxes, then runs in the domain that created the object.
@@ -168,13 +168,13 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(MySQLException)
                     End If
                     ErrorDatabase.LogException(MySQLException)
-                    MySqlTransaction.Rollback()
+                    If MySqlTransaction IsNot Nothing Then MySqlTransaction.Rollback()
                     MySqlTransaction = Nothing
                     MySQLConnection.Close()
                     ' Rethrowing after the rollback tells the caller the save failed.
                     Throw MySQLException
                 Catch Ex As Exception
-                    MySqlTransaction.Rollback()
+                    If MySqlTransaction IsNot Nothing Then MySqlTransaction.Rollback()
                     MySqlTransaction = Nothing
                     MySQLConnection.Close()
                     Throw Ex
@@ -255,7 +255,7 @@ Partial Public Class OutwardDC
                     ' ApplicationProductType are non-empty after trimming. Here a value made only
                     ' of spaces counts as missing, unlike in the loops.
                     If Not IsNothing(Me.Certificate.JobNumber) And Not IsNothing(Me.Certificate.CRNumber) And Not IsNothing(Me.Certificate.UserID) Then
-                        If Len(Me.Certificate.CRNumber.Trim) <> 0 And Len(Me.Certificate.JobNumber.Trim) <> 0 And Len(Me.Certificate.UserID.Trim) <> 0 And Len(Me.Certificate.ApplicationProductType.Trim) <> 0 Then
+                        If Len(Me.Certificate.CRNumber.Trim) <> 0 And Len(Me.Certificate.JobNumber.Trim) <> 0 And Len(Me.Certificate.UserID.Trim) <> 0 And Len(Trim(Me.Certificate.ApplicationProductType)) <> 0 Then
                             Dim CertificateObj As ICertificate
                             CertificateObj = New CertificateDC
                             CertificateObj.Save(SQLEXPRESSTransaction, Me.Certificate)
@@ -353,6 +353,8 @@ Partial Public Class OutwardDC
                     SQLEXPRESSConnection.Close()
 
                 Catch SQLEXPRESSException As SqlClient.SqlException
+                    If SQLEXPRESSTransaction IsNot Nothing Then SQLEXPRESSTransaction.Rollback()
+                    SQLEXPRESSTransaction = Nothing
 
                     mstrErrorMessage = ""
                     ' The text is looked up by the server error number. An empty result falls back
@@ -360,8 +362,8 @@ Partial Public Class OutwardDC
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLEXPRESSException.Number.ToString)
 
                     If Len(mstrErrorMessage.Trim) = 0 Then
-                        ' The message box is modal. The rollback below runs only after the user
-                        ' closes it, and the transaction stays open until then.
+                        ' The message box is modal. The rollback above has already run, so no
+                        ' transaction stays open while it is shown.
                         MessageBox.Show("Outward - " & "Database SQL General Error." & "  " & "Error has been logged.", "Save Outward")
                     Else
                         MessageBox.Show("Outward - " & mstrErrorMessage, "Save Outward")
@@ -371,13 +373,11 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLEXPRESSException)
                     End If
                     ErrorDatabase.LogException(SQLEXPRESSException)
-                    SQLEXPRESSTransaction.Rollback()
-                    SQLEXPRESSTransaction = Nothing
                     SQLEXPRESSConnection.Close()
                     Throw (SQLEXPRESSException)
 
                 Catch Ex As Exception
-                    SQLEXPRESSTransaction.Rollback()
+                    If SQLEXPRESSTransaction IsNot Nothing Then SQLEXPRESSTransaction.Rollback()
                     SQLEXPRESSTransaction = Nothing
                     SQLEXPRESSConnection.Close()
                     Throw Ex
@@ -543,6 +543,8 @@ Partial Public Class OutwardDC
                     SQLiteConnection.Close()
 
                 Catch SQLiteException As SQLite.SQLiteException
+                    If SQLiteTransaction IsNot Nothing Then SQLiteTransaction.Rollback()
+                    SQLiteTransaction = Nothing
 
                     ' The provider's own message is shown, since no lookup is made for SQLite
                     ' errors.
@@ -552,13 +554,11 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLiteException)
                     End If
                     ErrorDatabase.LogException(SQLiteException)
-                    SQLiteTransaction.Rollback()
-                    SQLiteTransaction = Nothing
                     SQLiteConnection.Close()
                     Throw SQLiteException
 
                 Catch Ex As Exception
-                    SQLiteTransaction.Rollback()
+                    If SQLiteTransaction IsNot Nothing Then SQLiteTransaction.Rollback()
                     SQLiteTransaction = Nothing
                     SQLiteConnection.Close()
                     Throw Ex
@@ -566,9 +566,10 @@ Partial Public Class OutwardDC
                 End Try
 
             Case Else
-                ' An unknown database type saves nothing and returns without raising an error, so
-                ' the caller cannot tell this from a successful save.
+                ' An unknown database type saves nothing and raises an error after the message, so
+                ' the caller cannot take this for a successful save.
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
 
         End Select
 

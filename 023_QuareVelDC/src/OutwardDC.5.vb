@@ -313,7 +313,7 @@ Partial Public Class OutwardDC
                         If Len(Certificate.CRNumber.Trim()) = 0 Or _
                         Len(Certificate.JobNumber.Trim()) = 0 Or _
                         Len(Certificate.UserID.Trim()) = 0 Or _
-                        Len(Certificate.ApplicationProductType.Trim()) = 0 Then
+                        Len(Trim(Certificate.ApplicationProductType)) = 0 Then
                         Else
                             oCertificateDC = New CertificateDC
                             oCertificateDC.Save(transaction, Certificate)
@@ -407,13 +407,17 @@ Partial Public Class OutwardDC
                     connection.Close()
 
                 Catch sqlEx As SqlException
+                    If transaction IsNot Nothing Then
+                        transaction.Rollback()
+                    End If
+                    transaction = Nothing
                     ' The dialog text is looked up by SQL Server error number. When no text is
                     ' found, a general message is shown instead.
                     mstrErrorMessage = ""
                     mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlEx.Number.ToString)
                     If Len(mstrErrorMessage.Trim()) = 0 Then
-                        ' MessageBox is modal. The logging, rollback and close below wait until
-                        ' the user dismisses it, and the transaction stays open until then.
+                        ' MessageBox is modal. The logging and close below wait until the user
+                        ' dismisses it; the transaction is already rolled back above.
                         MessageBox.Show("Outward - Database SQL General Error.  Error has been logged.", "Update Outward")
                     Else
                         MessageBox.Show("Outward - " & mstrErrorMessage, "Update Outward")
@@ -422,10 +426,6 @@ Partial Public Class OutwardDC
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
-                    If transaction IsNot Nothing Then
-                        transaction.Rollback()
-                    End If
-                    transaction = Nothing
                     connection.Close()
                     Throw sqlEx
                 Catch ex As Exception
@@ -555,7 +555,7 @@ Partial Public Class OutwardDC
                         If Len(Certificate.CRNumber.Trim()) = 0 Or _
                         Len(Certificate.JobNumber.Trim()) = 0 Or _
                         Len(Certificate.UserID.Trim()) = 0 Or _
-                        Len(Certificate.ApplicationProductType.Trim()) = 0 Then
+                        Len(Trim(Certificate.ApplicationProductType)) = 0 Then
                         Else
                             oCertificateDC = New CertificateDC
                             oCertificateDC.Save(transaction, Certificate)
@@ -637,17 +637,17 @@ Partial Public Class OutwardDC
                     connection.Close()
 
                 Catch sqlEx As SQLiteException
+                    If transaction IsNot Nothing Then
+                        transaction.Rollback()
+                    End If
+                    transaction = Nothing
                     ' SQLite shows the driver's own message text rather than a looked-up one. The
-                    ' dialog is modal here too, so the rollback waits for it to be dismissed.
+                    ' dialog is modal here too, and comes after the rollback.
                     MessageBox.Show("Outward - " & sqlEx.Message, "Update Outward")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                         CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
                     End If
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
-                    If transaction IsNot Nothing Then
-                        transaction.Rollback()
-                    End If
-                    transaction = Nothing
                     connection.Close()
                     Throw sqlEx
                 Catch ex As Exception
@@ -658,10 +658,11 @@ Partial Public Class OutwardDC
                     connection.Close()
                     Throw ex
                 End Try
-            ' For any other type nothing is deleted or written and no exception is raised, so the
-            ' caller sees the call return normally after the dialog.
+            ' For any other type nothing is deleted or written, and an error is raised after the
+            ' dialog so that the caller cannot take this for an update.
             Case Else
                 MessageBox.Show("Please check configuration.")
+                Throw New InvalidOperationException("Please check configuration.")
         End Select
 
     End Sub
