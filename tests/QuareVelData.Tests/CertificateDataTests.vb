@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports QuareVel.UC
 
 ''' <summary>
@@ -7,25 +6,15 @@ Imports QuareVel.UC
 ''' </summary>
 Public Class CertificateDataTests
 
-    Private Shared Sub Insert(ByVal strSQL As String, ByVal strJobNumber As String)
-        Using cnn As New SQLiteConnection(CalnoRix.Utilities.CalnoRixRegReader.getConnString("SQLite"))
-            cnn.Open()
-            Using cmd As New SQLiteCommand(strSQL, cnn)
-                cmd.Parameters.AddWithValue("@Job_Number", strJobNumber)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
-
     <Fact>
     Public Sub LinesWithNoFlagOrTimeStampLoadUnderAHeaderThatHasThem()
         Dim strJobNumber As String = "C" & DateTime.Now.ToString("HHmmssfff")
-        Insert("INSERT INTO TTEC_TED_CERTIFICATE (Job_Number, CR_Number, User_ID, Entry_Year, Preference_Content_Percent, Complete_Indicator, Time_Stamp) " &
-               "VALUES (@Job_Number, 'CR1', 'TESTER', 2024, 40, 1, '2024-03-04 05:06:07')", strJobNumber)
-        Insert("INSERT INTO ZENLAVO_TED_CERTIFICATE_DETAILS (Job_Number, CR_Number, User_ID, Sequence_Number, Certificate_Type, Copies_Numeric) " &
-               "VALUES (@Job_Number, 'CR1', 'TESTER', 1, 'FA', 2)", strJobNumber)
-        Insert("INSERT INTO TTEC_TED_CERTIFICATE_DETAILS_OTHERS (Job_Number, CR_Number, User_ID, Details_Type, Sequence_Number, Details_Item) " &
-               "VALUES (@Job_Number, 'CR1', 'TESTER', 'ADD', 1, 'Line')", strJobNumber)
+        Sql("INSERT INTO TTEC_TED_CERTIFICATE (Job_Number, CR_Number, User_ID, Entry_Year, Preference_Content_Percent, Complete_Indicator, Time_Stamp) " &
+               "VALUES (@p0, 'CR1', 'TESTER', 2024, 40, 1, '2024-03-04 05:06:07')", strJobNumber)
+        Sql("INSERT INTO ZENLAVO_TED_CERTIFICATE_DETAILS (Job_Number, CR_Number, User_ID, Sequence_Number, Certificate_Type, Copies_Numeric) " &
+               "VALUES (@p0, 'CR1', 'TESTER', 1, 'FA', 2)", strJobNumber)
+        Sql("INSERT INTO TTEC_TED_CERTIFICATE_DETAILS_OTHERS (Job_Number, CR_Number, User_ID, Details_Type, Sequence_Number, Details_Item) " &
+               "VALUES (@p0, 'CR1', 'TESTER', 'ADD', 1, 'Line')", strJobNumber)
 
         Dim objCertificate As New Certificate(strJobNumber, "CR1", "TESTER", False)
         objCertificate.LoadRecord()

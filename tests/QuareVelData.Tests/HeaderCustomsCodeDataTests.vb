@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports QuareVel.UC
 
 ''' <summary>
@@ -11,31 +10,18 @@ Public Class HeaderCustomsCodeDataTests
     Private Const CRNumber As String = "CRHCPC"
     Private Const UserID As String = "TESTER"
 
-    Private Shared Function Run(ByVal strSQL As String, ByVal intSequenceNumber As Integer) As Object
-        Using cnn As New SQLiteConnection(CalnoRix.Utilities.CalnoRixRegReader.getConnString("SQLite"))
-            cnn.Open()
-            Using cmd As New SQLiteCommand(strSQL, cnn)
-                cmd.Parameters.AddWithValue("@Job_Number", JobNumber)
-                cmd.Parameters.AddWithValue("@CR_Number", CRNumber)
-                cmd.Parameters.AddWithValue("@User_ID", UserID)
-                cmd.Parameters.AddWithValue("@Sequence_Number", intSequenceNumber)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Shared Function ProcessingSequences() As String
-        Return Convert.ToString(Run("SELECT group_concat(Sequence_Number) FROM (SELECT Sequence_Number FROM ttec_ted_header_customs_processing_code" & _
-                                    " WHERE Job_Number = @Job_Number AND CR_Number = @CR_Number AND User_ID = @User_ID ORDER BY Sequence_Number)", 0))
+        Return Convert.ToString(Sql("SELECT group_concat(Sequence_Number) FROM (SELECT Sequence_Number FROM ttec_ted_header_customs_processing_code" & _
+                                    " WHERE Job_Number = @p0 AND CR_Number = @p1 AND User_ID = @p2 ORDER BY Sequence_Number)", JobNumber, CRNumber, UserID).Rows(0)(0))
     End Function
 
     <Fact>
     Public Sub DeletingOneCustomsProcedureCodeKeepsTheOtherCodesProcessingCodes()
         For intSequence As Integer = 1 To 3
-            Run("INSERT INTO ttec_ted_header_customs_procedure_code (Job_Number, CR_Number, User_ID, Sequence_Number, CustomsProcedureCode)" & _
-                " VALUES (@Job_Number, @CR_Number, @User_ID, @Sequence_Number, '4000')", intSequence)
-            Run("INSERT INTO ttec_ted_header_customs_processing_code (Job_Number, CR_Number, User_ID, Sequence_Number, CustomsProcedureCode, Additional_Sequence_Number, Processing_Code_One)" & _
-                " VALUES (@Job_Number, @CR_Number, @User_ID, @Sequence_Number, '4000', 1, 'P1')", intSequence)
+            Sql("INSERT INTO ttec_ted_header_customs_procedure_code (Job_Number, CR_Number, User_ID, Sequence_Number, CustomsProcedureCode)" & _
+                " VALUES (@p0, @p1, @p2, @p3, '4000')", JobNumber, CRNumber, UserID, intSequence)
+            Sql("INSERT INTO ttec_ted_header_customs_processing_code (Job_Number, CR_Number, User_ID, Sequence_Number, CustomsProcedureCode, Additional_Sequence_Number, Processing_Code_One)" & _
+                " VALUES (@p0, @p1, @p2, @p3, '4000', 1, 'P1')", JobNumber, CRNumber, UserID, intSequence)
         Next
 
         Dim objCode As New HeaderCustomsProcedureCode()

@@ -8,22 +8,6 @@ Public Class InNonPaymentDataTests
 
     Private Const UserID As String = "TESTER"
 
-    ' Runs objAction while a timer closes each message box it shows; returns how many it closed.
-    Private Shared Function MessagesShown(ByVal objAction As Action) As Integer
-        Dim intShown As Integer = 0
-        Using tmrDialogs As New Timer With {.Interval = 100}
-            AddHandler tmrDialogs.Tick, Sub()
-                                            For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-                                                intShown += 1
-                                                frmOpen.DialogResult = DialogResult.OK
-                                            Next
-                                        End Sub
-            tmrDialogs.Start()
-            objAction()
-        End Using
-        Return intShown
-    End Function
-
     <Fact>
     Public Sub ListsByMessageTypeAndByStatusHoldTheSavedDeclaration()
         Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
@@ -36,10 +20,10 @@ Public Class InNonPaymentDataTests
 
         Dim objByType As InNonPayments = Nothing
         Dim objByStatus As InNonPayments = Nothing
-        Assert.Equal(0, MessagesShown(Sub()
-                                          objByType = New InNonPayments(strCRNumber, UserID, "INPDEC")
-                                          objByStatus = New InNonPayments(strCRNumber, UserID, "INPDEC", "I")
-                                      End Sub))
+        Assert.Empty(MessagesShown(Sub()
+                                       objByType = New InNonPayments(strCRNumber, UserID, "INPDEC")
+                                       objByStatus = New InNonPayments(strCRNumber, UserID, "INPDEC", "I")
+                                   End Sub))
         Assert.Equal(strJobNumber, Assert.Single(objByType).TradeNetMessage.JobNumber)
         Assert.Equal(strJobNumber, Assert.Single(objByStatus).TradeNetMessage.JobNumber)
     End Sub
