@@ -83,15 +83,7 @@ Partial Public Class PermitDC
             sqlCmd = Nothing
 
         Catch sqlex As System.Data.SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' The SQL error number is looked up for a user-facing message. A blank result
-            ' falls back to the generic text.
-            Me.mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                System.Windows.Forms.MessageBox.Show("Permit - Database SQL General Error.  Error has been logged.", "Load Permit")
-            Else
-                System.Windows.Forms.MessageBox.Show("Permit - " & mstrErrorMessage, "Load Permit")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
 
             ' Only members of the local Administrators role get the extra LogNoPrompt entry,
             ' while ErrorDatabase.LogException below runs for every user.
@@ -102,6 +94,7 @@ Partial Public Class PermitDC
 
             'log the exception information.
             Call ErrorDatabase.LogException(sqlex)
+            Throw
 
         Catch ex As Exception
 
@@ -185,7 +178,7 @@ Partial Public Class PermitDC
         ds = Nothing
 
         'load the approval condition tables
-        System.Windows.Forms.MessageBox.Show("at FeeMessageDC:Load b4 CAA")
+        System.Diagnostics.Debug.WriteLine("at FeeMessageDC:Load b4 CAA")
         ' iRecordCount is the write index into the current condition array and is reset to 0
         ' before each category.
         iRecordCount = 0
@@ -233,7 +226,7 @@ Partial Public Class PermitDC
         ds = Nothing
         ds = New DataSet
         iRecordCount = 0
-        System.Windows.Forms.MessageBox.Show("at FeeMessageDC:Load b4 REF")
+        System.Diagnostics.Debug.WriteLine("at FeeMessageDC:Load b4 REF")
         i = New PermitApprovalConditionDC
         ds = i.LoadRecords(strJobNumber, strCRNumber, strUserID, "REF")
         i = Nothing
@@ -267,7 +260,7 @@ Partial Public Class PermitDC
         ds = Nothing
         ds = New DataSet
         iRecordCount = 0
-        System.Windows.Forms.MessageBox.Show("at FeeMessageDC:Load b4 SCA")
+        System.Diagnostics.Debug.WriteLine("at FeeMessageDC:Load b4 SCA")
         i = New PermitApprovalConditionDC
         ds = i.LoadRecords(strJobNumber, strCRNumber, strUserID, "SCA")
         i = Nothing
