@@ -69,6 +69,9 @@ Partial Public Class PermitDC
             Return Nothing
         Catch ex As Exception
             Throw ex
+        Finally
+            adt.SelectCommand.Dispose()
+            adt.Dispose()
         End Try
 
         'To load the information retrieved from data store into structure 
