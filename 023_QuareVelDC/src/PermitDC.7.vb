@@ -46,13 +46,14 @@ Partial Public Class PermitDC
             pDataAdapter.Fill(pDataSet)
             pSelectCmd = Nothing
         Catch sqlEx As SQLiteException
-            MessageBox.Show("Permit - " & sqlEx.Message, "Load Permit")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             ' Only Windows administrators get the LogNoPrompt entry. ErrorDatabase.LogException
             ' runs for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(sqlEx)
             End If
             ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -280,6 +281,8 @@ Partial Public Class PermitDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myCon.Dispose()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConString As String = CalnoRixRegReader.getConnString(strProvider, "")
@@ -398,6 +401,8 @@ Partial Public Class PermitDC
                     ErrorDatabase.LogException(sqlEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    myCon.Dispose()
                 End Try
             Case "SQLite"
                 Dim strConString As String = CalnoRixRegReader.getConnString(strProvider, "")
@@ -508,6 +513,8 @@ Partial Public Class PermitDC
                     ErrorDatabase.LogException(sqlliteEx)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mySQLiteConn.Dispose()
                 End Try
             Case Else
                 ' This branch opens no connection and logs nothing, so the caller cannot tell it
