@@ -56,9 +56,13 @@ Partial Public Class PermitDC
                 .Parameters.Add("?User_ID", Me.UserID)
                 .Parameters.Add("?Permit_Number", Me.PermitNumber)
                 .Parameters.Add("?Certificate_Number", Me.CertificateNumber)
-                ' In this overload Permit_Approval_Date is passed as is, with no
-                ' MinDate-to-NULL mapping like the dates that follow.
-                .Parameters.Add("?Permit_Approval_Date", Me.PermitApprovalDate)
+                ' Permit_Approval_Date uses the same MinDate-to-NULL mapping as the dates
+                ' that follow.
+                If Me.PermitApprovalDate = CalnoRixConstant.MinDate Then
+                    .Parameters.Add("?Permit_Approval_Date", DBNull.Value)
+                Else
+                    .Parameters.Add("?Permit_Approval_Date", Me.PermitApprovalDate)
+                End If
                 ' A date equal to CalnoRixConstant.MinDate is treated as unset and stored as
                 ' NULL. Any other value is stored unchanged.
                 If Me.CertificateApprovalDate = CalnoRixConstant.MinDate Then
@@ -150,9 +154,8 @@ Partial Public Class PermitDC
     End Sub
 
     ''' <summary>
-    ''' SQL Server overload, with the same steps and order as the MySQL one. Here
-    ''' Permit_Approval_Date is also stored as NULL when it equals MinDate, and a SqlException
-    ''' is reported to the user in a message box before it is logged.
+    ''' SQL Server overload, with the same steps and order as the MySQL one. A SqlException is
+    ''' logged and rethrown; the caller shows it and rolls back tr.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SqlTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit) Implements QuareVel.Shared.Interfaces.IPermit.Save
         Dim conitem As New SqlCommand
@@ -264,24 +267,14 @@ Partial Public Class PermitDC
 
             End With
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-            ' The message is looked up by the key "SQLEXPRESS" and the server error number.
-            ' Empty or all-blank text falls back to the general message below.
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                ' MessageBox.Show is modal, so this call blocks until the user dismisses it,
-                ' and only then is the error logged.
-                MessageBox.Show("Permit - Database SQL General Error.  Error has been logged.", "Save Permit")
-            Else
-                MessageBox.Show("Permit - " & mstrErrorMessage, "Save Permit")
-            End If
             ' Only administrators get the LogNoPrompt entry. The error database log runs for
             ' every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
-            ' Handled and not rethrown, so the method returns normally after a failed insert.
+            ' Logged, then rethrown so the caller can decide the transaction outcome.
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As Exception
             ' Other exceptions go on to the caller, which owns rolling back tr.
@@ -292,8 +285,7 @@ Partial Public Class PermitDC
 
     End Sub
     ''' <summary>
-    ''' SQLite overload, with the same steps, NULL mapping and order as the SQL Server one. On a
-    ''' SQLiteException the user sees the exception's own message instead of a looked-up one.
+    ''' SQLite overload, with the same steps, NULL mapping and order as the SQL Server one.
     ''' </summary>
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As System.Data.SQLite.SQLiteTransaction, ByVal sPermit As QuareVel.Shared.Structures.structPermit) Implements QuareVel.Shared.Interfaces.IPermit.Save
         Dim conitem As New System.Data.SQLite.SQLiteCommand
@@ -404,16 +396,14 @@ Partial Public Class PermitDC
 
             End With
         Catch ex As System.Data.SQLite.SQLiteException
-            ' The provider's message text is shown unchanged. The box is modal and blocks
-            ' until dismissed.
-            MessageBox.Show("Permit - " & ex.Message, "Save Permit")
             ' Only administrators get the LogNoPrompt entry. The error database log runs for
             ' every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
-            ' Handled and not rethrown, so the method returns normally after a failed insert.
+            ' Logged, then rethrown so the caller can decide the transaction outcome.
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
 
         Catch ex As Exception
             ' Other exceptions go on to the caller, which owns rolling back tr.
