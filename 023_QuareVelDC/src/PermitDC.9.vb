@@ -218,6 +218,8 @@ Partial Public Class PermitDC
                 ' Any exception other than the provider's own type goes to the caller, and the
                 ' remaining steps do not run.
                 Throw generalException
+            Finally
+                objConnection.Close()
             End Try
 
         ElseIf strDataBase = "SQLEXPRESS" Then
@@ -363,6 +365,8 @@ Partial Public Class PermitDC
                 ErrorDatabase.LogException(sqlExcept)
             Catch generalException As Exception
                 Throw generalException
+            Finally
+                objConnection.Close()
             End Try
 
         ElseIf strDataBase = "SQLite" Then
@@ -492,6 +496,8 @@ Partial Public Class PermitDC
                 ErrorDatabase.LogException(sqlLiteExcept)
             Catch generalException As Exception
                 Throw generalException
+            Finally
+                objConnection.Close()
             End Try
         Else
             ' Reached for any database type other than the three handled above. A message is
