@@ -21,7 +21,7 @@ Partial Public Class StatusMessageDC
         Dim objSQL As MySql.Data.MySqlClient.MySqlCommand
         Dim dsData As DataSet = New DataSet
         Dim structReturn As Structures.structStatusMessage = New Structures.structStatusMessage
-        Dim objEx As SqlClient.SqlException
+        Dim objEx As MySql.Data.MySqlClient.MySqlException
         Dim ex As Exception
         Dim intIndex As Integer
         Dim objStatusMessageDetail As Interfaces.IStatusMessageDetail
@@ -58,7 +58,7 @@ Partial Public Class StatusMessageDC
             Throw ex
         End Try
         ' No matching row returns a new structure with default fields and no detail array.
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' Only the first row is used if several rows match the four key values.
             drData = dsData.Tables(0).Rows(0)
             structReturn.JobNumber = Convert.ToString(drData.Item("Job_Number"))
@@ -192,7 +192,7 @@ Partial Public Class StatusMessageDC
         Catch ex
             Throw ex
         End Try
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             drData = dsData.Tables(0).Rows(0)
             structReturn.JobNumber = Convert.ToString(drData.Item("Job_Number"))
             structReturn.CRNumber = Convert.ToString(drData.Item("CR_Number"))
@@ -299,7 +299,7 @@ Partial Public Class StatusMessageDC
         Catch ex
             Throw ex
         End Try
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             drData = dsData.Tables(0).Rows(0)
             structReturn.JobNumber = Convert.ToString(drData.Item("Job_Number"))
             structReturn.CRNumber = Convert.ToString(drData.Item("CR_Number"))
