@@ -89,8 +89,8 @@ Partial Public Class StatusMessageDC
             End With
             sqltCommand = Nothing
         Catch ex As SQLiteException
-            ' SQLite errors are shown and logged here but not rethrown. The caller gets no signal
-            ' that the update failed.
+            ' SQLite errors are shown and logged here, then rethrown so the caller knows the
+            ' update failed.
             MessageBox.Show("Status Message - " & ex.Message, "Update Status Message")
             ' Only administrators get the extra event entry; ErrorDatabase logging happens for
             ' every user.
@@ -98,6 +98,7 @@ Partial Public Class StatusMessageDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
