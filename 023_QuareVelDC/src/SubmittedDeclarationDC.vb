@@ -591,27 +591,27 @@ Public Class SubmittedDeclarationDC
                             ' The party type code is paired with the name, so a name matches only
                             ' a party of that role: IM for importer, EX for exporter, CA for
                             ' inward carrier agent and CG for outward carrier agent.
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CA")
+                            .Parameters.AddWithValue("@Party_Name_1_CA", strInCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CA", "CA")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", " WITH(NOLOCK)", "Party_Name_1", "Type", "CG")
+                            .Parameters.AddWithValue("@Party_Name_1_CG", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CG", "CG")
                         End If
 
                         ' The date filter applies only when both dates differ from MinDate. If
@@ -672,6 +672,7 @@ Public Class SubmittedDeclarationDC
                 Finally
                     strPermitApprovalDateTo = Nothing
                     strPermitApprovalDateFrom = Nothing
+                    conSQLExpress.Close()
                 End Try
 
             Case "SQLite"
@@ -726,27 +727,27 @@ Public Class SubmittedDeclarationDC
                         End If
 
                         If Len(Trim(strImporterName)) > 0 Then
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strImporterName)
-                            .Parameters.AddWithValue("@Type", "IM")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "IM")
+                            .Parameters.AddWithValue("@Party_Name_1_IM", strImporterName)
+                            .Parameters.AddWithValue("@Type_IM", "IM")
                         End If
 
                         If Len(Trim(strExporterName)) > 0 Then
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strExporterName)
-                            .Parameters.AddWithValue("@Type", "EX")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "EX")
+                            .Parameters.AddWithValue("@Party_Name_1_EX", strExporterName)
+                            .Parameters.AddWithValue("@Type_EX", "EX")
                         End If
 
                         If Len(Trim(strInCarrierAgent)) > 0 Then
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strInCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CA")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CA")
+                            .Parameters.AddWithValue("@Party_Name_1_CA", strInCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CA", "CA")
                         End If
 
                         If Len(Trim(strOutCarrierAgent)) > 0 Then
-                            .CommandText += " AND c.Party_Name_1 = @Party_Name_1 AND c.Type = @Type"
-                            .Parameters.AddWithValue("@Party_Name_1", strOutCarrierAgent)
-                            .Parameters.AddWithValue("@Type", "CG")
+                            .CommandText += ExistsFilter("TTEC_TED_PARTY", "", "Party_Name_1", "Type", "CG")
+                            .Parameters.AddWithValue("@Party_Name_1_CG", strOutCarrierAgent)
+                            .Parameters.AddWithValue("@Type_CG", "CG")
                         End If
 
                         If dtePermitApprovalDateTo <> CalnoRix.Utilities.CalnoRixConstant.MinDate() And dtePermitApprovalDateFrom <> CalnoRix.Utilities.CalnoRixConstant.MinDate() Then
@@ -779,6 +780,7 @@ Public Class SubmittedDeclarationDC
                 Finally
                     sPermitApprovalDateTo = Nothing
                     sPermitApprovalDateFrom = Nothing
+                    conSQLexp.Close()
                 End Try
 
 
