@@ -196,6 +196,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(oExcept)
                 Catch oExcept As Exception
                     Throw oExcept
+                Finally
+                    oCnn.Close()
                 End Try
 
             ' This branch repeats the SQL Server query with || for concatenation and without
@@ -315,6 +317,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(oExcept)
                 Catch oExcept As Exception
                     Throw oExcept
+                Finally
+                    oCnn.Close()
                 End Try
 
             Case Else
