@@ -86,6 +86,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                mySqlConn.Close()
             End Try
 
         ElseIf strDatabaseType = "SQLEXPRESS" Then
@@ -146,6 +148,8 @@ Partial Public Class OutwardDC
             Catch ex As Exception
                 ' Any exception that is not a SqlException goes up to the caller.
                 Throw ex
+            Finally
+                myConn.Close()
             End Try
 
 
@@ -191,6 +195,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                myConn.Close()
             End Try
 
         Else
@@ -253,6 +259,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                mySqlConn.Close()
             End Try
 
         ElseIf strDatabaseType = "SQLEXPRESS" Then
@@ -304,6 +312,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                myConn.Close()
             End Try
 
 
@@ -474,6 +484,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                myConn.Close()
             End Try
 
 
