@@ -271,6 +271,8 @@ Partial Public Class OutwardDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch exp As Global.System.Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLite"
@@ -302,6 +304,8 @@ Partial Public Class OutwardDC
                     TradEConnectDC.ErrorDatabase.LogException(etECtCommon)
                 Catch exp As Global.System.Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
 
             ' For any unrecognised database type, this message is shown and the method returns an
@@ -389,6 +393,8 @@ Partial Public Class OutwardDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch exp As Global.System.Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLite"
@@ -419,6 +425,8 @@ Partial Public Class OutwardDC
                     TradEConnectDC.ErrorDatabase.LogException(etECtCommon)
                 Catch exp As Global.System.Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
