@@ -356,6 +356,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                myConn.Close()
             End Try
 
         Else
@@ -426,6 +428,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                mySqlConn.Close()
             End Try
 
         ElseIf strDatabaseType = "SQLEXPRESS" Then
@@ -540,6 +544,8 @@ Partial Public Class OutwardDC
                 Exit Function
             Catch ex As Exception
                 Throw ex
+            Finally
+                myConn.Close()
             End Try
 
         Else

@@ -218,8 +218,8 @@ Partial Public Class OutwardDC
                     End With
                     myDataAdapter.Fill(ds)
                     objCmd = Nothing
-                    ' Fill leaves an already open connection open, so it is closed here. This line
-                    ' is reached only when the query succeeds.
+                    ' Fill leaves an already open connection open, so it is closed here, and on
+                    ' the error paths by the Finally.
                     objConn.Close()
                 Catch SQLExcept As MySqlException
                     ' The event log entry is written only for users in the Administrators role.
@@ -228,6 +228,8 @@ Partial Public Class OutwardDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch exp As Global.System.Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -357,6 +359,8 @@ Partial Public Class OutwardDC
                     TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch exp As Global.System.Exception
                     Throw exp
+                Finally
+                    objConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
