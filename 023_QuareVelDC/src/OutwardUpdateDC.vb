@@ -139,6 +139,8 @@ Public Class OutwardUpdateDC
                     ' Errors other than the one caught above go back to the caller, and no
                     ' DataSet is returned.
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -181,6 +183,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -211,6 +215,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised database type only shows a message. The method then returns an
             ' empty DataSet with no tables.
@@ -254,6 +260,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -293,6 +301,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -322,6 +332,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             Case Else
                 ' An unrecognised database type only shows a message and returns an empty
@@ -387,7 +399,7 @@ Public Class OutwardUpdateDC
                     Throw SQLexc
                 Catch exc As Exception
                     ' Any other failure is also rolled back, closed and rethrown.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1760,6 +1772,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1799,6 +1813,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -1830,6 +1846,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised type returns an empty DataSet.
             Case Else
@@ -1878,6 +1896,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1918,6 +1938,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -1951,6 +1973,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2022,6 +2046,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2079,6 +2105,8 @@ Public Class OutwardUpdateDC
 
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLite"
@@ -2122,6 +2150,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised type returns an empty DataSet.
             Case Else
@@ -2184,6 +2214,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2238,6 +2270,8 @@ Public Class OutwardUpdateDC
 
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLite"
@@ -2283,6 +2317,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised type returns an empty DataSet.
             Case Else
