@@ -393,7 +393,7 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Rollback comes after logging and before rethrow, so the caller sees the
                     ' failure and this transaction commits nothing.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
@@ -451,12 +451,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Rollback comes after the message and logging, then the exception is
                     ' rethrown to the caller.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -502,12 +502,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Rollback comes after the message and logging, then the exception is
                     ' rethrown to the caller.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -568,12 +568,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -625,12 +625,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -676,12 +676,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -747,12 +747,12 @@ Public Class OutwardUpdateDC
                     dtsDataSet = Nothing
                     ' The exception is rethrown after rollback, so the partly filled msReturn
                     ' is never returned.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -806,12 +806,12 @@ Public Class OutwardUpdateDC
                     dtsDataSet = Nothing
                     ' The exception is rethrown after rollback, so the caller gets no partial
                     ' record.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -858,13 +858,13 @@ Public Class OutwardUpdateDC
                     dtsDataSet = Nothing
                     ' The exception is rethrown after rollback, so the caller gets no partial
                     ' record.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw exc
@@ -930,12 +930,12 @@ Public Class OutwardUpdateDC
                     End If
                     ErrorDatabase.LogException(SQLexc)
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -989,12 +989,12 @@ Public Class OutwardUpdateDC
                     End If
                     ErrorDatabase.LogException(SQLexc)
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -1041,13 +1041,13 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
 
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw exc
@@ -1125,12 +1125,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Roll back, close, then rethrow, so no half-saved record is committed
                     ' through this transaction and the caller sees the failure.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1182,12 +1182,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1231,12 +1231,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -1339,12 +1339,12 @@ Public Class OutwardUpdateDC
                     ' Rollback undoes the deletes as well as the saves made through this
                     ' transaction, so a failed replace does not leave the record half removed
                     ' there.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1415,12 +1415,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1483,12 +1483,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -1579,12 +1579,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1652,12 +1652,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1717,12 +1717,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
