@@ -523,6 +523,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -568,6 +570,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -606,6 +610,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             ' For an unknown database type, only a message is shown, and the empty DataSet is
             ' returned.
@@ -661,6 +667,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -704,6 +712,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -740,6 +750,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -926,6 +938,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -967,6 +981,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1000,6 +1016,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1189,6 +1207,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1234,6 +1254,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1271,6 +1293,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             ' For an unknown database type, only the message is shown before the mapping below
             ' runs.
@@ -1281,7 +1305,7 @@ Public Class PartyDC
         ' Only the first row is mapped, so when more than one row matches the four keys the rest
         ' are ignored. With zero rows, sParty is returned as created, with no field read from the
         ' database.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 ' Convert.ToString turns a DBNull column into an empty string, so null text
                 ' columns come back as "" rather than Nothing.
@@ -1486,7 +1510,7 @@ Public Class PartyDC
 
 
         ' Same row mapping as Load. An empty result leaves sParty as created.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 sParty.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sParty.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1675,6 +1699,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1719,6 +1745,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1755,6 +1783,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             ' For an unknown database type, only the message is shown, and the empty DataSet is
             ' returned.
@@ -1976,15 +2006,23 @@ Public Class PartyDC
                         .Connection = clsConn
                         .CommandTimeout = 120
                         .CommandText = "INSERT INTO TTEC_TED_PARTY " & _
-                                       "( Job_Number, CR_Number, User_ID, Type, IC_Number, Name_1, Name_2, " & _
+                                       "( Job_Number, CR_Number, User_ID, Type, Short_Code, IC_Number, Name_1, Name_2, " & _
                                        " Name_3, Telephone_Number, Party_CR_Number, Party_Name_1, Party_Name_2, " & _
                                        "Party_Name_3, Party_Address_1, Party_Address_2, Party_Address_3, " & _
+                                       "City_Name, Country_Subentity_Code, Country_Subentity, Postal_Zone, Country_Code, " & _
                                        "Complete_Indicator, Task_ID, Time_Stamp) " & _
-                                       "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?IC_Number, " & _
+                                       "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?Short_Code, ?IC_Number, " & _
                                        "?Name_1, ?Name_2, ?Name_3, ?Telephone_Number, ?Party_CR_Number, " & _
                                        "?Party_Name_1, ?Party_Name_2, ?Party_Name_3, ?Party_Address_1, ?Party_Address_2, " & _
-                                       "?Party_Address_3, ?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
+                                       "?Party_Address_3, ?City_Name, ?Country_Subentity_Code, ?Country_Subentity, ?Postal_Zone, ?Country_Code, " & _
+                                       "?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
                         .Parameters.Add("?Job_Number", JobNumber)
+                        .Parameters.Add("?Short_Code", ShortCode)
+                        .Parameters.Add("?City_Name", CityName)
+                        .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                        .Parameters.Add("?Country_Subentity", CountrySubentity)
+                        .Parameters.Add("?Postal_Zone", PostalZone)
+                        .Parameters.Add("?Country_Code", CountryCode)
                         .Parameters.Add("?CR_Number", CRNumber)
                         .Parameters.Add("?User_ID", UserID)
                         .Parameters.Add("?Type", Type)
@@ -2026,6 +2064,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2110,6 +2150,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case "SQLite"
                 strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2180,6 +2222,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2233,15 +2277,23 @@ Public Class PartyDC
                 .Connection = tr.Connection
                 .Transaction = tr
                 .CommandText = "INSERT INTO TTEC_TED_PARTY " & _
-                               "( Job_Number, CR_Number, User_ID, Type, IC_Number, Name_1, Name_2, " & _
+                               "( Job_Number, CR_Number, User_ID, Type, Short_Code, IC_Number, Name_1, Name_2, " & _
                                " Name_3, Telephone_Number, Party_CR_Number, Party_Name_1, Party_Name_2, " & _
                                "Party_Name_3, Party_Address_1, Party_Address_2, Party_Address_3, " & _
+                               "City_Name, Country_Subentity_Code, Country_Subentity, Postal_Zone, Country_Code, " & _
                                "Complete_Indicator, Task_ID, Time_Stamp) " & _
-                               "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?IC_Number, " & _
+                               "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?Short_Code, ?IC_Number, " & _
                                "?Name_1, ?Name_2, ?Name_3, ?Telephone_Number, ?Party_CR_Number, " & _
                                "?Party_Name_1, ?Party_Name_2, ?Party_Name_3, ?Party_Address_1, ?Party_Address_2, " & _
-                               "?Party_Address_3, ?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
+                               "?Party_Address_3, ?City_Name, ?Country_Subentity_Code, ?Country_Subentity, ?Postal_Zone, ?Country_Code, " & _
+                               "?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
                 .Parameters.Add("?Job_Number", JobNumber)
+                .Parameters.Add("?Short_Code", ShortCode)
+                .Parameters.Add("?City_Name", CityName)
+                .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                .Parameters.Add("?Country_Subentity", CountrySubentity)
+                .Parameters.Add("?Postal_Zone", PostalZone)
+                .Parameters.Add("?Country_Code", CountryCode)
                 .Parameters.Add("?CR_Number", CRNumber)
                 .Parameters.Add("?User_ID", UserID)
                 .Parameters.Add("?Type", Type)
@@ -2381,21 +2433,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported, logged and not rethrown, so the caller decides what happens
-            ' to tr.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Party - Database SQL General Error.  Error has been logged.", "Save Party")
-            Else
-                MessageBox.Show("Party - " & mstrErrorMessage, "Save Party")
-            End If
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -2585,10 +2630,17 @@ Public Class PartyDC
                                         "Party_CR_Number = ?Party_CR_Number, Party_Name_1 = ?Party_Name_1, Party_Name_2 = ?Party_Name_2, " & _
                                         "Party_Name_3 = ?Party_Name_3, Party_Address_1 = ?Party_Address_1, Party_Address_2 = ?Party_Address_2, " & _
                                         "Party_Address_3 = ?Party_Address_3, " & _
+                                        "City_Name = ?City_Name, Country_Subentity_Code = ?Country_Subentity_Code, " & _
+                                        "Country_Subentity = ?Country_Subentity, Postal_Zone = ?Postal_Zone, Country_Code = ?Country_Code, " & _
                                         "Complete_Indicator = ?Complete_Indicator, " & _
                                         "Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp " & _
                                         "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Type = ?Type)"
                         .Parameters.Add("?IC_Number", ICNumber)
+                        .Parameters.Add("?City_Name", CityName)
+                        .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                        .Parameters.Add("?Country_Subentity", CountrySubentity)
+                        .Parameters.Add("?Postal_Zone", PostalZone)
+                        .Parameters.Add("?Country_Code", CountryCode)
                         .Parameters.Add("?Short_Code", ShortCode)
                         .Parameters.Add("?Name_1", Name1)
                         .Parameters.Add("?Name_2", Name2)
@@ -2632,6 +2684,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2714,6 +2768,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case "SQLite"
                 strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2786,6 +2842,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2848,10 +2906,17 @@ Public Class PartyDC
                                 "Party_CR_Number = ?Party_CR_Number, Party_Name_1 = ?Party_Name_1, Party_Name_2 = ?Party_Name_2, " & _
                                 "Party_Name_3 = ?Party_Name_3, Party_Address_1 = ?Party_Address_1, Party_Address_2 = ?Party_Address_2, " & _
                                 "Party_Address_3 = ?Party_Address_3, " & _
+                                "City_Name = ?City_Name, Country_Subentity_Code = ?Country_Subentity_Code, " & _
+                                "Country_Subentity = ?Country_Subentity, Postal_Zone = ?Postal_Zone, Country_Code = ?Country_Code, " & _
                                 "Complete_Indicator = ?Complete_Indicator, " & _
                                 "Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp " & _
                                 "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Type = ?Type)"
                 .Parameters.Add("?IC_Number", ICNumber)
+                .Parameters.Add("?City_Name", CityName)
+                .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                .Parameters.Add("?Country_Subentity", CountrySubentity)
+                .Parameters.Add("?Postal_Zone", PostalZone)
+                .Parameters.Add("?Country_Code", CountryCode)
                 .Parameters.Add("?Short_Code", ShortCode)
                 .Parameters.Add("?Name_1", Name1)
                 .Parameters.Add("?Name_2", Name2)
