@@ -791,6 +791,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -828,8 +829,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported and logged but not rethrown. tr is left for the caller to
-            ' commit or roll back, and the caller sees a normal return.
+            ' The error is reported, logged and rethrown, so the caller can roll back tr.
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
             If Len(mstrErrorMessage.Trim) = 0 Then
@@ -843,6 +843,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -879,8 +880,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            ' The error is shown, logged and not rethrown. tr is left as it is for the caller to
-            ' finish.
+            ' The error is shown, logged and rethrown, so the caller can roll back tr.
             MessageBox.Show("Party - " & sqliteExcept.Message, "Delete Party")
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
@@ -888,6 +888,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -1056,6 +1057,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -1091,21 +1093,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported and not rethrown, so the caller continues with tr still in its
-            ' hands.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Party - Database SQL General Error.  Error has been logged.", "Delete Party")
-            Else
-                MessageBox.Show("Party - " & mstrErrorMessage, "Delete Party")
-            End If
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -1141,13 +1136,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            MessageBox.Show("Party - " & sqliteExcept.Message, "Delete Party")
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -1406,7 +1402,7 @@ Public Class PartyDC
 
         ' Mapping identical to Load: first row only, DBNull text as "", a null flag as False, and
         ' a null Time_Stamp as MinDate().
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 sParty.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sParty.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1606,7 +1602,7 @@ Public Class PartyDC
 
 
         ' Same row mapping as Load. An empty result leaves sParty as created.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 sParty.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sParty.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -2328,6 +2324,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -2550,14 +2547,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            ' The SQLite message is shown and logged. The caller's transaction is left untouched.
-            MessageBox.Show("Party - " & sqliteExcept.Message, "Save Party")
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -2952,6 +2949,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -3060,8 +3058,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported, logged and not rethrown. tr stays with the caller to commit
-            ' or roll back.
+            ' The error is reported, logged and rethrown, so the caller can roll back tr.
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
             If Len(mstrErrorMessage.Trim) = 0 Then
@@ -3075,6 +3072,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -3182,7 +3180,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            ' The SQLite message is shown and logged. tr is left for the caller to finish.
+            ' The SQLite message is shown, logged and rethrown, so the caller can roll back tr.
             MessageBox.Show("Party - " & sqliteExcept.Message, "Update Party")
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
@@ -3190,6 +3188,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
