@@ -840,6 +840,12 @@ Partial Public Class TradeNetMessageDC
                     ' must handle it.
                     Throw ERR
 
+                Finally
+
+                    If CON_TRDPM IsNot Nothing Then
+                        CON_TRDPM.Close()
+                    End If
+
                 End Try
 
             ' Same cases, filters and column aliases as the SQL Server branch. Strings are
@@ -1506,6 +1512,12 @@ Partial Public Class TradeNetMessageDC
                     ' Any exception other than SQLiteException leaves the method, and the
                     ' caller must handle it.
                     Throw ERR
+
+                Finally
+
+                    If CON_TRDPM IsNot Nothing Then
+                        CON_TRDPM.Close()
+                    End If
 
                 End Try
 
