@@ -89,6 +89,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
@@ -291,12 +293,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
