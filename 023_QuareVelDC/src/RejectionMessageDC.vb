@@ -124,6 +124,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
@@ -151,6 +153,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -188,6 +192,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
@@ -222,6 +228,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
@@ -250,6 +258,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -343,12 +353,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -387,12 +397,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Delete Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -439,12 +449,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -489,12 +499,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -533,12 +543,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Delete Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -615,12 +625,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -694,12 +704,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw ex
                 End Try
@@ -768,12 +778,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -851,12 +861,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -930,12 +940,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw ex
                 End Try
@@ -1004,12 +1014,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -1088,12 +1098,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -1167,12 +1177,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw ex
                 End Try
@@ -1241,12 +1251,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -1298,12 +1308,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1352,12 +1362,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -1400,12 +1410,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Save Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1479,12 +1489,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1551,12 +1561,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -1617,12 +1627,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Update Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1697,12 +1707,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1769,12 +1779,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -1835,12 +1845,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Update Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1878,6 +1888,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -1909,6 +1921,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -1934,6 +1948,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1971,6 +1987,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2003,6 +2021,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2029,6 +2049,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2068,6 +2090,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2101,6 +2125,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2128,6 +2154,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2171,6 +2199,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2207,6 +2237,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2237,6 +2269,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
