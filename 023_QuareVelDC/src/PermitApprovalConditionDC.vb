@@ -532,6 +532,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnLoad.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -571,6 +573,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnLoad.Close()
                 End Try
 
             Case "SQLite"
@@ -716,6 +720,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnDelete.Close()
                 End Try
 
             Case "SQLite"
@@ -828,7 +834,7 @@ Partial Public Class PermitApprovalConditionDC
             ByVal strConditionType As String) Implements IPermitApprovalCondition.Delete
         Dim cmdDelete As New SqlCommand
 
-        ' Unlike the MySQL transaction overload, provider errors here are caught and not
+        ' Unlike the MySQL transaction overload, provider errors here are caught, logged and
         ' rethrown.
         Try
             With cmdDelete
@@ -855,6 +861,7 @@ Partial Public Class PermitApprovalConditionDC
         Catch MyExp As SqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(MyExp)
             ErrorDatabase.LogException(MyExp)
+            Throw
         Catch e As Exception
             ' Non-provider exceptions still propagate, so the caller can roll back for those.
             Throw (e)
@@ -878,7 +885,7 @@ Partial Public Class PermitApprovalConditionDC
         Dim cmdDelete As New SQLiteCommand
 
         ' Same handling as the SQL Server transaction overload: SQLite errors are logged and
-        ' swallowed, and anything else is rethrown.
+        ' rethrown, and anything else is rethrown.
         Try
             With cmdDelete
                 ' tr must belong to an open SQLite connection. This method neither opens nor
@@ -902,10 +909,11 @@ Partial Public Class PermitApprovalConditionDC
 
             cmdDelete = Nothing
         Catch objException As SQLiteException
-            ' No message box is shown in the transactional overloads. Failures are only
-            ' logged.
+            ' No message box is shown in the transactional overloads. Failures are logged
+            ' and rethrown.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(objException)
             ErrorDatabase.LogException(objException)
+            Throw
         Catch e As Exception
             Throw (e)
         End Try
