@@ -47,8 +47,8 @@ Partial Public Class PermitApprovalConditionDC
 				.Parameters.Add("?Sequence_Number", intSequenceNumber)
 				.Parameters.Add("?Condition_Type", strConditionType)
 			End With
-			' Only SqlException is handled here. Any other exception type is rethrown to the
-			' caller.
+			' MySqlException is logged here and then rethrown. Any other exception type is
+			' rethrown to the caller.
 			dadapt.Fill(dst)
 			dcmd = Nothing
 		Catch myException As MySqlException
@@ -58,6 +58,7 @@ Partial Public Class PermitApprovalConditionDC
 				CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
 			End If
 			TradEConnectDC.ErrorDatabase.LogException(myException)
+			Throw
 		Catch exp As Exception
 			Throw exp
 		End Try
@@ -157,9 +158,9 @@ Partial Public Class PermitApprovalConditionDC
 			If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
 				CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
 			End If
-			' The exception is shown and logged here but not rethrown, so execution continues
-			' after the Try block.
+			' The exception is shown and logged here, then rethrown to the caller.
 			TradEConnectDC.ErrorDatabase.LogException(myException)
+			Throw
 		Catch exp As Exception
 			Throw exp
 		End Try
@@ -239,6 +240,7 @@ Partial Public Class PermitApprovalConditionDC
 				CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
 			End If
 			TradEConnectDC.ErrorDatabase.LogException(myException)
+			Throw
 		Catch exp As Exception
 			Throw exp
 		End Try
@@ -328,6 +330,8 @@ Partial Public Class PermitApprovalConditionDC
 					TradEConnectDC.ErrorDatabase.LogException(myException)
 				Catch exp As Exception
 					Throw exp
+				Finally
+					conn.Close()
 				End Try
 			Case "SQLEXPRESS"
 				Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -364,6 +368,8 @@ Partial Public Class PermitApprovalConditionDC
 					TradEConnectDC.ErrorDatabase.LogException(myException)
 				Catch exp As Exception
 					Throw exp
+				Finally
+					conn.Close()
 				End Try
 			Case "SQLite"
 				Dim strConn As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -394,6 +400,8 @@ Partial Public Class PermitApprovalConditionDC
 					TradEConnectDC.ErrorDatabase.LogException(myException)
 				Catch exp As Exception
 					Throw exp
+				Finally
+					conn.Close()
 				End Try
 			Case Else
 				MessageBox.Show("Please check configuration.")
