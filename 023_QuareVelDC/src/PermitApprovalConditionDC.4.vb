@@ -128,6 +128,8 @@ Partial Public Class PermitApprovalConditionDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -188,6 +190,8 @@ Partial Public Class PermitApprovalConditionDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -235,6 +239,8 @@ Partial Public Class PermitApprovalConditionDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
         End Select
     End Sub
