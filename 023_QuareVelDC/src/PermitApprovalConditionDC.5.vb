@@ -92,8 +92,8 @@ Partial Public Class PermitApprovalConditionDC
             End With
             cmd = Nothing
         Catch eEX As SQLiteException
-            ' A SQLite error is shown and logged here but not rethrown, so the caller's
-            ' transaction stays open for the caller to commit or roll back.
+            ' A SQLite error is shown, logged and then rethrown, so the caller's
+            ' transaction stays open for the caller to roll back.
             MessageBox.Show("Permit Approval Condition - " & eEX.Message, "Save Permit Approval Condition")
             ' Only users in the Administrators role get the extra LogNoPrompt entry; LogException
             ' runs for every user.
@@ -101,6 +101,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(eEX)
             End If
             LogException(eEX)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -195,13 +196,13 @@ Partial Public Class PermitApprovalConditionDC
                         LogException(exSQL)
                         intRecordsAffected = 0
                         'If we get an Error Rollback....
-                        trMySql.Rollback()
+                        If trMySql IsNot Nothing Then trMySql.Rollback()
                         'Output the Error Message....
                         strErrorMessage = exSQL.Message
                     Catch exGen As Exception
                         intRecordsAffected = 0
                         'If we get an Error Rollback....
-                        trMySql.Rollback()
+                        If trMySql IsNot Nothing Then trMySql.Rollback()
                         'Output the Error Message....
                         strErrorMessage = exGen.Message
                     Finally
@@ -267,13 +268,13 @@ Partial Public Class PermitApprovalConditionDC
                         LogException(exSQL)
                         intRecordsAffected = 0
                         'If we get an Error Rollback....
-                        trSQL.Rollback()
+                        If trSQL IsNot Nothing Then trSQL.Rollback()
                         'Output the Error Message....
                         strErrorMessage = exSQL.Message
                     Catch exGen As Exception
                         intRecordsAffected = 0
                         'If we get an Error Rollback....
-                        trSQL.Rollback()
+                        If trSQL IsNot Nothing Then trSQL.Rollback()
                         'Output the Error Message....
                         strErrorMessage = exGen.Message
                     Finally
@@ -328,13 +329,13 @@ Partial Public Class PermitApprovalConditionDC
                         LogException(exSQL)
                         intRecordsAffected = 0
                         'If we get an Error Rollback....
-                        trSQLite.Rollback()
+                        If trSQLite IsNot Nothing Then trSQLite.Rollback()
                         'Output the Error Message....
                         strErrorMessage = exSQL.Message
                     Catch exGen As Exception
                         intRecordsAffected = 0
                         'If we get an Error Rollback....
-                        trSQLite.Rollback()
+                        If trSQLite IsNot Nothing Then trSQLite.Rollback()
                         'Output the Error Message....
                         strErrorMessage = exGen.Message
                     Finally
