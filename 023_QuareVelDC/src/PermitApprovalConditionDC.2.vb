@@ -81,6 +81,8 @@ Implements IPermitApprovalCondition
                 Catch exExcept As Exception
                     ' Any other exception goes to the caller.
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim conn As SqlClient.SqlConnection
@@ -127,6 +129,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim conn As SQLite.SQLiteConnection
@@ -167,6 +171,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
         End Select
     End Sub
@@ -345,6 +351,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim conn As SqlClient.SqlConnection
@@ -401,6 +409,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim conn As SQLite.SQLiteConnection
@@ -449,6 +459,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case Else
                 ' The DataSet stays empty here, so the empty-struct result below is returned after

@@ -138,6 +138,8 @@ Partial Public Class PermitApprovalConditionDC
                     ' Any other exception reaches the caller. Database exceptions are handled
                     ' here and do not reach the caller.
                     Throw oEx
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -224,6 +226,8 @@ Partial Public Class PermitApprovalConditionDC
                     Call ErrorDatabase.LogException(eSQL)
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -296,6 +300,8 @@ Partial Public Class PermitApprovalConditionDC
                     Call ErrorDatabase.LogException(eSQL)
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    cn.Close()
                 End Try
 
             ' An unrecognised database type only shows this message. Nothing is saved, and the

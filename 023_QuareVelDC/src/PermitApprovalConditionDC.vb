@@ -607,6 +607,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(objException)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnLoad.Close()
                 End Try
 
             ' For an unknown database type the user gets a prompt and an empty DataSet comes
@@ -675,6 +677,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnDelete.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -760,6 +764,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(objException)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnInsert.Close()
                 End Try
 
             ' For an unknown database type the user gets a prompt and nothing is deleted.
