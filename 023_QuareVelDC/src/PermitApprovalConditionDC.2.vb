@@ -200,12 +200,13 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As MySqlException
-            ' This overload shows nothing to the user. It only logs before returning.
+            ' This overload shows nothing to the user. It logs, then rethrows.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(sqlEx)
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch exExcept As Exception
             Throw exExcept
         End Try
@@ -233,8 +234,8 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As SqlException
-            ' A SqlException is shown and logged here and not rethrown, so the caller's
-            ' transaction is still open when this returns.
+            ' A SqlException is shown, logged and rethrown, so the caller can roll back its
+            ' transaction.
             mstrErrorMessage = ""
             mstrErrorMessage = GetXMLMessage("SQLEXPRESS", sqlEx.Number.ToString)
 
@@ -250,6 +251,7 @@ Implements IPermitApprovalCondition
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch exExcept As Exception
             Throw exExcept
         End Try
@@ -277,7 +279,7 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As SQLite.SQLiteException
-            ' SQLite errors are shown with the provider message, logged, and not rethrown to the
+            ' SQLite errors are shown with the provider message, logged, and rethrown to the
             ' caller.
             MessageBox.Show("Permit Approval Condition - " & sqlEx.Message, "Delete Permit Approval Condition")
 
@@ -286,6 +288,7 @@ Implements IPermitApprovalCondition
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch exExcept As Exception
             Throw exExcept
         End Try

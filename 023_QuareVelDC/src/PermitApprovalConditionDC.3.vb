@@ -440,6 +440,7 @@ Partial Public Class PermitApprovalConditionDC
 				CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
 			End If
 			TradEConnectDC.ErrorDatabase.LogException(myException)
+			Throw
 		Catch exp As Exception
 			Throw exp
 		End Try
@@ -484,6 +485,7 @@ Partial Public Class PermitApprovalConditionDC
 				CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(myException)
 			End If
 			TradEConnectDC.ErrorDatabase.LogException(myException)
+			Throw
 		Catch exp As Exception
 			Throw exp
 		End Try

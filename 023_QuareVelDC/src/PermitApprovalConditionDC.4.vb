@@ -42,6 +42,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -304,6 +305,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -374,6 +376,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

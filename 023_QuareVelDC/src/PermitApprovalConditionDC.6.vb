@@ -411,6 +411,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(eSQL)
             End If
             Call ErrorDatabase.LogException(eSQL)
+            Throw
         Catch oEx As Exception
             Throw oEx
         End Try
@@ -525,6 +526,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(eSQL)
             End If
             Call ErrorDatabase.LogException(eSQL)
+            Throw
         Catch oEx As Exception
             Throw oEx
         End Try
@@ -628,6 +630,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(eSQL)
             End If
             Call ErrorDatabase.LogException(eSQL)
+            Throw
         Catch oEx As Exception
             Throw oEx
         End Try
