@@ -83,6 +83,8 @@ Partial Public Class PermitDC
                     ' Exceptions other than the provider's own type go to the caller without a
                     ' message box.
                     Throw ex
+                Finally
+                    Call mysqlConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -134,6 +136,8 @@ Partial Public Class PermitDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Call sqlConn.Close()
                 End Try
 
 
@@ -172,6 +176,8 @@ Partial Public Class PermitDC
                 Catch ex As Exception
                     Throw ex
 
+                Finally
+                    Call sqliteConn.Close()
                 End Try
 
             ' An unrecognised provider shows only a prompt to check the configuration and leaves
@@ -180,6 +186,8 @@ Partial Public Class PermitDC
                 MessageBox.Show("Please check configuration.")
 
         End Select
+        ' No table after a handled error or an unknown provider: the empty record is returned.
+        If ds.Tables.Count = 0 Then Return recStructPermit
 
 
         ' Only the first row is read, even if several match the three keys. With no match, the
