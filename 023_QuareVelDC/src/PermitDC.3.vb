@@ -76,6 +76,7 @@ Partial Public Class PermitDC
             End If
             ' 4.0.0.0 (X2016.06.26)
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             ' Throw an error again
             ' 4.0.0.0 (X2016.06.26)

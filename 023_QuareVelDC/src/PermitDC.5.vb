@@ -18,8 +18,7 @@ Partial Public Class PermitDC
 
     ''' <summary>
     ''' Loads one permit matched on job number, CR number and user ID, then fills its CA, RE and SC
-    ''' approval condition arrays. On a SQLiteException it returns Nothing; any other exception goes
-    ''' to the caller.
+    ''' approval condition arrays. A SQLiteException is logged and rethrown; the caller shows it.
     ''' </summary>
     <CLSCompliant(False)> _
   Public Function Load(ByVal tr As SQLiteTransaction, _
@@ -57,16 +56,14 @@ Partial Public Class PermitDC
             adt.Fill(ds)
             obj = Nothing
         Catch ex As SQLiteException
-            ' The user sees the message first; the error is then logged and Nothing is returned,
-            ' so the condition groups are not loaded.
-            MessageBox.Show("Permit - " & ex.Message, "Load Permit")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             ' The exception event object is only created when the current Windows user is an
             ' administrator.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Dim objApp As New CalnoRixExceptionEvent(ex)
             End If
             ErrorDatabase.LogException(ex)
-            Return Nothing
+            Throw
         Catch ex As Exception
             Throw ex
         Finally

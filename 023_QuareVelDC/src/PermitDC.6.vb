@@ -268,11 +268,12 @@ Partial Public Class PermitDC
             MySqlCommand = Nothing
         Catch SQLExcept As MySqlException
             ' The prompt-less event log entry is written only for users in the Administrators
-            ' role. Unlike the SQL Server overload, no message box is shown here.
+            ' role. Logged and rethrown: the caller rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -337,8 +338,8 @@ Partial Public Class PermitDC
         Return structFEEMSG
     End Function
     ''' <summary>
-    ''' Same read, run inside an already open SQL Server transaction. Unlike the MySQL transaction
-    ''' overload, it also shows a message box for SQL errors.
+    ''' Same read, run inside an already open SQL Server transaction. A SQL error is logged and
+    ''' rethrown; the caller shows it.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Function LoadFEEMSG(ByVal tr As SqlTransaction, _
@@ -377,18 +378,11 @@ Partial Public Class PermitDC
             SqlAdapter.Fill(oDS)
             SqlCommand = Nothing
         Catch SQLExcept As SqlException
-            ' Cleared first so a message from an earlier failure cannot carry over into this one.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Permit - Database SQL General Error.  Error has been logged.", "Load Permit")
-            Else
-                MessageBox.Show("Permit - " & mstrErrorMessage, "Load Permit")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
