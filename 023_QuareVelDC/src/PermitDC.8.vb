@@ -140,9 +140,9 @@ Partial Public Class PermitDC
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
-            ' The exception is handled here and not rethrown, so the method returns normally
-            ' and the caller gets no exception on which to base the transaction outcome.
+            ' Logged, then rethrown so the caller can decide the transaction outcome.
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             ' Any non-database exception goes on to the caller, which then owns rolling back
             ' tr.

@@ -576,6 +576,7 @@ Partial Public Class PermitDC
                 CalnoRixExceptionEvent.LogNoPrompt(exc)
             End If
             TradEConnectDC.ErrorDatabase.LogException(exc)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
@@ -606,17 +607,12 @@ Partial Public Class PermitDC
             End With
             objCommand = Nothing
         Catch exc As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", exc.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Permit - Database SQL General Error.  Error has been logged.", "Delete Permit")
-            Else
-                MessageBox.Show("Permit - " & mstrErrorMessage, "Delete Permit")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exc)
             End If
             TradEConnectDC.ErrorDatabase.LogException(exc)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
@@ -647,11 +643,12 @@ Partial Public Class PermitDC
             End With
             objCommand = Nothing
         Catch exc As SQLite.SQLiteException
-            MessageBox.Show("Permit - " & exc.Message, "Delete Permit")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exc)
             End If
             TradEConnectDC.ErrorDatabase.LogException(exc)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
