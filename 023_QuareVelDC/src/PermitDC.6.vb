@@ -74,6 +74,8 @@ Partial Public Class PermitDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(mstrDBServerType, "")
@@ -122,6 +124,8 @@ Partial Public Class PermitDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(mstrDBServerType, "")
@@ -156,6 +160,8 @@ Partial Public Class PermitDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqLiteConn.Close()
                 End Try
             ' An unrecognised database type shows a prompt and runs no query.
             Case Else
@@ -163,9 +169,9 @@ Partial Public Class PermitDC
         End Select
 
         ' Only the first matching row is read, and any further rows for the same job, CR number
-        ' and user are ignored. With no match, the structure comes back with its default field
-        ' values.
-        If oDS.Tables(0).Rows.Count > 0 Then
+        ' and user are ignored. With no match, or no table after a handled error or an unknown
+        ' database type, the structure comes back with its default field values.
+        If oDS.Tables.Count > 0 AndAlso oDS.Tables(0).Rows.Count > 0 Then
             With oDS.Tables(0).Rows(0)
                 ' Convert.ToString turns a DBNull column into an empty string, so none of the text
                 ' fields come back as DBNull.

@@ -337,6 +337,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -377,6 +379,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -406,6 +410,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case Else
                 ' This is shown for any database type other than the three above. Nothing is read,
@@ -462,6 +468,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -502,6 +510,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -536,6 +546,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case Else
                 ' For an unknown database type nothing is deleted and no exception is raised.
