@@ -326,6 +326,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -365,6 +367,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
 
@@ -395,6 +399,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' Any database type other than the three names above lands here. Nothing is queried,
@@ -445,6 +451,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -480,6 +488,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
             Case "SQLite"
@@ -507,6 +517,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' An unrecognised database type deletes nothing.
@@ -669,6 +681,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -707,6 +721,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
             Case "SQLite"
@@ -735,6 +751,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' An unrecognised database type runs no query, so the structure is returned unfilled.
@@ -1059,6 +1077,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1112,6 +1132,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1154,6 +1176,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' An unrecognised database type inserts nothing.
@@ -1230,8 +1254,7 @@ Public Class RefundDC
     Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sRefund As structRefund) Implements IRefund.Save
 
         ' Runs on the caller's open connection and transaction. Nothing is committed, rolled back
-        ' or closed here, and a SQL Server error is shown and logged rather than passed back to
-        ' the caller.
+        ' or closed here, and a SQL Server error is logged and passed back to the caller.
         Dim SQLExpressCmd As New SqlCommand
         Me.JobNumber = sRefund.JobNumber
         Me.CRNumber = sRefund.CRNumber
@@ -1272,17 +1295,12 @@ Public Class RefundDC
             End With
             SQLExpressCmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Refund - Database SQL General Error.  Error has been logged.", "Save Refund")
-            Else
-                MessageBox.Show("Refund - " & mstrErrorMessage, "Save Refund")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
