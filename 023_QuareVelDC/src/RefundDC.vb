@@ -559,6 +559,7 @@ Public Class RefundDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -590,17 +591,12 @@ Public Class RefundDC
             End With
             SQLExpressCmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Refund - Database SQL General Error.  Error has been logged.", "Delete Refund")
-            Else
-                MessageBox.Show("Refund - " & mstrErrorMessage, "Delete Refund")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -632,11 +628,12 @@ Public Class RefundDC
             End With
             SQLiteCmd = Nothing
         Catch ex As SQLite.SQLiteException
-            MessageBox.Show("Refund - " & ex.Message, "Delete Refund")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -831,6 +828,7 @@ Public Class RefundDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -895,17 +893,12 @@ Public Class RefundDC
             SQLExpressDa.Fill(ds)
             SQLExpressCmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Refund - Database SQL General Error.  Error has been logged.", "Load Refund")
-            Else
-                MessageBox.Show("Refund - " & mstrErrorMessage, "Load Refund")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -970,11 +963,12 @@ Public Class RefundDC
             SQLiteDa.Fill(ds)
             SQLiteCmd = Nothing
         Catch ex As SQLite.SQLiteException
-            MessageBox.Show("Refund - " & ex.Message, "Load Refund")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1241,6 +1235,7 @@ Public Class RefundDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1314,8 +1309,7 @@ Public Class RefundDC
     Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sRefund As structRefund) Implements IRefund.Save
 
         ' Runs on the caller's open connection and transaction. Nothing is committed, rolled back
-        ' or closed here, and a SQLite error is shown and logged rather than passed back to the
-        ' caller.
+        ' or closed here, and a SQLite error is logged and passed back to the caller.
         Dim SQLiteCmd As New SQLiteCommand
         Me.JobNumber = sRefund.JobNumber
         Me.CRNumber = sRefund.CRNumber
@@ -1356,11 +1350,12 @@ Public Class RefundDC
             End With
             SQLiteCmd = Nothing
         Catch ex As SQLite.SQLiteException
-            MessageBox.Show("Refund - " & ex.Message, "Save Refund")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
