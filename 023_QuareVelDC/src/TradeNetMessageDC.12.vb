@@ -77,6 +77,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conMySQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -132,6 +134,8 @@ Partial Public Class TradeNetMessageDC
                 Catch ex As Exception
                     ' Any exception not handled above goes on to the caller.
                     Throw ex
+                Finally
+                    conSQLExpress.Close()
                 End Try
 
             Case "SQLite"
@@ -170,6 +174,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conSQLite.Close()
                 End Try
 
             Case Else
@@ -287,6 +293,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conMySQL.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -335,6 +343,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conSQLExpress.Close()
                 End Try
 
             Case "SQLite"
@@ -373,6 +383,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conSQLite.Close()
                 End Try
 
             Case Else

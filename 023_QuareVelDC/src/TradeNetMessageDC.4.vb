@@ -113,6 +113,8 @@ Partial Public Class TradeNetMessageDC
                     ' Only exceptions from the database client are handled here. Anything else
                     ' goes back to the caller, and no dialog is shown.
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
 
             Case "SQLite"
@@ -168,6 +170,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             ' No database work is done here, and the empty DataSet is returned.
             Case Else
@@ -222,6 +226,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -268,6 +274,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
 
             Case "SQLite"
@@ -307,6 +315,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -362,6 +372,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -410,6 +422,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
 
             Case "SQLite"
@@ -452,6 +466,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    Conn.Close()
                 End Try
             ' No delete is attempted when the engine name is not recognised.
             Case Else

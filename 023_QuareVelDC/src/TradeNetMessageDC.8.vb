@@ -966,6 +966,8 @@ Partial Public Class TradeNetMessageDC
                 ' Any exception other than SqlException reaches the caller, and no table is
                 ' returned.
                 Throw objError
+            Finally
+                If mcnDBConnection IsNot Nothing Then mcnDBConnection.Close()
             End Try
 
         ElseIf mstrDBString = "SQLite" Then
@@ -1826,6 +1828,8 @@ Partial Public Class TradeNetMessageDC
                 ' Exceptions other than SQLiteException reach the caller without a table being
                 ' returned.
                 Throw objError
+            Finally
+                If mcnDBConnection IsNot Nothing Then mcnDBConnection.Close()
             End Try
         Else
 

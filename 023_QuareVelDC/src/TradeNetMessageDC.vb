@@ -339,6 +339,8 @@ Partial Public Class TradeNetMessageDC
                     ' Errors other than the provider exception caught above are not shown or
                     ' logged here. They reach the caller.
                     Throw ex
+                Finally
+                    objMySQLConnection.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -375,6 +377,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(objSQLException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLConnection.Close()
                 End Try
 
             Case "SQLite"
@@ -406,6 +410,8 @@ Partial Public Class TradeNetMessageDC
                     ErrorDatabase.LogException(objSQLException)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSQLiteConnection.Close()
                 End Try
             ' Shows a dialog and returns an empty DataSet.
             Case Else
@@ -520,6 +526,7 @@ Partial Public Class TradeNetMessageDC
                 Finally
                     strApprovalDateTo = Nothing
                     strApprovalDateFrom = Nothing
+                    objSQLConnection.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -588,6 +595,7 @@ Partial Public Class TradeNetMessageDC
                 Finally
                     strApprovalDateTo = Nothing
                     strApprovalDateFrom = Nothing
+                    objSQLiteConnection.Close()
                 End Try
             ' Shows a dialog and returns an empty DataSet.
             Case Else
