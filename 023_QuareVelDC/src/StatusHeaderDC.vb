@@ -231,6 +231,8 @@ Public Class StatusHeaderDC
                     Exit Function
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connMySQL.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -277,6 +279,8 @@ Public Class StatusHeaderDC
                     Exit Function
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQL.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -393,6 +397,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQL.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -622,6 +628,8 @@ Public Class StatusHeaderDC
                     Exit Function
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQL.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1007,6 +1015,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQL.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1352,6 +1362,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQL.Close()
                 End Try
             Case "SQLite"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
