@@ -132,6 +132,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    pCONN.Close()
                 End Try
 
 
@@ -175,6 +177,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnPermit.Close()
                 End Try
 
 
@@ -210,6 +214,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnPermit.Close()
                 End Try
 
             Case Else
