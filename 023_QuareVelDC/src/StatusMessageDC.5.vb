@@ -50,6 +50,8 @@ Partial Public Class StatusMessageDC
                     ' Exceptions not caught above go to the caller, with no message box and no log
                     ' entry from this method.
                     Throw ex
+                Finally
+                    con.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -91,6 +93,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    con.Close()
                 End Try
             Case "SQLite"
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -120,6 +124,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    con.Close()
                 End Try
             Case Else
                 ' An unrecognised provider name only shows this prompt. The empty DataSet is still
@@ -452,6 +458,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connection.Close()
                 End Try
             ' Same two-step save, with SQLite's own error text shown to the user.
             Case "SQLite"
@@ -544,6 +552,8 @@ Partial Public Class StatusMessageDC
 
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connection.Close()
                 End Try
             Case Else
                 ' An unrecognised provider name shows this prompt and writes nothing. The field
