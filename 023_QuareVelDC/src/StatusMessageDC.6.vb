@@ -153,8 +153,8 @@ Partial Public Class StatusMessageDC
     '''</Procedure>
     ''' -----------------------------------------------------------------------------------
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sStatusMessage As structStatusMessage) Implements IStatusMessage.Save
-        ' Same flow as the MySQL overload, but this insert also writes Condition_Code. On a
-        ' SqlException it shows a message to the user.
+        ' Same flow as the MySQL overload, but this insert also writes Condition_Code. A
+        ' SqlException is logged and rethrown; the caller shows it and rolls back tr.
         Dim mcmdStatusMessage As New SqlClient.SqlCommand
 
         Me.JobNumber = sStatusMessage.JobNumber
@@ -254,21 +254,10 @@ Partial Public Class StatusMessageDC
             End With
             mcmdStatusMessage = Nothing
         Catch exc As SqlClient.SqlException
-            ' Cleared first so that text from an earlier failure on this instance cannot be shown
-            ' for this one.
-            mstrErrorMessage = ""
-            ' Looks up the user-facing text for the SQL Server error number. If the lookup returns
-            ' blank or whitespace, the general message below is shown instead.
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", exc.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Status Message - Database SQL General Error.  Error has been logged.", "Save Status Message")
-            Else
-                MessageBox.Show("Status Message - " & mstrErrorMessage, "Save Status Message")
-            End If
-            ' Save returns normally after a SqlException. The caller is not told the insert failed
-            ' and still owns tr.
+            ' Every caller shows the error and rolls back tr, so it is only logged here.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(exc)
             ErrorDatabase.LogException(exc)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -290,8 +279,8 @@ Partial Public Class StatusMessageDC
     '''</Procedure>
     ''' -----------------------------------------------------------------------------------
     <CLSCompliant(False)> Public Overloads Sub Save(ByVal tr As SQLiteTransaction, ByVal sStatusMessage As structStatusMessage) Implements IStatusMessage.Save
-        ' SQLite overload of the same insert. It includes Condition_Code, and on a SQLiteException
-        ' it shows the provider's own message.
+        ' SQLite overload of the same insert. It includes Condition_Code, and a SQLiteException
+        ' is logged and rethrown to the caller.
         Dim mcmdStatusMessage As New SQLiteCommand
 
         JobNumber = sStatusMessage.JobNumber
@@ -387,11 +376,10 @@ Partial Public Class StatusMessageDC
             End With
             mcmdStatusMessage = Nothing
         Catch exc As SQLiteException
-            ' The exception text is shown directly, with no lookup by error number. The exception
-            ' is logged but not rethrown, so the caller continues with tr still open.
-            MessageBox.Show("Status Message - " & exc.Message, "Save Status Message")
+            ' Every caller shows the error and rolls back tr, so it is only logged here.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(exc)
             ErrorDatabase.LogException(exc)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
