@@ -297,6 +297,8 @@ Partial Public Class StatusMessageDC
                 Catch ex As Exception
                     ' Non-provider exceptions are passed on to the caller.
                     Throw ex
+                Finally
+                    cmnMySql.Close()
                 End Try
             Case "SQLEXPRESS"
                 strSqlServer = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -360,6 +362,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(CType(sqlError, Exception))
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cmnSqlServer.Close()
                 End Try
             Case "SQLite"
                 strSQLite = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -414,6 +418,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(sqlError)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cmnSQLite.Close()
                 End Try
             Case Else
                 ' Only a prompt is shown; no update runs and no exception is raised.
