@@ -291,6 +291,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -331,6 +333,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
             Case "SQLite"
@@ -364,6 +368,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             ' For an unknown database type, no query runs and the caller gets an empty DataSet
             ' with no tables.
@@ -424,6 +430,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -463,6 +471,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
             Case "SQLite"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -496,6 +506,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             ' For an unknown database type, nothing is deleted and no exception reaches the
             ' caller. Only the message box is shown.
@@ -550,6 +562,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -586,6 +600,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
             Case "SQLite"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -616,6 +632,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -770,6 +788,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -805,6 +825,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
             Case "SQLite"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -834,6 +856,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -985,13 +1009,15 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
 
                 ' Only the first returned row is copied. The query has no ORDER BY, so when
                 ' several sequence lines share these four keys, the database picks which one comes
                 ' first. When nothing matches, the caller gets a new structure with its default
                 ' values.
-                If ds.Tables(0).Rows.Count > 0 Then
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
 
                     With ds.Tables(0).Rows(0)
 
@@ -1064,11 +1090,13 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
                 ' Only the first row is used, as in the MySQL branch. The row order is not fixed
                 ' by the query.
-                If ds.Tables(0).Rows.Count > 0 Then
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
 
                     With ds.Tables(0).Rows(0)
 
@@ -1125,11 +1153,13 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
 
                 ' The first row only is copied, and with no ORDER BY the choice among several
                 ' sequence lines is up to SQLite.
-                If ds.Tables(0).Rows.Count > 0 Then
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
 
                     With ds.Tables(0).Rows(0)
 
@@ -1215,6 +1245,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1254,6 +1286,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
 
@@ -1288,6 +1322,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
 
             ' For an unknown database type, the returned DataSet has no tables.
@@ -1488,6 +1524,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1537,6 +1575,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
             Case "SQLite"
@@ -1579,6 +1619,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             ' For an unknown database type, nothing is inserted and the caller is not told except
             ' through the message box.
