@@ -314,6 +314,8 @@ Public Class StatusHeaderDC
                     Exit Function
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQLite.Close()
                 End Try
             Case Else     ' Error: Missing Registry Key.
                 ' LoadProxy goes on to return the empty DataSet created above.
@@ -358,6 +360,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connMySQL.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -429,6 +433,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQLite.Close()
                 End Try
             Case Else     ' Error: Missing Registry Key.
                 MessageBox.Show("Please check configuration.")
@@ -586,6 +592,8 @@ Public Class StatusHeaderDC
                     Exit Function
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connMySQL.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -663,6 +671,8 @@ Public Class StatusHeaderDC
                     Exit Function
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQLite.Close()
                 End Try
             Case Else     ' Error: Missing Registry Key.
                 MessageBox.Show("Please check configuration.")
@@ -964,6 +974,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connMySQL.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1058,6 +1070,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQLite.Close()
                 End Try
             Case Else     ' Error: Missing Registry Key.
                 MessageBox.Show("Please check configuration.")
@@ -1308,6 +1322,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connMySQL.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1409,6 +1425,8 @@ Public Class StatusHeaderDC
                     Exit Sub
                 Catch err As Exception
                     Throw (err)
+                Finally
+                    connSQLite.Close()
                 End Try
             Case Else     ' Error: Missing Registry Key.
                 MessageBox.Show("Please check configuration.")

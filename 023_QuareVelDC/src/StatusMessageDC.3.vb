@@ -79,6 +79,8 @@ Partial Public Class StatusMessageDC
                     ' Any exception other than the one caught above goes to the caller, and the
                     ' rest of the method does not run.
                     Throw objException
+                Finally
+                    conStatusMessage.Close()
                 End Try
                 ' Tables.Count is checked first because an error caught before Fill leaves the
                 ' DataSet with no tables.
@@ -222,6 +224,8 @@ Partial Public Class StatusMessageDC
                     'Don't throw but let the program keep running.
                 Catch objException As Exception
                     Throw objException
+                Finally
+                    conStatusMessage.Close()
                 End Try
                 ' Tables.Count is checked first because an error caught before Fill leaves the
                 ' DataSet with no tables.
@@ -342,6 +346,8 @@ Partial Public Class StatusMessageDC
                     'Don't throw but let the program keep running.
                 Catch objException As Exception
                     Throw objException
+                Finally
+                    conStatusMessage.Close()
                 End Try
                 ' Tables.Count is checked first because an error caught before Fill leaves the
                 ' DataSet with no tables.

@@ -357,6 +357,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    connection.Close()
                 End Try
             ' Same two-step save as the MySQL branch, with the error text looked up for SQL
             ' Server.

@@ -408,6 +408,8 @@ Partial Public Class StatusMessageDC
                     ' Re-throw error
                     Throw ex
 
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -477,6 +479,8 @@ Partial Public Class StatusMessageDC
                     ' Re-throw error
                     Throw ex
 
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -533,6 +537,8 @@ Partial Public Class StatusMessageDC
                     ' Re-throw error
                     Throw ex
 
+                Finally
+                    cn.Close()
                 End Try
 
             ' An unrecognised or missing database type shows a prompt and returns the empty
@@ -638,6 +644,8 @@ Partial Public Class StatusMessageDC
                     ' Re-throw error
                     Throw ex
 
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLEXPRESS"
 
@@ -716,6 +724,8 @@ Partial Public Class StatusMessageDC
                     ' Re-throw error
                     Throw ex
 
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLite"
@@ -787,6 +797,8 @@ Partial Public Class StatusMessageDC
                     ' Re-throw error
                     Throw ex
 
+                Finally
+                    cn.Close()
                 End Try
 
             ' An unrecognised or missing database type shows a prompt, deletes nothing and
