@@ -17,8 +17,9 @@ Imports System.Windows.Forms
 ''' Data component for the status header table. Each operation either picks MySQL, SQL Server or
 ''' SQLite from the configured database type and opens its own connection, or runs inside a
 ''' transaction the caller supplies. SQL Server and SQLite errors are shown to the user and logged
-''' instead of being thrown, and other exceptions are rethrown. Inheriting MarshalByRefObject lets
-''' an instance be used by reference across application domain boundaries.
+''' instead of being thrown, but a write in the caller's transaction rethrows them, and other
+''' exceptions are rethrown. Inheriting MarshalByRefObject lets an instance be used by reference
+''' across application domain boundaries.
 ''' </summary>
 Public Class StatusHeaderDC
     Inherits MarshalByRefObject
@@ -468,7 +469,7 @@ Public Class StatusHeaderDC
                 CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
             End If
             ErrorDatabase.LogException(errMySQL)
-            Exit Sub
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
@@ -496,24 +497,12 @@ Public Class StatusHeaderDC
             End With
             cmdSQL = Nothing
         Catch errSQL As SqlException
-            mstrErrorMessage = ""
-
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", errSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Status Header - Database SQL General Error.  Error has been logged.", _
-                                "Delete Status Header")
-            Else
-                MessageBox.Show("Status Header - " & mstrErrorMessage, _
-                                "Delete Status Header")
-            End If
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errSQL)
             End If
             ErrorDatabase.LogException(errSQL)
-            ' The error is shown and logged but not rethrown. This call returns normally and the
-            ' caller's transaction stays open.
-            Exit Sub
+            ' Every caller shows the error and rolls back its transaction.
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
@@ -541,14 +530,12 @@ Public Class StatusHeaderDC
             End With
             cmdSQLite = Nothing
         Catch errSQLite As SQLiteException
-            MessageBox.Show("Status Header - " & errSQLite.Message, _
-                            "Delete Status Header")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errSQLite)
             End If
             ErrorDatabase.LogException(errSQLite)
-            ' The error is shown and logged but not rethrown. The caller's transaction stays open.
-            Exit Sub
+            ' Every caller shows the error and rolls back its transaction.
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
@@ -1125,14 +1112,14 @@ Public Class StatusHeaderDC
                 CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
             End If
             ErrorDatabase.LogException(errMySQL)
-            Exit Sub
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
     End Sub
     ''' <summary>
-    ''' The same insert as Save, inside the caller's SQL Server transaction. A caught error is shown
-    ''' and logged, and the transaction is left to the caller.
+    ''' The same insert as Save, inside the caller's SQL Server transaction. A caught error is logged
+    ''' and rethrown, and the transaction is left to the caller.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Save(ByVal tr As SqlTransaction, ByVal sStatusHeader As structStatusHeader) Implements IStatusHeader.Save
@@ -1174,24 +1161,12 @@ Public Class StatusHeaderDC
             End With
             cmdSQL = Nothing
         Catch errSQL As SqlException
-            mstrErrorMessage = ""
-
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", errSQL.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Status Header - Database SQL General Error.  Error has been logged.", _
-                                "Save Status Header")
-            Else
-                MessageBox.Show("Status Header - " & mstrErrorMessage, _
-                                "Save Status Header")
-            End If
-
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errSQL)
             End If
             ErrorDatabase.LogException(errSQL)
-            ' The error is shown and logged but not rethrown, so the caller cannot tell from this
-            ' call that the insert failed.
-            Exit Sub
+            ' Every caller shows the error and rolls back its transaction.
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
@@ -1239,13 +1214,11 @@ Public Class StatusHeaderDC
             End With
             cmdSQLite = Nothing
         Catch errSQLite As SQLiteException
-            MessageBox.Show("Status Header - " & errSQLite.Message, _
-                            "Save Status Header")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(errSQLite)
             End If
             ErrorDatabase.LogException(errSQLite)
-            Exit Sub
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
@@ -1484,14 +1457,14 @@ Public Class StatusHeaderDC
                 CalnoRixExceptionEvent.LogNoPrompt(errMySQL)
             End If
             ErrorDatabase.LogException(errMySQL)
-            Exit Sub
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
     End Sub
     ''' <summary>
     ''' The same update as Update, inside the caller's SQL Server transaction. A caught error is
-    ''' shown and logged but not rethrown.
+    ''' shown, logged and rethrown.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As SqlTransaction, ByVal sStatusHeader As structStatusHeader, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IStatusHeader.Update
@@ -1552,8 +1525,7 @@ Public Class StatusHeaderDC
                 CalnoRixExceptionEvent.LogNoPrompt(errSQL)
             End If
             ErrorDatabase.LogException(errSQL)
-            ' The caller's transaction stays open, and this call returns normally after the error.
-            Exit Sub
+            Throw
         Catch err As Exception
             Throw (err)
         End Try
@@ -1612,7 +1584,7 @@ Public Class StatusHeaderDC
                 CalnoRixExceptionEvent.LogNoPrompt(errSQLite)
             End If
             ErrorDatabase.LogException(errSQLite)
-            Exit Sub
+            Throw
         Catch err As Exception
             Throw (err)
         End Try

@@ -72,6 +72,7 @@ Partial Public Class StatusMessageDC
             ' Administrator role. The error database entry is written for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -257,6 +258,7 @@ Partial Public Class StatusMessageDC
         Catch ex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -264,8 +266,8 @@ Partial Public Class StatusMessageDC
     End Sub
 
     ''' <summary>
-    ''' Does the SQL Server delete on the caller's transaction. Errors get the same number
-    ''' lookup as the SQL Express case and are not raised again.
+    ''' Does the SQL Server delete on the caller's transaction. Errors are logged and raised again
+    ''' for the caller to show and roll back.
     ''' </summary>
     <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, _
      ByVal strCRNumber As String, ByVal strUserID As String) Implements IStatusMessage.DeleteRecords
@@ -291,15 +293,9 @@ Partial Public Class StatusMessageDC
             dcStatusMessageDetail = Nothing
 
         Catch ex As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Status Message - Database SQL General Error.  Error has been logged.", "Delete Status Message")
-            Else
-                MessageBox.Show("Status Message - " & mstrErrorMessage, "Delete Status Message")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -307,8 +303,8 @@ Partial Public Class StatusMessageDC
     End Sub
 
     ''' <summary>
-    ''' Does the SQLite delete on the caller's transaction. Errors are shown and logged, not
-    ''' raised again, so the caller still decides whether to commit.
+    ''' Does the SQLite delete on the caller's transaction. Errors are logged and raised again
+    ''' for the caller to show and roll back.
     ''' </summary>
     <CLSCompliant(False)> Public Sub DeleteRecords(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, _
      ByVal strCRNumber As String, ByVal strUserID As String) Implements IStatusMessage.DeleteRecords
@@ -334,9 +330,9 @@ Partial Public Class StatusMessageDC
             dcStatusMessageDetail = Nothing
 
         Catch ex As SQLiteException
-            MessageBox.Show("Status Message - " & ex.Message, "Delete Status Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

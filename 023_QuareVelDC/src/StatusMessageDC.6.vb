@@ -125,11 +125,12 @@ Partial Public Class StatusMessageDC
                 End If
             End With
             mcmdStatusMessage = Nothing
-        Catch exc As SqlClient.SqlException
+        Catch exc As MySqlException
             ' Only users in the Administrator role get the LogNoPrompt entry.
             ' ErrorDatabase.LogException runs for every user.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(exc)
             ErrorDatabase.LogException(exc)
+            Throw
         Catch ex As Exception
             ' Any exception not handled above goes to the caller, which then owns the rollback of
             ' tr.

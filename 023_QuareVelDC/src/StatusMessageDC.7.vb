@@ -497,6 +497,7 @@ Partial Public Class StatusMessageDC
                     CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                 End If
                 ErrorDatabase.LogException(CType(sqlError, Exception))
+                Throw
             Catch ex As Exception
                 Throw ex
             End Try
@@ -506,9 +507,8 @@ Partial Public Class StatusMessageDC
 
     End Sub
     ''' <summary>
-    ''' SQL Server update inside the caller's transaction. A SqlException is shown and logged but
-    ''' not passed on, and tr is not rolled back, so the caller gets no signal that the update
-    ''' failed.
+    ''' SQL Server update inside the caller's transaction. A SqlException is shown, logged and
+    ''' passed on; tr is not rolled back here, so the caller rolls it back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub Update(ByVal tr As SqlTransaction, ByVal sStatusMessage As structStatusMessage, _
@@ -592,6 +592,7 @@ Partial Public Class StatusMessageDC
                 CalnoRixExceptionEvent.LogNoPrompt(sqlError)
             End If
             ErrorDatabase.LogException(CType(sqlError, Exception))
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -866,7 +866,7 @@ Partial Public Class StatusMessageDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
-            ' Continue error handling
+            Throw
         Catch ex As Exception
 
             ' Re-throw error
@@ -940,7 +940,7 @@ Partial Public Class StatusMessageDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
-            ' Continue error handling
+            Throw
         Catch ex As Exception
 
             ' Re-throw error

@@ -669,6 +669,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -705,6 +706,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -736,6 +738,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQLite)
             End If
             ErrorDatabase.LogException(objSQLite)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -887,6 +890,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -910,17 +914,11 @@ Public Class StatusMessageDetailDC
 
             objCmdSQLEXPRESS = Nothing
         Catch objSQL As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", objSQL.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Status Message Detail - Database SQL General Error.  Error has been logged.", "Delete Status Message")
-            Else
-                MessageBox.Show("Status Message Detail - " & mstrErrorMessage, "Delete Status Message")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -945,11 +943,11 @@ Public Class StatusMessageDetailDC
             objCmdSQLite = Nothing
 
         Catch objSQLite As SQLite.SQLiteException
-            MessageBox.Show("Status Message Detail - " & objSQLite.Message, "Delete Status Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQLite)
             End If
             ErrorDatabase.LogException(objSQLite)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1676,6 +1674,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1734,6 +1733,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1786,6 +1786,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQLite)
             End If
             ErrorDatabase.LogException(objSQLite)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
