@@ -128,8 +128,9 @@ Partial Public Class StatusMessageDC
                     myStatusMessageDetailDC = Nothing
 
                     ' With no detail rows the upper bound is -1, which gives a zero-length array
-                    ' rather than an error. Tables(0) assumes LoadRecords always returns at least
-                    ' one table.
+                    ' rather than an error. After an error LoadRecords handled it returns no table,
+                    ' and the message goes back without details.
+                    If dsStatusMessage.Tables.Count = 0 Then Return objStatusMessage
                     ReDim objStatusMessage.StatusMessageDetail(dsStatusMessage.Tables(0).Rows.Count - 1)
                     Dim intStatusMessageDetail As Integer = 0
                     For Each rowStatusMessageDetail As DataRow In dsStatusMessage.Tables(0).Rows
@@ -266,8 +267,9 @@ Partial Public Class StatusMessageDC
                     myStatusMessageDetailDC = Nothing
 
                     ' With no detail rows the upper bound is -1, which gives a zero-length array
-                    ' rather than an error. Tables(0) assumes LoadRecords always returns at least
-                    ' one table.
+                    ' rather than an error. After an error LoadRecords handled it returns no table,
+                    ' and the message goes back without details.
+                    If dsStatusMessage.Tables.Count = 0 Then Return objStatusMessage
                     ReDim objStatusMessage.StatusMessageDetail(dsStatusMessage.Tables(0).Rows.Count - 1)
                     Dim intStatusMessageDetail As Integer = 0
                     For Each rowStatusMessageDetail As DataRow In dsStatusMessage.Tables(0).Rows
@@ -388,8 +390,9 @@ Partial Public Class StatusMessageDC
                     myStatusMessageDetailDC = Nothing
 
                     ' With no detail rows the upper bound is -1, which gives a zero-length array
-                    ' rather than an error. Tables(0) assumes LoadRecords always returns at least
-                    ' one table.
+                    ' rather than an error. After an error LoadRecords handled it returns no table,
+                    ' and the message goes back without details.
+                    If dsStatusMessage.Tables.Count = 0 Then Return objStatusMessage
                     ReDim objStatusMessage.StatusMessageDetail(dsStatusMessage.Tables(0).Rows.Count - 1)
                     Dim intStatusMessageDetail As Integer = 0
                     For Each rowStatusMessageDetail As DataRow In dsStatusMessage.Tables(0).Rows
