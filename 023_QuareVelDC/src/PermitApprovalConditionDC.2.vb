@@ -234,18 +234,8 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As SqlException
-            ' A SqlException is shown, logged and rethrown, so the caller can roll back its
-            ' transaction.
-            mstrErrorMessage = ""
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", sqlEx.Number.ToString)
-
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Permit Approval Condition - Database SQL General Error.  Error has been logged.",
-                                "Delete Permit Approval Condition")
-            Else
-                MessageBox.Show("Permit Approval Condition - " & mstrErrorMessage, "Delete Permit Approval Condition")
-            End If
-
+            ' A SqlException is logged and rethrown; the caller (PermitDC.Delete) passes it on to
+            ' the code that shows it and rolls back its transaction.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(sqlEx)
             End If
@@ -279,10 +269,7 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As SQLite.SQLiteException
-            ' SQLite errors are shown with the provider message, logged, and rethrown to the
-            ' caller.
-            MessageBox.Show("Permit Approval Condition - " & sqlEx.Message, "Delete Permit Approval Condition")
-
+            ' SQLite errors are logged and rethrown to the caller, as on SQL Server.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(sqlEx)
             End If

@@ -572,15 +572,13 @@ Partial Public Class PermitDC
                 .Parameters.Add("?User_ID", strUserID)
                 .ExecuteNonQuery()
                 ' The condition rows are deleted only after the permit row, with a new
-                ' PermitApprovalConditionDC for each of "CAA", "REF" and "SCA". None of these
-                ' calls is given tr or its connection. If one of them throws, the permit row has
-                ' already been deleted within tr.
+                ' PermitApprovalConditionDC for each of "CAA", "REF" and "SCA", within tr.
                 Dim objPermitApprovalConditionDC As IPermitApprovalCondition = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
             End With
             objCommand = Nothing
         Catch exc As MySql.Data.MySqlClient.MySqlException
@@ -611,11 +609,11 @@ Partial Public Class PermitDC
                 .Parameters.AddWithValue("@User_ID", strUserID)
                 .ExecuteNonQuery()
                 Dim objPermitApprovalConditionDC As IPermitApprovalCondition = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
             End With
             objCommand = Nothing
         Catch exc As SqlClient.SqlException
@@ -647,11 +645,11 @@ Partial Public Class PermitDC
                 .Parameters.AddWithValue("@User_ID", strUserID)
                 .ExecuteNonQuery()
                 Dim objPermitApprovalConditionDC As IPermitApprovalCondition = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
             End With
             objCommand = Nothing
         Catch exc As SQLite.SQLiteException
