@@ -616,6 +616,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1050,7 +1052,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
         End Select
 
         ' Fill the structure with the information requested
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             ' Only the first matching row is read. If duplicate keys exist, the others are
             ' silently ignored.
             With objDataSet.Tables(0).Rows(0)
@@ -1234,9 +1236,9 @@ Public Class SummaryDC : Inherits MarshalByRefObject
         End Try
 
 
-        ' This check runs after the Try, so it runs even when the SqlException handler above has
-        ' already shown and logged an error.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        ' This check runs after the Try. After a SqlException the handler above has shown and
+        ' logged, the DataSet holds no table and the check is skipped.
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             With objDataSet.Tables(0).Rows(0)
                 structSummary.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structSummary.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1434,10 +1436,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                                 " Total_Goods_Services_Tax_Amount, " & _
                                 " Total_Excise_Duty_Amount, " & _
                                 " Total_Customs_Duty_Amount, " & _
+                                " Total_Other_Tax_Amount, " & _
                                 " Total_Amount_Payable, " & _
                                 " Total_Goods_Services_Tax_Refund_Amount, " & _
                                 " Total_Excise_Duty_Refund_Amount, " & _
                                 " Total_Customs_Duty_Refund_Amount, " & _
+                                " Total_Other_Tax_Refund_Amount, " & _
                                 " Complete_Indicator, " & _
                                 " Task_ID, " & _
                                 " Time_Stamp) " & _
@@ -1454,10 +1458,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                                 " ?Total_Goods_Services_Tax_Amount, " & _
                                 " ?Total_Excise_Duty_Amount, " & _
                                 " ?Total_Customs_Duty_Amount, " & _
+                                " ?Total_Other_Tax_Amount, " & _
                                 " ?Total_Amount_Payable, " & _
                                 " ?Total_Goods_Services_Tax_Refund_Amount, " & _
                                 " ?Total_Excise_Duty_Refund_Amount, " & _
                                 " ?Total_Customs_Duty_Refund_Amount, " & _
+                                " ?Total_Other_Tax_Refund_Amount, " & _
                                 " ?Complete_Indicator, " & _
                                 " ?Task_ID, " & _
                                 " ?Time_Stamp)"
@@ -1478,6 +1484,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         .Parameters.Add("?Total_Goods_Services_Tax_Refund_Amount", Me.TotalGoodsServicesTaxRefundAmount)
                         .Parameters.Add("?Total_Excise_Duty_Refund_Amount", Me.TotalExciseDutyRefundAmount)
                         .Parameters.Add("?Total_Customs_Duty_Refund_Amount", Me.TotalCustomsDutyRefundAmount)
+                        .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                        .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                         ' The flag is written as the integer 1 or 0 rather than as a Boolean, so
                         ' the column receives the same numeric form on every provider.
                         If CompleteIndicator Then
@@ -1753,6 +1761,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             Me.TotalExciseDutyRefundAmount = .TotalExciseDutyRefundAmount
             ' Assign Properties
             Me.TotalCustomsDutyRefundAmount = .TotalCustomsDutyRefundAmount
+            Me.TotalOtherTaxAmount = .TotalOtherTaxAmount
+            Me.TotalOtherTaxRefundAmount = .TotalOtherTaxRefundAmount
             Me.CompleteIndicator = .CompleteIndicator
             Me.TaskID = .TaskID
             Me.TimeStamp = .TimeStamp
@@ -1778,10 +1788,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         " Total_Goods_Services_Tax_Amount, " & _
                         " Total_Excise_Duty_Amount, " & _
                         " Total_Customs_Duty_Amount, " & _
+                        " Total_Other_Tax_Amount, " & _
                         " Total_Amount_Payable, " & _
                         " Total_Goods_Services_Tax_Refund_Amount, " & _
                         " Total_Excise_Duty_Refund_Amount, " & _
                         " Total_Customs_Duty_Refund_Amount, " & _
+                        " Total_Other_Tax_Refund_Amount, " & _
                         " Complete_Indicator, " & _
                         " Task_ID, " & _
                         " Time_Stamp) " & _
@@ -1798,10 +1810,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         " ?Total_Goods_Services_Tax_Amount, " & _
                         " ?Total_Excise_Duty_Amount, " & _
                         " ?Total_Customs_Duty_Amount, " & _
+                        " ?Total_Other_Tax_Amount, " & _
                         " ?Total_Amount_Payable, " & _
                         " ?Total_Goods_Services_Tax_Refund_Amount, " & _
                         " ?Total_Excise_Duty_Refund_Amount, " & _
                         " ?Total_Customs_Duty_Refund_Amount, " & _
+                        " ?Total_Other_Tax_Refund_Amount, " & _
                         " ?Complete_Indicator, " & _
                         " ?Task_ID, " & _
                         " ?Time_Stamp)"
@@ -1826,6 +1840,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 Else
                     .Parameters.Add("?Complete_Indicator", 0)
                 End If
+                .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                 .Parameters.Add("?Task_ID", Me.TaskID)
                 ' As in the self-connecting Save, the stamp is the insert time and not
                 ' sSummary.TimeStamp.
@@ -1964,17 +1980,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdIns = Nothing
         Catch sqlex As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                System.Windows.Forms.MessageBox.Show("Summary Information - Database SQL General Error.  Error has been logged.", "Save Summary Information")
-            Else
-                System.Windows.Forms.MessageBox.Show("Summary Information - " & mstrErrorMessage, "Save Summary Information")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2188,10 +2199,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                             "Total_Goods_Services_Tax_Amount = ?Total_Goods_Services_Tax_Amount, " & _
                             "Total_Excise_Duty_Amount = ?Total_Excise_Duty_Amount, " & _
                             "Total_Customs_Duty_Amount = ?Total_Customs_Duty_Amount, " & _
+                            "Total_Other_Tax_Amount = ?Total_Other_Tax_Amount, " & _
                             "Total_Amount_Payable = ?Total_Amount_Payable, " & _
                             "Total_Goods_Services_Tax_Refund_Amount = ?Total_Goods_Services_Tax_Refund_Amount, " & _
                             "Total_Excise_Duty_Refund_Amount = ?Total_Excise_Duty_Refund_Amount, " & _
                             "Total_Customs_Duty_Refund_Amount = ?Total_Customs_Duty_Refund_Amount, " & _
+                            "Total_Other_Tax_Refund_Amount = ?Total_Other_Tax_Refund_Amount, " & _
                             "Complete_Indicator = ?Complete_Indicator, " & _
                             "Task_ID = ?Task_ID, " & _
                             "Time_Stamp = ?Time_Stamp" & _
@@ -2216,6 +2229,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         Else
                             .Parameters.Add("?Complete_Indicator", 0)
                         End If
+                        .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                        .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                         .Parameters.Add("?Task_ID", Me.TaskID)
                         .Parameters.Add("?Time_Stamp", Date.Now())
                         ' The WHERE keys come from the three arguments, not from the key fields in
@@ -2474,10 +2489,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     "Total_Goods_Services_Tax_Amount = ?Total_Goods_Services_Tax_Amount, " & _
                     "Total_Excise_Duty_Amount = ?Total_Excise_Duty_Amount, " & _
                     "Total_Customs_Duty_Amount = ?Total_Customs_Duty_Amount, " & _
+                    "Total_Other_Tax_Amount = ?Total_Other_Tax_Amount, " & _
                     "Total_Amount_Payable = ?Total_Amount_Payable, " & _
                     "Total_Goods_Services_Tax_Refund_Amount = ?Total_Goods_Services_Tax_Refund_Amount, " & _
                     "Total_Excise_Duty_Refund_Amount = ?Total_Excise_Duty_Refund_Amount, " & _
                     "Total_Customs_Duty_Refund_Amount = ?Total_Customs_Duty_Refund_Amount, " & _
+                    "Total_Other_Tax_Refund_Amount = ?Total_Other_Tax_Refund_Amount, " & _
                     "Complete_Indicator = ?Complete_Indicator, " & _
                     "Task_ID = ?Task_ID, " & _
                     "Time_Stamp = ?Time_Stamp" & _
@@ -2503,6 +2520,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     .Parameters.Add("?Complete_Indicator", 0)
                 End If
                 .Parameters.Add("?Task_ID", Me.TaskID)
+                .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                 .Parameters.Add("?Time_Stamp", Date.Now())
                 ' The keys come from the arguments, as in the self-connecting Update. A key
                 ' mismatch updates nothing and raises no error.
