@@ -569,6 +569,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     ' Any other exception type is rethrown to the caller. Rethrowing through the
                     ' variable restarts its stack trace at this line.
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -653,6 +655,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
@@ -713,6 +717,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -752,6 +758,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             ' SQLite path. It shows the provider's own message on failure and does not rethrow.
@@ -786,6 +794,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
         End Select
@@ -967,6 +977,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1009,6 +1021,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1043,6 +1057,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
@@ -1509,6 +1525,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             ' SQL Server path. Errors are shown through the looked-up message and logged, then the
@@ -1619,6 +1637,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             ' SQLite path. It opens its own connection, and errors show the provider's message
@@ -1715,6 +1735,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             ' For an unknown database type, a message is shown and nothing is written, although
@@ -2255,6 +2277,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2340,6 +2364,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -2413,6 +2439,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             ' For an unknown database type, nothing is written, but the properties already hold
