@@ -1336,7 +1336,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
 
         ' As in the SQL Server overload, mapping happens outside the Try, after any SQLite error
         ' has been shown and logged.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             With objDataSet.Tables(0).Rows(0)
                 structSummary.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structSummary.CRNumber = Convert.ToString(.Item("CR_Number"))
