@@ -832,11 +832,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 .ExecuteNonQuery()
             End With
             objCmdDel = Nothing
-        Catch ogex As SqlException
+        Catch ogex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ogex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -872,17 +873,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdDel = Nothing
         Catch sqlex As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                System.Windows.Forms.MessageBox.Show("Summary Information - Database SQL General Error.  Error has been logged.", "Delete Summary Information")
-            Else
-                System.Windows.Forms.MessageBox.Show("Summary Information - " & mstrErrorMessage, "Delete Summary Information")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -915,11 +911,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdDel = Nothing
         Catch sqlex As SQLiteException
-            System.Windows.Forms.MessageBox.Show("Summary Information - " & sqlex.Message, "Delete Summary Information")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1876,6 +1873,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ogex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2133,11 +2131,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdIns = Nothing
         Catch sqlex As SQLiteException
-            System.Windows.Forms.MessageBox.Show("Summary Information - " & sqlex.Message, "Save Summary Information")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2564,6 +2563,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ogex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2690,6 +2690,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2811,6 +2812,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
