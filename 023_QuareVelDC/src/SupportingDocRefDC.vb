@@ -324,6 +324,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -395,6 +398,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -777,6 +783,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -1405,7 +1412,7 @@ Public Class SupportingDocRefDC
         End Select
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read. The four key columns are expected to pick out at most
             ' one row.
             With dsSupportingDocRef.Tables(0).Rows(0)
@@ -1602,7 +1609,7 @@ Public Class SupportingDocRefDC
         End Try
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             With dsSupportingDocRef.Tables(0).Rows(0)
                 '/* Populate business object with data */
                 sSupportingDocRef.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1690,7 +1697,7 @@ Public Class SupportingDocRefDC
         End Try
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             With dsSupportingDocRef.Tables(0).Rows(0)
                 '/* Populate business object with data */
                 sSupportingDocRef.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -2319,6 +2326,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -2570,26 +2580,13 @@ Public Class SupportingDocRefDC
             cmdMsSql = Nothing
 
         Catch objMsSqlException As SqlException
-            mstrErrorMessage = ""
-
-            '/* Get the XML Message based on error Number */
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objMsSqlException.Number.ToString)
-
-            '/* Check XML Error Message */
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - Database SQL " & _
-                                              "General Error.  Error has been logged.", _
-                                              "Save Supporting Document Reference")
-            Else
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - " & mstrErrorMessage, _
-                                              "Save Supporting Document Reference")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMsSqlException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -2821,7 +2818,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -2915,7 +2912,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMsSqlException.Message
@@ -3992,7 +3989,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
