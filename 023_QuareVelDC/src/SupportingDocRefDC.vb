@@ -453,6 +453,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             ' Any other value lands here, including an empty or missing setting. Nothing is
@@ -547,6 +550,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -613,6 +619,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -666,6 +675,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -921,6 +933,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -985,6 +1000,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -1036,6 +1054,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -1285,6 +1306,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -1351,6 +1375,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -1404,6 +1431,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -1812,6 +1842,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -1876,6 +1909,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -1927,6 +1963,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -2234,6 +2273,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -2408,6 +2450,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -3444,6 +3489,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -3528,6 +3576,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -3599,6 +3650,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
