@@ -1536,7 +1536,7 @@ Public Class SupportingDocRefDC
         End Try
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             ' The row mapping is the same as in the standalone Load: null text becomes "", a null
             ' flag becomes False, and a null time stamp becomes CalnoRixConstant.MinDate().
             With dsSupportingDocRef.Tables(0).Rows(0)
