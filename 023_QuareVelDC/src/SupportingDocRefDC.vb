@@ -731,6 +731,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -848,6 +849,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -1104,6 +1106,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -1145,26 +1148,13 @@ Public Class SupportingDocRefDC
             cmdMsSql = Nothing
 
         Catch objMsSqlException As SqlException
-            mstrErrorMessage = ""
-
-            '/* Get the XML Message based on error Number */
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objMsSqlException.Number.ToString)
-
-            '/* Check XML Error Message */
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - Database SQL " & _
-                                              "General Error.  Error has been logged.", _
-                                              "Delete Supporting Document")
-            Else
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - " & mstrErrorMessage, _
-                                              "Delete Supporting Document")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMsSqlException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -1207,14 +1197,13 @@ Public Class SupportingDocRefDC
             cmdSQLite = Nothing
 
         Catch objSQLiteException As SQLiteException
-            Windows.Forms.MessageBox.Show("Supporting Document Reference - " & objSQLiteException.Message, _
-                                          "Delete Supporting Document")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objSQLiteException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -2542,6 +2531,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -2714,14 +2704,13 @@ Public Class SupportingDocRefDC
 
 
         Catch objSQLiteException As SQLiteException
-            Windows.Forms.MessageBox.Show("Supporting Document Reference - " & objSQLiteException.Message, _
-                                          "Save Supporting Document Reference")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objSQLiteException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -3734,6 +3723,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -3827,6 +3817,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -3907,6 +3898,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
