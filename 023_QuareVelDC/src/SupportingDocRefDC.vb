@@ -2842,7 +2842,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMySqlException.Message
@@ -2956,7 +2956,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -3036,7 +3036,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = OBJSQLiteException.Message
@@ -3046,7 +3046,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -4025,7 +4025,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMySqlException.Message
@@ -4129,7 +4129,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMsSqlException.Message
@@ -4139,7 +4139,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -4219,7 +4219,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = OBJSQLiteException.Message
@@ -4229,7 +4229,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
