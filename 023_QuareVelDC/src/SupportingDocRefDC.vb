@@ -4306,7 +4306,7 @@ Public Class SupportingDocRefDC
                     intRowsAffected = 0
                 End If
 
-            Catch objMySqlException As SqlException
+            Catch objMySqlException As MySqlException
                 '/* Log Exception Message if user has admin rights */
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
