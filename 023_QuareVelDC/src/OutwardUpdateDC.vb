@@ -139,6 +139,8 @@ Public Class OutwardUpdateDC
                     ' Errors other than the one caught above go back to the caller, and no
                     ' DataSet is returned.
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -181,6 +183,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -211,6 +215,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised database type only shows a message. The method then returns an
             ' empty DataSet with no tables.
@@ -254,6 +260,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -293,6 +301,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -322,6 +332,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             Case Else
                 ' An unrecognised database type only shows a message and returns an empty
@@ -381,13 +393,13 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Rollback comes after logging and before rethrow, so the caller sees the
                     ' failure and this transaction commits nothing.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     ' Any other failure is also rolled back, closed and rethrown.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -439,12 +451,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Rollback comes after the message and logging, then the exception is
                     ' rethrown to the caller.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -490,12 +502,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Rollback comes after the message and logging, then the exception is
                     ' rethrown to the caller.
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -556,12 +568,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -613,12 +625,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -664,12 +676,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -735,12 +747,12 @@ Public Class OutwardUpdateDC
                     dtsDataSet = Nothing
                     ' The exception is rethrown after rollback, so the partly filled msReturn
                     ' is never returned.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -794,12 +806,12 @@ Public Class OutwardUpdateDC
                     dtsDataSet = Nothing
                     ' The exception is rethrown after rollback, so the caller gets no partial
                     ' record.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -846,13 +858,13 @@ Public Class OutwardUpdateDC
                     dtsDataSet = Nothing
                     ' The exception is rethrown after rollback, so the caller gets no partial
                     ' record.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw exc
@@ -918,12 +930,12 @@ Public Class OutwardUpdateDC
                     End If
                     ErrorDatabase.LogException(SQLexc)
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -977,12 +989,12 @@ Public Class OutwardUpdateDC
                     End If
                     ErrorDatabase.LogException(SQLexc)
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myConOutwardUpdate.Close()
                     Throw exc
                 End Try
@@ -1029,13 +1041,13 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
 
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw SQLexc
                 Catch exc As Exception
                     dtsDataSet = Nothing
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     sqlConnection.Close()
 
                     Throw exc
@@ -1113,12 +1125,12 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                     ' Roll back, close, then rethrow, so no half-saved record is committed
                     ' through this transaction and the caller sees the failure.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1170,12 +1182,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1219,12 +1231,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -1327,12 +1339,12 @@ Public Class OutwardUpdateDC
                     ' Rollback undoes the deletes as well as the saves made through this
                     ' transaction, so a failed replace does not leave the record half removed
                     ' there.
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1403,12 +1415,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1471,12 +1483,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -1567,12 +1579,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1640,12 +1652,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    myTrans.Rollback()
+                    If myTrans IsNot Nothing Then myTrans.Rollback()
                     myTrans = Nothing
                     myConOutward.Close()
                     Throw exc
@@ -1705,12 +1717,12 @@ Public Class OutwardUpdateDC
                         CalnoRixExceptionEvent.LogNoPrompt(SQLexc)
                     End If
                     ErrorDatabase.LogException(SQLexc)
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw SQLexc
                 Catch exc As Exception
-                    sqlTrans.Rollback()
+                    If sqlTrans IsNot Nothing Then sqlTrans.Rollback()
                     sqlTrans = Nothing
                     sqlConnection.Close()
                     Throw exc
@@ -1760,6 +1772,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1799,6 +1813,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -1830,6 +1846,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised type returns an empty DataSet.
             Case Else
@@ -1878,6 +1896,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1918,6 +1938,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conOutward.Close()
                 End Try
 
             Case "SQLite"
@@ -1951,6 +1973,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2022,6 +2046,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2079,6 +2105,8 @@ Public Class OutwardUpdateDC
 
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLite"
@@ -2122,6 +2150,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised type returns an empty DataSet.
             Case Else
@@ -2184,6 +2214,8 @@ Public Class OutwardUpdateDC
                     ErrorDatabase.LogException(SQLexc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2238,6 +2270,8 @@ Public Class OutwardUpdateDC
 
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    conManifest.Close()
                 End Try
 
             Case "SQLite"
@@ -2283,6 +2317,8 @@ Public Class OutwardUpdateDC
                 Catch exc As Exception
 
                     Throw exc
+                Finally
+                    sqlConnection.Close()
                 End Try
             ' An unrecognised type returns an empty DataSet.
             Case Else

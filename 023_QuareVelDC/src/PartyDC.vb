@@ -523,6 +523,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -568,6 +570,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -606,6 +610,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             ' For an unknown database type, only a message is shown, and the empty DataSet is
             ' returned.
@@ -661,6 +667,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -704,6 +712,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -740,6 +750,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -779,6 +791,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -816,8 +829,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported and logged but not rethrown. tr is left for the caller to
-            ' commit or roll back, and the caller sees a normal return.
+            ' The error is reported, logged and rethrown, so the caller can roll back tr.
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
             If Len(mstrErrorMessage.Trim) = 0 Then
@@ -831,6 +843,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -867,8 +880,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            ' The error is shown, logged and not rethrown. tr is left as it is for the caller to
-            ' finish.
+            ' The error is shown, logged and rethrown, so the caller can roll back tr.
             MessageBox.Show("Party - " & sqliteExcept.Message, "Delete Party")
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
@@ -876,6 +888,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -926,6 +939,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -967,6 +982,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1000,6 +1017,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1038,6 +1057,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -1073,21 +1093,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported and not rethrown, so the caller continues with tr still in its
-            ' hands.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Party - Database SQL General Error.  Error has been logged.", "Delete Party")
-            Else
-                MessageBox.Show("Party - " & mstrErrorMessage, "Delete Party")
-            End If
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -1123,13 +1136,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            MessageBox.Show("Party - " & sqliteExcept.Message, "Delete Party")
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -1189,6 +1203,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1234,6 +1250,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1271,6 +1289,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             ' For an unknown database type, only the message is shown before the mapping below
             ' runs.
@@ -1281,7 +1301,7 @@ Public Class PartyDC
         ' Only the first row is mapped, so when more than one row matches the four keys the rest
         ' are ignored. With zero rows, sParty is returned as created, with no field read from the
         ' database.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 ' Convert.ToString turns a DBNull column into an empty string, so null text
                 ' columns come back as "" rather than Nothing.
@@ -1382,7 +1402,7 @@ Public Class PartyDC
 
         ' Mapping identical to Load: first row only, DBNull text as "", a null flag as False, and
         ' a null Time_Stamp as MinDate().
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 sParty.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sParty.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1486,7 +1506,7 @@ Public Class PartyDC
 
 
         ' Same row mapping as Load. An empty result leaves sParty as created.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 sParty.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sParty.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1582,7 +1602,7 @@ Public Class PartyDC
 
 
         ' Same row mapping as Load. An empty result leaves sParty as created.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 sParty.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sParty.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1675,6 +1695,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1719,6 +1741,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1755,6 +1779,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             ' For an unknown database type, only the message is shown, and the empty DataSet is
             ' returned.
@@ -1976,15 +2002,23 @@ Public Class PartyDC
                         .Connection = clsConn
                         .CommandTimeout = 120
                         .CommandText = "INSERT INTO TTEC_TED_PARTY " & _
-                                       "( Job_Number, CR_Number, User_ID, Type, IC_Number, Name_1, Name_2, " & _
+                                       "( Job_Number, CR_Number, User_ID, Type, Short_Code, IC_Number, Name_1, Name_2, " & _
                                        " Name_3, Telephone_Number, Party_CR_Number, Party_Name_1, Party_Name_2, " & _
                                        "Party_Name_3, Party_Address_1, Party_Address_2, Party_Address_3, " & _
+                                       "City_Name, Country_Subentity_Code, Country_Subentity, Postal_Zone, Country_Code, " & _
                                        "Complete_Indicator, Task_ID, Time_Stamp) " & _
-                                       "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?IC_Number, " & _
+                                       "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?Short_Code, ?IC_Number, " & _
                                        "?Name_1, ?Name_2, ?Name_3, ?Telephone_Number, ?Party_CR_Number, " & _
                                        "?Party_Name_1, ?Party_Name_2, ?Party_Name_3, ?Party_Address_1, ?Party_Address_2, " & _
-                                       "?Party_Address_3, ?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
+                                       "?Party_Address_3, ?City_Name, ?Country_Subentity_Code, ?Country_Subentity, ?Postal_Zone, ?Country_Code, " & _
+                                       "?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
                         .Parameters.Add("?Job_Number", JobNumber)
+                        .Parameters.Add("?Short_Code", ShortCode)
+                        .Parameters.Add("?City_Name", CityName)
+                        .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                        .Parameters.Add("?Country_Subentity", CountrySubentity)
+                        .Parameters.Add("?Postal_Zone", PostalZone)
+                        .Parameters.Add("?Country_Code", CountryCode)
                         .Parameters.Add("?CR_Number", CRNumber)
                         .Parameters.Add("?User_ID", UserID)
                         .Parameters.Add("?Type", Type)
@@ -2026,6 +2060,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2110,6 +2146,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case "SQLite"
                 strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2180,6 +2218,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2233,15 +2273,23 @@ Public Class PartyDC
                 .Connection = tr.Connection
                 .Transaction = tr
                 .CommandText = "INSERT INTO TTEC_TED_PARTY " & _
-                               "( Job_Number, CR_Number, User_ID, Type, IC_Number, Name_1, Name_2, " & _
+                               "( Job_Number, CR_Number, User_ID, Type, Short_Code, IC_Number, Name_1, Name_2, " & _
                                " Name_3, Telephone_Number, Party_CR_Number, Party_Name_1, Party_Name_2, " & _
                                "Party_Name_3, Party_Address_1, Party_Address_2, Party_Address_3, " & _
+                               "City_Name, Country_Subentity_Code, Country_Subentity, Postal_Zone, Country_Code, " & _
                                "Complete_Indicator, Task_ID, Time_Stamp) " & _
-                               "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?IC_Number, " & _
+                               "VALUES ( ?Job_Number, ?CR_Number, ?User_ID, ?Type, ?Short_Code, ?IC_Number, " & _
                                "?Name_1, ?Name_2, ?Name_3, ?Telephone_Number, ?Party_CR_Number, " & _
                                "?Party_Name_1, ?Party_Name_2, ?Party_Name_3, ?Party_Address_1, ?Party_Address_2, " & _
-                               "?Party_Address_3, ?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
+                               "?Party_Address_3, ?City_Name, ?Country_Subentity_Code, ?Country_Subentity, ?Postal_Zone, ?Country_Code, " & _
+                               "?Complete_Indicator, ?Task_ID, ?Time_Stamp)"
                 .Parameters.Add("?Job_Number", JobNumber)
+                .Parameters.Add("?Short_Code", ShortCode)
+                .Parameters.Add("?City_Name", CityName)
+                .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                .Parameters.Add("?Country_Subentity", CountrySubentity)
+                .Parameters.Add("?Postal_Zone", PostalZone)
+                .Parameters.Add("?Country_Code", CountryCode)
                 .Parameters.Add("?CR_Number", CRNumber)
                 .Parameters.Add("?User_ID", UserID)
                 .Parameters.Add("?Type", Type)
@@ -2276,6 +2324,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -2381,21 +2430,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported, logged and not rethrown, so the caller decides what happens
-            ' to tr.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Party - Database SQL General Error.  Error has been logged.", "Save Party")
-            Else
-                MessageBox.Show("Party - " & mstrErrorMessage, "Save Party")
-            End If
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -2505,14 +2547,14 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            ' The SQLite message is shown and logged. The caller's transaction is left untouched.
-            MessageBox.Show("Party - " & sqliteExcept.Message, "Save Party")
+            ' The error is logged and rethrown; the caller shows it and rolls back tr.
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqliteExcept)
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -2585,10 +2627,17 @@ Public Class PartyDC
                                         "Party_CR_Number = ?Party_CR_Number, Party_Name_1 = ?Party_Name_1, Party_Name_2 = ?Party_Name_2, " & _
                                         "Party_Name_3 = ?Party_Name_3, Party_Address_1 = ?Party_Address_1, Party_Address_2 = ?Party_Address_2, " & _
                                         "Party_Address_3 = ?Party_Address_3, " & _
+                                        "City_Name = ?City_Name, Country_Subentity_Code = ?Country_Subentity_Code, " & _
+                                        "Country_Subentity = ?Country_Subentity, Postal_Zone = ?Postal_Zone, Country_Code = ?Country_Code, " & _
                                         "Complete_Indicator = ?Complete_Indicator, " & _
                                         "Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp " & _
                                         "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Type = ?Type)"
                         .Parameters.Add("?IC_Number", ICNumber)
+                        .Parameters.Add("?City_Name", CityName)
+                        .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                        .Parameters.Add("?Country_Subentity", CountrySubentity)
+                        .Parameters.Add("?Postal_Zone", PostalZone)
+                        .Parameters.Add("?Country_Code", CountryCode)
                         .Parameters.Add("?Short_Code", ShortCode)
                         .Parameters.Add("?Name_1", Name1)
                         .Parameters.Add("?Name_2", Name2)
@@ -2632,6 +2681,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2714,6 +2765,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case "SQLite"
                 strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -2786,6 +2839,8 @@ Public Class PartyDC
                 Catch ex As Exception
                     'Do not catch nothing. Throw error to client.
                     Throw ex
+                Finally
+                    clsConn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2848,10 +2903,17 @@ Public Class PartyDC
                                 "Party_CR_Number = ?Party_CR_Number, Party_Name_1 = ?Party_Name_1, Party_Name_2 = ?Party_Name_2, " & _
                                 "Party_Name_3 = ?Party_Name_3, Party_Address_1 = ?Party_Address_1, Party_Address_2 = ?Party_Address_2, " & _
                                 "Party_Address_3 = ?Party_Address_3, " & _
+                                "City_Name = ?City_Name, Country_Subentity_Code = ?Country_Subentity_Code, " & _
+                                "Country_Subentity = ?Country_Subentity, Postal_Zone = ?Postal_Zone, Country_Code = ?Country_Code, " & _
                                 "Complete_Indicator = ?Complete_Indicator, " & _
                                 "Task_ID = ?Task_ID, Time_Stamp = ?Time_Stamp " & _
                                 "WHERE (Job_Number = ?Job_Number AND CR_Number = ?CR_Number AND User_ID = ?User_ID AND Type = ?Type)"
                 .Parameters.Add("?IC_Number", ICNumber)
+                .Parameters.Add("?City_Name", CityName)
+                .Parameters.Add("?Country_Subentity_Code", CountrySubentityCode)
+                .Parameters.Add("?Country_Subentity", CountrySubentity)
+                .Parameters.Add("?Postal_Zone", PostalZone)
+                .Parameters.Add("?Country_Code", CountryCode)
                 .Parameters.Add("?Short_Code", ShortCode)
                 .Parameters.Add("?Name_1", Name1)
                 .Parameters.Add("?Name_2", Name2)
@@ -2887,6 +2949,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -2995,8 +3058,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch SQLExcept As SqlClient.SqlException
-            ' The error is reported, logged and not rethrown. tr stays with the caller to commit
-            ' or roll back.
+            ' The error is reported, logged and rethrown, so the caller can roll back tr.
             mstrErrorMessage = ""
             mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
             If Len(mstrErrorMessage.Trim) = 0 Then
@@ -3010,6 +3072,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex
@@ -3117,7 +3180,7 @@ Public Class PartyDC
             clsCmd = Nothing
 
         Catch sqliteExcept As SQLiteException
-            ' The SQLite message is shown and logged. tr is left for the caller to finish.
+            ' The SQLite message is shown, logged and rethrown, so the caller can roll back tr.
             MessageBox.Show("Party - " & sqliteExcept.Message, "Update Party")
             If (My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)) Then
                 'Admin can see the real error message.
@@ -3125,6 +3188,7 @@ Public Class PartyDC
             End If
             'Log all error messages.
             TradEConnectDC.ErrorDatabase.LogException(sqliteExcept)
+            Throw
         Catch ex As Exception
             'Do not catch nothing. Throw error to client.
             Throw ex

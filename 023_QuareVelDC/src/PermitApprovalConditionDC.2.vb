@@ -81,6 +81,8 @@ Implements IPermitApprovalCondition
                 Catch exExcept As Exception
                     ' Any other exception goes to the caller.
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim conn As SqlClient.SqlConnection
@@ -127,6 +129,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim conn As SQLite.SQLiteConnection
@@ -167,6 +171,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
         End Select
     End Sub
@@ -194,12 +200,13 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As MySqlException
-            ' This overload shows nothing to the user. It only logs before returning.
+            ' This overload shows nothing to the user. It logs, then rethrows.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(sqlEx)
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch exExcept As Exception
             Throw exExcept
         End Try
@@ -227,23 +234,14 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As SqlException
-            ' A SqlException is shown and logged here and not rethrown, so the caller's
-            ' transaction is still open when this returns.
-            mstrErrorMessage = ""
-            mstrErrorMessage = GetXMLMessage("SQLEXPRESS", sqlEx.Number.ToString)
-
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Permit Approval Condition - Database SQL General Error.  Error has been logged.",
-                                "Delete Permit Approval Condition")
-            Else
-                MessageBox.Show("Permit Approval Condition - " & mstrErrorMessage, "Delete Permit Approval Condition")
-            End If
-
+            ' A SqlException is logged and rethrown; the caller (PermitDC.Delete) passes it on to
+            ' the code that shows it and rolls back its transaction.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(sqlEx)
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch exExcept As Exception
             Throw exExcept
         End Try
@@ -271,15 +269,13 @@ Implements IPermitApprovalCondition
             End With
             cmd = Nothing
         Catch sqlEx As SQLite.SQLiteException
-            ' SQLite errors are shown with the provider message, logged, and not rethrown to the
-            ' caller.
-            MessageBox.Show("Permit Approval Condition - " & sqlEx.Message, "Delete Permit Approval Condition")
-
+            ' SQLite errors are logged and rethrown to the caller, as on SQL Server.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 LogNoPrompt(sqlEx)
             End If
 
             TradEConnectDC.ErrorDatabase.LogException(sqlEx)
+            Throw
         Catch exExcept As Exception
             Throw exExcept
         End Try
@@ -345,6 +341,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim conn As SqlClient.SqlConnection
@@ -401,6 +399,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case "SQLite"
                 Dim conn As SQLite.SQLiteConnection
@@ -449,6 +449,8 @@ Implements IPermitApprovalCondition
                     TradEConnectDC.ErrorDatabase.LogException(sqlEx)
                 Catch exExcept As Exception
                     Throw exExcept
+                Finally
+                    conn.Close()
                 End Try
             Case Else
                 ' The DataSet stays empty here, so the empty-struct result below is returned after

@@ -42,6 +42,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -128,6 +129,8 @@ Partial Public Class PermitApprovalConditionDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -188,6 +191,8 @@ Partial Public Class PermitApprovalConditionDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
 
             Case "SQLite"
@@ -235,6 +240,8 @@ Partial Public Class PermitApprovalConditionDC
                     TradEConnectDC.ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    conn.Close()
                 End Try
         End Select
     End Sub
@@ -298,6 +305,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -368,6 +376,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

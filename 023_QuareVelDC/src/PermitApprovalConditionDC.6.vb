@@ -138,6 +138,8 @@ Partial Public Class PermitApprovalConditionDC
                     ' Any other exception reaches the caller. Database exceptions are handled
                     ' here and do not reach the caller.
                     Throw oEx
+                Finally
+                    cn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -224,6 +226,8 @@ Partial Public Class PermitApprovalConditionDC
                     Call ErrorDatabase.LogException(eSQL)
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    cn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -296,6 +300,8 @@ Partial Public Class PermitApprovalConditionDC
                     Call ErrorDatabase.LogException(eSQL)
                 Catch oEx As Exception
                     Throw oEx
+                Finally
+                    cn.Close()
                 End Try
 
             ' An unrecognised database type only shows this message. Nothing is saved, and the
@@ -405,6 +411,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(eSQL)
             End If
             Call ErrorDatabase.LogException(eSQL)
+            Throw
         Catch oEx As Exception
             Throw oEx
         End Try
@@ -519,6 +526,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(eSQL)
             End If
             Call ErrorDatabase.LogException(eSQL)
+            Throw
         Catch oEx As Exception
             Throw oEx
         End Try
@@ -622,6 +630,7 @@ Partial Public Class PermitApprovalConditionDC
                 CalnoRixExceptionEvent.LogNoPrompt(eSQL)
             End If
             Call ErrorDatabase.LogException(eSQL)
+            Throw
         Catch oEx As Exception
             Throw oEx
         End Try

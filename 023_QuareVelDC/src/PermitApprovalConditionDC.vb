@@ -532,6 +532,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnLoad.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -571,6 +573,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnLoad.Close()
                 End Try
 
             Case "SQLite"
@@ -603,6 +607,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(objException)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnLoad.Close()
                 End Try
 
             ' For an unknown database type the user gets a prompt and an empty DataSet comes
@@ -671,6 +677,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnDelete.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -716,6 +724,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(MyExp)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnDelete.Close()
                 End Try
 
             Case "SQLite"
@@ -754,6 +764,8 @@ Partial Public Class PermitApprovalConditionDC
                     ErrorDatabase.LogException(objException)
                 Catch e As Exception
                     Throw (e)
+                Finally
+                    cnnInsert.Close()
                 End Try
 
             ' For an unknown database type the user gets a prompt and nothing is deleted.
@@ -828,7 +840,7 @@ Partial Public Class PermitApprovalConditionDC
             ByVal strConditionType As String) Implements IPermitApprovalCondition.Delete
         Dim cmdDelete As New SqlCommand
 
-        ' Unlike the MySQL transaction overload, provider errors here are caught and not
+        ' Unlike the MySQL transaction overload, provider errors here are caught, logged and
         ' rethrown.
         Try
             With cmdDelete
@@ -855,6 +867,7 @@ Partial Public Class PermitApprovalConditionDC
         Catch MyExp As SqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(MyExp)
             ErrorDatabase.LogException(MyExp)
+            Throw
         Catch e As Exception
             ' Non-provider exceptions still propagate, so the caller can roll back for those.
             Throw (e)
@@ -878,7 +891,7 @@ Partial Public Class PermitApprovalConditionDC
         Dim cmdDelete As New SQLiteCommand
 
         ' Same handling as the SQL Server transaction overload: SQLite errors are logged and
-        ' swallowed, and anything else is rethrown.
+        ' rethrown, and anything else is rethrown.
         Try
             With cmdDelete
                 ' tr must belong to an open SQLite connection. This method neither opens nor
@@ -902,10 +915,11 @@ Partial Public Class PermitApprovalConditionDC
 
             cmdDelete = Nothing
         Catch objException As SQLiteException
-            ' No message box is shown in the transactional overloads. Failures are only
-            ' logged.
+            ' No message box is shown in the transactional overloads. Failures are logged
+            ' and rethrown.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(objException)
             ErrorDatabase.LogException(objException)
+            Throw
         Catch e As Exception
             Throw (e)
         End Try

@@ -74,6 +74,8 @@ Partial Public Class PermitDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySqlConn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(mstrDBServerType, "")
@@ -122,6 +124,8 @@ Partial Public Class PermitDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SqlConn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(mstrDBServerType, "")
@@ -156,6 +160,8 @@ Partial Public Class PermitDC
                     Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    sqLiteConn.Close()
                 End Try
             ' An unrecognised database type shows a prompt and runs no query.
             Case Else
@@ -163,9 +169,9 @@ Partial Public Class PermitDC
         End Select
 
         ' Only the first matching row is read, and any further rows for the same job, CR number
-        ' and user are ignored. With no match, the structure comes back with its default field
-        ' values.
-        If oDS.Tables(0).Rows.Count > 0 Then
+        ' and user are ignored. With no match, or no table after a handled error or an unknown
+        ' database type, the structure comes back with its default field values.
+        If oDS.Tables.Count > 0 AndAlso oDS.Tables(0).Rows.Count > 0 Then
             With oDS.Tables(0).Rows(0)
                 ' Convert.ToString turns a DBNull column into an empty string, so none of the text
                 ' fields come back as DBNull.
@@ -268,11 +274,12 @@ Partial Public Class PermitDC
             MySqlCommand = Nothing
         Catch SQLExcept As MySqlException
             ' The prompt-less event log entry is written only for users in the Administrators
-            ' role. Unlike the SQL Server overload, no message box is shown here.
+            ' role. Logged and rethrown: the caller rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -337,8 +344,8 @@ Partial Public Class PermitDC
         Return structFEEMSG
     End Function
     ''' <summary>
-    ''' Same read, run inside an already open SQL Server transaction. Unlike the MySQL transaction
-    ''' overload, it also shows a message box for SQL errors.
+    ''' Same read, run inside an already open SQL Server transaction. A SQL error is logged and
+    ''' rethrown; the caller shows it.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Function LoadFEEMSG(ByVal tr As SqlTransaction, _
@@ -377,18 +384,11 @@ Partial Public Class PermitDC
             SqlAdapter.Fill(oDS)
             SqlCommand = Nothing
         Catch SQLExcept As SqlException
-            ' Cleared first so a message from an earlier failure cannot carry over into this one.
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", SQLExcept.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Permit - Database SQL General Error.  Error has been logged.", "Load Permit")
-            Else
-                MessageBox.Show("Permit - " & mstrErrorMessage, "Load Permit")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 Call CalnoRixExceptionEvent.LogNoPrompt(SQLExcept)
             End If
             Call TradEConnectDC.ErrorDatabase.LogException(SQLExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -337,6 +337,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -377,6 +379,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -406,6 +410,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case Else
                 ' This is shown for any database type other than the three above. Nothing is read,
@@ -462,6 +468,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -502,6 +510,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case "SQLite"
                 Dim strSQLConnect As String = CalnoRixRegReader.getConnString(strDBType, "")
@@ -536,6 +546,8 @@ Partial Public Class PermitDC
                     TradEConnectDC.ErrorDatabase.LogException(exc)
                 Catch exc As Exception
                     Throw exc
+                Finally
+                    objSQLDB.Close()
                 End Try
             Case Else
                 ' For an unknown database type nothing is deleted and no exception is raised.
@@ -560,15 +572,13 @@ Partial Public Class PermitDC
                 .Parameters.Add("?User_ID", strUserID)
                 .ExecuteNonQuery()
                 ' The condition rows are deleted only after the permit row, with a new
-                ' PermitApprovalConditionDC for each of "CAA", "REF" and "SCA". None of these
-                ' calls is given tr or its connection. If one of them throws, the permit row has
-                ' already been deleted within tr.
+                ' PermitApprovalConditionDC for each of "CAA", "REF" and "SCA", within tr.
                 Dim objPermitApprovalConditionDC As IPermitApprovalCondition = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
             End With
             objCommand = Nothing
         Catch exc As MySql.Data.MySqlClient.MySqlException
@@ -576,6 +586,7 @@ Partial Public Class PermitDC
                 CalnoRixExceptionEvent.LogNoPrompt(exc)
             End If
             TradEConnectDC.ErrorDatabase.LogException(exc)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
@@ -598,25 +609,20 @@ Partial Public Class PermitDC
                 .Parameters.AddWithValue("@User_ID", strUserID)
                 .ExecuteNonQuery()
                 Dim objPermitApprovalConditionDC As IPermitApprovalCondition = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
             End With
             objCommand = Nothing
         Catch exc As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", exc.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Permit - Database SQL General Error.  Error has been logged.", "Delete Permit")
-            Else
-                MessageBox.Show("Permit - " & mstrErrorMessage, "Delete Permit")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exc)
             End If
             TradEConnectDC.ErrorDatabase.LogException(exc)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try
@@ -639,19 +645,20 @@ Partial Public Class PermitDC
                 .Parameters.AddWithValue("@User_ID", strUserID)
                 .ExecuteNonQuery()
                 Dim objPermitApprovalConditionDC As IPermitApprovalCondition = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 objPermitApprovalConditionDC = New PermitApprovalConditionDC
-                objPermitApprovalConditionDC.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                objPermitApprovalConditionDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
             End With
             objCommand = Nothing
         Catch exc As SQLite.SQLiteException
-            MessageBox.Show("Permit - " & exc.Message, "Delete Permit")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(exc)
             End If
             TradEConnectDC.ErrorDatabase.LogException(exc)
+            Throw
         Catch exc As Exception
             Throw exc
         End Try

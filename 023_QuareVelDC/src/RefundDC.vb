@@ -326,6 +326,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -365,6 +367,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
 
@@ -395,6 +399,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' Any database type other than the three names above lands here. Nothing is queried,
@@ -445,6 +451,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -480,6 +488,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
             Case "SQLite"
@@ -507,6 +517,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' An unrecognised database type deletes nothing.
@@ -547,6 +559,7 @@ Public Class RefundDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -578,17 +591,12 @@ Public Class RefundDC
             End With
             SQLExpressCmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Refund - Database SQL General Error.  Error has been logged.", "Delete Refund")
-            Else
-                MessageBox.Show("Refund - " & mstrErrorMessage, "Delete Refund")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -620,11 +628,12 @@ Public Class RefundDC
             End With
             SQLiteCmd = Nothing
         Catch ex As SQLite.SQLiteException
-            MessageBox.Show("Refund - " & ex.Message, "Delete Refund")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -669,6 +678,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -707,6 +718,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
             Case "SQLite"
@@ -735,6 +748,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' An unrecognised database type runs no query, so the structure is returned unfilled.
@@ -813,6 +828,7 @@ Public Class RefundDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -877,17 +893,12 @@ Public Class RefundDC
             SQLExpressDa.Fill(ds)
             SQLExpressCmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Refund - Database SQL General Error.  Error has been logged.", "Load Refund")
-            Else
-                MessageBox.Show("Refund - " & mstrErrorMessage, "Load Refund")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -952,11 +963,12 @@ Public Class RefundDC
             SQLiteDa.Fill(ds)
             SQLiteCmd = Nothing
         Catch ex As SQLite.SQLiteException
-            MessageBox.Show("Refund - " & ex.Message, "Load Refund")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1059,6 +1071,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    MySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1112,6 +1126,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLExpressConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1154,6 +1170,8 @@ Public Class RefundDC
                     ErrorDatabase.LogException(ex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    SQLiteConn.Close()
                 End Try
 
             ' An unrecognised database type inserts nothing.
@@ -1217,6 +1235,7 @@ Public Class RefundDC
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1230,8 +1249,7 @@ Public Class RefundDC
     Public Sub Save(ByVal tr As SqlClient.SqlTransaction, ByVal sRefund As structRefund) Implements IRefund.Save
 
         ' Runs on the caller's open connection and transaction. Nothing is committed, rolled back
-        ' or closed here, and a SQL Server error is shown and logged rather than passed back to
-        ' the caller.
+        ' or closed here, and a SQL Server error is logged and passed back to the caller.
         Dim SQLExpressCmd As New SqlCommand
         Me.JobNumber = sRefund.JobNumber
         Me.CRNumber = sRefund.CRNumber
@@ -1272,17 +1290,12 @@ Public Class RefundDC
             End With
             SQLExpressCmd = Nothing
         Catch ex As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", ex.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Refund - Database SQL General Error.  Error has been logged.", "Save Refund")
-            Else
-                MessageBox.Show("Refund - " & mstrErrorMessage, "Save Refund")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1296,8 +1309,7 @@ Public Class RefundDC
     Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sRefund As structRefund) Implements IRefund.Save
 
         ' Runs on the caller's open connection and transaction. Nothing is committed, rolled back
-        ' or closed here, and a SQLite error is shown and logged rather than passed back to the
-        ' caller.
+        ' or closed here, and a SQLite error is logged and passed back to the caller.
         Dim SQLiteCmd As New SQLiteCommand
         Me.JobNumber = sRefund.JobNumber
         Me.CRNumber = sRefund.CRNumber
@@ -1338,11 +1350,12 @@ Public Class RefundDC
             End With
             SQLiteCmd = Nothing
         Catch ex As SQLite.SQLiteException
-            MessageBox.Show("Refund - " & ex.Message, "Save Refund")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(ex)
             End If
             ErrorDatabase.LogException(ex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

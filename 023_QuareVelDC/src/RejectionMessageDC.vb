@@ -89,6 +89,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
@@ -122,6 +124,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
@@ -149,6 +153,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -186,6 +192,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
@@ -220,6 +228,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
@@ -248,6 +258,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -291,12 +303,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -341,12 +353,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -385,12 +397,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Delete Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -437,12 +449,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -487,12 +499,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -531,12 +543,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Delete Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -613,12 +625,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -692,12 +704,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw ex
                 End Try
@@ -766,12 +778,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -849,12 +861,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -928,12 +940,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw ex
                 End Try
@@ -1002,12 +1014,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -1086,12 +1098,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -1165,12 +1177,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     cnn.Close()
                     Throw ex
                 End Try
@@ -1239,12 +1251,12 @@ Public Class RejectionMessageDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
                     dset = Nothing
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mycnn.Close()
                     Throw ex
                 End Try
@@ -1296,12 +1308,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1350,12 +1362,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -1398,12 +1410,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Save Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1477,12 +1489,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1549,12 +1561,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -1615,12 +1627,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Update Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1695,12 +1707,12 @@ Public Class RejectionMessageDC
                 Catch myex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myex)
                     Call LogException(myex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw myex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1767,12 +1779,12 @@ Public Class RejectionMessageDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    trx.Rollback()
+                    If trx IsNot Nothing Then trx.Rollback()
                     trx = Nothing
                     cnn.Close()
                     Throw ex
@@ -1833,12 +1845,12 @@ Public Class RejectionMessageDC
                     MessageBox.Show("Rejection Message - " & sex.Message, "Update Rejection Message")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(sex)
                     Call LogException(sex)
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw sex
                 Catch ex As Exception
-                    mytrx.Rollback()
+                    If mytrx IsNot Nothing Then mytrx.Rollback()
                     mytrx = Nothing
                     mycnn.Close()
                     Throw ex
@@ -1876,6 +1888,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -1907,6 +1921,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -1932,6 +1948,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -1969,6 +1987,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2001,6 +2021,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2027,6 +2049,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2066,6 +2090,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2099,6 +2125,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2126,6 +2154,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -2169,6 +2199,8 @@ Public Class RejectionMessageDC
                     Call LogException(myex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2205,6 +2237,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cnn.Close()
                 End Try
             Case "SQLite"
                 Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
@@ -2235,6 +2269,8 @@ Public Class RejectionMessageDC
                     Call LogException(sex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    mycnn.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")

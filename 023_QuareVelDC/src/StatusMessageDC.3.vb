@@ -79,6 +79,8 @@ Partial Public Class StatusMessageDC
                     ' Any exception other than the one caught above goes to the caller, and the
                     ' rest of the method does not run.
                     Throw objException
+                Finally
+                    conStatusMessage.Close()
                 End Try
                 ' Tables.Count is checked first because an error caught before Fill leaves the
                 ' DataSet with no tables.
@@ -126,8 +128,9 @@ Partial Public Class StatusMessageDC
                     myStatusMessageDetailDC = Nothing
 
                     ' With no detail rows the upper bound is -1, which gives a zero-length array
-                    ' rather than an error. Tables(0) assumes LoadRecords always returns at least
-                    ' one table.
+                    ' rather than an error. After an error LoadRecords handled it returns no table,
+                    ' and the message goes back without details.
+                    If dsStatusMessage.Tables.Count = 0 Then Return objStatusMessage
                     ReDim objStatusMessage.StatusMessageDetail(dsStatusMessage.Tables(0).Rows.Count - 1)
                     Dim intStatusMessageDetail As Integer = 0
                     For Each rowStatusMessageDetail As DataRow In dsStatusMessage.Tables(0).Rows
@@ -222,6 +225,8 @@ Partial Public Class StatusMessageDC
                     'Don't throw but let the program keep running.
                 Catch objException As Exception
                     Throw objException
+                Finally
+                    conStatusMessage.Close()
                 End Try
                 ' Tables.Count is checked first because an error caught before Fill leaves the
                 ' DataSet with no tables.
@@ -262,8 +267,9 @@ Partial Public Class StatusMessageDC
                     myStatusMessageDetailDC = Nothing
 
                     ' With no detail rows the upper bound is -1, which gives a zero-length array
-                    ' rather than an error. Tables(0) assumes LoadRecords always returns at least
-                    ' one table.
+                    ' rather than an error. After an error LoadRecords handled it returns no table,
+                    ' and the message goes back without details.
+                    If dsStatusMessage.Tables.Count = 0 Then Return objStatusMessage
                     ReDim objStatusMessage.StatusMessageDetail(dsStatusMessage.Tables(0).Rows.Count - 1)
                     Dim intStatusMessageDetail As Integer = 0
                     For Each rowStatusMessageDetail As DataRow In dsStatusMessage.Tables(0).Rows
@@ -342,6 +348,8 @@ Partial Public Class StatusMessageDC
                     'Don't throw but let the program keep running.
                 Catch objException As Exception
                     Throw objException
+                Finally
+                    conStatusMessage.Close()
                 End Try
                 ' Tables.Count is checked first because an error caught before Fill leaves the
                 ' DataSet with no tables.
@@ -382,8 +390,9 @@ Partial Public Class StatusMessageDC
                     myStatusMessageDetailDC = Nothing
 
                     ' With no detail rows the upper bound is -1, which gives a zero-length array
-                    ' rather than an error. Tables(0) assumes LoadRecords always returns at least
-                    ' one table.
+                    ' rather than an error. After an error LoadRecords handled it returns no table,
+                    ' and the message goes back without details.
+                    If dsStatusMessage.Tables.Count = 0 Then Return objStatusMessage
                     ReDim objStatusMessage.StatusMessageDetail(dsStatusMessage.Tables(0).Rows.Count - 1)
                     Dim intStatusMessageDetail As Integer = 0
                     For Each rowStatusMessageDetail As DataRow In dsStatusMessage.Tables(0).Rows

@@ -21,7 +21,7 @@ Partial Public Class StatusMessageDC
         Dim objSQL As MySql.Data.MySqlClient.MySqlCommand
         Dim dsData As DataSet = New DataSet
         Dim structReturn As Structures.structStatusMessage = New Structures.structStatusMessage
-        Dim objEx As SqlClient.SqlException
+        Dim objEx As MySql.Data.MySqlClient.MySqlException
         Dim ex As Exception
         Dim intIndex As Integer
         Dim objStatusMessageDetail As Interfaces.IStatusMessageDetail
@@ -58,7 +58,7 @@ Partial Public Class StatusMessageDC
             Throw ex
         End Try
         ' No matching row returns a new structure with default fields and no detail array.
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             ' Only the first row is used if several rows match the four key values.
             drData = dsData.Tables(0).Rows(0)
             structReturn.JobNumber = Convert.ToString(drData.Item("Job_Number"))
@@ -102,6 +102,7 @@ Partial Public Class StatusMessageDC
             ' ReDim takes the upper bound, so Count - 1 gives exactly one slot per detail row.
             ' Three rows give indexes 0 to 2, and zero rows give ReDim(-1), an empty array rather
             ' than Nothing.
+            If dsData.Tables.Count = 0 Then Return structReturn
             ReDim structReturn.StatusMessageDetail(dsData.Tables(0).Rows.Count - 1)
             intIndex = 0
             For Each drData In dsData.Tables(0).Rows
@@ -192,7 +193,7 @@ Partial Public Class StatusMessageDC
         Catch ex
             Throw ex
         End Try
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             drData = dsData.Tables(0).Rows(0)
             structReturn.JobNumber = Convert.ToString(drData.Item("Job_Number"))
             structReturn.CRNumber = Convert.ToString(drData.Item("CR_Number"))
@@ -225,6 +226,7 @@ Partial Public Class StatusMessageDC
             objStatusMessageDetail = Nothing
 
             ' A detail row count of zero gives an empty array, so the loop below runs no times.
+            If dsData.Tables.Count = 0 Then Return structReturn
             ReDim structReturn.StatusMessageDetail(dsData.Tables(0).Rows.Count - 1)
             intIndex = 0
             For Each drData In dsData.Tables(0).Rows
@@ -299,7 +301,7 @@ Partial Public Class StatusMessageDC
         Catch ex
             Throw ex
         End Try
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             drData = dsData.Tables(0).Rows(0)
             structReturn.JobNumber = Convert.ToString(drData.Item("Job_Number"))
             structReturn.CRNumber = Convert.ToString(drData.Item("CR_Number"))
@@ -331,6 +333,7 @@ Partial Public Class StatusMessageDC
             dsData = objStatusMessageDetail.LoadRecords(strJobNumber, strCRNumber, strUserID, Convert.ToInt32(drData.Item("Sequence_Number")))
             objStatusMessageDetail = Nothing
 
+            If dsData.Tables.Count = 0 Then Return structReturn
             ReDim structReturn.StatusMessageDetail(dsData.Tables(0).Rows.Count - 1)
             intIndex = 0
             For Each drData In dsData.Tables(0).Rows

@@ -297,6 +297,8 @@ Partial Public Class StatusMessageDC
                 Catch ex As Exception
                     ' Non-provider exceptions are passed on to the caller.
                     Throw ex
+                Finally
+                    cmnMySql.Close()
                 End Try
             Case "SQLEXPRESS"
                 strSqlServer = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -360,6 +362,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(CType(sqlError, Exception))
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cmnSqlServer.Close()
                 End Try
             Case "SQLite"
                 strSQLite = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -414,6 +418,8 @@ Partial Public Class StatusMessageDC
                     ErrorDatabase.LogException(sqlError)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    cmnSQLite.Close()
                 End Try
             Case Else
                 ' Only a prompt is shown; no update runs and no exception is raised.
@@ -491,6 +497,7 @@ Partial Public Class StatusMessageDC
                     CalnoRixExceptionEvent.LogNoPrompt(sqlError)
                 End If
                 ErrorDatabase.LogException(CType(sqlError, Exception))
+                Throw
             Catch ex As Exception
                 Throw ex
             End Try
@@ -500,9 +507,8 @@ Partial Public Class StatusMessageDC
 
     End Sub
     ''' <summary>
-    ''' SQL Server update inside the caller's transaction. A SqlException is shown and logged but
-    ''' not passed on, and tr is not rolled back, so the caller gets no signal that the update
-    ''' failed.
+    ''' SQL Server update inside the caller's transaction. A SqlException is shown, logged and
+    ''' passed on; tr is not rolled back here, so the caller rolls it back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Overloads Sub Update(ByVal tr As SqlTransaction, ByVal sStatusMessage As structStatusMessage, _
@@ -586,6 +592,7 @@ Partial Public Class StatusMessageDC
                 CalnoRixExceptionEvent.LogNoPrompt(sqlError)
             End If
             ErrorDatabase.LogException(CType(sqlError, Exception))
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -291,6 +291,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -331,6 +333,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
             Case "SQLite"
@@ -364,6 +368,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             ' For an unknown database type, no query runs and the caller gets an empty DataSet
             ' with no tables.
@@ -424,6 +430,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -463,6 +471,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
             Case "SQLite"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -496,6 +506,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             ' For an unknown database type, nothing is deleted and no exception reaches the
             ' caller. Only the message box is shown.
@@ -550,6 +562,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -586,6 +600,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
             Case "SQLite"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -616,6 +632,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -651,6 +669,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -687,6 +706,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -718,6 +738,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQLite)
             End If
             ErrorDatabase.LogException(objSQLite)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -770,6 +791,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -805,6 +828,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
             Case "SQLite"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -834,6 +859,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             Case Else
                 MessageBox.Show("Please check configuration.")
@@ -863,6 +890,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -886,17 +914,11 @@ Public Class StatusMessageDetailDC
 
             objCmdSQLEXPRESS = Nothing
         Catch objSQL As SqlClient.SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", objSQL.Number.ToString())
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                MessageBox.Show("Status Message Detail - Database SQL General Error.  Error has been logged.", "Delete Status Message")
-            Else
-                MessageBox.Show("Status Message Detail - " & mstrErrorMessage, "Delete Status Message")
-            End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -921,11 +943,11 @@ Public Class StatusMessageDetailDC
             objCmdSQLite = Nothing
 
         Catch objSQLite As SQLite.SQLiteException
-            MessageBox.Show("Status Message Detail - " & objSQLite.Message, "Delete Status Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) = True Then
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQLite)
             End If
             ErrorDatabase.LogException(objSQLite)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -985,13 +1007,15 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
 
                 ' Only the first returned row is copied. The query has no ORDER BY, so when
                 ' several sequence lines share these four keys, the database picks which one comes
                 ' first. When nothing matches, the caller gets a new structure with its default
                 ' values.
-                If ds.Tables(0).Rows.Count > 0 Then
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
 
                     With ds.Tables(0).Rows(0)
 
@@ -1064,11 +1088,13 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
                 ' Only the first row is used, as in the MySQL branch. The row order is not fixed
                 ' by the query.
-                If ds.Tables(0).Rows.Count > 0 Then
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
 
                     With ds.Tables(0).Rows(0)
 
@@ -1125,11 +1151,13 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
 
                 ' The first row only is copied, and with no ORDER BY the choice among several
                 ' sequence lines is up to SQLite.
-                If ds.Tables(0).Rows.Count > 0 Then
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
 
                     With ds.Tables(0).Rows(0)
 
@@ -1215,6 +1243,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1254,6 +1284,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
 
@@ -1288,6 +1320,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
 
             ' For an unknown database type, the returned DataSet has no tables.
@@ -1488,6 +1522,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objCon.Close()
                 End Try
             Case "SQLEXPRESS"
                 strConn = Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
@@ -1537,6 +1573,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQL)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLEXPRESS.Close()
                 End Try
 
             Case "SQLite"
@@ -1579,6 +1617,8 @@ Public Class StatusMessageDetailDC
                     ErrorDatabase.LogException(objSQLite)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConSQLite.Close()
                 End Try
             ' For an unknown database type, nothing is inserted and the caller is not told except
             ' through the message box.
@@ -1634,6 +1674,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1692,6 +1733,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQL)
             End If
             ErrorDatabase.LogException(objSQL)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1744,6 +1786,7 @@ Public Class StatusMessageDetailDC
                 Utilities.CalnoRixExceptionEvent.LogNoPrompt(objSQLite)
             End If
             ErrorDatabase.LogException(objSQLite)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

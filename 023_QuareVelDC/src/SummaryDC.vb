@@ -569,6 +569,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     ' Any other exception type is rethrown to the caller. Rethrowing through the
                     ' variable restarts its stack trace at this line.
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -616,6 +618,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -651,6 +655,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
@@ -711,6 +717,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -750,6 +758,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             ' SQLite path. It shows the provider's own message on failure and does not rethrow.
@@ -784,6 +794,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
         End Select
@@ -820,11 +832,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 .ExecuteNonQuery()
             End With
             objCmdDel = Nothing
-        Catch ogex As SqlException
+        Catch ogex As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ogex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -860,17 +873,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdDel = Nothing
         Catch sqlex As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                System.Windows.Forms.MessageBox.Show("Summary Information - Database SQL General Error.  Error has been logged.", "Delete Summary Information")
-            Else
-                System.Windows.Forms.MessageBox.Show("Summary Information - " & mstrErrorMessage, "Delete Summary Information")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -903,11 +911,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdDel = Nothing
         Catch sqlex As SQLiteException
-            System.Windows.Forms.MessageBox.Show("Summary Information - " & sqlex.Message, "Delete Summary Information")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -965,6 +974,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -1007,6 +1018,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -1041,6 +1054,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             Case Else
@@ -1050,7 +1065,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
         End Select
 
         ' Fill the structure with the information requested
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             ' Only the first matching row is read. If duplicate keys exist, the others are
             ' silently ignored.
             With objDataSet.Tables(0).Rows(0)
@@ -1234,9 +1249,9 @@ Public Class SummaryDC : Inherits MarshalByRefObject
         End Try
 
 
-        ' This check runs after the Try, so it runs even when the SqlException handler above has
-        ' already shown and logged an error.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        ' This check runs after the Try. After a SqlException the handler above has shown and
+        ' logged, the DataSet holds no table and the check is skipped.
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             With objDataSet.Tables(0).Rows(0)
                 structSummary.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structSummary.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1318,7 +1333,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
 
         ' As in the SQL Server overload, mapping happens outside the Try, after any SQLite error
         ' has been shown and logged.
-        If objDataSet.Tables(0).Rows.Count > 0 Then
+        If objDataSet.Tables.Count > 0 AndAlso objDataSet.Tables(0).Rows.Count > 0 Then
             With objDataSet.Tables(0).Rows(0)
                 structSummary.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structSummary.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1434,10 +1449,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                                 " Total_Goods_Services_Tax_Amount, " & _
                                 " Total_Excise_Duty_Amount, " & _
                                 " Total_Customs_Duty_Amount, " & _
+                                " Total_Other_Tax_Amount, " & _
                                 " Total_Amount_Payable, " & _
                                 " Total_Goods_Services_Tax_Refund_Amount, " & _
                                 " Total_Excise_Duty_Refund_Amount, " & _
                                 " Total_Customs_Duty_Refund_Amount, " & _
+                                " Total_Other_Tax_Refund_Amount, " & _
                                 " Complete_Indicator, " & _
                                 " Task_ID, " & _
                                 " Time_Stamp) " & _
@@ -1454,10 +1471,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                                 " ?Total_Goods_Services_Tax_Amount, " & _
                                 " ?Total_Excise_Duty_Amount, " & _
                                 " ?Total_Customs_Duty_Amount, " & _
+                                " ?Total_Other_Tax_Amount, " & _
                                 " ?Total_Amount_Payable, " & _
                                 " ?Total_Goods_Services_Tax_Refund_Amount, " & _
                                 " ?Total_Excise_Duty_Refund_Amount, " & _
                                 " ?Total_Customs_Duty_Refund_Amount, " & _
+                                " ?Total_Other_Tax_Refund_Amount, " & _
                                 " ?Complete_Indicator, " & _
                                 " ?Task_ID, " & _
                                 " ?Time_Stamp)"
@@ -1478,6 +1497,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         .Parameters.Add("?Total_Goods_Services_Tax_Refund_Amount", Me.TotalGoodsServicesTaxRefundAmount)
                         .Parameters.Add("?Total_Excise_Duty_Refund_Amount", Me.TotalExciseDutyRefundAmount)
                         .Parameters.Add("?Total_Customs_Duty_Refund_Amount", Me.TotalCustomsDutyRefundAmount)
+                        .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                        .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                         ' The flag is written as the integer 1 or 0 rather than as a Boolean, so
                         ' the column receives the same numeric form on every provider.
                         If CompleteIndicator Then
@@ -1501,6 +1522,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             ' SQL Server path. Errors are shown through the looked-up message and logged, then the
@@ -1611,6 +1634,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             ' SQLite path. It opens its own connection, and errors show the provider's message
@@ -1707,6 +1732,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             ' For an unknown database type, a message is shown and nothing is written, although
@@ -1753,6 +1780,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             Me.TotalExciseDutyRefundAmount = .TotalExciseDutyRefundAmount
             ' Assign Properties
             Me.TotalCustomsDutyRefundAmount = .TotalCustomsDutyRefundAmount
+            Me.TotalOtherTaxAmount = .TotalOtherTaxAmount
+            Me.TotalOtherTaxRefundAmount = .TotalOtherTaxRefundAmount
             Me.CompleteIndicator = .CompleteIndicator
             Me.TaskID = .TaskID
             Me.TimeStamp = .TimeStamp
@@ -1778,10 +1807,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         " Total_Goods_Services_Tax_Amount, " & _
                         " Total_Excise_Duty_Amount, " & _
                         " Total_Customs_Duty_Amount, " & _
+                        " Total_Other_Tax_Amount, " & _
                         " Total_Amount_Payable, " & _
                         " Total_Goods_Services_Tax_Refund_Amount, " & _
                         " Total_Excise_Duty_Refund_Amount, " & _
                         " Total_Customs_Duty_Refund_Amount, " & _
+                        " Total_Other_Tax_Refund_Amount, " & _
                         " Complete_Indicator, " & _
                         " Task_ID, " & _
                         " Time_Stamp) " & _
@@ -1798,10 +1829,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         " ?Total_Goods_Services_Tax_Amount, " & _
                         " ?Total_Excise_Duty_Amount, " & _
                         " ?Total_Customs_Duty_Amount, " & _
+                        " ?Total_Other_Tax_Amount, " & _
                         " ?Total_Amount_Payable, " & _
                         " ?Total_Goods_Services_Tax_Refund_Amount, " & _
                         " ?Total_Excise_Duty_Refund_Amount, " & _
                         " ?Total_Customs_Duty_Refund_Amount, " & _
+                        " ?Total_Other_Tax_Refund_Amount, " & _
                         " ?Complete_Indicator, " & _
                         " ?Task_ID, " & _
                         " ?Time_Stamp)"
@@ -1826,6 +1859,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 Else
                     .Parameters.Add("?Complete_Indicator", 0)
                 End If
+                .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                 .Parameters.Add("?Task_ID", Me.TaskID)
                 ' As in the self-connecting Save, the stamp is the insert time and not
                 ' sSummary.TimeStamp.
@@ -1838,6 +1873,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ogex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1964,17 +2000,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdIns = Nothing
         Catch sqlex As SqlException
-            mstrErrorMessage = ""
-            mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", sqlex.Number.ToString)
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                System.Windows.Forms.MessageBox.Show("Summary Information - Database SQL General Error.  Error has been logged.", "Save Summary Information")
-            Else
-                System.Windows.Forms.MessageBox.Show("Summary Information - " & mstrErrorMessage, "Save Summary Information")
-            End If
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2100,11 +2131,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
             End With
             objCmdIns = Nothing
         Catch sqlex As SQLiteException
-            System.Windows.Forms.MessageBox.Show("Summary Information - " & sqlex.Message, "Save Summary Information")
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2188,10 +2220,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                             "Total_Goods_Services_Tax_Amount = ?Total_Goods_Services_Tax_Amount, " & _
                             "Total_Excise_Duty_Amount = ?Total_Excise_Duty_Amount, " & _
                             "Total_Customs_Duty_Amount = ?Total_Customs_Duty_Amount, " & _
+                            "Total_Other_Tax_Amount = ?Total_Other_Tax_Amount, " & _
                             "Total_Amount_Payable = ?Total_Amount_Payable, " & _
                             "Total_Goods_Services_Tax_Refund_Amount = ?Total_Goods_Services_Tax_Refund_Amount, " & _
                             "Total_Excise_Duty_Refund_Amount = ?Total_Excise_Duty_Refund_Amount, " & _
                             "Total_Customs_Duty_Refund_Amount = ?Total_Customs_Duty_Refund_Amount, " & _
+                            "Total_Other_Tax_Refund_Amount = ?Total_Other_Tax_Refund_Amount, " & _
                             "Complete_Indicator = ?Complete_Indicator, " & _
                             "Task_ID = ?Task_ID, " & _
                             "Time_Stamp = ?Time_Stamp" & _
@@ -2216,6 +2250,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                         Else
                             .Parameters.Add("?Complete_Indicator", 0)
                         End If
+                        .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                        .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                         .Parameters.Add("?Task_ID", Me.TaskID)
                         .Parameters.Add("?Time_Stamp", Date.Now())
                         ' The WHERE keys come from the three arguments, not from the key fields in
@@ -2240,6 +2276,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(ogex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objMySQLConn.Close()
                 End Try
 
             Case "SQLEXPRESS"
@@ -2325,6 +2363,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objSqlConn.Close()
                 End Try
 
             Case "SQLite"
@@ -2398,6 +2438,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     TradEConnectDC.ErrorDatabase.LogException(sqlex)
                 Catch ex As Exception
                     Throw ex
+                Finally
+                    objConn.Close()
                 End Try
 
             ' For an unknown database type, nothing is written, but the properties already hold
@@ -2474,10 +2516,12 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     "Total_Goods_Services_Tax_Amount = ?Total_Goods_Services_Tax_Amount, " & _
                     "Total_Excise_Duty_Amount = ?Total_Excise_Duty_Amount, " & _
                     "Total_Customs_Duty_Amount = ?Total_Customs_Duty_Amount, " & _
+                    "Total_Other_Tax_Amount = ?Total_Other_Tax_Amount, " & _
                     "Total_Amount_Payable = ?Total_Amount_Payable, " & _
                     "Total_Goods_Services_Tax_Refund_Amount = ?Total_Goods_Services_Tax_Refund_Amount, " & _
                     "Total_Excise_Duty_Refund_Amount = ?Total_Excise_Duty_Refund_Amount, " & _
                     "Total_Customs_Duty_Refund_Amount = ?Total_Customs_Duty_Refund_Amount, " & _
+                    "Total_Other_Tax_Refund_Amount = ?Total_Other_Tax_Refund_Amount, " & _
                     "Complete_Indicator = ?Complete_Indicator, " & _
                     "Task_ID = ?Task_ID, " & _
                     "Time_Stamp = ?Time_Stamp" & _
@@ -2503,6 +2547,8 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                     .Parameters.Add("?Complete_Indicator", 0)
                 End If
                 .Parameters.Add("?Task_ID", Me.TaskID)
+                .Parameters.Add("?Total_Other_Tax_Amount", Me.TotalOtherTaxAmount)
+                .Parameters.Add("?Total_Other_Tax_Refund_Amount", Me.TotalOtherTaxRefundAmount)
                 .Parameters.Add("?Time_Stamp", Date.Now())
                 ' The keys come from the arguments, as in the self-connecting Update. A key
                 ' mismatch updates nothing and raises no error.
@@ -2517,6 +2563,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ogex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(ogex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2643,6 +2690,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2764,6 +2812,7 @@ Public Class SummaryDC : Inherits MarshalByRefObject
                 CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(sqlex)
             End If
             TradEConnectDC.ErrorDatabase.LogException(sqlex)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -324,6 +324,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -395,6 +398,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -447,6 +453,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             ' Any other value lands here, including an empty or missing setting. Nothing is
@@ -541,6 +550,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -607,6 +619,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -660,6 +675,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -713,6 +731,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -777,6 +796,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -829,6 +849,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -914,6 +935,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -978,6 +1002,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -1029,6 +1056,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -1076,6 +1106,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -1117,26 +1148,13 @@ Public Class SupportingDocRefDC
             cmdMsSql = Nothing
 
         Catch objMsSqlException As SqlException
-            mstrErrorMessage = ""
-
-            '/* Get the XML Message based on error Number */
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objMsSqlException.Number.ToString)
-
-            '/* Check XML Error Message */
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - Database SQL " & _
-                                              "General Error.  Error has been logged.", _
-                                              "Delete Supporting Document")
-            Else
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - " & mstrErrorMessage, _
-                                              "Delete Supporting Document")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMsSqlException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -1179,14 +1197,13 @@ Public Class SupportingDocRefDC
             cmdSQLite = Nothing
 
         Catch objSQLiteException As SQLiteException
-            Windows.Forms.MessageBox.Show("Supporting Document Reference - " & objSQLiteException.Message, _
-                                          "Delete Supporting Document")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objSQLiteException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -1278,6 +1295,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -1344,6 +1364,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -1397,6 +1420,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -1405,7 +1431,7 @@ Public Class SupportingDocRefDC
         End Select
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read. The four key columns are expected to pick out at most
             ' one row.
             With dsSupportingDocRef.Tables(0).Rows(0)
@@ -1499,7 +1525,7 @@ Public Class SupportingDocRefDC
         End Try
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             ' The row mapping is the same as in the standalone Load: null text becomes "", a null
             ' flag becomes False, and a null time stamp becomes CalnoRixConstant.MinDate().
             With dsSupportingDocRef.Tables(0).Rows(0)
@@ -1602,7 +1628,7 @@ Public Class SupportingDocRefDC
         End Try
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             With dsSupportingDocRef.Tables(0).Rows(0)
                 '/* Populate business object with data */
                 sSupportingDocRef.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1690,7 +1716,7 @@ Public Class SupportingDocRefDC
         End Try
 
         '/* Check record counts */
-        If dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
+        If dsSupportingDocRef.Tables.Count > 0 AndAlso dsSupportingDocRef.Tables(0).Rows.Count > 0 Then
             With dsSupportingDocRef.Tables(0).Rows(0)
                 '/* Populate business object with data */
                 sSupportingDocRef.JobNumber = Convert.ToString(.Item("Job_Number"))
@@ -1805,6 +1831,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -1869,6 +1898,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -1920,6 +1952,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -2227,6 +2262,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -2319,6 +2357,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -2398,6 +2439,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -2487,6 +2531,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -2570,26 +2615,13 @@ Public Class SupportingDocRefDC
             cmdMsSql = Nothing
 
         Catch objMsSqlException As SqlException
-            mstrErrorMessage = ""
-
-            '/* Get the XML Message based on error Number */
-            mstrErrorMessage = CalnoRixError.GetXMLMessage("SQLEXPRESS", objMsSqlException.Number.ToString)
-
-            '/* Check XML Error Message */
-            If Len(mstrErrorMessage.Trim) = 0 Then
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - Database SQL " & _
-                                              "General Error.  Error has been logged.", _
-                                              "Save Supporting Document Reference")
-            Else
-                Windows.Forms.MessageBox.Show("Supporting Document Reference - " & mstrErrorMessage, _
-                                              "Save Supporting Document Reference")
-            End If
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMsSqlException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -2672,14 +2704,13 @@ Public Class SupportingDocRefDC
 
 
         Catch objSQLiteException As SQLiteException
-            Windows.Forms.MessageBox.Show("Supporting Document Reference - " & objSQLiteException.Message, _
-                                          "Save Supporting Document Reference")
-
+            ' Logged and rethrown: the caller shows the error and rolls back tr.
             '/* Log Exception Message if user has admin rights */
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objSQLiteException)
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -2811,7 +2842,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMySqlException.Message
@@ -2821,7 +2852,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -2915,7 +2946,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMsSqlException.Message
@@ -2925,7 +2956,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -3005,7 +3036,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = OBJSQLiteException.Message
@@ -3015,7 +3046,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -3447,6 +3478,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMySQL.Close()
                 End Try
 
                 '/* In case of SQL Express Database */
@@ -3531,6 +3565,9 @@ Public Class SupportingDocRefDC
 
                 Catch objMsSqlSystemException
                     Throw objMsSqlSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnMsSql.Close()
                 End Try
 
                 '/* In case of SQLite Database */
@@ -3602,6 +3639,9 @@ Public Class SupportingDocRefDC
 
                 Catch objSystemException
                     Throw objSystemException
+                Finally
+                    '/* Close Database Connection */
+                    cnSQLite.Close()
                 End Try
 
             Case Else
@@ -3683,6 +3723,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMySqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -3776,6 +3817,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objMsSqlException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -3856,6 +3898,7 @@ Public Class SupportingDocRefDC
 
             '/* Log exceptions on to database for other users */
             ErrorDatabase.LogException(objSQLiteException)
+            Throw
 
         Catch objSystemException As System.Exception
             Throw objSystemException
@@ -3982,7 +4025,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMySqlException.Message
@@ -3992,7 +4035,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMySQL.Rollback()
+                        If tnMySQL IsNot Nothing Then tnMySQL.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -4086,7 +4129,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objMsSqlException.Message
@@ -4096,7 +4139,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnMsSql.Rollback()
+                        If tnMsSql IsNot Nothing Then tnMsSql.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -4176,7 +4219,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = OBJSQLiteException.Message
@@ -4186,7 +4229,7 @@ Public Class SupportingDocRefDC
                         intRowsAffected = 0
 
                         '/* Rollback Transaction */
-                        tnSQLite.Rollback()
+                        If tnSQLite IsNot Nothing Then tnSQLite.Rollback()
 
                         '/* Output error message */
                         strErrorMessage = objSystemException.Message
@@ -4263,7 +4306,7 @@ Public Class SupportingDocRefDC
                     intRowsAffected = 0
                 End If
 
-            Catch objMySqlException As SqlException
+            Catch objMySqlException As MySqlException
                 '/* Log Exception Message if user has admin rights */
                 If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(objMySqlException)
 
