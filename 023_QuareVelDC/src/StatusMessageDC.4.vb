@@ -99,10 +99,10 @@ Partial Public Class StatusMessageDC
             dsData = objStatusMessageDetail.LoadRecords(strJobNumber, strCRNumber, strUserID, Convert.ToInt32(drData.Item("Sequence_Number")))
             objStatusMessageDetail = Nothing
 
+            If dsData.Tables.Count = 0 Then Return structReturn
             ' ReDim takes the upper bound, so Count - 1 gives exactly one slot per detail row.
             ' Three rows give indexes 0 to 2, and zero rows give ReDim(-1), an empty array rather
             ' than Nothing.
-            If dsData.Tables.Count = 0 Then Return structReturn
             ReDim structReturn.StatusMessageDetail(dsData.Tables(0).Rows.Count - 1)
             intIndex = 0
             For Each drData In dsData.Tables(0).Rows
@@ -225,8 +225,8 @@ Partial Public Class StatusMessageDC
             dsData = objStatusMessageDetail.LoadRecords(strJobNumber, strCRNumber, strUserID, Convert.ToInt32(drData.Item("Sequence_Number")))
             objStatusMessageDetail = Nothing
 
-            ' A detail row count of zero gives an empty array, so the loop below runs no times.
             If dsData.Tables.Count = 0 Then Return structReturn
+            ' A detail row count of zero gives an empty array, so the loop below runs no times.
             ReDim structReturn.StatusMessageDetail(dsData.Tables(0).Rows.Count - 1)
             intIndex = 0
             For Each drData In dsData.Tables(0).Rows
