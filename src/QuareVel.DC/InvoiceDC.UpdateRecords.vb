@@ -14,7 +14,7 @@ Partial Public Class InvoiceDC
 
 #Region " Invoice Properties "
 
-#If False Then ' Left out: these auto-properties repeat the validating properties of InvoiceDC.vb/.2.vb, which are kept.
+#If False Then ' Left out: these auto-properties repeat the validating properties of InvoiceDC.vb and InvoiceDC.PropertiesAndDelete.vb, which are kept.
     ''' <summary>
     ''' Each property mirrors a column of TTEC_TED_INVOICE. Update fills them from a
     ''' structInvoice before building its parameters.
