@@ -23,9 +23,9 @@ Partial Public Class CertificateOfOriginDC
         ' The three database branches run the same chain of deletes inside one transaction, so
         ' either every table for the job is cleared or none is. The provider name read here
         ' must match one of the Case labels exactly.
-        Dim strVariation As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 
-        Select Case strVariation
+        Select Case strDatabaseType
 
             Case "MySQL"
 
@@ -34,7 +34,7 @@ Partial Public Class CertificateOfOriginDC
                 Dim mySqlTrans As MySqlTransaction = Nothing
                 Dim mySqlCmd As New MySqlCommand
 
-                strConnectionString = CalnoRixRegReader.getConnString(strVariation, "")
+                strConnectionString = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 mySqlConn = New MySqlConnection(strConnectionString)
 
                 Try
@@ -144,7 +144,7 @@ Partial Public Class CertificateOfOriginDC
                 Dim sqlTrans As SqlTransaction = Nothing
                 Dim sqlCmd As New SqlCommand
 
-                strConnectionString = CalnoRixRegReader.getConnString(strVariation, "")
+                strConnectionString = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 sqlConn = New SqlConnection(strConnectionString)
 
                 Try
@@ -271,7 +271,7 @@ Partial Public Class CertificateOfOriginDC
                 Dim sqliteTrans As SQLiteTransaction = Nothing
                 Dim sqliteCmd As New SQLiteCommand
 
-                strConnectionString = CalnoRixRegReader.getConnString(strVariation, "")
+                strConnectionString = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 sqliteConn = New SQLiteConnection(strConnectionString)
 
                 Try

@@ -291,7 +291,7 @@ Partial Public Class HeaderDC
                       ByRef strUserID As String) _
                 Implements IHeader.Update
 
-        Dim IsleCmd As SQLiteCommand = New SQLiteCommand
+        Dim SQLiteCmd As SQLiteCommand = New SQLiteCommand
 
         Me.JobNumber = sHeader.JobNumber
         Me.CRNumber = sHeader.CRNumber
@@ -328,7 +328,7 @@ Partial Public Class HeaderDC
 
         Try
 
-            With IsleCmd
+            With SQLiteCmd
                 ' As with SQL Server, the command is enlisted in the caller's transaction, so its
                 ' write commits or rolls back together with the caller's other statements.
                 .Connection = tr.Connection
@@ -447,7 +447,7 @@ Partial Public Class HeaderDC
                 ' Zero matching rows is not an error, and the returned count is ignored.
                 .ExecuteNonQuery()
             End With
-            IsleCmd = Nothing
+            SQLiteCmd = Nothing
 
 
         Catch ex As SQLiteException
@@ -480,7 +480,7 @@ Partial Public Class HeaderDC
                           ByRef strMessageType As String) _
                         Implements IHeader.Update
 
-        Dim IsleCmd As SQLiteCommand = New SQLiteCommand
+        Dim SQLiteCmd As SQLiteCommand = New SQLiteCommand
 
         ' The fields are copied first, because the parameters below read the properties rather
         ' than sHeader.
@@ -518,7 +518,7 @@ Partial Public Class HeaderDC
         Me.DutyExemptionIndicator = sHeader.DutyExemptionIndicator
 
         Try
-            With IsleCmd
+            With SQLiteCmd
                 ' The command joins the caller's transaction, and commit and rollback remain the
                 ' caller's job.
                 .Connection = tr.Connection
@@ -634,7 +634,7 @@ Partial Public Class HeaderDC
                 .ExecuteNonQuery()
 
             End With
-            IsleCmd = Nothing
+            SQLiteCmd = Nothing
 
 
         Catch ex As SQLiteException

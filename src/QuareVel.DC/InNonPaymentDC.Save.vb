@@ -35,15 +35,15 @@ Partial Public Class InNonPaymentDC
         Select Case strDB
             Case "MySQL"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
-                Dim komConnection As New MySql.Data.MySqlClient.MySqlConnection(strConn)
+                Dim dbConnection As New MySql.Data.MySqlClient.MySqlConnection(strConn)
                 Dim transaction As MySql.Data.MySqlClient.MySqlTransaction = Nothing
                 Dim command As New MySql.Data.MySqlClient.MySqlCommand
 
                 Try
                     ' Open connection
-                    komConnection.Open()
+                    dbConnection.Open()
                     'Start a local transaction
-                    transaction = komConnection.BeginTransaction()
+                    transaction = dbConnection.BeginTransaction()
 
                     '1. TradeNetMessage
                     Dim tn As ITradeNetMessage = New TradeNetMessageDC()
@@ -56,25 +56,25 @@ Partial Public Class InNonPaymentDC
                     h = Nothing
 
                     '4. Header Remarks
-                    Dim budx As Integer
+                    Dim bhrIdx As Integer
                     Dim hr As IHeaderRemarks
-                    For budx = 0 To HeaderRemarks.Length - 1
+                    For bhrIdx = 0 To HeaderRemarks.Length - 1
                         hr = New HeaderRemarksDC()
                         ' A remark is silently skipped, not rejected, when JobNumber, CRNumber or
                         ' UserID is Nothing or empty. Skipped rows still use up an index, so
                         ' default sequence numbers can have gaps.
-                        If HeaderRemarks(budx).JobNumber Is Nothing Or HeaderRemarks(budx).CRNumber Is Nothing Or HeaderRemarks(budx).UserID Is Nothing Then
+                        If HeaderRemarks(bhrIdx).JobNumber Is Nothing Or HeaderRemarks(bhrIdx).CRNumber Is Nothing Or HeaderRemarks(bhrIdx).UserID Is Nothing Then
                             Continue For
                         End If
-                        If HeaderRemarks(budx).JobNumber = "" Or HeaderRemarks(budx).CRNumber = "" Or HeaderRemarks(budx).UserID = "" Then
+                        If HeaderRemarks(bhrIdx).JobNumber = "" Or HeaderRemarks(bhrIdx).CRNumber = "" Or HeaderRemarks(bhrIdx).UserID = "" Then
                             Continue For
                         End If
                         ' A zero SequenceNumber becomes the 1-based array position, so index 0
                         ' gets 1 and index 2 gets 3. If index 1 was skipped, the saved remarks are
                         ' numbered 1 and 3. Nonzero values are kept as given and are not checked
                         ' for duplicates.
-                        If HeaderRemarks(budx).SequenceNumber = 0 Then HeaderRemarks(budx).SequenceNumber = budx + 1
-                        hr.Save(transaction, HeaderRemarks(budx))
+                        If HeaderRemarks(bhrIdx).SequenceNumber = 0 Then HeaderRemarks(bhrIdx).SequenceNumber = bhrIdx + 1
+                        hr.Save(transaction, HeaderRemarks(bhrIdx))
                         hr = Nothing
                     Next
 
@@ -160,7 +160,7 @@ Partial Public Class InNonPaymentDC
                     transaction.Commit()
                     transaction = Nothing
                     command = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
 
                 Catch exp As MySql.Data.MySqlClient.MySqlException
                     ' The no-prompt log is written only when the current Windows user is an
@@ -172,12 +172,12 @@ Partial Public Class InNonPaymentDC
                     ' first, then close, then rethrow.
                     If transaction IsNot Nothing Then transaction.Rollback()
                     transaction = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
                     Throw exp
                 Catch exp As Exception
                     If transaction IsNot Nothing Then transaction.Rollback()
                     transaction = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
                     Throw exp
                 End Try
             ' This branch and the SQLite branch also save the customs procedure codes. They apply
@@ -185,15 +185,15 @@ Partial Public Class InNonPaymentDC
             ' items as well as to remarks.
             Case "SQLEXPRESS"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
-                Dim komConnection As New SqlConnection(strConn)
+                Dim dbConnection As New SqlConnection(strConn)
                 Dim transaction As SqlTransaction = Nothing
                 Dim command As New SqlCommand
 
                 Try
                     ' Open connection
-                    komConnection.Open()
+                    dbConnection.Open()
                     'Start a local transaction
-                    transaction = komConnection.BeginTransaction()
+                    transaction = dbConnection.BeginTransaction()
 
                     '1. TradeNetMessage
                     Dim tn As ITradeNetMessage = New TradeNetMessageDC()
@@ -206,19 +206,19 @@ Partial Public Class InNonPaymentDC
                     h = Nothing
 
                     '4. Header Remarks
-                    Dim budx As Integer
+                    Dim bhrIdx As Integer
                     Dim hr As IHeaderRemarks
-                    For budx = 0 To HeaderRemarks.Length - 1
+                    For bhrIdx = 0 To HeaderRemarks.Length - 1
                         hr = New HeaderRemarksDC()
                         ' All three keys must be non-Nothing and must have a nonzero length before
                         ' the row is saved. Len of Nothing is 0, so the inner test alone would
                         ' also reject Nothing.
-                        If Not (HeaderRemarks(budx).JobNumber Is Nothing) And Not (HeaderRemarks(budx).CRNumber Is Nothing) And Not (HeaderRemarks(budx).UserID Is Nothing) Then
-                            If Len(HeaderRemarks(budx).JobNumber) <> 0 And Len(HeaderRemarks(budx).CRNumber) <> 0 And Len(HeaderRemarks(budx).UserID) <> 0 Then
-                                If HeaderRemarks(budx).SequenceNumber = 0 Then
-                                    HeaderRemarks(budx).SequenceNumber = budx + 1
+                        If Not (HeaderRemarks(bhrIdx).JobNumber Is Nothing) And Not (HeaderRemarks(bhrIdx).CRNumber Is Nothing) And Not (HeaderRemarks(bhrIdx).UserID Is Nothing) Then
+                            If Len(HeaderRemarks(bhrIdx).JobNumber) <> 0 And Len(HeaderRemarks(bhrIdx).CRNumber) <> 0 And Len(HeaderRemarks(bhrIdx).UserID) <> 0 Then
+                                If HeaderRemarks(bhrIdx).SequenceNumber = 0 Then
+                                    HeaderRemarks(bhrIdx).SequenceNumber = bhrIdx + 1
                                 End If
-                                hr.Save(transaction, HeaderRemarks(budx))
+                                hr.Save(transaction, HeaderRemarks(bhrIdx))
                                 hr = Nothing
                             End If
                         End If
@@ -350,7 +350,7 @@ Partial Public Class InNonPaymentDC
                     transaction.Commit()
                     transaction = Nothing
                     command = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
 
                 Catch exp As SqlException
                     mstrErrorMessage = ""
@@ -368,28 +368,28 @@ Partial Public Class InNonPaymentDC
                     Call TradEConnectDC.ErrorDatabase.LogException(exp)
                     If transaction IsNot Nothing Then transaction.Rollback()
                     transaction = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
                     ' The exception is rethrown after logging, so the caller still sees the
                     ' failure after the dialog.
                     Throw exp
                 Catch exp As Exception
                     If transaction IsNot Nothing Then transaction.Rollback()
                     transaction = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
                     Throw exp
                 End Try
 
             Case "SQLite"
                 Dim strConn As String = CalnoRixRegReader.getConnString(strDB, "")
-                Dim komConnection As New SQLite.SQLiteConnection(strConn)
+                Dim dbConnection As New SQLite.SQLiteConnection(strConn)
                 Dim transaction As SQLite.SQLiteTransaction = Nothing
                 Dim command As New SQLite.SQLiteCommand
 
                 Try
                     ' Open connection
-                    komConnection.Open()
+                    dbConnection.Open()
                     'Start a local transaction
-                    transaction = komConnection.BeginTransaction()
+                    transaction = dbConnection.BeginTransaction()
 
                     '1. TradeNetMessage
                     Dim tn As ITradeNetMessage = New TradeNetMessageDC()
@@ -402,16 +402,16 @@ Partial Public Class InNonPaymentDC
                     h = Nothing
 
                     '4. Header Remarks
-                    Dim budx As Integer
+                    Dim bhrIdx As Integer
                     Dim hr As IHeaderRemarks
-                    For budx = 0 To HeaderRemarks.Length - 1
+                    For bhrIdx = 0 To HeaderRemarks.Length - 1
                         hr = New HeaderRemarksDC()
-                        If Not (HeaderRemarks(budx).JobNumber Is Nothing) And Not (HeaderRemarks(budx).CRNumber Is Nothing) And Not (HeaderRemarks(budx).UserID Is Nothing) Then
-                            If Len(HeaderRemarks(budx).JobNumber) <> 0 And Len(HeaderRemarks(budx).CRNumber) <> 0 And Len(HeaderRemarks(budx).UserID) <> 0 Then
-                                If HeaderRemarks(budx).SequenceNumber = 0 Then
-                                    HeaderRemarks(budx).SequenceNumber = budx + 1
+                        If Not (HeaderRemarks(bhrIdx).JobNumber Is Nothing) And Not (HeaderRemarks(bhrIdx).CRNumber Is Nothing) And Not (HeaderRemarks(bhrIdx).UserID Is Nothing) Then
+                            If Len(HeaderRemarks(bhrIdx).JobNumber) <> 0 And Len(HeaderRemarks(bhrIdx).CRNumber) <> 0 And Len(HeaderRemarks(bhrIdx).UserID) <> 0 Then
+                                If HeaderRemarks(bhrIdx).SequenceNumber = 0 Then
+                                    HeaderRemarks(bhrIdx).SequenceNumber = bhrIdx + 1
                                 End If
-                                hr.Save(transaction, HeaderRemarks(budx))
+                                hr.Save(transaction, HeaderRemarks(bhrIdx))
                                 hr = Nothing
                             End If
                         End If
@@ -544,7 +544,7 @@ Partial Public Class InNonPaymentDC
                     transaction.Commit()
                     transaction = Nothing
                     command = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
 
                 Catch exp As SQLite.SQLiteException
                     ' SQLite errors show the provider's own message text, with no lookup table.
@@ -553,14 +553,14 @@ Partial Public Class InNonPaymentDC
                     Call TradEConnectDC.ErrorDatabase.LogException(exp)
                     If transaction IsNot Nothing Then transaction.Rollback()
                     transaction = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
                     ' The provider exception is rethrown after rollback and close. The general
                     ' handler below catches only failures that are not SQLite exceptions.
                     Throw exp
                 Catch exp As Exception
                     If transaction IsNot Nothing Then transaction.Rollback()
                     transaction = Nothing
-                    komConnection.Close()
+                    dbConnection.Close()
 
                     Throw exp
                 End Try

@@ -157,14 +157,14 @@ Partial Public Class InvoiceDC
         ' The provider is chosen on every call from the configured database type. The value
         ' must match one of the Case strings below exactly, or nothing runs against a
         ' database.
-        Dim xTypeWeAre As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim ldstTemp As DataSet = New DataSet
 
-        Select Case xTypeWeAre
+        Select Case strDatabaseType
 
             Case "MySQL"
 
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim mycn As New MySql.Data.MySqlClient.MySqlConnection(strConn)
                 Dim mycm As New MySql.Data.MySqlClient.MySqlCommand
@@ -213,7 +213,7 @@ Partial Public Class InvoiceDC
 
             Case "SQLEXPRESS"
 
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim sqlCn As New SqlClient.SqlConnection(strConn)
                 Dim sqlCm As New SqlClient.SqlCommand
@@ -269,7 +269,7 @@ Partial Public Class InvoiceDC
                 End Try
 
             Case "SQLite"
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim lcnnTemp As New SQLiteConnection(strConn)
                 Dim lcmmTemp As New SQLiteCommand
@@ -329,13 +329,13 @@ Partial Public Class InvoiceDC
     ''' </summary>
     Public Overloads Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements QuareVel.Shared.Interfaces.IInvoice.Delete
 
-        Dim xTypeWeAre As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 
-        Select Case xTypeWeAre
+        Select Case strDatabaseType
 
             Case "MySQL"
 
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim mycn As New MySql.Data.MySqlClient.MySqlConnection(strConn)
                 Dim mycm As New MySql.Data.MySqlClient.MySqlCommand
@@ -379,7 +379,7 @@ Partial Public Class InvoiceDC
 
             Case "SQLEXPRESS"
 
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim sqlCn As New SqlClient.SqlConnection(strConn)
                 Dim sqlCm As New SqlClient.SqlCommand
@@ -431,7 +431,7 @@ Partial Public Class InvoiceDC
                 End Try
 
             Case "SQLite"
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim lcnnTemp As New SQLiteConnection(strConn)
                 Dim lcmmTemp As New SQLiteCommand
@@ -637,13 +637,13 @@ Partial Public Class InvoiceDC
     ''' </summary>
     Public Sub DeleteRecords(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements QuareVel.Shared.Interfaces.IInvoice.DeleteRecords
 
-        Dim xTypeWeAre As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
 
-        Select Case xTypeWeAre
+        Select Case strDatabaseType
 
             Case "MySQL"
 
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim mycn As New MySql.Data.MySqlClient.MySqlConnection(strConn)
                 Dim mycm As New MySql.Data.MySqlClient.MySqlCommand
@@ -688,7 +688,7 @@ Partial Public Class InvoiceDC
 
             Case "SQLEXPRESS"
 
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim sqlCn As New SqlClient.SqlConnection(strConn)
                 Dim sqlCm As New SqlClient.SqlCommand
@@ -738,7 +738,7 @@ Partial Public Class InvoiceDC
                 End Try
 
             Case "SQLite"
-                Dim strConn As String = CalnoRixRegReader.getConnString(xTypeWeAre, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 Dim lcnnTemp As New SQLiteConnection(strConn)
                 Dim lcmmTemp As New SQLiteCommand

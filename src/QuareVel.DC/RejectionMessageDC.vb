@@ -62,11 +62,11 @@ Public Class RejectionMessageDC
     End Function
     Function LoadProxy(ByVal strCRNumber As String, _
             ByVal strUserID As String) As DataSet Implements IRejectionMessage.LoadProxy
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim objExecutive As New DataSet
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -94,7 +94,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -129,7 +129,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -164,11 +164,11 @@ Public Class RejectionMessageDC
     Function LoadProxy(ByVal strCRNumber As String, _
             ByVal strUserID As String, _
             ByVal strMessageType As String) As DataSet Implements IRejectionMessage.LoadProxy
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim objExecutive As New DataSet
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -197,7 +197,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -233,7 +233,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -269,10 +269,10 @@ Public Class RejectionMessageDC
     Sub Delete(ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
             ByVal strUserID As String) Implements IRejectionMessage.Delete
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
-        Select Case strTransaction
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mytrx As MySqlTransaction = Nothing
                 Dim mycmd As New MySqlCommand
@@ -315,7 +315,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim trx As SqlTransaction = Nothing
                 Dim cmd As New SqlCommand
@@ -365,7 +365,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mytrx As SQLiteTransaction = Nothing
                 Dim mycmd As New SQLiteCommand
@@ -415,10 +415,10 @@ Public Class RejectionMessageDC
             ByVal strCRNumber As String, _
             ByVal strUserID As String, _
             ByVal strMessageType As String) Implements IRejectionMessage.Delete
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
-        Select Case strTransaction
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mytrx As MySqlTransaction = Nothing
                 Dim mycmd As New MySqlCommand
@@ -461,7 +461,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim trx As SqlTransaction = Nothing
                 Dim cmd As New SqlCommand
@@ -511,7 +511,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mytrx As SQLiteTransaction = Nothing
                 Dim mycmd As New SQLiteCommand
@@ -560,11 +560,11 @@ Public Class RejectionMessageDC
     Function Load(ByVal strJobNumber As String, _
             ByVal strCRNumber As String, _
             ByVal strUserID As String) As structRejectionMessage Implements IRejectionMessage.Load
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim myRejectionMessage As New structRejectionMessage
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -636,7 +636,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' =====================================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -715,7 +715,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -796,11 +796,11 @@ Public Class RejectionMessageDC
            ByVal strCRNumber As String, _
            ByVal strUserID As String, _
            ByVal strMessageType As String) As structRejectionMessage Implements IRejectionMessage.Load
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim myRejectionMessage As New structRejectionMessage
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -872,7 +872,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' =====================================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -951,7 +951,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -1033,11 +1033,11 @@ Public Class RejectionMessageDC
          ByVal strUserID As String, _
          ByVal strMessageType As String, _
          ByVal strDocumentStatus As String) As structRejectionMessage Implements IRejectionMessage.Load
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim myRejectionMessage As New structRejectionMessage
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -1109,7 +1109,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' =====================================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -1188,7 +1188,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ===============================================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -1266,14 +1266,14 @@ Public Class RejectionMessageDC
         Return myRejectionMessage
     End Function
     Sub Save(ByVal sRejectionMessage As structRejectionMessage) Implements IRejectionMessage.Save
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         msStatusMessage = sRejectionMessage.StatusMessage
         Header = sRejectionMessage.Header
         StatusHeader = sRejectionMessage.StatusHeader
         TradeNetMessage = sRejectionMessage.TradeNetMessage
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mytrx As MySqlTransaction = Nothing
                 Dim intErrorMessage As Integer
@@ -1320,7 +1320,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' =======================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim trx As SqlTransaction = Nothing
                 Dim intErrorMessage As Integer
@@ -1374,7 +1374,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ========================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mytrx As SQLiteTransaction = Nothing
                 Dim intErrorMessage As Integer
@@ -1429,14 +1429,14 @@ Public Class RejectionMessageDC
             ByRef strCRNumber As String, _
             ByRef strUserID As String) Implements IRejectionMessage.Update
         Dim intErrorMessage As Integer
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         msStatusMessage = sRejectionMessage.StatusMessage
         Header = sRejectionMessage.Header
         StatusHeader = sRejectionMessage.StatusHeader
         TradeNetMessage = sRejectionMessage.TradeNetMessage
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mytrx As MySqlTransaction = Nothing
                 Dim mycmd As New MySqlCommand
@@ -1501,7 +1501,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' =====================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim trx As SqlTransaction = Nothing
                 Dim cmd As New SqlCommand
@@ -1573,7 +1573,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ========================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mytrx As SQLiteTransaction = Nothing
                 Dim mycmd As New SQLiteCommand
@@ -1647,14 +1647,14 @@ Public Class RejectionMessageDC
             ByRef strUserID As String, _
             ByRef strMessageType As String) Implements IRejectionMessage.Update
         Dim intErrorMessage As Integer
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         msStatusMessage = sRejectionMessage.StatusMessage
         Header = sRejectionMessage.Header
         StatusHeader = sRejectionMessage.StatusHeader
         TradeNetMessage = sRejectionMessage.TradeNetMessage
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mytrx As MySqlTransaction = Nothing
                 Dim mycmd As New MySqlCommand
@@ -1719,7 +1719,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' =====================================================================
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim trx As SqlTransaction = Nothing
                 Dim cmd As New SqlCommand
@@ -1791,7 +1791,7 @@ Public Class RejectionMessageDC
                 End Try
                 ' ========================================================================
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mytrx As SQLiteTransaction = Nothing
                 Dim mycmd As New SQLiteCommand
@@ -1862,11 +1862,11 @@ Public Class RejectionMessageDC
     Function LoadRecords(ByVal strCRNumber As String, _
         ByVal strUserID As String, _
         ByVal strMessageType As String) As DataSet Implements IRejectionMessage.LoadRecords
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dset As New DataSet
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -1892,7 +1892,7 @@ Public Class RejectionMessageDC
                     mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -1925,7 +1925,7 @@ Public Class RejectionMessageDC
                     cnn.Close()
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -1960,11 +1960,11 @@ Public Class RejectionMessageDC
          ByVal strUserID As String, _
          ByVal strMessageType As String, _
          ByVal strMessageStatus As String) As DataSet Implements IRejectionMessage.LoadRecords
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dset As New DataSet
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -1991,7 +1991,7 @@ Public Class RejectionMessageDC
                     mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -2025,7 +2025,7 @@ Public Class RejectionMessageDC
                     cnn.Close()
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -2062,11 +2062,11 @@ Public Class RejectionMessageDC
        ByVal strMessageType As String, _
        ByVal strDocumentStatus As String, _
        ByVal strMessageStatus As String) As DataSet Implements IRejectionMessage.LoadRecords
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dset As New DataSet
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -2094,7 +2094,7 @@ Public Class RejectionMessageDC
                     mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -2129,7 +2129,7 @@ Public Class RejectionMessageDC
                     cnn.Close()
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)
@@ -2168,11 +2168,11 @@ Public Class RejectionMessageDC
         ByVal strDocumentStatus As String, _
         ByVal dteDateFrom As Date, _
         ByVal dteDateTo As Date) As DataSet Implements IRejectionMessage.LoadRecords
-        Dim strTransaction As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dset As New DataSet
-        Select Case strTransaction
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New MySqlConnection(strConnection)
                 Dim mycmd As New MySqlCommand
                 Dim mydta As New MySqlDataAdapter(mycmd)
@@ -2203,7 +2203,7 @@ Public Class RejectionMessageDC
                     mycnn.Close()
                 End Try
             Case "SQLEXPRESS"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim cnn As New SqlConnection(strConnection)
                 Dim cmd As New SqlCommand
                 Dim dta As New SqlDataAdapter(cmd)
@@ -2241,7 +2241,7 @@ Public Class RejectionMessageDC
                     cnn.Close()
                 End Try
             Case "SQLite"
-                Dim strConnection As String = CalnoRixRegReader.getConnString(strTransaction)
+                Dim strConnection As String = CalnoRixRegReader.getConnString(strDatabaseType)
                 Dim mycnn As New SQLiteConnection(strConnection)
                 Dim mycmd As New SQLiteCommand
                 Dim mydta As New SQLiteDataAdapter(mycmd)

@@ -297,11 +297,11 @@ Partial Public Class TradeNetMessageDC
             Case "SQLEXPRESS"
                 Dim sqlexpressdb As String = CalnoRixRegReader.getConnString(strCalnoRixDatabaseType, "")
                 Dim SqlExpressconn As New SqlConnection(sqlexpressdb)
-                Dim mysqlExpresscmd As New SqlCommand
+                Dim sqlExpressCmd As New SqlCommand
 
                 Try
                     SqlExpressconn.Open()
-                    With mysqlExpresscmd
+                    With sqlExpressCmd
                         .Connection = SqlExpressconn
                         .CommandTimeout = 120
                         .CommandText = _
@@ -365,7 +365,7 @@ Partial Public Class TradeNetMessageDC
 
                         .ExecuteNonQuery()
                     End With
-                    mysqlExpresscmd = Nothing
+                    sqlExpressCmd = Nothing
                     SqlExpressconn.Close()
                 Catch ex As SqlException
                     mstrErrorMessage = ""
