@@ -88,7 +88,7 @@ Partial Public Class ItemDC
     Private mdblCustomsDutyRateValue As Double
     Private mstrCustomsDutyRateUOM As String
     Private mdblCustomsDutyRateAmount As Double
-#If False Then ' Left out: ItemDC.11.vb declares these two fields with mdblOtherTaxRateValue.
+#If False Then ' Left out: ItemDC.SaveSqlServer.vb declares these two fields with mdblOtherTaxRateValue.
     Private mstrOtherTaxRateUOM As String
     Private mdblOtherTaxAmount As Double
 #End If

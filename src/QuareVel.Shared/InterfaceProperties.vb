@@ -2,7 +2,7 @@ Imports QuareVel.[Shared].Structures
 
 ''' <summary>
 ''' The properties that the QuareVel.DC data classes implement for each interface, beside the
-''' Load, Save, Update and Delete members that Interfaces.vb … Interfaces.7.vb declare.
+''' Load, Save, Update and Delete members that Interfaces.vb and its other pieces (Interfaces.*.vb) declare.
 ''' </summary>
 Partial Public Class Interfaces
 

@@ -6,7 +6,7 @@ Imports QuareVel.Cancel
 ''' </summary>
 Public Class CancellationTests
 
-    ''' <summary>Builds the update object and the form exactly as frmMain.6's LoadCancellation* methods do.</summary>
+    ''' <summary>Builds the update object and the form exactly as frmMain's LoadCancellation* methods do.</summary>
     Friend Shared Function OpenCancellation(ByVal strMessageType As String, ByVal strJobNumber As String) As frmCancellation
         Dim frm As frmCancellation
         Select Case strMessageType

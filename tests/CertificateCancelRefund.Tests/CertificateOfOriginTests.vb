@@ -22,7 +22,7 @@ Public Class CertificateOfOriginTests
         EnsureAccount()
         EnsureSequence()
 
-        ' -- New declaration, built as frmMain.6's LoadCOODEC builds it
+        ' -- New declaration, built as frmMain's LoadCOODEC builds it
         Dim strJobNumber As String = NewJobNumber("D")
         Dim objControl As New QuareVel.UC.CertificateOfOrigin(strJobNumber, CRNumber, UserID)
         objControl.TradeNetMessage.MessageType = "COODEC"

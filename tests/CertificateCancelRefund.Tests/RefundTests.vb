@@ -26,7 +26,7 @@ Public Class RefundTests
         Return objPermit.Permit.PermitNumber
     End Function
 
-    ''' <summary>Opens the reference list as frmMain.6's LoadRefundIPTUPD does.</summary>
+    ''' <summary>Opens the reference list as frmMain's LoadRefundIPTUPD does.</summary>
     Private Shared Function OpenReference() As frmRefundReference
         Dim frm As New frmRefundReference
         frm.DisplayCRNumber = CRNumber
