@@ -141,7 +141,7 @@ Partial Public Class CertificateOfOriginDC
 
         ' The configured database type decides which provider, connection string and SQL syntax
         ' are used. Only "MySQL", "SQLEXPRESS" and "SQLite" are handled.
-        Dim _strRegReader As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim _dsDatabase As New DataSet
         Dim _objMySQLConnection As MySqlConnection
         Dim _objMySQLCommand As MySqlCommand
@@ -156,11 +156,11 @@ Partial Public Class CertificateOfOriginDC
         Dim _objSQLiteCommand As SQLiteCommand
         Dim _objSQLiteAdapter As SQLiteDataAdapter
 
-        Select Case _strRegReader
+        Select Case strDatabaseType
 
             Case "MySQL"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objMySQLConnection = New MySqlConnection(_strConnection)
                 _objMySQLCommand = New MySqlCommand
                 _objMySQLAdapter = New MySqlDataAdapter(_objMySQLCommand)
@@ -216,7 +216,7 @@ Partial Public Class CertificateOfOriginDC
 
             Case "SQLEXPRESS"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objConnection = New SqlConnection(_strConnection)
                 _objCommand = New SqlCommand
                 _objAdapter = New SqlDataAdapter(_objCommand)
@@ -270,7 +270,7 @@ Partial Public Class CertificateOfOriginDC
 
             Case "SQLite"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objSQLiteConnection = New SQLiteConnection(_strConnection)
                 _objSQLiteCommand = New SQLiteCommand
                 _objSQLiteAdapter = New SQLiteDataAdapter(_objSQLiteCommand)
@@ -331,7 +331,7 @@ Partial Public Class CertificateOfOriginDC
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) As DataSet Implements ICertificateOfOrigin.LoadProxy
 
-        Dim _strRegReader As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim _dsDatabase As New DataSet
         Dim _objMySQLConnection As MySqlConnection
         Dim _objMySQLCommand As MySqlCommand
@@ -346,11 +346,11 @@ Partial Public Class CertificateOfOriginDC
         Dim _objSQLiteCommand As SQLiteCommand
         Dim _objSQLiteAdapter As SQLiteDataAdapter
 
-        Select Case _strRegReader
+        Select Case strDatabaseType
 
             Case "MySQL"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objMySQLConnection = New MySqlConnection(_strConnection)
                 _objMySQLCommand = New MySqlCommand
                 _objMySQLAdapter = New MySqlDataAdapter(_objMySQLCommand)
@@ -392,7 +392,7 @@ Partial Public Class CertificateOfOriginDC
 
             Case "SQLEXPRESS"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objConnection = New SqlConnection(_strConnection)
                 _objCommand = New SqlCommand
                 _objAdapter = New SqlDataAdapter(_objCommand)
@@ -440,7 +440,7 @@ Partial Public Class CertificateOfOriginDC
 
             Case "SQLite"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objSQLiteConnection = New SQLiteConnection(_strConnection)
                 _objSQLiteCommand = New SQLiteCommand
                 _objSQLiteAdapter = New SQLiteDataAdapter(_objSQLiteCommand)
@@ -495,7 +495,7 @@ Partial Public Class CertificateOfOriginDC
     ''' </summary>
     Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements ICertificateOfOrigin.Delete
 
-        Dim _strRegReader As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         Dim _strConnection As String
 
         Dim _objMySQLConnection As MySqlConnection
@@ -510,11 +510,11 @@ Partial Public Class CertificateOfOriginDC
         Dim _objSQLiteTransaction As SQLiteTransaction
         Dim _objSQLiteCommand As SQLiteCommand
 
-        Select Case _strRegReader
+        Select Case strDatabaseType
 
             Case "MySQL"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objMySQLConnection = New MySqlConnection(_strConnection)
                 ' This is set to Nothing before the Try so both Catch blocks can test whether a
                 ' transaction was begun.
@@ -614,7 +614,7 @@ Partial Public Class CertificateOfOriginDC
 
                 End Try
             Case "SQLEXPRESS"
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objConnection = New SqlConnection(_strConnection)
                 _objTransaction = Nothing
                 _objCommand = New SqlCommand
@@ -709,7 +709,7 @@ Partial Public Class CertificateOfOriginDC
                 End Try
             Case "SQLite"
 
-                _strConnection = CalnoRixRegReader.getConnString(_strRegReader, "")
+                _strConnection = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 _objSQLiteConnection = New SQLiteConnection(_strConnection)
                 _objSQLiteTransaction = Nothing
                 _objSQLiteCommand = New SQLiteCommand

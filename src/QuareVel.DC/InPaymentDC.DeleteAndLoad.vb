@@ -21,11 +21,11 @@ Partial Public Class InPaymentDC
     Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String) Implements IInPayment.Delete
         ' The configured database type picks the branch; each branch repeats the same delete
         ' sequence with its own provider's classes.
-        Dim strData As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
 
-        Select Case strData
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConnString As String = CalnoRixRegReader.getConnString(strData, "")
+                Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim conn As New MySqlConnection(strConnString)
                 Dim trn As MySqlTransaction = Nothing
                 Dim cmd As New MySqlCommand
@@ -115,7 +115,7 @@ Partial Public Class InPaymentDC
                 End Try
 
             Case "SQLEXPRESS"
-                Dim strConnString As String = CalnoRixRegReader.getConnString(strData, "")
+                Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim conn As New SqlConnection(strConnString)
                 Dim trn As SqlTransaction = Nothing
                 Dim cmd As New SqlCommand
@@ -213,7 +213,7 @@ Partial Public Class InPaymentDC
                     conn.Close()
                 End Try
             Case "SQLite"
-                Dim strConnString As String = CalnoRixRegReader.getConnString(strData, "")
+                Dim strConnString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim conn As New System.Data.SQLite.SQLiteConnection(strConnString)
                 Dim trn As SQLite.SQLiteTransaction = Nothing
                 Dim cmd As New SQLite.SQLiteCommand

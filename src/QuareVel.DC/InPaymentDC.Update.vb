@@ -29,7 +29,7 @@ Partial Public Class InPaymentDC
 
         ' The configured database type selects one of the three branches below. Each branch
         ' repeats the same delete and save sequence against its own provider.
-        Dim strTemp As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         ' Sections are copied to the instance members first. The branches below read only from
         ' Me, never from sInPayment directly.
         Me.TradeNetMessage = sInPayment.TradeNetMessage
@@ -47,9 +47,9 @@ Partial Public Class InPaymentDC
         Me.Items = sInPayment.Items
         Me.Summary = sInPayment.Summary
 
-        Select Case strTemp
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim strConn As String = CalnoRixRegReader.getConnString(strTemp, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim oConn As New MySqlConnection(strConn)
                 Dim oTran As MySqlTransaction = Nothing
                 Dim objCmd As New MySqlCommand
@@ -256,7 +256,7 @@ Partial Public Class InPaymentDC
                 End Try
 
             Case "SQLEXPRESS"
-                Dim strConn As String = CalnoRixRegReader.getConnString(strTemp, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim oConn As New SqlConnection(strConn)
                 Dim oTran As SqlTransaction = Nothing
                 Dim objCmd As New SqlCommand
@@ -532,7 +532,7 @@ Partial Public Class InPaymentDC
                 End Try
 
             Case "SQLite"
-                Dim strConn As String = CalnoRixRegReader.getConnString(strTemp, "")
+                Dim strConn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim oConn As New SQLiteConnection(strConn)
                 Dim oTran As SQLiteTransaction = Nothing
                 Dim objCmd As New SQLiteCommand

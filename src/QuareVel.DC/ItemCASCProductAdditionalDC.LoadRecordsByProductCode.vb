@@ -136,12 +136,12 @@ Partial Public Class ItemCASCProductAdditionalDC
                                 ByVal strUserID As String, ByVal intItemNumber As Integer, _
                                 ByVal intSequenceNumber As Integer, ByVal strCASCProductCode As String) As DataSet _
             Implements IItemCASCProductAdditional.LoadRecords
-        Dim strConn As String = CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Dim dstTemp As DataSet = New DataSet
 
-        Select Case strConn
+        Select Case strDatabaseType
             Case "MySQL"
-                Dim msqconn As String = CalnoRixRegReader.getConnString(strConn, "")
+                Dim msqconn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim mscnGet As MySqlConnection = New MySqlConnection(msqconn)
                 Dim mscmdGet As MySqlCommand = New MySqlCommand
                 Dim mysqlAdapter As MySqlDataAdapter = New MySqlDataAdapter(mscmdGet)
@@ -182,7 +182,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 End Try
 
             Case "SQLEXPRESS"
-                Dim connString As String = CalnoRixRegReader.getConnString(strConn, "")
+                Dim connString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqlconn As SqlConnection = New SqlConnection(connString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand
                 Dim adapter As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)
@@ -231,7 +231,7 @@ Partial Public Class ItemCASCProductAdditionalDC
                 End Try
 
             Case "SQLite"
-                Dim sqliteconn As String = CalnoRixRegReader.getConnString(strConn, "")
+                Dim sqliteconn As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim sqlitecnGet As SQLiteConnection = New SQLiteConnection(sqliteconn)
                 Dim sqlitecmdGet As SQLiteCommand = New SQLiteCommand
                 Dim sqliteAdapter As SQLiteDataAdapter = New SQLiteDataAdapter(sqlitecmdGet)

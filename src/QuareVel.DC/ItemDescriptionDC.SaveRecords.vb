@@ -112,7 +112,7 @@ Partial Public Class ItemDescriptionDC
     ''' </summary>
     Public Function SaveRecords(ByVal dsItemDescription As DataSet, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intItemNumber As Integer, ByRef strErrorMessage As String) As Boolean Implements IItemDescription.SaveRecords
         Dim intRowCount As Integer
-        Dim strValue As String
+        Dim strDatabaseType As String
         Dim connectionString As String
         Dim mySQLSaveCmd As MySqlCommand
         Dim mysqlConnection As MySqlConnection
@@ -129,15 +129,15 @@ Partial Public Class ItemDescriptionDC
         Dim sqliteSaveAdapter As SQLiteDataAdapter
         Dim sqliteCmdBuilder As SQLiteCommandBuilder
 
-        strValue = CalnoRixRegReader.getDatabaseType
+        strDatabaseType = CalnoRixRegReader.getDatabaseType
 
         intRowCount = 0
 
         ' The configured value must be exactly one of these three names. Any other value only
         ' shows a configuration prompt and returns False without setting strErrorMessage.
-        Select Case strValue
+        Select Case strDatabaseType
             Case "MySQL"
-                connectionString = CalnoRixRegReader.getConnString(strValue, "")
+                connectionString = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 mySQLSaveCmd = New MySqlCommand
                 mysqlConnection = New MySqlConnection(connectionString)
@@ -230,7 +230,7 @@ Partial Public Class ItemDescriptionDC
                 End If
 
             Case "SQLEXPRESS"
-                connectionString = CalnoRixRegReader.getConnString(strValue, "")
+                connectionString = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 sqlSaveCmd = New SqlCommand
                 sqlConnection = New SqlConnection(connectionString)
@@ -316,7 +316,7 @@ Partial Public Class ItemDescriptionDC
                 End If
 
             Case "SQLite"
-                connectionString = CalnoRixRegReader.getConnString(strValue, "")
+                connectionString = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
                 sqliteSaveCmd = New SQLiteCommand
                 sqliteConnection = New SQLiteConnection(connectionString)

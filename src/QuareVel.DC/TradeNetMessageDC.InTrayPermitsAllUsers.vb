@@ -30,15 +30,15 @@ Partial Public Class TradeNetMessageDC
                                     ByVal dteDateFrom As Date, ByVal dteDateTo As Date, _
                                     Optional ByRef ADT_Table As DataTable = Nothing) As DataTable
 
-        Dim mstrDBString As String = CalnoRixRegReader.getDatabaseType()
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType()
         ' A fresh table is made on every call, so rows from an earlier call never carry over.
         ' Fill adds the columns of whichever query runs, so the column set depends on
         ' strMessageType.
         ADT_Table = New DataTable
 
         'Database - MSSQL
-        If mstrDBString = "SQLEXPRESS" Then
-            Dim mstrConString As String = CalnoRixRegReader.getConnString(mstrDBString, "")
+        If strDatabaseType = "SQLEXPRESS" Then
+            Dim mstrConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
             Dim mcnDBConnection As New SqlConnection(mstrConString)
             Dim mcmdCommand As New SqlCommand
@@ -970,10 +970,10 @@ Partial Public Class TradeNetMessageDC
                 If mcnDBConnection IsNot Nothing Then mcnDBConnection.Close()
             End Try
 
-        ElseIf mstrDBString = "SQLite" Then
+        ElseIf strDatabaseType = "SQLite" Then
             ' The SQLite branch runs the same set of queries. Any change to a query above must
             ' be repeated here in SQLite syntax.
-            Dim mstrConString As String = CalnoRixRegReader.getConnString(mstrDBString, "")
+            Dim mstrConString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")
 
             Dim mcnDBConnection As New SQLiteConnection(mstrConString)
             Dim mcmdCommand As New SQLiteCommand

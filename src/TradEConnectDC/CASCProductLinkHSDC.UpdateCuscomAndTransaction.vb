@@ -26,7 +26,7 @@ Partial Public Class CASCProductLinkHSDC
     Public Sub UpdateCuscom(ByVal sCASCProductLinkHS As structCASCProductLinkHSTemp, _
                             ByVal strInhouseShortCode As String, _
                             ByVal strCASCProductCode As String) Implements ICASCProductLinkHS.UpdateCuscom
-        Dim appSetting As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
+        Dim strDatabaseType As String = CalnoRix.Utilities.CalnoRixRegReader.getDatabaseType
 
         ' Every field of the instance is overwritten from the structure before the statement is
         ' built. Two calls running on one instance at the same time would overwrite each other's
@@ -57,9 +57,9 @@ Partial Public Class CASCProductLinkHSDC
             TimeStamp = .TimeStamp
         End With
 
-        Select Case appSetting
+        Select Case strDatabaseType
             Case "SQLEXPRESS"
-                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(appSetting, "")
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim cnn1 As New System.Data.SqlClient.SqlConnection(strConnString)
                 Dim cmd1 As New System.Data.SqlClient.SqlCommand
 
@@ -181,7 +181,7 @@ Partial Public Class CASCProductLinkHSDC
             ' This branch runs the same UPDATE as the SQL Server branch against the same _TEMP
             ' table. It uses the same date and flag rules, with SQLite types.
             Case "SQLite"
-                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(appSetting, "")
+                Dim strConnString As String = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDatabaseType, "")
                 Dim cnn As New System.Data.SQLite.SQLiteConnection(strConnString)
                 Dim cmd As New System.Data.SQLite.SQLiteCommand
 
