@@ -523,7 +523,7 @@ Public Class pnlCompanyInfo
             tip2 = "Up to 50 characters - In/Out Carrier Agent, Handling Agent, Freight Forwarder, Claiment, End User and Supplier/Manufacturer."
             ' The length is taken after Trim, so leading and trailing spaces do not count. At
             ' exactly 34 characters neither branch runs, and any tip already showing stays.
-            If Len(Trim(CType(txtCurrent, System.Windows.Forms.TextBox).Text)) > 34 Then
+            If Len(Trim(txtCurrent.Text)) > 34 Then
                 ' A new ToolTip is assigned to the field on each qualifying key. The previous
                 ' instance is disposed first, so the Dispose calls below and in LostFocus act on
                 ' the only live instance.
@@ -541,7 +541,7 @@ Public Class pnlCompanyInfo
                 tpFieldLength.ToolTipTitle = "Field Length Reached Info:"
                 tpFieldLength.SetToolTip(CType(txtCurrent, System.Windows.Forms.Control), tip1 & vbCrLf & tip2)
                 tpFieldLength.Show(tip1 & vbCrLf & tip2, CType(txtCurrent, System.Windows.Forms.IWin32Window))
-            ElseIf Len(Trim(CType(txtCurrent, System.Windows.Forms.TextBox).Text)) < 34 Then
+            ElseIf Len(Trim(txtCurrent.Text)) < 34 Then
                 tpFieldLength.Active = False
                 tpFieldLength.Dispose()
             End If
@@ -573,7 +573,7 @@ Public Class pnlCompanyInfo
             Dim tip1, tip2 As String
             tip1 = "Up to 35 characters - Importer/Exporter, Consignee and Manufacturer."
             tip2 = "Up to 50 characters - In/Out Carrier Agent, Handling Agent, Freight Forwarder, Claiment, End User and Supplier/Manufacturer."
-            If Len(Trim(CType(txtCurrent, System.Windows.Forms.TextBox).Text)) > 34 Then
+            If Len(Trim(txtCurrent.Text)) > 34 Then
                 If tpFieldLength IsNot Nothing Then tpFieldLength.Dispose()
                 tpFieldLength = New ToolTip
                 tpFieldLength.Active = True
@@ -588,7 +588,7 @@ Public Class pnlCompanyInfo
                 tpFieldLength.ToolTipTitle = "Field Length Reached Info:"
                 tpFieldLength.SetToolTip(CType(txtCurrent, System.Windows.Forms.Control), tip1 & vbCrLf & tip2)
                 tpFieldLength.Show(tip1 & vbCrLf & tip2, CType(txtCurrent, System.Windows.Forms.IWin32Window))
-            ElseIf Len(Trim(CType(txtCurrent, System.Windows.Forms.TextBox).Text)) < 34 Then
+            ElseIf Len(Trim(txtCurrent.Text)) < 34 Then
                 tpFieldLength.Active = False
                 tpFieldLength.Dispose()
             End If

@@ -282,7 +282,7 @@ Partial Public Class frmInPaymentExplorer
             Me.ToolStripProgressBar1.Visible = True
             Me.ToolStripProgressBar1.Step = 1
             Me.ToolStripProgressBar1.Value = 0
-            Me.ToolStripProgressBar1.Maximum = CInt(intTotalSelectedRecord)
+            Me.ToolStripProgressBar1.Maximum = intTotalSelectedRecord
 
             ' The loop count is fixed at the number of rows selected at the start. Each row is
             ' looked up by its position in SelectedRows.

@@ -57,7 +57,7 @@ Partial Public Class frmInPaymentUpdate
                 Dim ClipR As Rectangle = e.Bounds
                 ClipR = tabInPaymentUpdate.GetTabRect(e.Index)
                 Dim tabImageTextPos As New PointF(r.Left + (r.Width \ 2), r.Top + (r.Height \ 2))
-                e.Graphics.DrawImage(CType(imErrorSmall, Image), New Point(ClipR.X + (tabInPaymentUpdate.GetTabRect(e.Index).Width - imErrorSmallLocation.X), imErrorSmallLocation.Y))
+                e.Graphics.DrawImage(imErrorSmall, New Point(ClipR.X + (tabInPaymentUpdate.GetTabRect(e.Index).Width - imErrorSmallLocation.X), imErrorSmallLocation.Y))
             End If
         Catch ex As Exception
         End Try

@@ -363,8 +363,7 @@ Public Class InNonPaymentUpdatePermits
             If secondInNonPaymentUpdatePermit Is Nothing Then
                 Return 1
             Else
-                Dim retVal As Integer = firstInNonPaymentUpdatePermit.HeaderJobNumber.CompareTo(secondInNonPaymentUpdatePermit.HeaderJobNumber)
-                Return retVal
+                Return firstInNonPaymentUpdatePermit.HeaderJobNumber.CompareTo(secondInNonPaymentUpdatePermit.HeaderJobNumber)
             End If
         End If
     End Function

@@ -343,9 +343,7 @@ Public Class InNonPaymentUpdates
             If secondInNonPaymentUpdate Is Nothing Then
                 Return 1
             Else
-                Dim intResult As Integer = firstInNonPaymentUpdate.HeaderJobNumber.CompareTo(secondInNonPaymentUpdate.HeaderJobNumber)
-
-                Return intResult
+                Return firstInNonPaymentUpdate.HeaderJobNumber.CompareTo(secondInNonPaymentUpdate.HeaderJobNumber)
             End If
         End If
     End Function

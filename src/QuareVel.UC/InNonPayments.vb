@@ -537,8 +537,7 @@ Public Class InNonPayments
             If secondInNonPayment Is Nothing Then
                 Return 1
             Else
-                Dim intResult As Integer = firstInNonPayment.HeaderJobNumber.CompareTo(secondInNonPayment.HeaderJobNumber)
-                Return intResult
+                Return firstInNonPayment.HeaderJobNumber.CompareTo(secondInNonPayment.HeaderJobNumber)
             End If
         End If
     End Function

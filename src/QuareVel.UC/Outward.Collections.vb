@@ -540,9 +540,7 @@ Public Class Outwards
             Else
                 ' Uses String.CompareTo, which is culture-sensitive, so job numbers compare as
                 ' text, not as numbers. "10" sorts before "9".
-                Dim intResult As Integer = firstOutward.HeaderJobNumber.CompareTo(secondOutward.HeaderJobNumber)
-
-                Return intResult
+                Return firstOutward.HeaderJobNumber.CompareTo(secondOutward.HeaderJobNumber)
             End If
         End If
     End Function

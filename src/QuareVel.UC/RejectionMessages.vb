@@ -262,8 +262,7 @@ Public Class RejectionMessages
             If secondRejectionMessage Is Nothing Then
                 Return 1
             Else
-                Dim intResult As Integer = firstRejectionMessage.HeaderJobNumber.CompareTo(secondRejectionMessage.HeaderJobNumber)
-                Return intResult
+                Return firstRejectionMessage.HeaderJobNumber.CompareTo(secondRejectionMessage.HeaderJobNumber)
             End If
         End If
     End Function

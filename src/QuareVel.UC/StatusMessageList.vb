@@ -156,29 +156,29 @@ Public Class StatusMessageList
         Try
             Dim objTemp As StatusMessage = Nothing
             For Each objTemp In Me
-                If CType(objTemp, StatusMessage).JobNumber.ToLower & _
-                    CType(objTemp, StatusMessage).CRNumber.ToLower & _
-                    CType(objTemp, StatusMessage).UserID.ToLower & _
-                    CType(objTemp, StatusMessage).SequenceNumber. _
+                If objTemp.JobNumber.ToLower & _
+                    objTemp.CRNumber.ToLower & _
+                    objTemp.UserID.ToLower & _
+                    objTemp.SequenceNumber. _
                     ToString.ToLower() = _
                     CType(key, String).ToLower Then
 
-                    objItem.JobNumber = CType(objTemp, StatusMessage).JobNumber.Trim
-                    objItem.CRNumber = CType(objTemp, StatusMessage).CRNumber.Trim
-                    objItem.UserID = CType(objTemp, StatusMessage).UserID.Trim
-                    objItem.SequenceNumber = CType(objTemp, StatusMessage).SequenceNumber
-                    objItem.StatusType = CType(objTemp, StatusMessage).StatusType
-                    objItem.ErrorID = CType(objTemp, StatusMessage).ErrorID
-                    objItem.ConditionCode = CType(objTemp, StatusMessage).ConditionCode
-                    objItem.MessageDescription1 = CType(objTemp, StatusMessage).MessageDescription1
-                    objItem.MessageDescription2 = CType(objTemp, StatusMessage).MessageDescription2
-                    objItem.ErrorSequence = CType(objTemp, StatusMessage).ErrorSequence
-                    objItem.ErrorTrace1 = CType(objTemp, StatusMessage).ErrorTrace1
-                    objItem.ErrorTrace2 = CType(objTemp, StatusMessage).ErrorTrace2
-                    objItem.ErrorTrace3 = CType(objTemp, StatusMessage).ErrorTrace3
-                    objItem.CompleteIndicator = CType(objTemp, StatusMessage).CompleteIndicator
-                    objItem.TaskID = CType(objTemp, StatusMessage).TaskID
-                    objItem.TimeStamp = CType(objTemp, StatusMessage).TimeStamp
+                    objItem.JobNumber = objTemp.JobNumber.Trim
+                    objItem.CRNumber = objTemp.CRNumber.Trim
+                    objItem.UserID = objTemp.UserID.Trim
+                    objItem.SequenceNumber = objTemp.SequenceNumber
+                    objItem.StatusType = objTemp.StatusType
+                    objItem.ErrorID = objTemp.ErrorID
+                    objItem.ConditionCode = objTemp.ConditionCode
+                    objItem.MessageDescription1 = objTemp.MessageDescription1
+                    objItem.MessageDescription2 = objTemp.MessageDescription2
+                    objItem.ErrorSequence = objTemp.ErrorSequence
+                    objItem.ErrorTrace1 = objTemp.ErrorTrace1
+                    objItem.ErrorTrace2 = objTemp.ErrorTrace2
+                    objItem.ErrorTrace3 = objTemp.ErrorTrace3
+                    objItem.CompleteIndicator = objTemp.CompleteIndicator
+                    objItem.TaskID = objTemp.TaskID
+                    objItem.TimeStamp = objTemp.TimeStamp
 
                     Exit For
                 End If

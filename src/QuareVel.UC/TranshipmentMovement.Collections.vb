@@ -430,9 +430,7 @@ Public Class TranshipmentMovements
             If secondTranshipmentMovement Is Nothing Then
                 Return 1
             Else
-                Dim retval As Integer = firstTranshipmentMovement.HeaderJobNumber.CompareTo(secondTranshipmentMovement.HeaderJobNumber)
-
-                Return retval
+                Return firstTranshipmentMovement.HeaderJobNumber.CompareTo(secondTranshipmentMovement.HeaderJobNumber)
             End If
         End If
     End Function

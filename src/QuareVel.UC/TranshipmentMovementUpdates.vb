@@ -393,9 +393,7 @@ Public Class TranshipmentMovementUpdates
             If secondTranshipmentMovementUpdate Is Nothing Then
                 Return 1
             Else
-                Dim intResult As Integer = firstTranshipmentMovementUpdate.HeaderJobNumber.CompareTo(secondTranshipmentMovementUpdate.HeaderJobNumber)
-
-                Return intResult
+                Return firstTranshipmentMovementUpdate.HeaderJobNumber.CompareTo(secondTranshipmentMovementUpdate.HeaderJobNumber)
             End If
         End If
 

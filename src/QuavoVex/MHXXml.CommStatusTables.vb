@@ -191,7 +191,7 @@ Public Class MHXXml
         objRow("CommStatus") = strCommStatus
         ' Only a first line of exactly "0" counts as Successful. Any other value, or an empty or
         ' missing line, gives Failed.
-        If CStr(strCommStatus) = "0" Then
+        If strCommStatus = "0" Then
             strNotification = "Successful"
         Else
             strNotification = "Failed"
@@ -245,7 +245,7 @@ Public Class MHXXml
             objSupportingDocs = Nothing
 
             objRow("CommStatus") = strCommStatus
-            If CStr(strCommStatus) = "0" Then
+            If strCommStatus = "0" Then
                 strNotification = "Successful"
             Else
                 strNotification = "Failed"

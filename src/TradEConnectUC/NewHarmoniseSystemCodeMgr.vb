@@ -32,7 +32,7 @@ Public Class NewHarmoniseSystemCodeMgr
     Public Sub Add(ByVal obj As HarmoniseSystemCode)
         ' The key is the trimmed code read from the object, so add only after its fields are set.
         ' A second code with the same key throws ArgumentException, and keys are case-sensitive.
-        Dictionary.Add(obj.InhouseShortCode, CType(obj, HarmoniseSystemCode))
+        Dictionary.Add(obj.InhouseShortCode, obj)
     End Sub
 
     Public Function Item(ByVal Key As Object) As HarmoniseSystemCode
