@@ -11,7 +11,7 @@ Imports TradEConnectShared.Structures
 
 ''' <summary>
 ''' The In Non-Payment (INPDEC) declaration: frmMain.LoadINPDEC opens it on a new declaration and
-''' the explorers on a saved or duplicated one. Each tab binds the 004 sections of one part of the
+''' the explorers on a saved or duplicated one. Each tab binds the CalnoRix.Windows.Control.QuareVel sections of one part of the
 ''' declaration; Save marks every tab that still misses a mandatory field and stores the
 ''' declaration as complete ("C") or partly completed ("I").
 ''' </summary>
