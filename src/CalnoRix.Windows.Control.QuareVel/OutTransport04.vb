@@ -1169,11 +1169,10 @@ Public Class OutTransport04
 
 
     ''' <summary>
-    ''' Handles both btnAdd1 and btnAdd2. Because btnAdd1_Click also handles btnAdd1.Click, a click
-    ''' on btnAdd1 runs both handlers, and each calls Add_InternationalPort. This handler reloads
-    ''' the final and next port lists together, since both are filled from the same port table.
+    ''' Handles btnAdd2; btnAdd1 has its own handler, btnAdd1_Click. This handler reloads the final
+    ''' and next port lists together, since both are filled from the same port table.
     ''' </summary>
-    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd1.Click, btnAdd2.Click
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd2.Click
         Dim objData As CalnoRixData
         Dim objDSData As DataSet
         Dim arstrDisplayColumns() As String
