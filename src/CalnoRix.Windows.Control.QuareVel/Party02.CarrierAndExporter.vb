@@ -322,7 +322,7 @@ Partial Public Class Party02
         cmbTemp = CType(sender, CalnoRixComboBox)
         objDataTable = Nothing
         Try
-            If Len(cmbTemp.Text.Trim) <> 0 Then mobjPartyExporter.CRNumber = cmbTemp.Text
+            If Len(cmbTemp.Text.Trim) <> 0 Then mobjPartyExporter.PartyCRNumber = cmbTemp.Text
 
             'Loads data base trades from System Data File to Exporter CR Number Item.
             objPartyTrader = New TradEConnectDC.PartyTraderDC

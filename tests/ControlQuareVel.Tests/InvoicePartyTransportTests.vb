@@ -35,4 +35,18 @@ Public Class InvoicePartyTransportTests
         End Using
     End Sub
 
+    ''' <summary>Party02: a CR number typed in the exporter box goes into the exporter's party CR number when its list opens, not into its company key.</summary>
+    <Fact>
+    Public Sub TypedExporterCRNumberIsKeptAsThePartyCRNumberWhenTheListOpens()
+        Using frmHost As New Form, pnlParty As New Party02(New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}, New Parties)
+            frmHost.Controls.Add(pnlParty)
+            frmHost.Show()
+            Dim cmbExporter As ComboBox = CType(Box(pnlParty, "cmbExporterCRNumber"), ComboBox)
+            cmbExporter.Text = "TYPED01"
+            GetType(ComboBox).GetMethod("OnDropDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cmbExporter, {EventArgs.Empty})
+
+            Assert.Equal("C1/TYPED01", pnlParty.PermitPartyExporter.CRNumber & "/" & pnlParty.PermitPartyExporter.PartyCRNumber)
+        End Using
+    End Sub
+
 End Class
