@@ -187,9 +187,8 @@ Public Class Update05A
             ' rather than zeroing it.
             If Len(Trim(txt.Text)) = 0 Then
             ElseIf Not mobjCurrentItem Is Nothing Then
-                ' CDbl parses with the current culture. Text it cannot parse throws, and the
-                ' exception leaves the event handler.
-                mobjCurrentItem.GoodsServicesTaxRefundAmount = CDbl(txt.Text)
+                ' Val reads the number typed so far, so a lone "." (the start of ".5") gives 0.
+                mobjCurrentItem.GoodsServicesTaxRefundAmount = Val(txt.Text)
 
             End If
 
@@ -236,7 +235,7 @@ Public Class Update05A
             If Len(Trim(txt.Text)) = 0 Then
 
             ElseIf Not mobjCurrentItem Is Nothing Then
-                mobjCurrentItem.ExciseDutyRefundAmount = CDbl(txt.Text)
+                mobjCurrentItem.ExciseDutyRefundAmount = Val(txt.Text)
 
             End If
 
@@ -279,7 +278,7 @@ Public Class Update05A
             If Len(Trim(txt.Text)) = 0 Then
 
             ElseIf Not mobjCurrentItem Is Nothing Then
-                mobjCurrentItem.CustomsDutyRefundAmount = CDbl(txt.Text)
+                mobjCurrentItem.CustomsDutyRefundAmount = Val(txt.Text)
 
             End If
 

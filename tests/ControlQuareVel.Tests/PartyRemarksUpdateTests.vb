@@ -1,0 +1,31 @@
+Imports CalnoRix.Windows.Control.QuareVel
+Imports QuareVel.UC
+
+''' <summary>The refund sections, bound to real permit objects as the forms join them.</summary>
+Public Class PartyRemarksUpdateTests
+
+    Private Shared Function Box(ByVal ctlSection As Control, ByVal strName As String) As Control
+        Return ctlSection.Controls.Find(strName, True)(0)
+    End Function
+
+    <Fact>
+    Public Sub RefundAmountsBegunWithADecimalPointAreTakenAsTyped()
+        Dim objItems As New Items
+        objItems.Add(New Item With {.SequenceNumber = 1, .GoodsServicesTaxRefundAmount = 7, .ExciseDutyRefundAmount = 20, .CustomsDutyRefundAmount = 3})
+        Using frmHost As New Form, pnlRefundItem As New Update05A
+            frmHost.Controls.Add(pnlRefundItem)
+            frmHost.Show()
+            pnlRefundItem.Bind_Controls(New BindingSource With {.DataSource = objItems})
+
+            For Each strBox As String In {"txtGSTAmount", "txtExciseDutyAmount", "txtCustomsDutyAmount"}
+                Box(pnlRefundItem, strBox).Text = "."
+                Box(pnlRefundItem, strBox).Text = ".5"
+            Next
+
+            Assert.Equal(0.5, objItems(0).GoodsServicesTaxRefundAmount)
+            Assert.Equal(0.5, objItems(0).ExciseDutyRefundAmount)
+            Assert.Equal(0.5, objItems(0).CustomsDutyRefundAmount)
+        End Using
+    End Sub
+
+End Class
