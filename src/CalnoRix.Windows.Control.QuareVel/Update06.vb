@@ -97,7 +97,8 @@ Public Class Update06
             Return cbxConfirmDeclaration.Checked
         End Get
         Set(ByVal Value As Boolean)
-            mbolConfirmDeclaration = cbxConfirmDeclaration.Checked
+            mbolConfirmDeclaration = Value
+            cbxConfirmDeclaration.Checked = Value
         End Set
     End Property
 
