@@ -151,10 +151,9 @@ Partial Public Class frmInTrayExplorer
             blnCoORight = objMenuDC.GetRightForDelete(mstrAccountType, "Delete - Certificate of Origin Permit")
             blnChangeRefundright = objMenuDC.GetRightForDelete(mstrAccountType, "Delete - FEEMSG")
 
-            ' The six rights are combined exactly as written here. When the condition holds, the
-            ' menu item is disabled and the navigator delete button is hidden. Otherwise both are
-            ' available.
-            If (Not blnInPaymentRight) And (blnInNonPaymentRight) And (blnTranshipementRight) And (blnOutwardRight) And (blnCoORight) And (blnChangeRefundright) Then
+            ' When the account holds none of the six rights, the menu item is disabled and the
+            ' navigator delete button is hidden. Otherwise both are available.
+            If (Not blnInPaymentRight) And (Not blnInNonPaymentRight) And (Not blnTranshipementRight) And (Not blnOutwardRight) And (Not blnCoORight) And (Not blnChangeRefundright) Then
                 tsmDeletePermit.Enabled = False
                 BindingNavigatorDeleteItem.Visible = False
             Else

@@ -320,7 +320,7 @@ Partial Public Class frmInTrayExplorer
         Dim MyCheckDeleteRights As MenuDC = New MenuDC()
 
         Dim bolIsDisabledForDelete As Boolean = False
-        Dim bolIsEnabledForDelete As Boolean = False
+        Dim bolIsEnabledForDelete As Boolean = True
 
         ITD_Table = New DataTable
         mstrItemMenuSelect = tvSelectedText
@@ -400,7 +400,7 @@ Partial Public Class frmInTrayExplorer
 
             If mbolViewAllClicked Then
                 ' Delete rights already applied by GetDeleteRights
-            ElseIf bolIsEnabledForDelete = True Then
+            ElseIf bolIsEnabledForDelete = False Then
 
                 tsmDeletePermit.Enabled = False
 

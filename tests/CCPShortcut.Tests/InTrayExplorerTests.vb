@@ -7,12 +7,12 @@ Imports CalnoRix.Windows.Control.Base.Others
 ''' </summary>
 Public Class InTrayExplorerTests
 
-    Private Shared Function Open(ByVal strUser As String, ByVal intView As Integer) As frmInTrayExplorer
+    Private Shared Function Open(ByVal strUser As String, ByVal intView As Integer, Optional ByVal strAccountType As String = "SPV1") As frmInTrayExplorer
         Dim frm As New frmInTrayExplorer
         frm.DisplayCRNumber = "CR1"
         frm.DisplayUserID = strUser
         frm.DisplayMailboxID = "MBX1"
-        frm.DisplayAccountType = "SPV1"
+        frm.DisplayAccountType = strAccountType
         frm.ViewType = intView
         frm.Bind_Controls()
         frm.Show()
@@ -38,6 +38,23 @@ Public Class InTrayExplorerTests
         Using frm As frmInTrayExplorer = Open(strUser, 0)
             Assert.Equal(astrJobs.OrderBy(Function(s) s), Jobs(Find(Of DataGridView)(frm, "dgvInTrayList")).OrderBy(Function(s) s))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Delete is offered, on the View All list and on a permit type's list, to an account type
+    ''' that holds the delete rights (SPV1), and not to one that holds none.
+    ''' </summary>
+    <Fact>
+    Public Sub DeleteIsOfferedOnlyToAnAccountTypeWithTheDeleteRight()
+        Dim strUser As String = NewJob()
+        For Each intView As Integer In {0, 1}
+            Using frm As frmInTrayExplorer = Open(strUser, intView)
+                Assert.True(Item(frm, "tsmDeletePermit").Enabled, "SPV1, view " & intView)
+            End Using
+            Using frm As frmInTrayExplorer = Open(strUser, intView, "NODELETE")
+                Assert.False(Item(frm, "tsmDeletePermit").Enabled, "no rights, view " & intView)
+            End Using
+        Next
     End Sub
 
     <Fact>
