@@ -266,9 +266,7 @@ Public Class pnlUpdateSearch
             ' A non-zero length counts as True, so the Else branch only ever stores an empty
             ' string.
             If objtextBox.Text.Length Then
-                ' Drops the first two characters and keeps the rest untrimmed, e.g. "AB12345" is
-                ' stored as "12345".
-                mobjReportSearch.JobNumberReference = Mid(objtextBox.Text, 3)
+                mobjReportSearch.JobNumberReference = Trim(objtextBox.Text)
             Else
                 mobjReportSearch.JobNumberReference = Trim(objtextBox.Text)
             End If

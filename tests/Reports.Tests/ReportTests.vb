@@ -180,11 +180,13 @@ Partial Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub UpdateReportFiltersByUpdatedPermitNumber()
+    Public Sub UpdateReportFiltersByUpdatedPermitNumberAndJobNumberReference()
         ClearMessages()
+        Exec("DELETE FROM TTEC_TED_HEADER")
         Permit("J1", "USER1", "IPTUPT", Now)
         Permit("J2", "USER1", "IPTUPT", Now)
         Exec("INSERT INTO TTEC_TED_UPDATE (Job_Number, CR_Number, User_ID, Update_Indicator_Code, Update_Permit_Number) VALUES ('J1', 'CR1', 'USER1', 'AME', 'OLD1'), ('J2', 'CR1', 'USER1', 'CNL', 'OLD2')")
+        Exec("INSERT INTO TTEC_TED_HEADER (Job_Number, CR_Number, User_ID, Message_Type, Message_Reference) VALUES ('J1', 'CR1', 'USER1', 'IPTUPT', 'AB12345'), ('J2', 'CR1', 'USER1', 'IPTUPT', 'XY12345')")
 
         Using frm As frmUpdate = Open(Of frmUpdate)("USER1")
             Assert.Equal(2, Grid(frm, "dgvUpdateList").Rows.Count)
@@ -193,6 +195,13 @@ Partial Public Class ReportTests
             CType(frm.Controls.Find("btnSearch", True)(0), Button).PerformClick()
             Dim drRow As DataRow = PrintedRows(frm, "UpdateReport").Rows.Cast(Of DataRow).Single
             Assert.Equal({"J2", "CNL"}, {drRow("JobNumber"), drRow("UpdateIndicator")})
+
+            ' The reference is searched as typed: the other reference that ends alike is left out.
+            frm.Controls.Find("txtPermitNumber", True)(0).Text = ""
+            frm.Controls.Find("txtJobNumberReference", True)(0).Text = "AB12345"
+            frm.ValidateChildren()
+            CType(frm.Controls.Find("btnSearch", True)(0), Button).PerformClick()
+            Assert.Equal({"J1"}, PrintedRows(frm, "UpdateReport").Rows.Cast(Of DataRow).Select(Function(r) r("JobNumber")).ToArray)
         End Using
     End Sub
 
