@@ -280,6 +280,7 @@ Public Class frmCancellation
             Select Case mstrMessageType
                 Case "IPTUPD"
                     If mobjInPaymentUpdate.InPayment.Parties Is Nothing Then
+                        mobjInPaymentUpdate.InPayment.Parties = New QuareVel.UC.Parties
                         mobjInPaymentUpdate.InPayment.Parties.Add(mobjPartyDeclarant)
                     Else
                         ' Clear followed by Add leaves exactly one party, the declarant.
@@ -289,6 +290,7 @@ Public Class frmCancellation
 
                 Case "INPUPD"
                     If mobjInNonPaymentUpdate.InNonPayment.Parties Is Nothing Then
+                        mobjInNonPaymentUpdate.InNonPayment.Parties = New QuareVel.UC.Parties
                         mobjInNonPaymentUpdate.InNonPayment.Parties.Add(mobjPartyDeclarant)
                     Else
                         mobjInNonPaymentUpdate.InNonPayment.Parties.Clear()
@@ -297,6 +299,7 @@ Public Class frmCancellation
 
                 Case "TNPUPD"
                     If mobjTranshipmentMovementUpdate.TranshipmentMovement.Parties Is Nothing Then
+                        mobjTranshipmentMovementUpdate.TranshipmentMovement.Parties = New QuareVel.UC.Parties
                         mobjTranshipmentMovementUpdate.TranshipmentMovement.Parties.Add(mobjPartyDeclarant)
                     Else
                         mobjTranshipmentMovementUpdate.TranshipmentMovement.Parties.Clear()
@@ -305,6 +308,7 @@ Public Class frmCancellation
 
                 Case "OUTUPD"
                     If mobjOutwardUpdate.Outward.Parties Is Nothing Then
+                        mobjOutwardUpdate.Outward.Parties = New QuareVel.UC.Parties
                         mobjOutwardUpdate.Outward.Parties.Add(mobjPartyDeclarant)
                     Else
                         mobjOutwardUpdate.Outward.Parties.Clear()

@@ -235,6 +235,7 @@ Public Class frmRefund
             If Len(mobjPartyDeclarant.Type.Trim) = 0 Then mobjPartyDeclarant.Type = "DT"
 
             If mobjInPaymentUpdate.InPayment.Parties Is Nothing Then
+                mobjInPaymentUpdate.InPayment.Parties = New Parties
                 mobjInPaymentUpdate.InPayment.Parties.Add(mobjPartyDeclarant)
             Else
                 ' Any parties already on the InPayment are replaced by this one declarant.
