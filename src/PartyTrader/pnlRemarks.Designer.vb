@@ -52,7 +52,7 @@ Partial Class pnlRemarks
         Me.txtRemarks.LeaveFocusColor = System.Drawing.Color.Empty
         Me.txtRemarks.Location = New System.Drawing.Point(110, 24)
         Me.txtRemarks.Mandatory = False
-        Me.txtRemarks.MaxLength = 10
+        Me.txtRemarks.MaxLength = 35
         Me.txtRemarks.Multiline = True
         Me.txtRemarks.Name = "txtRemarks"
         Me.txtRemarks.Size = New System.Drawing.Size(520, 120)

@@ -16,9 +16,11 @@ Public Class PartyTraderTests
                         Fill(frm, "txtCompanyCRNumber", "199901234K")
                         Fill(frm, "txtCompanyName1", "Acme Trading")
                         Fill(frm, "cmbCountryCode", "SG")
+                        Type(frm, "txtRemarks", "Deliver to the back gate")
                         Press(frm, "btnOK")
                     End Sub)
         Assert.Equal("Acme Trading", Field("SELECT Company_Name_1 FROM ttec_party WHERE Inhouse_Short_Code = 'PTY1'"))
+        Assert.Equal("DELIVER TO THE BACK GATE", Field("SELECT Remarks FROM ttec_party WHERE Inhouse_Short_Code = 'PTY1'"))
 
         ' Search: the column and the text typed in the panel's search bar select the row.
         Dim cmbColumns As ComboBox = CType(pnl.Controls.Find("cmbColumns", True)(0), ComboBox)

@@ -23,6 +23,16 @@ Friend Module Screens
         Leave(ctl)
     End Sub
 
+    ''' <summary>Types strText into the text box key by key, as the keyboard does (so its MaxLength holds), and leaves it.</summary>
+    Friend Sub Type(ByVal ctlParent As Control, ByVal strControl As String, ByVal strText As String)
+        Dim ctl As Control = ctlParent.Controls.Find(strControl, True)(0)
+        Dim objWndProc As Reflection.MethodInfo = GetType(TextBox).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each chrKey As Char In strText
+            objWndProc.Invoke(ctl, {Message.Create(ctl.Handle, &H102, New IntPtr(AscW(chrKey)), IntPtr.Zero)})
+        Next
+        Leave(ctl)
+    End Sub
+
     Friend Sub Leave(ByVal ctl As Control)
         Dim objFlags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         GetType(Control).GetMethod("OnValidating", objFlags).Invoke(ctl, {New System.ComponentModel.CancelEventArgs})
