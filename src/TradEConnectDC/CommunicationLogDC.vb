@@ -970,16 +970,16 @@ Public Class CommunicationLogDC
 
     End Sub
     ''' <summary>
-    ''' Writes sCommunicationLog with the caller's strCRNumber and strUserID as key columns. The
-    ''' ByRef arguments are left as passed.
+    ''' Writes sCommunicationLog over the entries keyed by the caller's strCRNumber and strUserID.
+    ''' The ByRef arguments are left as passed.
     ''' </summary>
     Public Sub Update(ByVal sCommunicationLog As structCommunicationLog _
                 , ByRef strCRNumber As String _
                 , ByRef strUserID As String) _
             Implements ICommunicationLog.Update
 
-        ' The ByRef keys are not overwritten here, unlike in Save. The key columns below take
-        ' the caller's strCRNumber and strUserID, while the structure's CRNumber and UserID
+        ' The ByRef keys are not overwritten here, unlike in Save. The entries changed below are
+        ' those of the caller's strCRNumber and strUserID, while the structure's CRNumber and UserID
         ' only reach the fields of this instance.
         Me.UserID = sCommunicationLog.UserID
         Me.CRNumber = sCommunicationLog.CRNumber
@@ -1014,13 +1014,12 @@ Public Class CommunicationLogDC
 
                     With MySqlCommCommunicationLog
                         .Connection = MySqlConn
-                        .CommandText = "INSERT INTO TTEC_COMMUNICATION_LOG " & _
-                                        "( CR_Number, User_ID, Transaction_Type, Message_Type, Sender_ID, Recipient_ID" & _
-                                        ", Start_Date_Time, Sequence_Number, Delivery_Date_Time, Error_Code, Communication_Status" & _
-                                        ", Message_Size, Notification_Type, Notification_Date_Time) " & _
-                                        "VALUES ( ?CR_Number, ?User_ID, ?Transaction_Type, ?Message_Type, ?Sender_ID, ?Recipient_ID" & _
-                                        ", ?Start_Date_Time, ?Sequence_Number, ?Delivery_Date_Time, ?Error_Code" & _
-                                        ", ?Communication_Status, ?Message_Size, ?Notification_Type, ?Notification_Date_Time)"
+                        .CommandText = "UPDATE TTEC_COMMUNICATION_LOG " & _
+                                        "SET Transaction_Type = ?Transaction_Type, Message_Type = ?Message_Type, Sender_ID = ?Sender_ID, Recipient_ID = ?Recipient_ID" & _
+                                        ", Start_Date_Time = ?Start_Date_Time, Sequence_Number = ?Sequence_Number, Delivery_Date_Time = ?Delivery_Date_Time, Error_Code = ?Error_Code" & _
+                                        ", Communication_Status = ?Communication_Status, Message_Size = ?Message_Size, Notification_Type = ?Notification_Type" & _
+                                        ", Notification_Date_Time = ?Notification_Date_Time " & _
+                                        "WHERE (CR_Number = ?CR_Number AND User_ID = ?User_ID)"
                         ' The key values come from the method parameters, not from
                         ' sCommunicationLog.
                         .Parameters.Add("?CR_Number", strCRNumber)
@@ -1083,13 +1082,12 @@ Public Class CommunicationLogDC
                     With SqlCommCommunicationLog
                         .Connection = SqlConn
                         .CommandTimeout = 120
-                        .CommandText = "INSERT INTO " & _
-                                        "TTEC_COMMUNICATION_LOG ( CR_Number, User_ID, Transaction_Type, Message_Type, Sender_ID, Recipient_ID" & _
-                                        ", Start_Date_Time, Sequence_Number, Delivery_Date_Time, Error_Code, Communication_Status" & _
-                                        ", Message_Size, Notification_Type, Notification_Date_Time) " & _
-                                        "VALUES ( @CR_Number, @User_ID, @Transaction_Type, @Message_Type, @Sender_ID, @Recipient_ID" & _
-                                        ", @Start_Date_Time, @Sequence_Number, @Delivery_Date_Time, @Error_Code" & _
-                                        ", @Communication_Status, @Message_Size, @Notification_Type, @Notification_Date_Time)"
+                        .CommandText = "UPDATE TTEC_COMMUNICATION_LOG " & _
+                                        "SET Transaction_Type = @Transaction_Type, Message_Type = @Message_Type, Sender_ID = @Sender_ID, Recipient_ID = @Recipient_ID" & _
+                                        ", Start_Date_Time = @Start_Date_Time, Sequence_Number = @Sequence_Number, Delivery_Date_Time = @Delivery_Date_Time, Error_Code = @Error_Code" & _
+                                        ", Communication_Status = @Communication_Status, Message_Size = @Message_Size, Notification_Type = @Notification_Type" & _
+                                        ", Notification_Date_Time = @Notification_Date_Time " & _
+                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Transaction_Type", IIf(Me.TransactionType Is Nothing, DBNull.Value, Me.TransactionType))
@@ -1169,13 +1167,12 @@ Public Class CommunicationLogDC
                     With SQLiteCommCommunicationLog
                         .Connection = SQLiteConn
                         .CommandTimeout = 120
-                        .CommandText = "INSERT INTO " & _
-                                        "TTEC_COMMUNICATION_LOG ( CR_Number, User_ID, Transaction_Type, Message_Type, Sender_ID, Recipient_ID" & _
-                                        ", Start_Date_Time, Sequence_Number, Delivery_Date_Time, Error_Code, Communication_Status" & _
-                                        ", Message_Size, Notification_Type, Notification_Date_Time) " & _
-                                        "VALUES ( @CR_Number, @User_ID, @Transaction_Type, @Message_Type, @Sender_ID, @Recipient_ID" & _
-                                        ", @Start_Date_Time, @Sequence_Number, @Delivery_Date_Time, @Error_Code" & _
-                                        ", @Communication_Status, @Message_Size, @Notification_Type, @Notification_Date_Time)"
+                        .CommandText = "UPDATE TTEC_COMMUNICATION_LOG " & _
+                                        "SET Transaction_Type = @Transaction_Type, Message_Type = @Message_Type, Sender_ID = @Sender_ID, Recipient_ID = @Recipient_ID" & _
+                                        ", Start_Date_Time = @Start_Date_Time, Sequence_Number = @Sequence_Number, Delivery_Date_Time = @Delivery_Date_Time, Error_Code = @Error_Code" & _
+                                        ", Communication_Status = @Communication_Status, Message_Size = @Message_Size, Notification_Type = @Notification_Type" & _
+                                        ", Notification_Date_Time = @Notification_Date_Time " & _
+                                        "WHERE (CR_Number = @CR_Number AND User_ID = @User_ID)"
                         .Parameters.AddWithValue("@CR_Number", strCRNumber)
                         .Parameters.AddWithValue("@User_ID", strUserID)
                         .Parameters.AddWithValue("@Transaction_Type", Me.TransactionType)

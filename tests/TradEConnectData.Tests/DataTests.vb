@@ -191,6 +191,23 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub CommunicationLogUpdateChangesTheEntryOfItsKeys()
+        Dim dc As ICommunicationLog = New CommunicationLogDC
+        Dim sLog As New structCommunicationLog
+        sLog.CRNumber = "199900001A"
+        sLog.UserID = "TESTLOG"
+        sLog.CommunicationStatus = "SENDING"
+        dc.Save(sLog, "199900001A", "TESTLOG")
+        Try
+            sLog.CommunicationStatus = "SENT"
+            dc.Update(sLog, "199900001A", "TESTLOG")
+            Assert.Equal({"SENT"}, dc.LoadRecords("199900001A", "TESTLOG").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Communication_Status"))))
+        Finally
+            dc.Delete("199900001A", "TESTLOG")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ErrorDatabaseWritesARow()
         Dim strMessage As String = "test failure " & Guid.NewGuid().ToString("N")
         ErrorDatabase.LogException(New InvalidOperationException(strMessage))
