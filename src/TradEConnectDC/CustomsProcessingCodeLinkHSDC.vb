@@ -460,9 +460,10 @@ Public Class CustomsProcessingCodeLinkHSDC
                 MessageBox.Show("Please check configuration.")
         End Select
         ' The query has no ORDER BY. When a short code and procedure code match more than one
-        ' sequence number, the row used is whichever the database lists first. With no match, the
-        ' struct comes back with its default values.
-        If mDataSet.Tables(0).Rows.Count > 0 Then
+        ' sequence number, the row used is whichever the database lists first. With no match, or no
+        ' table after a handled error or an unknown database type, the struct comes back with its
+        ' default values.
+        If mDataSet.Tables.Count > 0 AndAlso mDataSet.Tables(0).Rows.Count > 0 Then
             With mDataSet.Tables(0).Rows(0)
                 ' Convert.ToString turns DBNull into an empty string, so a null text column comes
                 ' back as empty. Trim strips trailing blanks such as padding from fixed-length
