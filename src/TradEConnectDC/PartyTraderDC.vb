@@ -563,7 +563,7 @@ Implements IPartyTrader.LoadRecordByShCd
                 MessageBox.Show("Please check configuration.")
         End Select
         ' Only row 0 is mapped. Any further rows with the same code are ignored.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 ' Convert.ToString turns DBNull into "", so text fields read from a row are
                 ' never Nothing. An empty column and a null column look the same to the
@@ -758,7 +758,7 @@ Implements IPartyTrader.LoadRecordByCRNo
         End Select
         ' Only the first row is mapped. There is no ORDER BY, so with duplicate CR numbers the
         ' chosen row is up to the database.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 objPartyTrader.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code"))
                 objPartyTrader.CompanyCRNumber = Convert.ToString(.Item("Company_CR_Number"))
@@ -946,7 +946,7 @@ Implements IPartyTrader.LoadRecordByNam1
                 MessageBox.Show("Please check configuration.")
         End Select
         ' Only the first row with this exact name is mapped.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 objPartyTrader.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code"))
                 objPartyTrader.CompanyCRNumber = Convert.ToString(.Item("Company_CR_Number"))
@@ -1130,7 +1130,7 @@ Implements IPartyTrader.LoadRecordByNam1
         End Select
         ' The same rows from LoadProxy come back uncut. Only this list and
         ' LoadRecordByCompanyName1 shorten the three company names.
-        If dsPartyByName1.Tables(0).Rows.Count > 0 Then
+        If dsPartyByName1.Tables.Count > 0 AndAlso dsPartyByName1.Tables(0).Rows.Count > 0 Then
             ' Rows are edited in place, so the DataSet returned below is the same object that
             ' was filled.
             For Each dr As DataRow In dsPartyByName1.Tables(0).Rows
@@ -1262,7 +1262,7 @@ Implements IPartyTrader.LoadRecordByCompanyName1
             Case Else
                 MessageBox.Show("Please check configuration.")
         End Select
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             ' Only the first matching row is mapped. There is no ORDER BY, so when several
             ' names share the prefix, the database decides which one comes first.
             With dsTemp.Tables(0).Rows(0)
@@ -1482,7 +1482,7 @@ Implements IPartyTrader.LoadRecordBySupplierManufacturerCode
                 MessageBox.Show("Please check configuration.")
         End Select
         ' Only the first row with this code is mapped.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 objPartyTrader.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code"))
                 objPartyTrader.CompanyCRNumber = Convert.ToString(.Item("Company_CR_Number"))
