@@ -563,7 +563,7 @@ Implements IPartyTrader.LoadRecordByShCd
                 MessageBox.Show("Please check configuration.")
         End Select
         ' Only row 0 is mapped. Any further rows with the same code are ignored.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 ' Convert.ToString turns DBNull into "", so text fields read from a row are
                 ' never Nothing. An empty column and a null column look the same to the
@@ -758,7 +758,7 @@ Implements IPartyTrader.LoadRecordByCRNo
         End Select
         ' Only the first row is mapped. There is no ORDER BY, so with duplicate CR numbers the
         ' chosen row is up to the database.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 objPartyTrader.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code"))
                 objPartyTrader.CompanyCRNumber = Convert.ToString(.Item("Company_CR_Number"))
@@ -946,7 +946,7 @@ Implements IPartyTrader.LoadRecordByNam1
                 MessageBox.Show("Please check configuration.")
         End Select
         ' Only the first row with this exact name is mapped.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 objPartyTrader.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code"))
                 objPartyTrader.CompanyCRNumber = Convert.ToString(.Item("Company_CR_Number"))
@@ -1130,7 +1130,7 @@ Implements IPartyTrader.LoadRecordByNam1
         End Select
         ' The same rows from LoadProxy come back uncut. Only this list and
         ' LoadRecordByCompanyName1 shorten the three company names.
-        If dsPartyByName1.Tables(0).Rows.Count > 0 Then
+        If dsPartyByName1.Tables.Count > 0 AndAlso dsPartyByName1.Tables(0).Rows.Count > 0 Then
             ' Rows are edited in place, so the DataSet returned below is the same object that
             ' was filled.
             For Each dr As DataRow In dsPartyByName1.Tables(0).Rows
@@ -1262,7 +1262,7 @@ Implements IPartyTrader.LoadRecordByCompanyName1
             Case Else
                 MessageBox.Show("Please check configuration.")
         End Select
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             ' Only the first matching row is mapped. There is no ORDER BY, so when several
             ' names share the prefix, the database decides which one comes first.
             With dsTemp.Tables(0).Rows(0)
@@ -1482,7 +1482,7 @@ Implements IPartyTrader.LoadRecordBySupplierManufacturerCode
                 MessageBox.Show("Please check configuration.")
         End Select
         ' Only the first row with this code is mapped.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 objPartyTrader.InhouseShortCode = Convert.ToString(.Item("Inhouse_Short_Code"))
                 objPartyTrader.CompanyCRNumber = Convert.ToString(.Item("Company_CR_Number"))
@@ -1648,7 +1648,7 @@ ByRef strInhouseShortCode As String) Implements IPartyTrader.Save
                         ' name added below. Connector/NET matches parameters by name, so
                         ' adding a column needs both a name in this text and a matching
                         ' Parameters.Add.
-                        .CommandText = "INSERT INTO TTEC_PARTY ( Inhouse_Short_Code, Company_CR_Number, Company_Name_1, Company_Name_2, Company_Name_3, Company_Address_1, Company_Address_2, Company_Address_3, Me_Indicator, BG_Indicator, InterBankGiro_Indicator, Sea_Carrier_Indicator, Air_Carrier_Indicator, Consignee_Indicator, Importer_Indicator, Exporter_Indicator, Supplier_Manufacturer_Indicator, Claimant_Indicator, End_User_Indicator, Freight_Forwarder_Indicator, Supplier_Importer_Relationship, Supplier_Manufacturer_Code, Contact_Person_Title, Contact_Person_Name_1, Contact_Person_Name_2, Contact_Person_Name_3, Contact_Person_Nationality, Contact_Person_IC_Number, Contact_Person_Telephone_Number, Contact_Person_Handphone_Number, Contact_Person_Fax_Number, Contact_Person_Mailbox, Contact_Person_Email, Remarks, Time_Stamp) VALUES ( ?Inhouse_Short_Code, ?Company_CR_Number, ?Company_Name_1, ?Company_Name_2, ?Company_Name_3, ?Company_Address_1, ?Company_Address_2, ?Company_Address_3, ?Me_Indicator, ?BG_Indicator, ?InterBankGiro_Indicator, ?Sea_Carrier_Indicator, ?Air_Carrier_Indicator, ?Consignee_Indicator, ?Importer_Indicator, ?Exporter_Indicator, ?Supplier_Manufacturer_Indicator, ?Claimant_Indicator, ?End_User_Indicator, ?Freight_Forwarder_Indicator, ?Supplier_Importer_Relationship, ?Supplier_Manufacturer_Code, ?Contact_Person_Title, ?Contact_Person_Name_1, ?Contact_Person_Name_2, ?Contact_Person_Name_3, ?Contact_Person_Nationality, ?Contact_Person_IC_Number, ?Contact_Person_Telephone_Number, ?Contact_Person_Handphone_Number, ?Contact_Person_Fax_Number, ?Contact_Person_Mailbox, ?Contact_Person_Email, ?Remarks, ?Time_Stamp)"
+                        .CommandText = "INSERT INTO TTEC_PARTY ( Inhouse_Short_Code, Company_CR_Number, Company_Name_1, Company_Name_2, Company_Name_3, Company_Address_1, Company_Address_2, Company_Address_3, City_Name, Country_Subentity_Code, Country_Subentity, Postal_Zone, Country_Code, Me_Indicator, BG_Indicator, InterBankGiro_Indicator, Sea_Carrier_Indicator, Air_Carrier_Indicator, Consignee_Indicator, Importer_Indicator, Exporter_Indicator, Supplier_Manufacturer_Indicator, Claimant_Indicator, End_User_Indicator, Freight_Forwarder_Indicator, Supplier_Importer_Relationship, Supplier_Manufacturer_Code, Contact_Person_Title, Contact_Person_Name_1, Contact_Person_Name_2, Contact_Person_Name_3, Contact_Person_Nationality, Contact_Person_IC_Number, Contact_Person_Telephone_Number, Contact_Person_Handphone_Number, Contact_Person_Fax_Number, Contact_Person_Mailbox, Contact_Person_Email, Remarks, Time_Stamp) VALUES ( ?Inhouse_Short_Code, ?Company_CR_Number, ?Company_Name_1, ?Company_Name_2, ?Company_Name_3, ?Company_Address_1, ?Company_Address_2, ?Company_Address_3, ?City_Name, ?Country_Subentity_Code, ?Country_Subentity, ?Postal_Zone, ?Country_Code, ?Me_Indicator, ?BG_Indicator, ?InterBankGiro_Indicator, ?Sea_Carrier_Indicator, ?Air_Carrier_Indicator, ?Consignee_Indicator, ?Importer_Indicator, ?Exporter_Indicator, ?Supplier_Manufacturer_Indicator, ?Claimant_Indicator, ?End_User_Indicator, ?Freight_Forwarder_Indicator, ?Supplier_Importer_Relationship, ?Supplier_Manufacturer_Code, ?Contact_Person_Title, ?Contact_Person_Name_1, ?Contact_Person_Name_2, ?Contact_Person_Name_3, ?Contact_Person_Nationality, ?Contact_Person_IC_Number, ?Contact_Person_Telephone_Number, ?Contact_Person_Handphone_Number, ?Contact_Person_Fax_Number, ?Contact_Person_Mailbox, ?Contact_Person_Email, ?Remarks, ?Time_Stamp)"
                         ' The bound key is the ByRef argument, which the line above has
                         ' already set to the structure's code.
                         .Parameters.Add("?Inhouse_Short_Code", strInhouseShortCode)
@@ -1659,6 +1659,11 @@ ByRef strInhouseShortCode As String) Implements IPartyTrader.Save
                         .Parameters.Add("?Company_Address_1", Me.CompanyAddress1)
                         .Parameters.Add("?Company_Address_2", Me.CompanyAddress2)
                         .Parameters.Add("?Company_Address_3", Me.CompanyAddress3)
+                        .Parameters.Add("?City_Name", Me.CityName)
+                        .Parameters.Add("?Country_Subentity_Code", Me.CountrySubentityCode)
+                        .Parameters.Add("?Country_Subentity", Me.CountrySubentity)
+                        .Parameters.Add("?Postal_Zone", Me.PostalZone)
+                        .Parameters.Add("?Country_Code", Me.CountryCode)
                         ' Booleans are bound as the integers 1 and 0, not as Boolean. The
                         ' loaders read them back through Convert.ToBoolean, which turns any
                         ' nonzero number into True.
@@ -2065,7 +2070,7 @@ ByRef strInhouseShortCode As String) Implements IPartyTrader.Update
                         ' The text and the Parameters.Add calls are paired by name. The order
                         ' of the Add calls does not matter, which is why ?Inhouse_Short_Code
                         ' can come last.
-                        .CommandText = "UPDATE TTEC_PARTY SET Company_CR_Number = ?Company_CR_Number, Company_Name_1 = ?Company_Name_1, Company_Name_2 = ?Company_Name_2, Company_Name_3 = ?Company_Name_3, Company_Address_1 = ?Company_Address_1, Company_Address_2 = ?Company_Address_2, Company_Address_3 = ?Company_Address_3, Me_Indicator = ?Me_Indicator, BG_Indicator = ?BG_Indicator, InterBankGiro_Indicator = ?InterBankGiro_Indicator, Sea_Carrier_Indicator = ?Sea_Carrier_Indicator, Air_Carrier_Indicator = ?Air_Carrier_Indicator, Consignee_Indicator = ?Consignee_Indicator, Importer_Indicator = ?Importer_Indicator, Exporter_Indicator = ?Exporter_Indicator, Supplier_Manufacturer_Indicator = ?Supplier_Manufacturer_Indicator, Claimant_Indicator = ?Claimant_Indicator, End_User_Indicator = ?End_User_Indicator, Freight_Forwarder_Indicator = ?Freight_Forwarder_Indicator, Supplier_Importer_Relationship = ?Supplier_Importer_Relationship, Supplier_Manufacturer_Code = ?Supplier_Manufacturer_Code, Contact_Person_Title = ?Contact_Person_Title, Contact_Person_Name_1 = ?Contact_Person_Name_1, Contact_Person_Name_2 = ?Contact_Person_Name_2, Contact_Person_Name_3 = ?Contact_Person_Name_3, Contact_Person_Nationality = ?Contact_Person_Nationality, Contact_Person_IC_Number = ?Contact_Person_IC_Number, Contact_Person_Telephone_Number = ?Contact_Person_Telephone_Number, Contact_Person_Handphone_Number = ?Contact_Person_Handphone_Number, Contact_Person_Fax_Number = ?Contact_Person_Fax_Number, Contact_Person_Mailbox = ?Contact_Person_Mailbox, Contact_Person_Email = ?Contact_Person_Email, Remarks = ?Remarks, Time_Stamp = ?Time_Stamp WHERE (Inhouse_Short_Code = ?Inhouse_Short_Code)"
+                        .CommandText = "UPDATE TTEC_PARTY SET Company_CR_Number = ?Company_CR_Number, Company_Name_1 = ?Company_Name_1, Company_Name_2 = ?Company_Name_2, Company_Name_3 = ?Company_Name_3, Company_Address_1 = ?Company_Address_1, Company_Address_2 = ?Company_Address_2, Company_Address_3 = ?Company_Address_3, City_Name = ?City_Name, Country_Subentity_Code = ?Country_Subentity_Code, Country_Subentity = ?Country_Subentity, Postal_Zone = ?Postal_Zone, Country_Code = ?Country_Code, Me_Indicator = ?Me_Indicator, BG_Indicator = ?BG_Indicator, InterBankGiro_Indicator = ?InterBankGiro_Indicator, Sea_Carrier_Indicator = ?Sea_Carrier_Indicator, Air_Carrier_Indicator = ?Air_Carrier_Indicator, Consignee_Indicator = ?Consignee_Indicator, Importer_Indicator = ?Importer_Indicator, Exporter_Indicator = ?Exporter_Indicator, Supplier_Manufacturer_Indicator = ?Supplier_Manufacturer_Indicator, Claimant_Indicator = ?Claimant_Indicator, End_User_Indicator = ?End_User_Indicator, Freight_Forwarder_Indicator = ?Freight_Forwarder_Indicator, Supplier_Importer_Relationship = ?Supplier_Importer_Relationship, Supplier_Manufacturer_Code = ?Supplier_Manufacturer_Code, Contact_Person_Title = ?Contact_Person_Title, Contact_Person_Name_1 = ?Contact_Person_Name_1, Contact_Person_Name_2 = ?Contact_Person_Name_2, Contact_Person_Name_3 = ?Contact_Person_Name_3, Contact_Person_Nationality = ?Contact_Person_Nationality, Contact_Person_IC_Number = ?Contact_Person_IC_Number, Contact_Person_Telephone_Number = ?Contact_Person_Telephone_Number, Contact_Person_Handphone_Number = ?Contact_Person_Handphone_Number, Contact_Person_Fax_Number = ?Contact_Person_Fax_Number, Contact_Person_Mailbox = ?Contact_Person_Mailbox, Contact_Person_Email = ?Contact_Person_Email, Remarks = ?Remarks, Time_Stamp = ?Time_Stamp WHERE (Inhouse_Short_Code = ?Inhouse_Short_Code)"
                         .Parameters.Add("?Company_CR_Number", Me.CompanyCRNumber)
                         .Parameters.Add("?Company_Name_1", Me.CompanyName1)
                         .Parameters.Add("?Company_Name_2", Me.CompanyName2)
@@ -2073,6 +2078,11 @@ ByRef strInhouseShortCode As String) Implements IPartyTrader.Update
                         .Parameters.Add("?Company_Address_1", Me.CompanyAddress1)
                         .Parameters.Add("?Company_Address_2", Me.CompanyAddress2)
                         .Parameters.Add("?Company_Address_3", Me.CompanyAddress3)
+                        .Parameters.Add("?City_Name", Me.CityName)
+                        .Parameters.Add("?Country_Subentity_Code", Me.CountrySubentityCode)
+                        .Parameters.Add("?Country_Subentity", Me.CountrySubentity)
+                        .Parameters.Add("?Postal_Zone", Me.PostalZone)
+                        .Parameters.Add("?Country_Code", Me.CountryCode)
                         ' Flags are sent as 1/0, matching the insert.
                         If Me.MeIndicator = True Then
                             .Parameters.Add("?Me_Indicator", 1)

@@ -191,6 +191,38 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub CommunicationLogUpdateChangesTheEntryOfItsKeys()
+        Dim dc As ICommunicationLog = New CommunicationLogDC
+        Dim sLog As New structCommunicationLog
+        sLog.CRNumber = "199900001A"
+        sLog.UserID = "TESTLOG"
+        sLog.CommunicationStatus = "SENDING"
+        dc.Save(sLog, "199900001A", "TESTLOG")
+        Try
+            sLog.CommunicationStatus = "SENT"
+            dc.Update(sLog, "199900001A", "TESTLOG")
+            Assert.Equal({"SENT"}, dc.LoadRecords("199900001A", "TESTLOG").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Communication_Status"))))
+        Finally
+            dc.Delete("199900001A", "TESTLOG")
+        End Try
+    End Sub
+
+    ''' <summary>MySQL is a database type of the data classes, but the processing code links have no branch for it.</summary>
+    <Fact>
+    Public Sub ProcessingCodeLinkLoadUnderMySQLGivesTheEmptyRecord()
+        Dim strConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+        Dim strShipped As String = IO.File.ReadAllText(strConfig)
+        IO.File.WriteAllText(strConfig, strShipped.Replace("value=""SQLite""", "value=""MySQL"""))
+        Try
+            Dim sLink As structCustomsProcessingCodeLinkHS
+            Assert.Single(MessagesShown(Sub() sLink = New CustomsProcessingCodeLinkHSDC().LoadRecord("TESTHS", "4000000")))
+            Assert.Null(sLink.InhouseShortCode)
+        Finally
+            IO.File.WriteAllText(strConfig, strShipped)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ErrorDatabaseWritesARow()
         Dim strMessage As String = "test failure " & Guid.NewGuid().ToString("N")
         ErrorDatabase.LogException(New InvalidOperationException(strMessage))
