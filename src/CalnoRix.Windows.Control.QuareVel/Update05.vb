@@ -513,7 +513,7 @@ Public Class Update05
             ' the item and committed.
             If Len(Trim(txt.Text)) > 0 Then
                 If mobjCurrentItem IsNot Nothing Then
-                    mobjCurrentItem.GoodsServicesTaxRefundAmount = txt.Text
+                    mobjCurrentItem.GoodsServicesTaxRefundAmount = Val(txt.Text)
                     mbsItems.EndEdit()
                 End If
             End If
@@ -555,7 +555,7 @@ Public Class Update05
         Try
             If Len(Trim(txt.Text)) > 0 Then
                 If mobjCurrentItem IsNot Nothing Then
-                    mobjCurrentItem.ExciseDutyRefundAmount = txt.Text
+                    mobjCurrentItem.ExciseDutyRefundAmount = Val(txt.Text)
                     mbsItems.EndEdit()
                 End If
             End If
@@ -593,7 +593,7 @@ Public Class Update05
         Try
             If Len(Trim(txt.Text)) > 0 Then
                 If mobjCurrentItem IsNot Nothing Then
-                    mobjCurrentItem.CustomsDutyRefundAmount = txt.Text
+                    mobjCurrentItem.CustomsDutyRefundAmount = Val(txt.Text)
                     mbsItems.EndEdit()
                 End If
             End If
@@ -632,7 +632,7 @@ Public Class Update05
         Try
             If Len(Trim(txt.Text)) > 0 Then
                 If mobjCurrentItem IsNot Nothing Then
-                    mobjCurrentItem.OtherTaxRefundAmount = txt.Text
+                    mobjCurrentItem.OtherTaxRefundAmount = Val(txt.Text)
                     mbsItems.EndEdit()
                 End If
             End If

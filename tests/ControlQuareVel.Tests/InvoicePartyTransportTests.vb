@@ -9,7 +9,7 @@ Public Class InvoicePartyTransportTests
     End Function
 
     ''' <summary>Runs objAction, closing each dialog it opens; returns the dialogs' types.</summary>
-    Private Shared Function DialogsShown(ByVal objAction As Action) As List(Of Type)
+    Friend Shared Function DialogsShown(ByVal objAction As Action) As List(Of Type)
         Dim lstShown As New List(Of Type)
         Using tmrClose As New Timer With {.Interval = 100}
             AddHandler tmrClose.Tick, Sub()

@@ -28,4 +28,27 @@ Public Class PartyRemarksUpdateTests
         End Using
     End Sub
 
+    ''' <summary>The refund screen's item section: a "." on the way to ".5" is no error.</summary>
+    <Fact>
+    Public Sub RefundScreenAmountsBegunWithADecimalPointShowNoError()
+        Dim objItems As New Items
+        objItems.Add(New Item With {.SequenceNumber = 1})
+        Using frmHost As New Form, pnlRefundItem As New Update05
+            frmHost.Controls.Add(pnlRefundItem)
+            frmHost.Show()
+            pnlRefundItem.Bind_Controls(New BindingSource With {.DataSource = objItems})
+
+            Dim lstShown As List(Of Type) = InvoicePartyTransportTests.DialogsShown(
+                Sub()
+                    For Each strBox As String In {"txtGSTRefundAmount", "txtExciseDutyRefundAmount", "txtCustomsDutyRefundAmount", "txtOtherTaxRefundAmount"}
+                        Box(pnlRefundItem, strBox).Text = "."
+                        Box(pnlRefundItem, strBox).Text = ".5"
+                    Next
+                End Sub)
+
+            Assert.Empty(lstShown)
+            Assert.Equal({0.5, 0.5, 0.5, 0.5}, {objItems(0).GoodsServicesTaxRefundAmount, objItems(0).ExciseDutyRefundAmount, objItems(0).CustomsDutyRefundAmount, objItems(0).OtherTaxRefundAmount})
+        End Using
+    End Sub
+
 End Class
