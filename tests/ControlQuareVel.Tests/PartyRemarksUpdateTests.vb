@@ -4,10 +4,6 @@ Imports QuareVel.UC
 ''' <summary>The refund sections, bound to real permit objects as the forms join them.</summary>
 Public Class PartyRemarksUpdateTests
 
-    Private Shared Function Box(ByVal ctlSection As Control, ByVal strName As String) As Control
-        Return ctlSection.Controls.Find(strName, True)(0)
-    End Function
-
     <Fact>
     Public Sub RefundAmountsBegunWithADecimalPointAreTakenAsTyped()
         Dim objItems As New Items
@@ -18,8 +14,8 @@ Public Class PartyRemarksUpdateTests
             pnlRefundItem.Bind_Controls(New BindingSource With {.DataSource = objItems})
 
             For Each strBox As String In {"txtGSTAmount", "txtExciseDutyAmount", "txtCustomsDutyAmount"}
-                Box(pnlRefundItem, strBox).Text = "."
-                Box(pnlRefundItem, strBox).Text = ".5"
+                SectionTests.Box(pnlRefundItem, strBox).Text = "."
+                SectionTests.Box(pnlRefundItem, strBox).Text = ".5"
             Next
 
             Assert.Equal(0.5, objItems(0).GoodsServicesTaxRefundAmount)
@@ -38,11 +34,11 @@ Public Class PartyRemarksUpdateTests
             frmHost.Show()
             pnlRefundItem.Bind_Controls(New BindingSource With {.DataSource = objItems})
 
-            Dim lstShown As List(Of Type) = InvoicePartyTransportTests.DialogsShown(
+            Dim lstShown As List(Of String) = MessagesShown(
                 Sub()
                     For Each strBox As String In {"txtGSTRefundAmount", "txtExciseDutyRefundAmount", "txtCustomsDutyRefundAmount", "txtOtherTaxRefundAmount"}
-                        Box(pnlRefundItem, strBox).Text = "."
-                        Box(pnlRefundItem, strBox).Text = ".5"
+                        SectionTests.Box(pnlRefundItem, strBox).Text = "."
+                        SectionTests.Box(pnlRefundItem, strBox).Text = ".5"
                     Next
                 End Sub)
 

@@ -5,7 +5,7 @@ Imports QuareVel.Business.Rules
 ''' <summary>The declaration sections bound to real permit objects, as the forms join them.</summary>
 Public Class SectionTests
 
-    Private Shared Function Box(ByVal ctlSection As Control, ByVal strName As String) As Control
+    Friend Shared Function Box(ByVal ctlSection As Control, ByVal strName As String) As Control
         Return ctlSection.Controls.Find(strName, True)(0)
     End Function
 
