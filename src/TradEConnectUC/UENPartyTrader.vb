@@ -653,11 +653,50 @@ Public Class UENPartyTrader
   End Sub
 
   ''' <summary>
-  ''' Only InhouseShortCode is taken from the loaded structure. Every other field keeps its current
-  ''' value.
+  ''' Every field, the time stamp too, is taken from the loaded structure and assigned directly. No
+  ''' validation runs.
   ''' </summary>
   Private Sub LoadObject()
     mstrInhouseShortCode = msPartyTrader.InhouseShortCode
+    mstrCompanyCRNumber = msPartyTrader.CompanyCRNumber
+    mstrCompanyName1 = msPartyTrader.CompanyName1
+    mstrCompanyName2 = msPartyTrader.CompanyName2
+    mstrCompanyName3 = msPartyTrader.CompanyName3
+    mstrCompanyAddress1 = msPartyTrader.CompanyAddress1
+    mstrCompanyAddress2 = msPartyTrader.CompanyAddress2
+    mstrCompanyAddress3 = msPartyTrader.CompanyAddress3
+    mstrCityName = msPartyTrader.CityName
+    mstrCountrySubentityCode = msPartyTrader.CountrySubentityCode
+    mstrCountrySubentity = msPartyTrader.CountrySubentity
+    mstrPostalZone = msPartyTrader.PostalZone
+    mstrCountryCode = msPartyTrader.CountryCode
+    mbolMeIndicator = msPartyTrader.MeIndicator
+    mstrBGIndicator = msPartyTrader.BGIndicator
+    mbolInterBankGiroIndicator = msPartyTrader.InterBankGiroIndicator
+    mbolSeaCarrierIndicator = msPartyTrader.SeaCarrierIndicator
+    mbolAirCarrierIndicator = msPartyTrader.AirCarrierIndicator
+    mbolConsigneeIndicator = msPartyTrader.ConsigneeIndicator
+    mbolImporterIndicator = msPartyTrader.ImporterIndicator
+    mbolExporterIndicator = msPartyTrader.ExporterIndicator
+    mbolSupplierManufacturerIndicator = msPartyTrader.SupplierManufacturerIndicator
+    mbolClaimantIndicator = msPartyTrader.ClaimantIndicator
+    mbolEndUserIndicator = msPartyTrader.EndUserIndicator
+    mbolFreightForwarderIndicator = msPartyTrader.FreightForwarderIndicator
+    mstrSupplierImporterRelationship = msPartyTrader.SupplierImporterRelationship
+    mstrSupplierManufacturerCode = msPartyTrader.SupplierManufacturerCode
+    mstrContactPersonTitle = msPartyTrader.ContactPersonTitle
+    mstrContactPersonName1 = msPartyTrader.ContactPersonName1
+    mstrContactPersonName2 = msPartyTrader.ContactPersonName2
+    mstrContactPersonName3 = msPartyTrader.ContactPersonName3
+    mstrContactPersonNationality = msPartyTrader.ContactPersonNationality
+    mstrContactPersonICNumber = msPartyTrader.ContactPersonICNumber
+    mstrContactPersonTelephoneNumber = msPartyTrader.ContactPersonTelephoneNumber
+    mstrContactPersonHandphoneNumber = msPartyTrader.ContactPersonHandphoneNumber
+    mstrContactPersonFaxNumber = msPartyTrader.ContactPersonFaxNumber
+    mstrContactPersonMailbox = msPartyTrader.ContactPersonMailbox
+    mstrContactPersonEmail = msPartyTrader.ContactPersonEmail
+    mstrRemarks = msPartyTrader.Remarks
+    mdteTimeStamp = msPartyTrader.TimeStamp
   End Sub
 
   ''' <summary>
@@ -745,8 +784,8 @@ Public Class UENPartyTrader
           sPartyTrader.ContactPersonMailbox = mstrContactPersonMailbox
           sPartyTrader.ContactPersonEmail = mstrContactPersonEmail
           sPartyTrader.Remarks = mstrRemarks
-          ' No member of this class assigns mdteTimeStamp after its declaration. Here it is still
-          ' Date's default (1 January of year 1) and is passed through unchanged.
+          ' mdteTimeStamp is the loaded record's time stamp, or Date's default (1 January of year
+          ' 1) when nothing was loaded, and is passed through unchanged.
           sPartyTrader.TimeStamp = mdteTimeStamp
 
           objPartyTraderDC = New TradEConnectDC.UENPartyTraderDC

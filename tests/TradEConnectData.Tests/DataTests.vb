@@ -78,6 +78,23 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub UENPartyTraderIsLoadedAndRolledBack()
+        InsertRow("ttec_party_uen", "Inhouse_Short_Code", "TESTUEN", "Company_Name_1", "UEN Party Pte Ltd", "Importer_Indicator", 1)
+        Try
+            Dim objParty As New UENPartyTrader("TESTUEN")
+            objParty.LoadRecord()
+            Assert.Equal("UEN Party Pte Ltd", objParty.CompanyName1)
+            Assert.True(objParty.ImporterIndicator)
+            Assert.Equal(New Date(2024, 3, 4, 5, 6, 7), objParty.TimeStamp)
+            objParty.CompanyName1 = "Renamed"
+            objParty.Rollback()
+            Assert.Equal("UEN Party Pte Ltd", objParty.CompanyName1)
+        Finally
+            Sql("DELETE FROM ttec_party_uen WHERE Inhouse_Short_Code = 'TESTUEN'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CurrencyExchangeRateIsSavedLoadedUpdatedAndDeleted()
         Dim dteIssue As New Date(2021, 3, 1)
         Dim objRate As New CurrencyExchangeRate()
