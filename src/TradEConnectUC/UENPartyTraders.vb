@@ -43,7 +43,7 @@ Public Class UENPartyTraders
             ' no such allowance. DBNull there throws InvalidCastException and stops the load, and
             ' the rows added so far stay in the list.
             For Each dtrowCurrent In objDataSet.Tables(0).Rows
-                currentObject = New UENPartyTrader(Convert.ToString(dtrowCurrent.Item("Port_Code")))
+                currentObject = New UENPartyTrader(Convert.ToString(dtrowCurrent.Item("Inhouse_Short_Code")))
                 With currentObject
                     .InhouseShortCode = Convert.ToString(dtrowCurrent.Item("Inhouse_Short_Code"))
                     .CompanyCRNumber = Convert.ToString(dtrowCurrent.Item("Company_CR_Number"))

@@ -78,7 +78,7 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub UENPartyTraderIsLoadedAndRolledBack()
+    Public Sub UENPartyTraderIsLoadedListedAndRolledBack()
         InsertRow("ttec_party_uen", "Inhouse_Short_Code", "TESTUEN", "Company_Name_1", "UEN Party Pte Ltd", "Importer_Indicator", 1)
         Try
             Dim objParty As New UENPartyTrader("TESTUEN")
@@ -89,6 +89,7 @@ Public Class DataTests
             objParty.CompanyName1 = "Renamed"
             objParty.Rollback()
             Assert.Equal("UEN Party Pte Ltd", objParty.CompanyName1)
+            Assert.Equal("UEN Party Pte Ltd", New UENPartyTraders().GetItem("testuen").CompanyName1)
         Finally
             Sql("DELETE FROM ttec_party_uen WHERE Inhouse_Short_Code = 'TESTUEN'")
         End Try
