@@ -3,9 +3,9 @@ Imports TradEConnectDC
 Imports CalnoRix.Utilities
 
 ''' <summary>
-''' Shared cache of product-to-tariff links. The key is the trimmed InhouseShortCode joined
-''' directly to the trimmed CASCProductCode, so "AB" and "123" give the key "AB123". Keys are
-''' case-sensitive.
+''' Shared cache of product-to-tariff links. The key is the trimmed InhouseShortCode, a tab
+''' and the trimmed CASCProductCode, so "AB" and "123" give the key "AB" &amp; vbTab &amp; "123".
+''' Keys are case-sensitive.
 ''' </summary>
 Public Class CASCProductLinkHSMgr
     Inherits System.Collections.DictionaryBase
@@ -33,9 +33,9 @@ Public Class CASCProductLinkHSMgr
     End Sub
 
     Public Sub Add(ByVal obj As CASCProductLinkHS)
-        ' The codes are joined with no separator, so "A" + "B123" and "AB" + "123" make the
-        ' same key. Adding a key that is already present throws and stops the load.
-        Dictionary.Add(obj.InhouseShortCode + obj.CASCProductCode, obj)
+        ' The tab keeps "A" + "B123" and "AB" + "123" apart. Adding a key that is already
+        ' present throws and stops the load.
+        Dictionary.Add(obj.InhouseShortCode + vbTab + obj.CASCProductCode, obj)
     End Sub
 
     Public Function Item(ByVal Key As Object) As CASCProductLinkHS

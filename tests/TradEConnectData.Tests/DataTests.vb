@@ -148,6 +148,19 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub CASCProductLinksWhoseCodesJoinAlikeAreBothCached()
+        InsertRow("ttec_casc_product_code_link_hs", "Inhouse_Short_Code", "TA", "CASC_Product_Code", "B123")
+        InsertRow("ttec_casc_product_code_link_hs", "Inhouse_Short_Code", "TAB", "CASC_Product_Code", "123")
+        Try
+            Dim objMgr As CASCProductLinkHSMgr = CASCProductLinkHSMgr.GetInstanceRefresh()
+            Assert.Equal("B123", objMgr.Item("TA" & vbTab & "B123").CASCProductCode)
+            Assert.Equal("123", objMgr.Item("TAB" & vbTab & "123").CASCProductCode)
+        Finally
+            Sql("DELETE FROM ttec_casc_product_code_link_hs WHERE Inhouse_Short_Code IN ('TA', 'TAB')")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TooLongCodeBreaksTheRuleAndAValidOneClearsIt()
         Dim objStates As New List(Of Boolean)
         Dim objAccount As New Account()
