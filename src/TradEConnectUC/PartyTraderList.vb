@@ -28,7 +28,7 @@ Public Class PartyTraderList
 
         Dim oPartyTraderClass As PartyTrader
         For Each dr In ds.Tables(0).Rows
-            oPartyTraderClass = New PartyTrader(Convert.ToString(dr("Port_Code")))
+            oPartyTraderClass = New PartyTrader(Convert.ToString(dr("Inhouse_Short_Code")))
             With oPartyTraderClass
                 .InhouseShortCode = Convert.ToString(dr("Inhouse_Short_Code"))
                 .CompanyCRNumber = Convert.ToString(dr("Company_CR_Number"))

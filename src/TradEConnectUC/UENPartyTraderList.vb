@@ -33,7 +33,7 @@ Public Class UENPartyTraderList
         ' load.
         For Each objData In ds.Tables(0).Rows
             ' German 4 
-            obj = New UENPartyTrader(Convert.ToString(objData.Item("Port_Code")))
+            obj = New UENPartyTrader(Convert.ToString(objData.Item("Inhouse_Short_Code")))
             With obj
                 .InhouseShortCode = Convert.ToString(objData.Item("Inhouse_Short_Code"))
                 .CompanyCRNumber = Convert.ToString(objData.Item("Company_CR_Number"))

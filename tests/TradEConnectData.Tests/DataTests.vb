@@ -72,6 +72,7 @@ Public Class DataTests
         objParty.CompanyName1 = "Renamed Party"
         objParty.Update()
         Assert.Equal("Renamed Party", dc.LoadRecordByShCd("TESTPTY").CompanyName1)
+        Assert.Contains(New PartyTraderList(), Function(p) p.InhouseShortCode = "TESTPTY")
 
         objParty.Delete()
         Assert.Null(dc.LoadRecordByShCd("TESTPTY").InhouseShortCode)
@@ -90,6 +91,7 @@ Public Class DataTests
             objParty.Rollback()
             Assert.Equal("UEN Party Pte Ltd", objParty.CompanyName1)
             Assert.Equal("UEN Party Pte Ltd", New UENPartyTraders().GetItem("testuen").CompanyName1)
+            Assert.Contains(New UENPartyTraderList(), Function(p) p.InhouseShortCode = "TESTUEN")
         Finally
             Sql("DELETE FROM ttec_party_uen WHERE Inhouse_Short_Code = 'TESTUEN'")
         End Try
