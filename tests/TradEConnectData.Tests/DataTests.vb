@@ -72,9 +72,29 @@ Public Class DataTests
         objParty.CompanyName1 = "Renamed Party"
         objParty.Update()
         Assert.Equal("Renamed Party", dc.LoadRecordByShCd("TESTPTY").CompanyName1)
+        Assert.Contains(New PartyTraderList(), Function(p) p.InhouseShortCode = "TESTPTY")
 
         objParty.Delete()
         Assert.Null(dc.LoadRecordByShCd("TESTPTY").InhouseShortCode)
+    End Sub
+
+    <Fact>
+    Public Sub UENPartyTraderIsLoadedListedAndRolledBack()
+        InsertRow("ttec_party_uen", "Inhouse_Short_Code", "TESTUEN", "Company_Name_1", "UEN Party Pte Ltd", "Importer_Indicator", 1)
+        Try
+            Dim objParty As New UENPartyTrader("TESTUEN")
+            objParty.LoadRecord()
+            Assert.Equal("UEN Party Pte Ltd", objParty.CompanyName1)
+            Assert.True(objParty.ImporterIndicator)
+            Assert.Equal(New Date(2024, 3, 4, 5, 6, 7), objParty.TimeStamp)
+            objParty.CompanyName1 = "Renamed"
+            objParty.Rollback()
+            Assert.Equal("UEN Party Pte Ltd", objParty.CompanyName1)
+            Assert.Equal("UEN Party Pte Ltd", New UENPartyTraders().GetItem("testuen").CompanyName1)
+            Assert.Contains(New UENPartyTraderList(), Function(p) p.InhouseShortCode = "TESTUEN")
+        Finally
+            Sql("DELETE FROM ttec_party_uen WHERE Inhouse_Short_Code = 'TESTUEN'")
+        End Try
     End Sub
 
     <Fact>
@@ -127,6 +147,19 @@ Public Class DataTests
 
         objLoaded.Delete()
         Assert.Null(New SingaporePlaceDC().LoadRecordByShCd("TESTPLC").InhouseShortCode)
+    End Sub
+
+    <Fact>
+    Public Sub CASCProductLinksWhoseCodesJoinAlikeAreBothCached()
+        InsertRow("ttec_casc_product_code_link_hs", "Inhouse_Short_Code", "TA", "CASC_Product_Code", "B123")
+        InsertRow("ttec_casc_product_code_link_hs", "Inhouse_Short_Code", "TAB", "CASC_Product_Code", "123")
+        Try
+            Dim objMgr As CASCProductLinkHSMgr = CASCProductLinkHSMgr.GetInstanceRefresh()
+            Assert.Equal("B123", objMgr.Item("TA" & vbTab & "B123").CASCProductCode)
+            Assert.Equal("123", objMgr.Item("TAB" & vbTab & "123").CASCProductCode)
+        Finally
+            Sql("DELETE FROM ttec_casc_product_code_link_hs WHERE Inhouse_Short_Code IN ('TA', 'TAB')")
+        End Try
     End Sub
 
     <Fact>
