@@ -895,8 +895,8 @@ Partial Public Class DeclarationField
                         mstrState = "Mandatory"
                     End If
                 Case "INP"
-                    ' Only APS is handled for INP. Other declaration types set nothing, so the
-                    ' previous state is raised.
+                    ' Other declaration types than APS take the FP and TFC checks alone, as in
+                    ' the GST amount rule.
                     Select Case strDeclarationType
                         Case "APS"
 
@@ -910,6 +910,14 @@ Partial Public Class DeclarationField
                                 mstrState = "Mandatory"
                             End If
 
+                        Case Else
+                            If strReceiptLocationCode.IndexOf("FP") = 0 Or _
+                                strReleaseLocationCode.IndexOf("FP") = 0 Or _
+                                strReceiptCategory = "TFC" Or strReleaseCategory = "TFC" Then
+                                mstrState = "Optional"
+                            Else
+                                mstrState = "Mandatory"
+                            End If
                     End Select
                 Case "OUT", "TNP"
                     mstrState = "Disable"

@@ -76,9 +76,11 @@ Public Class DeclarationRulesTests
         objField.ChangeStateCertificateRule01("COODEC", False)
         objField.ChangeStateOutTransportRule("INPDEC", "SFZ", "", "", "", "")
         objField.ChangeStateInTransportRule("OUTUPD", "DRT", "", "", "", "")
+        objField.ChangeStateOutTransportRule("INPDEC", "SFZ", "", "", "", "")
+        objField.ChangeStateGSTRateRule01("INPDEC", "GTR", "N")
 
         Assert.Equal({"EndUserParty=Optional", "PercentOfPreferenceContent=Disable", "Certificate=Enable",
-                      "OutTransport=Disable", "InTransport="}, lstStates)
+                      "OutTransport=Disable", "InTransport=", "OutTransport=Disable", "GSTRate=Mandatory"}, lstStates)
     End Sub
 
     <Fact>
