@@ -1971,6 +1971,8 @@ Public Class AmendmentReasonsDC
             .SequenceNumber = sAmendmentReasons.SequenceNumber
             .Qualifier = sAmendmentReasons.Qualifier
             .Reason = sAmendmentReasons.Reason
+            .NewSegment = sAmendmentReasons.NewSegment
+            .ApprovalCode = sAmendmentReasons.ApprovalCode
             .CompleteIndicator = sAmendmentReasons.CompleteIndicator
             .TaskID = sAmendmentReasons.TaskID
             .TimeStamp = sAmendmentReasons.TimeStamp

@@ -97,4 +97,17 @@ Public Class AmendmentReasonsTests
         Assert.Equal({"WRONG PORT,WRONG WEIGHT", "VESSEL DELAYED,PORT CLOSED", "FIRST REMARK,SECOND REMARK"}, astrShown)
     End Sub
 
+    ''' <summary>A reason updated on its own connection (AmendmentReasons.Update) writes its new segment flag and approval code too.</summary>
+    <Fact>
+    Public Sub ReasonUpdatedWritesItsNewSegmentAndApprovalCode()
+        Dim strJob As String = DeclarationTests.NewJobNumber()
+        Field("INSERT INTO TTEC_TED_AMENDMENT_REASONS (Job_Number, CR_Number, User_ID, Sequence_Number, Qualifier, Reason, New_Segment, Approval_Code, Complete_Indicator) VALUES (@p0, @p1, @p2, 1, 'AME', 'WRONG PORT', 0, '', 0)", strJob, CRNumber, UserID)
+        Dim sReason As New QuareVel.Shared.Structures.structAmendmentReasons With {.JobNumber = strJob, .CRNumber = CRNumber, .UserID = UserID, .SequenceNumber = 1,
+                                                                                   .Qualifier = "AME", .Reason = "WRONG WEIGHT", .NewSegment = True, .ApprovalCode = "APP1", .TaskID = ""}
+
+        Call New QuareVel.DC.AmendmentReasonsDC().Update(sReason, strJob, CRNumber, UserID, 1)
+
+        Assert.Equal("WRONG WEIGHT|1|APP1", Field("SELECT Reason || '|' || New_Segment || '|' || Approval_Code FROM TTEC_TED_AMENDMENT_REASONS WHERE Job_Number = @p0", strJob))
+    End Sub
+
 End Class
