@@ -1048,7 +1048,7 @@ Public Class HeaderRemarksDC
         End Select
 
         ' Only the first row is copied. Any further rows with the same key values are ignored.
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 ' Convert.ToString turns DBNull into an empty string, so a NULL text column
                 ' loads as "" and not as Nothing.
@@ -1127,7 +1127,7 @@ Public Class HeaderRemarksDC
 
         ' Same mapping as the standalone Load: the first row only, DBNull flag as False,
         ' DBNull stamp as CalnoRixConstant.MinDate.
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 structItem.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structItem.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1205,7 +1205,7 @@ Public Class HeaderRemarksDC
 
         End Try
 
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 structItem.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structItem.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1275,7 +1275,7 @@ Public Class HeaderRemarksDC
 
         End Try
 
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 structItem.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structItem.CRNumber = Convert.ToString(.Item("CR_Number"))

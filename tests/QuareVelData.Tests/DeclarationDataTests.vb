@@ -156,4 +156,19 @@ Public Class DeclarationDataTests
         Assert.Equal("Research", Assert.Single(objLoadedProduct.ItemCASCProductAdditionals).EndUseDescription1)
     End Sub
 
+    ''' <summary>With a database type the data classes don't know, a remark's Load shows the configuration message and gives the empty record.</summary>
+    <Fact>
+    Public Sub LoadUnderAnUnknownDatabaseTypeGivesTheEmptyRecord()
+        Dim strConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+        Dim strShipped As String = IO.File.ReadAllText(strConfig)
+        IO.File.WriteAllText(strConfig, strShipped.Replace("value=""SQLite""", "value=""Oracle"""))
+        Try
+            Dim sRemarks As QuareVel.Shared.Structures.structHeaderRemarks
+            Assert.Single(MessagesShown(Sub() sRemarks = New QuareVel.DC.HeaderRemarksDC().Load("J1", CRNumber, UserID, 1)))
+            Assert.Null(sRemarks.JobNumber)
+        Finally
+            IO.File.WriteAllText(strConfig, strShipped)
+        End Try
+    End Sub
+
 End Class
