@@ -809,7 +809,7 @@ Public Class AmendmentReasonsDC
         ' normally at most one row, but the query has no ORDER BY, so the row chosen among
         ' several is not defined. When no row comes back, the structure is returned as
         ' constructed, with no field read from the database.
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             With dsData.Tables(0).Rows(0)
                 ' Convert.ToString turns a DBNull column into an empty string, so null text
                 ' columns come back as "" rather than Nothing.
@@ -877,7 +877,7 @@ Public Class AmendmentReasonsDC
         Catch ex As Exception
             Throw ex
         End Try
-        If dsData.Tables(0).Rows.Count > 0 Then
+        If dsData.Tables.Count > 0 AndAlso dsData.Tables(0).Rows.Count > 0 Then
             With dsData.Tables(0).Rows(0)
                 sEntity.JobNumber = Convert.ToString(.Item("Job_Number"))
                 sEntity.CRNumber = Convert.ToString(.Item("CR_Number"))

@@ -723,7 +723,7 @@ Public Class FeeMessageDetailDC
 
         ' Only the first row is mapped. If more than one row shares the key, the others are
         ' ignored.
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 ' Convert.ToString turns a NULL column into an empty string, so text fields read
                 ' back as empty rather than Nothing.
@@ -780,7 +780,7 @@ Public Class FeeMessageDetailDC
         Catch ex As Exception
             Throw ex
         End Try
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 structFeeMessage.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structFeeMessage.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -836,7 +836,7 @@ Public Class FeeMessageDetailDC
         Catch ex As Exception
             Throw ex
         End Try
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 structFeeMessage.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structFeeMessage.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -888,7 +888,7 @@ Public Class FeeMessageDetailDC
         Catch ex As Exception
             Throw ex
         End Try
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             With ds.Tables(0).Rows(0)
                 structFeeMessage.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structFeeMessage.CRNumber = Convert.ToString(.Item("CR_Number"))

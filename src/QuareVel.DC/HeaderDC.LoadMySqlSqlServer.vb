@@ -50,7 +50,7 @@ Partial Public Class HeaderDC
         ' When no row matches, the structure is returned as it was created, with every field at
         ' its default. Callers cannot tell a missing header from an empty one by the return value
         ' alone.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             ' Only the first row is read. The query has no ORDER BY, so if several rows match,
             ' which one is used is not fixed.
             With dsTemp.Tables(0).Rows(0)
@@ -176,7 +176,7 @@ Partial Public Class HeaderDC
 
         ' Uses the same column-to-field mapping and NULL defaults as the three-key MySQL overload.
         ' A change to one mapping should be made in all three.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 structTemp.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structTemp.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -307,7 +307,7 @@ Partial Public Class HeaderDC
         End Try
         ' When a row exists, the fields are filled exactly as in the MySQL overloads. Only the
         ' order of the indicator checks differs, which has no effect on the result.
-        If dsTemp.Tables(0).Rows.Count > 0 Then
+        If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
             With dsTemp.Tables(0).Rows(0)
                 structTemp.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structTemp.CRNumber = Convert.ToString(.Item("CR_Number"))

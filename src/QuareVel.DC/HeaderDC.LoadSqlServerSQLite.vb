@@ -78,7 +78,7 @@ Partial Public Class HeaderDC
         ' Only the first matching row is copied. If several rows share the same key, there is no
         ' ORDER BY, so which one wins is up to the database. With no matching row, the caller gets
         ' the structHeader created at the start.
-        If dt.Tables(0).Rows.Count > 0 Then
+        If dt.Tables.Count > 0 AndAlso dt.Tables(0).Rows.Count > 0 Then
             ' SELECT * feeds these lookups by column name, so every column named below must exist
             ' in TTEC_TED_HEADER; a missing or renamed column makes Item throw ArgumentException.
             With dt.Tables(0).Rows(0)
@@ -208,7 +208,7 @@ Partial Public Class HeaderDC
 
         ' As in the SQL Server overload, only the first matching row is used, and no match leaves
         ' the fresh structHeader.
-        If dt.Tables(0).Rows.Count > 0 Then
+        If dt.Tables.Count > 0 AndAlso dt.Tables(0).Rows.Count > 0 Then
             With dt.Tables(0).Rows(0)
                 Load.JobNumber = Convert.ToString(.Item("Job_Number"))
                 Load.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -337,7 +337,7 @@ Partial Public Class HeaderDC
 
         ' Only the first matching row is copied. With no match, the caller gets the structHeader
         ' created above.
-        If dt.Tables(0).Rows.Count > 0 Then
+        If dt.Tables.Count > 0 AndAlso dt.Tables(0).Rows.Count > 0 Then
             With dt.Tables(0).Rows(0)
                 Load.JobNumber = Convert.ToString(.Item("Job_Number"))
                 Load.CRNumber = Convert.ToString(.Item("CR_Number"))
