@@ -323,11 +323,12 @@ Partial Public Class HeaderDC
             End With
             cmd = Nothing
 
-        Catch oSQLEx As Data.SqlClient.SqlException
+        Catch oSQLEx As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
@@ -358,11 +359,12 @@ Partial Public Class HeaderDC
             End With
             cmd = Nothing
 
-        Catch oSQLEx As Data.SqlClient.SqlException
+        Catch oSQLEx As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
                 CalnoRixExceptionEvent.LogNoPrompt(oSQLEx)
             End If
             ErrorDatabase.LogException(oSQLEx)
+            Throw
 
         Catch oEx As Exception
             Throw oEx
