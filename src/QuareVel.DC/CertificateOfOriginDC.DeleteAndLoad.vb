@@ -150,8 +150,7 @@ Partial Public Class CertificateOfOriginDC
                 Try
 
                     sqlConn.Open()
-                    ' Same ordering and rollback rules as the MySQL branch, with the extra
-                    ' invoice delete.
+                    ' Same ordering and rollback rules as the MySQL branch.
                     sqlTrans = sqlConn.BeginTransaction
 
                     ' Delete the Messages.
