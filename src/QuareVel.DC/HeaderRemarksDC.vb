@@ -571,6 +571,7 @@ Public Class HeaderRemarksDC
         Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -621,6 +622,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -664,6 +666,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Delete Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -824,6 +827,7 @@ Public Class HeaderRemarksDC
         Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -870,6 +874,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -910,6 +915,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Delete Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -1799,6 +1805,7 @@ Public Class HeaderRemarksDC
         Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -1862,6 +1869,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -1919,6 +1927,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Save Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -2630,6 +2639,7 @@ Public Class HeaderRemarksDC
         Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -2698,6 +2708,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -2760,6 +2771,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Update Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
