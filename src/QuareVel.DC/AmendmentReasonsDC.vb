@@ -18,9 +18,10 @@ Imports QuareVel.Shared.Interfaces
 ''' Data component for TTEC_TED_AMENDMENT_REASONS rows, which are addressed by job number, CR
 ''' number, user ID and sequence number. Each public operation reads the configured database
 ''' type and repeats the same SQL for MySQL, SQL Server and SQLite. The overloads that take a
-''' transaction run on the caller's connection and leave the outcome to the caller. Exceptions
-''' of the caught database type are logged and not rethrown, and all other exceptions are
-''' rethrown. Inheriting MarshalByRefObject lets an instance be used by reference across an
+''' transaction run on the caller's connection and leave the outcome to the caller. Outside a
+''' transaction, exceptions of the caught database type are logged and not rethrown; in one, a
+''' delete, save or update logs and rethrows them, so the caller rolls back. All other
+''' exceptions are rethrown. Inheriting MarshalByRefObject lets an instance be used by reference across an
 ''' application domain boundary.
 ''' </summary>
 Public Class AmendmentReasonsDC
@@ -465,15 +466,15 @@ Public Class AmendmentReasonsDC
         Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' Same delete inside the caller's SQL Server transaction. A SqlException is shown and
-    ''' logged but not rethrown, and the transaction is left for the caller to commit or roll
-    ''' back.
+    ''' Same delete inside the caller's SQL Server transaction. A SqlException is shown, logged
+    ''' and rethrown, so the caller rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements IAmendmentReasons.Delete
@@ -500,14 +501,15 @@ Public Class AmendmentReasonsDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' Same delete inside the caller's SQLite transaction. Errors are shown and logged, and the
-    ''' transaction itself is not touched.
+    ''' Same delete inside the caller's SQLite transaction. Errors are shown, logged and rethrown,
+    ''' and the transaction itself is not touched.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Delete(ByVal tr As SQLiteTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String, ByVal intSequenceNumber As Integer) Implements IAmendmentReasons.Delete
@@ -528,6 +530,7 @@ Public Class AmendmentReasonsDC
             MessageBox.Show("Amendment Reasons - " + oExcept.Message, "Delete Amendment Reasons")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -644,14 +647,15 @@ Public Class AmendmentReasonsDC
         Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' Bulk delete inside the caller's SQL Server transaction. A SqlException is shown and
-    ''' logged, and the transaction stays open for the caller.
+    ''' Bulk delete inside the caller's SQL Server transaction. A SqlException is shown, logged
+    ''' and rethrown, so the caller rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub DeleteRecords(ByVal tr As SqlTransaction, ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal strUserID As String) Implements IAmendmentReasons.DeleteRecords
@@ -677,6 +681,7 @@ Public Class AmendmentReasonsDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -700,6 +705,7 @@ Public Class AmendmentReasonsDC
             MessageBox.Show("Amendment Reasons - " + mstrErrorMessage, "Update Amendment Reasons")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1465,14 +1471,15 @@ Public Class AmendmentReasonsDC
         Catch oExcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' Same insert inside the caller's SQL Server transaction. A SqlException is shown and
-    ''' logged, and the transaction is left for the caller.
+    ''' Same insert inside the caller's SQL Server transaction. A SqlException is shown, logged
+    ''' and rethrown, so the caller rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Save(ByVal tr As SqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons) Implements IAmendmentReasons.Save
@@ -1529,14 +1536,15 @@ Public Class AmendmentReasonsDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' Same insert inside the caller's SQLite transaction. A SQLiteException is shown and
-    ''' logged, and the transaction is left for the caller.
+    ''' Same insert inside the caller's SQLite transaction. A SQLiteException is shown, logged
+    ''' and rethrown, so the caller rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Save(ByVal tr As SQLiteTransaction, ByVal sAmendmentReasons As structAmendmentReasons) Implements IAmendmentReasons.Save
@@ -1587,6 +1595,7 @@ Public Class AmendmentReasonsDC
             MessageBox.Show("Amendment Reasons - " + oExcept.Message, "Save Amendment Reasons")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -2199,14 +2208,15 @@ Public Class AmendmentReasonsDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' Same update inside the caller's SQL Server transaction. A SqlException is logged without
-    ''' a message box, and the transaction stays open for the caller.
+    ''' Same update inside the caller's SQL Server transaction. A SqlException is logged and
+    ''' rethrown, so the caller rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As SqlTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IAmendmentReasons.Update
@@ -2258,14 +2268,15 @@ Public Class AmendmentReasonsDC
         Catch oExcept As SqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
 
     ''' <summary>
-    ''' Same update inside the caller's SQLite transaction. An error is shown and logged, and
-    ''' the transaction is left for the caller.
+    ''' Same update inside the caller's SQLite transaction. An error is shown, logged and
+    ''' rethrown, so the caller rolls back.
     ''' </summary>
     <CLSCompliant(False)> _
     Public Sub Update(ByVal tr As SQLiteTransaction, ByVal sAmendmentReasons As structAmendmentReasons, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByRef intSequenceNumber As Integer) Implements IAmendmentReasons.Update
@@ -2318,6 +2329,7 @@ Public Class AmendmentReasonsDC
             MessageBox.Show("Amendment Reasons - " + oExcept.Message, "Update Amendment Reasons")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
             ErrorDatabase.LogException(oExcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try

@@ -546,6 +546,7 @@ Public Class FeeMessageDetailDC
         Catch SQLexcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -572,8 +573,7 @@ Public Class FeeMessageDetailDC
             comm = Nothing
         Catch SQLexcept As SqlException
             mstrErrorMessage = ""
-            ' The failure is shown and logged but not rethrown. The caller's transaction stays
-            ' open and is neither rolled back nor marked failed here.
+            ' The failure is shown, logged and rethrown, so the caller rolls back its transaction.
             mstrErrorMessage = GetXMLMessage("SQLEXPRESS", SQLexcept.Number.ToString)
             If Len(mstrErrorMessage.Trim).Equals(0) Then
                 MessageBox.Show("Fee Message - Database SQL General Error.  Error has been logged.", "Delete Fee Message")
@@ -582,6 +582,7 @@ Public Class FeeMessageDetailDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)  'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -606,11 +607,12 @@ Public Class FeeMessageDetailDC
             End With
             comm = Nothing
         Catch SQLexcept As SQLiteException
-            ' SQLite errors are shown and logged, not rethrown. The caller continues with its
-            ' transaction as if the delete had run.
+            ' SQLite errors are shown, logged and rethrown, so the caller rolls back its
+            ' transaction.
             MessageBox.Show("Fee Message - " & SQLexcept.Message, "Delete Fee Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1135,6 +1137,7 @@ Public Class FeeMessageDetailDC
         Catch SQLexcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1194,8 +1197,7 @@ Public Class FeeMessageDetailDC
             comm = Nothing
         Catch SQLexcept As SqlException
             mstrErrorMessage = ""
-            ' Not rethrown. The caller continues with its transaction as though the INSERT had
-            ' run, and any rollback stays with the caller.
+            ' Rethrown after the message and the log, so the caller rolls back its transaction.
             mstrErrorMessage = GetXMLMessage("SQLEXPRESS", SQLexcept.Number.ToString)
             If Len(mstrErrorMessage.Trim).Equals(0) Then
                 MessageBox.Show("Fee Message - Database SQL General Error.  Error has been logged.", "Save Fee Message")
@@ -1204,6 +1206,7 @@ Public Class FeeMessageDetailDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)  'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1260,11 +1263,11 @@ Public Class FeeMessageDetailDC
             End With
             comm = Nothing
         Catch SQLexcept As SQLiteException
-            ' Shown and logged, not rethrown. The caller's SQLite transaction is left for the
-            ' caller to finish.
+            ' Shown, logged and rethrown, so the caller rolls back its SQLite transaction.
             MessageBox.Show("Fee Message - " & SQLexcept.Message, "Save Fee Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1496,6 +1499,7 @@ Public Class FeeMessageDetailDC
         Catch SQLexcept As MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1555,8 +1559,7 @@ Public Class FeeMessageDetailDC
             comm = Nothing
         Catch SQLexcept As SqlException
             mstrErrorMessage = ""
-            ' Not rethrown. A failed UPDATE leaves the caller's transaction open and unchanged by
-            ' this method.
+            ' Rethrown after the message and the log, so the caller rolls back its transaction.
             mstrErrorMessage = GetXMLMessage("SQLEXPRESS", SQLexcept.Number.ToString)
             If Len(mstrErrorMessage.Trim).Equals(0) Then
                 MessageBox.Show("Fee Message - Database SQL General Error.  Error has been logged.", "Update Fee Message")
@@ -1565,6 +1568,7 @@ Public Class FeeMessageDetailDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)  'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
@@ -1621,11 +1625,11 @@ Public Class FeeMessageDetailDC
             End With
             comm = Nothing
         Catch SQLexcept As SQLiteException
-            ' Shown and logged, not rethrown. The caller's transaction is neither rolled back nor
-            ' marked failed here.
+            ' Shown, logged and rethrown, so the caller rolls back its transaction.
             MessageBox.Show("Fee Message - " & SQLexcept.Message, "Update Fee Message")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then LogNoPrompt(SQLexcept)   'For Event Log
             LogException(SQLexcept)
+            Throw
         Catch ex As Exception
             Throw ex
         End Try
