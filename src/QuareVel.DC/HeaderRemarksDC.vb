@@ -571,6 +571,7 @@ Public Class HeaderRemarksDC
         Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -621,6 +622,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -664,6 +666,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Delete Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -824,6 +827,7 @@ Public Class HeaderRemarksDC
         Catch myException As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(myException)
             ErrorDatabase.LogException(myException)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -870,6 +874,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -910,6 +915,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Delete Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -1048,7 +1054,7 @@ Public Class HeaderRemarksDC
         End Select
 
         ' Only the first row is copied. Any further rows with the same key values are ignored.
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 ' Convert.ToString turns DBNull into an empty string, so a NULL text column
                 ' loads as "" and not as Nothing.
@@ -1127,7 +1133,7 @@ Public Class HeaderRemarksDC
 
         ' Same mapping as the standalone Load: the first row only, DBNull flag as False,
         ' DBNull stamp as CalnoRixConstant.MinDate.
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 structItem.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structItem.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1205,7 +1211,7 @@ Public Class HeaderRemarksDC
 
         End Try
 
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 structItem.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structItem.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1275,7 +1281,7 @@ Public Class HeaderRemarksDC
 
         End Try
 
-        If dsItem.Tables(0).Rows.Count > 0 Then
+        If dsItem.Tables.Count > 0 AndAlso dsItem.Tables(0).Rows.Count > 0 Then
             With dsItem.Tables(0).Rows(0)
                 structItem.JobNumber = Convert.ToString(.Item("Job_Number"))
                 structItem.CRNumber = Convert.ToString(.Item("CR_Number"))
@@ -1799,6 +1805,7 @@ Public Class HeaderRemarksDC
         Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -1862,6 +1869,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -1919,6 +1927,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Save Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -2630,6 +2639,7 @@ Public Class HeaderRemarksDC
         Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -2698,6 +2708,7 @@ Public Class HeaderRemarksDC
             End If
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
@@ -2760,6 +2771,7 @@ Public Class HeaderRemarksDC
             MessageBox.Show("Header Remarks - " & mySQLEx.Message, "Update Header Remarks")
             If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
             ErrorDatabase.LogException(mySQLEx)
+            Throw
         Catch ex As Exception
             Throw ex
 
