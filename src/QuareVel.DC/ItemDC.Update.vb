@@ -308,26 +308,28 @@ Partial Public Class ItemDC
                     Dim objItemDescriptionDC As New ItemDescriptionDC
 
                     ' ITEM DESCRIPTION
-                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "GDS")
+                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "CDS")
                     ' All four child sets are deleted before any child is saved, and all of them
                     ' run on dbTransaction. A failure in any later save therefore also undoes
-                    ' these deletes on rollback. Each DeleteRecords call receives the job, CR and
-                    ' user numbers only, with no sequence number.
+                    ' these deletes on rollback. Each delete receives the job, CR and user
+                    ' numbers and intSequenceNumber, so only this goods line's children go; the
+                    ' certificate's descriptions ("CDS") are saved again with the certificate.
                     objItemDescriptionDC = Nothing
 
                     ' ITEM MARKS AND NUMBERS
                     Dim objItemMarksAndNumbersDC As New ItemMarksAndNumbersDC
-                    objItemMarksAndNumbersDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemMarksAndNumbersDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemDescriptionDC = Nothing
 
                     ' CASC PRODUCT
                     Dim objItemCASCProductDC As New ItemCASCProductDC
-                    objItemCASCProductDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemCASCProductDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemCASCProductDC = Nothing
 
                     ' CERTIFICATE
                     Dim objItemCertificateDC As New ItemCertificateDC
-                    objItemCertificateDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemCertificateDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemCertificateDC = Nothing
 
                     ' Descriptions are re-saved from Me.ItemDescriptions in array order. An empty
@@ -690,24 +692,25 @@ Partial Public Class ItemDC
                     Dim objItemDescriptionDC As New ItemDescriptionDC
 
                     ' ITEM DESCRIPTION
-                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "GDS")
+                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "CDS")
                     ' The deletes again come before every save and share dbTransaction, so a later
                     ' failure restores the old child rows on rollback.
                     objItemDescriptionDC = Nothing
 
                     ' ITEM MARKS AND NUMBERS
                     Dim objItemMarksAndNumbersDC As New ItemMarksAndNumbersDC
-                    objItemMarksAndNumbersDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemMarksAndNumbersDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemDescriptionDC = Nothing
 
                     ' CASC PRODUCT
                     Dim objItemCASCProductDC As New ItemCASCProductDC
-                    objItemCASCProductDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemCASCProductDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemCASCProductDC = Nothing
 
                     ' CERTIFICATE
                     Dim objItemCertificateDC As New ItemCertificateDC
-                    objItemCertificateDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemCertificateDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemCertificateDC = Nothing
 
                     ' Same skip and numbering rules as in the MySQL branch. Numbers come from
@@ -1045,24 +1048,25 @@ Partial Public Class ItemDC
                     Dim objItemDescriptionDC As New ItemDescriptionDC
 
                     ' ITEM DESCRIPTION
-                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "GDS")
+                    objItemDescriptionDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "CDS")
                     objItemDescriptionDC = Nothing
 
                     ' ITEM MARKS AND NUMBERS
                     Dim objItemMarksAndNumbersDC As New ItemMarksAndNumbersDC
-                    objItemMarksAndNumbersDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemMarksAndNumbersDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     ' As in the other branches, all four child sets are gone before any child is
                     ' saved, and only rollback restores them.
                     objItemDescriptionDC = Nothing
 
                     ' CASC PRODUCT
                     Dim objItemCASCProductDC As New ItemCASCProductDC
-                    objItemCASCProductDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemCASCProductDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemCASCProductDC = Nothing
 
                     ' CERTIFICATE
                     Dim objItemCertificateDC As New ItemCertificateDC
-                    objItemCertificateDC.DeleteRecords(dbTransaction, strJobNumber, strCRNumber, strUserID)
+                    objItemCertificateDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
                     objItemCertificateDC = Nothing
 
                     ' Same skip and numbering rules as in the other branches.

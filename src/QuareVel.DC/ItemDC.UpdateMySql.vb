@@ -301,24 +301,27 @@ Partial Public Class ItemDC
 
             'Delete existing item description
             itmDescription = New ItemDescriptionDC
-            ' The child rows are replaced rather than merged. Everything stored for the key is
-            ' deleted first, so entries absent from sItem do not survive this call.
-            itmDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            ' The child rows are replaced rather than merged. Everything stored for this goods
+            ' line (intSequenceNumber) is deleted first, so entries absent from sItem do not
+            ' survive this call; the other goods lines of the job keep theirs. The certificate's
+            ' descriptions ("CDS") are saved again with the certificate.
+            itmDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "GDS")
+            itmDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "CDS")
             itmDescription = Nothing
 
             'Delete existing item marks and numbers
             itmMarksAndNumbers = New ItemMarksAndNumbersDC
-            itmMarksAndNumbers.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            itmMarksAndNumbers.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             itmDescription = Nothing
 
             'Delete existing item CASC Products
             itmCASCProduct = New ItemCASCProductDC
-            itmCASCProduct.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            itmCASCProduct.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             itmCASCProduct = Nothing
 
             'Delete existing item certificate
             itmCertificate = New ItemCertificateDC
-            itmCertificate.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            itmCertificate.Delete(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             itmCertificate = Nothing
 
             'update item descriptions

@@ -295,27 +295,29 @@ Partial Public Class ItemDC
             ' The number of rows changed by the UPDATE is not checked. If no row matches, the
             ' child records below are still deleted and rewritten.
             itmDescDC = New ItemDescriptionDC()
-            ' All four child tables are cleared before any new rows are written, so what is
-            ' saved afterwards is exactly what the arrays hold. An entry skipped below is
-            ' therefore lost. The deletes are keyed on job, CR and user only, without the
-            ' sequence number.
-            itmDescDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            ' All four child tables are cleared for this goods line before any new rows are
+            ' written, so what is saved afterwards is exactly what the arrays hold. An entry
+            ' skipped below is therefore lost. The deletes are keyed on job, CR, user and
+            ' intSequenceNumber, so the other goods lines of the job keep theirs; the
+            ' certificate's own descriptions ("CDS") are saved again with the certificate.
+            itmDescDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "GDS")
+            itmDescDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "CDS")
             itmDescDC = Nothing
 
             Dim itmMarksAndNumbersDC As IItemMarksAndNumbers
             itmMarksAndNumbersDC = New ItemMarksAndNumbersDC()
-            itmMarksAndNumbersDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            itmMarksAndNumbersDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             itmDescDC = Nothing
 
             Dim itmCASCProdDC As IItemCASCProduct
             itmCASCProdDC = New ItemCASCProductDC()
-            itmCASCProdDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            itmCASCProdDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             itmCASCProdDC = Nothing
 
 
             Dim itmCertDC As IItemCertificate
             itmCertDC = New ItemCertificateDC()
-            itmCertDC.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            itmCertDC.Delete(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             itmCertDC = Nothing
 
             Dim i As Integer

@@ -375,28 +375,30 @@ Partial Public Class ItemDC
 
             'DESCRIPTION
             objItemDescription = New DC.ItemDescriptionDC
-            ' All four child sets are cleared before any are saved, so the saves below rebuild
-            ' each set from the arrays instead of merging with old rows. The delete calls receive
-            ' job, CR and user but no sequence number.
-            objItemDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            ' All four child sets of this goods line are cleared before any are saved, so the
+            ' saves below rebuild each set from the arrays instead of merging with old rows. The
+            ' delete calls receive job, CR, user and intSequenceNumber, so the other goods lines
+            ' keep theirs; the certificate's descriptions ("CDS") are saved again with it.
+            objItemDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "GDS")
+            objItemDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber, "CDS")
             objItemDescription = Nothing
             '----------------------------------------------------------------------------------------
 
             'MARKS AND NUMBERS
             objItemMarksAndNumbers = New DC.ItemMarksAndNumbersDC
-            objItemMarksAndNumbers.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            objItemMarksAndNumbers.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             objItemDescription = Nothing
             '----------------------------------------------------------------------------------------
 
             'APS PRODUCT
             objItemCASCProduct = New DC.ItemCASCProductDC
-            objItemCASCProduct.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            objItemCASCProduct.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             objItemCASCProduct = Nothing
             '----------------------------------------------------------------------------------------
 
             'CERTIFICATE
             objItemCertificate = New DC.ItemCertificateDC
-            objItemCertificate.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            objItemCertificate.Delete(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
             objItemCertificate = Nothing
             '----------------------------------------------------------------------------------------
 

@@ -59,4 +59,31 @@ Public Class ItemSaveUpdateDataTests
         Assert.Equal(astrExpected, StoredLists("JU" & strStamp, strCRNumber))
     End Sub
 
+    <Fact>
+    Public Sub UpdatingOneItemKeepsTheLinesOfTheOtherItems()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strJobNumber As String = "JO" & strStamp, strCRNumber As String = "CRO" & strStamp
+        Dim astrTables() As String = {"TTEC_TED_ITEM_DESCRIPTION", "TTEC_TED_ITEM_MARKS_AND_NUMBERS", "TTEC_TED_ITEM_CASC_PRODUCT", "TTEC_TED_ITEM_CERTIFICATE"}
+        For Each intItem As Integer In {1, 2}
+            InsertRow("TTEC_TED_ITEM", "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Sequence_Number", intItem)
+            InsertRow(astrTables(0), "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Item_Number", intItem, "Description_Type", "GDS", "Sequence_Number", 1)
+            InsertRow(astrTables(1), "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Item_Number", intItem, "Sequence_Number", 1)
+            InsertRow(astrTables(2), "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Item_Number", intItem, "Sequence_Number", 1)
+            InsertRow(astrTables(3), "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Item_Number", intItem)
+        Next
+        ' Goods line 1 updated as the item screen does it, then in a declaration's transaction.
+        Dim objItem As QuareVel.Shared.Interfaces.IItem = New QuareVel.DC.ItemDC
+        objItem.Update(NewItem(strJobNumber, strCRNumber), strJobNumber, strCRNumber, UserID, 1)
+        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
+            cnn.Open()
+            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
+            objItem.Update(tr, NewItem(strJobNumber, strCRNumber), strJobNumber, strCRNumber, UserID, 1)
+            tr.Commit()
+        End Using
+
+        For Each strTable As String In astrTables
+            Assert.Equal(1, Sql("SELECT * FROM " & strTable & " WHERE Job_Number = @p0 AND Item_Number = 2", strJobNumber).Rows.Count)
+        Next
+    End Sub
+
 End Class
