@@ -2983,16 +2983,16 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment = Nothing
 
                     Dim objUpdate As IUpdate = New UpdateDC()
-                    objUpdate.Save(Me.PermitUpdate)
+                    objUpdate.Save(mySqlTrans, Me.PermitUpdate)
                     objUpdate = Nothing
 
                     Dim objRefund As IRefund = New RefundDC()
-                    objRefund.Save(Me.Refund)
+                    objRefund.Save(mySqlTrans, Me.Refund)
                     objRefund = Nothing
 
                     Dim objPermit As IPermit = New PermitDC()
-                    ' The permit save is the call that receives the transaction object. The
-                    ' in-payment, update and refund saves are passed only their structures.
+                    ' The update, refund and permit saves receive the transaction object. The
+                    ' in-payment save, which has no such overload, is passed only its structure.
                     objPermit.Save(mySqlTrans, Me.Permit)
                     objPermit = Nothing
 
@@ -3055,14 +3055,14 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment = Nothing
 
                     Dim objUpdate As IUpdate = New UpdateDC()
-                    objUpdate.Save(Me.PermitUpdate)
+                    objUpdate.Save(sqlTrans, Me.PermitUpdate)
                     objUpdate = Nothing
 
                     Dim objRefund As IRefund = New RefundDC()
-                    objRefund.Save(Me.Refund)
+                    objRefund.Save(sqlTrans, Me.Refund)
                     objRefund = Nothing
 
-                    ' Of the four saves, only this one is handed sqlTrans.
+                    ' Of the four saves, all but the in-payment one are handed sqlTrans.
                     Dim objPermit As IPermit = New PermitDC()
                     objPermit.Save(sqlTrans, Me.Permit)
                     objPermit = Nothing
@@ -3143,11 +3143,11 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment = Nothing
 
                     Dim objUpdate As IUpdate = New UpdateDC()
-                    objUpdate.Save(Me.PermitUpdate)
+                    objUpdate.Save(sqlTrans, Me.PermitUpdate)
                     objUpdate = Nothing
 
                     Dim objRefund As IRefund = New RefundDC()
-                    objRefund.Save(Me.Refund)
+                    objRefund.Save(sqlTrans, Me.Refund)
                     objRefund = Nothing
 
                     ' The permit save runs through sqlTrans and is undone by the rollback
@@ -3279,16 +3279,16 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment2 = Nothing
 
                     Dim objUpdate2 As IUpdate = New UpdateDC()
-                    objUpdate2.Save(Me.PermitUpdate)
+                    objUpdate2.Save(mySqlTrans, Me.PermitUpdate)
                     objUpdate2 = Nothing
 
                     Dim objRefund2 As IRefund = New RefundDC()
-                    objRefund2.Save(Me.Refund)
+                    objRefund2.Save(mySqlTrans, Me.Refund)
                     objRefund2 = Nothing
 
                     Dim objPermit2 As IPermit = New PermitDC()
-                    ' As in Save, only the permit write is given the transaction; the other
-                    ' three saves take their structures alone.
+                    ' As in Save, the update, refund and permit writes are given the
+                    ' transaction; the in-payment save takes its structure alone.
                     objPermit2.Save(mySqlTrans, Me.Permit)
                     objPermit2 = Nothing
 
@@ -3372,11 +3372,11 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment2 = Nothing
 
                     Dim objUpdate2 As IUpdate = New UpdateDC()
-                    objUpdate2.Save(Me.PermitUpdate)
+                    objUpdate2.Save(sqlTrans, Me.PermitUpdate)
                     objUpdate2 = Nothing
 
                     Dim objRefund2 As IRefund = New RefundDC()
-                    objRefund2.Save(Me.Refund)
+                    objRefund2.Save(sqlTrans, Me.Refund)
                     objRefund2 = Nothing
 
                     Dim objPermit2 As IPermit = New PermitDC()
@@ -3481,11 +3481,11 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment2 = Nothing
 
                     Dim objUpdate2 As IUpdate = New UpdateDC()
-                    objUpdate2.Save(Me.PermitUpdate)
+                    objUpdate2.Save(sqlTrans, Me.PermitUpdate)
                     objUpdate2 = Nothing
 
                     Dim objRefund2 As IRefund = New RefundDC()
-                    objRefund2.Save(Me.Refund)
+                    objRefund2.Save(sqlTrans, Me.Refund)
                     objRefund2 = Nothing
 
                     Dim objPermit2 As IPermit = New PermitDC()
@@ -3611,11 +3611,11 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment2 = Nothing
 
                     Dim objUpdate2 As IUpdate = New UpdateDC()
-                    objUpdate2.Save(Me.PermitUpdate)
+                    objUpdate2.Save(mySqlTrans, Me.PermitUpdate)
                     objUpdate2 = Nothing
 
                     Dim objRefund2 As IRefund = New RefundDC()
-                    objRefund2.Save(Me.Refund)
+                    objRefund2.Save(mySqlTrans, Me.Refund)
                     objRefund2 = Nothing
 
                     Dim objPermit2 As IPermit = New PermitDC()
@@ -3700,11 +3700,11 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment2 = Nothing
 
                     Dim objUpdate2 As IUpdate = New UpdateDC()
-                    objUpdate2.Save(Me.PermitUpdate)
+                    objUpdate2.Save(sqlTrans, Me.PermitUpdate)
                     objUpdate2 = Nothing
 
                     Dim objRefund2 As IRefund = New RefundDC()
-                    objRefund2.Save(Me.Refund)
+                    objRefund2.Save(sqlTrans, Me.Refund)
                     objRefund2 = Nothing
 
                     Dim objPermit2 As IPermit = New PermitDC()
@@ -3805,11 +3805,11 @@ Public Class InPaymentUpdatePermitDC
                     objInPayment2 = Nothing
 
                     Dim objUpdate2 As IUpdate = New UpdateDC()
-                    objUpdate2.Save(Me.PermitUpdate)
+                    objUpdate2.Save(sqlTrans, Me.PermitUpdate)
                     objUpdate2 = Nothing
 
                     Dim objRefund2 As IRefund = New RefundDC()
-                    objRefund2.Save(Me.Refund)
+                    objRefund2.Save(sqlTrans, Me.Refund)
                     objRefund2 = Nothing
 
                     Dim objPermit2 As IPermit = New PermitDC()
