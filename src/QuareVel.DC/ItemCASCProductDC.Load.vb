@@ -211,9 +211,9 @@ Partial Public Class ItemCASCProductDC
 			structItemCASCProduct.CASCProductUOM = Convert.ToString( row.Item("CASC_Product_UOM") )
 			Dim dsItemCASCProductAdditional As DataSet = Nothing
 			Dim BLL As [Shared].Interfaces.IItemCASCProductAdditional = New ItemCASCProductAdditionalDC
-			' Additional lines are loaded by job, CR number, user and item number, without the
-			' sequence number.
-			dsItemCASCProductAdditional = BLL.LoadRecords( strJobNumber, strCRNumber, strUserID, intItemNumber )
+			' Additional lines are loaded by job, CR number, user, item number, sequence number
+			' and product code, so only this product's lines come back.
+			dsItemCASCProductAdditional = BLL.LoadRecords( strJobNumber, strCRNumber, strUserID, intItemNumber, intSequenceNumber, structItemCASCProduct.CASCProductCode )
 			BLL = Nothing
 			' One slot per row of the first table of the additional-line result. For example, 3
 			' rows give indices 0 to 2, and 0 rows give an empty array with upper bound -1.
@@ -222,7 +222,7 @@ Partial Public Class ItemCASCProductDC
 			' A Dim without an initializer inside a loop keeps its value across iterations. It
 			' starts at zero here only because the outer loop runs once.
 			Dim intCount As Integer
-			For Each rowItemCASCProductAdditional As DataRow In dsItemCASCProductAdditional.Tables( 1 ).Rows
+			For Each rowItemCASCProductAdditional As DataRow In dsItemCASCProductAdditional.Tables( 0 ).Rows
 
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).JobNumber = Convert.ToString(row.Item("Job_Number"))
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CRNumber = Convert.ToString(row.Item("CR_Number"))
@@ -230,29 +230,29 @@ Partial Public Class ItemCASCProductDC
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).ItemNumber = Convert.ToInt32(row.Item("Item_Number"))
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).SequenceNumber = Convert.ToInt32(row.Item("Sequence_Number"))
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCProductCode = Convert.ToString(row.Item("CASC_Product_Code"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).AdditionalSequenceNumber = Convert.ToInt32(row.Item("Additional_Sequence_Number"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeOne = Convert.ToString(row.Item("CASC_Code_One"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeTwo = Convert.ToString(row.Item("CASC_Code_Two"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeThree = Convert.ToString(row.Item("CASC_Code_Three"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription1 = Convert.ToString(row.Item("End_Use_Description_1"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription2 = Convert.ToString(row.Item("End_Use_Description_2"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription3 = Convert.ToString(row.Item("End_Use_Description_3"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).AdditionalSequenceNumber = Convert.ToInt32(rowItemCASCProductAdditional.Item("Additional_Sequence_Number"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeOne = Convert.ToString(rowItemCASCProductAdditional.Item("CASC_Code_One"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeTwo = Convert.ToString(rowItemCASCProductAdditional.Item("CASC_Code_Two"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeThree = Convert.ToString(rowItemCASCProductAdditional.Item("CASC_Code_Three"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription1 = Convert.ToString(rowItemCASCProductAdditional.Item("End_Use_Description_1"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription2 = Convert.ToString(rowItemCASCProductAdditional.Item("End_Use_Description_2"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription3 = Convert.ToString(rowItemCASCProductAdditional.Item("End_Use_Description_3"))
 
 				' A null Complete_Indicator becomes False rather than reaching Convert.ToBoolean.
-				If IsDBNull(row.Item("Complete_Indicator")) Then
+				If IsDBNull(rowItemCASCProductAdditional.Item("Complete_Indicator")) Then
 					structItemCASCProduct.ItemCASCProductAdditionals(intCount).CompleteIndicator = False
 				Else
-					structItemCASCProduct.ItemCASCProductAdditionals(intCount).CompleteIndicator = Convert.ToBoolean(row.Item("Complete_Indicator"))
+					structItemCASCProduct.ItemCASCProductAdditionals(intCount).CompleteIndicator = Convert.ToBoolean(rowItemCASCProductAdditional.Item("Complete_Indicator"))
 				End If
 
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).TaskID = Convert.ToString(row.Item("Task_ID"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).TaskID = Convert.ToString(rowItemCASCProductAdditional.Item("Task_ID"))
 
 				' A null Time_Stamp becomes the shared MinDate constant rather than reaching
 				' Convert.ToDateTime.
-				If IsDBNull(row.Item("Time_Stamp")) Then
+				If IsDBNull(rowItemCASCProductAdditional.Item("Time_Stamp")) Then
 					structItemCASCProduct.ItemCASCProductAdditionals(intCount).TimeStamp = Utilities.CalnoRixConstant.MinDate
 				Else
-					structItemCASCProduct.ItemCASCProductAdditionals(intCount).TimeStamp = Convert.ToDateTime(row.Item("Time_Stamp"))
+					structItemCASCProduct.ItemCASCProductAdditionals(intCount).TimeStamp = Convert.ToDateTime(rowItemCASCProductAdditional.Item("Time_Stamp"))
 				End If
 				intCount = intCount + 1
 			Next
@@ -345,12 +345,12 @@ Partial Public Class ItemCASCProductDC
 			Dim BLL As [Shared].Interfaces.IItemCASCProductAdditional = New ItemCASCProductAdditionalDC
 			' The additional lines are read through the same transaction, so they see the same
 			' uncommitted changes.
-			dsItemCASCProductAdditional = BLL.LoadRecords( tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber )
+			dsItemCASCProductAdditional = BLL.LoadRecords( tr, strJobNumber, strCRNumber, strUserID, intItemNumber, intSequenceNumber, structItemCASCProduct.CASCProductCode )
 			BLL = Nothing
 			ReDim structItemCASCProduct.ItemCASCProductAdditionals( dsItemCASCProductAdditional.Tables( 0 ).Rows.Count - 1 )
 
 			Dim intCount As Integer
-			For Each rowItemCASCProductAdditional As DataRow In dsItemCASCProductAdditional.Tables( 1 ).Rows
+			For Each rowItemCASCProductAdditional As DataRow In dsItemCASCProductAdditional.Tables( 0 ).Rows
 
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).JobNumber = Convert.ToString( row.Item("Job_Number") )
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CRNumber = Convert.ToString( row.Item("CR_Number") )
@@ -358,26 +358,26 @@ Partial Public Class ItemCASCProductDC
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).ItemNumber = Convert.ToInt32( row.Item("Item_Number") )
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).SequenceNumber = Convert.ToInt32( row.Item("Sequence_Number") )
 				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCProductCode = Convert.ToString( row.Item("CASC_Product_Code") )
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).AdditionalSequenceNumber = Convert.ToInt32(row.Item("Additional_Sequence_Number"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeOne = Convert.ToString(row.Item("CASC_Code_One"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeTwo = Convert.ToString(row.Item("CASC_Code_Two"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeThree = Convert.ToString(row.Item("CASC_Code_Three"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription1 = Convert.ToString(row.Item("End_Use_Description_1"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription2 = Convert.ToString(row.Item("End_Use_Description_2"))
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription3 = Convert.ToString(row.Item("End_Use_Description_3"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).AdditionalSequenceNumber = Convert.ToInt32(rowItemCASCProductAdditional.Item("Additional_Sequence_Number"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeOne = Convert.ToString(rowItemCASCProductAdditional.Item("CASC_Code_One"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeTwo = Convert.ToString(rowItemCASCProductAdditional.Item("CASC_Code_Two"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).CASCCodeThree = Convert.ToString(rowItemCASCProductAdditional.Item("CASC_Code_Three"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription1 = Convert.ToString(rowItemCASCProductAdditional.Item("End_Use_Description_1"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription2 = Convert.ToString(rowItemCASCProductAdditional.Item("End_Use_Description_2"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).EndUseDescription3 = Convert.ToString(rowItemCASCProductAdditional.Item("End_Use_Description_3"))
 
-				If IsDBNull(row.Item("Complete_Indicator")) Then
+				If IsDBNull(rowItemCASCProductAdditional.Item("Complete_Indicator")) Then
 					structItemCASCProduct.ItemCASCProductAdditionals(intCount).CompleteIndicator = False
 				Else
-					structItemCASCProduct.ItemCASCProductAdditionals(intCount).CompleteIndicator = Convert.ToBoolean(row.Item("Complete_Indicator"))
+					structItemCASCProduct.ItemCASCProductAdditionals(intCount).CompleteIndicator = Convert.ToBoolean(rowItemCASCProductAdditional.Item("Complete_Indicator"))
 				End If
 
-				structItemCASCProduct.ItemCASCProductAdditionals(intCount).TaskID = Convert.ToString(row.Item("Task_ID"))
+				structItemCASCProduct.ItemCASCProductAdditionals(intCount).TaskID = Convert.ToString(rowItemCASCProductAdditional.Item("Task_ID"))
 
-				If IsDBNull(row.Item("Time_Stamp")) Then
+				If IsDBNull(rowItemCASCProductAdditional.Item("Time_Stamp")) Then
 					structItemCASCProduct.ItemCASCProductAdditionals(intCount).TimeStamp = Utilities.CalnoRixConstant.MinDate
 				Else
-					structItemCASCProduct.ItemCASCProductAdditionals(intCount).TimeStamp = Convert.ToDateTime(row.Item("Time_Stamp"))
+					structItemCASCProduct.ItemCASCProductAdditionals(intCount).TimeStamp = Convert.ToDateTime(rowItemCASCProductAdditional.Item("Time_Stamp"))
 				End If
 				intCount = intCount + 1
 			Next

@@ -100,19 +100,18 @@ Partial Public Class ItemCASCProductDC
 
                 dsLoadChildRecords = Nothing
                 ItemCASCProductAdditional = New ItemCASCProductAdditionalDC
-                ' Child records are fetched by job, CR, user and sequence number inside the same
-                ' transaction. The item number is not passed.
-                dsLoadChildRecords = ItemCASCProductAdditional.LoadRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
+                ' Child records are fetched by job, CR, user, item number, sequence number and
+                ' product code inside the same transaction, so only this product's lines come back.
+                dsLoadChildRecords = ItemCASCProductAdditional.LoadRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber, intSequenceNumber, struct.CASCProductCode)
                 ItemCASCProductAdditional = Nothing
 
                 ' The upper bound is the row count minus one. For example, 3 child rows give ReDim
                 ' (2), which is three slots, and 0 rows give ReDim (-1), which is an empty array.
                 ReDim struct.ItemCASCProductAdditionals(dsLoadChildRecords.Tables(0).Rows.Count - 1)
                 intItemCASCProductAdditionalCount = 0
-                ' Rows are read from the second table of the child set, while the array length
-                ' comes from the first table. The two tables must hold the same number of rows, or
-                ' the index runs past the array or leaves slots unfilled.
-                For Each drLoadItemCASCProductAdditional In dsLoadChildRecords.Tables(1).Rows
+                ' Rows are read from the same (first) table of the child set that gives the array
+                ' length.
+                For Each drLoadItemCASCProductAdditional In dsLoadChildRecords.Tables(0).Rows
                     ' The key fields and the product code of each additional entry are copied from
                     ' the parent row, not from the child row, so every entry carries the parent's
                     ' keys.
@@ -235,16 +234,16 @@ Partial Public Class ItemCASCProductDC
 
                 dsLoadChildRecords = Nothing
                 ItemCASCProductAdditional = New ItemCASCProductAdditionalDC
-                ' Same child lookup as the SQL Server overload: by sequence number, within the
-                ' caller's SQLite transaction.
-                dsLoadChildRecords = ItemCASCProductAdditional.LoadRecords(tr, strJobNumber, strCRNumber, strUserID, intSequenceNumber)
+                ' Same child lookup as the SQL Server overload: by item, sequence number and
+                ' product code, within the caller's SQLite transaction.
+                dsLoadChildRecords = ItemCASCProductAdditional.LoadRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber, intSequenceNumber, struct.CASCProductCode)
                 ItemCASCProductAdditional = Nothing
 
-                ' Same sizing rule as above. The first table sets the length and the second table
-                ' supplies the rows.
+                ' Same sizing rule as above. The first table sets the length and supplies the
+                ' rows.
                 ReDim struct.ItemCASCProductAdditionals(dsLoadChildRecords.Tables(0).Rows.Count - 1)
                 intItemCASCProductAdditionalCount = 0
-                For Each drLoadItemCASCProductAdditional In dsLoadChildRecords.Tables(1).Rows
+                For Each drLoadItemCASCProductAdditional In dsLoadChildRecords.Tables(0).Rows
                     struct.ItemCASCProductAdditionals(intItemCASCProductAdditionalCount).JobNumber = Convert.ToString(drLoadItemCASCProduct("Job_Number"))
                     struct.ItemCASCProductAdditionals(intItemCASCProductAdditionalCount).CRNumber = Convert.ToString(drLoadItemCASCProduct("CR_Number"))
                     struct.ItemCASCProductAdditionals(intItemCASCProductAdditionalCount).UserID = Convert.ToString(drLoadItemCASCProduct("User_ID"))

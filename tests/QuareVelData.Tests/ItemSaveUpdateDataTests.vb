@@ -86,4 +86,24 @@ Public Class ItemSaveUpdateDataTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ProductLoadsItsOwnAdditionalCodeLines()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strJobNumber As String = "JP" & strStamp, strCRNumber As String = "CRP" & strStamp
+        For Each astrProduct As String() In {New String() {"1", "P1", "Research"}, New String() {"2", "P2", "Other"}}
+            Dim aobjKeys() As Object = {"Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Item_Number", 1, "Sequence_Number", CInt(astrProduct(0)), "CASC_Product_Code", astrProduct(1)}
+            InsertRow("TTEC_TED_ITEM_CASC_PRODUCT", aobjKeys)
+            InsertRow("TTEC_TED_ITEM_CASC_PRODUCT_ADDITIONAL", aobjKeys.Concat({"Additional_Sequence_Number", 1, "End_Use_Description_1", astrProduct(2)}).ToArray)
+        Next
+
+        Dim objProduct As QuareVel.Shared.Interfaces.IItemCASCProduct = New QuareVel.DC.ItemCASCProductDC
+        Assert.Equal("Research", Assert.Single(objProduct.Load(strJobNumber, strCRNumber, UserID, 1, 1).ItemCASCProductAdditionals).EndUseDescription1)
+        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
+            cnn.Open()
+            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
+            Assert.Equal("Research", Assert.Single(objProduct.Load(tr, strJobNumber, strCRNumber, UserID, 1, 1).ItemCASCProductAdditionals).EndUseDescription1)
+            tr.Commit()
+        End Using
+    End Sub
+
 End Class
