@@ -165,7 +165,7 @@ Partial Public Class ItemCertificateDescriptionDC
                 Finally
                     conn.Close()
                 End Try
-            Case "SQLEite"
+            Case "SQLite"
 
                 Dim strConnString As String = calnorix.utilities.CalnoRixRegReader.getConnString(strDBType, "")
 

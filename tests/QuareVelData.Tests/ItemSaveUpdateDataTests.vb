@@ -106,4 +106,12 @@ Public Class ItemSaveUpdateDataTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CertificateDescriptionIsSavedOnSQLite()
+        Dim strJobNumber As String = "JC" & DateTime.Now.ToString("HHmmssfff")
+        Dim sDescription As New structItemDescription With {.JobNumber = strJobNumber, .CRNumber = "CRC", .UserID = UserID, .ItemNumber = 1, .DescriptionType = "CDS", .SequenceNumber = 1, .Description1 = "Cotton"}
+        Assert.Empty(MessagesShown(Sub() Call New QuareVel.DC.ItemCertificateDescriptionDC().Save(sDescription)))
+        Assert.Equal("Cotton", Sql("SELECT Description_1 FROM TTEC_TED_ITEM_DESCRIPTION WHERE Job_Number = @p0", strJobNumber).Rows(0)(0))
+    End Sub
+
 End Class
