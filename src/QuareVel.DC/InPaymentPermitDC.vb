@@ -2402,18 +2402,19 @@ Public Class InPaymentPermitDC
                         .Connection = cnnMySql
                         .CommandTimeout = 120
 
-                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
-                        .CommandText = "(a.CR_number = ?a.CR_number"
-                        .CommandText = "and a.Job_Number=?a.Job_Number "
-                        .CommandText = "and a.User_ID=?a.User_ID) "
-                        .CommandText = "where b.Permit_Approval_Date  >= ? "
-                        .CommandText = "and b.Permit_Approval_Date <=  ? "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
+                        .CommandText &= "(a.CR_Number = b.CR_number "
+                        .CommandText &= "and a.Job_Number = b.Job_Number "
+                        .CommandText &= "and a.User_ID = b.User_ID) "
+                        .CommandText &= "where (a.CR_Number = ?CR_Number and a.User_ID = ?User_ID and a.Message_Type = ?Message_Type "
+                        .CommandText &= "and b.Permit_Approval_Date >= ?DateFrom "
+                        .CommandText &= "and b.Permit_Approval_Date <= ?DateTo)"
 
-                        .Parameters.Add("?a.User_ID", strUserID)
-                        .Parameters.Add("?a.CR_Number", strCRNumber)
-                        .Parameters.Add("?a.Message_Type ", strMessageType)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateFrom)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
+                        .Parameters.Add("?User_ID", strUserID)
+                        .Parameters.Add("?CR_Number", strCRNumber)
+                        .Parameters.Add("?Message_Type", strMessageType)
+                        .Parameters.Add("?DateFrom", dteDateFrom)
+                        .Parameters.Add("?DateTo", dteDateTo)
 
                     End With
                     daMySql.Fill(dsData)
@@ -2577,18 +2578,41 @@ Public Class InPaymentPermitDC
                         .Connection = cnnMySql
                         .CommandTimeout = 120
 
-                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
-                        .CommandText = "(a.CR_number = ?a.CR_number"
-                        .CommandText = "and a.Job_Number=?a.Job_Number "
-                        .CommandText = "and a.User_ID=?a.User_ID) "
-                        .CommandText = "where b.Permit_Approval_Date  >= ? "
-                        .CommandText = "and b.Permit_Approval_Date <=  ? "
+                        .CommandText = "Select DISTINCT a.Job_Number, a.CR_Number, a.User_ID, a.Message_Type FROM" & _
+                                       " TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT_APPROVAL_CONDITION b" & _
+                                       " ON (a.Job_Number = b.Job_Number AND a.CR_Number = b.CR_Number AND a.User_ID = b.User_ID)" & _
+                                       " JOIN TTEC_TED_PARTY c" & _
+                                       " ON (a.Job_Number = c.Job_Number AND a.CR_Number = c.CR_Number AND a.User_ID = c.User_ID)" & _
+                                       " JOIN TTEC_TED_PERMIT d" & _
+                                       " ON (a.Job_Number = d.Job_Number AND a.CR_Number = d.CR_Number AND a.User_ID = d.User_ID)" & _
+                                       " JOIN TTEC_TED_TRANSPORT e" & _
+                                       " ON (a.Job_Number = e.Job_Number AND a.CR_Number = e.CR_Number AND a.User_ID = e.User_ID)" & _
+                                       " JOIN TTEC_TED_HEADER f" & _
+                                       " ON (a.Job_Number = f.Job_Number AND a.CR_Number = f.CR_Number AND a.User_ID = f.User_ID)" & _
+                                       " JOIN TTEC_TED_INVOICE g" & _
+                                       " ON (a.Job_Number = g.Job_Number AND a.CR_Number = g.CR_Number AND a.User_ID = g.User_ID)" & _
+                                       " WHERE (a.CR_Number = ?CR_Number"
 
-                        .Parameters.Add("?a.User_ID", strUserID)
-                        .Parameters.Add("?a.CR_Number", strCRNumber)
-                        .Parameters.Add("?a.Message_Type ", strMessageType)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateFrom)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
+                        .Parameters.Add("?CR_Number", strCRNumber)
+                        If Len(Trim(strUserID)) > 0 Then
+                            .CommandText &= " AND a.User_ID = ?User_ID"
+                            .Parameters.Add("?User_ID", strUserID)
+                        End If
+                        If Len(Trim(strMessageType)) > 0 Then
+                            .CommandText &= " AND a.Message_Type = ?Message_Type"
+                            .Parameters.Add("?Message_Type", strMessageType)
+                        End If
+                        If dteDateTo <> CalnoRixConstant.MinDate And _
+                          dteDateFrom <> CalnoRixConstant.MinDate Then
+                            .CommandText &= " AND d.Permit_Approval_Date >= ?Permit_Approval_Date_From AND d.Permit_Approval_Date <= ?Permit_Approval_Date_To"
+                            .Parameters.Add("?Permit_Approval_Date_From", dteDateFrom)
+                            .Parameters.Add("?Permit_Approval_Date_To", dteDateTo)
+                        End If
+                        If Len(Trim(strPermitConditionCode)) > 0 Then
+                            .CommandText &= " AND b.Condition_Code_Description_1 like ?Condition_Code_Description_1"
+                            .Parameters.Add("?Condition_Code_Description_1", "%" & strPermitConditionCode & "%")
+                        End If
+                        .CommandText &= ")"
 
                     End With
                     daMySql.Fill(dsData)
