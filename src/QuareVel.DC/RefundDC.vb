@@ -1371,11 +1371,56 @@ Public Class RefundDC
                                ByRef strUserID As String) Implements IRefund.Update
         ' replaces the original row found by the passed in parameters with
         ' the data in the passed in structure
-        Delete(strJobNumber, strCRNumber, strUserID)
         ' Delete runs before Save so that when the keys are unchanged the new row is not removed
-        ' by the delete. Without a transaction the two steps commit separately, so if the insert
-        ' fails after the delete the original row stays deleted.
-        Save(sRefund)
+        ' by the delete. Both run in one local transaction through the transaction overload, so
+        ' if the insert fails after the delete the original row is restored and the error rethrown.
+        Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
+        Select Case strDatabaseType
+            Case "MySQL"
+                Dim MySQLConn As New MySqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim MySQLTrans As MySqlTransaction = Nothing
+                Try
+                    MySQLConn.Open()
+                    MySQLTrans = MySQLConn.BeginTransaction
+                    Update(MySQLTrans, sRefund, strJobNumber, strCRNumber, strUserID)
+                    MySQLTrans.Commit()
+                Catch ex As Exception
+                    If MySQLTrans IsNot Nothing Then MySQLTrans.Rollback()
+                    Throw
+                Finally
+                    MySQLConn.Close()
+                End Try
+            Case "SQLEXPRESS"
+                Dim SQLExpressConn As New SqlConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim SQLExpressTrans As SqlTransaction = Nothing
+                Try
+                    SQLExpressConn.Open()
+                    SQLExpressTrans = SQLExpressConn.BeginTransaction
+                    Update(SQLExpressTrans, sRefund, strJobNumber, strCRNumber, strUserID)
+                    SQLExpressTrans.Commit()
+                Catch ex As Exception
+                    If SQLExpressTrans IsNot Nothing Then SQLExpressTrans.Rollback()
+                    Throw
+                Finally
+                    SQLExpressConn.Close()
+                End Try
+            Case "SQLite"
+                Dim SQLiteConn As New SQLiteConnection(CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim SQLiteTrans As SQLiteTransaction = Nothing
+                Try
+                    SQLiteConn.Open()
+                    SQLiteTrans = SQLiteConn.BeginTransaction
+                    Update(SQLiteTrans, sRefund, strJobNumber, strCRNumber, strUserID)
+                    SQLiteTrans.Commit()
+                Catch ex As Exception
+                    If SQLiteTrans IsNot Nothing Then SQLiteTrans.Rollback()
+                    Throw
+                Finally
+                    SQLiteConn.Close()
+                End Try
+            Case Else
+                MessageBox.Show("Please check configuration.")
+        End Select
     End Sub
 
     ' *****************************************************
