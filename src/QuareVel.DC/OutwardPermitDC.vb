@@ -922,7 +922,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     ' Reached only when both deletes returned without an exception.
                     objTransaction.Commit()
@@ -967,7 +967,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     ' Commit runs only after both Delete calls succeed.
                     objSQLTransaction.Commit()
@@ -1020,7 +1020,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objSQLTransaction.Commit()
                     objSQLTransaction = Nothing
@@ -1080,7 +1080,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objTransaction.Commit()
                     objTransaction = Nothing
@@ -1120,7 +1120,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objSQLTransaction.Commit()
                     objSQLTransaction = Nothing
@@ -1169,7 +1169,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objSQLTransaction.Commit()
                     objSQLTransaction = Nothing
@@ -1574,7 +1574,7 @@ Public Class OutwardPermitDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objTransaction, Permit)
                     objPermit = Nothing
                     objTransaction.Commit()
                     objTransaction = Nothing
@@ -1616,7 +1616,7 @@ Public Class OutwardPermitDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objSQLTransaction, Permit)
                     objPermit = Nothing
                     ' This point is not reached when either save throws; the catch rolls back
                     ' instead.
@@ -1669,7 +1669,7 @@ Public Class OutwardPermitDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objSQLTransaction, Permit)
                     objPermit = Nothing
                     objSQLTransaction.Commit()
                     objSQLTransaction = Nothing
@@ -1703,7 +1703,8 @@ Public Class OutwardPermitDC
     ''' key arguments, and the records inside sOutwardPermit are then saved. Because old rows
     ''' are located by the arguments and not by the keys inside the structure, the two sets of
     ''' keys may differ, which lets a record move to new keys. The ByRef key arguments are never
-    ''' reassigned in this method.
+    ''' reassigned in this method. The permit delete and save run in this method's transaction, so
+    ''' a failed save rolls the permit delete back; OutwardDC has no transaction overload.
     ''' </summary>
     Public Overloads Sub Update(ByVal sOutwardPermit As Structures.structOutwardPermit, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String) Implements IOutwardPermit.Update
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
@@ -1733,14 +1734,14 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     objOutward = New OutwardDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objTransaction, Permit)
                     objPermit = Nothing
 
                     objTransaction.Commit()
@@ -1783,14 +1784,14 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     objOutward = New OutwardDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objSQLTransaction, Permit)
                     objPermit = Nothing
 
                     objSQLTransaction.Commit()
@@ -1840,7 +1841,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save New Record
@@ -1848,7 +1849,7 @@ Public Class OutwardPermitDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objSQLTransaction, Permit)
                     objPermit = Nothing
 
                     objSQLTransaction.Commit()
@@ -1910,14 +1911,14 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     objOutward = New OutwardDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objTransaction, Permit)
                     objPermit = Nothing
 
                     objTransaction.Commit()
@@ -1958,14 +1959,14 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     objOutward = New OutwardDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objSQLTransaction, Permit)
                     objPermit = Nothing
 
                     objSQLTransaction.Commit()
@@ -2013,7 +2014,7 @@ Public Class OutwardPermitDC
                     objOutward.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(objSQLTransaction, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save New Record
@@ -2021,7 +2022,7 @@ Public Class OutwardPermitDC
                     objOutward.Save(Outward)
                     objOutward = Nothing
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(objSQLTransaction, Permit)
                     objPermit = Nothing
 
                     objSQLTransaction.Commit()
