@@ -1943,8 +1943,8 @@ Public Class OutwardUpdatePermitDC
 
 #Region " Save "
     ''' <summary>
-    ''' Saves all four parts of the passed structure. Only the permit save receives the transaction
-    ''' object.
+    ''' Saves all four parts of the passed structure. The update, refund and permit saves receive the
+    ''' transaction object; OutwardDC has no transaction overload.
     ''' </summary>
     Public Sub Save(ByVal sOutwardUpdatePermit As Structures.structOutwardUpdatePermit) _
         Implements Interfaces.IOutwardUpdatePermit.Save
@@ -1976,12 +1976,12 @@ Public Class OutwardUpdatePermitDC
 
                     Dim myU As Interfaces.IUpdate
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     Dim myRFD As Interfaces.IRefund
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     Dim myPMT As Interfaces.IPermit
@@ -2030,12 +2030,12 @@ Public Class OutwardUpdatePermitDC
 
                     Dim myU As Interfaces.IUpdate
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     Dim myRFD As Interfaces.IRefund
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     Dim myPMT As Interfaces.IPermit
@@ -2084,7 +2084,7 @@ Public Class OutwardUpdatePermitDC
 
                 Try
                     conn.Open()
-                    ' One transaction for the permit save on this SQLite connection.
+                    ' One transaction for the update, refund and permit saves on this SQLite connection.
                     trans = conn.BeginTransaction()
 
                     Dim myOW As Interfaces.IOutward
@@ -2094,12 +2094,12 @@ Public Class OutwardUpdatePermitDC
 
                     Dim myU As Interfaces.IUpdate
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     Dim myRFD As Interfaces.IRefund
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     Dim myPMT As Interfaces.IPermit
@@ -2193,11 +2193,11 @@ Public Class OutwardUpdatePermitDC
                     myOW = Nothing
 
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     myPMT = New PermitDC()
@@ -2264,11 +2264,11 @@ Public Class OutwardUpdatePermitDC
                     myOW = Nothing
 
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     myPMT = New PermitDC()
@@ -2342,11 +2342,11 @@ Public Class OutwardUpdatePermitDC
                     myOW = Nothing
 
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     myPMT = New PermitDC()
@@ -2432,11 +2432,11 @@ Public Class OutwardUpdatePermitDC
                     myOW = Nothing
 
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     myPMT = New PermitDC()
@@ -2500,11 +2500,11 @@ Public Class OutwardUpdatePermitDC
                     myOW = Nothing
 
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     myPMT = New PermitDC()
@@ -2577,11 +2577,11 @@ Public Class OutwardUpdatePermitDC
                     myOW = Nothing
 
                     myU = New UpdateDC()
-                    myU.Save(PermitUpdate)
+                    myU.Save(trans, PermitUpdate)
                     myU = Nothing
 
                     myRFD = New RefundDC()
-                    myRFD.Save(Refund)
+                    myRFD.Save(trans, Refund)
                     myRFD = Nothing
 
                     myPMT = New PermitDC()

@@ -1050,7 +1050,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1119,7 +1119,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransactionSql.Commit()
@@ -1194,7 +1194,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1269,7 +1269,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1334,7 +1334,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransactionSql.Commit()
@@ -1405,7 +1405,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1875,7 +1875,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Save the Permit record
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 ' The commit comes after both saves. A failure in either save rolls back and
@@ -1934,7 +1934,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Save the Permit record
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransactionSql, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -1999,7 +1999,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Save the Permit record
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -2080,7 +2080,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2090,7 +2090,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 ' The commit follows the second save. An exception from any of the four steps goes
@@ -2148,7 +2148,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2158,7 +2158,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransactionSql, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -2221,7 +2221,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2231,7 +2231,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -2309,7 +2309,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2319,7 +2319,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -2376,7 +2376,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2386,7 +2386,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransactionSql, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -2449,7 +2449,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2459,7 +2459,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
