@@ -365,21 +365,21 @@ Public Class TranshipmentMovementUpdateDC
                     objTranshipmentMovement = Nothing
 
                     objPmtUpdate = New UpdateDC
-                    ' Of the five part classes, only the update part receives the open transaction
-                    ' as an argument.
+                    ' The update, refund, amendment and header parts receive the open transaction
+                    ' as an argument; TranshipmentMovementDC has no transaction overload.
                     Call objPmtUpdate.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
 
                     'Complete Transaction
@@ -427,20 +427,20 @@ Public Class TranshipmentMovementUpdateDC
                     objTranshipmentMovement = Nothing
 
                     objPmtUpdate = New UpdateDC
-                    ' The update part is again the only one handed the transaction.
+                    ' The update, refund, amendment and header parts are again handed the transaction.
                     Call objPmtUpdate.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
 
                     'Complete Transaction
@@ -500,15 +500,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
 
                     'Complete Transaction
@@ -575,17 +575,17 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
                     ' Header removal is narrowed by message type, and as in the other paths it
                     ' runs last.
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
 
                     'Complete Transaction
@@ -632,15 +632,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
 
                     'Complete Transaction
@@ -695,15 +695,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
 
                     'Complete Transaction
@@ -1375,15 +1375,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
 
                     ' Rewriting starts only after all five deletions have returned. The order of
@@ -1453,15 +1453,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
 
 
@@ -1539,15 +1539,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
 
 
@@ -1642,16 +1642,16 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
                     ' Header removal is narrowed by message type, like the movement removal above.
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
 
                     ' Writing back uses the structure's contents. The message type used for the
@@ -1721,15 +1721,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
 
                     'Add New Transaction
@@ -1806,15 +1806,15 @@ Public Class TranshipmentMovementUpdateDC
                     objPmtUpdate = Nothing
 
                     objRefund = New RefundDC
-                    Call objRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objRefund.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objRefund = Nothing
 
                     objAmendment = New AmendmentDC
-                    Call objAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Call objAmendment.Delete(tran, strJobNumber, strCRNumber, strUserID)
                     objAmendment = Nothing
 
                     objHeader = New HeaderDC
-                    Call objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Call objHeader.Delete(tran, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
 
                     'Add New Transaction
