@@ -2848,17 +2848,18 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
-                    .CommandText = "(a.CR_number = ?a.CR_number"
-                    .CommandText = "and a.Job_Number=?a.Job_Number "
-                    .CommandText = "and a.User_ID=?a.User_ID) "
-                    .CommandText = "where b.Permit_Approval_Date  >= ? "
-                    .CommandText = "and b.Permit_Approval_Date <=  ? "
-                    .Parameters.Add("?a.User_ID", strUserID)
-                    .Parameters.Add("?a.CR_Number", strCRNumber)
-                    .Parameters.Add("?a.Message_Type ", strMessageType)
-                    .Parameters.Add("?b.Permit_Approval_Date", dteDateFrom)
-                    .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
+                    .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
+                    .CommandText &= "(a.CR_Number = b.CR_number "
+                    .CommandText &= "and a.Job_Number = b.Job_Number "
+                    .CommandText &= "and a.User_ID = b.User_ID) "
+                    .CommandText &= "where (a.CR_Number = ?CR_Number and a.User_ID = ?User_ID and a.Message_Type = ?Message_Type "
+                    .CommandText &= "and b.Permit_Approval_Date >= ?DateFrom "
+                    .CommandText &= "and b.Permit_Approval_Date <= ?DateTo)"
+                    .Parameters.Add("?User_ID", strUserID)
+                    .Parameters.Add("?CR_Number", strCRNumber)
+                    .Parameters.Add("?Message_Type", strMessageType)
+                    .Parameters.Add("?DateFrom", dteDateFrom)
+                    .Parameters.Add("?DateTo", dteDateTo)
 
                 End With
 
