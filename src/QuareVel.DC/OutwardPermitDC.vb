@@ -2298,10 +2298,8 @@ Public Class OutwardPermitDC
     End Function
 
     ''' <summary>
-    ''' This overload has no Implements clause, so it is reachable only through an
-    ''' OutwardPermitDC reference and not through IOutwardPermit. The SQL Server and SQLite
-    ''' branches return message columns only (a.*) for messages whose permit approval date lies
-    ''' in the range. Both dates are always normalised and applied, with no MinDate check as in
+    ''' Every branch returns message columns only (a.*) for messages whose permit approval date
+    ''' lies in the range. Both dates are always normalised and applied, with no MinDate check as in
     ''' the search overloads.
     ''' </summary>
     Public Overloads Function LoadRecords(ByVal strCRNumber As String, ByVal strUserID As String, ByVal strMessageType As String, ByVal dteDateFrom As Date, ByVal dteDateTo As Date) As DataSet Implements IOutwardPermit.LoadRecords
@@ -2326,18 +2324,19 @@ Public Class OutwardPermitDC
                     With objMyCommand
                         .Connection = objMyConnect
                         .CommandTimeout = 120
-                        .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
-                        .CommandText = "(a.CR_number = ?a.CR_number"
-                        .CommandText = "and a.Job_Number=?a.Job_Number "
-                        .CommandText = "and a.User_ID=?a.User_ID) "
-                        .CommandText = "where b.Permit_Approval_Date  >= ? "
-                        .CommandText = "and b.Permit_Approval_Date <=  ? "
+                        .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
+                        .CommandText &= "(a.CR_Number = b.CR_number "
+                        .CommandText &= "and a.Job_Number = b.Job_Number "
+                        .CommandText &= "and a.User_ID = b.User_ID) "
+                        .CommandText &= "where (a.CR_Number = ?CR_Number and a.User_ID = ?User_ID and a.Message_Type = ?Message_Type "
+                        .CommandText &= "and b.Permit_Approval_Date >= ?DateFrom "
+                        .CommandText &= "and b.Permit_Approval_Date <= ?DateTo)"
 
-                        .Parameters.Add("?a.User_ID", strUserID)
-                        .Parameters.Add("?a.CR_Number", strCRNumber)
-                        .Parameters.Add("?a.Message_Type ", strMessageType)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateFrom)
-                        .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
+                        .Parameters.Add("?User_ID", strUserID)
+                        .Parameters.Add("?CR_Number", strCRNumber)
+                        .Parameters.Add("?Message_Type", strMessageType)
+                        .Parameters.Add("?DateFrom", dteDateFrom)
+                        .Parameters.Add("?DateTo", dteDateTo)
                     End With
                     objMyAdapter.Fill(dsReturn)
                     objMyCommand = Nothing
