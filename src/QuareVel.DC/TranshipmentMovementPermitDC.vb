@@ -1231,9 +1231,9 @@ Public Class TranshipmentMovementPermitDC
     End Sub
 
     ''' <summary>
-    ''' Same as the three-key Delete, but the message type is passed on. In the SQL Server and
-    ''' SQLite branches it narrows the trade-message delete; in the MySQL branch it narrows the
-    ''' movement delete. The permit delete always uses job number, CR number and user only.
+    ''' Same as the three-key Delete, but the message type is passed on. It narrows the movement
+    ''' delete, and in the SQL Server and SQLite branches the trade-message delete too. The permit
+    ''' delete always uses job number, CR number and user only.
     ''' </summary>
     Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, _
                      ByVal strUserID As String, ByVal strMessageType As String) Implements ITranshipmentMovementPermit.Delete
@@ -1321,15 +1321,15 @@ Public Class TranshipmentMovementPermitDC
                 dbConnectionSql.Open()
                 dbTransactionSql = dbConnectionSql.BeginTransaction
 
-                ' Only trade-message rows of this message type are removed; the movement and
-                ' permit deletes below use the three keys.
+                ' The trade-message and movement deletes take the message type; the permit
+                ' delete below uses the three keys.
                 oTradeNetMessageDC = New TradeNetMessageDC
                 'Delete the TradeNetMessage record
                 oTradeNetMessageDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTradeNetMessageDC = Nothing
 
                 oTranshipmentMovementDC = New TranshipmentMovementDC
-                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTranshipmentMovementDC = Nothing
 
                 oPermitDC = New PermitDC
@@ -1392,15 +1392,15 @@ Public Class TranshipmentMovementPermitDC
                 dbConnection.Open()
                 dbTransaction = dbConnection.BeginTransaction
 
-                ' Only trade-message rows of this message type are removed before the movement and
-                ' permit deletes.
+                ' The trade-message and movement deletes take the message type; the permit
+                ' delete below uses the three keys.
                 oTradeNetMessageDC = New TradeNetMessageDC
                 'Delete the TradeNetMessage record
                 oTradeNetMessageDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTradeNetMessageDC = Nothing
 
                 oTranshipmentMovementDC = New TranshipmentMovementDC
-                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTranshipmentMovementDC = Nothing
 
                 oPermitDC = New PermitDC
