@@ -1050,7 +1050,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1119,7 +1119,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransactionSql.Commit()
@@ -1194,7 +1194,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1231,9 +1231,9 @@ Public Class TranshipmentMovementPermitDC
     End Sub
 
     ''' <summary>
-    ''' Same as the three-key Delete, but the message type is passed on. In the SQL Server and
-    ''' SQLite branches it narrows the trade-message delete; in the MySQL branch it narrows the
-    ''' movement delete. The permit delete always uses job number, CR number and user only.
+    ''' Same as the three-key Delete, but the message type is passed on. It narrows the movement
+    ''' delete, and in the SQL Server and SQLite branches the trade-message delete too. The permit
+    ''' delete always uses job number, CR number and user only.
     ''' </summary>
     Public Sub Delete(ByVal strJobNumber As String, ByVal strCRNumber As String, _
                      ByVal strUserID As String, ByVal strMessageType As String) Implements ITranshipmentMovementPermit.Delete
@@ -1269,7 +1269,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1321,20 +1321,20 @@ Public Class TranshipmentMovementPermitDC
                 dbConnectionSql.Open()
                 dbTransactionSql = dbConnectionSql.BeginTransaction
 
-                ' Only trade-message rows of this message type are removed; the movement and
-                ' permit deletes below use the three keys.
+                ' The trade-message and movement deletes take the message type; the permit
+                ' delete below uses the three keys.
                 oTradeNetMessageDC = New TradeNetMessageDC
                 'Delete the TradeNetMessage record
                 oTradeNetMessageDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTradeNetMessageDC = Nothing
 
                 oTranshipmentMovementDC = New TranshipmentMovementDC
-                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTranshipmentMovementDC = Nothing
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransactionSql.Commit()
@@ -1392,20 +1392,20 @@ Public Class TranshipmentMovementPermitDC
                 dbConnection.Open()
                 dbTransaction = dbConnection.BeginTransaction
 
-                ' Only trade-message rows of this message type are removed before the movement and
-                ' permit deletes.
+                ' The trade-message and movement deletes take the message type; the permit
+                ' delete below uses the three keys.
                 oTradeNetMessageDC = New TradeNetMessageDC
                 'Delete the TradeNetMessage record
                 oTradeNetMessageDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTradeNetMessageDC = Nothing
 
                 oTranshipmentMovementDC = New TranshipmentMovementDC
-                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oTranshipmentMovementDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                 oTranshipmentMovementDC = Nothing
 
                 oPermitDC = New PermitDC
                 'Delete the Permit record
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -1875,7 +1875,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Save the Permit record
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 ' The commit comes after both saves. A failure in either save rolls back and
@@ -1934,7 +1934,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Save the Permit record
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransactionSql, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -1999,7 +1999,7 @@ Public Class TranshipmentMovementPermitDC
 
                 oPermitDC = New PermitDC
                 'Save the Permit record
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -2080,7 +2080,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2090,7 +2090,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 ' The commit follows the second save. An exception from any of the four steps goes
@@ -2148,7 +2148,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2158,7 +2158,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransactionSql, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -2221,7 +2221,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2231,7 +2231,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -2309,7 +2309,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2319,7 +2319,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -2376,7 +2376,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransactionSql, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2386,7 +2386,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransactionSql, Me.Permit)
                 oPermitDC = Nothing
 
 
@@ -2449,7 +2449,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Delete the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Delete(strJobNumber, strCRNumber, strUserID)
+                oPermitDC.Delete(dbTransaction, strJobNumber, strCRNumber, strUserID)
                 oPermitDC = Nothing
 
                 'Save the TranshipmentMovement record
@@ -2459,7 +2459,7 @@ Public Class TranshipmentMovementPermitDC
 
                 'Save the Permit record
                 oPermitDC = New PermitDC
-                oPermitDC.Save(Me.Permit)
+                oPermitDC.Save(dbTransaction, Me.Permit)
                 oPermitDC = Nothing
 
                 dbTransaction.Commit()
@@ -2848,17 +2848,18 @@ Public Class TranshipmentMovementPermitDC
                 With dbCommand
                     .Connection = dbConnection
                     .CommandTimeout = 120
-                    .CommandText = "select * from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
-                    .CommandText = "(a.CR_number = ?a.CR_number"
-                    .CommandText = "and a.Job_Number=?a.Job_Number "
-                    .CommandText = "and a.User_ID=?a.User_ID) "
-                    .CommandText = "where b.Permit_Approval_Date  >= ? "
-                    .CommandText = "and b.Permit_Approval_Date <=  ? "
-                    .Parameters.Add("?a.User_ID", strUserID)
-                    .Parameters.Add("?a.CR_Number", strCRNumber)
-                    .Parameters.Add("?a.Message_Type ", strMessageType)
-                    .Parameters.Add("?b.Permit_Approval_Date", dteDateFrom)
-                    .Parameters.Add("?b.Permit_Approval_Date", dteDateTo)
+                    .CommandText = "select a.* from TTEC_TED_TRADENET_MESSAGE a JOIN TTEC_TED_PERMIT b on "
+                    .CommandText &= "(a.CR_Number = b.CR_number "
+                    .CommandText &= "and a.Job_Number = b.Job_Number "
+                    .CommandText &= "and a.User_ID = b.User_ID) "
+                    .CommandText &= "where (a.CR_Number = ?CR_Number and a.User_ID = ?User_ID and a.Message_Type = ?Message_Type "
+                    .CommandText &= "and b.Permit_Approval_Date >= ?DateFrom "
+                    .CommandText &= "and b.Permit_Approval_Date <= ?DateTo)"
+                    .Parameters.Add("?User_ID", strUserID)
+                    .Parameters.Add("?CR_Number", strCRNumber)
+                    .Parameters.Add("?Message_Type", strMessageType)
+                    .Parameters.Add("?DateFrom", dteDateFrom)
+                    .Parameters.Add("?DateTo", dteDateTo)
 
                 End With
 
