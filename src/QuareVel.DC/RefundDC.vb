@@ -1373,7 +1373,8 @@ Public Class RefundDC
         ' the data in the passed in structure
         ' Delete runs before Save so that when the keys are unchanged the new row is not removed
         ' by the delete. Both run in one local transaction through the transaction overload, so
-        ' if the insert fails after the delete the original row is restored and the error rethrown.
+        ' if the insert fails after the delete the original row is restored; a database error is
+        ' then shown, as Save shows it, and not rethrown.
         Dim strDatabaseType As String = CalnoRixRegReader.getDatabaseType
         Select Case strDatabaseType
             Case "MySQL"
@@ -1384,6 +1385,8 @@ Public Class RefundDC
                     MySQLTrans = MySQLConn.BeginTransaction
                     Update(MySQLTrans, sRefund, strJobNumber, strCRNumber, strUserID)
                     MySQLTrans.Commit()
+                Catch ex As MySqlException
+                    If MySQLTrans IsNot Nothing Then MySQLTrans.Rollback()
                 Catch ex As Exception
                     If MySQLTrans IsNot Nothing Then MySQLTrans.Rollback()
                     Throw
@@ -1398,6 +1401,9 @@ Public Class RefundDC
                     SQLExpressTrans = SQLExpressConn.BeginTransaction
                     Update(SQLExpressTrans, sRefund, strJobNumber, strCRNumber, strUserID)
                     SQLExpressTrans.Commit()
+                Catch ex As SqlClient.SqlException
+                    If SQLExpressTrans IsNot Nothing Then SQLExpressTrans.Rollback()
+                    MessageBox.Show("Refund - Database SQL General Error.  Error has been logged.", "Save Refund")
                 Catch ex As Exception
                     If SQLExpressTrans IsNot Nothing Then SQLExpressTrans.Rollback()
                     Throw
@@ -1412,6 +1418,9 @@ Public Class RefundDC
                     SQLiteTrans = SQLiteConn.BeginTransaction
                     Update(SQLiteTrans, sRefund, strJobNumber, strCRNumber, strUserID)
                     SQLiteTrans.Commit()
+                Catch ex As SQLite.SQLiteException
+                    If SQLiteTrans IsNot Nothing Then SQLiteTrans.Rollback()
+                    MessageBox.Show("Refund - " & ex.Message, "Save Refund")
                 Catch ex As Exception
                     If SQLiteTrans IsNot Nothing Then SQLiteTrans.Rollback()
                     Throw

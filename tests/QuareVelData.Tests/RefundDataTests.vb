@@ -17,21 +17,15 @@ Public Class RefundDataTests
 
         ' The insert fails as on a constraint error: a trigger refuses this reason text.
         Sql("CREATE TRIGGER TEST_REFUSE_REFUND BEFORE INSERT ON TTEC_TED_REFUND WHEN NEW.Reason_1 = 'REFUSED' BEGIN SELECT RAISE(ABORT, 'refund refused'); END")
-        Dim exUpdate As Exception = Nothing
+        Dim lstShown As List(Of String)
         Try
-            MessagesShown(Sub()
-                              Try
-                                  Call New QuareVel.DC.RefundDC().Update(sRefund, strJobNumber, strCRNumber, UserID)
-                              Catch ex As Exception
-                                  exUpdate = ex
-                              End Try
-                          End Sub)
+            lstShown = MessagesShown(Sub() Call New QuareVel.DC.RefundDC().Update(sRefund, strJobNumber, strCRNumber, UserID))
         Finally
             Sql("DROP TRIGGER IF EXISTS TEST_REFUSE_REFUND")
         End Try
 
         Assert.Equal("RF01", Sql("SELECT Reason_Code FROM TTEC_TED_REFUND WHERE Job_Number = @p0", strJobNumber).Rows.Cast(Of DataRow).Single()(0))
-        Assert.NotNull(exUpdate)
+        Assert.Equal({"Save Refund"}, lstShown)
     End Sub
 
 End Class
