@@ -291,7 +291,7 @@ Partial Public Class ItemDescriptionDC : Inherits System.MarshalByRefObject
                     Connection.Dispose()
                 End Try
 
-            Case "SQLEite"
+            Case "SQLite"
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(strSQLDatabaseType, "")
                 Dim Connection As SQLiteConnection = New SQLiteConnection(strConnectionString)
                 Dim Command As SQLiteCommand = New SQLiteCommand

@@ -107,11 +107,13 @@ Public Class ItemSaveUpdateDataTests
     End Sub
 
     <Fact>
-    Public Sub CertificateDescriptionIsSavedOnSQLite()
+    Public Sub CertificateAndGoodsDescriptionsAreSavedOnSQLite()
         Dim strJobNumber As String = "JC" & DateTime.Now.ToString("HHmmssfff")
         Dim sDescription As New structItemDescription With {.JobNumber = strJobNumber, .CRNumber = "CRC", .UserID = UserID, .ItemNumber = 1, .DescriptionType = "CDS", .SequenceNumber = 1, .Description1 = "Cotton"}
         Assert.Empty(MessagesShown(Sub() Call New QuareVel.DC.ItemCertificateDescriptionDC().Save(sDescription)))
-        Assert.Equal("Cotton", Sql("SELECT Description_1 FROM TTEC_TED_ITEM_DESCRIPTION WHERE Job_Number = @p0", strJobNumber).Rows(0)(0))
+        sDescription.DescriptionType = "GDS" : sDescription.Description1 = "Wool"
+        Assert.Empty(MessagesShown(Sub() Call New QuareVel.DC.ItemDescriptionDC().Save(sDescription)))
+        Assert.Equal({"Cotton", "Wool"}, Sql("SELECT Description_1 FROM TTEC_TED_ITEM_DESCRIPTION WHERE Job_Number = @p0 ORDER BY Description_Type", strJobNumber).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
     End Sub
 
 End Class
