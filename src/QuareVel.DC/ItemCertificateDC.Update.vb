@@ -176,10 +176,10 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
 
                     'Delete the item certificate entries
                     Dim objItemCertDis As [Shared].Interfaces.IItemDescription = New ItemCertificateDescriptionDC
-                    ' Only job, CR and user are passed here, not the item number. Deleting
-                    ' must come before the saves below, or the new descriptions would be
-                    ' removed along with the old ones.
-                    objItemCertDis.DeleteRecords(mtTrans, strJobNumber, strCRNumber, strUserID)
+                    ' Only this item's certificate ("CDS") descriptions are deleted, so the other
+                    ' items' and the goods descriptions stay. Deleting must come before the saves
+                    ' below, or the new descriptions would be removed along with the old ones.
+                    objItemCertDis.DeleteRecords(mtTrans, strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
                     objItemCertDis = Nothing
 
                     'Save the item certificate entries
@@ -316,7 +316,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     Dim objItemCertDis As [Shared].Interfaces.IItemDescription = New ItemCertificateDescriptionDC
                     ' The SQL Server transaction is handed on, so the description delete and
                     ' saves commit or roll back together with the row update.
-                    objItemCertDis.DeleteRecords(setTrans, strJobNumber, strCRNumber, strUserID)
+                    objItemCertDis.DeleteRecords(setTrans, strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
                     objItemCertDis = Nothing
 
                     'Save the item certificate entries
@@ -463,7 +463,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
                     Dim objItemCertDis As [Shared].Interfaces.IItemDescription = New ItemCertificateDescriptionDC
                     ' The SQLite transaction is handed on, so the description delete and saves
                     ' commit or roll back together with the row update.
-                    objItemCertDis.DeleteRecords(m_tTrans, strJobNumber, strCRNumber, strUserID)
+                    objItemCertDis.DeleteRecords(m_tTrans, strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
                     objItemCertDis = Nothing
 
                     'Save the item certificate entries
@@ -627,7 +627,7 @@ Partial Class ItemCertificateDC : Inherits MarshalByRefObject : Implements [Shar
             Dim objItemCertDis As [Shared].Interfaces.IItemDescription = New ItemCertificateDescriptionDC
             ' The caller's transaction is passed on, so the description delete and saves
             ' commit or roll back with whatever else the caller has done.
-            objItemCertDis.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            objItemCertDis.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
             objItemCertDis = Nothing
 
             'Save the item certificate entries

@@ -108,7 +108,7 @@ Partial Public Class ItemCertificateDC
             ' replaces them instead of adding to them. Both steps use the same transaction, so a
             ' failure in either undoes the row update too.
             objCertificateDescription = New ItemCertificateDescriptionDC
-            objCertificateDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            objCertificateDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
             objCertificateDescription = Nothing
 
             ' If ItemDescriptions is Nothing, reading Length throws a NullReferenceException. The
@@ -252,7 +252,7 @@ Partial Public Class ItemCertificateDC
             objCertificateDescription = New ItemCertificateDescriptionDC
             ' Deletion runs before saving, so the new descriptions replace the old ones inside
             ' this same transaction.
-            objCertificateDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID)
+            objCertificateDescription.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, intItemNumber, "CDS")
             objCertificateDescription = Nothing
 
             ' A Nothing ItemDescriptions array throws here and leads to a rollback in the general

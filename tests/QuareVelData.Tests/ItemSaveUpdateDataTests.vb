@@ -87,6 +87,31 @@ Public Class ItemSaveUpdateDataTests
     End Sub
 
     <Fact>
+    Public Sub UpdatingOneItemsCertificateKeepsTheDescriptionsOfTheOtherItems()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strJobNumber As String = "JK" & strStamp, strCRNumber As String = "CRK" & strStamp
+        For Each intItem As Integer In {1, 2}
+            InsertRow("TTEC_TED_ITEM_CERTIFICATE", "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Item_Number", intItem)
+            For Each strType As String In {"CDS", "GDS"}
+                InsertRow("TTEC_TED_ITEM_DESCRIPTION", "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Item_Number", intItem, "Description_Type", strType, "Sequence_Number", 1, "Description_1", "OLD")
+            Next
+        Next
+        ' Item 1's certificate updated as the certificate screen does it, then in a caller's transaction.
+        Dim sCertificate As New structItemCertificate With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .ItemNumber = 1, _
+            .ItemDescriptions = {New structItemDescription With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .ItemNumber = 1, .DescriptionType = "CDS", .SequenceNumber = 1, .Description1 = "NEW"}}}
+        Dim objCertificate As QuareVel.Shared.Interfaces.IItemCertificate = New QuareVel.DC.ItemCertificateDC
+        objCertificate.Update(sCertificate, strJobNumber, strCRNumber, UserID, 1)
+        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
+            cnn.Open()
+            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
+            objCertificate.Update(tr, sCertificate, strJobNumber, strCRNumber, UserID, 1)
+            tr.Commit()
+        End Using
+
+        Assert.Equal({"1CDSNEW", "1GDSOLD", "2CDSOLD", "2GDSOLD"}, Sql("SELECT Item_Number || Description_Type || Description_1 FROM TTEC_TED_ITEM_DESCRIPTION WHERE Job_Number = @p0 ORDER BY 1", strJobNumber).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+    End Sub
+
+    <Fact>
     Public Sub ProductLoadsItsOwnAdditionalCodeLines()
         Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
         Dim strJobNumber As String = "JP" & strStamp, strCRNumber As String = "CRP" & strStamp
