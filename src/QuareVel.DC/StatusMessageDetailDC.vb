@@ -1817,9 +1817,64 @@ Public Class StatusMessageDetailDC
     Public Sub Update(ByVal sStatusMessageDetail As QuareVel.Shared.Structures.structStatusMessageDetail, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByVal intErrorID As Integer) Implements QuareVel.Shared.Interfaces.IStatusMessageDetail.Update
         ' This delete matches on only four keys, so it removes every sequence line for the error
         ' ID. Only the single row in the structure is then inserted. Other sequence lines for that
-        ' error are not restored.
-        Delete(strJobNumber, strCRNumber, strUserID, intErrorID)
-        Save(sStatusMessageDetail)
+        ' error are not restored. The delete and the insert run in one local transaction through
+        ' the transaction overload, so if the insert fails the delete is undone; a database error
+        ' is then shown, as Save shows it, and not rethrown.
+        Dim strDatabaseType As String = Utilities.CalnoRixRegReader.getDatabaseType
+        Select Case strDatabaseType
+            Case "MySQL"
+                Dim objCon As New MySql.Data.MySqlClient.MySqlConnection(Utilities.CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim objTran As MySql.Data.MySqlClient.MySqlTransaction = Nothing
+                Try
+                    objCon.Open()
+                    objTran = objCon.BeginTransaction
+                    Update(objTran, sStatusMessageDetail, strJobNumber, strCRNumber, strUserID, intErrorID)
+                    objTran.Commit()
+                Catch objSQL As MySql.Data.MySqlClient.MySqlException
+                    If objTran IsNot Nothing Then objTran.Rollback()
+                Catch ex As Exception
+                    If objTran IsNot Nothing Then objTran.Rollback()
+                    Throw
+                Finally
+                    objCon.Close()
+                End Try
+            Case "SQLEXPRESS"
+                Dim objConSQLEXPRESS As New SqlClient.SqlConnection(Utilities.CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim objTranSQLEXPRESS As SqlClient.SqlTransaction = Nothing
+                Try
+                    objConSQLEXPRESS.Open()
+                    objTranSQLEXPRESS = objConSQLEXPRESS.BeginTransaction
+                    Update(objTranSQLEXPRESS, sStatusMessageDetail, strJobNumber, strCRNumber, strUserID, intErrorID)
+                    objTranSQLEXPRESS.Commit()
+                Catch objSQL As SqlClient.SqlException
+                    If objTranSQLEXPRESS IsNot Nothing Then objTranSQLEXPRESS.Rollback()
+                    MessageBox.Show("Status Message Detail - Database SQL General Error.  Error has been logged.", "Save Status Message")
+                Catch ex As Exception
+                    If objTranSQLEXPRESS IsNot Nothing Then objTranSQLEXPRESS.Rollback()
+                    Throw
+                Finally
+                    objConSQLEXPRESS.Close()
+                End Try
+            Case "SQLite"
+                Dim objConSQLite As New SQLite.SQLiteConnection(Utilities.CalnoRixRegReader.getConnString(strDatabaseType, ""))
+                Dim objTranSQLite As SQLite.SQLiteTransaction = Nothing
+                Try
+                    objConSQLite.Open()
+                    objTranSQLite = objConSQLite.BeginTransaction
+                    Update(objTranSQLite, sStatusMessageDetail, strJobNumber, strCRNumber, strUserID, intErrorID)
+                    objTranSQLite.Commit()
+                Catch objSQLite As SQLite.SQLiteException
+                    If objTranSQLite IsNot Nothing Then objTranSQLite.Rollback()
+                    MessageBox.Show("Status Message Detail - " & objSQLite.Message, "Save Status Message")
+                Catch ex As Exception
+                    If objTranSQLite IsNot Nothing Then objTranSQLite.Rollback()
+                    Throw
+                Finally
+                    objConSQLite.Close()
+                End Try
+            Case Else
+                MessageBox.Show("Please check configuration.")
+        End Select
     End Sub
 
     <CLSCompliant(False)>
