@@ -37,6 +37,9 @@ Partial Public Class PermitDC
             Me.CompleteIndicator = .CompleteIndicator
             Me.TaskID = .TaskID
             Me.TimeStamp = .TimeStamp
+            Me.CAApprovalCondition = .CAApprovalCondition
+            Me.REApprovalCondition = .REApprovalCondition
+            Me.SCApprovalCondition = .SCApprovalCondition
 
         End With
         Try
@@ -180,6 +183,9 @@ Partial Public Class PermitDC
             Me.CompleteIndicator = .CompleteIndicator
             Me.TaskID = .TaskID
             Me.TimeStamp = .TimeStamp
+            Me.CAApprovalCondition = .CAApprovalCondition
+            Me.REApprovalCondition = .REApprovalCondition
+            Me.SCApprovalCondition = .SCApprovalCondition
 
         End With
         Try
@@ -310,6 +316,9 @@ Partial Public Class PermitDC
             Me.CompleteIndicator = .CompleteIndicator
             Me.TaskID = .TaskID
             Me.TimeStamp = .TimeStamp
+            Me.CAApprovalCondition = .CAApprovalCondition
+            Me.REApprovalCondition = .REApprovalCondition
+            Me.SCApprovalCondition = .SCApprovalCondition
 
         End With
         Try

@@ -1,0 +1,54 @@
+Imports System.Data.SQLite
+Imports QuareVel.DC
+Imports QuareVel.Shared.Structures
+
+''' <summary>
+''' Permits saved and updated through QuareVel.DC's PermitDC in a transaction of the caller's (as
+''' the declaration and fee message saves hand it theirs), on the SQLite database that the build
+''' makes beside the tests.
+''' </summary>
+Public Class PermitDataTests
+
+    Private Const UserID As String = "TESTER"
+
+    ' A permit with one CA approval condition per description given, none of the other kinds.
+    Private Shared Function NewPermit(ByVal strJobNumber As String, ByVal strCRNumber As String, ByVal ParamArray astrConditions() As String) As structPermit
+        Dim sPermit As New structPermit
+        sPermit.JobNumber = strJobNumber : sPermit.CRNumber = strCRNumber : sPermit.UserID = UserID
+        sPermit.PermitNumber = "P" & strJobNumber
+        sPermit.CAApprovalCondition = astrConditions.Select(Function(s, i) New structPermitApprovalCondition With {
+            .JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .SequenceNumber = i + 1,
+            .ConditionType = "CAA", .ConditionCodeDescription1 = s}).ToArray()
+        sPermit.REApprovalCondition = {} : sPermit.SCApprovalCondition = {}
+        Return sPermit
+    End Function
+
+    ' Runs objWork in a transaction on a connection of its own and commits it; returns the titles of the messages shown.
+    Private Shared Function InTransaction(ByVal objWork As Action(Of SQLiteTransaction)) As List(Of String)
+        Return MessagesShown(Sub()
+                                 Using cn As New SQLiteConnection(CalnoRix.Utilities.CalnoRixRegReader.getConnString("SQLite", ""))
+                                     cn.Open()
+                                     Using tr As SQLiteTransaction = cn.BeginTransaction()
+                                         objWork(tr)
+                                         tr.Commit()
+                                     End Using
+                                 End Using
+                             End Sub)
+    End Function
+
+    Private Shared Function Conditions(ByVal strJobNumber As String) As String()
+        Return Sql("SELECT Condition_Code_Description_1 FROM TTEC_TED_PERMIT_APPROVAL_CONDITION WHERE Job_Number = @p0 ORDER BY Sequence_Number", strJobNumber).
+            Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SaveInATransactionSavesThePermit()
+        Dim strJobNumber As String = "P" & DateTime.Now.ToString("HHmmssfff")
+        Dim sPermit As structPermit = NewPermit(strJobNumber, "CRP" & strJobNumber)
+
+        Assert.Empty(InTransaction(Sub(tr) Call New PermitDC().Save(tr, sPermit)))
+
+        Assert.Equal("P" & strJobNumber, CStr(Sql("SELECT Permit_Number FROM TTEC_TED_PERMIT WHERE Job_Number = @p0", strJobNumber).Rows.Cast(Of DataRow).Single()(0)))
+    End Sub
+
+End Class
