@@ -116,23 +116,23 @@ Partial Public Class PermitDC
                 'CA Approval Conditions
                 For intCA_PA = 0 To CAApprovalCondition.Length - 1
                     ' Conditions are saved in the order CA, then RE, then SC, each through a
-                    ' new PermitApprovalConditionDC. Save receives only the condition, not tr.
+                    ' new PermitApprovalConditionDC. Save receives tr with the condition.
                     ' An empty array skips its loop. An array that is Nothing raises
                     ' NullReferenceException on Length, which the general Catch rethrows.
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(CAApprovalCondition(intCA_PA))
+                    Lv_PermitApprovalCondition.Save(tr, CAApprovalCondition(intCA_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
                 'RE Approval Conditions
                 For intRE_PA = 0 To REApprovalCondition.Length - 1
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(REApprovalCondition(intRE_PA))
+                    Lv_PermitApprovalCondition.Save(tr, REApprovalCondition(intRE_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
                 'SC Approval Conditions
                 For intSC_PA = 0 To SCApprovalCondition.Length - 1
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(SCApprovalCondition(intSC_PA))
+                    Lv_PermitApprovalCondition.Save(tr, SCApprovalCondition(intSC_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
 
@@ -252,22 +252,22 @@ Partial Public Class PermitDC
 
                 'CA Approval Conditions
                 For intCA_PA = 0 To CAApprovalCondition.Length - 1
-                    ' Order is CA, RE, SC. Save is passed only the condition, not tr. An empty
+                    ' Order is CA, RE, SC. Save is passed tr with the condition. An empty
                     ' array skips its loop, and an array that is Nothing throws on Length.
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(CAApprovalCondition(intCA_PA))
+                    Lv_PermitApprovalCondition.Save(tr, CAApprovalCondition(intCA_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
                 'RE Approval Conditions
                 For intRE_PA = 0 To REApprovalCondition.Length - 1
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(REApprovalCondition(intRE_PA))
+                    Lv_PermitApprovalCondition.Save(tr, REApprovalCondition(intRE_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
                 'SC Approval Conditions
                 For intSC_PA = 0 To SCApprovalCondition.Length - 1
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(SCApprovalCondition(intSC_PA))
+                    Lv_PermitApprovalCondition.Save(tr, SCApprovalCondition(intSC_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
 
@@ -384,22 +384,22 @@ Partial Public Class PermitDC
 
                 'CA Approval Conditions
                 For intCA_PA = 0 To CAApprovalCondition.Length - 1
-                    ' Order is CA, RE, SC. Save is passed only the condition, not tr. An empty
+                    ' Order is CA, RE, SC. Save is passed tr with the condition. An empty
                     ' array skips its loop, and an array that is Nothing throws on Length.
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(CAApprovalCondition(intCA_PA))
+                    Lv_PermitApprovalCondition.Save(tr, CAApprovalCondition(intCA_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
                 'RE Approval Conditions
                 For intRE_PA = 0 To REApprovalCondition.Length - 1
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(REApprovalCondition(intRE_PA))
+                    Lv_PermitApprovalCondition.Save(tr, REApprovalCondition(intRE_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
                 'SC Approval Conditions
                 For intSC_PA = 0 To SCApprovalCondition.Length - 1
                     Lv_PermitApprovalCondition = New QuareVel.DC.PermitApprovalConditionDC
-                    Lv_PermitApprovalCondition.Save(SCApprovalCondition(intSC_PA))
+                    Lv_PermitApprovalCondition.Save(tr, SCApprovalCondition(intSC_PA))
                     Lv_PermitApprovalCondition = Nothing
                 Next
 

@@ -139,27 +139,27 @@ Partial Public Class PermitDC
                 ' reversed, the delete could remove rows that were just written. Each delete gets
                 ' a fresh PermitApprovalConditionDC instance.
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
                 ' then add the new ones
                 For intIDX = 0 To CAApprovalCondition.Length - 1
                     colApprovalConditionCA = New PermitApprovalConditionDC
-                    colApprovalConditionCA.Save(CAApprovalCondition(intIDX))
+                    colApprovalConditionCA.Save(tr, CAApprovalCondition(intIDX))
                     colApprovalConditionCA = Nothing
                 Next
 
                 For intIDX1 = 0 To REApprovalCondition.Length - 1
                     colApprovalConditionRE = New PermitApprovalConditionDC
-                    colApprovalConditionRE.Save(REApprovalCondition(intIDX1))
+                    colApprovalConditionRE.Save(tr, REApprovalCondition(intIDX1))
                     colApprovalConditionRE = Nothing
                 Next
 
                 For intIDX2 = 0 To SCApprovalCondition.Length - 1
                     colApprovalConditionSC = New PermitApprovalConditionDC
-                    colApprovalConditionSC.Save(SCApprovalCondition(intIDX2))
+                    colApprovalConditionSC.Save(tr, SCApprovalCondition(intIDX2))
                     colApprovalConditionSC = Nothing
                 Next
             End With
@@ -301,27 +301,27 @@ Partial Public Class PermitDC
 
 
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
 
                 For intIDX = 0 To CAApprovalCondition.Length - 1
                     colApprovalConditionCA = New PermitApprovalConditionDC
-                    colApprovalConditionCA.Save(CAApprovalCondition(intIDX))
+                    colApprovalConditionCA.Save(tr, CAApprovalCondition(intIDX))
                     colApprovalConditionCA = Nothing
                 Next
 
                 For intIDX1 = 0 To REApprovalCondition.Length - 1
                     colApprovalConditionRE = New PermitApprovalConditionDC
-                    colApprovalConditionRE.Save(REApprovalCondition(intIDX1))
+                    colApprovalConditionRE.Save(tr, REApprovalCondition(intIDX1))
                     colApprovalConditionRE = Nothing
                 Next
 
                 For intIDX2 = 0 To SCApprovalCondition.Length - 1
                     colApprovalConditionSC = New PermitApprovalConditionDC
-                    colApprovalConditionSC.Save(SCApprovalCondition(intIDX2))
+                    colApprovalConditionSC.Save(tr, SCApprovalCondition(intIDX2))
                     colApprovalConditionSC = Nothing
                 Next
             End With
@@ -471,27 +471,27 @@ Partial Public Class PermitDC
 
 
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "CAA")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "CAA")
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "REF")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "REF")
                 colApprovalConditionCA = New PermitApprovalConditionDC
-                colApprovalConditionCA.DeleteRecords(strJobNumber, strCRNumber, strUserID, "SCA")
+                colApprovalConditionCA.DeleteRecords(tr, strJobNumber, strCRNumber, strUserID, "SCA")
 
                 For intIDX = 0 To CAApprovalCondition.Length - 1
                     colApprovalConditionCA = New PermitApprovalConditionDC
-                    colApprovalConditionCA.Save(CAApprovalCondition(intIDX))
+                    colApprovalConditionCA.Save(tr, CAApprovalCondition(intIDX))
                     colApprovalConditionCA = Nothing
                 Next
 
                 For intIDX1 = 0 To REApprovalCondition.Length - 1
                     colApprovalConditionRE = New PermitApprovalConditionDC
-                    colApprovalConditionRE.Save(REApprovalCondition(intIDX1))
+                    colApprovalConditionRE.Save(tr, REApprovalCondition(intIDX1))
                     colApprovalConditionRE = Nothing
                 Next
 
                 For intIDX2 = 0 To SCApprovalCondition.Length - 1
                     colApprovalConditionSC = New PermitApprovalConditionDC
-                    colApprovalConditionSC.Save(SCApprovalCondition(intIDX2))
+                    colApprovalConditionSC.Save(tr, SCApprovalCondition(intIDX2))
                     colApprovalConditionSC = Nothing
                 Next
             End With

@@ -51,4 +51,27 @@ Public Class PermitDataTests
         Assert.Equal("P" & strJobNumber, CStr(Sql("SELECT Permit_Number FROM TTEC_TED_PERMIT WHERE Job_Number = @p0", strJobNumber).Rows.Cast(Of DataRow).Single()(0)))
     End Sub
 
+    <Fact>
+    Public Sub SaveInATransactionSavesTheApprovalConditionsInIt()
+        Dim strJobNumber As String = "P" & DateTime.Now.ToString("HHmmssfff")
+        Dim sPermit As structPermit = NewPermit(strJobNumber, "CRP" & strJobNumber, "Keep dry")
+
+        Assert.Empty(InTransaction(Sub(tr) Call New PermitDC().Save(tr, sPermit)))
+
+        Assert.Equal({"Keep dry"}, Conditions(strJobNumber))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateInATransactionReplacesTheApprovalConditionsInIt()
+        Dim strJobNumber As String = "P" & DateTime.Now.ToString("HHmmssfff")
+        Dim strCRNumber As String = "CRP" & strJobNumber
+        Dim strUserID As String = UserID
+        InsertRow("TTEC_TED_PERMIT", "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID)
+        InsertRow("TTEC_TED_PERMIT_APPROVAL_CONDITION", "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Condition_Type", "CAA", "Condition_Code_Description_1", "Old")
+
+        Assert.Empty(InTransaction(Sub(tr) Call New PermitDC().Update(tr, NewPermit(strJobNumber, strCRNumber, "New"), strJobNumber, strCRNumber, strUserID)))
+
+        Assert.Equal({"New"}, Conditions(strJobNumber))
+    End Sub
+
 End Class
