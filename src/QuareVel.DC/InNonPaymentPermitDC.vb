@@ -921,10 +921,10 @@ Public Class InNonPaymentPermitDC
                     MySqlTrans = MySqlConn.BeginTransaction()
 
                     Dim objTradeNetMessage As [Shared].Interfaces.ITradeNetMessage = New TradeNetMessageDC
-                    ' Only the message delete is handed the open transaction; the in-non-payment
-                    ' and permit deletes below receive the keys alone. The order is message, then
-                    ' in-non-payment, then permit, and Update repeats the same order before
-                    ' saving.
+                    ' The message and permit deletes are handed the open transaction; the
+                    ' in-non-payment delete, which has no such overload, receives the keys alone.
+                    ' The order is message, then in-non-payment, then permit, and Update repeats
+                    ' the same order before saving.
                     objTradeNetMessage.Delete(MySqlTrans, strJobNumber, strCRNumber, strUserID)
                     objTradeNetMessage = Nothing
 
@@ -933,7 +933,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(MySqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     ' Commit is reached only after all three deletes have returned without an
@@ -976,7 +976,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(SqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     SqlTrans.Commit()
@@ -1028,7 +1028,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(sqliteTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     sqliteTrans.Commit()
@@ -1093,7 +1093,7 @@ Public Class InNonPaymentPermitDC
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
                     ' The permit delete takes no message type, so it removes the permit for the
                     ' job, CR number and user whichever message type was named.
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(MySqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     MySqlTrans.Commit()
@@ -1134,7 +1134,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(SqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     SqlTrans.Commit()
@@ -1183,7 +1183,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(sqliteTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     sqliteTrans.Commit()
@@ -1545,7 +1545,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(MySqlTrans, Permit)
                     objPermit = Nothing
 
                     MySqlTrans.Commit()
@@ -1583,7 +1583,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(SqlTrans, Permit)
                     objPermit = Nothing
 
                     SqlTrans.Commit()
@@ -1627,7 +1627,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(sqliteTrans, Permit)
                     objPermit = Nothing
 
                     sqliteTrans.Commit()
@@ -1696,7 +1696,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(MySqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save
@@ -1713,7 +1713,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(MySqlTrans, Permit)
                     objPermit = Nothing
 
                     ' Commit runs only after all three deletes and all three saves have returned.
@@ -1756,7 +1756,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(SqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save
@@ -1769,7 +1769,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(SqlTrans, Permit)
                     objPermit = Nothing
 
                     SqlTrans.Commit()
@@ -1817,7 +1817,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(sqliteTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save
@@ -1830,7 +1830,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(sqliteTrans, Permit)
                     objPermit = Nothing
 
                     sqliteTrans.Commit()
@@ -1892,7 +1892,7 @@ Public Class InNonPaymentPermitDC
                     ' The permit delete is not narrowed by strMessageType, so the permit for the
                     ' job, CR number and user is removed and then saved again from Permit,
                     ' whatever message type is being updated.
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(MySqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save
@@ -1905,7 +1905,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(MySqlTrans, Permit)
                     objPermit = Nothing
 
                     MySqlTrans.Commit()
@@ -1946,7 +1946,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(SqlTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save
@@ -1959,7 +1959,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(SqlTrans, Permit)
                     objPermit = Nothing
 
                     SqlTrans.Commit()
@@ -2007,7 +2007,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     Dim objPermit As [Shared].Interfaces.IPermit = New PermitDC
-                    objPermit.Delete(strJobNumber, strCRNumber, strUserID)
+                    objPermit.Delete(sqliteTrans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
 
                     'Save
@@ -2020,7 +2020,7 @@ Public Class InNonPaymentPermitDC
                     objInNonPayment = Nothing
 
                     objPermit = New PermitDC
-                    objPermit.Save(Permit)
+                    objPermit.Save(sqliteTrans, Permit)
                     objPermit = Nothing
 
                     sqliteTrans.Commit()
