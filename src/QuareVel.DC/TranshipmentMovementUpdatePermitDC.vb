@@ -2042,15 +2042,16 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(transRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(transRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
-                    ' Only the permit save is given the transaction object opened above.
+                    ' The update, refund and permit saves are given the transaction object opened
+                    ' above; TranshipmentMovementDC has no transaction overload.
                     objSavePermit.Save(transRecord, Permit)
                     objSavePermit = Nothing
 
@@ -2106,11 +2107,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
@@ -2171,11 +2172,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
@@ -2280,11 +2281,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
@@ -2356,11 +2357,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
@@ -2438,11 +2439,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
@@ -2539,11 +2540,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
@@ -2615,11 +2616,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
@@ -2695,11 +2696,11 @@ Public Class TranshipmentMovementUpdatePermitDC
                     objSave = Nothing
 
                     Dim objSaveUpdate As IUpdate = New UpdateDC
-                    objSaveUpdate.Save(PermitUpdate)
+                    objSaveUpdate.Save(tranRecord, PermitUpdate)
                     objSaveUpdate = Nothing
 
                     Dim objSaveRefund As IRefund = New RefundDC
-                    objSaveRefund.Save(Refund)
+                    objSaveRefund.Save(tranRecord, Refund)
                     objSaveRefund = Nothing
 
                     Dim objSavePermit As IPermit = New PermitDC
