@@ -1973,28 +1973,28 @@ Public Class InNonPaymentUpdatePermitDC
 
                     objTrans = objConn.BeginTransaction()
 
-                    ' The header, update and refund saves are handed only their part, with no
-                    ' transaction. Only the permit save further down receives objTrans.
+                    ' The header save is handed only its part, with no transaction (InNonPaymentDC
+                    ' has no such overload). The update, refund and permit saves receive objTrans.
                     Dim objInNonPayment As QuareVel.Shared.Interfaces.IInNonPayment = New QuareVel.DC.InNonPaymentDC
                     objInNonPayment.Save(InNonPayment)
                     objInNonPayment = Nothing
 
                     Dim objUpdate As QuareVel.Shared.Interfaces.IUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     Dim objRefund As QuareVel.Shared.Interfaces.IRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     Dim objPermit As QuareVel.Shared.Interfaces.IPermit = New QuareVel.DC.PermitDC
-                    ' The permit save is the one write in this method that is bound to objTrans.
-                    ' It is therefore the write the commit below finalises and the rollback in the
-                    ' catch blocks reverts.
+                    ' The update, refund and permit saves are the writes in this method that are
+                    ' bound to objTrans. They are therefore the writes the commit below finalises
+                    ' and the rollback in the catch blocks reverts.
                     objPermit.Save(objTrans, Permit)
                     objPermit = Nothing
 
-                    ' Commits the permit save made under objTrans.
+                    ' Commits the update, refund and permit saves made under objTrans.
                     objTrans.Commit()
                     objTrans = Nothing
 
@@ -2036,17 +2036,17 @@ Public Class InNonPaymentUpdatePermitDC
                     objTrans = objConn.BeginTransaction()
 
                     Dim objInNonPayment As QuareVel.Shared.Interfaces.IInNonPayment = New QuareVel.DC.InNonPaymentDC
-                    ' The header, update and refund saves take only their part; the permit save
-                    ' below is handed objTrans.
+                    ' The header save takes only its part; the update, refund and permit saves
+                    ' are handed objTrans.
                     objInNonPayment.Save(InNonPayment)
                     objInNonPayment = Nothing
 
                     Dim objUpdate As QuareVel.Shared.Interfaces.IUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     Dim objRefund As QuareVel.Shared.Interfaces.IRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     Dim objPermit As QuareVel.Shared.Interfaces.IPermit = New QuareVel.DC.PermitDC
@@ -2105,15 +2105,16 @@ Public Class InNonPaymentUpdatePermitDC
                     objInNonPayment = Nothing
 
                     Dim objUpdate As QuareVel.Shared.Interfaces.IUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     Dim objRefund As QuareVel.Shared.Interfaces.IRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     Dim objPermit As QuareVel.Shared.Interfaces.IPermit = New QuareVel.DC.PermitDC
-                    ' As in the other branches, only the permit save is bound to objTrans.
+                    ' As in the other branches, the update, refund and permit saves are bound to
+                    ' objTrans.
                     objPermit.Save(objTrans, Permit)
                     objPermit = Nothing
 
@@ -2206,20 +2207,20 @@ Public Class InNonPaymentUpdatePermitDC
                     objInNonPayment = Nothing
 
                     objUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     objRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     objPermit = New QuareVel.DC.PermitDC
-                    ' The permit save is the one write in the save half that is handed objTrans.
+                    ' The update, refund and permit saves are the writes in the save half that
+                    ' are handed objTrans.
                     objPermit.Save(objTrans, Permit)
                     objPermit = Nothing
 
-                    ' A single commit covers both the transaction-bound deletes and the permit
-                    ' save.
+                    ' A single commit covers both the transaction-bound deletes and saves.
                     objTrans.Commit()
                     objTrans = Nothing
 
@@ -2232,8 +2233,8 @@ Public Class InNonPaymentUpdatePermitDC
                         Call CalnoRixExceptionEvent.LogNoPrompt(objSQLExcept)
                     End If
                     Call ErrorDatabase.LogException(objSQLExcept)
-                    ' The rollback reverts the transaction-bound deletes and the permit save
-                    ' together, then the exception goes to the caller.
+                    ' The rollback reverts the transaction-bound deletes and saves together,
+                    ' then the exception goes to the caller.
                     If objTrans IsNot Nothing Then objTrans.Rollback()
                     objTrans = Nothing
                     objConn.Close()
@@ -2283,11 +2284,11 @@ Public Class InNonPaymentUpdatePermitDC
                     objInNonPayment = Nothing
 
                     objUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     objRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     objPermit = New QuareVel.DC.PermitDC
@@ -2363,11 +2364,11 @@ Public Class InNonPaymentUpdatePermitDC
                     objInNonPayment = Nothing
 
                     objUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     objRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     objPermit = New QuareVel.DC.PermitDC
@@ -2460,11 +2461,11 @@ Public Class InNonPaymentUpdatePermitDC
                     objInNonPayment = Nothing
 
                     objUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     objRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     objPermit = New QuareVel.DC.PermitDC
@@ -2532,11 +2533,11 @@ Public Class InNonPaymentUpdatePermitDC
                     objInNonPayment = Nothing
 
                     objUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     objRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     objPermit = New QuareVel.DC.PermitDC
@@ -2610,11 +2611,11 @@ Public Class InNonPaymentUpdatePermitDC
                     objInNonPayment = Nothing
 
                     objUpdate = New QuareVel.DC.UpdateDC
-                    objUpdate.Save(PermitUpdate)
+                    objUpdate.Save(objTrans, PermitUpdate)
                     objUpdate = Nothing
 
                     objRefund = New QuareVel.DC.RefundDC
-                    objRefund.Save(Refund)
+                    objRefund.Save(objTrans, Refund)
                     objRefund = Nothing
 
                     objPermit = New QuareVel.DC.PermitDC
