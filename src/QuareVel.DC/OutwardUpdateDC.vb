@@ -367,18 +367,18 @@ Public Class OutwardUpdateDC
                     OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
                     OutwardDC = Nothing
                     UpdateDC = New UpdateDC
-                    ' Only the update delete is handed the transaction; the other four deletes
-                    ' run with the keys alone.
+                    ' The update, refund, amendment and header deletes are handed the
+                    ' transaction; OutwardDC has no transaction overload.
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     HeaderDC = Nothing
                     ' The commit is reached only if all five deletes returned without
                     ' throwing.
@@ -425,13 +425,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     HeaderDC = Nothing
                     myTrans.Commit()
                     myTrans = Nothing
@@ -482,13 +482,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    HeaderDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     HeaderDC = Nothing
                     sqlTrans.Commit()
                     sqlTrans = Nothing
@@ -550,14 +550,14 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
                     ' The header delete is the other call narrowed by strMessageType.
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
                     myTrans.Commit()
                     myTrans = Nothing
@@ -601,13 +601,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
                     myTrans.Commit()
                     myTrans = Nothing
@@ -658,13 +658,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    HeaderDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
                     sqlTrans.Commit()
                     sqlTrans = Nothing
@@ -1292,18 +1292,19 @@ Public Class OutwardUpdateDC
                     OutwardDC.Delete(strJobNumber, strCRNumber, strUserID)
                     OutwardDC = Nothing
                     UpdateDC = New UpdateDC
-                    ' Of the five deletes, only the update part is handed the transaction. The
-                    ' commit and rollback below act on that transaction.
+                    ' Of the five deletes, all but the outward one (OutwardDC has no transaction
+                    ' overload) are handed the transaction. The commit and rollback below act on
+                    ' that transaction.
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     HeaderDC = Nothing
                     ' The saves start only after all five deletes have run. When the record's
                     ' keys match the ones passed in, the rows being replaced are already gone
@@ -1374,13 +1375,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     HeaderDC = Nothing
                     ' The saves begin only after every delete has run, so matching rows are
                     ' cleared first.
@@ -1448,13 +1449,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    HeaderDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     HeaderDC = Nothing
                     ' The saves begin only after every delete has run, so matching rows are
                     ' cleared first.
@@ -1542,14 +1543,14 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
                     ' The header delete is the other call narrowed by message type.
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
                     ' The saves begin only after every delete has run. The message type of the
                     ' saved rows comes from the record, not from strMessageType.
@@ -1613,13 +1614,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    HeaderDC.Delete(myTrans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
                     OutwardDC = New OutwardDC
                     OutwardDC.Save(Outward)
@@ -1684,13 +1685,13 @@ Public Class OutwardUpdateDC
                     UpdateDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     UpdateDC = Nothing
                     RefundDC = New RefundDC
-                    RefundDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    RefundDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     RefundDC = Nothing
                     AmendmentDC = New AmendmentDC
-                    AmendmentDC.Delete(strJobNumber, strCRNumber, strUserID)
+                    AmendmentDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     AmendmentDC = Nothing
                     HeaderDC = New HeaderDC
-                    HeaderDC.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    HeaderDC.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     HeaderDC = Nothing
                     OutwardDC = New OutwardDC
                     OutwardDC.Save(Outward)
