@@ -360,21 +360,22 @@ Public Class InNonPaymentUpdateDC
                     objInNonPayment = Nothing
                     'Update
                     Dim InNonPaymentUpdate As [Shared].Interfaces.IUpdate = New UpdateDC()
-                    ' Only the Update delete is passed the transaction. The others get the three
-                    ' keys alone.
+                    ' The Update, Refund, Amendment and Header deletes are passed the
+                    ' transaction. InNonPaymentDC has no transaction overload, so its delete gets
+                    ' the three keys alone.
                     InNonPaymentUpdate.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim objHeader As [Shared].Interfaces.IHeader = New HeaderDC()
-                    objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    objHeader.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
                     ' Commit is reached only when all five deletes return.
                     trans.Commit()
@@ -411,20 +412,20 @@ Public Class InNonPaymentUpdateDC
                     objInNonPayment = Nothing
                     'Update
                     Dim InNonPaymentUpdate As [Shared].Interfaces.IUpdate = New UpdateDC()
-                    ' The transaction is handed only to the Update delete.
+                    ' The transaction is handed to every delete but the InNonPayment one.
                     InNonPaymentUpdate.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim objHeader As [Shared].Interfaces.IHeader = New HeaderDC()
-                    objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    objHeader.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
                     ' Commit after the Header delete.
                     trans.Commit()
@@ -472,20 +473,20 @@ Public Class InNonPaymentUpdateDC
                     objInNonPayment = Nothing
                     'Update
                     Dim InNonPaymentUpdate As [Shared].Interfaces.IUpdate = New UpdateDC()
-                    ' sqlTrans is passed only to the Update delete.
+                    ' sqlTrans is passed to every delete but the InNonPayment one.
                     InNonPaymentUpdate.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim objHeader As [Shared].Interfaces.IHeader = New HeaderDC()
-                    objHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    objHeader.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     objHeader = Nothing
                     ' Commit follows the last of the five deletes.
                     sqlTrans.Commit()
@@ -549,16 +550,16 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim objHeader As [Shared].Interfaces.IHeader = New HeaderDC()
                     ' The Header delete is narrowed by message type, like the InNonPayment delete.
-                    objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    objHeader.Delete(trans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
                     trans.Commit()
                     trans = Nothing
@@ -598,16 +599,16 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim objHeader As [Shared].Interfaces.IHeader = New HeaderDC()
                     ' The Header delete is narrowed by message type.
-                    objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    objHeader.Delete(trans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
                     trans.Commit()
                     trans = Nothing
@@ -656,16 +657,16 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim objHeader As [Shared].Interfaces.IHeader = New HeaderDC()
                     ' The Header delete by message type is the last step before commit.
-                    objHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    objHeader.Delete(sqlTrans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     objHeader = Nothing
                     sqlTrans.Commit()
                     sqlTrans = Nothing
@@ -1287,21 +1288,22 @@ Public Class InNonPaymentUpdateDC
                     InNonPayment = Nothing
                     'Update
                     Dim InNonPaymentUpdate As [Shared].Interfaces.IUpdate = New UpdateDC()
-                    ' Of the deletes, only the Update part is handed the transaction. The other
-                    ' four receive the keys alone.
+                    ' Of the deletes, only the InNonPayment part (InNonPaymentDC has no
+                    ' transaction overload) receives the keys alone. The other four are handed
+                    ' the transaction.
                     InNonPaymentUpdate.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim Header As [Shared].Interfaces.IHeader = New HeaderDC()
-                    Header.Delete(strJobNumber, strCRNumber, strUserID)
+                    Header.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Header = Nothing
 
                     'Save
@@ -1373,15 +1375,15 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim Header As [Shared].Interfaces.IHeader = New HeaderDC()
-                    Header.Delete(strJobNumber, strCRNumber, strUserID)
+                    Header.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Header = Nothing
                     'Save
                     'InNonPayment
@@ -1459,15 +1461,15 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim Header As [Shared].Interfaces.IHeader = New HeaderDC()
-                    Header.Delete(strJobNumber, strCRNumber, strUserID)
+                    Header.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Header = Nothing
                     'Save
                     'InNonPayment
@@ -1565,17 +1567,17 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim Header As [Shared].Interfaces.IHeader = New HeaderDC()
                     ' The Header delete also takes the message type, matching the InNonPayment
                     ' delete above.
-                    Header.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Header.Delete(trans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     Header = Nothing
 
                     'Save
@@ -1644,16 +1646,16 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim Header As [Shared].Interfaces.IHeader = New HeaderDC()
                     ' The Header delete is narrowed by message type, like the InNonPayment delete.
-                    Header.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Header.Delete(trans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     Header = Nothing
                     'Save
                     'InNonPayment
@@ -1726,16 +1728,16 @@ Public Class InNonPaymentUpdateDC
                     InNonPaymentUpdate = Nothing
                     'Refund
                     Dim Refund As [Shared].Interfaces.IRefund = New RefundDC()
-                    Refund.Delete(strJobNumber, strCRNumber, strUserID)
+                    Refund.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Refund = Nothing
                     'Amendment
                     Dim Amendment As [Shared].Interfaces.IAmendment = New AmendmentDC()
-                    Amendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    Amendment.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     Amendment = Nothing
                     'Header
                     Dim Header As [Shared].Interfaces.IHeader = New HeaderDC()
                     ' The Header delete by message type pairs with the InNonPayment delete above.
-                    Header.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    Header.Delete(trans, strJobNumber, strCRNumber, strUserID, strMessageType)
                     Header = Nothing
                     'Save
                     'InNonPayment
