@@ -454,26 +454,27 @@ Public Class InPaymentUpdateDC
 
                     Dim dcUpdate As IUpdate
                     dcUpdate = New UpdateDC
-                    ' The update part is the one call here that receives the open transaction.
-                    ' The other four receive only the key values.
+                    ' The update, refund, amendment and header deletes receive the open
+                    ' transaction. InPaymentDC has no transaction overload, so the in-payment
+                    ' delete receives only the key values.
                     dcUpdate.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcUpdate = Nothing
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
                     ' The header part goes last, after every other part of the record has been
                     ' removed.
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
                     ' Commit is reached only when all five deletes have returned. Clearing the
@@ -509,7 +510,7 @@ Public Class InPaymentUpdateDC
                 End Try
 
             ' SQL Server Express branch of the same delete. It follows the same order, and the
-            ' update part is again the one step given the transaction.
+            ' same four parts are given the transaction.
             Case "SQLEXPRESS"
                 Dim strConnString As String
                 Dim myConnection As System.Data.SqlClient.SqlConnection
@@ -537,17 +538,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
                     myTransaction.Commit()
@@ -587,7 +588,7 @@ Public Class InPaymentUpdateDC
                 End Try
 
             ' SQLite branch of the same delete. It uses the same five steps and the same
-            ' order, and only the update part receives the transaction.
+            ' order, and all parts but the in-payment one receive the transaction.
             Case "SQLite"
                 Dim strConnString As String
                 strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -612,17 +613,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
                     ' Commit only after all five calls returned.
@@ -696,19 +697,19 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
                     ' The header goes last and is narrowed by message type like the in-payment
                     ' delete.
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcHeader = Nothing
 
                     ' Commit runs only after every part has been removed without an exception.
@@ -765,17 +766,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcHeader = Nothing
 
                     myTransaction.Commit()
@@ -839,17 +840,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    dcHeader.Delete(strTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcHeader = Nothing
 
                     strTransaction.Commit()
@@ -1630,8 +1631,8 @@ Public Class InPaymentUpdateDC
 
                     Dim dcInPayment As IInPayment
                     dcInPayment = New InPaymentDC
-                    ' The delete half mirrors Delete exactly, in the same order and with the
-                    ' update part alone given the transaction.
+                    ' The delete half mirrors Delete exactly, in the same order and with all
+                    ' parts but the in-payment one given the transaction.
                     dcInPayment.Delete(strJobNumber, strCRNumber, strUserID)
                     dcInPayment = Nothing
 
@@ -1642,18 +1643,18 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
                     ' The header is deleted last, after every other part has been removed.
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
 
@@ -1737,17 +1738,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
                     ' The save half starts here, after the last delete, in the same order as
@@ -1832,17 +1833,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
                     ' Saves follow the five deletes, in Save's order, with the header last.
@@ -1944,17 +1945,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcHeader = Nothing
 
                     ' Saves follow all five deletes, in Save's order.
@@ -2004,8 +2005,8 @@ Public Class InPaymentUpdateDC
 
                 End Try
 
-            ' SQL Server Express branch of the message-type replacement. Its delete calls pass
-            ' only the job number, CR number and user ID.
+            ' SQL Server Express branch of the message-type replacement. Its delete calls select
+            ' by the job number, CR number and user ID alone.
             Case "SQLEXPRESS"
                 Dim strConnString As String
                 Dim myConnection As System.Data.SqlClient.SqlConnection
@@ -2031,17 +2032,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
                     ' The save half begins after all deletes, in the same order as Save.
@@ -2098,8 +2099,8 @@ Public Class InPaymentUpdateDC
 
                 End Try
 
-            ' SQLite branch of the message-type replacement. Its delete calls also pass only
-            ' the three keys.
+            ' SQLite branch of the message-type replacement. Its delete calls also select by
+            ' the three keys alone.
             Case "SQLite"
                 Dim strConnString As String
                 strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -2124,17 +2125,17 @@ Public Class InPaymentUpdateDC
 
                     Dim dcRefund As IRefund
                     dcRefund = New RefundDC
-                    dcRefund.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcRefund.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcRefund = Nothing
 
                     Dim dcAmendment As IAmendment
                     dcAmendment = New AmendmentDC
-                    dcAmendment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcAmendment.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcAmendment = Nothing
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
                     dcHeader = Nothing
 
                     ' The saves follow the deletes, with the header last.
