@@ -2005,8 +2005,8 @@ Public Class InPaymentUpdateDC
 
                 End Try
 
-            ' SQL Server Express branch of the message-type replacement. Its delete calls select
-            ' by the job number, CR number and user ID alone.
+            ' SQL Server Express branch of the message-type replacement. As in the MySQL branch,
+            ' the in-payment and header deletes are narrowed by message type.
             Case "SQLEXPRESS"
                 Dim strConnString As String
                 Dim myConnection As System.Data.SqlClient.SqlConnection
@@ -2022,7 +2022,7 @@ Public Class InPaymentUpdateDC
 
                     Dim dcInPayment As IInPayment
                     dcInPayment = New InPaymentDC
-                    dcInPayment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcInPayment.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcInPayment = Nothing
 
                     Dim dcUpdate As IUpdate
@@ -2042,7 +2042,7 @@ Public Class InPaymentUpdateDC
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(myTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcHeader = Nothing
 
                     ' The save half begins after all deletes, in the same order as Save.
@@ -2099,8 +2099,8 @@ Public Class InPaymentUpdateDC
 
                 End Try
 
-            ' SQLite branch of the message-type replacement. Its delete calls also select by
-            ' the three keys alone.
+            ' SQLite branch of the message-type replacement. As in the MySQL branch, the
+            ' in-payment and header deletes are narrowed by message type.
             Case "SQLite"
                 Dim strConnString As String
                 strConnString = CalnoRix.Utilities.CalnoRixRegReader.getConnString(strDBType, "")
@@ -2115,7 +2115,7 @@ Public Class InPaymentUpdateDC
 
                     Dim dcInPayment As IInPayment
                     dcInPayment = New InPaymentDC
-                    dcInPayment.Delete(strJobNumber, strCRNumber, strUserID)
+                    dcInPayment.Delete(strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcInPayment = Nothing
 
                     Dim dcUpdate As IUpdate
@@ -2135,7 +2135,7 @@ Public Class InPaymentUpdateDC
 
                     Dim dcHeader As IHeader
                     dcHeader = New HeaderDC
-                    dcHeader.Delete(strTransaction, strJobNumber, strCRNumber, strUserID)
+                    dcHeader.Delete(strTransaction, strJobNumber, strCRNumber, strUserID, strMessageType)
                     dcHeader = Nothing
 
                     ' The saves follow the deletes, with the header last.
