@@ -42,22 +42,13 @@ Public Class PermitDataTests
     End Function
 
     <Fact>
-    Public Sub SaveInATransactionSavesThePermit()
-        Dim strJobNumber As String = "P" & DateTime.Now.ToString("HHmmssfff")
-        Dim sPermit As structPermit = NewPermit(strJobNumber, "CRP" & strJobNumber)
-
-        Assert.Empty(InTransaction(Sub(tr) Call New PermitDC().Save(tr, sPermit)))
-
-        Assert.Equal("P" & strJobNumber, CStr(Sql("SELECT Permit_Number FROM TTEC_TED_PERMIT WHERE Job_Number = @p0", strJobNumber).Rows.Cast(Of DataRow).Single()(0)))
-    End Sub
-
-    <Fact>
-    Public Sub SaveInATransactionSavesTheApprovalConditionsInIt()
+    Public Sub SaveInATransactionSavesThePermitAndItsApprovalConditionsInIt()
         Dim strJobNumber As String = "P" & DateTime.Now.ToString("HHmmssfff")
         Dim sPermit As structPermit = NewPermit(strJobNumber, "CRP" & strJobNumber, "Keep dry")
 
         Assert.Empty(InTransaction(Sub(tr) Call New PermitDC().Save(tr, sPermit)))
 
+        Assert.Equal("P" & strJobNumber, CStr(Sql("SELECT Permit_Number FROM TTEC_TED_PERMIT WHERE Job_Number = @p0", strJobNumber).Rows.Cast(Of DataRow).Single()(0)))
         Assert.Equal({"Keep dry"}, Conditions(strJobNumber))
     End Sub
 
