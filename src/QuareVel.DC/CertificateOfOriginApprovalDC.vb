@@ -995,7 +995,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
                     trans.Commit()
                     trans = Nothing
@@ -1173,7 +1173,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
                     trans.Commit()
                     trans = Nothing
