@@ -159,22 +159,18 @@ Public Class DeclarationDataTests
     ''' <summary>With a database type the data classes don't know, the Loads of a remark, an amendment reason and a fee message show the configuration message and give the empty record.</summary>
     <Fact>
     Public Sub LoadUnderAnUnknownDatabaseTypeGivesTheEmptyRecord()
-        Dim strConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
-        Dim strShipped As String = IO.File.ReadAllText(strConfig)
-        IO.File.WriteAllText(strConfig, strShipped.Replace("value=""SQLite""", "value=""Oracle"""))
-        Try
-            Dim sRemarks As QuareVel.Shared.Structures.structHeaderRemarks
-            Dim sReason As QuareVel.Shared.Structures.structAmendmentReasons
-            Dim sFee As QuareVel.Shared.Structures.structFeeMessageDetail
-            Assert.Equal(3, MessagesShown(Sub()
-                                              sRemarks = New QuareVel.DC.HeaderRemarksDC().Load("J1", CRNumber, UserID, 1)
-                                              sReason = New QuareVel.DC.AmendmentReasonsDC().Load("J1", CRNumber, UserID, 1)
-                                              sFee = New QuareVel.DC.FeeMessageDetailDC().Load("J1", CRNumber, UserID)
-                                          End Sub).Count)
-            Assert.All({sRemarks.JobNumber, sReason.JobNumber, sFee.JobNumber}, AddressOf Assert.Null)
-        Finally
-            IO.File.WriteAllText(strConfig, strShipped)
-        End Try
+        UnderDatabaseType("Oracle",
+            Sub()
+                Dim sRemarks As QuareVel.Shared.Structures.structHeaderRemarks
+                Dim sReason As QuareVel.Shared.Structures.structAmendmentReasons
+                Dim sFee As QuareVel.Shared.Structures.structFeeMessageDetail
+                Assert.Equal(3, MessagesShown(Sub()
+                                                  sRemarks = New QuareVel.DC.HeaderRemarksDC().Load("J1", CRNumber, UserID, 1)
+                                                  sReason = New QuareVel.DC.AmendmentReasonsDC().Load("J1", CRNumber, UserID, 1)
+                                                  sFee = New QuareVel.DC.FeeMessageDetailDC().Load("J1", CRNumber, UserID)
+                                              End Sub).Count)
+                Assert.All({sRemarks.JobNumber, sReason.JobNumber, sFee.JobNumber}, AddressOf Assert.Null)
+            End Sub)
     End Sub
 
 End Class

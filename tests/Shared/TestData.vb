@@ -42,6 +42,18 @@ Friend Module TestData
             String.Join(", ", Enumerable.Range(0, colValues.Count).Select(Function(i) "@p" & i)) & ")", colValues.Values.ToArray)
     End Sub
 
+    ''' <summary>Runs objAction with the program's config naming strDatabaseType instead of SQLite, then puts the shipped config back.</summary>
+    Friend Sub UnderDatabaseType(ByVal strDatabaseType As String, ByVal objAction As Action)
+        Dim strConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+        Dim strShipped As String = IO.File.ReadAllText(strConfig)
+        IO.File.WriteAllText(strConfig, strShipped.Replace("value=""SQLite""", "value=""" & strDatabaseType & """"))
+        Try
+            objAction()
+        Finally
+            IO.File.WriteAllText(strConfig, strShipped)
+        End Try
+    End Sub
+
     ''' <summary>Runs objAction, closing each message box it shows (one would wait for a click); returns their titles.</summary>
     Friend Function MessagesShown(ByVal objAction As Action) As List(Of String)
         Dim lstTitles As New List(Of String)

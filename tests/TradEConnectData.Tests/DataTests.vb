@@ -243,16 +243,12 @@ Public Class DataTests
     ''' <summary>MySQL is a database type of the data classes, but the processing code links have no branch for it.</summary>
     <Fact>
     Public Sub ProcessingCodeLinkLoadUnderMySQLGivesTheEmptyRecord()
-        Dim strConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
-        Dim strShipped As String = IO.File.ReadAllText(strConfig)
-        IO.File.WriteAllText(strConfig, strShipped.Replace("value=""SQLite""", "value=""MySQL"""))
-        Try
-            Dim sLink As structCustomsProcessingCodeLinkHS
-            Assert.Single(MessagesShown(Sub() sLink = New CustomsProcessingCodeLinkHSDC().LoadRecord("TESTHS", "4000000")))
-            Assert.Null(sLink.InhouseShortCode)
-        Finally
-            IO.File.WriteAllText(strConfig, strShipped)
-        End Try
+        UnderDatabaseType("MySQL",
+            Sub()
+                Dim sLink As structCustomsProcessingCodeLinkHS
+                Assert.Single(MessagesShown(Sub() sLink = New CustomsProcessingCodeLinkHSDC().LoadRecord("TESTHS", "4000000")))
+                Assert.Null(sLink.InhouseShortCode)
+            End Sub)
     End Sub
 
     <Fact>
