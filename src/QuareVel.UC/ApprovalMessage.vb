@@ -310,7 +310,10 @@ Public Class ApprovalMessage
       mobjTradeNetMessage.TaskID = msApprovalMessage.TradeNetMessage.TaskID
       mobjTradeNetMessage.TimeStamp = msApprovalMessage.TradeNetMessage.TimeStamp
 
-      ' A null status message array means no lines; nothing is added in that case.
+      ' A new collection is created on every load, as for the trade message, header and status
+      ' header, so lines from an earlier load are never carried over. A null status message array
+      ' means no lines; nothing is added in that case.
+      mobjStatusMessages = New StatusMessages(strJobNumber, strCRNumber, strUserID, False)
       If (msApprovalMessage.StatusMessage IsNot Nothing) Then
          intUpperBound = msApprovalMessage.StatusMessage.Length - 1
          intLowerBound = 0
@@ -331,9 +334,6 @@ Public Class ApprovalMessage
             objStatusMessage.TaskID = msApprovalMessage.StatusMessage(intCounter).TaskID
             objStatusMessage.UserID = msApprovalMessage.StatusMessage(intCounter).UserID
             objStatusMessage.ConditionCode = msApprovalMessage.StatusMessage(intCounter).ConditionCode
-            ' The status message collection is not replaced in this method, unlike the trade
-            ' message, header and status header; each line is passed to Add on the collection
-            ' already held.
             mobjStatusMessages.Add(objStatusMessage)
             objStatusMessage = Nothing
          Next
@@ -413,6 +413,7 @@ Public Class ApprovalMessage
       mobjTradeNetMessage.TaskID = msApprovalMessage.TradeNetMessage.TaskID
       mobjTradeNetMessage.TimeStamp = msApprovalMessage.TradeNetMessage.TimeStamp
 
+      mobjStatusMessages = New StatusMessages(strJobNumber, strCRNumber, strUserID, False)
       If (msApprovalMessage.StatusMessage IsNot Nothing) Then
          intUpperBound = msApprovalMessage.StatusMessage.Length - 1
          intLowerBound = 0
@@ -510,6 +511,7 @@ Public Class ApprovalMessage
       mobjTradeNetMessage.TaskID = msApprovalMessage.TradeNetMessage.TaskID
       mobjTradeNetMessage.TimeStamp = msApprovalMessage.TradeNetMessage.TimeStamp
 
+      mobjStatusMessages = New StatusMessages(strJobNumber, strCRNumber, strUserID, False)
       If (msApprovalMessage.StatusMessage IsNot Nothing) Then
          intUpperBound = msApprovalMessage.StatusMessage.Length - 1
          intLowerBound = 0
