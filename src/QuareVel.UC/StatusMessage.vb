@@ -401,8 +401,8 @@ Public Class StatusMessage
 
     ''' <summary>
     ''' Fields are written directly, bypassing the setters, so no validation runs and the rule
-    ''' set is unchanged. Detail rows are appended to the current collection; it is not cleared
-    ''' here.
+    ''' set is unchanged. The detail collection is cleared first, so a reload or rollback does not
+    ''' append to the rows already held.
     ''' </summary>
     Private Sub LoadObject()
 
@@ -426,7 +426,8 @@ Public Class StatusMessage
         mstrTaskID = msStatusMessage.TaskID
         mdteTimeStamp = msStatusMessage.TimeStamp
 
-        ' A record with no detail array leaves the detail collection as it was.
+        ' A record with no detail array leaves the detail collection empty.
+        mobjStatusMessageDetails.Clear()
         If Not msStatusMessage.StatusMessageDetail Is Nothing Then
             For i = 0 To msStatusMessage.StatusMessageDetail.Length - 1
 
