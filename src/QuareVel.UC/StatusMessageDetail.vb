@@ -347,8 +347,8 @@ Public Class StatusMessageDetailMgr
         Dictionary.Add(obj.Key, obj)
     End Sub
 
-    Public Function Item(ByVal Key As Object) As StatusMessage
-        Return CType(Dictionary.Item(Key), StatusMessage)
+    Public Function Item(ByVal Key As Object) As StatusMessageDetail
+        Return CType(Dictionary.Item(Key), StatusMessageDetail)
     End Function
 
     Public Sub Remove(ByVal Key As Object)

@@ -20,4 +20,15 @@ Public Class StatusMessageDataTests
         Assert.Single(objStatusMessage.StatusMessageDetails)
     End Sub
 
+    <Fact>
+    Public Sub DetailManagerGivesTheLineStoredUnderItsKey()
+        Dim strJobNumber As String = "JD" & DateTime.Now.ToString("HHmmssfff")
+        InsertRow("ZENLAVO_TED_STATUS_MESSAGE_DETAIL", "Job_Number", strJobNumber, "CR_Number", "CR1", "User_ID", "TESTER", "Error_ID", 1, "Sequence_Number", 2)
+
+        Dim objManager As StatusMessageDetailMgr = StatusMessageDetailMgr.GetInstance(strJobNumber, "CR1", "TESTER", 1)
+        objManager.Refresh(strJobNumber, "CR1", "TESTER", 1)
+
+        Assert.Equal(2, objManager.Item(strJobNumber & "CR1TESTER2").SequenceNumber)
+    End Sub
+
 End Class
