@@ -167,16 +167,19 @@ Public Class ApprovalMessages
 
         Try
             iprApprovalMessage = New ApprovalMessageDC
-            ' This overload passes the date range to the data layer as well.
+            ' This overload passes the date range to the data layer as well. Its date search has no
+            ' message status condition, so the status is matched on each row below.
             dseApprovalMessages = iprApprovalMessage.LoadRecords(strCRNumber, strUserID, strMessageType, strDocumentStatus, dteDateFrom, dteDateTo)
             iprApprovalMessage = Nothing
             ' Maximum is the row count, so each row gets one PerformStep. With a step of 1, the
             ' bar is full on the last row, and with zero rows it stays at 0.
             objProgressBar.Maximum = dseApprovalMessages.Tables(0).Rows.Count
             For Each drwApprovalMessages In dseApprovalMessages.Tables(0).Rows
-                objApprovalMessage = New ApprovalMessage
-                objApprovalMessage.LoadRecord(Convert.ToString(drwApprovalMessages("Job_Number")).Trim, Convert.ToString(drwApprovalMessages("CR_Number")).Trim, Convert.ToString(drwApprovalMessages("User_ID")).Trim, Convert.ToString(drwApprovalMessages("Message_Type")).Trim, Convert.ToString(drwApprovalMessages("Document_Status")).Trim)
-                Me.Add(objApprovalMessage)
+                If Convert.ToString(drwApprovalMessages("Message_Status")).Trim = strMessageStatus Then
+                    objApprovalMessage = New ApprovalMessage
+                    objApprovalMessage.LoadRecord(Convert.ToString(drwApprovalMessages("Job_Number")).Trim, Convert.ToString(drwApprovalMessages("CR_Number")).Trim, Convert.ToString(drwApprovalMessages("User_ID")).Trim, Convert.ToString(drwApprovalMessages("Message_Type")).Trim, Convert.ToString(drwApprovalMessages("Document_Status")).Trim)
+                    Me.Add(objApprovalMessage)
+                End If
                 objProgressBar.PerformStep()
             Next
             dseApprovalMessages = Nothing

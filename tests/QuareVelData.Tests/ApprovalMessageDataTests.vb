@@ -19,4 +19,15 @@ Public Class ApprovalMessageDataTests
         Assert.Single(objApprovalMessage.StatusMessages)
     End Sub
 
+    <Fact>
+    Public Sub DateRangeListKeepsOnlyTheMessagesOfTheGivenStatus()
+        Dim strCRNumber As String = "CS" & DateTime.Now.ToString("HHmmssfff")
+        InsertRow("TTEC_TED_TRADENET_MESSAGE", "Job_Number", "J1", "CR_Number", strCRNumber, "User_ID", "TESTER", "Message_Type", "INPDEC", "Document_Status", "D", "Message_Status", "APR")
+        InsertRow("TTEC_TED_TRADENET_MESSAGE", "Job_Number", "J2", "CR_Number", strCRNumber, "User_ID", "TESTER", "Message_Type", "INPDEC", "Document_Status", "D", "Message_Status", "REJ")
+
+        Dim objApprovalMessages As New ApprovalMessages(strCRNumber, "TESTER", "INPDEC", "D", "APR", New Date(2024, 3, 1), New Date(2024, 3, 31), New System.Windows.Forms.ToolStripProgressBar)
+
+        Assert.Equal("J1", Assert.Single(objApprovalMessages).TradeNetMessage.JobNumber)
+    End Sub
+
 End Class
