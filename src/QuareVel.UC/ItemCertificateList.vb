@@ -76,9 +76,8 @@ Public Class ItemCertificateMgr
                 Dim strCRNumberRow As String = Convert.ToString(objRow.Item("CR_Number")).Trim
                 Dim strUserIDRow As String = Convert.ToString(objRow.Item("User_ID")).Trim
                 ' Converting through Int32 drops formatting from the stored value, so a stored
-                ' 007 becomes "7" in the key. A null sequence number converts to 0 and gives
-                ' "0".
-                Dim intSequenceNumberRow As String = (Convert.ToInt32(objRow.Item("Sequence_Number"))).ToString.Trim
+                ' 007 becomes "7" in the key. A null item number converts to 0 and gives "0".
+                Dim intSequenceNumberRow As String = (Convert.ToInt32(objRow.Item("Item_Number"))).ToString.Trim
 
                 Dim objItemCertificate As ItemCertificate = New ItemCertificate(strJobNumberRow & _
                                                                                 strCRNumberRow & _
@@ -88,7 +87,7 @@ Public Class ItemCertificateMgr
 
                     .Loading = True
 
-                    ' The Key joins job, CR, user and sequence number with no separator. For
+                    ' The Key joins job, CR, user and item number with no separator. For
                     ' example, "J1", "C2", "U3" and 4 give "J1C2U34". Add stores the record
                     ' under this value.
                     .Key = strJobNumberRow & strCRNumberRow & strUserIDRow & intSequenceNumberRow
@@ -135,9 +134,9 @@ Public Class ItemCertificateMgr
                     End If
 
                     Dim objItemCertificateDescriptionDC As IItemDescription = New ItemCertificateDescriptionDC
-                    ' The data layer is called once per certificate row, for descriptions of
-                    ' type "ITM" only, using the trimmed key parts of that row.
-                    Dim objItemCertificateDescriptionDS As DataSet = objItemCertificateDescriptionDC.LoadRecords(strJobNumberRow, strCRNumberRow, strUserIDRow, intSequenceNumberRow, "ITM")
+                    ' The data layer is called once per certificate row, for the certificate's
+                    ' descriptions (type "CDS") only, using the trimmed key parts of that row.
+                    Dim objItemCertificateDescriptionDS As DataSet = objItemCertificateDescriptionDC.LoadRecords(strJobNumberRow, strCRNumberRow, strUserIDRow, intSequenceNumberRow, "CDS")
                     objItemCertificateDescriptionDC = Nothing
 
                     For Each objCurrRow As DataRow In objItemCertificateDescriptionDS.Tables(0).Rows
@@ -145,7 +144,7 @@ Public Class ItemCertificateMgr
                         ' This constructor argument appends Item_Number and the sequence
                         ' number again after the four parts used for Key below, so the two
                         ' strings differ.
-                        Dim objItemDescription As New ItemDescription(Convert.ToString(objCurrRow.Item("Job_Number")).Trim & _
+                        Dim objItemDescription As New ItemCertificateDescription(Convert.ToString(objCurrRow.Item("Job_Number")).Trim & _
                                                                            Convert.ToString(objCurrRow.Item("CR_Number")).Trim & _
                                                                            Convert.ToString(objCurrRow.Item("User_ID")).Trim & _
                                                                            Convert.ToInt32(objCurrRow.Item("Sequence_Number")).ToString & _
@@ -187,6 +186,7 @@ Public Class ItemCertificateMgr
                             .Loading = False
 
                         End With
+                        .ItemDescriptions.Add(objItemDescription)
                     Next
 
                     .Loading = False
@@ -245,7 +245,7 @@ Public Class ItemCertificateList
                 Dim strJobNumberRow As String = Convert.ToString(objRow.Item("Job_Number")).Trim
                 Dim strCRNumberRow As String = Convert.ToString(objRow.Item("CR_Number")).Trim
                 Dim strUserIDRow As String = Convert.ToString(objRow.Item("User_ID")).Trim
-                Dim intSequenceNumberRow As String = (Convert.ToInt32(objRow.Item("Sequence_Number"))).ToString.Trim
+                Dim intSequenceNumberRow As String = (Convert.ToInt32(objRow.Item("Item_Number"))).ToString.Trim
 
                 Dim objItemCertificate As ItemCertificate = New ItemCertificate(strJobNumberRow & _
                                                                                 strCRNumberRow & _
@@ -296,12 +296,12 @@ Public Class ItemCertificateList
                     End If
 
                     Dim objItemCertificateDescriptionDC As IItemDescription = New ItemCertificateDescriptionDC
-                    Dim objItemCertificateDescriptionDS As DataSet = objItemCertificateDescriptionDC.LoadRecords(strJobNumberRow, strCRNumberRow, strUserIDRow, intSequenceNumberRow, "ITM")
+                    Dim objItemCertificateDescriptionDS As DataSet = objItemCertificateDescriptionDC.LoadRecords(strJobNumberRow, strCRNumberRow, strUserIDRow, intSequenceNumberRow, "CDS")
                     objItemCertificateDescriptionDC = Nothing
 
                     For Each objCurrRow As DataRow In objItemCertificateDescriptionDS.Tables(0).Rows
 
-                        Dim objItemDescription As New ItemDescription(Convert.ToString(objCurrRow.Item("Job_Number")).Trim & _
+                        Dim objItemDescription As New ItemCertificateDescription(Convert.ToString(objCurrRow.Item("Job_Number")).Trim & _
                                                                            Convert.ToString(objCurrRow.Item("CR_Number")).Trim & _
                                                                            Convert.ToString(objCurrRow.Item("User_ID")).Trim & _
                                                                            Convert.ToInt32(objCurrRow.Item("Sequence_Number")).ToString & _
@@ -341,6 +341,7 @@ Public Class ItemCertificateList
                             .Loading = False
 
                         End With
+                        .ItemDescriptions.Add(objItemDescription)
                     Next
 
                     .Loading = False
@@ -391,9 +392,8 @@ Public Class ItemCertificateList
             While pos < Count
                 With Items(pos)
                     ' The search key joins job number, CR number, user ID and ItemNumber,
-                    ' compared case-insensitively. Key is built from Sequence_Number instead,
-                    ' so a Key value will not match here. With job "J1", CR "C2", user "u3"
-                    ' and item 4, the key "j1c2U34" matches.
+                    ' compared case-insensitively, as Key does. With job "J1", CR "C2", user
+                    ' "u3" and item 4, the key "j1c2U34" matches.
                     If String.Concat(.JobNumber.ToLower, .CRNumber.ToLower, .UserID.ToLower, .ItemNumber.ToString.ToLower) = CType(key, String).ToLower Then
                         intIndex = pos
                         ' The search stops at the first match, so if several items share the

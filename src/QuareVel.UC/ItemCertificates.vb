@@ -48,9 +48,9 @@ Public Class ItemCertificates
         strJobNum = CType(objRow("Job_Number"), String).Trim
         strCR = CType(objRow("CR_Number"), String).Trim
         strUser = CType(objRow("User_ID"), String).Trim
-        strSeq = CType(objRow("Sequence_Number"), Integer).ToString.Trim
+        strSeq = CType(objRow("Item_Number"), Integer).ToString.Trim
 
-        ' Example: job "J1", CR "CR9", user "U" and sequence 3 give the key "J1CR9U3".
+        ' Example: job "J1", CR "CR9", user "U" and item 3 give the key "J1CR9U3".
         Dim objItemCertificate As New ItemCertificate(strJobNum & strCR & strUser & strSeq)
 
         With objItemCertificate
@@ -104,9 +104,8 @@ Public Class ItemCertificates
           Dim dtSet_des As DataSet
           objDescription = New ItemCertificateDescriptionDC
 
-          ' Only descriptions of type "ITM" are requested, and the certificate's Sequence_Number
-          ' is passed as the fourth argument.
-          dtSet_des = objDescription.LoadRecords(strJobNum, strCR, strUser, CType(strSeq, Integer), "ITM")
+          ' Only the certificate's own descriptions (type "CDS") of its item are requested.
+          dtSet_des = objDescription.LoadRecords(strJobNum, strCR, strUser, CType(strSeq, Integer), "CDS")
           objDescription = Nothing
 
           For Each objRowDes In dtSet_des.Tables(0).Rows
@@ -117,7 +116,7 @@ Public Class ItemCertificates
                                         CType((objRowDes("Item_Number")), String) & CType(objRowDes("Sequence_Number"), String).ToString
 
 
-            Dim objItemDes As New ItemDescription(strKey_des)
+            Dim objItemDes As New ItemCertificateDescription(strKey_des)
 
             With objItemDes
               .Loading = True
@@ -154,6 +153,7 @@ Public Class ItemCertificates
               .Loading = False
 
             End With
+            .ItemDescriptions.Add(objItemDes)
           Next
 
           .Loading = False
@@ -188,8 +188,7 @@ Public Class ItemCertificates
 
   ''' <summary>
   ''' The prop argument is ignored. The match is case-insensitive on job number, CR number, user ID
-  ''' and item number, not on the sequence number used to build Key. Returns -1 when nothing
-  ''' matches.
+  ''' and item number, the parts that build Key. Returns -1 when nothing matches.
   ''' </summary>
   Protected Function FindCore(ByVal prop As System.ComponentModel.PropertyDescriptor, ByVal key As Object) As Integer
     Dim intIndex As Integer
