@@ -452,6 +452,15 @@ Public Class OutwardUpdate
                     Next
                 End If
 
+                If Not .HeaderCustomsProcedureCodes Is Nothing Then
+                    For HeaderRemarksIndex = 0 To .HeaderCustomsProcedureCodes.Count - 1
+                        .HeaderCustomsProcedureCodes(HeaderRemarksIndex).JobNumber = strJobNumber
+                        For intProcessingIndex As Integer = 0 To .HeaderCustomsProcedureCodes(HeaderRemarksIndex).HeaderCustomsProcessingCodes.Count - 1
+                            .HeaderCustomsProcedureCodes(HeaderRemarksIndex).HeaderCustomsProcessingCodes(intProcessingIndex).JobNumber = strJobNumber
+                        Next
+                    Next
+                End If
+
                 If Not .Certificate Is Nothing Then
                     ' When job, CR number and user ID are all empty, the certificate is left as it
                     ' is and is not renumbered. Len returns 0 for Nothing as well as for "".

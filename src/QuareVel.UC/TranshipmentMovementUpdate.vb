@@ -431,6 +431,15 @@ Public Class TranshipmentMovementUpdate
                 Next
             End If
 
+            If Not objTranshipmentMovement.HeaderCustomsProcedureCodes Is Nothing Then
+                For i = 0 To objTranshipmentMovement.HeaderCustomsProcedureCodes.Count - 1
+                    objTranshipmentMovement.HeaderCustomsProcedureCodes(i).JobNumber = strJobNumber
+                    For j = 0 To objTranshipmentMovement.HeaderCustomsProcedureCodes(i).HeaderCustomsProcessingCodes.Count - 1
+                        objTranshipmentMovement.HeaderCustomsProcedureCodes(i).HeaderCustomsProcessingCodes(j).JobNumber = strJobNumber
+                    Next
+                Next
+            End If
+
             If Not objTranshipmentMovement.Cargo Is Nothing Then
                 objTranshipmentMovement.Cargo.JobNumber = strJobNumber
                 ' A duplicated cargo keeps its packing type only when it is not "1", "2", "3" or

@@ -132,4 +132,22 @@ Public Class OutwardUpdateTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' DuplicateRecord puts the declaration's customs procedure codes and their processing codes
+    ''' under the new job number, as the rest of it, so that saving the copy does not write them
+    ''' under the original's job.
+    ''' </summary>
+    <Fact>
+    Public Sub DuplicateRecordRenumbersTheCustomsProcedureAndProcessingCodes()
+        Dim objUpdate As New QuareVel.UC.OutwardUpdate("JOBOLD", CRNumber, UserID, "OUTUPD")
+        Dim objCode As New QuareVel.UC.HeaderCustomsProcedureCode With {.JobNumber = "JOBOLD"}
+        objCode.HeaderCustomsProcessingCodes.Add(New QuareVel.UC.HeaderCustomsProcessingCode With {.JobNumber = "JOBOLD"})
+        objUpdate.Outward.HeaderCustomsProcedureCodes.Add(objCode)
+
+        Dim objCopy As QuareVel.UC.Outward = objUpdate.DuplicateRecord("JOBNEW")
+
+        Assert.Equal("JOBNEW", objCopy.HeaderCustomsProcedureCodes(0).JobNumber)
+        Assert.Equal("JOBNEW", objCopy.HeaderCustomsProcedureCodes(0).HeaderCustomsProcessingCodes(0).JobNumber)
+    End Sub
+
 End Class
