@@ -88,6 +88,10 @@ Partial Public Class frmSubmittedDeclaration
             lblSearchResultInfo.Visible = (mbsMessages.Count = 0)
             lblTotalRecord.Text = "Total Record Found : " & mbsMessages.Count.ToString
         Catch ex As Exception
+            ' The previous search's results are dropped, so they are not shown or printed as
+            ' this one's.
+            mbsMessages = New BindingSource
+            lblTotalRecord.Text = "Total Record Found : 0"
             lblSearchResultInfo.Visible = False
             MessageBox.Show("Error at LoadSubmittedDeclaration: " & ex.Message & ". Error has been logged", "Submitted Declaration Report", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)

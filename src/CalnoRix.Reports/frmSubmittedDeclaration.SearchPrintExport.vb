@@ -176,17 +176,22 @@ Partial Public Class frmSubmittedDeclaration
             ' restored.
             Me.Cursor = Cursors.WaitCursor
 
-            ' Loads the data first; list choices are reloaded only after a load that did not
-            ' throw.
+            ' Loads the data first, then rebinds the grid; a load that fails shows its error and
+            ' leaves no results, so the grid is emptied.
             LoadSubmittedDeclarationData()
 
             All_Load_List_Choices()
 
         Catch ex As Exception
-            ' A failure while loading is neither shown nor logged here; only the result label is
-            ' hidden.
             lblSearchResultInfo.Visible = False
-            'Don't show any error message
+            MessageBox.Show("Error at Search: " + ex.Message + ". Error has been logged",
+                            "Submitted Declaration Report",
+                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+                CalnoRix.Utilities.CalnoRixExceptionEvent.LogNoPrompt(ex)
+            End If
+            'Log exception to database
+            TradEConnectDC.ErrorDatabase.LogException(ex)
         Finally
             Me.Cursor = Cursors.Default
         End Try

@@ -60,6 +60,24 @@ Partial Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub SubmittedDeclarationReportDropsTheResultsOfASearchThatFails()
+        ClearMessages()
+        Permit("J1", "USER1", "IPTPMT", Now)
+
+        Using frm As frmSubmittedDeclaration = Open(Of frmSubmittedDeclaration)("USER1")
+            Assert.Equal(1, Grid(frm, "dgvSubmittedDecList").Rows.Count)
+            ' A table the search reads is gone, as when the database cannot be reached.
+            Exec("ALTER TABLE TTEC_TED_SUMMARY RENAME TO TTEC_TED_SUMMARY_GONE")
+            Try
+                Answer("Submitted Declaration Report", "OK", Sub() CType(frm.Controls.Find("btnSearch", True)(0), Button).PerformClick())
+            Finally
+                Exec("ALTER TABLE TTEC_TED_SUMMARY_GONE RENAME TO TTEC_TED_SUMMARY")
+            End Try
+            Assert.Equal(0, Grid(frm, "dgvSubmittedDecList").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SubmittedDeclarationReportPrintsAPlaceOfReleaseWithAnAmpersand()
         ClearMessages()
         Exec("DELETE FROM TTEC_TED_CARGO")
