@@ -1015,12 +1015,14 @@ Public Class MHXSend
             pdfForm = Nothing
 
         Catch ex As Exception
-
+            MessageBox.Show("Error at Send : " & ex.Message, "Communication - Out-Tray", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            ' Runs on every path, including errors and the early Exit Sub. Close ends the dialog and
-            ' gives the window below it back (disposing it while shown leaves that window disabled
-            ' under Mono); the main window's LoadCommunicationSend disposes it.
-            CheckPermitAndZipXMLFiles(objTradeNetMessagesOut)
+            ' Runs on every path, including errors and the early Exit Sub. The files are archived
+            ' once the client has run and its result was read (strPmmoutMsg is set); a send that
+            ' failed before that keeps them. Close ends the dialog and gives the window below it
+            ' back (disposing it while shown leaves that window disabled under Mono); the main
+            ' window's LoadCommunicationSend disposes it.
+            If strPmmoutMsg IsNot Nothing Then CheckPermitAndZipXMLFiles(objTradeNetMessagesOut)
             Me.Close()
         End Try
 

@@ -138,6 +138,20 @@ Public Class CommunicationTests
     End Sub
 
     <Fact>
+    Public Sub OutTrayReportsASendWhoseClientDoesNotStartAndKeepsItsFiles()
+        StoreDeclaration("TSTSEND7", "IPTDEC", "C")
+        Dim frm As Form = OpenOutTray()
+        ' The client is taken away after the Out-Tray found it, so it cannot be started.
+        File.Delete(Path.Combine(mstrComm, "MHAccess.exe"))
+        Find(Of Button)(frm, "btnAAR").PerformClick()
+        Find(Of Button)(frm, "btnSend").PerformClick()
+
+        Assert.Contains(mlstDialogs, Function(s) s.EndsWith("Communication - Out-Tray"))
+        Assert.Equal("C", Status("TSTSEND7"))
+        Assert.False(Directory.Exists(Path.Combine(mstrComm, "outmsg")))
+    End Sub
+
+    <Fact>
     Public Sub ResetSendStatusBringsTheSelectedJobBackToComplete()
         StoreDeclaration("TSTRSET1", "IPTDEC", "S")
         StoreDeclaration("TSTRSET2", "OUTDEC", "S")
