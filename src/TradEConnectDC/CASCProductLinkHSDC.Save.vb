@@ -18,8 +18,9 @@ Partial Public Class CASCProductLinkHSDC
 
     ''' <summary>
     ''' Inserts one row for the structure into TTEC_CASC_PRODUCT_CODE_LINK_HS, in the database whose
-    ''' type the configuration names. Exceptions other than the database errors handled in each
-    ''' branch are rethrown to the caller.
+    ''' type the configuration names. A database error is shown on SQL Server and SQLite, and
+    ''' every exception is rethrown to the caller, so a row that was not written is not taken as
+    ''' saved.
     ''' </summary>
     Public Sub Save(ByVal sCASCProductLinkHS As structCASCProductLinkHS, ByVal strInhouseShortCode As String, ByVal strCASCProductCode As String) Implements Interfaces.ICASCProductLinkHS.Save
 
@@ -213,13 +214,13 @@ Partial Public Class CASCProductLinkHSDC
                     mstrErrorMessage = CalnoRix.Utilities.CalnoRixError.GetXMLMessage("SQLEXPRESS", objException.Number.ToString)
                     ' Any error number with a message in the lookup is reported as a duplicate
                     ' code. Any other number gets the general message. In both cases the exception
-                    ' is not rethrown, so Save returns normally and the caller cannot tell that no
-                    ' row was written.
+                    ' is rethrown, so the caller can tell that no row was written.
                     If Len(mstrErrorMessage.Trim()) = 0 Then
                         MessageBox.Show("CASC Product Code - Database SQL General Error.  Error has been logged.", "Save CASC Product Code")
                     Else
                         MessageBox.Show(strCASCProductCode & "  has already been added. Please use different CASC Product Code.", "Save CASC Product Code", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
+                    Throw
                 Catch objException As Exception
                     Throw objException
                 Finally
@@ -311,8 +312,9 @@ Partial Public Class CASCProductLinkHSDC
                     objSQLite = Nothing
                     objSQLiteConnection.Close()
                 Catch objException As SQLite.SQLiteException
-                    ' Shown as a duplicate code or with its own message, logged, not rethrown.
+                    ' Shown as a duplicate code or with its own message, logged and rethrown.
                     DCDatabase.ShowSQLiteSaveError(objException, strCASCProductCode & "  has already been added. Please use different CASC Product Code.", "CASC Product Code", "Save CASC Product Code")
+                    Throw
                 Catch objException As Exception
                     Throw objException
                 Finally
