@@ -1819,7 +1819,7 @@ Public Class StatusMessageDetailDC
         ' ID. Only the single row in the structure is then inserted. Other sequence lines for that
         ' error are not restored. The delete and the insert run in one local transaction through
         ' the transaction overload, so if the insert fails the delete is undone; a database error
-        ' is then shown, as Save shows it, and not rethrown.
+        ' is shown there, as Save shows it, and not rethrown.
         Dim strDatabaseType As String = Utilities.CalnoRixRegReader.getDatabaseType
         Select Case strDatabaseType
             Case "MySQL"
@@ -1848,7 +1848,6 @@ Public Class StatusMessageDetailDC
                     objTranSQLEXPRESS.Commit()
                 Catch objSQL As SqlClient.SqlException
                     If objTranSQLEXPRESS IsNot Nothing Then objTranSQLEXPRESS.Rollback()
-                    MessageBox.Show("Status Message Detail - Database SQL General Error.  Error has been logged.", "Save Status Message")
                 Catch ex As Exception
                     If objTranSQLEXPRESS IsNot Nothing Then objTranSQLEXPRESS.Rollback()
                     Throw
@@ -1865,7 +1864,6 @@ Public Class StatusMessageDetailDC
                     objTranSQLite.Commit()
                 Catch objSQLite As SQLite.SQLiteException
                     If objTranSQLite IsNot Nothing Then objTranSQLite.Rollback()
-                    MessageBox.Show("Status Message Detail - " & objSQLite.Message, "Save Status Message")
                 Catch ex As Exception
                     If objTranSQLite IsNot Nothing Then objTranSQLite.Rollback()
                     Throw

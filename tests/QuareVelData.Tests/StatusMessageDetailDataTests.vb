@@ -25,7 +25,7 @@ Public Class StatusMessageDetailDataTests
         End Try
 
         Assert.Equal("OLD", Sql("SELECT Error_Trace FROM ZENLAVO_TED_STATUS_MESSAGE_DETAIL WHERE Job_Number = @p0", strJobNumber).Rows.Cast(Of DataRow).Single()(0))
-        Assert.Contains("Save Status Message", lstShown)
+        Assert.Equal({"Save Status Message"}, lstShown)
     End Sub
 
 End Class
