@@ -189,6 +189,8 @@ Partial Public Class frmInNonPaymentPermitExplorer
             'Log the Error Accordingly
             ErrorDatabase.LogException(ex)
 
+        Finally
+            dbConn.Close()
         End Try
     End Sub
 

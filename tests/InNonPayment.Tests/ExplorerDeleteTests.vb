@@ -8,10 +8,11 @@ Imports QuareVel.InNonPaymentUpdate
 Public Class ExplorerDeleteTests
 
     ''' <summary>
-    ''' Shows the explorer as frmMain opens it, deletes strDeleted through its Delete entry and
-    ''' returns the jobs listed after the form's timers have run.
+    ''' Shows the explorer as frmMain opens it, deletes strDeleted through its Delete entry (the
+    ''' prompt answered Yes, or No when strAnswerNoTo is given) and returns the jobs listed after
+    ''' the form's timers have run.
     ''' </summary>
-    Private Shared Function ListedAfterDelete(ByVal frm As Form, ByVal strGrid As String, ByVal strDeleted As String) As List(Of String)
+    Private Shared Function ListedAfterDelete(ByVal frm As Form, ByVal strGrid As String, ByVal strDeleted As String, Optional ByVal strAnswerNoTo As String = Nothing) As List(Of String)
         Dim dgvList As DataGridView = Find(Of DataGridView)(frm, strGrid)
         WithDialogs(Sub()
                         frm.Show()
@@ -25,7 +26,7 @@ Public Class ExplorerDeleteTests
                             Threading.Thread.Sleep(50)
                             Application.DoEvents()
                         Next
-                    End Sub)
+                    End Sub, strAnswerNoTo:=strAnswerNoTo)
         Return dgvList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
     End Function
 
@@ -73,6 +74,38 @@ Public Class ExplorerDeleteTests
             Assert.DoesNotContain(astrJobs(1), lstListed)
             Assert.Contains(astrJobs(0), lstListed)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The INPPMT explorer's Delete answered No: the permit stays listed and every connection
+    ''' opened meanwhile is closed again.
+    ''' </summary>
+    <Fact>
+    Public Sub PermitExplorerDeleteAnsweredNoClosesItsConnection()
+        EnsureAccount()
+        Dim strJob As String = DeclarationTests.NewJobNumber()
+        UpdateTests.SavePermit(strJob, "R" & Right(strJob, 10))
+        Dim lstOpen As New List(Of Object)
+        Dim objChanged As System.Data.SQLite.SQLiteConnectionEventHandler =
+            Sub(sender, e)
+                If e.EventType = System.Data.SQLite.SQLiteConnectionEventType.Opened Then lstOpen.Add(sender)
+                If e.EventType = System.Data.SQLite.SQLiteConnectionEventType.Closed Then lstOpen.Remove(sender)
+            End Sub
+        Using frm As New frmInNonPaymentPermitExplorer
+            frm.DisplayCRNumber = CRNumber
+            frm.DisplayUserID = UserID
+            frm.DisplayMailboxID = MailboxID
+            frm.TaskName = "Edit"
+            frm.DisplayAccountType = "SPV1"
+            frm.Bind_Controls()
+            AddHandler System.Data.SQLite.SQLiteConnection.Changed, objChanged
+            Try
+                Assert.Contains(strJob, ListedAfterDelete(frm, "dgvInNonPaymentList", strJob, "delete"))
+            Finally
+                RemoveHandler System.Data.SQLite.SQLiteConnection.Changed, objChanged
+            End Try
+        End Using
+        Assert.Empty(lstOpen)
     End Sub
 
 End Class
