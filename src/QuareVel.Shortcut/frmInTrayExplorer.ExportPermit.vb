@@ -133,8 +133,8 @@ Partial Public Class frmInTrayExplorer
                             lstrMessageType = "IPTPMT - In Payment Permit"
                         Case "IPTUPT"
                             ' The three refund indicators select the refund report. Amendment and
-                            ' Refund, Amendment and Cancellation all resolve to the same update
-                            ' permit label and report.
+                            ' Refund, Amendment, Cancellation and a blank indicator all resolve to
+                            ' the same update permit label and report.
                             If lstrUpdateIndicator = "Full Refund" Then
                                 lstrMessageType = "IPTUPT/FRF - In Payment Full Refund"
                             ElseIf lstrUpdateIndicator = "Partial Refund (General)" Then
@@ -147,7 +147,7 @@ Partial Public Class frmInTrayExplorer
                                 lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                             ElseIf lstrUpdateIndicator = "Cancellation" Then
                                 lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
-                            ElseIf mstrItemMenuSelect = "IPTUPT" And lstrUpdateIndicator = "" Then
+                            ElseIf lstrMessageType = "IPTUPT" And lstrUpdateIndicator = "" Then
                                 lstrMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                             End If
                         Case "INPPMT"

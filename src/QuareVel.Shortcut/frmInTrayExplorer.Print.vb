@@ -114,8 +114,8 @@ Partial Public Class frmInTrayExplorer
                                 strMessageType = "IPTPMT - In Payment Permit"
                             Case "IPTUPT"
                                 ' The three refund indicators go to the refund report. Amendment,
-                                ' amendment-with-refund and cancellation all share the
-                                ' update-permit label.
+                                ' amendment-with-refund, cancellation and a blank indicator all
+                                ' share the update-permit label.
                                 If strUpdateIndicator = "Full Refund" Then
                                     strMessageType = "IPTUPT/FRF - In Payment Full Refund"
                                 ElseIf strUpdateIndicator = "Partial Refund (General)" Then
@@ -128,7 +128,7 @@ Partial Public Class frmInTrayExplorer
                                     strMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                                 ElseIf strUpdateIndicator = "Cancellation" Then
                                     strMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
-                                ElseIf mstrItemMenuSelect = "IPTUPT" And strUpdateIndicator = "" Then
+                                ElseIf strMessageType = "IPTUPT" And strUpdateIndicator = "" Then
                                     strMessageType = "IPTUPT - In Payment Update Permit (Amendment/CNL)"
                                 End If
                             Case "INPPMT"

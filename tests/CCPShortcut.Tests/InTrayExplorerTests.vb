@@ -132,4 +132,24 @@ Public Class InTrayExplorerTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Print on the View All list: an In Payment update permit received with no update indicator
+    ''' prints as the update permit (its data written for that report).
+    ''' </summary>
+    <Fact>
+    Public Sub ViewAllPrintsAnUpdatePermitWithNoUpdateIndicatorAsTheUpdatePermit()
+        Dim strUser As String = NewJob(), strJob As String = NewJob()
+        Received(strJob, strUser, "IPTUPT", Now)
+        Dim strReport As String = IO.Path.Combine(DatabaseFolder, "AmendmentData.xml")
+        IO.File.Delete(strReport)
+
+        Using frm As frmInTrayExplorer = Open(strUser, 0)
+            SelectJobs(Find(Of DataGridView)(frm, "dgvInTrayList"), strJob)
+            ' The print dialog is answered OK; with no printer here the print itself fails.
+            WithDialogs(Sub() Item(frm, "PrintToolStripMenuItem").PerformClick(), Sub(frmDialog) frmDialog.AcceptButton.PerformClick())
+        End Using
+
+        Assert.Contains(strJob, IO.File.ReadAllText(strReport))
+    End Sub
+
 End Class
