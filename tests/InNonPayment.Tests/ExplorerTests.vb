@@ -111,4 +111,23 @@ Public Class ExplorerTests
                     End Sub)
     End Sub
 
+    ''' <summary>A search for the first listed amendment's job number counts that row.</summary>
+    <Fact>
+    Public Sub UpdateExplorerSearchCountsAMatchInTheFirstRow()
+        EnsureAccount()
+        Dim objUpdate As New QuareVel.UC.InNonPaymentUpdate(DeclarationTests.NewJobNumber(), CRNumber, UserID, "INPUPD")
+        objUpdate.InNonPayment.TradeNetMessage.MessageStatus = "I"
+        objUpdate.InNonPayment.TradeNetMessage.DateCreated = Date.Now
+        objUpdate.Save()
+
+        WithDialogs(Sub()
+                        Using frmExplorer As frmInNonPaymentUpdateExplorer = OpenUpdateExplorer()
+                            Dim Member As Func(Of String, Object) = Function(strName) frmExplorer.GetType().GetProperty(strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmExplorer)
+                            CType(Member("tspFind"), ToolStripItem).Text = GridJobs(frmExplorer, "dgvInNonPaymentUpdateList")(0)
+                            CType(Member("btnSearch"), ToolStripItem).PerformClick()
+                            Assert.Equal("There were 1 record(s) found.", CType(Member("lblTotalMatch"), Label).Text)
+                        End Using
+                    End Sub)
+    End Sub
+
 End Class
