@@ -65,5 +65,26 @@ namespace QuareVelOutward.Tests
 			}
 			Assert.Equal(0L, Field("SELECT COUNT(*) FROM TTEC_TED_TRADENET_MESSAGE WHERE Job_Number = @p0", strDeleted));
 		}
+
+		/// <summary>A search for the first listed permit's job number counts that row.</summary>
+		[Fact]
+		public void SearchCountsAMatchInTheFirstRow()
+		{
+			EnsureAccount();
+			ReceivedPermit();
+			using (frmOutwardPermitExplorer frmExplorer = new frmOutwardPermitExplorer())
+			{
+				frmExplorer.DisplayCRNumber = CRNumber;
+				frmExplorer.DisplayUserID = UserID;
+				frmExplorer.TaskName = "Edit";
+				frmExplorer.Bind_Controls();
+				frmExplorer.Show();
+				Application.DoEvents();
+				Func<string, object> Member = strName => typeof(frmOutwardPermitExplorer).GetField(strName, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(frmExplorer);
+				((ToolStripItem)Member("tspFind")).Text = (string)Find<DataGridView>(frmExplorer, "dgvOutwardList").Rows[0].Cells["Job_Number"].Value;
+				WithDialogs(() => ((ToolStripItem)Member("btnSearch")).PerformClick());
+				Assert.Equal("There were 1 record(s) found.", ((Label)Member("lblTotalMatch")).Text);
+			}
+		}
 	}
 }
