@@ -1034,9 +1034,8 @@ Public Class OutTransport04
                     Call Field.ChangeState(Me.cmbFinalPortOfLoadingName, strCharacterValue)
 
                 Case "FinalDestinationCountry"
-                    ' Only the code combo gets the state here. The country name combo keeps its
-                    ' current state.
                     Call Field.ChangeState(Me.cmbCountryOfFinalDestinationCode, strCharacterValue)
+                    Call Field.ChangeState(Me.cmbCountryOfFinalDestinationName, strCharacterValue)
 
             End Select
 

@@ -29,4 +29,20 @@ Public Class InvoicePartyTransportTests
         End Using
     End Sub
 
+    ''' <summary>OutTransport04: a rule that disables the final destination country disables its name list too.</summary>
+    <Fact>
+    Public Sub RuleDisablingTheFinalDestinationCountryDisablesItsName()
+        Using frmHost As New Form, pnlTransport As New OutTransport04(New Transport With {.Direction = "OU"})
+            frmHost.Controls.Add(pnlTransport)
+            frmHost.Show()
+            pnlTransport.PermitHeader = New Header With {.MessageType = "TNPDEC"}
+            pnlTransport.PermitItems = New Items
+            pnlTransport.DeclarationField = New QuareVel.Business.Rules.DeclarationField
+            pnlTransport.Check_State_Fields()
+
+            Assert.False(SectionTests.Box(pnlTransport, "cmbCountryOfFinalDestinationCode").Enabled)
+            Assert.False(SectionTests.Box(pnlTransport, "cmbCountryOfFinalDestinationName").Enabled)
+        End Using
+    End Sub
+
 End Class
