@@ -32,7 +32,7 @@ Public Class Certificate02A
 
     Private mbolListLoaded As Boolean = False
     ''' <summary>
-    ''' Only the exact value "Amendment" switches sequence numbering to the last-row rule in
+    ''' Only the exact value "Amendment" switches sequence numbering to the previous-row rule in
     ''' RowPostPaint.
     ''' </summary>
     Private mstrUpdateType As String = ""
@@ -219,8 +219,8 @@ Public Class Certificate02A
 
                 ' Set Sequence Number
                 If mstrUpdateType = "Amendment" Then
-                    If dgvCertificateDetails.Rows.Count > 1 Then
-                        mobjCurrentCertificateDetails.SequenceNumber = Convert.ToInt32(dgvCertificateDetails.Rows(dgvCertificateDetails.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
+                    If e.RowIndex > 0 Then
+                        mobjCurrentCertificateDetails.SequenceNumber = CType(mbsCertificateDetails.Item(e.RowIndex - 1), CertificateDetails).SequenceNumber + 1
                     End If
                 Else
                     ' Each paint renumbers the item to its 1-based row position, so after deleting

@@ -155,11 +155,10 @@ Public Class Certificate05
                 Else
                     mobjCurrentAdditionalTransportDetail = CType(mbsAdditionalTransportDetails(e.RowIndex), UC.CertificateDetailsOthers)
                     ' In amendments the number is one more than the sequence number of the item in
-                    ' the last displayed row, and only when the grid has more than one row.
-                    If dgvAdditionalTransportDetails.Rows.Count > 1 Then
-                        Dim intLastRow As Integer = Math.Min(dgvAdditionalTransportDetails.Rows.GetLastRow(DataGridViewElementStates.Displayed), mbsAdditionalTransportDetails.Count - 1)
+                    ' the row before, and the first row keeps its own.
+                    If e.RowIndex > 0 Then
                         mobjCurrentAdditionalTransportDetail.SequenceNumber = _
-                        CType(mbsAdditionalTransportDetails(intLastRow), UC.CertificateDetailsOthers).SequenceNumber + 1
+                        CType(mbsAdditionalTransportDetails(e.RowIndex - 1), UC.CertificateDetailsOthers).SequenceNumber + 1
                     End If
                 End If
 

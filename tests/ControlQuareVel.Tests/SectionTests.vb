@@ -239,4 +239,41 @@ Public Class SectionTests
         End Using
     End Sub
 
+    ''' <summary>Amendment: a certificate line (Certificate02A) and a transport line (Certificate05) are numbered on from the line before, and a repaint keeps the numbers.</summary>
+    <Fact>
+    Public Sub AmendedCertificateLinesAreNumberedOnFromThePreviousLine()
+        Dim objCertificates As New CertificateDetailsS From {New CertificateDetails With {.SequenceNumber = 3, .CertificateType = "CO"}, New CertificateDetails With {.CertificateType = "GSP"}}
+        Dim tblTypes As New DataTable
+        tblTypes.Columns.Add("Certificate_Type_Code")
+        tblTypes.Columns.Add("Certificate_Type_Description")
+        tblTypes.Rows.Add("CO", "CERTIFICATE OF ORIGIN")
+        tblTypes.Rows.Add("GSP", "GSP FORM A")
+        Using frmHost As New Form, pnlCertificate As New Certificate02A(objCertificates)
+            pnlCertificate.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+            pnlCertificate.CertificateTypeDataTable = tblTypes
+            pnlCertificate.UpdateType = "Amendment"
+            pnlCertificate.Bind_Controls()
+            frmHost.Controls.Add(pnlCertificate)
+            frmHost.Show()
+            Application.DoEvents()
+            pnlCertificate.Refresh()
+            Application.DoEvents()
+
+            Assert.Equal("3/4", objCertificates(0).SequenceNumber & "/" & objCertificates(1).SequenceNumber)
+        End Using
+        Dim objTransportLines As New CertificateDetailsOthersS From {New CertificateDetailsOthers With {.SequenceNumber = 3, .DetailsItem = "BY SEA"}, New CertificateDetailsOthers With {.DetailsItem = "VIA PORT KLANG"}}
+        Using frmHost As New Form, pnlTransport As New Certificate05(objTransportLines)
+            pnlTransport.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+            pnlTransport.UpdateType = "Amendment"
+            pnlTransport.Bind_Controls()
+            frmHost.Controls.Add(pnlTransport)
+            frmHost.Show()
+            Application.DoEvents()
+            pnlTransport.Refresh()
+            Application.DoEvents()
+
+            Assert.Equal("3/4", objTransportLines(0).SequenceNumber & "/" & objTransportLines(1).SequenceNumber)
+        End Using
+    End Sub
+
 End Class
