@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports CalnoRix.Utilities
 Imports QuareVel.Shared.Structures
 
@@ -43,13 +42,8 @@ Public Class ItemSaveUpdateDataTests
         Dim astrExpected() As String = {"1:OLD,2:NEW", "1:OLD,2:NEW", "1:OLD,2:NEW"}
 
         ' Save, in the transaction of the declaration that holds the item.
-        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cnn.Open()
-            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
-            Dim objItem As QuareVel.Shared.Interfaces.IItem = New QuareVel.DC.ItemDC
-            objItem.Save(tr, NewItem("JS" & strStamp, strCRNumber))
-            tr.Commit()
-        End Using
+        Dim objItem As QuareVel.Shared.Interfaces.IItem = New QuareVel.DC.ItemDC
+        InTransaction(Sub(tr) objItem.Save(tr, NewItem("JS" & strStamp, strCRNumber)))
         Assert.Equal(astrExpected, StoredLists("JS" & strStamp, strCRNumber))
 
         ' Update, as the item screen does it (its own connection and transaction).
@@ -74,12 +68,7 @@ Public Class ItemSaveUpdateDataTests
         ' Goods line 1 updated as the item screen does it, then in a declaration's transaction.
         Dim objItem As QuareVel.Shared.Interfaces.IItem = New QuareVel.DC.ItemDC
         objItem.Update(NewItem(strJobNumber, strCRNumber), strJobNumber, strCRNumber, UserID, 1)
-        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cnn.Open()
-            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
-            objItem.Update(tr, NewItem(strJobNumber, strCRNumber), strJobNumber, strCRNumber, UserID, 1)
-            tr.Commit()
-        End Using
+        InTransaction(Sub(tr) objItem.Update(tr, NewItem(strJobNumber, strCRNumber), strJobNumber, strCRNumber, UserID, 1))
 
         For Each strTable As String In astrTables
             Assert.Equal(1, Sql("SELECT * FROM " & strTable & " WHERE Job_Number = @p0 AND Item_Number = 2", strJobNumber).Rows.Count)
@@ -101,12 +90,7 @@ Public Class ItemSaveUpdateDataTests
             .ItemDescriptions = {New structItemDescription With {.JobNumber = strJobNumber, .CRNumber = strCRNumber, .UserID = UserID, .ItemNumber = 1, .DescriptionType = "CDS", .SequenceNumber = 1, .Description1 = "NEW"}}}
         Dim objCertificate As QuareVel.Shared.Interfaces.IItemCertificate = New QuareVel.DC.ItemCertificateDC
         objCertificate.Update(sCertificate, strJobNumber, strCRNumber, UserID, 1)
-        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cnn.Open()
-            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
-            objCertificate.Update(tr, sCertificate, strJobNumber, strCRNumber, UserID, 1)
-            tr.Commit()
-        End Using
+        InTransaction(Sub(tr) objCertificate.Update(tr, sCertificate, strJobNumber, strCRNumber, UserID, 1))
 
         Assert.Equal({"1CDSNEW", "1GDSOLD", "2CDSOLD", "2GDSOLD"}, Sql("SELECT Item_Number || Description_Type || Description_1 FROM TTEC_TED_ITEM_DESCRIPTION WHERE Job_Number = @p0 ORDER BY 1", strJobNumber).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
     End Sub
@@ -123,12 +107,7 @@ Public Class ItemSaveUpdateDataTests
 
         Dim objProduct As QuareVel.Shared.Interfaces.IItemCASCProduct = New QuareVel.DC.ItemCASCProductDC
         Assert.Equal("Research", Assert.Single(objProduct.Load(strJobNumber, strCRNumber, UserID, 1, 1).ItemCASCProductAdditionals).EndUseDescription1)
-        Using cnn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
-            cnn.Open()
-            Dim tr As SQLiteTransaction = cnn.BeginTransaction()
-            Assert.Equal("Research", Assert.Single(objProduct.Load(tr, strJobNumber, strCRNumber, UserID, 1, 1).ItemCASCProductAdditionals).EndUseDescription1)
-            tr.Commit()
-        End Using
+        InTransaction(Sub(tr) Assert.Equal("Research", Assert.Single(objProduct.Load(tr, strJobNumber, strCRNumber, UserID, 1, 1).ItemCASCProductAdditionals).EndUseDescription1))
     End Sub
 
     <Fact>

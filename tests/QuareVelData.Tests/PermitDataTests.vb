@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports QuareVel.DC
 Imports QuareVel.Shared.Structures
 
@@ -23,19 +22,6 @@ Public Class PermitDataTests
         Return sPermit
     End Function
 
-    ' Runs objWork in a transaction on a connection of its own and commits it; returns the titles of the messages shown.
-    Private Shared Function InTransaction(ByVal objWork As Action(Of SQLiteTransaction)) As List(Of String)
-        Return MessagesShown(Sub()
-                                 Using cn As New SQLiteConnection(CalnoRix.Utilities.CalnoRixRegReader.getConnString("SQLite", ""))
-                                     cn.Open()
-                                     Using tr As SQLiteTransaction = cn.BeginTransaction()
-                                         objWork(tr)
-                                         tr.Commit()
-                                     End Using
-                                 End Using
-                             End Sub)
-    End Function
-
     Private Shared Function Conditions(ByVal strJobNumber As String) As String()
         Return Sql("SELECT Condition_Code_Description_1 FROM TTEC_TED_PERMIT_APPROVAL_CONDITION WHERE Job_Number = @p0 ORDER BY Sequence_Number", strJobNumber).
             Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
@@ -46,7 +32,7 @@ Public Class PermitDataTests
         Dim strJobNumber As String = "P" & DateTime.Now.ToString("HHmmssfff")
         Dim sPermit As structPermit = NewPermit(strJobNumber, "CRP" & strJobNumber, "Keep dry")
 
-        Assert.Empty(InTransaction(Sub(tr) Call New PermitDC().Save(tr, sPermit)))
+        Assert.Empty(MessagesShown(Sub() InTransaction(Sub(tr) Call New PermitDC().Save(tr, sPermit))))
 
         Assert.Equal("P" & strJobNumber, CStr(Sql("SELECT Permit_Number FROM TTEC_TED_PERMIT WHERE Job_Number = @p0", strJobNumber).Rows.Cast(Of DataRow).Single()(0)))
         Assert.Equal({"Keep dry"}, Conditions(strJobNumber))
@@ -60,7 +46,7 @@ Public Class PermitDataTests
         InsertRow("TTEC_TED_PERMIT", "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID)
         InsertRow("TTEC_TED_PERMIT_APPROVAL_CONDITION", "Job_Number", strJobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Condition_Type", "CAA", "Condition_Code_Description_1", "Old")
 
-        Assert.Empty(InTransaction(Sub(tr) Call New PermitDC().Update(tr, NewPermit(strJobNumber, strCRNumber, "New"), strJobNumber, strCRNumber, strUserID)))
+        Assert.Empty(MessagesShown(Sub() InTransaction(Sub(tr) Call New PermitDC().Update(tr, NewPermit(strJobNumber, strCRNumber, "New"), strJobNumber, strCRNumber, strUserID))))
 
         Assert.Equal({"New"}, Conditions(strJobNumber))
     End Sub

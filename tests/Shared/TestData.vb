@@ -42,6 +42,17 @@ Friend Module TestData
             String.Join(", ", Enumerable.Range(0, colValues.Count).Select(Function(i) "@p" & i)) & ")", colValues.Values.ToArray)
     End Sub
 
+    ''' <summary>Runs objWork in a transaction on a connection of its own, then commits it.</summary>
+    Friend Sub InTransaction(ByVal objWork As Action(Of SQLiteTransaction))
+        Using cn As New SQLiteConnection(CalnoRixRegReader.getConnString("SQLite", ""))
+            cn.Open()
+            Using tr As SQLiteTransaction = cn.BeginTransaction()
+                objWork(tr)
+                tr.Commit()
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>Runs objAction with the program's config naming strDatabaseType instead of SQLite, then puts the shipped config back.</summary>
     Friend Sub UnderDatabaseType(ByVal strDatabaseType As String, ByVal objAction As Action)
         Dim strConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
