@@ -263,13 +263,7 @@ Public Class pnlUpdateSearch
         Dim objtextBox As CalnoRixTextBox = CType(sender, CalnoRixTextBox)
 
         Try
-            ' A non-zero length counts as True, so the Else branch only ever stores an empty
-            ' string.
-            If objtextBox.Text.Length Then
-                mobjReportSearch.JobNumberReference = Trim(objtextBox.Text)
-            Else
-                mobjReportSearch.JobNumberReference = Trim(objtextBox.Text)
-            End If
+            mobjReportSearch.JobNumberReference = Trim(objtextBox.Text)
         Catch ex As Exception
             MessageBox.Show("Job Number Reference: " & ex.Message & ". Error has been logged", _
             "Update Report")
