@@ -204,4 +204,25 @@ Public Class RefundTests
         Assert.Equal(intListed, intAfter)
     End Sub
 
+    ''' <summary>A search for the first listed permit's number counts that row.</summary>
+    <Fact>
+    Public Sub RefundReferenceSearchCountsAMatchInTheFirstRow()
+        EnsureAccount()
+        ReceivePermit()
+        Dim frm As frmRefundReference = OpenReference()
+        Dim strFound As String = ""
+        Dim lstMessages As List(Of String) = WithDialogs(
+            Sub()
+                frm.Show()
+                Application.DoEvents()
+                Dim dgvList As DataGridView = Find(Of DataGridView)(frm, "dgvRefundPermitList")
+                Dim tsFind As ToolStrip = Find(Of ToolStrip)(frm, "tsRefundReference")
+                tsFind.Items("tspFind").Text = CStr(CType(dgvList.Rows(0).DataBoundItem, DataRowView)("Permit_Number")).Trim
+                tsFind.Items("btnSearch").PerformClick()
+                strFound = Find(Of Label)(frm, "lblTotalMatch").Text
+                frm.Close()
+            End Sub)
+        Assert.True(strFound = "There were 1 record(s) found.", strFound & ": " & String.Join(" | ", lstMessages))
+    End Sub
+
 End Class
