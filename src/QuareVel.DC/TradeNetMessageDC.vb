@@ -422,7 +422,8 @@ Partial Public Class TradeNetMessageDC
 
     ''' <summary>
     ''' Loads messages joined with their permit updates. The CR number is always a filter; user,
-    ''' job, message family, job reference and permit number are used only when non-blank.
+    ''' job, message family, job reference and permit number are used only when non-blank, and
+    ''' the permit approval date range only when neither end is CalnoRixConstant.MinDate.
     ''' </summary>
     Public Function LoadProxy(ByVal strCRNumber As String, ByVal strJobNumber As String, ByVal strUserID As String,
                               ByVal strMessageType As String, ByVal strPermitNumber As String,
@@ -504,6 +505,15 @@ Partial Public Class TradeNetMessageDC
                             .CommandText &= " AND b.Update_Permit_Number = @Update_Permit_Number"
                             .Parameters.AddWithValue("@Update_Permit_Number", strPermitNumber)
                         End If
+                        If dtePermitApprovalDateTo <> CalnoRixConstant.MinDate() And dtePermitApprovalDateFrom <> CalnoRixConstant.MinDate() Then
+                            ' The range is the job's permit approval date, widened to whole days.
+                            dtePermitApprovalDateFrom = New Date(dtePermitApprovalDateFrom.Year, dtePermitApprovalDateFrom.Month, dtePermitApprovalDateFrom.Day, 0, 0, 0)
+                            dtePermitApprovalDateTo = New Date(dtePermitApprovalDateTo.Year, dtePermitApprovalDateTo.Month, dtePermitApprovalDateTo.Day, 23, 59, 59)
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PERMIT c WITH(NOLOCK) WHERE c.Job_Number = a.Job_Number AND c.CR_Number = a.CR_Number AND c.User_ID = a.User_ID" +
+                                            " AND c.Permit_Approval_Date >= @Permit_Approval_Date_From AND c.Permit_Approval_Date <= @Permit_Approval_Date_To)"
+                            .Parameters.AddWithValue("@Permit_Approval_Date_From", dtePermitApprovalDateFrom)
+                            .Parameters.AddWithValue("@Permit_Approval_Date_To", dtePermitApprovalDateTo)
+                        End If
                         .CommandText &= ")"
                     End With
                     objSQLDataAdapter.Fill(objDS)
@@ -578,6 +588,15 @@ Partial Public Class TradeNetMessageDC
                         If Len(Trim(strPermitNumber)) > 0 Then
                             .CommandText &= " AND b.Update_Permit_Number = @Update_Permit_Number"
                             .Parameters.AddWithValue("@Update_Permit_Number", strPermitNumber)
+                        End If
+                        If dtePermitApprovalDateTo <> CalnoRixConstant.MinDate() And dtePermitApprovalDateFrom <> CalnoRixConstant.MinDate() Then
+                            ' The range is the job's permit approval date, widened to whole days.
+                            dtePermitApprovalDateFrom = New Date(dtePermitApprovalDateFrom.Year, dtePermitApprovalDateFrom.Month, dtePermitApprovalDateFrom.Day, 0, 0, 0)
+                            dtePermitApprovalDateTo = New Date(dtePermitApprovalDateTo.Year, dtePermitApprovalDateTo.Month, dtePermitApprovalDateTo.Day, 23, 59, 59)
+                            .CommandText &= " AND EXISTS (SELECT 1 FROM TTEC_TED_PERMIT c WHERE c.Job_Number = a.Job_Number AND c.CR_Number = a.CR_Number AND c.User_ID = a.User_ID" +
+                                            " AND c.Permit_Approval_Date >= @Permit_Approval_Date_From AND c.Permit_Approval_Date <= @Permit_Approval_Date_To)"
+                            .Parameters.AddWithValue("@Permit_Approval_Date_From", dtePermitApprovalDateFrom)
+                            .Parameters.AddWithValue("@Permit_Approval_Date_To", dtePermitApprovalDateTo)
                         End If
                         .CommandText &= ")"
                     End With

@@ -41,4 +41,20 @@ Public Class TradeNetMessageDataTests
         Assert.Equal("CRA" & strStamp, Assert.Single(objList).CRNumber)
     End Sub
 
+    <Fact>
+    Public Sub UpdateSearchKeepsOnlyPermitsApprovedInTheDateRange()
+        Dim strStamp As String = DateTime.Now.ToString("HHmmssfff")
+        Dim strCRNumber As String = "CRU" & strStamp
+        For Each objJob In {New With {.JobNumber = "JIN" & strStamp, .Approved = New Date(2024, 5, 10, 14, 30, 0)},
+                            New With {.JobNumber = "JOUT" & strStamp, .Approved = New Date(2024, 6, 20, 9, 0, 0)}}
+            InsertRow("TTEC_TED_TRADENET_MESSAGE", "Job_Number", objJob.JobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Message_Type", "OUTUPD")
+            InsertRow("TTEC_TED_UPDATE", "Job_Number", objJob.JobNumber, "CR_Number", strCRNumber, "User_ID", UserID)
+            InsertRow("TTEC_TED_PERMIT", "Job_Number", objJob.JobNumber, "CR_Number", strCRNumber, "User_ID", UserID, "Permit_Approval_Date", objJob.Approved)
+        Next
+
+        Dim dsFound As DataSet = New TradeNetMessageDC().LoadProxy(strCRNumber, "", UserID, "OUTUPD", "", "", New Date(2024, 5, 1), New Date(2024, 5, 10))
+
+        Assert.Equal("JIN" & strStamp, CStr(Assert.Single(dsFound.Tables(0).Rows.Cast(Of DataRow)())("Job_Number")))
+    End Sub
+
 End Class
