@@ -146,10 +146,25 @@ Public Class CustomsProcessingCodeLinkHS
         Try
             Dim oICustomsProcessingCodeLinkHS As ICustomsProcessingCodeLinkHS
             oICustomsProcessingCodeLinkHS = New CustomsProcessingCodeLinkHSDC
-            ' The record is fetched by short code and procedure code only. Delete, Save and Update
-            ' also pass the sequence number.
-            msCustomsProcessingCodeLinkHS = oICustomsProcessingCodeLinkHS.LoadRecord(mstrInhouseShortCode, mstrCustomsProcedureCode)
+            ' The data layer's LoadRecord takes no sequence number, so the rows of the short code
+            ' and procedure code are read and the one with this object's sequence number is kept,
+            ' the row that Delete, Save and Update name. With none, the record is left empty.
+            msCustomsProcessingCodeLinkHS = New structCustomsProcessingCodeLinkHS
+            Dim oData As DataSet = oICustomsProcessingCodeLinkHS.LoadRecords(mstrInhouseShortCode, mstrCustomsProcedureCode)
             oICustomsProcessingCodeLinkHS = Nothing
+            If oData.Tables.Count > 0 Then
+                For Each oRow As DataRow In oData.Tables(0).Rows
+                    If Convert.ToInt32(oRow("Sequence_Number")) = mintSequenceNumber Then
+                        msCustomsProcessingCodeLinkHS.InhouseShortCode = Convert.ToString(oRow("Inhouse_Short_Code")).Trim
+                        msCustomsProcessingCodeLinkHS.CustomsProcedureCode = Convert.ToString(oRow("CustomsProcedureCode")).Trim
+                        msCustomsProcessingCodeLinkHS.SequenceNumber = mintSequenceNumber
+                        msCustomsProcessingCodeLinkHS.ProcessingCodeOne = Convert.ToString(oRow("Processing_Code_One")).Trim
+                        msCustomsProcessingCodeLinkHS.ProcessingCodeTwo = Convert.ToString(oRow("Processing_Code_Two")).Trim
+                        msCustomsProcessingCodeLinkHS.ProcessingCodeThree = Convert.ToString(oRow("Processing_Code_Three")).Trim
+                        Exit For
+                    End If
+                Next
+            End If
             LoadObject()
         Catch e As Exception
             Throw e

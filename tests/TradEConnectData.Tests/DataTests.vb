@@ -252,6 +252,22 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub ProcessingCodeLinkLoadsAndDeletesTheRowOfItsSequenceNumber()
+        InsertRow("ttec_customs_processing_code_link_hs", "Inhouse_Short_Code", "TESTHS", "CustomsProcedureCode", "4000000", "Sequence_Number", 1, "Processing_Code_One", "FIRST")
+        InsertRow("ttec_customs_processing_code_link_hs", "Inhouse_Short_Code", "TESTHS", "CustomsProcedureCode", "4000000", "Sequence_Number", 2, "Processing_Code_One", "SECOND")
+        Try
+            Dim objLink As New CustomsProcessingCodeLinkHS("TESTHS", "4000000", 2)
+            objLink.LoadRecord()
+            Assert.Equal(2, objLink.SequenceNumber)
+            Assert.Equal("SECOND", objLink.ProcessingCodeOne)
+            objLink.Delete()
+            Assert.Equal({"FIRST"}, Sql("SELECT Processing_Code_One FROM ttec_customs_processing_code_link_hs WHERE Inhouse_Short_Code = 'TESTHS'").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Finally
+            Sql("DELETE FROM ttec_customs_processing_code_link_hs WHERE Inhouse_Short_Code = 'TESTHS'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ErrorDatabaseWritesARow()
         Dim strMessage As String = "test failure " & Guid.NewGuid().ToString("N")
         ErrorDatabase.LogException(New InvalidOperationException(strMessage))
