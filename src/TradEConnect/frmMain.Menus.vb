@@ -258,8 +258,8 @@ Partial Public Class frmMain
                     End If
                     If lmnuItem.Text = "&IPTUPD - In Payment Permit Amendment and Refund" _
                             And lmnuItem.Enabled = False Then
-                        PnlMain1.CancellationIPTUPDToolStripMenuItem.Text = lmnuItem.Text
-                        PnlMain1.CancellationIPTUPDToolStripMenuItem.Enabled = False
+                        PnlMain1.InPaymentAmendmentAndRefundToolStripMenuItem.Text = lmnuItem.Text
+                        PnlMain1.InPaymentAmendmentAndRefundToolStripMenuItem.Enabled = False
                     End If
                     If lmnuItem.Text = "&IPTUPD - In Payment Permit Cancellation" _
                          And lmnuItem.Enabled = False Then

@@ -74,4 +74,31 @@ Partial Public Class StartTests
         Assert.Equal(500L, Field("SELECT Permit_Sequence FROM ttec_sequence_number WHERE Sequence_Range_Type = 'GEN'"))
     End Sub
 
+    ''' <summary>
+    ''' An account whose In Payment amendment-and-refund menu row is disabled finds the dashboard's
+    ''' Update Permit > Amendment Refund item disabled too, and its cancellation item left as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub DisabledAmendmentAndRefundRowDisablesTheDashboardsAmendmentAndRefundItem()
+        Field("DELETE FROM ttec_menu WHERE Menu_ID = 220")
+        Field("INSERT INTO ttec_menu (Account_Type, Menu_ID, Menu_Under_ID, Menu_Order, Menu_Caption, Menu_Name, Description, Enabled, Group_Number, Got_Access, For_User_Maintenance) " &
+              "VALUES ('SPV1', 220, 206, 10, '&IPTUPD - In Payment Permit Amendment and Refund', 'mnuAmendmentRefundIPTUPD', 'Amendment and Refund - In Payment Permit', 0, 2, 1, 1)")
+        Dim frm As New frmMain
+        Try
+            Dim tmrDialogs As Timer = StartDialogs()
+            frm.Show()
+            tmrDialogs.Stop()
+
+            Dim mnuUpdate As ToolStripMenuItem = CType(frm.Controls.Find("lblDeclarationEntry", True)(0).ContextMenuStrip.Items("UpdatePermitToolStripMenuItem"), ToolStripMenuItem)
+            Dim mnuAmendRefund As ToolStripItem = CType(mnuUpdate.DropDownItems("AmendmentRefundToolStripMenuItem"), ToolStripMenuItem).DropDownItems("InPaymentAmendmentAndRefundToolStripMenuItem")
+            Dim mnuCancel As ToolStripItem = CType(mnuUpdate.DropDownItems("CancellationToolStripMenuItem"), ToolStripMenuItem).DropDownItems("CancellationIPTUPDToolStripMenuItem")
+            Assert.False(mnuAmendRefund.Enabled)
+            Assert.True(mnuCancel.Enabled)
+            Assert.Equal("IPTUPD - In Payment Cancellation", mnuCancel.Text)
+        Finally
+            frm.Dispose()
+            Field("DELETE FROM ttec_menu WHERE Menu_ID = 220")
+        End Try
+    End Sub
+
 End Class
