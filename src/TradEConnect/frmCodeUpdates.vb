@@ -390,7 +390,7 @@ Public Class frmCodeUpdates
             If Len(mstrImportFilePath) > 0 Then
                 mstrDatabasePath = System.IO.Path.GetDirectoryName(mstrImportFilePath) & "\"
             End If
-            Dim info As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(mstrDatabasePath & "AllProductCode.xls")
+            Dim info As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(If(Len(mstrImportCASCCode) <> 0, mstrImportFilePath, mstrDatabasePath & "AllProductCode.xls"))
             Dim Size As String
             Size = FormatFileSize(info.Length)
             If Size.ToString <> "0" Then
@@ -408,7 +408,7 @@ Public Class frmCodeUpdates
             If Len(mstrImportFilePath) > 0 Then
                 mstrDatabasePath = System.IO.Path.GetDirectoryName(mstrImportFilePath) & "\"
             End If
-            Dim info As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(mstrDatabasePath & "CountryPortCode.xls")
+            Dim info As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(If(Len(mstrImportCountryCode) <> 0, mstrImportFilePath, mstrDatabasePath & "CountryPortCode.xls"))
             Dim Size As String
             Size = FormatFileSize(info.Length)
             If Size.ToString <> "0" Then
@@ -427,7 +427,7 @@ Public Class frmCodeUpdates
             If Len(mstrImportFilePath) > 0 Then
                 mstrDatabasePath = System.IO.Path.GetDirectoryName(mstrImportFilePath) & "\"
             End If
-            Dim info As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(mstrDatabasePath & "CountryPortCode.xls")
+            Dim info As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(If(Len(mstrImportPortCode) <> 0, mstrImportFilePath, mstrDatabasePath & "CountryPortCode.xls"))
             Dim Size As String
             Size = FormatFileSize(info.Length)
             If Size.ToString <> "0" Then
