@@ -204,4 +204,40 @@ Public Class CCPExplorerTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Sort Ascending and Sort Descending on the column menu of a right-clicked header sort the
+    ''' list by that column in their direction, also when it is already sorted ascending.
+    ''' </summary>
+    <Fact>
+    Public Sub SortMenuSortsTheRightClickedColumnInItsDirection()
+        For Each objCase In {New With {.Form = GetType(frmCOO_CCPExplorer), .Type = "COODCI"}, New With {.Form = GetType(frmINP_CCPExplorer), .Type = "INPPMT"},
+                             New With {.Form = GetType(frmIPT_CCPExplorer), .Type = "IPTPMT"}, New With {.Form = GetType(frmOUT_CCPExplorer), .Type = "OUTPMT"},
+                             New With {.Form = GetType(frmSTATUS_CCPExplorer), .Type = "STATUS"}, New With {.Form = GetType(frmTNP_CCPExplorer), .Type = "TNPPMT"}}
+            Dim strUser As String = NewJob(), strKey As String = NewJob().Substring(0, 8)
+            For Each strSuffix As String In {"0002", "0003", "0001"}
+                Received(strKey & strSuffix, strUser, objCase.Type, Now)
+            Next
+            Dim astrAscending() As String = {strKey & "0001", strKey & "0002", strKey & "0003"}
+
+            Using frm As Form = CType(GetType(CCPExplorerTests).GetMethod("Open", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).MakeGenericMethod(objCase.Form).Invoke(Nothing, {strUser}), Form)
+                Dim dgv As DataGridView = Find(Of DataGridView)(frm, "dgvCCPList")
+                Dim objSortBy As Action(Of String) =
+                    Sub(strItem)
+                        GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv,
+                            {New DataGridViewCellMouseEventArgs(dgv.Columns("Job_Number").Index, -1, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))})
+                        Item(frm, strItem).PerformClick()
+                        CType(Item(frm, strItem).Owner, ContextMenuStrip).Close()
+                    End Sub
+                dgv.Sort(dgv.Columns("Job_Number"), System.ComponentModel.ListSortDirection.Descending)
+                objSortBy("tsbSortAsc")
+                Assert.Equal(astrAscending, Jobs(dgv))
+                objSortBy("tsbSortDesc")
+                Assert.Equal(astrAscending.Reverse(), Jobs(dgv))
+                dgv.Sort(dgv.Columns("Job_Number"), System.ComponentModel.ListSortDirection.Ascending)
+                objSortBy("tsbSortAsc")
+                Assert.Equal(astrAscending, Jobs(dgv))
+            End Using
+        Next
+    End Sub
+
 End Class
