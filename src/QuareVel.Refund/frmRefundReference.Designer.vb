@@ -164,8 +164,10 @@ Partial Class frmRefundReference
         '
         Me.CmnuColumns.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbSortAsc, Me.tsbSortDesc, Me.ToolStripMenuItem7, Me.tsbSelectColumns, Me.ToolStripMenuItem1, Me.RetoreDefaultsToolStripMenuItem})
         Me.CmnuColumns.Name = "CmnuColumns"
+        Me.tsbSortAsc.CheckOnClick = True
         Me.tsbSortAsc.Name = "tsbSortAsc"
         Me.tsbSortAsc.Text = "Sort Ascending"
+        Me.tsbSortDesc.CheckOnClick = True
         Me.tsbSortDesc.Name = "tsbSortDesc"
         Me.tsbSortDesc.Text = "Sort Descending"
         Me.tsbSelectColumns.Name = "tsbSelectColumns"

@@ -225,4 +225,36 @@ Public Class RefundTests
         Assert.True(strFound = "There were 1 record(s) found.", strFound & ": " & String.Join(" | ", lstMessages))
     End Sub
 
+    ''' <summary>Sort Ascending and Sort Descending on the column menu sort the list in their direction.</summary>
+    <Fact>
+    Public Sub RefundReferenceSortMenuSortsTheListInItsDirection()
+        EnsureAccount()
+        ReceivePermit()
+        ReceivePermit()
+        Dim frm As frmRefundReference = OpenReference()
+        Dim lstAscending As List(Of String) = Nothing, lstAfterAscending As List(Of String) = Nothing, lstAfterDescending As List(Of String) = Nothing
+        WithDialogs(
+            Sub()
+                frm.Show()
+                Application.DoEvents()
+                Dim dgvList As DataGridView = Find(Of DataGridView)(frm, "dgvRefundPermitList")
+                Dim objPermits As Func(Of List(Of String)) = Function() dgvList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(CType(r.DataBoundItem, DataRowView)("Permit_Number"))).ToList()
+                Dim objSortBy As Action(Of String) =
+                    Sub(strItem)
+                        ' The sort acts on the current cell's column.
+                        dgvList.CurrentCell = dgvList.Rows(0).Cells("Permit_Number")
+                        CType(GetType(frmRefundReference).GetProperty("CmnuColumns", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), ContextMenuStrip).Items(strItem).PerformClick()
+                    End Sub
+                lstAscending = objPermits().OrderBy(Function(s) s, StringComparer.Ordinal).ToList()
+                dgvList.Sort(dgvList.Columns("Permit_Number"), System.ComponentModel.ListSortDirection.Descending)
+                objSortBy("tsbSortAsc")
+                lstAfterAscending = objPermits()
+                objSortBy("tsbSortDesc")
+                lstAfterDescending = objPermits()
+                frm.Close()
+            End Sub)
+        Assert.Equal(lstAscending, lstAfterAscending)
+        Assert.Equal(Enumerable.Reverse(lstAscending), lstAfterDescending)
+    End Sub
+
 End Class
