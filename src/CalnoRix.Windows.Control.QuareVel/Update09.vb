@@ -165,14 +165,14 @@ Public Class Update09
                 ' Outside Amendment mode, sequence numbers follow row position and are redone on
                 ' every paint. For example, row index 2 gets 3, and rows after a deleted one move
                 ' up by one.
+                mobjCurrentAmendmentReasons = DirectCast(mbsAmendmentReasons(e.RowIndex), Global.QuareVel.UC.AmendmentReasons)
                 If mstrUpdateType <> "Amendment" Then
-                    mobjCurrentAmendmentReasons = DirectCast(mbsAmendmentReasons(e.RowIndex), Global.QuareVel.UC.AmendmentReasons)
                     mobjCurrentAmendmentReasons.SequenceNumber = e.RowIndex + 1
                 Else
-                    ' In Amendment mode the row position is not used. The value is the first cell
-                    ' of the last displayed row plus one.
-                    If dgvAmendmentReasons.Rows.Count > 1 Then
-                        mobjCurrentAmendmentReasons.SequenceNumber = (Convert.ToInt32(dgvAmendmentReasons.Rows(dgvAmendmentReasons.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1)
+                    ' In Amendment mode the row position is not used. A reason after the first is
+                    ' numbered one more than the reason before; the first keeps its own.
+                    If e.RowIndex > 0 Then
+                        mobjCurrentAmendmentReasons.SequenceNumber = (DirectCast(mbsAmendmentReasons(e.RowIndex - 1), Global.QuareVel.UC.AmendmentReasons).SequenceNumber + 1)
                     End If
                 End If
             End If

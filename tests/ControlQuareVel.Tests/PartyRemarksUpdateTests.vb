@@ -47,4 +47,25 @@ Public Class PartyRemarksUpdateTests
         End Using
     End Sub
 
+    ''' <summary>Amendment: a reason after the first (Update09) is numbered on from the reason before, and painting shows no error.</summary>
+    <Fact>
+    Public Sub AmendedReasonsAreNumberedOnFromThePreviousReason()
+        Dim objReasons As New AmendmentReasonsS From {New AmendmentReasons With {.SequenceNumber = 2, .Reason = "WRONG HS CODE"}, New AmendmentReasons With {.Reason = "WRONG QUANTITY"}}
+        Using frmHost As New Form, pnlReasons As New Update09(objReasons)
+            pnlReasons.UpdateType = "Amendment"
+            pnlReasons.Bind_Controls()
+            frmHost.Controls.Add(pnlReasons)
+            Dim lstShown As List(Of String) = MessagesShown(
+                Sub()
+                    frmHost.Show()
+                    Application.DoEvents()
+                    pnlReasons.Refresh()
+                    Application.DoEvents()
+                End Sub)
+
+            Assert.Empty(lstShown)
+            Assert.Equal("2/3", objReasons(0).SequenceNumber & "/" & objReasons(1).SequenceNumber)
+        End Using
+    End Sub
+
 End Class
