@@ -69,7 +69,7 @@ Public Class Update03
         End Set
     End Property
     ''' <summary>
-    ''' "Amendment" switches sequence numbering to continue from the last row.
+    ''' "Amendment" switches sequence numbering to continue from the row before.
     ''' </summary>
     Public WriteOnly Property UpdateType() As String
         Set(ByVal value As String)
@@ -248,11 +248,10 @@ Public Class Update03
                 If mstrUpdateType <> "Amendment" Then
                     mobjCurrentSupportingDocument.SequenceNumber = e.RowIndex + 1
                 Else
-                    ' For an amendment the number is the first cell of the last row plus one, so a
-                    ' last row showing 4 gives 5.
-                    If dgvSupportingDocument.Rows.Count > 1 Then
-                        mobjCurrentSupportingDocument.SequenceNumber = Convert.ToInt32(dgvSupportingDocument.Rows(dgvSupportingDocument.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
-                        mobjCurrentSupportingDocument.SequenceNumber = Convert.ToInt32(dgvSupportingDocument.Rows(dgvSupportingDocument.Rows.Count - 1).Cells(0).Value) + 1
+                    ' For an amendment a document after the first is numbered one more than the
+                    ' document before, so one after a 4 gets 5; the first keeps its own.
+                    If e.RowIndex > 0 Then
+                        mobjCurrentSupportingDocument.SequenceNumber = CType(mbsSupportingDocument.Item(e.RowIndex - 1), SupportingDocRef).SequenceNumber + 1
                     End If
                 End If
 

@@ -68,4 +68,33 @@ Public Class PartyRemarksUpdateTests
         End Using
     End Sub
 
+    ''' <summary>Amendment: a cancellation's supporting document after the first (Update03) is numbered on from the one before, and painting shows no error.</summary>
+    <Fact>
+    Public Sub AmendedSupportingDocumentsAreNumberedOnFromThePreviousDocument()
+        Dim objDocuments As New SupportingDocRefs From {New SupportingDocRef With {.SequenceNumber = 4, .DocumentID = "INV", .FileName = "A.PDF"}, New SupportingDocRef With {.DocumentID = "PKL", .FileName = "B.PDF"}}
+        Dim tblTypes As New DataTable
+        tblTypes.Columns.Add("Code")
+        tblTypes.Columns.Add("Description")
+        tblTypes.Rows.Add("INV", "INVOICE")
+        tblTypes.Rows.Add("PKL", "PACKING LIST")
+        Using frmHost As New Form, pnlDocuments As New Update03
+            pnlDocuments.PermitUpdate = New Global.QuareVel.UC.Update With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+            pnlDocuments.PermitSupportDocRefs = objDocuments
+            pnlDocuments.DocumentTypeDataTable = tblTypes
+            pnlDocuments.UpdateType = "Amendment"
+            pnlDocuments.Bind_Controls()
+            frmHost.Controls.Add(pnlDocuments)
+            Dim lstShown As List(Of String) = MessagesShown(
+                Sub()
+                    frmHost.Show()
+                    Application.DoEvents()
+                    pnlDocuments.Refresh()
+                    Application.DoEvents()
+                End Sub)
+
+            Assert.Empty(lstShown)
+            Assert.Equal("4/5", objDocuments(0).SequenceNumber & "/" & objDocuments(1).SequenceNumber)
+        End Using
+    End Sub
+
 End Class
