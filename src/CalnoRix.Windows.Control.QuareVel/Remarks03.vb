@@ -128,17 +128,15 @@ Public Class Remarks03
                 ' Any update type other than exactly "Amendment" (case-sensitive) renumbers each
                 ' row from its position as it is painted, so row index 2 gets SequenceNumber 3.
                 ' Rows that are never painted are not renumbered.
+                mobjCurrentAmendmentReasons = DirectCast(mbsExtensionReasons(e.RowIndex), AmendmentReasons)
                 If mstrUpdateType <> "Amendment" Then
-                    mobjCurrentAmendmentReasons = DirectCast(mbsExtensionReasons(e.RowIndex), AmendmentReasons)
                     mobjCurrentAmendmentReasons.SequenceNumber = e.RowIndex + 1
                 Else
-                    ' In "Amendment" mode the number comes from the first cell of the last
-                    ' displayed row plus one, so a value of 3 there gives 4. It is written to the
-                    ' row last stored in mobjCurrentAmendmentReasons, not to the row being
-                    ' painted.
-                    If dgvExtensionReasons.Rows.Count > 1 Then
+                    ' In "Amendment" mode a row after the first is numbered one more than the row
+                    ' before, so one after a 3 gets 4; the first keeps its own.
+                    If e.RowIndex > 0 Then
                         Dim intNextRow As Integer
-                        intNextRow = Convert.ToInt32(dgvExtensionReasons.Rows(dgvExtensionReasons.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
+                        intNextRow = DirectCast(mbsExtensionReasons(e.RowIndex - 1), AmendmentReasons).SequenceNumber + 1
                         mobjCurrentAmendmentReasons.SequenceNumber = intNextRow
                     End If
                 End If

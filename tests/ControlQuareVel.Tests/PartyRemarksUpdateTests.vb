@@ -97,4 +97,24 @@ Public Class PartyRemarksUpdateTests
         End Using
     End Sub
 
+    ''' <summary>Amendment: an extension reason after the first (Remarks03) is numbered on from the reason before, and painting shows no error.</summary>
+    <Fact>
+    Public Sub AmendedExtensionReasonsAreNumberedOnFromThePreviousReason()
+        Dim objReasons As New AmendmentReasonsS From {New AmendmentReasons With {.SequenceNumber = 2, .Reason = "VESSEL DELAYED"}, New AmendmentReasons With {.Reason = "PORT CLOSED"}}
+        Using frmHost As New Form, pnlReasons As New Remarks03(objReasons)
+            pnlReasons.UpdateType = "Amendment"
+            frmHost.Controls.Add(pnlReasons)
+            Dim lstShown As List(Of String) = MessagesShown(
+                Sub()
+                    frmHost.Show()
+                    Application.DoEvents()
+                    pnlReasons.Refresh()
+                    Application.DoEvents()
+                End Sub)
+
+            Assert.Empty(lstShown)
+            Assert.Equal("2/3", objReasons(0).SequenceNumber & "/" & objReasons(1).SequenceNumber)
+        End Using
+    End Sub
+
 End Class
