@@ -246,16 +246,15 @@ Public Class Document01
             ' deleting row 2 of 3, the former row 3 is numbered 2 on the next paint.
             If mbsLicence.Count > e.RowIndex AndAlso mbsLicence.Item(e.RowIndex) IsNot Nothing Then
 
+                'Get Licences Item Data.
+                mobjCurrentLicence = DirectCast(mbsLicence.Item(e.RowIndex), Global.QuareVel.UC.Licence)
                 If mstrUpdateType <> "Amendment" Then
-                    'Get Licences Item Data.
-                    mobjCurrentLicence = DirectCast(mbsLicence.Item(e.RowIndex), Global.QuareVel.UC.Licence)
                     'Assign Licences Sequence Number.
 
                     mobjCurrentLicence.SequenceNumber = e.RowIndex + 1
                 Else
-                    If dgvLicence.Rows.Count > 1 Then
-                        mobjCurrentLicence.SequenceNumber = Convert.ToInt32(dgvLicence.Rows(dgvLicence.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
-                        mobjCurrentLicence.SequenceNumber = Convert.ToInt32(dgvLicence.Rows(dgvLicence.Rows.Count - 1).Cells(0).Value) + 1
+                    If e.RowIndex > 0 Then
+                        mobjCurrentLicence.SequenceNumber = DirectCast(mbsLicence.Item(e.RowIndex - 1), Global.QuareVel.UC.Licence).SequenceNumber + 1
                     End If
 
                 End If

@@ -232,14 +232,14 @@ Public Class Document01A
         'For row indicator
         If mbsSupportingDocument.Count > e.RowIndex Then
             If Not mbsSupportingDocument(e.RowIndex) Is Nothing Then
-                ' In Amendment mode the sequence continues from the last displayed row's first
-                ' cell plus one, instead of the row index.
+                ' In Amendment mode a document after the first continues from the document
+                ' before plus one (the first keeps its own), instead of the row index.
+                mobjCurrentSupportingDocument = CType(mbsSupportingDocument(e.RowIndex), SupportingDocRef)
                 If mstrUpdateType <> "Amendment" Then
-                    mobjCurrentSupportingDocument = CType(mbsSupportingDocument(e.RowIndex), SupportingDocRef)
                     mobjCurrentSupportingDocument.SequenceNumber = e.RowIndex + 1
                 Else
-                    If dgvSupportingDocument.Rows.Count > 1 Then
-                        mobjCurrentSupportingDocument.SequenceNumber = Convert.ToInt32(dgvSupportingDocument.Rows(dgvSupportingDocument.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
+                    If e.RowIndex > 0 Then
+                        mobjCurrentSupportingDocument.SequenceNumber = CType(mbsSupportingDocument(e.RowIndex - 1), SupportingDocRef).SequenceNumber + 1
                     End If
                 End If
 

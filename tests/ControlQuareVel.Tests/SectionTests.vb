@@ -276,4 +276,42 @@ Public Class SectionTests
         End Using
     End Sub
 
+    ''' <summary>Amendment: a licence (Document01) and a certificate's supporting document (Document01A) after the first are numbered on from the line before.</summary>
+    <Fact>
+    Public Sub AmendedLicencesAndDocumentsAreNumberedOnFromThePreviousLine()
+        Dim objHeader As New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+        Dim objLicences As New Licences From {New Licence With {.SequenceNumber = 2, .IDNumber = "LIC-A"}, New Licence With {.IDNumber = "LIC-B"}}
+        Using frmHost As New Form, pnlDocuments As New Document01(objLicences, New SupportingDocRefs)
+            pnlDocuments.PermitHeader = objHeader
+            pnlDocuments.UpdateType = "Amendment"
+            pnlDocuments.Bind_Controls()
+            frmHost.Controls.Add(pnlDocuments)
+            frmHost.Show()
+            Application.DoEvents()
+            pnlDocuments.Refresh()
+            Application.DoEvents()
+
+            Assert.Equal("2/3", objLicences(0).SequenceNumber & "/" & objLicences(1).SequenceNumber)
+        End Using
+        Dim objDocuments As New SupportingDocRefs From {New SupportingDocRef With {.SequenceNumber = 4, .DocumentID = "INV"}, New SupportingDocRef With {.DocumentID = "PKL"}}
+        Dim tblTypes As New DataTable
+        tblTypes.Columns.Add("Code")
+        tblTypes.Columns.Add("Description")
+        tblTypes.Rows.Add("INV", "INVOICE")
+        tblTypes.Rows.Add("PKL", "PACKING LIST")
+        Using frmHost As New Form, pnlDocuments As New Document01A(New Licences, objDocuments)
+            pnlDocuments.PermitHeader = objHeader
+            pnlDocuments.DocumentTypeDataTable = tblTypes
+            pnlDocuments.UpdateType = "Amendment"
+            pnlDocuments.Bind_Controls()
+            frmHost.Controls.Add(pnlDocuments)
+            frmHost.Show()
+            Application.DoEvents()
+            pnlDocuments.Refresh()
+            Application.DoEvents()
+
+            Assert.Equal("4/5", objDocuments(0).SequenceNumber & "/" & objDocuments(1).SequenceNumber)
+        End Using
+    End Sub
+
 End Class
