@@ -197,8 +197,8 @@ Partial Public Class Remarks01A
                 Else
                     mobjCurrentHeaderRemarks = mbsCertificateAdditionalInformation.Item(e.RowIndex)
                     'Incase no line is inserted and you save and amend.
-                    If dgvCertificateAdditionalInformation.Rows.Count > 1 Then
-                        mobjCurrentHeaderRemarks.SequenceNumber = Convert.ToInt32(dgvCertificateAdditionalInformation.Rows(dgvCertificateAdditionalInformation.Rows.GetLastRow(DataGridViewElementStates.Displayed)).Cells(0).Value) + 1
+                    If e.RowIndex > 0 Then
+                        mobjCurrentHeaderRemarks.SequenceNumber = CType(mbsCertificateAdditionalInformation.Item(e.RowIndex - 1), HeaderRemarks).SequenceNumber + 1
                     End If
                 End If
 

@@ -117,4 +117,22 @@ Public Class PartyRemarksUpdateTests
         End Using
     End Sub
 
+    ''' <summary>Amendment: a certificate's additional information line after the first (Remarks01A) is numbered on from the line before.</summary>
+    <Fact>
+    Public Sub AmendedAdditionalInformationLinesAreNumberedOnFromThePreviousLine()
+        Dim objRemarks As New HeaderRemarksS From {New HeaderRemarks With {.SequenceNumber = 2, .Remarks = "GOODS OF MALAYSIAN ORIGIN"}, New HeaderRemarks With {.Remarks = "INVOICE 123"}}
+        Using frmHost As New Form, pnlRemarks As New Remarks01A(objRemarks)
+            pnlRemarks.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+            pnlRemarks.UpdateType = "Amendment"
+            pnlRemarks.Bind_Controls()
+            frmHost.Controls.Add(pnlRemarks)
+            frmHost.Show()
+            Application.DoEvents()
+            pnlRemarks.Refresh()
+            Application.DoEvents()
+
+            Assert.Equal("2/3", objRemarks(0).SequenceNumber & "/" & objRemarks(1).SequenceNumber)
+        End Using
+    End Sub
+
 End Class
