@@ -2024,13 +2024,13 @@ Public Class HeaderRemarksDC
 
                     Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                         ErrorDatabase.LogException(mySQLEx)
                     Catch ex As Exception
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -2105,12 +2105,12 @@ Public Class HeaderRemarksDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                         ErrorDatabase.LogException(mySQLEx)
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
 
                     Catch ex As Exception
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -2173,12 +2173,12 @@ Public Class HeaderRemarksDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                         ErrorDatabase.LogException(mySQLEx)
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
 
                     Catch ex As Exception
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -2851,13 +2851,13 @@ Public Class HeaderRemarksDC
 
                     Catch mySQLEx As MySql.Data.MySqlClient.MySqlException
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                         ErrorDatabase.LogException(mySQLEx)
                     Catch ex As Exception
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -2927,12 +2927,12 @@ Public Class HeaderRemarksDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                         ErrorDatabase.LogException(mySQLEx)
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
 
                     Catch ex As Exception
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
@@ -2997,12 +2997,12 @@ Public Class HeaderRemarksDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(mySQLEx)
                         ErrorDatabase.LogException(mySQLEx)
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = mySQLEx.Message
 
                     Catch ex As Exception
                         intInsItem = 0
-                        trToSQL.Rollback()
+                        If trToSQL IsNot Nothing Then trToSQL.Rollback()
                         strErrorMessage = ex.Message
 
                     Finally
