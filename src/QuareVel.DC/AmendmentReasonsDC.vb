@@ -1665,13 +1665,13 @@ Public Class AmendmentReasonsDC
                         End If
                     Catch oExcept As MySqlException
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = oExcept.Message
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                         ErrorDatabase.LogException(oExcept)
                     Catch ex As Exception
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         cnt.Close()
@@ -1726,13 +1726,13 @@ Public Class AmendmentReasonsDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                         ErrorDatabase.LogException(oExcept)
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         ' The caller receives the raw provider message, while the user was
                         ' shown the looked-up text.
                         strErrorMessage = oExcept.Message
                     Catch ex As Exception
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         cnt.Close()
@@ -1778,11 +1778,11 @@ Public Class AmendmentReasonsDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                         ErrorDatabase.LogException(oExcept)
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = oExcept.Message
                     Catch ex As Exception
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         cnt.Close()
@@ -2389,13 +2389,13 @@ Public Class AmendmentReasonsDC
                         End If
                     Catch oExcept As MySqlException
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = oExcept.Message
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                         ErrorDatabase.LogException(oExcept)
                     Catch ex As Exception
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         cnt.Close()
@@ -2448,11 +2448,11 @@ Public Class AmendmentReasonsDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                         ErrorDatabase.LogException(oExcept)
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = oExcept.Message
                     Catch ex As Exception
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         cnt.Close()
@@ -2496,11 +2496,11 @@ Public Class AmendmentReasonsDC
                         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(oExcept)
                         ErrorDatabase.LogException(oExcept)
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = oExcept.Message
                     Catch ex As Exception
                         intNumRows = 0
-                        tr.Rollback()
+                        If tr IsNot Nothing Then tr.Rollback()
                         strErrorMessage = ex.Message
                     Finally
                         cnt.Close()

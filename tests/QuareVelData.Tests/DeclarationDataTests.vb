@@ -173,7 +173,7 @@ Public Class DeclarationDataTests
             End Sub)
     End Sub
 
-    ''' <summary>Where the connection can't be opened (no MySQL server here), SaveRecords and UpdateRecords of the remarks give False and the error, as for any other failure.</summary>
+    ''' <summary>Where the connection can't be opened (no MySQL server here), SaveRecords and UpdateRecords of the remarks and of the amendment reasons give False and the error, as for any other failure.</summary>
     <Fact>
     Public Sub SaveRecordsWhoseConnectionFailsGiveFalseAndTheError()
         UnderDatabaseType("MySQL",
@@ -181,13 +181,15 @@ Public Class DeclarationDataTests
                 Dim dsRemarks As New DataSet
                 dsRemarks.Tables.Add("TTEC_TED_HEADER_REMARKS").Columns.Add("Job_Number")
                 dsRemarks.Tables(0).Rows.Add("J1")
-                Dim astrErrors(1) As String
-                Dim abolSaved(1) As Boolean
+                Dim astrErrors(3) As String
+                Dim abolSaved(3) As Boolean
                 MessagesShown(Sub()
                                   abolSaved(0) = New QuareVel.DC.HeaderRemarksDC().SaveRecords(dsRemarks, "J1", CRNumber, UserID, astrErrors(0))
                                   abolSaved(1) = New QuareVel.DC.HeaderRemarksDC().UpdateRecords(dsRemarks, "J1", CRNumber, UserID, astrErrors(1))
+                                  abolSaved(2) = New QuareVel.DC.AmendmentReasonsDC().SaveRecords(dsRemarks, "J1", CRNumber, UserID, astrErrors(2))
+                                  abolSaved(3) = New QuareVel.DC.AmendmentReasonsDC().UpdateRecords(dsRemarks, "J1", CRNumber, UserID, astrErrors(3))
                               End Sub)
-                Assert.Equal({False, False}, abolSaved)
+                Assert.Equal({False, False, False, False}, abolSaved)
                 Assert.All(astrErrors, AddressOf Assert.NotEmpty)
             End Sub)
     End Sub
