@@ -989,14 +989,14 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
                     ' On any other exception the transaction is rolled back, the connection is
                     ' closed and the exception is rethrown, without a message box.
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1047,12 +1047,12 @@ Public Class InPaymentPermitDC
                     ' Unlike the reads, which return Nothing, a failed delete rolls back and
                     ' rethrows after the message and log, so the caller always sees the
                     ' failure.
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -1090,13 +1090,13 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Delete In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
                 Catch ex As Exception
                     ' Any other exception rolls back, closes the connection and rethrows.
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
@@ -1154,12 +1154,12 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1203,12 +1203,12 @@ Public Class InPaymentPermitDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -1247,12 +1247,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Delete In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraSqlite.Rollback()
+                    If TraSqlite IsNot Nothing Then TraSqlite.Rollback()
                     TraSqlite = Nothing
                     cnnSqlite.Close()
                     Throw ex
                 Catch ex As Exception
-                    TraSqlite.Rollback()
+                    If TraSqlite IsNot Nothing Then TraSqlite.Rollback()
                     TraSqlite = Nothing
                     cnnSqlite.Close()
                     Throw ex
@@ -1304,12 +1304,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw Ex
                 End Try
@@ -1349,12 +1349,12 @@ Public Class InPaymentPermitDC
                     dsDataSet = Nothing
                     ' After the message and log, the transaction is rolled back and the
                     ' exception rethrown, so a failed load never returns a half-filled struct.
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw Ex
                 End Try
@@ -1384,12 +1384,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw Ex
                 End Try
@@ -1441,12 +1441,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw Ex
                 End Try
@@ -1483,12 +1483,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw Ex
                 End Try
@@ -1517,12 +1517,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw Ex
                 End Try
@@ -1582,14 +1582,14 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
                     ' Any failure rolls back, closes the connection and rethrows, so the
                     ' caller always learns that the save failed.
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1640,12 +1640,12 @@ Public Class InPaymentPermitDC
                     ErrorDatabase.LogException(ex)
                     ' After the message and log, the save is rolled back and the exception
                     ' rethrown.
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
 
@@ -1689,12 +1689,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Save In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
 
@@ -1777,13 +1777,13 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
 
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1846,12 +1846,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     ' Any SQL Server error rolls back and rethrows after the message and log.
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -1906,12 +1906,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Update In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
@@ -1986,13 +1986,13 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
 
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -2053,12 +2053,12 @@ Public Class InPaymentPermitDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -2113,12 +2113,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Update In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraSql.Rollback()
+                    If TraSql IsNot Nothing Then TraSql.Rollback()
                     TraSql = Nothing
                     cnnSql.Close()
                     Throw ex
                 Catch ex As Exception
-                    TraSql.Rollback()
+                    If TraSql IsNot Nothing Then TraSql.Rollback()
                     TraSql = Nothing
                     cnnSql.Close()
                     Throw ex
