@@ -2191,7 +2191,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
                     'Save
                     objCertificateOfOrigin = New CertificateOfOriginDC
@@ -2248,9 +2248,10 @@ Public Class CertificateOfOriginApprovalDC
 
                 Try
                     conn.Open()
-                    ' Deletes and saves share this transaction. On a SQL Server error the user
-                    ' sees a message, then the transaction is rolled back and the error is
-                    ' rethrown to the caller.
+                    ' The permit and condition deletes and saves share this transaction (the
+                    ' certificate of origin has no transaction overload and commits on its own).
+                    ' On a SQL Server error the user sees a message, then the transaction is
+                    ' rolled back and the error is rethrown to the caller.
                     trans = conn.BeginTransaction
                     'Delete
                     objCertificateOfOrigin = New CertificateOfOriginDC
@@ -2260,7 +2261,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
                     'Save
                     objCertificateOfOrigin = New CertificateOfOriginDC
@@ -2337,7 +2338,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
 
                     'Save
@@ -2424,7 +2425,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
                     'Save
                     objCertificateOfOrigin = New CertificateOfOriginDC
@@ -2478,7 +2479,8 @@ Public Class CertificateOfOriginApprovalDC
 
                 Try
                     conn.Open()
-                    ' Deletes and saves share this transaction; a failure anywhere rolls it
+                    ' The permit and condition deletes and saves share this transaction (the
+                    ' certificate of origin commits on its own); a failure anywhere rolls it
                     ' back and is rethrown.
                     trans = conn.BeginTransaction
                     'Delete
@@ -2489,7 +2491,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
                     'Save
                     objCertificateOfOrigin = New CertificateOfOriginDC
@@ -2565,7 +2567,7 @@ Public Class CertificateOfOriginApprovalDC
                     objPermit.Delete(trans, strJobNumber, strCRNumber, strUserID)
                     objPermit = Nothing
                     objPermitApprovalCondition = New PermitApprovalConditionDC
-                    objPermitApprovalCondition.DeleteRecords(strJobNumber, strCRNumber, strUserID, strConditionType)
+                    objPermitApprovalCondition.DeleteRecords(trans, strJobNumber, strCRNumber, strUserID, strConditionType)
                     objPermitApprovalCondition = Nothing
                     'Save
                     objCertificateOfOrigin = New CertificateOfOriginDC
