@@ -965,15 +965,16 @@ Public Class InPaymentPermitDC
                     ' connection, before either data class is called.
                     Dim _objInPaymentDC As IInPayment = New DC.InPaymentDC
                     With _objInPaymentDC
-                        ' The in-payment record is deleted before the permit. Both calls
-                        ' receive only the three keys, not this connection or transaction.
+                        ' The in-payment record is deleted before the permit. It has no
+                        ' transaction overload and receives only the three keys; the permit
+                        ' delete below is handed this transaction.
                         .Delete(strJobNumber, strCRNumber, strUserID)
                     End With
                     _objInPaymentDC = Nothing
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1023,7 +1024,7 @@ Public Class InPaymentPermitDC
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
 
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1075,7 +1076,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqLite, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1140,7 +1141,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1183,7 +1184,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1232,7 +1233,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraSqlite, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1567,7 +1568,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TraMySql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1616,7 +1617,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqlServer, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1673,7 +1674,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqLite, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1743,7 +1744,7 @@ Public Class InPaymentPermitDC
                     With _objPermitDC
                         ' The permit is deleted right after the in-payment record, before
                         ' anything is inserted.
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1763,7 +1764,7 @@ Public Class InPaymentPermitDC
                     With _objPermitDC
                         ' The permit is saved last. The commit on the next step is reached
                         ' only if all four calls return.
-                        .Save(Me.Permit)
+                        .Save(TraMySql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1807,7 +1808,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1825,7 +1826,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqlServer, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1876,7 +1877,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqLite, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1892,7 +1893,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqLite, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1956,7 +1957,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1972,7 +1973,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TraMySql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -2017,7 +2018,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -2033,7 +2034,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqlServer, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -2083,7 +2084,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraSql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -2099,7 +2100,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TraSql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
