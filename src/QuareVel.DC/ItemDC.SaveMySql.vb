@@ -179,9 +179,13 @@ Partial Public Class ItemDC
                         "Customs_Duty_Rate_Value, " &
                         "Customs_Duty_Rate_UOM, " &
                         "Customs_Duty_Rate_Amount, " &
+                        "Other_Tax_Rate_Value, " &
+                        "Other_Tax_Rate_UOM, " &
+                        "Other_Tax_Amount, " &
                         "Goods_Services_Tax_Refund_Amount, " &
                         "Excise_Duty_Refund_Amount, " &
                         "Customs_Duty_Refund_Amount, " &
+                        "Other_Tax_Refund_Amount, " &
                         "Complete_Indicator, " &
                         "Task_ID, " &
                         "Time_Stamp" &
@@ -246,9 +250,13 @@ Partial Public Class ItemDC
                         "?Customs_Duty_Rate_Value, " &
                         "?Customs_Duty_Rate_UOM, " &
                         "?Customs_Duty_Rate_Amount, " &
+                        "?Other_Tax_Rate_Value, " &
+                        "?Other_Tax_Rate_UOM, " &
+                        "?Other_Tax_Amount, " &
                         "?Goods_Services_Tax_Refund_Amount, " &
                         "?Excise_Duty_Refund_Amount, " &
                         "?Customs_Duty_Refund_Amount, " &
+                        "?Other_Tax_Refund_Amount, " &
                         "?Complete_Indicator, " &
                         "?Task_ID, " &
                         "?Time_Stamp" &
@@ -330,9 +338,13 @@ Partial Public Class ItemDC
                 .Parameters.Add("?Customs_Duty_Rate_Value", CustomsDutyRateValue)
                 .Parameters.Add("?Customs_Duty_Rate_UOM", CustomsDutyRateUOM)
                 .Parameters.Add("?Customs_Duty_Rate_Amount", CustomsDutyRateAmount)
+                .Parameters.Add("?Other_Tax_Rate_Value", OtherTaxRateValue)
+                .Parameters.Add("?Other_Tax_Rate_UOM", OtherTaxRateUOM)
+                .Parameters.Add("?Other_Tax_Amount", OtherTaxAmount)
                 .Parameters.Add("?Goods_Services_Tax_Refund_Amount", GoodsServicesTaxRefundAmount)
                 .Parameters.Add("?Excise_Duty_Refund_Amount", ExciseDutyRefundAmount)
                 .Parameters.Add("?Customs_Duty_Refund_Amount", CustomsDutyRefundAmount)
+                .Parameters.Add("?Other_Tax_Refund_Amount", OtherTaxRefundAmount)
                 ' Stored as 1 or 0 in the same way as the dutiable and controlled flags.
                 If CompleteIndicator Then
                     .Parameters.Add("?Complete_Indicator", 1)
