@@ -191,9 +191,13 @@ Partial Public Class ItemDC
                                         "Customs_Duty_Rate_Value = ?Customs_Duty_Rate_Value, " & _
                                         "Customs_Duty_Rate_UOM = ?Customs_Duty_Rate_UOM, " & _
                                         "Customs_Duty_Rate_Amount = ?Customs_Duty_Rate_Amount, " & _
+                                        "Other_Tax_Rate_Value = ?Other_Tax_Rate_Value, " & _
+                                        "Other_Tax_Rate_UOM = ?Other_Tax_Rate_UOM, " & _
+                                        "Other_Tax_Amount = ?Other_Tax_Amount, " & _
                                         "Goods_Services_Tax_Refund_Amount = ?Goods_Services_Tax_Refund_Amount, " & _
                                         "Excise_Duty_Refund_Amount = ?Excise_Duty_Refund_Amount, " & _
                                         "Customs_Duty_Refund_Amount = ?Customs_Duty_Refund_Amount, " & _
+                                        "Other_Tax_Refund_Amount = ?Other_Tax_Refund_Amount, " & _
                                         "Complete_Indicator = ?Complete_Indicator, " & _
                                         "Task_ID = ?Task_ID, " & _
                                         "Time_Stamp = ?Time_Stamp " & _
@@ -276,9 +280,13 @@ Partial Public Class ItemDC
                         .Parameters.Add("?Customs_Duty_Rate_Value", Me.CustomsDutyRateValue)
                         .Parameters.Add("?Customs_Duty_Rate_UOM", Me.CustomsDutyRateUOM)
                         .Parameters.Add("?Customs_Duty_Rate_Amount", Me.CustomsDutyRateAmount)
+                        .Parameters.Add("?Other_Tax_Rate_Value", Me.OtherTaxRateValue)
+                        .Parameters.Add("?Other_Tax_Rate_UOM", Me.OtherTaxRateUOM)
+                        .Parameters.Add("?Other_Tax_Amount", Me.OtherTaxAmount)
                         .Parameters.Add("?Goods_Services_Tax_Refund_Amount", Me.GoodsServicesTaxRefundAmount)
                         .Parameters.Add("?Excise_Duty_Refund_Amount", Me.ExciseDutyRefundAmount)
                         .Parameters.Add("?Customs_Duty_Refund_Amount", Me.CustomsDutyRefundAmount)
+                        .Parameters.Add("?Other_Tax_Refund_Amount", Me.OtherTaxRefundAmount)
                         If Me.CompleteIndicator Then
                             .Parameters.Add("?Complete_Indicator", 1)
                         Else
@@ -484,7 +492,7 @@ Partial Public Class ItemDC
                     Throw ex
                 End Try
             ' Same steps as the MySQL branch, with @-named parameters for SqlClient. This
-            ' statement also writes the four Other_Tax columns and Item_CertficateCDS_Indicator.
+            ' statement also writes Item_CertficateCDS_Indicator.
             Case "SQLEXPRESS"
                 '// Update into permit system database
                 Dim strConnectionString As String = CalnoRixRegReader.getConnString(strDatabaseType, "")

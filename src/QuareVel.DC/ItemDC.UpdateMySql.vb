@@ -101,14 +101,13 @@ Partial Public Class ItemDC
         Me.CustomsDutyRateValue = sItem.CustomsDutyRateValue
         Me.CustomsDutyRateUOM = sItem.CustomsDutyRateUOM
         Me.CustomsDutyRateAmount = sItem.CustomsDutyRateAmount
-        ' These three values go to private fields only and are not written to the item row
-        ' below.
         Me.mdblOtherTaxRateValue = sItem.OtherTaxRateValue
         Me.mstrOtherTaxRateUOM = sItem.OtherTaxRateUOM
         Me.mdblOtherTaxAmount = sItem.OtherTaxAmount
         Me.GoodsServicesTaxRefundAmount = sItem.GoodsServicesTaxRefundAmount
         Me.ExciseDutyRefundAmount = sItem.ExciseDutyRefundAmount
         Me.CustomsDutyRefundAmount = sItem.CustomsDutyRefundAmount
+        Me.OtherTaxRefundAmount = sItem.OtherTaxRefundAmount
         Me.ItemDescriptions = sItem.ItemDescriptions
         Me.ItemMarksAndNumbers = sItem.ItemMarksAndNumbers
         Me.ItemCASCProducts = sItem.ItemCASCProducts
@@ -190,9 +189,13 @@ Partial Public Class ItemDC
                                 "Customs_Duty_Rate_Value = ?Customs_Duty_Rate_Value, " & _
                                 "Customs_Duty_Rate_UOM = ?Customs_Duty_Rate_UOM, " & _
                                 "Customs_Duty_Rate_Amount = ?Customs_Duty_Rate_Amount, " & _
+                                "Other_Tax_Rate_Value = ?Other_Tax_Rate_Value, " & _
+                                "Other_Tax_Rate_UOM = ?Other_Tax_Rate_UOM, " & _
+                                "Other_Tax_Amount = ?Other_Tax_Amount, " & _
                                 "Goods_Services_Tax_Refund_Amount = ?Goods_Services_Tax_Refund_Amount, " & _
                                 "Excise_Duty_Refund_Amount = ?Excise_Duty_Refund_Amount, " & _
                                 "Customs_Duty_Refund_Amount = ?Customs_Duty_Refund_Amount, " & _
+                                "Other_Tax_Refund_Amount = ?Other_Tax_Refund_Amount, " & _
                                 "Complete_Indicator = ?Complete_Indicator, " & _
                                 "Task_ID = ?Task_ID, " & _
                                 "Time_Stamp = ?Time_Stamp " & _
@@ -278,9 +281,13 @@ Partial Public Class ItemDC
                 .Parameters.Add("?Customs_Duty_Rate_Value", CDbl(Me.CustomsDutyRateValue))
                 .Parameters.Add("?Customs_Duty_Rate_UOM", CStr(Me.CustomsDutyRateUOM))
                 .Parameters.Add("?Customs_Duty_Rate_Amount", CDbl(Me.CustomsDutyRateAmount))
+                .Parameters.Add("?Other_Tax_Rate_Value", CDbl(Me.OtherTaxRateValue))
+                .Parameters.Add("?Other_Tax_Rate_UOM", CStr(Me.OtherTaxRateUOM))
+                .Parameters.Add("?Other_Tax_Amount", CDbl(Me.OtherTaxAmount))
                 .Parameters.Add("?Goods_Services_Tax_Refund_Amount", CDbl(Me.GoodsServicesTaxRefundAmount))
                 .Parameters.Add("?Excise_Duty_Refund_Amount", CDbl(Me.ExciseDutyRefundAmount))
                 .Parameters.Add("?Customs_Duty_Refund_Amount", CDbl(Me.CustomsDutyRefundAmount))
+                .Parameters.Add("?Other_Tax_Refund_Amount", CDbl(Me.OtherTaxRefundAmount))
                 If Me.CompleteIndicator = True Then
                     .Parameters.Add("?Complete_Indicator", 1)
                 Else
