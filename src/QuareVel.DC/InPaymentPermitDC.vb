@@ -965,15 +965,16 @@ Public Class InPaymentPermitDC
                     ' connection, before either data class is called.
                     Dim _objInPaymentDC As IInPayment = New DC.InPaymentDC
                     With _objInPaymentDC
-                        ' The in-payment record is deleted before the permit. Both calls
-                        ' receive only the three keys, not this connection or transaction.
+                        ' The in-payment record is deleted before the permit. It has no
+                        ' transaction overload and receives only the three keys; the permit
+                        ' delete below is handed this transaction.
                         .Delete(strJobNumber, strCRNumber, strUserID)
                     End With
                     _objInPaymentDC = Nothing
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -989,14 +990,14 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
                     ' On any other exception the transaction is rolled back, the connection is
                     ' closed and the exception is rethrown, without a message box.
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1023,7 +1024,7 @@ Public Class InPaymentPermitDC
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
 
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1047,12 +1048,12 @@ Public Class InPaymentPermitDC
                     ' Unlike the reads, which return Nothing, a failed delete rolls back and
                     ' rethrows after the message and log, so the caller always sees the
                     ' failure.
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -1075,7 +1076,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqLite, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1090,13 +1091,13 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Delete In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
                 Catch ex As Exception
                     ' Any other exception rolls back, closes the connection and rethrows.
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
@@ -1140,7 +1141,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1154,12 +1155,12 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1183,7 +1184,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1203,12 +1204,12 @@ Public Class InPaymentPermitDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -1232,7 +1233,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraSqlite, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1247,12 +1248,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Delete In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraSqlite.Rollback()
+                    If TraSqlite IsNot Nothing Then TraSqlite.Rollback()
                     TraSqlite = Nothing
                     cnnSqlite.Close()
                     Throw ex
                 Catch ex As Exception
-                    TraSqlite.Rollback()
+                    If TraSqlite IsNot Nothing Then TraSqlite.Rollback()
                     TraSqlite = Nothing
                     cnnSqlite.Close()
                     Throw ex
@@ -1304,12 +1305,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw Ex
                 End Try
@@ -1349,12 +1350,12 @@ Public Class InPaymentPermitDC
                     dsDataSet = Nothing
                     ' After the message and log, the transaction is rolled back and the
                     ' exception rethrown, so a failed load never returns a half-filled struct.
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw Ex
                 End Try
@@ -1384,12 +1385,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw Ex
                 End Try
@@ -1441,12 +1442,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     cnnMySql.Close()
                     Throw Ex
                 End Try
@@ -1483,12 +1484,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TraSqlServer.Rollback()
+                    If TraSqlServer IsNot Nothing Then TraSqlServer.Rollback()
                     cnnSqlServer.Close()
                     Throw Ex
                 End Try
@@ -1517,12 +1518,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw ex
                 Catch Ex As Exception
                     dsDataSet = Nothing
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     cnnSqLite.Close()
                     Throw Ex
                 End Try
@@ -1567,7 +1568,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TraMySql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1582,14 +1583,14 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
                     ' Any failure rolls back, closes the connection and rethrows, so the
                     ' caller always learns that the save failed.
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1616,7 +1617,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqlServer, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1640,12 +1641,12 @@ Public Class InPaymentPermitDC
                     ErrorDatabase.LogException(ex)
                     ' After the message and log, the save is rolled back and the exception
                     ' rethrown.
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
 
@@ -1673,7 +1674,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqLite, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1689,12 +1690,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Save In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
 
@@ -1743,7 +1744,7 @@ Public Class InPaymentPermitDC
                     With _objPermitDC
                         ' The permit is deleted right after the in-payment record, before
                         ' anything is inserted.
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1763,7 +1764,7 @@ Public Class InPaymentPermitDC
                     With _objPermitDC
                         ' The permit is saved last. The commit on the next step is reached
                         ' only if all four calls return.
-                        .Save(Me.Permit)
+                        .Save(TraMySql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1777,13 +1778,13 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
 
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -1807,7 +1808,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1825,7 +1826,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqlServer, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1846,12 +1847,12 @@ Public Class InPaymentPermitDC
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
                     ' Any SQL Server error rolls back and rethrows after the message and log.
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -1876,7 +1877,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqLite, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1892,7 +1893,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqLite, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1906,12 +1907,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Update In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqLite.Rollback()
+                    If TrnSqLite IsNot Nothing Then TrnSqLite.Rollback()
                     TrnSqLite = Nothing
                     cnnSqLite.Close()
                     Throw ex
@@ -1956,7 +1957,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraMySql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -1972,7 +1973,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TraMySql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -1986,13 +1987,13 @@ Public Class InPaymentPermitDC
                 Catch ex As MySqlException
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
                 Catch ex As Exception
 
-                    TraMySql.Rollback()
+                    If TraMySql IsNot Nothing Then TraMySql.Rollback()
                     TraMySql = Nothing
                     cnnMySql.Close()
                     Throw ex
@@ -2017,7 +2018,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TrnSqlServer, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -2033,7 +2034,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TrnSqlServer, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -2053,12 +2054,12 @@ Public Class InPaymentPermitDC
                     End If
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
                 Catch ex As Exception
-                    TrnSqlServer.Rollback()
+                    If TrnSqlServer IsNot Nothing Then TrnSqlServer.Rollback()
                     TrnSqlServer = Nothing
                     cnnSqlServer.Close()
                     Throw ex
@@ -2083,7 +2084,7 @@ Public Class InPaymentPermitDC
 
                     Dim _objPermitDC As IPermit = New DC.PermitDC
                     With _objPermitDC
-                        .Delete(strJobNumber, strCRNumber, strUserID)
+                        .Delete(TraSql, strJobNumber, strCRNumber, strUserID)
                     End With
                     _objPermitDC = Nothing
 
@@ -2099,7 +2100,7 @@ Public Class InPaymentPermitDC
 
                     _objPermitDC = New DC.PermitDC
                     With _objPermitDC
-                        .Save(Me.Permit)
+                        .Save(TraSql, Me.Permit)
                     End With
                     _objPermitDC = Nothing
 
@@ -2113,12 +2114,12 @@ Public Class InPaymentPermitDC
                     MessageBox.Show("In Payment - " & ex.Message, "Update In Payment")
                     If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then CalnoRixExceptionEvent.LogNoPrompt(ex)
                     ErrorDatabase.LogException(ex)
-                    TraSql.Rollback()
+                    If TraSql IsNot Nothing Then TraSql.Rollback()
                     TraSql = Nothing
                     cnnSql.Close()
                     Throw ex
                 Catch ex As Exception
-                    TraSql.Rollback()
+                    If TraSql IsNot Nothing Then TraSql.Rollback()
                     TraSql = Nothing
                     cnnSql.Close()
                     Throw ex
