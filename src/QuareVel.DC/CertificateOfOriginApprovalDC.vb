@@ -1944,8 +1944,9 @@ Public Class CertificateOfOriginApprovalDC
     'Save
     '******************
     Public Sub Save(ByVal sCertificateOfOriginApproval As structCertificateOfOriginApproval) Implements ICertificateOfOriginApproval.Save
-        ' Writes all three parts of an approval in one transaction: the certificate of origin,
-        ' then the permit, then each approval condition in array order. The parts are first
+        ' Writes all three parts of an approval: the certificate of origin (on its own
+        ' connection, as it has no transaction overload), then in one transaction the permit,
+        ' then each approval condition in array order. The parts are first
         ' copied into this object's properties, so they stay readable through those properties
         ' after the call. Errors roll back, close the connection and rethrow.
         Dim strDatabaseName As String = CalnoRixRegReader.getDatabaseType
@@ -2148,7 +2149,8 @@ Public Class CertificateOfOriginApprovalDC
     'Update
     '******************
     Public Sub Update(ByVal sCertificateOfOriginApproval As structCertificateOfOriginApproval, ByRef strJobNumber As String, ByRef strCRNumber As String, ByRef strUserID As String, ByVal strConditionType As String) Implements ICertificateOfOriginApproval.Update
-        ' Update replaces the record inside one transaction. It first removes the parts found
+        ' Update replaces the record inside one transaction (the certificate of origin, which
+        ' has no transaction overload, commits on its own). It first removes the parts found
         ' under the passed job number, CR number and user ID, then saves the parts held in
         ' sCertificateOfOriginApproval. Conditions go through DeleteRecords for
         ' strConditionType and are then saved one by one from the new array, so pass the
