@@ -51,21 +51,11 @@ Public Class PartyRemarksUpdateTests
     <Fact>
     Public Sub AmendedReasonsAreNumberedOnFromThePreviousReason()
         Dim objReasons As New AmendmentReasonsS From {New AmendmentReasons With {.SequenceNumber = 2, .Reason = "WRONG HS CODE"}, New AmendmentReasons With {.Reason = "WRONG QUANTITY"}}
-        Using frmHost As New Form, pnlReasons As New Update09(objReasons)
-            pnlReasons.UpdateType = "Amendment"
-            pnlReasons.Bind_Controls()
-            frmHost.Controls.Add(pnlReasons)
-            Dim lstShown As List(Of String) = MessagesShown(
-                Sub()
-                    frmHost.Show()
-                    Application.DoEvents()
-                    pnlReasons.Refresh()
-                    Application.DoEvents()
-                End Sub)
-
-            Assert.Empty(lstShown)
-            Assert.Equal("2/3", objReasons(0).SequenceNumber & "/" & objReasons(1).SequenceNumber)
-        End Using
+        Dim pnlReasons As New Update09(objReasons)
+        pnlReasons.UpdateType = "Amendment"
+        pnlReasons.Bind_Controls()
+        Assert.Empty(SectionTests.Painted(pnlReasons))
+        Assert.Equal("2/3", objReasons(0).SequenceNumber & "/" & objReasons(1).SequenceNumber)
     End Sub
 
     ''' <summary>Amendment: a cancellation's supporting document after the first (Update03) is numbered on from the one before, and painting shows no error.</summary>
@@ -77,62 +67,36 @@ Public Class PartyRemarksUpdateTests
         tblTypes.Columns.Add("Description")
         tblTypes.Rows.Add("INV", "INVOICE")
         tblTypes.Rows.Add("PKL", "PACKING LIST")
-        Using frmHost As New Form, pnlDocuments As New Update03
-            pnlDocuments.PermitUpdate = New Global.QuareVel.UC.Update With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
-            pnlDocuments.PermitSupportDocRefs = objDocuments
-            pnlDocuments.DocumentTypeDataTable = tblTypes
-            pnlDocuments.UpdateType = "Amendment"
-            pnlDocuments.Bind_Controls()
-            frmHost.Controls.Add(pnlDocuments)
-            Dim lstShown As List(Of String) = MessagesShown(
-                Sub()
-                    frmHost.Show()
-                    Application.DoEvents()
-                    pnlDocuments.Refresh()
-                    Application.DoEvents()
-                End Sub)
-
-            Assert.Empty(lstShown)
-            Assert.Equal("4/5", objDocuments(0).SequenceNumber & "/" & objDocuments(1).SequenceNumber)
-        End Using
+        Dim pnlDocuments As New Update03
+        pnlDocuments.PermitUpdate = New Global.QuareVel.UC.Update With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+        pnlDocuments.PermitSupportDocRefs = objDocuments
+        pnlDocuments.DocumentTypeDataTable = tblTypes
+        pnlDocuments.UpdateType = "Amendment"
+        pnlDocuments.Bind_Controls()
+        Assert.Empty(SectionTests.Painted(pnlDocuments))
+        Assert.Equal("4/5", objDocuments(0).SequenceNumber & "/" & objDocuments(1).SequenceNumber)
     End Sub
 
     ''' <summary>Amendment: an extension reason after the first (Remarks03) is numbered on from the reason before, and painting shows no error.</summary>
     <Fact>
     Public Sub AmendedExtensionReasonsAreNumberedOnFromThePreviousReason()
         Dim objReasons As New AmendmentReasonsS From {New AmendmentReasons With {.SequenceNumber = 2, .Reason = "VESSEL DELAYED"}, New AmendmentReasons With {.Reason = "PORT CLOSED"}}
-        Using frmHost As New Form, pnlReasons As New Remarks03(objReasons)
-            pnlReasons.UpdateType = "Amendment"
-            frmHost.Controls.Add(pnlReasons)
-            Dim lstShown As List(Of String) = MessagesShown(
-                Sub()
-                    frmHost.Show()
-                    Application.DoEvents()
-                    pnlReasons.Refresh()
-                    Application.DoEvents()
-                End Sub)
-
-            Assert.Empty(lstShown)
-            Assert.Equal("2/3", objReasons(0).SequenceNumber & "/" & objReasons(1).SequenceNumber)
-        End Using
+        Dim pnlReasons As New Remarks03(objReasons)
+        pnlReasons.UpdateType = "Amendment"
+        Assert.Empty(SectionTests.Painted(pnlReasons))
+        Assert.Equal("2/3", objReasons(0).SequenceNumber & "/" & objReasons(1).SequenceNumber)
     End Sub
 
     ''' <summary>Amendment: a certificate's additional information line after the first (Remarks01A) is numbered on from the line before.</summary>
     <Fact>
     Public Sub AmendedAdditionalInformationLinesAreNumberedOnFromThePreviousLine()
         Dim objRemarks As New HeaderRemarksS From {New HeaderRemarks With {.SequenceNumber = 2, .Remarks = "GOODS OF MALAYSIAN ORIGIN"}, New HeaderRemarks With {.Remarks = "INVOICE 123"}}
-        Using frmHost As New Form, pnlRemarks As New Remarks01A(objRemarks)
-            pnlRemarks.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
-            pnlRemarks.UpdateType = "Amendment"
-            pnlRemarks.Bind_Controls()
-            frmHost.Controls.Add(pnlRemarks)
-            frmHost.Show()
-            Application.DoEvents()
-            pnlRemarks.Refresh()
-            Application.DoEvents()
-
-            Assert.Equal("2/3", objRemarks(0).SequenceNumber & "/" & objRemarks(1).SequenceNumber)
-        End Using
+        Dim pnlRemarks As New Remarks01A(objRemarks)
+        pnlRemarks.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+        pnlRemarks.UpdateType = "Amendment"
+        pnlRemarks.Bind_Controls()
+        SectionTests.Painted(pnlRemarks)
+        Assert.Equal("2/3", objRemarks(0).SequenceNumber & "/" & objRemarks(1).SequenceNumber)
     End Sub
 
 End Class

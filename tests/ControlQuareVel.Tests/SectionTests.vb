@@ -9,6 +9,23 @@ Public Class SectionTests
         Return ctlSection.Controls.Find(strName, True)(0)
     End Function
 
+    ''' <summary>
+    ''' Shows the section on a form and paints it once more (the grids number their lines as they
+    ''' paint them), giving the titles of the messages shown meanwhile.
+    ''' </summary>
+    Friend Shared Function Painted(ByVal ctlSection As Control) As List(Of String)
+        Using frmHost As New Form
+            frmHost.Controls.Add(ctlSection)
+            Return MessagesShown(
+                Sub()
+                    frmHost.Show()
+                    Application.DoEvents()
+                    ctlSection.Refresh()
+                    Application.DoEvents()
+                End Sub)
+        End Using
+    End Function
+
     ''' <summary>Types into a box, then leaves it for the next one, which validates it.</summary>
     Private Shared Sub Enter(ByVal ctlSection As Control, ByVal strName As String, ByVal strText As String, ByVal strNext As String)
         Dim ctlBox As Control = Box(ctlSection, strName)
@@ -248,32 +265,20 @@ Public Class SectionTests
         tblTypes.Columns.Add("Certificate_Type_Description")
         tblTypes.Rows.Add("CO", "CERTIFICATE OF ORIGIN")
         tblTypes.Rows.Add("GSP", "GSP FORM A")
-        Using frmHost As New Form, pnlCertificate As New Certificate02A(objCertificates)
-            pnlCertificate.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
-            pnlCertificate.CertificateTypeDataTable = tblTypes
-            pnlCertificate.UpdateType = "Amendment"
-            pnlCertificate.Bind_Controls()
-            frmHost.Controls.Add(pnlCertificate)
-            frmHost.Show()
-            Application.DoEvents()
-            pnlCertificate.Refresh()
-            Application.DoEvents()
-
-            Assert.Equal("3/4", objCertificates(0).SequenceNumber & "/" & objCertificates(1).SequenceNumber)
-        End Using
+        Dim pnlCertificate As New Certificate02A(objCertificates)
+        pnlCertificate.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+        pnlCertificate.CertificateTypeDataTable = tblTypes
+        pnlCertificate.UpdateType = "Amendment"
+        pnlCertificate.Bind_Controls()
+        Painted(pnlCertificate)
+        Assert.Equal("3/4", objCertificates(0).SequenceNumber & "/" & objCertificates(1).SequenceNumber)
         Dim objTransportLines As New CertificateDetailsOthersS From {New CertificateDetailsOthers With {.SequenceNumber = 3, .DetailsItem = "BY SEA"}, New CertificateDetailsOthers With {.DetailsItem = "VIA PORT KLANG"}}
-        Using frmHost As New Form, pnlTransport As New Certificate05(objTransportLines)
-            pnlTransport.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
-            pnlTransport.UpdateType = "Amendment"
-            pnlTransport.Bind_Controls()
-            frmHost.Controls.Add(pnlTransport)
-            frmHost.Show()
-            Application.DoEvents()
-            pnlTransport.Refresh()
-            Application.DoEvents()
-
-            Assert.Equal("3/4", objTransportLines(0).SequenceNumber & "/" & objTransportLines(1).SequenceNumber)
-        End Using
+        Dim pnlTransport As New Certificate05(objTransportLines)
+        pnlTransport.PermitHeader = New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
+        pnlTransport.UpdateType = "Amendment"
+        pnlTransport.Bind_Controls()
+        Painted(pnlTransport)
+        Assert.Equal("3/4", objTransportLines(0).SequenceNumber & "/" & objTransportLines(1).SequenceNumber)
     End Sub
 
     ''' <summary>Amendment: a licence (Document01) and a certificate's supporting document (Document01A) after the first are numbered on from the line before.</summary>
@@ -281,37 +286,25 @@ Public Class SectionTests
     Public Sub AmendedLicencesAndDocumentsAreNumberedOnFromThePreviousLine()
         Dim objHeader As New Header With {.JobNumber = "J1", .CRNumber = "C1", .UserID = "U1"}
         Dim objLicences As New Licences From {New Licence With {.SequenceNumber = 2, .IDNumber = "LIC-A"}, New Licence With {.IDNumber = "LIC-B"}}
-        Using frmHost As New Form, pnlDocuments As New Document01(objLicences, New SupportingDocRefs)
-            pnlDocuments.PermitHeader = objHeader
-            pnlDocuments.UpdateType = "Amendment"
-            pnlDocuments.Bind_Controls()
-            frmHost.Controls.Add(pnlDocuments)
-            frmHost.Show()
-            Application.DoEvents()
-            pnlDocuments.Refresh()
-            Application.DoEvents()
-
-            Assert.Equal("2/3", objLicences(0).SequenceNumber & "/" & objLicences(1).SequenceNumber)
-        End Using
+        Dim pnlLicences As New Document01(objLicences, New SupportingDocRefs)
+        pnlLicences.PermitHeader = objHeader
+        pnlLicences.UpdateType = "Amendment"
+        pnlLicences.Bind_Controls()
+        Painted(pnlLicences)
+        Assert.Equal("2/3", objLicences(0).SequenceNumber & "/" & objLicences(1).SequenceNumber)
         Dim objDocuments As New SupportingDocRefs From {New SupportingDocRef With {.SequenceNumber = 4, .DocumentID = "INV"}, New SupportingDocRef With {.DocumentID = "PKL"}}
         Dim tblTypes As New DataTable
         tblTypes.Columns.Add("Code")
         tblTypes.Columns.Add("Description")
         tblTypes.Rows.Add("INV", "INVOICE")
         tblTypes.Rows.Add("PKL", "PACKING LIST")
-        Using frmHost As New Form, pnlDocuments As New Document01A(New Licences, objDocuments)
-            pnlDocuments.PermitHeader = objHeader
-            pnlDocuments.DocumentTypeDataTable = tblTypes
-            pnlDocuments.UpdateType = "Amendment"
-            pnlDocuments.Bind_Controls()
-            frmHost.Controls.Add(pnlDocuments)
-            frmHost.Show()
-            Application.DoEvents()
-            pnlDocuments.Refresh()
-            Application.DoEvents()
-
-            Assert.Equal("4/5", objDocuments(0).SequenceNumber & "/" & objDocuments(1).SequenceNumber)
-        End Using
+        Dim pnlDocuments As New Document01A(New Licences, objDocuments)
+        pnlDocuments.PermitHeader = objHeader
+        pnlDocuments.DocumentTypeDataTable = tblTypes
+        pnlDocuments.UpdateType = "Amendment"
+        pnlDocuments.Bind_Controls()
+        Painted(pnlDocuments)
+        Assert.Equal("4/5", objDocuments(0).SequenceNumber & "/" & objDocuments(1).SequenceNumber)
     End Sub
 
 End Class
